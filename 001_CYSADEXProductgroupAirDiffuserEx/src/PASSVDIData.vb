@@ -1,0 +1,28 @@
+Imports CYSADEX.Core
+Imports CYSADEX.Core.Model.IOC
+
+Public Class PASSVDIData
+    Inherits VDIStandardData
+
+    Public Sub New(ByVal ordercode As IOrderCode)
+        MyBase.New(ordercode)
+    End Sub
+
+    Public Overrides ReadOnly Property VDI110Filename As String
+        Get
+            Return DirectoryOfFile & Deckenluftdurchlass & "PASSCLEAN PASS.110"
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property Blatt800 As String
+        Get
+            Dim plenumbox As String = If(Me.GetPlenumbox() <> String.Empty, "-" & Me.GetPlenumbox(), String.Empty)
+            Dim airfloretion As String = If(Me.GetAirflowdirection() <> "0", "-" & Me.GetAirflowdirection(), String.Empty)
+            Dim controllipseal As String = If(Me.GetVolumeflowratecontrolLipseal() <> String.Empty, "-" & Me.GetVolumeflowratecontrolLipseal(), String.Empty)
+            ' The airflow direction is kept only when a plenum box is chosen. A lip seal
+            ' segment appears only for the four known seal codes.
+            Return Me.GetSeries() & "-" & Me.GetFrontdesign() & plenumbox & If(plenumbox <> String.Empty, airfloretion, String.Empty) & controllipseal & Separator & Me.Size & Separator
+        End Get
+    End Property
+
+End Class

@@ -1,0 +1,11 @@
+namespace DorsaTor
+{
+    /// <summary>
+    /// The default value is AC, the first member. Reordering members changes their numeric values.
+    /// </summary>
+    enum FanType
+    {
+        AC,
+        EC
+    }
+}

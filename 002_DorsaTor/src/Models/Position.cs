@@ -1,0 +1,11 @@
+namespace DorsaTor.Models
+{
+    /// <summary>
+    /// Plain row type. Name may be null when unset.
+    /// </summary>
+    class Position
+    {
+        public int Pk { get; set; }
+        public string Name { get; set; }
+    }
+}

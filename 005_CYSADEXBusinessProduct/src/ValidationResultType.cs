@@ -1,0 +1,14 @@
+namespace CYSADEX.Business.Product
+{
+    /// <summary>
+    /// Declared from None to Critical, so the numeric values rise in that order; None is 0 and the
+    /// default.
+    /// </summary>
+    public enum ValidationResultType
+    {
+        None,
+        Information,
+        Warning,
+        Critical,
+    }
+}

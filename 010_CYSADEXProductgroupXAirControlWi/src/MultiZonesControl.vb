@@ -1,0 +1,5 @@
+Public Class MultiZonesControl
+    Inherits SelfContainedZonesControl
+
+    Public Property NumberOfZoneMasters As Integer
+End Class

@@ -1,0 +1,40 @@
+Namespace Autodesk.Revit.DB
+
+#Region "Enumerations"
+
+''' <summary>
+''' Values are explicit, negative and unordered, so no range check or arithmetic on them holds.
+''' There is no zero member: an unset field holds 0, which matches no group, while INVALID is -1.
+''' </summary>
+Public Enum BuiltInParameterGroup
+	PG_GENERAL = -5000173
+	PG_DATA = -5000175
+	PG_TITLE = -5000149
+	PG_TEXT = -5000123
+	PG_IDENTITY_DATA = -5000100
+	PG_GEOMETRY = -5000101
+	PG_CONSTRAINTS = -5000119
+	PG_MECHANICAL = -5000113
+	PG_PLUMBING = -5000111
+	PG_MECHANICAL_AIRFLOW = -5000127
+	PG_SEGMENTS_FITTINGS = -5000205
+	PG_FITTING = -5000168
+	PG_MATERIALS = -5000105
+	PG_INSULATION = -5000188
+	PG_ANALYTICAL_MODEL = -5000145
+	PG_ANALYTICAL_PROPERTIES = -5000192
+	PG_ANALYTICAL_ALIGNMENT = -5000191
+	PG_ANALYSIS_RESULTS = -5000161
+	PG_ENERGY_ANALYSIS = -5000129
+	PG_CONCEPTUAL_ENERGY_DATA = -5000167
+	PG_GREEN_BUILDING = -5000157
+	PG_IFC = -5000131
+	PG_CONSTRUCTION = -5000103
+	PG_FABRICATION_PRODUCT_DATA = -5000210
+	PG_FLEXIBLE = -5000172
+	INVALID = -1
+End Enum
+
+#End Region
+
+End Namespace

@@ -1,0 +1,250 @@
+Imports System.Runtime.Serialization
+Imports CYSADEX.Application.Service.v1.DataContracts
+
+''' <summary>
+''' The cysadex Application service contract.
+''' </summary>
+<System.ServiceModel.ServiceContract(SessionMode:=System.ServiceModel.SessionMode.Required)>
+Public Interface ICysadexService
+
+#Region "Properties set by CYSADEX (our client) are available via the service"
+
+	''' <summary>
+	''' Returns all countries for which prices are available.
+	''' </summary>
+	<System.ServiceModel.OperationContract>
+	Function GetSupportedCountries() As List(Of String)
+
+	''' <summary>
+	''' Returns the current country for the online check.
+	''' </summary>
+	<System.ServiceModel.OperationContract>
+	Function GetCountry() As String
+
+	''' <summary>
+	''' Sets the current country for the online check.
+	''' </summary>
+	''' <param name="country">
+	''' The country as string
+	''' </param>
+	<System.ServiceModel.OperationContract>
+	Function SetCountry(country As String) As Boolean
+
+	''' <summary>
+	''' Returns all languages supported to get texts for the products from PIM  and price information from ERP.
+	''' </summary>
+	<System.ServiceModel.OperationContract>
+	Function GetSupportedLanguages() As List(Of String)
+
+	''' <summary>
+	''' Returns the currently selected language for the online check.
+	''' </summary>
+	<System.ServiceModel.OperationContract>
+	Function GetLanguage() As String
+
+	''' <summary>
+	''' Sets the current language for the online check.
+	''' </summary>
+	''' <param name="language">
+	''' The language as string
+	''' </param>
+	<System.ServiceModel.OperationContract>
+	Function SetLanguage(language As String) As Boolean
+
+#End Region
+
+	''' <summary>
+	''' Returns the supported products with their supported series.
+	''' </summary>
+	''' <returns>A <see cref="ServiceProductList" /> object.</returns>
+	<System.ServiceModel.OperationContract>
+	Function GetSupportedProducts() As ServiceProductList
+
+	''' <summary>
+	''' Selects a product and retrieves only the product decision, the position has to be set
+	''' afterwards using SetPosition()
+	''' </summary>
+	''' <param name="parentHandle">The parent window to display the CYSADEX UI elements via this window.</param>
+	''' <param name="series">The series ID of the desired product series.</param>
+	''' <returns>A <see cref="ServiceResult" /> object.</returns>
+	<System.ServiceModel.OperationContract>
+	Function SelectProduct(parentHandle As IntPtr, series As String) _
+		As ServiceResult
+
+	''' <summary>
+	''' Selects a product and retrieves the report, the specification text and the position status
+	''' </summary>
+	''' <param name="parentHandle">The parent window to display the CYSADEX UI elements via this window.</param>
+	''' <param name="series">The series ID of the desired product series.</param>
+	''' <returns>A <see cref="ServiceResultWithReport" /> object.</returns>
+	''' <remarks>The caller is responsible for object disposal.</remarks>
+	<System.ServiceModel.OperationContract>
+	Function SelectProductWithReport(parentHandle As IntPtr, series As String) _
+		As ServiceResultWithReport
+
+	''' <summary>
+	''' Causes CYSADEX to shutdown.
+	''' </summary>
+	<System.ServiceModel.OperationContract(IsOneWay:=True, IsTerminating:=True)>
+	Sub Shutdown()
+
+	''' <summary>
+	''' Selects a product and retrieves the report, the specification text and the position status.
+	'''
+	''' Specially built for Python. Python has no proper XML deserialization use the XML serialized
+	''' result of SelectProductWithReport instead!
+	''' </summary>
+	''' <param name="parentHandle">The parent window to display the CYSADEX UI elements via this window.</param>
+	''' <param name="series">The series ID of the desired product series.</param>
+	''' <returns>XML serialized object of <see cref="ServiceResult" /> or <see cref="ServiceResultWithReport" /></returns>
+	<System.ServiceModel.OperationContract>
+	Function SelectProductXml(parentHandle As IntPtr, series As String) _
+		As String
+
+End Interface
+
+#Region "Enumerations"
+
+''' <summary>
+''' Enumerates positions of <see cref="IServiceResult.TechnicalProperties" />, see TechnicalProperty.xlsx for details
+''' </summary>
+<Serializable>
+<DataContract>
+Public Enum TechnicalPropertyType
+	''' <summary>
+	''' Values are implicit and consecutive from 0: Volumeflow=1, SoundPowerLevel=4, Weight=39,
+	''' StaticDifferentialPressureMin=43. Inserting or reordering members shifts every later number
+	''' that clients exchange, so new members go at the end.
+	''' </summary>
+	Undefined = 0
+	Volumeflow
+	UpstreamVelocity
+	PressureDrop
+	SoundPowerLevel
+	''' <summary>
+	''' Each sound block is an overall level followed by eight octave bands from 63 Hz to 8000 Hz.
+	''' Octave0063..Octave8000 are 5..12, the Generated block is 13..21 and the Radiated block is
+	''' 22..30.
+	''' </summary>
+	Octave0063
+	Octave0125
+	Octave0250
+	Octave0500
+	Octave1000
+	Octave2000
+	Octave4000
+	Octave8000
+	GeneratedSoundPowerLevel
+	GeneratedOctave0063
+	GeneratedOctave0125
+	GeneratedOctave0250
+	GeneratedOctave0500
+	GeneratedOctave1000
+	GeneratedOctave2000
+	GeneratedOctave4000
+	GeneratedOctave8000
+	RadiatedSoundPowerLevel
+	RadiatedOctave0063
+	RadiatedOctave0125
+	RadiatedOctave0250
+	RadiatedOctave0500
+	RadiatedOctave1000
+	RadiatedOctave2000
+	RadiatedOctave4000
+	RadiatedOctave8000
+	''' <summary>
+	''' This block has no overall-level member, only the eight bands 31..38. Any offset arithmetic
+	''' used for the blocks above is one short here.
+	''' </summary>
+	InsulationLossOctave0063
+	InsulationLossOctave0125
+	InsulationLossOctave0250
+	InsulationLossOctave0500
+	InsulationLossOctave1000
+	InsulationLossOctave2000
+	InsulationLossOctave4000
+	InsulationLossOctave8000
+	''' <summary>
+	''' Weight=39, Zeta=40, VolumeflowMin=41, VolumeflowMax=42.
+	''' </summary>
+	Weight
+	Zeta
+	VolumeflowMin
+	VolumeflowMax
+	StaticDifferentialPressureMin
+End Enum
+
+''' <summary>
+''' Contains additional information to distinguish <c>Technical Properties</c>. To enumerate their relevance to
+''' product position
+''' selection.
+''' </summary>
+Public Enum TechnicalPropertyTypeDiscriminator
+	''' <summary>
+	''' Values are implicit from 0: angles 1..3, blade positions 0%..100% are 4..8, Cooling=9,
+	''' Heating=10, Generated=11, Radiated=12, InsulationLoss=13, AxialCooling..BranchHeating
+	''' 14..17. Default=0 is what an unset field holds.
+	''' </summary>
+	[Default] = 0
+	'discriminator for measurement point "Winkel": 0°
+	Open_0_degree
+	'discriminator for measurement point "Winkel": 45°
+	HalfOpen_45_degree
+	'discriminator for measurement point "Winkel": 90°
+	Closed_90_degree
+	'discriminator for measurement point "Klappenblattstellung": 0%
+	DamperBladePosition_0_percent
+	'discriminator for measurement point "Klappenblattstellung": 25%
+	DamperBladePosition_25_percent
+	'discriminator for measurement point "Klappenblattstellung": 50%
+	DamperBladePosition_50_percent
+	'discriminator for measurement point "Klappenblattstellung": 75%
+	DamperBladePosition_75_percent
+	'discriminator for measurement point "Klappenblattstellung": 100%
+	DamperBladePosition_100_percent
+	'discriminator for order type "Kühlbetrieb"
+	Cooling
+	'discriminator for order type "Heizbetrieb"
+	Heating
+	'discriminator for sound power level category "generated"
+	Generated
+	'discriminator for sound power level category "radiated"
+	Radiated
+	'discriminator for sound power level category "insulationLoss"
+	InsulationLoss
+	'discriminator for trajectory type "Axial"
+	AxialCooling
+	'discriminator for trajectory type "Axial"
+	AxialHeating
+	'discriminator for trajectory type "Zweig"
+	BranchCooling
+	'discriminator for trajectory type "Zweig"
+	BranchHeating
+End Enum
+
+''' <summary>
+''' An unset field holds undefined (0). supplyAir=1, extractAir=2.
+''' </summary>
+Public Enum AirType
+	undefined = 0
+	supplyAir
+	extractAir
+End Enum
+
+''' <summary>
+''' There is no undefined member: LWA is 0, so an unset field reads as LWA. F0063Hz..F8000Hz are
+''' 1..8; adding 4 gives Octave0063..Octave8000 (5..12) in TechnicalPropertyType.
+''' </summary>
+Public Enum AcousticType
+	LWA
+	F0063Hz
+	F0125Hz
+	F0250Hz
+	F0500Hz
+	F1000Hz
+	F2000Hz
+	F4000Hz
+	F8000Hz
+End Enum
+
+#End Region

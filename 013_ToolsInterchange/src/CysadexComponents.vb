@@ -1,0 +1,167 @@
+Imports System.Drawing
+
+#Region "Copy of CYSADEX values"
+
+''' <summary>
+''' Members run from 0 to 8 without gaps, so they map directly onto the indexes of a
+''' nine-element array.
+''' </summary>
+Public Enum eOctavos
+    LWA = 0
+    O0063 = 1
+    O0125 = 2
+    O0250 = 3
+    O0500 = 4
+    O1000 = 5
+    O2000 = 6
+    O4000 = 7
+    O8000 = 8
+End Enum
+
+Public Enum eOrderCodePart
+    ''' <summary>
+    ''' -1 lies outside every real part number. EvaluateOrdercode uses it as the default for its
+    ''' second part.
+    ''' </summary>
+    UnKnown = -1
+    Options = 0
+    Size = 1
+    Attachment = 2
+    Accessories = 3
+    Surface = 4
+    RALColor = 5
+    AirDischarge = 6
+    WhiteBlades = 7
+    [Variant] = 8
+    InstallationBlock = 9
+    DestinationCountry = 10
+    CoilFinish = 11
+    LightFitting = 12
+    Width = 13
+    Height = 14
+    Length = 15
+    HEConnection = 16
+    AirLeadingBlades = 17
+    VolumeFlow = 18
+    FaceSize = 19
+    Resilience = 20
+    ''' <summary>
+    ''' Numbers 21 to 29 are unused, so code that loops over parts by number must skip them.
+    ''' </summary>
+    Construction = 30
+    ServiceDoor = 31
+    CasingArrangement = 32
+    Equipment = 33
+    SpigotSize = 34
+    SpigotArrangement = 35
+    SpigotDimension = 36
+    DiffuserFacePlate = 37
+    MeasuringPoint = 38
+    MaterialOfCasing = 39
+    NumberOfFixingPoints = 40
+
+    'Added for 2, 5 layer filter frames
+    FlangeWidth = 41
+    SealingIntegrityTestFacility = 42
+    FilterArea = 43
+    UnitSize = 44
+    FrameAndUnitsize = 45
+    ScanTest = 46
+    Seal = 47
+    SealPosition = 48
+    Potting = 49
+    Labeling = 50
+    PleatHeight = 51
+    Testing = 52
+    FrontFrame = 53
+    Filtervariants = 54
+    'Added for AirFilterCAF
+    ProtectionGrid = 55
+    'Added for Pleated filter
+    FrameDepth = 56
+
+    ''' <summary>
+    ''' Complete asks Query and EvaluateOrdercode to search every part. When a part is added, it
+    ''' needs a number other than 57 so that it is not read as Complete.
+    ''' </summary>
+    Complete = 57
+End Enum
+
+#End Region
+
+''' <summary>
+''' False makes this a warning, not an error, so existing implementers still compile. The
+''' attributes below without a flag behave the same way.
+''' </summary>
+<Obsolete("Use SettingsProxyData instead.", False)>
+Public Interface IInternetSettings
+
+    Property UserDefinedProxy() As Boolean
+
+    Property Address() As Byte()
+
+    Property Port() As Byte()
+
+    Property DNSResolve() As Boolean
+
+    Property AuthenticateToProxy() As Boolean
+
+    Property Username() As Byte()
+
+    Property Password() As Byte()
+
+End Interface
+
+<Obsolete("Use new SettingsService instead")>
+Public Interface IUserClass
+
+    Property Address() As String
+
+    Property City() As String
+
+    Property Company() As String
+
+    Property Country() As String
+
+    Property Department() As String
+
+    Property EMail() As String
+
+    Property Fax() As String
+
+    Property FirstName() As String
+
+    Property LastName() As String
+
+    Property Name() As String
+
+    Property Phone() As String
+
+    Property State() As String
+
+    Property Website() As String
+
+    Property ZIPCode() As String
+
+End Interface
+
+<Obsolete("Use new SettingsService instead")>
+Public Interface IErpSettings
+
+    Property LDAPPath() As Byte()
+
+    Property LDAPUsername() As Byte()
+
+    Property LDAPPassword() As Byte()
+
+    Property ExportFileFullNameBaaN() As String
+
+    Property ExportFileFullNameLN() As String
+
+    Property NewColor() As Color
+
+    Property PatternPath() As String
+
+    Property SavedColor() As Color
+
+End Interface

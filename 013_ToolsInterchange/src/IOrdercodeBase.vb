@@ -1,0 +1,275 @@
+Imports System.Collections.Generic
+Imports CYSADEX.Data.Models
+Imports System.Data
+
+''' <summary>
+''' Represents different flags-options for the Orercode.ToString(...) method
+''' </summary>
+Public Enum eFormatOptions
+    ''' <summary>
+    ''' The values count up by one, not by powers of two, so they cannot be combined with Or:
+    ''' WithoutLenght Or aeff gives 3, which is Language. Pass exactly one member.
+    ''' </summary>
+    Standard = 0
+    WithoutLenght = 1
+    aeff = 2
+    Language = 3
+    Filter = 4
+End Enum
+
+Namespace OrderCode
+
+    ''' <summary>
+    ''' Represents a generic orderocde implementation to query the content and
+    ''' contains several derived classes for more specific tasks.
+    ''' </summary>
+    Public Interface IOrdercodeBase
+
+        ReadOnly Property PlugInName() As String
+
+        ReadOnly Property ProductType() As eProductGroupType
+
+        ReadOnly Property ProductGroupName() As String
+
+        ReadOnly Property Serie() As String
+
+        ReadOnly Property DisplaySerie() As String
+
+        ''' <summary>
+        ''' Determines if an option is in the current ordercode or not.
+        ''' </summary>
+        ''' <param name="sOption"></param>
+        ''' <param name="oPart">The part of the ordercode the given option is placed in. Per default this will be only searched in the options part of the ordercode. To search in
+        ''' all parts of the ordercode, use value <see cref="eOrderCodePart.Complete"/>. In order to ensure the position of the option, you can either use the "normal" Query(string) method,
+        ''' which only searches for value and part assignment in the options part, or set this parameter accordingly.</param>
+        Default ReadOnly Property Query(ByVal sOption As String, Optional ByVal oPart As eOrderCodePart = eOrderCodePart.Options) As Boolean
+
+        Property Accessories() As Dictionary(Of String, Integer)
+
+        ReadOnly Property ExtendedInfos() As Dictionary(Of String, String)
+
+        Property Size() As String
+
+        ReadOnly Property Pockets() As Integer
+
+        ReadOnly Property Material() As String
+
+        ReadOnly Property VDI800() As String
+
+        ReadOnly Property VDI110_Farbe2() As String
+
+        ReadOnly Property VDI110_Farbe3() As String
+
+        Sub VDI970_01(ByVal sFields970() As String)
+
+        ReadOnly Property VDI110_FullFilename() As String
+
+        ReadOnly Property VDI110_Filename() As String
+
+        ''' <summary>
+        ''' Indicates whether the current ordercode represents a precompiled set of components
+        ''' or whether all accessories where resolved to their individual items
+        ''' </summary>
+        ReadOnly Property IsNewOrderCode() As Boolean
+
+        ''' <summary>
+        ''' Both switches default to False, so a call without arguments asks for the full table
+        ''' that is not meant for a report.
+        ''' </summary>
+        Function CreateOptionsTable(Optional ByVal isShortVersion As Boolean = False, Optional ByVal isForReport As Boolean = False) As DataTable
+
+        ''' <summary>
+        ''' Will create a valid ordercode of this type, filled with the given parameters
+        ''' </summary>
+        ''' <param name="PreviousOrdercode"></param>
+        ''' <param name="VolumeFlow"></param>
+        ''' <returns>A valid ordercode</returns>
+        Function CreateNewOrderCode(ByVal PreviousOrdercode As String, ByVal VolumeFlow As Double) As IOrdercodeBase
+
+        Function ProductGroupChanged(ByVal ProductID As Integer) As Boolean
+
+        Function GetOptionsText(ByVal ocOptions() As OrdercodeOptionsLegacy, ByVal nOptions As Integer, ByVal nOrderCodePart As eOrderCodePart) As String()
+
+        Property Diameter() As Double
+
+        Function CalculateRangeAndQuerySubItems(ByVal Range As String, Optional ByVal Digits As Integer = 0) As String
+
+        Property Height() As Double
+        Property Width() As Double
+        ReadOnly Property Length() As Double
+        ReadOnly Property Depth() As Double
+
+        ReadOnly Property PrettyString() As String
+
+        ''' <summary>
+        ''' Same as <see cref="System.Object.ToString"/>, but optimizes the output for usability (spaces are inserted according to scheme
+        ''' </summary>
+        ''' <returns></returns>
+        ''' <remarks></remarks>
+        Function ToString() As String
+
+        ''' <summary>
+        ''' ProductType defaults to Undefined, the value meant only for tests, so callers that
+        ''' need product-specific output must pass the group. bWithOutStandardOptions defaults
+        ''' to False.
+        ''' </summary>
+        Function ToString(ByVal FormatOption As eFormatOptions, Optional ByVal bWithOutStandardOptions As Boolean = False, Optional ByVal ProductType As eProductGroupType = eProductGroupType.Undefined) As String
+
+        ''' <summary>
+        ''' Will return an unmodified string, not considering tagging or any other language-specific rules
+        ''' </summary>
+        ''' <returns></returns>
+        ''' <remarks></remarks>
+        Function ToStringUnmodified() As String
+
+        ''' <summary>
+        ''' Gets or sets the part of the ordercode selected by the parameters
+        ''' </summary>
+        ''' <param name="n">The part of the ordercode to get or set</param>
+        ''' <value>The string to set, might contain only a part of the expected string (starting at the left-most character)</value>
+        ''' <returns>The part or remaining (the "value not set") part of the current ordercode</returns>
+        ''' <exception cref="System.ArgumentException">Thrown on the setter if value contains more characters than the category can hold
+        ''' or the value is less than the category must be length great.</exception>
+        ''' <remarks></remarks>
+        Property Part(ByVal n As eOrderCodePart) As String
+
+        ''' <summary>
+        ''' Will try to resolve any multi-range characters into different ordercodes
+        ''' It is mainly used for the DisplacementFlowDiffuser in order to provide a simplyfied data model
+        ''' </summary>
+        ''' <param name="DistinctOrderCodes"></param>
+        ''' <param name="Accessories"></param>
+        ''' <returns></returns>
+        Function TryGetSplitOrdercodes(ByRef DistinctOrderCodes As Dictionary(Of IOrdercodeBase, Integer), Optional ByRef Accessories As Dictionary(Of String, Integer) = Nothing) As Boolean
+
+        ''' <summary>
+        ''' Allows to evaluate a custom query, which might have several attributes. In order to avoid ambigious results, the Expression 
+        ''' and the PartID must match exactly. Therefore Options.OptionID = 1 and Variant.OptionID = 1 means, "OptionID = 1" has to be found
+        ''' in OptionsPart and for the VariantPart the value "OptionID" = 2 will be the expected result.        
+        ''' </summary>
+        ''' <param name="Expression"></param>
+        ''' <param name="oPart">Will only search for the results in the speciffiyed part. If PartID should
+        ''' be searched in all parts of the part, use CompletePart instead</param>
+        ''' <param name="oPart2">Can be used in conjunction with eOrderCodePart.UnKnown to search in any part of the ordercode for a specific expression
+        ''' Otherwise, it might be a second part to search for in</param>
+        ''' <value></value>
+        ''' <returns></returns>
+        ReadOnly Property EvaluateOrdercode(ByVal Expression As String, ByVal oPart As eOrderCodePart, Optional ByVal oPart2 As eOrderCodePart = eOrderCodePart.UnKnown) As Boolean
+        ReadOnly Property EvaluateOrdercode(ByVal sRestrictions As String, ByVal sParts As String) As Boolean
+        ReadOnly Property EvaluateOrdercode(ByVal oRestrictions() As String, ByVal oParts() As eOrderCodePart) As Boolean
+
+        ReadOnly Property PreviousOrdercode() As String
+
+        ''' <summary>
+        ''' RestoreState brings back what SaveState stored, so SaveState has to run first.
+        ''' </summary>
+        Sub SaveState()
+
+        Sub RestoreState()
+
+        Function GetPriceMappingData() As Dictionary(Of String, String)
+
+        ''' <summary>
+        ''' The series name of the parent object (used for the xair bypass for now)
+        ''' </summary>
+        ''' <value></value>
+        ''' <returns></returns>
+        ''' <remarks></remarks>
+        Property ParentSeries() As String
+
+        ''' <summary>
+        ''' The ordercode of the parent object (used for the xair bypass for now)
+        ''' </summary>
+        ''' <value></value>
+        ''' <returns></returns>
+        ''' <remarks></remarks>
+        Property ParentOrdercode() As String
+
+    End Interface
+
+
+    ''' <summary>
+    ''' Flags lets a value hold several groups, but only some members are single bits. Being
+    ''' Serializable, an enum is stored by its number, so existing members must keep their
+    ''' values.
+    ''' </summary>
+    <Serializable(), Flags()> _
+    Public Enum eProductGroupType
+        ''' <summary>
+        ''' Zero is also what any unset field of this type holds, and it is the default
+        ''' ProductType of ToString.
+        ''' </summary>
+        Undefined = 0   'This should only be used for test purposes
+        SwirlDiffuser = 1
+        CeilingDiffuser = 2
+
+        Slotdiffuser = 4
+        ''' <summary>
+        ''' 5 is not a single bit. AirDiffuserSlot equals SwirlDiffuser Or Slotdiffuser (1 Or
+        ''' 4), so a bitwise test for either of those also matches it. Compare it with =.
+        ''' </summary>
+        AirDiffuserSlot = 5
+        Nozzles = 8
+
+        Grilles = 16
+
+        Industry = 32
+        FireDampers = 64
+
+        AirWaterSystems = 128
+        Template = 256
+        Software = 512
+        DisplacementFlowDiffuser = 1024
+        Silencers = 2048
+
+        'Do not put anything added after this line, as this will break all products
+        'being added after this enum value
+        NozzleTubeDiffuser = CInt(2 ^ 12)
+        VFController = CInt(2 ^ 13)
+        FilterMedia = CInt(2 ^ 14)
+        FilterUnits = CInt(2 ^ 15)
+        FilterAirDiffuser = CInt(2 ^ 16)
+        FilterMediaSpecialDimension = CInt(2 ^ 17)
+        LabControl = CInt(2 ^ 18)
+        AirDiffuserExt = CInt(2 ^ 19)
+        SilencersVfc = CInt(2 ^ 20)
+        LabControlAccessories = CInt(2 ^ 21)
+        FireDampersEU = CInt(2 ^ 22)
+        XCUBE = CInt(2 ^ 23)
+
+        FilterExt = CInt(2 ^ 24)
+        FilterAirDiffuserExt = CInt(2 ^ 25)
+        ''' <summary>
+        ''' From here on each member is 2 ^ 25 (33554432) plus a counter. MultileafDampers =
+        ''' 33554433 shares bits with FilterAirDiffuserExt and SwirlDiffuser, so compare these
+        ''' members with =, not with And or HasFlag. The next member takes the next counter;
+        ''' XSensSensors is 33554451.
+        ''' </summary>
+        MultileafDampers = CInt(2 ^ 25) + 1
+        ''' <summary>
+        ''' Every member from here on still sets the 2 ^ 25 bit, so a test for
+        ''' FilterAirDiffuserExt with And also matches all of them.
+        ''' </summary>
+        JalleDor = CInt(2 ^ 25) + 2
+        SmokeDetectors = CInt(2 ^ 25) + 3
+        WeatherLouvre = CInt(2 ^ 25) + 4
+        JetNozzleExt = CInt(2 ^ 25) + 5
+        AirWaterSystemsExt = CInt(2 ^ 25) + 6
+        XCubeAccessories = CInt(2 ^ 25) + 7
+        XAirControl = CInt(2 ^ 25) + 8
+        SmokeControlDampers = CInt(2 ^ 25) + 9
+        DiscValve = CInt(2 ^ 25) + 10
+        IndustryDiffuser = CInt(2 ^ 25) + 11
+        Attenuator = CInt(2 ^ 25) + 12
+        Splitter = CInt(2 ^ 25) + 13
+        CircularSilencer = CInt(2 ^ 25) + 14
+        FireDampersAccessories = CInt(2 ^ 25) + 15
+        Accessories = CInt(2 ^ 25) + 16
+        WallDiffuser = CInt(2 ^ 25) + 17
+        XAirControlAccessories = CInt(2 ^ 25) + 18
+        XSensSensors = CInt(2 ^ 25) + 19
+
+
+    End Enum
+
+End Namespace

@@ -1,0 +1,225 @@
+using System;
+using Microsoft.VisualStudio.TestTools.UITesting;
+using DevExpress.Utils.CodedUISupport;
+using ComponentModel = System.ComponentModel;
+using DevExpress.CodedUIExtension.PropertyProviders;
+using System.Collections.Generic;
+using Microsoft.VisualStudio.TestTools.UITesting.HtmlControls;
+namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
+	/// <summary>
+	/// Test control for a melnolial grid; most queries go over the interprocess connection keyed by
+	/// the grid's window handle.
+	/// </summary>
+	public class DXMelnolialGrid : DXTestControl {
+		public DXMelnolialGrid()
+			: this((UITestControl)null) {
+		}
+		public DXMelnolialGrid(UITestControl testControl)
+			: base(testControl) { }
+		public DXMelnolialGrid(UITestControl parent, string name, string className, int hierarchyLevel)
+			: base(parent, name, className, hierarchyLevel) {
+		}
+		public class PropertyNames : DXTestControl.PropertyNames {
+			public const string RecordWidth = "RecordWidth";
+			public const string RowHeaderWidth = "RowHeaderWidth";
+			public const string RecordsInterval = "RecordsInterval";
+		}
+		#region Properties
+		public override string FocusedRowAsString
+		{
+			set { SetProperty("FocusedRowAsString", value); }
+		}
+		/// <summary>
+		/// Returns null when the application reports no focus, no focused row, or -1 for either the
+		/// record or the cell index.
+		/// </summary>
+		public DXMelnolialGridCell FocusedCell
+		{
+			get
+			{
+				string rowName;
+				int recordIndex, cellIndex;
+				IntPtr handle = (IntPtr)GetProperty("WindowHandle");				
+				if(IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetMelnolialGridFocus(handle, out rowName, out recordIndex, out cellIndex)) {
+					if(rowName == null) return null;
+					if(recordIndex == -1 || cellIndex == -1) return null;
+					DXMelnolialGridRow row = new DXMelnolialGridRow(this, rowName);
+					DXMelnolialGridCell cell = null;
+					if (row != null) {
+						cell = new DXMelnolialGridCell(row, recordIndex, cellIndex);
+					}
+					return cell;
+				}
+				return null;
+			}
+			set { SetProperty("FocusedCell", value); }
+		}
+		public DXMelnolialGridRow GetRow(string rowName) {
+			return new DXMelnolialGridRow(this, rowName);
+		}
+		public DXMelnolialGridCell GetCell(string rowName, int recordIndex, int cellIndex) {
+			DXMelnolialGridRow row = new DXMelnolialGridRow(this, rowName);
+			if (row != null) {
+				return new DXMelnolialGridCell(row, recordIndex, cellIndex);
+			}
+			return null;
+		}
+		public DXMelnolialGridHeaderCell GetHeaderCell(string rowName, string rowCaption) {
+			DXMelnolialGridRow row = new DXMelnolialGridRow(this, rowName);
+			if (row != null) {
+				return new DXMelnolialGridHeaderCell(row, rowCaption);
+			}
+			return null;
+		}
+		/// <summary>
+		/// Builds a search object for the in-place editor currently open in the grid, or null when
+		/// the editor handle is zero.
+		/// </summary>
+		public DXTestControl ActiveEditor
+		{
+			get
+			{
+				IntPtr gridHandle = (IntPtr)GetProperty("WindowHandle");
+				IntPtr editorHandle = IpcConnectionHelper.GetRemoteObject(gridHandle).MelnolialGridMethods.GetMelnolialGridActiveEditorHandle(gridHandle);				
+				if(editorHandle == IntPtr.Zero) return null;
+				DXTechnologyElement editorElement = UIElementFactory.GetUIElement(editorHandle);
+				// The test control type is picked from the editor's control type name and must
+				// have a constructor taking a single parent control.
+				Type editorType = TestControlsHelper.GetTestControlTypeFromControlTypeName(editorElement.ControlTypeName);
+				DXTestControl editorControl = (DXTestControl)Activator.CreateInstance(editorType, new Object[] { this });
+				editorControl.SearchProperties.Add(PropertyNames.Name, editorElement.Name);
+				editorControl.SearchProperties.Add(PropertyNames.ClassName, editorElement.ClassName);
+				// The editor is searched only among direct children of the grid.
+				editorControl.SearchProperties.Add("HierarchyLevel", 1.ToString());
+				return editorControl;
+			}
+		}
+		/// <summary>
+		/// Does nothing when the technology element is not a melnolial grid element.
+		/// </summary>
+		public void PostEditor() {
+			MelnolialGridTechnologyElement vgElement = GetProperty(PropertyNames.UITechnologyElement) as MelnolialGridTechnologyElement;
+			if(vgElement != null) {
+				vgElement.PostEditor();
+			}
+		}
+		public DXMelnolialGridRow[] Rows
+		{
+			get
+			{
+				// A null parent name asks for the top-level rows.
+				string[] childRowNames = GetChildRowNames(null);
+				DXMelnolialGridRow[] result = new DXMelnolialGridRow[childRowNames.Length];
+				for(int i = 0; i < result.Length; i++) {
+					result[i] = new DXMelnolialGridRow(this, childRowNames[i]);
+				}
+				return result;
+			}
+		}
+		public string[] GetChildRowNames(string parentRowName) {
+			IntPtr handle = (IntPtr)GetProperty("WindowHandle");			
+			string[] childRowNames = IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetRowNames(handle, parentRowName);
+			return childRowNames;
+		}
+		public string GetRowParentName(string rowName) {
+			IntPtr handle = (IntPtr)GetProperty("WindowHandle");
+			MelnolialGridElementInfo info = new MelnolialGridElementInfo() {
+				ElementType = MelnolialGridElements.Row,
+				RowName = rowName
+			};
+			return IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(handle, info).ParentRow;
+		}
+		public bool IsRowExpanded(string rowName) {
+			IntPtr handle = (IntPtr)GetProperty("WindowHandle");
+			MelnolialGridElementInfo info = new MelnolialGridElementInfo() {
+				ElementType = MelnolialGridElements.Row,
+				RowName = rowName
+			};
+			return IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(handle, info).Expanded;
+		}
+		public int GetRowVisibleIndex(string rowName) {
+			IntPtr handle = (IntPtr)GetProperty("WindowHandle");
+			MelnolialGridElementInfo info = new MelnolialGridElementInfo() {
+				ElementType = MelnolialGridElements.Row,
+				RowName = rowName
+			};
+			return IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(handle, info).VisibleIndex;
+		}
+		public string GetRowCaption(string rowName) {
+			IntPtr handle = (IntPtr)GetProperty("WindowHandle");
+			MelnolialGridElementInfo info = new MelnolialGridElementInfo() {
+				ElementType = MelnolialGridElements.Row,
+				RowName = rowName
+			};
+			return IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(handle, info).DisplayText;
+		}
+		public object GetCellValue(string rowName, int recordIndex, int cellIndex) {
+			IntPtr handle = (IntPtr)GetProperty("WindowHandle");
+			MelnolialGridElementInfo info = new MelnolialGridElementInfo() {
+				ElementType = MelnolialGridElements.Cell,
+				RowName = rowName,
+				CellIndex = cellIndex,
+				RecordIndex = recordIndex
+			};
+			return IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(handle, info).Value;
+		}
+		public string GetCellText(string rowName, int recordIndex, int cellIndex) {
+			IntPtr handle = (IntPtr)GetProperty("WindowHandle");
+			MelnolialGridElementInfo info = new MelnolialGridElementInfo() {
+				ElementType = MelnolialGridElements.Cell,
+				RowName = rowName,
+				CellIndex = cellIndex,
+				RecordIndex = recordIndex
+			};
+			return IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(handle, info).DisplayText;
+		}
+		[ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)]
+		public DXMelnolialGridRow[] Categories
+		{
+			get
+			{
+				List<string> categories = GetMelnolialGridCategoriesNames();
+				DXMelnolialGridRow[] result = new DXMelnolialGridRow[categories.Count];
+				for(int i = 0; i < result.Length; i++) {
+					result[i] = new DXMelnolialGridRow(this, categories[i]);
+				}
+				return result;
+			}
+		}
+		/// <summary>
+		/// Asks for category names by increasing index until the application answers null, so the
+		/// count is not known in advance; an empty result means the first query returned null.
+		/// </summary>
+		protected List<string> GetMelnolialGridCategoriesNames() {
+			List<string> categories = new List<string>();
+			int index = 0;
+			IntPtr handle = (IntPtr)GetProperty("WindowHandle");			
+			while (true) {
+				string category = IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetCategoryName(handle, index);
+				if (category == null) break;
+				index++;
+				categories.Add(category);
+			}
+			return categories;
+		}
+		/// <summary>
+		/// These casts throw if the application returns null or a non-int value.
+		/// </summary>
+		public virtual int RecordWidth
+		{
+			get { return (int)GetProperty("RecordWidth"); }
+			set { SetProperty("RecordWidth", value); }
+		}
+		public virtual int RowHeaderWidth
+		{
+			get { return (int)GetProperty("RowHeaderWidth"); }
+			set { SetProperty("RowHeaderWidth", value); }
+		}
+		public virtual int RecordsInterval
+		{
+			get { return (int)GetProperty("RecordsInterval"); }
+			set { SetProperty("RecordsInterval", value); }
+		}
+		#endregion
+	}
+}

@@ -1,0 +1,78 @@
+''' <summary>
+''' Values are set explicitly and leave 21 to 29 unused. UnKnown is -1, outside the range of real
+''' parts.
+''' </summary>
+Public Enum OrderCodePart
+    UnKnown = -1
+    Options = 0
+    Size = 1
+    Attachment = 2
+    Accessories = 3
+    Surface = 4
+    RALColor = 5
+    AirDischarge = 6
+    WhiteBlades = 7
+    ''' <summary>
+    ''' Brackets are needed because Variant is a reserved word in Visual Basic.
+    ''' </summary>
+    [Variant] = 8
+    InstallationBlock = 9
+    DestinationCountry = 10
+    CoilFinish = 11
+    LightFitting = 12
+    Width = 13
+    Height = 14
+    Length = 15
+    HEConnection = 16
+
+
+    '---fans
+    AirLeadingBlades = 17
+
+    'ACD
+    VolumeFlow = 18
+    FaceSize = 19
+    Resilience = 20
+
+    '---unitspresent devices
+    Construction = 30
+    ServiceDoor = 31
+    CasingArrangement = 32
+    Equipment = 33
+    SpigotSize = 34
+    SpigotArrangement = 35
+    SpigotDimension = 36
+    DiffuserFacePlate = 37
+    MeasuringPoint = 38
+    MaterialOfCasing = 39
+    NumberOfFixingPoints = 40
+    '---Flange
+    FlangeWidth = 41
+
+    SealingIntegrityTestFacility = 42
+
+    '---Filterboxes
+    FilterArea = 43
+
+    UnitSize = 44
+    FrameAndUnitsize = 45
+    ScanTest = 46
+    Seal = 47
+    SealPosition = 48
+    Potting = 49
+    Labeling = 50
+
+
+    '--PleatedFilter
+    PleatHeight = 51
+    Testing = 52
+    FrontFrame = 53
+    Filtervariants = 54
+    ProtectionGrid = 55
+
+
+    '--MultiFilter
+    FrameDepth = 56
+    Complete = 57
+
+End Enum

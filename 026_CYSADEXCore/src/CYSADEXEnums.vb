@@ -1,0 +1,87 @@
+Imports CYSADEX.Core.Attributes
+Imports System.Runtime.CompilerServices
+Imports CYSADEX.Core.SpreadSheet
+
+''' <summary>
+''' Beschreibt die Wertekategorien für einen Preis
+''' </summary>
+Public Enum PriceType
+    ''' <summary>
+    ''' nur Zubehör
+    ''' </summary>
+    AccessoriesOnly
+    ''' <summary>
+    ''' nur Anbauten
+    ''' </summary>
+    AttachmentsOnly
+    ''' <summary>
+    ''' nur Anbauten 1
+    ''' </summary>
+    Attachments1Only
+    ''' <summary>
+    ''' nur Anbauten 2
+    ''' </summary>
+    Attachments2Only
+    ''' <summary>
+    ''' Wert für das Produkt
+    ''' </summary>
+    BaseProduct
+    ''' <summary>
+    '''Wert für die saemtlichen Komponenten
+    ''' </summary>
+    Complete
+End Enum
+
+''' <summary>
+''' Beschreibt die Wertekategorien für einen Preis
+''' </summary>
+Public Enum PriceModification
+    ''' <summary>
+    ''' None is 0, so an unset PriceModification field reads as None. The optional parameters in
+    ''' IPrice default to Default instead.
+    ''' </summary>
+    None
+    ''' <summary>
+    ''' Default = der Preis wird abhängig der Einstellung des Preisblatts dargestellt
+    ''' </summary>
+    [Default]
+    ''' <summary>
+    ''' Der Preis wird in der Form Faktor * listenpreis dargestellt. Dies wird als Preispanel bezeichnet
+    ''' </summary>
+    PricePanel
+    ''' <summary>
+    ''' der Preis wird mit Rabatt verrechnet dargestellt
+    ''' </summary>
+    Rebate
+    ''' <summary>
+    ''' Der Preis wird mit dem Zuschlag verrechnet dargestellt
+    ''' </summary>
+    Surcharge
+    ''' <summary>
+    ''' Der Preis wird mit Rabatt und ZUschlag verrechent, d.h. es gilt price_a = price +  price  * discount  + price * Surcharge
+    ''' </summary>
+    RebateAndSurcharge
+End Enum
+
+''' <summary>
+''' ErrorOccured is 0, so an unset reason reads as a general error.
+''' </summary>
+Public Enum ProjectSettingsExceptionReason
+    ErrorOccured
+    UnSelectable
+    OptionDoesNotExist
+End Enum
+
+Namespace Attributes
+
+''' <summary>
+''' None is 0 and is therefore the value of an unset field.
+''' </summary>
+Public Enum FormatType
+    None
+    Numeric
+    DateTime
+    Custom
+End Enum
+
+End Namespace

@@ -1,0 +1,33 @@
+Namespace CYSADEXGlobalization
+
+Public Enum CYSADEXCategory
+    Language
+    SystemOfUnits
+End Enum
+
+''' <summary>
+''' INVALID is last, so it is 3, not 0. An unset field reads as SI_with_LiterPerSeconds.
+''' </summary>
+Public Enum CYSADEXSystemOfUnits
+    SI_with_LiterPerSeconds
+    SI_with_Meter3PerHour
+    Imperial
+    INVALID
+End Enum
+
+''' <summary>
+''' English is 0 and is therefore the value of an unset field.
+''' </summary>
+Public Enum eLanguage
+    English
+    German
+    French
+    Italian
+    Dutch
+    Russian
+    Spanish
+    Polish
+    Portuguese
+End Enum
+
+End Namespace

@@ -1,0 +1,49 @@
+Namespace CYSADEXGlobalization
+''' <summary>
+''' None is fixed at -1, so the implicit numbering starts at 0 with AirVolumeflowRoom and
+''' AirPressureDrop is 5. Inserting a member shifts every later value.
+''' </summary>
+Public Enum eUnit
+    None = -1
+    AirVolumeflowRoom
+    AirVolumeflowDiffuser
+    AirVolumeflowSlot
+    WaterVolumeflow
+    AirChangeRate
+    AirPressureDrop
+    WaterPressureDrop
+    TemperatureRelativ
+    TemperatureAbsolute
+    Power
+    DistanceMeter
+    DistanceMilliMeter
+    AirVelocity
+    WaterVelocity
+    SoundPowerLevel
+    Number
+    CoolLoad
+    Angle
+    Area
+    FireDampersVolumeFlow
+    FireDampersUpstreamVelocity
+    Weight
+    TemplateVolumeFlow
+    Dewpoint
+    Volume
+    RasterUnit
+    AngleDiscrete
+    SpecificVolumeFlow
+    AirDensity
+    Decibel
+    LWNC
+    Percent
+    DistanceMMPrecision1
+    DistanceMilliMeterIncPrec
+    Voltage
+    Current
+    Torque
+    DuctVelocity
+    Currency
+    AirPressureDropLabControl
+End Enum
+End Namespace

@@ -1,0 +1,30 @@
+Imports System.ComponentModel
+Imports System.Xml.Serialization
+
+Namespace Model.Dimensions
+
+    ''' <summary>
+    ''' Row dimensions only. Both constructors start with an empty list.
+    ''' </summary>
+    Public Class DimensionSetList
+        Inherits DimensionSetBase
+
+        Public Sub New()
+            MelnolialDimension = New DiscriminatorsList()
+        End Sub
+
+        Public Sub New(name As String)
+            MyBase.New(name)
+            MelnolialDimension = New DiscriminatorsList()
+        End Sub
+
+        ''' <summary>
+        ''' A Nothing value is written as an xsi:nil element. Reading a nil element sets it back to
+        ''' Nothing.
+        ''' </summary>
+        <XmlElement(IsNullable:=True)>
+        <DefaultValue(CStr(Nothing))>
+        Public Property MelnolialDimension As DiscriminatorsList
+
+    End Class
+End Namespace

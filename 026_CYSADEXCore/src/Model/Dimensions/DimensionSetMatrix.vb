@@ -1,0 +1,36 @@
+Imports System.ComponentModel
+Imports System.Xml.Serialization
+
+Namespace Model.Dimensions
+    ''' <summary>
+    ''' Rows and columns come from two separate discriminator lists, and both start empty.
+    ''' </summary>
+    Public Class DimensionSetMatrix
+        Inherits DimensionSetBase
+
+        Public Sub New()
+            Me.MelnolialDimension = New DiscriminatorsList()
+            Me.HorizontalDimension = New DiscriminatorsList()
+        End Sub
+
+        Public Sub New(name As String)
+            MyBase.New(name)
+            MelnolialDimension = New DiscriminatorsList()
+            HorizontalDimension = New DiscriminatorsList()
+        End Sub
+
+        ''' <summary>
+        ''' With IsNullable, a nil element read from XML leaves this Nothing even though the
+        ''' constructors set it.
+        ''' </summary>
+        <XmlElement(IsNullable:=True)>
+        <DefaultValue(CStr(Nothing))>
+        Public Property MelnolialDimension As DiscriminatorsList
+
+        <XmlElement(IsNullable:=True)>
+        <DefaultValue(CStr(Nothing))>
+        Public Property HorizontalDimension As DiscriminatorsList
+
+    End Class
+
+End Namespace

@@ -1,0 +1,15 @@
+Namespace Model.Enumeration
+''' <summary>
+''' Part, Option und Signature in ruleset xml
+''' </summary>
+Public Enum AccessState
+    ''' <summary>
+    ''' RelevantChangeable is 0, so any AccessState that was never assigned has this value.
+    ''' </summary>
+    RelevantChangeable
+    RelevantNotChangeable
+    NotRelevant
+    NotRelevantChangeable
+    Hidden
+End Enum
+End Namespace

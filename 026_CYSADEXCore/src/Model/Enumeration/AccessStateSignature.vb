@@ -1,0 +1,14 @@
+Namespace Model.Enumeration
+''' <summary>
+''' Signature im ruleset xml
+''' </summary>
+Public Enum AccessStateSignature
+    ''' <summary>
+    ''' Selectable is 0, so any AccessStateSignature that was never assigned has this value.
+    ''' </summary>
+    Selectable
+    UnSelectable
+    Hidden
+    OutOfRange
+End Enum
+End Namespace

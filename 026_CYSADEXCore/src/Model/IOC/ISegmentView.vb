@@ -1,0 +1,19 @@
+Imports CYSADEX.Core.Model.OC
+Imports CYSADEX.Core.Model.Enumeration
+Namespace Model.IOC
+''' <summary>
+''' Shared parent of options and signatures. Root reaches the whole order code.
+''' </summary>
+Public Interface ISegmentView
+    ReadOnly Property Root As IOrderCode
+
+    Property Unit As OptionUnit
+    Property AdaptPresentation As AdaptPresentationDelegate
+
+    ''' <summary>
+    ''' withRaiseEvent defaults to True.
+    ''' </summary>
+    Sub ForceRules(Optional ByVal withRaiseEvent As Boolean = True)
+
+End Interface
+End Namespace

@@ -1,0 +1,27 @@
+Imports System.ComponentModel
+
+Namespace Model.Media
+''' <summary>
+''' Medium type Enumeration
+''' Values copied deliberately from WBC
+''' </summary>
+''' <remarks>
+''' Do not change a value. If you need a new medium type, add a new value to the end so that all values are compatible between Fast Views!
+''' </remarks>
+Public Enum MediaType
+    ''' <summary>
+    ''' The numbers are explicit and shared between Fast Views, so a value must never be reused. The
+    ''' Description text is read through reflection and is not the member name.
+    ''' </summary>
+    Unknown = 0
+    <Description("Product Photo")> ProductPhoto = 1
+    <Description("Connection Sketch")> ConnectionSketch = 2
+    <Description("Visualisation Video")> VisualisationVideo = 3
+    <Description("Schematic View")> SchematicView = 4
+    <Description("alternate Product Photo")> ProductPhoto2 = 5
+    <Description("(don't use)")> FrontViewAWSGrilles = 6
+    <Description("Language Dependent Image")> LanguageDependentImage = 7
+    <Description("Dynamic Painting")> DynamicPainting = 8
+    <Description("Assembly")> Assembly = 9
+End Enum
+End Namespace

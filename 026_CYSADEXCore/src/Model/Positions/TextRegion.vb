@@ -1,0 +1,9 @@
+Namespace Model.Positions
+Public Enum TextRegion
+    ''' <summary>
+    ''' Standard is 0 and is the default value of an unset TextRegion.
+    ''' </summary>
+    Standard
+    Last
+End Enum
+End Namespace

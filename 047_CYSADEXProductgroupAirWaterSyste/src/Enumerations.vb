@@ -1,0 +1,36 @@
+Public Module enums
+    ''' <summary>
+    ''' Flags, so Warning and Abort can combine into 3.
+    ''' </summary>
+    <Flags()> Public Enum eAction
+        OK = 0
+        Warning = 1
+        Abort = 2
+    End Enum
+
+    Public Enum eOperationPipes
+        C2
+        H2
+        C4
+        H4
+    End Enum
+
+    ''' <summary>
+    ''' Cool is 0, so it is the default value.
+    ''' </summary>
+    Public Enum eCoolHeat As Byte
+        Cool
+        Heat
+    End Enum
+End Module
+
+Public Enum eOperation
+    Cooling
+    Heating
+    CoolingHeating
+End Enum
+
+Public Enum eStrategy
+    V_WaterConst
+    dT_WaterConst
+End Enum

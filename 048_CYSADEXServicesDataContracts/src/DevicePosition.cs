@@ -1,0 +1,19 @@
+using System;
+using System.Runtime.Serialization;
+
+namespace CYSADEX.Services.DataContracts
+{
+    /// <summary>
+    /// Places a device, identified by Id, at a point in three-dimensional space.
+    /// </summary>
+    [Serializable]
+    [DataContract]
+    public class DevicePosition
+    {
+        [DataMember]
+        public string Id { get; set; }
+
+        [DataMember]
+        public Point3D Coordinates { get; set; }
+    }
+}

@@ -1,0 +1,9 @@
+namespace CYSADEX.Services.DataContracts.MyFentario
+{
+    /// <summary>
+    /// Leaf entry held in a cart directory's Items.
+    /// </summary>
+    public class CartItem
+    {
+    }
+}

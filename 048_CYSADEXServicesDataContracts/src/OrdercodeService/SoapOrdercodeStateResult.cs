@@ -1,0 +1,15 @@
+using System;
+using System.Runtime.Serialization;
+
+namespace CYSADEX.Services.DataContracts.OrdercodeService
+{
+    /// <summary>
+    /// Adds no members. Its data contract name defaults to the class name, so SOAP clients see a
+    /// distinct type.
+    /// </summary>
+    [DataContract]
+    [Serializable]
+    public class SoapOrdercodeStateResult : OrdercodeStateResult
+    {
+    }
+}

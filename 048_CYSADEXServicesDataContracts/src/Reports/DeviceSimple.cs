@@ -1,0 +1,14 @@
+using System;
+
+namespace CYSADEX.Services.DataContracts.Reports
+{
+    /// <summary>
+    /// Device id and 3D position for the device position table.
+    /// </summary>
+    public class DeviceSimple
+    {
+        public String Id { get; set; }
+
+        public Point3D Position { get; set; }
+    }
+}

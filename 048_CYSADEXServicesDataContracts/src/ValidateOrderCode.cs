@@ -1,0 +1,9 @@
+namespace CYSADEX.Services.DataContracts
+{
+    /// <summary>
+    /// Internal type; adds nothing to OrdercodeRequest.
+    /// </summary>
+    class ValidateOrderCode : OrdercodeRequest
+    {
+    }
+}

@@ -1,0 +1,16 @@
+Imports System.Runtime.Serialization
+
+''' <summary>
+''' Implicit values 0 to 3 line up with FilterClass; renaming a member breaks exchange.
+''' </summary>
+<DataContract()>
+Public Enum FilterClassEnum
+    <EnumMember()>
+    none
+    <EnumMember()>
+    M6
+    <EnumMember()>
+    F7
+    <EnumMember()>
+    F9
+End Enum

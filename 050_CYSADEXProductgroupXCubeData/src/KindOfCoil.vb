@@ -1,0 +1,11 @@
+''' <summary>
+''' After None, values run 1 to 4 implicitly in the listed order.
+''' </summary>
+<CLSCompliant(True)>
+Public Enum KindOfCoil
+    None = 0
+    electric
+    PWW_Duct
+    PWW_Modul
+    PWW_PKW_Modul
+End Enum

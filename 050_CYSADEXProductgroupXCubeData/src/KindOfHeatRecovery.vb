@@ -1,0 +1,8 @@
+''' <summary>
+''' Plate is 0 and Rotor is 1, unlike HeatRecoveryType, so map by name rather than cast.
+''' </summary>
+<CLSCompliant(True)>
+Public Enum KindOfHeatRecovery
+    Plate
+    Rotor
+End Enum

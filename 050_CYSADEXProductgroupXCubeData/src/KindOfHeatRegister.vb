@@ -1,0 +1,8 @@
+''' <summary>
+''' There are only two members: None is 0 and PreheatRegister is 1.
+''' </summary>
+<CLSCompliant(True)>
+Public Enum KindOfHeatRegister
+    None = 0
+    PreheatRegister
+End Enum

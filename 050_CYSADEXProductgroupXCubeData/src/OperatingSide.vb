@@ -1,0 +1,12 @@
+Imports System.Runtime.Serialization
+
+''' <summary>
+''' There is no zero member, so an unset value cannot be serialized.
+''' </summary>
+<DataContract()>
+Public Enum OperatingSide
+    <EnumMember()>
+    Left = 1
+    <EnumMember()>
+    Right = 2
+End Enum

@@ -1,0 +1,13 @@
+''' <summary>
+''' Implicit values run 0 to 5, so inserting a member shifts all later ones.
+''' </summary>
+Public Enum XCubeExceptionType
+    FendaLiaException
+    KlingenburgPlateException
+    KlingenburgRotorException
+    DatabaseData
+
+    PressureDropTooHigh
+    CoilNotValid
+
+End Enum

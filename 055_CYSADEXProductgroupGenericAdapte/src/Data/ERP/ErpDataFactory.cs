@@ -1,0 +1,102 @@
+using CYSADEX.Business.Product.Objects;
+using CYSADEX.Core.Model.Positions;
+using System.Data.SqlTypes;
+
+namespace CYSADEX.Productgroup.GenericAdapter.Data.ERP
+{
+    /// <summary>
+    /// Chooses the ERP data type by an exact, case-sensitive match on the series name.
+    /// </summary>
+    internal static class ErpDataFactory
+    {
+        internal static IErpData GetErpData(GenericProductData data)
+        {
+            // Without data or product, the caller gets the empty, non-exportable base.
+            if (data == null || data.Business == null)
+            {
+                return new ErpDataBase();
+            }
+
+            switch (data.Business.Ordercode.Serie)
+            {
+                case "CA-2014":
+                case "CB-2014":
+                case "CF-2014":
+                case "CS-2014":
+                case "MS-2014":
+                case "XS-2014":
+                case "CA-2014_CZ":
+                case "CK-2014_CZ":
+                case "CAH-2014":
+                case "CAK-2014":
+                case "MSA-2014":
+                case "MKA-2014":
+                case "XSA-2014":
+                case "XKA-2014":
+                case "RKA-2014":
+                    return new ErpDataSilencer(data.Business);
+
+                // TS and TX get their own type, whose data row holds only the position.
+                case "TS-2014":
+                case "TX-2014":
+                    return new ErpDataSilencerTxTs(data.Business);
+
+                // Regelgeräte Standard
+                case "RN-2014":
+                case "AK-2014":
+                case "EN-2014":
+                case "AK-Ex-2014":
+                case "RN-Ex-2014":
+                case "EN-Ex-2014":
+                case "VFL-2014":
+                case "AKK-2014":
+
+                // The Vari and Silenzio series share the control unit handling.
+                case "TVR-Vari-2014":
+                case "VFR-Vari-2014":
+                case "VMR-Vari-2014":
+                case "LVC-Vari-2014":
+                case "VFC-Vari-2014":
+                case "TVJ-Vari-2014":
+                case "TVA-Vari-2014":
+                case "TVT-Vari-2014":
+                case "TVZ-Vari-2014":
+                case "VME-Vari-2014":
+                case "TVE-Vari-2014":
+                case "TVM-Vari-2014":
+                case "TA-Silenzio-2014":
+                case "TVR-Ex-Vari-2014":
+                case "TZ-Silenzio-2014":
+                case "TVLK-Vari-2014":
+                case "TVRK-Vari-2014":
+                case "VMLK-Vari-2014":
+                case "VMRK-Vari-2014":
+                    return new ErpDataControlUnit(data.Business);
+
+                // SonderLA Kontrollgeräte Lab
+                case "TVRK-Lab-2014":
+                // Only the Lab series receive the whole GenericProductData, because they need its
+                // plugin name and variants text.
+                case "VMRK-Lab-2014":
+                case "TVLK-Lab-2014":
+                case "VMLK-Lab-2014":
+                case "TA-Silenzio-Lab-2014":
+                case "TZ-Silenzio-Lab-2014":
+                case "TVA-Lab-2014":
+                case "TVJ-Lab-2014":
+                case "TVR-Lab-2014":
+                case "VMR-Lab-2014":
+                case "TVT-Lab-2014":
+                case "TVZ-Lab-2014":
+                case "VME-Lab-2014":
+                case "FMS-Lab-2014":
+                case "TAM-Lab-2014":
+                    return new ErpDataControlSystem(data);
+
+                // Any series not listed here falls back to the non-exportable base.
+                default:
+                    return new ErpDataBase();
+            }
+        }
+    }
+}

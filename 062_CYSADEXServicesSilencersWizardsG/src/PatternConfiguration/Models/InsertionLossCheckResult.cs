@@ -1,0 +1,14 @@
+namespace CYSADEX.Services.SilencersWizards.Generic.PatternConfiguration.Models
+{
+    /// <summary>
+    /// Outcome of comparing insertion loss with the requested values.
+    /// </summary>
+    public enum InsertionLossCheckResult
+    {
+        Low,
+
+        Equal,
+
+        High,
+    }
+}

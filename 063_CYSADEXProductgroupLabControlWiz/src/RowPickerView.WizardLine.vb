@@ -1,0 +1,5 @@
+Imports CYSADEX.Productgroup.LabControl.Common
+
+Partial Public Class RowPickerView
+
+End Class

@@ -1,0 +1,56 @@
+Partial Class SupplyExtractAirPanel
+    Inherits DevExpress.XtraEditors.XtraUserControl
+
+    Friend WithEvents lcMain As DevExpress.XtraLayout.LayoutControl
+    Friend WithEvents lcgFumeCupboardPanel As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents grpVolumeflowControllers As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents lciVolumeflowControllers As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lcProductDialog As DevExpress.XtraLayout.LayoutControl
+    Friend WithEvents gridVolumeflowControllers As DevExpress.XtraGrid.GridControl
+    Friend WithEvents gridViewVolumeflowControllers As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents lcgVolumeflowControllersPanel As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents txeOrdercode As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents cmdCopyFumeCupboard As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents cmdDeleteFumeCupboard As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents cmdNewFumeCupboard As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents mevSelectedProdukt As CYSADEX.Core.Forms.Controls.MediaViewer.MediaViewer
+    Friend WithEvents lciNewFumeCupboard As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciDeleteFumeCupboard As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciCopyFumeCupboard As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents txeCustomerName As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txeName As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents grpFumeCupboardName As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents inpVolumeflowEmerge As CYSADEX.Core.Forms.InputControl
+    Friend WithEvents inpVolumeflowStandby As CYSADEX.Core.Forms.InputControl
+    Friend WithEvents grpFumeCupboardData As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents lciVolumeflowStandby As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciVolumeflowEmerge As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents chkDiversityControl As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents chkCompleteShutOff As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents lciCompleteShutOff As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciDiversityControl As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents pedInfoCompleteShutOff As DevExpress.XtraEditors.PictureEdit
+    Friend WithEvents lciCompleteShutOffInfo As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lcgFumeCupboardDataFilterRight As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents lcgFumeCupboardDataFilterMiddle As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents lcgFumeCupboardDataFilterLeft As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents colSeries As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colDimension As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colVolumeflowMin As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colVolumeFlowMax As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colGeneratedNoise As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colRadiatedNoise As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colPrice As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents inpVolumeflow3 As CYSADEX.Core.Forms.InputControl
+    Friend WithEvents inpVolumeflow2 As CYSADEX.Core.Forms.InputControl
+    Friend WithEvents inpVolumeflow1 As CYSADEX.Core.Forms.InputControl
+    Friend WithEvents lciVolumeflow1 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciVolumeflow2 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciVolumeflow3 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents inpQuantity As CYSADEX.Core.Forms.InputControl
+    Friend WithEvents lciQuantity As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciName As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciCustomerName As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents grpFumeCupboardSelection As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents lueDeviceFunctions As CYSADEX.Core.Forms.AutoSizeGridLookupEdit
+End Class

@@ -1,0 +1,69 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class TechnicalRasterControl
+    Inherits DevExpress.XtraEditors.XtraUserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.groupControl = New DevExpress.XtraEditors.GroupControl()
+        Me.PictureEdit1 = New DevExpress.XtraEditors.PictureEdit()
+        CType(Me.groupControl, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.groupControl.SuspendLayout()
+        CType(Me.PictureEdit1.Properties, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'groupControl
+        '
+        Me.groupControl.Controls.Add(Me.PictureEdit1)
+        Me.groupControl.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.groupControl.Location = New System.Drawing.Point(0, 0)
+        Me.groupControl.Name = "groupControl"
+        Me.groupControl.Size = New System.Drawing.Size(323, 537)
+        Me.groupControl.TabIndex = 0
+        Me.groupControl.Text = "Raster"
+        '
+        'PictureEdit1
+        '
+        Me.PictureEdit1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.PictureEdit1.EditValue = My.Resources.Resources.WelcomePicture
+        Me.PictureEdit1.Location = New System.Drawing.Point(2, 21)
+        Me.PictureEdit1.Name = "PictureEdit1"
+        Me.PictureEdit1.Properties.Padding = New System.Windows.Forms.Padding(5)
+        Me.PictureEdit1.Properties.PictureInterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBilinear
+        Me.PictureEdit1.Properties.ShowMenu = False
+        Me.PictureEdit1.Properties.SizeMode = DevExpress.XtraEditors.Controls.PictureSizeMode.Zoom
+        Me.PictureEdit1.ShowToolTips = False
+        Me.PictureEdit1.Size = New System.Drawing.Size(319, 514)
+        Me.PictureEdit1.TabIndex = 1
+        '
+        'TechnicalRasterControl
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.Controls.Add(Me.groupControl)
+        Me.Name = "TechnicalRasterControl"
+        Me.Size = New System.Drawing.Size(323, 537)
+        CType(Me.groupControl, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.groupControl.ResumeLayout(False)
+        CType(Me.PictureEdit1.Properties, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents groupControl As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents PictureEdit1 As DevExpress.XtraEditors.PictureEdit
+
+End Class

@@ -1,0 +1,28 @@
+using System;
+using System.Collections.Generic;
+
+namespace CYSADEX.ProductWizard
+{
+    /// <summary>
+    /// Pairs a three-part search key with the signatures relevant to it. The default value has both
+    /// properties set to null.
+    /// </summary>
+    public struct SearchOCStructure
+    {
+        public Tuple<string, string, string> Key
+        {
+            get;
+            set;
+        }
+
+        /// <summary>
+        /// Copying the struct copies only this reference, so every copy adds to and removes from
+        /// the same list.
+        /// </summary>
+        public List<string> RelevantSignatures
+        {
+            get;
+            set;
+        }
+    }
+}

@@ -1,0 +1,8 @@
+''' <summary>
+''' None is 0, so an unset value reads as None.
+''' </summary>
+Public Enum ControllerNumber
+    None
+    Einzelcontroller
+    Doppelcontroller
+End Enum

@@ -1,0 +1,7 @@
+''' <summary>
+''' DP is 0, so an unset value reads as DP.
+''' </summary>
+Public Enum CrossLinking
+    DP
+    Ethernet
+End Enum

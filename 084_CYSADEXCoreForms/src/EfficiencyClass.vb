@@ -1,0 +1,9 @@
+''' <summary>
+''' None comes first, so an unset value defaults to it.
+''' </summary>
+Public Enum EfficiencyClass
+    None
+    APlus
+    A
+    B
+End Enum

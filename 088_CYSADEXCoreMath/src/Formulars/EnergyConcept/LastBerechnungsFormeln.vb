@@ -1,0 +1,3 @@
+Namespace Formulars.EnergyConcept
+
+End Namespace

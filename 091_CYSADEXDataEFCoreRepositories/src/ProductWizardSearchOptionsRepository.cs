@@ -1,0 +1,35 @@
+using System.Collections.Generic;
+using System.Linq;
+using System.Linq.Expressions;
+using Microsoft.EntityFrameworkCore;
+using CYSADEX.Data.DataAccess.Interfaces;
+using CYSADEX.Data.DataConditions.Interfaces;
+using CYSADEX.Data.Models;
+
+namespace CYSADEX.Data.EFCore.Repositories
+{
+	/// <summary>
+	/// Read-only access to the search-wizard options table, typed as the legacy model.
+	/// </summary>
+	public class ProductWizardSearchOptionsRepository : BaseRepository<ProductWizardSearchOptions>, IProductWizardSearchOptionsRepository
+	{
+		public ProductWizardSearchOptionsRepository(CysadexCoreDbContext dbContext) : base(dbContext) { }
+
+		public new IEnumerable<ProductWizardSearchOptionsLegacy> GetAll()
+		{
+			return base.GetAll();
+		}
+
+		public new IEnumerable<ProductWizardSearchOptionsLegacy> Where(IWhereCondition conditions)
+		{
+			return base.Where(conditions);
+		}
+
+		public ProductWizardSearchOptionsLegacy GetByKey(int id)
+		{
+			// The match is on Id alone, with no other filter.
+			var returnValue = First(x => x.Id == id);
+			return returnValue;
+		}
+	}
+}

@@ -1,0 +1,35 @@
+using System.Collections.Generic;
+using System.Linq;
+using System.Linq.Expressions;
+using Microsoft.EntityFrameworkCore;
+using CYSADEX.Data.DataAccess.Interfaces;
+using CYSADEX.Data.DataConditions.Interfaces;
+using CYSADEX.Data.Models;
+
+namespace CYSADEX.Data.EFCore.Repositories
+{
+	/// <summary>
+	/// Read-only access to the second-step unit variants table of the search wizard.
+	/// </summary>
+	public class ProductWizardSearch_2_UnitVariantsRepository : BaseRepository<ProductWizardSearch_2_UnitVariants>, IProductWizardSearch_2_UnitVariantsRepository
+	{
+		public ProductWizardSearch_2_UnitVariantsRepository(CysadexCoreDbContext dbContext) : base(dbContext) { }
+
+		public new IEnumerable<ProductWizardSearch_2_UnitVariantsLegacy> GetAll()
+		{
+			return base.GetAll();
+		}
+
+		public new IEnumerable<ProductWizardSearch_2_UnitVariantsLegacy> Where(IWhereCondition conditions)
+		{
+			return base.Where(conditions);
+		}
+
+		public ProductWizardSearch_2_UnitVariantsLegacy GetByKey(int id)
+		{
+			// The match is on Id alone, with no other filter.
+			var returnValue = First(x => x.Id == id);
+			return returnValue;
+		}
+	}
+}

@@ -1,0 +1,45 @@
+using CYSADEX.Data.DataAccess.Interfaces;
+using CYSADEX.Data.DataConditions.Interfaces;
+using System.Collections.Generic;
+using CYSADEX.Data.Models;
+
+namespace CYSADEX.Data.EFCore.Repositories
+{
+    /// <summary>
+    /// Repository for SIL_Specifications rows that returns the legacy model.
+    /// </summary>
+    public class SIL_SpecificationsRepository : BaseRepository<SIL_Specifications>, ISIL_SpecificationsRepository
+    {
+        public SIL_SpecificationsRepository(CysadexCoreDbContext dbContext) : base(dbContext)
+        {
+
+        }
+
+        /// <summary>
+        /// Gets all.
+        /// </summary>
+        /// <returns>IEnumerable&lt;SIL_Specifications&gt;.</returns>
+        public new IEnumerable<SIL_SpecificationsLegacy> GetAll()
+        {
+            // Hidden with new to change the return type. Calls through the base type still get the
+            // base member.
+            return base.GetAll();
+        }
+
+        /// <summary>
+        /// Where the specified conditions.
+        /// </summary>
+        /// <param name="conditions">The conditions.</param>
+        /// <returns>IEnumerable&lt;SIL_Specifications&gt;.</returns>
+        public new IEnumerable<SIL_SpecificationsLegacy> Where(IWhereCondition conditions)
+        {
+            return base.Where(conditions);
+        }
+
+        public SIL_SpecificationsLegacy GetByKey(int iD)
+        {
+            // Looks the row up by its Id column.
+            return First(x => x.Id == iD);
+        }
+    }
+}

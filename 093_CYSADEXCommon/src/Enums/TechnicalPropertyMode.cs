@@ -1,0 +1,20 @@
+using System;
+using System.Runtime.Serialization;
+
+namespace CYSADEX.Common.Enums
+{
+    /// <summary>
+    /// The numbers are explicit because serialized data stores them. Do not renumber existing
+    /// members.
+    /// </summary>
+    [Serializable]
+    [DataContract]
+    public enum TechnicalPropertyMode
+    {
+        None = 0,       
+        Internal = 1,   // Internal calculated parameters are non editable evn for the writer
+        Input = 2,       //legacy - was depricated
+        Output = 3,      //this is for non editable Parameters for the user which come from an external source
+        InputFilter = 4   //Search mask iteam               
+    }
+}

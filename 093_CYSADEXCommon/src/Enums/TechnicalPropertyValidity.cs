@@ -1,0 +1,11 @@
+namespace CYSADEX.Common.Enums
+{
+    /// <summary>
+    /// There are no explicit numbers, so the order sets the values, with Valid as 0. Add new
+    /// members only at the end.
+    /// </summary>
+    public enum TechnicalPropertyValidity
+    {
+        Valid, ValueZeroInvalid, ValueTooSmall, ValueTooLarge, ValueSmall, ValueLarge, ExternalValidation, MatrixAsterisk
+    }
+}

@@ -1,0 +1,8 @@
+''' <summary>
+''' Standard is the default value (0).
+''' </summary>
+Public Enum TechnicalContext
+    Standard
+    Empty
+    NotAvailable
+End Enum

@@ -1,0 +1,61 @@
+Imports CYSADEX.Core
+Imports CYSADEX.Core.Model.Positions
+Imports CYSADEX.Core.Services.UI
+Imports CYSADEX.Productgroup.Services
+Imports CYSADEX.Productgroup.FilterExt.Data
+
+''' <summary>
+''' Jede Anlage braucht ein IPlugIn und ein IPlugInProvider Modul
+''' </summary>
+Public Class DuctInstallationProvider : Inherits AbstractModuleProvider
+
+    ''' <summary>
+    ''' PlugInName starts empty so the first CreateProductData call fills it from that order
+    ''' code's series.
+    ''' </summary>
+    Public Sub New()
+        PlugInName = ""
+    End Sub
+
+    Public Overrides Function GetModulByData(data As IProductData) As ICysadexModule
+        Dim resultModul As New DuctInstallationModule()
+        resultModul.Initialize(DirectCast(data, IProductData))
+        Return resultModul
+
+    End Function
+
+    Public Overrides Function GetModulByOrderCode(orderCode As ICode) As ICysadexModule
+        Dim resultModul As New DuctInstallationModule()
+        resultModul.Initialize(DirectCast(orderCode, ICode))
+        Return resultModul
+    End Function
+
+    Protected Overrides Function CreateProductData(orderCode As ICode) As IProductData
+        ' The name is set only once, so later calls keep the first series' name even for order
+        ' codes of another series.
+        If String.IsNullOrEmpty(PlugInName) Then
+            PlugInName = orderCode.Serie
+        End If
+
+        Dim ductInstallationData As DuctInstallationData
+
+        Select Case orderCode.Serie
+            Case "SIF"
+                ductInstallationData = New SIFDuctInstallationData(orderCode, PlugInName)
+            ' KSFS and KSFSSP share the KSF data class. KSF itself, UCA, DCA and unknown
+            ' series fall back to the base DuctInstallationData.
+            Case "KSFS", "KSFSSP"
+                ductInstallationData = New KSFDuctInstallationData(orderCode, PlugInName)
+            Case Else
+                ductInstallationData = New DuctInstallationData(orderCode, PlugInName)
+        End Select
+
+        'Refresh nötig, da filterAllowed() in filterParameter.aspx (businessdll) über this-reference nur FilterExtData auswertet...
+        Dim filterRefresher = New FilterRefresher()
+        filterRefresher.RefreshData(ductInstallationData)
+
+        Return DirectCast(ductInstallationData, IProductData)
+
+    End Function
+
+End Class

@@ -1,0 +1,266 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports DevExpress.XtraEditors
+Imports CYSADEX.Core.Model.Positions
+Imports CYSADEX.Core.Model.Projects
+Imports CYSADEX.Core.Services.SpecificationText
+Imports evrilix.ListLabel23
+Imports CommonServiceLocator
+Imports CYSADEX.Core.Services
+
+Public Class LLSpecificationTextReport
+    Inherits LLReport
+
+    Private currPosition As IData
+    Private Shared _bInstance_Flag As Boolean = False
+
+    Public Shared ReadOnly Property Instance_Flag As Boolean
+        Get
+            Return _bInstance_Flag
+        End Get
+    End Property
+
+    Protected Sub New(PrjInfos As DataTable,
+                      data As Dictionary(Of Integer,
+                                           IData))
+        MyBase.New(PrjInfos,
+                   data)
+
+        currPosition = data.ElementAt(0).Value
+        _bInstance_Flag = False
+        m_prjFileName = Path.GetFullPath(Path.Combine(ServiceLocator.Current.GetInstance(Of IEnvironmentService)().ApplicationStartupPath.FullName, "LLSpecificationTextReport.lst"))
+    End Sub
+
+    Private Sub AddDictionary()
+        Dim ts = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
+
+        ' page indicator variables
+        With LL.Variables
+            .Add("Dic.Page", ts.Translate("Page: "))
+            .Add("Dic.Header.ProjectStructure", ts.Translate("Project Structure"))
+            .Add("Dic.Date", ts.Translate("Date: "))
+        End With
+    End Sub
+
+    Public Overrides Sub Dispose()
+        Try
+            _bInstance_Flag = False
+            m_pjProject = Nothing
+        Finally
+            MyBase.Dispose()
+        End Try
+    End Sub
+
+    Public Shared Function GetReport(PrjInfos As DataTable, data As Dictionary(Of Integer, IData)) As LLReport
+        If Instance_Flag Then
+            Return Nothing
+        End If
+        Return New LLSpecificationTextReport(PrjInfos, data)
+    End Function
+
+    Public Sub LL_DefineFields(IsTitleSite As Boolean)
+        If (IsTitleSite) Then
+            LL.Core.LlPrintEnableObject(":Tree", True)
+            For i = 0 To ProjectTable.Rows.Count - 1
+                With ProjectTable.DefaultView(i)
+                    LL.Fields.AddFromDataRow(.Row)
+                End With
+                While (LL.Core.LlPrintFields() = LL_Warning.LL_WRN_REPEAT_DATA) : LL.Core.LlPrint() : End While
+            Next
+        Else
+            LL.Core.LlPrintEnableObject(":Tree", False)
+            While (LL.Core.LlPrintFields() = LL_Warning.LL_WRN_REPEAT_DATA) : LL.Core.LlPrint() : End While
+            LL.Core.LlPrintEnableObject(":Tree", True)
+        End If
+    End Sub
+
+    Public Sub LL_DefineVariables()
+        Dim settingsService = ServiceLocator.Current.GetInstance(Of Settings.ISettingsService)()
+        Dim ts = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
+        Dim envService = ServiceLocator.Current.GetInstance(Of IEnvironmentService)()
+
+        With LL.Variables
+            .Add("FileName", String.Empty)
+            .Add("ReportName", ts.Translate(settingsService.GetSettings(Of Settings.Data.SettingsGlobalData)().ProgramTitel))
+            .Add("Country", ts.Translate(settingsService.GetSettings(Of Settings.Data.SettingsUnitsData)().TwoLetterISOLanguageName))
+            .Add("ProductVersion", envService.DisplayVersion)
+            .Add("BuiltDate", envService.BuildDateDiffInDays)
+            Dim s As String = envService.ApplicationStartupPath.FullName & "\Data\LOGO.wmf"
+            .Add("LogoPath", s)
+            .Add("IsTitleSite", False)
+            .Add("IsPreliminarySite", False)
+            .Add("SpecificationText", "Specification text")
+            .Add("PositionsName", "Positions name")
+            .Add("PreliminaryText", String.Empty)
+            .Add("IsXCube", False)
+            .Add("IsFollowingSide", False)
+            .Add("Supplement", String.Empty)
+            .Add("IsSupplementSite", False)
+            .Add("NoSpaceOptimization", False)
+        End With
+        LL.Core.LlDefineVariableExt("xlsExport", "False", LlFieldType.LL_FIELD_COMPARE_ANY)
+        AddDictionary()
+    End Sub
+
+    Public Overrides Sub StartDesigner(wHandle As IntPtr)
+        LL_DefineVariables()
+
+        With ProjectTable.DefaultView(0)
+            LL.Fields.AddFromDataRow(.Row)
+        End With
+
+        Dim ts = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
+        Try
+            If Not File.Exists(m_prjFileName) Then Throw New Exception(ts.Translate("No project file found."))
+
+            LL.Core.LlDefineLayout(wHandle,
+                                   ts.Translate("Design Report"),
+                                   LlProject.LL_PROJECT_LIST,
+                                   m_prjFileName)
+        Catch ex As Exception
+            XtraMessageBox.Show(ts.Translate("Information: ") & ex.Message & vbNewLine & ts.Translate("This information was generated by a List & Label custom exception."), ts.Translate("Information"), MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End Try
+        LL.Dispose()
+    End Sub
+
+    Public Overloads Overrides Sub StartPrinting(mpOption As PrintOptions, wHandle As IntPtr)
+        Dim treeTable As IProductData = TryCast(currPosition, IProductData)
+
+        If treeTable Is Nothing Then
+            Exit Sub
+        End If
+
+        Dim prvType As String
+        Dim exportFileName = Guid.NewGuid().ToString() & Path.GetFileName(Path.ChangeExtension(m_prjFileName, ".ll"))
+
+        Dim pstext1 As ISpecificationTextService
+        Dim ALBs As List(Of String)
+        Dim _titlein As String
+        Dim _filename As String
+        Dim printMode As LlPrintMode
+        Dim ts = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
+        Try
+            If Not File.Exists(m_prjFileName) Then Throw New Exception(ts.Translate("No project file found."))
+
+            _titlein = CType(ProjectTable.Rows(0)("Title"), String)
+            _filename = System.IO.Path.Combine(System.Environment.GetFolderPath(Environment.SpecialFolder.Personal), _titlein)
+            Select Case mpOption
+                Case PrintOptions.SpecificationTextList
+                    printMode = LlPrintMode.Export
+                Case PrintOptions.SpecificationTextItem
+                    printMode = LlPrintMode.Preview
+            End Select
+
+            LL_DefineVariables()
+            With ProjectTable.DefaultView(0)
+                LL.Fields.AddFromDataRow(.Row)
+            End With
+
+            If printMode = LlPrintMode.Preview Then
+                LL.Core.LlPrintWithBoxStart(LlProject.LL_PROJECT_LIST, m_prjFileName, LlPrintMode.Preview, LlBoxType.LL_BOXTYPE_MESSAGE_BOX, wHandle, ts.Translate("Printing report..."))
+                prvType = "PRV"
+            Else
+                LL.Core.LlPrintWithBoxStart(LlProject.LL_PROJECT_LIST, m_prjFileName, LlPrintMode.Export, LlBoxType.LL_BOXTYPE_MESSAGE_BOX, wHandle, ts.Translate("Printing report..."))
+
+                If File.Exists(m_printerSettings) Then
+                    LL.Core.LlPrintCopyPrinterConfiguration(m_printerSettings, LlPrinterConfiguration.LL_PRINTERCONFIGURATION_FILE)
+                End If
+                LL.Core.LlPrintOptionsDialog(wHandle, ts.Translate("Print report"))
+
+                prvType = LL.Core.LlPrintGetOptionString(LlPrintOptionString.LL_PRINTOPTION_DESTINATION)
+
+                If prvType = "XLS" Then
+                    LL.Core.LlDefineVariableExt("xlsExport", "True", LlFieldType.LL_FIELD_COMPARE_ANY)
+                End If
+            End If
+
+            LL.Core.LlSetOptionString(LlOptionString.LL_OPTION_PREVIEWCAPTION, _filename)
+            LL.Core.LlSetOptionString(LlOptionString.LL_OPTION_PREVIEWALLOWEDCOMMANDS, "PRN;PDF;PICTURE_EMF;PICTURE_JPEG;PICTURE_TIFF;TTY")
+
+            LL.Core.LlSetOptionString(LlOptionString.LL_OPTION_PRINTFILENAME, exportFileName)
+
+            LL.Core.LlPreviewSetTempPath(LocalApplicationDataFolder())
+
+            LL.Variables.Add("IsTitleSite", True)
+
+            While Not LL.Core.LlPrint()
+            End While
+
+            LL_DefineFields(True)
+
+            LL.Variables.Add("IsTitleSite", False)
+            PrintPreliminarySite()
+            For ii As Integer = 0 To m_pjProject.Count - 1
+                currPosition = m_pjProject.ElementAt(ii).Value
+                Dim _item As AbstractItem = ServiceLocator.Current.GetInstance(Of IProjectService)().GetItemById(currPosition.Id)
+                Dim posnr As String = ProjectTable.Rows(ii)("PositionID").ToString
+
+                If currPosition Is Nothing OrElse treeTable.Code Is Nothing Then Continue For
+                Dim itemCodeString As String = treeTable.Code.OrderCodeAsString
+                pstext1 = ServiceLocator.Current.GetInstance(Of ISpecificationTextService)(currPosition.PlugInName)
+
+                LL.Variables.Add("SpecificationText", pstext1.GetSpecificationText(currPosition, False))
+                LL.Variables.Add("PositionsName", _item.Title)
+
+                While Not LL.Core.LlPrint()
+                End While
+
+                LL.Core.LlPrintResetObjectStates()
+
+                LL_DefineFields(False)
+                While (LL.Core.LlPrintFieldsEnd() = LL_Warning.LL_WRN_REPEAT_DATA)
+                End While
+            Next
+            LL.Core.LlPrintEnd()
+            If prvType = "PRV" Then
+                LL.Core.LlPreviewDisplay(exportFileName, LocalApplicationDataFolder(), wHandle)
+                LL.Core.LlPreviewDeleteFiles(exportFileName, LocalApplicationDataFolder())
+            End If
+        Catch ex1 As LL_User_Aborted_Exception
+        Catch ex2 As LL_Exporting_Exception
+            XtraMessageBox.Show(ex2.Message, "FENTARIO Easy Product Finder", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Catch ex As Exception
+            Try
+                LL.Core.LlPrintEnd()
+            Catch ex3 As Exception
+            End Try
+            Throw New Exception(ex.Message, ex)
+        End Try
+
+        LL.Dispose()
+    End Sub
+
+    Public Overloads Overrides Sub StartPrinting(ByRef mpOption As PrintConfiguration, wHandle As IntPtr)
+        StartPrinting(mpOption.PrintOptions, wHandle)
+    End Sub
+
+    Private Sub PrintPreliminarySite()
+        Dim preliText As New Dictionary(Of String, String)
+
+        For Each prod As IProductData In m_pjProject.Values
+            If prod.HasPreliminaryText AndAlso Not preliText.ContainsKey(prod.PreliminaryTextType) Then
+                preliText.Add(prod.PreliminaryTextType, prod.PreliminaryText)
+            End If
+        Next
+
+        Dim preliTextSite As String = String.Empty
+
+        For Each preliTextSite In preliText.Values
+            If Not preliTextSite Is "" Then
+                LL.Variables.Add("PreliminaryText", preliTextSite)
+                LL.Variables.Add("IsPreliminarySite", True)
+
+                While Not LL.Core.LlPrint()
+                End While
+
+                While (LL.Core.LlPrintFieldsEnd() = LL_Warning.LL_WRN_REPEAT_DATA)
+                End While
+
+                LL.Core.LlPrintResetObjectStates()
+            End If
+        Next
+
+        LL.Variables.Add("IsPreliminarySite", False)
+    End Sub
+
+End Class

@@ -1,0 +1,9 @@
+''' <summary>
+''' Values follow position, so reordering members changes their numbers.
+''' </summary>
+Public Enum SpigotTypeCode
+    O
+    E
+    RO
+    RU
+End Enum

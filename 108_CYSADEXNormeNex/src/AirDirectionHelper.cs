@@ -1,0 +1,162 @@
+using System;
+using CYSADEX.Application.Service.v1;
+using CYSADEX.Business.Product.Objects;
+using CYSADEX.Core.Model.IOC;
+using CYSADEX.Core.Model.OC;
+using CYSADEX.Core.Model.Enumeration;
+using NLog;
+
+namespace CYSADEX.NormeNex
+{
+    /// <summary>
+    /// Works out the air direction of a product, first from its product type and then, for any
+    /// other type, from its series and order code options.
+    /// </summary>
+    internal class AirDirectionHelper
+    {
+        /// <summary>
+        /// Slot diffusers and grilles take the direction from the strategy name. Nozzles,
+        /// displacement flow and industry diffusers are always Supply. Every other type falls
+        /// through to the series lookup.
+        /// </summary>
+        internal static AirType GetAirDirection(IProduct product)
+        {
+            switch (product.Ordercode.ProductType)
+            {
+                case "AirDiffuserSlot":
+                case "Slotdiffuser":
+                    return GetAirDirectionByStrategy(product);
+
+                case "Grilles":
+                case "AirDiffuserGrill":
+                    return GetAirDirectionByStrategy(product);
+
+                case "Nozzles":
+                    return AirType.Supply;
+
+                case "DisplacementFlowDiffuser":
+                    return AirType.Supply;
+
+                case "IndustryDiffuser":
+                    return AirType.Supply;
+
+                default:
+                    return GetAirDirectionByOrdercode(product);
+            }
+        }
+ 
+        /// <summary>
+        /// Matching ignores case, and "supply" is tested before "extract", so a name containing
+        /// both gives Supply. A null, blank or unmatched name gives Undefined.
+        /// </summary>
+        private static AirType GetAirDirectionByStrategy(IProduct product)
+        {
+            if (string.IsNullOrWhiteSpace(product.CurrentStrategyName))
+                return AirType.Undefined;
+            if (product.CurrentStrategyName.ToLowerInvariant().Contains("supply"))
+                return AirType.Supply;
+            if (product.CurrentStrategyName.ToLowerInvariant().Contains("extract"))
+                return AirType.Extract;
+            return AirType.Undefined;
+        }
+
+        /// <summary>
+        /// A series not listed here gives Undefined. A listed series that reads an option returns
+        /// Supply or Extract only when that option holds exactly the expected signature.
+        /// </summary>
+        private static AirType GetAirDirectionByOrdercode(IProduct product)
+        {
+            switch (product.Ordercode.Serie)
+            {
+                case "AIRNAMIC-2014":
+                case "FD-2014":
+                case "TDF-2014":
+                case "TDV-2014":
+                case "VDW-2014":
+                case "XARTO-2014":
+                    var airtypeOc = new OrderCodeOptionReference("01", "02");
+                    if (HasOptionCurrentValue(product.Ordercode, airtypeOc, "Z"))
+                        return AirType.Supply;
+                    if (HasOptionCurrentValue(product.Ordercode, airtypeOc, "A"))
+                        return AirType.Extract;
+                    return AirType.Undefined;
+
+                case "SQUAIRLIGHT-2014":
+                    var luftrichtungOc = new OrderCodeOptionReference("01", "01");
+                    if (HasOptionCurrentValue(product.Ordercode, luftrichtungOc, "Z"))
+                        return AirType.Supply;
+                    if (HasOptionCurrentValue(product.Ordercode, luftrichtungOc, "A"))
+                        return AirType.Extract;
+                    return AirType.Undefined;
+
+                // Two options are checked here. If they disagree, Supply wins over Extract.
+                case "TID-2014":
+                    var tidAirtypeOc = new OrderCodeOptionReference("01", "02");
+                    var tidLuftrichtungOc = new OrderCodeOptionReference("01", "01");
+                    if (HasOptionCurrentValue(product.Ordercode, tidAirtypeOc, "Z")
+                        || HasOptionCurrentValue(product.Ordercode, tidLuftrichtungOc, "Z"))
+                        return AirType.Supply;
+                    if (HasOptionCurrentValue(product.Ordercode, tidAirtypeOc, "A")
+                        || HasOptionCurrentValue(product.Ordercode, tidLuftrichtungOc, "A"))
+                        return AirType.Extract;
+                    return AirType.Undefined;
+                // The signatures compared here have two characters, so an option holding a single
+                // character never matches.
+                case "WD-2014":
+                    var tDddhLuftrichtungOc = new OrderCodeOptionReference("01", "03");
+                    if (HasOptionCurrentValue(product.Ordercode, tDddhLuftrichtungOc, "ZL"))
+                        return AirType.Supply;
+                    if (HasOptionCurrentValue(product.Ordercode, tDddhLuftrichtungOc, "AL"))
+                        return AirType.Extract;
+                    return AirType.Undefined;
+                case "VD-2014":
+                case "RFD-2014":
+                case "DCS-2014":
+                case "VDL-2014":
+                    return AirType.Supply;
+
+                // These series ignore the order code and use the strategy name, as slot diffusers
+                // do.
+                case "DD-2014":
+                case "DLQ-2014":
+                case "ADLR-2014":
+                case "ADLQ-2014":
+                case "DLQL-2014":
+                case "DLQ-AK-2014":
+                    return GetAirDirectionByStrategy(product);
+
+                case "VDR-2014":
+                    return AirType.Supply;
+
+                case "Z-LVS-2014":
+                    return AirType.Supply;
+
+                case "LVS-2014":
+                    return AirType.Extract;
+
+                default:
+                    return AirType.Undefined;
+            }
+        }
+
+        /// <summary>
+        /// The comparison is exact and case-sensitive. A missing part or option, or one in any
+        /// state other than Current or ReadOnly, gives false rather than throwing.
+        /// </summary>
+        internal static bool HasOptionCurrentValue(IOrderCode ordercode, OrderCodeOptionReference reference, string signatureValue)
+        {
+            var part = ordercode.GetPart(reference.PartKey);
+            // Because && binds tighter than ||, this reads: part is null, or its state is neither
+            // Current nor ReadOnly.
+            if (part == null || part.AccessState != AccessState.Current && part.AccessState != AccessState.ReadOnly)
+                return false;
+
+            var option = part.GetOption(reference.OptionKey);
+
+            if (option == null || option.AccessState != AccessState.Current && option.AccessState != AccessState.ReadOnly)
+                return false;
+
+            return option.CurrentSignature.GetValue <string>() == signatureValue;
+        }
+    }
+}

@@ -1,0 +1,43 @@
+using System.Collections.Generic;
+using System.Linq;
+using System.Data.Common;
+
+using CYSADEX.Data.Models;
+using CYSADEX.Data.DataAccess.Interfaces;
+
+using CYSADEX.Data.DataConditions.Implementations;
+using CYSADEX.Data.DataConditions.Interfaces;
+using CYSADEX.Core.BaseInterfaces;
+
+namespace CYSADEX.Data.DataAccess.Implementations
+{
+    #region Model
+    public class XGrille_WurfweiteRepository : Repository< XGrille_WurfweiteLegacy>, IXGrille_WurfweiteRepository
+    {
+        /// <summary>
+        /// Loads the whole table on every call. L and H must both match exactly. The first match
+        /// wins, and null is returned when no row matches.
+        /// </summary>
+        public XGrille_WurfweiteLegacy GetWurfseiteData(int l, int h)
+        {
+           var data = GetAll().ToList(); 
+
+            XGrille_WurfweiteLegacy i = data.FirstOrDefault(f => f.L == l && f.H == h);
+            return i;
+        }
+
+        public override IEnumerable<XGrille_WurfweiteLegacy> GetAll()
+        {
+            DbConnection conn = CreateConnection();
+            return XGrille_WurfweiteLegacy.GetList(conn);
+        }
+
+        public override IEnumerable<XGrille_WurfweiteLegacy> Where(IWhereCondition whereCondition)
+        {
+            DbConnection conn = CreateConnection();
+            return XGrille_WurfweiteLegacy.GetList(whereCondition, conn);
+        }
+
+    }
+#endregion
+}

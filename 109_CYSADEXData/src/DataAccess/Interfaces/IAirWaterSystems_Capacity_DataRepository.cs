@@ -1,0 +1,12 @@
+using CYSADEX.Data.Models;
+
+namespace CYSADEX.Data.DataAccess.Interfaces
+{
+	/// <summary>
+	/// Single-row lookup by numeric id, plus the generic loader members.
+	/// </summary>
+	public interface IAirWaterSystems_Capacity_DataRepository : IRepository<AirWaterSystems_Capacity_DataLegacy>, IDataLoaderRepository
+	{
+		AirWaterSystems_Capacity_DataLegacy GetByKey(int id);
+	}
+}

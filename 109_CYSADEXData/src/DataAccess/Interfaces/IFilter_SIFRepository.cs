@@ -1,0 +1,12 @@
+using CYSADEX.Data.Models;
+
+namespace CYSADEX.Data.DataAccess.Interfaces
+{
+	/// <summary>
+	/// Keyed by the variant and two option strings, horizontal before melnolial.
+	/// </summary>
+	public interface IFilter_SIFRepository : IRepository<Filter_SIFLegacy>, IDataLoaderRepository
+	{
+		Filter_SIFLegacy GetFilterData(string variante, string horizontalOption, string melnolialOption);
+	}
+}

@@ -1,0 +1,24 @@
+using System;
+using System.Linq.Expressions;
+
+namespace CYSADEX.Data.DataConditions.Implementations
+{
+    /// <summary>
+    /// Stores a null value; the right operand is ignored and always compared against null.
+    /// </summary>
+    public class NullCondition : ConditionBase
+    {
+        public NullCondition(Enum field) : base(field, (IConvertible)null) {}
+
+        internal override Expression GetConditionExpression(Expression left, Expression right)
+        {
+            // Compares with an object-typed null rather than a constant of the property type.
+            return Expression.Equal(left, Expression.Constant(null, typeof(object)));
+        }
+
+        internal override string ToQueryInternal()
+        {
+            return $"[{Field.ToString()}] IS NULL ";
+        }
+    }
+}

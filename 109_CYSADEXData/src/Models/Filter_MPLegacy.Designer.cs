@@ -1,0 +1,163 @@
+using System;
+using System.ComponentModel;
+using CYSADEX.Data.DataCollections;
+using CYSADEX.Data.DataConditions.Interfaces;
+using CYSADEX.Data.DataRetrieval.Interfaces;
+using CYSADEX.Localization;
+using CYSADEX.Data.Models.Interfaces;
+using CYSADEX.Data.Utils;
+
+namespace CYSADEX.Data.Models
+{
+    /// <summary>
+    /// The class representing an object from Filter_MP table
+    /// </summary>
+    public class Filter_MPLegacy : DataCollectionItem
+    {
+        /// <summary>
+        /// Enum that contains names of columns of Filter_MP table
+        /// </summary>
+        public enum Column
+        {
+            /// <summary>
+            /// decimal Breite
+            /// </summary>
+            Breite,
+            /// <summary>
+            /// decimal Hoehe
+            /// </summary>
+            Hoehe,
+            /// <summary>
+            /// decimal Tiefe
+            /// </summary>
+            Tiefe,
+            /// <summary>
+            /// decimal AnzahlPatronen
+            /// </summary>
+            AnzahlPatronen,
+            /// <summary>
+            /// decimal Gewicht
+            /// </summary>
+            Gewicht,
+        }
+
+        #region Constructors
+        /// <summary>
+        /// Constructor is used only for internal needs of class. Do not use it.
+        /// </summary>
+        [EditorBrowsable(EditorBrowsableState.Never)]
+        public Filter_MPLegacy()
+            : base()
+        {
+        }
+
+        /// <summary>
+        /// Constructor is used only for internal needs of class. Do not use it.
+        /// </summary>
+        [EditorBrowsable(EditorBrowsableState.Never)]
+        public Filter_MPLegacy(System.Data.IDataReader rdr)
+            : base(rdr)
+        {
+        }
+        #endregion
+
+        #region Simple properties
+        /// <summary>
+        /// decimal Breite
+        /// </summary>
+        [DisplayName("Breite")]
+        public virtual decimal Breite
+        {
+            get
+            {
+                return GetNonNullableValue<decimal>((int)Column.Breite);
+            }
+            set
+            {
+//#DATAOBJECTCREATOR: PROPERTY CANNOT CHANGE VALUES IN TABLE Filter_MP, BECAUSE THIS TABLE IS NOT editable!
+            }
+        }
+
+        /// <summary>
+        /// decimal Hoehe
+        /// </summary>
+        [DisplayName("Hoehe")]
+        public virtual decimal Hoehe
+        {
+            get
+            {
+                return GetNonNullableValue<decimal>((int)Column.Hoehe);
+            }
+            set
+            {
+//#DATAOBJECTCREATOR: PROPERTY CANNOT CHANGE VALUES IN TABLE Filter_MP, BECAUSE THIS TABLE IS NOT editable!
+            }
+        }
+
+        /// <summary>
+        /// decimal Tiefe
+        /// </summary>
+        [DisplayName("Tiefe")]
+        public virtual decimal Tiefe
+        {
+            get
+            {
+                return GetNonNullableValue<decimal>((int)Column.Tiefe);
+            }
+            set
+            {
+//#DATAOBJECTCREATOR: PROPERTY CANNOT CHANGE VALUES IN TABLE Filter_MP, BECAUSE THIS TABLE IS NOT editable!
+            }
+        }
+
+        /// <summary>
+        /// decimal AnzahlPatronen
+        /// </summary>
+        [DisplayName("AnzahlPatronen")]
+        public virtual decimal AnzahlPatronen
+        {
+            get
+            {
+                return GetNonNullableValue<decimal>((int)Column.AnzahlPatronen);
+            }
+            set
+            {
+//#DATAOBJECTCREATOR: PROPERTY CANNOT CHANGE VALUES IN TABLE Filter_MP, BECAUSE THIS TABLE IS NOT editable!
+            }
+        }
+
+        /// <summary>
+        /// decimal Gewicht
+        /// </summary>
+        [DisplayName("Gewicht")]
+        public virtual decimal Gewicht
+        {
+            get
+            {
+                return GetNonNullableValue<decimal>((int)Column.Gewicht);
+            }
+            set
+            {
+//#DATAOBJECTCREATOR: PROPERTY CANNOT CHANGE VALUES IN TABLE Filter_MP, BECAUSE THIS TABLE IS NOT editable!
+            }
+        }
+
+#line hidden
+        #endregion
+
+        #region static methods
+        private static string sql = string.Format("select {0} from [dbo].[Filter_MP]", string.Join(", ", Enum.GetNames(typeof(Column))));
+
+        internal static DataCollection<Filter_MPLegacy> GetList(System.Data.Common.DbConnection cn)
+        {
+            return new DataCollection<Filter_MPLegacy>(sql, cn);
+        }
+
+        internal static DataCollection<Filter_MPLegacy> GetList(IWhereCondition whereCondition, System.Data.Common.DbConnection cn)
+        {
+            DataCollection<Filter_MPLegacy> ret = new DataCollection<Filter_MPLegacy>(sql + whereCondition.ToQuery(), cn);
+            return ret;
+        }
+        #endregion
+     }
+}

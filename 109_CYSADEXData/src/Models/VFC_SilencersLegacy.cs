@@ -1,0 +1,106 @@
+using System;
+using System.ComponentModel;
+using System.Data;
+using CYSADEX.Data.DataCollections;
+using CYSADEX.Data.DataConditions.Implementations;
+using CYSADEX.Data.DataConditions.Interfaces;
+using CYSADEX.Data.Utils;
+using NLog;
+using System.Data.Common;
+using CYSADEX.Data.DataMiddleware;
+using NLog.Fluent;
+
+namespace CYSADEX.Data.Models
+{
+    /// <summary>
+    /// Read-only row over VFC_Silencers; there is no GetByKey, so single records are fetched
+    /// through GetList with a condition.
+    /// </summary>
+    public class VFC_SilencersLegacy : CYSADEX.Data.DataCollections.DataCollectionItem
+    { 
+        [EditorBrowsable(EditorBrowsableState.Never)]
+        public VFC_SilencersLegacy(){}
+        
+        [EditorBrowsable(EditorBrowsableState.Never)]
+        public VFC_SilencersLegacy(IDataReader rdr): base(rdr)
+        {
+        }
+
+        [DisplayName(@"Id")]
+        public virtual int Id { get { return GetNonNullableValue<int>(0);} set{} }
+        [DisplayName(@"Valid")]
+        public virtual bool Valid { get { return GetNonNullableValue<bool>(1);} set{} }
+        [DisplayName(@"InternalName")]
+        public virtual string InternalName { get { return GetStringValue(2); } set { } }
+        [DisplayName(@"DisplayName")]
+        public virtual string DisplayName { get { return GetStringValue(3); } set { } }
+        /// <summary>
+        /// Marked obsolete with error set, so any compiled reference to this property fails to
+        /// build; the column is still selected to keep later ordinals aligned.
+        /// </summary>
+        [Obsolete(@"DATAOBJECTCREATOR: This is obsolete.", true)]
+        [DisplayName(@"Description")]
+        public virtual string Description { get { return GetNullOrStringValue(4);} set{} }
+        [DisplayName(@"VFCOnly")]
+        public virtual bool VFCOnly { get { return GetNonNullableValue<bool>(5);} set{} }
+        [DisplayName(@"OrderCodeTemplate")]
+        public virtual string OrderCodeTemplate { get { return GetNullOrStringValue(6);} set{} }
+        [DisplayName(@"Lengths")]
+        public virtual string Lengths { get { return GetNullOrStringValue(7);} set{} }
+        [DisplayName(@"NominalWidthMin")]
+        public virtual int? NominalWidthMin { get { return GetNullableValue<int>(8);} set{} }
+        /// <summary>
+        /// Read with GetStringValue rather than GetNullOrStringValue, unlike the optional text
+        /// columns around it.
+        /// </summary>
+        [DisplayName(@"Usage")]
+        public virtual string Usage { get { return GetStringValue(9);} set{} }
+        [Obsolete(@"DATAOBJECTCREATOR: This is obsolete.", true)]
+        [DisplayName(@"ProductGroup")]
+        public virtual string ProductGroup { get { return GetNullOrStringValue(10);} set{} }
+        [Obsolete(@"DATAOBJECTCREATOR: This is obsolete.", true)]
+        [DisplayName(@"Branch")]
+        public virtual string Branch { get { return GetNullOrStringValue(11);} set{} }
+        [Obsolete(@"DATAOBJECTCREATOR: This is obsolete.", true)]
+        [DisplayName(@"DateCreated")]
+        public virtual DateTime? DateCreated { get { return GetNullableValue<DateTime>(12);} set{} }
+        [Obsolete(@"DATAOBJECTCREATOR: This is obsolete.", true)]
+        [DisplayName(@"DateChanged")]
+        public virtual DateTime? DateChanged { get { return GetNullableValue<DateTime>(13);} set{} }
+        internal static DataCollection<VFC_SilencersLegacy> GetList(DbConnection cn)
+        {
+            return new DataCollection<VFC_SilencersLegacy>(sql, cn);
+        }
+
+        internal static  DataCollection<VFC_SilencersLegacy> GetList(IWhereCondition whereCondition, DbConnection cn)
+        {
+            // The condition string is concatenated after the table name, so it must begin with its
+            // own keyword and spacing.
+            return new DataCollection<VFC_SilencersLegacy>(sql + whereCondition.ToQuery(), cn);
+        }
+        
+        /// <summary>
+        /// Column order here fixes the getter ordinals, so the obsolete columns stay in the enum
+        /// and the select list even though their properties cannot be used.
+        /// </summary>
+        private static readonly string sql = $"select {string.Join(", ", Enum.GetNames(typeof (Column)))} from " + @"[dbo].[VFC_Silencers]" + "";
+
+        public enum Column
+        {
+            Id,
+            Valid,
+            InternalName,
+            DisplayName,
+            Description,
+            VFCOnly,
+            OrderCodeTemplate,
+            Lengths,
+            NominalWidthMin,
+            Usage,
+            ProductGroup,
+            Branch,
+            DateCreated,
+            DateChanged
+        }
+    }
+}
