@@ -1,3 +1,4 @@
+using DorsaTor.Enum;
 using DorsaTor.Models;
 using System;
 using System.Collections.Generic;

@@ -1,4 +1,4 @@
-namespace DorsaTor
+namespace DorsaTor.Enum
 {
     /// <summary>
     /// The default value is ThreePhase, the first member, so an unset field reads as three-phase.

@@ -1,3 +1,4 @@
+using DorsaTor.Enum;
 using System;
 using System.Collections.Generic;
 using System.Drawing;

@@ -1,3 +1,4 @@
+using DorsaTor.Enum;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -29,7 +30,7 @@ namespace DorsaTor
         {
             get
             {
-                if (CurveType == PerformanceCurveType.AerodynamicCurve || CurveType == PerformanceCurveType.AerodynamicCurve2 || CurveType == PerformanceCurveType.PowerCurve)
+                if (CurveType == PerformanceCurveType.AerodynamicCurve1 || CurveType == PerformanceCurveType.AerodynamicCurve2 || CurveType == PerformanceCurveType.PowerCurve)
                     return densityCoefficient;
                 else
                     return 1;

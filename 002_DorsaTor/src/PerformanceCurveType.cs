@@ -1,4 +1,4 @@
-namespace DorsaTor
+namespace DorsaTor.Enum
 {
     /// <summary>
     /// The default value is AerodynamicCurve1, the first member. Reordering members changes their

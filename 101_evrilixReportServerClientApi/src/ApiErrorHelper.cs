@@ -32,7 +32,7 @@ namespace evrilix.ReportServer.ClientApi
         /// 2xx codes still end in GenericHttpRequestException, because anything other than OK
         /// reaches the generic branch below.
         /// </summary>
-        public static async Task ThrowForHttpErrorAsync(HttpResponseMessage response)
+        public static async Task ThrowForHttpErrorAsync(this HttpResponseMessage response)
         {
             // The reason phrase, not the body, carries the ERR_ code. A status whose phrase does
             // not match falls through to the generic handling at the end.

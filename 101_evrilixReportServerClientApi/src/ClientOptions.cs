@@ -1,5 +1,3 @@
-using evrilix.ReportServer.ClientApi.Models;
-using evrilix.ReportServer.ClientApi.Models.Configuration;
 using Newtonsoft.Json;
 using System.Net.Http;
 using System.Net.Http.Headers;

@@ -1,6 +1,3 @@
-using evrilix.ReportServer.ClientApi.Models;
-using evrilix.ReportServer.ClientApi.Models.Presentation;
-using evrilix.ReportServer.ClientApi.Models.Security;
 using Newtonsoft.Json;
 using System.Net.Http;
 using System.Net.Http.Headers;

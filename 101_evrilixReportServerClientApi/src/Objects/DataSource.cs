@@ -1,4 +1,4 @@
-using evrilix.ReportServer.ClientApi.Services.DataSourceService;
+using static evrilix.ReportServer.ClientApi.Services.DataSourceService;
 using System;
 using System.Collections.Generic;
 using System.Globalization;

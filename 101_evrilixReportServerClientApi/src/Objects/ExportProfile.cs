@@ -1,6 +1,6 @@
 namespace evrilix.ReportServer.ClientApi.Objects
 {
-    using evrilix.ReportServer.ClientApi.Services.ExportProfileService;
+    using static evrilix.ReportServer.ClientApi.Services.ExportProfileService;
 
     /// <summary>
     /// Base class for export and print on server profile.

@@ -9,7 +9,7 @@ namespace evrilix.ReportServer.ClientApi.Objects
     using System.Threading;
     using System.Threading.Tasks;
 
-    using evrilix.ReportServer.ClientApi.Services.ExportService;
+    using static evrilix.ReportServer.ClientApi.Services.ExportService;
 
     /// <summary>
     /// Represents the result of an export operation

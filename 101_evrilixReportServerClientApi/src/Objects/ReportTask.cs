@@ -1,5 +1,5 @@
 using evrilix.ReportServer.ClientApi.Services;
-using evrilix.ReportServer.ClientApi.Services.ReportTaskService;
+using static evrilix.ReportServer.ClientApi.Services.ReportTaskService;
 using Newtonsoft.Json.Converters;
 using System;
 using System.Collections.Generic;

@@ -1,4 +1,4 @@
-using evrilix.ReportServer.ClientApi.Services.ReportTaskService;
+using static evrilix.ReportServer.ClientApi.Services.ReportTaskService;
 using Newtonsoft.Json;
 using System;
 using System.Threading.Tasks;

@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Globalization;
 using System.Threading.Tasks;
-using evrilix.ReportServer.ClientApi.Services.ReportTemplateService;
+using static evrilix.ReportServer.ClientApi.Services.ReportTemplateService;
 // ReSharper disable ExplicitCallerInfoArgument
 
 namespace evrilix.ReportServer.ClientApi.Objects

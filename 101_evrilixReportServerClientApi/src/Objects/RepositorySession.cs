@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Net.Http;
 using System.Threading.Tasks;
-using evrilix.ReportServer.ClientApi.Services.RepositoryService;
+using static evrilix.ReportServer.ClientApi.Services.RepositoryService;
 using System.IO;
 using System.Net.Http.Headers;
 using System.Threading;

@@ -1,6 +1,6 @@
 namespace evrilix.ReportServer.ClientApi.Objects
 {
-    using evrilix.ReportServer.ClientApi.Services.ManagementService;
+    using static evrilix.ReportServer.ClientApi.Services.ManagementService;
     using System.Collections.Generic;
     using System.Linq;
 

@@ -2,7 +2,7 @@ using System;
 using System.Globalization;
 using System.IO;
 using System.Threading.Tasks;
-using evrilix.ReportServer.ClientApi.Services.RepositoryService;
+using static evrilix.ReportServer.ClientApi.Services.RepositoryService;
 
 namespace evrilix.ReportServer.ClientApi.Objects
 {

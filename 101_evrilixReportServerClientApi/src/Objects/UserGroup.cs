@@ -1,5 +1,5 @@
 using System.Net.Http;
-using evrilix.ReportServer.ClientApi.Services.UserGroupService;
+using static evrilix.ReportServer.ClientApi.Services.UserGroupService;
 
 namespace evrilix.ReportServer.ClientApi.Objects
 {

@@ -4,7 +4,7 @@ using System.Threading.Tasks;
 using System.Net.Http;
 using System.Net.Http.Headers;
 using evrilix.ReportServer.ClientApi.Objects;
-using evrilix.ReportServer.ClientApi.Services.RepositoryService;
+using static evrilix.ReportServer.ClientApi.Services.RepositoryService;
 
 namespace evrilix.ReportServer.ClientApi.Services
 {
