@@ -20,6 +20,7 @@ namespace evrilix.ReportServer.ClientApi.Objects
         {
         }
 
+        [Newtonsoft.Json.JsonProperty]
         internal override bool EnableMonthlyDoW => false;
     }
 }

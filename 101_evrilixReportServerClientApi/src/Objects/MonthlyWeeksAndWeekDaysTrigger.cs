@@ -23,13 +23,14 @@ namespace evrilix.ReportServer.ClientApi.Objects
         {
         }
         /// <summary>
-        /// Reports false so that the base class treats this trigger as the week-and-weekday variant
-        /// rather than the day-of-week variant. The weekday flags below are serialized under the
+        /// Reports true: this is the week-and-weekday (day-of-week) variant, as the server reads it
+        /// back. The weekday flags below are serialized under the
         /// MonthlyDoW_ names through JsonProperty, so those names are part of the wire format with
         /// the server. Renaming the C# properties is therefore safe, but changing the JsonProperty
         /// strings would silently drop the weekday settings when a trigger is sent or read back.
         /// </summary>
-        internal override bool EnableMonthlyDoW => false;
+        [JsonProperty]
+        internal override bool EnableMonthlyDoW => true;
 
         /// <summary>
         /// True if the trigger triggers in the first week, otherwise false

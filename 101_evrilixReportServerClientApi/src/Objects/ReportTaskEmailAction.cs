@@ -11,6 +11,7 @@ namespace evrilix.ReportServer.ClientApi.Objects
         internal const string ACTION_TYPE = "email";
         public ReportTaskEmailAction(ReportTask parentTask) : base(parentTask) { }
 
+        [JsonProperty]
         protected override string ActionType { get { return ACTION_TYPE; } }
 
         public string Recipients { get; set; }

@@ -8,6 +8,7 @@ namespace evrilix.ReportServer.ClientApi.Objects
         internal const string ACTION_TYPE = "filecopy";
         public ReportTaskFileCopyAction(ReportTask parentTask) : base(parentTask) { }
 
+        [Newtonsoft.Json.JsonProperty]
         protected override string ActionType {  get { return ACTION_TYPE; } }
 
         public string Location { get; set; }

@@ -9,6 +9,7 @@ namespace evrilix.ReportServer.ClientApi.Objects
         internal const string ACTION_TYPE = "sharepoint";
         public ReportTaskSharepointUploadAction(ReportTask parentTask) : base(parentTask) { }
 
+        [Newtonsoft.Json.JsonProperty]
         protected override string ActionType { get { return ACTION_TYPE; } }
 
         public string ServerUrl { get; set; }

@@ -11,6 +11,7 @@ namespace evrilix.ReportServer.ClientApi.Objects
         /// </summary>
         [JsonProperty]
         internal TimeIntervalType IntervalType { get; private set; }
+        [JsonProperty]
         protected override string TriggerType { get { return "TimeTrigger"; } }
 
         public DateTime StartBoundary { get; set; }
