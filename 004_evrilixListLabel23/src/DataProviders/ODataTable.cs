@@ -10,7 +10,6 @@ namespace evrilix.ListLabel23.DataProviders
     using System.Text;
     using System.Text.RegularExpressions;
     using evrilix.ListLabel23;
-    using evrilix.MulticastDebug;
     using LitJson;
 
     [TableSetUsedIdentifierDelayedMode]
