@@ -4,8 +4,7 @@ Imports System.Drawing.Printing
 Imports System.Drawing.Text
 Imports System.Runtime.CompilerServices
 
-<HideModuleName>
-Public Module ImageExtensions
+Partial Public Module ImageExtensions
 
     ''' <summary>
     ''' Draws self scaled to fit inside the canvas minus margin on every side, keeping its

@@ -5,7 +5,7 @@ Imports SkiaSharp
 ''' Provides extension methods for working with images using SkiaSharp.
 ''' </summary>
 <HideModuleName>
-Public Module ImageExtensions
+Partial Public Module ImageExtensions
 
 #Region "Methods - Drawing Extensions"
 

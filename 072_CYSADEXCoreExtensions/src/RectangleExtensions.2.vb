@@ -1,8 +1,7 @@
 Imports System.Drawing
 Imports System.Runtime.CompilerServices
 
-<HideModuleName>
-Public Module RectangleExtensions
+Partial Public Module RectangleExtensions
 
     ''' <summary>
     ''' Each value is converted to Integer by rounding, ties to even, not by truncation: 2.5

@@ -5,7 +5,7 @@ Imports SkiaSharp
 ''' Provides extension methods for SKRect.
 ''' </summary>
 <HideModuleName>
-Public Module RectangleExtensions
+Partial Public Module RectangleExtensions
 
     ''' <summary>
     ''' Converts a SKRect to an SKRect by rounding the values to integers.

@@ -1,8 +1,7 @@
 Imports System.Drawing
 Imports System.Runtime.CompilerServices
 
-<HideModuleName>
-Public Module SizeExtensions
+Partial Public Module SizeExtensions
 
     ''' <summary>
     ''' The origin goes negative when self is larger than the frame.

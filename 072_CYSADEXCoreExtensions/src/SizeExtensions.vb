@@ -5,7 +5,7 @@ Imports SkiaSharp
 ''' Provides extension methods for SKSize.
 ''' </summary>
 <HideModuleName>
-Public Module SizeExtensions
+Partial Public Module SizeExtensions
 
     ''' <summary>
     ''' Calculates the center position of the current size within the target frame size.

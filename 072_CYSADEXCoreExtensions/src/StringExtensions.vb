@@ -213,7 +213,7 @@ Public Module StringExtensions
         ' allows an optional sign, commas between digit groups and an optional fraction, and
         ' allows an exponent only with an explicit sign: "1,234.5" and "1e+3" match, but "1e3"
         ' does not.
-        Static regex As Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex("(^[-+]?\d+(,?\d*)*\.?\d*([Ee][-+]\d*)?$)|(^[-+]?\d?(,?\d*)*\.\d+([Ee][-+]\d*)?$)", Text.RegularExpressions.RegexOptions.Compiled Or Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.IgnorePatternWhitespace)
+        Static regex As RegularExpressions.Regex = New RegularExpressions.Regex("(^[-+]?\d+(,?\d*)*\.?\d*([Ee][-+]\d*)?$)|(^[-+]?\d?(,?\d*)*\.\d+([Ee][-+]\d*)?$)", RegularExpressions.RegexOptions.Compiled Or RegularExpressions.RegexOptions.IgnoreCase Or RegularExpressions.RegexOptions.IgnorePatternWhitespace)
 
         Return If(regex.Match(o).Success, True, False)
     End Function
@@ -308,7 +308,7 @@ Public Module StringExtensions
         Dim res As String = self.Replace("\n", Environment.NewLine)
 
         'Convert \u0000 -> UniCode strings
-        Return Text.RegularExpressions.Regex.Replace(res, "\\u([0-9A-Fa-f]{4})", Function(m) Convert.ToChar(CInt("&H" & m.Groups(1).ToString)))
+        Return RegularExpressions.Regex.Replace(res, "\\u([0-9A-Fa-f]{4})", Function(m) Convert.ToChar(CInt("&H" & m.Groups(1).ToString)))
     End Function
 
     ''' <summary>
