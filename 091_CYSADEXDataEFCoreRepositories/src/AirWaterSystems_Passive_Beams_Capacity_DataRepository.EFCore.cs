@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.EFCore;
-using CYSADEX.Data.Mapper;
 using CYSADEX.Data.Models;
 using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Data.DataConditions.Implementations;

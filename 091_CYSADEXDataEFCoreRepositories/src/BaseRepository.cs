@@ -8,7 +8,6 @@ namespace CYSADEX.Data.EFCore.Repositories
     using System.Linq;
     using System.Linq.Expressions;
     using System.Reflection;
-    using Core.Extensions;
     using DataAccess.Interfaces;
     using DataConditions.Implementations;
     using DataConditions.Interfaces;
@@ -75,7 +74,7 @@ namespace CYSADEX.Data.EFCore.Repositories
             {
                 try
                 {
-                    return Query().FromSql(sql).ToList();
+                    return dbContext.Repository<T>().FromSqlRaw(sql).AsNoTracking().ToList();
                 }
                 catch (Exception ex)
                 {
@@ -333,7 +332,7 @@ namespace CYSADEX.Data.EFCore.Repositories
 
             lock (dbContext)
             {
-                return Query().FromSql(sql).ToList();
+                return dbContext.Repository<T>().FromSqlRaw(sql).AsNoTracking().ToList();
             }
         }
     }

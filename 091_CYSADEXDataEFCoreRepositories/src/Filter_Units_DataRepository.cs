@@ -5,10 +5,7 @@ using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.DataConditions;
 using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Data.DataConditions.Implementations;
-using CYSADEX.Data.DbHandling;
 using CYSADEX.Data.Models;
-using CYSADEX.Log.Catalog;
-using CYSADEX.Log.Catalog.Attributes;
 
 
 namespace CYSADEX.Data.EFCore.Repositories

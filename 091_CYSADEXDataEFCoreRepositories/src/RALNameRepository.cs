@@ -1,5 +1,4 @@
 using System.Collections.Generic;
-using CYSADEX.Data.CriteriaSearch;
 using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.Models;
 

@@ -1,4 +1,3 @@
-using CYSADEX.Data.CriteriaSearch;
 using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.Models;
 

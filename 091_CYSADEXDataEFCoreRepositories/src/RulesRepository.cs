@@ -1,5 +1,4 @@
 using System.Collections.Generic;
-using CYSADEX.Data.CriteriaSearch;
 using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.Models;
 
@@ -10,7 +9,6 @@ namespace CYSADEX.Data.EFCore.Repositories
  
     using CYSADEX.Data.DataAccess.Interfaces;
     using CYSADEX.Data.DataConditions.Interfaces;
-    using CYSADEX.Data.Conditions;
 
     /// <summary>
     /// Repository for rules. Rules can be looked up by RuleID or collected per order code.

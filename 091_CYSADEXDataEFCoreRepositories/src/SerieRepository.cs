@@ -1,5 +1,4 @@
 using System.Collections.Generic;
-using CYSADEX.Data.CriteriaSearch;
 using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.Models;
 
@@ -11,7 +10,6 @@ namespace CYSADEX.Data.EFCore.Repositories
  
     using CYSADEX.Data.DataAccess.Interfaces;
     using CYSADEX.Data.DataConditions.Interfaces;
-    using CYSADEX.Data.Conditions;
 
     /// <summary>
     /// Repository for product series. It also handles plug-in grouping and market-area membership

@@ -1,5 +1,4 @@
 using CYSADEX.Core.Caching;
-using CYSADEX.Core.Extensions;
 using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.Models;
 using JetBrains.Annotations;

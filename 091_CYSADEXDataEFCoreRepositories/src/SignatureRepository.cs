@@ -1,6 +1,5 @@
 using System.Collections.Generic;
 using System.Data;
-using CYSADEX.Core.Extensions;
 using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Data.Models;

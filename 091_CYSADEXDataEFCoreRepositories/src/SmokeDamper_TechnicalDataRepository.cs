@@ -2,7 +2,6 @@ using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.DataConditions.Interfaces;
 using System.Collections.Generic;
 using CYSADEX.Data.Models;
-using CYSADEX.Data.Models.QueryModels;
 
 namespace CYSADEX.Data.EFCore.Repositories
 {

@@ -5,7 +5,6 @@ using CYSADEX.Data.DataConditions.Interfaces;
 using System.Linq;
 using System.Collections.Generic;
 using CYSADEX.Data.Models;
-using CYSADEX.Data.Models.QueryModels;
 
 namespace CYSADEX.Data.EFCore.Repositories
 {

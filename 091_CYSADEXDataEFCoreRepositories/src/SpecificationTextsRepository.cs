@@ -1,4 +1,3 @@
-using CYSADEX.Core.Extensions;
 using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.DataConditions.Interfaces;
 using System.Collections.Generic;

@@ -5,7 +5,6 @@ using System.Linq.Expressions;
 using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;
-using CYSADEX.Data.DataConditions.Utility;
 using CYSADEX.Data.Models;
 using Microsoft.EntityFrameworkCore;
 
@@ -92,23 +91,23 @@ namespace CYSADEX.Data.EFCore.Repositories
                 // column must hold "x".
                 condition = new AndCondition(
                     new EqualCondition((Volumeflowcontrollers_ControllerLegacy.Column) Enum.Parse(typeof(Volumeflowcontrollers_ControllerLegacy.Column), Serie), "x"),
-                    new EqualCondition(Volumeflowcontrollers_ControllerLegacy.Column.Steuerkomponente1, ControlComponent),
-                    new LikeCondition(Volumeflowcontrollers_ControllerLegacy.Column.Antriebstyp, Actuatortype,
-                        LikePlaceholder.Suffix),
+                    new EqualCondition(Volumeflowcontrollers_ControllerLegacy.Column.Anbauteil, ControlComponent),
+                    new LikeCondition(Volumeflowcontrollers_ControllerLegacy.Column.V_Volumenstrom_PD_Kanaldruck_PR_Raumdruck_M_Messeinrichtung, Actuatortype,
+                        LikePlaceholder.Right),
                     new GreaterThanCondition(Volumeflowcontrollers_ControllerLegacy.Column.Dreh_moment, minTorque, true),
-                    new EqualCondition(Volumeflowcontrollers_ControllerLegacy.Column.Actuator, "1")
+                    new EqualCondition(Volumeflowcontrollers_ControllerLegacy.Column.CYSADEXActive, "1")
                 );
             }
             else
             {
                 condition = new AndCondition(
                     new EqualCondition((Volumeflowcontrollers_ControllerLegacy.Column) Enum.Parse(typeof(Volumeflowcontrollers_ControllerLegacy.Column), Serie), "x"),
-                    new EqualCondition(Volumeflowcontrollers_ControllerLegacy.Column.Steuerkomponente1, ControlComponent),
-                    new LikeCondition(Volumeflowcontrollers_ControllerLegacy.Column.Antriebstyp, Actuatortype,
-                        LikePlaceholder.Suffix),
+                    new EqualCondition(Volumeflowcontrollers_ControllerLegacy.Column.Anbauteil, ControlComponent),
+                    new LikeCondition(Volumeflowcontrollers_ControllerLegacy.Column.V_Volumenstrom_PD_Kanaldruck_PR_Raumdruck_M_Messeinrichtung, Actuatortype,
+                        LikePlaceholder.Right),
                     new GreaterThanCondition(Volumeflowcontrollers_ControllerLegacy.Column.Dreh_moment, minTorque, true),
-                    new EqualCondition(Volumeflowcontrollers_ControllerLegacy.Column.Actuator, "1"),
-                    new EqualCondition(Volumeflowcontrollers_ControllerLegacy.Column.Antrieb_ID, Actuator)
+                    new EqualCondition(Volumeflowcontrollers_ControllerLegacy.Column.CYSADEXActive, "1"),
+                    new EqualCondition(Volumeflowcontrollers_ControllerLegacy.Column.Typ1, Actuator)
                 );
             }
 
@@ -128,7 +127,7 @@ namespace CYSADEX.Data.EFCore.Repositories
             var condition = new AndCondition(
                 new EqualCondition((Volumeflowcontrollers_ControllerLegacy.Column)Enum.Parse(typeof(Volumeflowcontrollers_ControllerLegacy.Column), Serie), "x"),
                 new GreaterThanCondition(Volumeflowcontrollers_ControllerLegacy.Column.Dreh_moment, minTorque, true),
-                new EqualCondition(Volumeflowcontrollers_ControllerLegacy.Column.Actuator, "1")
+                new EqualCondition(Volumeflowcontrollers_ControllerLegacy.Column.CYSADEXActive, "1")
             );
 
             return Where(condition);

@@ -4,7 +4,6 @@ namespace CYSADEX.Data.Models
     using System.ComponentModel.DataAnnotations;
     using System.ComponentModel.DataAnnotations.Schema;
 
-    using CYSADEX.Core.Extensions;
 
     /// <summary>
     /// Entity for one aerodynamic coefficient set, keyed in practice by series, nominal length and

@@ -1,6 +1,5 @@
 using System.ComponentModel;
 using System.ComponentModel.DataAnnotations.Schema;
-using CYSADEX.Core.Extensions;
 
 namespace CYSADEX.Data.Models
 {

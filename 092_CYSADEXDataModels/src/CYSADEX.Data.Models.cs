@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.ComponentModel.DataAnnotations;
 using System.ComponentModel.DataAnnotations.Schema;
-using CYSADEX.Core.Model.IOC;
 using Microsoft.EntityFrameworkCore;
 
 namespace CYSADEX.Data.Models {
@@ -344,7 +343,7 @@ namespace CYSADEX.Data.Models {
         /// it, and instances built through the parameterless constructor keep it null.
         /// </summary>
         [NotMapped]
-        public Func<ISignature, bool> SignatureDenyFilter { get; }
+        public Func<object, bool> SignatureDenyFilter { get; }
 
         /// <summary>
         /// Leaves PartKey null even though it is Required, so set PartKey before saving.
@@ -354,7 +353,7 @@ namespace CYSADEX.Data.Models {
         /// <summary>
         /// signatureDenyFilter may be omitted or null. The reference then carries no filter.
         /// </summary>
-        public OrderCodeOptionReference(string partKey, string optionKey, Func<ISignature, bool> signatureDenyFilter = null)
+        public OrderCodeOptionReference(string partKey, string optionKey, Func<object, bool> signatureDenyFilter = null)
         {
             PartKey = partKey;
             OptionKey = optionKey;

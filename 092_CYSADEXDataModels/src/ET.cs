@@ -12,7 +12,6 @@
 * Custom Tool "TextTemplatingFileGenerator" des Templates generiert werden.
 *****************************************************************************/
 using System.ComponentModel;
-using Epsilon.Data;
 using System.Data.Common;
 
 namespace CYSADEX.Data.Models

@@ -9,7 +9,6 @@
 *****************************************************************************/
 using System;
 using System.ComponentModel;
-using Epsilon.Data;
 using System.Data.Common;
 
 namespace CYSADEX.Data.Models

@@ -13,7 +13,6 @@
 *****************************************************************************/
 using System;
 using System.ComponentModel;
-using Epsilon.Data;
 using System.Data.Common;
 
 namespace CYSADEX.Data.Models

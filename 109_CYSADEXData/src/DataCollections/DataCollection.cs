@@ -53,21 +53,52 @@ namespace CYSADEX.Data.DataCollections
 
         internal DataCollection(string sql, DbConnection connection)
         {
-
+            ExecuteSql(sql, connection);
         }
 
         internal DataCollection(string sql, DbConnection connection, DbParameter[] parameters)
         {
-
+            ExecuteSqlWithParameters(sql, connection, parameters);
         }
 
         internal void ExecuteSql(string sql, DbConnection connection)
         {
+            ExecuteSqlWithParameters(sql, connection, null);
         }
 
+        /// <summary>
+        /// Reads one item per row, built by the item's reader constructor. A cached SQL text is
+        /// answered from the cache. The SQLite file has no schema "dbo", so that prefix is dropped
+        /// for a SQLite connection.
+        /// </summary>
         internal void ExecuteSqlWithParameters(string sql, DbConnection connection, DbParameter[] parameters)
         {
-
+            var watch = System.Diagnostics.Stopwatch.StartNew();
+            if (UseCache(sql))
+            {
+                AddRange(_simpleCache[sql]);
+            }
+            else
+            {
+                using (var cmd = connection.CreateCommand())
+                {
+                    cmd.CommandText = connection.GetType().Name.StartsWith("Sqlite", StringComparison.OrdinalIgnoreCase)
+                        ? sql.Replace("[dbo].", "")
+                        : sql;
+                    SetParameters(parameters, cmd);
+                    Log.Debug(cmd.CommandText);
+                    using (var reader = cmd.ExecuteReader())
+                    {
+                        while (reader.Read())
+                        {
+                            var item = (T)Activator.CreateInstance(typeof(T), reader);
+                            Add(item);
+                            AddToSimpleCache(sql, item);
+                        }
+                    }
+                }
+            }
+            _wsExecutionTime = watch.Elapsed;
         }
 
         // returns whether or not the cache is enabled and if it contains the passed sql statement
@@ -94,6 +125,8 @@ namespace CYSADEX.Data.DataCollections
 
         private static void SetParameters(DbParameter[] parameters, DbCommand cmd)
         {
+            if (parameters != null)
+                cmd.Parameters.AddRange(parameters);
         }
 
         /// <summary>

@@ -62,9 +62,16 @@ namespace CYSADEX.Data.DataCollections
             {
                 return (T)Convert.ChangeType(Convert.ToDouble(Values[columnIndex]), typeof(T));
             }
+            else if (!(Values[columnIndex] is T))
+            {
+                // SQLite returns only its storage types (Int64, Double, String), e.g. a bit
+                // column as Int64 and a decimal or Guid column as Double or String.
+                return typeof(T) == typeof(Guid)
+                    ? (T)(object)Guid.Parse(Convert.ToString(Values[columnIndex]))
+                    : (T)Convert.ChangeType(Values[columnIndex], typeof(T), System.Globalization.CultureInfo.InvariantCulture);
+            }
 
-            // For any other case this is an unboxing cast, which requires the boxed type to be
-            // exactly T. For example, boxed Int32 read as long throws InvalidCastException.
+            // Here the boxed type is exactly T.
             return (T)Values[columnIndex];
         }
         protected T? GetNullableValue<T>(int columnIndex) where T : struct

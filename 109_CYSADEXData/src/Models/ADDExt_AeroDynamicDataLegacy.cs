@@ -7,7 +7,6 @@ using CYSADEX.Data.DataCollections;
 using CYSADEX.Data.DataConditions;
 using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;
-using CYSADEX.Data.Utils.Extensions;
 
 namespace CYSADEX.Data.Models
 {

@@ -5,7 +5,6 @@ using CYSADEX.Data.DataCollections;
 using CYSADEX.Data.DataConditions;
 using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;
-using CYSADEX.Data.BCProviders;
 using System.Data.Common;
 using System.ComponentModel;
 using CYSADEX.Core.Caching;

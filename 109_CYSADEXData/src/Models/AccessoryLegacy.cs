@@ -1,7 +1,6 @@
 using CYSADEX.Data.DataCollections;
 using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;
-using CYSADEX.Data.DataReader;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Data.SQLite;
 using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Data.DataCollections;
 using CYSADEX.Data.DataConditions.Implementations;

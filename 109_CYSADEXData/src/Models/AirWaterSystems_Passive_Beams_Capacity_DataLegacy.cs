@@ -14,10 +14,6 @@ using CYSADEX.Data.DataConditions;
 using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;
 using System.Xml.Serialization;
-using CYSADEX.Data.CodeGeneration.Definitions;
-using CYSADEX.Data.DataDefinitions;
-using CYSADEX.Data.Formatting;
-using CYSADEX.Data.ReflectionHelpers;
 
 #endregion
 

@@ -8,8 +8,6 @@ using CYSADEX.Data;
 using CYSADEX.Data.DataCollections;
 using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;
-using CYSADEX.Data.Interfaces;
-using CYSADEX.Data.Mapping;
 
 namespace CYSADEX.Data.Models
 {

@@ -8,8 +8,6 @@ using CYSADEX.Data.DataCollections;
 using CYSADEX.Data.DataConditions;
 using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Data.DataConditions.Implementations;
-using CYSADEX.Data.Attributes;
-using CYSADEX.Data.Enums;
 
 namespace CYSADEX.Data.Models
 {

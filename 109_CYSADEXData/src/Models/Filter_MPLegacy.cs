@@ -4,7 +4,7 @@ namespace CYSADEX.Data.Models
     using System;
     using System.ComponentModel;
     using System.Data;
-    using static CYSADEX.Data.DataConditions.Implementations;
+    using CYSADEX.Data.DataConditions.Implementations;
 
     /// <summary>
     /// Read-only row of the Filter_MP table. Every setter is empty, so assignments have no effect.

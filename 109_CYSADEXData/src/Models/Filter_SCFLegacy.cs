@@ -5,7 +5,7 @@ namespace CYSADEX.Data.Models
     using System.ComponentModel;
     using System.Data;
     using System.Linq;
-    using static CYSADEX.Data.DataConditions.Implementations;
+    using CYSADEX.Data.DataConditions.Implementations;
 
     /// <summary>
     /// Read-only row of the Filter_SCF table. Every setter is empty, so assignments have no effect.

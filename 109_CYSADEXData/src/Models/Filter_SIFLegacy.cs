@@ -5,7 +5,7 @@ namespace CYSADEX.Data.Models
     using System;
     using System.ComponentModel;
     using System.Data;
-    using static CYSADEX.Data.DataConditions.Implementations;
+    using CYSADEX.Data.DataConditions.Implementations;
 
     /// <summary>
     /// Read-only row of the Filter_SIF table that also exposes the shared IFilter_Casting view. The

@@ -6,7 +6,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Data;
 using System.Data.SqlClient;
-using System.Data.SQLite;
 using CYSADEX.Data.DataCollections;
 using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Data.DataConditions.Implementations;

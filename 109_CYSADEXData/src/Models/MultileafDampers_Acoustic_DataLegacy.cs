@@ -1,12 +1,10 @@
 using CYSADEX.Data.DataCollections;
 using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;
-using CYSADEX.Data.DataReader;
 using System;
 using System.ComponentModel;
 using System.Data.Common;
 using System.Linq;
-using CYSADEX.Data.Context;
 
 namespace CYSADEX.Data.Models
 {

@@ -4,7 +4,6 @@ using System.Linq;
 using System.Data;
 using System.Data.Common;
 using CYSADEX.Data.DataCollections;
-using CYSADEX.Data.Config;
 using CYSADEX.Data;
 using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;

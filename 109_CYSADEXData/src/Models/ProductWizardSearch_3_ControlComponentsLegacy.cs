@@ -1,9 +1,6 @@
 using CYSADEX.Data.DataCollections;
 using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;
-using CYSADEX.Data.Providers.Interfaces;
-using CYSADEX.Data.StoreValues.Implementations;
-using CYSADEX.Data.StoreValues.Interfaces;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;

@@ -6,7 +6,6 @@ using System.Linq;
 using System.Linq.Expressions;
 using System.Transactions;
 using System.ComponentModel;
-using CYSADEX.Data.Extensions;
 using CYSADEX.Data.DataCollections;
 
 namespace CYSADEX.Data.Models

@@ -1,6 +1,5 @@
 using System;
 using System.ComponentModel;
-using CYSADEX.Data.TableInformations;
 using CYSADEX.Data.DataCollections;
 using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Data.DataConditions.Implementations;
@@ -11,9 +10,6 @@ using System.Linq;
 using static System.String;
 
 using CYSADEX.Data.Utils;
-using static CYSADEX.Data.Utils.NullCaster;
-using CYSADEX.Data.Values;
-using static CYSADEX.Data.Values.UTF8StringTransformer;
 using System.ComponentModel.DataAnnotations;
 
 namespace CYSADEX.Data.Models

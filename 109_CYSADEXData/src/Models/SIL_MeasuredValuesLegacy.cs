@@ -1,4 +1,3 @@
-using CYSADEX.Data.Constants;
 using CYSADEX.Data.DataCollections;
 using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;

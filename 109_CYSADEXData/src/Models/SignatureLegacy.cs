@@ -7,13 +7,9 @@ using System.Collections.Generic;
 using static System.String;
 
 using CYSADEX.Data.Utils;
-using static CYSADEX.Data.Utils.NullCaster;
-using CYSADEX.Data.Values;
 using CYSADEX.Data.DataCollections;
 using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Data.DataConditions.Implementations;
-using static CYSADEX.Data.Values.UTF8StringTransformer;
-using CYSADEX.Data.TableInformations;
 using System.ComponentModel.DataAnnotations;
 
 namespace CYSADEX.Data.Models

@@ -1,4 +1,3 @@
-using CYSADEX.Data.Context;
 using CYSADEX.Data.DataCollections;
 
 namespace CYSADEX.Data.Models

@@ -7,7 +7,6 @@ using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Data.Utils;
 using NLog;
 using System.Data.Common;
-using CYSADEX.Data.DataMiddleware;
 using NLog.Fluent;
 
 namespace CYSADEX.Data.Models

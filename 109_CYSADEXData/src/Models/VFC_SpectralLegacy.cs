@@ -9,7 +9,6 @@ using CYSADEX.Data.Utils;
 using NLog;
 using System.Data.Common;
 using System.Linq;
-using CYSADEX.Data.DataMiddleware;
 using NLog.Fluent;
 
 namespace CYSADEX.Data.Models

@@ -2,14 +2,13 @@ using System;
 using System.Linq;
 using System.Data;
 using CYSADEX.Data;
-using CYSADEX.Data.Computations;
 using CYSADEX.Data.DataConditions;
 using CYSADEX.Data.DataCollections;
 using System.ComponentModel;
 using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Data.DataConditions.Implementations;
-using CYSADEX.Data.Utils;
 
+using CYSADEX.Data.Utils;
 namespace CYSADEX.Data.Models
 {
     // <summary>

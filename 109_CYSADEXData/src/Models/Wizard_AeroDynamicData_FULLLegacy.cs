@@ -5,14 +5,10 @@ using System.ComponentModel;
 using System.ComponentModel.DataAnnotations;
 using System.Data;
 using System.Data.Common;
-using CYSADEX.Core.Configuration;
 using CYSADEX.Data;
-using CYSADEX.Data.Models.Base;
 using CYSADEX.Data.DataCollections;
 using CYSADEX.Data.DataConditions;
 using CYSADEX.Data.DataConditions.Interfaces;
-using CYSADEX.Data.DataConditions.ValidationRules;
-using CYSADEX.Data.DataConditions.ValidationRules.StringValidationRules;
 
 namespace CYSADEX.Data.Models
 {

@@ -2,7 +2,6 @@ using System;
 using System.Linq;
 using System.Data;
 using System.Collections.Generic;
-using CYSADEX.Data.DataBase;
 using CYSADEX.Data.DataCollections;
 using CYSADEX.Data.DataConditions.Implementations;
 using System.Data.Common;

@@ -11,7 +11,6 @@ using NLog.Config;
 using CYSADEX.Data.DataAccess.DataSource.Interfaces;
 
 using CYSADEX.Data.DataConditions.Interfaces;
-using CYSADEX.Core.BaseInterfaces;
 
 using System.Data.SqlClient;
 

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Configuration;
 using System.Data.Common;
-using System.Data.SQLite;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;

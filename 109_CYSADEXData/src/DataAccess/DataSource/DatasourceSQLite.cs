@@ -1,9 +1,11 @@
 using System;
 using System.Data.Common;
-using System.Data.SQLite;
+using SQLiteConnection = Microsoft.Data.Sqlite.SqliteConnection;
+using SQLiteFactory = Microsoft.Data.Sqlite.SqliteFactory;
 using System.Diagnostics;
 using System.IO;
 using System.Reflection;
+using System.Text;
 using CYSADEX.Data.Utils;
 using CYSADEX.Data.DataAccess.DataSource.Interfaces;
 using NLog;
@@ -43,8 +45,10 @@ namespace CYSADEX.Data.DataAccess.DataSource
             var configuredConnection = configurationFile.ConnectionStrings.ConnectionStrings[connectionName];
             var connectionBuilder =
                 SQLiteFactory.Instance.CreateConnectionStringBuilder();
-            connectionBuilder.ConnectionString = encryptionService.Decrypt(
-                Convert.FromBase64String(configuredConnection.ConnectionString));
+            // Without CryptoService's key the bytes cannot be decrypted, and they are taken as the
+            // connection string's own text.
+            var connectionBytes = Convert.FromBase64String(configuredConnection.ConnectionString);
+            connectionBuilder.ConnectionString = encryptionService.Decrypt(connectionBytes) ?? Encoding.UTF8.GetString(connectionBytes);
             // A relative Data Source is resolved against the startup directory. If that file is
             // missing, only the file name is tried there. For example, "Data\cysadex.db" under C:\App
             // falls back to C:\App\cysadex.db.

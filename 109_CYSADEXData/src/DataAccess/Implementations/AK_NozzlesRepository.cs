@@ -4,7 +4,6 @@ using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Data.Models;
 using JetBrains.Annotations;
-using CYSADEX.Extensions;
 
 namespace CYSADEX.Data.DataAccess.Implementations
 {

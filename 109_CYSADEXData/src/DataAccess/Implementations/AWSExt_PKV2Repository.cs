@@ -5,7 +5,6 @@ using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Data.Models;
 using JetBrains.Annotations;
-using CYSADEX.Extensions;
 
 namespace CYSADEX.Data.DataAccess.Implementations
 {

@@ -1,6 +1,8 @@
 using System.Collections.Generic;
+using System.Linq;
 
 using CYSADEX.Data.DataAccess.Interfaces;
+using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Data.Models;
 
@@ -27,6 +29,14 @@ namespace CYSADEX.Data.DataAccess.Implementations
         public virtual OrderCodeLegacy GetByKey(int orderCodeID)
         {
             return OrderCodeLegacy.GetByKey(orderCodeID, CreateConnection());
+        }
+
+        /// <summary>
+        /// The serie's order code with the highest Version, or null when the serie has none.
+        /// </summary>
+        public virtual OrderCodeLegacy GetOrdercodeBySerie(int serieId)
+        {
+            return Where(new EqualCondition(OrderCodeLegacy.Column.SerieID, serieId)).OrderByDescending(oc => oc.Version).FirstOrDefault();
         }
     }
 }

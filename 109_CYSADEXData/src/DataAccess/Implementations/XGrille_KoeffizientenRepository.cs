@@ -7,7 +7,6 @@ using CYSADEX.Data.DataAccess.Interfaces;
 
 using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;
-using CYSADEX.Core.BaseInterfaces;
 
 namespace CYSADEX.Data.DataAccess.Implementations
 {

@@ -1,0 +1,97 @@
+using System;
+using System.IO;
+using System.Linq;
+using CYSADEX.Data.DataAccess.DataSource;
+using CYSADEX.Data.DataConditions.Implementations;
+using CYSADEX.Data.EFCore;
+using CYSADEX.Data.Models;
+using Xunit;
+using LegacyRepositories = CYSADEX.Data.DataAccess.Implementations;
+using EFCoreRepositories = CYSADEX.Data.EFCore.Repositories;
+
+namespace CYSADEX.Tests.Data
+{
+    /// <summary>
+    /// The data layer over the product database shipped beside the program (Data/Data.sqlite),
+    /// opened the way the start-up task opens it.
+    /// </summary>
+    public class DataLayerTests
+    {
+        private static readonly DirectoryInfo StartUpPath =
+            new DirectoryInfo(Path.GetDirectoryName(new Uri(typeof(DataLayerTests).Assembly.CodeBase).LocalPath));
+
+        public DataLayerTests()
+        {
+            DataSourceFactory.StartUpPath = StartUpPath;
+        }
+
+        private static CysadexCoreDbContext NewContext()
+        {
+            return new CysadexCoreDbContext(DataSourceFactory.GetDbContextOptions<CysadexCoreDbContext>());
+        }
+
+        [Fact]
+        public void GetDataSource_OpensTheShippedDatabaseUnderTheStartUpPath()
+        {
+            var dataSource = DataSourceFactory.GetDataSource();
+
+            Assert.Equal(Path.Combine(StartUpPath.FullName, "Data", "Data.sqlite"), dataSource.DisplayName);
+            Assert.Equal(System.Data.ConnectionState.Open, dataSource.CreateConnection().State);
+        }
+
+        [Fact]
+        public void GetDataSourceSQLite_MissingStartUpPath_Throws()
+        {
+            Assert.Throws<DirectoryNotFoundException>(() =>
+                DataSourceFactory.GetDataSourceSQLite(new DirectoryInfo(Path.Combine(StartUpPath.FullName, "no such folder"))));
+        }
+
+        [Fact]
+        public void LegacyRepository_ReadsTheRowsOfTheShippedFile()
+        {
+            var marketAreas = new LegacyRepositories.MarketAreaRepository().GetAll().ToList();
+
+            Assert.Equal(new[] { "INT", "DE", "UK" }, marketAreas.OrderBy(m => m.Id).Select(m => m.Name));
+        }
+
+        [Fact]
+        public void EFCoreRepository_ReadsTheRowsOfTheShippedFile()
+        {
+            using (var context = NewContext())
+            {
+                var series = new EFCoreRepositories.SerieRepository(context).GetAll().ToList();
+
+                Assert.Contains(series, s => s.SerieText == "TVR" && s.SerieID == 1 && !s.OnlyWeb);
+            }
+        }
+
+        [Fact]
+        public void Where_WithConditionObject_FiltersAsSqlAndAsExpression()
+        {
+            var condition = new AndCondition(
+                new LikeCondition(NodeDescriptionLegacy.Column.Parent, "Products", LikePlaceholder.Left),
+                new EqualCondition(NodeDescriptionLegacy.Column.OnlyTest, false));
+
+            var legacy = new LegacyRepositories.NodeDescriptionRepository().Where(condition).Select(n => n.Name).OrderBy(n => n).ToList();
+            using (var context = NewContext())
+            {
+                var efCore = new EFCoreRepositories.NodeDescriptionRepository(context).Where(condition).Select(n => n.Name).OrderBy(n => n).ToList();
+
+                Assert.Equal(new[] { "FireProtection", "Silencers", "VolumeFlowControl" }, legacy);
+                Assert.Equal(legacy, efCore);
+            }
+        }
+
+        [Fact]
+        public void SerieRepository_ExistsInMarketArea_FollowsTheMapping()
+        {
+            using (var context = NewContext())
+            {
+                var repository = new EFCoreRepositories.SerieRepository(context);
+
+                Assert.True(repository.ExistsInMarketArea(1, "INT"));
+                Assert.False(repository.ExistsInMarketArea(1, "DE"));
+            }
+        }
+    }
+}
