@@ -24,12 +24,17 @@ Public Enum eOrderCodePart
     ''' second part.
     ''' </summary>
     UnKnown = -1
+    None = UnKnown
     Options = 0
+    Serie = Options
     Size = 1
+    Innendurchmesser = Size
     Attachment = 2
+    MontageWinkel = Attachment
     Accessories = 3
     Surface = 4
     RALColor = 5
+    Farbe = RALColor
     AirDischarge = 6
     WhiteBlades = 7
     [Variant] = 8
@@ -85,6 +90,8 @@ Public Enum eOrderCodePart
     ''' needs a number other than 57 so that it is not read as Complete.
     ''' </summary>
     Complete = 57
+    Description = 58
+    Option3 = 59
 End Enum
 
 #End Region

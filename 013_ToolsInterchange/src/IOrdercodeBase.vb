@@ -15,6 +15,9 @@ Public Enum eFormatOptions
     aeff = 2
     Language = 3
     Filter = 4
+    ShowOnlyTransmittedOptions = 5
+    ShowInvisibleCodes = 6
+    ShowInvisibleAccessoryCodes = 7
 End Enum
 
 Namespace OrderCode
@@ -268,6 +271,43 @@ Namespace OrderCode
         WallDiffuser = CInt(2 ^ 25) + 17
         XAirControlAccessories = CInt(2 ^ 25) + 18
         XSensSensors = CInt(2 ^ 25) + 19
+        SCHALLDAEMPFER = Silencers
+        VFC = VFController
+        AirTerminals = CInt(2 ^ 25) + 20
+        ArtikFaceless2014 = CInt(2 ^ 25) + 21
+        ArtikModular = CInt(2 ^ 25) + 22
+        ArtikModular2014 = CInt(2 ^ 25) + 23
+        BAG_FILTER = CInt(2 ^ 25) + 24
+        BAG_FILTER_ROLL = CInt(2 ^ 25) + 25
+        BaseDiffuser = CInt(2 ^ 25) + 26
+        DR30 = CInt(2 ^ 25) + 27
+        EK_JZ = CInt(2 ^ 25) + 28
+        FILTER = CInt(2 ^ 25) + 29
+        FLR_FLU = CInt(2 ^ 25) + 30
+        GURT_KASSETTE = CInt(2 ^ 25) + 31
+        GeneralArex = CInt(2 ^ 25) + 32
+        IntelligentDamper = CInt(2 ^ 25) + 33
+        QUICKLOCK = CInt(2 ^ 25) + 34
+        QUICKLOCK_OvalRectFlange = CInt(2 ^ 25) + 35
+        REGISTERKUEHLER = CInt(2 ^ 25) + 36
+        Regulator = CInt(2 ^ 25) + 37
+        RoomControlUnits = CInt(2 ^ 25) + 38
+        Sensors = CInt(2 ^ 25) + 39
+        TX_TS = CInt(2 ^ 25) + 40
+        Terminals = CInt(2 ^ 25) + 41
+        UmwaOrdner = CInt(2 ^ 25) + 42
+        VariableDischarge = CInt(2 ^ 25) + 43
+        VariableSupplyDiffusers = CInt(2 ^ 25) + 44
+        VentilationTypesA = CInt(2 ^ 25) + 45
+        Ventilation_QuickLine = CInt(2 ^ 25) + 46
+        VolumeControl = CInt(2 ^ 25) + 47
+        WD_HCF_HKS_RA_PASS = CInt(2 ^ 25) + 48
+        WIZARD = CInt(2 ^ 25) + 49
+        WIZARD_HSV_Rectangular = CInt(2 ^ 25) + 50
+        WIZARD_HSV_Round = CInt(2 ^ 25) + 51
+        WallLouvers = CInt(2 ^ 25) + 52
+        XccTypes = CInt(2 ^ 25) + 53
+        artikSQR2014 = CInt(2 ^ 25) + 54
 
 
     End Enum

@@ -17,6 +17,7 @@ Imports CYSADEX.Core.Extensions
     ''' </summary>
     Public Enum eUnit As Integer
         None = -1
+        NOUNIT = None
         AirVolumeflowRoom = 0
         AirVolumeflowDiffuser = 1
         AirVolumeflowSlot = 2

@@ -4,12 +4,17 @@
 ''' </summary>
 Public Enum OrderCodePart
     UnKnown = -1
+    None = UnKnown
     Options = 0
+    Serie = Options
     Size = 1
+    Innendurchmesser = Size
     Attachment = 2
+    MontageWinkel = Attachment
     Accessories = 3
     Surface = 4
     RALColor = 5
+    Farbe = RALColor
     AirDischarge = 6
     WhiteBlades = 7
     ''' <summary>
@@ -74,5 +79,7 @@ Public Enum OrderCodePart
     '--MultiFilter
     FrameDepth = 56
     Complete = 57
+    Description = 58
+    Option3 = 59
 
 End Enum

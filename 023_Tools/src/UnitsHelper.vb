@@ -16,7 +16,7 @@ Public Class UnitsHelper
         Return metric.Unit(eUnit)
     End Function
     Public Shared Function UnitFactor(ByVal Unit As eUnit) As Double
-        Return New clsUnits(SettingsTransporter.GetSystemOfUnitsShortCut).Factor(Unit)
+        Return New clsUnits(SettingsTransporter.GetSystemOfUnitsShortCut).Factor(CType([Enum].Parse(GetType(clsUnits.eUnit), Unit.ToString), clsUnits.eUnit))
     End Function
 
     Public Shared Function GetMetricShortCut() As clsUnits

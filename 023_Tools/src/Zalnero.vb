@@ -177,8 +177,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			conditions,
 			New OrCondition(
-			New EqualCondition(ADD_ProcondifLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(ADD_ProcondifLegacy.Column.Markt, "INT")
+			New EqualCondition(ADD_ProcondifLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(ADD_ProcondifLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -192,8 +192,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			conditions,
 			New OrCondition(
-			New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Markt, "INT")
+			New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -217,8 +217,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			New EqualCondition(AeroDynamicDataLegacy.Column.Serie, serie),
 			New OrCondition(
-			New EqualCondition(AeroDynamicDataLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(AeroDynamicDataLegacy.Column.Markt, "INT")
+			New EqualCondition(AeroDynamicDataLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(AeroDynamicDataLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -231,8 +231,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			conditions,
 			New OrCondition(
-			New EqualCondition(AK_NozzlesLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(AK_NozzlesLegacy.Column.Markt, "INT")
+			New EqualCondition(AK_NozzlesLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(AK_NozzlesLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -245,8 +245,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			conditions,
 			New OrCondition(
-			New EqualCondition(AWS_AeroDynamicDataLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(AWS_AeroDynamicDataLegacy.Column.Markt, "INT")
+			New EqualCondition(AWS_AeroDynamicDataLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(AWS_AeroDynamicDataLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -260,8 +260,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			conditions,
 			New OrCondition(
-			New EqualCondition(BEMASSUNGLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(BEMASSUNGLegacy.Column.Markt, "INT")
+			New EqualCondition(BEMASSUNGLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(BEMASSUNGLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -276,8 +276,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			conditions,
 			New OrCondition(
-			New EqualCondition(DIDLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(DIDLegacy.Column.Markt, "INT")
+			New EqualCondition(DIDLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(DIDLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -292,8 +292,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			New EqualCondition(DIDLegacy.Column.Serie, serie),
 			New OrCondition(
-			New EqualCondition(DIDLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(DIDLegacy.Column.Markt, "INT")
+			New EqualCondition(DIDLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(DIDLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -309,10 +309,10 @@ Public Module Zalnero
 		Dim conditions As IWhereCondition
 		conditions = New AndCondition(
 			New EqualCondition(DIDLegacy.Column.Serie, serie),
-			New EqualCondition(DIDLegacy.Column.NozzleType, nozzleType),
+			New EqualCondition(DIDLegacy.Column.Nozzle, nozzleType),
 			New OrCondition(
-			New EqualCondition(DIDLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(DIDLegacy.Column.Markt, "INT")
+			New EqualCondition(DIDLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(DIDLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -330,8 +330,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			New EqualCondition(dpLegacy.Column.Serie, serie),
 			New OrCondition(
-			New EqualCondition(dpLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(dpLegacy.Column.Markt, "INT")
+			New EqualCondition(dpLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(dpLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -345,8 +345,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			conditions,
 			New OrCondition(
-			New EqualCondition(dplwaLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(dplwaLegacy.Column.Markt, "INT")
+			New EqualCondition(dplwaLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(dplwaLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -360,8 +360,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			New EqualCondition(dplwaLegacy.Column.Serie, serie),
 			New OrCondition(
-			New EqualCondition(dplwaLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(dplwaLegacy.Column.Markt, "INT")
+			New EqualCondition(dplwaLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(dplwaLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -433,8 +433,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			New EqualCondition(VH1Legacy.Column.Serie, serie),
 			New OrCondition(
-			New EqualCondition(VH1Legacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(VH1Legacy.Column.Markt, "INT")
+			New EqualCondition(VH1Legacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(VH1Legacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -448,8 +448,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			conditions,
 			New OrCondition(
-			New EqualCondition(HeatExchangerLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(HeatExchangerLegacy.Column.Markt, "INT")
+			New EqualCondition(HeatExchangerLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(HeatExchangerLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -463,8 +463,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			conditions,
 			New OrCondition(
-			New EqualCondition(KNozzlesLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(KNozzlesLegacy.Column.Markt, "INT")
+			New EqualCondition(KNozzlesLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(KNozzlesLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -478,8 +478,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			conditions,
 			New OrCondition(
-			New EqualCondition(KORRLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(KORRLegacy.Column.Markt, "INT")
+			New EqualCondition(KORRLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(KORRLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -493,8 +493,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			conditions,
 			New OrCondition(
-			New EqualCondition(LNNozzlesLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(LNNozzlesLegacy.Column.Markt, "INT")
+			New EqualCondition(LNNozzlesLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(LNNozzlesLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -508,8 +508,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			conditions,
 			New OrCondition(
-			New EqualCondition(NozzlesLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(NozzlesLegacy.Column.Markt, "INT")
+			New EqualCondition(NozzlesLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(NozzlesLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -542,7 +542,7 @@ Public Module Zalnero
 		' by equality. This overload also applies no market filter.
 		conditions = New AndCondition(
 			New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, serie),
-			New LikeCondition(OrdercodeOptionsLegacy.Column.OrdercodePart, type, LikePlaceholder.End)
+			New LikeCondition(OrdercodeOptionsLegacy.Column.Part, type, LikePlaceholder.Right)
 			)
 
 		Return repository.Where(conditions).OrderBy(Function(i) i.Number)
@@ -576,7 +576,7 @@ Public Module Zalnero
 		Dim conditions As IWhereCondition
 		conditions = New AndCondition(
 			New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, serie),
-			New EqualCondition(OrdercodeOptionsLegacy.Column.OrdercodePart, sPart)
+			New EqualCondition(OrdercodeOptionsLegacy.Column.Part, sPart)
 		)
 
 		Return repository.Where(conditions).OrderBy(Function(i) i.Number)
@@ -590,8 +590,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			conditions,
 			New OrCondition(
-			New EqualCondition(PhotosLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(PhotosLegacy.Column.Markt, "INT")
+			New EqualCondition(PhotosLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(PhotosLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -606,8 +606,8 @@ Public Module Zalnero
 		conditions = New AndCondition(
 			conditions,
 			New OrCondition(
-			New EqualCondition(QLD_AeroDynamicsDataLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(QLD_AeroDynamicsDataLegacy.Column.Markt, "INT")
+			New EqualCondition(QLD_AeroDynamicsDataLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(QLD_AeroDynamicsDataLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -635,10 +635,10 @@ Public Module Zalnero
 
 		Dim conditions As IWhereCondition
 		conditions = New AndCondition(
-			New EqualCondition(RALLegacy.Column.RALNumber, RALNumber),
+			New EqualCondition(RALLegacy.Column.Number, RALNumber),
 			New OrCondition(
-			New EqualCondition(RALLegacy.Column.Markt, GetMarketArea()),
-			New EqualCondition(RALLegacy.Column.Markt, "INT")
+			New EqualCondition(RALLegacy.Column.MarketArea, GetMarketArea()),
+			New EqualCondition(RALLegacy.Column.MarketArea, "INT")
 			)
 			)
 
@@ -659,7 +659,7 @@ Public Module Zalnero
 
 		Dim conditions As IWhereCondition
 		conditions = New AndCondition(
-			New EqualCondition(RALNameLegacy.Column.RALNumber, RALNumber),
+			New EqualCondition(RALNameLegacy.Column.Number, RALNumber),
 			New EqualCondition(RALNameLegacy.Column.Sprache, sprache)
 			)
 

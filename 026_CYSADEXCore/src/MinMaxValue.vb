@@ -7,7 +7,7 @@ Imports System.ComponentModel
 ''' The minimal and maximal value specifies a range in which
 ''' a specific value is allowed.
 ''' </summary>
-<Serializable(), DataContract(), TypeConverter(GetType(MinMaxConverter))>
+<Serializable(), DataContract(), TypeConverter(GetType(MinMaxValue.MinMaxConverter))>
 Public Class MinMaxValue : Implements IComparable
 
 #Region " MinMaxConverter class "

@@ -113,7 +113,7 @@ Public Module ProjectSettingsHelper
     Public Function SetValue(ByRef oc As IOrderCodeOption, sigString As String, newValue As String) As Boolean
         Dim sig As ISignature = oc.GetSignature(sigString)
         If sig IsNot Nothing Then
-            If Not sig.State = SignatureState.Selectable Then
+            If Not sig.State = Model.Enumeration.AccessStateSignature.Selectable Then
                 Throw New ProjectSettingsException(ProjectSettingsExceptionReason.UnSelectable, oc.Title, sigString)
             End If
             Try
@@ -159,7 +159,7 @@ Public Module ProjectSettingsHelper
                 For Each orderCodeOption As IOrderCodeOption In oci.GetOptions()
                     For Each title As String In OrderCodeAttribute.GetTitle(GetType(T))
                         If orderCodeOption.Title.Equals(title, StringComparison.CurrentCultureIgnoreCase) Then
-                            If Not orderCodeOption.AccessState = AccessStateEnum.Writeable Then
+                            If Not orderCodeOption.AccessState = Model.Enumeration.AccessState.Writeable Then
                                 ' A read-only option leaves the order code unchanged without
                                 ' raising an error.
                                 Exit Sub

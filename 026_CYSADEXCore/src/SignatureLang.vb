@@ -77,7 +77,7 @@ Public Class SignatureLang
     ''' <summary>
     ''' This member is not part of ISignature and is reachable only through SignatureLang.
     ''' </summary>
-    Public ReadOnly Property SignaturKey As String
+    Public ReadOnly Property SignaturKey As String Implements ISignature.SignaturKey
         Get
             Return _signature.SignaturKey
         End Get

@@ -7,7 +7,7 @@ Imports CYSADEX.Core.Model.IOC
 ''' Chooses one list of text lines from Mapping, keyed by the current signatures of the parts
 ''' and options named in PartKey and OptionKey.
 ''' </summary>
-Public Class TextSectionOCMapper
+Partial Public Class TextSectionOCMapper
     Inherits TextSection
 
 

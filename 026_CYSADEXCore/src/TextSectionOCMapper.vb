@@ -6,7 +6,7 @@ Imports System.Xml.Serialization
 ''' </summary>
 <XmlInclude(GetType(TextSectionMethodTextSupplier))>
 <XmlInclude(GetType(TextSectionPlainText))>
-Public Class TextSectionOCMapper
+Partial Public Class TextSectionOCMapper
     Inherits TextSection
 
 End Class

@@ -9,7 +9,7 @@ Imports CYSADEX.Core.Model.IOC
 ''' is declared.
 ''' </summary>
 <XmlInclude(GetType(TextSectionOCReplacer))> _
-Public Class TextSectionPlainText
+Partial Public Class TextSectionPlainText
     Inherits TextSection
 
     Public Property PlainSectionText() As List(Of String)

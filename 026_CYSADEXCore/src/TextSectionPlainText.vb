@@ -1,10 +1,10 @@
 Imports System.Xml.Serialization
 
 ''' <summary>
-''' This class adds no override, so its GetText returns the base String.Empty and TextRule skips
-''' it.
+''' Lets XmlSerializer read TextSectionMethodTextSupplier objects where a TextSectionPlainText
+''' is declared.
 ''' </summary>
 <XmlInclude(GetType(TextSectionMethodTextSupplier))>
-Public Class TextSectionPlainText
+Partial Public Class TextSectionPlainText
     Inherits TextSection
 End Class

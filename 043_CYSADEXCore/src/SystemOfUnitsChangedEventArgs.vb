@@ -3,3 +3,14 @@
 ''' SystemOfUnitsChangedEventArgs.
 ''' </summary>
 Public Delegate Sub SystemOfUnitsChangedEventHandler(sender As Object, args As SystemOfUnitsChangedEventArgs)
+
+Public Class SystemOfUnitsChangedEventArgs
+    Inherits EventArgs
+
+    Public ReadOnly Property SystemOfUnits As CYSADEXGlobalization.SystemOfUnits
+
+    Public Sub New(systemOfUnits As CYSADEXGlobalization.SystemOfUnits)
+        _SystemOfUnits = systemOfUnits
+    End Sub
+
+End Class

@@ -1,5 +1,6 @@
 using System;
 using System.Runtime.Serialization;
+using CYSADEX.Services.DataContracts.AirflowPattern;
 
 namespace CYSADEX.Services.DataContracts
 {

@@ -182,7 +182,7 @@ Public Module ListOfStringExtensions
     ''' <param name="preText">The text that will be added at the beginning of the joined List(Of String).</param>
     ''' <returns>A string value of the List(Of String) with the preText at the beginning of the joined List(Of String).</returns>
     <Extension()>
-    Public Function ToStringStartingWith(ByVal self As List(Of String), ByVal preText As String) As String
+    Public Function ToStringStartingWith(ByVal self As List(Of String), Optional ByVal preText As String = "") As String
 
         ' preText appears once, before the first item only. An empty list returns preText
         ' alone, and a Nothing list throws.

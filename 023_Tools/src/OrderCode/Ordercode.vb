@@ -59,7 +59,7 @@ Namespace OrderCode
                                                     Optional oPart As eOrderCodePart = eOrderCodePart.Serie _
                                                     ) As Boolean Implements IOrdercodeBase.Query
 
-        Public MustOverride ReadOnly Property Valid(Serie As String) As Boolean Implements IOrdercodeBase.Valid
+        Public MustOverride ReadOnly Property Valid(Serie As String) As Boolean
 
         Public MustOverride ReadOnly Property VDI730_Filename() As String
 
@@ -71,9 +71,9 @@ Namespace OrderCode
 
         Public MustOverride Function CreateOptionsTable(Optional isShortVersion As Boolean = False, _
                                                         Optional isForReport As Boolean = False _
-                                                        ) As DataTable
+                                                        ) As DataTable Implements IOrdercodeBase.CreateOptionsTable
 
-        Public MustOverride Function CreateNewOrderCode(PreviousOrdercode As String, VolumeFlow As Double) As IOrdercodeBase
+        Public MustOverride Function CreateNewOrderCode(PreviousOrdercode As String, VolumeFlow As Double) As IOrdercodeBase Implements IOrdercodeBase.CreateNewOrderCode
 
         ''' <summary>
         ''' Only the index map is set up here. The parts stay unset until a code is split.
@@ -317,7 +317,7 @@ Namespace OrderCode
             End Get
         End Property
 
-        Public ReadOnly Property IndexFromPart(nx As eOrderCodePart) As Integer Implements IOrdercodeBase.IndexFromPart
+        Public ReadOnly Property IndexFromPart(nx As eOrderCodePart) As Integer
             Get
                 ' The part is matched by name, so every eOrderCodePart passed here must also be
                 ' named in OrderCodePart, or Enum.Parse throws. Parts without an index entry
@@ -335,8 +335,8 @@ Namespace OrderCode
             End Get
         End Property
 
-        Public Overridable ReadOnly Property PartFromIndex(n As Integer) As eOrderCodePart _
-                                Implements IOrdercodeBase.PartFromIndex
+        Public Overridable ReadOnly Property PartFromIndex(n As Integer) As eOrderCodePart
+
             Get
                 ' An index held by no entry makes IndexOf return -1, so ElementAtOrDefault yields
                 ' the default OrderCodePart value rather than throwing.
@@ -466,8 +466,8 @@ Namespace OrderCode
         ''' <example>OC.Regex("FV")</example>
         Public ReadOnly Property Regex(sOption As String, _
                                        Optional oPart As eOrderCodePart = eOrderCodePart.Serie _
-                                       ) As Boolean _
-            Implements IOrdercodeBase.Regex
+                                       ) As Boolean
+
             Get
                 ' Only the Options part is matched, and any other part returns False.
                 Select Case oPart
@@ -485,13 +485,13 @@ Namespace OrderCode
             End Get
         End Property
 
-        Public ReadOnly Property Valid() As Boolean Implements IOrdercodeBase.Valid
+        Public ReadOnly Property Valid() As Boolean
             Get
                 Return Valid(Serie)
             End Get
         End Property
 
-        Public Overridable Function ReplaceInvalidOptionWithDefault() As Boolean Implements IOrdercodeBase.ReplaceInvalidOptionWithDefault
+        Public Overridable Function ReplaceInvalidOptionWithDefault() As Boolean
 
             Return False
 
@@ -519,7 +519,7 @@ Namespace OrderCode
             End Set
         End Property
 
-        Public ReadOnly Property IsNewOrderCode As Boolean
+        Public ReadOnly Property IsNewOrderCode As Boolean Implements IOrdercodeBase.IsNewOrderCode
 
             Get
                 Return False
@@ -715,7 +715,7 @@ Namespace OrderCode
             Return Not (ProductID = CInt(ProductType))
         End Function
 
-        Public Overridable Sub VDI970_01(sFields970 As String())
+        Public Overridable Sub VDI970_01(sFields970 As String()) Implements IOrdercodeBase.VDI970_01
         End Sub
 
         Protected Overridable Function _Check_Attachment_Dimension(A As Integer, Toleranz As Integer) As Boolean
@@ -916,7 +916,7 @@ Namespace OrderCode
                                             ByVal sSpalte As String _
                                             ) As Double
 
-            Dim oBemassung = Zalnero.GetLegacy_BEMASSUNG(New AndCondition(New EqualCondition(BEMASSUNGLegacy.Column.BEMASSUNGSCHLUESSEL, sBemassungKey))).FirstOrDefault
+            Dim oBemassung = Zalnero.GetLegacy_BEMASSUNG(New AndCondition(New EqualCondition(BEMASSUNGLegacy.Column.Serie, sBemassungKey))).FirstOrDefault
 
             Try
                 ' Reads the column named sSpalte from the first matching row by reflection and
@@ -933,7 +933,7 @@ Namespace OrderCode
                                                         ocOptions() As OrdercodeOptionsLegacy, _
                                                         nOptions As Integer, _
                                                         nOrderCodePart As eOrderCodePart _
-                                                        ) As String()
+                                                        ) As String() Implements IOrdercodeBase.GetOptionsText
 
             ' A null option text yields a single empty entry.
             Return If(ocOptions(nOptions).OptionText, String.Empty).Split(";"c)
@@ -955,13 +955,13 @@ Namespace OrderCode
 
         End Sub
 
-        Public Sub SaveState()
+        Public Sub SaveState() Implements IOrdercodeBase.SaveState
             ' Relies on both arrays having the length SplitOrdercode gave them.
             Array.Copy(__Part, _SavedPart, __Part.GetUpperBound(0) + 1)
 
         End Sub
 
-        Public Sub RestoreState()
+        Public Sub RestoreState() Implements IOrdercodeBase.RestoreState
             Array.Copy(_SavedPart, __Part, __Part.GetUpperBound(0) + 1)
 
         End Sub
@@ -1007,7 +1007,7 @@ Namespace OrderCode
         ''' <remarks>ONLY FOR CLIPRO!!!</remarks>
         Public Overridable Function CalculateRangeAndQuerySubItems(ByVal Range As String, _
                         Optional Digits As Integer = 0 _
-                        ) As String
+                        ) As String Implements IOrdercodeBase.CalculateRangeAndQuerySubItems
 
             Dim sRange As String = String.Empty
 
@@ -1018,7 +1018,7 @@ Namespace OrderCode
 
         End Function
 
-        Public Function StateChanged(ParamArray parts() As eOrderCodePart) As Boolean Implements IOrdercodeBase.StateChanged
+        Public Function StateChanged(ParamArray parts() As eOrderCodePart) As Boolean
 
             Dim SC As Boolean = False
 
@@ -1044,7 +1044,7 @@ Namespace OrderCode
 
         Protected MustOverride Function BuildOrdercode(FormatOption As eFormatOptions, Optional bWithOutStandardOptions As Boolean = False) As String
 
-        Public Overrides Function ToString() As String
+        Public Overrides Function ToString() As String Implements IOrdercodeBase.ToString
 
             Return BuildOrdercode(FormatOption:=eFormatOptions.ShowOnlyTransmittedOptions)
 
@@ -1053,13 +1053,13 @@ Namespace OrderCode
         Public Overloads Function ToString( _
                                     ByVal FormatOption As eFormatOptions, _
                                     Optional bWithOutStandardOptions As Boolean = False, _
-                                    Optional ProductType As eProductGroupType = eProductGroupType.Invalid _
+                                    Optional ProductType As eProductGroupType = eProductGroupType.Undefined _
                                 ) As String _
         Implements IOrdercodeBase.ToString
 
             Dim rv As String = BuildOrdercode(FormatOption, bWithOutStandardOptions)
             ' Wizard product types get the code without "/" separators, e.g. "A/B/C" becomes
-            ' "ABC". The default Invalid leaves it unchanged.
+            ' "ABC". The default Undefined leaves it unchanged.
             Select Case ProductType
                 Case eProductGroupType.WIZARD, eProductGroupType.WIZARD_HSV_Rectangular, eProductGroupType.WIZARD_HSV_Round
                     rv = rv.Replace("/", "")
@@ -1084,8 +1084,8 @@ Namespace OrderCode
 
         End Function
 
-        Public Function ToDictionary(Optional IncludeNullOrEmpty As Boolean = False) As Dictionary(Of eOrderCodePart, String) _
-        Implements IOrdercodeBase.ToDictionary
+        Public Function ToDictionary(Optional IncludeNullOrEmpty As Boolean = False) As Dictionary(Of eOrderCodePart, String)
+
 
             Dim dic As New Dictionary(Of eOrderCodePart, String)
             Dim s As String
@@ -1108,8 +1108,8 @@ Namespace OrderCode
         ''' </summary>
         ''' <returns>Cloned IOrdercodeBase.</returns>
         ''' <remarks></remarks>
-        Public Overridable Function Clone() As IOrdercodeBase _
-        Implements IOrdercodeBase.Clone
+        Public Overridable Function Clone() As IOrdercodeBase
+
 
             Return CloneExtensions.CloneDataContract(Of Ordercode)(Me)
 

@@ -135,7 +135,7 @@ Namespace OrderCode
             End Get
         End Property
 
-        Public ReadOnly Property EvaluateOrdercode(Expression As String, oPart As eOrderCodePart, Optional oPart2 As eOrderCodePart = eOrderCodePart.ePartNotSet) As Boolean Implements IOrdercodeBase.EvaluateOrdercode
+        Public ReadOnly Property EvaluateOrdercode(Expression As String, oPart As eOrderCodePart, Optional oPart2 As eOrderCodePart = eOrderCodePart.UnKnown) As Boolean Implements IOrdercodeBase.EvaluateOrdercode
             Get
                 Throw New OrderCodeAdapterNotSupportedException("EvaluateOrdercode Variant 2")
             End Get
@@ -203,7 +203,7 @@ Namespace OrderCode
                 ' The enum value is used as a list index. A part number at or beyond the part
                 ' count throws instead of returning an empty string.
                 If _ordercode.GetParts.Count > n Then
-                    presentation = _ordercode.GetParts(n).CurrentPresentation
+                    presentation = _ordercode.GetParts()(n).CurrentPresentation
                 Else
                     Throw New OrderCodeAdapterNotSupportedException("get_Part", "Not Supported for this ordercode.")
                 End If
@@ -252,7 +252,7 @@ Namespace OrderCode
             End Get
         End Property
 
-        Public ReadOnly Property Query(sOption As String, Optional oPart As eOrderCodePart = eOrderCodePart.ePart00) As Boolean Implements IOrdercodeBase.Query
+        Public ReadOnly Property Query(sOption As String, Optional oPart As eOrderCodePart = eOrderCodePart.Options) As Boolean Implements IOrdercodeBase.Query
             Get
                 ' do not support this method
                 Throw New OrderCodeAdapterNotSupportedException("Query", "Use GetValue instead")
@@ -270,7 +270,7 @@ Namespace OrderCode
         ''' "A//B/", then "A/B/", then "A/B". The loop is needed because a single Replace leaves
         ''' "//" behind when three or more slashes are in a row.
         ''' </summary>
-        Public Overloads Overrides Function ToString() As String
+        Public Overloads Overrides Function ToString() As String Implements IOrdercodeBase.ToString
             Dim outputstring = _ordercode.CurrentPresentation
             While outputstring.Contains("//")
                 outputstring = outputstring.Replace("//", "/") 'clean up OrdercodeDefintionfault
@@ -282,7 +282,7 @@ Namespace OrderCode
         ''' Unlike the parameterless overload, this returns the raw presentation without slash
         ''' cleanup, and all arguments are ignored.
         ''' </summary>
-        Public Overloads Function ToString(FormatOption As eFormatOptions, Optional bWithOutStandardOptions As Boolean = False, Optional ProductType As eProductGroupType = eProductGroupType.eNull) As String Implements IOrdercodeBase.ToString
+        Public Overloads Function ToString(FormatOption As eFormatOptions, Optional bWithOutStandardOptions As Boolean = False, Optional ProductType As eProductGroupType = eProductGroupType.Undefined) As String Implements IOrdercodeBase.ToString
             Return _ordercode.CurrentPresentation
         End Function
 

@@ -13,6 +13,7 @@ Public Enum CYSADEXSystemOfUnits
     SI_with_Meter3PerHour
     Imperial
     INVALID
+    None = INVALID
 End Enum
 
 ''' <summary>

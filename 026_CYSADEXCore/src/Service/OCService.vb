@@ -91,12 +91,12 @@ Namespace Service
         ''' </summary>
         Public Function ExecuteVDIRule(targetOrdercode As IOrderCode) As Boolean Implements IOCService.ExecuteVDIRule
             Try
-                Dim orderCodeImplementation As OrderCode = DirectCast(targetOrdercode, OrderCode)
+                Dim orderCodeImplementation As Model.OC.OrderCode = DirectCast(targetOrdercode, Model.OC.OrderCode)
                 ' Cleared first so the copy-back at the end starts from an empty VDI result. After
                 ' a failure the target keeps that reset result.
                 orderCodeImplementation.ResetVdi()
 
-                Dim orderCodeForVdi As OrderCode = DirectCast(Me.GetOrdercode(Me.GetState(targetOrdercode)), OrderCode)
+                Dim orderCodeForVdi As Model.OC.OrderCode = DirectCast(Me.GetOrdercode(Me.GetState(targetOrdercode)), Model.OC.OrderCode)
                 orderCodeForVdi.SetRuleSetNameVDI("VDI")
 
                 ' Rules are applied in list order, each seeing the effects of the ones before.
@@ -128,9 +128,9 @@ Namespace Service
         ''' presentation.
         ''' </summary>
         Public Sub CheckSettingsOf(oc As IOrderCode) Implements IOCService.CheckSettingsOf
-            Dim orderCodeImplementation As OrderCode = DirectCast(oc, OrderCode)
-            For Each part As OrderCodePart In orderCodeImplementation.GetParts()
-                For Each opt As OrderCodeOption In part.GetOptions()
+            Dim orderCodeImplementation As Model.OC.OrderCode = DirectCast(oc, Model.OC.OrderCode)
+            For Each part As Model.OC.OrderCodePart In orderCodeImplementation.GetParts()
+                For Each opt As Model.OC.OrderCodeOption In part.GetOptions()
                     If opt.Unit <> OptionUnit.None Then
                         CheckOpt(opt)
                     End If
@@ -172,7 +172,7 @@ Namespace Service
                                                            String.Empty,
                                                            evaluatedPresentation)
                         Me.GetState(oc).AddState(Me.GetLeafFromSignature(opt, opt.CurrentSignature, oc))
-                        DirectCast(dynamicSignature, Signature).SetPresentation(newPresentation)
+                        DirectCast(dynamicSignature, Model.OC.Signature).SetPresentation(newPresentation)
                         opt.SetCurrent(dynamicSignature)
                     Next
                 Next
@@ -221,7 +221,7 @@ Namespace Service
 
                                 Me.GetState(defaultOC).AddState(
                                     Me.GetLeafFromSignature(origOcOption, origOcOption.CurrentSignature, defaultOC))
-                                DirectCast(origOcOption.GetSignature(dynamicSignature.SignaturKey), Signature).SetPresentation(newPresentation)
+                                DirectCast(origOcOption.GetSignature(dynamicSignature.SignaturKey), Model.OC.Signature).SetPresentation(newPresentation)
 
                                 ' Both SetCurrent calls use the key tested above, so the default
                                 ' copy ends with the same signature selected as oc.
@@ -253,7 +253,7 @@ Namespace Service
                         Me.GetState(oc).AddState(Me.GetLeafFromSignature(ocOption, ocOption.CurrentSignature, oc))
 
                         DirectCast(ocOption.GetSignature(defaultOption.CurrentSignature.SignaturKey),
-                                   Signature).SetPresentation(defaultOption.CurrentPresentation)
+                                   Model.OC.Signature).SetPresentation(defaultOption.CurrentPresentation)
                         ocOption.SetCurrent(defaultOption.CurrentSignature)
                         ' Regel anwenden
                         DirectCast(ocOption, ISegmentView).ForceRules(True)
@@ -457,7 +457,7 @@ Namespace Service
             Dim sw = Stopwatch.StartNew()
             Try
                 Dim serieCondition As IWhereCondition =
-                        New EqualCondition(SerieLegacy.Column.ID, serieId)
+                        New EqualCondition(SerieLegacy.Column.SerieID, serieId)
                 Dim serie As SerieLegacy =
                         ServiceLocator.Current.GetInstance(Of ISerieRepository)().Where(serieCondition).Single()
 
@@ -508,9 +508,9 @@ Namespace Service
             End If
 
             Try
-                Dim resultOC As IOrderCode = New OrderCode()
+                Dim resultOC As IOrderCode = New Model.OC.OrderCode()
                 Dim iWhereConditionSerie As IWhereCondition =
-                        New EqualCondition(SerieLegacy.Column.TEXT, serie)
+                        New EqualCondition(SerieLegacy.Column.Serie, serie)
                 Dim serieCollection As IEnumerable(Of SerieLegacy) =
                         ServiceLocator.Current.GetInstance(Of ISerieRepository)().Where(iWhereConditionSerie)
 
@@ -524,7 +524,7 @@ Namespace Service
 
                 Dim serieRow As SerieLegacy = serieCollection.Single()
 
-                With DirectCast(resultOC, OrderCode)
+                With DirectCast(resultOC, Model.OC.OrderCode)
                     .SetSerieId(serieRow.SerieID)
                     .SetSerie(serieRow.SerieText)
                     .SetSerieAlias(serieRow.SerieAlias)
@@ -548,7 +548,7 @@ Namespace Service
 
                 Dim ocLegacy As OrderCodeLegacy = ordercodeCollection.Single()
 
-                With DirectCast(resultOC, OrderCode)
+                With DirectCast(resultOC, Model.OC.OrderCode)
                     .SetVersion(ocLegacy.Version)
                     .OrdercodeID = ocLegacy.OrderCodeID
                     .SetVersion(ocLegacy.Version)
@@ -556,11 +556,11 @@ Namespace Service
                                            ocLegacy.VDI110Filename))
                     .SetVDIPart(
                         [Enum].Parse(
-                                GetType(VDIPart),
+                                GetType(Model.Enumeration.VDIPart),
                                 ocLegacy.VDIPartResolved))
                     .SetVDICategory(
                         [Enum].Parse(
-                                GetType(VDICategory),
+                                GetType(Model.Enumeration.VDICategory),
                                 ocLegacy.VDICategoryResolved))
                     .SetXBimCalculateSteps(ocLegacy.XBimCalculateSteps)
                 End With
@@ -572,7 +572,7 @@ Namespace Service
 
                 Dim strategies As Dictionary(Of String, ISearchStrategy(Of String, String)) =
                         Me.GetStrategyMapping(resultOC)
-                DirectCast(resultOC, OrderCode).SetSearchStrategies(strategies)
+                DirectCast(resultOC, Model.OC.OrderCode).SetSearchStrategies(strategies)
 
                 ' Additional info is rebuilt from scratch: one entry per technical data key,
                 ' holding the value its strategy returns at this point, before init rules.
@@ -589,8 +589,8 @@ Namespace Service
                 ' remembered for the step after the init rules.
                 For Each p As IOrderCodePart In resultOC.GetParts()
                     For Each o As ISegmentView In p.GetOptions().Cast(Of ISegmentView)()
-                        o.AdaptSelection?.Invoke(DirectCast(o, OrderCodeOption))
-                        Dim currentSignatureKey As String = DirectCast(o, OrderCodeOption).CurrentSignature?.SignaturKey
+                        o.AdaptSelection?.Invoke(DirectCast(o, Model.OC.OrderCodeOption))
+                        Dim currentSignatureKey As String = DirectCast(o, Model.OC.OrderCodeOption).CurrentSignature?.SignaturKey
 
                         For Each ncalcSignature As ISignature In
                             DirectCast(o, IOrderCodeOption).GetSignatures().Where(
@@ -668,10 +668,10 @@ Namespace Service
             End If
 
             Try
-                Dim resultOC As IOrderCode = New OrderCode()
+                Dim resultOC As IOrderCode = New Model.OC.OrderCode()
                 Dim iWhereConditionSerie As IWhereCondition =
                         New EqualCondition(
-                         SerieLegacy.Column.TEXT, serie)
+                         SerieLegacy.Column.Serie, serie)
 
                 Dim serieCollection As IEnumerable(Of SerieLegacy) =
                         ServiceLocator.Current.GetInstance(Of ISerieRepository)().Where(iWhereConditionSerie)
@@ -684,7 +684,7 @@ Namespace Service
 
                 Dim serieRow As SerieLegacy = serieCollection.Single()
 
-                With DirectCast(resultOC, OrderCode)
+                With DirectCast(resultOC, Model.OC.OrderCode)
                     .SetSerieId(serieRow.SerieID)
                     .SetSerie(serieRow.SerieText)
                     .SetSerieAlias(serieRow.SerieAlias)
@@ -709,7 +709,7 @@ Namespace Service
 
                     Dim ocLegacy As OrderCodeLegacy = ordercodeCollection.Single()
 
-                    With DirectCast(resultOC, OrderCode)
+                    With DirectCast(resultOC, Model.OC.OrderCode)
                         .SetVersion(ocLegacy.Version)
                         .OrdercodeID = ocLegacy.OrderCodeID
                         .SetVersion(ocLegacy.Version)
@@ -722,7 +722,7 @@ Namespace Service
 
                     Dim strategies As Dictionary(Of String, ISearchStrategy(Of String, String)) =
                             Me.GetStrategyMapping(resultOC)
-                    DirectCast(resultOC, OrderCode).SetSearchStrategies(strategies)
+                    DirectCast(resultOC, Model.OC.OrderCode).SetSearchStrategies(strategies)
 
                     resultOC.ClearOrderCodeAdditionalInfo()
                     Dim technicalDataMappings As Dictionary(Of String, ISearchStrategy(Of String, String)).KeyCollection =
@@ -738,7 +738,7 @@ Namespace Service
 
                     Return resultOC
                 End If
-                Return New OrderCode()
+                Return New Model.OC.OrderCode()
             Catch ex As Exception
                 Throw New OrderCodeException(OCExceptionType.NoRowsException, ex, serie)
             End Try
@@ -843,8 +843,8 @@ Namespace Service
 
                 For optionIndex As Integer = 0 To part.OptionsCount - 1
                     Dim opt As IOrderCodeOption = part.GetOption(optionIndex)
-                    If opt.GetSignature(Signature.DYNAMIC_SIGNATURE) IsNot Nothing Then
-                        state.AddState(Me.GetLeafFromSignature(opt, opt.GetSignature(Signature.DYNAMIC_SIGNATURE),
+                    If opt.GetSignature(Model.OC.Signature.DYNAMIC_SIGNATURE) IsNot Nothing Then
+                        state.AddState(Me.GetLeafFromSignature(opt, opt.GetSignature(Model.OC.Signature.DYNAMIC_SIGNATURE),
                                                                Nothing))
                     End If
                     If opt.CurrentSignature IsNot Nothing Then
@@ -955,12 +955,12 @@ Namespace Service
 
             Dim changes As New List(Of OrdercodeChangeInfo)()
 
-            DirectCast(oc, OrderCode).SetStateValues(state)
+            DirectCast(oc, Model.OC.OrderCode).SetStateValues(state)
 
             For Each leaf As IOrdercodeStateLeaf In state.GetStates()
                 If leaf.KeyParent IsNot Nothing Then
-                    Dim part As OrderCodePart = DirectCast(oc.GetPart(leaf.KeyParent), OrderCodePart)
-                    Dim opt As OrderCodeOption = DirectCast(part.GetOption(leaf.KeyLeaf), OrderCodeOption)
+                    Dim part As Model.OC.OrderCodePart = DirectCast(oc.GetPart(leaf.KeyParent), Model.OC.OrderCodePart)
+                    Dim opt As Model.OC.OrderCodeOption = DirectCast(part.GetOption(leaf.KeyLeaf), Model.OC.OrderCodeOption)
 
                     ' get other changes
                     changes.AddRange(Me.SetRange(opt, leaf))
@@ -980,7 +980,7 @@ Namespace Service
                     ' it must see the newly restored selection.
                     Me.SetSigStatesFromString(opt, leaf.SignatureStates)
                 Else
-                    Dim part As OrderCodePart = DirectCast(oc.GetPart(leaf.KeyLeaf), OrderCodePart)
+                    Dim part As Model.OC.OrderCodePart = DirectCast(oc.GetPart(leaf.KeyLeaf), Model.OC.OrderCodePart)
                     If leaf.KeySignature IsNot Nothing Then
                         ' don't change the part change time
                         part.SetCurrentQuiet(leaf.KeySignature)
@@ -994,11 +994,11 @@ Namespace Service
                 ' Selections are restored quietly, so every option's formatter selection is
                 ' adapted again once all leaves are in.
                 For Each currentOpt As ISegmentView In currentPart.GetOptions().Cast(Of ISegmentView)()
-                    currentOpt.AdaptSelection?.Invoke(DirectCast(currentOpt, OrderCodeOption))
+                    currentOpt.AdaptSelection?.Invoke(DirectCast(currentOpt, Model.OC.OrderCodeOption))
                 Next
             Next
 
-            DirectCast(oc, OrderCode).RaiseEventOnAllChanges(changes)
+            DirectCast(oc, Model.OC.OrderCode).RaiseEventOnAllChanges(changes)
         End Sub
 
         ''' <summary>
@@ -1035,7 +1035,7 @@ Namespace Service
 
             ' Bestellschlüssel Form-Options
             Try
-                Dim ocimi As OrderCode = TryCast(orderCode, OrderCode)
+                Dim ocimi As Model.OC.OrderCode = TryCast(orderCode, Model.OC.OrderCode)
 
                 If Not IsNothing(ocimi) Then
                     Dim o110ByOc As OrderCodeLegacy =
@@ -1107,7 +1107,7 @@ Namespace Service
         Public Function CreateRulesFromFile(fullFilePath As String, serie As String, ruleSetName As String) As Boolean _
             Implements IOCService.CreateRulesFromFile
             Dim iWhereConditionSerie As IWhereCondition =
-                    New EqualCondition(SerieLegacy.Column.TEXT, serie)
+                    New EqualCondition(SerieLegacy.Column.Serie, serie)
             Dim serieCollection As IEnumerable(Of SerieLegacy) =
                     ServiceLocator.Current.GetInstance(Of ISerieRepository)().Where(iWhereConditionSerie)
 
@@ -1164,7 +1164,7 @@ Namespace Service
 
                     ' ZeroAllowed is kept from the existing range because the state leaf does not
                     ' carry it. A missing leaf StepWidth keeps the current one as well.
-                    opt.SetRange(New Range(leaf.Min.Value, leaf.Max.Value, stepWidth, opt.Range.ZeroAllowed,
+                    opt.SetRange(New Model.OC.Range(leaf.Min.Value, leaf.Max.Value, stepWidth, opt.Range.ZeroAllowed,
                                            leaf.IsVisible))
                 End If
             End If
@@ -1173,7 +1173,7 @@ Namespace Service
         End Function
 
         Private Function SetTitle(
-                                   opt As OrderCodeOption,
+                                   opt As Model.OC.OrderCodeOption,
                                    leaf As IOrdercodeStateLeaf) _
             As IEnumerable(Of OrdercodeChangeInfo)
 
@@ -1189,7 +1189,7 @@ Namespace Service
         End Function
 
         Private Function SetState(
-                                   opt As OrderCodeOption,
+                                   opt As Model.OC.OrderCodeOption,
                                    leaf As IOrdercodeStateLeaf) _
             As IEnumerable(Of OrdercodeChangeInfo)
 
@@ -1213,7 +1213,7 @@ Namespace Service
         ''' recorded before the values are overwritten, so it compares against the old ones.
         ''' </summary>
         Private Function SetSignature(
-                                       opt As OrderCodeOption,
+                                       opt As Model.OC.OrderCodeOption,
                                        leaf As IOrdercodeStateLeaf,
                                        oc As IOrderCode,
                                        Optional workOC As IOrderCode = Nothing) _
@@ -1222,12 +1222,12 @@ Namespace Service
             Dim changes As New List(Of OrdercodeChangeInfo)()
 
             If leaf.KeySignature IsNot Nothing Then
-                If leaf.KeySignature = Signature.DYNAMIC_SIGNATURE Then
+                If leaf.KeySignature = Model.OC.Signature.DYNAMIC_SIGNATURE Then
                     Dim currentSignature As ISignature = opt.GetSignature(leaf.KeySignature)
                     If currentSignature Is Nothing Then
                         ' A new DYNAMIC signature starts with an empty presentation and holds the
                         ' leaf's value. Its description names that value.
-                        currentSignature = New Signature(Signature.DYNAMIC_SIGNATURE, String.Empty, String.Empty,
+                        currentSignature = New Model.OC.Signature(Model.OC.Signature.DYNAMIC_SIGNATURE, String.Empty, String.Empty,
                                                          String.Concat("Dynamic signature for ", leaf.Value), String.Empty,
                                                          AccessStateSignature.Selectable, False,
                                                          "DummySigGenConvPresentation",
@@ -1277,8 +1277,8 @@ Namespace Service
                     End If
 
 
-                    DirectCast(currentSignature, Signature).SetValue(Of Object)(leaf.Value)
-                    DirectCast(currentSignature, Signature).SetPresentation(leaf.Presentation)
+                    DirectCast(currentSignature, Model.OC.Signature).SetValue(Of Object)(leaf.Value)
+                    DirectCast(currentSignature, Model.OC.Signature).SetPresentation(leaf.Presentation)
                 Else
                     ' A leaf with no value only changes the selection below.
                     If leaf.Value IsNot Nothing Then
@@ -1307,7 +1307,7 @@ Namespace Service
                         If opt.GetSignature(leaf.KeySignature).Presentation <> leaf.Presentation Then
                             Me.AddOrdercodeChangeInfo_SigPresentation(opt, leaf, evaluatedPresentation, changes)
                         End If
-                        DirectCast(opt.GetSignature(leaf.KeySignature), Signature).SetPresentation(leaf.Presentation)
+                        DirectCast(opt.GetSignature(leaf.KeySignature), Model.OC.Signature).SetPresentation(leaf.Presentation)
                         If Not opt.GetSignature(leaf.KeySignature).GetValue(Of Object)().Equals(leaf.Value) Then
                             Me.AddOrdercodeChangeInfo(opt, leaf, changes)
                         End If
@@ -1348,7 +1348,7 @@ Namespace Service
         ''' evaluated against workOC. Only the leaf is written; the option keeps its signature text
         ''' until SetSignature.
         ''' </summary>
-        Private Sub AdaptLeafPresentation(opt As OrderCodeOption, leaf As IOrdercodeStateLeaf, workOC As IOrderCode)
+        Private Sub AdaptLeafPresentation(opt As Model.OC.OrderCodeOption, leaf As IOrdercodeStateLeaf, workOC As IOrderCode)
 
             If leaf.KeySignature = "DYNAMIC" Then
                 Return
@@ -1413,7 +1413,7 @@ Namespace Service
             Dim ocStrategies As New Dictionary(Of String, ISearchStrategy(Of String, String))
 
             Try
-                Dim pcocimi As OrderCode = TryCast(orderCodeToMap, OrderCode)
+                Dim pcocimi As Model.OC.OrderCode = TryCast(orderCodeToMap, Model.OC.OrderCode)
 
                 If Not IsNothing(pcocimi) Then
                     Dim whereConditionOrderCode As IWhereCondition =
@@ -1537,7 +1537,7 @@ Namespace Service
         ''' </summary>
         Private Sub CreateOrdercodeParts(
                                           ordercodeId As Integer,
-                                          oc As OrderCode)
+                                          oc As Model.OC.OrderCode)
             Dim iWhereConditionPart As IWhereCondition =
                     New EqualCondition(OrderCodePartLegacy.Column.ORDERCODEID,
                                        ordercodeId)
@@ -1549,7 +1549,7 @@ Namespace Service
             For Each partLegacy As OrderCodePartLegacy In ordercodePartList
                 Try
                     Dim pclegacy As OrderCodePartLegacy = DirectCast((partLegacy), OrderCodePartLegacy)
-                    Dim part As New OrderCodePart()
+                    Dim part As New Model.OC.OrderCodePart()
                     ' The part is added to the code before its key and signatures are set.
                     oc.AddOrderCodePart(part)
 
@@ -1579,15 +1579,15 @@ Namespace Service
         ''' </summary>
         Private Sub CreateOrdercodePartSignatures(
                                                    partId As Integer,
-                                                   part As OrderCodePart)
+                                                   part As Model.OC.OrderCodePart)
             Dim iWherePartSignatureProperties As IWhereCondition =
-                    New EqualCondition(SignatureLegacy.Column.PARTID, partId)
+                    New EqualCondition(SignatureLegacy.Column.OrderCodePartID, partId)
             Dim partSignaturesRangeCollection As IEnumerable(Of SignatureLegacy) =
                     ServiceLocator.Current.GetInstance(Of ISignatureRepository)().Where(iWherePartSignatureProperties)
 
             For Each sigLegacy As SignatureLegacy In partSignaturesRangeCollection
                 Try
-                    Dim sig As New Signature(
+                    Dim sig As New Model.OC.Signature(
                         sigLegacy.SignatureKey, sigLegacy.Presentation, sigLegacy.Title, sigLegacy.Description, "",
                         AccessStateSignature.Selectable,
                         sigLegacy.SignatureDefaultResolved, sigLegacy.GenConvPresentation,
@@ -1612,9 +1612,9 @@ Namespace Service
         ''' </summary>
         Private Sub CreateOrdercodeOptions(
                                             partId As Integer,
-                                            part As OrderCodePart)
+                                            part As Model.OC.OrderCodePart)
             Dim iWhereOptionProperties As IWhereCondition =
-                    New EqualCondition(OrderCodeOptionLegacy.Column.PARTID, partId)
+                    New EqualCondition(OrderCodeOptionLegacy.Column.OrderCodePartID, partId)
             Dim partOptionsRangeCollection As IEnumerable(Of OrderCodeOptionLegacy) =
                     ServiceLocator.Current.GetInstance(Of IOrderCodeOptionRepository)().Where(iWhereOptionProperties)
 
@@ -1623,7 +1623,7 @@ Namespace Service
             For Each partOptionRangElement As OrderCodeOptionLegacy In partOptionsRangeList
                 Try
                     Dim pclegacy As OrderCodeOptionLegacy = DirectCast(partOptionRangElement, OrderCodeOptionLegacy)
-                    Dim partOption As New OrderCodeOption()
+                    Dim partOption As New Model.OC.OrderCodeOption()
                     part.AddOrderCodeOption(partOption)
 
                     With partOption
@@ -1688,7 +1688,7 @@ Namespace Service
                         End If
 
                         Dim whereConditionRange As IWhereCondition =
-                                New EqualCondition(RangeLegacy.Column.OPTIONID,
+                                New EqualCondition(RangeLegacy.Column.OrderCodeOptionID,
                                                    pclegacy.OrderCodeOptionID)
                         Dim rangeCollection As IEnumerable(Of RangeLegacy) =
                                 ServiceLocator.Current.GetInstance(Of IRangeRepository)().Where(whereConditionRange)
@@ -1696,7 +1696,7 @@ Namespace Service
                         ' Zero or several range rows leave the option without a range.
                         If (rangeCollection.Count = 1) Then
                             Dim rangeRow As RangeLegacy = rangeCollection.First()
-                            Dim irangeInstance As IRange = New Range(
+                            Dim irangeInstance As IRange = New Model.OC.Range(
                                     rangeRow.MinRangeValue,
                                     rangeRow.MaxRangeValue,
                                     rangeRow.StepSize,
@@ -1731,9 +1731,9 @@ Namespace Service
         ''' </summary>
         Private Sub CreateOrdercodeOptionSignatures(
                                                      optionId As Integer,
-                                                     opt As OrderCodeOption)
+                                                     opt As Model.OC.OrderCodeOption)
             Dim iWhereSignatureProperties As IWhereCondition =
-                    New EqualCondition(SignatureLegacy.Column.OPTIONID, optionId)
+                    New EqualCondition(SignatureLegacy.Column.OrderCodeOptionID, optionId)
             Dim partSignaturesRangeCollection As IEnumerable(Of SignatureLegacy) =
                     ServiceLocator.Current.GetInstance(Of ISignatureRepository)().Where(iWhereSignatureProperties)
 
@@ -1751,7 +1751,7 @@ Namespace Service
                     Dim genConvTargetReference As String = sigLegacy.GenConvTargetReference
                     Dim relevantCAD As Boolean = sigLegacy.RelevantCAD
 
-                    Dim sig As New Signature(
+                    Dim sig As New Model.OC.Signature(
                         signatureKey, presentation, sigLegacytitle, description, String.Empty,
                         AccessStateSignature.Selectable,
                         isDefault, genConvPresentation,
@@ -1809,17 +1809,17 @@ Namespace Service
 
             Dim changeSelectableSignature As Boolean = False
             ' The DYNAMIC check is a substring test over the whole string.
-            If states.Contains(Signature.DYNAMIC_SIGNATURE) And
-               opt.CurrentSignature.SignaturKey <> Signature.DYNAMIC_SIGNATURE Then
+            If states.Contains(Model.OC.Signature.DYNAMIC_SIGNATURE) And
+               opt.CurrentSignature.SignaturKey <> Model.OC.Signature.DYNAMIC_SIGNATURE Then
                 changeSelectableSignature = True
             End If
 
             Dim sigStates As String() = states.Split(New [Char]() {";"c})
             For Each sigState As String In sigStates
                 Dim keyState As String() = sigState.Split(New [Char]() {","c})
-                If (Not changeSelectableSignature) Or (keyState(0) <> Signature.DYNAMIC_SIGNATURE) Then
+                If (Not changeSelectableSignature) Or (keyState(0) <> Model.OC.Signature.DYNAMIC_SIGNATURE) Then
                     If opt.GetSignature(keyState(0)) IsNot Nothing Then
-                        DirectCast(opt.GetSignature(keyState(0)), Signature).SetState(
+                        DirectCast(opt.GetSignature(keyState(0)), Model.OC.Signature).SetState(
                             [Enum].Parse(GetType(AccessStateSignature), keyState(1)))
                     End If
                 End If
@@ -1830,7 +1830,7 @@ Namespace Service
         ''' Does nothing without a formatter. Otherwise the delegates are replaced and the
         ''' presentation refreshed at once through SystemOfUnitsChanged(Nothing).
         ''' </summary>
-        Private Sub CheckOpt(opt As OrderCodeOption)
+        Private Sub CheckOpt(opt As Model.OC.OrderCodeOption)
             If Me.OCFormatter IsNot Nothing Then
                 ' currently no leaf specific unit implemented
                 ' - apply for all options the correct unit and format
@@ -2236,7 +2236,7 @@ Namespace Service
                                             End If
                                         End If
                                     Else
-                                        tempOc = DirectCast(currentOc.CloneOnlyForTools(), OrderCode)
+                                        tempOc = DirectCast(currentOc.CloneOnlyForTools(), Model.OC.OrderCode)
 
                                         ' Reachable means the option and its part are
                                         ' RelevantChangeable or NotRelevantChangeable and the
@@ -2299,7 +2299,7 @@ Namespace Service
                                                 Next
                                             End If
 
-                                            Dim notGoodOc As IOrderCode = DirectCast(currentOc.CloneOnlyForTools(), OrderCode)
+                                            Dim notGoodOc As IOrderCode = DirectCast(currentOc.CloneOnlyForTools(), Model.OC.OrderCode)
                                             ' Forces the selection past the rules so the
                                             ' unreachable combination still gets a key to compare
                                             ' against the good dictionary.

@@ -187,7 +187,7 @@ Namespace Service
             If String.IsNullOrWhiteSpace(rulesetName4X) Then
                 rulesetName4X = Nothing
             End If
-            Dim condition As IWhereCondition = New AndCondition(New EqualCondition(RulesLegacy.Column.OrdercodeId, ordercodeId), New EqualCondition(RulesLegacy.Column.NametoRuleset, rulesetName4X))
+            Dim condition As IWhereCondition = New AndCondition(New EqualCondition(RulesLegacy.Column.OrdercodeId, ordercodeId), New EqualCondition(RulesLegacy.Column.RuleSetName, rulesetName4X))
             Dim ruleTexts As IEnumerable(Of RulesLegacy) = repository.Where(condition)
             ' Returns Nothing when no record matches and throws when more than one does.
             Return ruleTexts.SingleOrDefault()

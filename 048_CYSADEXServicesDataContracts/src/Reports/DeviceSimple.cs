@@ -1,4 +1,5 @@
 using System;
+using CYSADEX.Services.DataContracts.AirflowPattern;
 
 namespace CYSADEX.Services.DataContracts.Reports
 {

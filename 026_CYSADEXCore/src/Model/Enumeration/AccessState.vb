@@ -11,5 +11,10 @@ Public Enum AccessState
     NotRelevant
     NotRelevantChangeable
     Hidden
+    Changeable = RelevantChangeable
+    Writeable = RelevantChangeable
+    Visible = RelevantChangeable
+    Preset = RelevantNotChangeable
+    Free = RelevantChangeable
 End Enum
 End Namespace

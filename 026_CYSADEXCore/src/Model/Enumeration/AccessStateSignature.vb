@@ -10,5 +10,6 @@ Public Enum AccessStateSignature
     UnSelectable
     Hidden
     OutOfRange
+    NotAvailable = UnSelectable
 End Enum
 End Namespace

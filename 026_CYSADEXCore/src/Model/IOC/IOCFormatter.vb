@@ -9,6 +9,11 @@ Namespace Model.IOC
 ''' </summary>
 Public Delegate Sub AdaptPresentationDelegate(ByVal sig As Signature, ByVal presentation As String, ByVal wert As String)
 
+''' <summary>
+''' Shape of SegmentView.AdaptSelection, bound to IOCFormatter.AdaptSelection.
+''' </summary>
+Public Delegate Sub AdaptSelectionDelegate(ByVal opt As OrderCodeOption)
+
 Public Interface IOCFormatter
 
     Sub AdaptSelection(ByVal opt As IOrderCodeOption)

@@ -151,5 +151,36 @@ Public Interface IOrderCode
     ''' </summary>
     Function GetAllOptions() As List(Of IOrderCodeOption)
 
+    Event Changed As ChangedEventHandler
+    Event StateInitialized As StateInitializedEventHandler
+    Event OrdercodeChanged As OrdercodeChangedEventHandler
+
+    ReadOnly Property SearchStrategies() As Dictionary(Of String, ISearchStrategy(Of String, String))
+    Property OrdercodeID As Integer
+    ReadOnly Property Version As String
+    ReadOnly Property RuleSetName As String
+    ReadOnly Property VDIPart As VDIPart
+    ReadOnly Property VDICategory As VDICategory
+    ReadOnly Property XBimCalculateSteps As Boolean?
+    ReadOnly Property CurrentPresentation As String
+    ReadOnly Property CurrentPresentationUnmodified As String
+    ReadOnly Property Manufacturer As String
+    ReadOnly Property MarketArea As Integer
+    ReadOnly Property PartsCount() As Integer
+    ReadOnly Property SerieId As Integer
+    ReadOnly Property Serie As String
+    ReadOnly Property SerieAlias As String
+    ReadOnly Property ProductType As String
+    ReadOnly Property PlugInName As String
+    ReadOnly Property VDI110Filename As String
+    ReadOnly Property VdiMainGeo As Integer
+    ReadOnly Property VdiReferences() As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
+    Property ParentSeries As String
+    Property ParentOrdercode As String
+    ReadOnly Property SplitInfo As IOCSplitInfo
+
+    Sub OnSerialized()
+    Sub OnDeserialized()
+
 End Interface
 End Namespace

@@ -93,5 +93,9 @@ Public Interface IOrderCodeOption
     ''' <remarks>Splitted because of length and in favor of readability (CA1502)</remarks>
     Sub CreateGenericOptionRegEx(ByVal omitReferences As List(Of OrderCodeOptionReference), ByRef orderCodeRegex As String, ByRef isMandatory As Boolean, ByRef lastSeparator As String, ByVal orderCodeOption As IOrderCodeOption)
 
+    ReadOnly Property AccessState As AccessState
+    Function SetCurrentQuiet(ByVal key As String) As Boolean
+    Function SetCurrentSignatureValueFixed(newValue As String) As ISignature
+
 End Interface
 End Namespace

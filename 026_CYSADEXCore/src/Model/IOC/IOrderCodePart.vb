@@ -45,5 +45,7 @@ Public Interface IOrderCodePart
     Sub SetState(ByVal newState As AccessState)
     Sub SetGenConvRelevant(ByVal value As Boolean)
 
+    ReadOnly Property AccessState() As AccessState
+
 End Interface
 End Namespace

@@ -15,5 +15,9 @@ Public Interface ISegmentView
     ''' </summary>
     Sub ForceRules(Optional ByVal withRaiseEvent As Boolean = True)
 
+    ReadOnly Property AccessState As AccessState
+    ReadOnly Property Key As String
+    Property AdaptSelection As AdaptSelectionDelegate
+
 End Interface
 End Namespace

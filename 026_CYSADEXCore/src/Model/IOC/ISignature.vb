@@ -6,6 +6,7 @@ Namespace Model.IOC
 Public Interface ISignature
     Inherits ICloneable
     ReadOnly Property Title() As String
+    ReadOnly Property SignaturKey As String
     ReadOnly Property RelevantCAD() As Boolean
 
     ReadOnly Property Description() As String

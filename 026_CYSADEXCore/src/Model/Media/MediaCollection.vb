@@ -60,7 +60,7 @@ Namespace Model.Media
         ''' </summary>
         Public Shared Function Parse(items As IEnumerable(Of MediumLegacy)) As MediaCollection
             Dim mc As New MediaCollection
-            For Each item In items.OrderBy(Function(i) i.Number)
+            For Each item As MediumLegacy In items.OrderBy(Function(i) i.Number)
                 ' The new collection is passed to each item while it is still being filled.
                 mc.Add(MediaItem.Parse(mc, item))
             Next

@@ -792,7 +792,7 @@ Namespace Model.OC
         End Sub
 
 
-        Public Sub OnSerialization()
+        Public Sub OnSerialization() Implements IOrderCode.OnSerialization
             OnSerialized()
         End Sub
 

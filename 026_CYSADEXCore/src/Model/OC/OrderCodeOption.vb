@@ -18,6 +18,39 @@ Namespace Model.OC
 
 #Region "Fields"
 
+        <DataMember()>
+        Private _Title As String
+
+        <DataMember()>
+        Private _OptionType As TypeCode
+
+        <DataMember()>
+        Private _AccessState As Enumeration.AccessState
+
+        <DataMember()>
+        Private _VDIRecordType As Enumeration.VDIRecord
+
+        <DataMember()>
+        Private _ControlInfo As IControlInfo
+
+        <DataMember()>
+        Private _Range As IRange
+
+        <DataMember()>
+        Private _GenConvRelevant As Boolean
+
+        <DataMember()>
+        Private _VDIColourRelevant As Boolean
+
+        <DataMember()>
+        Private _Vdi700Relevant As Boolean
+
+        <DataMember()>
+        Private _CheckboxGroupId As String
+
+        <DataMember()>
+        Private _Comment As String
+
 #End Region
 
 #End Region
@@ -144,7 +177,7 @@ Namespace Model.OC
         ''' </summary>
         ''' <param name="newState">State to set.</param>
         ''' <remarks></remarks>
-        Public Sub SetState(ByVal newState As Enumeration.AccessState)
+        Public Sub SetState(ByVal newState As Enumeration.AccessState) Implements IOrderCodeOption.SetState
 
             ' Setting the same state again raises no callback and does not mark the root dirty.
             If _AccessState <> newState Then
@@ -166,7 +199,7 @@ Namespace Model.OC
 
         End Sub
 
-        Public Sub SetVDIRecord(ByVal newRecord As Enumeration.VDIRecord)
+        Public Sub SetVDIRecord(ByVal newRecord As Enumeration.VDIRecord) Implements IOrderCodeOption.SetVDIRecord
 
             If _VDIRecordType <> newRecord Then
 

@@ -44,6 +44,20 @@ Namespace Model.OC
 #End Region 'Constructors
 
 #Region "Fields"
+		<DataMember()>
+		Private _OrderCodeOptions As List(Of IOrderCodeOption)
+
+		<DataMember()>
+		Private _AccessState As AccessState
+
+		<DataMember()>
+		Private _Title As String
+
+		<DataMember()>
+		Private _PartType As PartType
+
+		<DataMember()>
+		Private _GenConvRelevant As Boolean
 #End Region 'Fields
 
 #Region "Methods"
@@ -87,7 +101,7 @@ Namespace Model.OC
 		End Function
 
 		''' <summary>Title of this part.</summary>
-		Public ReadOnly Property Title() As String
+		Public ReadOnly Property Title() As String Implements IOrderCodePart.Title
 			Get
 				Return _Title
 			End Get
@@ -101,14 +115,14 @@ Namespace Model.OC
 		End Property
 
 		''' <summary>Number of options of this part.</summary>
-		Public ReadOnly Property OptionsCount() As Integer
+		Public ReadOnly Property OptionsCount() As Integer Implements IOrderCodePart.OptionsCount
 			Get
 				Return _OrderCodeOptions.Count
 			End Get
 		End Property
 
 		''' <summary>Current presentation of this part including the presentations of its relevant options.</summary>
-		Public ReadOnly Property CurrentPresentation() As String
+		Public ReadOnly Property CurrentPresentation() As String Implements IOrderCodePart.CurrentPresentation
 			Get
 				Dim intPresentation As String = String.Empty
 				If CurrentSignature IsNot Nothing AndAlso CurrentSignature.Presentation IsNot Nothing Then intPresentation = CurrentSignature.Presentation
@@ -284,6 +298,21 @@ Namespace Model.OC
 
 #Region "IOrderCodePart"
 
+		Private ReadOnly Property IOrderCodePart_CurrentSignature() As ISignature Implements IOrderCodePart.CurrentSignature
+			Get
+				Return CurrentSignature
+			End Get
+		End Property
+
+		Public Function SetCurrent(ByVal signature As ISignature) As Boolean Implements IOrderCodePart.SetCurrent
+			Return SetCurrentSignature(signature.SignaturKey, True)
+		End Function
+
+		''' <summary>The options whose key is the name of the given type.</summary>
+		Public Function GetOptions(type As OptionType) As List(Of IOrderCodeOption) Implements IOrderCodePart.GetOptions
+			Return _OrderCodeOptions.Where(Function(o) String.Equals(o.Key, type.ToString(), StringComparison.OrdinalIgnoreCase)).ToList()
+		End Function
+
 		Private ReadOnly Property IOrderCodePart_Key() As String Implements IOrderCodePart.Key
 			Get
 				Return Key
@@ -350,7 +379,7 @@ Namespace Model.OC
 		''' <value>
 		'''   <c>true</c> if used for GenConv); otherwise, <c>false</c>.
 		''' </value>
-		Public ReadOnly Property GenConvRelevant() As Boolean Implements ITSoftStructureObject.GenConvRelevant
+		Public ReadOnly Property GenConvRelevant() As Boolean Implements IOrderCodePart.GenConvRelevant
 			Get
 				Return Me._GenConvRelevant
 			End Get
@@ -446,7 +475,7 @@ Namespace Model.OC
         ''' Clones the part with his options
         ''' </summary>
         ''' <returns></returns>
-        Public Function Clone() As Object
+        Public Function Clone() As Object Implements ICloneable.Clone
             ' This is the same as ClonePartWithTools, except that options are copied with Clone
             ' and also keep CheckboxGroupId and Comment.
             Dim newPart As New OrderCodePart

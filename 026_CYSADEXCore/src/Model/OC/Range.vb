@@ -83,6 +83,13 @@ Namespace Model.OC
         ''' Beispiel: der Bereich von 1 bis 999 ist deklariert, dann ist der Nullwert nicht enthalten. Um eine 0 für den Anwender zu ermöglichen, *Zero*= true
         ''' Bereich = (0, 1...999)
         ''' </remarks>
+        ''' <summary>Bounds only; step, zero and visibility as in the parameterless constructor.</summary>
+        Public Sub New(min As Double, max As Double)
+            Me.New()
+            _Min = min
+            _Max = max
+        End Sub
+
         Public Sub New(min As Double, max As Double, stepWidth As Double, zeroAllowed As Boolean, Optional isVisible As Boolean = True)
             ' Arguments are stored unchecked. Pass Double.NaN for a missing bound.
             _Max = max

@@ -80,7 +80,9 @@ Namespace Model.OC
         ''' The OC Option Unique Key
         ''' </summary>
         ''' <remarks></remarks>
-        Public ReadOnly Property Key As String
+        Public MustOverride ReadOnly Property AccessState As AccessState Implements ISegmentView.AccessState
+
+        Public ReadOnly Property Key As String Implements ISegmentView.Key
             Get
                 Return _Key
             End Get
@@ -152,7 +154,7 @@ Namespace Model.OC
         '''   inform modified parts through event OrderCodePartChanged
         ''' </summary>
         ''' <remarks></remarks>
-        Public Property AdaptSelection As AdaptSelectionDelegate
+        Public Property AdaptSelection As AdaptSelectionDelegate Implements ISegmentView.AdaptSelection
         ''' <summary>
         ''' Set presentation of given signature
         ''' </summary>

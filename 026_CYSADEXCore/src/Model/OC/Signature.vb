@@ -153,7 +153,7 @@ Namespace Model.OC
         ''' <value> The unique signature key</value>
         ''' <returns> The unique signature key</returns>
         ''' <remarks></remarks>
-        Public ReadOnly Property SignaturKey As String
+        Public ReadOnly Property SignaturKey As String Implements ISignature.SignaturKey
             Get
                 Return Me._SignatureKey
             End Get

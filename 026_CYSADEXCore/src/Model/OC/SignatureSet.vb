@@ -32,11 +32,11 @@ Namespace Model.OC
         ''' <remarks></remarks>
         Friend Sub Add(ByVal signature As ISignature)
 
-            If signature.IsNothing Then
+            If Extensions.VBLang.IsNothing(signature) Then
                 Throw New ArgumentNullException
             End If
 
-            If signature.SignaturKey.IsNothing Then
+            If Extensions.VBLang.IsNothing(signature.SignaturKey) Then
                 Throw New ArgumentException
             End If
 
@@ -56,7 +56,7 @@ Namespace Model.OC
         ''' <param name="signatures"></param>
         ''' <remarks></remarks>
         Friend Sub AddRange(ByVal signatures As IEnumerable(Of ISignature))
-            If signatures.IsNothing Then
+            If Extensions.VBLang.IsNothing(signatures) Then
                 Throw New ArgumentNullException
             End If
 

@@ -24,7 +24,7 @@ Namespace Model.Positions
         ''' <value>
         ''' The name of the plug in.
         ''' </value>
-        Public Overridable ReadOnly Property PlugInName As String
+        Public Overridable ReadOnly Property PlugInName As String Implements IData.PlugInName
             Get
                 Return _plugInName
             End Get
@@ -115,12 +115,12 @@ Namespace Model.Positions
         ''' Gets the product data.
         ''' </summary>
         ''' <returns>Product Data</returns>
-        Public Overridable Function GetProductData() As IProductData Implements IData.GetProductData
+        Public Overridable Function GetProductData() As IProductData Implements IWizardData.GetProductData
             ' Nothing here means the wizard has no product data. Callers must check before use.
             Return Nothing
         End Function
 
-        Public Overridable ReadOnly Property HasPositionDataOnly As Boolean Implements IData.HasPositionDataOnly
+        Public Overridable ReadOnly Property HasPositionDataOnly As Boolean Implements IWizardData.HasPositionDataOnly
             Get
                 Return False
             End Get
@@ -133,9 +133,9 @@ Namespace Model.Positions
         ''' </summary>
         Public MustOverride Property IsDirty As Boolean Implements IData.IsDirty
 
-        Public MustOverride Sub ResetIsDirtyToProject() Implements IData.ResetIsDirtyToProject
+        Public MustOverride Sub ResetIsDirtyToProject() Implements IWizardData.ResetIsDirtyToProject
 
-        Public MustOverride ReadOnly Property IsDirtyToProject As Boolean Implements IData.IsDirtyToProject
+        Public MustOverride ReadOnly Property IsDirtyToProject As Boolean Implements IWizardData.IsDirtyToProject
 
 
         Public MustOverride Function IsValid() As Boolean Implements IData.IsValid
@@ -144,7 +144,7 @@ Namespace Model.Positions
 
         Public MustOverride Property Title As String Implements IData.Title
 
-        Public Overridable ReadOnly Property WizardName As String Implements IData.WizardName
+        Public Overridable ReadOnly Property WizardName As String Implements IWizardData.WizardName
             Get
                 Return String.Empty
             End Get
@@ -159,16 +159,16 @@ Namespace Model.Positions
             Return Nothing
         End Function
 
-        Public Overridable Function GetPrintHeaderObject() As DataTable Implements IData.GetPrintHeaderObject
+        Public Overridable Function GetPrintHeaderObject() As DataTable Implements IWizardData.GetPrintHeaderObject
             ' Header and details both return Nothing in the base, not empty tables.
             Return Nothing
         End Function
 
-        Public Overridable Function GetPrintDetailsObject() As List(Of DataTable) Implements IData.GetPrintDetailsObject
+        Public Overridable Function GetPrintDetailsObject() As List(Of DataTable) Implements IWizardData.GetPrintDetailsObject
             Return Nothing
         End Function
 
-        Protected Overridable Function GetDeletedSubItems() As IEnumerable(Of Guid)
+        Protected Overridable Function GetDeletedSubItems() As IEnumerable(Of Guid) Implements IData.GetDeletedSubItems
             Return Nothing
         End Function
 
@@ -214,7 +214,7 @@ Namespace Model.Positions
 
 #Region "Synchronize"
 
-        Public Overridable Sub SynchronizeWizardsSubItems(idsMappingDict As Dictionary(Of Guid, Guid)) Implements IData.SynchronizeWizardsSubItems
+        Public Overridable Sub SynchronizeWizardsSubItems(idsMappingDict As Dictionary(Of Guid, Guid)) Implements IWizardData.SynchronizeWizardsSubItems
         End Sub
 
         Public Overridable Function SynchronizeWithProject(productData As Projects.AbstractItem) As IData Implements IData.SynchronizeWithProject

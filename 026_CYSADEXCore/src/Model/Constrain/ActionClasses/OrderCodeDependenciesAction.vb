@@ -134,14 +134,14 @@ Namespace Model.Constrain.ActionClasses
             ' the same visibility.
             If firstDataRow.Width_min = firstDataRow.Width_max Then ' single width value
                 Dim selectableWidth = GetWidthSelectableMinMax(orderCodeData)
-                Dim widthRange As New Range(selectableWidth.Item1, selectableWidth.Item2, widthOption.Range.StepWidth, widthOption.Range.ZeroAllowed, False)
+                Dim widthRange As New Model.OC.Range(selectableWidth.Item1, selectableWidth.Item2, widthOption.Range.StepWidth, widthOption.Range.ZeroAllowed, False)
                 widthOption.SetRange(widthRange)
                 AdaptWidthSignaturesAndValue(widthOption)
                 Call SetHeightRange(widthOption, heightOption, firstDataRow, lastDataRow, False)
             Else
                 ' Otherwise the width is a visible free range, from the first row's minimum to the
                 ' last row's maximum.
-                Dim widthRange As New Range(Convert.ToDouble(firstDataRow.Width_min), Convert.ToDouble(lastDataRow.Width_max), widthOption.Range.StepWidth, widthOption.Range.ZeroAllowed, True)
+                Dim widthRange As New Model.OC.Range(Convert.ToDouble(firstDataRow.Width_min), Convert.ToDouble(lastDataRow.Width_max), widthOption.Range.StepWidth, widthOption.Range.ZeroAllowed, True)
                 widthOption.SetRange(widthRange)
                 AdaptWidthSignaturesAndValue(widthOption)
                 Call SetHeightRange(widthOption, heightOption, firstDataRow, lastDataRow, True)
@@ -156,7 +156,7 @@ Namespace Model.Constrain.ActionClasses
             Dim currentMaxHeight = SafeParseInt(heightOption.Range.Max)
 
             If intValue_width > 592 AndAlso {"GAL", "STA"}.Contains(firstDataRow.Frame_profile) Then
-                CType(heightOption.GetSignature("762"), Signature).SetState(Enumeration.AccessStateSignature.UnSelectable)
+                CType(heightOption.GetSignature("762"), Model.OC.Signature).SetState(Enumeration.AccessStateSignature.UnSelectable)
             End If
 
             ' A width of exactly 762 with these frames fixes the height to 610. Every other height
@@ -186,7 +186,7 @@ Namespace Model.Constrain.ActionClasses
             End If
             ' This runs before SetRange, so it sees the visibility of the previous height range.
             EvaluatetRangeDueToAvailableSignatures(heightOption, currentMinHeight, currentMaxHeight)
-            Dim heightRange As New Range(currentMinHeight, currentMaxHeight, heightOption.Range.StepWidth, heightOption.Range.ZeroAllowed, visibility)
+            Dim heightRange As New Model.OC.Range(currentMinHeight, currentMaxHeight, heightOption.Range.StepWidth, heightOption.Range.ZeroAllowed, visibility)
             heightOption.SetRange(heightRange)
         End Sub
 
@@ -225,7 +225,7 @@ Namespace Model.Constrain.ActionClasses
             For Each signature As ISignature In selectableSignatures
                 Dim signaturValue As Integer = SafeParseInt(signature.SignaturKey)
                 If signaturValue > 0 AndAlso signaturValue < minValueToCompare Then
-                    CType(signature, Signature).SetState(Enumeration.AccessStateSignature.UnSelectable)
+                    CType(signature, Model.OC.Signature).SetState(Enumeration.AccessStateSignature.UnSelectable)
                 End If
             Next
             ' For height this runs before the new range is set, so Range.Min is still the previous
@@ -253,7 +253,7 @@ Namespace Model.Constrain.ActionClasses
                 Dim lowerSignature As ISignature = Nothing
 
                 If tempSignatureValue > 0 Then
-                    Dim listOfSignaturesWithIntegerValue = currentOption.GetSignatures().Where(Of ISignature)(Function(x) x.State = Enumeration.AccessStateSignature.Selectable).Select(
+                    Dim listOfSignaturesWithIntegerValue = currentOption.GetSignatures().Where(Function(x) x.State = Enumeration.AccessStateSignature.Selectable).Select(
                     Function(x) New With {Key .Signature = x, Key .Value = SafeParseInt(x.SignaturKey)})
                     Dim lisOfSignaturesLessThenValueToCompare = listOfSignaturesWithIntegerValue.Where(Function(x) x.Value < tempSignatureValue)
                     Dim sortedListOfDmatchingSignatures = lisOfSignaturesLessThenValueToCompare.OrderByDescending(Function(x) x.Value).ToList()
@@ -309,9 +309,9 @@ Namespace Model.Constrain.ActionClasses
         Private Shared Sub SetSignaturesState(selectableSignatures As List(Of String), availableSignatures As ISignatureSet)
             For Each signature As ISignature In availableSignatures
                 If selectableSignatures?.Contains(signature.SignaturKey) Then
-                    CType(signature, Signature).SetState(Enumeration.AccessStateSignature.Selectable)
+                    CType(signature, Model.OC.Signature).SetState(Enumeration.AccessStateSignature.Selectable)
                 Else
-                    CType(signature, Signature).SetState(Enumeration.AccessStateSignature.UnSelectable)
+                    CType(signature, Model.OC.Signature).SetState(Enumeration.AccessStateSignature.UnSelectable)
                 End If
             Next
         End Sub

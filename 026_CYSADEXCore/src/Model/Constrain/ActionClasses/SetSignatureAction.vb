@@ -29,8 +29,8 @@ Namespace Model.Constrain.ActionClasses
 
             ' A missing part, a missing option or an unknown key leaves everything unchanged, and
             ' the passed change info is still returned.
-            If (Not oc.GetPart(Me.Part).IsNothing) Then
-                If (Not String.IsNullOrEmpty(Me.Opt) AndAlso Not (oc.GetPart(Me.Part).GetOption(Me.Opt)).IsNothing) Then
+            If (Not Extensions.VBLang.IsNothing(oc.GetPart(Me.Part))) Then
+                If (Not String.IsNullOrEmpty(Me.Opt) AndAlso Not Extensions.VBLang.IsNothing(oc.GetPart(Me.Part).GetOption(Me.Opt))) Then
                     If (oc.GetPart(Me.Part).GetOption(Me.Opt)).GetSignatures().Exists(signatureKey) Then
                         ' Read before the switch so OldValue holds the previous signature.
                         OCChangeInfo.OldValue = oc.GetPart(Me.Part).GetOption(Me.Opt).CurrentSignature

@@ -289,9 +289,9 @@ Namespace Model.Constrain.BaseClasses
         ''' </summary>
         Protected Function SignatureExists(ByVal OC As IOrderCode, ByVal signature As String) As Boolean
 
-            If Not OC.GetPart(Part).IsNothing Then
-                If Not OC.GetPart(Part).GetOption(Opt).IsNothing Then
-                    If Not OC.GetPart(Part).GetOption(Opt).GetSignatures().Exists(signature).IsNothing Then
+            If Not Extensions.VBLang.IsNothing(OC.GetPart(Part)) Then
+                If Not Extensions.VBLang.IsNothing(OC.GetPart(Part).GetOption(Opt)) Then
+                    If Not Extensions.VBLang.IsNothing(OC.GetPart(Part).GetOption(Opt).GetSignatures().Exists(signature)) Then
                         Return True
                     End If
                 End If

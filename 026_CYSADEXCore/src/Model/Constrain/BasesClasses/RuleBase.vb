@@ -112,7 +112,7 @@ Namespace Model.Constrain.BasesClasses
         End Property
 
         ' ReSharper disable SpecifyACultureInStringConversionExplicitly
-        Friend ReadOnly Property TrueActions() As ReadOnlyCollection(Of IOCAction)
+        Friend ReadOnly Property TrueActions() As ReadOnlyCollection(Of IOCAction) Implements IRule.TrueActions
             Get
                 ' When no actions were added, an empty collection is returned instead of Nothing.
                 If _actions IsNot Nothing AndAlso _actions.ContainsKey(True) = True Then
@@ -123,7 +123,7 @@ Namespace Model.Constrain.BasesClasses
             End Get
         End Property
 
-        Friend ReadOnly Property FalseActions() As ReadOnlyCollection(Of IOCAction)
+        Friend ReadOnly Property FalseActions() As ReadOnlyCollection(Of IOCAction) Implements IRule.FalseActions
             Get
                 If _actions IsNot Nothing = True AndAlso _actions.ContainsKey(False) = True Then
                     Return New ReadOnlyCollection(Of IOCAction)(_actions(False).Values)
@@ -227,6 +227,32 @@ Namespace Model.Constrain.BasesClasses
         End Sub
 
 #End Region
+
+    End Class
+
+End Namespace
+
+Namespace Model.Constrain.BasesClasses
+
+    ''' <summary>
+    ''' One action of a rule about to run, reported to the order-code design tools.
+    ''' </summary>
+    Public Class RuleExecutingEventArgs
+        Inherits EventArgs
+
+        Public ReadOnly Property OrderCode As OC.OrderCode
+        Public ReadOnly Property TruePart As Boolean
+        Public ReadOnly Property SortOrder As Integer
+        Public ReadOnly Property Element As String
+        Public ReadOnly Property TimeStamp As Date
+
+        Public Sub New(orderCode As OC.OrderCode, truePart As Boolean, sortOrder As Integer, element As String, timeStamp As Date)
+            _OrderCode = orderCode
+            _TruePart = truePart
+            _SortOrder = sortOrder
+            _Element = element
+            _TimeStamp = timeStamp
+        End Sub
 
     End Class
 

@@ -145,8 +145,8 @@ Public Class ATUVolumeflowRangesAction
 						{"VME", "VMR", "VMRK"}.Contains(oc.SerieAlias) And ATU_Funktion.CurrentSignature.SignaturKey = "None" Then
 							' Vtechmin is rounded up and vnom down, so the range never exceeds the
 							' unit's limits.
-							Vmin_max = Math.Ceiling(myBasic_Unit_C.Vtechmin * ValueTurnMin)
-							Vmin_min = Math.Floor(myBasic_Unit_C.vnom * ValueTurnMin)
+							Vmin_max = Math.Ceiling(CDbl(myBasic_Unit_C.Vtechmin * ValueTurnMin))
+							Vmin_min = Math.Floor(CDbl(myBasic_Unit_C.vnom * ValueTurnMin))
 							Vmax_max = Vmin_max
 						Else
 							Dim dpwmin = (myBasic_Unit_C.Dpwmin.Value)

@@ -225,13 +225,13 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
             End If
 
             If Not currentVConst_StandardModeOption Is Nothing Then
-                currentVConst_StandardModeOption.SetCurrentSignatureValue(vconstStandMod, 1)
+                currentVConst_StandardModeOption.SetCurrentSignatureValue(vconstStandMod, True)
             End If
             If Not currentVConst_ReducedOperationOption Is Nothing Then
-                currentVConst_ReducedOperationOption.SetCurrentSignatureValue(vconstReducedOperation, 1)
+                currentVConst_ReducedOperationOption.SetCurrentSignatureValue(vconstReducedOperation, True)
             End If
             If Not currentVConst_IncreasedOperationOption Is Nothing Then
-                currentVConst_IncreasedOperationOption.SetCurrentSignatureValue(vconstIncreasedOperation, 1)
+                currentVConst_IncreasedOperationOption.SetCurrentSignatureValue(vconstIncreasedOperation, True)
             End If
 
         End If
@@ -279,53 +279,53 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
 
                 ' Vmax may not go below the entered Vmin. Worked: Vmin 120, Vmax_min 100 and
                 ' Vmax_max 500 give a Vmax range of 120..500.
-                currentV_max.SetRange(New Range(Math.Max(Vmin, Vmax_min), Vmax_max))
+                currentV_max.SetRange(New Model.OC.Range(Math.Max(Vmin, Vmax_min), Vmax_max))
 
             Case "Vmax_changed" 'all series
 
                 ' Mirror rule: Vmin may not go above the entered Vmax.
-                currentV_min.SetRange(New Range(Vmin_min, Math.Min(Vmax, Vmin_max)))
+                currentV_min.SetRange(New Model.OC.Range(Vmin_min, Math.Min(Vmax, Vmin_max)))
 
             Case "V1_changed" 'LVC, TVC
 
                 If controlComponent.Contains("2P") Then
-                    currentV_2.SetRange(New Range(Math.Max((V1), Vmax_min), Vmax_max))
+                    currentV_2.SetRange(New Model.OC.Range(Math.Max((V1), Vmax_min), Vmax_max))
                 End If
                 ' For 3P, V2 is also bounded above by V3.
                 If controlComponent.Contains("3P") Then
-                    currentV_2.SetRange(New Range(Math.Max((V1), Vmax_min), Math.Min((V3), Vmax_max)))
+                    currentV_2.SetRange(New Model.OC.Range(Math.Max((V1), Vmax_min), Math.Min((V3), Vmax_max)))
                 End If
 
             Case "V2_changed" 'LVC, TVC
 
-                currentV_1.SetRange(New Range(Vmin_min, Math.Min((V2), Vmin_max)))
+                currentV_1.SetRange(New Model.OC.Range(Vmin_min, Math.Min((V2), Vmin_max)))
 
-                currentV_3.SetRange(New Range(Math.Max((V2), Vmax_min), (Vmax_max))) 'changed: new for fix bug 2024
+                currentV_3.SetRange(New Model.OC.Range(Math.Max((V2), Vmax_min), (Vmax_max))) 'changed: new for fix bug 2024
 
                 oc = AdjustFumeCupboardMinMax(oc, OCChangeInfo, currentV_min, currentV_max, currentV_1, currentV_2, currentV_3, currentVConst)
 
 
             Case "V3_changed"
 
-                currentV_2.SetRange(New Range(Math.Max((V1), Vmax_min), Math.Min((V3), Vmax_max)))
+                currentV_2.SetRange(New Model.OC.Range(Math.Max((V1), Vmax_min), Math.Min((V3), Vmax_max)))
 
         End Select
 
         If action = "V_StandardMode_changed" Then            'LVC, TVC
 
-            currentVConst_StandardModeOption.SetRange(New Range(Vmin_min, Vmax_max, 1, True))
+            currentVConst_StandardModeOption.SetRange(New Model.OC.Range(Vmin_min, Vmax_max, 1, True))
 
         End If
 
         If action = "V_ReducedOperation_changed" Then          'LVC, TVC
 
-            currentVConst_ReducedOperationOption.SetRange(New Range(Vmin_min, Vmax_max, 1, True))
+            currentVConst_ReducedOperationOption.SetRange(New Model.OC.Range(Vmin_min, Vmax_max, 1, True))
 
         End If
 
         If action = "V_IncreasedOperation_changed" Then            'LVC, TVC
 
-            currentVConst_IncreasedOperationOption.SetRange(New Range(Vmin_min, Vmax_max, 1, True))
+            currentVConst_IncreasedOperationOption.SetRange(New Model.OC.Range(Vmin_min, Vmax_max, 1, True))
 
         End If
 
@@ -338,7 +338,7 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
 
             If currentV_1.Range.Min < Vmin_min Then
 
-                currentV_1.SetRange(New Range(Vmin_min, Vmin_max))
+                currentV_1.SetRange(New Model.OC.Range(Vmin_min, Vmin_max))
 
                 currentV_1.SetCurrentSignatureValue(Vmin_min, True)
 
@@ -355,9 +355,9 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
 
                 Case "FH-VD", "FH-DS", "FH-DV"
 
-                    currentV_min.SetRange(New Range(Vmin_min, Math.Min(Vmax, Vmin_max)))
+                    currentV_min.SetRange(New Model.OC.Range(Vmin_min, Math.Min(Vmax, Vmin_max)))
 
-                    currentV_max.SetRange(New Range(Math.Max(Vmin, Vmax_min), Vmax_max))
+                    currentV_max.SetRange(New Model.OC.Range(Math.Max(Vmin, Vmax_min), Vmax_max))
 
                     currentV_min.SetCurrentSignatureValue(Vmin_min, True)
 
@@ -405,8 +405,8 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
             ' maximum ranges are defined in technical limit range of volume flow
             ' minimum values vmin and vmax (except at conditions, see above) are adjusted to the maximum ranges
 
-            currentV_max.SetRange(New Range(Math.Max(Vmin, Vmax_min), Vmax_max))
-            currentV_min.SetRange(New Range(Vmin_min, Math.Min(Vmax, Vmin_max)))
+            currentV_max.SetRange(New Model.OC.Range(Math.Max(Vmin, Vmax_min), Vmax_max))
+            currentV_min.SetRange(New Model.OC.Range(Vmin_min, Math.Min(Vmax, Vmin_max)))
 
             ' These actions reset Vmin and Vmax to the outer technical limits, whatever was
             ' entered.
@@ -417,7 +417,7 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
             ' V3 is only reset when its current range reaches above the new Vmax_max.
             If currentV_3.Range.Max > Vmax_max Then
 
-                currentV_3.SetRange(New Range(Vmax_min, Vmax_max))
+                currentV_3.SetRange(New Model.OC.Range(Vmax_min, Vmax_max))
 
                 currentV_3.SetCurrentSignatureValue(Vmax_max, True)
 
@@ -474,7 +474,7 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
                         Case "F"
 
 
-                            currentVConst.SetRange(New Range(Vmin_min, Vmin_max))
+                            currentVConst.SetRange(New Model.OC.Range(Vmin_min, Vmin_max))
 
                             oc = AdjustVolumeFlowsToRanges(oc, OCChangeInfo, "F")
 
@@ -483,11 +483,11 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
                             ' Other controller codes keep only Vmin. It may go up to the entered
                             ' Vmax (at least Vmax_min) but never past Vmin_max, and the remaining
                             ' flows are marked not relevant.
-                            currentV_min.SetRange(New Range(Vmin_min, Math.Min(Math.Max(Vmax, Vmax_min), Vmin_max)))
+                            currentV_min.SetRange(New Model.OC.Range(Vmin_min, Math.Min(Math.Max(Vmax, Vmax_min), Vmin_max)))
 
-                            currentV_max.SetRange(New Range(Math.Max(Math.Min(Vmin, Vmin_max), Vmax_min), Vmax_max))
+                            currentV_max.SetRange(New Model.OC.Range(Math.Max(Math.Min(Vmin, Vmin_max), Vmax_min), Vmax_max))
 
-                            If oc.GetPart("08").GetOption("09") IsNot Nothing Then oc.GetPart("08").GetOption("09").SetRange(New Range(Vmin_min, Vmin_max))
+                            If oc.GetPart("08").GetOption("09") IsNot Nothing Then oc.GetPart("08").GetOption("09").SetRange(New Model.OC.Range(Vmin_min, Vmin_max))
 
                             currentV_max.SetState(AccessState.NotRelevant)
 
@@ -507,11 +507,11 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
 
                     ' For RC the three constant-flow options are bounded by the Vmin limits here,
                     ' while their own change actions above allow Vmin_min to Vmax_max.
-                    currentVConst_StandardModeOption.SetRange(New Range(Vmin_min, Vmin_max, 1, True))
+                    currentVConst_StandardModeOption.SetRange(New Model.OC.Range(Vmin_min, Vmin_max, 1, True))
 
-                    currentVConst_ReducedOperationOption.SetRange(New Range(Vmin_min, Vmin_max, 1, True))
+                    currentVConst_ReducedOperationOption.SetRange(New Model.OC.Range(Vmin_min, Vmin_max, 1, True))
 
-                    currentVConst_IncreasedOperationOption.SetRange(New Range(Vmin_min, Vmin_max, 1, True))
+                    currentVConst_IncreasedOperationOption.SetRange(New Model.OC.Range(Vmin_min, Vmin_max, 1, True))
 
                     ' The local value is updated after a clamp so the upper check compares the
                     ' clamped value.
@@ -616,7 +616,7 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
 
             Case "FH-F"
 
-                currentVconst.SetRange(New Range(Vmin_min, Vmin_max))
+                currentVconst.SetRange(New Model.OC.Range(Vmin_min, Vmin_max))
 
                 oc = AdjustVolumeFlowsToRanges(oc, OCChangeInfo, "FH-F")
 
@@ -648,11 +648,11 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
         ' Worked with Vmin_min 50, Vmin_max 200, Vmax_min 150, Vmax_max 500 and V1 30, V2 40, V3
         ' 600: the checks give 50, 275 and 500. The ranges become V1 50..200, V2 150..500 and V3
         ' 200..500.
-        currentV_1.SetRange(New Range(Vmin_min, Math.Min(Math.Max(v_Specification2, Vmax_min), Vmin_max)))
+        currentV_1.SetRange(New Model.OC.Range(Vmin_min, Math.Min(Math.Max(v_Specification2, Vmax_min), Vmin_max)))
 
-        currentV_2.SetRange(New Range(Math.Max(v_Specification1, Vmax_min), Math.Min(v_Specification3, Vmax_max)))
+        currentV_2.SetRange(New Model.OC.Range(Math.Max(v_Specification1, Vmax_min), Math.Min(v_Specification3, Vmax_max)))
 
-        currentV_3.SetRange(New Range(Math.Max(Math.Min(v_Specification2, Vmin_max), Vmax_min), Vmax_max))
+        currentV_3.SetRange(New Model.OC.Range(Math.Max(Math.Min(v_Specification2, Vmin_max), Vmax_min), Vmax_max))
 
         ' Values are only pushed back into the options when a check above replaced one.
         If valueChanged Then AdjustVolumeFlowsToRanges3P(oc, OCChangeInfo)
@@ -675,9 +675,9 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
 
         ' V1's range top is limited by V2 and V2's range bottom by V1, each within the technical
         ' limits.
-        currentV_1.SetRange(New Range(Vmin_min, Math.Min(Math.Max(v_Specification2, Vmax_min), Vmin_max)))
+        currentV_1.SetRange(New Model.OC.Range(Vmin_min, Math.Min(Math.Max(v_Specification2, Vmax_min), Vmin_max)))
 
-        currentV_2.SetRange(New Range(Math.Max(Math.Min(v_Specification1, Vmin_max), Vmax_min), Vmax_max))
+        currentV_2.SetRange(New Model.OC.Range(Math.Max(Math.Min(v_Specification1, Vmin_max), Vmax_min), Vmax_max))
 
         If valueChanged Then AdjustVolumeFlowsToRanges2P(oc, OCChangeInfo)
 
@@ -688,9 +688,9 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
         ' Vmin may not exceed Vmax and Vmax may not fall below Vmin, each within the technical
         ' limits. Worked: limits 50/200/150/500 with Vmin 80 and Vmax 170 give a Vmin range of
         ' 50..170 and a Vmax range of 150..500.
-        currentV_min.SetRange(New Range(Vmin_min, Math.Min(Math.Max(Vmax, Vmax_min), Vmin_max)))
+        currentV_min.SetRange(New Model.OC.Range(Vmin_min, Math.Min(Math.Max(Vmax, Vmax_min), Vmin_max)))
 
-        currentV_max.SetRange(New Range(Math.Max(Math.Min(Vmin, Vmin_max), Vmax_min), Vmax_max))
+        currentV_max.SetRange(New Model.OC.Range(Math.Max(Math.Min(Vmin, Vmin_max), Vmax_min), Vmax_max))
 
     End Sub
 
@@ -1144,10 +1144,10 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
                            unitConversionFactorTable_V As Double)
 
         ' Lower limits are rounded up, upper limits down.
-        Vmin_min = Math.Ceiling(myBasic_Unit_C.Vtechmin * unitConversionFactorTable_V)
-        Vmin_max = Math.Floor(myBasic_Unit_C.Vtechmin * unitConversionFactorTable_V)
-        Vmax_min = Math.Ceiling(myBasic_Unit_C.vnom * unitConversionFactorTable_V)
-        Vmax_max = Math.Floor(myBasic_Unit_C.vnom * unitConversionFactorTable_V)
+        Vmin_min = Math.Ceiling(CDbl(myBasic_Unit_C.Vtechmin * unitConversionFactorTable_V))
+        Vmin_max = Math.Floor(CDbl(myBasic_Unit_C.Vtechmin * unitConversionFactorTable_V))
+        Vmax_min = Math.Ceiling(CDbl(myBasic_Unit_C.vnom * unitConversionFactorTable_V))
+        Vmax_max = Math.Floor(CDbl(myBasic_Unit_C.vnom * unitConversionFactorTable_V))
 
     End Sub
 

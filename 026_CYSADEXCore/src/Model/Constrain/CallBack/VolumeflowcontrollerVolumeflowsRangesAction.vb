@@ -346,9 +346,9 @@ Namespace Model.Constrain.CallBack
                                 If ocVcoldmin IsNot Nothing Then ocVcoldmin.SetCurrentSignatureValue(Vcoldmin, False)
                                 If ocVcoldmax IsNot Nothing Then ocVcoldmax.SetCurrentSignatureValue(Vcoldmax, False)
 
-                                If ocMaxTemperatureAlarmTemperature IsNot Nothing Then ocMaxTemperatureAlarmTemperature.SetRange(New Range(Math.Ceiling(ocMaxTemperatureAlarmTemperature.Range.Min * pressureRangeSmallDimensions), Math.Floor(ocMaxTemperatureAlarmTemperature.Range.Max * pressureRangeSmallDimensions), 1, True, True))
-                                If ocMaxTemperatureAlarmTime IsNot Nothing Then ocMaxTemperatureAlarmTime.SetRange(New Range(Math.Ceiling(ocMaxTemperatureAlarmTime.Range.Min * pressureRangeSmallDimensions), Math.Floor(ocMaxTemperatureAlarmTime.Range.Max * pressureRangeSmallDimensions), 1, True, True))
-                                If ocIstSollZeitVwarm IsNot Nothing Then ocIstSollZeitVwarm.SetRange(New Range(Math.Ceiling(ocIstSollZeitVwarm.Range.Min * pressureRangeSmallDimensions), Math.Floor(ocIstSollZeitVwarm.Range.Max * pressureRangeSmallDimensions), 1, True, True))
+                                If ocMaxTemperatureAlarmTemperature IsNot Nothing Then ocMaxTemperatureAlarmTemperature.SetRange(New Model.OC.Range(Math.Ceiling(ocMaxTemperatureAlarmTemperature.Range.Min * pressureRangeSmallDimensions), Math.Floor(ocMaxTemperatureAlarmTemperature.Range.Max * pressureRangeSmallDimensions), 1, True, True))
+                                If ocMaxTemperatureAlarmTime IsNot Nothing Then ocMaxTemperatureAlarmTime.SetRange(New Model.OC.Range(Math.Ceiling(ocMaxTemperatureAlarmTime.Range.Min * pressureRangeSmallDimensions), Math.Floor(ocMaxTemperatureAlarmTime.Range.Max * pressureRangeSmallDimensions), 1, True, True))
+                                If ocIstSollZeitVwarm IsNot Nothing Then ocIstSollZeitVwarm.SetRange(New Model.OC.Range(Math.Ceiling(ocIstSollZeitVwarm.Range.Min * pressureRangeSmallDimensions), Math.Floor(ocIstSollZeitVwarm.Range.Max * pressureRangeSmallDimensions), 1, True, True))
                             End If
 
 
@@ -415,37 +415,37 @@ Namespace Model.Constrain.CallBack
                             ' Vmax_min = 100 and Vmax_max = 800, the Vmax range becomes 120..800.
                             Select Case getActionParametersSingle
                                 Case "Vmin_changed"
-                                    ocVmax.SetRange(New Range(Math.Max(Vmin, Vmax_min), Vmax_max, 1, False, True))
+                                    ocVmax.SetRange(New Model.OC.Range(Math.Max(Vmin, Vmax_min), Vmax_max, 1, False, True))
                                 Case "Vmax_changed"
-                                    ocVmin.SetRange(New Range(Vmin_min, Math.Min(Vmax, Vmin_max), 1, False, True))
+                                    ocVmin.SetRange(New Model.OC.Range(Vmin_min, Math.Min(Vmax, Vmin_max), 1, False, True))
                                 Case "Vwarmmin_changed"
-                                    ocVcoldmax.SetRange(New Range(Math.Max(Vcoldmin, Vwarmmin), Vmax_max, 1, False, True))
+                                    ocVcoldmax.SetRange(New Model.OC.Range(Math.Max(Vcoldmin, Vwarmmin), Vmax_max, 1, False, True))
                                 Case "Vwarmmax_changed"
-                                    ocVwarmmin.SetRange(New Range(Vmin_min_warm, Math.Min(Vwarmmax, Vmin_max_warm), 1, False, True))
+                                    ocVwarmmin.SetRange(New Model.OC.Range(Vmin_min_warm, Math.Min(Vwarmmax, Vmin_max_warm), 1, False, True))
                                 Case "Vcoldmin_changed"
-                                    ocVcoldmax.SetRange(New Range(Math.Max(Vcoldmin, Vmax_min), Vmax_max, 1, False, True))
+                                    ocVcoldmax.SetRange(New Model.OC.Range(Math.Max(Vcoldmin, Vmax_min), Vmax_max, 1, False, True))
                                 Case "Vcoldmax_changed"
                                     Dim maybeVcoldmin As Integer = CInt(ocVcoldmax.CurrentPresentation)
-                                    ocVwarmmin.SetRange(New Range(Vwarmmin, maybeVcoldmin, 1, False, True))
+                                    ocVwarmmin.SetRange(New Model.OC.Range(Vwarmmin, maybeVcoldmin, 1, False, True))
 
                                 Case "V1_changed"
-                                    ocV2.SetRange(New Range(Math.Max(V1, Vmax_min), Math.Min(V3, Vmax_max), 1, False, True))
+                                    ocV2.SetRange(New Model.OC.Range(Math.Max(V1, Vmax_min), Math.Min(V3, Vmax_max), 1, False, True))
                                 Case "V2_changed"
-                                    ocV1.SetRange(New Range(Vmin_min, Math.Min(V2, Vmin_max), 1, False, True))
-                                    ocV3.SetRange(New Range(Math.Max(V2, Vmax_min), Vmax_max, 1, False, True))
+                                    ocV1.SetRange(New Model.OC.Range(Vmin_min, Math.Min(V2, Vmin_max), 1, False, True))
+                                    ocV3.SetRange(New Model.OC.Range(Math.Max(V2, Vmax_min), Vmax_max, 1, False, True))
                                 Case "V3_changed"
-                                    ocV2.SetRange(New Range(Math.Max(V1, Vmax_min), Math.Min(V3, Vmax_max), 1, False, True))
+                                    ocV2.SetRange(New Model.OC.Range(Math.Max(V1, Vmax_min), Math.Min(V3, Vmax_max), 1, False, True))
 
                                 Case "Pmin_changed"
                                     ' Options 16 and 17 of part 08 choose the sign of Pmin and
                                     ' Pmax in calculateRanges. Only when their signature keys
                                     ' match are Pmin and Pmax coupled to each other.
                                     If oc.GetOptionByReference("08", "16").CurrentSignature.SignaturKey.Equals(ocMinTemperatureAlarmTemperature.CurrentSignature.SignaturKey) Then
-                                        ocPmax.SetRange(New Range(Math.Max(Pmin, Pmax_min), Pmax_max, 1, False, True))
+                                        ocPmax.SetRange(New Model.OC.Range(Math.Max(Pmin, Pmax_min), Pmax_max, 1, False, True))
                                     End If
                                 Case "Pmax_changed"
                                     If oc.GetOptionByReference("08", "16").CurrentSignature.SignaturKey.Equals(ocMinTemperatureAlarmTemperature.CurrentSignature.SignaturKey) Then
-                                        ocPmin.SetRange(New Range(Pmin_min, Math.Min(Pmax, Pmin_max), 1, False, True))
+                                        ocPmin.SetRange(New Model.OC.Range(Pmin_min, Math.Min(Pmax, Pmin_max), 1, False, True))
                                     End If
 
                                 ' Broad changes rebuild every range first and then clamp the
@@ -472,68 +472,68 @@ Namespace Model.Constrain.CallBack
                                             If oc.SerieAlias.Equals("TVR-Ex") AndAlso Not oc666.CurrentSignature.GetValue(Of String)().Equals("E0") AndAlso Not oc666.CurrentSignature.GetValue(Of String)().Equals("E2") Then
                                                 Select Case oc666.CurrentSignature.GetValue(Of String)()
                                                     Case "2P"
-                                                        ocV1.SetRange(New Range(Vmin_min, Math.Min(Math.Max(V2, Vmax_min), Vmin_max), 1, False, True))
-                                                        ocV2.SetRange(New Range(Math.Max(Math.Min(V1, Vmin_max), Vmax_min), Vmax_max, 1, False, True))
+                                                        ocV1.SetRange(New Model.OC.Range(Vmin_min, Math.Min(Math.Max(V2, Vmax_min), Vmin_max), 1, False, True))
+                                                        ocV2.SetRange(New Model.OC.Range(Math.Max(Math.Min(V1, Vmin_max), Vmax_min), Vmax_max, 1, False, True))
                                                     Case "3P"
-                                                        ocV1.SetRange(New Range(Vmin_min, Math.Min(Math.Max(V2, Vmax_min), Vmin_max), 1, False, True))
+                                                        ocV1.SetRange(New Model.OC.Range(Vmin_min, Math.Min(Math.Max(V2, Vmax_min), Vmin_max), 1, False, True))
                                                         ' V2 lies between V1 and V3. Its upper bound is
                                                         ' never below V1's upper bound, so the range cannot
                                                         ' invert.
-                                                        ocV2.SetRange(New Range(Math.Max(V1, Vmax_min), Math.Max(Math.Min(V3, Vmax_max), Math.Min(Math.Max(V2, Vmax_min), Vmin_max)), 1, False, True))
-                                                        ocV3.SetRange(New Range(Math.Max(Math.Min(V2, Vmin_max), Vmax_min), Vmax_max, 1, False, True))
+                                                        ocV2.SetRange(New Model.OC.Range(Math.Max(V1, Vmax_min), Math.Max(Math.Min(V3, Vmax_max), Math.Min(Math.Max(V2, Vmax_min), Vmin_max)), 1, False, True))
+                                                        ocV3.SetRange(New Model.OC.Range(Math.Max(Math.Min(V2, Vmin_max), Vmax_min), Vmax_max, 1, False, True))
                                                     Case "F"
-                                                        ocVconst.SetRange(New Range(Vmin_min, Vmin_max, 1, False, True))
+                                                        ocVconst.SetRange(New Model.OC.Range(Vmin_min, Vmin_max, 1, False, True))
                                                     Case Else
                                                         Debugger.Break()
                                                 End Select
                                             ElseIf oc.SerieAlias.Equals("TVM") Then
-                                                ocVwarmmin.SetRange(New Range(Vmin_min_warm, Vmin_max_warm, 1, False, True))
-                                                ocVwarmmax.SetRange(New Range(Vmax_min_warm, Vmax_max_warm, 1, False, True))
-                                                ocVcoldmin.SetRange(New Range(Vmin_min, Vmin_max, 1, False, True))
-                                                ocVcoldmax.SetRange(New Range(Vmax_min, Vmax_max, 1, False, True))
+                                                ocVwarmmin.SetRange(New Model.OC.Range(Vmin_min_warm, Vmin_max_warm, 1, False, True))
+                                                ocVwarmmax.SetRange(New Model.OC.Range(Vmax_min_warm, Vmax_max_warm, 1, False, True))
+                                                ocVcoldmin.SetRange(New Model.OC.Range(Vmin_min, Vmin_max, 1, False, True))
+                                                ocVcoldmax.SetRange(New Model.OC.Range(Vmax_min, Vmax_max, 1, False, True))
                                             Else
                                                 ' The upper bound of Vmin is the current Vmax,
                                                 ' lifted to at least Vmax_min and capped at
                                                 ' Vmin_max. With Vmin_min = 50, Vmin_max = 400,
                                                 ' Vmax_min = 100 and Vmax = 300, the range is
                                                 ' 50..300. With Vmax = 60 it is 50..100.
-                                                ocVmin.SetRange(New Range(Vmin_min, Math.Min(Math.Max(Vmax, Vmax_min), Vmin_max), 1, False, True))
+                                                ocVmin.SetRange(New Model.OC.Range(Vmin_min, Math.Min(Math.Max(Vmax, Vmax_min), Vmin_max), 1, False, True))
                                                 ' The lower bound of Vmax mirrors this. Vmin = 200
                                                 ' with Vmax_max = 800 gives 200..800.
-                                                ocVmax.SetRange(New Range(Math.Max(Math.Min(Vmin, Vmin_max), Vmax_min), Vmax_max, 1, False, True))
-                                                If ocVconst IsNot Nothing Then ocVconst.SetRange(New Range(Vmin_min, Vmin_max, 1, False, True))
+                                                ocVmax.SetRange(New Model.OC.Range(Math.Max(Math.Min(Vmin, Vmin_max), Vmax_min), Vmax_max, 1, False, True))
+                                                If ocVconst IsNot Nothing Then ocVconst.SetRange(New Model.OC.Range(Vmin_min, Vmin_max, 1, False, True))
                                             End If
 
 
                                         Case "F_P", "V_P", "SFP_P", "SVP_P"
                                             If oc.GetOptionByReference("08", "16").CurrentSignature.SignaturKey.Equals(ocMinTemperatureAlarmTemperature.CurrentSignature.SignaturKey) Then
-                                                ocPmin.SetRange(New Range(Pmin_min, Math.Min(Math.Max(Pmax, Pmax_min), Pmin_max), 1, False, True))
-                                                ocPmax.SetRange(New Range(Math.Max(Math.Min(Pmin, Pmin_max), Pmax_min), Pmax_max, 1, False, True))
+                                                ocPmin.SetRange(New Model.OC.Range(Pmin_min, Math.Min(Math.Max(Pmax, Pmax_min), Pmin_max), 1, False, True))
+                                                ocPmax.SetRange(New Model.OC.Range(Math.Max(Math.Min(Pmin, Pmin_max), Pmax_min), Pmax_max, 1, False, True))
                                             Else
-                                                ocPmin.SetRange(New Range(Pmin_min, Pmin_max, 1, False, True))
-                                                ocPmax.SetRange(New Range(Pmax_min, Pmax_max, 1, False, True))
+                                                ocPmin.SetRange(New Model.OC.Range(Pmin_min, Pmin_max, 1, False, True))
+                                                ocPmax.SetRange(New Model.OC.Range(Pmax_min, Pmax_max, 1, False, True))
                                             End If
-                                            If ocPconst IsNot Nothing Then ocPconst.SetRange(New Range(Pmin_min, Pmin_max, 1, False, True))
+                                            If ocPconst IsNot Nothing Then ocPconst.SetRange(New Model.OC.Range(Pmin_min, Pmin_max, 1, False, True))
                                         Case "MVP_VP", "MFP_VP"
-                                            ocVmin.SetRange(New Range(Vmin_min, Math.Min(Math.Max(Vmax, Vmax_min), Vmin_max), 1, False, True))
-                                            ocVmax.SetRange(New Range(Math.Max(Math.Min(Vmin, Vmin_max), Vmax_min), Vmax_max, 1, False, True))
-                                            ocVconst.SetRange(New Range(Vmin_min, Vmin_max, 1, False, True))
+                                            ocVmin.SetRange(New Model.OC.Range(Vmin_min, Math.Min(Math.Max(Vmax, Vmax_min), Vmin_max), 1, False, True))
+                                            ocVmax.SetRange(New Model.OC.Range(Math.Max(Math.Min(Vmin, Vmin_max), Vmax_min), Vmax_max, 1, False, True))
+                                            ocVconst.SetRange(New Model.OC.Range(Vmin_min, Vmin_max, 1, False, True))
 
                                             If oc.GetOptionByReference("08", "16").CurrentSignature.SignaturKey.Equals(ocMinTemperatureAlarmTemperature.CurrentSignature.SignaturKey) Then
-                                                ocPmin.SetRange(New Range(Pmin_min, Math.Min(Math.Max(Pmax, Pmax_min), Pmin_max), 1, False, True))
-                                                ocPmax.SetRange(New Range(Math.Max(Math.Min(Pmin, Pmin_max), Pmax_min), Pmax_max, 1, False, True))
+                                                ocPmin.SetRange(New Model.OC.Range(Pmin_min, Math.Min(Math.Max(Pmax, Pmax_min), Pmin_max), 1, False, True))
+                                                ocPmax.SetRange(New Model.OC.Range(Math.Max(Math.Min(Pmin, Pmin_max), Pmax_min), Pmax_max, 1, False, True))
                                             Else
-                                                ocPmin.SetRange(New Range(Pmin_min, Pmin_max, 1, False, True))
-                                                ocPmax.SetRange(New Range(Pmax_min, Pmax_max, 1, False, True))
+                                                ocPmin.SetRange(New Model.OC.Range(Pmin_min, Pmin_max, 1, False, True))
+                                                ocPmax.SetRange(New Model.OC.Range(Pmax_min, Pmax_max, 1, False, True))
                                             End If
 
-                                            ocPconst.SetRange(New Range(Pmin_min, Pmin_max, 1, False, True))
+                                            ocPconst.SetRange(New Model.OC.Range(Pmin_min, Pmin_max, 1, False, True))
 
 
                                         Case "S_V"
-                                            ocVmin.SetRange(New Range(Vmin_min, Math.Min(Math.Max(Vmax, Vmax_min), Vmin_max), 1, False, True))
-                                            ocVmax.SetRange(New Range(Math.Max(Math.Min(Vmin, Vmin_max), Vmax_min), Vmax_max, 1, False, True))
-                                            If ocVconst IsNot Nothing Then ocVconst.SetRange(New Range(Vmin_min, Vmin_max, 1, False, True))
+                                            ocVmin.SetRange(New Model.OC.Range(Vmin_min, Math.Min(Math.Max(Vmax, Vmax_min), Vmin_max), 1, False, True))
+                                            ocVmax.SetRange(New Model.OC.Range(Math.Max(Math.Min(Vmin, Vmin_max), Vmax_min), Vmax_max, 1, False, True))
+                                            If ocVconst IsNot Nothing Then ocVconst.SetRange(New Model.OC.Range(Vmin_min, Vmin_max, 1, False, True))
                                         Case Else
                                             Debugger.Break()
                                     End Select

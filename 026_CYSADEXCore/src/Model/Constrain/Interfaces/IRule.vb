@@ -10,6 +10,8 @@ Public Interface IRule
     ReadOnly Property TestEvaluator As ITestEvaluator
     ReadOnly Property OCPart() As String
     ReadOnly Property OCOpt() As String
+    ReadOnly Property TrueActions() As System.Collections.ObjectModel.ReadOnlyCollection(Of IOCAction)
+    ReadOnly Property FalseActions() As System.Collections.ObjectModel.ReadOnlyCollection(Of IOCAction)
     ''' <summary>
     ''' One overload checks a part and an option, the other checks a part only.
     ''' </summary>
