@@ -233,7 +233,7 @@ Public Class VFCCalculator
 
                 ' First() throws when no series matches the code. This runs outside the
                 ' per-variant Try, so the whole call fails.
-                Dim pRoduct As IProduct = ProductFactory.GetProduct(SerieRepository.Where(New EqualCondition(SerieLegacy.Column.SerieCode, serie)).First().SerieID, CYSADEXSystemOfUnits.Internal)
+                Dim pRoduct As IProduct = ProductFactory.GetProduct(SerieRepository.Where(New EqualCondition(SerieLegacy.Column.Serie, serie)).First().SerieID, CYSADEXSystemOfUnits.Internal)
 
                 Dim tmpAccessibleOption = New List(Of OrderCodeOptionReference)
 
@@ -469,7 +469,7 @@ Public Class VFCCalculator
         Dim serieID As String = seriesList(0)
         ' SingleOrDefault gives Nothing when no series matches, and reading SerieID then
         ' throws. Several matches throw as well. Both happen outside the per-variant Try.
-        Dim pRoduct As IProduct = ProductFactory.GetProduct(SerieRepository.Where(New EqualCondition(SerieLegacy.Column.SerieCode, serieID)).SingleOrDefault().SerieID, CYSADEXSystemOfUnits.Internal)
+        Dim pRoduct As IProduct = ProductFactory.GetProduct(SerieRepository.Where(New EqualCondition(SerieLegacy.Column.Serie, serieID)).SingleOrDefault().SerieID, CYSADEXSystemOfUnits.Internal)
 
         Dim tmpAccessibleOption = New List(Of OrderCodeOptionReference)
 

@@ -14,6 +14,7 @@ Public Enum CYSADEXSystemOfUnits
     Imperial
     INVALID
     None = INVALID
+    Internal = SI_with_LiterPerSeconds
 End Enum
 
 ''' <summary>
