@@ -16,6 +16,7 @@ Public MustInherit Class AbstractProjectItemConverter
     Public Enum ConversionEventType
         [Error]
         Info
+        Conversion
     End Enum
 
     ''' <summary>

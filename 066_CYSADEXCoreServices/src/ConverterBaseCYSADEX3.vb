@@ -117,7 +117,7 @@ Public MustInherit Class ConverterBaseCYSADEX3
         Dim origOC As IOrderCode
         Dim isFound As Boolean = False
         Dim allOk As Boolean = True
-        Dim tempTargetOrdercode As OrderCode = targetOrdercode
+        Dim tempTargetOrdercode As Model.OC.OrderCode = targetOrdercode
         origOC = CSL.Current.GetInstance(Of Core.Service.IOCService).GetOrdercode(origSerieName, True, True, False)
         sourceOrdercode = RemoveSerieNameFromOC(sourceOrdercode, origOC)
         ' Leading separators are trimmed so that index 0 is the first part's segment: "/A/B" gives
@@ -181,7 +181,7 @@ Public MustInherit Class ConverterBaseCYSADEX3
                                         ' loop after the first match even when the state is not
                                         ' Regular. In that case isFound stays False and the next
                                         ' signature is tried.
-                                        If tempTargetOrdercode.GetPart(targetPartKey).GetOption(targetOptionKey).GetSignature(res).State = Enumeration.AccessStateSignature.Regular Then
+                                        If tempTargetOrdercode.GetPart(targetPartKey).GetOption(targetOptionKey).GetSignature(res).State = Enumeration.AccessStateSignature.Selectable Then
                                             tempTargetOrdercode.GetPart(targetPartKey).GetOption(targetOptionKey).SetCurrent(res)
                                             isFound = True
                                         Else

@@ -9,6 +9,7 @@ Public Interface IPriceListAdapter(Of T)
     Function GetOrdercodeParentSeries(ByVal data As T) As String
     Function GetOrdercodeParentOrdercode(ByVal data As T) As String
     Function CreateOrdercode(ByVal data As T) As IOrdercodeBase
+    ReadOnly Property Advanced As Boolean
     ''' <summary>
     ''' Plain string prices use WritePrice and ReadPrice; IPrice values use the Advanced pair. An
     ''' adapter should keep each read and write pair consistent.

@@ -4,7 +4,6 @@ Imports CYSADEX.Core.Model.OC
 Imports CYSADEX.Core.Model.State
 Imports CYSADEX.Services.DataContracts
 Imports CYSADEX.Data.DataAccess.Interfaces
-Imports CYSADEX.Data.Models
 Imports CYSADEX.Core.Service
 Imports System.Runtime.InteropServices
 Imports System.Text.RegularExpressions
@@ -43,7 +42,7 @@ End Sub
 ''' Returns True only for a fully resolved code of the requested series. errorMessage is set
 ''' only when a part is not changeable.
 ''' </summary>
-Public Function ValidateOrderCode(ordercodeRequest As OrdercodeValidationRequest, countryData As Country, ByRef targetOCState As OrdercodeState, ByRef presentation As String, <Out> ByRef errorMessage As String) As Boolean
+Public Function ValidateOrderCode(ordercodeRequest As OrdercodeValidationRequest, countryData As Country, ByRef targetOCState As CYSADEX.Core.Model.State.OrdercodeState, ByRef presentation As String, <Out> ByRef errorMessage As String) As Boolean
 
   Dim validationResult As Boolean = True
 
@@ -94,7 +93,7 @@ Public Function ValidateOrderCode(ordercodeRequest As OrdercodeValidationRequest
     OCValidatorHelper.PrepareOrderCodeForValidation(targetOc, ordercodeRequest)
 
     'SET ALL REFERENCES TO THE NOT-SET STATE
-    targetOrderCodeReference = targetOc.GetParts().SelectMany(Function(part) part.GetOptions(), Function(part, opt) New OrderCodeOptionReference(part.Key, opt.Key, Nothing)).ToList()
+    targetOrderCodeReference = targetOc.GetParts().SelectMany(Function(part) part.GetOptions(), Function(part, opt) New OrderCodeOptionReference(part.Key, opt.Key)).ToList()
 
     ' Presetting targetOption lets the exception handler pencil an option even if the failure
     ' happens before the first state entry.
@@ -159,10 +158,10 @@ Public Function ValidateOrderCode(ordercodeRequest As OrdercodeValidationRequest
       ' The part must be Changeable or ChangeableNotReadOnly. Any other state ends validation
       ' at once with False and an errorMessage, and targetOCState and presentation are not
       ' assigned.
-      If IsPartRelevantChangeable(targetPart) OrElse {Enumeration.AccessState.ChangeableNotReadOnly}.Contains(targetPart.AccessState) Then
+      If IsPartRelevantChangeable(targetPart) OrElse {Enumeration.AccessState.NotRelevantChangeable}.Contains(targetPart.AccessState) Then
         ' An option already removed from the obligation list, or not changeable, is not set
         ' again. It goes to the similar-option lookup below.
-        If targetOrderCodeReference.Any(Function(ocr) ocr.PartKey = targetPart.Key AndAlso ocr.OptionKey = targetOption.Key) AndAlso (IsOptionRelevantChangeable(targetOption) OrElse {Enumeration.AccessState.ChangeableNotReadOnly}.Contains(targetOption.AccessState)) Then
+        If targetOrderCodeReference.Any(Function(ocr) ocr.PartKey = targetPart.Key AndAlso ocr.OptionKey = targetOption.Key) AndAlso (IsOptionRelevantChangeable(targetOption) OrElse {Enumeration.AccessState.NotRelevantChangeable}.Contains(targetOption.AccessState)) Then
           Dim setStateSignature As ISignature = targetOption.GetSignatures().FirstOrDefault(Function(x) x.SignaturKey = signatureToSet)
           ' This changes signatureToSet only when a signature with exactly this key exists. If
           ' none exists, signatureToSet stays as it is and the check below sends it to the
@@ -181,7 +180,7 @@ Public Function ValidateOrderCode(ordercodeRequest As OrdercodeValidationRequest
               targetOrderCodeReference.RemoveAll(Function(ocr) ocr.PartKey = targetPart.Key AndAlso ocr.OptionKey = targetOption.Key)
               Log.Debug(" Signature set ")
               Log.Debug($"      targetPart = '{targetPart}', targetOption = '{targetOption}', signature = '{signatureToSet}' ")
-            ElseIf targetOption.AccessState = Enumeration.AccessState.ChangeableNotReadOnly Then
+            ElseIf targetOption.AccessState = Enumeration.AccessState.NotRelevantChangeable Then
               targetOrderCodeReference.RemoveAll(Function(ocr) ocr.PartKey = targetPart.Key AndAlso ocr.OptionKey = targetOption.Key)
               'ELSE IF CAN BE IGNORED --> REMOVE IT FROM the obligation list
             ElseIf OCValidatorHelper.CanBeIgnored(targetOc, targetPart, targetOption) Then
@@ -220,7 +219,7 @@ Public Function ValidateOrderCode(ordercodeRequest As OrdercodeValidationRequest
 
               ' Blanked or Hidden replacements are passed over. The first remaining
               ' replacement decides the outcome, whether it is set directly or dynamically.
-              If Not {Enumeration.AccessState.Blanked, Enumeration.AccessState.Hidden}.Contains(option1.AccessState) Then
+              If Not {Enumeration.AccessState.NotRelevant, Enumeration.AccessState.Hidden}.Contains(option1.AccessState) Then
                 If state IsNot Nothing Then
                   If option1.GetSignature(signatureToSet).State = Enumeration.AccessStateSignature.Selectable Then
                     option1.SetCurrent(signatureToSet)
@@ -325,7 +324,7 @@ Private Shared Sub SetEmptySignaturerAtNotProvidedOptions(ordercodeRequest As Or
 
   For Each targetOptionRef As Tuple(Of String, String) In targetOptionReferences
     If Not optionStateTuples.Any(Function(ost) targetOptionRef.Item1 = ost.Item1 AndAlso targetOptionRef.Item2 = ost.Item2) Then
-      notTreatedTargetOrderCodeReferences.Add(New OrderCodeOptionReference(targetOptionRef.Item1, targetOptionRef.Item2, Nothing))
+      notTreatedTargetOrderCodeReferences.Add(New OrderCodeOptionReference(targetOptionRef.Item1, targetOptionRef.Item2))
     End If
   Next
 
@@ -344,7 +343,7 @@ Private Shared Function SetOrderCodeReferencesToEmptySignature(targetOc As IOrde
     Dim targetPart As IOrderCodePart = targetOc.GetPart(targetOrderCodeReference.PartKey)
     Dim targetOption As IOrderCodeOption = targetPart.GetOption(targetOrderCodeReference.OptionKey)
 
-    If {Enumeration.AccessState.Changeable, Enumeration.AccessState.ChangeableNotReadOnly}.Contains(targetPart.AccessState) AndAlso {Enumeration.AccessState.Changeable, Enumeration.AccessState.ChangeableNotReadOnly}.Contains(targetOption.AccessState) AndAlso Not OCValidatorHelper.CanBeIgnored(targetOc, targetPart, targetOption) Then
+    If {Enumeration.AccessState.Changeable, Enumeration.AccessState.NotRelevantChangeable}.Contains(targetPart.AccessState) AndAlso {Enumeration.AccessState.Changeable, Enumeration.AccessState.NotRelevantChangeable}.Contains(targetOption.AccessState) AndAlso Not OCValidatorHelper.CanBeIgnored(targetOc, targetPart, targetOption) Then
       Log.Debug($"      Option must be resetted to empty presentation: Part = '{targetPart}', Option = '{targetOption}'")
       emptySignaturesSet = False
 
@@ -374,7 +373,7 @@ Private Shared Function SetOrderCodeReferencesToEmptySignature(targetOc As IOrde
       End If
 
 
-    ElseIf {Enumeration.AccessState.Blanked, Enumeration.AccessState.Hidden}.Contains(targetPart.AccessState) OrElse {Enumeration.AccessState.Blanked, Enumeration.AccessState.Hidden}.Contains(targetOption.AccessState) Then
+    ElseIf {Enumeration.AccessState.NotRelevant, Enumeration.AccessState.Hidden}.Contains(targetPart.AccessState) OrElse {Enumeration.AccessState.NotRelevant, Enumeration.AccessState.Hidden}.Contains(targetOption.AccessState) Then
       emptySignaturesSet = True
     ElseIf OCValidatorHelper.CanBeIgnored(targetOc, targetPart, targetOption) Then
       'Ok
@@ -456,7 +455,7 @@ Private Shared Function TryToSetSignatureDynamically(targetPart As IOrderCodePar
     ' Normalises the spacing, e.g. "ral12" becomes "RAL 12". The stored RAL Number is then
     ' set, not the typed text.
     Dim ral = FormatRALString(signatureToSet)
-    Dim enteredRAl = CType(ServiceLocator.Current.GetInstance(Of IRALRepository)(), IRepository(Of RALLegacy)).GetAll().Where(Function(r) r.Number = ral).FirstOrDefault()
+    Dim enteredRAl = CType(ServiceLocator.Current.GetInstance(Of IRALRepository)(), IRepository(Of CYSADEX.Data.Models.RALLegacy)).GetAll().Where(Function(r) r.Number = ral).FirstOrDefault()
 
     targetOption.SetCurrentSignatureValue(enteredRAl.Number, True)
 

@@ -157,8 +157,8 @@ Public Class OCValidatorHelper
             Case 1640, 1723
                 ' Option 01/03 and option 01/04 are hidden on every call for these two series,
                 ' whatever the request holds.
-                targetOc.GetPart("01").GetOption("03").SetState(AccessState.Hidden)
-                targetOc.GetPart("01").GetOption("04").SetState(AccessState.Hidden)
+                targetOc.GetPart("01").GetOption("03").SetState(Model.Enumeration.AccessState.Hidden)
+                targetOc.GetPart("01").GetOption("04").SetState(Model.Enumeration.AccessState.Hidden)
 
             Case 1936, 1949, 1951
                 'BugID:46188 CYSADEX4.4 - Systematic for validating the Volume flow (states value)
