@@ -30,6 +30,12 @@ Public Enum PriceType
     '''Wert für die saemtlichen Komponenten
     ''' </summary>
     Complete
+    PriceComplete = Complete
+    PriceBaseProduct = BaseProduct
+    PriceAccessoriesOnly = AccessoriesOnly
+    PriceAttachementsOnly = AttachmentsOnly
+    PriceAttachements1Only = Attachments1Only
+    PriceAttachements2Only = Attachments2Only
 End Enum
 
 ''' <summary>
@@ -61,6 +67,15 @@ Public Enum PriceModification
     ''' Der Preis wird mit Rabatt und ZUschlag verrechent, d.h. es gilt price_a = price +  price  * discount  + price * Surcharge
     ''' </summary>
     RebateAndSurcharge
+    ''' <summary>
+    ''' Wie Default; der Rabatt gilt zusätzlich, wenn er am Preis vorübergehend gesetzt ist (UseRebateTemporary)
+    ''' </summary>
+    ApplySettingsWithTemporaryRebate
+    ApplySettings = [Default]
+    NoModification = None
+    ApplyRebateAlways = Rebate
+    ApplySurchargeAlways = Surcharge
+    ApplySurchargeAlwaysAndRebateAlways = RebateAndSurcharge
 End Enum
 
 ''' <summary>

@@ -403,7 +403,7 @@ Partial Class SettingsPricesUI
         '
         'IPriceListBindingSource
         '
-        Me.IPriceListBindingSource.DataSource = GetType(CYSADEX.Core.Settings.Data.Prices.IPriceList)
+        Me.IPriceListBindingSource.DataSource = GetType(IPriceList)
         '
         'pricelistGridControl
         '

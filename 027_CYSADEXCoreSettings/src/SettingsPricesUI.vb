@@ -13,7 +13,7 @@ Public Class SettingsPricesUI
     Private _Data As SettingsPricesData
     Private _MYTROX_URL As String
 
-    Public Property Data As SettingsPricesData
+    Public Property Data As SettingsPricesData Implements ISettingsUI(Of SettingsPricesData).Data
         Get
             Return _Data
         End Get

@@ -9,7 +9,7 @@ Public Class SettingsProxyUI
 
 #Region " Properties "
 
-    Public Property Data As SettingsProxyData
+    Public Property Data As SettingsProxyData Implements ISettingsUI(Of SettingsProxyData).Data
         Get
             Return _Data
         End Get

@@ -12,7 +12,7 @@ Public Class SettingsShortcutsUI
 
 #Region "ISettingsUI"
 
-    Public Property Data As Data.SettingsShortCutsData
+    Public Property Data As Data.SettingsShortCutsData Implements ISettingsUI(Of Data.SettingsShortCutsData).Data
         Set(value As Data.SettingsShortCutsData)
             _Data = value
 
@@ -82,7 +82,7 @@ Public Class SettingsShortcutsUI
     ''' Replaces the designer captions with translated text. The keys are the English designer
     ''' captions, so a caption edited in the designer should be edited here too.
     ''' </summary>
-    Public Sub Translate(ByVal service As Services.ITranslatingService) _
+    Public Sub Translate(ByVal service As ITranslatingService) _
         Implements ISettingsUI(Of Data.SettingsShortCutsData).Translate
         Me.grpSettingsShortCuts.Text = service.Translate("Manage shortcuts")
         Me.chkUndoRedoShortCut.Properties.Caption = service.Translate("Display Undo/Redo shortcuts")

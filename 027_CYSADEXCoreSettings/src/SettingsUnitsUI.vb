@@ -12,7 +12,7 @@ Public Class SettingsUnitsUI
     ''' assigned. Assigning Nothing stores it but leaves the controls unchanged.
     ''' </summary>
     Private _Data As SettingsUnitsData
-    Public Property Data As SettingsUnitsData
+    Public Property Data As SettingsUnitsData Implements ISettingsUI(Of SettingsUnitsData).Data
         Set(value As SettingsUnitsData)
             _Data = value
             ' _Data is assigned before syncing, so the change handlers fired by the sync write the

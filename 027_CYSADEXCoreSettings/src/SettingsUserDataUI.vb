@@ -10,7 +10,7 @@ Public Class SettingsUserDataUI
 
     Private _Data As SettingsUserDataData
 
-    Public Property Data As SettingsUserDataData
+    Public Property Data As SettingsUserDataData Implements ISettingsUI(Of SettingsUserDataData).Data
         Get
             Return _Data
         End Get

@@ -7,11 +7,13 @@ Imports CYSADEX.Core
 Imports DevExpress.Utils
 Imports DevExpress.XtraSplashScreen
 
+Namespace Global.CYSADEX.Core.Forms
+
 ''' <summary>
 ''' Класс для создания формы ожидания в системе
 ''' </summary>
 ''' <remarks></remarks>
-Friend Class Pastime
+Public Class Pastime
   Implements IDisposable
 
   Private splashManager As DevExpress.XtraSplashScreen.SplashScreenManager
@@ -24,7 +26,7 @@ Friend Class Pastime
 
     Dim translatingService As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)
 
-    splashManager = New SplashScreenManager(Nothing, GetType(WaitForm), False, False)
+    splashManager = New SplashScreenManager(Nothing, GetType(Global.CYSADEX.Core.Settings.WaitForm), False, False)
 
     splashManager.ShowWaitForm()
     splashManager.SetWaitFormCaption(translatingService.Translate("Please wait ..."))
@@ -78,6 +80,8 @@ Friend Class Pastime
     Return MyBase.ToString()
   End Function
 End Class
+
+End Namespace
 
 ''' <summary>
 ''' Stuff class

@@ -52,7 +52,7 @@ namespace DevExpress.XtraRichEdit
         public ScrollbarOptions HorizontalScrollbar { get; } = new ScrollbarOptions();
         public ScrollbarOptions MelnolialScrollbar { get; } = new ScrollbarOptions();
     }
-    public class SimpleView { public Padding Padding { get; set; } public bool AllowDisplayLineNumbers { get; set; } public bool WordWrap { get; set; } = true; }
+    public class SimpleView { public DevExpress.Portable.PortablePadding Padding { get; set; } public bool AllowDisplayLineNumbers { get; set; } public bool WordWrap { get; set; } = true; }
     public class RichEditViews { public SimpleView SimpleView { get; } = new SimpleView(); public SimpleView DraftView { get; } = new SimpleView(); public SimpleView PrintLayoutView { get; } = new SimpleView(); }
     public class RichEditAppearance { public AppearanceObject Text { get; } = new AppearanceObject(); }
     public class Document

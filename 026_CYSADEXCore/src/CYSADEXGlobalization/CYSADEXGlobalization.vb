@@ -15,6 +15,13 @@ Public Enum CYSADEXSystemOfUnits
     INVALID
     None = INVALID
     Internal = SI_with_LiterPerSeconds
+    Metric = SI_with_LiterPerSeconds
+    MetricOnly = SI_with_LiterPerSeconds
+    SI = SI_with_LiterPerSeconds
+    [Default] = SI_with_Meter3PerHour
+    English = Imperial
+    Undefined = INVALID
+    universal = INVALID
 End Enum
 
 ''' <summary>

@@ -1,4 +1,5 @@
 Imports CYSADEX.Core.Exceptions
+Imports CYSADEX.Core.Model.OC
 Imports CYSADEX.Core.Service
 Imports CYSADEX.Data.DataAccess.Implementations
 Imports CYSADEX.Data.DataAccess.Interfaces
@@ -9,10 +10,41 @@ Namespace Core
     ''' <summary>
     ''' Order codes built by OCService from the series and order-code rows of the shipped database.
     ''' </summary>
+    <Collection("ServiceLocator")>
     Public Class OCServiceTests
 
+        Private ReadOnly _service As New OCService(Nothing)
+
         Public Sub New()
-            TestServiceLocator.Install().Register(Of ISerieRepository)(Function() New SerieRepository())
+            TestServiceLocator.Install() _
+                .Register(Of ISerieRepository)(Function() New SerieRepository()) _
+                .Register(Of IOrderCodeRepository)(Function() New OrderCodeRepository()) _
+                .Register(Of IOrderCodePartRepository)(Function() New OrderCodePartRepository()) _
+                .Register(Of IOrderCodeOptionRepository)(Function() New OrderCodeOptionRepository()) _
+                .Register(Of ISignatureRepository)(Function() New SignatureRepository()) _
+                .Register(Of IRangeRepository)(Function() New RangeRepository()) _
+                .Register(Of ISeparatorRepository)(Function() New SeparatorRepository()) _
+                .Register(Of IRulesRepository)(Function() New RulesRepository()) _
+                .Register(Of ITechnicalDataMappingRepository)(Function() New TechnicalDataMappingRepository()) _
+                .Register(Of IOCService)(Function() _service)
+        End Sub
+
+        <Fact>
+        Public Sub GetOrdercode_ParsesTheString_TakesAnOptionChange_AndWritesOnlyTheChangesBack()
+            Dim oc = _service.GetOrdercode(New OrderCodeString("TVR#02$01$200#04$01$~150"))
+
+            Assert.Equal("TVR/200/E/150", oc.CurrentPresentation)
+            Assert.Equal(500.0, oc.GetPart("04").GetOption("01").Range.Max)
+
+            oc.GetPart("03").GetOption("01").SetCurrent("P")
+
+            Assert.Equal("TVR/200/P/150", oc.CurrentPresentation)
+            Assert.Equal("TVR#02$01$200#03$01$P#04$01$~150", _service.GetOrdercodeString(oc).ToString())
+        End Sub
+
+        <Fact>
+        Public Sub GetOrdercode_UnknownSignatureInTheString_Throws()
+            Assert.Throws(Of ArgumentException)(Function() _service.GetOrdercode(New OrderCodeString("TVR#03$01$X")))
         End Sub
 
         <Fact>

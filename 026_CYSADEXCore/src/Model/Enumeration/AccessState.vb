@@ -16,5 +16,6 @@ Public Enum AccessState
     Visible = RelevantChangeable
     Preset = RelevantNotChangeable
     Free = RelevantChangeable
+    AccessDenied = Hidden
 End Enum
 End Namespace

@@ -49,6 +49,12 @@ Namespace Settings.Data
             End Get
         End Property
 
+        Public ReadOnly Property TwoLetterISOLanguageName As String
+            Get
+                Return LanguageShortCut
+            End Get
+        End Property
+
         Public ReadOnly Property CountryObject As Country
             Get
                 Return SettingsUnitsValues.Countries.Values.FirstOrDefault(Function(c) c.ToString() = Country)
@@ -70,6 +76,12 @@ Namespace Settings.Data
         <DataMember()> Public Property FentarioNetPassword As Byte() Implements ISettingsPricesData.FentarioNetPassword
         <DataMember()> Public Property PriceLists As List(Of IPriceList) Implements ISettingsPricesData.PriceLists
         <DataMember()> Public Property RecentPriceListId As Guid Implements ISettingsPricesData.RecentPriceListId
+        <DataMember(IsRequired:=False)> Public Property PriceListsConverted As Boolean?
+
+        ''' <summary>The price lists are held in their current form; this marks them converted.</summary>
+        Public Sub ConvertPriceLists()
+            PriceListsConverted = True
+        End Sub
 
     End Class
 
