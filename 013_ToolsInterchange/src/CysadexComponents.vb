@@ -35,6 +35,8 @@ Public Enum eOrderCodePart
     Surface = 4
     RALColor = 5
     Farbe = RALColor
+    _04_Surface = Surface
+    _05_RalColor = RALColor
     AirDischarge = 6
     WhiteBlades = 7
     [Variant] = 8

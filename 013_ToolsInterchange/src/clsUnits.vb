@@ -1846,6 +1846,14 @@ Imports CYSADEX.Core.Extensions
     ''' Rounds the stored value, not the converted one, using Math.Round's default round-to-even
     ''' rule at midpoints: 2.5 at precision 0 gives 2. Math.Round throws for a precision above 15.
     ''' </summary>
+    ''' <summary>
+    ''' The stored value in the display unit of this location: value times Factor plus Offset, as
+    ''' DisplayValue shows it.
+    ''' </summary>
+    Public Function Value(ByVal val As Double, ByVal nUnit As eUnit) As Double
+        Return val * _Factor(nUnit) + _Offset(nUnit)
+    End Function
+
     Public Function Round(ByVal val As Double, ByVal nUnit As eUnit) As Double
 
         Return Math.Round(val, _Precision(nUnit))

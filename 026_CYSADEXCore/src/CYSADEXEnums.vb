@@ -36,6 +36,7 @@ Public Enum PriceType
     PriceAttachementsOnly = AttachmentsOnly
     PriceAttachements1Only = Attachments1Only
     PriceAttachements2Only = Attachments2Only
+    TotalPrice = Complete
 End Enum
 
 ''' <summary>
@@ -76,6 +77,7 @@ Public Enum PriceModification
     ApplyRebateAlways = Rebate
     ApplySurchargeAlways = Surcharge
     ApplySurchargeAlwaysAndRebateAlways = RebateAndSurcharge
+    Undefined = None
 End Enum
 
 ''' <summary>

@@ -28,7 +28,7 @@ Partial Public Class FreeProductData
 
     ' Evaluated before anything is assigned: OrderCode is still Nothing and Price is unset, so
     ' UnitPrice here is NaN. These are the values handed to the new Price.
-    Me.Price = New Price("", "", "EUR", "", "EUR", System.DateTime.Now, Me.OrderCode, Me.UnitPrice, 0, 0, 0, 0, 0, False)
+    Me.Price = New Price("", "", "EUR", "", "EUR", System.DateTime.Now, Me.OrderCode, Me.UnitPrice, 0, 0, 0, 0, 0, False, "", "", "", "", "")
 
     _code = New SimpleOrderCode
 
@@ -86,7 +86,7 @@ Partial Public Class FreeProductData
         Return Double.NaN
       Else
         ' Sales price for a quantity of one.
-        Return Me.Price.GetPriceValue(PriceType.SalesPrice, PriceModification.UnitPrice, 1)
+        Return Me.Price.GetPriceValue(PriceType.Complete, PriceModification.Default, 1)
       End If
     End Get
   End Property

@@ -147,14 +147,14 @@ Public Class OrderCodeWrapper
 				End Select
 			ElseIf oldOrderCode IsNot Nothing Then
 				' The legacy format has a dedicated accessory part and needs no series lookup.
-				Return oldOrderCode.Part(eOrderCodePart.Accessory)
+				Return oldOrderCode.Part(eOrderCodePart.Accessories)
 			Else
 				Return Nothing
 			End If
 		End Get
 	End Property
 
-	Public ReadOnly Property Attachment As String
+	Public ReadOnly Property Attachment As String Implements ICode.Attachment
 		Get
 			Dim newOrderCode = GetOriginalOrderCode(Of IOrderCode)()
 			Dim oldOrderCode = GetOriginalOrderCode(Of IOrdercodeBase)()
@@ -249,7 +249,7 @@ Public Class OrderCodeWrapper
 	''' result instead. Otherwise it returns Nothing, so callers asking for the other format get
 	''' Nothing rather than an exception.
 	''' </summary>
-	Public Function GetOriginalOrderCode(Of TOrderCode As Class)() As TOrderCode
+	Public Function GetOriginalOrderCode(Of TOrderCode As Class)() As TOrderCode Implements ICode.GetOriginalOrderCode
 		Try
 			Dim v = TryCast(OriginalOrderCode, TOrderCode)
 			If v IsNot Nothing Then Return v

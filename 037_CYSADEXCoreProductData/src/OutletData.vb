@@ -40,7 +40,7 @@ Public Class OutletData
         _NumberOfSlots = New MinMaxValue()
 
         ' New instances default to homogeneous blow-out.
-        _BlowOutDirection = Zalnero.eBlowOutDirection.eHomogen
+        _BlowOutDirection = Zalnero.eBlowOutDirection.OneSideHorizontal
     End Sub
 
 #End Region
@@ -88,7 +88,7 @@ Public Class OutletData
 
     Public ReadOnly Property clone As OutletData
         Get
-            Return Me.CloneDataContract(Of OutletData)()
+            Return Me.CloneDataContract()
         End Get
     End Property
 

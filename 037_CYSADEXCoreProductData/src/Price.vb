@@ -93,7 +93,7 @@ Public Class Price
   ''' Returns a prices value per type, applying the modifications for discounts and surcharges given by the SettingsPricesData.
   ''' </summary>
   ''' <value>The value.</value>
-  Private ReadOnly Property PriceComplete(Optional Modification As PriceModification = PriceModification.ApplySettings) As Double Implements IPrice.PriceComplete
+  Private ReadOnly Property PriceComplete(Optional Modification As PriceModification = PriceModification.ApplySettings) As Double Implements IPrice.PriceValueComplete
     Get
       Return GetPriceValue(PriceType.PriceComplete, Modification)
     End Get
@@ -103,7 +103,7 @@ Public Class Price
   ''' Returns a prices value per type, applying the modifications for discounts and surcharges given by the SettingsPricesData.
   ''' </summary>
   ''' <value>The value.</value>
-  Private ReadOnly Property PriceAccessoriesOnly(Optional Modification As PriceModification = PriceModification.ApplySettings) As Double Implements IPrice.PriceAccessoriesOnly
+  Private ReadOnly Property PriceAccessoriesOnly(Optional Modification As PriceModification = PriceModification.ApplySettings) As Double Implements IPrice.PriceValueAccessoriesOnly
     Get
       Return GetPriceValue(PriceType.PriceAccessoriesOnly, Modification)
     End Get
@@ -113,7 +113,7 @@ Public Class Price
   ''' Returns a prices value per type, applying the modifications for discounts and surcharges given by the SettingsPricesData.
   ''' </summary>
   ''' <value>The value.</value>
-  Private ReadOnly Property PriceAttachements1Only(Optional Modification As PriceModification = PriceModification.ApplySettings) As Double Implements IPrice.PriceAttachements1Only
+  Private ReadOnly Property PriceAttachements1Only(Optional Modification As PriceModification = PriceModification.ApplySettings) As Double Implements IPrice.PriceValueAttachements1Only
     Get
       Return GetPriceValue(PriceType.PriceAttachements1Only, Modification)
     End Get
@@ -123,7 +123,7 @@ Public Class Price
   ''' Returns a prices value per type, applying the modifications for discounts and surcharges given by the SettingsPricesData.
   ''' </summary>
   ''' <value>The value.</value>
-  Private ReadOnly Property PriceAttachements2Only(Optional Modification As PriceModification = PriceModification.ApplySettings) As Double Implements IPrice.PriceAttachements2Only
+  Private ReadOnly Property PriceAttachements2Only(Optional Modification As PriceModification = PriceModification.ApplySettings) As Double Implements IPrice.PriceValueAttachements2Only
     Get
       Return GetPriceValue(PriceType.PriceAttachements2Only, Modification)
     End Get
@@ -133,13 +133,13 @@ Public Class Price
   ''' Returns a prices value per type, applying the modifications for discounts and surcharges given by the SettingsPricesData.
   ''' </summary>
   ''' <value>The value.</value>
-  Private ReadOnly Property PriceAttachementsOnly(Optional Modification As PriceModification = PriceModification.ApplySettings) As Double Implements IPrice.PriceAttachementsOnly
+  Private ReadOnly Property PriceAttachementsOnly(Optional Modification As PriceModification = PriceModification.ApplySettings) As Double Implements IPrice.PriceValueAttachementsOnly
     Get
       Return GetPriceValue(PriceType.PriceAttachementsOnly, Modification)
     End Get
   End Property
 
-  Private ReadOnly Property PriceBaseProduct(Optional Modification As PriceModification = PriceModification.ApplySettings) As Double Implements IPrice.PriceBaseProduct
+  Private ReadOnly Property PriceBaseProduct(Optional Modification As PriceModification = PriceModification.ApplySettings) As Double Implements IPrice.PriceValueBaseProduct
     Get
       Return GetPriceValue(PriceType.PriceBaseProduct, Modification)
     End Get
@@ -313,13 +313,13 @@ Public Class Price
   ''' depend on them. The results are cached, so later settings changes take effect only when this
   ''' is called again.
   ''' </summary>
-  Public Sub UpdatePriceListAndGroup()
+  Public Sub UpdatePriceListAndGroup() Implements IPrice.UpdatePriceListAndGroup
     Dim settingsPricesData = SettingsTransporter.GetPriceSettings()
     _PriceList = settingsPricesData.GetPriceList(_MarketArea, _Version)
     _PriceGroup = settingsPricesData.GetPriceGroup(_MarketArea, _Version, _PriceGroupName)
   End Sub
 
-  Public Function GetPriceInfoText(Optional NoPriceGroup As Boolean = False, Optional NoPriceList As Boolean = False) As String
+  Public Function GetPriceInfoText(Optional NoPriceGroup As Boolean = False, Optional NoPriceList As Boolean = False) As String Implements IPrice.GetPriceInfoText
     Dim settingsPrices = SettingsTransporter.GetPriceSettings
     ' This requires ServiceLocator.Current to be set and to resolve an ITranslatingService.
     Dim t As ITranslatingService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)
@@ -363,13 +363,13 @@ Public Class Price
     Return result.ToString()
   End Function
 
-  Public Function GetPriceDisplayString(Optional [Type] As PriceType = PriceType.PriceComplete, Optional Modification As PriceModification = PriceModification.ApplySettings, Optional WithCurrency As Boolean = True, Optional Quantity As Integer = 1, Optional WithOnRequestAbbreviation As Boolean = False) As String
+  Public Function GetPriceDisplayString(Optional [Type] As PriceType = PriceType.PriceComplete, Optional Modification As PriceModification = PriceModification.ApplySettings, Optional WithCurrency As Boolean = True, Optional Quantity As Integer = 1, Optional WithOnRequestAbbreviation As Boolean = False) As String Implements IPrice.GetPriceDisplayString
     ' Quantity is multiplied here rather than in GetPriceValue, but the result is the same
     ' because both multiply after modifications.
     Return ApplyPriceDisplayFormat(GetPriceValue([Type], Modification, 1) * Quantity, Currency, State, [Type], WithCurrency, WithOnRequestAbbreviation)
   End Function
 
-  Public Function GetPriceValue(Optional [Type] As PriceType = PriceType.PriceComplete, Optional Modification As PriceModification = PriceModification.ApplySettings, Optional Quantity As Integer = 1) As Double
+  Public Function GetPriceValue(Optional [Type] As PriceType = PriceType.PriceComplete, Optional Modification As PriceModification = PriceModification.ApplySettings, Optional Quantity As Integer = 1) As Double Implements IPrice.GetPriceValue
     Dim PriceValue As Double
     Select Case [Type]
       Case PriceType.PriceComplete

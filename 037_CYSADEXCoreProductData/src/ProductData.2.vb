@@ -35,7 +35,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' Lets the position pass an accessory change on to listeners of this product.
     ''' </summary>
-    Public Sub OnAccessoriesChanged(ByVal e As PropertyChangedEventArgs) Implements IProductData.OnAccessoriesChanged
+    Public Sub OnAccessoriesChanged(ByVal e As PropertyChangedEventArgs)
         RaiseEvent AccessoriesChanged(e)
     End Sub
 #End Region
@@ -59,7 +59,7 @@ Public MustInherit Class ProductData
         dic.Add(sName, New KeyValuePair(Of Tools.Interchange.clsUnits.eUnit, Double)(nUnit, value))
     End Sub
 
-    Public Overridable Sub UpdateData()
+    Public Overridable Sub UpdateData() Implements IProductDataBase.UpdateData
     End Sub
 
 #Region "IDisposable Interface"
@@ -121,7 +121,7 @@ Public MustInherit Class ProductData
     ''' Info text to describe the article such as it is used in the catalog
     ''' </summary>        
     <Browsable(False)>
-    Public Overridable ReadOnly Property ManufacturerInfoText As String Implements Model.Positions.IData.ManufacturerInfoText
+    Public Overridable ReadOnly Property ManufacturerInfoText As String Implements IProductData.ManufacturerInfoText
         Get
 
             'Bisher unspezifiziert, aber so oder so ähnlich sah der der Eintrag in der Produkt-auswahl liste aus: "Schalldämpfer, Produkt: GRS 250-10 RIM-RD-RIM" 
@@ -139,7 +139,7 @@ Public MustInherit Class ProductData
     ''' Order code formated as string for user presentation
     ''' </summary>
     <Browsable(False)>
-    Public Overridable ReadOnly Property OrderCodePresentation As String Implements IData.OrderCodePresentation
+    Public Overridable ReadOnly Property OrderCodePresentation As String Implements IProductData.OrderCodePresentation
         Get
             Return Me.OrderCode.ToString()
         End Get
@@ -148,27 +148,27 @@ Public MustInherit Class ProductData
 
 
 #Region "IPosition Interface"
-    Public Overridable Sub SynchronizeWithChild(child As IData) Implements IData.SynchronizeWithChild
+    Public Overridable Sub SynchronizeWithChild(child As IData) Implements IProductData.SynchronizeWithChild
 
     End Sub
 
 
-    Public Overridable Sub Update(orderCodeAsString As String) Implements IData.Update
+    Public Overridable Sub Update(orderCodeAsString As String) Implements IProductData.Update
 
     End Sub
 
 
-    Public Overridable Function GetVDIData() As IVDIData Implements IData.GetVDIData
+    Public Overridable Function GetVDIData() As IVDIData Implements IProductData.GetVDIData
         Return Nothing
     End Function
 
 
 
-    Public Overridable Function IsPrintable() As Boolean Implements IPrintable.IsPrintable
+    Public Overridable Function IsPrintable() As Boolean Implements IProductData.IsPrintable
         Return True
     End Function
 
-    Public Overridable Function GetPrintObject() As Object Implements IPrintable.GetPrintObject
+    Public Overridable Function GetPrintObject() As Object Implements IProductData.GetPrintObject
         Return GetLLPrintObject_inner()
     End Function
 
@@ -178,7 +178,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' Data Object that is used to save the wizad data, must be derived from DataWizad
     ''' </summary>
-    Public Overridable Property WizardData As Object Implements IData.WizardData
+    Public Overridable Property WizardData As Object Implements IProductData.WizardData
         Get
             Return _wizardData
         End Get
@@ -192,31 +192,31 @@ Public MustInherit Class ProductData
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overridable Function GetWizardPrintObject() As Object
+    Public Overridable Function GetWizardPrintObject() As Object Implements IProductData.GetWizardPrintObject
         ' Gives Nothing when WizardData is Nothing or not a WizardDataBase.
         Return TryCast(WizardData, WizardDataBase)
     End Function
 
-    Public Overridable Sub CreateOrUpdateProductSubItems(item As AbstractItem) Implements IData.CreateOrUpdateProductSubItems
+    Public Overridable Sub CreateOrUpdateProductSubItems(item As AbstractItem) Implements IProductData.CreateOrUpdateProductSubItems
 
     End Sub
 
-    Public Overridable Function GetCurrentVolatileProductSubItems() As Dictionary(Of String, IProductData) Implements IData.GetCurrentVolatileProductSubItems
+    Public Overridable Function GetCurrentVolatileProductSubItems() As Dictionary(Of String, IProductData) Implements IProductData.GetCurrentVolatileProductSubItems
         Return Nothing
     End Function
 
-    Public Overridable Function GetAccessoryData() As IAccessoryData Implements IData.GetAccessoryData
+    Public Overridable Function GetAccessoryData() As IAccessoryData Implements IProductData.GetAccessoryData
         Return Nothing
     End Function
 
-    Public Overridable ReadOnly Property IsExportableToErp As Boolean Implements IData.IsExportableToErp
+    Public Overridable ReadOnly Property IsExportableToErp As Boolean Implements IProductData.IsExportableToErp
         Get
             Return False
         End Get
     End Property
 
 
-    Public Overridable ReadOnly Property ErpKostenpositionsName As String Implements IData.ErpKostenpositionsName
+    Public Overridable ReadOnly Property ErpKostenpositionsName As String Implements IProductData.ErpKostenpositionsName
         Get
             ' The cost position name is "KO" followed by the series, e.g. series "GRS" gives
             ' "KOGRS".
@@ -224,45 +224,45 @@ Public MustInherit Class ProductData
         End Get
     End Property
 
-    Public Overridable ReadOnly Property ErpCategory As String Implements IData.ErpCategory
+    Public Overridable ReadOnly Property ErpCategory As String Implements IProductData.ErpCategory
         Get
             Return (OrdercodeHelper.DiffuserType(Me.OrderCode.Serie)).ToString()
         End Get
     End Property
 
-    Public Overridable ReadOnly Property Region As TextRegion Implements IData.Region
+    Public Overridable ReadOnly Property Region As TextRegion Implements IProductData.Region
         Get
             Return Nothing
         End Get
     End Property
 
-    Public Overridable ReadOnly Property ErpTechnicalHeader As List(Of String) Implements IData.ErpTechnicalHeader
+    Public Overridable ReadOnly Property ErpTechnicalHeader As List(Of String) Implements IProductData.ErpTechnicalHeader
         Get
             Return New List(Of String)()
         End Get
     End Property
 
-    Public Overridable Function ErpTechnicalData(positionName As String) As List(Of String) Implements IData.ErpTechnicalData
+    Public Overridable Function ErpTechnicalData(positionName As String) As List(Of String) Implements IProductData.ErpTechnicalData
         Return New List(Of String)()
     End Function
 
-    Public Overridable ReadOnly Property ErpOrderCode As String Implements IData.ErpOrderCode
+    Public Overridable ReadOnly Property ErpOrderCode As String Implements IProductData.ErpOrderCode
         Get
             ' The ERP code is written without units and without the product group part.
-            Return OrderCode.ToString(eFormatOptions.NoUnits, False, Tools.Interchange.OrderCode.eProductGroupType.None)
+            Return OrderCode.ToString(eFormatOptions.Standard, False, Tools.Interchange.OrderCode.eProductGroupType.Undefined)
         End Get
     End Property
 
-    Public Overridable Function ErpTechnicalLegend() As List(Of KeyValuePair(Of String, String)) Implements IData.ErpTechnicalLegend
+    Public Overridable Function ErpTechnicalLegend() As List(Of KeyValuePair(Of String, String)) Implements IProductData.ErpTechnicalLegend
         Return New List(Of KeyValuePair(Of String, String))
     End Function
 
-    Public Overridable ReadOnly Property PriceValue As Double Implements IData.PriceValue
+    Public Overridable ReadOnly Property PriceValue As Double Implements IProductData.PriceValue
         Get
             If Price IsNot Nothing Then
-                ' Price per unit for one piece from net price 1. It gives the same figure as
+                ' Price per unit for one piece, the complete price. It gives the same figure as
                 ' UnitPrice, and NaN when no price is set.
-                Return Price.GetPriceValue(PriceType.EkNetPrice1, PriceModification.PriceUnit, 1)
+                Return Price.GetPriceValue(PriceType.Complete, PriceModification.Default, 1)
             Else
                 Return Double.NaN
             End If
@@ -270,7 +270,7 @@ Public MustInherit Class ProductData
 
     End Property
 
-    Public Overridable ReadOnly Property PriceGroupInternalName As String Implements IData.PriceGroupInternalName
+    Public Overridable ReadOnly Property PriceGroupInternalName As String Implements IProductData.PriceGroupInternalName
         Get
             If Price IsNot Nothing Then
                 ' With IgnorePrice set this still gives the real group name, taken over into
@@ -285,7 +285,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' PriceGroup graded as interessing or extraordinary
     ''' </summary>
-    Public Property SpezialPriceGroup As String Implements IData.SpezialPriceGroup
+    Public Property SpezialPriceGroup As String Implements IProductData.SpezialPriceGroup
         Get
             ' An empty string is the "no override" sentinel, and the price group name of the
             ' current price is returned while it stands.
@@ -316,7 +316,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' PriceGroup graded as interessing or extraordinary
     ''' </summary>
-    Public Property SpezialPriceValue As Double Implements IData.SpezialPriceValue
+    Public Property SpezialPriceValue As Double Implements IProductData.SpezialPriceValue
         Get
             ' Double.Equals treats NaN as equal to NaN, unlike the = operator, so this is the
             ' test for "no override stored". NaN is the sentinel, and PriceValue is returned
@@ -347,7 +347,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' Grade as interessing or extraordinary
     ''' </summary>
-    Public Property SpezialOrderCode As String Implements IData.SpezialOrderCode
+    Public Property SpezialOrderCode As String Implements IProductData.SpezialOrderCode
         Get
             ' An empty string means no override, so the ERP order code is returned.
             If _SpezialOrderCode.Equals(String.Empty) Then
@@ -376,7 +376,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' Grade as interessing or extraordinary
     ''' </summary>
-    Public Property SpezialModificationFlag As Integer Implements IData.SpezialModificationFlag
+    Public Property SpezialModificationFlag As Integer Implements IProductData.SpezialModificationFlag
         Get
             Return _SpezialModificationFlag
         End Get
@@ -398,6 +398,32 @@ Public MustInherit Class ProductData
     <NonSerialized()>
     Protected _printObject As Object
 
+    ''' <summary>
+    ''' The order code of the product; each product group keeps its own.
+    ''' </summary>
+    Public MustOverride Property OrderCode As Tools.Interchange.OrderCode.IOrdercodeBase
+
+    ''' <summary>
+    ''' The order code as the project sees it.
+    ''' </summary>
+    Public MustOverride ReadOnly Property Code As ICode Implements IProductData.Code
+
+    Public MustOverride Sub CreateNewOrderCode(value As String, previousOrdercode As String, volumeFlow As Double) Implements IProductDataBase.CreateNewOrderCode
+
+    Public MustOverride Function CreateOptionsTable(Optional target As EOptionTableTarget = EOptionTableTarget.SPECIFICATION_TEXT) As DataTable Implements IProductDataBase.CreateOptionsTable
+
+    ''' <summary>
+    ''' The List &amp; Label print object of the product, handed out by GetPrintObject.
+    ''' </summary>
+    Public MustOverride Function GetLLPrintObject_inner() As Object
+
+    ''' <summary>
+    ''' The product's own lines of the specification, under "PRODUCT DATA".
+    ''' </summary>
+    Protected MustOverride Function ProductDataText(columnFormat As String, leadingSpace As String) As String
+
+    Public MustOverride Function GetTechnicalProperties() As IList(Of ITechnicalProperty) Implements IProductData.GetTechnicalProperties
+
 
     Public Sub New()
         MyBase.new()
@@ -415,7 +441,7 @@ Public MustInherit Class ProductData
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overridable Function Clone() As IData Implements IData.Clone
+    Public Overridable Function Clone() As IData Implements IProductData.Clone
         Return CloneExtensions.CloneDataContract(Of ProductData)(Me)
     End Function
 
@@ -426,7 +452,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' plugin, that has changed the state of this item, or has created or loaded the item
     ''' </summary>
-    Public Overridable ReadOnly Property PlugInName() As String Implements IData.PlugInName
+    Public Overridable ReadOnly Property PlugInName() As String Implements IProductData.PlugInName
         Get
             Return _plugInName
         End Get
@@ -438,13 +464,13 @@ Public MustInherit Class ProductData
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overridable Property IsDirty As Boolean Implements IData.IsDirty
+    Public Overridable Property IsDirty As Boolean Implements IProductData.IsDirty
 
-    Public Overridable Function IsValid() As Boolean Implements IData.IsValid
+    Public Overridable Function IsValid() As Boolean Implements IProductData.IsValid
         Return True
     End Function
 
-    Public Overridable Function IsSelectable() As Boolean Implements IData.IsSelectable
+    Public Overridable Function IsSelectable() As Boolean Implements IProductData.IsSelectable
         Return True
     End Function
 #End Region
@@ -456,7 +482,7 @@ Public MustInherit Class ProductData
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overridable Function IsSavable() As Boolean Implements ISavable.IsSavable
+    Public Overridable Function IsSavable() As Boolean Implements IProductData.IsSavable
         Return True
     End Function
 #End Region
@@ -465,7 +491,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' A collection of data that may be print  
     ''' </summary>        
-    Public Overridable Property ReportDataTables As Dictionary(Of String, DataTable) Implements IData.ReportDataTables
+    Public Overridable Property ReportDataTables As Dictionary(Of String, DataTable) Implements IProductData.ReportDataTables
         Get
             'It is perhapps more efficient to test  first the class for testing ((IPrintable)Me).IsPrintable() and the return nothing, rahter than return an empty collection
             Return Nothing
@@ -477,7 +503,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' A collection of data that may be print  
     ''' </summary>        
-    Public Overridable Property ReportDataPictures As Dictionary(Of String, IProductDataDetailReportPicture) Implements IData.ReportDataPictures
+    Public Overridable Property ReportDataPictures As Dictionary(Of String, IProductDataDetailReportPicture) Implements IProductData.ReportDataPictures
         Get
             'It is perhaps more efficient to test first the class for testing ((IPrintable)Me).IsPrintable() and the return nothing, rahter than return an empty collection
             Return Nothing
@@ -489,7 +515,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' A collection of data that may be print  
     ''' </summary>
-    Public Overridable Property ReportDataPictureTitles As Dictionary(Of String, IProductDataDetailReportPictureTitle) Implements IData.ReportDataPictureTitles
+    Public Overridable Property ReportDataPictureTitles As Dictionary(Of String, IProductDataDetailReportPictureTitle) Implements IProductData.ReportDataPictureTitles
         Get
             'It is perhaps more efficient to test  first the class for testing ((IPrintable)Me).IsPrintable() and the return nothing, rahter than return an empty collection
             Return Nothing
@@ -501,7 +527,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' A collection of data that may be print  
     ''' </summary>        
-    Public Overridable Property ReportDataControl As Dictionary(Of String, Object) Implements IData.ReportDataControl
+    Public Overridable Property ReportDataControl As Dictionary(Of String, Object) Implements IProductData.ReportDataControl
         Get
             'It is perhaps more efficient to test  first the class for testing ((IPrintable)Me).IsPrintable() and the return nothing, rahter than return an empty collection
             Return Nothing
@@ -517,7 +543,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' Datachanged from silent model is observed by all subscribers
     ''' </summary>        
-    Public Event QuantityChanged As PropertyChangedEventHandler Implements IProductData.QuantityChanged
+    Public Event QuantityChanged As PropertyChangedEventHandler
 
     ''' <summary>
     ''' Ignore Price submitted to Price Manager
@@ -528,7 +554,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' Ignore Price submitted to Price Manager
     ''' </summary>
-    Public Property IgnorePrice As Boolean Implements IProductData.IgnorePrice
+    Public Property IgnorePrice As Boolean
         Get
             Return _IgnorePrice
         End Get
@@ -572,7 +598,7 @@ Public MustInherit Class ProductData
 
     Private _StandardVariant As String = ""
 
-    Public Overridable Property StandardVariant As String
+    Public Overridable Property StandardVariant As String Implements IProductData.StandardVariant
         Get
             Return _StandardVariant
         End Get
@@ -587,7 +613,7 @@ Public MustInherit Class ProductData
             If Me.Price Is Nothing Then
                 Return Double.NaN
             Else
-                Return Me.Price.GetPriceValue(PriceType.EkNetPrice1, PriceModification.PriceUnit, 1)
+                Return Me.Price.GetPriceValue(PriceType.Complete, PriceModification.Default, 1)
             End If
         End Get
     End Property
@@ -689,13 +715,13 @@ Public MustInherit Class ProductData
 
 #Region "attributes for binding to the ui"
 
-    Private _Volumeflow As Tools.Interchange.clsUnits.MinMaxValue
+    Private _Volumeflow As MinMaxValue
 
-    Public Overridable Property Volumeflow As Tools.Interchange.clsUnits.MinMaxValue Implements Model.Positions.IProductData.Volumeflow
+    Public Overridable Property Volumeflow As MinMaxValue
         Get
             Return _Volumeflow
         End Get
-        Set(value As Tools.Interchange.clsUnits.MinMaxValue)
+        Set(value As MinMaxValue)
             _Volumeflow = value
         End Set
     End Property
@@ -704,7 +730,7 @@ Public MustInherit Class ProductData
     ''' This should be overriden by products to display the corresponding unit, storing Volumeflow
     ''' </summary>
     ''' <returns></returns>
-    Public Overridable ReadOnly Property VolumeFlowUnit As clsUnits.eUnit Implements Model.Positions.IProductData.VolumeFlowUnit
+    Public Overridable ReadOnly Property VolumeFlowUnit As clsUnits.eUnit
         Get
             ' Nothing for an enum is its zero value, so this returns the first-valued member
             ' rather than no unit.
@@ -712,7 +738,7 @@ Public MustInherit Class ProductData
         End Get
     End Property
 
-    Public ReadOnly Property bVMinOld As Boolean Implements Model.Positions.IProductData.bVMinOld
+    Public ReadOnly Property bVMinOld As Boolean
         Get
             ' True only if a volume flow is set and its value is below VMin_old. With VMin_old
             ' at its default of 0, a positive flow never counts as below.
@@ -739,7 +765,7 @@ Public MustInherit Class ProductData
     ''' </summary>
     ''' <param name="n"></param>        
     ''' <remarks>Overridable to db products may implement dpi and dpa to avoid unfriendly dependency</remarks>
-    Public Overridable Property Dp(n As Integer) As Double Implements IProductData.Dp
+    Public Overridable Property Dp(n As Integer) As Double
         Get
             ' Same rule as LWA: NaN when unset or past the end. Writes need _dp to be
             ' allocated first.
@@ -757,7 +783,7 @@ Public MustInherit Class ProductData
 
     <NonSerialized()>
     Protected _LWA() As Double = New Double(0) {}
-    Public Overridable Property LWA(n As Integer) As Double Implements IProductData.LWA
+    Public Overridable Property LWA(n As Integer) As Double Implements IProductDataBase.LWA
         Get
             ' Reading past the end, or with no array, gives NaN. Only the upper bound is
             ' checked, and the setter checks nothing, so a write needs an allocated array
@@ -775,7 +801,7 @@ Public MustInherit Class ProductData
 
     Private _Cancel As Boolean
 
-    Public Property Cancel() As Boolean Implements IProductData.Cancel
+    Public Property Cancel() As Boolean
         Get
             Return _Cancel
         End Get
@@ -784,33 +810,33 @@ Public MustInherit Class ProductData
         End Set
     End Property
 
-    Public Overridable ReadOnly Property HasPreliminaryText As Boolean Implements Model.Positions.IProductData.HasPreliminaryText
+    Public Overridable ReadOnly Property HasPreliminaryText As Boolean Implements IProductData.HasPreliminaryText
         Get
             Return False
         End Get
     End Property
 
-    Public Overridable ReadOnly Property PreliminaryTextType As String Implements Model.Positions.IProductData.PreliminaryTextType
+    Public Overridable ReadOnly Property PreliminaryTextType As String Implements IProductData.PreliminaryTextType
         Get
             Return Nothing
         End Get
     End Property
 
-    Public Overridable ReadOnly Property PreliminaryText As String Implements Model.Positions.IProductData.PreliminaryText
+    Public Overridable ReadOnly Property PreliminaryText As String Implements IProductData.PreliminaryText
         Get
             Return Nothing
         End Get
     End Property
 
 
-    Public Overridable ReadOnly Property HasAdditionalSite As Boolean Implements Model.Positions.IProductData.HasAdditionalSite
+    Public Overridable ReadOnly Property HasAdditionalSite As Boolean Implements IProductData.HasAdditionalSite
         Get
             ' Nothing converts to False for a Boolean.
             Return Nothing
         End Get
     End Property
 
-    Public Overridable ReadOnly Property ReportText As String Implements Model.Positions.IProductData.ReportText
+    Public Overridable ReadOnly Property ReportText As String Implements IProductData.ReportText
         Get
             Return Nothing
         End Get
@@ -824,7 +850,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' The Id
     ''' </summary>
-    Public Property Id() As System.Guid Implements Model.Positions.IProductData.Id
+    Public Property Id() As System.Guid Implements IProductData.Id
         Get
             Return _id
         End Get
@@ -844,7 +870,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' The OrderDetailsHeadline
     ''' </summary>
-    Public Overridable Property OrderDetailsHeadline() As String Implements Model.Positions.IProductData.OrderDetailsHeadline
+    Public Overridable Property OrderDetailsHeadline() As String Implements IProductData.OrderDetailsHeadline
         Get
             Return _OrderDetailsHeadline
         End Get
@@ -853,7 +879,7 @@ Public MustInherit Class ProductData
         End Set
     End Property
 
-    Public Overridable Property DisableSpecificationText As Boolean Implements Model.Positions.IProductData.DisableSpecificationText
+    Public Overridable Property DisableSpecificationText As Boolean Implements IProductData.DisableSpecificationText
         Get
             Return False
         End Get
@@ -866,11 +892,11 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' Update is Nothing for Product: product change by user is created by a new data set
     ''' </summary>
-    Public Overridable Function GetProductValues() As System.Collections.Generic.Dictionary(Of String, KeyValuePair(Of Tools.Interchange.clsUnits.eUnit, Double)) Implements Model.Positions.IProductData.GetProductValues
+    Public Overridable Function GetProductValues() As System.Collections.Generic.Dictionary(Of String, KeyValuePair(Of Tools.Interchange.clsUnits.eUnit, Double)) Implements IProductDataBase.GetProductValues
         Dim dic As New Dictionary(Of String, KeyValuePair(Of Tools.Interchange.clsUnits.eUnit, Double))
         ' Volumeflow must be set before calling this, since its Value is read directly.
         ' Subclasses adding more values must use distinct names.
-        AddValues(dic, "V", clsUnits.eUnit.m3ph, Me.Volumeflow.Value)
+        AddValues(dic, "V", clsUnits.eUnit.AirVolumeflowDiffuser, Me.Volumeflow.Value)
         Return dic
     End Function
 
@@ -878,12 +904,12 @@ Public MustInherit Class ProductData
     ''' Template with ProductDataText   
     ''' </summary>        
     ''' <returns></returns>
-    Public Overridable Function GetProductSpecification(columnFormat As String, leadingSpace As String) As String Implements Model.Positions.IProductData.GetProductSpecification
+    Public Overridable Function GetProductSpecification(columnFormat As String, leadingSpace As String) As String Implements IProductDataBase.GetProductSpecification
         Dim specification As String
         Dim text As String
 
         ' The manufacturer name depends only on the product group of the order code.
-        Dim manufacturerName As String = If(Me.OrderCode.ProductType = eProductGroup.OBMEVAN, "FENTARIO OBMEVAN Schweiz AG", "FENTARIO GmbH")
+        Dim manufacturerName As String = If(Me.OrderCode.ProductType = Tools.Interchange.OrderCode.eProductGroupType.DisplacementFlowDiffuser, "FENTARIO OBMEVAN Schweiz AG", "FENTARIO GmbH")
         Dim ts As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
         specification = String.Empty
 
@@ -903,7 +929,7 @@ Public MustInherit Class ProductData
         specification &= String.Format(columnFormat, ts.Translate("Manufacturer")) & ": " + vbTab & manufacturerName & Environment.NewLine
 
         'Ordercodet im Klartext
-        specification &= String.Format(columnFormat, ts.Translate("Type")) & ": " + vbTab & Me.OrderCode.ToString(eFormatOptions.NoUnits, True, Me.OrderCode.ProductType) & Environment.NewLine
+        specification &= String.Format(columnFormat, ts.Translate("Type")) & ": " + vbTab & Me.OrderCode.ToString(eFormatOptions.Standard, True, Me.OrderCode.ProductType) & Environment.NewLine
         Dim dic As Dictionary(Of String, String) = Me.Ordercode.ExtendedInfos
         Dim i As Integer
         If dic IsNot Nothing AndAlso dic.Count > 0 Then
@@ -933,7 +959,7 @@ Public MustInherit Class ProductData
     ''' <param name="p"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overridable Function PhotoKeyIsValid(sPhotoKey As String, ParamArray p() As Object) As Boolean Implements IData.PhotoKeyIsValid
+    Public Overridable Function PhotoKeyIsValid(sPhotoKey As String, ParamArray p() As Object) As Boolean Implements IProductDataBase.PhotoKeyIsValid
         ' Extra arguments are rejected rather than ignored. sPhotoKey must not be Nothing.
         If p IsNot Nothing AndAlso p.Length > 0 Then
             Throw New NotImplementedException("Parameter p ist not Nothing but not used")
@@ -952,7 +978,7 @@ Public MustInherit Class ProductData
         Return result
     End Function
 
-    Protected Overridable Function GetDeletedSubItems() As IEnumerable(Of Guid)
+    Protected Overridable Function GetDeletedSubItems() As IEnumerable(Of Guid) Implements IProductData.GetDeletedSubItems
         Return Nothing
     End Function
 
@@ -1006,7 +1032,7 @@ Public MustInherit Class ProductData
         End If
     End Sub
 
-    Public Overridable Function NotifySubIdChanged(oldId As Guid, newId As Guid) As Boolean Implements Model.Positions.IProductData.NotifySubIdChanged
+    Public Overridable Function NotifySubIdChanged(oldId As Guid, newId As Guid) As Boolean Implements IProductData.NotifySubIdChanged
         Return False ' Return true, if subscriber changed state and needs to be updated.
     End Function
 
@@ -1015,7 +1041,7 @@ Public MustInherit Class ProductData
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overridable Function GetSubProductOrdercodes() As IList(Of Tools.Interchange.OrderCode.IOrdercodeBase) Implements IProductData.GetSubProductOrdercodes
+    Public Overridable Function GetSubProductOrdercodes() As IList(Of Tools.Interchange.OrderCode.IOrdercodeBase) Implements IProductDataBase.GetSubProductOrdercodes
         Return Nothing
     End Function
 
@@ -1025,7 +1051,7 @@ Public MustInherit Class ProductData
     ''' <param name="prices"></param>
     ''' <returns>Number of prices assigned</returns>
     ''' <remarks></remarks>
-    Public Overridable Function SetSubProductPrices(prices As IDictionary(Of PriceKey, IPrice)) As Integer Implements IProductData.SetSubProductPrices
+    Public Overridable Function SetSubProductPrices(prices As IDictionary(Of PriceKey, IPrice)) As Integer Implements IProductDataBase.SetSubProductPrices
         ' 0 means no sub-product price was assigned.
         Return 0
     End Function
@@ -1033,7 +1059,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' Provides the ProductData for the report
     ''' </summary>
-    Public Overridable Function GetProductDataText(html As Boolean) As String
+    Public Overridable Function GetProductDataText(html As Boolean) As String Implements IProductData.GetProductDataText
         Return String.Empty
     End Function
 
@@ -1046,7 +1072,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' NeedsCalculation
     ''' </summary>
-    Public Property NeedsCalculation As Boolean Implements IData.NeedsCalculation
+    Public Property NeedsCalculation As Boolean Implements IProductData.NeedsCalculation
         Get
             Return _NeedsCalculation
         End Get
@@ -1064,7 +1090,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' IsConvertedFrom
     ''' </summary>
-    Public Property IsConvertedFrom As String Implements IData.IsConvertedFrom
+    Public Property IsConvertedFrom As String Implements IProductData.IsConvertedFrom
         Get
             Return _convertedFrom
         End Get
@@ -1125,11 +1151,11 @@ Public MustInherit Class ProductData
     Private Function GetDiscriminator(angle As Integer) As TechnicalPropertyTypeDiscriminator
         Select Case angle
             Case 0
-                Return TechnicalPropertyTypeDiscriminator.Angle0
+                Return TechnicalPropertyTypeDiscriminator.Open_0_degree
             Case 45
-                Return TechnicalPropertyTypeDiscriminator.Angle45
+                Return TechnicalPropertyTypeDiscriminator.HalfOpen_45_degree
             Case 90
-                Return TechnicalPropertyTypeDiscriminator.Angle90
+                Return TechnicalPropertyTypeDiscriminator.Closed_90_degree
         End Select
         ' Any angle other than 0, 45 or 90 ends here and throws.
         Throw New NotSupportedException($"Could not map angle '{angle}' to TypeDiscriminator!")
@@ -1140,7 +1166,7 @@ Public MustInherit Class ProductData
     ''' </summary>
     ''' <returns>Null if no recalculation occured or a ProductData.</returns>
     ''' <remarks>The project may be needed to evaluate if an accessory is contained in the project. Only valid accessory data should be synchronised.</remarks>
-    Public Overridable Function SynchronizeWithProject(productData As AbstractItem) As IData Implements IData.SynchronizeWithProject
+    Public Overridable Function SynchronizeWithProject(productData As AbstractItem) As IData Implements IProductData.SynchronizeWithProject
         Return Nothing
     End Function
 
@@ -1153,7 +1179,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' AccessoryGroupId
     ''' </summary>
-    Public Property AccessoryGroupId() As System.Guid Implements Model.Positions.IProductData.AccessoryGroupId
+    Public Property AccessoryGroupId() As System.Guid Implements IProductData.AccessoryGroupId
         Get
             Return _AccessoryGroupId
         End Get
@@ -1171,7 +1197,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' AccessoryId
     ''' </summary>
-    Public Property AccessoryId() As System.Guid Implements Model.Positions.IProductData.AccessoryId
+    Public Property AccessoryId() As System.Guid Implements IProductData.AccessoryId
         Get
             Return _AccessoryId
         End Get
@@ -1183,38 +1209,38 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' Undoable operations implement this to signal that they are undoable.
     ''' </summary>
-    Public Overridable ReadOnly Property SupportsUndoRedo As Boolean Implements IUndoable.SupportsUndoRedo
+    Public Overridable ReadOnly Property SupportsUndoRedo As Boolean Implements IProductData.SupportsUndoRedo
         Get
             Return False
         End Get
     End Property
 
-    Public Overridable ReadOnly Property CanUndo As Boolean Implements IUndoable.CanUndo
+    Public Overridable ReadOnly Property CanUndo As Boolean Implements IProductData.CanUndo
         Get
             Return False
         End Get
     End Property
 
-    Public Overridable ReadOnly Property CanRedo As Boolean Implements IUndoable.CanRedo
+    Public Overridable ReadOnly Property CanRedo As Boolean Implements IProductData.CanRedo
         Get
             Return False
         End Get
     End Property
 
-    Public Overridable Function Undo() As Boolean Implements IUndoable.Undo
+    Public Overridable Function Undo() As Boolean Implements IProductData.Undo
         ' Callers must check SupportsUndoRedo or CanUndo first. The base class throws on any
         ' call.
         Throw New NotSupportedException()
     End Function
 
-    Public Overridable Function Redo() As Boolean Implements IUndoable.Redo
+    Public Overridable Function Redo() As Boolean Implements IProductData.Redo
         ' Same as Undo: the base class has nothing to redo and throws.
         Throw New NotSupportedException()
     End Function
 
     Private _canShowPrices As Boolean = True
 
-    Public Overridable Property CanShowPrices As Boolean Implements IProductDataBase.CanShowPrices
+    Public Overridable Property CanShowPrices As Boolean Implements IProductData.CanShowPrices
         Get
             Return _canShowPrices
         End Get
@@ -1225,7 +1251,7 @@ Public MustInherit Class ProductData
 
     Private _canShowActionBar As Boolean = True
 
-    Public Overridable Property CanShowActionBar As Boolean Implements IProductDataBase.CanShowActionBar
+    Public Overridable Property CanShowActionBar As Boolean Implements IProductData.CanShowActionBar
         Get
             Return _canShowActionBar
         End Get
@@ -1240,7 +1266,7 @@ Public MustInherit Class ProductData
     ''' </summary>
     Private _canShowAccessoryControl As Boolean
 
-    Public Overridable Property CanShowAccessoryControl As Boolean Implements IProductDataBase.CanShowAccessoryControl
+    Public Overridable Property CanShowAccessoryControl As Boolean Implements IProductData.CanShowAccessoryControl
         Get
             Return _canShowAccessoryControl
         End Get
@@ -1251,7 +1277,7 @@ Public MustInherit Class ProductData
 
     Private _canShowAccessories As Boolean
 
-    Public Overridable ReadOnly Property CanShowAccessories As Boolean Implements IProductDataBase.CanShowAccessories
+    Public Overridable ReadOnly Property CanShowAccessories As Boolean Implements IProductData.CanShowAccessories
         Get
             ' _canShowAccessories is never assigned in this class, so the base property always
             ' returns False.

@@ -50,7 +50,7 @@ Public Class ProductDataDetailReportPicture
 		End Get
 	End Property
 
-	Public ReadOnly Property BitmapPath As FileInfo
+	Public ReadOnly Property BitmapPath As FileInfo Implements IProductDataDetailReportPicture.BitmapPath
 		Get
 			Return _Path
 		End Get

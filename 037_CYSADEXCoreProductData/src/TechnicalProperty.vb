@@ -64,10 +64,9 @@ Public Class TechnicalProperty
 
 
     ''' <summary>
-    ''' Not part of ITechnicalProperty, so code that holds only the interface cannot read the
-    ''' name.
+    ''' The display name given to the constructor.
     ''' </summary>
-    Public ReadOnly Property Name() As String
+    Public ReadOnly Property Name() As String Implements ITechnicalProperty.Name
         Get
             Return _DisplayName
         End Get

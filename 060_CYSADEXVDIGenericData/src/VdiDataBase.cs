@@ -1,10 +1,8 @@
 using CYSADEX.Core;
 using CYSADEX.Core.Model.IOC;
-using CYSADEX.Tools;
 using System;
 using System.Security.Cryptography.X509Certificates;
 using CYSADEX.Core.Model;
-using CYSADEX.Core.Model.Attributes;
 
 namespace CYSADEX.VDIGenericData
 {

@@ -1,7 +1,6 @@
 using System;
 using CYSADEX.Core;
 using CYSADEX.Core.Model.IOC;
-using CYSADEX.VDIGenericData.CommonData;
 using CYSADEX.VDIGenericData.AirDiffuser;
 using CYSADEX.VDIGenericData.AirDiffuser.CeilingDiffuser;
 using CYSADEX.VDIGenericData.AirDiffuser.SwirlDiffuser;
@@ -329,6 +328,52 @@ namespace CYSADEX.VDIGenericData
                 case "X-Grille-Modul-2014":
                 case "Z-LVS-2014":
                 case "ZL-2014":
+                case "AGS-2014":
+                case "AGW-2014":
+                case "AK-Ex-2014":
+                case "ASW-2014":
+                case "CHM-2014":
+                case "CHS-2014":
+                case "CM-2014":
+                case "CP-2014":
+                case "DG2-2014":
+                case "DG2MOVE-2014":
+                case "DG2X-2014":
+                case "DGW-2014":
+                case "EKA2-EU-2014":
+                case "EL-2014":
+                case "FAM-2014":
+                case "FAM-X-2014":
+                case "FVZ-K30-2014":
+                case "JZ-RS-2014":
+                case "KA2-EU-2014":
+                case "KS-2014":
+                case "KU-K30-2014":
+                case "Leo-2014":
+                case "MD-2014":
+                case "MFPCR-2014":
+                case "NAK-2014":
+                case "PL50-CS-2014":
+                case "RFD-V-2014":
+                case "RN-Ex-2014":
+                case "RS-2014":
+                case "SC-2014":
+                case "SD-2014":
+                case "SPL-2014":
+                case "TA-Silenzio-Lab-2014":
+                case "TAM-2014":
+                case "TFC-NE-2014":
+                case "TFEA-2014":
+                case "TFW-2014":
+                case "TR2-2014":
+                case "TR2MOVE-2014":
+                case "TR2X-2014":
+                case "TVA-Lab-2014":
+                case "TZ-Silenzio-Lab-2014":
+                case "VMLK-Lab-2014":
+                case "WG-JZ-2014":
+                case "WG-KUL-2014":
+                case "WT-2014":
                     // Series in this list have no record of their own and get the generic base
                     // record built from the same order code.
                     return new VdiDataBase(ordercode);

@@ -111,6 +111,8 @@ namespace CYSADEX.Data.Models
         public override double VolumeFlowMin { get; set; }
         [DisplayName("VolumeFlowDef")]
         public override double VolumeFlowDef { get; set; }
+        [DisplayName("Parameter1")]
+        public override string Parameter1 { get; set; }
 
         /// <summary>
         /// All members override ADDExt_AeroDynamicDataLegacy, so changing a type here needs the

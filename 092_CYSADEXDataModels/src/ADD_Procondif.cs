@@ -117,6 +117,8 @@ namespace CYSADEX.Data.Models
         public override double C13 { get; set; }
         [DisplayName("C14")]
         public override double C14 { get; set; }
+        [DisplayName("Text")]
+        public override string Text { get; set; }
         
         /// <summary>
         /// Every mapped member overrides ADD_ProcondifLegacy; keep the two in step when columns

@@ -27,6 +27,7 @@ Public Interface IAccessory
     Enum InfoType
         UI_RESOURCE
         SPECIFICATION_TEXT_INFO
+        Technical = SPECIFICATION_TEXT_INFO
     End Enum
     ReadOnly Property Info As InfoType
 

@@ -57,11 +57,11 @@ Namespace Services
         ''' </summary>
         Default Public Overridable ReadOnly Property AirPressureDropDisplay(dp As Double) As String
             Get
-                Dim trans = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.CrossPlatform.Translation.ITranslatingService)()
+                Dim trans = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ITranslatingService)()
                 If Double.IsNaN(dp) Then
                     Return trans.Translate("notAvailableShort")
                 End If
-                Dim val As Double = Math.Round(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.CrossPlatform.Measuring.ISystemOfUnitsConversionService)().ConvertFromSItoUI(dp, Tools.Interchange.clsUnits.eUnit.mmAQ), 0)
+                Dim val As Double = Math.Round(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ISystemOfUnitsConversionService)().ConvertFromSItoUI(dp, Tools.Interchange.clsUnits.eUnit.AirPressureDrop), 0)
                 ' Math.Round rounds halves to even, so 4.5 becomes 4 and shows "<5", while 4.6
                 ' becomes 5 and shows "5". Only positive infinity is greater than Double.MaxValue,
                 ' so ">100" appears only for that. IIf evaluates both branches.
@@ -71,17 +71,17 @@ Namespace Services
 
         Public Overridable ReadOnly Property SoundPowerLevelDisplay(LWA As Double) As String
             Get
-                Dim trans = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.CrossPlatform.Translation.ITranslatingService)()
+                Dim trans = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ITranslatingService)()
                 If Double.IsNaN(LWA) Then
                     Return trans.Translate("notAvailableShort")
                 End If
-                Dim val As Double = Math.Round(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.CrossPlatform.Measuring.ISystemOfUnitsConversionService)().ConvertFromSItoUI(LWA, Tools.Interchange.clsUnits.eUnit.NoiseForSPL), 0)
+                Dim val As Double = Math.Round(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ISystemOfUnitsConversionService)().ConvertFromSItoUI(LWA, Tools.Interchange.clsUnits.eUnit.SoundPowerLevel), 0)
                 ' Same rounding as above, so 14.5 shows "<15" and 15.4 shows "15".
                 Return IIf(val >= 15, val, "<15")
             End Get
         End Property
 
-        Public Property OrderCode As IOrderCode Implements IMediaSearch.OrderCode
+        Public Property OrderCode As IOrderCode
             Get
                 Return Me._orderCode
             End Get
@@ -129,7 +129,7 @@ Namespace Services
             Return AbstractProductData._Media.Item2
         End Function
 
-        Public Overridable Function IsPhotoKeyValid(ByVal photoKey As String, ByVal phototype As Model.Media.MediaType) As Boolean Implements IMediaSearch.IsPhotoKeyValid
+        Public Overridable Function IsPhotoKeyValid(ByVal photoKey As String, ByVal phototype As Model.Media.MediaType) As Boolean
             ' In this base every medium is flagged invalid unless a subclass overrides this.
             Return False
         End Function
@@ -139,7 +139,7 @@ Namespace Services
         End Function
 
         Public Overridable Overloads Function CreateOptionsTable(ByVal sizePartKey As String, ByVal sizeOptionKey As String) As DataTable
-            Dim trans = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.CrossPlatform.Translation.ITranslatingService)()
+            Dim trans = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ITranslatingService)()
             Dim result As DataTable = CreateEmptyOptionsTable()
 
             For Each part As IOrderCodePart In Me.OrderCode.GetParts()
@@ -175,7 +175,7 @@ Namespace Services
             Return result
         End Function
 
-        Protected Overridable Sub SplitSizeOption(ByVal service As CYSADEX.Core.CrossPlatform.Translation.ITranslatingService, ByVal optionsTable As DataTable, ByVal part As IOrderCodePart, ByVal title As String, ByVal value As String)
+        Protected Overridable Sub SplitSizeOption(ByVal service As CYSADEX.Core.ITranslatingService, ByVal optionsTable As DataTable, ByVal part As IOrderCodePart, ByVal title As String, ByVal value As String)
             Dim dims As String() = {service.Translate("Width"), service.Translate("Height"), service.Translate("Depth")}
             ' For example, "600x400x300" gives three rows: width, height and depth. More than
             ' three parts would index past dims and throw. Only a lowercase x splits, so "600X400"
@@ -225,7 +225,7 @@ Namespace Services
             row = result.NewRow()
             ' The table must already have Parameter, Value1 and Value2 columns. The delimiter is
             ' appended after translation, so it is never translated.
-            row.Item("Parameter") = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.CrossPlatform.Translation.ITranslatingService)().Translate(title) + delimiter
+            row.Item("Parameter") = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ITranslatingService)().Translate(title) + delimiter
             row.Item("Value1") = value1
             row.Item("Value2") = value2
 
@@ -247,7 +247,7 @@ Namespace Services
 
             row = result.NewRow()
             ' Needs a Value3 column in addition to those of AddDataTableRow.
-            row.Item("Parameter") = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.CrossPlatform.Translation.ITranslatingService)().Translate(title) + delimiter
+            row.Item("Parameter") = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ITranslatingService)().Translate(title) + delimiter
             row.Item("Value1") = value1
             row.Item("Value2") = value2
             row.Item("Value3") = value3
@@ -276,7 +276,7 @@ Namespace Services
             row = result.NewRow()
             ' Needs one column per octave band plus Descr and LWA. The values are written as
             ' passed, without formatting.
-            row.Item("Descr") = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.CrossPlatform.Translation.ITranslatingService)().Translate(title) + delimiter
+            row.Item("Descr") = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ITranslatingService)().Translate(title) + delimiter
             row.Item("63") = value1
             row.Item("125") = value2
             row.Item("250") = value3
@@ -304,7 +304,7 @@ Namespace Services
 
             row = result.NewRow()
             ' No delimiter is appended here, unlike AddDataTableRow.
-            row.Item("Parameter") = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.CrossPlatform.Translation.ITranslatingService)().Translate(title)
+            row.Item("Parameter") = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ITranslatingService)().Translate(title)
             row.Item("Value1") = value1
 
             result.Rows.Add(row)
@@ -323,7 +323,7 @@ Namespace Services
             Dim row As DataRow
 
             row = result.NewRow()
-            row.Item("Parameter") = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.CrossPlatform.Translation.ITranslatingService)().Translate(title)
+            row.Item("Parameter") = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ITranslatingService)().Translate(title)
             row.Item("Value1") = value1
             row.Item("Value2") = value2
             row.Item("Value3") = value3

@@ -21,7 +21,6 @@ Namespace Services
 	<DataContract()>
 	Public Class EmptyProductData
 		Implements Model.Positions.IProductData
-		Implements Model.Positions.IProductDataDetailReportData
 		Implements IDisposable
 		Implements IDeserializationCallback
 
@@ -39,7 +38,7 @@ Namespace Services
 		''' All four report collections return Nothing, and their setters discard the value, so
 		''' report code must handle Nothing.
 		''' </summary>
-		Public Property ReportDataTables As Dictionary(Of String, DataTable) Implements IProductDataDetailReportData.ReportDataTables
+		Public Property ReportDataTables As Dictionary(Of String, DataTable) Implements IProductData.ReportDataTables
 			Get
 				Return Nothing
 			End Get
@@ -58,7 +57,7 @@ Namespace Services
 			End Set
 		End Property
 
-		Public Property ReportDataPictures As Dictionary(Of String, IProductDataDetailReportPicture) Implements IProductDataDetailReportData.ReportDataPictures
+		Public Property ReportDataPictures As Dictionary(Of String, IProductDataDetailReportPicture) Implements IProductData.ReportDataPictures
 			Get
 				Return Nothing
 			End Get
@@ -67,7 +66,7 @@ Namespace Services
 			End Set
 		End Property
 
-		Public Property ReportDataPictureTitles As Dictionary(Of String, IProductDataDetailReportPictureTitle) Implements IProductDataDetailReportData.ReportDataPictureTitles
+		Public Property ReportDataPictureTitles As Dictionary(Of String, IProductDataDetailReportPictureTitle) Implements IProductData.ReportDataPictureTitles
 			Get
 				Return Nothing
 			End Get
@@ -76,7 +75,7 @@ Namespace Services
 			End Set
 		End Property
 
-		Public Overridable Property ReportDataControl As Dictionary(Of String, Object) Implements IProductDataDetailReportData.ReportDataControl
+		Public Overridable Property ReportDataControl As Dictionary(Of String, Object) Implements IProductData.ReportDataControl
 			Get
 				Return Nothing
 			End Get
@@ -91,13 +90,13 @@ Namespace Services
 		''' <remarks></remarks>
 		Public Delegate Sub InitDoneEventHandler(ByVal sender As EmptyProductData)
 
-		Public Event AccessoriesChanged(ByVal obj As PropertyChangedEventArgs) Implements Model.Positions.IProductData.AccessoriesChanged
+		Public Event AccessoriesChanged(ByVal obj As PropertyChangedEventArgs) Implements IProductData.AccessoriesChanged
 
 		''' <summary>
 		''' Raises AccessoriesChanged with the given arguments unchanged. No handler is attached in
 		''' this class.
 		''' </summary>
-		Public Sub OnAccessoriesChanged(ByVal e As PropertyChangedEventArgs) Implements IProductData.OnAccessoriesChanged
+		Public Sub OnAccessoriesChanged(ByVal e As PropertyChangedEventArgs)
 			RaiseEvent AccessoriesChanged(e)
 		End Sub
 
@@ -125,7 +124,7 @@ Namespace Services
 		''' <value></value>
 		''' <returns></returns>
 		''' <remarks></remarks>
-		Public Property Id As Guid Implements Model.Positions.IData.Id
+		Public Property Id As Guid Implements IProductData.Id
 			Get
 				Return _id
 			End Get
@@ -176,7 +175,7 @@ Namespace Services
 		''' The clone goes through data-contract copying, so only the DataMember fields listed above
 		''' carry over.
 		''' </summary>
-		Public Overridable Function Clone() As IData Implements IData.Clone
+		Public Overridable Function Clone() As IData Implements IProductData.Clone
 			Return DirectCast(Me.CloneDataContract(), IData)
 		End Function
 
@@ -186,7 +185,7 @@ Namespace Services
 		''' <value></value>
 		''' <returns></returns>
 		''' <remarks></remarks>
-		Public Overridable Readonly Property Code As ICode Implements IData.Code
+		Public Overridable Readonly Property Code As ICode Implements IProductData.Code
 			Get
 				' Each read builds a new wrapper, so no instance is shared between two reads of
 				' Code.
@@ -202,7 +201,7 @@ Namespace Services
 		''' <value></value>
 		''' <returns></returns>
 		''' <remarks></remarks>
-		Public Overridable Property IsDirty() As Boolean Implements IData.IsDirty
+		Public Overridable Property IsDirty() As Boolean Implements IProductData.IsDirty
 			Get
 				Return _IsDirty
 			End Get
@@ -212,7 +211,7 @@ Namespace Services
 		End Property
 
 		Protected _NeedsCalculation As Boolean = False
-		Public Property NeedsCalculation As Boolean Implements IData.NeedsCalculation
+		Public Property NeedsCalculation As Boolean Implements IProductData.NeedsCalculation
 			Get
 				Return _NeedsCalculation
 			End Get
@@ -226,21 +225,21 @@ Namespace Services
 		''' </summary>
 		''' <returns></returns>
 		''' <remarks>Default: Always true</remarks>
-		Public Function IsValid() As Boolean Implements IData.IsValid
+		Public Function IsValid() As Boolean Implements IProductData.IsValid
 			Return True
 		End Function
 
 		''' <summary>
 		''' Default: Always true
 		''' </summary>
-		Public Overridable Function IsSelectable() As Boolean Implements IData.IsSelectable
+		Public Overridable Function IsSelectable() As Boolean Implements IProductData.IsSelectable
 			Return True
 		End Function
 
 		''' <summary>
 		''' Default: Always true
 		''' </summary>
-		Public Overridable Function IsSavable() As Boolean Implements IData.IsSavable
+		Public Overridable Function IsSavable() As Boolean Implements IProductData.IsSavable
 			Return True
 		End Function
 
@@ -250,7 +249,7 @@ Namespace Services
 		''' <value></value>
 		''' <returns></returns>
 		''' <remarks></remarks>
-		Public Overridable Property Title As String Implements IData.Title
+		Public Overridable Property Title As String Implements IProductData.Title
 			Get
 				' The title always follows the plug-in name. Assigned values are ignored.
 				Return PlugInName
@@ -521,7 +520,7 @@ Namespace Services
 		''' The text is stored even though HasPreliminaryText is False here. PreliminaryText returns
 		''' it unchanged.
 		''' </summary>
-		Public WriteOnly Property SetPreliminaryText As String Implements IProductData.SetPreliminaryText
+		Public WriteOnly Property SetPreliminaryText As String
 			Set(ByVal value As String)
 				_PreliminaryText = value
 			End Set
@@ -613,7 +612,7 @@ Namespace Services
 		''' Is called to collect Sub Items to be removed during deletion
 		''' </summary>
 		''' <returns></returns>
-		Protected Overridable Function GetDeletedSubItems() As IEnumerable(Of Guid)
+		Protected Overridable Function GetDeletedSubItems() As IEnumerable(Of Guid) Implements IProductData.GetDeletedSubItems
 			Return Nothing
 		End Function
 
@@ -639,7 +638,7 @@ Namespace Services
 			Return t
 		End Function
 
-		Public Overridable Function CreateOptionsTable() As System.Data.DataTable Implements IProductData.CreateOptionsTable
+		Public Overridable Function CreateOptionsTable() As System.Data.DataTable
 			' Overrides that replace the rows can call CreateEmptyOptionsTable to keep the same
 			' schema.
 			Return CreateEmptyOptionsTable()
@@ -737,7 +736,7 @@ Namespace Services
 			' Messages on this Id channel are applied only when their order code matches the
 			' current one. Others are ignored.
 			If message.Ordercode = Code.OrderCodeAsString Then
-				Me.Price = message.Price.CloneDataContract(Of IPrice)
+				Me.Price = message.Price.CloneDataContract()
 			End If
 		End Sub
 

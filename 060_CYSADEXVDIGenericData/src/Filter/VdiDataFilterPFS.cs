@@ -21,9 +21,9 @@ namespace CYSADEX.VDIGenericData.Filter
             {
                 string klasse = string.Empty;
 
-                IOption filterClass = _Ordercode.GetOptionByReference("01", "01");
+                IOrderCodeOption filterClass = _Ordercode.GetOptionByReference("01", "01");
                 string pm10 = filterClass.CurrentSignature.SignaturKey;
-                IOption efficiency = _Ordercode.GetOptionByReference("01", "02");
+                IOrderCodeOption efficiency = _Ordercode.GetOptionByReference("01", "02");
                 string eee = efficiency.CurrentSignature.SignaturKey;
                 // The two signature keys are joined with a hyphen, e.g. "ePM10" and "60%" give
                 // "ePM10-60%".

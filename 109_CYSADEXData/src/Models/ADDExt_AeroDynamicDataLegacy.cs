@@ -364,6 +364,13 @@ namespace CYSADEX.Data.Models
 			
 			set {}	
 		}
+		[DisplayName("Parameter1")]
+		public virtual string Parameter1
+		{
+			get { return GetStringValue((int) Column.Parameter1); }
+			
+			set {}	
+		}
 		
 		/// <summary>
 		/// Order defines both the select list and the ordinal each getter reads. Renaming or
@@ -419,6 +426,7 @@ namespace CYSADEX.Data.Models
 			VolumeFlowMax,
 			VolumeFlowMin,
 			VolumeFlowDef,
+			Parameter1,
 		}
 
 		internal static DataCollection<ADDExt_AeroDynamicDataLegacy> GetList(System.Data.Common.DbConnection cn)

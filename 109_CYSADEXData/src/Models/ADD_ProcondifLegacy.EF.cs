@@ -820,6 +820,22 @@ namespace CYSADEX.Data.Models
                 /* ADD_ProcondifLegacy.C14 is read only */
             }
         }
+
+        /// <summary>
+        /// Text
+        /// </summary>
+        [System.ComponentModel.DisplayName("Text")]
+        public virtual string Text
+        {
+            get
+            {
+                return GetStringValue((int)Column.Text);
+            }
+            set
+            {
+                /* ADD_ProcondifLegacy.Text is read only */
+            }
+        }
         #endregion
         #region Statics
         /// <summary>
@@ -904,6 +920,7 @@ namespace CYSADEX.Data.Models
             Id = 44,
             C13 = 45,
             C14 = 46,
+            Text = 47,
         }
         #endregion
     }

@@ -17,5 +17,12 @@ Public Enum AccessState
     Preset = RelevantNotChangeable
     Free = RelevantChangeable
     AccessDenied = Hidden
+    Full = RelevantChangeable
+    Selectable = RelevantChangeable
+    ReadWrite = RelevantChangeable
+    Available = RelevantChangeable
+    Fix = RelevantNotChangeable
+    InformationOnly = RelevantNotChangeable
+    Limited = RelevantNotChangeable
 End Enum
 End Namespace

@@ -11,5 +11,8 @@ Public Enum AccessStateSignature
     Hidden
     OutOfRange
     NotAvailable = UnSelectable
+    Available = Selectable
+    NotExist = UnSelectable
+    Customized = OutOfRange
 End Enum
 End Namespace

@@ -83,6 +83,16 @@ Namespace Settings.Data
             PriceListsConverted = True
         End Sub
 
+        ''' <summary>The price list of the market area whose InternalId is the given price version; Nothing if there is none.</summary>
+        Public Function GetPriceList(marketArea As String, version As String) As IPriceList
+            Return PriceLists?.FirstOrDefault(Function(l) l.MarketArea = marketArea AndAlso l.InternalId = version)
+        End Function
+
+        ''' <summary>The group of that price list with the given name; Nothing if there is none.</summary>
+        Public Function GetPriceGroup(marketArea As String, version As String, name As String) As IPriceGroup
+            Return GetPriceList(marketArea, version)?.Groups?.FirstOrDefault(Function(g) g.Name = name)
+        End Function
+
     End Class
 
     ''' <summary>Which shortcut hints the screens show; Nothing until the settings are loaded.</summary>
