@@ -76,7 +76,7 @@ namespace CYSADEX.Business.Product
         ///     Raises the <see cref="E:PropertyChanging" />-event.
         /// </summary>
         /// <param name="propertyName">The name of the property which is changing.</param>
-        protected void NotifyPropertyChanging(string propertyName)
+        protected void NotifyPropertyChanging([System.Runtime.CompilerServices.CallerMemberName] string propertyName = null)
         {
             // Event args are only allocated when a handler is attached.
             if (this.PropertyChanging != null)
@@ -89,7 +89,7 @@ namespace CYSADEX.Business.Product
         ///     Raises the <see cref="E:PropertyChanged" />-event.
         /// </summary>
         /// <param name="propertyName">The name of the property which has changed.</param>
-        protected void NotifyPropertyChanged(string propertyName)
+        protected void NotifyPropertyChanged([System.Runtime.CompilerServices.CallerMemberName] string propertyName = null)
         {
             // Event args are only allocated when a handler is attached.
             if (this.PropertyChanged != null)

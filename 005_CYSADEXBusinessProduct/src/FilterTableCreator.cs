@@ -50,14 +50,14 @@ namespace CYSADEX.Business.Product
                     // The columns follow the references read above, in order. M5 takes option
                     // 01/06 and M6 takes 01/04; M7 and M9 take 02/01 and 02/02.
                     condition = new AndCondition(
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M2, parentOrdercode.SerieAlias),
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M3, parentOrdercode_02_01),
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M4, parentOrdercode_02_02),
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M5, parentOrdercode_02_04),
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M6, parentOrdercode_02_05),
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M7, parentOrdercode_03_01),
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M8, ordercode.SerieAlias),
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M9, parentOrdercode_03_02));
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Type, parentOrdercode.SerieAlias),
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Variant1, parentOrdercode_02_01),
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Variant2, parentOrdercode_02_02),
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Variant3, parentOrdercode_02_04),
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Diffuser, parentOrdercode_02_05),
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.DiffuserNominalSize, parentOrdercode_03_01),
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Spigot, ordercode.SerieAlias),
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.CasingHeight, parentOrdercode_03_02));
                     break;
 
                 case 1918:
@@ -72,14 +72,14 @@ namespace CYSADEX.Business.Product
                     // This is the same mapping as 1228, except that M2 is fixed to "TFC" instead
                     // of the parent's series alias.
                     condition = new AndCondition(
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M2, "TFC"),
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M3, ParentOrdercode_M2),
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M4, ParentOrdercode_M3),
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M5, ParentOrdercode_M5),
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M6, ParentOrdercode_M6),
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M7, ParentOrdercode_M7),
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M8, ordercode.SerieAlias),
-                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M9, ParentOrdercode_M9));
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Type, "TFC"),
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Variant1, ParentOrdercode_M2),
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Variant2, ParentOrdercode_M3),
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Variant3, ParentOrdercode_M5),
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Diffuser, ParentOrdercode_M6),
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.DiffuserNominalSize, ParentOrdercode_M7),
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Spigot, ordercode.SerieAlias),
+                                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.CasingHeight, ParentOrdercode_M9));
                     break;
                 case 1229:
                     string ParentOrdercode_M6_1229 = parentOrdercode.GetPart("01").GetOption("04").CurrentPresentation;
@@ -93,26 +93,26 @@ namespace CYSADEX.Business.Product
                     int ParentOrdercode_M8_1229 = Int32.Parse(parentOrdercode.GetPart("02").GetOption("03").CurrentPresentation);
 
                     condition = new AndCondition(
-                       new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M2, parentOrdercode.SerieAlias),
-                       new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M6, ParentOrdercode_M6_1229),
-                       new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M7, ParentOrdercode_M7_1229),
-                       new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M10, ParentOrdercode_M8_1229),
-                       new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M8, ordercode.SerieAlias));
+                       new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Type, parentOrdercode.SerieAlias),
+                       new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Diffuser, ParentOrdercode_M6_1229),
+                       new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.DiffuserNominalSize, ParentOrdercode_M7_1229),
+                       new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Medium, ParentOrdercode_M8_1229),
+                       new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Spigot, ordercode.SerieAlias));
                      break;
                 case 1230:
                     string ParentOrdercode_M7_1230 = parentOrdercode.GetPart("02").GetOption("01").CurrentPresentation;
                     condition = new AndCondition(
-                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M2, parentOrdercode.SerieAlias),
-                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M7, ParentOrdercode_M7_1230),
-                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M8, ordercode.SerieAlias));
+                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Type, parentOrdercode.SerieAlias),
+                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.DiffuserNominalSize, ParentOrdercode_M7_1230),
+                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Spigot, ordercode.SerieAlias));
                     break;
                 case 1189:
                     // Unlike 1230, this series takes M7 from option 02/02.
                     string ParentOrdercode_M7_1189 = parentOrdercode.GetPart("02").GetOption("02").CurrentPresentation;
                     condition = new AndCondition(
-                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M2, parentOrdercode.SerieAlias),
-                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M7, ParentOrdercode_M7_1189),
-                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M8, ordercode.SerieAlias));
+                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Type, parentOrdercode.SerieAlias),
+                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.DiffuserNominalSize, ParentOrdercode_M7_1189),
+                        new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Spigot, ordercode.SerieAlias));
                     break;
                 case 1817:
                     string ParentOrdercode_02_01_HFCR = parentOrdercode.GetOptionByReference("01", "01").CurrentPresentation;
@@ -122,10 +122,10 @@ namespace CYSADEX.Business.Product
                     // There is no condition on M3 to M6 here, so rows with any value in those
                     // columns are kept.
                     condition = new AndCondition(
-                                     new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M2, parentOrdercode.SerieAlias),
-                                    new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M7, ParentOrdercode_03_01_HFCR),
-                                    new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M8, ordercode.SerieAlias),
-                                    new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.M9, ParentOrdercode_03_02_HFCR));
+                                     new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Type, parentOrdercode.SerieAlias),
+                                    new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.DiffuserNominalSize, ParentOrdercode_03_01_HFCR),
+                                    new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.Spigot, ordercode.SerieAlias),
+                                    new DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.Particulate_Diffusers_DataLegacy.Column.CasingHeight, ParentOrdercode_03_02_HFCR));
                     break;
 
             }

@@ -4,11 +4,8 @@ using System.Collections.Generic;
 using System.Linq;
 using CYSADEX.Business.Product.Accessories;
 using CYSADEX.Business.Product.Accessories.Repositories;
-using CYSADEX.Business.Product.Accessories.Specifications;
 using CYSADEX.Business.Product.ObjectSelectors;
 using CYSADEX.Business.Product.Objects;
-using CYSADEX.Business.Product.Services;
-using CYSADEX.Common.Repositories;
 using CYSADEX.Core;
 using CYSADEX.Core.CYSADEXGlobalization;
 using CYSADEX.Core.Extensions;
@@ -231,7 +228,7 @@ namespace CYSADEX.Business.Product
             // New products from a series are built in internal expert mode, while products from
             // saved data are not. The country code is passed to the provider as is, even when
             // null.
-            var product = new Objects.Product(definition, data, ordercode, isInternalExpertMode: true, factory: this, country: _countryProvider.GetCountry(countryIso2L), unit: systemOfUnits);
+            var product = new Objects.Product(definition, data, ordercode, initial: true, factory: this, country: _countryProvider.GetCountry(countryIso2L), systemOfUnits: systemOfUnits);
             Log.Trace("{0}.{1}: EXIT {2}", LogTypeName, method, st.Elapsed);
             return product;
         }
@@ -357,7 +354,7 @@ namespace CYSADEX.Business.Product
         /// </summary>
         /// <param name="property">The property</param>
         /// <remarks>Threshold are only set when not already set.</remarks>
-        public static void SetThresholds(TechnicalProperty property)
+        public static void SetThresholds(Objects.TechnicalProperty property)
         {
             // Only thresholds that are still NaN are filled, so values already set are kept. Units
             // match exactly and case-sensitively, and a null unit falls to the default branch.

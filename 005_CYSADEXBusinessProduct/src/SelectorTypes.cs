@@ -7,6 +7,11 @@ namespace CYSADEX.Business.Product
     {
         Default,
         List,
-        Matrix
+        Matrix,
+        MultiSelection,
+        SingleSelection = Default,
+        ProductSelector = Default,
+        ObjectSelector = List,
+        Products = List
     }
 }

@@ -63,6 +63,8 @@ Imports CYSADEX.Core.Extensions
         Currency
         AirPressureDropLabControl
         InsertionLoss  'IL
+        m_h = AirVolumeflowRoom
+        Pa = AirPressureDrop
     End Enum
 
 #End Region

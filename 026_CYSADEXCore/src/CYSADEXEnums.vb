@@ -37,6 +37,7 @@ Public Enum PriceType
     PriceAttachements1Only = Attachments1Only
     PriceAttachements2Only = Attachments2Only
     TotalPrice = Complete
+    ClientPrice = Complete
 End Enum
 
 ''' <summary>
@@ -78,6 +79,7 @@ Public Enum PriceModification
     ApplySurchargeAlways = Surcharge
     ApplySurchargeAlwaysAndRebateAlways = RebateAndSurcharge
     Undefined = None
+    CompletePrice = [Default]
 End Enum
 
 ''' <summary>

@@ -159,7 +159,7 @@ Friend Class Broker
         Dim dataTable As DataTable = New DataTable
         dataTable.Columns.Add("Model", GetType(T))
 
-        For Each model In dataList
+        For Each model As T In dataList
             Dim row As DataRow = dataTable.NewRow()
             row(0) = model
             dataTable.Rows.Add(row)

@@ -86,7 +86,7 @@ Public Class MediaService
 
     Public Function GetMediaCollectionUnique(photoKey As String, serie As String) As MediaCollection Implements IMediaService.GetMediaCollectionUnique
         ' Both the photo key and the series must match.
-        Dim condition As IWhereCondition = New AndCondition(New IWhereCondition() {New EqualCondition(MediumLegacy.Column.Photokey, photoKey), New EqualCondition(MediumLegacy.Column.Series, serie)})
+        Dim condition As IWhereCondition = New AndCondition(New IWhereCondition() {New EqualCondition(MediumLegacy.Column.Photokey, photoKey), New EqualCondition(MediumLegacy.Column.Serie, serie)})
 
         Return MediaCollection.Parse(ServiceLocator.Current.GetInstance(Of IMediumRepository)().Where(condition))
     End Function

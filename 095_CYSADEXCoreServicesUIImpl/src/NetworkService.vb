@@ -1,5 +1,4 @@
 Imports CYSADEX.Core.Services
-Imports CYSADEX.Core.Services.INetworkService
 Imports CYSADEX.Core.Settings
 Imports CYSADEX.Core.Settings.Data
 Imports System.Runtime.InteropServices
@@ -38,6 +37,9 @@ Public Class NetworkService
         Try
             ' Any failure of the native call is reported as not connected.
             result = GetInternetState(description, 0)
+        Catch ex As DllNotFoundException
+            ' Without wininet (Mono), a network interface that is up counts as a connection.
+            result = Net.NetworkInformation.NetworkInterface.GetIsNetworkAvailable()
         Catch ex As Exception
 
         End Try

@@ -163,7 +163,7 @@ Public Class PriceService
 		End Get
 	End Property
 
-	Private Function DoGetPrices(unsaved As Boolean) As Boolean Implements IPriceService.DoGetPrices
+	Private Function DoGetPrices(Optional unsaved As Boolean = False) As Boolean Implements IPriceService.DoGetPrices
 		If unsaved Then
 			Return DoGetPrices(_SettingsService.GetUnsavedSettings(Of SettingsPricesData))
 		End If
@@ -178,7 +178,7 @@ Public Class PriceService
 		Return (settings.ShowPrices AndAlso (settings.FentarioNetUser IsNot Nothing) AndAlso (settings.FentarioNetPassword IsNot Nothing))
 	End Function
 
-	Public Function GetBroker() As IBroker
+	Public Function GetBroker() As IBroker Implements IPriceService.GetBroker
 		Return New Broker()
 	End Function
 
@@ -723,7 +723,7 @@ Public Class PriceService
 		Return result
 	End Function
 
-	Public Function GetPriceFromCache(ordercode As IOrdercodeBase) As IPrice
+	Public Function GetPriceFromCache(ordercode As IOrdercodeBase) As IPrice Implements IPriceService.GetPriceFromCache
 		Dim priceResult As New List(Of CYSADEXService.PriceResult)()
 
 		Try
@@ -1215,8 +1215,8 @@ Public Class PriceService
 			Dim data As New CYSADEXService.PriceRequest() With {.Ordercode = accessory}
 			With data
 				.ProductType = If(accessory.StartsWith("TS") OrElse accessory.StartsWith("TX"),
-								  eProductGroupType.FlexibleDuctConnection.ToString(),
-								  eProductGroupType.Accessory.ToString())
+								  "FlexibleDuctConnection",
+								  "Accessory")
 				.Serie = accessory
 				' Empty parent fields make the result key match PriceKey(acc.Key,
 				' String.Empty, String.Empty) in ConnectOrdercodeWithPrices.

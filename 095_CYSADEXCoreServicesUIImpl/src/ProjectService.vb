@@ -69,7 +69,7 @@ Public Class ProjectService
         End Set
     End Property
 
-    Public Property PrepareSaveData As Boolean
+    Public Property PrepareSaveData As Boolean Implements Services.IProjectService.PrepareSaveData
 
     Public Property DoNotPrintTitleSide As Boolean Implements Services.IProjectService.DoNotPrintTitleSide
 
@@ -446,14 +446,14 @@ Public Class ProjectService
 
     End Function
 
-    Public Sub InsertProjectSubItemsToDictionary(root As AbstractItem)
+    Public Sub InsertProjectSubItemsToDictionary(root As AbstractItem) Implements Services.IProjectService.InsertProjectSubItemsToDictionary
         For Each item As Model.Projects.AbstractItem In root.Items
             InsertItemToDictionary(item.Id, item)
             InsertProjectSubItemsToDictionary(item)
         Next
     End Sub
 
-    Public Sub InsertItemToDictionary(itemId As Guid, item As AbstractItem)
+    Public Sub InsertItemToDictionary(itemId As Guid, item As AbstractItem) Implements Services.IProjectService.InsertItemToDictionary
         _itemsDictionary.AddOrUpdate(itemId, item, Function(id, aI) aI)
     End Sub
 
@@ -514,7 +514,7 @@ Public Class ProjectService
     ''' <param name="id">Die ID des zu suchenden Modells</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function GetDataById(Of TData As Positions.IData)(id As Guid) As TData
+    Public Function GetDataById(Of TData As Positions.IData)(id As Guid) As TData Implements Services.IProjectService.GetDataById
         Dim data As Positions.IData = Nothing
         _productData.TryGetValue(id, data)
         'Hole das Modell aus dem Dictionary
@@ -792,7 +792,7 @@ Public Class ProjectService
     ''' Load specified data object from project file and add it to _productData dictionary
     ''' </summary>
     ''' 
-    Public Sub MoveDataToProjectService(id As Guid)
+    Public Sub MoveDataToProjectService(id As Guid) Implements Services.IProjectService.MoveDataToProjectService
 
         Dim data = LoadDataOnly(id)
         AddOrUpdate(id, data)
@@ -1084,7 +1084,7 @@ Public Class ProjectService
                         Dim sMarketArea4Country As String = ServiceLocator.Current.GetInstance(Of Settings.ISettingsService).GetSettings(Of SettingsUnitsData)(Nothing).CountryObject.Marketarea4Country
                         If sMarketArea4Country = projectItemTemp.MarketArea Then
                             ServiceLocator.Current _
-                                          .GetInstance(Of Converter.IProjectItemConverterService).CheckForConvertibleItems(projectFile, projectItemTemp)
+                                          .GetInstance(Of IProjectItemConverterService).CheckForConvertibleItems(projectFile, projectItemTemp)
                         End If
                     Catch ex As Exception
                         _projectItem = oldProjectItem
@@ -1376,7 +1376,7 @@ Public Class ProjectService
         Next
     End Sub
 
-    Public Function GetData() As IEnumerable(Of Positions.IData)
+    Public Function GetData() As IEnumerable(Of Positions.IData) Implements Services.IProjectService.GetData
         Return GetDataByIds(GetIds())
     End Function
 
@@ -1408,7 +1408,7 @@ Public Class ProjectService
     ''' </summary>
     ''' <param name="items">The project items.</param>
     ''' <returns>Value that indicates whether the project contains a lab control.</returns>
-    Public Function ContainsLabControl(items As ProjectItems) As Boolean
+    Public Function ContainsLabControl(items As ProjectItems) As Boolean Implements Services.IProjectService.ContainsLabControl
         For Each item As AbstractItem In items
             If item.TypeCode = AbstractItem.ItemType.Wizard Then
                 Dim wizardItem As WizardItem = DirectCast(item, WizardItem)

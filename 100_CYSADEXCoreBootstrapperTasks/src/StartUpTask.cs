@@ -29,7 +29,7 @@ namespace CYSADEX.Core.Bootstrapper.Tasks
                 if (unitsData.CountryObject.Iso2LetterCode.Equals("TX", StringComparison.InvariantCultureIgnoreCase))
                 {
                     unitsData.Country = SettingsUnitsValues.DefaultCountry;
-                    settingsService.SaveSettings<SettingsUnitsData>();
+                    settingsService.Save<SettingsUnitsData>();
                 }
 
                 Log.Info("StartUpTask: Not connected!");
@@ -55,7 +55,7 @@ namespace CYSADEX.Core.Bootstrapper.Tasks
                     if (!environmentService.HasUserInternalRights && unitsData.CountryObject.Iso2LetterCode.Equals("TX", StringComparison.InvariantCultureIgnoreCase))
                     {
                         unitsData.Country = SettingsUnitsValues.DefaultCountry;
-                        settingsService.SaveSettings<SettingsUnitsData>();
+                        settingsService.Save<SettingsUnitsData>();
                     }
 
                     // Directory credentials are overwritten only when the offer state is OK,
@@ -67,7 +67,7 @@ namespace CYSADEX.Core.Bootstrapper.Tasks
                         erpData.LDAPUsername = startUpInfos.Value2;
                         erpData.LDAPPassword = startUpInfos.Value3;
 
-                        settingsService.SaveSettings<SettingsERPData>();
+                        settingsService.Save<SettingsERPData>();
                     }
 
                     var priceService = ServiceLocator.Current.GetInstance<IPriceService>();
@@ -83,7 +83,7 @@ namespace CYSADEX.Core.Bootstrapper.Tasks
                     if (unitsData.CountryObject.Iso2LetterCode.Equals("TX", StringComparison.InvariantCultureIgnoreCase))
                     {
                         unitsData.Country = SettingsUnitsValues.DefaultCountry;
-                        settingsService.SaveSettings<SettingsUnitsData>();
+                        settingsService.Save<SettingsUnitsData>();
                     }
 
                     Log.Info("StartUpTask: No startUpInfos!");

@@ -1,8 +1,6 @@
 using CYSADEX.Business.Product.Objects;
-using CYSADEX.Business.Unit.Models;
 using CYSADEX.Common.Enums;
 using CYSADEX.Data.Product.Models;
-using Microsoft.Practices.ObjectBuilder2;
 using NLog;
 using System;
 using System.Collections.Generic;
@@ -59,7 +57,7 @@ namespace CYSADEX.Business.Product.Calculation
 				// 1) Zuweisung der DataSources mit den direkten Abhängigkeiten
 				foreach (var dataLoader in product.DataLoaders.OfType<DataLoader>()) {
 					foreach (DataLoaderMappingDefinitionData mapping in dataLoader.Definition.Mappings) {
-						itemKey = new CalculatorItemKey(mapping.TechnicalPropertyId, mapping.Target);
+						itemKey = new CalculatorItemKey(mapping.TechnicalPropertyId, (TechnicalPropertyTarget)mapping.Target);
 						// Throws KeyNotFoundException when the mapping names a property or target
 						// that has no item; itemKey holds that key for the log.
 						_items[itemKey].SetDataSource(dataLoader);
@@ -67,7 +65,7 @@ namespace CYSADEX.Business.Product.Calculation
 				}
 
 				foreach (StrategyFormulaDefinitionData strategyFormula in (strategy as global::CYSADEX.Business.Product.Objects.Strategy).Definition.StrategyFormulas) {
-					itemKey = new CalculatorItemKey(strategyFormula.TechnicalPropertyId, strategyFormula.Target);
+					itemKey = new CalculatorItemKey(strategyFormula.TechnicalPropertyId, (TechnicalPropertyTarget)strategyFormula.Target);
 
 					// A missing formula gives null here, and SetDataSource then throws
 					// ArgumentNullException.
@@ -124,7 +122,49 @@ namespace CYSADEX.Business.Product.Calculation
 				item.Execute();
 		}
 
-		internal void Calculate(bool omitSolvers = false)
+		/// <summary>
+		/// All items by key; the sorted order is kept apart in SortedItems.
+		/// </summary>
+		public Dictionary<CalculatorItemKey, CalculatorItem> Items => _items;
+
+		/// <summary>
+		/// The items that depend, directly or through others, on the property last passed to
+		/// SetTechnicalPropertyDependentItems, in sorted order.
+		/// </summary>
+		private List<CalculatorItem> _dependentItems = new List<CalculatorItem>();
+
+		internal void SetTechnicalPropertyDependentItems(ITechnicalProperty property)
+		{
+			var changed = new HashSet<Guid> { property.Id };
+			_dependentItems = new List<CalculatorItem>();
+			foreach (var item in _sortedItems) {
+				if (item.GetDependencies().Any(k => changed.Contains(k.TechnicalPropertyId))) {
+					_dependentItems.Add(item);
+					changed.Add(item.Key.TechnicalPropertyId);
+				}
+			}
+		}
+
+		/// <summary>
+		/// The keys of the items that compute the property and of everything they read, directly
+		/// or through other items.
+		/// </summary>
+		public IEnumerable<CalculatorItemKey> GetAllDependentTechnicalPropertiesFor(Guid technicalPropertyId)
+		{
+			var byKey = _sortedItems.ToDictionary(i => i.Key);
+			var result = new HashSet<CalculatorItemKey>();
+			var pending = new Stack<CalculatorItemKey>(byKey.Keys.Where(k => k.TechnicalPropertyId == technicalPropertyId));
+			while (pending.Count > 0) {
+				var key = pending.Pop();
+				if (!result.Add(key) || !byKey.TryGetValue(key, out var item))
+					continue;
+				foreach (var dependency in item.GetDependencies())
+					pending.Push(dependency);
+			}
+			return result;
+		}
+
+		internal void Calculate(bool omitSolvers = false, bool onlyDependentItems = false)
 		{
 			string currentMethod = System.Reflection.MethodBase.GetCurrentMethod().Name;
 			Log.Debug("{0}.{1}: ENTER omitSolers={2}", LogTypeName, currentMethod, omitSolvers);
@@ -133,7 +173,7 @@ namespace CYSADEX.Business.Product.Calculation
 			try {
 				// Runs in topological order, so each item reads values its dependencies have
 				// already written.
-				foreach (var item in _sortedItems) {
+				foreach (var item in onlyDependentItems ? _dependentItems : _sortedItems) {
 					if (!item.IsSolver || !omitSolvers)
 						item.Execute();
 				}

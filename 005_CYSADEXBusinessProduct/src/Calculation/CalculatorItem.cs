@@ -73,14 +73,14 @@ namespace CYSADEX.Business.Product.Calculation
 			get
 			{
 				switch (_key.Target) {
-					case TechnicalPropertyTarget.DefaultValue:
-					case TechnicalPropertyTarget.MinValue:
-					case TechnicalPropertyTarget.MaxValue:
+					case TechnicalPropertyTarget.ValueDefault:
+					case TechnicalPropertyTarget.ValueMin:
+					case TechnicalPropertyTarget.ValueMax:
 					case TechnicalPropertyTarget.Value:
-					case TechnicalPropertyTarget.ActualValue:
-					case TechnicalPropertyTarget.VdiTaX:
-					case TechnicalPropertyTarget.Hasse:
-					case TechnicalPropertyTarget.Schleppzeiger:
+					case TechnicalPropertyTarget.ValueMinWarn:
+					case TechnicalPropertyTarget.ValueMaxWarn:
+					case TechnicalPropertyTarget.ValueThresholdLower:
+					case TechnicalPropertyTarget.ValueThresholdUpper:
 						// Numeric targets are read through GetValue and turned into a string by
 						// Convert.ToString; a null value becomes an empty string.
 						return Convert.ToString(_technicalProperty.GetValue(_key.Target));
@@ -88,8 +88,8 @@ namespace CYSADEX.Business.Product.Calculation
 					case TechnicalPropertyTarget.Precision:
 						return _technicalProperty.Precision.ToString();
 
-					case TechnicalPropertyTarget.LowerLimit:
-					case TechnicalPropertyTarget.UpperLimit:
+					case TechnicalPropertyTarget.ExtValMessage:
+					case TechnicalPropertyTarget.ExternalValidation:
 						// Both limit targets show the external validation message rather than a
 						// number, or an empty string when no validation is set.
 						return (_technicalProperty.ExternalValidation != null) ? _technicalProperty.ExternalValidation.Message : String.Empty;
@@ -143,7 +143,7 @@ namespace CYSADEX.Business.Product.Calculation
 		{
 			get
 			{
-				return (_technicalProperty.Mode == TechnicalPropertyMode.Read && _key.Target == TechnicalPropertyTarget.DefaultValue);
+				return (_technicalProperty.Mode == TechnicalPropertyMode.Output && _key.Target == TechnicalPropertyTarget.ValueDefault);
 			}
 		}
 

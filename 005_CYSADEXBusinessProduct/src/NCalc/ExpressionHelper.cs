@@ -11,14 +11,12 @@ using System.Text.RegularExpressions;
 using System.Threading.Tasks;
 using CommonServiceLocator;
 using CYSADEX.Business.Product.Objects;
-using CYSADEX.Business.Units;
 using CYSADEX.Common.Enums;
 using CYSADEX.Core;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 using CYSADEX.Core.CrossPlatform.Transporters;
 using CYSADEX.Core.CYSADEXGlobalization;
 using CYSADEX.Core.Extensions;
-using CYSADEX.Core.Gateway;
-using CYSADEX.Core.ISS;
 using CYSADEX.Core.Model.Enumeration;
 using CYSADEX.Core.Model.IOC;
 using CYSADEX.Data.Models;
@@ -83,15 +81,15 @@ namespace CYSADEX.Business.Product.NCalc
         private static List<string> GetValidParameterSources() =>
             new List<string>
             {
-                    TechnicalPropertyTarget.Manual.ToString(),
-                    TechnicalPropertyTarget.Fixed.ToString(),
-                    TechnicalPropertyTarget.Constrain.ToString(),
-                    TechnicalPropertyTarget.SelectionCommunication.ToString(),
-                    TechnicalPropertyTarget.Reference.ToString(),
-                    TechnicalPropertyTarget.GeneratedByNominalValue.ToString(),
-                    TechnicalPropertyTarget.ReportSortOrder.ToString(),
-                    TechnicalPropertyTarget.ReportRelevance.ToString(),
-                    TechnicalPropertyTarget.ByTable.ToString()
+                    TechnicalPropertyTarget.Value.ToString(),
+                    TechnicalPropertyTarget.ValueMin.ToString(),
+                    TechnicalPropertyTarget.ValueMax.ToString(),
+                    TechnicalPropertyTarget.ValueMinWarn.ToString(),
+                    TechnicalPropertyTarget.ValueMaxWarn.ToString(),
+                    TechnicalPropertyTarget.Precision.ToString(),
+                    TechnicalPropertyTarget.ValueThresholdLower.ToString(),
+                    TechnicalPropertyTarget.ValueThresholdUpper.ToString(),
+                    TechnicalPropertyTarget.ValueDefault.ToString()
             };
 
         /// <summary>
@@ -1275,7 +1273,7 @@ namespace CYSADEX.Business.Product.NCalc
             // after the last one. Every Input and InputAfterAccessory property of the parent must
             // exist on the child, or the lookup throws while calculation is still off.
             _ChildProduct.SetCalculationState(CalculationState.Deactivated);
-            var tpsToSync = _CurrentProduct.AllTechnicalProperties.Where(tp => tp.Mode == TechnicalPropertyMode.Input || tp.Mode == TechnicalPropertyMode.InputAfterAccessory);
+            var tpsToSync = _CurrentProduct.AllTechnicalProperties.Where(tp => tp.Mode == TechnicalPropertyMode.Input || tp.Mode == TechnicalPropertyMode.InputFilter);
             foreach (var tp in tpsToSync)
             {
                 _ChildProduct.TechnicalPropertiesByIdDict[tp.Id].Value = tp.Value;

@@ -7,7 +7,6 @@ using System.ComponentModel;
 using System.Linq;
 using System.Text;
 using CYSADEX.Business.Product.Accessories;
-using CYSADEX.Business.Units.BusinessObjects;
 using CYSADEX.Common;
 using CYSADEX.Core;
 using CYSADEX.Core.Model.IOC;

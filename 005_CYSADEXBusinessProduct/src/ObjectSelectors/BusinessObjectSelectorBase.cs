@@ -34,6 +34,8 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
         public abstract bool Init(IProduct business, Dictionary<Guid, SettingsEntry> legacySettings = null, bool forceUpdate = false, bool isOpenedFromProductTree = false);
 
+        public override IList<ValidationResult> ValidateAllProperties() => new List<ValidationResult>();
+
         /// <summary>
         /// The old product's handlers are detached first, so events from the previous product no
         /// longer reach this selector. Assigning the same product again does not double the

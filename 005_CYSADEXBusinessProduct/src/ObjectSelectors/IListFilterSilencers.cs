@@ -11,7 +11,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
     /// Filter that keeps or rejects products by silencer accessory and cladding, and limits which
     /// series, insulation thickness keys and length keys are allowed.
     /// </summary>
-    public interface IListFilterSilencers : IListProductSelectorFilter
+    public interface IListFilterSilencers : IListProductSelectorFilter, System.ComponentModel.INotifyPropertyChanged
     {
         Guid AccessoryGroupId { get; }
 

@@ -5,14 +5,14 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 {
     /// <summary>
     /// Describes one list column by its property id and display name. When no source target is
-    /// given, it is Undefined.
+    /// given, it is Value.
     /// </summary>
     public class ListColumnInfo
     {
         public Guid _propertyId;
         public string _name;
         public TechnicalPropertyTarget _source;
-        public ListColumnInfo(Guid propertyId, string name, TechnicalPropertyTarget source = TechnicalPropertyTarget.Undefined)
+        public ListColumnInfo(Guid propertyId, string name, TechnicalPropertyTarget source = TechnicalPropertyTarget.Value)
         {
             _propertyId = propertyId;
             _name = name;

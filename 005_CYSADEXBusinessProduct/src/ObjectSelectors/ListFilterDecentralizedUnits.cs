@@ -1,5 +1,4 @@
 using CYSADEX.Business.Product.Accessories;
-using CYSADEX.Business.Product.Object;
 using CYSADEX.Business.Product.Objects;
 using CYSADEX.Core.Model.IOC;
 using System.Collections.Generic;

@@ -8,7 +8,6 @@ using CommonServiceLocator;
 using CYSADEX.Business.Product.Accessories;
 using CYSADEX.Business.Product.Objects;
 using CYSADEX.Core.Extensions;
-using CYSADEX.Core.Model.Extensions;
 
 namespace CYSADEX.Business.Product.ObjectSelectors
 {
@@ -38,7 +37,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 var factory = ServiceLocator.Current.GetInstance<IProductFactory>();
                 // The ordercode must be the concrete OrderCode type for this cast. If no product
                 // exists for its series, construction throws InvalidOperationException.
-                var product = factory.GetProduct(((Core.Model.OC.OrderCode)ordercode).SerieId, null, Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.Si);
+                var product = factory.GetProduct(((Core.Model.OC.OrderCode)ordercode).SerieId, null, Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.SI);
                 if (product == null)
                 {
                     throw new InvalidOperationException();

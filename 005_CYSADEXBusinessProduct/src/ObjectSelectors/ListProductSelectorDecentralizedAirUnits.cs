@@ -1,7 +1,7 @@
 using CYSADEX.Common;
 using CYSADEX.Common.Enums;
 using CYSADEX.Core.Extensions;
-using Microsoft.Practices.Unity;
+using Unity;
 using NLog;
 using System;
 using System.Collections.Generic;
@@ -411,6 +411,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 			get { return VolumflowModes.none; }
 		}
 
+		public IEnumerable<string> DimensionsMelnolialEnhanced => throw new NotSupportedException();
+
+		public IEnumerable<string> DimensionsMelnolialStandard => throw new NotSupportedException();
+
 		public int CurrentItemRowIndex
 		{
 			get { return _listIndex; }
@@ -478,7 +482,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 				{
 					if (propertiesToPrintInResultGrid.Contains(technicalProperty.Id.ToString()))
 					{
-						result.Add(new ListColumnInfo(technicalProperty.Id, technicalProperty.Name, TechnicalPropertyTarget.None));
+						result.Add(new ListColumnInfo(technicalProperty.Id, technicalProperty.Name, TechnicalPropertyTarget.Value));
 					}
 				}
 			}
@@ -2044,7 +2048,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 				((Objects.TechnicalProperty)tp).DoNotCalculate = false;
 			}
 
-			foreach (Objects.ITechnicalProperty entry in result.AllTechnicalProperties.Where(tp => tp.Mode == Common.Enums.TechnicalPropertyMode.Input | tp.Mode == Common.Enums.TechnicalPropertyMode.InputCalculated))
+			foreach (Objects.ITechnicalProperty entry in result.AllTechnicalProperties.Where(tp => tp.Mode == Common.Enums.TechnicalPropertyMode.Input | tp.Mode == Common.Enums.TechnicalPropertyMode.Internal))
 			{
 				// Nothing in this loop runs while initializing or while toggling from the single
 				// view, so variants then keep their cloned input values.

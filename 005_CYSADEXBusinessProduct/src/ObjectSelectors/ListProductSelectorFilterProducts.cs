@@ -1,10 +1,8 @@
 using CYSADEX.Common.Enums;
 using CYSADEX.Core;
-using CYSADEX.Core.Dimensions;
-using CYSADEX.Core.DIService;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 using CYSADEX.Core.CYSADEXGlobalization;
 using CYSADEX.Core.Extensions;
-using CYSADEX.Core.HelperClasses;
 using CYSADEX.Core.Model;
 using CYSADEX.Core.Model.Dimensions;
 using CYSADEX.Core.Model.Enumeration;
@@ -13,12 +11,9 @@ using CYSADEX.Core.Model.OC;
 using CYSADEX.Core.Model.Positions;
 using CYSADEX.Core.Service;
 using CYSADEX.Core.UI;
-using CYSADEX.Data.Product.Dimensions;
 using CYSADEX.Data.Product.Models;
 using CYSADEX.Business.Product.Objects;
 using CYSADEX.Common;
-using CYSADEX.ProductData;
-using CYSADEX.Core.ProductData.Service;
 using CommonServiceLocator;
 using NLog;
 using System;
@@ -299,7 +294,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             {
                 foreach (var tp in CurrentItem.TechnicalPropertySetsOutput.SelectMany(tps => tps.Properties))
                 {
-                    result.Add(new ListColumnInfo(tp.Id, tp.Name, TechnicalPropertyTarget.Column));
+                    result.Add(new ListColumnInfo(tp.Id, tp.Name, TechnicalPropertyTarget.Value));
                 }
                 return result;
             }
@@ -312,7 +307,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                     var prop = List[0].AllTechnicalProperties.FirstOrDefault(x => x.Id == Guid.Parse(tpkk.Guid));
                     if (prop != null)
                     {
-                        result.Add(new ListColumnInfo(Guid.Parse(tpkk.Guid), prop.Name, TechnicalPropertyTarget.Column));
+                        result.Add(new ListColumnInfo(Guid.Parse(tpkk.Guid), prop.Name, TechnicalPropertyTarget.Value));
                     }
                 }
             }
@@ -1019,7 +1014,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 // The entry's order-code state is written into CurrentItem's own order code
                 // instead of replacing that object.
                 serv.SetState(CurrentItem.Ordercode, serv.GetState(product.Ordercode, null), null);
-                product.CopyAccessories(CurrentItem, forceCopy: true);
+                product.CopyAccessories(CurrentItem, true);
                 CurrentItem.PropagateAccessories();
                 CurrentItem.ListFilterData = Filter?.GetData();
 

@@ -1,17 +1,16 @@
-using CYSADEX.Business.Interfaces;
 using CYSADEX.Business.Product.Accessories;
 using CYSADEX.Business.Product.Objects;
 using CYSADEX.Common.Enums;
 using CYSADEX.Core;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 using CYSADEX.Core.Extensions;
 using CYSADEX.Core.Model.Dimensions;
 using CYSADEX.Core.Model.Enumeration;
-using CYSADEX.Core.Model.IObjectSelector;
 using CYSADEX.Core.Model.IOC;
 using CYSADEX.Core.Model.OC;
 using CYSADEX.Core.UI;
 using CYSADEX.Data.Product.Models;
-using Microsoft.Practices.Unity;
+using Unity;
 using NLog;
 using System;
 using System.Collections.Generic;
@@ -20,7 +19,6 @@ using System.Text.RegularExpressions;
 using CommonServiceLocator;
 using CYSADEX.Core.CYSADEXGlobalization;
 using CYSADEX.Core.Service;
-using TPS = CYSADEX.Common.Enums.TechnicalPropertyState;
 using TPM = CYSADEX.Common.Enums.TechnicalPropertyMode;
 
 namespace CYSADEX.Business.Product.ObjectSelectors
@@ -265,7 +263,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
       if (this._columnlistProperies == null)
       {
         foreach (ITechnicalProperty property in ((IEnumerable<ITechnicalPropertySet>) this.CurrentItem.TechnicalPropertySetsOutput).SelectMany<ITechnicalPropertySet, ITechnicalProperty>((Func<ITechnicalPropertySet, IEnumerable<ITechnicalProperty>>) (tps => tps.Properties)))
-          additionalListColumnInfos.Add(new ListColumnInfo(property.Id, property.Name, TechnicalPropertyTarget.VirtualColumn));
+          additionalListColumnInfos.Add(new ListColumnInfo(property.Id, property.Name, TechnicalPropertyTarget.Value));
         return additionalListColumnInfos;
       }
       foreach (TechnicalPropertyColumnSet propertyColumnSet in this._columnlistProperies)
@@ -278,7 +276,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             // Guid.Parse throws FormatException on a malformed key string.
             ITechnicalProperty groupProperty = this.List[0].AllTechnicalProperties.FirstOrDefault<ITechnicalProperty>((Func<ITechnicalProperty, bool>) (x => x.Id == Guid.Parse(tpk.Guid)));
             if (groupProperty != null)
-              additionalListColumnInfos.Add(new ListColumnInfo(Guid.Parse(tpk.Guid), groupProperty.Name, TechnicalPropertyTarget.VirtualColumn));
+              additionalListColumnInfos.Add(new ListColumnInfo(Guid.Parse(tpk.Guid), groupProperty.Name, TechnicalPropertyTarget.Value));
           }
         }
       }
@@ -329,7 +327,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
           property.ValidationSupendend = true;
       }
       this._accessoryDefinitions = this._factory.GetAccessoryDefinitions(this.CurrentItem.Ordercode.SerieId);
-      this._currentFilter = (IListFilterSilencers) new ListFilterNoSilencers(this.CurrentItem.Ordercode, (ProductState) null, this.CurrentItem.ListFilterData);
+      this._currentFilter = (IListFilterSilencers) new ListFilterNoSilencers(this.CurrentItem.Ordercode, (AccessoryGroupDefinition) null, this.CurrentItem.ListFilterData);
       // Snapshot of the input filter values, used by RestoreSavedProperties when no variant fits.
       // ToDictionary throws if two properties share an id.
       this._currentPropertiesFilter = ((IEnumerable<ITechnicalPropertySet>) this.CurrentItem.TechnicalPropertySetsInputFilter).SelectMany<ITechnicalPropertySet, ITechnicalProperty>((Func<ITechnicalPropertySet, IEnumerable<ITechnicalProperty>>) (tps => tps.Properties)).ToDictionary<ITechnicalProperty, Guid, double>((Func<ITechnicalProperty, Guid>) (k => k.Id), (Func<ITechnicalProperty, double>) (v => v.Value));
@@ -704,7 +702,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
           clonedProduct.StrategyId = product.StrategyId;
           clonedProduct.SetCalculationState(CalculationState.Deactivated);
 
-          foreach (ITechnicalProperty property in product.AllTechnicalProperties.Where(tp => tp.Mode == TPM.Input || tp.Mode == TPM.CalculatedTransferInput))
+          foreach (ITechnicalProperty property in product.AllTechnicalProperties.Where(tp => tp.Mode == TPM.Input || tp.Mode == TPM.Internal))
             clonedProduct.TechnicalPropertiesByIdDict[property.Id].Value = property.Value;
           clonedProduct.SetCalculationState(CalculationState.Activated);
           return clonedProduct;

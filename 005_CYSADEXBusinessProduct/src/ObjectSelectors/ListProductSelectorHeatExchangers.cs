@@ -1,13 +1,11 @@
 namespace CYSADEX.Business.Product.ObjectSelectors
 {
-    using CYSADEX.Business.Product.Calculators;
     using CYSADEX.Business.Product.Objects;
-    using CYSADEX.Business.Product.ProductData;
     using CYSADEX.Common;
     using CYSADEX.Common.Enums;
     using CYSADEX.Core;
+    using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
     using CYSADEX.Core.Extensions;
-    using CYSADEX.Core.Global;
     using CYSADEX.Core.Model;
     using CYSADEX.Core.Model.Dimensions;
     using CYSADEX.Core.Model.Enumeration;
@@ -150,16 +148,16 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             // of the entered one.
             if (GetInputVolumeFlow().Value == 0)
             {
-                listColumns.Add(new ListColumnInfo(ID_Q_V_MAX, $"{volumeFlowDisplayName} q v", TechnicalPropertyTarget.None));
+                listColumns.Add(new ListColumnInfo(ID_Q_V_MAX, $"{volumeFlowDisplayName} q v", TechnicalPropertyTarget.Value));
             }
             else
             {
-                listColumns.Add(new ListColumnInfo(ID_Q_V, $"{volumeFlowDisplayName} q v", TechnicalPropertyTarget.None));
+                listColumns.Add(new ListColumnInfo(ID_Q_V, $"{volumeFlowDisplayName} q v", TechnicalPropertyTarget.Value));
             }
 
             foreach (ITechnicalProperty technicalProperty in technicalProperties)
             {
-                listColumns.Add(new ListColumnInfo(technicalProperty.Id, technicalProperty.Name, TechnicalPropertyTarget.None));
+                listColumns.Add(new ListColumnInfo(technicalProperty.Id, technicalProperty.Name, TechnicalPropertyTarget.Value));
             }
 
             return listColumns;
@@ -510,7 +508,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                     ClearList();
                 }
 
-                bool resultOutOfRange = UpdateList(inputObject.Mode == TechnicalPropertyMode.Variant, inputObject);
+                bool resultOutOfRange = UpdateList(inputObject.Mode == TechnicalPropertyMode.InputFilter, inputObject);
 
                 // With a volume flow entered, the new value is copied into every row so the list
                 // shows it.
@@ -881,7 +879,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                     newProduct.StrategyId = product.StrategyId;
                     newProduct.SetCalculationState(Objects.CalculationState.Deactivated);
 
-                    foreach (var inputProperty in product.AllTechnicalProperties.Where(tp => tp.Mode == TechnicalPropertyMode.Variant || tp.Mode == TechnicalPropertyMode.Input))
+                    foreach (var inputProperty in product.AllTechnicalProperties.Where(tp => tp.Mode == TechnicalPropertyMode.InputFilter || tp.Mode == TechnicalPropertyMode.Input))
                     {
                         // A zero-allowed input left at zero is filled with the variant's maximum
                         // volume flow. If that is NaN, the property's ValueMax is used instead.

@@ -6,10 +6,10 @@ using System.Text.RegularExpressions;
 using CommonServiceLocator;
 using CYSADEX.Business.Product.Accessories;
 using CYSADEX.Business.Product.Objects;
-using CYSADEX.Business.Units;
 using CYSADEX.Common.Enums;
-using CYSADEX.Common.Iterators;
 using CYSADEX.Core;
+using CYSADEX.Core.Model.Enumeration;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 using CYSADEX.Core.CYSADEXGlobalization;
 using CYSADEX.Core.Extensions;
 using CYSADEX.Core.Model.Dimensions;
@@ -471,8 +471,8 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                     string columnAirflowVelocity = t.Translate("Airflow velocity");
                     return new List<ListColumnInfo>
                     {
-                        new ListColumnInfo(ID_Q_V, $"{columnVolumeflow} q v", TechnicalPropertyTarget.Ce),
-                        new ListColumnInfo(ID_VELOCITY, $"{columnAirflowVelocity} v", TechnicalPropertyTarget.Ce)
+                        new ListColumnInfo(ID_Q_V, $"{columnVolumeflow} q v", TechnicalPropertyTarget.Value),
+                        new ListColumnInfo(ID_VELOCITY, $"{columnAirflowVelocity} v", TechnicalPropertyTarget.Value)
                     };
                 }
                 else
@@ -484,12 +484,12 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
                     return new List<ListColumnInfo>
                     {
-                        new ListColumnInfo(ID_Q_V, $"{columnVolumeflow} q v", TechnicalPropertyTarget.Ce),
-                        new ListColumnInfo(ID_VELOCITY, $"{columnAirflowVelocity} v", TechnicalPropertyTarget.Ce),
-                        new ListColumnInfo(ID_L_W_A, $"{columnAirRegeneratedNoise} L W,A", TechnicalPropertyTarget.Ce),
-                        new ListColumnInfo(ID_L_W_A_C, $"{columnCaseRadiatedNoise} L W,A", TechnicalPropertyTarget.Ce),
-                        new ListColumnInfo(ID_L_P_A, $"{columnAirRegeneratedNoise} L p,A", TechnicalPropertyTarget.Ce),
-                        new ListColumnInfo(ID_L_P_A_C, $"{columnCaseRadiatedNoise} L p,A", TechnicalPropertyTarget.Ce)
+                        new ListColumnInfo(ID_Q_V, $"{columnVolumeflow} q v", TechnicalPropertyTarget.Value),
+                        new ListColumnInfo(ID_VELOCITY, $"{columnAirflowVelocity} v", TechnicalPropertyTarget.Value),
+                        new ListColumnInfo(ID_L_W_A, $"{columnAirRegeneratedNoise} L W,A", TechnicalPropertyTarget.Value),
+                        new ListColumnInfo(ID_L_W_A_C, $"{columnCaseRadiatedNoise} L W,A", TechnicalPropertyTarget.Value),
+                        new ListColumnInfo(ID_L_P_A, $"{columnAirRegeneratedNoise} L p,A", TechnicalPropertyTarget.Value),
+                        new ListColumnInfo(ID_L_P_A_C, $"{columnCaseRadiatedNoise} L p,A", TechnicalPropertyTarget.Value)
                     };
                 }
             }
@@ -504,7 +504,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                         // Keys that the first row lacks produce no column.
                         if (nextNum != null)
                         {
-                            result.Add(new ListColumnInfo(Guid.Parse(tpk.Guid), nextNum.Name, TechnicalPropertyTarget.Ce));
+                            result.Add(new ListColumnInfo(Guid.Parse(tpk.Guid), nextNum.Name, TechnicalPropertyTarget.Value));
                         }
                     }
                 }

@@ -42,6 +42,13 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             _CanReduceView = false;
         }
 
+        private readonly IProductFactory _factory;
+
+        public MatrixProductSelector(IProductFactory factory) : this()
+        {
+            _factory = factory;
+        }
+
         #region Properties
 
         public IEnumerable<int> DimensionsMelnolialStandard
@@ -302,7 +309,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         /// Fills unset (NaN) input properties from the settings' ValueMax, then builds the grid
         /// unless one exists and no update is forced.
         /// </summary>
-        public override bool Init(IProduct business, Dictionary<Guid, SettingsEntry> legacySettings = null, bool forceUpdate = false)
+        public override bool Init(IProduct business, Dictionary<Guid, SettingsEntry> legacySettings = null, bool forceUpdate = false, bool isOpenedFromProductTree = false)
         {
             if (legacySettings == null)
             {
@@ -548,7 +555,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
             try
             {
-                var prod = ProductFactory.GetClonedProduct(product);
+                var prod = _factory.GetClonedProduct(product);
                 // Calculation stays off while several options change, and is turned on again only
                 // for a product that succeeds.
                 prod.SetCalculationState(CalculationState.Deactivated);

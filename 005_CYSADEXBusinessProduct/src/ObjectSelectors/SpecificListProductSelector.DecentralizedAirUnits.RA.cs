@@ -2,16 +2,12 @@
 
 using CYSADEX.Business.Product.Objects;
 using CYSADEX.Core;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 using CYSADEX.Core.Extensions;
 using CYSADEX.Core.Model.Dimensions;
-using CYSADEX.Core.Model.ECAD;
 using CYSADEX.Core.Model.Enumeration;
 using CYSADEX.Core.Model.IOC;
 using CYSADEX.Core.Model.OC;
-using CYSADEX.Core.Model.Strategies;
-using CYSADEX.Core.StringTable.ExchangeModel;
-using CYSADEX.Data.Interfaces;
-using CYSADEX.Data.Interfaces.Iso;
 using CommonServiceLocator;
 using NLog;
 #endregion
@@ -22,18 +18,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 	using System;
 	using System.Linq;
 	using System.Reflection;
-	using Core.Enumeration;
 	using Calculation;
 	using Common;
-	using Core.Properties;
-	using Strategies;
-	using TypeSelectors.Units;
-	using Units;
-	using Units.DecentralizedAirUnits;
-	using Langauge = CYSADEX.Core.Langauge;
 	using System.Data;
-	using CYSADEX.Core.Model.OCD;
-	using Object = CYSADEX.Core.Object;
 
 	/// <summary>
 	/// Summary description for ListProductSelectorDecentralizedAirUnitsRA.

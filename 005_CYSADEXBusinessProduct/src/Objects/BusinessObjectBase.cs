@@ -1,6 +1,5 @@
 using System.Collections.Generic;
 using CYSADEX.Data.Product.Models;
-using CYSADEX.Core.ProductData.Classes;
 
 namespace CYSADEX.Business.Product.Objects
 {

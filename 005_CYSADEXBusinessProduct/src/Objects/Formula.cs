@@ -190,7 +190,7 @@ namespace CYSADEX.Business.Product.Objects
         else
           inUnit = inSelectedUnit;
 
-        if (target == TechnicalPropertyTarget.ValueInSelection && _ExpressionHelper.ExpressionParameters.ContainsKey(tp.Symbol))
+        if (target == TechnicalPropertyTarget.Value && _ExpressionHelper.ExpressionParameters.ContainsKey(tp.Symbol))
           parameters.Add(tp.Symbol, inUnit);
         else if (_ExpressionHelper.ExpressionParameters.ContainsKey($"{tp.Symbol}#{target}"))
           parameters.Add($"{tp.Symbol}#{target}", inUnit);
@@ -227,25 +227,25 @@ namespace CYSADEX.Business.Product.Objects
     {
       // In CCR modes a value that is already set is kept, and the formula only fills a value that
       // is NaN.
-      if (target.Mode == TechnicalPropertyMode.CCR || target.Mode == TechnicalPropertyMode.CalcCCR)
+      if (target.Mode == TechnicalPropertyMode.Internal || target.Mode == TechnicalPropertyMode.Internal)
       {
-        if (targetProperty == TechnicalPropertyTarget.ValueInSelection && !Double.IsNaN(target.Value))
+        if (targetProperty == TechnicalPropertyTarget.Value && !Double.IsNaN(target.Value))
           return;
       }
 
       switch (targetProperty)
       {
-        case TechnicalPropertyTarget.ValueInSelection:
-        case TechnicalPropertyTarget.MinimumInSelection:
-        case TechnicalPropertyTarget.MaximumInSelection:
-        case TechnicalPropertyTarget.ShowQuantityTolerancesInSelection:
-        case TechnicalPropertyTarget.ColumnMinimum:
-        case TechnicalPropertyTarget.ColumnMaximum:
-        case TechnicalPropertyTarget.Increment:
-        case TechnicalPropertyTarget.DefaultValue:
+        case TechnicalPropertyTarget.Value:
+        case TechnicalPropertyTarget.ValueMin:
+        case TechnicalPropertyTarget.ValueMax:
+        case TechnicalPropertyTarget.ValueMinWarn:
+        case TechnicalPropertyTarget.ValueThresholdLower:
+        case TechnicalPropertyTarget.ValueThresholdUpper:
+        case TechnicalPropertyTarget.ValueMaxWarn:
+        case TechnicalPropertyTarget.ValueDefault:
           CalculateValue(ref target, targetProperty);
           break;
-        case TechnicalPropertyTarget.ExternalValidationMessage:
+        case TechnicalPropertyTarget.ExtValMessage:
           CalculateExtValMessage(ref target);
           break;
         case TechnicalPropertyTarget.Precision:
@@ -254,7 +254,7 @@ namespace CYSADEX.Business.Product.Objects
         case TechnicalPropertyTarget.Values:
           CalculateValues(ref target);
           break;
-        case TechnicalPropertyTarget.ExternalValidationResult:
+        case TechnicalPropertyTarget.ExternalValidation:
           CalculateExternalValidation(ref target);
           break;
         default:

@@ -4,7 +4,6 @@ namespace CYSADEX.Business.Product.Objects
     using System.Collections.Generic;
     using System.Collections.ObjectModel;
     using CYSADEX.Business.Product.Calculation;
-    using CYSADEX.Business.Product.Formulas;
     using CYSADEX.Common.Enums;
     using CYSADEX.Core;
     using CYSADEX.Core.CYSADEXGlobalization;
@@ -112,7 +111,7 @@ namespace CYSADEX.Business.Product.Objects
         /// Unlike adding, removing requires silent to be passed explicitly.
         /// </summary>
         void RemoveAccessory(Guid id, bool silent);
-        void RemoveAllAccessories(bool silent);
+        void RemoveAllAccessories(bool silent = false);
 
         void PropagateAccessories();
 

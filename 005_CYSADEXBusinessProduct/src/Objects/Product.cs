@@ -19,8 +19,6 @@ using CYSADEX.Core.Model.OC;
 using CYSADEX.Core.Service;
 using CYSADEX.Data.Product.Models;
 using NLog;
-using CYSADEX.Business.Units;
-using CYSADEX.Core.ProductData;
 
 namespace CYSADEX.Business.Product.Objects
 {
@@ -143,7 +141,7 @@ namespace CYSADEX.Business.Product.Objects
             if (systemOfUnits != CYSADEXSystemOfUnits.Undefined)
             {
                 ServiceLocator.Current.GetInstance<IOCService>().OCFormatter.SystemOfUnits = systemOfUnits;
-                var segmentOptions = ordercode.GetParts().SelectMany(p => p.GetOptions()).OfType<OrderCodeOption>().Where(o => o.Unit != CYSADEXUnit.None);
+                var segmentOptions = ordercode.GetParts().SelectMany(p => p.GetOptions()).OfType<OrderCodeOption>().Where(o => o.Unit != Core.Model.Enumeration.OptionUnit.None);
                 var changeMessage = new SystemOfUnitsChangedMessage(new SystemOfUnits { CYSADEXSystemOfUnits = systemOfUnits });
                 foreach (var segmentOption in segmentOptions)
                 {
@@ -254,9 +252,9 @@ namespace CYSADEX.Business.Product.Objects
 
                         switch (tpsDefinition.Type)
                         {
-                            case (int)TechnicalPropertySetType.Input:
-                            case (int)TechnicalPropertySetType.Output:
-                            case (int)TechnicalPropertySetType.ClimateEnergy:
+                            case (int)TechnicalPropertySetType.Standard:
+                            case (int)TechnicalPropertySetType.AcousticResult:
+                            case (int)TechnicalPropertySetType.AcousticOctave:
                                 tpsData = data.Single(d => d.TechnicalPropertySetId == tpsDefinition.Id);
 
                                 this._TechnicalPropertySets.Add(new TechnicalPropertySet(tpsDefinition, tpsData, this.Root));
@@ -303,7 +301,7 @@ namespace CYSADEX.Business.Product.Objects
             {
                 foreach (var formulaDefinition in this.Definition.Formulas)
                 {
-                    this._Formulas.Add(new Formula(formulaDefinition, this.Root, this._factory));
+                    this._Formulas.Add(new Formula(formulaDefinition, this.Root));
                 }
             }
         }
@@ -317,7 +315,7 @@ namespace CYSADEX.Business.Product.Objects
             {
                 foreach (var s in this.Definition.Strategies.OrderBy(s => s.Sort))
                 {
-                    this._AllStrategies.Add(new Strategy(s, this.Root, this._factory));
+                    this._AllStrategies.Add(new Strategy(s, this.Root));
                 }
             }
 
@@ -339,12 +337,12 @@ namespace CYSADEX.Business.Product.Objects
             {
                 foreach (var l in this.Definition.Loaders.Where(dl => !dl.Initial))
                 {
-                    this._Loaders.Add(new DataLoader(l, this.Root, this._factory));
+                    this._Loaders.Add(new DataLoader(l, this.Root));
                 }
 
                 foreach (var l in this.Definition.Loaders.Where(dl => dl.Initial))
                 {
-                    this._InitialLoaders.Add(new DataLoader(l, this.Root, this._factory));
+                    this._InitialLoaders.Add(new DataLoader(l, this.Root));
                 }
             }
         }
@@ -376,7 +374,7 @@ namespace CYSADEX.Business.Product.Objects
         public void UpdateExternalValidations()
         {
             foreach (var ci in this.AllCalculatorItems.Where(c =>
-                (c.TargetTargetEnum == TechnicalPropertyTarget.Minimum || c.TargetTargetEnum == TechnicalPropertyTarget.Maximum) && c.HasSource))
+                (c.TargetTargetEnum == TechnicalPropertyTarget.ValueMin || c.TargetTargetEnum == TechnicalPropertyTarget.ValueMax) && c.HasSource))
             {
                 try
                 {
@@ -658,7 +656,7 @@ namespace CYSADEX.Business.Product.Objects
 
             if (tp != null)
             {
-                if (tp.Mode == TechnicalPropertyMode.Input || tp.Mode == TechnicalPropertyMode.InputGeneralFilter)
+                if (tp.Mode == TechnicalPropertyMode.Input || tp.Mode == TechnicalPropertyMode.InputFilter)
                 {
                     if (e.PropertyName == "Value")
                     {
@@ -723,7 +721,7 @@ namespace CYSADEX.Business.Product.Objects
         {
             bool apl = false;
 
-            var socListProps = this._AllTechnicalProperties.Where(x => x.Mode == TechnicalPropertyMode.Output2OC);
+            var socListProps = this._AllTechnicalProperties.Where(x => x.Mode == TechnicalPropertyMode.Output);
 
             foreach (var prop in socListProps)
             {
@@ -948,7 +946,7 @@ namespace CYSADEX.Business.Product.Objects
 
             foreach (var tps in source)
             {
-                ret.AddRange(tps.Properties.Where(tp => tp.Relevance.IsRelevant(relevance)));
+                ret.AddRange(tps.Properties.Where(tp => TechnicalPropertyRelevanceHelper.IsRelevant(tp.Relevance, relevance)));
             }
 
             return ret;
@@ -1039,16 +1037,16 @@ namespace CYSADEX.Business.Product.Objects
             {
                 switch (tps.Type)
                 {
-                    case TechnicalPropertySetType.Input:
+                    case TechnicalPropertySetType.Standard:
                         this._TechnicalPropertySetsInput.Add(new TechnicalPropertySetFilter(tps, TechnicalPropertyMode.Input));
-                        this._TechnicalPropertySetsInputFilter.Add(new TechnicalPropertySetFilter(tps, TechnicalPropertyMode.InputGeneralFilter));
+                        this._TechnicalPropertySetsInputFilter.Add(new TechnicalPropertySetFilter(tps, TechnicalPropertyMode.InputFilter));
                         this._TechnicalPropertySetsInternal.Add(new TechnicalPropertySetFilter(tps, TechnicalPropertyMode.Internal));
                         this._TechnicalPropertySetsOutput.Add(new TechnicalPropertySetFilter(tps, TechnicalPropertyMode.Output));
 
                         break;
 
-                    case TechnicalPropertySetType.Output:
-                    case TechnicalPropertySetType.ClimateEnergy:
+                    case TechnicalPropertySetType.AcousticResult:
+                    case TechnicalPropertySetType.AcousticOctave:
                         this._TechnicalPropertySetsOutputAcoustic.Add(new TechnicalPropertySetFilter(tps, TechnicalPropertyMode.Output));
 
                         break;

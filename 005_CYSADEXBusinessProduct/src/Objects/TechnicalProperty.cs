@@ -294,6 +294,17 @@ namespace CYSADEX.Business.Product.Objects
 
         public ValidationResult? ValueValidation => this._ValueValidation;
 
+        /// <summary>
+        /// While set, a change of this input does not start a calculation of the product.
+        /// </summary>
+        public bool DoNotCalculate { get; set; }
+
+        /// <summary>
+        /// Set while a value is written without the changes that follow from it; cleared again by
+        /// the product once the value is taken.
+        /// </summary>
+        public bool SetValueOnly { get; set; }
+
         public string DisplayUnit => UnitsHelper.GetDisplayUnit(this._Data.Unit);
 
         public string Unit
@@ -437,7 +448,7 @@ namespace CYSADEX.Business.Product.Objects
 
                     // In RANGE mode a value outside the thresholds shows as a bound. For example,
                     // with a lower threshold of 10 and precision 0, the value 3 shows as "< 10".
-                    if (this.Mode == TechnicalPropertyMode.RANGE)
+                    if (this.Mode == TechnicalPropertyMode.Output)
                     {
                         if (roundedValue < roundedValueThresholdLower)
                         {
@@ -484,47 +495,47 @@ namespace CYSADEX.Business.Product.Objects
         {
             switch (target)
             {
-                case TechnicalPropertyTarget.VALUE:
+                case TechnicalPropertyTarget.Value:
                     {
                         return this.Value;
                     }
 
-                case TechnicalPropertyTarget.MIN:
+                case TechnicalPropertyTarget.ValueMin:
                     {
                         return this.ValueMin;
                     }
 
-                case TechnicalPropertyTarget.MAX:
+                case TechnicalPropertyTarget.ValueMax:
                     {
                         return this.ValueMax;
                     }
 
-                case TechnicalPropertyTarget.MIN_WARN:
+                case TechnicalPropertyTarget.ValueMinWarn:
                     {
                         return this.ValueMinWarn;
                     }
 
-                case TechnicalPropertyTarget.MAX_WARN:
+                case TechnicalPropertyTarget.ValueMaxWarn:
                     {
                         return this.ValueMaxWarn;
                     }
 
-                case TechnicalPropertyTarget.THRESHOLD_LOWER:
+                case TechnicalPropertyTarget.ValueThresholdLower:
                     {
                         return this.ValueThresholdLower;
                     }
 
-                case TechnicalPropertyTarget.THRESHOLD_UPPER:
+                case TechnicalPropertyTarget.ValueThresholdUpper:
                     {
                         return this.ValueThresholdUpper;
                     }
 
-                case TechnicalPropertyTarget.DEFAULT:
+                case TechnicalPropertyTarget.ValueDefault:
                     {
                         return this.ValueDefault;
                     }
 
-                case TechnicalPropertyTarget.PRECISION:
+                case TechnicalPropertyTarget.Precision:
                     {
                         return this.Precision;
                     }
@@ -538,55 +549,55 @@ namespace CYSADEX.Business.Product.Objects
         {
             switch (target)
             {
-                case TechnicalPropertyTarget.VALUE:
+                case TechnicalPropertyTarget.Value:
                     {
                         this.Value = value;
                         break;
                     }
 
-                case TechnicalPropertyTarget.MIN:
+                case TechnicalPropertyTarget.ValueMin:
                     {
                         this.ValueMin = value;
                         break;
                     }
 
-                case TechnicalPropertyTarget.MAX:
+                case TechnicalPropertyTarget.ValueMax:
                     {
                         this.ValueMax = value;
                         break;
                     }
 
-                case TechnicalPropertyTarget.MIN_WARN:
+                case TechnicalPropertyTarget.ValueMinWarn:
                     {
                         this.ValueMinWarn = value;
                         break;
                     }
 
-                case TechnicalPropertyTarget.MAX_WARN:
+                case TechnicalPropertyTarget.ValueMaxWarn:
                     {
                         this.ValueMaxWarn = value;
                         break;
                     }
 
-                case TechnicalPropertyTarget.THRESHOLD_LOWER:
+                case TechnicalPropertyTarget.ValueThresholdLower:
                     {
                         this.ValueThresholdLower = value;
                         break;
                     }
 
-                case TechnicalPropertyTarget.THRESHOLD_UPPER:
+                case TechnicalPropertyTarget.ValueThresholdUpper:
                     {
                         this.ValueThresholdUpper = value;
                         break;
                     }
 
-                case TechnicalPropertyTarget.DEFAULT:
+                case TechnicalPropertyTarget.ValueDefault:
                     {
                         this.ValueDefault = value;
                         break;
                     }
 
-                case TechnicalPropertyTarget.PRECISION:
+                case TechnicalPropertyTarget.Precision:
                     {
                         // NaN becomes precision 0. Otherwise Convert.ToInt32 rounds to the nearest
                         // integer, with ties to even, so 2.5 becomes 2.
@@ -605,11 +616,11 @@ namespace CYSADEX.Business.Product.Objects
         /// </summary>
         public static readonly ImmutableDictionary<TechnicalPropertyValidity, string> TechnicalPropertyValidityMapping = new Dictionary<TechnicalPropertyValidity, string>()
         {
-            { TechnicalPropertyValidity.ZERO, "Value zero is invalid!" },
-            { TechnicalPropertyValidity.CRITICAL_MIN, "{0} ({1} {2}) is too low!" },
-            { TechnicalPropertyValidity.WARN_MIN, "Value warn small!"},
-            { TechnicalPropertyValidity.CRITICAL_MAX, "{0} ({1} {2}) is too high!" },
-            { TechnicalPropertyValidity.WARN_MAX, "Value warn large!"}
+            { TechnicalPropertyValidity.ValueZeroInvalid, "Value zero is invalid!" },
+            { TechnicalPropertyValidity.ValueTooSmall, "{0} ({1} {2}) is too low!" },
+            { TechnicalPropertyValidity.ValueSmall, "Value warn small!"},
+            { TechnicalPropertyValidity.ValueTooLarge, "{0} ({1} {2}) is too high!" },
+            { TechnicalPropertyValidity.ValueLarge, "Value warn large!"}
         }.ToImmutableDictionary();
 
         private ValidationResult? _ExternalValidation;
@@ -664,28 +675,28 @@ namespace CYSADEX.Business.Product.Objects
             // warn, and then the external result.
             if (!checkZero)
             {
-                this._ValueValidation = CreateValidationResult(ValidationResultType.Critical, TechnicalPropertyValidity.ZERO,
-                    TechnicalPropertyValidityMapping[TechnicalPropertyValidity.ZERO]);
+                this._ValueValidation = CreateValidationResult(ValidationResultType.Critical, TechnicalPropertyValidity.ValueZeroInvalid,
+                    TechnicalPropertyValidityMapping[TechnicalPropertyValidity.ValueZeroInvalid]);
             }
             else if (!checkMin)
             {
-                this._ValueValidation = CreateValidationResult(ValidationResultType.Critical, TechnicalPropertyValidity.CRITICAL_MIN,
-                    TechnicalPropertyValidityMapping[TechnicalPropertyValidity.CRITICAL_MIN]);
+                this._ValueValidation = CreateValidationResult(ValidationResultType.Critical, TechnicalPropertyValidity.ValueTooSmall,
+                    TechnicalPropertyValidityMapping[TechnicalPropertyValidity.ValueTooSmall]);
             }
             else if (!checkMinWarn)
             {
-                this._ValueValidation = CreateValidationResult(ValidationResultType.Warning, TechnicalPropertyValidity.WARN_MIN,
-                    TechnicalPropertyValidityMapping[TechnicalPropertyValidity.WARN_MIN]);
+                this._ValueValidation = CreateValidationResult(ValidationResultType.Warning, TechnicalPropertyValidity.ValueSmall,
+                    TechnicalPropertyValidityMapping[TechnicalPropertyValidity.ValueSmall]);
             }
             else if (!checkMax)
             {
-                this._ValueValidation = CreateValidationResult(ValidationResultType.Critical, TechnicalPropertyValidity.CRITICAL_MAX,
-                    TechnicalPropertyValidityMapping[TechnicalPropertyValidity.CRITICAL_MAX]);
+                this._ValueValidation = CreateValidationResult(ValidationResultType.Critical, TechnicalPropertyValidity.ValueTooLarge,
+                    TechnicalPropertyValidityMapping[TechnicalPropertyValidity.ValueTooLarge]);
             }
             else if (!checkMaxWarn)
             {
-                this._ValueValidation = CreateValidationResult(ValidationResultType.Warning, TechnicalPropertyValidity.WARN_MAX,
-                    TechnicalPropertyValidityMapping[TechnicalPropertyValidity.WARN_MAX]);
+                this._ValueValidation = CreateValidationResult(ValidationResultType.Warning, TechnicalPropertyValidity.ValueLarge,
+                    TechnicalPropertyValidityMapping[TechnicalPropertyValidity.ValueLarge]);
             }
             else if (this._ExternalValidation != null && this._ExternalValidation!.Type != ValidationResultType.None && string.IsNullOrWhiteSpace(this._ExternalValidation.Message) == false)
             {
@@ -694,7 +705,7 @@ namespace CYSADEX.Business.Product.Objects
             }
             else
             {
-                this._ValueValidation = new ValidationResult(ValidationResultType.None, TechnicalPropertyValidity.NONE, string.Empty, ValidationSourceName, this);
+                this._ValueValidation = new ValidationResult(ValidationResultType.None, TechnicalPropertyValidity.Valid, string.Empty, ValidationSourceName, this);
                 this.Validity = this._ValueValidation.Validity;
                 this._ExternalValidation = null;
             }

@@ -52,7 +52,7 @@ Namespace Prices
         ''' True when prices are shown and the credentials are set, in the saved or the unsaved
         ''' settings.
         ''' </summary>
-        Function DoGetPrices(ByVal unsaved As Boolean) As Boolean
+        Function DoGetPrices(Optional ByVal unsaved As Boolean = False) As Boolean
         Function DoGetPrices(ByVal settings As ISettingsPricesData) As Boolean
 
         Function GetBroker() As IBroker

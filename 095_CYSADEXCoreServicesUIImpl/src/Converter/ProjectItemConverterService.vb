@@ -158,7 +158,7 @@ Namespace Converter
                 If xAtr.Name.LocalName = "Assembly" Then
                     Dim attrArray() As String = xAtr.Value.Split(",")
 
-                    For Each val In attrArray
+                    For Each val As String In attrArray
                         If val.TrimStart.StartsWith("Version=") Then
                             ' it is a project version
                             projectConverterId = val.Replace("Version=", String.Empty)

@@ -7,15 +7,12 @@ using CYSADEX.Common.Enums;
 using CYSADEX.Core;
 using CYSADEX.Core.CrossPlatform.Transporters;
 using CYSADEX.Core.CYSADEXGlobalization;
-using CYSADEX.Core.Extensions.ExtensionsMethods;
-using CYSADEX.Core.Model.Configuration;
 using CYSADEX.Core.Model.Enumeration;
 using CYSADEX.Core.Model.IOC;
 using CYSADEX.Core.Model.OC;
 using CYSADEX.Core.ProductData;
 using CYSADEX.Core.Service;
 using CYSADEX.Data.Product.Models;
-using UnitSystem = CYSADEX.Core.Model.Configuration.UnitSystem;
 
 namespace CYSADEX.Business.Product.Accessories.Repositories
 {
@@ -1990,7 +1987,7 @@ namespace CYSADEX.Business.Product.Accessories.Repositories
 			// Output properties are left out, so only values a user could enter reach the child.
 			// ToList snapshots the set before any writes happen.
 			var selectedOcPartsProperties = parentBusiness.AllTechnicalProperties.Where(tp =>
-				tp.Mode == TechnicalPropertyMode.Input || tp.Mode == TechnicalPropertyMode.Configurable).ToList();
+				tp.Mode == TechnicalPropertyMode.Input || tp.Mode == TechnicalPropertyMode.InputFilter).ToList();
 
 			foreach (var tp in selectedOcPartsProperties)
 			{

@@ -1,22 +1,5 @@
 using CYSADEX.Business;
-using CYSADEX.Business.Products;
-using CYSADEX.BusinessExceptions;
-using CYSADEX.BusinessInterfaces.Model;
-using CYSADEX.BusinessInterfaces.Repositories;
-using CYSADEX.BusinessInterfaces.Units;
 using CYSADEX.Core.CrossPlatform;
-using CYSADEX.Core.Extensions.Configuration;
-using CYSADEX.Core.Extensions.Primitives;
-using CYSADEX.Data.Product.Repositories;
-using CYSADEX.Types.Entities;
-using CYSADEX.Types.Extensions.Entities;
-using CYSADEX.Types.Interfaces;
-using CYSADEX.Types.Mapping;
-using CYSADEX.Types.Mapping.Extensions;
-using CYSADEX.Types.Mapping.Extensions.Entity;
-using CYSADEX.Types.TypeExtensions;
-using CYSADEX.Types.TypeExtensions.Model;
-using CYSADEX.Types.TypeExtensions.Model.Enums;
 
 namespace CYSADEX.Business.Product.Accessories.Repositories
 {

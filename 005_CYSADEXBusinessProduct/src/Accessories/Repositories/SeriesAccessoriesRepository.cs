@@ -1,9 +1,8 @@
 using CYSADEX.Business.Product.NCalc;
 using CYSADEX.Core.Extensions;
-using CYSADEX.Core.IOC;
 using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.Models;
-using Microsoft.Practices.Unity;
+using Unity;
 using System;
 using System.Collections.Generic;
 using System.Globalization;

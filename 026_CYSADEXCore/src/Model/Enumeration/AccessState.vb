@@ -24,5 +24,12 @@ Public Enum AccessState
     Fix = RelevantNotChangeable
     InformationOnly = RelevantNotChangeable
     Limited = RelevantNotChangeable
+    Accessable = RelevantChangeable
+    [ReadOnly] = RelevantNotChangeable
+    [Variant] = RelevantChangeable
+    ''' <summary>
+    ''' A state of its own that no part takes unless it is set to it.
+    ''' </summary>
+    Undefined = -1
 End Enum
 End Namespace

@@ -14,5 +14,7 @@ Public Enum AccessStateSignature
     Available = Selectable
     NotExist = UnSelectable
     Customized = OutOfRange
+    Valid = Selectable
+    Accessable = Selectable
 End Enum
 End Namespace

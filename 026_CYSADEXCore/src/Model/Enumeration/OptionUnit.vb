@@ -22,5 +22,10 @@ Public Enum OptionUnitFormat
     UnitPressureDropLabControl
     GenericUnitVolumflow
     GenericUnitPressure
+    DefaultUnits
+    DefaultUnitsWithValue
+    DefaultDiameterUnits
+    DefaultDiameterUnitsWithValue
+    TorqueSpringControlUnitFormat
 End Enum
 End Namespace

@@ -17,6 +17,7 @@ Public Interface ISegmentView
 
     ReadOnly Property AccessState As AccessState
     ReadOnly Property Key As String
+    ReadOnly Property SegmentFormat As OptionUnitFormat
     Property AdaptSelection As AdaptSelectionDelegate
 
 End Interface

@@ -119,7 +119,7 @@ Namespace Model.OC
         ''' <value> The SegmentFormat of FormaView</value>
         ''' <returns> The SegmentFormat of FormaView</returns>
         ''' <remarks></remarks>
-        Friend ReadOnly Property SegmentFormat As OptionUnitFormat
+        Friend ReadOnly Property SegmentFormat As OptionUnitFormat Implements ISegmentView.SegmentFormat
             Get
                 Return _SegmentFormat
             End Get

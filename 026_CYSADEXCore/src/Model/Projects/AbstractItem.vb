@@ -42,6 +42,10 @@ Namespace Model.Projects
             ProductSubItem = 5
 
             FreePositionItem = 6
+            UnknownItem = Unknown
+            Classification = ClassificationItem
+            Product = ProductItem
+            Wizard = WizardItem
         End Enum
 
         Public Enum ItemAction
