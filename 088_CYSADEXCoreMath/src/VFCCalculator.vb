@@ -221,11 +221,11 @@ Public Class VFCCalculator
 
         If isGeneric Then
             ' Moment mal 01=00-02=01,02,03
-            Dim tmpOCOR = New List(Of OrderCodeOptionReference) From {
-                    New OrderCodeOptionReference("01", "00", Nothing),
-                    New OrderCodeOptionReference("02", "01", Nothing),
-                    New OrderCodeOptionReference("02", "02", Nothing),
-                    New OrderCodeOptionReference("02", "03", Nothing)}
+            Dim tmpOCOR = New List(Of OC.OrderCodeOptionReference) From {
+                    New OC.OrderCodeOptionReference("01", "00"),
+                    New OC.OrderCodeOptionReference("02", "01"),
+                    New OC.OrderCodeOptionReference("02", "02"),
+                    New OC.OrderCodeOptionReference("02", "03")}
 
             Dim SerieRepository = ServiceLocator.Current.GetInstance(Of ISerieRepository)()
 
@@ -233,9 +233,9 @@ Public Class VFCCalculator
 
                 ' First() throws when no series matches the code. This runs outside the
                 ' per-variant Try, so the whole call fails.
-                Dim pRoduct As IProduct = ProductFactory.GetProduct(SerieRepository.Where(New EqualCondition(SerieLegacy.Column.Serie, serie)).First().SerieID, CYSADEXSystemOfUnits.Internal)
+                Dim pRoduct As IProduct = ServiceLocator.Current.GetInstance(Of IProductFactory)().GetProduct(SerieRepository.Where(New EqualCondition(SerieLegacy.Column.Serie, serie)).First().SerieID, systemOfUnits:=CYSADEXSystemOfUnits.Internal)
 
-                Dim tmpAccessibleOption = New List(Of OrderCodeOptionReference)
+                Dim tmpAccessibleOption = New List(Of OC.OrderCodeOptionReference)
 
                 ' Kursor auf alle Positionen die geändert werden können
                 For Each item In tmpOCOR
@@ -247,10 +247,10 @@ Public Class VFCCalculator
                         tmpAccessibleOption.Add(item)
                     End If
                 Next
-                ' The product stays Suspended while the iterator switches options. Both
-                ' targets are set before it is made Consistent, and the noise properties are
+                ' The product stays Deactivated while the iterator switches options. Both
+                ' targets are set before it is made Activated, and the noise properties are
                 ' read afterwards.
-                pRoduct.SetCalculationState(CalculationState.Suspended)
+                pRoduct.SetCalculationState(CalculationState.Deactivated)
 
                 Dim variantIterator As OCIterator = New OCIterator(pRoduct.Ordercode, tmpAccessibleOption)
 
@@ -267,7 +267,7 @@ Public Class VFCCalculator
                             ' 1 = m³/h; 39 = Pa
                             SetTarget(volumeFlowAcousticLitersPerSecond, Tools.Interchange.clsUnits.eUnit.m_h, pRoduct.TechnicalPropertiesByIdDict(Guid.Parse("ba195867-7ccc-4932-0002-000000000001")))
                             SetTarget(paValue, Tools.Interchange.clsUnits.eUnit.Pa, pRoduct.TechnicalPropertiesByIdDict(Guid.Parse("79cd403b-3f03-4fcb-9c84-9045b45689bf")))
-                            pRoduct.SetCalculationState(CalculationState.Consistent)
+                            pRoduct.SetCalculationState(CalculationState.Activated)
 
                             Dim row2 = result.NewRow()
 
@@ -337,9 +337,9 @@ Public Class VFCCalculator
                             result.Rows.Add(row2)
                         End If
 
-                        ' Returns the product to Suspended, the state the iterator started in,
+                        ' Returns the product to Deactivated, the state the iterator started in,
                         ' before the next variant.
-                        pRoduct.SetCalculationState(CalculationState.Suspended)
+                        pRoduct.SetCalculationState(CalculationState.Deactivated)
                     Catch ex As Exception
                     End Try
                 End While
@@ -459,19 +459,19 @@ Public Class VFCCalculator
         Dim vFlowAcousticLPH = System.Math.Round(volumeFlowAcousticLitersPerSecond * 3.6)
 
         ' Moment mal 01=00-02=01,02,03
-        Dim tmpOCOR = New List(Of OrderCodeOptionReference) From {
-                New OrderCodeOptionReference("01", "00", Nothing),
-                New OrderCodeOptionReference("02", "01", Nothing),
-                New OrderCodeOptionReference("02", "02", Nothing),
-                New OrderCodeOptionReference("02", "03", Nothing)}
+        Dim tmpOCOR = New List(Of OC.OrderCodeOptionReference) From {
+                New OC.OrderCodeOptionReference("01", "00"),
+                New OC.OrderCodeOptionReference("02", "01"),
+                New OC.OrderCodeOptionReference("02", "02"),
+                New OC.OrderCodeOptionReference("02", "03")}
 
         Dim SerieRepository = ServiceLocator.Current.GetInstance(Of ISerieRepository)()
         Dim serieID As String = seriesList(0)
         ' SingleOrDefault gives Nothing when no series matches, and reading SerieID then
         ' throws. Several matches throw as well. Both happen outside the per-variant Try.
-        Dim pRoduct As IProduct = ProductFactory.GetProduct(SerieRepository.Where(New EqualCondition(SerieLegacy.Column.Serie, serieID)).SingleOrDefault().SerieID, CYSADEXSystemOfUnits.Internal)
+        Dim pRoduct As IProduct = ServiceLocator.Current.GetInstance(Of IProductFactory)().GetProduct(SerieRepository.Where(New EqualCondition(SerieLegacy.Column.Serie, serieID)).SingleOrDefault().SerieID, systemOfUnits:=CYSADEXSystemOfUnits.Internal)
 
-        Dim tmpAccessibleOption = New List(Of OrderCodeOptionReference)
+        Dim tmpAccessibleOption = New List(Of OC.OrderCodeOptionReference)
 
         ' Kursor auf alle Positionen die geändert werden können
         For Each item In tmpOCOR
@@ -483,7 +483,7 @@ Public Class VFCCalculator
                 tmpAccessibleOption.Add(item)
             End If
         Next
-        pRoduct.SetCalculationState(CalculationState.Suspended)
+        pRoduct.SetCalculationState(CalculationState.Deactivated)
 
         Dim variantIterator As OCIterator = New OCIterator(pRoduct.Ordercode, tmpAccessibleOption)
 
@@ -516,7 +516,7 @@ Public Class VFCCalculator
 
                 If isVariable Then
                     ' The requested limits are written into the order code before the product
-                    ' is made Consistent.
+                    ' is made Activated.
                     pRoduct.Ordercode.GetPart("08").GetOption("01").SetCurrentSignatureValue(vFlowMinLPH, False)
                     pRoduct.Ordercode.GetPart("08").GetOption("02").SetCurrentSignatureValue(vFlowMaxLPH, False)
                 Else
@@ -531,7 +531,7 @@ Public Class VFCCalculator
                     pRoduct.Ordercode.GetPart("05").GetOption("02").SetCurrent("0")
                 End If
 
-                pRoduct.SetCalculationState(CalculationState.Consistent)
+                pRoduct.SetCalculationState(CalculationState.Activated)
 
                 ' Laden der Datensatzfelder in Variablen
                 Dim row2 = result.NewRow()
