@@ -76,8 +76,8 @@ Public Class VDI100
                 _V110(V110Index).Add(sLine)
 
                 With _V110(V110Index)
-                    K800Key = .V700(0).V700Key
-                    K800Index = .V700.GetUpperBound(0)
+                    K800Key = .Item(0).V700Key
+                    K800Index = .V700.Count - 1
 
                 End With
 
@@ -277,7 +277,7 @@ Public Class VDI100
             End Get
         End Property
 
-        Default Public ReadOnly Property V700(ByVal Index As Integer) As VDI700
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As VDI700
             Get
                 Select Case Index
                     Case -1
@@ -290,7 +290,7 @@ Public Class VDI100
             End Get
         End Property
 
-        Public ReadOnly Property V700() As VDI700()
+        Public ReadOnly Property V700() As IList(Of VDI700)
             Get
                 Return _V700
             End Get
@@ -1092,7 +1092,7 @@ Public Class VDI100
 
         Private _Elements() As Integer
 
-        Default Public Property TGAIndex(ByVal Part As eSatzart) As Integer
+        Default Public Property Item(ByVal Part As eSatzart) As Integer
             Get
                 Return _Elements(CInt(Part))
             End Get

@@ -91,6 +91,8 @@ Partial Public Class VDILite_Vars
                 vd = VARSLite_CM(ordercode)
             Case "CP-2014"
                 vd = VARSLite_Empty(ordercode)
+            Case "DD-2014"
+                vd = VARSLite_DD(ordercode)
             Case "DG2-2014"
                 vd = VARSLite_DG2(ordercode)
             Case "DG2MOVE-2014"

@@ -146,7 +146,7 @@ Partial Public Class VDI_Part05
             If (i300 = 3) OrElse (i300 = 4) Then '"Gekreppt" ... orientiert
                 ' Only the crepe variants 3 and 4 carry a value, taken from the second V730 entry
                 ' at position 4. Every other i300 leaves H at 0.
-                z1 = CType(V110(i700).V730()(1).sArray(4), Integer)
+                z1 = CType(V110(i700).V730(1).sArray(4), Integer)
                 z1T = "B"
             End If
             If (i300 = 5) OrElse (i300 = 6) Then '"Gekreppt und Gewellt"
@@ -195,26 +195,26 @@ Partial Public Class VDI_Part05
         Dim i700 As Integer = VDIINDEX_RFD(ordercode, "700") '"Grundausführung"
         ' Every value is read from the second V730 entry of the basic version, positions 3 to 21.
         ' Each must convert to Integer, or the conversion throws.
-        Dim z1 As Integer = CType(V110(i700).V730()(1).sArray(3), Integer)
-        Dim z1q As Integer = CType(V110(i700).V730()(1).sArray(4), Integer)
-        Dim z2 As Integer = CType(V110(i700).V730()(1).sArray(5), Integer)
+        Dim z1 As Integer = CType(V110(i700).V730(1).sArray(3), Integer)
+        Dim z1q As Integer = CType(V110(i700).V730(1).sArray(4), Integer)
+        Dim z2 As Integer = CType(V110(i700).V730(1).sArray(5), Integer)
 
-        Dim q1 As Integer = CType(V110(i700).V730()(1).sArray(6), Integer)
-        Dim q2 As Integer = CType(V110(i700).V730()(1).sArray(7), Integer)
-        Dim r1 As Integer = CType(V110(i700).V730()(1).sArray(8), Integer)
-        Dim r2 As Integer = CType(V110(i700).V730()(1).sArray(9), Integer)
-        Dim u1 As Integer = CType(V110(i700).V730()(1).sArray(10), Integer)
-        Dim u2 As Integer = CType(V110(i700).V730()(1).sArray(11), Integer)
-        Dim u3 As Integer = CType(V110(i700).V730()(1).sArray(12), Integer)
-        Dim u4 As Integer = CType(V110(i700).V730()(1).sArray(13), Integer)
-        Dim u5 As Integer = CType(V110(i700).V730()(1).sArray(14), Integer)
-        Dim u6 As Integer = CType(V110(i700).V730()(1).sArray(15), Integer)
-        Dim k As Integer = CType(V110(i700).V730()(1).sArray(16), Integer)
-        Dim k1 As Integer = CType(V110(i700).V730()(1).sArray(17), Integer)
-        Dim k2 As Integer = CType(V110(i700).V730()(1).sArray(18), Integer)
-        Dim f As Integer = CType(V110(i700).V730()(1).sArray(19), Integer)
-        Dim g As Integer = CType(V110(i700).V730()(1).sArray(20), Integer)
-        Dim i As Integer = CType(V110(i700).V730()(1).sArray(21), Integer)
+        Dim q1 As Integer = CType(V110(i700).V730(1).sArray(6), Integer)
+        Dim q2 As Integer = CType(V110(i700).V730(1).sArray(7), Integer)
+        Dim r1 As Integer = CType(V110(i700).V730(1).sArray(8), Integer)
+        Dim r2 As Integer = CType(V110(i700).V730(1).sArray(9), Integer)
+        Dim u1 As Integer = CType(V110(i700).V730(1).sArray(10), Integer)
+        Dim u2 As Integer = CType(V110(i700).V730(1).sArray(11), Integer)
+        Dim u3 As Integer = CType(V110(i700).V730(1).sArray(12), Integer)
+        Dim u4 As Integer = CType(V110(i700).V730(1).sArray(13), Integer)
+        Dim u5 As Integer = CType(V110(i700).V730(1).sArray(14), Integer)
+        Dim u6 As Integer = CType(V110(i700).V730(1).sArray(15), Integer)
+        Dim k As Integer = CType(V110(i700).V730(1).sArray(16), Integer)
+        Dim k1 As Integer = CType(V110(i700).V730(1).sArray(17), Integer)
+        Dim k2 As Integer = CType(V110(i700).V730(1).sArray(18), Integer)
+        Dim f As Integer = CType(V110(i700).V730(1).sArray(19), Integer)
+        Dim g As Integer = CType(V110(i700).V730(1).sArray(20), Integer)
+        Dim i As Integer = CType(V110(i700).V730(1).sArray(21), Integer)
 
         'Perffarben
         Dim F1 As Integer = i400 '"Perfzuteilung"
@@ -433,14 +433,14 @@ Partial Public Class VDI_Part05
         Dim i700 As Integer = VDIINDEX_TDF(ordercode, "700") '"Grundausführung"
         ' Every value is read from the second V730 entry of the basic version, positions 3 to 10.
         ' Each must convert to Integer, or the conversion throws.
-        Dim b As Integer = CType(V110(i700).V730()(1).sArray(3), Integer)
-        Dim d As Integer = CType(V110(i700).V730()(1).sArray(4), Integer)
-        Dim l As Integer = CType(V110(i700).V730()(1).sArray(5), Integer)
-        Dim q As Integer = CType(V110(i700).V730()(1).sArray(6), Integer)
-        Dim r As Integer = CType(V110(i700).V730()(1).sArray(7), Integer)
-        Dim h2 As Integer = CType(V110(i700).V730()(1).sArray(8), Integer)
-        Dim k As Integer = CType(V110(i700).V730()(1).sArray(9), Integer)
-        Dim p As Integer = CType(V110(i700).V730()(1).sArray(10), Integer)
+        Dim b As Integer = CType(V110(i700).V730(1).sArray(3), Integer)
+        Dim d As Integer = CType(V110(i700).V730(1).sArray(4), Integer)
+        Dim l As Integer = CType(V110(i700).V730(1).sArray(5), Integer)
+        Dim q As Integer = CType(V110(i700).V730(1).sArray(6), Integer)
+        Dim r As Integer = CType(V110(i700).V730(1).sArray(7), Integer)
+        Dim h2 As Integer = CType(V110(i700).V730(1).sArray(8), Integer)
+        Dim k As Integer = CType(V110(i700).V730(1).sArray(9), Integer)
+        Dim p As Integer = CType(V110(i700).V730(1).sArray(10), Integer)
 
         'Perffarben
         Dim F1 As Integer = i400

@@ -118,17 +118,17 @@ Partial Public Class VDI_Part05
         ' not be -1. DN comes from the size record itself, and the other values come from its
         ' first 730 subrecord.
         DN = V110.V700.Item(Idx700).sArray(8)
-        D3 = CDbl(V110.V700.Item(Idx700).V730.Item(1).sArray(3))
+        D3 = CDbl(V110.V700.Item(Idx700).V730(1).sArray(3))
         ' D4 and D5 are rounded to whole numbers by CInt, and E through L are rounded the same
         ' way. Only D3 keeps its fraction.
-        D4 = CInt(V110.V700.Item(Idx700).V730.Item(1).sArray(4))
-        D5 = CInt(V110.V700.Item(Idx700).V730.Item(1).sArray(5))
-        E = CDbl(CInt(V110.V700.Item(Idx700).V730.Item(1).sArray(6)))
-        F = CDbl(CInt(V110.V700.Item(Idx700).V730.Item(1).sArray(7)))
-        K = CDbl(CInt(V110.V700.Item(Idx700).V730.Item(1).sArray(8)))
-        L2 = CDbl(CInt(V110.V700.Item(Idx700).V730.Item(1).sArray(9)))
+        D4 = CInt(V110.V700.Item(Idx700).V730(1).sArray(4))
+        D5 = CInt(V110.V700.Item(Idx700).V730(1).sArray(5))
+        E = CDbl(CInt(V110.V700.Item(Idx700).V730(1).sArray(6)))
+        F = CDbl(CInt(V110.V700.Item(Idx700).V730(1).sArray(7)))
+        K = CDbl(CInt(V110.V700.Item(Idx700).V730(1).sArray(8)))
+        L2 = CDbl(CInt(V110.V700.Item(Idx700).V730(1).sArray(9)))
         L1 = L2
-        L = CDbl(CInt(V110.V700.Item(Idx700).V730.Item(1).sArray(10)))
+        L = CDbl(CInt(V110.V700.Item(Idx700).V730(1).sArray(10)))
         ' H is the height of a circular arc of radius 0.85·D5 over a chord of length D5. For
         ' example, with D5 = 200 the radius is 170 and the half chord is 100, so H = 170 − √(28900
         ' − 10000) ≈ 32.52.

@@ -26,7 +26,7 @@ Partial Public Class VDI_Part05
                     'Abstützwinkel
                 Case "200"
                     'Plattform -> Plattform Breite (8,9)
-                    Select Case ordercode.NewOrdercode.GetPart(0).GetOption(2).CurrentPresentation
+                    Select Case CType(ordercode, Tools.OrderCode.OrdercodeAdapter).NewOrdercode.GetPart(0).GetOption(2).CurrentPresentation
                         ' Platform index from option 2 of part 0. "TDF", "FDF", "DLQF", "PCD" and
                         ' unlisted codes leave -1.
                         Case "ADLQ" : UEBERHOEHUNG = 1                  'Spurkegel über Auge
@@ -37,7 +37,7 @@ Partial Public Class VDI_Part05
                         Case "VDW"
                             ' For VDW the index depends on the wheel size in part 1, option 0.
                             ' Sizes without an assignment, such as "500x24", leave -1.
-                            Select Case ordercode.NewOrdercode.GetPart(1).GetOption(0).CurrentPresentation
+                            Select Case CType(ordercode, Tools.OrderCode.OrdercodeAdapter).NewOrdercode.GetPart(1).GetOption(0).CurrentPresentation
                                 Case "400x16" : UEBERHOEHUNG = 4
                                 Case "500x24"
                                 Case "600x24"
@@ -71,12 +71,12 @@ Partial Public Class VDI_Part05
                     ' matches, the literal "{0}" remains, and the lookup only finds a record
                     ' carrying that text.
                     Dim ReifenTyp As String = "F660-{0}"
-                    PL_RAD = ordercode.NewOrdercode.GetPart(1).GetOption(0).CurrentPresentation
-                    PASSUNG_IN_TRAVERSE = ordercode.NewOrdercode.GetPart(1).GetOption(1).CurrentPresentation
-                    BREITE = ordercode.NewOrdercode.GetPart(1).GetOption(2).CurrentPresentation
+                    PL_RAD = CType(ordercode, Tools.OrderCode.OrdercodeAdapter).NewOrdercode.GetPart(1).GetOption(0).CurrentPresentation
+                    PASSUNG_IN_TRAVERSE = CType(ordercode, Tools.OrderCode.OrdercodeAdapter).NewOrdercode.GetPart(1).GetOption(1).CurrentPresentation
+                    BREITE = CType(ordercode, Tools.OrderCode.OrdercodeAdapter).NewOrdercode.GetPart(1).GetOption(2).CurrentPresentation
 
 
-                    Select Case ordercode.NewOrdercode.GetPart(0).GetOption(2).CurrentPresentation
+                    Select Case CType(ordercode, Tools.OrderCode.OrdercodeAdapter).NewOrdercode.GetPart(0).GetOption(2).CurrentPresentation
                         Case "VDW"
                             ' Only the listed size and width pairs get a letter. Any other pair
                             ' keeps the unformatted pattern.
@@ -182,9 +182,9 @@ Partial Public Class VDI_Part05
                     ' A tyre lookup of -1 or 0 gives 0 here, not -1.
                     If V700Index < 1 Then Return 0
 
-                    PL_RAD = ordercode.NewOrdercode.GetPart(1).GetOption(0).CurrentPresentation
-                    PASSUNG_IN_TRAVERSE = ordercode.NewOrdercode.GetPart(1).GetOption(1).CurrentPresentation
-                    BREITE = ordercode.NewOrdercode.GetPart(1).GetOption(2).CurrentPresentation
+                    PL_RAD = CType(ordercode, Tools.OrderCode.OrdercodeAdapter).NewOrdercode.GetPart(1).GetOption(0).CurrentPresentation
+                    PASSUNG_IN_TRAVERSE = CType(ordercode, Tools.OrderCode.OrdercodeAdapter).NewOrdercode.GetPart(1).GetOption(1).CurrentPresentation
+                    BREITE = CType(ordercode, Tools.OrderCode.OrdercodeAdapter).NewOrdercode.GetPart(1).GetOption(2).CurrentPresentation
                     Dim Item710 As VDI100.VDI71001 = Nothing
                     ' Matched by toothing equal to the fit option (part 1, option 1). The first
                     ' match wins, and no match leaves -1.
@@ -214,8 +214,8 @@ Partial Public Class VDI_Part05
         ' The same INDEX addresses both V71001 and V730, so both lists must line up. CDbl and CInt
         ' parse with the current culture.
         Dim FS As Double = CDbl(V110(I0100).V71001(INDEX).sArray(2))
-        Dim G1 As Integer = CInt(ordercode.NewOrdercode.GetPart(1).GetOption(2).CurrentPresentation)
-        Dim D As Integer = CInt(ordercode.NewOrdercode.GetPart(1).GetOption(1).CurrentPresentation)
+        Dim G1 As Integer = CInt(CType(ordercode, Tools.OrderCode.OrdercodeAdapter).NewOrdercode.GetPart(1).GetOption(2).CurrentPresentation)
+        Dim D As Integer = CInt(CType(ordercode, Tools.OrderCode.OrdercodeAdapter).NewOrdercode.GetPart(1).GetOption(1).CurrentPresentation)
         Dim M As Double = CDbl(V110(I0100).V730(INDEX).sArray(3))
         Dim A As Double = CDbl(V110(I0100).V730(INDEX).sArray(4))
         Dim L1 As Integer = CInt(V110(I0100).V730(INDEX).sArray(5))

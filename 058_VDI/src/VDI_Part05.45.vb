@@ -72,7 +72,7 @@ Partial Public Class VDI_Part05
             Case "720"
               ' Reuses the "700" size index to pick the record, then always takes entry 1 of its
               ' V720 list.
-              Value = V110(VDIINDEX_F620(V110, ordercode, "700")).V720.Item(1).Index
+              Value = V110(VDIINDEX_F620(V110, ordercode, "700")).V720(1).Index
 
             Case "760"
               Value = 0

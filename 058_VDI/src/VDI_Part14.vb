@@ -885,6 +885,16 @@ Public Class VDI_Part14
         V110 = Value
     End Sub
     ''' <summary>
+    ''' Without product data the geometry is built from the order code alone.
+    ''' </summary>
+    Public Overrides Function CreateVDIGeometrie(_Ordercode As Tools.Interchange.OrderCode.IOrdercodeBase) As VDI_Geometrie
+        Return CreateVDIGeometrie(_Ordercode, Nothing)
+    End Function
+
+    Protected Overrides Function GeoMetrie(ordercode As Tools.Interchange.OrderCode.IOrdercodeBase, vdi800 As String) As Dictionary(Of String, String)
+        Return GeoMetrie(ordercode, vdi800, Nothing)
+    End Function
+    ''' <summary>
     ''' Resolves the variables for the order code and collects the 970 template and the component
     ''' templates. It then reads them from disk and substitutes the variables into the lines.
     ''' </summary>
@@ -1216,7 +1226,7 @@ Public Class VDI_Part14
     Private Function VDIINDEX_MSA(V110 As VDI100.VDI110, ordercode As Tools.Interchange.OrderCode.IOrdercodeBase, Satzart As String) As Integer
         Dim vdiIndex As Integer = -1
 
-        Dim orderCodeParts() As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)
+        Dim orderCodeParts() As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)
         Dim restart As Boolean
         Do
             restart = True
@@ -1259,7 +1269,7 @@ Public Class VDI_Part14
                 Case "460"
 
                 Case "700"
-                    Dim searchProduct As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)(0)
+                    Dim searchProduct As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)(0)
                     Dim specificVDI700 As VDI100.VDI700 = Nothing
                     If V110.V700.Any(Function(p) p IsNot Nothing AndAlso p.Produktname = searchProduct) Then
                         specificVDI700 = V110.V700.First(Function(p) p IsNot Nothing AndAlso p.Produktname = searchProduct)
@@ -1269,7 +1279,7 @@ Public Class VDI_Part14
                     End If
 
                 Case "710.01"
-                    Dim searchBreite As Double = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(0)
+                    Dim searchBreite As Double = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(0)
                     Dim specificVDI71001 As VDI100.VDI71001 = Nothing
                     Dim vdiIndex700 As Integer = VDIINDEX_MSA(V110, ordercode, "700")
                     ' The guard on vdiIndex700 makes a missing product give -1 here instead of
@@ -1282,7 +1292,7 @@ Public Class VDI_Part14
                     End If
 
                 Case "710.02"
-                    Dim searchHoehe As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(1)
+                    Dim searchHoehe As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(1)
                     Dim specificVDI71002 As VDI100.VDI71002 = Nothing
                     Dim vdiIndex700 As Integer = VDIINDEX_MSA(V110, ordercode, "700")
                     If vdiIndex700 > -1 AndAlso V110(vdiIndex700).V71002.Any(Function(p) p IsNot Nothing AndAlso p.Hoehe = searchHoehe) Then
@@ -1293,7 +1303,7 @@ Public Class VDI_Part14
                     End If
 
                 Case "710.03"
-                    Dim searchEinbaulaenge As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(2)
+                    Dim searchEinbaulaenge As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(2)
                     Dim vdiIndex700 As Integer = VDIINDEX_MSA(V110, ordercode, "700")
                     Dim specificVDI71003 As VDI100.VDI71003 = Nothing
                     If vdiIndex700 > -1 Then
@@ -1306,7 +1316,7 @@ Public Class VDI_Part14
                     End If
 
                 Case "710.04"
-                    Dim searchKulissen As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)(2)
+                    Dim searchKulissen As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)(2)
                     Dim vdiIndex700 As Integer = VDIINDEX_MSA(V110, ordercode, "700")
                     Dim specificVDI71004 As VDI100.VDI71004 = Nothing
                     If vdiIndex700 > -1 Then
@@ -1372,7 +1382,7 @@ Public Class VDI_Part14
     End Function
     Private Function VDIINDEX_CAK(V110 As VDI100.VDI110, ordercode As Tools.Interchange.OrderCode.IOrdercodeBase, Satzart As String) As Integer
         Dim vdiIndex As Integer = -1
-        Dim orderCodeParts() As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)
+        Dim orderCodeParts() As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)
         Dim restart As Boolean
 
         Do
@@ -1390,7 +1400,7 @@ Public Class VDI_Part14
 
                 Case "300"
                     ' The execution is the whole W3 part. "000" gives 1 and "VF2" gives 2.
-                    vdiIndex = Array.IndexOf({"", "000", "VF2"}, ordercode.Part(Tools.Interchange.eOrderCodePart.W3))
+                    vdiIndex = Array.IndexOf({"", "000", "VF2"}, ordercode.Part(Tools.Interchange.eOrderCodePart.Attachment))
 
                 Case "350"
 
@@ -1404,12 +1414,12 @@ Public Class VDI_Part14
 
                 Case "700"
                     ' The name is W1, "/" and the W2 part before the first "x".
-                    Dim searchProduct As String = $"{ordercode.Part(Tools.Interchange.eOrderCodePart.W1)}/{ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(0)}"
+                    Dim searchProduct As String = $"{ordercode.Part(Tools.Interchange.eOrderCodePart.Serie)}/{ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(0)}"
                     Dim specificVDI700 As VDI100.VDI700 = V110.V700.First(Function(p) p IsNot Nothing AndAlso p.Produktname = searchProduct)
                     If Not specificVDI700.IsNothing Then vdiIndex = specificVDI700.Index
 
                     If vdiIndex = -1 Then
-                        Dim nenndurchmesser = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(1)
+                        Dim nenndurchmesser = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(1)
                         For Each v700Product In V110.V700
                             If (v700Product IsNot Nothing) AndAlso (v700Product.Nenngroesse.Split("x"c)(1) = nenndurchmesser) Then
                                 vdiIndex = v700Product.Index
@@ -1425,7 +1435,7 @@ Public Class VDI_Part14
                 Case "710.03"
                     ' The length is the W2 part after the first "x", the same field the 700
                     ' fallback uses as the diameter.
-                    Dim searchEinbaulaenge As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(1)
+                    Dim searchEinbaulaenge As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(1)
                     Dim specificVDI71003 As VDI100.VDI71003 = V110(VDIINDEX_CAK(V110, ordercode, "700")).V71003.First(Function(p) p IsNot Nothing AndAlso p.Einbaulaenge = searchEinbaulaenge)
                     If Not specificVDI71003.IsNothing Then
                         vdiIndex = specificVDI71003.Index
@@ -1470,7 +1480,7 @@ Public Class VDI_Part14
     End Function
     Private Function VDIINDEX_CF(V110 As VDI100.VDI110, ordercode As Tools.Interchange.OrderCode.IOrdercodeBase, Satzart As String) As Integer
         Dim vdiIndex As Integer = -1
-        Dim orderCodeParts() As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)
+        Dim orderCodeParts() As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)
         Dim restart As Boolean
 
         Do
@@ -1487,7 +1497,7 @@ Public Class VDI_Part14
                 Case "260"
 
                 Case "300"
-                    vdiIndex = Array.IndexOf({"", "000", "VD2", "AS2", "BK2"}, ordercode.Part(Tools.Interchange.eOrderCodePart.W3))
+                    vdiIndex = Array.IndexOf({"", "000", "VD2", "AS2", "BK2"}, ordercode.Part(Tools.Interchange.eOrderCodePart.Attachment))
 
                 Case "350"
 
@@ -1495,15 +1505,15 @@ Public Class VDI_Part14
 
                 Case "400"
                     ' Both tests run on W1, so a code containing both "050" and "025" ends at 2.
-                    If ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Contains("050") Then vdiIndex = 1
-                    If ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Contains("025") Then vdiIndex = 2
+                    If ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Contains("050") Then vdiIndex = 1
+                    If ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Contains("025") Then vdiIndex = 2
 
                 Case "450"
 
                 Case "460"
 
                 Case "700"
-                    Dim searchProduct As String = $"{ordercode.Part(Tools.Interchange.eOrderCodePart.W1)}/{ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(0)}"
+                    Dim searchProduct As String = $"{ordercode.Part(Tools.Interchange.eOrderCodePart.Serie)}/{ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(0)}"
                     Dim specificVDI700 As VDI100.VDI700 = V110.V700.First(Function(p) p IsNot Nothing AndAlso p.Produktname = searchProduct)
                     If Not specificVDI700.IsNothing Then
                         vdiIndex = specificVDI700.Index
@@ -1514,7 +1524,7 @@ Public Class VDI_Part14
                 Case "710.02"
 
                 Case "710.03"
-                    Dim searchEinbaulaenge As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(1)
+                    Dim searchEinbaulaenge As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(1)
                     Dim specificVDI71003 As VDI100.VDI71003 = V110(VDIINDEX_CF(V110, ordercode, "700")).V71003.First(Function(p) p IsNot Nothing AndAlso p.Einbaulaenge = searchEinbaulaenge)
                     If Not specificVDI71003.IsNothing Then vdiIndex = specificVDI71003.Index
 
@@ -1578,7 +1588,7 @@ Public Class VDI_Part14
     ''' </summary>
     Private Function VDIINDEX_XSA(V110 As VDI100.VDI110, ordercode As Tools.Interchange.OrderCode.IOrdercodeBase, Satzart As String) As Integer
         Dim vdiIndex As Integer = -1
-        Dim orderCodeParts() As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)
+        Dim orderCodeParts() As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)
         Dim restart As Boolean
 
         Do
@@ -1619,7 +1629,7 @@ Public Class VDI_Part14
                 Case "460"
 
                 Case "700"
-                    Dim searchProduct As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)(0)
+                    Dim searchProduct As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)(0)
                     Dim specificVDI700 As VDI100.VDI700 = Nothing
                     If V110.V700.Any(Function(p) p IsNot Nothing AndAlso p.Produktname = searchProduct) Then
                         specificVDI700 = V110.V700.First(Function(p) p IsNot Nothing AndAlso p.Produktname = searchProduct)
@@ -1629,7 +1639,7 @@ Public Class VDI_Part14
                     End If
 
                 Case "710.01"
-                    Dim searchBreite As Double = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(0)
+                    Dim searchBreite As Double = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(0)
                     Dim specificVDI71001 As VDI100.VDI71001 = Nothing
                     If V110(VDIINDEX_XSA(V110, ordercode, "700")).V71001.Any(Function(p) p IsNot Nothing AndAlso p.Breite = searchBreite) Then
                         specificVDI71001 = V110(VDIINDEX_XSA(V110, ordercode, "700")).V71001.First(Function(p) p IsNot Nothing AndAlso p.Breite = searchBreite)
@@ -1639,7 +1649,7 @@ Public Class VDI_Part14
                     End If
 
                 Case "710.02"
-                    Dim searchHoehe As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(1)
+                    Dim searchHoehe As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(1)
                     Dim specificVDI71002 As VDI100.VDI71002 = Nothing
                     If V110(VDIINDEX_XSA(V110, ordercode, "700")).V71002.Any(Function(p) p IsNot Nothing AndAlso p.Hoehe = searchHoehe) Then
                         specificVDI71002 = V110(VDIINDEX_XSA(V110, ordercode, "700")).V71002.First(Function(p) p IsNot Nothing AndAlso p.Hoehe = searchHoehe)
@@ -1649,7 +1659,7 @@ Public Class VDI_Part14
                     End If
 
                 Case "710.03"
-                    Dim searchEinbaulaenge As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(2)
+                    Dim searchEinbaulaenge As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(2)
                     Dim specificVDI71003 As VDI100.VDI71003 = Nothing
                     If V110(VDIINDEX_XSA(V110, ordercode, "700")).V71003.Any(Function(p) p IsNot Nothing AndAlso p.Einbaulaenge = searchEinbaulaenge) Then
                         specificVDI71003 = V110(VDIINDEX_XSA(V110, ordercode, "700")).V71003.First(Function(p) p IsNot Nothing AndAlso p.Einbaulaenge = searchEinbaulaenge)
@@ -1659,7 +1669,7 @@ Public Class VDI_Part14
                     End If
 
                 Case "710.04"
-                    Dim searchKulissen As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)(2)
+                    Dim searchKulissen As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)(2)
                     Dim specificVDI71004 As VDI100.VDI71004 = Nothing
                     If V110(VDIINDEX_XSA(V110, ordercode, "700")).V71004.Any(Function(p) p IsNot Nothing AndAlso p.Kulissenanzahl = searchKulissen) Then
                         specificVDI71004 = V110(VDIINDEX_XSA(V110, ordercode, "700")).V71004.First(Function(p) p IsNot Nothing AndAlso p.Kulissenanzahl = searchKulissen)
@@ -1729,7 +1739,7 @@ Public Class VDI_Part14
     ''' </summary>
     Private Function VDIINDEX_MKA(V110 As VDI100.VDI110, ordercode As Tools.Interchange.OrderCode.IOrdercodeBase, Satzart As String) As Integer
         Dim vdiIndex As Integer = -1
-        Dim orderCodeParts() As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)
+        Dim orderCodeParts() As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)
         Dim restart As Boolean
 
         Do
@@ -1765,7 +1775,7 @@ Public Class VDI_Part14
                 Case "460"
 
                 Case "700"
-                    Dim searchProduct As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)(0)
+                    Dim searchProduct As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)(0)
                     Dim specificVDI700 As VDI100.VDI700 = Nothing
                     If V110.V700.Any(Function(p) p IsNot Nothing AndAlso p.Produktname = searchProduct) Then
                         specificVDI700 = V110.V700.First(Function(p) p IsNot Nothing AndAlso p.Produktname = searchProduct)
@@ -1775,13 +1785,13 @@ Public Class VDI_Part14
                     End If
 
                 Case "710.01"
-                    Dim searchBreite As Double = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(0)
+                    Dim searchBreite As Double = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(0)
                     ' When W2 gives width 0, the width is derived from the three digits after
                     ' "MKA" in the product name as w + 30 + w/10. E.g. MKA200 gives 200 + 30 + 20
                     ' = 250, and MKA100 gives 140. The name must have at least six characters for
                     ' Substring(3, 3).
                     If searchBreite = 0 Then
-                        searchBreite = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)(0).Substring(3, 3)
+                        searchBreite = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)(0).Substring(3, 3)
                         searchBreite = searchBreite + 30 + searchBreite / 10
                     End If
                     Dim specificVDI71001 As VDI100.VDI71001 = Nothing
@@ -1793,7 +1803,7 @@ Public Class VDI_Part14
                     End If
 
                 Case "710.02"
-                    Dim searchHoehe As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(1)
+                    Dim searchHoehe As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(1)
                     Dim specificVDI71002 As VDI100.VDI71002 = Nothing
                     If V110(VDIINDEX_MKA(V110, ordercode, "700")).V71002.Any(Function(p) p IsNot Nothing AndAlso p.Hoehe = searchHoehe) Then
                         specificVDI71002 = V110(VDIINDEX_MKA(V110, ordercode, "700")).V71002.First(Function(p) p IsNot Nothing AndAlso p.Hoehe = searchHoehe)
@@ -1803,14 +1813,14 @@ Public Class VDI_Part14
                     End If
 
                 Case "710.03"
-                    Dim searchEinbaulaenge As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(2)
+                    Dim searchEinbaulaenge As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(2)
                     Dim specificVDI71003 As VDI100.VDI71003 = V110(VDIINDEX_MKA(V110, ordercode, "700")).V71003.First(Function(p) p IsNot Nothing AndAlso p.Einbaulaenge = searchEinbaulaenge)
                     If Not specificVDI71003.IsNothing Then
                         vdiIndex = specificVDI71003.Index
                     End If
 
                 Case "710.04"
-                    Dim searchKulissen As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)(2)
+                    Dim searchKulissen As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)(2)
                     Dim specificVDI71004 As VDI100.VDI71004 = V110(VDIINDEX_MKA(V110, ordercode, "700")).V71004.First(Function(p) p IsNot Nothing AndAlso p.Kulissenanzahl = searchKulissen)
                     If Not specificVDI71004.IsNothing Then
                         vdiIndex = specificVDI71004.Index
@@ -1869,7 +1879,7 @@ Public Class VDI_Part14
     End Function
     Private Function VDIINDEX_XKA(V110 As VDI100.VDI110, ordercode As Tools.Interchange.OrderCode.IOrdercodeBase, Satzart As String) As Integer
         Dim vdiIndex As Integer = -1
-        Dim orderCodeParts() As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)
+        Dim orderCodeParts() As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)
         Dim restart As Boolean
 
         Do
@@ -1903,7 +1913,7 @@ Public Class VDI_Part14
                 Case "460"
 
                 Case "700"
-                    Dim searchProduct As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)(0)
+                    Dim searchProduct As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)(0)
                     Dim specificVDI700 As VDI100.VDI700 = Nothing
                     If V110.V700.Any(Function(p) p IsNot Nothing AndAlso p.Produktname = searchProduct) Then
                         specificVDI700 = V110.V700.First(Function(p) p IsNot Nothing AndAlso p.Produktname = searchProduct)
@@ -1911,11 +1921,11 @@ Public Class VDI_Part14
                     If Not specificVDI700.IsNothing Then vdiIndex = specificVDI700.Index
 
                 Case "710.01"
-                    Dim searchBreite As Double = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(0)
+                    Dim searchBreite As Double = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(0)
                     ' The derivation matches MKA, except that XKA300 maps to 375 instead of the
                     ' formula's 360. XKA100 gives 140 and XKA200 gives 250.
                     If searchBreite = 0 Then
-                        searchBreite = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)(0).Substring(3, 3)
+                        searchBreite = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)(0).Substring(3, 3)
                         If searchBreite = 300 Then
                             searchBreite = 375
                         Else
@@ -1931,7 +1941,7 @@ Public Class VDI_Part14
                     End If
 
                 Case "710.02"
-                    Dim searchHoehe As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(1)
+                    Dim searchHoehe As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(1)
                     Dim specificVDI71002 As VDI100.VDI71002 = Nothing
                     If V110(VDIINDEX_XKA(V110, ordercode, "700")).V71002.Any(Function(p) p IsNot Nothing AndAlso p.Hoehe = searchHoehe) Then
                         specificVDI71002 = V110(VDIINDEX_XKA(V110, ordercode, "700")).V71002.First(Function(p) p IsNot Nothing AndAlso p.Hoehe = searchHoehe)
@@ -1941,14 +1951,14 @@ Public Class VDI_Part14
                     End If
 
                 Case "710.03"
-                    Dim searchEinbaulaenge As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(2)
+                    Dim searchEinbaulaenge As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(2)
                     Dim specificVDI71003 As VDI100.VDI71003 = V110(VDIINDEX_XKA(V110, ordercode, "700")).V71003.First(Function(p) p IsNot Nothing AndAlso p.Einbaulaenge = searchEinbaulaenge)
                     If Not specificVDI71003.IsNothing Then
                         vdiIndex = specificVDI71003.Index
                     End If
 
                 Case "710.04"
-                    Dim searchKulissen As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)(2)
+                    Dim searchKulissen As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)(2)
                     Dim specificVDI71004 As VDI100.VDI71004 = V110(VDIINDEX_XKA(V110, ordercode, "700")).V71004.First(Function(p) p IsNot Nothing AndAlso p.Kulissenanzahl = searchKulissen)
                     If Not specificVDI71004.IsNothing Then
                         vdiIndex = specificVDI71004.Index
@@ -2019,7 +2029,7 @@ Public Class VDI_Part14
     ''' </summary>
     Private Function VDIINDEX_CA(V110 As VDI100.VDI110, ordercode As Tools.Interchange.OrderCode.IOrdercodeBase, Satzart As String) As Integer
         Dim vdiIndex As Integer = -1
-        Dim orderCodeParts() As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Split("-"c)
+        Dim orderCodeParts() As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Split("-"c)
         Dim restart As Boolean
 
         Do
@@ -2036,15 +2046,15 @@ Public Class VDI_Part14
                 Case "260"
 
                 Case "300"
-                    vdiIndex = Array.IndexOf({"", "000", "VF1", "VF2", "VD2"}, ordercode.Part(Tools.Interchange.eOrderCodePart.W3))
+                    vdiIndex = Array.IndexOf({"", "000", "VF1", "VF2", "VD2"}, ordercode.Part(Tools.Interchange.eOrderCodePart.Attachment))
 
                 Case "350"
 
                 Case "360"
 
                 Case "400"
-                    If ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Contains("100") Then vdiIndex = 1
-                    If ordercode.Part(Tools.Interchange.eOrderCodePart.W1).Contains("050") Then vdiIndex = 2
+                    If ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Contains("100") Then vdiIndex = 1
+                    If ordercode.Part(Tools.Interchange.eOrderCodePart.Serie).Contains("050") Then vdiIndex = 2
 
                 Case "450"
 
@@ -2054,7 +2064,7 @@ Public Class VDI_Part14
                     For Each v700Product In V110.V700
                         ' The name is W1, "/" and the W2 part before the first "x". The first
                         ' match wins.
-                        If (v700Product IsNot Nothing) AndAlso (v700Product.Produktname = $"{ordercode.Part(Tools.Interchange.eOrderCodePart.W1)}/{ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(0)}") Then
+                        If (v700Product IsNot Nothing) AndAlso (v700Product.Produktname = $"{ordercode.Part(Tools.Interchange.eOrderCodePart.Serie)}/{ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(0)}") Then
                             vdiIndex = v700Product.Index
                             Exit For
                         End If
@@ -2063,7 +2073,7 @@ Public Class VDI_Part14
                         ' The fallback uses the W2 part after the first "x" as the nominal
                         ' diameter. This path has no CAH-2014 special case: the first Nenngroesse
                         ' match wins.
-                        Dim nenndurchmesser = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(1)
+                        Dim nenndurchmesser = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(1)
                         For Each v700Product In V110.V700
                             If (v700Product IsNot Nothing) AndAlso (v700Product.Nenngroesse.Split("x"c)(1) = nenndurchmesser) Then
                                 vdiIndex = v700Product.Index
@@ -2080,7 +2090,7 @@ Public Class VDI_Part14
                     ' The length is read from the same W2 field that the 700 fallback uses as the
                     ' nominal diameter. First is not guarded, so an unmatched length throws
                     ' InvalidOperationException.
-                    Dim searchEinbaulaenge As String = ordercode.Part(Tools.Interchange.eOrderCodePart.W2).Split("x"c)(1)
+                    Dim searchEinbaulaenge As String = ordercode.Part(Tools.Interchange.eOrderCodePart.Size).Split("x"c)(1)
                     vdiIndex = V110(VDIINDEX_CA(V110, ordercode, "700")).V71003.First(Function(p) p IsNot Nothing AndAlso p.Einbaulaenge = searchEinbaulaenge).Index
 
                 Case "710.04"

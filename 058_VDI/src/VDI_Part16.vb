@@ -800,7 +800,7 @@ Public Class VDI_Part16
         Dim sVDIPath As String = IO.Path.Combine(IO.Path.Combine(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.IEnvironmentService).ApplicationStartupPath.FullName, "Data", "VDI"), sVerzeichnis)
         Dim DicIndex As New Dictionary(Of eVDIIndex, Integer)
         If _Ordercode.VDI800.Length > 0 Then
-            Dim Vdi800Index As Dictionary(Of VDI100.eSatzart, Integer) = V110.V800(_Ordercode.VDI800)
+            Dim Vdi800Index As VDI100.VDI800 = V110.V800(_Ordercode.VDI800)
         End If
         Dim OldCult As Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         ' Switching the thread to en-US makes every Double.ToString in the variable builders write

@@ -279,7 +279,7 @@ Public NotInheritable Class VdiGenerator
             Using gs As New System.IO.Compression.GZipStream(fs, System.IO.Compression.CompressionMode.Decompress)
                 Try
                     Dim f As New BinaryFormatter() With {.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple}
-                    Dim loadedVdi = DirectCast(f.Deserialize(gs), VDI.VDI100.VDI110)
+                    Dim loadedVdi = DirectCast(f.Deserialize(gs), VDI110)
                     result = loadedVdi
                 Catch ex As Exception
                 End Try

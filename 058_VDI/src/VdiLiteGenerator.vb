@@ -28,7 +28,7 @@ Public Class VdiLiteGenerator
 
         Dim rulesLegacyCondition = New AndCondition(New IWhereCondition() {
                                                     New EqualCondition(RulesLegacy.Column.OrdercodeID, ordercodeId),
-                                                    New EqualCondition(RulesLegacy.Column.Funktion, "VDI")
+                                                    New EqualCondition(RulesLegacy.Column.RuleSetName, "VDI")
                                                     })
 
         With ServiceLocator.Current.GetInstance(Of CYSADEX.Data.DataAccess.Interfaces.IRulesRepository)()

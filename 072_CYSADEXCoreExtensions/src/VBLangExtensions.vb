@@ -309,4 +309,22 @@ Public Module VBLang
     End Function
 
 
+    ''' <summary>
+    ''' True when value lies between min and max; the interval type says whether each bound counts.
+    ''' </summary>
+    Public Function interval(value As Double, min As Double, max As Double, type As IntervalType) As Boolean
+        Select Case type
+            Case IntervalType.IncludeMinIncludeMax
+                Return value >= min AndAlso value <= max
+        End Select
+        Return False
+    End Function
+
 End Module
+
+''' <summary>
+''' Which bounds of an interval belong to it, for <see cref="VBLang.interval"/>.
+''' </summary>
+Public Enum IntervalType
+    IncludeMinIncludeMax
+End Enum
