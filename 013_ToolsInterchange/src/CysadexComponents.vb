@@ -32,6 +32,7 @@ Public Enum eOrderCodePart
     Attachment = 2
     MontageWinkel = Attachment
     Accessories = 3
+    Accessory = Accessories
     Surface = 4
     RALColor = 5
     Farbe = RALColor

@@ -18,6 +18,8 @@ Public Enum eFormatOptions
     ShowOnlyTransmittedOptions = 5
     ShowInvisibleCodes = 6
     ShowInvisibleAccessoryCodes = 7
+    NoUnits = Standard
+    Presentation = Standard
 End Enum
 
 Namespace OrderCode
@@ -351,6 +353,7 @@ Namespace OrderCode
         Wall = CInt(2 ^ 25) + 95
         WsWu = CInt(2 ^ 25) + 96
         _2064 = CInt(2 ^ 25) + 97
+        ExcludeRegelungsteile = CInt(2 ^ 25) + 98
 
 
     End Enum

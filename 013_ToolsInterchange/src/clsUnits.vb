@@ -65,6 +65,11 @@ Imports CYSADEX.Core.Extensions
         InsertionLoss  'IL
         m_h = AirVolumeflowRoom
         Pa = AirPressureDrop
+        Raster = RasterUnit
+        TechnicalUnit = DistanceMeter
+        m3ph = AirVolumeflowDiffuser
+        mmAQ = AirPressureDrop
+        NoiseForSPL = SoundPowerLevel
     End Enum
 
 #End Region

@@ -52,6 +52,11 @@ Public Module Zalnero
 		Undefined = 0
 		Widthwise = 1
 		Lengthwise = 2
+		AlongRoomSide = Lengthwise
+		Crosswise = Widthwise
+		None = Undefined
+		eLongitudinal = Lengthwise
+		eTransversal = Widthwise
 	End Enum
 
 	''' <summary> Identifies the slot type </summary>
@@ -59,6 +64,9 @@ Public Module Zalnero
 		Undefined = 0
 		Continuous = 1
 		Discrete = 2
+		eContinuousSlot = Continuous
+		Concrete = Discrete
+		None = Undefined
 	End Enum
 
 	''' <summary> Identifies if the outlet is punctual or slot (e.g. VSD has outlet type slot) </summary>
@@ -66,6 +74,9 @@ Public Module Zalnero
 		Undefined = 0
 		Punctual = 1
 		Slot = 2
+		Light = Punctual
+		eUncompact = Slot
+		None = Undefined
 	End Enum
 
 	''' <summary> Identifies the raster </summary>
@@ -76,6 +87,15 @@ Public Module Zalnero
 		Raster625 = 3
 		ChannelCeiling = 4
 		FreeRaster = 5
+		None = NoRaster
+		eCounterRaster = NoRaster
+		Rectangle = ChannelCeiling
+		Square = Raster600
+		RoomRaster = Raster600
+		Slot = Raster625
+		ArrangementRaster = Raster625
+		SquareVariable = FreeRaster
+		CustomRaster = FreeRaster
 	End Enum
 
 	''' <summary> Identifies the blow out direction </summary>
@@ -90,6 +110,8 @@ Public Module Zalnero
 		AlternatingAngled = 4
 		OneSideHorizontalLeft = 8
 		OneSideHorizontalRight = 16
+		eNone = Undefined
+		eHomogen = OneSideHorizontal
 	End Enum
 
 	''' <summary>Identifies if the blowing direction is to to other slot or to the wall</summary>

@@ -38,6 +38,16 @@ Public Enum PriceType
     PriceAttachements2Only = Attachments2Only
     TotalPrice = Complete
     ClientPrice = Complete
+    ProductOnly = BaseProduct
+    AttachementOnly = AttachmentsOnly
+    Attachement1Only = Attachments1Only
+    Attachement2Only = Attachments2Only
+    Attachement1 = Attachments1Only
+    Attachement2 = Attachments2Only
+    Attachement = AttachmentsOnly
+    Accessory = AccessoriesOnly
+    SalesPrice = Complete
+    EkNetPrice1 = Complete
 End Enum
 
 ''' <summary>
@@ -80,6 +90,12 @@ Public Enum PriceModification
     ApplySurchargeAlwaysAndRebateAlways = RebateAndSurcharge
     Undefined = None
     CompletePrice = [Default]
+    NoModifications = None
+    RebateOnly = Rebate
+    SurchargeOnly = Surcharge
+    BothModifications = RebateAndSurcharge
+    UnitPrice = [Default]
+    PriceUnit = [Default]
 End Enum
 
 ''' <summary>

@@ -86,7 +86,7 @@ Partial Public Class FreeProductData
         Return Double.NaN
       Else
         ' Sales price for a quantity of one.
-        Return Me.Price.GetPriceValue(PriceType.Complete, PriceModification.Default, 1)
+        Return Me.Price.GetPriceValue(PriceType.SalesPrice, PriceModification.UnitPrice, 1)
       End If
     End Get
   End Property

@@ -147,7 +147,7 @@ Public Class OrderCodeWrapper
 				End Select
 			ElseIf oldOrderCode IsNot Nothing Then
 				' The legacy format has a dedicated accessory part and needs no series lookup.
-				Return oldOrderCode.Part(eOrderCodePart.Accessories)
+				Return oldOrderCode.Part(eOrderCodePart.Accessory)
 			Else
 				Return Nothing
 			End If

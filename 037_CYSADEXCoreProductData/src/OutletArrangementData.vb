@@ -134,7 +134,7 @@ Public Class OutletArrangementData
         Public Property Form() As String
             Get
                 If String.IsNullOrEmpty(_Form) Then
-                    If Type = Zalnero.eOutletType.Punctual And Not IsSet Then Return "X"
+                    If Type = Zalnero.eOutletType.Light And Not IsSet Then Return "X"
                     Return "Q"
                 Else
                     Return _Form
@@ -189,8 +189,8 @@ Public Class OutletArrangementData
                 ' Unset sizes fall back to limits. Along the long axis, a slot uses its
                 ' minimum length and any other type its minimum width. Across, the maximum
                 ' width is assumed on an arrangement raster and the minimum width elsewhere.
-                If (orientation = Zalnero.eOrientation.Widthwise And dir = Direction.X) Or
-                   (orientation = Zalnero.eOrientation.Lengthwise And dir = Direction.Y) Then
+                If (orientation = Zalnero.eOrientation.Crosswise And dir = Direction.X) Or
+                   (orientation = Zalnero.eOrientation.AlongRoomSide And dir = Direction.Y) Then
                     If IsSetLength = True Then
                         Return _OutletLength
                     Else
@@ -222,8 +222,8 @@ Public Class OutletArrangementData
             ' return Length in case of orientation is crosswise and x direction or of orientation is along the room side and direction y
             ' return Width in case of orientation is crosswise aond y direction or of orientation is along the room side and direction x
             Get
-                If (orientation = Zalnero.eOrientation.Widthwise And dir = Direction.X) Or
-                   (orientation = Zalnero.eOrientation.Lengthwise And dir = Direction.Y) Then
+                If (orientation = Zalnero.eOrientation.Crosswise And dir = Direction.X) Or
+                   (orientation = Zalnero.eOrientation.AlongRoomSide And dir = Direction.Y) Then
                     If IsSetLength = True Then
                         Return _OutletLength
                     Else
@@ -244,8 +244,8 @@ Public Class OutletArrangementData
             ' return Length in case of orientation is crosswise and x direction or of orientation is along the room side and direction y
             ' return Width in case of orientation is crosswise aond y direction or of orientation is along the room side and direction x
             Get
-                If (orientation = Zalnero.eOrientation.Widthwise And dir = Direction.X) Or
-                   (orientation = Zalnero.eOrientation.Lengthwise And dir = Direction.Y) Then
+                If (orientation = Zalnero.eOrientation.Crosswise And dir = Direction.X) Or
+                   (orientation = Zalnero.eOrientation.AlongRoomSide And dir = Direction.Y) Then
                     If IsSetLength = True Then
                         Return _OutletLength
                     Else
@@ -318,8 +318,8 @@ Public Class OutletArrangementData
 
         Default Public ReadOnly Property MinDistanceToWall(ByVal dir As Direction, ByVal orientation As Zalnero.eOrientation) As Double
             Get
-                If (orientation = Zalnero.eOrientation.Widthwise And dir = Direction.X) Or
-                   (orientation = Zalnero.eOrientation.Lengthwise And dir = Direction.Y) Then
+                If (orientation = Zalnero.eOrientation.Crosswise And dir = Direction.X) Or
+                   (orientation = Zalnero.eOrientation.AlongRoomSide And dir = Direction.Y) Then
                     Return Me.MinDistanceToWallInLength
                 Else
                     Return Me.MinDistanceToWallInWidth
@@ -333,8 +333,8 @@ Public Class OutletArrangementData
         ''' </summary>
         Public ReadOnly Property MinDistanceToNextOutlet(ByVal dir As Direction, ByVal orientation As Zalnero.eOrientation) As Double
             Get
-                If (orientation = Zalnero.eOrientation.Widthwise And dir = Direction.X) Or
-                   (orientation = Zalnero.eOrientation.Lengthwise And dir = Direction.Y) Then
+                If (orientation = Zalnero.eOrientation.Crosswise And dir = Direction.X) Or
+                   (orientation = Zalnero.eOrientation.AlongRoomSide And dir = Direction.Y) Then
                     Return Me.MinSerialDistance
                 Else
                     Return Me.MinParallelDistance
@@ -344,8 +344,8 @@ Public Class OutletArrangementData
 
         Public ReadOnly Property MaxDistanceToNextOutlet(ByVal dir As Direction, ByVal orientation As Zalnero.eOrientation) As Double
             Get
-                If (orientation = Zalnero.eOrientation.Widthwise And dir = Direction.X) Or
-                   (orientation = Zalnero.eOrientation.Lengthwise And dir = Direction.Y) Then
+                If (orientation = Zalnero.eOrientation.Crosswise And dir = Direction.X) Or
+                   (orientation = Zalnero.eOrientation.AlongRoomSide And dir = Direction.Y) Then
                     Return Me.MaxSerialDistance
                 Else
                     Return Me.MaxParallelDistance
@@ -445,7 +445,7 @@ Public Class OutletArrangementData
         End If
         If _outlet Is Nothing Then
             _outlet = New Outlet
-            _outlet.Type = Zalnero.eOutletType.Undefined
+            _outlet.Type = Zalnero.eOutletType.None
         End If
         If _Raster Is Nothing Then
             _Raster = New RasterDataObject
@@ -585,10 +585,10 @@ Public Class OutletArrangementData
                 Me._SymmetricalArrangement = True
                 If Me.OutletType = Zalnero.eOutletType.Slot Then
                     Me._SlotType = Zalnero.eSlotType.Continuous
-                    Me._Orientation = Zalnero.eOrientation.Lengthwise
+                    Me._Orientation = Zalnero.eOrientation.AlongRoomSide
                 Else
-                    Me._SlotType = Zalnero.eSlotType.Undefined
-                    Me._Orientation = Zalnero.eOrientation.Undefined
+                    Me._SlotType = Zalnero.eSlotType.None
+                    Me._Orientation = Zalnero.eOrientation.None
                 End If
                 ResetNumberAndDistanceOfElements()
                 ' The slot fills the longest active length the current margins allow.
@@ -614,7 +614,7 @@ Public Class OutletArrangementData
                 End If
                 'Round ActiveL, X1 and B
                 If _SlotType = Zalnero.eSlotType.Continuous Then
-                    If _Orientation = Zalnero.eOrientation.Lengthwise Then
+                    If _Orientation = Zalnero.eOrientation.AlongRoomSide Then
                         _ActiveL.Value = JustifyByRaster(_ActiveL.Value, RasterJustification.inPlatesX, JustificationMode.Nearest)
                     Else
                         _ActiveL.Value = JustifyByRaster(_ActiveL.Value, RasterJustification.inPlatesY, JustificationMode.Nearest)
@@ -858,7 +858,7 @@ Public Class OutletArrangementData
     ''' </summary>
     Private ReadOnly Property MinDistanceToWallInX() As Double
         Get
-            If Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+            If Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
                 Return Me._restrictions.MinDistanceToWallInWidth
             Else
                 Return Me._restrictions.MinDistanceToWallInLength
@@ -868,7 +868,7 @@ Public Class OutletArrangementData
 
     Private ReadOnly Property MinDistanceToWallInY() As Double
         Get
-            If Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+            If Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
                 Return Me._restrictions.MinDistanceToWallInLength
             Else
                 Return Me._restrictions.MinDistanceToWallInWidth
@@ -884,7 +884,7 @@ Public Class OutletArrangementData
     Private Function MaxActiveL() As Double
         Dim result As Double
         result = 0
-        If Me.Orientation = Zalnero.eOrientation.Widthwise Then
+        If Me.Orientation = Zalnero.eOrientation.Crosswise Then
             If Me.AsymmetricalArrangement Then                                                                    'ImprovementNumber = 8
                 If InvolveRasterInX Or Me.InvolveChannelAndRasterInX Then
                     result = Me._roomWidthInX.Value - Me.RasterOffcutX - Me.X1.Value
@@ -894,7 +894,7 @@ Public Class OutletArrangementData
             Else
                 result = Me.WidthUseable
             End If
-        ElseIf Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+        ElseIf Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
             If Me.AsymmetricalArrangement Then                                                                 'ImprovementNumber = 7
                 If Me.InvolveRasterInY Or Me.InvolveChannelAndRasterInY Then
                     result = Me._roomLengthInY.Value - Me.RasterOffcutY - Me.Y1.Value
@@ -918,7 +918,7 @@ Public Class OutletArrangementData
             Dim result As Double
 
             Select Case True
-                Case _SlotType = Zalnero.eSlotType.Continuous And _Orientation = Zalnero.eOrientation.Widthwise
+                Case _SlotType = Zalnero.eSlotType.Continuous And _Orientation = Zalnero.eOrientation.Crosswise
                     result = Me.RasterOffsetX
                 Case InvolveChannelAndRasterInX
                     ' Channel case: at least the raster's own minimum wall distance plus half
@@ -953,7 +953,7 @@ Public Class OutletArrangementData
             Dim result As Double
 
             Select Case True
-                Case _SlotType = Zalnero.eSlotType.Continuous And _Orientation = Zalnero.eOrientation.Widthwise
+                Case _SlotType = Zalnero.eSlotType.Continuous And _Orientation = Zalnero.eOrientation.Crosswise
                     result = Me.RasterOffcutX
                 Case InvolveChannelAndRasterInX
                     result = Math.Max(Me.MinDistanceToWallInX, Me._Raster.MinimumDistanceToWallInX.Value + Me.OutletSizeInX / 2)
@@ -982,7 +982,7 @@ Public Class OutletArrangementData
             Dim result As Double
 
             Select Case True
-                Case Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Lengthwise
+                Case Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.AlongRoomSide
                     result = Me.RasterOffsetY
                 Case Me.InvolveChannelAndRasterInY
                     result = Math.Max(Me.MinDistanceToWallInY, Me._Raster.MinimumDistanceToWallInY.Value + Me.OutletSizeInY / 2)
@@ -1010,7 +1010,7 @@ Public Class OutletArrangementData
             Dim result As Double
 
             Select Case True
-                Case Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Lengthwise
+                Case Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.AlongRoomSide
                     result = Me.RasterOffcutY
                 Case Me.InvolveChannelAndRasterInY
                     result = Math.Max(Me.MinDistanceToWallInY, Me._Raster.MinimumDistanceToWallInY.Value + Me.OutletSizeInY / 2)
@@ -1042,7 +1042,7 @@ Public Class OutletArrangementData
         End If
 
         Select Case True
-            Case Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Widthwise
+            Case Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Crosswise
                 result = Me.RasterOffsetX
             Case Me.InvolveRasterInX Or Me.InvolveChannelAndRasterInX
                 If Me.MinDistanceToWallInX < Me.RasterOffsetX + Me.OutletCutoutSizeInX / 2 Then
@@ -1066,7 +1066,7 @@ Public Class OutletArrangementData
             result = 0
         End If
         Select Case True
-            Case Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Lengthwise
+            Case Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.AlongRoomSide
                 result = Me.RasterOffsetY
             Case Me.InvolveRasterInY Or Me.InvolveChannelAndRasterInY
                 If Me.MinDistanceToWallInY < Me.RasterOffsetY + Me.OutletCutoutSizeInY / 2 Then
@@ -1096,7 +1096,7 @@ Public Class OutletArrangementData
         If Me.SymmetricalArrangement Then
             result = Me._roomWidthInX.Value
         Else
-            If (Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Widthwise) Then
+            If (Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Crosswise) Then
                 ActiveSpacingInX = Me._ActiveL.Value
             Else
                 ' ResetNumberAndDistanceOfElements sets ElementsInWidth to NaN only for a
@@ -1105,7 +1105,7 @@ Public Class OutletArrangementData
             End If
 
             Select Case True
-                Case Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Widthwise
+                Case Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Crosswise
                     result = Me._roomWidthInX.Value - ActiveSpacingInX - Me.RasterOffcutX
                 Case Me.InvolveRasterInX Or Me.InvolveChannelAndRasterInX
                     If Me.MinDistanceToWallInX < (Me.RasterOffcutX + Me.OutletCutoutSizeInX / 2) Then
@@ -1130,14 +1130,14 @@ Public Class OutletArrangementData
         If Me.SymmetricalArrangement Then
             result = Me._roomLengthInY.Value
         Else
-            If (Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Lengthwise) Then
+            If (Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.AlongRoomSide) Then
                 ActiveSpacingInY = Me._ActiveL.Value   'ImprovementNumber = 9
             Else
                 ActiveSpacingInY = Me.ValueOf(Me._distanceBetweenElementsInY) * (Me._ElementsInLength.Value - 1)
             End If
 
             Select Case True
-                Case Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Lengthwise
+                Case Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.AlongRoomSide
                     result = Me._roomLengthInY.Value - ActiveSpacingInY - Me.RasterOffcutY
                 Case Me.InvolveRasterInY Or Me.InvolveChannelAndRasterInY
                     If Me.MinDistanceToWallInY < Me.RasterOffcutY + Me.OutletCutoutSizeInY / 2 Then
@@ -1231,7 +1231,7 @@ Public Class OutletArrangementData
         Dim NewSpan As Double
 
         If Me.OutletType = Zalnero.eOutletType.Slot AndAlso Me.SlotType = Zalnero.eSlotType.Continuous AndAlso
-            Me.Orientation = Zalnero.eOrientation.Widthwise Then 'ImprovementNumber = 10
+            Me.Orientation = Zalnero.eOrientation.Crosswise Then 'ImprovementNumber = 10
             Me._distanceBetweenElementsInX.Value = Double.NaN
         ElseIf Me._ElementsInWidth.Value <= 1 Then
             Me._distanceBetweenElementsInX.Value = Double.NaN
@@ -1254,7 +1254,7 @@ Public Class OutletArrangementData
         Dim NewSpan As Double
 
         If Me.OutletType = Zalnero.eOutletType.Slot AndAlso Me.SlotType = Zalnero.eSlotType.Continuous AndAlso
-           Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+           Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
             Me._distanceBetweenElementsInY.Value = Double.NaN 'ImprovementNumber = 10
         ElseIf Me._ElementsInLength.Value <= 1 Then
             Me._distanceBetweenElementsInY.Value = Double.NaN
@@ -1282,7 +1282,7 @@ Public Class OutletArrangementData
 
 
         If Me.SymmetricalArrangement Then
-            If (Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Widthwise) Then
+            If (Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Crosswise) Then
                 If _AutomaticalArrangement = True Then
                     If InvolveRasterInX Then
                         ' The automatic continuous slot starts at the first plate edge, or at
@@ -1320,7 +1320,7 @@ Public Class OutletArrangementData
                     Me._X1.Value = (Me._roomWidthInX.Value - sumOfBWOutlets) / 2 'ImprovementNumber = 15
                 End If
             End If
-            If (Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Lengthwise) Then
+            If (Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.AlongRoomSide) Then
                 If _AutomaticalArrangement = True Then
                     If Me.InvolveRasterInY Then
                         Me._Y1.Value = Me.RasterOffsetY 'ImprovementNumber = 17
@@ -1357,7 +1357,7 @@ Public Class OutletArrangementData
                 'Set Raster arrangementvalues
                 Me._Raster.ChannelWidthInX = Me.OutletWidth
                 Me._Raster.ChannelWidthInY = Me.OutletWidth
-                If Me._Orientation = Zalnero.eOrientation.Lengthwise Then
+                If Me._Orientation = Zalnero.eOrientation.AlongRoomSide Then
                     Me._Raster.ChannelsInX = Me._ElementsInWidth.Value
                     Me._Raster.ChannelsInY = 0
                 Else
@@ -1383,7 +1383,7 @@ Public Class OutletArrangementData
     Private Sub FitX1andY1toRaster()
         If Me.AsymmetricalArrangement Then
             If InvolveRasterInX Or InvolveChannelAndRasterInX Then
-                If Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Widthwise Then
+                If Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Crosswise Then
                     ' A continuous crosswise slot start snaps to a plate edge counted from the
                     ' raster offset.
                     Me._X1.Value = Me.RasterOffsetX + Me.JustifyByRaster(Me._X1.Value - Me.RasterOffsetX,
@@ -1408,7 +1408,7 @@ Public Class OutletArrangementData
                 End If
             End If
             If InvolveRasterInY Or InvolveChannelAndRasterInY Then
-                If Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Lengthwise Then
+                If Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.AlongRoomSide Then
                     Me._Y1.Value = Me.RasterOffsetY + Me.JustifyByRaster(Me._Y1.Value - Me.RasterOffsetY,
                     RasterJustification.inPlatesY, JustificationMode.Nearest)
                 ElseIf Me.InvolveRasterInY Then
@@ -1568,7 +1568,7 @@ Public Class OutletArrangementData
                 Return Me.X1.Value
             ElseIf Me._outlet.Type = Zalnero.eOutletType.Slot _
                     And Me._SlotType = Zalnero.eSlotType.Continuous _
-                    And Me._Orientation = Zalnero.eOrientation.Widthwise Then
+                    And Me._Orientation = Zalnero.eOrientation.Crosswise Then
                 Return Me._roomWidthInX.Value - Me.ActiveL.Value - Me._X1.Value  'ImprovementNumber = 27
             Else
                 Return Me._roomWidthInX.Value - (Me._ElementsInWidth.Value - 1) * Me.ValueOf(Me._distanceBetweenElementsInX) - Me._X1.Value
@@ -1582,7 +1582,7 @@ Public Class OutletArrangementData
                 Return Me.Y1.Value
             ElseIf Me._outlet.Type = Zalnero.eOutletType.Slot _
                     And Me._SlotType = Zalnero.eSlotType.Continuous _
-                    And Me._Orientation = Zalnero.eOrientation.Lengthwise Then
+                    And Me._Orientation = Zalnero.eOrientation.AlongRoomSide Then
                 Return Me._roomLengthInY.Value - Me.ActiveL.Value - Me._Y1.Value  'ImprovementNumber = 26
             Else
                 Return Me._roomLengthInY.Value - (Me._ElementsInLength.Value - 1) * Me.ValueOf(Me._distanceBetweenElementsInY) - Me._Y1.Value
@@ -1596,14 +1596,14 @@ Public Class OutletArrangementData
     ''' </summary>
     Public Property B() As MinMaxValue
         Get
-            If Me.SlotType = Zalnero.eSlotType.Continuous And Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+            If Me.SlotType = Zalnero.eSlotType.Continuous And Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
                 Return Me.SpanInY
             End If
             Return Me.SpanInX
         End Get
         Set(ByVal Value As MinMaxValue)
             SyncLock _syncLock
-                If Me.SlotType = Zalnero.eSlotType.Continuous And Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+                If Me.SlotType = Zalnero.eSlotType.Continuous And Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
                     Me.SpanInY = Value
                 Else
                     Me.SpanInX = Value
@@ -1614,7 +1614,7 @@ Public Class OutletArrangementData
 
     Public Property A() As MinMaxValue
         Get
-            If Me.SlotType = Zalnero.eSlotType.Continuous And Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+            If Me.SlotType = Zalnero.eSlotType.Continuous And Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
                 Return Me.SpanInX
             End If
             Return Me.SpanInY
@@ -1622,7 +1622,7 @@ Public Class OutletArrangementData
         Set(ByVal Value As MinMaxValue)
             ' SyncLock is re-entrant, so the lock taken again inside SpanInX does not block.
             SyncLock _syncLock
-                If Me.SlotType = Zalnero.eSlotType.Continuous And Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+                If Me.SlotType = Zalnero.eSlotType.Continuous And Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
                     Me.SpanInX = Value
                 Else
                     Me.SpanInY = Value
@@ -1752,7 +1752,7 @@ Public Class OutletArrangementData
                     ' ActiveL is refilled with the whole useable length along the new
                     ' direction, snapped to the nearest whole plate and never stepping past
                     ' that length.
-                    If Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+                    If Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
                         'Rotated mit select all
                         Me._ActiveL.Value = JustifyByRaster(LengthUseable * ScaleLength, RasterJustification.inPlatesY, JustificationMode.Nearest, Me.LengthUseable)
                     Else
@@ -1812,12 +1812,12 @@ Public Class OutletArrangementData
                 If _AutomaticalArrangement = True Then
                     ' In automatic mode only a continuous crosswise slot needs refitting; the
                     ' calls below recompute the rest.
-                    If _SlotType = Zalnero.eSlotType.Continuous And _Orientation = Zalnero.eOrientation.Widthwise Then _ActiveL.Value = MaxActiveL()
+                    If _SlotType = Zalnero.eSlotType.Continuous And _Orientation = Zalnero.eOrientation.Crosswise Then _ActiveL.Value = MaxActiveL()
                 Else
                     ' Manual mode keeps the count unless it no longer fits the new width.
                     _ElementsInWidth.Value = Math.Min(Me._ElementsInWidth.Value, MaxElementsInX)
                     Me.CalculateSpacingInX()
-                    If _SlotType = Zalnero.eSlotType.Continuous And _Orientation = Zalnero.eOrientation.Widthwise Then Me._ActiveL.Value = 'ImprovementNumber = 32
+                    If _SlotType = Zalnero.eSlotType.Continuous And _Orientation = Zalnero.eOrientation.Crosswise Then Me._ActiveL.Value = 'ImprovementNumber = 32
                      JustifyByRaster(Math.Min(_ActiveL.Value, MaxActiveL()), RasterJustification.inPlatesX, JustificationMode.Nearest, WidthUseable)  'ImprovementNumber = 31
 
                 End If
@@ -1837,13 +1837,13 @@ Public Class OutletArrangementData
                 Me._Raster.Length = Value
             End If
             If _AutomaticalArrangement = True Then
-                If _SlotType = Zalnero.eSlotType.Continuous And _Orientation = Zalnero.eOrientation.Lengthwise Then
+                If _SlotType = Zalnero.eSlotType.Continuous And _Orientation = Zalnero.eOrientation.AlongRoomSide Then
                     _ActiveL.Value = MaxActiveL() 'ImprovementNumber = 28
                 End If
             Else
                 _ElementsInLength.Value = Math.Min(Me._ElementsInLength.Value, MaxElementsInY())
                 Me.CalculateSpacingInY()
-                If _SlotType = Zalnero.eSlotType.Continuous And _Orientation = Zalnero.eOrientation.Lengthwise Then Me._ActiveL.Value = 'ImprovementNumber = 31
+                If _SlotType = Zalnero.eSlotType.Continuous And _Orientation = Zalnero.eOrientation.AlongRoomSide Then Me._ActiveL.Value = 'ImprovementNumber = 31
                     JustifyByRaster(Math.Min(_ActiveL.Value, MaxActiveL()), RasterJustification.inPlatesY, JustificationMode.Nearest, LengthUseable)
             End If
             Me.CalculateX1andY1Values()
@@ -1860,7 +1860,7 @@ Public Class OutletArrangementData
                 ' Snapped to the nearest plate along the slot direction, never stepping past
                 ' the useable length.
                 Me._ActiveL = Value
-                If Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+                If Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
                     Me._ActiveL.Value = JustifyByRaster(_ActiveL.Value,
                                                         RasterJustification.inPlatesY, JustificationMode.Nearest, LengthUseable) 'ImprovementNumber = 33
                 Else
@@ -1882,7 +1882,7 @@ Public Class OutletArrangementData
     Public ReadOnly Property TotalActiveL() As Double
         Get
             If Me.OutletType = Zalnero.eOutletType.Slot AndAlso Me.SlotType = Zalnero.eSlotType.Continuous Then
-                If Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+                If Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
                     Return Me.ActiveL.Value * Me.ElementsInWidth.Value
                 Else
                     Return Me.ActiveL.Value * Me.ElementsInLength.Value
@@ -1902,7 +1902,7 @@ Public Class OutletArrangementData
         Get
             ' AlongRoomSide with X always selects the width branch of Outlet.Size, whatever
             ' the current orientation.
-            Return Me._outlet.Size(Direction.X, Zalnero.eOrientation.Lengthwise, Raster.IsArrangementRaster()) 'Scheinbar immer aufruf für - () nicht erlaubt
+            Return Me._outlet.Size(Direction.X, Zalnero.eOrientation.AlongRoomSide, Raster.IsArrangementRaster()) 'Scheinbar immer aufruf für - () nicht erlaubt
         End Get
         Set(ByVal Value As Double)
 
@@ -1915,8 +1915,8 @@ Public Class OutletArrangementData
                 ' going to even. Example: A 2.4, old width 0.624 and plates of 0.6 give 1.776
                 ' / 0.6 = 2.96, so three plates.
                 If Raster.IsArrangementRaster = True Then
-                    dMasterValue = If(_Orientation = Zalnero.eOrientation.Lengthwise, Me.Raster.SizeX.Value, Me.Raster.SizeY.Value)
-                    nMasterNumber = CInt((Me.ValueOf(A) - Me._outlet.MaxOrRealSize(Direction.X, Zalnero.eOrientation.Lengthwise)) / dMasterValue)
+                    dMasterValue = If(_Orientation = Zalnero.eOrientation.AlongRoomSide, Me.Raster.SizeX.Value, Me.Raster.SizeY.Value)
+                    nMasterNumber = CInt((Me.ValueOf(A) - Me._outlet.MaxOrRealSize(Direction.X, Zalnero.eOrientation.AlongRoomSide)) / dMasterValue)
                 End If
 
                 Me._outlet.Width = Value
@@ -1924,7 +1924,7 @@ Public Class OutletArrangementData
                     ' Keeps that plate count and adds the new width: three plates of 0.6 with
                     ' width 0.3 give A = 2.1.
                     Me.A.Value = dMasterValue * nMasterNumber + Value
-                    If Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+                    If Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
                         Me.A.Value = JustifyByRaster(A.Value, RasterJustification.inBetweenX, JustificationMode.Nearest)  'ImprovementNumber = 33
                     Else
                         Me.A.Value = JustifyByRaster(A.Value, RasterJustification.inBetweenY, JustificationMode.Nearest) 'ImprovementNumber = 33
@@ -1946,7 +1946,7 @@ Public Class OutletArrangementData
         Get
             ' Crosswise with X selects the length branch, again independent of the current
             ' orientation.
-            Return Me._outlet.Size(Direction.X, Zalnero.eOrientation.Widthwise, Raster.IsArrangementRaster()) 'Scheinbar immer aufruf für - () nicht erlaubt
+            Return Me._outlet.Size(Direction.X, Zalnero.eOrientation.Crosswise, Raster.IsArrangementRaster()) 'Scheinbar immer aufruf für - () nicht erlaubt
         End Get
         Set(ByVal Value As Double)
 
@@ -1996,10 +1996,10 @@ Public Class OutletArrangementData
                         Me._SymmetricalArrangement = True   'ImprovementNumber = 34
                         If Me.OutletType = Zalnero.eOutletType.Slot Then
                             Me._SlotType = Zalnero.eSlotType.Continuous 'ImprovementNumber = 35
-                            Me._Orientation = Zalnero.eOrientation.Lengthwise 'ImprovementNumber = 36
+                            Me._Orientation = Zalnero.eOrientation.AlongRoomSide 'ImprovementNumber = 36
                         Else
-                            Me._SlotType = Zalnero.eSlotType.Undefined   'ImprovementNumber = 35
-                            Me._Orientation = Zalnero.eOrientation.Undefined 'ImprovementNumber = 36
+                            Me._SlotType = Zalnero.eSlotType.None   'ImprovementNumber = 35
+                            Me._Orientation = Zalnero.eOrientation.None 'ImprovementNumber = 36
                         End If
                     End If
                     ' Switching either way discards counts and spacings and refills ActiveL.
@@ -2020,9 +2020,9 @@ Public Class OutletArrangementData
         If Me._outlet.Type = Zalnero.eOutletType.Slot Then
             Me.SlotType = Zalnero.eSlotType.Continuous
         Else
-            Me.SlotType = Zalnero.eSlotType.Discrete
+            Me.SlotType = Zalnero.eSlotType.Concrete
         End If
-        Me.Orientation = Zalnero.eOrientation.Lengthwise
+        Me.Orientation = Zalnero.eOrientation.AlongRoomSide
     End Sub
 
     ''' <summary>
@@ -2032,7 +2032,7 @@ Public Class OutletArrangementData
     ''' </summary>
     Private Sub ResetNumberAndDistanceOfElements()
         If Me.OutletType = Zalnero.eOutletType.Slot AndAlso Me.SlotType = Zalnero.eSlotType.Continuous Then
-            If Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+            If Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
                 Me._ElementsInWidth.Value = 1
                 Me._ElementsInLength.Value = Double.NaN
                 ' Without a grid in that direction, JustifyByRaster returns the room length
@@ -2127,8 +2127,8 @@ Public Class OutletArrangementData
     ''' </summary>
     Private ReadOnly Property InvolveRasterInX() As Boolean
         Get
-            If Me._Raster IsNot Nothing AndAlso {Zalnero.eRaster.Raster600, Zalnero.eRaster.FreeRaster, Zalnero.eRaster.Raster625}.Contains(_Raster.Type) AndAlso
-               (Not Me._Raster.IsArrangementRaster() Or (Me._Raster.IsArrangementRaster() And Not Me.Orientation = Zalnero.eOrientation.Lengthwise)) Then
+            If Me._Raster IsNot Nothing AndAlso {Zalnero.eRaster.RoomRaster, Zalnero.eRaster.CustomRaster, Zalnero.eRaster.ArrangementRaster}.Contains(_Raster.Type) AndAlso
+               (Not Me._Raster.IsArrangementRaster() Or (Me._Raster.IsArrangementRaster() And Not Me.Orientation = Zalnero.eOrientation.AlongRoomSide)) Then
                 Return True
             End If
             Return False
@@ -2141,8 +2141,8 @@ Public Class OutletArrangementData
     ''' </summary>
     Private ReadOnly Property InvolveRasterInY() As Boolean
         Get
-            If Me._Raster IsNot Nothing AndAlso {Zalnero.eRaster.Raster600, Zalnero.eRaster.FreeRaster, Zalnero.eRaster.Raster625}.Contains(_Raster.Type) AndAlso
-               (Not Me._Raster.IsArrangementRaster Or (Me._Raster.IsArrangementRaster And Not Me.Orientation = Zalnero.eOrientation.Widthwise)) Then
+            If Me._Raster IsNot Nothing AndAlso {Zalnero.eRaster.RoomRaster, Zalnero.eRaster.CustomRaster, Zalnero.eRaster.ArrangementRaster}.Contains(_Raster.Type) AndAlso
+               (Not Me._Raster.IsArrangementRaster Or (Me._Raster.IsArrangementRaster And Not Me.Orientation = Zalnero.eOrientation.Crosswise)) Then
                 Return True
             End If
             Return False
@@ -2157,7 +2157,7 @@ Public Class OutletArrangementData
         Get
             If Me._Raster IsNot Nothing AndAlso
                Me._Raster.IsArrangementRaster() AndAlso
-               Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+               Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
                 Return True
             End If
             Return False
@@ -2168,7 +2168,7 @@ Public Class OutletArrangementData
         Get
             If Me._Raster IsNot Nothing AndAlso
                Me._Raster.IsArrangementRaster() AndAlso
-               Me.Orientation = Zalnero.eOrientation.Widthwise Then
+               Me.Orientation = Zalnero.eOrientation.Crosswise Then
                 Return True
             End If
             Return False
@@ -2363,9 +2363,9 @@ Public Class OutletArrangementData
     Public ReadOnly Property SpacingUnitInX() As Tools.Interchange.clsUnits.eUnit
         Get
             If Me.InvolveRasterInX Or Me.InvolveChannelAndRasterInX Then
-                Return Tools.Interchange.clsUnits.eUnit.RasterUnit
+                Return Tools.Interchange.clsUnits.eUnit.Raster
             Else
-                Return Tools.Interchange.clsUnits.eUnit.DistanceMeter
+                Return Tools.Interchange.clsUnits.eUnit.TechnicalUnit
             End If
         End Get
     End Property
@@ -2377,9 +2377,9 @@ Public Class OutletArrangementData
     Public ReadOnly Property SpacingUnitInY() As Tools.Interchange.clsUnits.eUnit
         Get
             If Me.InvolveRasterInY Or Me.InvolveChannelAndRasterInY Then
-                Return Tools.Interchange.clsUnits.eUnit.RasterUnit
+                Return Tools.Interchange.clsUnits.eUnit.Raster
             Else
-                Return Tools.Interchange.clsUnits.eUnit.DistanceMeter
+                Return Tools.Interchange.clsUnits.eUnit.TechnicalUnit
             End If
         End Get
     End Property
@@ -2402,7 +2402,7 @@ Public Class OutletArrangementData
                 nMaxValue = Me._X1.MaxValue
                 nMinValue = Me._X1.MinValue
             ElseIf Me.InvolveRasterInX Or Me.InvolveChannelAndRasterInX Then
-                If Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Widthwise Then
+                If Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Crosswise Then
                     nValue = CInt((Me._X1.Value - Me.RasterOffsetX) / Me._Raster.SizeX.Value)
                     nMinValue = CInt((Me._X1.MinValue - Me.RasterOffsetX) / Me._Raster.SizeX.Value)
                     nMaxValue = CInt((Me._X1.MaxValue - Me.RasterOffsetX) / Me._Raster.SizeX.Value)
@@ -2427,7 +2427,7 @@ Public Class OutletArrangementData
             If Double.IsNaN(value.Value) Then
                 nRealValue = value.Value
             ElseIf Me.InvolveRasterInX Or Me.InvolveChannelAndRasterInX Then
-                If Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Widthwise Then
+                If Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Crosswise Then
                     nRealValue = value.Value * Me._Raster.SizeX.Value + Me.RasterOffsetX
                     nRealMinValue = value.MinValue * Me._Raster.SizeX.Value + Me.RasterOffsetX
                     nRealMaxValue = value.MaxValue * Me._Raster.SizeX.Value + Me.RasterOffsetX
@@ -2459,7 +2459,7 @@ Public Class OutletArrangementData
                 nMaxValue = Me._Y1.MaxValue
                 nMinValue = Me._Y1.MinValue
             ElseIf Me.InvolveRasterInY Or Me.InvolveChannelAndRasterInY Then
-                If Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Lengthwise Then
+                If Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.AlongRoomSide Then
                     nValue = CInt((Me._Y1.Value - Me.RasterOffsetY) / Me._Raster.SizeY.Value)
                     nMinValue = CInt((Me._Y1.MinValue - Me.RasterOffsetY) / Me._Raster.SizeY.Value)
                     nMaxValue = CInt((Me._Y1.MaxValue - Me.RasterOffsetY) / Me._Raster.SizeY.Value)
@@ -2482,7 +2482,7 @@ Public Class OutletArrangementData
             If Double.IsNaN(value.Value) Then
                 nRealValue = value.Value
             ElseIf Me.InvolveRasterInY Or Me.InvolveChannelAndRasterInY Then
-                If Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Lengthwise Then
+                If Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.AlongRoomSide Then
                     nRealValue = value.Value * Me._Raster.SizeY.Value + Me.RasterOffsetY
                     nRealMinValue = value.MinValue * Me._Raster.SizeY.Value + Me.RasterOffsetY
                     nRealMaxValue = value.MaxValue * Me._Raster.SizeY.Value + Me.RasterOffsetY
@@ -2507,13 +2507,13 @@ Public Class OutletArrangementData
     Public Property MountingLenght() As MinMaxValue
         Get
             ' Dimension: Raster
-            If Me.InvolveRasterInX And Me.Orientation = Zalnero.eOrientation.Widthwise Then
+            If Me.InvolveRasterInX And Me.Orientation = Zalnero.eOrientation.Crosswise Then
                 ' ActiveL in whole plates, with a lower limit of one plate: 4.8 on 0.6 plates
                 ' is 8.
                 Return New MinMaxValue((Me._ActiveL.Value / Me._Raster.SizeX.Value).GetFloor, 1,
                                        (Me._ActiveL.MaxValue / Me._Raster.SizeX.Value).GetFloor,
                                        (Me._ActiveL.Value / Me._Raster.SizeX.Value).GetFloor)
-            ElseIf Me.InvolveRasterInY And Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+            ElseIf Me.InvolveRasterInY And Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
                 Return New MinMaxValue((Me._ActiveL.Value / Me._Raster.SizeY.Value).GetFloor, 1,
                                        (Me._ActiveL.MaxValue / Me._Raster.SizeY.Value).GetFloor,
                                        (Me._ActiveL.Value / Me._Raster.SizeY.Value).GetFloor)
@@ -2522,12 +2522,12 @@ Public Class OutletArrangementData
         End Get
         Set(value As MinMaxValue)
             ' Dimension: Raster
-            If Me.InvolveRasterInX And Me.Orientation = Zalnero.eOrientation.Widthwise Then
+            If Me.InvolveRasterInX And Me.Orientation = Zalnero.eOrientation.Crosswise Then
                 Me.ActiveL = New MinMaxValue(value.Value * Me._Raster.SizeX.Value,
                                              value.MinValue * Me._Raster.SizeX.Value,
                                              value.MaxValue * Me._Raster.SizeX.Value,
                                              value.Value * Me._Raster.SizeX.Value)
-            ElseIf Me.InvolveRasterInY And Me.Orientation = Zalnero.eOrientation.Lengthwise Then
+            ElseIf Me.InvolveRasterInY And Me.Orientation = Zalnero.eOrientation.AlongRoomSide Then
                 Me.ActiveL = New MinMaxValue(value.Value * Me._Raster.SizeY.Value,
                                              value.MinValue * Me._Raster.SizeY.Value,
                                              value.MaxValue * Me._Raster.SizeY.Value,
@@ -2543,7 +2543,7 @@ Public Class OutletArrangementData
 
     Public ReadOnly Property AreSlotsConcrete() As Boolean
         Get
-            Return Me.OutletType = Zalnero.eOutletType.Slot And Me.SlotType = Zalnero.eSlotType.Discrete
+            Return Me.OutletType = Zalnero.eOutletType.Slot And Me.SlotType = Zalnero.eSlotType.Concrete
         End Get
     End Property
 
@@ -2555,13 +2555,13 @@ Public Class OutletArrangementData
 
     Public ReadOnly Property IsOrientationLengthwise() As Boolean
         Get
-            Return Me._Orientation = Zalnero.eOrientation.Lengthwise
+            Return Me._Orientation = Zalnero.eOrientation.AlongRoomSide
         End Get
     End Property
 
     Public ReadOnly Property IsOrientationWidthwise() As Boolean
         Get
-            Return Me._Orientation = Zalnero.eOrientation.Widthwise
+            Return Me._Orientation = Zalnero.eOrientation.Crosswise
         End Get
     End Property
 
@@ -2571,7 +2571,7 @@ Public Class OutletArrangementData
     ''' </summary>
     Public ReadOnly Property BRelevant() As Boolean
         Get
-            Return Not ((Not Me._AutomaticalArrangement And Me.ValueOf(Me._ElementsInWidth) <= 1) Or (Me._outlet.Type = Zalnero.eOutletType.Slot And Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Widthwise))  'ImprovementNumber = 41
+            Return Not ((Not Me._AutomaticalArrangement And Me.ValueOf(Me._ElementsInWidth) <= 1) Or (Me._outlet.Type = Zalnero.eOutletType.Slot And Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Crosswise))  'ImprovementNumber = 41
         End Get
     End Property
 
@@ -2580,7 +2580,7 @@ Public Class OutletArrangementData
     ''' </summary>
     Public ReadOnly Property ARelevant() As Boolean
         Get
-            Return Not ((Not Me._AutomaticalArrangement And Me.ValueOf(Me._ElementsInLength) <= 1) Or (Me._outlet.Type = Zalnero.eOutletType.Slot And Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.Lengthwise))  'ImprovementNumber = 42
+            Return Not ((Not Me._AutomaticalArrangement And Me.ValueOf(Me._ElementsInLength) <= 1) Or (Me._outlet.Type = Zalnero.eOutletType.Slot And Me._SlotType = Zalnero.eSlotType.Continuous And Me._Orientation = Zalnero.eOrientation.AlongRoomSide))  'ImprovementNumber = 42
         End Get
     End Property
 

@@ -66,7 +66,7 @@ Public Class OutletArrangementDrawingData
     ''' = 8, (8 - 3) / 2 = 2.5 becomes 2. With SizeX = 0.6, B = 2 * 0.6 + 0.3 = 1.5.
     ''' </summary>
     Private Sub SetShowCasePropertiesForArrangementRaster()
-        _Orientation = Zalnero.eOrientation.Lengthwise
+        _Orientation = Zalnero.eOrientation.eLongitudinal
         _DiffusersInLength = 0
         _DiffusersInWidth = 2
         _calcOutletSizeInX = 0.3
@@ -80,7 +80,7 @@ Public Class OutletArrangementDrawingData
         _Orientation = arrangement.Orientation
         ' A longitudinal continuous slot stores A and B swapped against the arrangement. In every
         ' case a NaN distance is drawn as 0.
-        If arrangement.SlotType = Zalnero.eSlotType.Continuous And arrangement.Orientation = Zalnero.eOrientation.Lengthwise Then
+        If arrangement.SlotType = Zalnero.eSlotType.eContinuousSlot And arrangement.Orientation = Zalnero.eOrientation.eLongitudinal Then
             _A = If(Double.IsNaN(arrangement.B.Value), 0.0, arrangement.B.Value)
             _B = If(Double.IsNaN(arrangement.A.Value), 0.0, arrangement.A.Value)
         Else
@@ -93,7 +93,7 @@ Public Class OutletArrangementDrawingData
         _width = arrangement.Width.Value
         _SymmetricalArrangement = arrangement.SymmetricalArrangement
         _OutletType = arrangement.OutletType
-        _BlowOutDirection = Zalnero.eBlowOutDirection.Undefined
+        _BlowOutDirection = Zalnero.eBlowOutDirection.eNone
         _DiffusersInLength = CInt(IIf(Double.IsNaN(arrangement.ElementsInLength.Value), 0, arrangement.ElementsInLength.Value))
         _DiffusersInWidth = CInt(IIf(Double.IsNaN(arrangement.ElementsInWidth.Value), 0, arrangement.ElementsInWidth.Value))
         _Form = arrangement.OutletForm
@@ -112,11 +112,11 @@ Public Class OutletArrangementDrawingData
         If arrangement.IsShowCaseOnly Then
             ' The axis along which a continuous slot runs is skipped here, because the Select Case
             ' below sets min, max and calc for it.
-            If Not (arrangement.SlotType = Zalnero.eSlotType.Continuous And arrangement.Orientation = Zalnero.eOrientation.Widthwise) Then
+            If Not (arrangement.SlotType = Zalnero.eSlotType.eContinuousSlot And arrangement.Orientation = Zalnero.eOrientation.eTransversal) Then
                 _maxOutletSizeInX = arrangement.CalcMaxPossibleOutletSizeInX()
             End If
 
-            If Not (arrangement.SlotType = Zalnero.eSlotType.Continuous And arrangement.Orientation = Zalnero.eOrientation.Lengthwise) Then
+            If Not (arrangement.SlotType = Zalnero.eSlotType.eContinuousSlot And arrangement.Orientation = Zalnero.eOrientation.eLongitudinal) Then
                 _maxOutletSizeInY = arrangement.CalcMaxPossibleOutletSizeInY()
             End If
         End If
@@ -128,14 +128,14 @@ Public Class OutletArrangementDrawingData
         ' This must run after the sizes are read, since it overwrites them. Select Case True takes
         ' the first matching case, and other slot types keep the sizes read above.
         Select Case True
-            Case arrangement.SlotType = Zalnero.eSlotType.Continuous And arrangement.Orientation = Zalnero.eOrientation.Lengthwise
+            Case arrangement.SlotType = Zalnero.eSlotType.eContinuousSlot And arrangement.Orientation = Zalnero.eOrientation.eLongitudinal
                 ' The slot spans the room length minus both end distances, so min = max = calc.
                 ' For example, Length 10, Y1 1 and Y2 1.5 give 7.5. CSng rounds the result to
                 ' single precision.
                 _calcOutletSizeInY = CSng(arrangement.Length.Value - arrangement.Y1.Value - arrangement.Y2)
                 _minOutletSizeInY = _calcOutletSizeInY
                 _maxOutletSizeInY = _calcOutletSizeInY
-            Case arrangement.SlotType = Zalnero.eSlotType.Continuous And arrangement.Orientation = Zalnero.eOrientation.Widthwise
+            Case arrangement.SlotType = Zalnero.eSlotType.eContinuousSlot And arrangement.Orientation = Zalnero.eOrientation.eTransversal
                 _calcOutletSizeInX = CSng(arrangement.Width.Value - arrangement.X1.Value - arrangement.X2)
                 _minOutletSizeInX = _calcOutletSizeInX
                 _maxOutletSizeInX = _calcOutletSizeInX
@@ -152,9 +152,9 @@ Public Class OutletArrangementDrawingData
     ''' </summary>
     Public Sub New(pRoomLength As Double, pRoomWidth As Double, pOrientation As Zalnero.eOrientation, pDiffusersCount As Integer, pTubeLength As Double, pTubeWidth As Double, pA As Double, pB As Double, pX1 As Double, pX2 As Double, pY1 As Double, pY2 As Double)
         _Serie = ""
-        _SlotType = Zalnero.eSlotType.Continuous
+        _SlotType = Zalnero.eSlotType.eContinuousSlot
         _Orientation = pOrientation
-        If _Orientation = Zalnero.eOrientation.Lengthwise Then
+        If _Orientation = Zalnero.eOrientation.eLongitudinal Then
             _A = If(Double.IsNaN(pA), 0.0, pB)
             _B = If(Double.IsNaN(pB), 0.0, pA)
         Else
@@ -166,11 +166,11 @@ Public Class OutletArrangementDrawingData
         _length = pRoomLength
         _width = pRoomWidth
         _SymmetricalArrangement = False
-        _OutletType = Zalnero.eOutletType.Slot
-        _BlowOutDirection = Zalnero.eBlowOutDirection.Undefined
+        _OutletType = Zalnero.eOutletType.eUncompact
+        _BlowOutDirection = Zalnero.eBlowOutDirection.eNone
         ' Longitudinal tubes are counted across the width with one in length. Transversal tubes
         ' are the reverse.
-        If _Orientation = Zalnero.eOrientation.Lengthwise Then
+        If _Orientation = Zalnero.eOrientation.eLongitudinal Then
             _DiffusersInLength = 1
             _DiffusersInWidth = pDiffusersCount
         Else
@@ -179,7 +179,7 @@ Public Class OutletArrangementDrawingData
         End If
         _Form = ""
         _Raster = New RasterDataObject()
-        _Raster.Type = Zalnero.eRaster.NoRaster
+        _Raster.Type = Zalnero.eRaster.eCounterRaster
         _X1 = pX1
         _X2 = pX2
         _Y1 = pY1
@@ -191,7 +191,7 @@ Public Class OutletArrangementDrawingData
 
         ' Longitudinal tubes take the tube width as X and the tube length as Y. Transversal tubes
         ' swap these.
-        If pOrientation = Zalnero.eOrientation.Lengthwise Then
+        If pOrientation = Zalnero.eOrientation.eLongitudinal Then
             _calcOutletSizeInX = pTubeWidth
             _calcOutletSizeInY = pTubeLength
         Else
@@ -233,7 +233,7 @@ Public Class OutletArrangementDrawingData
     ''' </summary>
     Public ReadOnly Property DiffusersInLength As Integer
         Get
-            If OutletType = Zalnero.eOutletType.Slot And SlotType = Zalnero.eSlotType.Continuous And Orientation = Zalnero.eOrientation.Lengthwise Then
+            If OutletType = Zalnero.eOutletType.eUncompact And SlotType = Zalnero.eSlotType.eContinuousSlot And Orientation = Zalnero.eOrientation.eLongitudinal Then
                 DiffusersInLength = 1
             Else
                 DiffusersInLength = _DiffusersInLength
@@ -246,7 +246,7 @@ Public Class OutletArrangementDrawingData
     ''' </summary>
     Public ReadOnly Property DiffusersInWidth As Integer
         Get
-            If OutletType = Zalnero.eOutletType.Slot And SlotType = Zalnero.eSlotType.Continuous And Orientation = Zalnero.eOrientation.Widthwise Then
+            If OutletType = Zalnero.eOutletType.eUncompact And SlotType = Zalnero.eSlotType.eContinuousSlot And Orientation = Zalnero.eOrientation.eTransversal Then
                 DiffusersInWidth = 1
             Else
                 DiffusersInWidth = _DiffusersInWidth

@@ -40,7 +40,7 @@ Public Class OutletData
         _NumberOfSlots = New MinMaxValue()
 
         ' New instances default to homogeneous blow-out.
-        _BlowOutDirection = Zalnero.eBlowOutDirection.OneSideHorizontal
+        _BlowOutDirection = Zalnero.eBlowOutDirection.eHomogen
     End Sub
 
 #End Region

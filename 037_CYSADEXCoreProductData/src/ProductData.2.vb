@@ -249,7 +249,7 @@ Public MustInherit Class ProductData
     Public Overridable ReadOnly Property ErpOrderCode As String Implements IProductData.ErpOrderCode
         Get
             ' The ERP code is written without units and without the product group part.
-            Return OrderCode.ToString(eFormatOptions.Standard, False, Tools.Interchange.OrderCode.eProductGroupType.Undefined)
+            Return OrderCode.ToString(eFormatOptions.NoUnits, False, Tools.Interchange.OrderCode.eProductGroupType.Undefined)
         End Get
     End Property
 
@@ -262,7 +262,7 @@ Public MustInherit Class ProductData
             If Price IsNot Nothing Then
                 ' Price per unit for one piece, the complete price. It gives the same figure as
                 ' UnitPrice, and NaN when no price is set.
-                Return Price.GetPriceValue(PriceType.Complete, PriceModification.Default, 1)
+                Return Price.GetPriceValue(PriceType.EkNetPrice1, PriceModification.PriceUnit, 1)
             Else
                 Return Double.NaN
             End If
@@ -613,7 +613,7 @@ Public MustInherit Class ProductData
             If Me.Price Is Nothing Then
                 Return Double.NaN
             Else
-                Return Me.Price.GetPriceValue(PriceType.Complete, PriceModification.Default, 1)
+                Return Me.Price.GetPriceValue(PriceType.EkNetPrice1, PriceModification.PriceUnit, 1)
             End If
         End Get
     End Property
@@ -896,7 +896,7 @@ Public MustInherit Class ProductData
         Dim dic As New Dictionary(Of String, KeyValuePair(Of Tools.Interchange.clsUnits.eUnit, Double))
         ' Volumeflow must be set before calling this, since its Value is read directly.
         ' Subclasses adding more values must use distinct names.
-        AddValues(dic, "V", clsUnits.eUnit.AirVolumeflowDiffuser, Me.Volumeflow.Value)
+        AddValues(dic, "V", clsUnits.eUnit.m3ph, Me.Volumeflow.Value)
         Return dic
     End Function
 
@@ -929,7 +929,7 @@ Public MustInherit Class ProductData
         specification &= String.Format(columnFormat, ts.Translate("Manufacturer")) & ": " + vbTab & manufacturerName & Environment.NewLine
 
         'Ordercodet im Klartext
-        specification &= String.Format(columnFormat, ts.Translate("Type")) & ": " + vbTab & Me.OrderCode.ToString(eFormatOptions.Standard, True, Me.OrderCode.ProductType) & Environment.NewLine
+        specification &= String.Format(columnFormat, ts.Translate("Type")) & ": " + vbTab & Me.OrderCode.ToString(eFormatOptions.NoUnits, True, Me.OrderCode.ProductType) & Environment.NewLine
         Dim dic As Dictionary(Of String, String) = Me.Ordercode.ExtendedInfos
         Dim i As Integer
         If dic IsNot Nothing AndAlso dic.Count > 0 Then

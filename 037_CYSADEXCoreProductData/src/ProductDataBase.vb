@@ -14,6 +14,9 @@ Imports CYSADEX.Core
 Public Enum EOptionTableTarget
     REPORT
     SPECIFICATION_TEXT
+    Print = REPORT
+    LoadCaption = REPORT
+    Measures = REPORT
 End Enum
 
 ''' <summary>

@@ -8,7 +8,7 @@ Public Class RasterDataObject
 	Implements IDeserializationCallback
 
 	''' <summary>
-	''' Lower bound for both cell sizes, applied only by the FreeRaster type. Once set, it
+	''' Lower bound for both cell sizes, applied only by the SquareVariable type. Once set, it
 	''' remains after switching to another type.
 	''' </summary>
 	Public Const MINIMUM_RASTER_SIZE_IN_METER As Double = 0.3
@@ -110,7 +110,7 @@ Public Class RasterDataObject
 	''' <summary>
 	''' Cells across the width. With an arrangement grid the offset is removed from both sides,
 	''' otherwise from one, e.g. width 7, offset 0.2, size 0.6 gives (7 - 0.4) / 0.6 = 11.0. A SizeX
-	''' of 0 (types NoRaster and ChannelCeiling) makes the quotient infinite or NaN.
+	''' of 0 (types None and Rectangle) makes the quotient infinite or NaN.
 	''' </summary>
 	Public ReadOnly Property CellsInX As Integer
 		Get
@@ -254,21 +254,21 @@ Public Class RasterDataObject
 		End Get
 		Set(value As Tools.Zalnero.eRaster)
 			_Type = value
-			' NoRaster and ChannelCeiling clear the cell size and the arrangement flag directly, bypassing
-			' that property's setter, so AllowManualOffset is left unchanged. FreeRaster keeps
+			' None and Rectangle clear the cell size and the arrangement flag directly, bypassing
+			' that property's setter, so AllowManualOffset is left unchanged. SquareVariable keeps
 			' an existing size only if both sides are positive.
 			Select Case _Type
-				Case eRaster.NoRaster, eRaster.ChannelCeiling
+				Case eRaster.None, eRaster.Rectangle
 					_SizeX.Value = 0
 					_SizeY.Value = 0
 					_IsArrangementRaster = False
-				Case eRaster.Raster600
+				Case eRaster.Square
 					_SizeX.Value = 0.6
 					_SizeY.Value = 0.6
-				Case eRaster.Raster625
+				Case eRaster.Slot
 					_SizeX.Value = 0.625
 					_SizeY.Value = 0.625
-				Case eRaster.FreeRaster
+				Case eRaster.SquareVariable
 					If Not (_SizeX.Value > 0 AndAlso _SizeY.Value > 0) Then
 						_SizeX.Value = 0.625
 						_SizeY.Value = 0.625
@@ -323,8 +323,8 @@ Public Class RasterDataObject
 				_IsArrangementRaster = value
 				If _IsArrangementRaster Then
 					AllowManualOffset = False
-					If _Type = eRaster.NoRaster Then
-						_Type = eRaster.Raster600
+					If _Type = eRaster.None Then
+						_Type = eRaster.Square
 					End If
 				Else
 					AllowManualOffset = True
@@ -417,8 +417,8 @@ Public Class RasterDataObject
 	End Sub
 
 	Private Sub CalculateRasterOffsets()
-		' For NoRaster and Undefined nothing is computed, and the offsets keep their last values.
-		If _Type <> eRaster.NoRaster AndAlso _Type <> eRaster.Undefined Then
+		' For None and Undefined nothing is computed, and the offsets keep their last values.
+		If _Type <> eRaster.None AndAlso _Type <> eRaster.Undefined Then
 			If _IsArrangementRaster Then
 				' Falls back to the default grid when the channel count or width is NaN, zero or
 				' negative, or the spacing is NaN. The default splits the space left inside the

@@ -105,7 +105,7 @@ Friend NotInheritable Class DatabaseTranslationProvider
     Private Sub LoadDictionary(ByRef source As Collections.Generic.IEnumerable(Of Data.Models.TranslationsLegacy), ByRef target As Dictionary(Of String, String))
         ' Cleared first, so a reload replaces the entries rather than merging them.
         target.Clear()
-        For Each translate In source
+        For Each translate As Data.Models.TranslationsLegacy In source
             ' If the UI_ID already exists, the following 'Add' will throw an
             ' exception, so we must check this first
             If Not target.ContainsKey(translate.UI_ID) = True Then

@@ -44,8 +44,8 @@ Public Class SpecificationTextToGAEBConverter
                         result(iItem) = result(iItem).Trim(CType(" ", Char))
                     Next
 
-                    maxLength2 = Math.Max(maxLength2, result(result.GetUpperBound(0)).Length)
-                    maxLength1 = Math.Max(maxLength1, result(0).Length)
+                    maxLength2 = System.Math.Max(maxLength2, result(result.GetUpperBound(0)).Length)
+                    maxLength1 = System.Math.Max(maxLength1, result(0).Length)
                 End If
             Next
 
@@ -76,9 +76,9 @@ Public Class SpecificationTextToGAEBConverter
                             'enhanced index row
                             result = entries(iEntry).TrimStart(CType(vbTab, Char)).Split(CType(vbTab, Char))
                             Dim builder = New StringBuilder()
-                            builder.Append(CType(" ", Char).Repeat(Math.Max(0, 7 - (result(0).Length))) & result(0))
+                            builder.Append(CType(" ", Char).Repeat(System.Math.Max(0, 7 - (result(0).Length))) & result(0))
                             For iCol = 1 To result.GetUpperBound(0)
-                                builder.Append(CType(" ", Char).Repeat(Math.Max(6, result(iCol).Length) - result(iCol).Length) & result(iCol))
+                                builder.Append(CType(" ", Char).Repeat(System.Math.Max(6, result(iCol).Length) - result(iCol).Length) & result(iCol))
                             Next
 
                             entries(iEntry) = builder.ToString()

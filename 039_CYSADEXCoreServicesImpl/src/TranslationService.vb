@@ -90,18 +90,18 @@ Public Class TranslationService
     ''' formatAsTitle is not read; this overload always title-cases.
     ''' </summary>
     Private Function Translate(text As String, formatAsTitle As Boolean) As String Implements ITranslatingService.Translate
-        Return Translate(text, ITranslatingService.ResultFormat.Title)
+        Return Translate(text, ITranslatingService.ResultFormat.AsTitle)
     End Function
 
     Private Function Translate(text As String, format As ITranslatingService.ResultFormat) As String Implements ITranslatingService.Translate
         Dim translation = GetTranslation(text)
 
         Select Case format
-            Case ITranslatingService.ResultFormat.Title
+            Case ITranslatingService.ResultFormat.AsTitle
                 ' This uses the current UI culture. ToTitleCase leaves words that are entirely
                 ' upper case unchanged.
                 translation = (Threading.Thread.CurrentThread.CurrentUICulture.TextInfo.ToTitleCase(translation))
-            Case ITranslatingService.ResultFormat.FirstCharUppercase
+            Case ITranslatingService.ResultFormat.FirstLarge
                 If Not String.IsNullOrWhiteSpace(translation) AndAlso
                Not Char.IsUpper(translation, 0) Then
 

@@ -174,7 +174,7 @@ Public Class FreeProductDetailReport
   End Sub
 
 
-  Protected Overrides Function CreateOptionsTable(Optional ByVal target As EOptionTableTarget = EOptionTableTarget.REPORT) As DataTable
+  Protected Overrides Function CreateOptionsTable(Optional ByVal target As EOptionTableTarget = EOptionTableTarget.Measures) As DataTable
     ' The target is ignored; the options always come from the product data itself.
     Return _freeProductData.CreateOptionsTable()
   End Function

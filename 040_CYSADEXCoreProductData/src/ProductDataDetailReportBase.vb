@@ -422,13 +422,13 @@ Public MustInherit Class ProductDataDetailReportBase
                         ' This strips spaces after slashes and drops empty segments: "A/
                         ' B//C/" splits into A, B and C and is joined back as "A/B/C". "/ " is
                         ' listed first, so it is taken as one separator.
-                        .Add(NameOf(productData.OrderCode), String.Join("/", productData.OrderCode.ToString(Tools.Interchange.eFormatOptions.Standard, True, OrderCode.eProductGroupType.Undefined).Split(New String() {"/ ", "/"}, StringSplitOptions.RemoveEmptyEntries)))
+                        .Add(NameOf(productData.OrderCode), String.Join("/", productData.OrderCode.ToString(Tools.Interchange.eFormatOptions.Presentation, True, OrderCode.eProductGroupType.ExcludeRegelungsteile).Split(New String() {"/ ", "/"}, StringSplitOptions.RemoveEmptyEntries)))
                     ElseIf productData.OrderCode.Serie = "F7xxp" Then
                         ' This series gets a translated caption in front of the code and one
                         ' trailing space after it.
-                        .Add(NameOf(productData.OrderCode), Me._TranslationService.Translate("Minipleat filterpanels in special dimensions H13/H14") & " " & productData.OrderCode.ToString(Tools.Interchange.eFormatOptions.Standard, False, OrderCode.eProductGroupType.Undefined) & Space(1))
+                        .Add(NameOf(productData.OrderCode), Me._TranslationService.Translate("Minipleat filterpanels in special dimensions H13/H14") & " " & productData.OrderCode.ToString(Tools.Interchange.eFormatOptions.Presentation, False, OrderCode.eProductGroupType.ExcludeRegelungsteile) & Space(1))
                     Else
-                        .Add(NameOf(productData.OrderCode), productData.OrderCode.ToString(Tools.Interchange.eFormatOptions.Standard, False, OrderCode.eProductGroupType.Undefined))
+                        .Add(NameOf(productData.OrderCode), productData.OrderCode.ToString(Tools.Interchange.eFormatOptions.Presentation, False, OrderCode.eProductGroupType.ExcludeRegelungsteile))
                     End If
 
                     .Add(NameOf(UPageBegin), UPageBegin)
@@ -758,7 +758,7 @@ Public MustInherit Class ProductDataDetailReportBase
 
     Protected Overridable Function CreateOptionsTableInternal() As DataTable
         Dim optionsTable As DataTable = Nothing
-        optionsTable = CreateOptionsTable(EOptionTableTarget.REPORT)
+        optionsTable = CreateOptionsTable(EOptionTableTarget.Print)
 
         ' Summary rows are added only when an options table exists, which with the base
         ' CreateOptionsTable means only for ProductData. All of them pass -1 as OrderCodePart.
@@ -800,18 +800,18 @@ Public MustInherit Class ProductDataDetailReportBase
                     ' rows; otherwise they share one row.
                     If Me.DataObject.Price.HasDoubleAttachments Then
                         If Me.DataObject.Price.PriceValueAttachements1Only > 0 Then
-                            AddOptionsTableRow($"{_TranslationService.Translate("Unit price")}: {_TranslationService.Translate("Accessory")} 1", Me.DataObject.Price.GetPriceDisplayString(PriceType.Attachments1Only), Me.DataObject.Price.Currency, -1, optionsTable)
+                            AddOptionsTableRow($"{_TranslationService.Translate("Unit price")}: {_TranslationService.Translate("Accessory")} 1", Me.DataObject.Price.GetPriceDisplayString(PriceType.Attachement1), Me.DataObject.Price.Currency, -1, optionsTable)
                         End If
                         If Me.DataObject.Price.PriceValueAttachements2Only > 0 Then
-                            AddOptionsTableRow($"{_TranslationService.Translate("Unit price")}: {_TranslationService.Translate("Accessory")} 2", Me.DataObject.Price.GetPriceDisplayString(PriceType.Attachments2Only), Me.DataObject.Price.Currency, -1, optionsTable)
+                            AddOptionsTableRow($"{_TranslationService.Translate("Unit price")}: {_TranslationService.Translate("Accessory")} 2", Me.DataObject.Price.GetPriceDisplayString(PriceType.Attachement2), Me.DataObject.Price.Currency, -1, optionsTable)
                         End If
                     Else
                         If Me.DataObject.Price.PriceValueAttachementsOnly > 0 Then
-                            AddOptionsTableRow($"{_TranslationService.Translate("Unit price")}: {_TranslationService.Translate("Accessory")}", Me.DataObject.Price.GetPriceDisplayString(PriceType.AttachmentsOnly), Me.DataObject.Price.Currency, -1, optionsTable)
+                            AddOptionsTableRow($"{_TranslationService.Translate("Unit price")}: {_TranslationService.Translate("Accessory")}", Me.DataObject.Price.GetPriceDisplayString(PriceType.Attachement), Me.DataObject.Price.Currency, -1, optionsTable)
                         End If
                     End If
                     If Me.DataObject.Price.PriceValueAccessoriesOnly > 0 Then
-                        AddOptionsTableRow($"{_TranslationService.Translate("Unit price")}: {_TranslationService.Translate("Attachment")}", Me.DataObject.Price.GetPriceDisplayString(PriceType.AccessoriesOnly), Me.DataObject.Price.Currency, -1, optionsTable)
+                        AddOptionsTableRow($"{_TranslationService.Translate("Unit price")}: {_TranslationService.Translate("Attachment")}", Me.DataObject.Price.GetPriceDisplayString(PriceType.Accessory), Me.DataObject.Price.Currency, -1, optionsTable)
                     End If
                 End If
             End If
@@ -819,7 +819,7 @@ Public MustInherit Class ProductDataDetailReportBase
         Return optionsTable
     End Function
 
-    Protected Overridable Function CreateOptionsTable(Optional ByVal target As EOptionTableTarget = EOptionTableTarget.REPORT) As DataTable
+    Protected Overridable Function CreateOptionsTable(Optional ByVal target As EOptionTableTarget = EOptionTableTarget.LoadCaption) As DataTable
         Dim productData As ProductData = TryCast(Me.DataObject, ProductData)
 
         ' The base version builds the options from the order code for ProductData and returns

@@ -5,19 +5,45 @@ using CYSADEX.Core.Services;
 using CYSADEX.Core.Services.UI.Converter;
 using CYSADEX.Core.Services.UI.Impl;
 using CYSADEX.Core.Services.UI.Impl.Converter;
+#if PRODUCTGROUP_AIRDIFFUSER_DATA
 using CYSADEX.Productgroup.AirDiffuser.Data;
+#endif
+#if PRODUCTGROUP_AIRWATERSYSTEMS_DATA
 using CYSADEX.Productgroup.AirWaterSystems.Data;
+#endif
+#if PRODUCTGROUP_AIRWATERSYSTEMSEXT_DATA
 using CYSADEX.Productgroup.AirWaterSystemsExt.Data;
+#endif
+#if PRODUCTGROUP_FILTEREXT_DATA
 using CYSADEX.Productgroup.FilterExt.Data;
+#endif
+#if PRODUCTGROUP_FIREDAMPERSEU_DATA
 using CYSADEX.Productgroup.FireDampersEU.Data;
+#endif
+#if PRODUCTGROUP_GENERICADAPTER
 using CYSADEX.Productgroup.GenericAdapter.Converter;
+#endif
+#if PRODUCTGROUP_JALOUSIE_DATA
 using CYSADEX.Productgroup.Jalousie.Data;
+#endif
+#if PRODUCTGROUP_LABCONTROL_ACCESSORIES
 using CYSADEX.Productgroup.LabControl.Accessories;
+#endif
+#if PRODUCTGROUP_LABCONTROL_DATA
 using CYSADEX.Productgroup.LabControl.Data;
+#endif
+#if PRODUCTGROUP_LABCONTROL_WIZARDS
 using CYSADEX.Productgroup.LabControl.Wizards;
+#endif
+#if PRODUCTGROUP_SILENCERS_DATA
 using CYSADEX.Productgroup.Silencers.Data;
+#endif
+#if PRODUCTGROUP_JALLEDOR_WIZARDS
 using CYSADEX.Productgroup.JalleDor.Wizards;
+#endif
+#if PRODUCTGROUP_XCUBE_DATA
 using CYSADEX.Productgroup.XCube.Data;
+#endif
 
 namespace CYSADEX.Core.Unity.Container
 {
@@ -38,6 +64,7 @@ namespace CYSADEX.Core.Unity.Container
             // by hand to keep matching saved items. The Title, Message and Action values are
             // resource keys, not display text. This entry reuses the AirWaterSystemsRemover keys,
             // so editing those texts changes what both converters show.
+#if PRODUCTGROUP_FILTEREXT_DATA
             container.RegisterType<IProjectItemConverter, TFMRemover>(
                       "TFMRemover",
                       new InjectionProperty("Id", "TFMRemover"),
@@ -45,10 +72,12 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("Title", "ProjectItemConverter.AirWaterSystemsRemover.Title"),
                       new InjectionProperty("Message", "ProjectItemConverter.AirWaterSystemsRemover.Message"),
                       new InjectionProperty("Action", "ProjectItemConverter.AirWaterSystemsRemover.Action"));
+#endif
 
             // This entry and the next claim the same data type and use the same message keys. They
             // differ only in converter class and name. In the service list AirWaterSystemsRemover
             // comes first and AWSUKRemover much later.
+#if PRODUCTGROUP_AIRWATERSYSTEMS_DATA
             container.RegisterType<IProjectItemConverter, AWSUKRemover>(
                       "AWSUKRemover",
                       new InjectionProperty("Id", "AWSUKRemover"),
@@ -56,9 +85,11 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("Title", "ProjectItemConverter.AirWaterSystemsRemover.Title"),
                       new InjectionProperty("Message", "ProjectItemConverter.AirWaterSystemsRemover.Message"),
                       new InjectionProperty("Action", "ProjectItemConverter.AirWaterSystemsRemover.Action"));
+#endif
 
             // This is the first entry in the service list, ahead of every filter, fire damper and
             // generic converter.
+#if PRODUCTGROUP_AIRWATERSYSTEMSEXT_DATA
             container.RegisterType<IProjectItemConverter, AirWaterSystemsRemover>(
                       "AirWaterSystemsRemover",
                       new InjectionProperty("Id", "AirWaterSystemsRemover"),
@@ -66,6 +97,7 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("Title", "ProjectItemConverter.AirWaterSystemsRemover.Title"),
                       new InjectionProperty("Message", "ProjectItemConverter.AirWaterSystemsRemover.Message"),
                       new InjectionProperty("Action", "ProjectItemConverter.AirWaterSystemsRemover.Action"));
+#endif
 
             // RemoveItemConverter is a general class configured here only by its injected values.
             // The same class is registered again as "AirDiffuserRoomWizardPre22Remover". Each name
@@ -83,6 +115,7 @@ namespace CYSADEX.Core.Unity.Container
             // assembly version. FilterExtTFCAirnamicConverter and FilterToGenericConverter list
             // the same type without a pin. In the service list this remover is placed before both
             // of them.
+#if PRODUCTGROUP_FILTEREXT_DATA
             container.RegisterType<IProjectItemConverter, FilterExtTFCRemover>(
                       "FilterExtTFCRemover",
                       new InjectionProperty("Id", "FilterExtTFCRemover"),
@@ -114,11 +147,13 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("Title", "ProjectItemConverter.FilterRemover.Title"),
                       new InjectionProperty("Message", "ProjectItemConverter.FilterRemover.Message"),
                       new InjectionProperty("Action", "ProjectItemConverter.FilterRemover.Action"));
+#endif
 
 
             // FkEuData is also listed by every FireDampersEU version step and by
             // FireDampersToGenericConverter. In the service list this remover is placed before all
             // of them.
+#if PRODUCTGROUP_FIREDAMPERSEU_DATA
             container.RegisterType<IProjectItemConverter, FireDampersRemover>(
                       "FireDampersRemover",
                       new InjectionProperty("Id", "FireDampersRemover"),
@@ -217,9 +252,11 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("Title", "ProjectItemConverter.FireDampersConverter.Title"),
                       new InjectionProperty("Message", "ProjectItemConverter.FireDampersConverter.Message"),
                       new InjectionProperty("Action", "ProjectItemConverter.FireDampersConverter.Action"));
+#endif
 
             // JalousieData is also claimed by JalousieToGenericConverter. That converter comes
             // much later in the service list than this remover.
+#if PRODUCTGROUP_JALOUSIE_DATA
             container.RegisterType<IProjectItemConverter, JalousieALRemover>(
                       "JalousieALRemover",
                       new InjectionProperty("Id", "JalousieALRemover"),
@@ -227,10 +264,12 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("Title", "ProjectItemConverter.JalousieALRemover.Title"),
                       new InjectionProperty("Message", "ProjectItemConverter.JalousieALRemover.Message"),
                       new InjectionProperty("Action", "ProjectItemConverter.JalousieALRemover.Action"));
+#endif
 
             // This entry and "RN-D-P1-Remover" share the XK0Remover message keys and claim
             // LabControlData, as does LabControlToGenericConverter. "LabControlXK0Remover" is the
             // last entry of the service list, after LabControlToGenericConverter.
+#if PRODUCTGROUP_LABCONTROL_DATA
             container.RegisterType<IProjectItemConverter, XK0_RemoveItemConverter>(
                       "LabControlXK0Remover",
                       new InjectionProperty("Id", "LabControlXK0Remover"),
@@ -248,10 +287,12 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("Title", "ProjectItemConverter.XK0Remover.Title"),
                       new InjectionProperty("Message", "ProjectItemConverter.XK0Remover.Message"),
                       new InjectionProperty("Action", "ProjectItemConverter.XK0Remover.Action"));
+#endif
 
             // Registered as "CAK110_Remover" while the class is CAK_Remover. SilencersData is also
             // claimed by AttenuatorsToGenericConverter, which comes before this entry in the
             // service list.
+#if PRODUCTGROUP_SILENCERS_DATA
             container.RegisterType<IProjectItemConverter, CAK_Remover>(
                       "CAK110_Remover",
                       new InjectionProperty("Id", "CAK110_Remover"),
@@ -259,10 +300,12 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("Title", "ProjectItemConverter.CAK_Remover.Title"),
                       new InjectionProperty("Message", "ProjectItemConverter.CAK_Remover.Message"),
                       new InjectionProperty("Action", "ProjectItemConverter.CAK_Remover.Action"));
+#endif
 
             // This remover lists both the XCube item data and its accessory data. XCubeConverter,
             // registered next, claims only XCubeData and follows this entry directly in the
             // service list.
+#if PRODUCTGROUP_XCUBE_DATA
             container.RegisterType<IProjectItemConverter, OldXCube_RemoveItemConverter>(
                       "OldXCube_RemoveItemConverter",
                       new InjectionProperty("Id", "OldXCube_RemoveItemConverter"),
@@ -288,10 +331,12 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("ActionDecision", "ProjectItemConverter.Common.ActionDecision"),
                       new InjectionProperty("ActionConfirm", "ProjectItemConverter.Common.ActionConfirm"),
                       new InjectionProperty("ActionError", "ProjectItemConverter.Common.ActionError"));
+#endif
 
             // The Title and Message keys come from CommonRemover, but the Action key is specific
             // to AirDiffuserRemover. AirDiffusersData is also listed by
             // AirDiffusersToGenericConverter, which follows this entry in the service list.
+#if PRODUCTGROUP_AIRDIFFUSER_DATA
             container.RegisterType<IProjectItemConverter, AirDiffuserConverter>(
                       "AirDiffuserConverter",
                       new InjectionProperty("Id", "AirDiffuserConverter"),
@@ -299,6 +344,7 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("Title", "ProjectItemConverter.CommonRemover.Title"),
                       new InjectionProperty("Message", "ProjectItemConverter.CommonRemover.Message"),
                       new InjectionProperty("Action", "ProjectItemConverter.AirDiffuserRemover.Action"));
+#endif
 
             // This is the second registration of RemoveItemConverter. It is configured only by its
             // injected values and uses the plain Common keys, not the decision, confirm and error
@@ -313,6 +359,7 @@ namespace CYSADEX.Core.Unity.Container
 
             // This converter and the one registered before it both claim AirDiffusersData. It also
             // covers the AirDiffuserExt data type.
+#if PRODUCTGROUP_GENERICADAPTER
             container.RegisterType<IProjectItemConverter, AirDiffusersToGenericConverter>(
                       "AirDiffusersToGenericConverter",
                       new InjectionProperty("Id", "AirDiffusersToGenericConverter"),
@@ -413,8 +460,10 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("ActionDecision", "ProjectItemConverter.Common.ActionDecision"),
                       new InjectionProperty("ActionConfirm", "ProjectItemConverter.Common.ActionConfirm"),
                       new InjectionProperty("ActionError", "ProjectItemConverter.Common.ActionError"));
+#endif
 
             // EkEuData is also listed by FireDampersToGenericConverter.
+#if PRODUCTGROUP_FIREDAMPERSEU_DATA
             container.RegisterType<IProjectItemConverter, SmokeExtrDampersConverter>(
                       "SmokeExtrDampersConverter",
                       new InjectionProperty("Id", "SmokeExtrDampersConverter"),
@@ -427,10 +476,12 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("ActionDecision", "ProjectItemConverter.Common.ActionDecision"),
                       new InjectionProperty("ActionConfirm", "ProjectItemConverter.Common.ActionConfirm"),
                       new InjectionProperty("ActionError", "ProjectItemConverter.Common.ActionError"));
+#endif
 
             // FkEuAirTransferData is not listed here, although the version steps list it.
             // FireDampersAirTransferToGenericConverter, registered next, handles that type
             // instead.
+#if PRODUCTGROUP_GENERICADAPTER
             container.RegisterType<IProjectItemConverter, FireDampersToGenericConverter>(
                       "FireDampersToGenericConverter",
                       new InjectionProperty("Id", "FireDampersToGenericConverter"),
@@ -488,8 +539,10 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("ActionDecision", "ProjectItemConverter.Common.ActionDecision"),
                       new InjectionProperty("ActionConfirm", "ProjectItemConverter.Common.ActionConfirm"),
                       new InjectionProperty("ActionError", "ProjectItemConverter.Common.ActionError"));
+#endif
                       
             // LabControlWizardData is handled only by this converter among those registered here.
+#if PRODUCTGROUP_LABCONTROL_WIZARDS
             container.RegisterType<IProjectItemConverter, LabControlWizardConverter>(
                       "LabControlWizardConverter",
                       new InjectionProperty("Id", "LabControlWizardConverter"),
@@ -502,7 +555,9 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("ActionDecision", "ProjectItemConverter.Common.ActionDecision"),
                       new InjectionProperty("ActionConfirm", "ProjectItemConverter.Common.ActionConfirm"),
                       new InjectionProperty("ActionError", "ProjectItemConverter.Common.ActionError"));                      
+#endif
 
+#if PRODUCTGROUP_GENERICADAPTER
             container.RegisterType<IProjectItemConverter, LabControlToGenericConverter>(
                       "LabControlToGenericConverter",
                       new InjectionProperty("Id", "LabControlToGenericConverter"),
@@ -555,9 +610,11 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("ActionDecision", "ProjectItemConverter.Common.ActionDecision"),
                       new InjectionProperty("ActionConfirm", "ProjectItemConverter.Common.ActionConfirm"),
                       new InjectionProperty("ActionError", "ProjectItemConverter.Common.ActionError"));                      
+#endif
                       
             // The two wizard data types come from different product group namespaces,
             // JalleDor and XAirControl. Both are handled by this one converter.
+#if PRODUCTGROUP_JALLEDOR_WIZARDS
             container.RegisterType<IProjectItemConverter, JalleDorWizardConverter>(
                       "JalleDorWizardConverter",
                       new InjectionProperty("Id", "JalleDorWizardConverter"),
@@ -572,6 +629,7 @@ namespace CYSADEX.Core.Unity.Container
                       new InjectionProperty("ActionDecision", "ProjectItemConverter.Common.ActionDecision"),
                       new InjectionProperty("ActionConfirm", "ProjectItemConverter.Common.ActionConfirm"),
                       new InjectionProperty("ActionError", "ProjectItemConverter.Common.ActionError"));
+#endif
 
             #endregion
 
@@ -588,11 +646,16 @@ namespace CYSADEX.Core.Unity.Container
             container.RegisterType<IProjectItemConverterService, ProjectItemConverterService>(
                       new SingletonLifetimeManager(),
                       new InjectionProperty("ProjectItemConverters", new IProjectItemConverter[] { 
+#if PRODUCTGROUP_AIRWATERSYSTEMSEXT_DATA
                           container.Resolve<IProjectItemConverter>("AirWaterSystemsRemover"),
+#endif
                           container.Resolve<IProjectItemConverter>("FilterRemover"),
+#if PRODUCTGROUP_FILTEREXT_DATA
                           container.Resolve<IProjectItemConverter>("FilterExtTFCRemover"),
                           container.Resolve<IProjectItemConverter>("FilterExtTFCAirnamicConverter"),
                           container.Resolve<IProjectItemConverter>("FilterExtSimpleRemover"),
+#endif
+#if PRODUCTGROUP_FIREDAMPERSEU_DATA
                           container.Resolve<IProjectItemConverter>("FireDampersRemover"),
                           container.Resolve<IProjectItemConverter>("FireDampersConverter"),
                           container.Resolve<IProjectItemConverter>("FireDampersEUConverter_210_To_211"),
@@ -601,13 +664,27 @@ namespace CYSADEX.Core.Unity.Container
                           container.Resolve<IProjectItemConverter>("FireDampersEUConverter_213_To_220"),
                           container.Resolve<IProjectItemConverter>("FireDampersEUConverter_220_To_221"),
                           container.Resolve<IProjectItemConverter>("FireDampersEUConverter_221_To_222"),
+#endif
+#if PRODUCTGROUP_JALOUSIE_DATA
                           container.Resolve<IProjectItemConverter>("JalousieALRemover"),
+#endif
+#if PRODUCTGROUP_LABCONTROL_DATA
                           container.Resolve<IProjectItemConverter>("RN-D-P1-Remover"),
+#endif
+#if PRODUCTGROUP_AIRWATERSYSTEMS_DATA
                           container.Resolve<IProjectItemConverter>("AWSUKRemover"),
+#endif
+#if PRODUCTGROUP_FILTEREXT_DATA
                           container.Resolve<IProjectItemConverter>("TFMRemover"),
+#endif
+#if PRODUCTGROUP_XCUBE_DATA
                           container.Resolve<IProjectItemConverter>("OldXCube_RemoveItemConverter"),
                           container.Resolve<IProjectItemConverter>("XCubeConverter"),
+#endif
+#if PRODUCTGROUP_AIRDIFFUSER_DATA
                           container.Resolve<IProjectItemConverter>("AirDiffuserConverter"),
+#endif
+#if PRODUCTGROUP_GENERICADAPTER
                           container.Resolve<IProjectItemConverter>("AirDiffusersToGenericConverter"),
                           container.Resolve<IProjectItemConverter>("AirGrillesToGenericConverter"),
                           container.Resolve<IProjectItemConverter>("DisplacementFlowDiffusersToGenericConverter"),
@@ -615,18 +692,33 @@ namespace CYSADEX.Core.Unity.Container
                           container.Resolve<IProjectItemConverter>("NozzleTubeDiffusersToGenericConverter"),
                           container.Resolve<IProjectItemConverter>("AirWaterSystemsToGenericConverter"),
                           container.Resolve<IProjectItemConverter>("AttenuatorsToGenericConverter"),
+#endif
+#if PRODUCTGROUP_JALLEDOR_WIZARDS
                           container.Resolve<IProjectItemConverter>("JalleDorWizardConverter"),
+#endif
+#if PRODUCTGROUP_GENERICADAPTER
                           container.Resolve<IProjectItemConverter>("GenericToGenericConverter"),
+#endif
                           container.Resolve<IProjectItemConverter>("AirDiffuserRoomWizardPre22Remover"),
+#if PRODUCTGROUP_SILENCERS_DATA
                           container.Resolve<IProjectItemConverter>("CAK110_Remover"),
+#endif
+#if PRODUCTGROUP_GENERICADAPTER
                           container.Resolve<IProjectItemConverter>("FireDampersToGenericConverter"),
                           container.Resolve<IProjectItemConverter>("FireDampersAirTransferToGenericConverter"),
+#endif
+#if PRODUCTGROUP_LABCONTROL_WIZARDS
                           container.Resolve<IProjectItemConverter>("LabControlWizardConverter"),
+#endif
+#if PRODUCTGROUP_GENERICADAPTER
                           container.Resolve<IProjectItemConverter>("LabControlToGenericConverter"),
                           container.Resolve<IProjectItemConverter>("FilterToGenericConverter"),
                           container.Resolve<IProjectItemConverter>("JalousieToGenericConverter"),
                           container.Resolve<IProjectItemConverter>("ELNOLORAccessoriesToGenericConverter"),
+#endif
+#if PRODUCTGROUP_LABCONTROL_DATA
                           container.Resolve<IProjectItemConverter>("LabControlXK0Remover")
+#endif
                       }));
             #endregion
         }

@@ -1,4 +1,3 @@
-using CYSADEX.Core.Services.NetCom;
 using CYSADEX.Core.Services.Prices;
 using Unity;
 using Unity.Lifetime;
@@ -7,38 +6,85 @@ using CYSADEX.Core.Services.Impl;
 using CYSADEX.Core;
 using CYSADEX.Core.Services;
 using CYSADEX.Data;
+#if PRODUCTGROUP_NOZZLETUBE
 using CYSADEX.Productgroup.NozzleTube;
+#endif
+#if PRODUCTGROUP_NOZZLETUBE_DATA
 using CYSADEX.Productgroup.NozzleTube.Data;
+#endif
+#if PRODUCTREPLICATOR
 using CYSADEX.ProductReplicator;
+#endif
+#if PRODUCTGROUP
 using CYSADEX.Productgroup;
+#endif
+#if PRODUCTGROUP_AIRDIFFUSER_DATA
 using CYSADEX.Productgroup.AirDiffuser.Data;
+#endif
 using CYSADEX.Core.Services.UI;
+#if PRODUCTGROUP_AIRDIFFUSER_WIZARDS
 using CYSADEX.Productgroup.AirDiffuser.Wizards;
+#endif
+#if PRODUCTGROUP_JALLEDOR_WIZARDS
 using CYSADEX.Productgroup.JalleDor.Wizards;
+#endif
+#if PRODUCTGROUP_SILENCERS_WIZARDS
 using CYSADEX.Productgroup.Silencers.Wizards;
+#endif
+#if PRODUCTGROUP_LABCONTROL_WIZARDS
 using CYSADEX.Productgroup.LabControl.Wizards;
+#endif
+#if PRODUCTGROUP_AIRDIFFUSER
 using CYSADEX.Productgroup.AirDiffuser;
+#endif
+#if PRODUCTGROUP_GENERICADAPTER
 using CYSADEX.Productgroup.GenericAdapter;
+#endif
+#if PRODUCTGROUP_SILENCERS
 using CYSADEX.Productgroup.Silencers;
+#endif
+#if PRODUCTGROUP_AIRWATERSYSTEMS
 using CYSADEX.Productgroup.AirWaterSystems;
+#endif
+#if PRODUCTGROUP_LABCONTROL
 using CYSADEX.Productgroup.LabControl;
+#endif
+#if PRODUCTGROUP_XCUBE
 using CYSADEX.Productgroup.XCube;
+#endif
+#if PRODUCTGROUP_JALOUSIE
 using CYSADEX.Productgroup.Jalousie;
+#endif
+#if PRODUCTGROUP_FILTEREXT
 using CYSADEX.Productgroup.FilterExt;
+#endif
+#if PRODUCTGROUP_JETNOZZLEEXT
 using CYSADEX.Productgroup.JetNozzleExt;
+#endif
+#if PRODUCTGROUP_FIREDAMPERSEU
 using CYSADEX.Productgroup.FireDampersEU;
+#endif
+#if PRODUCTGROUP_AIRWATERSYSTEMSEXT
 using CYSADEX.Productgroup.AirWaterSystemsExt;
+#endif
+#if PRODUCTGROUP_LABCONTROL_ACCESSORIES
 using CYSADEX.Productgroup.LabControl.Accessories;
+#endif
+#if PRODUCTGROUP_DISPLACEMENTFLOWDIFFUSER
 using CYSADEX.Productgroup.DisplacementFlowDiffuser;
+#endif
+#if PRODUCTGROUP_AIRDIFFUSEREXT
 using CYSADEX.Productgroup.AirDiffuserExt;
+#endif
+#if PRODUCTGROUP_SILENCERSVFC
 using CYSADEX.Productgroup.SilencersVfc;
+#endif
 using CYSADEX.Core.Services.UI.Impl;
+#if CORE_PRINTING
 using CYSADEX.Core.Printing;
+#endif
 using CYSADEX.Core.Services.SpecificationText;
 using CYSADEX.Core.Services.Impl.SpecificationText;
-using CYSADEX.Productgroup.AirDiffuser.Wizards.Generic;
-using CYSADEX.Productgroup.AirWaterSystems.Wizards.Generic;
-using CYSADEX.Productgroup.SilencersWizards.Generic;
 using CYSADEX.Core.UI;
 using CYSADEX.Core.Updater;
 

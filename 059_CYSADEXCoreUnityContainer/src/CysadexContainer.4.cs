@@ -31,15 +31,29 @@ namespace CYSADEX.Core.Unity.Container
             container.RegisterType(typeof(ISettingsController), typeof(SettingsGlobalController), "SettingsGlobal");
             // The order of registration does not matter. Only the order of the array below decides
             // the order in which the service receives the controllers.
+#if PRODUCTGROUP_DISPLACEMENTFLOWDIFFUSER
             container.RegisterType(typeof(ISettingsController), typeof(CYSADEX.Productgroup.DisplacementFlowDiffuser.SettingsController), "SettingsDisplacementFlowDiffusers");
+#endif
+#if PRODUCTGROUP_SILENCERS
             container.RegisterType(typeof(ISettingsController), typeof(CYSADEX.Productgroup.Silencers.SettingsController), "SettingsSilencers");
+#endif
+#if PRODUCTGROUP_AIRDIFFUSER
             container.RegisterType(typeof(ISettingsController), typeof(CYSADEX.Productgroup.AirDiffuser.SettingsController), "SettingsAirDiffusers");
+#endif
+#if PRODUCTGROUP_AIRDIFFUSER_WIZARDS_DATA
             container.RegisterType(typeof(ISettingsController), typeof(CYSADEX.Productgroup.AirDiffuser.Wizards.Data.SettingsController), "SettingsAirDiffusersWizard");
+#endif
+#if PRODUCTGROUP_AIRWATERSYSTEMS
             container.RegisterType(typeof(ISettingsController), typeof(CYSADEX.Productgroup.AirWaterSystems.SettingsController), "SettingsAirWaterSystems");
+#endif
             // The FireDampersEU area maps to SettingsControllerNew, not to a type called
             // SettingsController.
+#if PRODUCTGROUP_FIREDAMPERSEU
             container.RegisterType(typeof(ISettingsController), typeof(CYSADEX.Productgroup.FireDampersEU.SettingsControllerNew), "SettingsFireDampersEU");
+#endif
+#if PRODUCTGROUP_JALOUSIE
             container.RegisterType(typeof(ISettingsController), typeof(CYSADEX.Productgroup.Jalousie.SettingsController), "SettingsJalousie");
+#endif
 
             //create an instance of the setting controller array
             var controllers = new[]
@@ -52,13 +66,27 @@ namespace CYSADEX.Core.Unity.Container
                 container.Resolve<ISettingsController>("SettingsApplication"),
                 container.Resolve<ISettingsController>("SettingsERP"),
                 container.Resolve<ISettingsController>("SettingsGlobal"),
+#if PRODUCTGROUP_AIRDIFFUSER
                 container.Resolve<ISettingsController>("SettingsAirDiffusers"),
+#endif
+#if PRODUCTGROUP_AIRDIFFUSER_WIZARDS_DATA
                 container.Resolve<ISettingsController>("SettingsAirDiffusersWizard"),
+#endif
+#if PRODUCTGROUP_DISPLACEMENTFLOWDIFFUSER
                 container.Resolve<ISettingsController>("SettingsDisplacementFlowDiffusers"),
+#endif
+#if PRODUCTGROUP_AIRWATERSYSTEMS
                 container.Resolve<ISettingsController>("SettingsAirWaterSystems"),
+#endif
+#if PRODUCTGROUP_FIREDAMPERSEU
                 container.Resolve<ISettingsController>("SettingsFireDampersEU"),
+#endif
+#if PRODUCTGROUP_SILENCERS
                 container.Resolve<ISettingsController>("SettingsSilencers"),
+#endif
+#if PRODUCTGROUP_JALOUSIE
                 container.Resolve<ISettingsController>("SettingsJalousie")
+#endif
             };
 
             //create the user settings service

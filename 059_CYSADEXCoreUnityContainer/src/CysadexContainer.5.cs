@@ -8,7 +8,7 @@ namespace CYSADEX.Core.Unity.Container
     /// Static holder for container setup. It keeps no state of its own, and all registrations land
     /// in the container the caller supplies.
     /// </summary>
-    public static class CysadexContainer
+    public static partial class CysadexContainer
     {
         /// <summary>
         /// Generic data container for replicated products
@@ -47,13 +47,13 @@ namespace CYSADEX.Core.Unity.Container
             container.RegisterType(typeof(IFilter_KSFSSPRepository), typeof(Filter_KSFSSPRepository));
             container.RegisterType(typeof(IFilter_Media_AktivkohleRepository), typeof(Filter_Media_AktivkohleRepository));
             container.RegisterType(typeof(IFilter_MediaByCasingRepository), typeof(Filter_MediaByCasingRepository));
-            container.RegisterType(typeof(IFilter_MFRepository), typeof(Filter_MFRepository));
-            container.RegisterType(typeof(IFilter_MPRepository), typeof(Filter_MPRepository));
-            container.RegisterType(typeof(IFilter_SCFRepository), typeof(Filter_SCFRepository));
-            container.RegisterType(typeof(IFilter_SIFRepository), typeof(Filter_SIFRepository));
-            container.RegisterType(typeof(IFilter_TFMRepository), typeof(Filter_TFMRepository));
-            container.RegisterType(typeof(IFilter_TFWRepository), typeof(Filter_TFWRepository));
-            container.RegisterType(typeof(IFilter_UCARepository), typeof(Filter_UCARepository));
+            container.RegisterType(typeof(IFilter_MFRepository), typeof(CYSADEX.Data.DataAccess.Implementations.Filter_MFRepository));
+            container.RegisterType(typeof(IFilter_MPRepository), typeof(CYSADEX.Data.DataAccess.Implementations.Filter_MPRepository));
+            container.RegisterType(typeof(IFilter_SCFRepository), typeof(CYSADEX.Data.DataAccess.Implementations.Filter_SCFRepository));
+            container.RegisterType(typeof(IFilter_SIFRepository), typeof(CYSADEX.Data.DataAccess.Implementations.Filter_SIFRepository));
+            container.RegisterType(typeof(IFilter_TFMRepository), typeof(CYSADEX.Data.DataAccess.Implementations.Filter_TFMRepository));
+            container.RegisterType(typeof(IFilter_TFWRepository), typeof(CYSADEX.Data.DataAccess.Implementations.Filter_TFWRepository));
+            container.RegisterType(typeof(IFilter_UCARepository), typeof(CYSADEX.Data.DataAccess.Implementations.Filter_UCARepository));
             container.RegisterType(typeof(IFilter_Units_DataRepository), typeof(Filter_Units_DataRepository));
             container.RegisterType(typeof(IFireDamper_GewichtRepository), typeof(FireDamper_GewichtRepository));
             container.RegisterType(typeof(IFireDampers_Acoustic_DataRepository), typeof(FireDampers_Acoustic_DataRepository));

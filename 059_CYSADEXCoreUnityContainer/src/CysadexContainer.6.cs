@@ -1,10 +1,16 @@
+#if PRODUCTGROUP_JALOUSIE_DATA
 using CYSADEX.Productgroup.Jalousie.Data;
+#endif
+#if PRODUCTGROUP_FIREDAMPERSEU_DATA
 using CYSADEX.Productgroup.FireDampersEU.Data;
+#endif
 using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.EFCore.Repositories;
 using CYSADEX.Core.Model.Constrain;
 using CYSADEX.Core.Model.Constrain.ActionClasses;
+#if PRODUCTGROUP
 using CYSADEX.Productgroup.Services;
+#endif
 using CYSADEX.Core.Services;
 using CYSADEX.Core.Services.UI;
 
@@ -102,7 +108,9 @@ namespace CYSADEX.Core.Unity.Container
         /// </summary>
         private static void InitializeProviders(ref UnityContainer container)
         {
+#if PRODUCTGROUP
             container.RegisterType<IDataService, DataService>();
+#endif
         }
 
         /// <summary>
@@ -139,15 +147,19 @@ namespace CYSADEX.Core.Unity.Container
             #region Actions
             // Product-group actions carry their group name as a prefix, for example "Jalousie." or
             // "FireDampersEU.". This keeps their keys distinct from the core callback keys below.
+#if PRODUCTGROUP_JALOUSIE_DATA
             container.RegisterType<IOCAction, WGKHeightLimitAction>("Jalousie.WGKHeightLimitAction");
             container.RegisterType<IOCAction, AreaLimit4m2Action>("Jalousie.AreaLimit4m2Action");
             container.RegisterType<IOCAction, UpdateAttachmentsStateAction>("Jalousie.UpdateAttachmentsStateAction");
             container.RegisterType<IOCAction, AdjustIntermediateSize>("Jalousie.AdjustIntermediateSize");
+#endif
             // The prefixed "FireDampersEU.UpdateAttachmentsAction" and the unprefixed
             // "FireDampersUpdateAttachmentsAction" on the next registration are separate keys
             // bound to different classes. Both have to stay registered for rules that name either
             // one.
+#if PRODUCTGROUP_FIREDAMPERSEU_DATA
             container.RegisterType<IOCAction, UpdateAttachmentsAction>("FireDampersEU.UpdateAttachmentsAction");
+#endif
 
             // The callback actions are written with fully qualified type names, which pins each
             // registration to the CallBack namespace.

@@ -1,32 +1,84 @@
 using CYSADEX.Business.Product.Objects;
 using CYSADEX.Core.Services.UI;
+#if PRODUCTGROUP
 using CYSADEX.Productgroup.Accessories;
+#endif
+#if PRODUCTGROUP_AIRDIFFUSER
 using CYSADEX.Productgroup.AirDiffuser;
+#endif
+#if PRODUCTGROUP_AIRDIFFUSER_WIZARDS
 using CYSADEX.Productgroup.AirDiffuser.Wizards;
+#endif
+#if PRODUCTGROUP_AIRDIFFUSEREXT
 using CYSADEX.Productgroup.AirDiffuserExt;
+#endif
+#if PRODUCTGROUP_AIRWATERSYSTEMS
 using CYSADEX.Productgroup.AirWaterSystems;
+#endif
+#if PRODUCTGROUP_AIRWATERSYSTEMSEXT
 using CYSADEX.Productgroup.AirWaterSystemsExt;
+#endif
+#if PRODUCTGROUP_DISPLACEMENTFLOWDIFFUSER
 using CYSADEX.Productgroup.DisplacementFlowDiffuser;
+#endif
+#if PRODUCTGROUP_FILTEREXT
 using CYSADEX.Productgroup.FilterExt;
+#endif
+#if PRODUCTGROUP_FILTEREXT_DATA
 using CYSADEX.Productgroup.FilterExt.Data;
+#endif
+#if PRODUCTGROUP_FILTEREXT
 using CYSADEX.Productgroup.FilterExt.DynamicPainters;
+#endif
+#if PRODUCTGROUP_FIREDAMPERSEU
 using CYSADEX.Productgroup.FireDampersEU;
+#endif
+#if PRODUCTGROUP_GENERICADAPTER
 using CYSADEX.Productgroup.GenericAdapter.Module;
+#endif
+#if PRODUCTGROUP_JALOUSIE
 using CYSADEX.Productgroup.Jalousie;
+#endif
+#if PRODUCTGROUP_JETNOZZLEEXT
 using CYSADEX.Productgroup.JetNozzleExt;
+#endif
+#if PRODUCTGROUP_LABCONTROL
 using CYSADEX.Productgroup.LabControl;
+#endif
+#if PRODUCTGROUP_LABCONTROL_ACCESSORIES
 using CYSADEX.Productgroup.LabControl.Accessories;
+#endif
+#if PRODUCTGROUP_LABCONTROL_WIZARDS
 using CYSADEX.Productgroup.LabControl.Wizards;
+#endif
+#if PRODUCTGROUP_NOZZLETUBE
 using CYSADEX.Productgroup.NozzleTube;
+#endif
+#if PRODUCTGROUP_SILENCERS
 using CYSADEX.Productgroup.Silencers;
+#endif
+#if PRODUCTGROUP_SILENCERS_DATA
 using CYSADEX.Productgroup.Silencers.Data;
+#endif
+#if PRODUCTGROUP_SILENCERS_WIZARDS
 using CYSADEX.Productgroup.Silencers.Wizards;
+#endif
+#if PRODUCTGROUP_SILENCERSVFC
 using CYSADEX.Productgroup.SilencersVfc;
+#endif
+#if PRODUCTGROUP
 using CYSADEX.Productgroup.Services;
+#endif
+#if PRODUCTGROUP_JALLEDOR_WIZARDS
 using CYSADEX.Productgroup.JalleDor.Wizards;
+#endif
+#if PRODUCTGROUP_XAIRCONTROL_WIZARDS
 using CYSADEX.Productgroup.XAirControl.Wizards;
+#endif
+#if PRODUCTGROUP_XCUBE
 using CYSADEX.Productgroup.XCube;
 using CYSADEX.Productgroup.XCube.Accessories;
+#endif
 using Unity;
 using Unity.Injection;
 
@@ -42,18 +94,43 @@ namespace CYSADEX.Core.Unity.Container
         /// </summary>
         private static void InitializeModules(ref UnityContainer container)
         {
+#if PRODUCTGROUP_GENERICADAPTER
             container.RegisterType(typeof(IModuleProvider), typeof(GenericModuleProvider), "GENERIC_ADAPTER");
+#endif
+#if PRODUCTGROUP_AIRDIFFUSEREXT
             container.RegisterType(typeof(IModuleProvider), typeof(AirDiffuserExtModuleProviderCache), "AirDiffuserExt");
+#endif
+#if PRODUCTGROUP_SILENCERS
             container.RegisterType(typeof(IModuleProvider), typeof(SilencerModuleProviderCache), "Silencers");
+#endif
+#if PRODUCTGROUP_NOZZLETUBE
             container.RegisterType(typeof(IModuleProvider), typeof(NozzleTubeModuleProviderCache), "NozzleTubeDiffuser");
+#endif
+#if PRODUCTGROUP_AIRDIFFUSER
             container.RegisterType(typeof(IModuleProvider), typeof(AirDiffusersModuleProviderCache), "AirDiffusers");
+#endif
+#if PRODUCTGROUP_LABCONTROL
             container.RegisterType(typeof(IModuleProvider), typeof(LabControlModulProviderCache), "LabControl");
+#endif
+#if PRODUCTGROUP_AIRDIFFUSER
             container.RegisterType(typeof(IModuleProvider), typeof(JetNozzlesModuleProviderCache), "JetNozzles");
+#endif
+#if PRODUCTGROUP_AIRWATERSYSTEMS
             container.RegisterType(typeof(IModuleProvider), typeof(AirWaterSystemsModuleProviderCache), "AirWaterSystems");
+#endif
+#if PRODUCTGROUP_AIRWATERSYSTEMSEXT
             container.RegisterType(typeof(IModuleProvider), typeof(AirWaterSystemsExtProviderCache), "AirWaterSystemsExt");
+#endif
+#if PRODUCTGROUP_DISPLACEMENTFLOWDIFFUSER
             container.RegisterType(typeof(IModuleProvider), typeof(DisplacementFlowDiffuserModuleProviderCache), "DisplacementFlowDiffuser");
+#endif
+#if PRODUCTGROUP_SILENCERSVFC
             container.RegisterType(typeof(IModuleProvider), typeof(SilencersVfcModuleProvider), "SilencersVfc");
+#endif
+#if PRODUCTGROUP_LABCONTROL_ACCESSORIES
             container.RegisterType(typeof(IModuleProvider), typeof(LabControlAccessoriesModuleProvider), "LabControlAccessories");
+#endif
+#if PRODUCTGROUP
             container.RegisterType(typeof(IModuleProvider), typeof(AccessoriesModuleProvider), "CommonAccessories");
             container.RegisterType(typeof(IModuleProvider), typeof(FreeProductModuleProvider), "Free");
             // The same EmptyModuleProvider type backs both "VSR" and "Empty"; only the injected
@@ -61,13 +138,21 @@ namespace CYSADEX.Core.Unity.Container
             // needs its own PlugInName injection.
             container.RegisterType(typeof(IModuleProvider), typeof(EmptyModuleProvider), "VSR", new InjectionProperty("PlugInName", "VSR"));
             container.RegisterType(typeof(IModuleProvider), typeof(EmptyModuleProvider), "Empty", new InjectionProperty("PlugInName", "Empty"));
+#endif
+#if PRODUCTGROUP_XCUBE
             container.RegisterType(typeof(IModuleProvider), typeof(XCubeModuleProviderCache), "XCube");
             container.RegisterType(typeof(IModuleProvider), typeof(XCubeAccessoriesModuleProvider), "XCubeAccessories");
+#endif
+#if PRODUCTGROUP_FIREDAMPERSEU
             container.RegisterType(typeof(IModuleProvider), typeof(FireDampersEUModuleProvider), "FireDampersEU");
+#endif
             // The key keeps its hyphen and mixed case exactly as written, since a named
             // registration only matches a lookup with the identical string.
+#if PRODUCTGROUP_JALOUSIE
             container.RegisterType(typeof(IModuleProvider), typeof(JalousieProviderCache), "JZ-luftdicht");
             container.RegisterType(typeof(IModuleProvider), typeof(WeatherGridProviderCache), "WG");
+#endif
+#if PRODUCTGROUP_FILTEREXT
             container.RegisterType(typeof(IModuleProvider), typeof(CellFrameForWallInstallationProviderCache), "SCF");
             // One provider type serves several filter codes, and each code must be registered
             // separately because lookup is by exact name. SCF, MF, MP, TFW and TFM all resolve to
@@ -104,11 +189,18 @@ namespace CYSADEX.Core.Unity.Container
             // MFPCRX is deliberately kept apart from the FilterMediaProviderCache codes; it has a
             // module provider here but no refresher task.
             container.RegisterType(typeof(IModuleProvider), typeof(SpecialDimensionFilterProviderCache), "MFPCRX");
+#endif
+#if PRODUCTGROUP_JETNOZZLEEXT
             container.RegisterType(typeof(IModuleProvider), typeof(JetNozzleExtProvider), "JetNozzleExt");
+#endif
+#if PRODUCTGROUP_AIRDIFFUSEREXT
             container.RegisterType(typeof(IModuleProvider), typeof(XGrilleProvider), "X-GRILLE");
+#endif
             // SmokeExtractDampers reuses FireDampersEUModuleProvider under a second product code,
             // so changes to that provider affect both groups.
+#if PRODUCTGROUP_FIREDAMPERSEU
             container.RegisterType(typeof(IModuleProvider), typeof(FireDampersEUModuleProvider), "SmokeExtractDampers");
+#endif
         }
 
         /// <summary>
@@ -118,6 +210,7 @@ namespace CYSADEX.Core.Unity.Container
         /// </summary>
         private static void InitializeFilterRefresherTasks(ref UnityContainer container)
         {
+#if PRODUCTGROUP_FILTEREXT_DATA
             container.RegisterType(typeof(IFilterRefresherTask), typeof(PFCFilterRefresherTask), "PFC");
             // PFS and PFN share PFNFilterRefresherTask, unlike their neighbours, which each get a
             // task of their own.
@@ -150,6 +243,7 @@ namespace CYSADEX.Core.Unity.Container
             container.RegisterType(typeof(IFilterRefresherTask), typeof(KSFRefresherTask), "KSF");
             container.RegisterType(typeof(IFilterRefresherTask), typeof(KSFSRefresherTask), "KSFS");
             container.RegisterType(typeof(IFilterRefresherTask), typeof(KSFSSPRefresherTask), "KSFSSP");
+#endif
         }
 
         /// <summary>
@@ -159,21 +253,31 @@ namespace CYSADEX.Core.Unity.Container
         /// </summary>
         private static void InitializeWizards(ref UnityContainer container)
         {
+#if PRODUCTGROUP_SILENCERS_WIZARDS
             container.RegisterType(typeof(IWizard), typeof(SilencerWizard), "Silencers", new InjectionProperty("Name", "Silencers"), new InjectionProperty("Title", "Attenuators Wizard"));
+#endif
+#if PRODUCTGROUP_LABCONTROL_WIZARDS
             container.RegisterType(typeof(IWizard), typeof(LabControlWizard), "LabControl", new InjectionProperty("Name", "LabControl"), new InjectionProperty("Title", "LabcontrolRoomWizard"));
+#endif
+#if PRODUCTGROUP_AIRDIFFUSER_WIZARDS
             container.RegisterType(typeof(IWizard), typeof(AirDiffuserWizard), "AirDiffusers", new InjectionProperty("Name", "AirDiffusers"), new InjectionProperty("Title", "Air Diffusers Room Wizard"));
+#endif
 
             // WizardProvider is registered as an IWizard under JalleDor; its Name and Title
             // are injected the same way as for the other wizards.
+#if PRODUCTGROUP_JALLEDOR_WIZARDS
             container.RegisterType(typeof(IWizard), typeof(WizardProvider),
                 "JalleDor",
                 new InjectionProperty("Name", "JalleDor"),
                 new InjectionProperty("Title", "JalleDorWizard"));
+#endif
 
+#if PRODUCTGROUP_XAIRCONTROL_WIZARDS
             container.RegisterType(typeof(IWizard), typeof(XAirControlWizard),
                 "XAirControl",
                 new InjectionProperty("Name", "XAirControl"),
                 new InjectionProperty("Title", "X-AIRCONTROL Wizard"));
+#endif
         }
 
         /// <summary>
@@ -182,9 +286,13 @@ namespace CYSADEX.Core.Unity.Container
         /// </summary>
         private static void InitializeDynamicMediaPainters(ref UnityContainer container)
         {
+#if PRODUCTGROUP_SILENCERS_DATA
             container.RegisterType(typeof(IMediaPainter), typeof(SilencersGenericMediaPainter), "Splitter");
             container.RegisterType(typeof(IMediaPainter), typeof(SilencersGenericMediaPainter), "Attenuator");
+#endif
+#if PRODUCTGROUP_FILTEREXT
             container.RegisterType(typeof(IMediaPainter), typeof(FilterCasingGenericSchemaPainter), "FilterExt");
+#endif
         }
     }
 }

@@ -1,37 +1,28 @@
-using CYSADEX.Core.Bootstrapper.Tasks.Configuration;
 using CYSADEX.Core.Services;
-using CYSADEX.Core.Services.InputData;
 using CYSADEX.Core.Services.Prices;
-using CYSADEX.Core.Services.Sync.Rest.Hub.Model;
 using CYSADEX.Core.Services.UI;
-using CYSADEX.Core.Services.UI.Grid;
 using CYSADEX.Core.Services.UI.Impl;
-using CYSADEX.Core.Services.UI.InputData;
-using CYSADEX.Core.Services.UI.Update;
-using CYSADEX.Core.Services.UI.Window;
-using CYSADEX.Core.Services.User;
-using CYSADEX.Core.Services.UserTemplate;
 using CYSADEX.Core.Settings;
 using CYSADEX.Core.Updater;
 using CYSADEX.Data;
 using CYSADEX.Data.EFCore;
-using CYSADEX.Data.EFCore.Repository;
-using CYSADEX.Data.EFCore.Services;
-using CYSADEX.Data.UnitOfWork;
-using CYSADEX.Order.CartPosition;
-using CYSADEX.Order.CartPosition.Dialog;
+#if PRODUCTREPLICATOR
 using CYSADEX.ProductReplicator;
+#endif
+#if SERVICES_AIRDIFFUSER_WIZARDS_GENERIC
 using CYSADEX.Services.AirDiffuser.Wizards.Generic;
+#endif
+#if SERVICES_AIRWATERSYSTEM_WIZARDS_GENERIC
 using CYSADEX.Services.AirWaterSystem.Wizards.Generic;
+#endif
+#if SERVICES_SILENCERSWIZARDS_GENERIC
 using CYSADEX.Services.SilencersWizards.Generic;
-using CYSADEX.Core.Services.Infrastructure.Impl;
-using CYSADEX.Core.Services.Infrastructure;
+#endif
 using Unity;
 
 namespace CYSADEX.Core.Unity.Container
 {
     using ICalculatorService = CYSADEX.Core.Services.ICalculatorService;
-    using IPriceRequestService = CYSADEX.Core.Services.Prices.IPriceRequestService;
 
     /// <summary>
     /// Main class to get access to the inversion of controll container

@@ -2,7 +2,9 @@ using CommonServiceLocator;
 using CYSADEX.Core;
 using CYSADEX.Core.Bootstrapper.Tasks;
 using CYSADEX.Core.Math.Calculators;
+#if CORE_PRINTING
 using CYSADEX.Core.Printing;
+#endif
 using CYSADEX.Core.Services;
 using CYSADEX.Core.Services.Impl;
 using CYSADEX.Core.Services.Impl.Adapter;
@@ -15,15 +17,27 @@ using CYSADEX.Core.Unity;
 using CYSADEX.Core.Unity.Container;
 using CYSADEX.Data.DataAccess.DataSource;
 using CYSADEX.Data.EFCore;
+#if PRODUCTREPLICATOR
 using CYSADEX.ProductReplicator;
+#endif
+#if PRODUCTGROUP_DISPLACEMENTFLOWDIFFUSER
 using CYSADEX.Productgroup.DisplacementFlowDiffuser;
+#endif
+#if PRODUCTGROUP_DISPLACEMENTFLOWDIFFUSER_DATA
 using CYSADEX.Productgroup.DisplacementFlowDiffuser.Data;
+#endif
+#if SERVICES_AIRDIFFUSER_WIZARDS_GENERIC
 using CYSADEX.Services.AirDiffuser.Wizards.Generic.Services;
 using CYSADEX.Services.AirDiffuser.Wizards.Generic.Services.Interfaces;
+#endif
+#if SERVICES_AIRWATERSYSTEM_WIZARDS_GENERIC
 using CYSADEX.Services.AirWaterSystem.Wizards.Generic.Services;
 using CYSADEX.Services.AirWaterSystem.Wizards.Generic.Services.Interfaces;
+#endif
+#if SERVICES_SILENCERSWIZARDS_GENERIC
 using CYSADEX.Services.SilencersWizards.Generic.Services;
 using CYSADEX.Services.SilencersWizards.Generic.Services.Interfaces;
+#endif
 using Unity;
 using Unity.Injection;
 using Unity.Lifetime;
@@ -71,8 +85,6 @@ namespace CYSADEX.Core.Unity.Container
 
             InitializeSpecificationTexts(ref container);
 
-            InitializeServices(ref container);
-
             InitializeGenericProductsData(ref container);
             InitializeLegacyProducts(ref container);
 
@@ -83,13 +95,23 @@ namespace CYSADEX.Core.Unity.Container
             InitializeFilterRefresherTasks(ref container);
             InitializeWizards(ref container);
             InitializeDynamicMediaPainters(ref container);
+#if PRODUCTREPLICATOR
             container.RegisterType<IProductReplicator, ProductReplicator.ProductReplicator>();
+#endif
+#if PRODUCTGROUP_DISPLACEMENTFLOWDIFFUSER_DATA
             container.RegisterType<ICalculator, DisplacementFlowDiffuserCalculator>();
+#endif
             // The named helper registrations are resolved by these names; an unnamed resolve does
             // not find them.
+#if SERVICES_AIRDIFFUSER_WIZARDS_GENERIC
             container.RegisterType<IProductConfigurations, ProductConfigurationsHelper>("AirDiffuserGenericProducts");
+#endif
+#if SERVICES_AIRWATERSYSTEM_WIZARDS_GENERIC
             container.RegisterType<IAirWaterSystemProductConfiguration, AirWaterSystemConfigurationHelper>("AirWaterSystemGenericProducts");
+#endif
+#if SERVICES_SILENCERSWIZARDS_GENERIC
             container.RegisterType<ISilencersConfiguration, SilencerConfigurationHelper>("SilencerGenericProducts");
+#endif
             SerializationTypesFabric.Init();
         }
 
@@ -100,10 +122,12 @@ namespace CYSADEX.Core.Unity.Container
             InitializeItemConverters(ref container);
 
             // MyFentarioApi
+#if MYFENTARIO
             container.RegisterType<MyFentario.API.WebShopApi>(new SingletonLifetimeManager(), new InjectionConstructor());
             // Registered under a name beside the tasks from InitializeBootstrapper; its four
             // constructor arguments are resolved from the container when the task is built.
             container.RegisterType<IBootstrapperTask, MyFentario.API.Desktop.MyFentarioLoginTask>("MyFentarioLogin", new InjectionConstructor(new ResolvedParameter<ISettingsService>(), new ResolvedParameter<ICryptoService>(), new ResolvedParameter<MyFentario.API.WebShopApi>(), new ResolvedParameter<INotificationService>()));
+#endif
         }
 
         private static void InitializeEfDbContext(ref UnityContainer container)
@@ -130,9 +154,13 @@ namespace CYSADEX.Core.Unity.Container
         {
             container.RegisterType<ITranslatingService, TranslationService>(new SingletonLifetimeManager());
             container.RegisterType<IWebCommunicationService, WebCommunicationService>();
+#if CORE_PRINTING
             container.RegisterType<IPrintingService, PrintingService>();
+#endif
             container.RegisterType<IPriceService, PriceService>(new SingletonLifetimeManager());
+#if PRODUCTGROUP
             container.RegisterType<IErpAgentService, Productgroup.ErpAgentService>();
+#endif
             container.RegisterType<IProjectService, ProjectService>(new SingletonLifetimeManager());
 
 

@@ -29,7 +29,15 @@ namespace CYSADEX.Core.Unity.Container
             AppDomain.CurrentDomain.GetAssemblies()
                 .Select(GetAssemblyTypes)
                 .Where(x => x != null)
-                .ForEach(_typesList.AddRange);
+                .ToList().ForEach(_typesList.AddRange);
+        }
+
+        /// <summary>
+        /// Runs the static constructor, so the types of the assemblies loaded so far are listed and
+        /// later loads are followed from here on.
+        /// </summary>
+        public static void Init()
+        {
         }
 
         /// <summary> Возвращает массив известных типов </summary>

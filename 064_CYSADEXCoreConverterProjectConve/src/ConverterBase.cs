@@ -465,8 +465,8 @@ namespace CYSADEX.Core.Converter.ProjectConverter
 
                 var serie = ServiceLocator.Current.GetInstance<ISerieRepository>();
                 IWhereCondition isValidSerie = new AndCondition(
-                                            new LikeCondition(SerieLegacy.Column.SerieText, OrigSerie, LikePlaceholder.Both),
-                                            new NotNullCondition(SerieLegacy.Column.ModuleName));
+                                            new LikeCondition(SerieLegacy.Column.Serie, OrigSerie, LikePlaceholder.Both),
+                                            new NotNullCondition(SerieLegacy.Column.PlugInName));
                 // Single throws when the serie text matches no valid serie or more than one, for
                 // example when a LIKE with wildcards on both sides hits two series.
                 var origSerieAlias = serie.Where(isValidSerie).Select(s => s.SerieAlias).Single();
@@ -496,7 +496,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
 		protected int GetSerieIdBySerie(string serie)
 		{
             var serieService = ServiceLocator.Current.GetInstance<ISerieRepository>();
-            var serieResult = serieService.Where(new EqualCondition(SerieLegacy.Column.SerieText, serie)).SingleOrDefault();
+            var serieResult = serieService.Where(new EqualCondition(SerieLegacy.Column.Serie, serie)).SingleOrDefault();
             if (serieResult == null)
             {
                 throw new InvalidOperationException();
@@ -585,7 +585,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                         // Only if part is taken
                         if (!string.IsNullOrWhiteSpace(signature.GenConvTargetReference))
                         {
-                            service.ParseTargetPartAndOption(signature.GenConvTargetReference, tgetOrdercode, ref targetOCPart, ref targetOCOption);
+                            service.ParseTargetPartAndOption(signature.GenConvTargetReference, tgetOrdercode, out targetOCPart, out targetOCOption);
                         }
 
                         // Does pre character exist
@@ -686,7 +686,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                                         else
                                         {
                                             // Special signatures like 123 L/s for options with temperature or airvolume as option
-                                            string presentationValue = service.EvaluatePresentation(0, signature.GenConvPresentation, tgetOrdercode, out targetOCPart, out targetOCOption);
+                                            string presentationValue = service.EvaluatePresentation(signature.GenConvPresentation, tgetOrdercode);
                                             if (presentationSignature != null)
                                             {
                                                 tgetOrdercode.GetPart(targetOCPart).GetOption(targetOCOption).SetCurrent(presentationValue);
@@ -966,7 +966,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                                 if (options[k].Equals(signature.SignaturKey))
                                 {
                                     // Resolve doubled signatures in source oc, translate signature into display value
-                                    var resolvedPresentation = parser.EvaluatePresentation(signature.Presentation, sourceOc);
+                                    var resolvedPresentation = parser.EvaluatePresentation(signature.Presentation, (OrderCode)sourceOc);
                                     sourceOc.GetPart(targetOCPart).GetOption(targetOcOption).SetCurrent(resolvedPresentation);
                                     partFount = true;
                                     Log.Debug<int, int, string>("     Presentation: {0} was set {1}", 0, 1, signature.Presentation);
@@ -989,7 +989,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                                             }
                                             else
                                             {
-                                                var resolvedPresentation = parser.EvaluatePresentation(signature.Presentation, sourceOc);
+                                                var resolvedPresentation = parser.EvaluatePresentation(signature.Presentation, (OrderCode)sourceOc);
                                                 sourceOc.GetPart(targetOCPart).GetOption(targetOcOption).SetCurrentSignatureValue(resolvedPresentation);
                                                 Log.Debug<string>("     TargetOC: {0}", sourceOc.CurrentPresentation);
                                             }
@@ -1052,7 +1052,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
             var serie = ServiceLocator.Current.GetInstance<ISerieRepository>();
             IWhereCondition isValidSerie = new AndCondition(
                                     new LikeCondition(SerieLegacy.Column.SerieAlias, serieAlias, LikePlaceholder.Both),
-                                    new NotNullCondition(SerieLegacy.Column.ModuleName));
+                                    new NotNullCondition(SerieLegacy.Column.PlugInName));
 
             foreach (var variant in serie.Where(isValidSerie))
             {
@@ -1061,7 +1061,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                     var orderCode = ServiceLocator.Current.GetInstance<IOrderCodeRepository>();
                     IWhereCondition isValidVersion = new AndCondition(
                                                 new EqualCondition(OrderCodeLegacy.Column.SerieID, variant.SerieID),
-                                                new EqualCondition(OrderCodeLegacy.Column.IsDefault, true));
+                                                new EqualCondition(OrderCodeLegacy.Column.Valid, true));
 
                     // Each serie must have exactly one default order code; two defaults throw and
                     // are reported as a duplicated version.

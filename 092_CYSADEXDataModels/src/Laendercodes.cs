@@ -48,4 +48,8 @@ public class Laendercodes : LaendercodesLegacy
     [DisplayName("WindowsLanguage2Letter")]
     [Obsolete("TEST", true)]
     public override string WindowsLanguage2Letter { get; set; }
+
+    /// <inheritdoc cref="LaendercodesLegacy.WebMarketAreaId" />
+    [DisplayName("WebMarketAreaId")]
+    public override int? WebMarketAreaId { get; set; }
 }

@@ -1454,15 +1454,15 @@ Public Class PriceService
 		''' result lands on the key its request looks up.
 		''' </summary>
 		Private Function CreateKey(ByVal request As CYSADEXService.PriceRequest, ByVal priceListId As Guid) As String
-			Return String.Concat(priceListId, request.Ordercode, request.ParentSeries, request.ParentOrdercode)
+			Return String.Concat(priceListId.ToString(), request.Ordercode, request.ParentSeries, request.ParentOrdercode)
 		End Function
 
 		Private Function CreateKey(ByVal result As CYSADEXService.PriceResult, ByVal priceListId As Guid) As String
-			Return String.Concat(priceListId, result.Ordercode, result.ParentSeries, result.ParentOrdercode)
+			Return String.Concat(priceListId.ToString(), result.Ordercode, result.ParentSeries, result.ParentOrdercode)
 		End Function
 
 		Private Function CreateKey(ByVal result As CYSADEXService.StandardVariantResult, ByVal priceListId As Guid) As String
-			Return String.Concat(priceListId, result.Ordercode, result.ParentSeries, result.ParentOrdercode)
+			Return String.Concat(priceListId.ToString(), result.Ordercode, result.ParentSeries, result.ParentOrdercode)
 		End Function
 
 #Region "Completion Event raisers"

@@ -19,7 +19,7 @@ namespace CYSADEX.Core.Bootstrapper.Tasks
         {
             var settingsService = ServiceLocator.Current.GetInstance<ISettingsService>();
             // Unsaved settings are used so that the country change below is written only through
-            // an explicit SaveSettings call.
+            // an explicit Save call.
             var unitsData = settingsService.GetUnsavedSettings<SettingsUnitsData>();
 
             if (!ServiceLocator.Current.GetInstance<INetworkService>().IsConnected())

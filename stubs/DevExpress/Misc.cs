@@ -38,7 +38,8 @@ namespace DevExpress.XtraRichEdit
     public class CopyPasteOptions { public bool MaintainDocumentSectionSettings { get; set; } }
     public class FieldOptions { public bool UseCurrentCultureDateTimeFormat { get; set; } }
     public class MailMergeOptions { public bool KeepLastParagraph { get; set; } }
-    public class RulerOptions { public RichEditRulerVisibility Visibility { get; set; } }
+    public class RulerOptions { public RichEditRulerVisibility Visibility { get; set; } public bool ShowLeftIndent { get; set; } = true; public bool ShowRightIndent { get; set; } = true; public bool ShowTabs { get; set; } = true; }
+    public class RichEditView { readonly Control owner; internal RichEditView(Control owner) { this.owner = owner; } public Color BackColor { get => owner.BackColor; set => owner.BackColor = value; } }
     public class ScrollbarOptions { public RichEditScrollbarVisibility Visibility { get; set; } }
     public class RichEditControlOptions
     {
@@ -77,6 +78,7 @@ namespace DevExpress.XtraRichEdit
         public RichEditAppearance Appearance { get; } = new RichEditAppearance();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public RichEditViewType ActiveViewType { get; set; }
+        public RichEditView ActiveView => new RichEditView(this);
         public DocumentLayoutUnit LayoutUnit { get; set; }
         public bool EnableToolTips { get; set; }
         public string RtfText { get => Rtf; set { try { Rtf = value ?? ""; } catch (ArgumentException) { Text = value ?? ""; } } }
@@ -112,6 +114,8 @@ namespace DevExpress.XtraNavBar
     public class NavBarGroupControlContainer : Panel { }
     public class NavBarItem : Component
     {
+        public NavBarItem() { }
+        public NavBarItem(string caption) { Caption = caption; }
         public string Caption { get; set; }
         public string Name { get; set; }
         public object Tag { get; set; }
@@ -127,7 +131,7 @@ namespace DevExpress.XtraNavBar
         public NavBarItem Item { get; }
         public string Caption => Item.Caption;
         public NavBarGroup Group { get; internal set; }
-        public bool Visible => Item.Visible;
+        public bool Visible { get => Item.Visible; set => Item.Visible = value; }
     }
     public class NavBarItemLinkCollection : Collection<NavBarItemLink>
     {
@@ -144,6 +148,8 @@ namespace DevExpress.XtraNavBar
         public AppearanceObject GroupHeader { get; } = new AppearanceObject();
         public AppearanceObject Item { get; } = new AppearanceObject();
         public AppearanceObject Background { get; } = new AppearanceObject();
+        public AppearanceObject Button { get; } = new AppearanceObject();
+        public AppearanceObject GroupHeaderHotTracked { get; } = new AppearanceObject();
     }
     public class NavBarGroup : Component
     {

@@ -146,7 +146,7 @@ namespace DevExpress.XtraBars
         }
         internal override ToolStripItem CreateView(bool inMenu)
         {
-            if (DropDownControl == null || ButtonStyle != BarButtonStyle.DropDown) return base.CreateView(inMenu);
+            if (DropDownControl == null || ButtonStyle == BarButtonStyle.Default) return base.CreateView(inMenu);
             var b = new ToolStripSplitButton();
             b.ButtonClick += (s, e) => { if (ActAsDropDown) b.ShowDropDown(); else OnClick(null); };
             b.DropDownOpening += (s, e) => DropDownControl.FillMenu(b.DropDownItems);
@@ -406,6 +406,8 @@ namespace DevExpress.XtraBars
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public string PaintStyleName { get; set; }
         public BarAndDockingControllerPropertiesBar PropertiesBar { get; } = new BarAndDockingControllerPropertiesBar();
+        public static BarAndDockingController Default { get; } = new BarAndDockingController();
+        public Styles.BarManagerPaintStyleCollection PaintStyles { get; } = new Styles.BarManagerPaintStyleCollection();
     }
     public class BarAndDockingControllerPropertiesBar { public bool AllowLinkLighting { get; set; } public DefaultBoolean ScaleIcons { get; set; } = DefaultBoolean.Default; }
 
@@ -528,6 +530,7 @@ namespace DevExpress.XtraBars
     {
         ToolStripDropDown dropDown;
         public PopupControlContainer() { Visible = false; }
+        public PopupControlContainer(IContainer container) : this() { container?.Add(this); }
         public BarManager Manager { get; set; }
         public new XtraEditors.Controls.BorderStyles BorderStyle { get; set; }
         public bool ShowCloseButton { get; set; }
@@ -780,17 +783,16 @@ namespace DevExpress.XtraBars.Ribbon
         internal void RaiseHover(GalleryItem item) => GalleryItemHover?.Invoke(this, new GalleryItemEventArgs(this, item));
         internal void RaiseLeave(GalleryItem item) => GalleryItemLeave?.Invoke(this, new GalleryItemEventArgs(this, item));
     }
-    public class GalleryControlGallery : BaseGallery { }
 
     public class GalleryControl : Control
     {
         readonly FlowLayoutPanel panel = new FlowLayoutPanel { Dock = DockStyle.Fill, AutoScroll = true };
         public GalleryControl()
         {
-            Gallery = new GalleryControlGallery { OnChanged = Rebuild };
+            Gallery = new global::DevExpress.XtraBars.Ribbon.Gallery.GalleryControlGallery { OnChanged = Rebuild };
             Controls.Add(panel);
         }
-        public GalleryControlGallery Gallery { get; }
+        public global::DevExpress.XtraBars.Ribbon.Gallery.GalleryControlGallery Gallery { get; }
         public int DesignGalleryGroupIndex { get; set; }
         public int DesignGalleryItemIndex { get; set; }
         public ToolTipController ToolTipController { get; set; }
@@ -838,5 +840,6 @@ namespace DevExpress.XtraBars.Ribbon
 
 namespace DevExpress.XtraBars.Ribbon.Gallery
 {
+    public class GalleryControlGallery : BaseGallery { public void Destroy() { Groups.Clear(); Changed(); } }
     public enum ItemCheckMode { None, SingleCheck, SingleRadio, Multiple, SingleRadioInGroup, SingleCheckInGroup }
 }

@@ -255,7 +255,7 @@ namespace DevExpress.XtraCharts
         public DefaultBoolean Visibility { get; set; } = DefaultBoolean.Default;
         public int MinorCount { get; set; } = 2;
         public bool Reverse { get; set; }
-        public string[] VisibleInPanesSerializable { get; set; }
+        public string VisibleInPanesSerializable { get; set; }
         public int Thickness { get; set; } = 1;
         public string Name { get; set; }
     }

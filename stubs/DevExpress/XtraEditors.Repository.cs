@@ -20,7 +20,7 @@ namespace DevExpress.XtraEditors.Controls
     public enum TextEditStyles { Standard, HideTextEditor, DisableTextEditor }
     public enum BestFitMode { None, BestFit, BestFitResizePopup }
     public enum ShowDropDown { SingleClick, DoubleClick, Never }
-    public enum CheckStyles { Standard, Radio, Style1, Style2, Style3, Style4, Style5, Style6, Style7, Style8, Style9, Style10, Style11, Style12, Style13, Style14, Style15, Style16, UserDefined }
+    public enum CheckStyles { Default = 0, Standard = 0, Radio, Style1, Style2, Style3, Style4, Style5, Style6, Style7, Style8, Style9, Style10, Style11, Style12, Style13, Style14, Style15, Style16, UserDefined }
     public enum StyleIndeterminate { Grayed, Unchecked, Checked, Inactive, InactiveChecked }
     public enum PictureSizeMode { Clip, Stretch, Zoom, StretchHorizontal, StretchMelnolial, Squeeze }
     public enum ProgressViewStyle { Broken, Solid }
@@ -387,7 +387,8 @@ namespace DevExpress.XtraEditors.Repository
         internal void RaiseClosed(object s, ClosedEventArgs e) => Closed?.Invoke(s, e);
         internal void RaiseQueryCloseUp(object s, CancelEventArgs e) => QueryCloseUp?.Invoke(s, e);
     }
-    public class RepositoryItemComboBox : RepositoryItemPopupBase
+    public class RepositoryItemPopupBaseAutoSearchEdit : RepositoryItemPopupBase { }
+    public class RepositoryItemComboBox : RepositoryItemPopupBaseAutoSearchEdit
     {
         public RepositoryItemComboBox() { Items.Changed += (s, e) => OnPropertiesChanged(); }
         public ComboBoxItemCollection Items { get; } = new ComboBoxItemCollection();
@@ -416,7 +417,7 @@ namespace DevExpress.XtraEditors.Repository
         }
     }
 
-    public class RepositoryItemLookUpEditBase : RepositoryItemPopupBase
+    public class RepositoryItemLookUpEditBase : RepositoryItemPopupBaseAutoSearchEdit
     {
         object dataSource;
         string displayMember = "", valueMember = "";

@@ -133,7 +133,8 @@ namespace DevExpress.XtraEditors
             base.OnGotFocus(e);
             if (InnerControl != null && !InnerControl.Focused && InnerControl.CanFocus) InnerControl.Focus();
         }
-        protected override void OnValidating(CancelEventArgs e) { base.OnValidating(e); properties.RaiseValidating(this, e); }
+        protected override void OnValidating(CancelEventArgs e) { base.OnValidating(e); properties.RaiseValidating(this, e); if (e.Cancel) OnInvalidValue(new Exception(ErrorText ?? "")); }
+        protected virtual bool OnInvalidValue(Exception sourceException) { ErrorText = sourceException?.Message; return true; }
 
         public RepositoryItem Properties => properties;
         internal RepositoryItem PropertiesCore => properties;
@@ -343,11 +344,12 @@ namespace DevExpress.XtraEditors
                 var text = string.IsNullOrEmpty(b.Caption) ? b.Glyph : b.Caption;
                 var w = b.Width > 0 ? b.Width : Math.Max(18, TextRenderer.MeasureText(text, Font).Width + 6);
                 var btn = new Button { Text = b.Image == null ? text : "", Image = b.Image, Width = w, Height = Math.Max(18, Height - 2), Margin = Padding.Empty, Enabled = b.Enabled, Tag = b, TabStop = false, FlatStyle = FlatStyle.Flat };
-                btn.Click += (s, e) => PerformClick(eb);
+                btn.Click += (s, e) => OnPressButton(new Drawing.EditorButtonObjectInfoArgs(eb));
                 if (!string.IsNullOrEmpty(b.ToolTip)) Style.SetToolTip(btn, b.ToolTip);
                 buttonPanel.Controls.Add(btn);
             }
         }
+        protected virtual void OnPressButton(Drawing.EditorButtonObjectInfoArgs buttonInfo) => PerformClick(buttonInfo.Button);
         public virtual void PerformClick(EditorButton button)
         {
             var e = new ButtonPressedEventArgs(button);
@@ -392,6 +394,7 @@ namespace DevExpress.XtraEditors
             Closed?.Invoke(this, c); Properties.RaiseClosed(this, c);
         }
         protected virtual Control GetPopupContent() => null;
+        protected virtual Size CalcPopupFormSize() => Size.Empty;
         protected virtual object GetPopupResult() => EditValue;
         public virtual void ShowPopup()
         {
@@ -401,6 +404,7 @@ namespace DevExpress.XtraEditors
             content.Visible = true;
             if (Properties.PopupWidthMode == PopupWidthMode.UseEditorWidth) content.Width = Width;
             if (!Properties.PopupFormSize.IsEmpty) content.Size = Properties.PopupFormSize;
+            var size = CalcPopupFormSize(); if (!size.IsEmpty) content.Size = size;
             var host = new ToolStripControlHost(content) { AutoSize = false, Size = content.Size, Margin = Padding.Empty, Padding = Padding.Empty };
             dropDown.Items.Add(host);
             dropDown.Closed += (s, e) =>
@@ -925,6 +929,8 @@ namespace DevExpress.XtraEditors
             }
         }
         public Size CalcBestSize() => GetPreferredSize(Size.Empty);
+        protected virtual Drawing.BaseControlPainter CreatePainter() => new Drawing.BaseButtonPainter();
+        protected virtual ViewInfo.BaseStyleControlViewInfo CreateViewInfo() => new ViewInfo.SimpleButtonViewInfo(this);
     }
     public class DropDownButton : SimpleButton
     {
@@ -1202,6 +1208,7 @@ namespace DevExpress.XtraEditors.Drawing
     public class EditorButtonObjectInfoArgs : Utils.Drawing.ObjectInfoArgs
     {
         public EditorButtonObjectInfoArgs(EditorButton button) { Button = button; }
+        public bool DrawFocusRectangle { get; set; } = true;
         public EditorButton Button { get; }
     }
 }

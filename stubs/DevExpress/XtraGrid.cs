@@ -149,7 +149,7 @@ namespace DevExpress.XtraGrid
         public ToolTipController ToolTipController { get; set; }
         public DefaultBoolean AllowRestoreSelectionAndFocusedRow { get; set; } = DefaultBoolean.Default;
         public bool ShowOnlyPredefinedDetails { get; set; }
-        public object DataSource { get => dataSource; set { if (dataSource is IBindingList ob) ob.ListChanged -= OnListChanged; dataSource = value; if (ListSource is IBindingList nb) nb.ListChanged += OnListChanged; RefreshDataSource(); } }
+        public virtual object DataSource { get => dataSource; set { if (dataSource is IBindingList ob) ob.ListChanged -= OnListChanged; dataSource = value; if (ListSource is IBindingList nb) nb.ListChanged += OnListChanged; RefreshDataSource(); } }
         public string DataMember { get => dataMember; set { dataMember = value ?? ""; RefreshDataSource(); } }
         object ListSource => dataSource == null ? null : ListBindingHelper.GetList(dataSource, dataMember);
         void OnListChanged(object sender, ListChangedEventArgs e) { if (updateCount == 0) mainView?.RefreshData(); }
@@ -169,7 +169,14 @@ namespace DevExpress.XtraGrid
         public void ForceInitialize() => RefreshDataSource();
         public void BeginInit() { }
         public void EndInit() => RefreshDataSource();
-        public BaseView CreateView(string name) => new GridView(this);
+        public BaseView CreateView(string name)
+        {
+            var views = new Registrator.InfoCollection();
+            RegisterAvailableViewsCore(views);
+            return views.LastOrDefault(r => r.ViewName == name)?.CreateView(this) ?? new GridView(this);
+        }
+        protected virtual BaseView CreateDefaultView() => CreateView("GridView");
+        protected virtual void RegisterAvailableViewsCore(Registrator.InfoCollection collection) => collection.Add(new Registrator.GridInfoRegistrator());
         public void ShowPrintPreview() { }
         public void ShowRibbonPrintPreview() { }
         public void Print() { }
@@ -533,6 +540,9 @@ namespace DevExpress.XtraGrid.Views.Base
         public virtual int RowCount => 0;
         public virtual object DataSource => grid?.DataSource;
         public bool IsDetailView => false;
+        protected virtual string ViewName => GetType().Name;
+        protected virtual int CheckRowHandle(int currentRowHandle, int newRowHandle) => newRowHandle;
+        protected virtual void OnEnter() { }
         public BaseView ParentView => null;
         public Rectangle CustomizationFormBounds { get; set; }
         public event EventHandler Click;
@@ -1663,8 +1673,8 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
 
 namespace DevExpress.XtraGrid.Registrator
 {
-    public class BaseInfoRegistrator { }
-    public class GridInfoRegistrator : BaseInfoRegistrator { }
+    public class BaseInfoRegistrator { public virtual string ViewName => "BaseView"; public virtual Views.Base.BaseView CreateView(GridControl grid) => null; }
+    public class GridInfoRegistrator : BaseInfoRegistrator { public override string ViewName => "GridView"; public override Views.Base.BaseView CreateView(GridControl grid) => new Views.Grid.GridView(grid); }
     public class InfoCollection : Collection<BaseInfoRegistrator> { }
 }
 namespace DevExpress.XtraGrid.EditForm.Helpers.Controls { public class EditFormContainer : XtraEditors.XtraUserControl { } }

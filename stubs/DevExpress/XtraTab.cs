@@ -106,6 +106,7 @@ namespace DevExpress.XtraTab
 
     public class XtraTabControl : TabControl
     {
+        public new Padding Padding { get; set; }
         internal readonly List<XtraTabPage> AllPages = new List<XtraTabPage>();
         XtraTabPage lastSelected;
         DefaultBoolean showTabHeader = DefaultBoolean.Default;

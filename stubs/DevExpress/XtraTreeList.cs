@@ -201,9 +201,12 @@ namespace DevExpress.XtraTreeList
     public enum HitInfoType { None, Empty, Cell, Button, Column, ColumnEdge, RowIndicator, Row, StateImage, SelectImage, Check, SummaryFooter, HScrollBar, VScrollBar }
     public enum TreeListMenuType { Column, Node, Summary, User }
 
-    public class TreeListOptionsBehavior { public bool Editable { get; set; } = true; public bool ImmediateEditor { get; set; } = true; public bool ReadOnly { get; set; } public bool AllowExpandOnDblClick { get; set; } = true; public bool EnableFiltering { get; set; } public bool PopulateServiceColumns { get; set; } public bool AutoPopulateColumns { get; set; } = true; public bool AllowIndeterminateCheckState { get; set; } public bool AllowRecursiveNodeChecking { get; set; } public bool CloseEditorOnLostFocus { get; set; } = true; }
+    public enum TreeListEditorShowMode { Default, MouseDown, MouseUp, Click, MouseDownFocused, DoubleClick }
+    public class TreeListOptionsBehavior { public TreeListEditorShowMode EditorShowMode { get; set; } public bool Editable { get; set; } = true; public bool ImmediateEditor { get; set; } = true; public bool ReadOnly { get; set; } public bool AllowExpandOnDblClick { get; set; } = true; public bool EnableFiltering { get; set; } public bool PopulateServiceColumns { get; set; } public bool AutoPopulateColumns { get; set; } = true; public bool AllowIndeterminateCheckState { get; set; } public bool AllowRecursiveNodeChecking { get; set; } public bool CloseEditorOnLostFocus { get; set; } = true; }
     public enum DragNodesMode { None, Standard, Advanced }
     public class TreeListOptionsView { public bool ShowColumns { get; set; } = true; public bool ShowIndicator { get; set; } = true; public bool ShowVertLines { get; set; } = true; public bool ShowHorzLines { get; set; } = true; public bool ShowButtons { get; set; } = true; public bool ShowRoot { get; set; } = true; public bool ShowCheckBoxes { get; set; } public bool ShowSummaryFooter { get; set; } public bool ShowFocusedFrame { get; set; } = true; public bool ShowPreview { get; set; } public bool AutoWidth { get; set; } = true; public bool EnableAppearanceEvenRow { get; set; } public bool EnableAppearanceOddRow { get; set; } public DefaultBoolean ShowTreeLines { get; set; } = DefaultBoolean.Default; public bool ShowIndentAsRowStyle { get; set; } public bool ShowAutoFilterRow { get; set; } }
+    public class TreeListMultiSelection : List<TreeListNode> { }
+    public class OptionsLayoutTreeList { public bool AddNewColumns { get; set; } = true; public bool RemoveOldColumns { get; set; } = true; public bool StoreAppearance { get; set; } }
     public class TreeListOptionsSelection { public bool MultiSelect { get; set; } public TreeListMultiSelectMode MultiSelectMode { get; set; } public bool EnableAppearanceFocusedCell { get; set; } = true; public bool EnableAppearanceFocusedRow { get; set; } = true; public bool InvertSelection { get; set; } public bool UseIndicatorForSelection { get; set; } public bool SelectNodesOnRightClick { get; set; } }
     public class TreeListOptionsCustomization { public bool AllowBandMoving { get; set; } = true; public bool AllowBandResizing { get; set; } = true; public bool AllowColumnMoving { get; set; } = true; public bool AllowColumnResizing { get; set; } = true; public bool AllowFilter { get; set; } = true; public bool AllowSort { get; set; } = true; public bool AllowQuickHideColumns { get; set; } = true; public bool ShowBandsInCustomizationForm { get; set; } = true; }
     public class TreeListOptionsFilter { public DefaultBoolean AllowAutoFilterConditionChange { get; set; } = DefaultBoolean.Default; public bool AllowColumnMRUFilterList { get; set; } = true; public bool AllowFilterEditor { get; set; } = true; public bool AllowMRUFilterList { get; set; } = true; }
@@ -350,7 +353,8 @@ namespace DevExpress.XtraTreeList
         protected virtual void OnItemDrag(ItemDragEventArgs e) => ItemDrag?.Invoke(this, e);
         public TreeListColumnCollection Columns { get; }
         public TreeListNodes Nodes { get; }
-        public List<TreeListNode> Selection { get; } = new List<TreeListNode>();
+        public TreeListMultiSelection Selection { get; } = new TreeListMultiSelection();
+        public OptionsLayoutTreeList OptionsLayout { get; } = new OptionsLayoutTreeList();
         public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
         public TreeListOptionsBehavior OptionsBehavior { get; } = new TreeListOptionsBehavior();
         public TreeListOptionsView OptionsView { get; } = new TreeListOptionsView();
@@ -465,6 +469,8 @@ namespace DevExpress.XtraTreeList
         public void SelectNode(TreeListNode node) { if (!Selection.Contains(node)) Selection.Add(node); SelectionChanged?.Invoke(this, EventArgs.Empty); }
         public void UnselectNode(TreeListNode node) { Selection.Remove(node); SelectionChanged?.Invoke(this, EventArgs.Empty); }
         public void SetNodeIndex(TreeListNode node, int index) { }
+        public int GetNodeIndex(TreeListNode node) => (node.ParentNode?.Nodes ?? Nodes).IndexOf(node);
+        public global::DevExpress.XtraTreeList.ViewInfo.TreeListViewInfo ViewInfo => new global::DevExpress.XtraTreeList.ViewInfo.TreeListViewInfo();
         public void MoveNode(TreeListNode node, TreeListNode destination) { }
         public void RefreshDataSource()
         {
@@ -524,7 +530,7 @@ namespace DevExpress.XtraTreeList
         public void MakeNodeVisible(TreeListNode node) => node?.View?.EnsureVisible();
         public void PostEditor() { }
         public void CloseEditor() { }
-        public void ShowEditor() { }
+        public virtual void ShowEditor() { }
         public void HideEditor() { }
         public void BestFitColumns() { }
         public void ShowPrintPreview() { }
@@ -599,10 +605,13 @@ namespace DevExpress.XtraTreeList.Menu
         public TreeListMenu(TreeList tree) { TreeList = tree; }
         public TreeList TreeList { get; }
         public TreeListMenuType MenuType { get; set; }
+        public void Show(Point pos) => ShowPopup(TreeList, pos);
     }
 }
 namespace DevExpress.XtraTreeList.ViewInfo
 {
     public class RowInfo { public Rectangle Bounds { get; set; } public Nodes.TreeListNode Node { get; set; } }
+    public class TreeListViewInfo { public RowsInfoCollection RowsInfo { get; } = new RowsInfoCollection(); }
+    public class RowsInfoCollection { public RowInfo this[Nodes.TreeListNode node] => new RowInfo { Node = node, Bounds = node?.View?.Bounds ?? Rectangle.Empty }; }
 }
 namespace DevExpress.XtraTreeList.Localization { public class TreeListLocalizer { public static TreeListLocalizer Active { get; set; } = new TreeListLocalizer(); } }

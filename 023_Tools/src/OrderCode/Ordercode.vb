@@ -1091,11 +1091,11 @@ Namespace OrderCode
             Dim s As String
             For Each p As eOrderCodePart In [Enum].GetValues(GetType(eOrderCodePart))
                 ' Only parts with an index entry are included, and empty values are left out
-                ' unless IncludeNullOrEmpty is set.
+                ' unless IncludeNullOrEmpty is set. A part named twice in the enum is written once.
                 If IndexFromPart(p) > -1 Then
                     s = Part(p)
                     If IncludeNullOrEmpty OrElse Not String.IsNullOrEmpty(s) Then
-                        dic.Add(p, s)
+                        dic(p) = s
                     End If
                 End If
             Next

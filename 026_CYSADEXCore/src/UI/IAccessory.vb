@@ -28,6 +28,8 @@ Public Interface IAccessory
         UI_RESOURCE
         SPECIFICATION_TEXT_INFO
         Technical = SPECIFICATION_TEXT_INFO
+        OnlyTextifSelectedProductData = UI_RESOURCE
+        ProductDataSpecificationText = SPECIFICATION_TEXT_INFO
     End Enum
     ReadOnly Property Info As InfoType
 

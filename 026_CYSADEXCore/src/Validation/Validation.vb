@@ -25,6 +25,12 @@ Namespace Validation
       MANDATORY_FIELD_GROUP
       MANDATORY_SELECTION
       CUSTOM
+      None = DONT_MENTION_IT
+      ControlException = DONT_MENTION_IN_TAB
+      MandatoryField = MANDATORY_FIELD
+      MandatoryFieldGroup = MANDATORY_FIELD_GROUP
+      MandatorySelection = MANDATORY_SELECTION
+      Explicit = CUSTOM
     End Enum
 
 #End Region

@@ -61,7 +61,7 @@ Namespace Services
                 If Double.IsNaN(dp) Then
                     Return trans.Translate("notAvailableShort")
                 End If
-                Dim val As Double = Math.Round(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ISystemOfUnitsConversionService)().ConvertFromSItoUI(dp, Tools.Interchange.clsUnits.eUnit.AirPressureDrop), 0)
+                Dim val As Double = Math.Round(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ISystemOfUnitsConversionService)().ConvertFromSItoUI(dp, Tools.Interchange.clsUnits.eUnit.mmAQ), 0)
                 ' Math.Round rounds halves to even, so 4.5 becomes 4 and shows "<5", while 4.6
                 ' becomes 5 and shows "5". Only positive infinity is greater than Double.MaxValue,
                 ' so ">100" appears only for that. IIf evaluates both branches.
@@ -75,7 +75,7 @@ Namespace Services
                 If Double.IsNaN(LWA) Then
                     Return trans.Translate("notAvailableShort")
                 End If
-                Dim val As Double = Math.Round(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ISystemOfUnitsConversionService)().ConvertFromSItoUI(LWA, Tools.Interchange.clsUnits.eUnit.SoundPowerLevel), 0)
+                Dim val As Double = Math.Round(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ISystemOfUnitsConversionService)().ConvertFromSItoUI(LWA, Tools.Interchange.clsUnits.eUnit.NoiseForSPL), 0)
                 ' Same rounding as above, so 14.5 shows "<15" and 15.4 shows "15".
                 Return IIf(val >= 15, val, "<15")
             End Get

@@ -21,15 +21,15 @@ Partial Public Class OCFormatter
             Select Case sig.Parent.SegmentFormat
 
                 Case Model.Enumeration.OptionUnitFormat.DefaultUnits
-                    AdaptUnitPresentation(sig, Tools.Interchange.clsUnits.eUnit.Measurement)
+                    AdaptUnitPresentation(sig, Tools.Interchange.clsUnits.eUnit.DistanceMilliMeter)
                 Case Model.Enumeration.OptionUnitFormat.DefaultUnitsWithValue
-                    AdaptValuePresentation(sig, wert, Tools.Interchange.clsUnits.eUnit.Measurement)
+                    AdaptValuePresentation(sig, wert, Tools.Interchange.clsUnits.eUnit.DistanceMilliMeter)
                 Case Model.Enumeration.OptionUnitFormat.DefaultDiameterUnits
-                    AdaptUnitPresentation(sig, Tools.Interchange.clsUnits.eUnit.Diameter)
+                    AdaptUnitPresentation(sig, Tools.Interchange.clsUnits.eUnit.DistanceMilliMeter)
                 Case Model.Enumeration.OptionUnitFormat.DefaultDiameterUnitsWithValue
-                    AdaptValuePresentation(sig, wert, Tools.Interchange.clsUnits.eUnit.Diameter)
+                    AdaptValuePresentation(sig, wert, Tools.Interchange.clsUnits.eUnit.DistanceMilliMeter)
                 Case Model.Enumeration.OptionUnitFormat.TorqueSpringControlUnitFormat
-                    AdaptValuePresentation(sig, wert, Tools.Interchange.clsUnits.eUnit.NCM)
+                    AdaptValuePresentation(sig, wert, Tools.Interchange.clsUnits.eUnit.Torque)
             End Select
         Catch ex As Exception
 
@@ -53,7 +53,29 @@ Partial Public Class OCFormatter
     End Sub
 
     <NonSerialized>
-    Public Event SettingsChanged() Implements IOCFormatter.SettingsChanged
+    Public Event SettingsChanged()
+
+    Private _SystemOfUnits As CYSADEXGlobalization.CYSADEXSystemOfUnits = CYSADEXGlobalization.CYSADEXSystemOfUnits.None
+
+    ''' <summary>
+    ''' The system of units set here, else the one of the settings.
+    ''' </summary>
+    Public Overridable Property SystemOfUnits As CYSADEXGlobalization.CYSADEXSystemOfUnits Implements IOCFormatter.SystemOfUnits
+        Get
+            If _SystemOfUnits <> CYSADEXGlobalization.CYSADEXSystemOfUnits.None Then Return _SystemOfUnits
+            Return CrossPlatform.Transporters.SettingsTransporter.GetSystemOfUnits()
+        End Get
+        Set(value As CYSADEXGlobalization.CYSADEXSystemOfUnits)
+            _SystemOfUnits = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The selection stays as it is: only the presentations depend on the system of units, and
+    ''' AdaptPresentation sets them.
+    ''' </summary>
+    Public Overridable Sub AdaptSelection(ByVal opt As Model.IOC.IOrderCodeOption) Implements IOCFormatter.AdaptSelection
+    End Sub
 
     Private Sub OnSystemOfUnitsChanged(ByVal message As SystemOfUnitsChangedMessage)
 

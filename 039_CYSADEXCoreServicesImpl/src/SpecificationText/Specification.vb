@@ -201,7 +201,7 @@ Namespace SpecificationText
         Else
           Dim productDataBase As IProductDataBase = TryCast(productData, IProductDataBase)
           If productDataBase IsNot Nothing Then
-            table = productDataBase.OrderCode.CreateOptionsTable(False, False)
+            table = productDataBase.CreateOptionsTable()
           End If
         End If
 

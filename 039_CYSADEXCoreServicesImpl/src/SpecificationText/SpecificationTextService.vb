@@ -19,7 +19,7 @@ Namespace SpecificationText
 
         Private Const DefaultLanguage As String = "EN"
 
-        Public Property TranslationService As ITranslatingService
+        Public Property TranslationService As ITranslatingService Implements ISpecificationTextService.TranslationService
 
         Private Shared ReadOnly Log As ILogger = LogManager.GetLogger(GetType(SpecificationTextService).FullName)
         Private Shared ReadOnly LogType As String = "SpecificationTextService"
@@ -200,11 +200,11 @@ Namespace SpecificationText
             ' English is tried only when the current language found nothing. The comparison is
             ' case-sensitive, so a lowercase "en" that finds nothing repeats the same upper-cased
             ' query.
-            If legacySpecificationTexts.IsNothing AndAlso Not languageName.Equals(DefaultLanguage) Then
+            If legacySpecificationTexts Is Nothing AndAlso Not languageName.Equals(DefaultLanguage) Then
                 legacySpecificationTexts = specificationRepository.GetSpecificationText(serie.ToUpper(), DefaultLanguage)
             End If
 
-            If Not legacySpecificationTexts.IsNothing Then
+            If legacySpecificationTexts IsNot Nothing Then
                 xmlTextModel.LoadXml(legacySpecificationTexts.XMLText)
             End If
 
@@ -268,7 +268,7 @@ Namespace SpecificationText
         ''' The translation service wins when set; otherwise the language comes from the settings.
         ''' This class never assigns TranslationService itself.
         ''' </summary>
-        Public Function GetLanguageName() As String
+        Public Function GetLanguageName() As String Implements ISpecificationTextService.GetLanguageName
             If TranslationService Is Nothing Then
                 Return SettingsTransporter.GetLanguage().ISO2Letter
             Else

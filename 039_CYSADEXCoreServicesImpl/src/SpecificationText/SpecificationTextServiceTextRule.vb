@@ -24,7 +24,7 @@ Namespace SpecificationText
 
         Private Const DefaultLanguage As String = "EN"
 
-        Public Property TranslationService As ITranslatingService
+        Public Property TranslationService As ITranslatingService Implements ISpecificationTextService.TranslationService
 
         Private Shared ReadOnly Log As ILogger = LogManager.GetLogger(GetType(SpecificationTextServiceTextRule).FullName)
         Private Shared ReadOnly LogType As String = "SpecificationTextServiceTextRule"
@@ -241,11 +241,11 @@ Namespace SpecificationText
             ' A second query runs only when the first found nothing. The comparison is
             ' case-sensitive against "EN", so a lowercase "en" that finds nothing repeats the same
             ' upper-cased query.
-            If legacySpecificationTexts.IsNothing AndAlso Not languageName.Equals(DefaultLanguage) Then
+            If legacySpecificationTexts Is Nothing AndAlso Not languageName.Equals(DefaultLanguage) Then
                 legacySpecificationTexts = specificationRepository.GetSpecificationText(serie.ToUpper(), DefaultLanguage)
             End If
 
-            If Not legacySpecificationTexts.IsNothing Then
+            If legacySpecificationTexts IsNot Nothing Then
                 Return New StringReader(legacySpecificationTexts.XMLText)
             End If
 
@@ -264,11 +264,11 @@ Namespace SpecificationText
             Dim xmlTextModel As New XmlDocument()
             Dim legacySpecificationTexts = specificationRepository.GetSpecificationText(serie.ToUpper(), languageName.ToUpper())
 
-            If legacySpecificationTexts.IsNothing AndAlso Not languageName.Equals(DefaultLanguage) Then
+            If legacySpecificationTexts Is Nothing AndAlso Not languageName.Equals(DefaultLanguage) Then
                 legacySpecificationTexts = specificationRepository.GetSpecificationText(serie.ToUpper(), DefaultLanguage)
             End If
 
-            If Not legacySpecificationTexts.IsNothing Then
+            If legacySpecificationTexts IsNot Nothing Then
                 xmlTextModel.LoadXml(legacySpecificationTexts.XMLText)
             End If
 
@@ -415,7 +415,7 @@ Namespace SpecificationText
         ''' <summary>
         ''' The translation service wins when set; otherwise the language comes from the settings.
         ''' </summary>
-        Public Function GetLanguageName() As String
+        Public Function GetLanguageName() As String Implements ISpecificationTextService.GetLanguageName
             If TranslationService Is Nothing Then
                 Return SettingsTransporter.GetLanguage().ISO2Letter
             Else

@@ -31,5 +31,14 @@ Public Enum AccessState
     ''' A state of its own that no part takes unless it is set to it.
     ''' </summary>
     Undefined = -1
+    Enabled = RelevantChangeable
+    Enable = RelevantChangeable
+    Activated = RelevantChangeable
+    Writable = RelevantChangeable
+    Unlocked = RelevantChangeable
+    ValueNormal = RelevantChangeable
+    Access_Desired_Value = RelevantChangeable
+    Invisible = Hidden
+    Deactivated = NotRelevant
 End Enum
 End Namespace

@@ -16,5 +16,12 @@ Public Enum AccessStateSignature
     Customized = OutOfRange
     Valid = Selectable
     Accessable = Selectable
+    Enabled = Selectable
+    Activated = Selectable
+    ValueNormal = Selectable
+    Open = Selectable
+    Disabled = UnSelectable
+    Hide = Hidden
+    ValueInvisible = Hidden
 End Enum
 End Namespace

@@ -23,5 +23,11 @@ Public Enum MediaType
     <Description("Language Dependent Image")> LanguageDependentImage = 7
     <Description("Dynamic Painting")> DynamicPainting = 8
     <Description("Assembly")> Assembly = 9
+    Normal = Unknown
+    Photo = ProductPhoto
+    Video = VisualisationVideo
+    Drawing = LanguageDependentImage
+    StaticModelView = SchematicView
+    DynamicModelView = DynamicPainting
 End Enum
 End Namespace

@@ -46,6 +46,7 @@ Namespace Model.Projects
             Classification = ClassificationItem
             Product = ProductItem
             Wizard = WizardItem
+            SubPosition = ProductSubItem
         End Enum
 
         Public Enum ItemAction
