@@ -9,7 +9,7 @@ runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.cons
 passed=0; failed=0; status=0
 for dll in tests/CYSADEX.Tests/bin/Debug/CYSADEX.Tests.dll tests/CYSADEX.VB.Tests/bin/Debug/CYSADEX.VB.Tests.dll; do
   xml="$(mktemp)"
-  xvfb-run -a mono "$runner" "$dll" -noshadow -xml "$xml" || status=1
+  timeout 1200 xvfb-run -a mono "$runner" "$dll" -noshadow -xml "$xml" || status=1
   t=$(grep -o 'total="[0-9]*"' "$xml" | head -1 | tr -dc 0-9); f=$(grep -o 'failed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9)
   e=$(grep -o 'errors="[0-9]*"' "$xml" | head -1 | tr -dc 0-9); s=$(grep -o 'skipped="[0-9]*"' "$xml" | head -1 | tr -dc 0-9)
   [ -n "$t" ] || { t=0; f=1; status=1; }

@@ -113,6 +113,7 @@ namespace CYSADEX.Core.Unity.Container
             container.RegisterType<ISilencersConfiguration, SilencerConfigurationHelper>("SilencerGenericProducts");
 #endif
             SerializationTypesFabric.Init();
+            CYSADEX.Core.Extensions.CloneExtensions.KnownTypesNeeded = SerializationTypesFabric.GetKnownTypes;
         }
 
         public static void BuildServices(ref UnityContainer container)

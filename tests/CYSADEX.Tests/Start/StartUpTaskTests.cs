@@ -38,18 +38,23 @@ namespace CYSADEX.Tests.Start
 
         public StartUpTaskTests()
         {
+            _container = BuildContainer();
+        }
+
+        private UnityContainer BuildContainer()
+        {
             // Mono places the application-data folders, where the settings are written, under these.
             Directory.CreateDirectory(_settingsHome);
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome);
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome);
 
             // As the bootstrapper does it: environment, then the data layer's start-up path, then services.
-            _container = new UnityContainer();
-            var container = _container;
+            var container = new UnityContainer();
             ServiceLocator.SetLocatorProvider(() => new UnityServiceLocator(container));
             CysadexContainer.BuildEnvironment(ref container);
             DataSourceFactory.StartUpPath = ServiceLocator.Current.GetInstance<IEnvironmentService>().ApplicationStartupPath;
             CysadexContainer.BuildServices(ref container);
+            return container;
         }
 
         public void Dispose()
@@ -75,6 +80,21 @@ namespace CYSADEX.Tests.Start
             Assert.Equal("UK", ruleParser.GetMarketArea());
             Assert.Equal("GB", ruleParser.GetCountry());
             Assert.Equal("de", Thread.CurrentThread.CurrentUICulture.Name);
+        }
+    
+        [Fact]
+        public void SettingsService_SavesTheUnitsSettingsAsXmlAndAFreshStartReadsThemBack()
+        {
+            var unitsData = ServiceLocator.Current.GetInstance<ISettingsService>().GetUnsavedSettings<SettingsUnitsData>();
+            unitsData.Country = "United Kingdom";
+            unitsData.Digits = 3;
+            ServiceLocator.Current.GetInstance<ISettingsService>().Save<SettingsUnitsData>();
+
+            Assert.NotEmpty(Directory.GetFiles(_settingsHome, "*.xml", SearchOption.AllDirectories));
+            BuildContainer();
+            var readBack = ServiceLocator.Current.GetInstance<ISettingsService>().GetSettings<SettingsUnitsData>();
+            Assert.Equal("United Kingdom", readBack.Country);
+            Assert.Equal(3, readBack.Digits);
         }
     }
 }

@@ -1,18 +1,13 @@
 Namespace Services
 
     ''' <summary>
-    ''' The known types that the program's container hands the data contract serializer for the
-    ''' copies of data objects: the data contracts of the program's assemblies and the object's
-    ''' own type.
+    ''' The known types hook for the copies of data objects, set as the program's container sets it.
     ''' </summary>
     Friend Module ContainerKnownTypes
 
         Public Sub Install()
-            CYSADEX.Core.Extensions.CloneExtensions.KnownTypesNeeded =
-                Function(o) AppDomain.CurrentDomain.GetAssemblies().Where(Function(a) a.GetName().Name.StartsWith("CYSADEX") OrElse a.GetName().Name.StartsWith("Tools")).
-                    SelectMany(Function(a) a.GetTypes()).
-                    Where(Function(t) t.IsClass AndAlso Not t.IsAbstract AndAlso Not t.IsGenericTypeDefinition AndAlso t.IsDefined(GetType(Runtime.Serialization.DataContractAttribute), False)).
-                    Union({o.GetType()}).ToArray()
+            CYSADEX.Core.Unity.Container.SerializationTypesFabric.Init()
+            CYSADEX.Core.Extensions.CloneExtensions.KnownTypesNeeded = AddressOf CYSADEX.Core.Unity.Container.SerializationTypesFabric.GetKnownTypes
         End Sub
 
     End Module
