@@ -93,6 +93,14 @@ namespace CYSADEX.Core.Unity.Container
             container.RegisterType(typeof(IRulesRepository), typeof(RulesRepository));
             container.RegisterType(typeof(ISeparatorRepository), typeof(SeparatorRepository));
             container.RegisterType(typeof(ISerieRepository), typeof(SerieRepository));
+            // The product factory of the generic products and what it asks for.
+            container.RegisterType<IAccessoryGroupDefinitionSerieRepository, CYSADEX.Data.EFCore.AccessoryGroupDefinitionSerieRepository>();
+            container.RegisterType<ISeriesAccessoriesRepository, CYSADEX.Data.EFCore.Repositories.SeriesAccessoriesRepository>();
+            container.RegisterType<CYSADEX.Business.Product.Accessories.Repositories.IAccessoryGroupDefinitionsRepository, CYSADEX.Business.Product.Accessories.Repositories.AccessoryGroupDefinitionsRepository>();
+            container.RegisterType<CYSADEX.Business.Product.Accessories.Repositories.ISeriesAccessoriesMixedRepository, CYSADEX.Business.Product.Accessories.Repositories.SeriesAccessoriesRepository>();
+            container.RegisterType<CYSADEX.Business.Product.IAccessoryEnumeratorFactory, CYSADEX.Business.Product.AccessoryEnumeratorFactory>();
+            container.RegisterType<ICountryProvider, CountryProvider>();
+            container.RegisterType<CYSADEX.Business.Product.IProductFactory, CYSADEX.Business.Product.ProductFactory>();
             container.RegisterType(typeof(ISignatureRepository), typeof(SignatureRepository));
             container.RegisterType(typeof(ISmokeDamper_TechnicalDataRepository), typeof(SmokeDamper_TechnicalDataRepository));
             container.RegisterType(typeof(ISmokeExtractDampers_Acoustic_DataRepository), typeof(SmokeExtractDampers_Acoustic_DataRepository));

@@ -209,6 +209,9 @@ namespace CYSADEX.Data.Models {
 		[DisplayName("VDICategory")]
         public override int? VDICategory { get; set; }
 
+		[DisplayName("XBimCalculateSteps")]
+        public override bool? XBimCalculateSteps { get; set; }
+
         public IList<OrderCodePart> OrderCodeParts { get; set; }
 
         public IList<Rules> Rules { get; set; }

@@ -721,7 +721,7 @@ namespace CYSADEX.Business.Product.Objects
         {
             bool apl = false;
 
-            var socListProps = this._AllTechnicalProperties.Where(x => x.Mode == TechnicalPropertyMode.Output);
+            var socListProps = this._AllTechnicalProperties.Where(x => x.Mode == TechnicalPropertyMode.Output2OC);
 
             foreach (var prop in socListProps)
             {

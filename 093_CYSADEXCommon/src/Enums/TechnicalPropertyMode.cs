@@ -15,6 +15,7 @@ namespace CYSADEX.Common.Enums
         Internal = 1,   // Internal calculated parameters are non editable evn for the writer
         Input = 2,       //legacy - was depricated
         Output = 3,      //this is for non editable Parameters for the user which come from an external source
-        InputFilter = 4   //Search mask iteam               
+        InputFilter = 4,   //Search mask iteam               
+        Output2OC = 5      // an output whose value the product writes into the order code's additional info
     }
 }
