@@ -43,9 +43,9 @@ Public Class EditableNumberCombo
     Public Event ValueChanged As EventHandler Implements IOptionEditor.ValueChanged
     Friend Property OCOption As IOrderCodeOption Implements IOptionEditor.OCOption
 
-    Public Property Value As Integer Implements IOptionEditor.Value
+    Public Property Value As Integer
 
-    Property AllowNull As Boolean = False Implements IOptionEditor.AllowNull
+    Property AllowNull As Boolean = False
 
     Public ReadOnly Property MinValue As Integer
         Get

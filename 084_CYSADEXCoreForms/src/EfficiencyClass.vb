@@ -6,4 +6,5 @@ Public Enum EfficiencyClass
     APlus
     A
     B
+    C
 End Enum

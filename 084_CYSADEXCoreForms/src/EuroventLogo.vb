@@ -129,7 +129,7 @@ Public Class EuroventLogo
     ''' returns a blank 1x1 bitmap without touching the repository.
     ''' </summary>
     Private Shared Function getPicture(ByVal photoKey As String) As Bitmap
-        Dim condition As New AndCondition(New IWhereCondition() {New EqualCondition(MediumLegacy.Column.Key, photoKey), New EqualCondition(MediumLegacy.Column.Reference, "XCUBE")})
+        Dim condition As New AndCondition(New IWhereCondition() {New EqualCondition(MediumLegacy.Column.PhotoKey, photoKey), New EqualCondition(MediumLegacy.Column.Serie, "XCUBE")})
 
         If (EnvironmentHelper.InDevelopmentEnvironment) Then
             Return New Drawing.Bitmap(1, 1)
@@ -140,7 +140,7 @@ Public Class EuroventLogo
         If (media IsNot Nothing AndAlso media.Count = 1) Then
             ' The stored small file name is resolved against the small media directory.
             Dim filename As String = Path.Combine(ServiceLocator.Current.GetInstance(Of IEnvironmentService).MediaSmallDirectory.FullName, media(0).FileSmall)
-            Return New ProductData.ProductDataDetailReportPicture("Eurovent", True, Nothing, New FileInfo(filename)).Bitmap
+            Return ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(New ProductData.ProductDataDetailReportPicture("Eurovent", True, Nothing, New FileInfo(filename)).Bitmap)
         End If
 
         Return Nothing

@@ -11,9 +11,9 @@ Class FreeTextControl
     Public Event ValueChanged As EventHandler Implements IOptionEditor.ValueChanged
     Friend Property OCOption As IOrderCodeOption Implements IOptionEditor.OCOption
 
-    Public Property Value As String Implements IOptionEditor.Value
+    Public Property Value As String
 
-    Property AllowNull As Boolean = False Implements IOptionEditor.AllowNull
+    Property AllowNull As Boolean = False
     Public Sub Initialize() Implements IOptionEditor.Initialize
         Dim oc = CType(OCOption, OrderCodeOption)
         Value = oc.CurrentSignature.GetValue(Of String)

@@ -137,7 +137,7 @@ Partial Public Class GalleryPanel
         btn.ImageLocation = DevExpress.XtraEditors.ImageLocation.MiddleCenter
         btn.Size = Me.ButtonSize
         btn.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.Default
-        btn.Appearance.GradientMode = Drawing2D.LinearGradientMode.Melnolial
+        btn.Appearance.GradientMode = Drawing2D.LinearGradientMode.Vertical
     End Sub
 
 

@@ -81,7 +81,7 @@ Public Module GridControlExtensions
             ' Needs a service locator provider that resolves ITranslatingService.
             Dim tls As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
             Dim unitString As String = String.Empty
-            If attr.DisplayUnit <> Unit.Unknown Then
+            If attr.DisplayUnit <> CYSADEXGlobalization.eUnit.None Then
                 unitString = " [" & Tools.UnitsHelper.ActualUnit(attr.DisplayUnit) & "]"
             End If
             self.Caption = tls.Translate(attr.DisplayName) & unitString

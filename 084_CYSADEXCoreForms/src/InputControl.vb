@@ -1710,7 +1710,7 @@ Partial Public Class InputControl
     Private Function ConvertSI2UIinternalForDesigner(ByVal siValue As Double) As Double
         If Not EnvironmentHelper.InDevelopmentEnvironment Then Throw New NotSupportedException("Diese Fuktion ist 'ausschließlich' für den Designer-Modus gedacht.")
 
-        If (Me.Unit = clsUnits.eUnit.Meter OrElse Me.Unit = clsUnits.eUnit.MeterPerSec OrElse Me.Unit = clsUnits.eUnit.MeterPerSec2) Then
+        If (Me.Unit = clsUnits.eUnit.DistanceMeter OrElse Me.Unit = clsUnits.eUnit.AirVelocity OrElse Me.Unit = clsUnits.eUnit.WaterVelocity) Then
             ' Design-time stub: only the three metre units are scaled by 1000, so 0.005 becomes 5.
             ' Other units show the SI number.
             Return siValue * 1000.0

@@ -423,7 +423,7 @@ Public Class MatrixGridControl
         Return DirectCast(GetPropertyByName(value, CellErrorBinding), IEnumerable(Of String))
     End Function
 
-    Private Function GetSpecialBackground(value As Object) As Drawing.Color
+    Private Function GetSpecialBackground(value As Object) As System.Drawing.Color
         Dim ret = GetPropertyByName(value, CellSpecialBackgroundBinding)
         If ret Is Nothing Then Return Nothing
         Return CType(ret, Color)

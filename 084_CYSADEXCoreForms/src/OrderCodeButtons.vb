@@ -125,7 +125,7 @@ Public Class OrderCodeButtons
         ' Walks back over trailing hidden parts and hides the separator before each one, so the
         ' code never ends in a separator. It stops at the first part that is not hidden.
         For intcnt As Integer = intIndex - 1 To 0 Step -1
-            If _OrderCode.GetParts(intcnt).AccessState <> AccessState.Hidden Then Exit For
+            If _OrderCode.GetPart(intcnt).AccessState <> AccessState.Hidden Then Exit For
             If intcnt > 0 AndAlso Not lblOrdercode(intcnt - 1) Is Nothing Then lblOrdercode(intcnt - 1).Visible = False
         Next
 

@@ -202,7 +202,7 @@ Public Class ProductGalleryPanel
     ''' overrun it and a long word gets a line of its own. Lines keep a trailing space, and
     ''' double spaces produce empty words.
     ''' </summary>
-    Private Function WrapText(text As String, font As Drawing.Font, maxWidth As Integer) As String
+    Private Function WrapText(text As String, font As System.Drawing.Font, maxWidth As Integer) As String
         Dim wordList As New Queue(Of String)(text.Split(" "c)) ' wordCollection of all the words in text
         Dim lineCollection As New List(Of String) ' List containing all the lines in the new wrapped text
         Dim currentLine = "" ' String to hold the line currently being built

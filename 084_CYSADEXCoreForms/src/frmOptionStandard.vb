@@ -245,7 +245,7 @@ Partial Public Class frmOptionStandard
 			'Falls das Form größer als der Screen ist, dann wird die 
 			'Breite angepasst um den Scollbar aufzunehmen
 			Me.Height = Windows.Forms.Screen.GetWorkingArea(Me).Height
-			Me.Width = Me.Width + SystemInformation.MelnolialScrollBarWidth
+			Me.Width = Me.Width + SystemInformation.VerticalScrollBarWidth
 		Else
 			'Falls bereits mal die Breite angepasst wurde, dann wieder zurücksetzen
 			Me.Width = 550
@@ -1221,7 +1221,7 @@ Partial Public Class frmOptionStandard
 			grdBox.DataSource = workingList
 
 			With CType(grdBox.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
-				.FocusedRowHandle = currSig.Index
+				.FocusedRowHandle = workingList.IndexOf(currSig)
 				.MakeRowVisible(.FocusedRowHandle)
 				' Places the focused row near the middle of roughly nine visible rows. With 30
 				' rows, focus 20 gives top row 16, and focus 25 gives 21 (the last nine rows).
@@ -1335,7 +1335,7 @@ Partial Public Class frmOptionStandard
 
 		With radios
 			.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-			.BackColor = Drawing.Color.Transparent
+			.BackColor = System.Drawing.Color.Transparent
 			.Enabled = If(opt.AccessState = AccessState.Enabled AndAlso opt.Parent.AccessState = AccessState.Enabled, True, False)
 
 
@@ -1409,7 +1409,7 @@ Partial Public Class frmOptionStandard
 	Protected Sub cmbOptions_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 		Dim cmb As LookUpEdit = CType(sender, LookUpEdit)
 
-		CType(CType(cmb, Windows.Forms.Control).Tag, IOrderCodeOption).SetCurrent(cmb.EditValue)
+		CType(CType(cmb, Windows.Forms.Control).Tag, IOrderCodeOption).SetCurrent(CType(cmb.EditValue, ISignature))
 	End Sub
 
 
@@ -1505,7 +1505,7 @@ Partial Public Class frmOptionStandard
 
 		' SetCurrent is called only when the key actually changes, so selecting the current
 		' item again raises no order code change.
-		If (CType(rb.Properties.Items(rb.SelectedIndex).Value, Signature).SignatureKey <> CType(CType(CType(grb, Windows.Forms.Control).Tag, IOrderCodeOption).CurrentSignature, Signature).SignatureKey) Then
+		If (CType(rb.Properties.Items(rb.SelectedIndex).Value, Signature).SignaturKey <> CType(CType(CType(grb, Windows.Forms.Control).Tag, IOrderCodeOption).CurrentSignature, Signature).SignaturKey) Then
 			Dim opt As IOrderCodeOption = CType(CType(grb, Windows.Forms.Control).Tag, IOrderCodeOption)
 			Dim sig As ISignature = CType(rb.Properties.Items(rb.SelectedIndex).Value, Signature)
 			opt.SetCurrent(sig)
@@ -1929,9 +1929,9 @@ Partial Public Class frmOptionStandard
 
 
 	Private Function GetKey(ByVal segview As ISegmentView) As String
-		If segview.Parent IsNot Nothing Then
+		If TryCast(segview, IOrderCodeOption)?.Parent IsNot Nothing Then
 			Dim opt As IOrderCodeOption = CType(segview, IOrderCodeOption)
-			Return segview.Parent.Key & "." & opt.Key
+			Return opt.Parent.Key & "." & opt.Key
 		Else
 			Return String.Empty
 		End If

@@ -257,7 +257,7 @@ Public Class frmOptionStandardATU
         ' the bar does not cover the controls, otherwise it returns to DefaultWidth.
         If Height > Screen.GetWorkingArea(Me).Height Then
             Height = Screen.GetWorkingArea(Me).Height
-            Width += SystemInformation.MelnolialScrollBarWidth
+            Width += SystemInformation.VerticalScrollBarWidth
         Else
             Width = DefaultWidth
         End If
@@ -654,7 +654,7 @@ Public Class frmOptionStandardATU
             End If
 
             ' Measured text width rounded up, plus 22.
-            .Width = MeasureString(chk).Width.GetCeiling + 22
+            .Width = chk.MeasureString().Width.GetCeiling + 22
 
 
         End With
@@ -1457,8 +1457,8 @@ Public Class frmOptionStandardATU
             CType(sig, Signature).SetPresentation(CType(numberCombo.Value, String))
         End If
 
-        ' Applied through the order code by signature key, not through option.SetCurrent.
-        Me.Ordercode.SetSegmentViewOption(numberCombo.OCOption.ID, sig.SignaturKey)
+        ' Applied by signature key.
+        numberCombo.OCOption.SetCurrent(sig.SignaturKey)
     End Sub
 
     Protected Sub ftcOptions_ValueChanged(sender As Object, e As EventArgs)
@@ -1475,7 +1475,7 @@ Public Class frmOptionStandardATU
             sig.SetValue(op.Value)
             CType(sig, Signature).SetPresentation(CStr(op.Value))
         End If
-        Me.Ordercode.SetSegmentViewOption(op.OCOption.ID, sig.SignaturKey)
+        op.OCOption.SetCurrent(sig.SignaturKey)
     End Sub
 
     Private Sub rcp_ColorChanged(sender As Object, e As RALColorPicker.ColorChangedEventArgs)
@@ -1517,7 +1517,7 @@ Public Class frmOptionStandardATU
         Dim option1 As IOrderCodeOption = CType(CType(parentControl.Tag, IOrderCodeOption), IOrderCodeOption)
         ' The option is only set when the chosen key differs from the current one, so re-selecting
         ' the same item does nothing; the items must be Signature instances.
-        If CType(lControl.Properties.Items(lControl.SelectedIndex).Value, Signature).SignatureKey <> CType(option1.CurrentSignature, Signature).SignatureKey Then
+        If CType(lControl.Properties.Items(lControl.SelectedIndex).Value, Signature).SignaturKey <> CType(option1.CurrentSignature, Signature).SignaturKey Then
             Dim option2 As IOrderCodeOption = CType(parentControl.Tag, IOrderCodeOption)
             Dim signature As ISignature = CType(lControl.Properties.Items(lControl.SelectedIndex).Value, Signature)
             option2.SetCurrent(signature)
@@ -1611,7 +1611,7 @@ Public Class frmOptionStandardATU
         ElseIf TypeOf e.SelectedControl Is CheckEdit Then
             ' Check boxes look up their tooltip by the current signature key, so the text follows
             ' the checked state.
-            toolTipTitle = CType(CType(e.SelectedControl.Tag, OrderCodeOption).CurrentSignature, Signature).SignatureKey
+            toolTipTitle = CType(CType(e.SelectedControl.Tag, OrderCodeOption).CurrentSignature, Signature).SignaturKey
             CreateToolTipUI_ID(toolTipTitle, toolTipUI_ID, toolTipText)
             If {"_ToolTip_ATU_rw_hr", "_ToolTip_ATU_msr", "_ToolTip_ATU_cntr_ovset", "_ToolTip_ATU_cntr_zero"}.Any(Function(prefix) toolTipText.StartsWith(prefix)) Then
                 toolTipText = TrimmTollTip_UI_ID_End(toolTipText, 4)
@@ -2019,9 +2019,9 @@ Public Class frmOptionStandardATU
     Private Function GetKey(segview As ISegmentView) As String
         Dim key As String
 
-        If segview.Parent IsNot Nothing Then
+        If TryCast(segview, IOrderCodeOption)?.Parent IsNot Nothing Then
             Dim option1 As IOrderCodeOption = CType(segview, IOrderCodeOption)
-            key = CType(segview.Parent, IOrderCodePart).Key & "." & option1.Key
+            key = CType(option1.Parent, IOrderCodePart).Key & "." & option1.Key
         Else
             key = String.Empty
         End If

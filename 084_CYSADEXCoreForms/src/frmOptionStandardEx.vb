@@ -229,7 +229,7 @@ Public Class frmOptionStandardEx
     End Function
 
     Protected Overrides Sub AdjustControlPosition(fromTop As Integer, adjustBy As Integer)
-        For Each ui In pnlMain.Controls
+        For Each ui As Object In pnlMain.Controls
             Dim t = ui.[GetType]()
             ' Types must match exactly, so subclasses of these types are not moved.
             If t Is GetType(DoubleBufferedPanel) Then
@@ -280,7 +280,7 @@ Public Class frmOptionStandardEx
         If Height > Screen.GetWorkingArea(Me).Height Then
             Height = Screen.GetWorkingArea(Me).Height
             ' The melnolial scrollbar takes width from the client area, so its width is added.
-            Width = workingWidth + SystemInformation.MelnolialScrollBarWidth
+            Width = workingWidth + SystemInformation.VerticalScrollBarWidth
         End If
 
         ' Recentred once the final size is known.

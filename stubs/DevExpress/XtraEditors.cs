@@ -63,6 +63,7 @@ namespace DevExpress.XtraEditors
     public class BaseControl : Control
     {
         string toolTip;
+        public BaseControl() { SetStyle(ControlStyles.SupportsTransparentBackColor, true); }
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public IStyleController StyleController { get; set; }
         public ToolTipController ToolTipController { get; set; }

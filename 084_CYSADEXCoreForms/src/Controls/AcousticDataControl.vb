@@ -132,7 +132,7 @@ Partial Public Class AcousticDataControl
                 For i As Integer = 0 To .RowCount - 2
                     ' ValueLabelText must be numeric, or CDbl throws.
                     .ValueLabel(i).Text = New clsUnits(settingsService.GetSettings(Of SettingsUnitsData).SystemOfUnitsShortCut).DisplayValue(CDbl(m_OutputFields(i).ValueLabelText), m_OutputFields(i).Unit)
-                    .TitleText(i) = m_OutputFields(i).TitleText
+                    .Title(i) = m_OutputFields(i).TitleText
                     .Unit(i) = m_OutputFields(i).Unit
 
                     If Not m_OutputFields(i).Columns Is Nothing Then
@@ -354,7 +354,7 @@ Partial Public Class AcousticDataControl
                 If ((m_OutputFields(i).TitleText = "LWNC") AndAlso (CDbl(value) = 999)) Then
                     m_OutPut.ValueLabel(i).Text = ">70"
                 Else
-                    m_OutPut.ValueLabel(i).Text = New clsUnits(settingsService.GetSettings(Of SettingsUnitsData).SystemOfUnitsShortCut).DisplayValue(CDbl(value), m_OutputFields(i).Unit, clsUnits.eLimit.nolimit)
+                    m_OutPut.ValueLabel(i).Text = New clsUnits(settingsService.GetSettings(Of SettingsUnitsData).SystemOfUnitsShortCut).DisplayValue(CDbl(value), m_OutputFields(i).Unit, clsUnits.eLimit.None)
                 End If
             Else
                 m_OutPut.ValueLabel(i).Text = value

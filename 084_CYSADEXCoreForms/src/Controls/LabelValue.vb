@@ -128,8 +128,8 @@ Namespace Controls
       Dim mUnits As New clsUnits(data.SystemOfUnitsShortCut)
       Select Case Me._Unit
         ' Temperature goes through C2F instead of a scale factor.
-        Case clsUnits.eUnit.Temperature '°F
-          Me.setText(mUnits.C2F(Me._Value).ToString(mUnits.Format(Me._Unit)))
+        Case clsUnits.eUnit.TemperatureAbsolute '°F
+          Me.setText(mUnits.Value(Me._Value, Me._Unit).ToString(mUnits.Format(Me._Unit)))
         Case Else
           Me.setText((Me._Value * mUnits.Factor(Me._Unit)).ToString(mUnits.Format(Me._Unit)))
       End Select

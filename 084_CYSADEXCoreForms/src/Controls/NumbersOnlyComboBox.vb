@@ -89,7 +89,7 @@ Namespace Controls
                     msg = "Invalid value input"
                 End If
 
-                Dim TranslatingService = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Controls.ITranslatingService)()
+                Dim TranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
                 ErrorProvider.SetError(Me, TranslatingService.Translate(msg), ErrorType.Critical)
             Else
                 ErrorProvider.ClearErrors()
@@ -140,7 +140,7 @@ Namespace Controls
             If _IsOptional Then
                 ' NaN at index 0 marks the "no value" entry while IsOptional is set.
                 _normalizedValues.Insert(0, Double.NaN)
-                Dim TranslatingService = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Controls.ITranslatingService)()
+                Dim TranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
                 Me.Properties.Items.Add(TranslatingService.Translate(_NoValueProvidedText))
             End If
             UpdateLabelRange()
@@ -187,7 +187,7 @@ Namespace Controls
             For Each item In _normalizedValues
                 Dim i As Double
                 If IsOptional AndAlso Double.IsNaN(item) Then
-                    Dim TranslatingService = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Controls.ITranslatingService)()
+                    Dim TranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
                     Me.Properties.Items.Add(TranslatingService.Translate(_NoValueProvidedText))
                     Continue For
                 Else
@@ -310,7 +310,7 @@ Namespace Controls
                     _IsOptional = value
                     If value Then
                         _normalizedValues.Insert(0, Double.NaN)
-                        Dim TranslatingService = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Controls.ITranslatingService)()
+                        Dim TranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
                         Me.Properties.Items.Insert(0, TranslatingService.Translate(_NoValueProvidedText))
                     Else
                         _normalizedValues.RemoveAt(0)

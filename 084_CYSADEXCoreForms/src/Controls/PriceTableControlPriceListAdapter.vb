@@ -46,7 +46,7 @@ Namespace Controls
             Throw New NotSupportedException()
         End Function
 
-        Public Function ReadPriceAdvanced(data As IProductData) As Model.Pricing.IPrice Implements IPriceListAdapter(Of IProductData).ReadPriceAdvanced
+        Public Function ReadPriceAdvanced(data As IProductData) As IPrice Implements IPriceListAdapter(Of IProductData).ReadPriceAdvanced
             Return data.Price
         End Function
 
@@ -54,7 +54,7 @@ Namespace Controls
             Throw New NotSupportedException()
         End Sub
 
-        Public Sub WritePriceAdvanced(data As IProductData, price As Model.Pricing.IPrice) Implements IPriceListAdapter(Of IProductData).WritePriceAdvanced
+        Public Sub WritePriceAdvanced(data As IProductData, price As IPrice) Implements IPriceListAdapter(Of IProductData).WritePriceAdvanced
             ' UseRebateTemporary carries over from the old price to the new one. It is False when
             ' there was no old price. Writing Nothing drops the flag.
             Dim rebateValue As Boolean = If(data.Price IsNot Nothing, data.Price.UseRebateTemporary, False)

@@ -204,7 +204,7 @@ Namespace Controls
           .Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Default
           .Appearance.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
           .Name = "_lblUnit_" & i
-          .Unit = Tools.Interchange.clsUnits.eUnit.NA
+          .Unit = Tools.Interchange.clsUnits.eUnit.None
         End With
       Next
 

@@ -77,7 +77,7 @@ Public Class ButtonDescriptions
     End Sub
 
 
-    Public Sub New(oc As Ordercode, Optional separator As Char = "/"c)
+    Public Sub New(oc As Tools.OrderCode.Ordercode, Optional separator As Char = "/"c)
         MyBase.New()
         If EnvironmentHelper.InDevelopmentEnvironment Then
             Exit Sub
@@ -130,7 +130,7 @@ Public Class ButtonDescriptions
     ''' <summary>
     ''' Get the flags
     ''' </summary>
-    Private Function GetFlagsClean(oc As Ordercode) As String
+    Private Function GetFlagsClean(oc As Tools.OrderCode.Ordercode) As String
         Dim flags As String = ServiceLocator.Current.GetInstance(Of IDefaultOrdercodeRepository)().Get(oc.Serie).Flags
         ' Turns a missing value into an empty string so Split never runs on Nothing.
         If String.IsNullOrEmpty(flags) Then
@@ -140,7 +140,7 @@ Public Class ButtonDescriptions
         Return flags
     End Function
 
-    Private Function GetToolTipsClean(oc As Ordercode) As String
+    Private Function GetToolTipsClean(oc As Tools.OrderCode.Ordercode) As String
         Dim toolTips As String = ServiceLocator.Current.GetInstance(Of IDefaultOrdercodeRepository)().Get(oc.Serie).Tooltips
         If String.IsNullOrEmpty(toolTips) Then
             toolTips = String.Empty
@@ -152,7 +152,7 @@ Public Class ButtonDescriptions
     ''' <summary>
     ''' Uses the same parsing as the Ordercode constructor: any section other than "0" is enabled.
     ''' </summary>
-    Public Function GetButtonsEnableAsDefault(oc As Ordercode) As Boolean()
+    Public Function GetButtonsEnableAsDefault(oc As Tools.OrderCode.Ordercode) As Boolean()
         Dim sections() As String = GetFlagsClean(oc).Split(CChar("/"))
 
         Dim result(sections.GetUpperBound(0)) As Boolean

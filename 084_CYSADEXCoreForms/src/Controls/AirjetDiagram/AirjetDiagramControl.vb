@@ -521,4 +521,61 @@ Public Class AirjetDiagramControl
     End Function
 
 End Class
+
+#Region "Eingabeklassen"
+''' <summary>
+''' This is declared in this namespace, so Point here means this type with Double coordinates, not
+''' System.Drawing.Point.
+''' </summary>
+Public Structure Point
+
+    Public Property X As Double
+    Public Property Y As Double
+
+    Public Sub New(x As Double, y As Double)
+        Me.X = x
+        Me.Y = y
+    End Sub
+
+End Structure
+
+Public Class Auslassdaten
+
+    Public Property Durchlassbreite As Double
+    Public Property Abmessung As String
+    Public Property C01 As Double
+    Public Property C02 As Double
+    Public Property C03 As Double
+    Public Property C04 As Double
+    Public Property C05 As Double
+    Public Property C06 As Double
+    Public Property C07 As Double
+    Public Property C08 As Double
+    Public Property C09 As Double
+    Public Property C10 As Double
+    Public Property C11 As Double
+    Public Property C12 As Double
+    Public Property C13 As Double
+    Public Property C14 As Double
+    Public Property F01 As Double
+    Public Property F02 As Double
+    Public Property F03 As Double
+    Public Property F04 As Double
+
+End Class
+
+Public Class ProConDifAirjetInput
+
+    Public Property Frontplatte As String = "R"
+    Public Property Ausblashoehe As Double
+    Public Property Isovelenradius As Double
+    Public Property Volumenstrom As Double
+    Public Property Durchlassabstand As Double
+    Public Property DeltaTemperatur As Double
+    Public Property Wandabstand As Double
+    Public Property Auslassdaten As Auslassdaten
+End Class
+
+#End Region
+
 End Namespace

@@ -25,7 +25,7 @@ Partial Class ContainerPanel
     Private Sub InitializeComponent()
         Me.ContentPanel = New System.Windows.Forms.Panel()
         Me.tlpHeader = New System.Windows.Forms.TableLayoutPanel()
-        Me.WizardHeadline = New CYSADEX.Core.Forms.Controls.WizardHeadline()
+        Me.WizardHeadline = New CYSADEX.Core.Forms.WizardHeadline()
         Me.tlpHeader.SuspendLayout()
         Me.SuspendLayout()
         '

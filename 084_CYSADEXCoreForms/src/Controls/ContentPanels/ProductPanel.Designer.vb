@@ -27,19 +27,19 @@ Partial Class ProductPanel
         Me.tabControl = New DevExpress.XtraTab.XtraTabControl()
         Me.productTabPage = New DevExpress.XtraTab.XtraTabPage()
         Me.accessoriesTabPage = New DevExpress.XtraTab.XtraTabPage()
-        Me.AccessoriesPanel1 = New CYSADEX.Core.Forms.Controls.ContentPanels.AccessoriesPanel()
+        Me.AccessoriesPanel1 = New CYSADEX.Core.Forms.AccessoriesPanel()
         Me.vdiTabPage = New DevExpress.XtraTab.XtraTabPage()
         Me.vdiControl = New CYSADEX.Core.Forms.Controls.Vdi.VdiControl()
         Me.specificationTextTabPage = New DevExpress.XtraTab.XtraTabPage()
         Me.TableLayoutPanel2 = New System.Windows.Forms.TableLayoutPanel()
-        Me.specificationTextControl = New CYSADEX.Core.Forms.Controls.SpecificationTextControl()
-        Me.priceTableControl = New CYSADEX.Core.Forms.Controls.PriceTableControl()
+        Me.specificationTextControl = New CYSADEX.Core.Forms.Controls.ContentPanels.SpecificationTextControl()
+        Me.priceTableControl = New CYSADEX.Core.Forms.Controls.ContentPanels.PriceTableControl()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
         Me.accessoryControl = New DevExpress.XtraEditors.GroupControl()
         Me.ordercodeGroup = New DevExpress.XtraEditors.GroupControl()
         Me.tlpOC_ActionButtons = New System.Windows.Forms.TableLayoutPanel()
         Me.orderCodePanel = New DevExpress.XtraEditors.GroupControl()
-        Me.actionButtons = New CYSADEX.Core.Forms.Controls.ContentPanels.ActionButtonsPosition()
+        Me.actionButtons = New CYSADEX.Core.Forms.ActionButtonsPosition()
         CType(Me.pnlContent, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.pnlContent.SuspendLayout()
         CType(Me.tabControl, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -234,7 +234,7 @@ Partial Class ProductPanel
         Me.actionButtons.AutoScrollMargin = New System.Drawing.Size(0, 0)
         Me.actionButtons.AutoScrollMinSize = New System.Drawing.Size(0, 0)
         Me.actionButtons.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
-        Me.actionButtons.AvailableActions = CYSADEX.Core.Forms.Controls.ActionButtons.ButtonActions.CatalogMode
+        Me.actionButtons.AvailableActions = CYSADEX.Core.Forms.ActionButtons.ButtonActions.CatalogMode
         Me.actionButtons.Location = New System.Drawing.Point(729, 8)
         Me.actionButtons.Margin = New System.Windows.Forms.Padding(3, 8, 3, 3)
         Me.actionButtons.Name = "actionButtons"

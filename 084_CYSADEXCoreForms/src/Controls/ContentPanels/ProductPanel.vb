@@ -364,7 +364,7 @@ Partial Public Class ProductPanel
         If Me.DataObject IsNot Nothing AndAlso Me.DataObject.Code IsNot Nothing Then
             ' The country of origin is appended only for this market area.
             If ServiceLocator.Current.GetInstance(Of ISettingsService).GetSettings(Of SettingsUnitsData)(Nothing).CountryObject.Marketarea4Country.Equals("FENTARIO", StringComparison.InvariantCultureIgnoreCase) Then
-                Dim specificationFilter = New EqualCondition(NodeDescriptionLegacy.Column.MajorID, Me.DataObject.Code.Serie)
+                Dim specificationFilter = New EqualCondition(NodeDescriptionLegacy.Column.Serie, Me.DataObject.Code.Serie)
                 Dim specificationData = ServiceLocator.Current.GetInstance(Of INodeDescriptionRepository).Where(specificationFilter) _
                                         .SingleOrDefault
                 If (specificationData IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(specificationData.CountryOfOrigin)) Then

@@ -155,7 +155,7 @@ Namespace Controls.ContentPanels
 
             MessageBox.Show(ServiceLocator.
                             Current.
-                            GetInstance(Of Services.ITranslatingService)().Translate("Specification text was copied to the clipboard."),
+                            GetInstance(Of ITranslatingService)().Translate("Specification text was copied to the clipboard."),
                             "Easy Product Finder 2",
                             MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -184,7 +184,7 @@ Namespace Controls.ContentPanels
 
             MessageBox.Show(ServiceLocator.
                             Current.
-                            GetInstance(Of Services.ITranslatingService)().Translate("Specification text (GAEB formated) was copied to the clipboard."),
+                            GetInstance(Of ITranslatingService)().Translate("Specification text (GAEB formated) was copied to the clipboard."),
                             "Easy Product Finder 2",
                             MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -224,7 +224,7 @@ Namespace Controls.ContentPanels
             ' In the designer the captions keep their designer text.
             If EnvironmentHelper.InDevelopmentEnvironment Then Exit Sub
 
-            With ServiceLocator.Current.GetInstance(Of Services.ITranslatingService)()
+            With ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 
                 copyButton.Text = .Translate("Copy")
                 copyButtonPreliminaryTxt.Text = .Translate("Copy")
@@ -289,7 +289,7 @@ Namespace Controls.ContentPanels
                     If Not String.IsNullOrWhiteSpace(_productData?.StandardVariant) Then
                         ' For example, a spec text "ABC" with variant "SV1" becomes "ABC", a new
                         ' line, then "<translated Standard variant>: SV1".
-                        With ServiceLocator.Current.GetInstance(Of Services.ITranslatingService)()
+                        With ServiceLocator.Current.GetInstance(Of ITranslatingService)()
                             SpecificationText = SpecificationText & System.Environment.NewLine & String.Format("{0}: {1}",
                                                                                                                .Translate("Standard variant"),
                                                                                                                _productData.StandardVariant)
@@ -341,7 +341,7 @@ Namespace Controls.ContentPanels
         Private Function GetAccessoryHeadline(info As String) As String
             ' An empty headline yields nothing, so the block then starts with blank lines.
             If String.IsNullOrWhiteSpace(info) Then Return String.Empty
-            Dim tmp As String = ServiceLocator.Current.GetInstance(Of Services.ITranslatingService)().Translate(info)
+            Dim tmp As String = ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate(info)
             ' The underline matches the translated length. For example, "Damper" (6 characters)
             ' gets "------" on the next line.
             Return tmp & Environment.NewLine & New String("-"c, tmp.Length)
@@ -358,7 +358,7 @@ Namespace Controls.ContentPanels
             Return MyBase.IsInputChar(charCode)
         End Function
 
-        Private Sub PricingService_StandardVariantChanged(standardvariants As IDictionary(Of PriceKey, Tools.Interchange.OrderCode.IStandardVariant), taskid As String)
+        Private Sub PricingService_StandardVariantChanged(standardvariants As IDictionary(Of PriceKey, IStandardVariant), taskid As String)
 
             ' Nothing changes without product data or without at least one variant.
             If _productData Is Nothing OrElse standardvariants Is Nothing OrElse standardvariants.Values.Count = 0 Then Exit Sub

@@ -20,7 +20,6 @@ Partial Class MediaViewer
 
                 Me.Media = Nothing
 
-                Me.VideoPlayer = Nothing
             End If
             Me.myRessourcesDisposed = True
         Catch ex As Exception
@@ -44,8 +43,7 @@ Partial Class MediaViewer
         Me.btnPrintMedia = New DevExpress.XtraEditors.SimpleButton()
         Me.btnEnlarge = New DevExpress.XtraEditors.SimpleButton()
         Me.picMedia = New System.Windows.Forms.PictureBox()
-        Me.VideoHost = New System.Windows.Forms.Integration.ElementHost()
-        Me.VideoPlayer = New CYSADEX.Core.Forms.Controls.MediaViewer.VideoPlayer()
+        Me.VideoHost = New System.Windows.Forms.Panel()
         CType(Me.cboMedia.Properties, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.picMedia, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -102,7 +100,6 @@ Partial Class MediaViewer
         Me.VideoHost.Size = New System.Drawing.Size(320, 279)
         Me.VideoHost.TabIndex = 5
         Me.VideoHost.Text = "VideoHost"
-        Me.VideoHost.Child = Me.VideoPlayer
         '
         'MediaViewer
         '
@@ -126,7 +123,6 @@ Partial Class MediaViewer
     Private WithEvents btnEnlarge As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents cboMedia As DevExpress.XtraEditors.LookUpEdit
     Private WithEvents btnPrintMedia As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents VideoHost As System.Windows.Forms.Integration.ElementHost
-    Public WithEvents VideoPlayer As Forms.Controls.MediaViewer.VideoPlayer
+    Friend WithEvents VideoHost As System.Windows.Forms.Panel
 End Class
 End Namespace

@@ -16,7 +16,6 @@ Imports NLog
 Imports SkiaSharp
 Imports CYSADEX.Core.Services.UI
 Imports System.Drawing.Printing
-Imports System.Windows.Forms.Integration
 
 Namespace Controls.MediaViewer
 
@@ -303,19 +302,12 @@ Public Class MediaViewer
 
         Select Case wsMda.Type
 
-            ' A video is shown by putting the WPF host in front of the picture. All other types
-            ' send it back.
+            ' The WPF video player does not run under Mono: a video shows the missing-media
+            ' picture. All other types send the host back.
             Case MediaType.Video
                 Me.btnPrintMedia.Visible = False
                 Me.btnEnlarge.Visible = False
-                Me.VideoHost.BringToFront()
-                Dim wsVideoUri = wsMda.Video.ToUri()
-                If wsVideoUri IsNot Nothing Then
-                    Me.VideoPlayer.MediaElement.Source = wsVideoUri
-                    Me.VideoPlayer.MediaElement.Play()
-                Else
-                    Me.picMedia.Image = My.Resources.MediaResources.missing
-                End If
+                Me.picMedia.Image = My.Resources.MediaResources.missing
 
             Case Else
                 ' The event is raised before any image is read, so the handler can paint the item
@@ -359,12 +351,12 @@ Public Class MediaViewer
                     ' Each caption is written into the same bitmap and converted again, so the
                     ' picture shows all captions written so far.
                     If (wsMda.Type = MediaType.StaticModelView) Or (wsMda.Type = MediaType.Photo) Then
-                        wsSkBitmap.WriteText(wsTranService.Translate(wsMda.ImageCaption).Coalesce(MyBase.Text), Me.ConvertFontToSKTypeface(TitleFont), 9.0F, ImageExtensions.TextAlignments.BottomRight, New Margins(8, 8, 8, 8), ConvertColorToSKColor(CysadexSkinManager.ControlTextColor()))
+                        wsSkBitmap.WriteText(wsTranService.Translate(wsMda.ImageCaption).Coalesce(MyBase.Text), Me.ConvertFontToSKTypeface(TitleFont), 9.0F, ImageExtensions.TextAlignments.BottomRight, New CYSADEX.Core.Extensions.Margins(8, 8, 8, 8), ConvertColorToSKColor(CysadexSkinManager.ControlTextColor()))
                         Me.picMedia.Image = ConvertSKImageToSystemDrawingImage(Global.SkiaSharp.SKImage.FromBitmap(wsSkBitmap))
                         If Not String.IsNullOrEmpty(wsMda.Image2Caption) Then
                             ' The left margin starts half the picture width in; for a width of 320
                             ' that is 168.
-                            wsSkBitmap.WriteText(wsMda.Image2Caption.Coalesce(MyBase.Text), Me.ConvertFontToSKTypeface(TitleFont), 9.0F, ImageExtensions.TextAlignments.BottomRight, New Margins(CInt(Me.picMedia.Width / 2) + 8, 8, 8, 8), ConvertColorToSKColor(CysadexSkinManager.ControlTextColor()))
+                            wsSkBitmap.WriteText(wsMda.Image2Caption.Coalesce(MyBase.Text), Me.ConvertFontToSKTypeface(TitleFont), 9.0F, ImageExtensions.TextAlignments.BottomRight, New CYSADEX.Core.Extensions.Margins(CInt(Me.picMedia.Width / 2) + 8, 8, 8, 8), ConvertColorToSKColor(CysadexSkinManager.ControlTextColor()))
                             Me.picMedia.Image = ConvertSKImageToSystemDrawingImage(Global.SkiaSharp.SKImage.FromBitmap(wsSkBitmap))
                         End If
                     End If
@@ -375,8 +367,8 @@ Public Class MediaViewer
                         wsSkBitmap.WriteText(ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate(MediaViewer.InvalidPhotoHint),
                                              Me.ConvertFontToSKTypeface(New Font(Me.Font.Name, 16.0F, FontStyle.Bold)),
                                              16.0F,
-                                             ImageExtensions.TextAlignments.Center,
-                                             New Margins(12, 12, 12, 12),
+                                             ImageExtensions.TextAlignments.MiddleCenter,
+                                             New CYSADEX.Core.Extensions.Margins(12, 12, 12, 12),
                                              ConvertColorToSKColor(CysadexSkinManager.ControlTextColor()))
                         Me.picMedia.Image = ConvertSKImageToSystemDrawingImage(Global.SkiaSharp.SKImage.FromBitmap(wsSkBitmap))
                     End If
@@ -498,11 +490,7 @@ Public Class MediaViewer
 #Region "Private Sub DropRunningVideo"
 
     Private Sub DropRunningVideo()
-        ' Clearing Source after Stop unloads the video, not just pauses it.
-        If Me.VideoPlayer.MediaElement.HasVideo Then
-            Me.VideoPlayer.MediaElement.Stop()
-            Me.VideoPlayer.MediaElement.Source = Nothing
-        End If
+        ' No video plays here, so there is none to stop.
     End Sub
 
 #End Region

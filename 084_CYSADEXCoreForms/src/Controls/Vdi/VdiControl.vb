@@ -123,7 +123,7 @@ Public Class VdiControl
                 _Viewer = Nothing
             End If
 
-            Dim vdiFileName As String = VDI.VdiGenerator.GetVdiFileName(ProductName)
+            Dim vdiFileName As String = Global.VDI.VdiGenerator.GetVdiFileName(ProductName)
             If String.IsNullOrWhiteSpace(vdiFileName) = False Then
                 If IO.File.Exists(vdiFileName) = True Then
                     IO.File.Delete(vdiFileName)
@@ -187,18 +187,18 @@ Public Class VdiControl
 
             _ProductData = productData
             Dim isVDILiteProduct = CheckIfVdiLight(productData)
-            Dim geo As VDI.VDI_Geometrie
+            Dim geo As Global.VDI.VDI_Geometrie
 
             If isVDILiteProduct Then
-                geo = VDI.VdiLiteGenerator.CreateVdiLiteGeo(productData, True)
+                geo = Global.VDI.VdiLiteGenerator.CreateVdiLiteGeo(productData, True)
             Else
-                geo = VDI.VdiGenerator.CreateVdiGeo(productData, True)
+                geo = Global.VDI.VdiGenerator.CreateVdiGeo(productData, True)
             End If
 
             ' The file is named from ProductName. OnDisposing finds the same file through
             ' GetVdiFileName(ProductName) and deletes it, so both places must keep using the same
             ' name source.
-            Dim file = VDI.VdiGenerator.SaveVdiGeo(geo, productData, ProductName)
+            Dim file = Global.VDI.VdiGenerator.SaveVdiGeo(geo, productData, ProductName)
 
             ' The dimensioning step runs under en-US culture, so numbers are formatted and parsed
             ' with a period as the decimal separator. The Finally block restores the caller's
@@ -314,12 +314,12 @@ Public Class VdiControl
     ''' </summary>
     Private Function CheckIfVdiLight(productData As IProductData) As Boolean
         Dim isNewOrdercode? = productData.Code.IsNewOrderCode
-        Dim isVDILiteProduct? = If(isNewOrdercode.HasValue AndAlso Not isNewOrdercode.Value, False, (If(VDI.VdiLiteGenerator.HasVdiLiteRule(productData.Code.GetOriginalOrderCode(Of IOrderCode)().OrdercodeID), isNewOrdercode, False)))
+        Dim isVDILiteProduct? = If(isNewOrdercode.HasValue AndAlso Not isNewOrdercode.Value, False, (If(Global.VDI.VdiLiteGenerator.HasVdiLiteRule(productData.Code.GetOriginalOrderCode(Of IOrderCode)().OrdercodeID), isNewOrdercode, False)))
 
         If Not isVDILiteProduct.HasValue OrElse isVDILiteProduct.Value Then
 
             ' ab hier wegen heizer
-            If VDI.VDILite_Vars.HasVDIGeo(productData.Code.GetOriginalOrderCode(Of IOrderCode)()) AndAlso isVDILiteProduct.HasValue Then
+            If Global.VDI.VDILite_Vars.HasVDIGeo(productData.Code.GetOriginalOrderCode(Of IOrderCode)()) AndAlso isVDILiteProduct.HasValue Then
                 Return True
             End If
             ' bis hier
@@ -337,12 +337,12 @@ Public Class VdiControl
         _ProductData = productData
         Try
             Dim isVDILiteProduct = CheckIfVdiLight(productData)
-            Dim geo As VDI.VDI_Geometrie
+            Dim geo As Global.VDI.VDI_Geometrie
 
             If isVDILiteProduct Then
-                geo = VDI.VdiLiteGenerator.CreateVdiLiteGeo(productData, False)
+                geo = Global.VDI.VdiLiteGenerator.CreateVdiLiteGeo(productData, False)
             Else
-                geo = VDI.VdiGenerator.CreateVdiGeo(productData, False)
+                geo = Global.VDI.VdiGenerator.CreateVdiGeo(productData, False)
             End If
             result = geo.Geo.ToArray
         Catch ex As Exception
@@ -358,7 +358,7 @@ Public Class VdiControl
     Public Shared Function FixGeo(lines As String()) As String()
         Dim result() As String = Nothing
         Try
-            result = VDI.VdiGenerator.FixGeo(lines.ToList).ToArray()
+            result = Global.VDI.VdiGenerator.FixGeo(lines.ToList).ToArray()
 
         Catch ex As Exception
 
@@ -458,22 +458,24 @@ Public Class VdiControl
             If specialcases.ContainsKey(code.Serie) Then
                 result = specialcases(code.Serie)
             Else
-                Select Case code.ProductType
-                    Case eProductGroupType.Radiator,
-                         eProductGroupType.ConvectorCover,
-                         eProductGroupType.Heater,
-                         eProductGroupType.AirHandlingUnit,
-                         CType(eProductGroupType.FloorStandingHeater, eProductGroupType)
+                ' The heating product groups are compared by name: this version's product-group enum
+                ' does not have them.
+                Select Case code.ProductType.ToString()
+                    Case "Radiator",
+                         "ConvectorCover",
+                         "Heater",
+                         "AirHandlingUnit",
+                         "FloorStandingHeater"
                         result = VdiViewerProtocol.ViewPoint.ISOVIEW_SW
-                    Case eProductGroupType.ConvectorCase
+                    Case "ConvectorCase"
                         result = VdiViewerProtocol.ViewPoint.ISOVIEW_SE
-                    Case eProductGroupType.HeatingCeilingWall
+                    Case "HeatingCeilingWall"
                         result = VdiViewerProtocol.ViewPoint.ISOVIEW_SW
-                    Case eProductGroupType.TrenchHeater
+                    Case "TrenchHeater"
                         result = VdiViewerProtocol.ViewPoint.ISOVIEW_NE
-                    Case eProductGroupType.HotWaterLounge
+                    Case "HotWaterLounge"
                         result = If(code.Serie = "BID", VdiViewerProtocol.ViewPoint.ISOVIEW_SW, VdiViewerProtocol.ViewPoint.ISOVIEW_NE_UP)
-                    Case eProductGroupType.KitchenSink
+                    Case "KitchenSink"
                         result = If(code.Serie = "WGK", VdiViewerProtocol.ViewPoint.ISOVIEW_SW_UP, result)
                     Case Else
                         result = VdiViewerProtocol.ViewPoint.ISOVIEW_NE_UP
@@ -514,7 +516,7 @@ Public Class VdiControl
         Try
             vdiGroupControl.Controls.Clear()
             Dim label = New LabelControl() With {.Parent = vdiGroupControl}
-            label.Font = New Drawing.Font(label.Font.Name, 24)
+            label.Font = New System.Drawing.Font(label.Font.Name, 24)
             label.Dock = DockStyle.Fill
             label.AutoSizeMode = LabelAutoSizeMode.None
             label.Appearance.TextOptions.HAlignment = HorzAlignment.Center

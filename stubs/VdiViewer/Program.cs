@@ -1,0 +1,72 @@
+// Stand-in for the external VDI 3805 viewer program that the product viewer (VdiControl) starts.
+// The real viewer renders the product geometry in the window it is given; this one shows a plain
+// window that lists the file, view point and language it was sent, and the number of records in
+// the file. It reads the same commands, one a line on its standard input:
+// LOAD;file;detail;viewpoint;language, POSITION;x;y;width;height, LANGUAGE;language and CLOSE.
+using System;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using System.Windows.Forms;
+
+namespace VdiViewer
+{
+    static class Program
+    {
+        [STAThread]
+        static void Main(string[] args)
+        {
+            Application.EnableVisualStyles();
+            var form = new ViewerForm();
+            var reader = new Thread(() =>
+            {
+                string line;
+                while ((line = Console.In.ReadLine()) != null)
+                {
+                    var command = line;
+                    if (form.IsHandleCreated) form.BeginInvoke(new Action(() => form.Execute(command)));
+                    if (command == "CLOSE") return;
+                }
+                if (form.IsHandleCreated) form.BeginInvoke(new Action(form.Close));
+            }) { IsBackground = true };
+            form.Load += (s, e) => reader.Start();
+            Application.Run(form);
+        }
+    }
+
+    class ViewerForm : Form
+    {
+        readonly Label text = new Label { Dock = DockStyle.Fill, TextAlign = ContentAlignment.MiddleCenter };
+        string file = "", view = "", language = "";
+
+        public ViewerForm()
+        {
+            Text = "VDI viewer";
+            Size = new Size(400, 300);
+            Controls.Add(text);
+        }
+
+        public void Execute(string command)
+        {
+            var parts = command.Split(';');
+            switch (parts[0])
+            {
+                case "LOAD":
+                    file = parts[1]; view = parts[3]; language = parts[4];
+                    break;
+                case "POSITION":
+                    Bounds = new Rectangle(int.Parse(parts[1]), int.Parse(parts[2]), int.Parse(parts[3]), int.Parse(parts[4]));
+                    break;
+                case "LANGUAGE":
+                    language = parts[1];
+                    break;
+                case "CLOSE":
+                    Close();
+                    return;
+            }
+            var records = File.Exists(file) ? File.ReadLines(file).Count(l => l.Length > 0) : 0;
+            text.Text = string.Format("{0}\n{1} records\n{2}, {3}", Path.GetFileName(file), records, view, language);
+        }
+    }
+}
