@@ -95,6 +95,17 @@ Public Enum eOrderCodePart
     Complete = 57
     Description = 58
     Option3 = 59
+    cSerie = Serie
+    cSize = Size
+    cAttachments = Attachment
+    cAccessories = Accessories
+    cSurface = Surface
+    cOptions = Options
+    cBox = InstallationBlock
+    cLeuchte = LightFitting
+    cHeatExchangerConnection = HEConnection
+    cOutlet = AirDischarge
+    cLouvre = AirLeadingBlades
 End Enum
 
 #End Region

@@ -20,6 +20,10 @@ Public Enum eFormatOptions
     ShowInvisibleAccessoryCodes = 7
     NoUnits = Standard
     Presentation = Standard
+    Displayvalues = Standard
+    eComplette = Standard
+    cHideRestrictions = Standard
+    cShowStandardRestrictions = Standard
 End Enum
 
 Namespace OrderCode

@@ -70,6 +70,11 @@ Imports CYSADEX.Core.Extensions
         m3ph = AirVolumeflowDiffuser
         mmAQ = AirPressureDrop
         NoiseForSPL = SoundPowerLevel
+        mm = DistanceMilliMeter
+        Meter = DistanceMeter
+        MeterPerSecond = AirVelocity
+        CentimeterPerMinute = SoundPowerLevel
+        SqMMConductor = LWNC
     End Enum
 
 #End Region

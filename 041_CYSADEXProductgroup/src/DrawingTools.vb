@@ -143,7 +143,7 @@ Public Module DrawingTools
     Private Sub DrawOutlets(g As Graphics, pen As Pen, np As Point, ratio As Double, drawingData As OutletArrangementDrawingData)
 
 
-        If drawingData.OutletType = eOutletType.Slot And drawingData.SlotType = eSlotType.Continuos Then
+        If drawingData.OutletType = eOutletType.Slot And drawingData.SlotType = eSlotType.Continuous Then
 
             DrawContinuosSlots(g, pen, np, ratio, drawingData)
 
@@ -173,8 +173,8 @@ Public Module DrawingTools
         fOutletX = CDbl(drawingData.X1) * ratio
         fOutletY = CDbl(drawingData.Y1) * ratio
 
-        If drawingData.SlotType = eSlotType.Continuos Then
-            If drawingData.Orientation = eOrientation.X Then
+        If drawingData.SlotType = eSlotType.Continuous Then
+            If drawingData.Orientation = eOrientation.Widthwise Then
                 If drawingData.IsShowCaseOnly Then
                     ' Rectangles are drawn centered on fPos. So along the slot axis the position
                     ' moves by half the slot length, while across the axis X1 or Y1 is used as the
@@ -221,7 +221,7 @@ Public Module DrawingTools
 
                     Dim RangeOutletSizeX, RangeOutletSizeY As Double
 
-                    If drawingData.Orientation = eOrientation.Y Then
+                    If drawingData.Orientation = eOrientation.Lengthwise Then
                         RangeOutletSizeX = drawingData.MaxOutletSizeInX * ratio
                         RangeOutletSizeY = fOutletSizeNewY
                     Else
@@ -382,7 +382,7 @@ Public Module DrawingTools
 
     Private Sub DrawRaster(g As Graphics, pen As Pen, np As Point, ratio As Double, drawingData As OutletArrangementDrawingData)
         ' No grid is drawn for NoRaster or Individual rasters.
-        If drawingData.Raster.Type <> eRaster.NoRaster AndAlso drawingData.Raster.Type <> eRaster.Individual Then
+        If drawingData.Raster.Type <> eRaster.NoRaster AndAlso drawingData.Raster.Type <> eRaster.FreeRaster Then
 
             Dim fObjX, fObjY As Double 'Feldgröße
             Dim fRasterX, fRasterY As Double
@@ -407,7 +407,7 @@ Public Module DrawingTools
             Dim fLastX As Double = np.X + fOffsetX + CDbl(drawingData.Raster.CellsInX) * fRasterX
             Dim fLastY As Double = np.Y + fOffsetY + CSng(CDbl(drawingData.Raster.CellsInY) * fRasterY)
 
-            If drawingData.Raster.IsArrangementRaster And (drawingData.Orientation = eOrientation.Y) Then
+            If drawingData.Raster.IsArrangementRaster And (drawingData.Orientation = eOrientation.Lengthwise) Then
 
                 Dim fMinDistWall As Double = If(Double.IsNaN(drawingData.Raster.MinimumDistanceToWallInX.Value), 0, drawingData.Raster.MinimumDistanceToWallInX.Value) * ratio
                 ' Counts the whole raster cells between the offset and the first outlet's left
@@ -464,7 +464,7 @@ Public Module DrawingTools
                 Loop Until rv > 0.001
             End If
 
-            If drawingData.Raster.IsArrangementRaster And (drawingData.Orientation = eOrientation.X) Then
+            If drawingData.Raster.IsArrangementRaster And (drawingData.Orientation = eOrientation.Widthwise) Then
 
                 Dim fMinDistWall As Double = If(Double.IsNaN(drawingData.Raster.MinimumDistanceToWallInY.Value), 0, drawingData.Raster.MinimumDistanceToWallInY.Value) * ratio
                 Dim StartAbstY As Integer = CInt((drawingData.Y1 - If(Double.IsNaN(drawingData.Raster.OffsetY.Value), 0, drawingData.Raster.OffsetY.Value) - drawingData.CalcOutletSizeInY / 2) / drawingData.Raster.SizeY.Value)
@@ -509,7 +509,7 @@ Public Module DrawingTools
                 ' The plain horizontal lines are skipped only for an arrangement raster oriented
                 ' in X, because its gapped lines were drawn above. An Undefined orientation gets
                 ' the plain grid in both directions.
-                If (drawingData.Raster.Type <> eRaster.NoRaster) AndAlso ((Not drawingData.Raster.IsArrangementRaster) Or (drawingData.Raster.IsArrangementRaster And ((drawingData.Orientation = eOrientation.Y) Or (drawingData.Orientation = eOrientation.Undefined)))) Then
+                If (drawingData.Raster.Type <> eRaster.NoRaster) AndAlso ((Not drawingData.Raster.IsArrangementRaster) Or (drawingData.Raster.IsArrangementRaster And ((drawingData.Orientation = eOrientation.Lengthwise) Or (drawingData.Orientation = eOrientation.Undefined)))) Then
 
                     ' Lines stop before the room length minus the wall distance and the width of
                     ' all channels. A NaN wall distance counts as 0.
@@ -536,7 +536,7 @@ Public Module DrawingTools
 
 
             If Not drawingData.Raster Is Nothing Then
-                If (drawingData.Raster.Type <> eRaster.NoRaster) AndAlso ((Not drawingData.Raster.IsArrangementRaster) Or (drawingData.Raster.IsArrangementRaster And ((drawingData.Orientation = eOrientation.X) Or (drawingData.Orientation = eOrientation.Undefined)))) Then
+                If (drawingData.Raster.Type <> eRaster.NoRaster) AndAlso ((Not drawingData.Raster.IsArrangementRaster) Or (drawingData.Raster.IsArrangementRaster And ((drawingData.Orientation = eOrientation.Widthwise) Or (drawingData.Orientation = eOrientation.Undefined)))) Then
 
                     Dim RasWandAbst As Double = ((If(Double.IsNaN(drawingData.Raster.MinimumDistanceToWallInX.Value), 0, drawingData.Raster.MinimumDistanceToWallInX.Value) + drawingData.Raster.ChannelsInX * drawingData.Raster.ChannelWidthInX) * ratio)
 
@@ -906,13 +906,13 @@ Public Module DrawingTools
 
         ' For a continuous slot the size along its own axis counts as 0. So the dimensions start
         ' at X1 or Y1 instead of past the slot's far side.
-        If drawingData.OutletType = eOutletType.Slot And drawingData.SlotType = eSlotType.Continuos And drawingData.Orientation = eOrientation.X Then
+        If drawingData.OutletType = eOutletType.Slot And drawingData.SlotType = eSlotType.Continuous And drawingData.Orientation = eOrientation.Widthwise Then
             fOutletSizeX = 0
         Else
             fOutletSizeX = drawingData.CalcOutletSizeInX * ratio
         End If
 
-        If drawingData.OutletType = eOutletType.Slot And drawingData.SlotType = eSlotType.Continuos And drawingData.Orientation = eOrientation.Y Then
+        If drawingData.OutletType = eOutletType.Slot And drawingData.SlotType = eSlotType.Continuous And drawingData.Orientation = eOrientation.Lengthwise Then
             fOutletSizeY = 0
         Else
             fOutletSizeY = drawingData.CalcOutletSizeInY * ratio
@@ -927,7 +927,7 @@ Public Module DrawingTools
 
         'X-Kordinate
 
-        If drawingData.OutletType <> eOutletType.Slot Or drawingData.SlotType <> eSlotType.Continuos Or (drawingData.Orientation = eOrientation.Y And (Double.IsNaN(drawingData.B) = False) And (drawingData.B > 0)) Then
+        If drawingData.OutletType <> eOutletType.Slot Or drawingData.SlotType <> eSlotType.Continuous Or (drawingData.Orientation = eOrientation.Lengthwise And (Double.IsNaN(drawingData.B) = False) And (drawingData.B > 0)) Then
 
             Dim x1d, x2d, y1d, y2d, fDist As Double
             ' Measures between the last two columns of outlets.
@@ -954,7 +954,7 @@ Public Module DrawingTools
             Dim strSymbol As String
 
             ' For a continuous slot oriented in Y, this X spacing carries the label A.
-            If drawingData.SlotType = eSlotType.Continuos AndAlso drawingData.Orientation = eOrientation.Y Then
+            If drawingData.SlotType = eSlotType.Continuous AndAlso drawingData.Orientation = eOrientation.Lengthwise Then
                 strSymbol = String.Format(ts.Translate("A{0}"), str)
             Else
                 strSymbol = String.Format(ts.Translate("B{0}"), str)
@@ -965,7 +965,7 @@ Public Module DrawingTools
         End If
         'Y-Kordinate
 
-        If drawingData.OutletType <> eOutletType.Slot Or drawingData.SlotType <> eSlotType.Continuos Or (drawingData.Orientation = eOrientation.X And (Double.IsNaN(drawingData.A) = False) And (drawingData.A > 0)) Then
+        If drawingData.OutletType <> eOutletType.Slot Or drawingData.SlotType <> eSlotType.Continuous Or (drawingData.Orientation = eOrientation.Widthwise And (Double.IsNaN(drawingData.A) = False) And (drawingData.A > 0)) Then
 
             Dim x1d, x2d, y1d, y2d, fDist As Double
             x1d = np.X + fX + fOutletSizeX
@@ -991,7 +991,7 @@ Public Module DrawingTools
 
         End If
 
-        If drawingData.IsShowCaseOnly And drawingData.Raster.IsArrangementRaster And drawingData.Orientation = eOrientation.X Then
+        If drawingData.IsShowCaseOnly And drawingData.Raster.IsArrangementRaster And drawingData.Orientation = eOrientation.Widthwise Then
 
             Dim x1d, x2d, y1d, y2d, fDist As Double
 
@@ -1005,7 +1005,7 @@ Public Module DrawingTools
             fDist = 0
             DrawDimensioning(g, x1d, y1d, x2d, y2d, eDimensioning.Left, fDist, ts.Translate("X"), picFont, "R")
 
-        ElseIf drawingData.IsShowCaseOnly And drawingData.Raster.IsArrangementRaster And drawingData.Orientation = eOrientation.Y Then
+        ElseIf drawingData.IsShowCaseOnly And drawingData.Raster.IsArrangementRaster And drawingData.Orientation = eOrientation.Lengthwise Then
 
             Dim x1d, x2d, y1d, y2d, fDist As Double
 

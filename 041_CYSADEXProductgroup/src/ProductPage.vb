@@ -218,9 +218,8 @@ Public Class ProductPage
             With ProductData.Code.GetOriginalOrderCode(Of IOC.IOrderCode)()
                 ' If necessary (depends on Propertyhandler and its Series) activate some Documents
                 For Each li In mediaViewer.Media
-                    ' The initial load passes the original order code, but here each medium is
-                    ' checked against the applied code derived from it.
-                    EnableDisableMedium(li, .GetAppliedOrderCode(Of IOC.IOrderCode)())
+                    ' Each medium is checked against the product's original order code.
+                    EnableDisableMedium(li, ProductData.Code.GetOriginalOrderCode(Of IOC.IOrderCode)())
                 Next
             End With
             ' Must follow the IsValid updates so the viewer rebuilds from the new flags.

@@ -662,7 +662,7 @@ Protected Overridable Sub SetRadioButtonData(aOptions As String(), aOptionText A
       .BackColor = CysadexSkinManager.ControlColor()
       .ForeColor = CysadexSkinManager.ControlTextColor()
       .BorderStyle = BorderStyle.None
-      .ScrollBars = RichTextBoxScrollBars.Melnolial
+      .ScrollBars = RichTextBoxScrollBars.Vertical
     End With
   End Sub
 
@@ -969,7 +969,7 @@ Protected Overridable Sub SetRadioButtonData(aOptions As String(), aOptionText A
             .Dock = DockStyle.Fill      'zu Anfang oben 14.03.2022
             .BringToFront()
             .BorderStyle = BorderStyles.NoBorder
-            .BackColor = Drawing.Color.Transparent
+            .BackColor = System.Drawing.Color.Transparent
             .Padding = New Padding(0, 0, 0, 0)
           End With
 
@@ -1252,7 +1252,7 @@ Protected Overridable Sub SetRadioButtonData(aOptions As String(), aOptionText A
 
         _Ordercode.Part(eOrderCodePart.cSize) = String.Join("x", aOptions)
 
-        lblOrdercode.Text = _Ordercode.ToString(eFormatOptions.cHideRestrictions, False, eProductGroupType.ceNone)
+        lblOrdercode.Text = _Ordercode.ToString(eFormatOptions.cHideRestrictions, False, eProductGroupType.Undefined)
 
         ' Update, es können nicht alle Größen für alle Serien und andere Optionen angeboten werden.
 
@@ -1351,7 +1351,7 @@ Protected Overridable Sub SetRadioButtonData(aOptions As String(), aOptionText A
 
             Dim Message, Text As String
             Select Case Ordercode(False).ProductType
-              Case eProductGroupType.ceAirDistributor
+              Case eProductGroupType.NozzleTubeDiffuser
                 Message = "Because of the selected size the number of avaliable pipe diameters has been chanced."
               Case Else
                 Message = "Because of the selected width the number of avaliable heigths has been chanced."
@@ -1438,7 +1438,7 @@ Protected Overridable Sub SetRadioButtonData(aOptions As String(), aOptionText A
 
     ' This always runs, so the displayed order code shows the size part after any fallback made
     ' above.
-    lblOrdercode.Text = _Ordercode.ToString(eFormatOptions.cShowStandardRestrictions, False, eProductGroupType.ceNone)
+    lblOrdercode.Text = _Ordercode.ToString(eFormatOptions.cShowStandardRestrictions, False, eProductGroupType.Undefined)
   End Sub
 
   Protected Sub pbtOK_Click(ByVal Sender As Object, ByVal e As System.EventArgs)

@@ -508,14 +508,14 @@ namespace DevExpress.XtraGrid.Views.Base
         public object Cell { get; internal set; }
     }
     public delegate void RowCellCustomDrawEventHandler(object sender, RowCellCustomDrawEventArgs e);
-    public class CustomRowFilterEventArgs : EventArgs
+    public class RowFilterEventArgs : EventArgs
     {
-        public CustomRowFilterEventArgs(int listSourceRow) { ListSourceRow = listSourceRow; Visible = true; }
+        public RowFilterEventArgs(int listSourceRow) { ListSourceRow = listSourceRow; Visible = true; }
         public int ListSourceRow { get; }
         public bool Visible { get; set; }
         public bool Handled { get; set; }
     }
-    public delegate void RowFilterEventHandler(object sender, CustomRowFilterEventArgs e);
+    public delegate void RowFilterEventHandler(object sender, RowFilterEventArgs e);
     public class SelectionChangedEventArgs : EventArgs
     {
         public SelectionChangedEventArgs() { }
@@ -671,7 +671,7 @@ namespace DevExpress.XtraGrid.Views.Base
             {
                 if (CustomRowFilter != null)
                 {
-                    var e = new CustomRowFilterEventArgs(i);
+                    var e = new RowFilterEventArgs(i);
                     CustomRowFilter(this, e);
                     if (e.Handled && !e.Visible) continue;
                 }

@@ -154,7 +154,7 @@ Namespace Accessories
         End Sub
 
         Private Sub SendOrderCodeChangedEvent()
-            Dim data = New ProductData.OrderCodeWrapper(ProductDataObject.OrderCode)
+            Dim data = New Core.ProductData.OrderCodeWrapper(_AccessoriesData.OrderCode)
             CommonServiceLocator.ServiceLocator.Current.GetInstance(Of INotificationService).Publish(New OrderCodeChangedMessage(data))
         End Sub
 

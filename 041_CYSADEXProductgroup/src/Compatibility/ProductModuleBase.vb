@@ -478,7 +478,7 @@ Namespace Compatibility
 
             ' ProductDataObject must be set before this call. The order code goes into the panel
             ' Tag first, so the button and accessory displays that follow see the current code.
-            SetOrderCode(ProductDataObject.OrderCode)
+            SetOrderCode(CType(ProductDataObject, CYSADEX.Core.ProductData.ProductData).OrderCode)
 
             DisplayOrderCodeButtons(pnlOrdercode)
 
@@ -512,7 +512,7 @@ Namespace Compatibility
 
             Dim settingService As ISettingsService = ServiceLocator.Current.GetInstance(Of ISettingsService)()
             ' Each '/'-separated part of the display string becomes one button text.
-            Dim myOrderCodeButtonsText As String() = ProductDataObject.OrderCode.ToString(Tools.Interchange.eFormatOptions.Displayvalues).Split("/"c)
+            Dim myOrderCodeButtonsText As String() = CType(ProductDataObject, CYSADEX.Core.ProductData.ProductData).OrderCode.ToString(Tools.Interchange.eFormatOptions.Displayvalues).Split("/"c)
 
             'add Shortcuts
             If (settingService.GetSettings(Of SettingsShortCutsData).DisplayOCShortcuts) Then
@@ -731,7 +731,7 @@ Namespace Compatibility
                                                    GetSettings(Of SettingsUnitsData).LanguageObject
 
                 If language IsNot Nothing Then
-                    Dim culture = language.GetLanguageCultureInfo
+                    Dim culture = CYSADEX.Core.CYSADEXGlobalization.Culture.GetLanguageCultureInfo(language)
 
                     If Not culture.Equals(Threading.Thread.CurrentThread.CurrentUICulture) Then
                         Threading.Thread.CurrentThread.CurrentUICulture = culture
@@ -739,7 +739,7 @@ Namespace Compatibility
                 End If
 
                 ' first check own product's ordercode
-                CheckedOrderCodeAdd(ProductDataObject, ordercodesToRequest)
+                CheckedOrderCodeAdd(CType(ProductDataObject, CYSADEX.Core.ProductData.ProductData), ordercodesToRequest)
 
                 ' then check ordercodes of subproducts.
                 Dim subOrdercodes = ProductDataObject.GetSubProductOrdercodes
@@ -773,7 +773,7 @@ Namespace Compatibility
         ''' </summary>
         ''' <param name="dataObject">the product data object to fetch the ordercode from</param>
         ''' <param name="orderCodes">the list of product level ordercodes to the request to the price service</param>
-        Private Sub CheckedOrderCodeAdd(dataObject As IProductDataBase, ByRef orderCodes As IDictionary(Of String, Tools.Interchange.OrderCode.IOrdercodeBase))
+        Private Sub CheckedOrderCodeAdd(dataObject As CYSADEX.Core.ProductData.ProductData, ByRef orderCodes As IDictionary(Of String, Tools.Interchange.OrderCode.IOrdercodeBase))
 
             If dataObject IsNot Nothing Then
                 If dataObject.OrderCode IsNot Nothing Then
@@ -898,7 +898,7 @@ Namespace Compatibility
             End If
         End Sub
 
-        Private Function CheckedPriceUpdate(dataObject As IProductDataBase,
+        Private Function CheckedPriceUpdate(dataObject As CYSADEX.Core.ProductData.ProductData,
                                             prices As IDictionary(Of PriceKey, IPrice),
                                             service As IPriceService) As Boolean
 

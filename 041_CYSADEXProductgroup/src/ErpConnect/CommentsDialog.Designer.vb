@@ -39,7 +39,7 @@ Partial Class CommentsDialog
         Me.lblFolder = New DevExpress.XtraEditors.LabelControl()
         Me.txtFolder = New DevExpress.XtraEditors.TextEdit()
         Me.btnFolder = New DevExpress.XtraEditors.SimpleButton()
-        Me.ErpExportHeaderControl1 = New CYSADEX.Productgroup.ErpConnect.ErpExportHeaderControl()
+        Me.ErpExportHeaderControl1 = New CYSADEX.Productgroup.ErpExportHeaderControl()
         Me.tlpPanel.SuspendLayout()
         CType(Me.SplitContainer1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SplitContainer1.Panel1.SuspendLayout()

@@ -54,7 +54,7 @@ Partial Class PricesDialog
         Me.GridColumn9 = New DevExpress.XtraGrid.Columns.GridColumn()
         Me.GridColumn10 = New DevExpress.XtraGrid.Columns.GridColumn()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
-        Me.ErpExportHeaderControl1 = New CYSADEX.Productgroup.ErpConnect.ErpExportHeaderControl()
+        Me.ErpExportHeaderControl1 = New CYSADEX.Productgroup.ErpExportHeaderControl()
         CType(Me.DataSet1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.dtBaanPrices, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.Panel1.SuspendLayout()

@@ -163,8 +163,8 @@ Friend Class PricesDialog
         Dim sdata As SettingsERPData = ServiceLocator.Current.GetInstance(Of ISettingsService)().GetSettings(Of SettingsERPData)(Nothing)
         ' Changes the settings object the service returned; GridControl1 is then repainted with
         ' the new colours.
-        sdata.SavedColor = ErpExportHeaderControl1.SavedColor
-        sdata.NewColor = ErpExportHeaderControl1.ChangedColor
+        sdata.SavedColor = ToSKColor(ErpExportHeaderControl1.SavedColor)
+        sdata.NewColor = ToSKColor(ErpExportHeaderControl1.ChangedColor)
         GridControl1.Refresh()
     End Sub
 
@@ -213,8 +213,8 @@ Friend Class PricesDialog
             .ErpParameter = _ErpParameter
             .ProjectName = _PricesDialogData.BaanProject
             .ExportFile = _PricesDialogData.BaanFile
-            .SavedColor = sdata.SavedColor
-            .ChangedColor = sdata.NewColor
+            .SavedColor = Color.FromArgb(sdata.SavedColor.Alpha, sdata.SavedColor.Red, sdata.SavedColor.Green, sdata.SavedColor.Blue)
+            .ChangedColor = Color.FromArgb(sdata.NewColor.Alpha, sdata.NewColor.Red, sdata.NewColor.Green, sdata.NewColor.Blue)
         End With
 
         'Save reference values for all unmodified entries.
@@ -252,5 +252,8 @@ Friend Class PricesDialog
         End With
     End Sub
 
+    Private Shared Function ToSKColor(value As Color) As SkiaSharp.SKColor
+        Return New SkiaSharp.SKColor(value.R, value.G, value.B, value.A)
+    End Function
 End Class
 End Namespace

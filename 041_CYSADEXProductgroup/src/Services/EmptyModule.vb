@@ -156,7 +156,7 @@ Namespace Services
                 If toolsOrderCode IsNot Nothing Then
                     ' For example, a formatted code "A/B/C" gives three parts, sets three button
                     ' texts and disables all three buttons.
-                    Dim OrderCodeParts As String() = toolsOrderCode.ToString(eFormatOptions.eComplette, False, eProductGroupType.eUnknown).Split("/"c)
+                    Dim OrderCodeParts As String() = toolsOrderCode.ToString(eFormatOptions.eComplette, False, eProductGroupType.Undefined).Split("/"c)
                     _ButtonDescriptions.SetText(OrderCodeParts)
                     _ButtonDescriptions.SetEnabled(OrderCodeParts.Select(Function(x) False).ToArray())
                 Else

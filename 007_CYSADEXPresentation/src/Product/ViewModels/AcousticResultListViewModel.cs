@@ -11,6 +11,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
     using CYSADEX.Common;
     using CYSADEX.Common.Enums;
     using CYSADEX.Core;
+    using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 
     /// <summary>
     /// Class representing the viewmodel related to the AcousticResultList.

@@ -14,6 +14,7 @@ using System.Linq;
 using Tools.Interchange.OrderCode;
 using Tools.OrderCode;
 
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 namespace CYSADEX.Presentation.Product.ViewModels
 {
     public class ProductResultListViewModel : ViewModelBase<IListProductSelector>, INotifyPropertyChanging, INotifyPropertyChanged
@@ -75,6 +76,10 @@ namespace CYSADEX.Presentation.Product.ViewModels
                 else if (Business.Filter is IListFilterFilterMedia)
                 {
                     this.Filter = new ProductResultListFilterFilterViewModel(Business.Filter as IListFilterFilterMedia);
+                }
+                else if (Business.Filter is ListFilterDecentralizedUnits)
+                {
+                    this.Filter = new ProductResultListFilterDecentralizedUnitsViewModel(Business.Filter as ListFilterDecentralizedUnits);
                 }
             }
 

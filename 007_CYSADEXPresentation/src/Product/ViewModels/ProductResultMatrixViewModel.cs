@@ -14,6 +14,7 @@ using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 using System.Security;
 using System.Windows.Input;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 namespace CYSADEX.Presentation.Product.ViewModels
 {
   /// <summary>

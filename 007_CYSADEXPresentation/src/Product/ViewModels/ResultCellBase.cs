@@ -146,6 +146,27 @@ namespace CYSADEX.Presentation.Product.ViewModels
         /// Left empty so cells do not react to product changes; derived cells subscribe to what
         /// they show themselves.
         /// </summary>
+        /// <summary>
+        /// The icon for a validation result: the error icon from <paramref name="errorFrom"/> on,
+        /// below it the warning or information icon, none for a result without findings.
+        /// </summary>
+        protected static Image GetErrorIcon(ValidationResultType type, ValidationResultType errorFrom)
+        {
+            if (type >= errorFrom)
+            {
+                return Properties.Resources._109_AllAnnotations_Error_16x16_72;
+            }
+            switch (type)
+            {
+                case ValidationResultType.Warning:
+                    return Properties.Resources._109_AllAnnotations_Warning_16x16_72;
+                case ValidationResultType.Information:
+                    return Properties.Resources.info;
+                default:
+                    return null;
+            }
+        }
+
         protected override void Business_PropertyChanged(object sender, PropertyChangedEventArgs e)
         {
         }

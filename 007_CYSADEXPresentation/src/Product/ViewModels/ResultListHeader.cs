@@ -10,7 +10,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
     /// </summary>
     public class ResultListHeader
     {
-        public string Name { get; }
+        public string Name { get; set; }
         public bool Visible { get; }
 
         public Guid TechnicalPropertyId { get; }

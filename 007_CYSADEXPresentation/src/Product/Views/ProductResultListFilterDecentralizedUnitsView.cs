@@ -17,6 +17,13 @@ namespace CYSADEX.Presentation.Product.Views {
         /// </summary>
         private IOrderCode _currentOrderCode;
 
+        public ProductResultListFilterDecentralizedUnitsView(ProductResultListViewModel viewModel) {
+            InitializeComponent();
+            _currentOrderCode = viewModel.CurrentItem.Ordercode;
+            SetViewModel(viewModel.Filter as ProductResultListFilterDecentralizedUnitsViewModel);
+            if (_viewModel != null) SetVariantHeatExchangerAndTwoPipesChangeOverUI();
+        }
+
         #region UI
 
         private void SetVariantHeatExchangerAndTwoPipesChangeOverUI() {

@@ -3,7 +3,6 @@ using System;
 using DevExpress.XtraEditors;
 using DevExpress.XtraEditors.Repository;
 
-using CYSADEX.Common.FilterService;
 using CYSADEX.Presentation.Product.ViewModels;
 using System.ComponentModel;
 

@@ -206,6 +206,14 @@ namespace CYSADEX.Presentation.Product.Views
         /// The getter reads the type choice child view, while the setter only writes to the view
         /// model. A value that is set is therefore not read back here.
         /// </summary>
+        /// <summary>
+        /// Selection index of the silencer choice; 0 is the choice without silencer.
+        /// </summary>
+        public static class Silencer
+        {
+            public const int NoSilencer = 0;
+        }
+
         public int SelectedIndex
         {
             get { return this.productResultListTypeChoiceView1.SelectedIndex; }

@@ -16,6 +16,14 @@ namespace CYSADEX.Presentation.Product.Views
             MainFilter
         }
 
+        /// <summary>
+        /// Selection index of the cladding choice; 0 is the choice without cladding.
+        /// </summary>
+        public static class CladdingType
+        {
+            public const int NoCladding = 0;
+        }
+
         private ProductResultListFilterSilencersViewModel _viewModelSilencers;
         private ProductResultListFilterFilterViewModel _viewModelFilters;
         private FilterType _filterType;

@@ -38,6 +38,7 @@ Public Enum AccessState
     Unlocked = RelevantChangeable
     ValueNormal = RelevantChangeable
     Access_Desired_Value = RelevantChangeable
+    Accessible = RelevantChangeable
     Invisible = Hidden
     Deactivated = NotRelevant
 End Enum

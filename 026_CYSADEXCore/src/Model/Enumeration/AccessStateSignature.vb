@@ -23,5 +23,6 @@ Public Enum AccessStateSignature
     Disabled = UnSelectable
     Hide = Hidden
     ValueInvisible = Hidden
+    Accessible = Selectable
 End Enum
 End Namespace

@@ -29,5 +29,6 @@ Public Enum MediaType
     Drawing = LanguageDependentImage
     StaticModelView = SchematicView
     DynamicModelView = DynamicPainting
+    Schematic = SchematicView
 End Enum
 End Namespace
