@@ -81,6 +81,22 @@ Public Enum TechnicalPropertyType
     [VolumeflowMin]
     [VolumeflowMax]
     [StaticDifferentialPressureMin]
+    [Temperature]
+    [FrontFaceVelocity]
+    [CoreVelocity]
+    [EffectiveCrossSection]
+    [PressureDropDifferenceHeatRecovery]
+    [PowerConsumption]
+    [SoundPressureAFilter]
+    [SoundPressureOctave63Hz]
+    [SoundPressureOctave125Hz]
+    [SoundPressureOctave250Hz]
+    [SoundPressureOctave500Hz]
+    [SoundPressureOctave1kHz]
+    [SoundPressureOctave2kHz]
+    [SoundPressureOctave4kHz]
+    [SoundPressureOctave8kHz]
+    [AttenuationOctave]
 
 End Enum
 
@@ -106,4 +122,15 @@ Public Enum TechnicalPropertyTypeDiscriminator
     AxialHeating
     BranchCooling
     BranchHeating
+    PacketRobur
+    Robur
+    Robur2
+    FanOutlet
+    FanSuction
+    FanMantle
+    Duct1
+    Duct2
+    Component
+    ElementChange1
+    ElementChange2
 End Enum

@@ -10,14 +10,12 @@ using System.Text;
 using CommonServiceLocator;
 using CYSADEX.Business.Product;
 using CYSADEX.Business.Product.Accessories;
-using CYSADEX.Business.Product.ContainerProduct.Interfaces;
 using CYSADEX.Business.Product.NCalc;
 using CYSADEX.Business.Product.Objects;
 using CYSADEX.Common.Enums;
 using CYSADEX.Core;
 using CYSADEX.Core.CYSADEXGlobalization;
 using CYSADEX.Core.Extensions;
-using CYSADEX.Core.Model.Enums;
 using CYSADEX.Core.Model.IOC;
 using CYSADEX.Core.Model.IState;
 using CYSADEX.Core.Model.Media;
@@ -38,6 +36,9 @@ using NLog;
 using Enumerable = System.Linq.Enumerable;
 using ISerializationCallback = CYSADEX.Core.Extensions.ISerializationCallback;
 using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
+using ProductData = CYSADEX.Data.Product.Models.ProductData;
+using AccessoryGroupDefinition = CYSADEX.Business.Product.Accessories.AccessoryGroupDefinition;
+using TechnicalProperty = CYSADEX.Core.ProductData.TechnicalProperty;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Data
 {
@@ -123,7 +124,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             _business.Calculated += _Business_Calculated;
             _business.AccessoryChanged += _Business_AccessoryChanged;
 
-            _accessoryGroups = ProductFactory.GetAccessoryDefinitions(OrderCode.SerieId);
+            _accessoryGroups = ServiceLocator.Current.GetInstance<IProductFactory>().GetAccessoryDefinitions(OrderCode.SerieId);
             _accessoryData = GetAccessoryData();
             _accessoryData.PropertyChanged += _accessoryData_PropertyChanged;
 
@@ -384,7 +385,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                             _accessories.Remove(group.GroupId);
                         }
 
-                        Business.RemoveAccessory(group.GroupId);
+                        Business.RemoveAccessory(group.GroupId, false);
                     }
                     else
                     {
@@ -411,7 +412,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                         }
                         else
                         {
-                            Business.AddOrUpdateAccessory(selection);
+                            Business.AddOrUpdateAccessory(selection, null);
                         }
                     }
                 }
@@ -586,12 +587,12 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
 
             // Volume flow
             TryAddRelevantValue(Guid.Parse("ba195867-7ccc-4932-0002-000000000001"),
-                TechnicalPropertyType.VolumeFlow, TechnicalPropertyTypeDiscriminator.Default, ref result);
+                TechnicalPropertyType.Volumeflow, TechnicalPropertyTypeDiscriminator.Default, ref result);
 
             // Both volume-flow ids map to the same type; each is exported only if the product has
             // it.
             TryAddRelevantValue(Guid.Parse("4719ed75-bd93-4285-9e53-d33e39b239e8"),
-                TechnicalPropertyType.VolumeFlow, TechnicalPropertyTypeDiscriminator.Default, ref result);
+                TechnicalPropertyType.Volumeflow, TechnicalPropertyTypeDiscriminator.Default, ref result);
 
             // Front face velocity
             TryAddValue(Guid.Parse("e01746b0-9342-444f-a9fe-50c81768b90d"),
@@ -613,7 +614,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
 
             // Pressure loss
             TryAddRelevantValue(Guid.Parse("aef62adf-9711-46ab-9e22-02675095b50e"),
-                TechnicalPropertyType.PressureLoss, TechnicalPropertyTypeDiscriminator.Default, ref result);
+                TechnicalPropertyType.PressureDrop, TechnicalPropertyTypeDiscriminator.Default, ref result);
 
             // Effective cross section
             TryAddRelevantValue(Guid.Parse("c30b14be-66bd-44b0-9083-939c97bff89c"),
@@ -655,7 +656,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                 // Other modes are skipped here, unlike TryAddValue, which exports a property in
                 // any mode.
                 if (property.Mode == TechnicalPropertyMode.Input ||
-                    property.Mode == TechnicalPropertyMode.Result)
+                    property.Mode == TechnicalPropertyMode.Output)
                 {
                     if (!double.IsNaN(property.Value))
                     {
@@ -819,9 +820,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             foreach (ITechnicalProperty property in acousticSet.Properties)
             {
                 // Only export relevant result values 
-                if (property.Mode == TechnicalPropertyMode.Result && !double.IsNaN(property.Value))
+                if (property.Mode == TechnicalPropertyMode.Output && !double.IsNaN(property.Value))
                 {
-                    TechnicalPropertyType propertyType = TechnicalPropertyType.NotSet;
+                    TechnicalPropertyType propertyType = TechnicalPropertyType.Undefined;
 
                     // Every dB(A) value is treated as the A-weighted sound pressure level; other
                     // units are classified by name and symbol.
@@ -830,7 +831,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                         propertyType = TechnicalPropertyType.SoundPressureAFilter;
 
                         // If not Sound level Total, determine property type depending on the property name and discriminator
-                        if (propertyType != TechnicalPropertyType.NotSet)
+                        if (propertyType != TechnicalPropertyType.Undefined)
                         {
                             switch (typeDiscriminator)
                             {
@@ -903,7 +904,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                             }
 
                             // Determine property type depending on the acoustic set type
-                            if (propertyType != TechnicalPropertyType.NotSet)
+                            if (propertyType != TechnicalPropertyType.Undefined)
                             {
                                 switch (typeDiscriminator)
                                 {
@@ -927,7 +928,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                     }
 
                     // Unclassified properties are not exported.
-                    if (propertyType != TechnicalPropertyType.NotSet)
+                    if (propertyType != TechnicalPropertyType.Undefined)
                     {
                         string propName = property.Name;
                         // Make names for radiation consistent
@@ -948,7 +949,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
 
                         // AddOrUpdate means a later acoustic set overwrites an earlier one with
                         // the same property id.
-                        result.AddOrUpdate(property.Id, tp);
+                        result[property.Id] = tp;
                     }
                 }
             }
@@ -1074,8 +1075,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             List<ITechnicalProperty> properties = new List<ITechnicalProperty>();
 
             // Get in- and output properties that are relevant for datasheet
-            properties.AddRange(_business.GetRelevantTechnicalPropertiesInput(TechnicalPropertyRelevance.DataSheet));
-            properties.AddRange(_business.GetRelevantTechnicalPropertiesOutput(TechnicalPropertyRelevance.DataSheet));
+            properties.AddRange(_business.GetRelevantTechnicalPropertiesInput(TechnicalPropertyRelevance.Report));
+            properties.AddRange(_business.GetRelevantTechnicalPropertiesOutput(TechnicalPropertyRelevance.Report));
 
             if (properties.Count > 0)
             {
@@ -1086,10 +1087,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                 foreach (ITechnicalProperty property in properties)
                 {
                     string note = string.Empty;
-                    // Each property is validated here. Any result other than Ok marks its row with
+                    // Each property is validated here. Any result other than None marks its row with
                     // " *)" and adds its message to the notes table.
                     ValidationResult result = ((IBusinessBase)property).ValidateProperty("Value");
-                    if (result.Type != ValidationResultType.Ok)
+                    if (result.Type != ValidationResultType.None)
                     {
                         note = " *)";
 
@@ -1125,11 +1126,11 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
 
             // Add property table, output of ValidationResult messages
             // Put footnotes after main table to be able to get the width of the properties part of the table
-            sb.Append(propertyTable.AsTextTable(html));
+            sb.Append(propertyTable.AsTextTable(html, false));
 
             if (notesTable.Rows.Count > 0)
             {
-                string notes = notesTable.AsTextTable(html);
+                string notes = notesTable.AsTextTable(html, false);
                 if (!string.IsNullOrWhiteSpace(notes))
                 {
                     sb.AppendLine();
@@ -1142,7 +1143,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             // Add acoustic data 
             if (_business.TechnicalPropertySetsOutputAcoustic.Count > 0)
             {
-                string acousticProductData = CreateDataTableAcoustic().AsTextTable(html);
+                string acousticProductData = CreateDataTableAcoustic().AsTextTable(html, false);
 
                 if (!string.IsNullOrWhiteSpace(acousticProductData))
                 {
@@ -1193,7 +1194,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                 _translationService = ServiceLocator.Current.GetInstance<ITranslatingService>();
 
                 // Recreate product
-                _business = ProductFactory.GetProduct(_Data);
+                _business = ServiceLocator.Current.GetInstance<IProductFactory>().GetProduct(_Data);
 
                 // The local OrderCode is taken from the rebuilt product, and its split info is
                 // recomputed the same way as in the constructor.
@@ -1351,7 +1352,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                         {
                             // Create either generic or specific accessory product data for selected accessory
                             IProductData accessoryData = CreateAccessoryData(group.SelectedAccessory);
-                            _accessories.AddOrUpdate(group.GroupId, accessoryData);
+                            _accessories[group.GroupId] = accessoryData;
 
                             if (accessoryData is GenericProductDataBase instance)
                             {
@@ -1376,7 +1377,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
 
                         // Create either generic or specific accessory product data for selected accessory
                         IProductData accessoryData = CreateAccessoryData(group2.SelectedAccessory);
-                        _accessories.AddOrUpdate(group2.GroupId, accessoryData);
+                        _accessories[group2.GroupId] = accessoryData;
 
                         if (accessoryData is GenericProductDataBase instance)
                         {
@@ -1481,7 +1482,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             }
 
             // On failure the exception is logged and null is returned.
-            data = ProductFactory.GetAccessoryData(OrderCode, Business);
+            data = ServiceLocator.Current.GetInstance<IProductFactory>().GetAccessoryData(OrderCode, Business);
             try
             {
                 IEnumerable<Guid> groupIds = data.Groups.Select(g => g.GroupId);
@@ -1590,10 +1591,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
 
             // Create an instance of a business object rather than of the data object.
             // This allows the GenericBuilder to fetch complete product information with group and series logic
-            IProduct product = ProductFactory.GetProduct(
+            IProduct product = ServiceLocator.Current.GetInstance<IProductFactory>().GetProduct(
                 ServiceLocator.Current.GetInstance<ISerieRepository>()
-                    .Where(new EqualCondition(SerieLegacy.Column.SerieName, code.Serie)).Single().SerieID,
-                orderCode?.RuleSetName);
+                    .Where(new EqualCondition(SerieLegacy.Column.Serie, code.Serie)).Single().SerieID,
+                orderCode?.RuleSetName, null);
 
             // Overwrite with specialized ordercode from e.g. accessory group
             product.Ordercode = orderCode as IOrderCode;

@@ -18,9 +18,8 @@ using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.Models;
 using CYSADEX.Productgroup.AirDiffuserExt.Data;
 using CYSADEX.Productgroup.GenericAdapter.Data;
-using SeriesData = CYSADEX.Productgroup.GenericAdapter.Data.SeriesData;
-using PositionNode = CYSADEX.Productgroup.GenericAdapter.Data.PositionNode;
 using Tools.Interchange;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 
 
 namespace CYSADEX.Productgroup.GenericAdapter.Converter

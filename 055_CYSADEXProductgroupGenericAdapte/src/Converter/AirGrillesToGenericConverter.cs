@@ -9,6 +9,7 @@ using CYSADEX.Core.Services;
 using System;
 using System.Diagnostics.CodeAnalysis;
 using CommonServiceLocator;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 
 
 namespace CYSADEX.Productgroup.GenericAdapter.Converter;

@@ -18,6 +18,7 @@ using CYSADEX.Core.Settings;
 using CYSADEX.Core.Settings.Data;
 using CYSADEX.Productgroup.GenericAdapter.Data;
 using Tools.Interchange;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Converter
 {

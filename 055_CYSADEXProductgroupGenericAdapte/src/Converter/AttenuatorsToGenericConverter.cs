@@ -37,6 +37,23 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             ConverterHelpers.Add(new AttenuatorsConverterHelper());
         }
 
+        /// <summary>
+        /// The first helper that resolves a serie name wins; -1 means no helper knew the order
+        /// code.
+        /// </summary>
+        protected override int GetTargetSerieId(string sourceOrdercode)
+        {
+            foreach (IConverterHelper converterHelper in ConverterHelpers)
+            {
+                if (converterHelper.TryGetSerieNameBySerie(sourceOrdercode, out string serieName))
+                {
+                    return GetSerieIdBySerie(serieName);
+                }
+            }
+
+            return -1;
+        }
+
         #endregion Constructors
 
         #region Public Methods

@@ -41,5 +41,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
         {
             return orderCode.SerieAlias;
         }
+
+        public string GetSerieDueToMarketArea(string origSerie)
+        {
+            throw new System.NotSupportedException();
+        }
     }
 }

@@ -19,6 +19,7 @@ using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Productgroup.GenericAdapter.Data;
 using NLog;
 using Tools.Interchange;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Converter
 {

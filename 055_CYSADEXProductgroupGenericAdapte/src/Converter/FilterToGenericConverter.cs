@@ -14,12 +14,9 @@ using CYSADEX.Business.Product.Objects;
 
 using CommonServiceLocator;
 
-using CYSADEX.Core.Model.Units;
-using CYSADEX.Core.Model.Settings;
 
 using CYSADEX.Productgroup.GenericAdapter.Data;
 using CYSADEX.Productgroup.FilterExt.Data;
-using CYSADEX.Core.Services.Constants;
 
 using Tools.Interchange;
 

@@ -11,45 +11,25 @@ using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Data.Models;
-using CYSADEX.DataAccess.Interfaces;
+using CYSADEX.Core;
 using CYSADEX.Core.Model.OC;
-using CYSADEX.Core.Prefix;
-using CYSADEX.Core.Serie;
-using CYSADEX.Core.Logging;
 using CYSADEX.Business.Product.Objects;
 using CYSADEX.Core.Forms;
-using CYSADEX.Core.Forms.Tasks;
 using CYSADEX.Core.Service;
 using CYSADEX.Core.Services;
-using CYSADEX.Core.Services.Technical;
-using CYSADEX.Core.Configuration;
 using CYSADEX.Core.ProductData;
 using CYSADEX.Core.Settings;
 using CYSADEX.Core.Settings.Data;
-using CYSADEX.Core.View;
-using CYSADEX.Core.ViewData;
-using CYSADEX.Functions;
 using CYSADEX.Productgroup.FireDampersEU.Data;
 using CYSADEX.Core.Model.IOC;
-using CYSADEX.Core.Caching.Interfaces;
-using CYSADEX.Core.ViewModels;
 using CYSADEX.Core.Services.UI;
 using DevExpress.XtraEditors;
 using System.Windows.Forms;
 using System.Resources;
 using System.Collections;
 using CYSADEX.Productgroup.GenericAdapter.Data;
-using CYSADEX.Productgroup.GenericAdapter.Functions;
 
-using CYSADEX.Productgroup.GenericAdapter.Allowance;
-using CYSADEX.Core.Services.PositionExport.Data;
-using CYSADEX.Core.Runtime;
 using CYSADEX.Data.DataAccess;
-using CYSADEX.Core.Serie.Helper;
-using CYSADEX.Core.Tools.Conversion;
-using CYSADEX.Core.Model.FreeText;
-using CYSADEX.Core.Tools.ExtensionMethods;
-using CYSADEX.Core.Serie.Technical;
 
 using Tools.Interchange;
 
@@ -57,11 +37,7 @@ using CYSADEX.Core.Model.Positions;
 
 using CYSADEX.Core.Converter;
 using CYSADEX.Core.ProductData.Services;
-using CYSADEX.Core.AirAccessories.Data;
 using CYSADEX.Data.Product;
-using CYSADEX.Core.Tools.EPLAN;
-using CYSADEX.Core.Resources;
-using CYSADEX.Core.FormParameter;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Converter
 {   

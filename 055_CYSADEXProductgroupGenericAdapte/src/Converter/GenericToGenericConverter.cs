@@ -4,25 +4,17 @@ using DevExpress.Utils.Extensions;
 using DevExpress.XtraEditors;
 using CYSADEX.Business.Product.Objects;
 using CYSADEX.Business.Product.ObjectSelectors;
-using CYSADEX.Business.Product.Silencers.Objects;
-using CYSADEX.Business.Units.Services;
 using CYSADEX.Common;
 using CYSADEX.Core;
-using CYSADEX.Core.DigitalArchive.ExportService;
 using CYSADEX.Core.Extensions;
-using CYSADEX.Core.Forms.Base.Model.Interfaces;
-using CYSADEX.Core.GenericPositionDialog.ViewModel.Abstractions;
 using CYSADEX.Core.Model.Enumeration;
 using CYSADEX.Core.Model.IOC;
 using CYSADEX.Core.Model.OC;
-using CYSADEX.Core.Model.OC.Exceptions;
 using CYSADEX.Core.Model.Positions;
 using CYSADEX.Core.Model.Projects;
 using CYSADEX.Core.ProductData.Services;
-using CYSADEX.Core.ProductData.UI.ViewModelFactories;
 using CYSADEX.Core.Service;
 using CYSADEX.Core.Services;
-using CYSADEX.Core.Services.UI.ViewModel;
 using CYSADEX.Core.Settings;
 using CYSADEX.Core.Settings.Data;
 using CYSADEX.Core.UI;
@@ -47,7 +39,6 @@ using CYSADEX.Productgroup.GenericAdapter.Data;
 
 using GenericProduct = CYSADEX.Business.Product.Objects.Product;
 using System.Security.Cryptography;
-using CYSADEX.Core.Model.Service.OrderConditions;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Converter
 {

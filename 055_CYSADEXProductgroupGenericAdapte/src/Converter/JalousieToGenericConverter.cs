@@ -15,6 +15,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
     using CYSADEX.Productgroup.GenericAdapter.Data;
     using CYSADEX.Business.Product.Objects;
     using CYSADEX.Core.ProductData.Services;
+    using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 
     /// <summary>
     /// Konvertiert Jalousieprojektdaten von der alten XML-Struktur in die neue GenericAdapter-Struktur.

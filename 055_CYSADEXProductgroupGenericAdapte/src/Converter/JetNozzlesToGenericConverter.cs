@@ -11,6 +11,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
     using CYSADEX.Core.Model.IOC;
     using CYSADEX.Core.Model.OC;
     using CYSADEX.Business.Product.Objects;
+    using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 
     /// <summary>
     /// Converts between jet nozzles and generic product data.

@@ -11,15 +11,12 @@ using CYSADEX.Business.Product.Objects;
 using CYSADEX.Business.Product.ObjectSelectors;
 using CYSADEX.Core;
 using CYSADEX.Core.Converter;
-using CYSADEX.Core.Converter.Evaluation;
 using CYSADEX.Core.Converter.ProjectConverter;
-using CYSADEX.Core.Enterprise;
 using CYSADEX.Core.Model.Enumeration;
 using CYSADEX.Core.Model.IOC;
 using CYSADEX.Core.Model.OC;
 using CYSADEX.Core.Model.Positions;
 using CYSADEX.Core.Model.Projects;
-using CYSADEX.Core.Productgroup;
 using CYSADEX.Core.Services;
 using CYSADEX.Core.Services.UI.Converter;
 using CYSADEX.Core.UI;
@@ -36,6 +33,8 @@ using CYSADEX.Core.Service;
 using CYSADEX.Core.ProductData.Services;
 using CYSADEX.Data.Product;
 using CYSADEX.Core.ProductData;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
+using OrderCode = CYSADEX.Core.Model.OC.OrderCode;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Converter
 {

@@ -1,13 +1,8 @@
 #region [Using directives]
 
-using CYSADEX.Business.Product.Exceptions;
 using CYSADEX.Business.Product.Objects;
-using CYSADEX.Core.Model.Parts;
-using CYSADEX.Core.Types;
 using CYSADEX.Core.Extensions;
 using CYSADEX.Core.ProductData.Services;
-using CYSADEX.Data.Contracts.Implementations;
-using CYSADEX.Data.Models.Attributes;
 using CYSADEX.Productgroup.GenericAdapter.Data;
 using System;
 using System.Collections.Generic;
@@ -25,8 +20,6 @@ using CYSADEX.Core.Model.Positions;
 using CYSADEX.Core.Settings;
 using CYSADEX.Core.Settings.Data;
 using CYSADEX.Core.Service;
-using CYSADEX.Core.ProductData.Enums;
-using CYSADEX.Core.GenericProduct;
 using CYSADEX.Core.Model.OC;
 using CYSADEX.Core.Converter.ProjectConverter;
 using CYSADEX.Core.Services;
@@ -37,8 +30,6 @@ using Tools.Interchange;
 using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.DataConditions.Interfaces;
 using CYSADEX.Business.Product;
-using CYSADEX.Data.Extensions;
-using CYSADEX.Business.Units;
 using CYSADEX.Productgroup.AirDiffuserExt.Data;
 using CYSADEX.Productgroup.FilterExt.Data;
 using CYSADEX.Productgroup.LabControl.Data;
@@ -48,6 +39,8 @@ using System.Xml.Serialization;
 using CYSADEX.Productgroup.Jalousie.Data;
 using CYSADEX.Productgroup.FireDampersEU.Data;
 using CYSADEX.Productgroup.Silencers.Data;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
+using OrderCode = CYSADEX.Core.Model.OC.OrderCode;
 
 #endregion
 

@@ -26,6 +26,8 @@ using Tools.Interchange;
 using CYSADEX.Productgroup.GenericAdapter.Data;
 using CYSADEX.Productgroup.NozzleTube.Data;
 using CYSADEX.Core.ProductData;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
+using OrderCodeOptionReference = CYSADEX.Core.Model.OC.OrderCodeOptionReference;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Converter
 {

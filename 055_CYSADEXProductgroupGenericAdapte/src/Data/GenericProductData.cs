@@ -1,6 +1,5 @@
 using CommonServiceLocator;
 using CYSADEX.Business.Product.Accessories;
-using CYSADEX.Business.Product.Extensions;
 using CYSADEX.Business.Product.Objects;
 using CYSADEX.Core;
 using CYSADEX.Core.Extensions;
@@ -10,7 +9,6 @@ using CYSADEX.Core.Model.IState;
 using CYSADEX.Core.Model.Positions;
 using CYSADEX.Core.ProductData;
 using CYSADEX.Core.ProductData.Services;
-using CYSADEX.Core.ProductData.UI;
 using CYSADEX.Core.Service;
 using CYSADEX.Core.Settings;
 using CYSADEX.Core.UI;
@@ -28,6 +26,7 @@ using System.Linq;
 using System.Reflection;
 using System.Runtime.Serialization;
 using System.Text.RegularExpressions;
+using AccessoryGroupDefinition = CYSADEX.Business.Product.Accessories.AccessoryGroupDefinition;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Data
 {

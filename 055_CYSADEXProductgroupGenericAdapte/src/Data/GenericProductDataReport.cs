@@ -87,7 +87,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             this._RowNumber = 0;
         }
 
-        protected override DataTable CreateOptionsTable(EOptionTableTarget target = EOptionTableTarget.Report)
+        protected override DataTable CreateOptionsTable(EOptionTableTarget target = EOptionTableTarget.REPORT)
         {
             return ((CYSADEX.Core.ProductData.Services.AbstractProductData)this._Data).CreateOptionsTable();
         }

@@ -17,15 +17,12 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
 
     using CYSADEX.Business.Product.ObjectSelectors;
     using CYSADEX.Business.Product.Objects;
-    using CYSADEX.Business.Product.SpecialProducts;
     using CYSADEX.Common;
     using CYSADEX.Common.Enums;
     using CYSADEX.Core;
     using CYSADEX.Core.Extensions;
     using CYSADEX.Core.Forms;
     using CYSADEX.Core.Forms.Controls.AirjetDiagram;
-    using CYSADEX.Core.Model.Config;
-    using CYSADEX.Core.Model.Enums;
     using CYSADEX.Core.Model.IOC;
     using CYSADEX.Core.Model.Media;
     using CYSADEX.Core.Model.Positions;

@@ -8,8 +8,6 @@ using CYSADEX.Business.Product.ObjectSelectors;
 using CYSADEX.Core;
 using CYSADEX.Core.Extensions;
 using CYSADEX.Core.Forms;
-using CYSADEX.Core.Globalization;
-using CYSADEX.Core.Messages;
 using CYSADEX.Core.Model;
 using CYSADEX.Core.Model.Dimensions;
 using CYSADEX.Core.Model.IOC;
@@ -22,7 +20,6 @@ using CYSADEX.Productgroup.GenericAdapter.Module;
 using CYSADEX.Productgroup.GenericAdapter.Pages.Controls;
 using DevExpress.XtraEditors;
 using CYSADEX.Common.Enums;
-using CYSADEX.Core.GenericProduct.Service;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Pages
 {

@@ -1,7 +1,6 @@
 using CYSADEX.Business.Product.Objects;
 using CYSADEX.Core.Model.Positions;
 using CYSADEX.Core.Services.SpecificationText;
-using CYSADEX.Core.Services.Translation;
 using CYSADEX.Productgroup.GenericAdapter.Data.ERP;
 using System;
 using System.Collections.Generic;

@@ -11,7 +11,6 @@ using System.Linq;
 using System.Text;
 using Tools.Interchange.OrderCode;
 using CommonServiceLocator;
-using CYSADEX.Core.Services.Translation;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Data.ERP
 {
