@@ -55,7 +55,7 @@ Public Class AirDiffuserExtData
     ''' The unit system is read from settings on every call, so a change in settings shows without
     ''' rebuilding this object.
     ''' </summary>
-    <GridBrowsable("SoundPowerLevel", DisplayName:="Sound power level", DisplayUnit:=clsUnits.eUnit.SoundPower, Precision:=0, Type:=GetType(String))>
+    <GridBrowsable("SoundPowerLevel", DisplayName:="Sound power level", DisplayUnit:=CType(clsUnits.eUnit.SoundPower, CYSADEXGlobalization.eUnit), Precision:=0, Type:=GetType(String))>
     Public ReadOnly Property CalcLWADisplay() As String
         Get
 
@@ -234,7 +234,7 @@ Public Class AirDiffuserExtData
     ''' <summary>
     ''' This displays the stored AirPressureDrop, not CalcDP.
     ''' </summary>
-    <GridBrowsable("AirPressureDrop", DisplayName:="Pressure drop", DisplayUnit:=clsUnits.eUnit.AiPressureDrop, Precision:=0, Type:=GetType(String))>
+    <GridBrowsable("AirPressureDrop", DisplayName:="Pressure drop", DisplayUnit:=CType(clsUnits.eUnit.AiPressureDrop, CYSADEXGlobalization.eUnit), Precision:=0, Type:=GetType(String))>
     Public ReadOnly Property AirPressureDropDisplay() As String
         Get
             Dim resultValue As Double = AirPressureDrop
@@ -244,7 +244,7 @@ Public Class AirDiffuserExtData
         End Get
     End Property
 
-    <GridBrowsable("Volumeflow", Simple:=True, DisplayName:="Volumeflow", DisplayUnit:=clsUnits.eUnit.VolumeFlow, Precision:=0, Type:=GetType(String)), NumericData(True, 0, False)>
+    <GridBrowsable("Volumeflow", Simple:=True, DisplayName:="Volumeflow", DisplayUnit:=CType(clsUnits.eUnit.VolumeFlow, CYSADEXGlobalization.eUnit), Precision:=0, Type:=GetType(String)), NumericData(True, 0, False)>
     Public ReadOnly Property DisplayVolumeflow As String
         Get
             Dim settings As ISettingsService = ServiceLocator.Current.GetInstance(Of ISettingsService)()
@@ -254,7 +254,7 @@ Public Class AirDiffuserExtData
     End Property
     <DataMember> Private _AirVelocity As Double
     <NumericData(2), GridEditable(False)>
-    <GridBrowsable("AirVelocity", DisplayName:="Air velocity", DisplayUnit:=clsUnits.eUnit.AiVelocity, Precision:=2)>
+    <GridBrowsable("AirVelocity", DisplayName:="Air velocity", DisplayUnit:=CType(clsUnits.eUnit.AiVelocity, CYSADEXGlobalization.eUnit), Precision:=2)>
     Public Property AirVelocity() As Double
         Get
             Return _AirVelocity

@@ -10,5 +10,10 @@ namespace CYSADEX.Business.Product
         Information,
         Warning,
         Critical,
+        // names the result cells use
+        Correct = None,
+        Ok = Information,
+        Error = Critical,
+        Infeasible = Critical,
     }
 }

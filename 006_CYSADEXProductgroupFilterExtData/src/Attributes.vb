@@ -84,9 +84,9 @@ Public Class SpecialDimensionFilterData
     ''' These are not DataMembers. They act as caches and are filled from the byte fields on the
     ''' first Get.
     ''' </summary>
-    Private _pressureDropImage As System.Drawing.Image
+    Private _pressureDropImage As SkiaSharp.SKImage
 
-    Private _degreeOfPermeabilityImage As System.Drawing.Image
+    Private _degreeOfPermeabilityImage As SkiaSharp.SKImage
 
     <NumericData(True, 0, False)>
     Public ReadOnly Property Volumeflow() As Double
@@ -155,7 +155,7 @@ Public Class SpecialDimensionFilterData
     End Function
 
 
-    Public Overrides Function GetPressureDropImage() As System.Drawing.Image
+    Public Overrides Function GetPressureDropImage() As SkiaSharp.SKImage
         ' If the bytes yield Nothing, nothing is cached and the next call tries again.
         If _pressureDropImage Is Nothing Then
             _pressureDropImage = GetByteArrayAsImage(_pressureDropImageAsBytes)
@@ -166,15 +166,15 @@ Public Class SpecialDimensionFilterData
     Public Sub SetPressureDropImage(image As System.Drawing.Image)
         ' The image and its bytes are set together, because only the bytes survive
         ' serialization.
-        _pressureDropImage = image
         _pressureDropImageAsBytes = GetImageAsByteArray(image)
+        _pressureDropImage = GetByteArrayAsImage(_pressureDropImageAsBytes)
     End Sub
 
     Public Overrides Function GetPressureDropImageTitle() As String
         Return ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate("Differential pressure depending on volume flow")
     End Function
 
-    Public Overrides Function GetDegreeOfPermeabilityImage() As System.Drawing.Image
+    Public Overrides Function GetDegreeOfPermeabilityImage() As SkiaSharp.SKImage
         If _degreeOfPermeabilityImage Is Nothing Then
             _degreeOfPermeabilityImage = GetByteArrayAsImage(_degreeOfPermeabilityImageAsBytes)
         End If
@@ -182,8 +182,8 @@ Public Class SpecialDimensionFilterData
     End Function
 
     Public Sub SetDegreeOfPermeabilityImage(image As System.Drawing.Image)
-        _degreeOfPermeabilityImage = image
         _degreeOfPermeabilityImageAsBytes = GetImageAsByteArray(image)
+        _degreeOfPermeabilityImage = GetByteArrayAsImage(_degreeOfPermeabilityImageAsBytes)
     End Sub
 
     Public Overrides Function GetDegreeOfPermeabilityImageTitle() As String

@@ -43,4 +43,23 @@ Public Class FilterExtData
         Return True
     End Function
 
+    ''' <summary>
+    ''' Decodes the serialized picture bytes; no bytes give Nothing.
+    ''' </summary>
+    Protected Function GetByteArrayAsImage(bytes As Byte()) As SkiaSharp.SKImage
+        If bytes Is Nothing OrElse bytes.Length = 0 Then Return Nothing
+        Return SkiaSharp.SKImage.FromEncodedData(bytes)
+    End Function
+
+    ''' <summary>
+    ''' Stores a picture as PNG bytes, which survive serialization; no picture gives Nothing.
+    ''' </summary>
+    Protected Function GetImageAsByteArray(image As System.Drawing.Image) As Byte()
+        If image Is Nothing Then Return Nothing
+        Using stream As New IO.MemoryStream()
+            image.Save(stream, System.Drawing.Imaging.ImageFormat.Png)
+            Return stream.ToArray()
+        End Using
+    End Function
+
 End Class

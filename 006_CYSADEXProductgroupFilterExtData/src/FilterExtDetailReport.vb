@@ -374,6 +374,7 @@ Public Class FilterExtDetailReport
 
     Protected Overrides Sub DefineVariables(LL As ListLabel, WizardDataAvailable As Boolean)
         Dim translationService As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
+        Dim skiaSharpHelper = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)()
 
         With LL.Variables
             ' Variable for the Medium
@@ -382,7 +383,7 @@ Public Class FilterExtDetailReport
                 .Add("Picture_0.Show", True)
                 .Add("Picture_0.DrawBitmap", True)
                 .Add("Picture_0Titel.Text", translationService.Translate(titleIcon.Text))
-                .Add("Picture_0.Bitmap", New Bitmap(titleIcon.ImageSmall))
+                .Add("Picture_0.Bitmap", skiaSharpHelper.ConvertToBitmap(titleIcon.ImageSmall))
             Else
                 .Add("Picture_0.Show", False)
                 .Add("Picture_0.DrawBitmap", False)
@@ -397,7 +398,7 @@ Public Class FilterExtDetailReport
                 .Add("Picture_1Titel.Show", True)
                 .Add("Picture_1Titel.Text", _DataObject.GetPressureDropImageTitle())
                 .Add("Picture_1.Show", True)
-                .Add("Picture_1.Bitmap", New Bitmap(pressureDropImage))
+                .Add("Picture_1.Bitmap", skiaSharpHelper.ConvertToBitmap(pressureDropImage))
             Else
                 .Add("Picture_1.Show", False)
                 .Add("Picture_1.DrawBitmap", False)
@@ -411,12 +412,12 @@ Public Class FilterExtDetailReport
             .Add("Picture_2.Path", String.Empty)
             .Add("Picture_2Titel.Text", "Titel3")
 
-            Dim degreeOfPermeabilityImage As Image = _DataObject.GetDegreeOfPermeabilityImage
+            Dim degreeOfPermeabilityImage = _DataObject.GetDegreeOfPermeabilityImage
             If degreeOfPermeabilityImage IsNot Nothing Then
                 .Add("Picture_3Titel.Show", True)
                 .Add("Picture_3Titel.Text", _DataObject.GetDegreeOfPermeabilityImageTitle)
                 .Add("Picture_3.Show", True)
-                .Add("Picture_3.Bitmap", New Bitmap(degreeOfPermeabilityImage))
+                .Add("Picture_3.Bitmap", skiaSharpHelper.ConvertToBitmap(degreeOfPermeabilityImage))
             Else
                 .Add("Picture_3.Show", False)
                 .Add("Picture_3.DrawBitmap", False)

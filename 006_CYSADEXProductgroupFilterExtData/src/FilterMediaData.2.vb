@@ -56,7 +56,7 @@ Imports CommonServiceLocator
     ''' Not a DataMember; only the byte array survives serialization and this field is filled
     ''' lazily from it.
     ''' </summary>
-    Private _pressureDropImage As Image
+    Private _pressureDropImage As SkiaSharp.SKImage
 
 
 #Region "Public Properties"
@@ -555,7 +555,7 @@ Imports CommonServiceLocator
     ''' deserialization the cache is empty, so the image is rebuilt from
     ''' _pressureDropImageAsBytes.
     ''' </summary>
-    Public Overrides Function GetPressureDropImage() As Image
+    Public Overrides Function GetPressureDropImage() As SkiaSharp.SKImage
 
         If (_pressureDropImage Is Nothing) Then
             _pressureDropImage = Me.GetByteArrayAsImage(Me._pressureDropImageAsBytes)
@@ -571,8 +571,8 @@ Imports CommonServiceLocator
     ''' alone would be lost on serialization.
     ''' </summary>
     Public Sub SetPressureDropImage(ByVal image As Image)
-        Me._pressureDropImage = image
         Me._pressureDropImageAsBytes = Me.GetImageAsByteArray(image)
+        Me._pressureDropImage = Me.GetByteArrayAsImage(Me._pressureDropImageAsBytes)
     End Sub
 
 #End Region

@@ -24,6 +24,7 @@ Public Enum eFormatOptions
     eComplette = Standard
     cHideRestrictions = Standard
     cShowStandardRestrictions = Standard
+    eNoSalesKey = Standard
 End Enum
 
 Namespace OrderCode
@@ -358,6 +359,14 @@ Namespace OrderCode
         WsWu = CInt(2 ^ 25) + 96
         _2064 = CInt(2 ^ 25) + 97
         ExcludeRegelungsteile = CInt(2 ^ 25) + 98
+        Linie = CInt(2 ^ 25) + 99
+        Linear = CInt(2 ^ 25) + 100
+        Lamelli = CInt(2 ^ 25) + 101
+        Diffuser = CInt(2 ^ 25) + 102
+        Drall = SwirlDiffuser
+        Slot = Slotdiffuser
+        Grid = Grilles
+        LinearDiffuser = Linear
 
 
     End Enum

@@ -235,7 +235,7 @@ Public Class SilencersData
     ''' The index is ignored; every index reads and writes the pressure drop.
     ''' </summary>
     <System.Runtime.CompilerServices.IndexerName("Dp")>
-    Public Overrides Property Item(ByVal n As Integer) As Double
+    Public Overrides Property Dp(ByVal n As Integer) As Double
         Get
             Return Me.AirPressureDrop
         End Get

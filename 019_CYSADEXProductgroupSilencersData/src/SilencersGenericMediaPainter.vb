@@ -11,7 +11,7 @@ Imports SkiaSharp
 Public Class SilencersGenericMediaPainter
     Implements IMediaPainter
 
-    Public Function DrawImage(smallImage As Boolean, product As IProduct) As Bitmap Implements IMediaPainter.DrawImage
+    Public Function DrawImage(smallImage As Boolean, product As IProduct) As Bitmap
         If product Is Nothing Then Return Nothing
 
         Dim drawing As New SilencersSchemaDrawing()

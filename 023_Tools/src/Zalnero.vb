@@ -28,6 +28,8 @@ Public Module Zalnero
 		SupplyAir
 		ExtractAir
 		Both
+		Supply = SupplyAir
+		Extract = ExtractAir
 	End Enum
 
 	''' <summary> Identifies the face design (e.g. 500x1000-we-90rf has face design "circular" because of "90rf")  </summary>
@@ -96,6 +98,11 @@ Public Module Zalnero
 		ArrangementRaster = Raster625
 		SquareVariable = FreeRaster
 		CustomRaster = FreeRaster
+		Rectangular = ChannelCeiling
+		Random = NoRaster
+		TriangularScale5 = Raster600
+		TriangularScale8 = Raster625
+		TriangularVarial = FreeRaster
 	End Enum
 
 	''' <summary> Identifies the blow out direction </summary>

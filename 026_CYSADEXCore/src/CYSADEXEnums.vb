@@ -48,6 +48,7 @@ Public Enum PriceType
     Accessory = AccessoriesOnly
     SalesPrice = Complete
     EkNetPrice1 = Complete
+    IncludingVAT_ExcludingHandlingCosts = Complete
 End Enum
 
 ''' <summary>
@@ -96,6 +97,7 @@ Public Enum PriceModification
     BothModifications = RebateAndSurcharge
     UnitPrice = [Default]
     PriceUnit = [Default]
+    Normal = [Default]
 End Enum
 
 ''' <summary>

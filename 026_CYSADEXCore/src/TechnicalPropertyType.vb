@@ -97,6 +97,7 @@ Public Enum TechnicalPropertyType
     [SoundPressureOctave4kHz]
     [SoundPressureOctave8kHz]
     [AttenuationOctave]
+    SoundPower = SoundPowerLevel
 
 End Enum
 
@@ -133,4 +134,5 @@ Public Enum TechnicalPropertyTypeDiscriminator
     Component
     ElementChange1
     ElementChange2
+    General = [Default]
 End Enum

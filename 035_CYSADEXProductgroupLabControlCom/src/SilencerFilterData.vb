@@ -96,10 +96,10 @@ Public Class SilencerFilterData
 
 		Dim result As New List(Of SilencerFilterData)
 
-		Dim vfcSilencers = Zalnero.GetLegacy_VFC_Silencers(New AndCondition({New LikeCondition(VFC_SilencersLegacy.Column.Display_Code, Series.Replace("-Ex", "") & ";", LikePlaceholder.Right)}))
+		Dim vfcSilencers = Zalnero.GetLegacy_VFC_Silencers(New AndCondition({New LikeCondition(VFC_SilencersLegacy.Column.InternalName, Series.Replace("-Ex", "") & ";", LikePlaceholder.Right)}))
 		For Each vfcSilencer In vfcSilencers
 			If Not vfcSilencer.VFCOnly Then
-				Dim ordercodeOptions = Zalnero.GetLegacy_OrdercodeOptions(New AndCondition({New EqualCondition(OrdercodeOptionsLegacy.Column.DisplayName, vfcSilencer.DisplayName)}))
+				Dim ordercodeOptions = Zalnero.GetLegacy_OrdercodeOptions(New AndCondition({New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, vfcSilencer.DisplayName)}))
 
 				Dim filterSerie = ordercodeOptions.FirstOrDefault.Serie
 				Dim filterOrderCodeTemplate = vfcSilencer.OrderCodeTemplate

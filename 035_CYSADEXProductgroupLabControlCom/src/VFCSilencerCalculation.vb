@@ -65,7 +65,7 @@ Public Class VFCSilencerCalculation
 				Dim noiseOctaves = New Dictionary(Of AcousticTypes, Octave)()
 
 				noiseOctaves.Add(AcousticTypes.Generated, silencer.GeneratedNoise)
-				noiseOctaves.Add(AcousticTypes.Insertion_Loss, silencer.InsertionLoss)
+				noiseOctaves.Add(AcousticTypes.InsertionLoss, silencer.InsertionLoss)
 
 				SilencerOctaves(silencer.NominalWidth)(volumeFlow).Add(silencer.OrderCode, noiseOctaves)
 			End If

@@ -658,7 +658,7 @@ Public Class VFCVariantCalculator
 
         If (Not variants Is Nothing) Then
           'daten festlegen für Schalldämpfer und Schalldämpfer mit Mantelblech
-          Dim silencers As Dictionary(Of AcousticTypes, Octave) = Nothing
+          Dim silencers As Dictionary(Of String, Dictionary(Of AcousticTypes, Octave)) = Nothing
           Dim sizeText As String = If(seriesData.BasicSize.Contains("-"), seriesData.BasicSize.Substring(0, seriesData.BasicSize.IndexOf("-"c)), seriesData.BasicSize)
           ' Silencer data are keyed by the integer size before any "-". Non-numeric sizes get 0
           ' and therefore no silencers.
@@ -838,7 +838,7 @@ Public Class VFCVariantCalculator
 
     Dim vfMin, vfMax, vfCold As Double
 
-    For Each data In m_SeriesDataObjects
+    For Each data As ISeriesData In m_SeriesDataObjects
       'build octaves for all variants
       If (m_Component Is Nothing OrElse (data.Torque <= m_Component.Torque AndAlso data.BasicSize <> m_Component.ExcludedSizes)) Then
         If (m_Component IsNot Nothing) Then
@@ -1888,11 +1888,11 @@ Public Class VFCVariantCalculator
         ' other is lowered so the sum equals the limit, but not below 1. Example for size "200":
         ' warm 1000 and cold 1296 give 2296 > 1458, so cold becomes 458. A size missing from the
         ' table throws KeyNotFoundException.
-        If (isNanWarmValue = ((Not Double.IsNaN(vfData.VolumeFlowMax) AndAlso vfData.VolumeFlowMax.IsNumeric) And Double.IsNaN(vfData.VolumeFlowMaxCold))) Then
+        If (isNanWarmValue = ((Not Double.IsNaN(vfData.VolumeFlowMax) AndAlso VBLang.IsNumeric(vfData.VolumeFlowMax)) And Double.IsNaN(vfData.VolumeFlowMaxCold))) Then
           If (mapping.VolumeflowWarm < tvmColdVolumeFlow(seriesData.BasicSize) AndAlso (mapping.VolumeflowCold + mapping.VolumeflowWarm) > tvmColdVolumeFlow(seriesData.BasicSize)) Then
             mapping.VolumeflowCold = Math.Max(tvmColdVolumeFlow(seriesData.BasicSize) - mapping.VolumeflowWarm, 1)
           End If
-        ElseIf (isNanWarmValue = ((Not Double.IsNaN(vfData.VolumeFlowMaxCold) AndAlso vfData.VolumeFlowMaxCold.IsNumeric) And Double.IsNaN(vfData.VolumeFlowMax))) Then
+        ElseIf (isNanWarmValue = ((Not Double.IsNaN(vfData.VolumeFlowMaxCold) AndAlso VBLang.IsNumeric(vfData.VolumeFlowMaxCold)) And Double.IsNaN(vfData.VolumeFlowMax))) Then
           If mapping.VolumeflowCold < tvmColdVolumeFlow(seriesData.BasicSize) AndAlso (mapping.VolumeflowCold + mapping.VolumeflowWarm) > tvmColdVolumeFlow(seriesData.BasicSize) Then
             mapping.VolumeflowWarm = Math.Max(tvmColdVolumeFlow(seriesData.BasicSize) - mapping.VolumeflowCold, 1)
           End If
@@ -1983,7 +1983,7 @@ Public Class VFCVariantCalculator
 
   Private Function CalculateDREL(acousticParams As List(Of AcousticVFCParamLegacy), frequency As OctaveFrequencies, volumeflow As Double, deltaPst As Double, LWA As Double) As Double
     Dim acousticParam As AcousticVFCParamLegacy = (From p As AcousticVFCParamLegacy In acousticParams
-                                           Where p.Frequenz.IsNumeric AndAlso CDbl(p.Frequenz) = Me.OctaveFrequencyToInteger(frequency)).Single
+                                           Where VBLang.IsNumeric(p.Frequenz) AndAlso CDbl(p.Frequenz) = Me.OctaveFrequencyToInteger(frequency)).Single
     Dim kVol As Double = Convert.ToDouble(acousticParam.K_vol)
     Dim Kdp As Double = Convert.ToDouble(acousticParam.K_dp)
     Dim C As Double = Convert.ToDouble(acousticParam.C)
@@ -2017,8 +2017,8 @@ Public Class VFCVariantCalculator
     ' Steps are stored per display unit and size, and converted with the unit factor. Position01
     ' to Position10 must have values; Position11 is optional.
     Dim repository As IVFC_Volumeflows_VFLRepository = ServiceLocator.Current.GetInstance(Of IVFC_Volumeflows_VFLRepository)()
-    Dim unit As String = Tools.UnitsHelper.ActualUnit(eUnit.Volumeflow)
-    Dim factor As Double = Tools.UnitsHelper.UnitFactor(eUnit.Volumeflow)
+    Dim unit As String = Tools.UnitsHelper.ActualUnit(eUnit.AirVolumeflowDiffuser)
+    Dim factor As Double = Tools.UnitsHelper.UnitFactor(eUnit.AirVolumeflowDiffuser)
 
     Dim model As VFC_Volumeflows_VFLLegacy = repository.GetByKey(unit, Size)
     Dim volumeflowList As New List(Of Double)
@@ -2045,8 +2045,8 @@ Public Class VFCVariantCalculator
 
     Try
       Dim whereCondition As New CYSADEX.Data.DataConditions.Implementations.AndCondition(
-                      New EqualCondition(AcousticVFCParamLegacy.Column.Series, "VFL"),
-                      New EqualCondition(AcousticVFCParamLegacy.Column.ND, size))
+                      New EqualCondition(AcousticVFCParamLegacy.Column.Serie, "VFL"),
+                      New EqualCondition(AcousticVFCParamLegacy.Column.Groesse, size))
       Dim repository As IRepository(Of AcousticVFCParamLegacy) = ServiceLocator.Current.GetInstance(Of IAcousticVFCParamRepository)()
       Dim acouVFCParamsEnumerable As IEnumerable(Of AcousticVFCParamLegacy) = repository.Where(whereCondition)
       acousticParams = New List(Of AcousticVFCParamLegacy)(acouVFCParamsEnumerable)
@@ -2063,7 +2063,7 @@ Public Class VFCVariantCalculator
     Try
 
       Dim acousticParam As AcousticVFCParamLegacy = (From p As AcousticVFCParamLegacy In acousticParams
-                                             Where p.Frequenz.IsNumeric AndAlso CDbl(p.Frequenz) = Me.OctaveFrequencyToInteger(frequency)).Single
+                                             Where VBLang.IsNumeric(p.Frequenz) AndAlso CDbl(p.Frequenz) = Me.OctaveFrequencyToInteger(frequency)).Single
       Dim kVol As Double = Convert.ToDouble(acousticParam.K_vol)
       Dim Kdp As Double = Convert.ToDouble(acousticParam.K_dp)
       Dim C As Double = Convert.ToDouble(acousticParam.C)

@@ -17,6 +17,10 @@ Public Enum EOptionTableTarget
     Print = REPORT
     LoadCaption = REPORT
     Measures = REPORT
+    [Default] = REPORT
+    SpecificationText = SPECIFICATION_TEXT
+    XML = REPORT
+    Programm = SPECIFICATION_TEXT
 End Enum
 
 ''' <summary>

@@ -83,28 +83,28 @@ Public Class LabControlComponentData
     End Property
 
     ''' <summary>Minimale Stellgliedauslegung</summary>
-    Public ReadOnly Property MinmalMin As Integer
+    Public ReadOnly Property MinmalMin As Integer Implements IComponentData.MinmalMin
         Get
             Return _MinmalMin
         End Get
     End Property
 
     ''' <summary>Optimale Stellgliedauslegung</summary>
-    Public ReadOnly Property MaximalMin As Integer
+    Public ReadOnly Property MaximalMin As Integer Implements IComponentData.MaximalMin
         Get
             Return _MaximalMin
         End Get
     End Property
 
     ''' <summary>Minimale Stellgliedauslegung</summary>
-    Public ReadOnly Property MinmalMax As Integer
+    Public ReadOnly Property MinmalMax As Integer Implements IComponentData.MinmalMax
         Get
             Return _MinmalMax
         End Get
     End Property
 
     ''' <summary>Optimale Stellgliedauslegung</summary>
-    Public ReadOnly Property MaximalMax As Integer
+    Public ReadOnly Property MaximalMax As Integer Implements IComponentData.MaximalMax
         Get
             Return _MaximalMax
         End Get

@@ -29,7 +29,7 @@ Public Class LabControlSeriesData
         ' name without it. For example, "TVR-Ex" looks up "TVR" with the flag set.
         Dim isAtexSeries As Boolean = Series.EndsWith("-Ex", StringComparison.InvariantCultureIgnoreCase)
         Series = Series.Replace("-Ex", "")
-        Dim seriesso = Tools.Zalnero.GetLegacy_VFC_Series(New AndCondition(VFC_SeriesLegacy.CSeries.EQ(Series), VFC_SeriesLegacy.CSize.EQ(Size)))
+        Dim seriesso = Tools.Zalnero.GetLegacy_VFC_Series(New AndCondition(New EqualCondition(VFC_SeriesLegacy.Column.Series, Series), New EqualCondition(VFC_SeriesLegacy.Column.Size, Size)))
         ' With no matching row, Nothing is passed on, and LoadSeriesData then throws
         ' ArgumentNullException unless the name is one of its placeholder series.
         LoadSeriesData(seriesso.FirstOrDefault(), Series)
@@ -163,13 +163,13 @@ End Sub
     Public ReadOnly Property Torque As Integer Implements ISeriesData.Torque
     Public ReadOnly Property Type As String Implements ISeriesData.Type
 
-    Public ReadOnly Property Volume1 As Integer
+    Public ReadOnly Property Volume1 As Integer Implements ISeriesData.Volume1
         Get
             Return _VolumeFlowMin
         End Get
     End Property
 
-    Public ReadOnly Property Volume5 As Integer
+    Public ReadOnly Property Volume5 As Integer Implements ISeriesData.Volume5
         Get
             Return _VolumeFlowMax
         End Get
@@ -180,7 +180,7 @@ End Sub
     Public Property VolumeFlowMinMax As Integer Implements ISeriesData.VolumeFlowMinMax
     Public Property VolumeFlowMaxMax As Integer Implements ISeriesData.VolumeFlowMaxMax
 
-    Public ReadOnly Property HasVolumeflowData As Boolean
+    Public ReadOnly Property HasVolumeflowData As Boolean Implements ISeriesData.HasVolumeflowData
         Get
             Return _HasVolumeFlowData
         End Get

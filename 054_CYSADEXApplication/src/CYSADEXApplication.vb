@@ -116,7 +116,9 @@ Public Class CYSADEXApplication
     Dim _loadFile As IO.FileInfo = Nothing
 
     Private WithEvents _MainForm As MainForm = Nothing
+#If SERVICE_FORM Then
     Private WithEvents _ServiceForm As CysadexServiceForm = Nothing
+#End If
 
     Private Sub New()
         Try
@@ -143,6 +145,7 @@ Public Class CYSADEXApplication
             ' Resolves through ServiceLocator, so it must stay after Bootstrapper.Run.
             SetEnvironment()
 
+#If SERVICE_FORM Then
             If _IsRunningAsService Then
                 _ServiceForm = CreateServiceForm()
 
@@ -157,9 +160,12 @@ Public Class CYSADEXApplication
                 xws.Set()
                 xws.Dispose()
             Else
+#End If
                 _MainForm = CreateMainForm(_loadFile)
                 MainForm = _MainForm
+#If SERVICE_FORM Then
             End If
+#End If
 
         Catch ex As Exception
             Log.Error(ex)
@@ -170,8 +176,12 @@ Public Class CYSADEXApplication
     ''' <summary>
     ''' Closing either form ends the message loop and the application.
     ''' </summary>
+#If SERVICE_FORM Then
     Private Sub MainForm_Closing(sender As Object, e As FormClosedEventArgs) Handles _MainForm.FormClosed,
         _ServiceForm.FormClosed
+#Else
+    Private Sub MainForm_Closing(sender As Object, e As FormClosedEventArgs) Handles _MainForm.FormClosed
+#End If
         Me.ExitThread()
     End Sub
 
@@ -192,12 +202,14 @@ Public Class CYSADEXApplication
         Return New MainForm(loadFile) With {.Font = DevExpress.Utils.AppearanceObject.DefaultFont}
     End Function
 
+#If SERVICE_FORM Then
     Private Function CreateServiceForm() As CysadexServiceForm
 
         Bootstrapper.CurrentTask = "Initialising service…"
 
         Return New CysadexServiceForm(AddressOf CreateMainForm, _AddMexEndPoint)
     End Function
+#End If
 
     Private Function ProcessCommandlineArgs() As Boolean
 

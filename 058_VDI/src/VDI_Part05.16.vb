@@ -429,6 +429,7 @@ Partial Public Class VDI_Part05
     Protected Overrides Function CheckV720(Index As Dictionary(Of eVDIIndex, Integer)) As Integer
 
         Dim _Index As Integer
+        _CheckV720Index = Index
         Dim I700 As Integer = Index(eVDIIndex.I700)
 
         Dim FilteredVDI720 = From p In V110(I700).V720 Where p IsNot Nothing

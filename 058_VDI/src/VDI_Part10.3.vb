@@ -197,7 +197,7 @@ Partial Public Class VDI_Part10
         Dim Index As Dictionary(Of eVDIIndex, Integer) = New Dictionary(Of eVDIIndex, Integer) ' Die GEO Daten Sammeln
         If _Ordercode.VDI800.Length > 0 Then
             ' The V800 geometry data is loaded only when the order code has a nominal size.
-            V110.V800(_Ordercode.VDI800) ' Geo-Daten einlesen, wenn ein Nominalmaß oder Nenngröße dafür vorhanden ist
+            Dim geoDaten800 = V110.V800(_Ordercode.VDI800) ' Geo-Daten einlesen, wenn ein Nominalmaß oder Nenngröße dafür vorhanden ist
         End If
 
         Dim Lang = Threading.Thread.CurrentThread.CurrentCulture

@@ -320,7 +320,7 @@ Public Module CalculateAcoustics
 
         ' Each entry point checks its own field before calling InitVars. InitVars fills only the
         ' tables of the group it is given, and Linie sets the three nozzle tables.
-        If DUK_F Is Nothing Then InitVars(OrderCode.eProductGroupType.Linie)
+        If DUK_F Is Nothing Then InitVars(Tools.Interchange.OrderCode.eProductGroupType.Linie)
 
         ' Clamping to at least 1 keeps Log10(alpha) finite and non-negative, so an angle of 0 or
         ' -0.5 is treated as 1.
@@ -468,7 +468,7 @@ Public Module CalculateAcoustics
 
         Dim seriesIndex As Integer
 
-        If SD3550 Is Nothing Then InitVars(OrderCode.eProductGroupType.Slot)
+        If SD3550 Is Nothing Then InitVars(Tools.Interchange.OrderCode.eProductGroupType.Slot)
 
         Dim muni As AcousticResultStructure = New AcousticResultStructure(0)
 
@@ -659,7 +659,7 @@ Public Module CalculateAcoustics
         Dim muni As AcousticResultStructure = New AcousticResultStructure(0)
 
         If dpData.Count = 0 Then Throw New ArgumentNullException("Data is nothing")
-        If sOctave Is Nothing Then InitVars(OrderCode.eProductGroupType.Drall)
+        If sOctave Is Nothing Then InitVars(Tools.Interchange.OrderCode.eProductGroupType.Drall)
 
         ' A flow outside min − 0.5 to max + 0.5 returns an all-NaN result. An empty dpData throws
         ' before this check.
@@ -819,7 +819,7 @@ Public Module CalculateAcoustics
                     ' exactly single match is applied; otherwise the uncorrected 0° values remain
                     ' and the 45° and 90° slots stay NaN.
                     If cols2.Count > 1 Then
-                        cols2 = GetLegacy_KORR(New AndCondition(New EqualCondition(KORRLegacy.Column.Serie, dpData(n).Serie), New EqualCondition(KORRLegacy.Column.SupplyExtractAir, dpData(n).SUPPLY_EXTRACT_AIR)))
+                        cols2 = GetLegacy_KORR(New AndCondition(New EqualCondition(KORRLegacy.Column.Serie, dpData(n).Serie), New EqualCondition(KORRLegacy.Column.SUPPLY_EXTRACT_AIR, dpData(n).SUPPLY_EXTRACT_AIR)))
                     End If
                     If cols2.Count = 1 Then
                         Dim row2 As KORRLegacy = cols2.FirstOrDefault
@@ -877,7 +877,7 @@ Public Module CalculateAcoustics
         Dim oktav(7) As Double
 
         If dplwaLegacyData.Count = 0 Then Throw New ArgumentNullException("DataRow is nothing")
-        If sOctave Is Nothing Then InitVars(OrderCode.eProductGroupType.Drall)
+        If sOctave Is Nothing Then InitVars(Tools.Interchange.OrderCode.eProductGroupType.Drall)
 
         ' Out-of-range flows return an all-NaN result, as in the other overload.
         If dVol + 0.5 >= dVolMin And dVol - 0.5 <= Math.Max(dVolMaxS, dVolMaxE) Then
@@ -953,13 +953,13 @@ Public Module CalculateAcoustics
     Public Sub InitVars(ByVal Diffusertype As Tools.Interchange.OrderCode.eProductGroupType)
 
         Select Case Diffusertype
-            Case OrderCode.eProductGroupType.Drall, OrderCode.eProductGroupType.Linear
+            Case Tools.Interchange.OrderCode.eProductGroupType.Drall, Tools.Interchange.OrderCode.eProductGroupType.Linear
                 ' These strings must equal property names of dplwaLegacy. Drall and Linear share
                 ' the table.
                 sOctave = New String(,) { _
                       {"P63_1", "P125_1", "P250_1", "P500_1", "P1000_1", "P2000_1", "P4000_1", "P8000_1"}, {"P63_2", "P125_2", "P250_2", "P500_2", "P1000_2", "P2000_2", "P4000_2", "P8000_2"}}
 
-            Case OrderCode.eProductGroupType.Linie
+            Case Tools.Interchange.OrderCode.eProductGroupType.Linie
 
                 'Berechnungsbasisdaten für Düsen (DUK-F)
                 DUK_F = New NozzlesDataF
@@ -1020,7 +1020,7 @@ Public Module CalculateAcoustics
                     .K7_Winkel = New Double() {0.679456925301321, 0.765052177522008, -0.415747670347904, 1.38371953163768, 1.02215393778586, 1.25347977851279, 1.78306656640118, 3.0303749425713, 1.02651883361623}
                 End With
 
-            Case OrderCode.eProductGroupType.Slot
+            Case Tools.Interchange.OrderCode.eProductGroupType.Slot
 
                 'Berechnungsbasisdaten für Schlitz-Deckeneinsätze
                 SD15 = New SlotData15
@@ -1148,10 +1148,10 @@ Public Module CalculateAcoustics
             Dim row As AeroDynamicDataLegacy
 
             Select Case nProductType
-                Case OrderCode.eProductGroupType.Drall _
-                    , OrderCode.eProductGroupType.Linear _
-                    , OrderCode.eProductGroupType.Slot _
-                    , OrderCode.eProductGroupType.Lamelli
+                Case Tools.Interchange.OrderCode.eProductGroupType.Drall _
+                    , Tools.Interchange.OrderCode.eProductGroupType.Linear _
+                    , Tools.Interchange.OrderCode.eProductGroupType.Slot _
+                    , Tools.Interchange.OrderCode.eProductGroupType.Lamelli
                     row = Zalnero.GetLegacy_AeroDynamicData(LTKey).FirstOrDefault
 
                     ' Without a stored V_MIN, the minimum is area × minimum velocity in l/s: 0.02
@@ -1191,7 +1191,7 @@ Public Module CalculateAcoustics
                     End If
 
 
-                Case OrderCode.eProductGroupType.Grid
+                Case Tools.Interchange.OrderCode.eProductGroupType.Grid
                     Dim nbreit As Integer
                     Dim nhoch As Integer
                     LTKey = LTKey.TrimEnd("-"c)
@@ -1218,7 +1218,7 @@ Public Module CalculateAcoustics
 
                     dVmax = 7.2 * Aeff * 1000.0#
 
-                Case OrderCode.eProductGroupType.Linie
+                Case Tools.Interchange.OrderCode.eProductGroupType.Linie
                     row = Zalnero.GetLegacy_AeroDynamicData(LTKey).FirstOrDefault
 
                     ' .Value throws when the stored value is null.
@@ -1288,7 +1288,7 @@ Public Module CalculateAcoustics
 
             Case "VSD15" 'Schlitzdecke >= 950: Breit und schmal
 
-                VolumeFlowMinMaxValue(sADKey, sDPKey, OrderCode.eProductGroupType.Slot, dv0, dv45, False)
+                VolumeFlowMinMaxValue(sADKey, sDPKey, Tools.Interchange.OrderCode.eProductGroupType.Slot, dv0, dv45, False)
 
                 ' Appends the second segment of sADKey, which AcousticSlots splits off again to
                 ' choose the subtype.
@@ -1301,7 +1301,7 @@ Public Module CalculateAcoustics
                                                   dv45 * (imodul / 1000), dv90 * (imodul / 1000), nBreite, imodul, nHoehe, bKorr)
 
             Case "VSD35", "VSD50" 'Schlitzdecke <= 950: Breit und schmal
-                VolumeFlowMinMaxValue(sADKey, sDPKey, OrderCode.eProductGroupType.Slot, dv0, dv45, False)
+                VolumeFlowMinMaxValue(sADKey, sDPKey, Tools.Interchange.OrderCode.eProductGroupType.Slot, dv0, dv45, False)
                 ' The key segments are passed on as nSlots, Spigotdiameter and slot length.
                 nBreite = CInt(sDPKey.Split("-"c)(1))
                 nHoehe = CInt(sDPKey.Split("-"c)(2))
@@ -1311,7 +1311,7 @@ Public Module CalculateAcoustics
                                   dv45 * (imodul / 1000), dv90 * (imodul / 1000), nBreite, imodul, nHoehe, bKorr)
 
             Case "ADD", "ADLR", "AIRNAMIC", "DLQ", "DLQL", "FD", "TDF", "TDV", "VDW", "VDR"
-                VolumeFlowMinMaxValue(sADKey, sDPKey, OrderCode.eProductGroupType.Drall, dv0, dv45, False)
+                VolumeFlowMinMaxValue(sADKey, sDPKey, Tools.Interchange.OrderCode.eProductGroupType.Drall, dv0, dv45, False)
                 ' Only the minimum is scaled by modFactor.
                 dv0 *= modFactor
                 myDpDataLegacy = GetLegacy_dp(sDPKey)
@@ -1338,25 +1338,25 @@ Public Module CalculateAcoustics
 
             Case "RFD", "DCS", "FDE", "VD", "VDL"
 
-                VolumeFlowMinMaxValue(sADKey, sDPKey, OrderCode.eProductGroupType.Linear, dv0, dv45, False)
+                VolumeFlowMinMaxValue(sADKey, sDPKey, Tools.Interchange.OrderCode.eProductGroupType.Linear, dv0, dv45, False)
 
                 myDplwaDataLegacy = GetLegacy_dplwa(sDPKey)
                 Ret = Acoustic(sSerie, sSupplyExtractAir, dVol, dv0, dv45, dv90, myDplwaDataLegacy.ToArray, bKorr)
 
             Case "XARTO"
 
-                VolumeFlowMinMaxValue(sADKey, sDPKey, OrderCode.eProductGroupType.Drall, dv0, dv45, False)
+                VolumeFlowMinMaxValue(sADKey, sDPKey, Tools.Interchange.OrderCode.eProductGroupType.Drall, dv0, dv45, False)
 
                 ' Replace removes every "S-" in the key, not only the direction marker.
                 If sDPKey.Contains("S-") Then
                     sDPKey = sDPKey.Replace("S-", "")
-                    myDplwaDataCon = New AndCondition(New EqualCondition(dplwaLegacy.Column.Typ, sDPKey), New EqualCondition(dplwaLegacy.Column.SUPPLY_EXTRACT_AIR, "S"))
+                    myDplwaDataCon = New AndCondition(New EqualCondition(dplwaLegacy.Column.Serie, sDPKey), New EqualCondition(dplwaLegacy.Column.SUPPLY_EXTRACT_AIR, "S"))
                     sSupplyExtractAir = eAirDirection.Supply
                 End If
 
                 If sDPKey.Contains("E-") Then
                     sDPKey = sDPKey.Replace("E-", "")
-                    myDplwaDataCon = New AndCondition(New EqualCondition(dplwaLegacy.Column.Typ, sDPKey), New EqualCondition(dplwaLegacy.Column.SUPPLY_EXTRACT_AIR, "E"))
+                    myDplwaDataCon = New AndCondition(New EqualCondition(dplwaLegacy.Column.Serie, sDPKey), New EqualCondition(dplwaLegacy.Column.SUPPLY_EXTRACT_AIR, "E"))
                     sSupplyExtractAir = eAirDirection.Extract
                     ' For extract the maximum moves into dv90 and is passed as dVolMaxE.
                     Swap(dv90, dv45)

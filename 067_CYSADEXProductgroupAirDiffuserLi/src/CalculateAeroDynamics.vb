@@ -1078,8 +1078,8 @@ Public Module CalculateAeroDynamics
 
 
         Dim AndConditionLmax As New AndCondition(
-            New EqualCondition(ETLegacy.Column.LT, LMaxKey),
-                New EqualCondition(ETLegacy.Column.ANGLE, DischargeAngle))
+            New EqualCondition(ETLegacy.Column.Serie, LMaxKey),
+                New EqualCondition(ETLegacy.Column.DischargeAngle, DischargeAngle))
 
 
         ' Single requires exactly one ET row for the key and angle; none or several throw.

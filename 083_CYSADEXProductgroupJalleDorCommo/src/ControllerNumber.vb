@@ -5,4 +5,6 @@ Public Enum ControllerNumber
     None
     Einzelcontroller
     Doppelcontroller
+    [Single] = Einzelcontroller
+    [Double] = Doppelcontroller
 End Enum

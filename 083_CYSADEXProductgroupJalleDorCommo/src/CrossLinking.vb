@@ -4,4 +4,5 @@
 Public Enum CrossLinking
     DP
     Ethernet
+    DoppeltXVerlinkt = DP
 End Enum

@@ -508,11 +508,12 @@ namespace DevExpress.XtraBars
         public BarItemLink AddItem(BarItem item) => ItemLinks.Add(item);
         public void AddItems(BarItem[] items) { foreach (var i in items) ItemLinks.Add(i); }
         public void ClearLinks() => ItemLinks.Clear();
+        protected virtual void OnBeforePopup(CancelEventArgs e) => BeforePopup?.Invoke(this, e);
         internal void FillMenu(ToolStripItemCollection items) => BarManager.Fill(items, ItemLinks, LinksPersistInfo, true);
         public void ShowPopup(Point screenPoint)
         {
             var e = new CancelEventArgs();
-            BeforePopup?.Invoke(this, e);
+            OnBeforePopup(e);
             if (e.Cancel) return;
             strip?.Dispose();
             strip = new ContextMenuStrip();

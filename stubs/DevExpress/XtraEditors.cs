@@ -241,18 +241,8 @@ namespace DevExpress.XtraEditors
         public virtual void SelectAll() { }
         public void Initialize() => RefreshInner();
         public void ForceInitialize() => RefreshInner();
-        public BaseEditViewInfo GetViewInfo() => new BaseEditViewInfo(this);
+        public ViewInfo.BaseEditViewInfo GetViewInfo() => new ViewInfo.BaseEditViewInfo(this);
         public override Size CalcBestSize() => InnerControl?.GetPreferredSize(Size.Empty) ?? base.CalcBestSize();
-    }
-
-    public class BaseEditViewInfo
-    {
-        readonly BaseEdit edit;
-        public BaseEditViewInfo(BaseEdit edit) { this.edit = edit; }
-        public Rectangle Bounds => edit.ClientRectangle;
-        public Rectangle ContentRect => edit.ClientRectangle;
-        public object EditValue => edit.EditValue;
-        public string DisplayText => edit.GetDisplayText();
     }
 
     // ---------------- text editors ----------------
@@ -1161,7 +1151,9 @@ namespace DevExpress.XtraEditors.ViewInfo
     public class BaseEditViewInfo : BaseControlViewInfo
     {
         public BaseEditViewInfo(RepositoryItem item) { Item = item; if (item != null) { Appearance = item.Appearance; AppearanceDisabled = item.AppearanceDisabled; } }
+        public BaseEditViewInfo(BaseEdit edit) : this(edit.Properties) { Bounds = edit.ClientRectangle; EditValue = edit.EditValue; }
         public RepositoryItem Item { get; }
+        public Rectangle ContentRect => Bounds;
         public object EditValue { get; set; }
         public AppearanceObject AppearanceDisabled { get; set; } = new AppearanceObject();
         public Image ErrorIcon { get; set; }

@@ -149,7 +149,8 @@ namespace DevExpress.XtraGrid
         public ToolTipController ToolTipController { get; set; }
         public DefaultBoolean AllowRestoreSelectionAndFocusedRow { get; set; } = DefaultBoolean.Default;
         public bool ShowOnlyPredefinedDetails { get; set; }
-        public virtual object DataSource { get => dataSource; set { if (dataSource is IBindingList ob) ob.ListChanged -= OnListChanged; dataSource = value; if (ListSource is IBindingList nb) nb.ListChanged += OnListChanged; RefreshDataSource(); } }
+        public virtual object DataSource { get => dataSource; set { if (dataSource is IBindingList ob) ob.ListChanged -= OnListChanged; dataSource = value; if (ListSource is IBindingList nb) nb.ListChanged += OnListChanged; RefreshDataSource(); DataSourceChanged?.Invoke(this, EventArgs.Empty); } }
+        public event EventHandler DataSourceChanged;
         public string DataMember { get => dataMember; set { dataMember = value ?? ""; RefreshDataSource(); } }
         object ListSource => dataSource == null ? null : ListBindingHelper.GetList(dataSource, dataMember);
         void OnListChanged(object sender, ListChangedEventArgs e) { if (updateCount == 0) mainView?.RefreshData(); }
@@ -960,7 +961,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public bool EnableAppearanceOddRow { get; set; }
         public GroupFooterShowMode GroupFooterShowMode { get; set; }
         public GridBestFitMode BestFitMode { get; set; }
-        public bool BestFitUseErrorInfo { get; set; }
+        public DefaultBoolean BestFitUseErrorInfo { get; set; } = DefaultBoolean.Default;
         public FilterButtonShowMode HeaderFilterButtonShowMode { get; set; }
         public bool ShowAutoFilterRow { get; set; }
         public bool ShowPreview { get; set; }
@@ -1033,6 +1034,13 @@ namespace DevExpress.XtraGrid.Views.Grid
     }
     public enum EditFormModifiedAction { Default, Save, Cancel, Nothing }
     public class GridOptionsSelection : ColumnViewOptionsSelection { }
+    public class GridOptionsClipboard : ViewOptionsBase
+    {
+        public DefaultBoolean AllowCopy { get; set; } = DefaultBoolean.Default;
+        public DefaultBoolean CopyColumnHeaders { get; set; } = DefaultBoolean.Default;
+        internal DataGridViewClipboardCopyMode CopyMode => AllowCopy == DefaultBoolean.False ? DataGridViewClipboardCopyMode.Disable
+            : CopyColumnHeaders == DefaultBoolean.False ? DataGridViewClipboardCopyMode.EnableWithoutHeaderText : DataGridViewClipboardCopyMode.EnableAlwaysIncludeHeaderText;
+    }
     public class GridOptionsPrint : ViewOptionsBase
     {
         public bool AutoWidth { get; set; } = true;
@@ -1165,6 +1173,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public new GridOptionsSelection OptionsSelection => optionsSelection;
         protected override ColumnViewOptionsSelection OptionsSelectionCore => optionsSelection;
         public GridOptionsPrint OptionsPrint { get; } = new GridOptionsPrint();
+        public GridOptionsClipboard OptionsClipboard { get; } = new GridOptionsClipboard();
         public GridGroupSummaryItemCollection GroupSummary { get; } = new GridGroupSummaryItemCollection();
         public DrawFocusRectStyle FocusRectStyle { get; set; }
         public string GroupFormat { get; set; } = "{0}: [#image]{1} {2}";
@@ -1222,6 +1231,7 @@ namespace DevExpress.XtraGrid.Views.Grid
                 if (IndicatorWidth > 4) g.RowHeadersWidth = IndicatorWidth;
                 g.ColumnHeadersVisible = OptionsView.ShowColumnHeaders;
                 g.MultiSelect = OptionsSelection.MultiSelect;
+                g.ClipboardCopyMode = OptionsClipboard.CopyMode;
                 g.SelectionMode = OptionsSelection.MultiSelectMode == GridMultiSelectMode.CellSelect ? DataGridViewSelectionMode.CellSelect : DataGridViewSelectionMode.FullRowSelect;
                 g.AutoSizeColumnsMode = OptionsView.ColumnAutoWidth ? DataGridViewAutoSizeColumnsMode.Fill : DataGridViewAutoSizeColumnsMode.None;
                 g.AutoSizeRowsMode = OptionsView.RowAutoHeight ? DataGridViewAutoSizeRowsMode.AllCells : DataGridViewAutoSizeRowsMode.None;

@@ -256,7 +256,7 @@ namespace DevExpress.XtraLayout
         public void AddRange(BaseLayoutItem[] items) { foreach (var i in items) Add(i); }
     }
 
-    public class LayoutControl : Panel
+    public class LayoutControl : Panel, XtraEditors.IStyleController
     {
         LayoutControlGroup root;
         int updateCount;
@@ -274,6 +274,7 @@ namespace DevExpress.XtraLayout
         public OptionsFocus OptionsFocus { get; } = new OptionsFocus();
         public OptionsCustomizationForm OptionsCustomizationForm { get; } = new OptionsCustomizationForm();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
+        AppearanceObject XtraEditors.IStyleController.Appearance => Appearance.Control;
         public XtraEditors.IStyleController StyleController { get; set; }
         public bool AllowCustomization { get; set; } = true;
         public bool AllowCustomizationMenu { get; set; } = true;

@@ -140,6 +140,7 @@ namespace DevExpress.XtraTreeList.Nodes
         {
             var col = TreeList?.ResolveColumn(columnId);
             var v = GetValue(columnId);
+            if (TreeList != null && col != null) v = TreeList.OnGetNodeDisplayValue(this, col, v);
             return col?.ColumnEdit != null ? col.ColumnEdit.GetDisplayText(v) : col != null ? col.Format.GetDisplayText(v) : Convert.ToString(v);
         }
         public void Expand() => Expanded = true;
@@ -274,6 +275,14 @@ namespace DevExpress.XtraTreeList
         public bool Handled { get; set; }
     }
     public delegate void CustomDrawNodeImagesEventHandler(object sender, CustomDrawNodeImagesEventArgs e);
+    public class GetNodeDisplayValueEventArgs : EventArgs
+    {
+        public GetNodeDisplayValueEventArgs(TreeListColumn column, TreeListNode node) { Column = column; Node = node; }
+        public TreeListColumn Column { get; }
+        public TreeListNode Node { get; }
+        public object Value { get; set; }
+    }
+    public delegate void GetNodeDisplayValueEventHandler(object sender, GetNodeDisplayValueEventArgs e);
     public class GetPreviewTextEventArgs : NodeEventArgs { public GetPreviewTextEventArgs(TreeListNode node) : base(node) { } public string PreviewText { get; set; } }
     public delegate void GetPreviewTextEventHandler(object sender, GetPreviewTextEventArgs e);
     public class PopupMenuShowingEventArgs : EventArgs
@@ -393,6 +402,14 @@ namespace DevExpress.XtraTreeList
         public event GetCustomNodeCellStyleEventHandler NodeCellStyle;
         public event CustomDrawNodeCellEventHandler CustomDrawNodeCell;
         public event CustomDrawNodeImagesEventHandler CustomDrawNodeImages;
+        public event GetNodeDisplayValueEventHandler GetNodeDisplayValue;
+        internal object OnGetNodeDisplayValue(TreeListNode n, TreeListColumn c, object v)
+        {
+            if (GetNodeDisplayValue == null) return v;
+            var a = new GetNodeDisplayValueEventArgs(c, n) { Value = v };
+            GetNodeDisplayValue(this, a);
+            return a.Value;
+        }
         public event GetPreviewTextEventHandler GetPreviewText;
         public event PopupMenuShowingEventHandler PopupMenuShowing;
         public event CancelEventHandler ShowingEditor;

@@ -33,5 +33,13 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         /// </summary>
         bool DenyProduct(IOrderCode orderCode);
         bool DenyAccessory(Guid groupId, IProduct parentBusiness, IOrderCode accessoryOrdercode, AccessoryDefinition definition);
+
+        void UpdateCladding(int index, bool force = false);
+        void UpdateSilencer(int index, List<string> series, List<string> insulationThicknesses, List<string> lengths, bool force = false);
+        /// <summary>
+        /// Combines the UpdateSilencer and UpdateCladding arguments: silencer index first, cladding
+        /// index last.
+        /// </summary>
+        void RecalculateList(int silencerIndex, List<string> series, List<string> insulationThicknesses, List<string> lengths, int claddingIndex, bool force = false);
     }
 }

@@ -13,6 +13,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         WithProduct,
         Empty,
         NotAvailable,
+        // names the matrix view model uses
+        Undefined = None,
+        Valid = WithProduct,
+        ExtraNonSelectable = Empty,
     }
 
     /// <summary>

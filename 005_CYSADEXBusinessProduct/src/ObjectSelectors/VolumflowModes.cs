@@ -11,6 +11,14 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         constant3P,
         variable,
         pressure,
-        special
+        special,
+        // names the result list uses, after the ranges each mode shows
+        Undefined = none,
+        Const = constant,
+        CompactV1V2 = constant2P,
+        CompactV1V3 = constant3P,
+        MinAndMax = variable,
+        CompactMaster = pressure,
+        WarmAndCold = special
     }
 }

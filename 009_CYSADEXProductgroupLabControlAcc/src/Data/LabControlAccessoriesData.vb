@@ -471,7 +471,7 @@ Namespace Data
 			Return Me.GetSpecificationText()
 		End Function
 
-		Public Function GetSpecificationText() As String Implements ICustomizedTextProvider.GetSpecificationText
+		Public Function GetSpecificationText() As String
 			Dim manufacturerInfoText As String = ManufacturerInfoText
 			'#6798 SpecificationText separate in two parts
 			Dim trans = ServiceLocator.Current.GetInstance(Of ITranslatingService)()

@@ -45,5 +45,30 @@ Public Enum eUnit
     DuctVelocity
     Currency
     AirPressureDropLabControl
+    pressure = AirPressureDrop
+    PressureLossesPa = AirPressureDrop
+    resmMeterPerSecond = AirVelocity
+    Velocity = AirVelocity
+    VelocityMs = AirVelocity
+    volumeflow = AirVolumeflowDiffuser
+    airflow = AirVolumeflowDiffuser
+    VolumeflowM3_h = AirVolumeflowDiffuser
+    acousticLevel = SoundPowerLevel
+    NoiseLevel = SoundPowerLevel
+    NoiseDecibelDb = SoundPowerLevel
+    temperature = TemperatureRelativ
+    resmDeltaTemperatureL = TemperatureRelativ
+    distanceMM = DistanceMilliMeter
+    resmSquareCentimeter = Area
+    resmInduction = Number
+    WeightKg = Weight
+    Grad = Angle
+    _dB = SoundPowerLevel
+    _Pa = AirPressureDrop
+    _m_per_s = AirVelocity
+    _m3_per_h = AirVolumeflowDiffuser
+    CubicMeterPerHour = AirVolumeflowDiffuser
+    PressureDrop = AirPressureDrop
+    DecibelB = Decibel
 End Enum
 End Namespace

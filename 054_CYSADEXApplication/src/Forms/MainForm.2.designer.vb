@@ -46,7 +46,9 @@ Partial Class MainForm
     Friend WithEvents ControlContainerPropertyGrid As DevExpress.XtraBars.Docking.ControlContainer
     Friend WithEvents mnuDebug As DevExpress.XtraBars.BarSubItem
     Friend WithEvents mnuDebugProperties As DevExpress.XtraBars.BarButtonItem
+#If VDI Then
     Friend WithEvents productPanel As CYSADEX.Core.Forms.Controls.ContentPanels.ProductPanel
+#End If
     Friend WithEvents mnuDebugForm As DevExpress.XtraBars.BarButtonItem
 End Class
 End Namespace

@@ -29,7 +29,9 @@ Partial Class MainForm
     Friend WithEvents mnuHelpEULA As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents mnuWizardLabControl As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents pnlwizard As Core.Forms.Controls.ContentPanels.ContainerPanel
+#If PROJECT_PANEL Then
     Friend WithEvents pnlGlobalSettings As Core.Forms.ProjectPanel
+#End If
     Friend WithEvents mnuDebugTraceFile As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents mnuTestAutomat As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents mnuProposals As DevExpress.XtraBars.BarSubItem

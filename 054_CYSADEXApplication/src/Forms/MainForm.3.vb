@@ -160,11 +160,13 @@ Namespace Forms
             ' current data object dirty makes the product panel rebuild with the new preference.
             ' Without a data object, only the setting changes.
             CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ISettingsService).GetUnsavedSettings(Of SettingsApplicationData)().PreferSingleSelection = mnuViewSingleSelection.Checked
+#If VDI Then
             Dim data = productPanel.DataObject
             If data IsNot Nothing Then
                 data.IsDirty = True
                 UpdateProductPanelDataObject(data)
             End If
+#End If
         End Sub
 
 
@@ -690,8 +692,10 @@ Namespace Forms
         End Sub
 
         Private Sub mnuTestAutomat_ItemClick(sender As Object, e As ItemClickEventArgs) Handles mnuTestAutomat.ItemClick
+#If VDI Then
             Dim test As New MainTestAutomat()
             test.TestSeries()
+#End If
         End Sub
 
 #End Region
@@ -815,7 +819,9 @@ Namespace Forms
         Private Sub searchLookupEdit_HiddenEditor(sender As Object, e As ItemClickEventArgs) Handles searchLookupEdit.HiddenEditor
             ' Die Verzuegerung ist noetig, da der LookupEdit bei der Auswahl den Eigenschaften-Panel von Innen heraus schließt
             ' Dieses Event kommt erst, nachdem diese Aktionen abgeschlossen ist. so kann der Focus umgesetzt werden
+#If VDI Then
             If productPanel.CanFocus Then productPanel.Focus()
+#End If
         End Sub
 
         Private Sub repositoryItemSearchLookUpEdit_Closed(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ClosedEventArgs) Handles repositoryItemSearchLookUpEdit.Closed

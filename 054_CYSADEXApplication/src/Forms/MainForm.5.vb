@@ -385,7 +385,9 @@ Partial Public Class MainForm
       End Using
       ' Clears the product panel and disables the property grid item, so nothing from before the
       ' switch stays editable.
+#If VDI Then
       productPanel.DataObject = Nothing
+#End If
       PropertyGridItem.Enabled = False
       SetCaption(project.SourceFile)
 

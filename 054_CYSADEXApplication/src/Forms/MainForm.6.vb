@@ -166,11 +166,15 @@ Namespace Forms
       Dim notificationService = ServiceLocator.Current.GetInstance(Of INotificationService)()
       ' The message is published only when switching between two non-null objects with different
       ' Ids, not when either side is Nothing.
+#If VDI Then
       If (Me.productPanel.DataObject IsNot Nothing AndAlso dataObject IsNot Nothing AndAlso Me.productPanel.DataObject.Id <> dataObject.Id) Then
         notificationService.Publish(New DataIdChangedMessage(dataObject.Id))
       End If
+#End If
       Me.tvwProject.DataInEditor = dataObject
+#If VDI Then
       Me.productPanel.DataObject = dataObject
+#End If
       ' Each call grows the form by one pixel in width and height, with a floor of 1024x768. For
       ' example, 1200x900 becomes 1201x901 and 800x600 becomes 1024x768.
       Me.Size = New Size(If(Me.Size.Width + 1 > 1024, Me.Size.Width + 1, 1024), If(Me.Size.Height + 1 > 768, Me.Size.Height + 1, 768))
@@ -201,7 +205,9 @@ Namespace Forms
       Dim editor As Control = Me.GetCurrentEditor()
       Dim iEditor As IContentEditor = TryCast(editor, IContentEditor)
       If iEditor Is Nothing OrElse iEditor.CanLeaveCurrentEdit Then
+#If PROJECT_PANEL Then
         Me.pnlGlobalSettings.ShowProjectSettings(items, defaultSettingsView)
+#End If
       End If
     End Sub
 
@@ -295,7 +301,9 @@ Namespace Forms
       If currentExplorerTree IsNot Nothing Then currentExplorerTree.Refresh()
       Me.tvwProject.DataInEditor = containerData
       ServiceLocator.Current.GetInstance(Of IStatusService)().SetStatus("MainApplicationStatusBar", String.Empty)
+#If VDI Then
       Me.productPanel.DataObject = Nothing
+#End If
       Me.pnlwizard.DataObject = containerData
       Me.pnlwizard.SetContentControl(containerPage)
       Me.pnlwizard.BringToFront()

@@ -374,7 +374,9 @@ Partial Public Class MainForm
 
             ' Replacing is offered only when the selected project item is a product item. With no
             ' project selection it is not offered.
+#If VDI Then
             productPanel.AllowReplace = tvwProject.SelectedItem IsNot Nothing AndAlso tvwProject.SelectedItem.TypeCode = AbstractItem.ItemType.ProductItem
+#End If
 
             ' A node with a series opens the product for that series' default order code. A node
             ' without a series shows the gallery.

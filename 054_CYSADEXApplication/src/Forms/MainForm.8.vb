@@ -51,6 +51,7 @@ Partial Public Class MainForm
     ''' Handles panel commands in two passes: first checks shared by Add, Save, Selection and Print,
     ''' then the command itself.
     ''' </summary>
+#If VDI Then
     Private Sub productPanel_CommandClick(sender As Object, e As CommandClickEventArgs) Handles productPanel.CommandClick
         Cursor.Current = Cursors.WaitCursor
 
@@ -208,6 +209,7 @@ Partial Public Class MainForm
 
         Cursor.Current = Cursors.Default
     End Sub
+#End If
 
     Private Sub pnlWizard_CommandClick(sender As Object, e As CommandClickEventArgs) Handles pnlwizard.CommandClick
         Dim data = pnlwizard.DataObject

@@ -160,8 +160,12 @@ Partial Class MainForm
         Me.pnlProject = New CYSADEX.Core.Forms.StartupPanel()
         Me.pnlGallery = New CYSADEX.Core.Forms.ProductGalleryPanel()
         Me.pnlwizard = New CYSADEX.Core.Forms.Controls.ContentPanels.ContainerPanel()
+#If VDI Then
         Me.productPanel = New CYSADEX.Core.Forms.Controls.ContentPanels.ProductPanel()
+#End If
+#If PROJECT_PANEL Then
         Me.pnlGlobalSettings = New CYSADEX.Core.Forms.ProjectPanel()
+#End If
         Me.PopupMenu1 = New DevExpress.XtraBars.PopupMenu(Me.components)
         Me.mnuFileWebShopExport = New DevExpress.XtraBars.BarButtonItem()
         CType(Me.bmBars, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -1229,8 +1233,12 @@ Partial Class MainForm
         Me.PanelContainer.Controls.Add(Me.pnlProject)
         Me.PanelContainer.Controls.Add(Me.pnlGallery)
         Me.PanelContainer.Controls.Add(Me.pnlwizard)
+#If VDI Then
         Me.PanelContainer.Controls.Add(Me.productPanel)
+#End If
+#If PROJECT_PANEL Then
         Me.PanelContainer.Controls.Add(Me.pnlGlobalSettings)
+#End If
         Me.PanelContainer.Dock = System.Windows.Forms.DockStyle.Fill
         Me.PanelContainer.Location = New System.Drawing.Point(273, 57)
         Me.PanelContainer.Name = "PanelContainer"
@@ -1267,6 +1275,7 @@ Partial Class MainForm
         Me.pnlwizard.Size = New System.Drawing.Size(735, 647)
         Me.pnlwizard.TabIndex = 33
         '
+#If VDI Then
         'productPanel
         '
         Me.productPanel.AllowReplace = False
@@ -1276,6 +1285,8 @@ Partial Class MainForm
         Me.productPanel.Name = "productPanel"
         Me.productPanel.Size = New System.Drawing.Size(735, 647)
         Me.productPanel.TabIndex = 30
+#End If
+#If PROJECT_PANEL Then
         '
         'pnlGlobalSettings
         '
@@ -1286,6 +1297,7 @@ Partial Class MainForm
         Me.pnlGlobalSettings.Padding = New System.Windows.Forms.Padding(8)
         Me.pnlGlobalSettings.Size = New System.Drawing.Size(735, 647)
         Me.pnlGlobalSettings.TabIndex = 34
+#End If
         '
         'PopupMenu1
         '

@@ -16,6 +16,13 @@ namespace CYSADEX.Common.Enums
         Input = 2,       //legacy - was depricated
         Output = 3,      //this is for non editable Parameters for the user which come from an external source
         InputFilter = 4,   //Search mask iteam               
-        Output2OC = 5      // an output whose value the product writes into the order code's additional info
+        Output2OC = 5,      // an output whose value the product writes into the order code's additional info
+        // names the property lists use: the set kinds, and how a property view edits its value
+        Key = Input,
+        Filter = InputFilter,
+        Write = Input,
+        WriteNumeric = InputFilter,
+        WriteBlocked = Internal,
+        Read = Output
     }
 }

@@ -16,7 +16,8 @@ namespace CYSADEX.Common.Enums
         None = 0,
         Report = 1, //Default
         BillOfMaterials = 2,
-        SpecificationText = 4
+        SpecificationText = 4,
+        Combined = Report | BillOfMaterials | SpecificationText
     }
 
     public static class TechnicalPropertyRelevanceHelper

@@ -6,6 +6,10 @@ namespace CYSADEX.Common.Enums
     /// </summary>
     public enum TechnicalPropertyValidity
     {
-        Valid, ValueZeroInvalid, ValueTooSmall, ValueTooLarge, ValueSmall, ValueLarge, ExternalValidation, MatrixAsterisk
+        Valid, ValueZeroInvalid, ValueTooSmall, ValueTooLarge, ValueSmall, ValueLarge, ExternalValidation, MatrixAsterisk,
+        // names the result cells use (add new members above this line, or give them explicit values)
+        None = Valid, OutOfRangeMissing = ValueZeroInvalid, OutOfRangeBelow = ValueTooSmall, OutOfRangeAbove = ValueTooLarge,
+        InvalidWarn = ValueSmall, InvalidError = ValueLarge, InvalidExternal = ExternalValidation,
+        Low = ValueTooSmall, High = ValueTooLarge, Invalid = MatrixAsterisk
     }
 }

@@ -1195,6 +1195,16 @@ CREATE TABLE [ELNOLOR_Accessories] (
     [space_consuming_in_controlbox] TEXT,
     [sub_type] TEXT,
     [type] TEXT,
+    [cat1] TEXT,
+    [cat2] TEXT,
+    [Category] TEXT,
+    [type_text] TEXT,
+    [component] TEXT,
+    [cabinet_identifier] TEXT,
+    [ck_is_sale] INTEGER,
+    [option_number_of_displays] INTEGER,
+    [control_panel] TEXT,
+    [dp_display] TEXT,
     PRIMARY KEY ([Id])
 );
 CREATE TABLE [ET] (
@@ -2210,6 +2220,7 @@ CREATE TABLE [OrdercodeOptions] (
     [Type] TEXT,
     [Valid] INTEGER,
     [WizardRelevant] INTEGER,
+    [Articlesubitem] TEXT,
     PRIMARY KEY ([Id])
 );
 CREATE TABLE [OrdercodePart] (
@@ -2681,6 +2692,9 @@ CREATE TABLE [SIL_MeasuredValues] (
     [Thickness] INTEGER,
     [Valid] INTEGER,
     [Weight] REAL,
+    [Main] TEXT,
+    [Variant] TEXT,
+    [SplitterThickness] TEXT,
     PRIMARY KEY ([ID])
 );
 CREATE TABLE [SIL_Specifications] (
@@ -2706,6 +2720,7 @@ CREATE TABLE [SIL_Specifications] (
     [PressureDropFactor] REAL,
     [Serie] TEXT,
     [Valid] INTEGER,
+    [Type] TEXT,
     PRIMARY KEY ([Id])
 );
 CREATE TABLE [SmokeDamper_TechnicalData] (

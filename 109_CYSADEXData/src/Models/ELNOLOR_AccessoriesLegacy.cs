@@ -174,6 +174,16 @@ namespace CYSADEX.Data.Models
             space_reserve,
             net_space_in_r,
             net_space_in_k,
+            cat1,
+            cat2,
+            Category,
+            type_text,
+            component,
+            cabinet_identifier,
+            ck_is_sale,
+            option_number_of_displays,
+            control_panel,
+            dp_display,
         }
         #endregion
 

@@ -267,6 +267,7 @@ namespace CYSADEX.Data.Models
 			Attribute = 25,
 			Part = 26,
 			SI_Enum = 27,
+			Articlesubitem = 28,
     }
 
     internal static DataCollection<OrdercodeOptionsLegacy> GetList(DbConnection cn)

@@ -222,6 +222,9 @@ namespace CYSADEX.Data.Models
             De8kHz,
             Weight,
             AccessoryWeight,
+            Main,
+            Variant,
+            SplitterThickness,
 
         }    
         

@@ -243,6 +243,7 @@ namespace CYSADEX.Data.Models
             DefLength,
             PressureDropFactor,
             AreaFactor,
+            Type,
 
         }
 

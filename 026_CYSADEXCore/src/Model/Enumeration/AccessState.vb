@@ -41,5 +41,8 @@ Public Enum AccessState
     Accessible = RelevantChangeable
     Invisible = Hidden
     Deactivated = NotRelevant
+    Relevant = RelevantChangeable
+    NonEditable = RelevantNotChangeable
+    Show = Visible
 End Enum
 End Namespace

@@ -24,5 +24,7 @@ Public Enum AccessStateSignature
     Hide = Hidden
     ValueInvisible = Hidden
     Accessible = Selectable
+    Active = Selectable
+    [Default] = UnSelectable
 End Enum
 End Namespace

@@ -5,5 +5,6 @@ Public Enum TextRegion
     ''' </summary>
     Standard
     Last
+    PossiblyControlled
 End Enum
 End Namespace

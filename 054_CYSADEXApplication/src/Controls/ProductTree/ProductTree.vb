@@ -253,9 +253,11 @@ Public Class ProductTree
         Else
 
             ' als Beispiel:           Produkt - z.B. "TTP"
+#If VDI Then
             Dim code As CYSADEX.Core.Model.IOC.IOrderCode = CType(ParentForm, CYSADEX.Application.Forms.MainForm).productPanel.DataObject.Code.GetOriginalOrderCode(Of CYSADEX.Core.Model.IOC.IOrderCode)()
 
             CreateProjectClickAddButton(code.CurrentPresentation)
+#End If
 
         End If
 
@@ -293,6 +295,7 @@ Public Class ProductTree
     End Sub
 
     Public Sub CreateTestProject(e As ExplorerTree.ActionExecutedEventArgs)
+#If VDI Then
         If e Is Nothing Then Exit Sub
         ' Requires e.Nodes to hold at least one node.
         Dim productTreeNode = tvwProduct.FindNodeByID(e.Nodes(0).Id)
@@ -315,6 +318,7 @@ Public Class ProductTree
         Dim productReplicator = ServiceLocator.Current.GetInstance(Of IProductReplicator)()
 
         productReplicator.CreateTestProject(position)
+#End If
     End Sub
 
 #Region "TreeviewMethods"

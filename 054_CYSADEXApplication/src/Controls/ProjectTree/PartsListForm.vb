@@ -183,6 +183,7 @@ Friend Class PartsListForm
         Dim gridAttribute As GridBrowsableAttributeBase = TryCast(column.Tag, GridBrowsableAttributeBase)
         Dim productData As Model.Positions.IProductData = service.GetDataById(Of Model.Positions.IProductData)(productItem.Id)
         If gridAttribute IsNot Nothing AndAlso productItem IsNot Nothing AndAlso productData IsNot Nothing Then
+#If PRODUCTGROUP_GENERICADAPTER Then
             If TypeOf productData Is GenericProductData AndAlso TypeOf gridAttribute Is GridBrowsableGenericAttribute Then
                 Try
                     ' This check must stay before GetInfoByGridAttribute, which calls Guid.Parse
@@ -197,6 +198,7 @@ Friend Class PartsListForm
                 Catch ex As Exception
                     Log.Error(ex)
                 End Try
+#End If
             End If
             If TypeOf gridAttribute Is GridBrowsableAttribute Then
                 Dim propertyInfo As Reflection.PropertyInfo = GetPropertyInfoByGridAttribute(productData, DirectCast(gridAttribute, GridBrowsableAttribute))
@@ -402,6 +404,7 @@ Friend Class PartsListForm
             End Try
         Next
         For Each data As Model.Positions.IData In productDataToBeShown
+#If PRODUCTGROUP_GENERICADAPTER Then
             If TypeOf data Is GenericProductData Then
                 Dim product As IProduct = DirectCast(data, GenericProductData).Business
                 If product IsNot Nothing Then
@@ -437,6 +440,7 @@ Friend Class PartsListForm
                     Next
                 End If
             End If
+#End If
         Next
         Dim properties As List(Of Reflection.PropertyInfo) = productDataToBeShown.SelectMany(Function(x) x.GetType().GetProperties()).ToList()
         For Each propertyInfo As Reflection.PropertyInfo In properties
@@ -684,6 +688,7 @@ Friend Class PartsListForm
         Return result
     End Function
 
+#If PRODUCTGROUP_GENERICADAPTER Then
     Private Shared Function GetInfoByGridAttribute(dataObject As GenericProductData, gridAttribute As GridBrowsableGenericAttribute) As KeyValuePair(Of Object, String)
         Dim technicalProperty As ITechnicalProperty = Nothing
         ' Unknown technical property ids, properties not relevant for the parts list and NaN
@@ -717,6 +722,7 @@ Friend Class PartsListForm
             Return String.Empty
         End If
     End Function
+#End If
 
     Private Shared ReadOnly Log As NLog.ILogger = LogManager.GetLogger(GetType(PartsListForm).FullName)
     Private Shared ReadOnly LogType As String = "PartsListForm"

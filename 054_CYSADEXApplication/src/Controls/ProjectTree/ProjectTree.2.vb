@@ -72,7 +72,9 @@ Namespace Controls.ProjectTree
 
             InitControl()
             tvwProject.NodesMoveable = True
+#If PRESENTATION_COMMON Then
             egProject.NodesMoveable = False
+#End If
 
             Select Case eViewMode
                 Case IProjectDisplay.ViewMode.TreeView
@@ -108,15 +110,21 @@ Namespace Controls.ProjectTree
             _settingsService = CSL.ServiceLocator.Current.GetInstance(Of ISettingsService)()
 
             tvwProject.AdditionalMenuEntries = AddressOf Me.GetAdditionalMenuEntries_Tree
+#If PRESENTATION_COMMON Then
             egProject.AdditionalMenuEntries = AddressOf Me.GetAdditionalMenuEntries_Grid
+#End If
             toolTipController.AllowHtmlText = True
             toolTipController.ToolTipLocation = ToolTipLocation.RightTop
             tvwProject.ToolTipController = toolTipController
+#If PRESENTATION_COMMON Then
             egProject.ToolTipController = toolTipController
+#End If
             AddHandler toolTipController.GetActiveObjectInfo, AddressOf ProjectTreeGetToolTip
             AddHandler toolTipController.HyperlinkClick, AddressOf HyperlinkClicked
             tvwProject.SingleClickFocus = False
+#If PRESENTATION_COMMON Then
             egProject.SingleClickFocus = False
+#End If
             ' DragDropManager.Default is process-wide, so these handlers also see drags started by
             ' other controls. This is why TreeDragOver checks the payload type and the hit node
             ' before acting.
@@ -268,7 +276,7 @@ Namespace Controls.ProjectTree
         ''' <summary>
         ''' Raised when an item is focussed.
         ''' </summary>
-        Public Event ItemFocussed As EventHandler(Of ItemEventArgs) Implements IProjectDisplay.ItemFocussed
+        Public Event ItemFocussed As EventHandler(Of ItemEventArgs)
 
         ''' <summary>
         ''' Convenience function to raise the ItemFocussed event.
@@ -281,7 +289,7 @@ Namespace Controls.ProjectTree
         ''' <summary>
         ''' Raised when an item is selected.
         ''' </summary>
-        Public Event ItemSelected As EventHandler(Of ItemEventArgs) Implements IProjectDisplay.ItemSelected
+        Public Event ItemSelected As EventHandler(Of ItemEventArgs)
 
         ''' <summary>
         ''' Convenience function to raise the ItemSelected event.
@@ -307,7 +315,9 @@ Namespace Controls.ProjectTree
             ' Subscribers run before the grid is updated. The item is then appended to the grid
             ' and the grid is refreshed, whether it was added or removed.
             RaiseEvent ItemAddOrRemoved(Me, args)
+#If PRESENTATION_COMMON Then
             egProject.AppendData(args.Item)
+#End If
             RefreshGridData()
         End Sub
 

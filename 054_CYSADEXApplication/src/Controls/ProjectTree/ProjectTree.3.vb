@@ -58,9 +58,11 @@ Partial Public Class ProjectTree
     ''' <returns>TreeList control.</returns>
     ''' <remarks></remarks>
     Public Function GetTreeList() As TreeList Implements IProjectDisplay.GetTreeList
+#If PRESENTATION_COMMON Then
         If eViewMode <> IProjectDisplay.ViewMode.TreeView Then
             Return egProject
         End If
+#End If
         Return tvwProject
     End Function
 
@@ -97,7 +99,9 @@ Partial Public Class ProjectTree
             Case IProjectDisplay.ViewMode.GridView
                 ' Only the grid's top-level nodes are searched. With toRefresh False the grid has
                 ' not been rebuilt, so Nothing can come back.
+#If PRESENTATION_COMMON Then
                 node = egProject.Nodes.FirstOrDefault(Function(x) x.GetItem Is item)
+#End If
             Case Else
                 Throw New NotImplementedException
         End Select
@@ -162,14 +166,18 @@ Partial Public Class ProjectTree
         newNode = AppendSingleNode(parentNode, item)
 
         treeNode = tvwProject.FindNode(Function(x) x Is newNode)
+#If PRESENTATION_COMMON Then
         Dim egNode = egProject.FindNode(Function(x) x Is newNode)
+#End If
         tvwProject.SetNodeIndex(treeNode, ind)
         tvwProject.OrderChanged = True
 
         ' newNode belongs to the list of the current view mode, so a grid node is found only in
+#If PRESENTATION_COMMON Then
         ' grid view.
         If egNode IsNot Nothing Then
             egProject.FocusedNode = egNode
+#End If
         End If
 
         If IsAutoSave() Then
@@ -440,7 +448,9 @@ Partial Public Class ProjectTree
             ' Both lists are locked for the batch and unlocked in Finally, so a failing delete
             ' does not leave them frozen.
             tvwProject.BeginUpdate()
+#If PRESENTATION_COMMON Then
             egProject.BeginUpdate()
+#End If
             Try
                 node.ForEach(Sub(n)
                                  If (GetAllowedActions(n.GetItem) And nodeAction) = nodeAction Then
@@ -453,7 +463,9 @@ Partial Public Class ProjectTree
             Finally
                 _pastime.Dispose()
                 tvwProject.EndUpdate()
+#If PRESENTATION_COMMON Then
                 egProject.EndUpdate()
+#End If
             End Try
             tvwProject.FocusedNode = refreshNode
             OnItemAddOrRemoved(New ItemEventArgs(DataSource))
@@ -496,6 +508,7 @@ Partial Public Class ProjectTree
         RefreshNodeAndAllSubNodes(parentTreeNode)
 
         'ProjectTree: Delete explicitly child nodes in list view/Grid View
+#If PRESENTATION_COMMON Then
         If node.TreeList Is egProject Then 'List View
             egProject.Nodes.Remove(node)
             Dim treeNode = tvwProject.FindNode(Function(x) x.Tag.Equals(itemGUID))
@@ -503,10 +516,13 @@ Partial Public Class ProjectTree
                 DeleteTreeNode(treeNode, treeNode.ParentNode, toRefresh)
             End If
         Else 'Tree view
+#End If
             DeleteTreeNode(node, parentTreeNode, toRefresh)
+#If PRESENTATION_COMMON Then
             Dim egNode = egProject.FindNode(Function(x) x("Id").Equals(itemGUID))
             egProject.Nodes.Remove(egNode)
         End If
+#End If
 
         If resetClip Then
             ProjectClip.ResetClip()

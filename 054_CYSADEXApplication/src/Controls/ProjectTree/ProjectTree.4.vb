@@ -67,12 +67,16 @@ Namespace Controls.ProjectTree
                     ' tree fires no selection changes. Finally attaches them again even when a
                     ' paste fails.
                     RemoveHandler tvwProject.ExplorerFocusedNodeChanged, AddressOf tvwProject_ExplorerSelectionChanged
+#If PRESENTATION_COMMON Then
                     RemoveHandler egProject.ExplorerFocusedNodeChanged, AddressOf tvwProject_ExplorerSelectionChanged
+#End If
 
                     _pastime = New Pastime("Please wait ...", False)
 
                     tvwProject.BeginUpdate()
+#If PRESENTATION_COMMON Then
                     egProject.BeginUpdate()
+#End If
                     Try
 
                         For Each kvp As KeyValuePair(Of AbstractItem, Dictionary(Of Guid, IData)) In
@@ -115,12 +119,16 @@ Namespace Controls.ProjectTree
                         Next
                     Finally
                         tvwProject.EndUpdate()
+#If PRESENTATION_COMMON Then
                         egProject.EndUpdate()
+#End If
 
                         _pastime.Dispose()
 
                         AddHandler tvwProject.ExplorerFocusedNodeChanged, AddressOf tvwProject_ExplorerSelectionChanged
+#If PRESENTATION_COMMON Then
                         AddHandler egProject.ExplorerFocusedNodeChanged, AddressOf tvwProject_ExplorerSelectionChanged
+#End If
 
                         ' This sits inside Finally, so auto-save also runs when the paste stopped
                         ' part way.
@@ -439,7 +447,9 @@ Namespace Controls.ProjectTree
 
             If clickedNode IsNot Nothing Then
                 FocusedNode = clickedNode
+#If PRESENTATION_COMMON Then
                 egProject.FocusedNode = clickedNode
+#End If
             End If
 
         End Sub

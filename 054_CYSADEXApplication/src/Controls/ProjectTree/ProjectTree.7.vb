@@ -90,7 +90,9 @@ Namespace Controls.ProjectTree
             End If
 
             If toRefresh Then
+#If PRESENTATION_COMMON Then
                 egProject.AppendData(DataSource)
+#End If
                 RefreshGridData()
             End If
         End Sub
@@ -403,7 +405,9 @@ Namespace Controls.ProjectTree
             ' SetData just below.
             AppendSingleNode(Nothing, _DataSource, False)
 
+#If PRESENTATION_COMMON Then
             egProject.SetData(DataSource)
+#End If
             RefreshGridData()
 
             ' The root is expanded only when one was created, and selection listeners are then
@@ -414,7 +418,9 @@ Namespace Controls.ProjectTree
         End Sub
 
         Private Sub RefreshGridData()
+#If PRESENTATION_COMMON Then
             egProject.Refresh()
+#End If
         End Sub
 
 #End Region
@@ -487,7 +493,9 @@ Namespace Controls.ProjectTree
 
         Public Sub RefreshAllNodes()
             tvwProject.Nodes.LoopNodes(AddressOf RefreshNodeValues)
+#If PRESENTATION_COMMON Then
             egProject.Nodes.LoopNodes(AddressOf RefreshNodeValues)
+#End If
         End Sub
 
         Public Sub RefreshNodeAndAllSubNodes(node As TreeListNode)
@@ -512,8 +520,10 @@ Namespace Controls.ProjectTree
 
             node.Nodes.LoopNodes(AddressOf RefreshNodeValues)
 
+#If PRESENTATION_COMMON Then
             Dim refreshNode = egProject.FindNode(Function(checkNode) CType(checkNode("Id"), Guid) = nodeId)
             RefreshNodeValues(refreshNode)
+#End If
 
 
         End Sub

@@ -95,7 +95,11 @@ Namespace Controls.ProjectTree
 
 #Region "Page 1 Explorer control events"
 
+#If PRESENTATION_COMMON Then
         Private Sub tvwProject_ActionExecuted(ByVal sender As Object, ByVal e As ExplorerTree.ActionExecutedEventArgs) Handles tvwProject.ActionExecuted, egProject.ActionExecuted
+#Else
+        Private Sub tvwProject_ActionExecuted(ByVal sender As Object, ByVal e As ExplorerTree.ActionExecutedEventArgs) Handles tvwProject.ActionExecuted
+#End If
             Select Case e.Action
                 Case NodeActions.Cut
                     CutNode(e.Nodes)
@@ -171,9 +175,13 @@ Namespace Controls.ProjectTree
                                            End Sub)
                         ' The grid receives the whole data source once, after all clones have been
                         ' appended, rather than once per clone.
+#If PRESENTATION_COMMON Then
                         egProject.AppendData(DataSource)
+#End If
                         RefreshGridData()
+#If PRESENTATION_COMMON Then
                         egProject.ForceRefreshPrices()
+#End If
                         _pastime.Dispose()
                     End If
                 End If
@@ -182,7 +190,11 @@ Namespace Controls.ProjectTree
 
 #End Region
 
+#If PRESENTATION_COMMON Then
         Private Sub tvwProject_CustomDrawNodeImages(sender As Object, e As CustomDrawNodeImagesEventArgs) Handles tvwProject.CustomDrawNodeImages, egProject.CustomDrawNodeImages
+#Else
+        Private Sub tvwProject_CustomDrawNodeImages(sender As Object, e As CustomDrawNodeImagesEventArgs) Handles tvwProject.CustomDrawNodeImages
+#End If
             ' Static local, so the overlay is loaded once per control instance and reused for
             ' every node drawn. It is never disposed here, unlike the per-call image below.
             Static hvcOverlay As Image = My.Resources.WarningDecoration
@@ -327,7 +339,11 @@ Namespace Controls.ProjectTree
             End If
         End Sub
 
+#If PRESENTATION_COMMON Then
         Private Sub tvwProject_ExplorerSelectionChanged(ByVal sender As Object, ByVal e As ExplorerTree.ExplorerSelectionChangedEventArgs) Handles tvwProject.ExplorerFocusedNodeChanged, egProject.ExplorerFocusedNodeChanged
+#Else
+        Private Sub tvwProject_ExplorerSelectionChanged(ByVal sender As Object, ByVal e As ExplorerTree.ExplorerSelectionChangedEventArgs) Handles tvwProject.ExplorerFocusedNodeChanged
+#End If
             Try
                 Dim hvcWizardItem = TryCast(FocusedItem, WizardItem)
 
@@ -344,13 +360,21 @@ Namespace Controls.ProjectTree
             OnItemSelected(New ItemEventArgs(e.NewSelection.GetItem()))
         End Sub
 
+#If PRESENTATION_COMMON Then
         Private Sub tvwProject_FocusedNodeChanged(ByVal sender As Object, ByVal e As DevExpress.XtraTreeList.FocusedNodeChangedEventArgs) Handles tvwProject.FocusedNodeChanged, egProject.FocusedNodeChanged
+#Else
+        Private Sub tvwProject_FocusedNodeChanged(ByVal sender As Object, ByVal e As DevExpress.XtraTreeList.FocusedNodeChangedEventArgs) Handles tvwProject.FocusedNodeChanged
+#End If
             Dim hvcItem = CType(e.Node.GetItem(), AbstractItem)
             Dim hvcArgs = New ItemEventArgs(hvcItem)
             OnItemFocussed(hvcArgs)
         End Sub
 
+#If PRESENTATION_COMMON Then
         Private Sub TvwProjectExplorerFocusedNodeChanging(sender As Object, e As ExplorerTree.ExplorerFocusChangingEventArgs) Handles egProject.ExplorerFocusedNodeChanging, tvwProject.ExplorerFocusedNodeChanging
+#Else
+        Private Sub TvwProjectExplorerFocusedNodeChanging(sender As Object, e As ExplorerTree.ExplorerFocusChangingEventArgs) Handles tvwProject.ExplorerFocusedNodeChanging
+#End If
 
             ' Cancel is assigned before the null checks, so the NodeSelectionCancelled result
             ' applies even when there is no new selection or no item.
@@ -388,7 +412,11 @@ Namespace Controls.ProjectTree
             End Try
         End Sub
 
+#If PRESENTATION_COMMON Then
         Private Sub tvwProject_QueryActionAllowed(ByVal sender As Object, ByVal e As ExplorerTree.QueryActionAllowedEventArgs) Handles tvwProject.QueryActionAllowed, egProject.QueryActionAllowed
+#Else
+        Private Sub tvwProject_QueryActionAllowed(ByVal sender As Object, ByVal e As ExplorerTree.QueryActionAllowedEventArgs) Handles tvwProject.QueryActionAllowed
+#End If
             e.AllowedActions = GetAllowedActions(e.AffectedNode.GetItem())
         End Sub
 
@@ -396,7 +424,11 @@ Namespace Controls.ProjectTree
 
 #Region "Edit Qty"
 
+#If PRESENTATION_COMMON Then
         Private Sub tvwProject_ShowingEditor(sender As Object, e As CancelEventArgs) Handles tvwProject.ShowingEditor, egProject.ShowingEditor
+#Else
+        Private Sub tvwProject_ShowingEditor(sender As Object, e As CancelEventArgs) Handles tvwProject.ShowingEditor
+#End If
             ' Contains matches both the "Quantity" and the "gcQuantity" column.
             If ecViewContainer.FocusedColumn.Name.Contains("Quantity") Then
                 e.Cancel = Not AllowsEditingQuantity(ecViewContainer.FocusedNode.GetItem())
@@ -432,7 +464,11 @@ Namespace Controls.ProjectTree
         ''' the editor in column 1, and backward Tab from column 1 opens it in column 0. Every other
         ''' case hands focus on to the editor via OnNavigatingToEditor.
         ''' </summary>
+#If PRESENTATION_COMMON Then
         Private Sub tvwProject_TabKeyPressed(sender As Object, e As TabKeyPressedEventArgs) Handles tvwProject.TabKeyPressed, egProject.TabKeyPressed
+#Else
+        Private Sub tvwProject_TabKeyPressed(sender As Object, e As TabKeyPressedEventArgs) Handles tvwProject.TabKeyPressed
+#End If
             If tvwProject.State = TreeListState.Editing Then
                 tvwProject.CloseEditor()
                 If tvwProject.FocusedColumn.VisibleIndex = 0 And e.Forward = True Then

@@ -112,18 +112,24 @@ Partial Public Class ProjectTree
 
         ' show selected control, hide the other
         tvwProject.Visible = viewMode.Equals(IProjectDisplay.ViewMode.TreeStructure)
+#If PRESENTATION_COMMON Then
         egProject.Visible = viewMode.Equals(IProjectDisplay.ViewMode.DataGrid)
+#End If
 
         If viewMode = IProjectDisplay.ViewMode.TreeStructure Then
             ecViewContainer = tvwProject
         Else
+#If PRESENTATION_COMMON Then
             ecViewContainer = egProject
+#End If
             ' The grid reloads the project data only after the tree order has changed. Clearing
             ' the flag stops later switches from reloading it again.
+#If PRESENTATION_COMMON Then
             If tvwProject.OrderChanged Then
                 egProject.AppendData(DataSource)
                 tvwProject.OrderChanged = False
             End If
+#End If
             RefreshGridData()
         End If
 
@@ -171,9 +177,11 @@ Partial Public Class ProjectTree
                 node = tvwProject.FocusedNode
             End If
         Else
+#If PRESENTATION_COMMON Then
             If egProject.VisibleNodesCount = egProject.Selection.Count Then
                 node = egProject.FocusedNode
             End If
+#End If
         End If
 
         ' Without a node, the tree's focused node is used, even in grid mode.
@@ -215,7 +223,9 @@ Partial Public Class ProjectTree
         If fromViewMode = IProjectDisplay.ViewMode.TreeStructure Then
             Return tvwProject.FindNode(Function(n) CType(n.Tag, Guid) = id)
         Else
+#If PRESENTATION_COMMON Then
             Return egProject.FindNode(Function(n) CType(n("Id"), Guid) = id)
+#End If
         End If
     End Function
 

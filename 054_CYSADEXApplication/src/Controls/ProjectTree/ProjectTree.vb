@@ -85,7 +85,9 @@ Partial Public Class ProjectTree
         Me.Title = New DevExpress.XtraTreeList.Columns.TreeListColumn()
         Me.Quantity = New DevExpress.XtraTreeList.Columns.TreeListColumn()
         Me.tvwProject = New CYSADEX.Core.Forms.ExplorerTree()
+#If PRESENTATION_COMMON Then
         Me.egProject = New CYSADEX.Presentation.Common.ExplorerGrid(Me.components)
+#End If
         Me.gcId = New DevExpress.XtraTreeList.Columns.TreeListColumn()
         Me.gcTitle = New DevExpress.XtraTreeList.Columns.TreeListColumn()
         Me.gcOrderCode = New DevExpress.XtraTreeList.Columns.TreeListColumn()
@@ -96,7 +98,9 @@ Partial Public Class ProjectTree
         Me.TreeListColumn2 = New DevExpress.XtraTreeList.Columns.TreeListColumn()
         Me.BehaviorManager1 = New DevExpress.Utils.Behaviors.BehaviorManager(Me.components)
         CType(Me.tvwProject, System.ComponentModel.ISupportInitialize).BeginInit()
+#If PRESENTATION_COMMON Then
         CType(Me.egProject, System.ComponentModel.ISupportInitialize).BeginInit()
+#End If
         CType(Me.BehaviorManager1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -159,6 +163,7 @@ Partial Public Class ProjectTree
         Me.tvwProject.Size = New System.Drawing.Size(327, 398)
         Me.tvwProject.TabIndex = 1
         '
+#If PRESENTATION_COMMON Then
         'egProject
         '
         Me.egProject.AdditionalMenuEntries = Nothing
@@ -176,6 +181,7 @@ Partial Public Class ProjectTree
         Me.egProject.SingleClickFocus = False
         Me.egProject.Size = New System.Drawing.Size(327, 398)
         Me.egProject.TabIndex = 2
+#End If
         '
         'gcId
         '
@@ -272,11 +278,15 @@ Partial Public Class ProjectTree
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Controls.Add(Me.tvwProject)
+#If PRESENTATION_COMMON Then
         Me.Controls.Add(Me.egProject)
+#End If
         Me.Name = "ProjectTree"
         Me.Size = New System.Drawing.Size(327, 398)
         CType(Me.tvwProject, System.ComponentModel.ISupportInitialize).EndInit()
+#If PRESENTATION_COMMON Then
         CType(Me.egProject, System.ComponentModel.ISupportInitialize).EndInit()
+#End If
         CType(Me.BehaviorManager1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 
@@ -291,7 +301,9 @@ Partial Public Class ProjectTree
     ''' sent behind it.
     ''' </summary>
     Friend WithEvents tvwProject As CYSADEX.Core.Forms.ExplorerTree
+#If PRESENTATION_COMMON Then
     Friend WithEvents egProject As CYSADEX.Presentation.Common.ExplorerGrid
+#End If
     Friend WithEvents gcId As DevExpress.XtraTreeList.Columns.TreeListColumn
     Friend WithEvents gcTitle As DevExpress.XtraTreeList.Columns.TreeListColumn
     Friend WithEvents gcOrderCode As DevExpress.XtraTreeList.Columns.TreeListColumn
@@ -355,7 +367,7 @@ Partial Public Class ProjectTree
 
     Private _DataSource As ProjectItem
 
-    Public Event PartListCalled As Action(Of Boolean, String)
+    Public Event PartListCalled As Action(Of Boolean, String) Implements IProjectDisplay.PartListCalled
 
 #End Region
 

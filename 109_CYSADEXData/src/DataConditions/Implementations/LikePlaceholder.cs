@@ -8,6 +8,7 @@ namespace CYSADEX.Data.DataConditions.Implementations
         None = 0,
         Left = 1,
         Right = 2,
-        Both = 3
+        Both = 3,
+        BeforeAndAfter = Both
     }
 }
