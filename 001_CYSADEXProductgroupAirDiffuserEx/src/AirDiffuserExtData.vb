@@ -924,23 +924,23 @@ Public Class AirDiffuserExtData
                             Return New MinMaxValue()
                     End Select
                 Case "W"
-                    oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Extension1, "WAVESTREAM"))
+                    oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Parameter1, "WAVESTREAM"))
                 Case "SB"
-                    oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Extension1, $"SB-St{NewOrdercode.GetPart("04").GetOption("01").CurrentPresentation}"))
+                    oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Parameter1, $"SB-St{NewOrdercode.GetPart("04").GetOption("01").CurrentPresentation}"))
                 Case "PASS"
-                    oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Extension1, $"PASS {GetFrontplateGeometrie()}"))
+                    oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Parameter1, $"PASS {GetFrontplateGeometrie()}"))
                 Case "RA"
-                    oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Extension1, $"RA {GetSize()} St. 6"))
+                    oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Parameter1, $"RA {GetSize()} St. 6"))
                 Case "HCF"
-                    oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Extension1, $"CENTERFLOW {GetFrontplateGeometrie()}-6"))
+                    oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Parameter1, $"CENTERFLOW {GetFrontplateGeometrie()}-6"))
                 Case "WD"
-                    oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Extension1, $"WAVEDRALL {GetSize()}"))
+                    oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Parameter1, $"WAVEDRALL {GetSize()}"))
                 Case "HKS"
                     ' HKS keys depend on the connection option. A "WK-…" option uses the
                     ' "KS-<width>-WK" row, and every other option uses width plus part 3 in
                     ' "KS-<width>-St<n>".
                     If NewOrdercode.GetPart(0).GetOption(1).CurrentPresentation.Split("-"c).FirstOrDefault() = "WK" Then
-                        oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Extension1, $"KS-{NewOrdercode.GetPart(0).GetOption(0).CurrentPresentation}-WK"))
+                        oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Parameter1, $"KS-{NewOrdercode.GetPart(0).GetOption(0).CurrentPresentation}-WK"))
                     Else
                         Dim Width As Double
                         ' The width option may carry a suffix after "-". If neither parse
@@ -949,7 +949,7 @@ Public Class AirDiffuserExtData
                         If Not Double.TryParse(NewOrdercode.GetPart(0).GetOption(0).CurrentPresentation, Width) Then
                             Double.TryParse(NewOrdercode.GetPart(0).GetOption(0).CurrentPresentation.Split("-"c)(0), Width)
                         End If
-                        oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Extension1, $"KS-{Width}-St{NewOrdercode.GetPart(3).GetOption(0).CurrentPresentation}"))
+                        oWhere = New AndCondition(New EqualCondition(ADDExt_AeroDynamicDataLegacy.Column.Parameter1, $"KS-{Width}-St{NewOrdercode.GetPart(3).GetOption(0).CurrentPresentation}"))
                     End If
                 ' For an unlisted series oWhere stays Nothing when the lookup runs.
                 Case Else

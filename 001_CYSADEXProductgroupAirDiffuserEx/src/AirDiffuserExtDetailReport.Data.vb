@@ -724,7 +724,7 @@ Friend Class AirDiffuserExtDetailReport
             .Add("Picture_0.Path", String.Empty)
             ' At least one valid photo is required. With none, the index yields Nothing and
             ' reading ImageSmall throws. The photo is copied into a new Bitmap.
-            .Add("Picture_0.Bitmap", New Bitmap(photoMediumCollection(0).ImageSmall))
+            .Add("Picture_0.Bitmap", New Bitmap(ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(photoMediumCollection(0).ImageSmall)))
             .Add("Picture_0.DrawBitmap", True)
 
             If _DataObject.OrderCode.Serie = "PCD" Then
@@ -735,7 +735,7 @@ Friend Class AirDiffuserExtDetailReport
 
                 .Add("Picture_1.Show", True)
                 .Add("Picture_1.Path", String.Empty)
-                .Add("Picture_1.Bitmap", picture.First().GetLargeImage().DrawOnCanvas(New Bitmap(800, 600), 10))
+                .Add("Picture_1.Bitmap", ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(picture.First().GetLargeImage()).DrawOnCanvas(New Bitmap(800, 600), 10))
                 .Add("Picture_1.DrawBitmap", True)
 
 
@@ -754,12 +754,12 @@ Friend Class AirDiffuserExtDetailReport
 
                 .Add("Picture_1.Show", True)
                 .Add("Picture_1.Path", String.Empty)
-                .Add("Picture_1.Bitmap", photoSketchCollection(1).GetLargeImage().DrawOnCanvas(New Bitmap(800, 600), 10))
+                .Add("Picture_1.Bitmap", ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(photoSketchCollection(1).GetLargeImage()).DrawOnCanvas(New Bitmap(800, 600), 10))
                 .Add("Picture_1.DrawBitmap", True)
                 'SZ 223212 erg.
                 .Add("Picture_2.Show", True)
                 .Add("Picture_2.Path", String.Empty)
-                .Add("Picture_2.Bitmap", photoSketchCollection(2).GetLargeImage().DrawOnCanvas(New Bitmap(800, 600), 10))
+                .Add("Picture_2.Bitmap", ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(photoSketchCollection(2).GetLargeImage()).DrawOnCanvas(New Bitmap(800, 600), 10))
                 .Add("Picture_2.DrawBitmap", True)
             Else
                 Dim photoSketchCollection = (From i In _DataObject.GetMedia()
@@ -767,12 +767,12 @@ Friend Class AirDiffuserExtDetailReport
 
                 .Add("Picture_1.Show", True)
                 .Add("Picture_1.Path", String.Empty)
-                .Add("Picture_1.Bitmap", photoSketchCollection(0).GetLargeImage().DrawOnCanvas(New Bitmap(800, 600), 10))
+                .Add("Picture_1.Bitmap", ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(photoSketchCollection(0).GetLargeImage()).DrawOnCanvas(New Bitmap(800, 600), 10))
                 .Add("Picture_1.DrawBitmap", True)
 
                 .Add("Picture_2.Show", True)
                 .Add("Picture_2.Path", String.Empty)
-                .Add("Picture_2.Bitmap", photoSketchCollection(1).GetLargeImage().DrawOnCanvas(New Bitmap(800, 600), 10))
+                .Add("Picture_2.Bitmap", ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(photoSketchCollection(1).GetLargeImage()).DrawOnCanvas(New Bitmap(800, 600), 10))
                 .Add("Picture_2.DrawBitmap", True)
             End If
 

@@ -47,14 +47,14 @@ Public Class XGrillDetailReport
 
 	Protected Overrides Sub DefineLayout(ByVal LL As ListLabel, ByVal WizardDataAvailable As Boolean)
 
-		Dim eProductType As OrderCode.eProductGroupType
+		Dim eProductType As Tools.Interchange.OrderCode.eProductGroupType
 		Dim fontsize As Double
 		Dim showSupplyAir As Boolean
 		Dim dValue As Double
 
 		' Enum.Parse matches names case-sensitively and throws ArgumentException when ProductType
 		' names no member. Every Define and Create method repeats this parse.
-		eProductType = CType([Enum].Parse(GetType(OrderCode.eProductGroupType), _DataObject.OrderCode.ProductType), OrderCode.eProductGroupType)
+		eProductType = CType([Enum].Parse(GetType(Tools.Interchange.OrderCode.eProductGroupType), _DataObject.OrderCode.ProductType), Tools.Interchange.OrderCode.eProductGroupType)
 
 		showSupplyAir = True
 
@@ -72,7 +72,7 @@ Public Class XGrillDetailReport
 
 		Dim uTop1, uTop2, uTop3, uTop4, uTop5 As Double
 
-		If eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct Then
+		If eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct Then
 			' With wizard data: uTop1 = 82, uTop2 = 82 + 45 = 127, uTop3 = 163. Without: uTop1 =
 			' 90, uTop2 = 155, uTop3 = 191.
 			uTop1 = nTableAddHeight + If(WizardDataAvailable, 33 + 49, 33 + 57)
@@ -88,14 +88,14 @@ Public Class XGrillDetailReport
 			' that is neither induction nor sidewall: 90, 155, 185, 225, 255, 280.
 			uTop1 = nTableAddHeight + If(WizardDataAvailable, 35 + 49, 33 + 57)
 			uTop2 = uTop1 + If(WizardDataAvailable, 70 + dValue, 65)
-			uTop3 = uTop2 + If(WizardDataAvailable, 55, 30) - If(eProductType = OrderCode.eProductGroupType.AirDiffuserInduction, 10, 0) + If(eProductType = OrderCode.eProductGroupType.AirDiffuserSidewall, 5, 0)
+			uTop3 = uTop2 + If(WizardDataAvailable, 55, 30) - If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserInduction, 10, 0) + If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserSidewall, 5, 0)
 			If (Not showSupplyAir) Then
 				uTop2 = uTop1 + 5
 				uTop3 = uTop2 + 10
 			End If
 			' fontsize holds a melnolial position, not a font size. It is exported as UPart4_Top
 			' and used below as a top for tables and the specification.
-			fontsize = uTop3 + If(WizardDataAvailable, 25, 40) - If(eProductType = OrderCode.eProductGroupType.AirDiffuserInduction, 10, 0)
+			fontsize = uTop3 + If(WizardDataAvailable, 25, 40) - If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserInduction, 10, 0)
 			uTop4 = fontsize + 30
 			uTop5 = uTop4 + 25
 		End If
@@ -115,7 +115,7 @@ Public Class XGrillDetailReport
 		LL.Variables.Add("Picture_1Titel.Left", 17)
 		' An end-duct product with wizard data puts the title at uTop3, other wizard layouts at
 		' uTop2, and layouts without wizard data at uTop1, each minus 7.
-		LL.Variables.Add("Picture_1Titel.Top", If(eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct And WizardDataAvailable, uTop3, If(WizardDataAvailable, uTop2, uTop1)) - 7)
+		LL.Variables.Add("Picture_1Titel.Top", If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct And WizardDataAvailable, uTop3, If(WizardDataAvailable, uTop2, uTop1)) - 7)
 		LL.Variables.Add("Picture_1Titel.Width", 80 - If(WizardDataAvailable, dValue * 4 / 3, 0))
 
 		LL.Variables.Add("Picture_2Titel.Left", If(WizardDataAvailable, 17, 112))
@@ -123,9 +123,9 @@ Public Class XGrillDetailReport
 		LL.Variables.Add("Picture_2Titel.Width", If(WizardDataAvailable, 7, 80))
 		LL.Variables.Add("Picture_2Titel.Height", If(WizardDataAvailable, 60 + dValue, 7))
 
-		LL.Variables.Add("Picture_3Titel.Show", eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct And WizardDataAvailable)
+		LL.Variables.Add("Picture_3Titel.Show", eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct And WizardDataAvailable)
 		LL.Variables.Add("Picture_3Titel.Left", 112)
-		LL.Variables.Add("Picture_3Titel.Top", If(eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct And WizardDataAvailable, uTop3, If(WizardDataAvailable, uTop2, uTop1)) - 5)
+		LL.Variables.Add("Picture_3Titel.Top", If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct And WizardDataAvailable, uTop3, If(WizardDataAvailable, uTop2, uTop1)) - 5)
 		LL.Variables.Add("Picture_3Titel.Width", 80 - If(WizardDataAvailable, dValue * 4 / 3, 0))
 
 		LL.Variables.Add("Acoustics_Titel.Show", False)
@@ -143,7 +143,7 @@ Public Class XGrillDetailReport
 		' With wizard data Picture_2 is a narrow picture at 22; without it, Picture_2 fills the
 		' right column at 112.
 		LL.Variables.Add("Picture_2.Left", If(WizardDataAvailable, 22, 112))
-		LL.Variables.Add("Picture_2.Top", If(eProductType = OrderCode.eProductGroupType.AirDiffuserExtract, uTop1 - 17, If(WizardDataAvailable, uTop1, uTop1 - 6)))
+		LL.Variables.Add("Picture_2.Top", If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserExtract, uTop1 - 17, If(WizardDataAvailable, uTop1, uTop1 - 6)))
 		LL.Variables.Add("Picture_2.Width", If(WizardDataAvailable, 40 + dValue * 3 / 4, 80))
 		LL.Variables.Add("Picture_2.Height", 60 + If(WizardDataAvailable, dValue, 12))
 		LL.Variables.Add("Picture_2.DrawBitmap", False)
@@ -180,7 +180,7 @@ Public Class XGrillDetailReport
 		LL.Variables.Add("DataTable1.Height", 40)
 		LL.Variables.Add("DataTable1.ShowGrid", False)
 		' And binds tighter than Or, so this reads (end duct And headline1_show) Or induction.
-		LL.Variables.Add("DataTable1.HeaderShow", eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct And headline1_show Or eProductType = OrderCode.eProductGroupType.AirDiffuserInduction)
+		LL.Variables.Add("DataTable1.HeaderShow", eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct And headline1_show Or eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserInduction)
 		LL.Variables.Add("DataTable1.HeaderAlign", 0)
 		LL.Variables.Add("DataTable1.HeaderWidth", 80)
 		LL.Variables.Add("DataTable1.NameWidth", 52)
@@ -195,7 +195,7 @@ Public Class XGrillDetailReport
 		LL.Variables.Add("DataTable2.Width", 80)
 		LL.Variables.Add("DataTable2.Height", 40)
 		LL.Variables.Add("DataTable2.ShowGrid", False)
-		LL.Variables.Add("DataTable2.HeaderShow", eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct And headline2_show Or eProductType = OrderCode.eProductGroupType.AirDiffuserInduction)
+		LL.Variables.Add("DataTable2.HeaderShow", eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct And headline2_show Or eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserInduction)
 		LL.Variables.Add("DataTable2.HeaderAlign", 0)
 		LL.Variables.Add("DataTable2.HeaderWidth", 80)
 		LL.Variables.Add("DataTable2.NameWidth", 52)
@@ -236,24 +236,24 @@ Public Class XGrillDetailReport
 		LL.Variables.Add("ResultFirstTable.Show", True)
 		LL.Variables.Add("ResultFirstTable.ShowGrid", True)
 
-		LL.Variables.Add("ResultFirstTable.Header", If(eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct, oTranslating.Translate("End duct mounted"), oTranslating.Translate("Acoustic Data - Supply air")))
+		LL.Variables.Add("ResultFirstTable.Header", If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct, oTranslating.Translate("End duct mounted"), oTranslating.Translate("Acoustic Data - Supply air")))
 		LL.Variables.Add("ResultFirstTable.Left", 17)
-		LL.Variables.Add("ResultFirstTable.Top", If(eProductType = OrderCode.eProductGroupType.AirDiffuserInduction Or eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct, If(WizardDataAvailable And headline1_show And headline2_show, uTop4, fontsize), uTop3))
+		LL.Variables.Add("ResultFirstTable.Top", If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserInduction Or eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct, If(WizardDataAvailable And headline1_show And headline2_show, uTop4, fontsize), uTop3))
 		LL.Variables.Add("ResultFirstTable.Width", 80)
 		LL.Variables.Add("ResultFirstTable.NameWidth", 31)
 		' For an end-duct product with headline2_show True the width is 0 + 6 + 12 = 18. With
 		' headline2_show False it would be 18 + 6 + 12 = 36. Other products get 12.
-		LL.Variables.Add("ResultFirstTable.par1Width", If(eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct, (If(headline2_show, 0, 18) + 6), 0) + 12.0)
-		LL.Variables.Add("ResultFirstTable.par1Show", If(eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct, headline1_show, True))
-		LL.Variables.Add("ResultFirstTable.par2Width", If(eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct, (If(headline1_show, 0, 18) + 6), 0) + 12.0)
-		LL.Variables.Add("ResultFirstTable.par2Show", If(eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct, headline2_show, True))
-		LL.Variables.Add("ResultFirstTable.par3Show", (eProductType <> OrderCode.eProductGroupType.AirDiffuserEndduct))
+		LL.Variables.Add("ResultFirstTable.par1Width", If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct, (If(headline2_show, 0, 18) + 6), 0) + 12.0)
+		LL.Variables.Add("ResultFirstTable.par1Show", If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct, headline1_show, True))
+		LL.Variables.Add("ResultFirstTable.par2Width", If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct, (If(headline1_show, 0, 18) + 6), 0) + 12.0)
+		LL.Variables.Add("ResultFirstTable.par2Show", If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct, headline2_show, True))
+		LL.Variables.Add("ResultFirstTable.par3Show", (eProductType <> Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct))
 
 		LL.Variables.Add("ResultSecondTable.Show", True)
 		LL.Variables.Add("ResultSecondTable.ShowGrid", True)
 
 		LL.Variables.Add("ResultSecondTable.Left", If(bIsOneResultTable, 17, 112))
-		LL.Variables.Add("ResultSecondTable.Top", If(eProductType = OrderCode.eProductGroupType.AirDiffuserInduction Or eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct, If(WizardDataAvailable And headline1_show And headline2_show, uTop4, fontsize), uTop3))
+		LL.Variables.Add("ResultSecondTable.Top", If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserInduction Or eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct, If(WizardDataAvailable And headline1_show And headline2_show, uTop4, fontsize), uTop3))
 		LL.Variables.Add("ResultSecondTable.Width", 80)
 
 		LL.Variables.Add("ResultSecondTable.NameShow", True)
@@ -275,10 +275,10 @@ Public Class XGrillDetailReport
 		Next nPos
 
 
-		If eProductType = OrderCode.eProductGroupType.AirDiffuserExtract Then
+		If eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserExtract Then
 			LL.Variables.Add("ResultSecondTable.Header1", oTranslating.Translate("Extract air") + " (" + oTranslating.Translate("optimized air control blades settings") + ")")
 		Else
-			If eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct Then
+			If eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct Then
 				LL.Variables.Add("ResultSecondTable.Header1", oTranslating.Translate("Side duct mounted"))
 			Else
 				LL.Variables.Add("ResultSecondTable.Header1", oTranslating.Translate("Acoustic Data - Extract air"))
@@ -287,9 +287,9 @@ Public Class XGrillDetailReport
 		LL.Variables.Add("ResultSecondTable.Header1Width", 80)
 		LL.Variables.Add("ResultSecondTable.Header1Show", True)
 
-		LL.Variables.Add("ResultSecondTable.par1Width", If(eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct, (If(headline2_show, 0, 18) + 6), 0) + 12.0)
+		LL.Variables.Add("ResultSecondTable.par1Width", If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct, (If(headline2_show, 0, 18) + 6), 0) + 12.0)
 		LL.Variables.Add("ResultSecondTable.par1Show", True)
-		LL.Variables.Add("ResultSecondTable.par2Width", If(eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct, (If(headline1_show, 0, 18) + 6), 0) + 12.0)
+		LL.Variables.Add("ResultSecondTable.par2Width", If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct, (If(headline1_show, 0, 18) + 6), 0) + 12.0)
 		LL.Variables.Add("ResultSecondTable.par2Show", True)
 		LL.Variables.Add("ResultSecondTable.par3Width", 12.0)
 		LL.Variables.Add("ResultSecondTable.par3Show", True)
@@ -310,9 +310,9 @@ Public Class XGrillDetailReport
 		Select Case showXCube1Table
 			Case Not showSupplyAir
 				showLayoutValues = False
-			Case eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct
+			Case eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct
 				showLayoutValues = WizardDataAvailable
-			Case eProductType = OrderCode.eProductGroupType.AirDiffuserExtract
+			Case eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserExtract
 			Case Else
 				showLayoutValues = True
 		End Select
@@ -329,7 +329,7 @@ Public Class XGrillDetailReport
 
 		LL.Variables.Add("Specification.Show", True)
 		LL.Variables.Add("Specification.Left", 17)
-		LL.Variables.Add("Specification.Top", If(eProductType = OrderCode.eProductGroupType.AirDiffuserInduction Or eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct, If(WizardDataAvailable And headline1_show And headline2_show, uTop5, uTop4), fontsize))
+		LL.Variables.Add("Specification.Top", If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserInduction Or eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct, If(WizardDataAvailable And headline1_show And headline2_show, uTop5, uTop4), fontsize))
 
 		LL.Variables.Add("InfoText.Top", 0)
 
@@ -341,7 +341,7 @@ Public Class XGrillDetailReport
 
 		Dim newUnits = New clsUnits(oSettingsUnit.SystemOfUnitsShortCut)
 		Dim oTranslating = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
-		Dim eProductType = CType([Enum].Parse(GetType(OrderCode.eProductGroupType), _DataObject.OrderCode.ProductType), OrderCode.eProductGroupType)
+		Dim eProductType = CType([Enum].Parse(GetType(Tools.Interchange.OrderCode.eProductGroupType), _DataObject.OrderCode.ProductType), Tools.Interchange.OrderCode.eProductGroupType)
 
 		' The 1×1 bitmaps give every picture variable a Bitmap value. DefinePhotos registers
 		' Picture_1.Bitmap again with the diffuser image.
@@ -373,9 +373,9 @@ Public Class XGrillDetailReport
 		If WizardDataAvailable Then
 			sValueTemp = oTranslating.Translate("Room wizard results")
 		Else
-			If eProductType = OrderCode.eProductGroupType.AirDiffuserEndduct Then
+			If eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct Then
 				sValueTemp = oTranslating.Translate("Heating")
-			ElseIf eProductType = OrderCode.eProductGroupType.AirDiffuserSidewall Then
+			ElseIf eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserSidewall Then
 				sValueTemp = oTranslating.Translate("Grilles arrangement")
 			Else
 				sValueTemp = oTranslating.Translate("Diffusers arrangement")
@@ -427,7 +427,7 @@ Public Class XGrillDetailReport
 	End Sub
 
 	Protected Overrides Sub DefinePhotos(ByVal LL As ListLabel, ByVal WizardDataAvailable As Boolean)
-		Dim eProductType As OrderCode.eProductGroupType
+		Dim eProductType As Tools.Interchange.OrderCode.eProductGroupType
 		Dim sPatternPicture As String = ""
 		Dim sDiffuserPicture As String = ""
 		Dim sArrangementPicture As String = ""
@@ -437,14 +437,14 @@ Public Class XGrillDetailReport
 		Dim xgdata As XGrilleData
 
 		xgdata = TryCast(Me.DataObject, XGrilleData)
-		eProductType = CType([Enum].Parse(GetType(OrderCode.eProductGroupType), _DataObject.OrderCode.ProductType), OrderCode.eProductGroupType)
+		eProductType = CType([Enum].Parse(GetType(Tools.Interchange.OrderCode.eProductGroupType), _DataObject.OrderCode.ProductType), Tools.Interchange.OrderCode.eProductGroupType)
 
 		Select Case eProductType
-			Case OrderCode.eProductGroupType.AirDiffuserCeilingTrack, OrderCode.eProductGroupType.AirDiffuserXCube, OrderCode.eProductGroupType.AirDiffuserInduction
+			Case Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserCeilingTrack, Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserXCube, Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserInduction
 				sDiffuserPictureKey = "S"
 				sArrangementPictureKey = "T"
 
-			Case OrderCode.eProductGroupType.AirGrilles
+			Case Tools.Interchange.OrderCode.eProductGroupType.AirGrilles
 				sPatternPictureKey = _DataObject.OrderCode.Serie
 				sDiffuserPicture = "grilles_airflow.png"
 				sArrangementPicture = "grilles_arrangement.png"
@@ -455,8 +455,8 @@ Public Class XGrillDetailReport
 					sDiffuserPictureKey = "T-ODE"
 				End If
 
-			Case OrderCode.eProductGroupType.AirDiffuserExtract
-			Case OrderCode.eProductGroupType.AirDiffuserEndduct
+			Case Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserExtract
+			Case Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct
 
 		End Select
 
@@ -516,7 +516,7 @@ Public Class XGrillDetailReport
 		Dim oRow As DataRow
 
 		Dim DataTable As DataTable = New DataTable("InputDataTable")
-		Dim eProductType = CType([Enum].Parse(GetType(OrderCode.eProductGroupType), _DataObject.OrderCode.ProductType), OrderCode.eProductGroupType)
+		Dim eProductType = CType([Enum].Parse(GetType(Tools.Interchange.OrderCode.eProductGroupType), _DataObject.OrderCode.ProductType), Tools.Interchange.OrderCode.eProductGroupType)
 
 		With DataTable.Columns
 			.Add("Parameter", Type.GetType("System.String"))
@@ -530,7 +530,7 @@ Public Class XGrillDetailReport
 		oRow("Parameter") = oTranslating.Translate("Volume flow") & " " & "V:"
 		' Extract products leave Value as DBNull but still add the row, so the row order stays
 		' fixed.
-		If Not eProductType = OrderCode.eProductGroupType.AirDiffuserExtract Then
+		If Not eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserExtract Then
 			oRow("Value") = usedUnits.valueWithUnitsToString(_DataObject.AirVolumeflow.Value, clsUnits.eUnit.VolumeFlowRound, " ")
 		End If
 		DataTable.Rows.Add(oRow)

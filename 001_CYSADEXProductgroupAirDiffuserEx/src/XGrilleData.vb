@@ -232,7 +232,7 @@ Public Class XGrilleData
     Public Overridable ReadOnly Property ResultB02 As MinMaxValue
         Get
             'Wurfweite (9.1.6)
-            Me._resultB02.Value = (0.117 * ((Math.Sqrt(Me.AreaGeometrisch) / Me._DistanceL.Value) ^ -1.2) * ((Me.GetHeight() / 1000) - 0.027)) * If(Me.WithCeilingEffect, 1, 0.71)
+            Me._resultB02.Value = (0.117 * ((System.Math.Sqrt(Me.AreaGeometrisch) / Me._DistanceL.Value) ^ -1.2) * ((Me.GetHeight() / 1000) - 0.027)) * If(Me.WithCeilingEffect, 1, 0.71)
             Return Me._resultB02
         End Get
     End Property
@@ -251,7 +251,7 @@ Public Class XGrilleData
     ''' </summary>
     Public Overridable ReadOnly Property ResultVelocityDistanceL As MinMaxValue
         Get
-            Return New MinMaxValue((7.3 * Me.AirVelocityGeo * Math.Sqrt(Me.AreaGeometrisch) / Me._DistanceL.Value) * If(Me.WithCeilingEffect, 1, 0.71))
+            Return New MinMaxValue((7.3 * Me.AirVelocityGeo * System.Math.Sqrt(Me.AreaGeometrisch) / Me._DistanceL.Value) * If(Me.WithCeilingEffect, 1, 0.71))
         End Get
     End Property
 
@@ -263,7 +263,7 @@ Public Class XGrilleData
     Public ReadOnly Property resultStrahlablenkung() As Double
         Get
             'Strahlablenkung (9.1.6)
-            Return 0.0014422 * (Math.Sqrt(1 / ResultAreaGeometrisch.Value)) * ((1 / Me.ResultVelocityGeometrisch.Value) ^ 2) * (Me._DistanceL.Value ^ 3) * Me.DeltaTemperatureZ.Value
+            Return 0.0014422 * (System.Math.Sqrt(1 / ResultAreaGeometrisch.Value)) * ((1 / Me.ResultVelocityGeometrisch.Value) ^ 2) * (Me._DistanceL.Value ^ 3) * Me.DeltaTemperatureZ.Value
         End Get
     End Property
 

@@ -70,18 +70,18 @@ Public Class AirDiffusersCalculationFacade
         If (dpKey.Length > 0) Then
             ' The library takes ltKey before dpKey, which is the reverse of this method's
             ' parameter order.
-            Dim temp As AirDiffuser.Lib.CalculateAcoustics.AcousticResultStructure = AirDiffuser.Lib.CalculateAcoustics.txDP(ltKey, dpKey, volumeFlow, 1.0, 0, 0, modFactor)
+            Dim temp As AirDiffuser.Lib.CalculateAcoustics.AcousticResultStructure = AirDiffuser.Lib.CalculateAcoustics.CalculateSeriesResult(ltKey, dpKey, volumeFlow, 1.0, 0, 0, modFactor)
 
             ' Only the 0° value decides whether all three supply-air angles are added.
-            If (Double.IsNaN(temp.dp(0)) = False) Then
-                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.SupplyAir, 0, temp.LWA(0), temp.NC(0), temp.dp(0)))
-                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.SupplyAir, 45, temp.LWA(1), temp.NC(1), temp.dp(1)))
-                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.SupplyAir, 90, temp.LWA(2), temp.NC(2), temp.dp(2)))
+            If (Double.IsNaN(temp.PressureDrop(0)) = False) Then
+                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.SupplyAir, 0, temp.LWA(0), temp.NoiseCriterion(0), temp.PressureDrop(0)))
+                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.SupplyAir, 45, temp.LWA(1), temp.NoiseCriterion(1), temp.PressureDrop(1)))
+                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.SupplyAir, 90, temp.LWA(2), temp.NoiseCriterion(2), temp.PressureDrop(2)))
             End If
-            If (Double.IsNaN(temp.dp(3)) = False) Then
-                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.ExhaustAir, 0, temp.LWA(3), temp.NC(3), temp.dp(3)))
-                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.ExhaustAir, 45, temp.LWA(4), temp.NC(4), temp.dp(4)))
-                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.ExhaustAir, 90, temp.LWA(5), temp.NC(5), temp.dp(5)))
+            If (Double.IsNaN(temp.PressureDrop(3)) = False) Then
+                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.ExhaustAir, 0, temp.LWA(3), temp.NoiseCriterion(3), temp.PressureDrop(3)))
+                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.ExhaustAir, 45, temp.LWA(4), temp.NoiseCriterion(4), temp.PressureDrop(4)))
+                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.ExhaustAir, 90, temp.LWA(5), temp.NoiseCriterion(5), temp.PressureDrop(5)))
             End If
             temp = Nothing
             ' An empty list becomes Nothing, so callers only have to test for one "no result"
@@ -105,7 +105,7 @@ Public Class AirDiffusersCalculationFacade
     Public Shared Function CalculateVH1(ltKey As String, volumeflow As Double, distanceA As Double, distanceB As Double, distanceH1 As Double, singleRowArrangement As Boolean, ceilingEffect As Boolean, AirDirection As Tools.Zalnero.eAirDirection) As Double
         Dim result As Double = Double.NaN
         If AirDirection = Tools.Zalnero.eAirDirection.SupplyAir Then
-            result = AirDiffuser.Lib.CalculateAeroDynamics.txvh1(ltKey, volumeflow, distanceA, distanceB, distanceH1, singleRowArrangement, ceilingEffect, Nothing)
+            result = AirDiffuser.Lib.CalculateAeroDynamics.GetVelocityH1(ltKey, volumeflow, distanceA, distanceB, distanceH1, singleRowArrangement, ceilingEffect, Nothing)
         End If
         Return result
     End Function
@@ -117,7 +117,7 @@ Public Class AirDiffusersCalculationFacade
     Public Shared Function CalculateVL(ltKey As String, volumeflow As Double, distanceA As Double, distanceB As Double, distanceX As Double, distanceH1 As Double, ceilingEffect As Boolean, singleRowArrangement As Boolean, AirDirection As Tools.Zalnero.eAirDirection) As Double
         Dim result As Double = Double.NaN
         If AirDirection = Tools.Zalnero.eAirDirection.SupplyAir Then
-            result = AirDiffuser.Lib.CalculateAeroDynamics.txvL(ltKey, volumeflow, distanceA, distanceB, distanceX, distanceH1, ceilingEffect, singleRowArrangement)
+            result = AirDiffuser.Lib.CalculateAeroDynamics.GetVolumeFlowLow(ltKey, volumeflow, distanceA, distanceB, distanceX, distanceH1, ceilingEffect, singleRowArrangement)
         End If
         Return result
     End Function
@@ -127,7 +127,7 @@ Public Class AirDiffusersCalculationFacade
         ' VB string comparison treats Nothing as equal to String.Empty, so a Nothing key also
         ' gives NaN.
         If AirDirection = Tools.Zalnero.eAirDirection.SupplyAir AndAlso ltKey <> String.Empty Then
-            result = AirDiffuser.Lib.CalculateAeroDynamics.txDTH1(ltKey, distanceA, distanceB, distanceH1, deltaT, ceilingEffect, singleRowArrangement)
+            result = AirDiffuser.Lib.CalculateAeroDynamics.GetTemperatureDifferenceH1(ltKey, distanceA, distanceB, distanceH1, deltaT, ceilingEffect, singleRowArrangement)
         End If
         Return result
     End Function
@@ -135,7 +135,7 @@ Public Class AirDiffusersCalculationFacade
     Public Shared Function CalculateDTL(ltKey As String, distanceX As Double, distanceH1 As Double, deltaT As Double, ceilingEffect As Boolean, AirDirection As Tools.Zalnero.eAirDirection) As Double
         Dim result As Double = Double.NaN
         If AirDirection = Tools.Zalnero.eAirDirection.SupplyAir Then
-            result = AirDiffuser.Lib.CalculateAeroDynamics.txDTL(ltKey, distanceX, distanceH1, deltaT, ceilingEffect)
+            result = AirDiffuser.Lib.CalculateAeroDynamics.GetTemperatureDifferenceLow(ltKey, distanceX, distanceH1, deltaT, ceilingEffect)
         End If
         Return result
     End Function

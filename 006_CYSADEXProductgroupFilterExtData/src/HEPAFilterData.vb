@@ -323,9 +323,8 @@ Public Class HEPAFilterData
             SetProductData(TryCast(subProductData, FilterMediaData))
             FilterMediaData.CalculatePressureDrop(TryCast(subProductData, FilterMediaData))
             Dim pos As String = Nothing
-            ' The sub-item is attached to this item's Id and gets the same quantity. Its own
-            ' sub-products are not copied.
-            projectService.CreateSubItem(Me.Id, pos, Me.Quantity, subProductData, CYSADEX.Core.Services.CopySubProductsOption.[Nothing])
+            ' The sub-item is attached to this item's Id and gets the same quantity.
+            projectService.CreateSubItem(Me.Id, pos, Me.Quantity, subProductData)
         End If
     End Sub
 
@@ -348,7 +347,7 @@ Public Class HEPAFilterData
         Dim clsUnit As New Tools.Interchange.clsUnits(unitsService.GetSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData).SystemOfUnitsShortCut)
 
         AddDataTableRow(result, "Volume flow", clsUnit.valueWithUnitsToString(AirVolumeflow.Value, Tools.Interchange.clsUnits.eUnit._L_per_s, " "), "", ":")
-        AddDataTableRow(result, "Δp", String.Format("{0} {1}", clsUnit.DisplayValue(AirPressureDrop, Tools.Interchange.clsUnits.eUnit._Pa), clsUnit.get_Unit(Tools.Interchange.clsUnits.eUnit._Pa)), "", ":")
+        AddDataTableRow(result, "Δp", String.Format("{0} {1}", clsUnit.DisplayValue(AirPressureDrop, Tools.Interchange.clsUnits.eUnit._Pa), clsUnit.Unit(Tools.Interchange.clsUnits.eUnit._Pa)), "", ":")
         FillResults(result, clsUnit)
 
     End Sub

@@ -186,7 +186,7 @@ Public Class LabControlAccessoriesModule
 
     Private Sub SendOrderCodeChangedEvent()
         ' The wrapper lets the order code travel in the message as Positions.ICode.
-        Dim codeAdapter As New OrderCodeWrapper(TryCast(ProductDataObject.OrderCode, Object))
+        Dim codeAdapter As New OrderCodeWrapper(TryCast(_LabControlAccessoriesData.OrderCode, Object))
         ServiceLocator.Current.GetInstance(Of INotificationService)().Publish(New OrderCodeChangedMessage(CType(codeAdapter, Positions.ICode)))
     End Sub
 

@@ -211,6 +211,10 @@ Public Enum eOrderCodePart
     cHeatExchangerConnection = HEConnection
     cOutlet = AirDischarge
     cLouvre = AirLeadingBlades
+    StandardOption = 156
+    MaterialSplitter = 157
+    MaterialCore = 158
+    MaterialCover = 159
 End Enum
 
 #End Region

@@ -18,6 +18,10 @@ Public Enum eFormatOptions
     ShowOnlyTransmittedOptions = 5
     ShowInvisibleCodes = 6
     ShowInvisibleAccessoryCodes = 7
+    eUseSeriesName = 8
+    WithoutSize = 9
+    SortSizes = 10
+    Mail = 11
     NoUnits = Standard
     Presentation = Standard
     Displayvalues = Standard
@@ -25,6 +29,7 @@ Public Enum eFormatOptions
     cHideRestrictions = Standard
     cShowStandardRestrictions = Standard
     eNoSalesKey = Standard
+    PositionList = Standard
 End Enum
 
 Namespace OrderCode
@@ -367,6 +372,13 @@ Namespace OrderCode
         Slot = Slotdiffuser
         Grid = Grilles
         LinearDiffuser = Linear
+        AirDiffuserEndduct = CInt(2 ^ 25) + 103
+        AirDiffuserInduction = CInt(2 ^ 25) + 104
+        AirDiffuserExtract = CInt(2 ^ 25) + 105
+        AirDiffuserCeilingTrack = CInt(2 ^ 25) + 106
+        AirDiffuserXCube = CInt(2 ^ 25) + 107
+        AirDiffuserSidewall = WallDiffuser
+        AirGrilles = Grilles
 
 
     End Enum

@@ -140,6 +140,58 @@ Imports CYSADEX.Core.Extensions
         Nm = Torque
         degrees = Angle
         unit_count = Number
+        Dimension = DistanceMilliMeter
+        EfficencyRatio = Percent
+        CubicMeterPerHour = AirVolumeflowDiffuser
+        ip = AirPressureDrop
+        UpstreamVelocity = AirVelocity
+        Fraction = Percent
+        Temperature = TemperatureAbsolute
+        utPercent = Percent
+        utTemp = TemperatureAbsolute
+        utAirVelocity = AirVelocity
+        utPressurediff = AirPressureDrop
+        utAirflow = AirVolumeflowDiffuser
+        _Pa = AirPressureDrop
+        _L_per_s = AirVolumeflowDiffuser
+        _m3_per_h = AirVolumeflowDiffuser
+        _mm = DistanceMilliMeter
+        _K = TemperatureRelativ
+        _m_per_s = AirVelocity
+        Volumeflow_m3h = AirVolumeflowDiffuser
+        SoundPowerLevel_dB = SoundPowerLevel
+        Slope = Decibel
+        VolumeFlow_cbmh = AirVolumeflowDiffuser
+        Frequency = SoundPowerLevel
+        PressureLoss = AirPressureDrop
+        DecibelBOctave = Decibel
+        attenuation = Decibel
+        DecibelA = SoundPowerLevel
+        powerLevel = SoundPowerLevel
+        AirVolumeFlow = AirVolumeflowDiffuser
+        DoubleNumber = Number
+        speed = AirVelocity
+        mass = Weight
+        Millimeter = DistanceMilliMeter
+        l_per_s = AirVolumeflowDiffuser
+        kleinelength = DistanceMeter
+        Velocity_Filter = AirVelocity
+        VOL_VOLUME_FLOW = AirVolumeflowDiffuser
+        VEL_UPSTREAM_VELOCITY_FILTER = AirVelocity
+        Additive11 = DistanceMilliMeter
+        eWeightFactor = LWNC
+        eSPL = SoundPowerLevel
+        UnitMasse = DistanceMilliMeter
+        Size = DistanceMilliMeter
+        m3_per_h = AirVolumeflowDiffuser
+        lfMetrohm = DistanceMeter
+        UnitVolumenStrom = AirVolumeflowDiffuser
+        StromVolumenstrom = AirVolumeflowDiffuser
+        UnitGewicht = Weight
+        Kilogram = Weight
+        Permeability = Percent
+        PRATIO = Percent
+        Dimensionless = Percent
     End Enum
 
 #End Region
@@ -164,6 +216,11 @@ Imports CYSADEX.Core.Extensions
         High = 1
         Low = 2
         Both = 3
+        NotSet = None
+        eStandard = None
+        eNothing = None
+        NotDefined = None
+        Surface = None
     End Enum
 
     Public Enum eRoundMethod

@@ -20,6 +20,10 @@ Public Class SilencersOrderCode
         MyBase.New()
     End Sub
 
+    Public Sub New(Value As String)
+        MyBase.New(Value)
+    End Sub
+
     Public Sub New(Value As String, PreviousOrdercode As String)
         MyBase.New()
         ' This is set before parsing and then replaced by the rebuilt standard code, so afterwards
@@ -32,7 +36,7 @@ Public Class SilencersOrderCode
     Protected Overrides Function BuildOrdercode(FormatOption As eFormatOptions, Optional bWithOutStandardOptions As Boolean = False) As String
         Dim s = String.Empty
         Select Case FormatOption
-            Case eFormatOptions.Standard
+            Case eFormatOptions.Standard, eFormatOptions.ShowOnlyTransmittedOptions, eFormatOptions.eUseSeriesName
                 s = String.Join("/", __Part)
             Case eFormatOptions.WithoutSize
                 Dim sSize(), sNewSize() As String
@@ -112,7 +116,7 @@ Public Class SilencersOrderCode
             ' For these series, option rows are stored in a different order from the code
             ' positions, and it maps position io to its row. For MSA, position 1 reads row 5 and
             ' position 5 reads row 1.
-            For io = 0 To Option1.GetUpperBound(0)
+            For io As Integer = 0 To Option1.GetUpperBound(0)
                 Select Case Serie
                     Case "MSA", "XSA"
                         Select Case io
@@ -781,9 +785,197 @@ Public Class SilencersOrderCode
         End Set
     End Property
 
-    Public Overrides WriteOnly Property Diameter() As Double
+    Public Overrides Property Diameter() As Double
+        Get
+            If AttenuatorCategory = AttenuatorCategory.Circular Then Return SizeValue(0)
+            Return Double.NaN
+        End Get
         Set(value As Double)
         End Set
     End Property
+
+    ''' <summary>
+    ''' The size part is width x height x length for splitter series and diameter x length for
+    ''' circular series, in millimetres. The length is always the last entry.
+    ''' </summary>
+    Public Overrides Property Width() As Double
+        Get
+            Return SizeValue(0)
+        End Get
+        Set(value As Double)
+            SetSizeValue(0, value)
+        End Set
+    End Property
+
+    Public Overrides Property Height() As Double
+        Get
+            If AttenuatorCategory = AttenuatorCategory.Circular Then Return SizeValue(0)
+            Return SizeValue(1)
+        End Get
+        Set(value As Double)
+            If AttenuatorCategory <> AttenuatorCategory.Circular Then SetSizeValue(1, value)
+        End Set
+    End Property
+
+    Public Overrides ReadOnly Property Length() As Double
+        Get
+            Return SizeValue(If(Part(eOrderCodePart.Size), String.Empty).Split("x"c).Length - 1)
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property VDI800() As String
+        Get
+            Return String.Empty
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The series part reads series and splitter thickness, then slot width, splitter count and
+    ''' the position letters, e.g. "MSA200-100-4-PL" gives MSA, 200, 100, 4, P, L. RKA codes
+    ''' carry their type letter after the thickness ("RKA200A-..."), so slot width and count move
+    ''' one place on.
+    ''' </summary>
+    Public ReadOnly Property SplitterThickness() As String
+        Get
+            Return PartOptions(eOrderCodePart.Serie)(1)
+        End Get
+    End Property
+
+    Public ReadOnly Property SlotWidth() As String
+        Get
+            Return PartOptions(eOrderCodePart.Serie)(SlotWidthIndex)
+        End Get
+    End Property
+
+    Public ReadOnly Property SplitterAmount() As String
+        Get
+            Return PartOptions(eOrderCodePart.Serie)(SlotWidthIndex + 1)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A single splitter has slot width 0 and count 1 ("MKA200-0-1-F").
+    ''' </summary>
+    Public ReadOnly Property IsSplitterOnly() As Boolean
+        Get
+            Return If(Part(eOrderCodePart.Serie), String.Empty).Contains("-0-1")
+        End Get
+    End Property
+
+    Private ReadOnly Property SlotWidthIndex() As Integer
+        Get
+            Return If(Serie = "RKA", 3, 2)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The options of one part. The series part is split as described at SplitterThickness, the
+    ''' size part at its "x", any other part at its "-". Missing positions read as empty, so every
+    ''' result has at least eight positions.
+    ''' </summary>
+    Public Function PartOptions(n As eOrderCodePart) As String()
+        Dim result As New List(Of String)
+        Dim sPart As String = If(Part(n), String.Empty)
+        Select Case n
+            Case eOrderCodePart.Serie
+                Dim tokens() As String = sPart.Split("-"c)
+                Dim sSerie As String = Serie
+                result.Add(sSerie)
+                Dim rest As String = tokens(0).Substring(Math.Min(sSerie.Length, tokens(0).Length))
+                Dim digits As New String(rest.TakeWhile(Function(c) Char.IsDigit(c)).ToArray())
+                result.Add(digits)
+                If rest.Length > digits.Length Then result.Add(rest.Substring(digits.Length))
+                For i = 1 To tokens.GetUpperBound(0)
+                    If AttenuatorCategory <> AttenuatorCategory.Circular AndAlso i = tokens.GetUpperBound(0) AndAlso tokens(i).Length > 0 AndAlso tokens(i).All(Function(c) Char.IsLetter(c)) Then
+                        result.AddRange(tokens(i).Select(Function(c) c.ToString()))
+                    Else
+                        result.Add(tokens(i))
+                    End If
+                Next
+            Case eOrderCodePart.Size
+                result.AddRange(sPart.Split("x"c))
+            Case Else
+                result.AddRange(sPart.Split("-"c))
+        End Select
+        While result.Count < 8
+            result.Add(String.Empty)
+        End While
+        Return result.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' One order code per part of a unit that is delivered split (see SplitSizePartsForSplitters):
+    ''' width and splitters are shared out across the width parts, the height as PartSizesInHeight
+    ''' gives it and the length evenly, the last part of each taking the remainder.
+    ''' </summary>
+    Public Function OrderCodesOfSplitProducts() As Tools.OrderCode.Ordercode()
+        Dim parts() As Integer = SplitSizePartsForSplitters()
+        Dim result As New List(Of Tools.OrderCode.Ordercode)
+        Dim totalWidth As Integer = CInt(Math.Round(Width))
+        Dim totalLength As Integer = CInt(Math.Round(Length))
+        Dim amount As Integer
+        Integer.TryParse(SplitterAmount, amount)
+        Dim heights() As Integer = PartSizesInHeight(CInt(Math.Round(Height)), parts(1))
+        For iw = 0 To parts(0) - 1
+            Dim w As Integer = SharePart(totalWidth, parts(0), iw)
+            Dim a As Integer = SharePart(amount, parts(0), iw)
+            For Each h In heights
+                For il = 0 To parts(2) - 1
+                    Dim l As Integer = SharePart(totalLength, parts(2), il)
+                    Dim oc As New SilencersOrderCode(ToStringUnmodified(), Me.PreviousOrdercode)
+                    If amount > 0 Then oc.SetSerieOption(oc.SlotWidthIndex + 1, a.ToString())
+                    oc.SetSizeValue(0, w)
+                    oc.SetSizeValue(1, h)
+                    oc.SetSizeValue(2, l)
+                    result.Add(oc)
+                Next
+            Next
+        Next
+        Return result.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Splitters without casing are priced one splitter at a time: slot width 0, count 1 and
+    ''' width 0, so that the code reads as a single splitter (see IsSplitterOnly).
+    ''' </summary>
+    Public Sub PrepareOrderCodeForPrice(oc As SilencersOrderCode)
+        If oc.AttenuatorType = AttenuatorType.AbsorptionSplitter AndAlso Not oc.IsSplitterOnly Then
+            oc.SetSerieOption(oc.SlotWidthIndex, "0")
+            oc.SetSerieOption(oc.SlotWidthIndex + 1, "1")
+            oc.SetSizeValue(0, 0)
+        End If
+    End Sub
+
+    Private Shared Function SharePart(total As Integer, parts As Integer, index As Integer) As Integer
+        If index < parts - 1 Then Return total \ parts
+        Return total - (total \ parts) * (parts - 1)
+    End Function
+
+    Private Function SizeValue(index As Integer) As Double
+        Dim sizes() As String = If(Part(eOrderCodePart.Size), String.Empty).Split("x"c)
+        Dim value As Double
+        If index < 0 OrElse index > sizes.GetUpperBound(0) OrElse Not Double.TryParse(sizes(index), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, value) Then
+            Return Double.NaN
+        End If
+        Return value
+    End Function
+
+    Private Sub SetSizeValue(index As Integer, value As Double)
+        Dim sizes() As String = If(Part(eOrderCodePart.Size), String.Empty).Split("x"c)
+        If index > sizes.GetUpperBound(0) Then Return
+        sizes(index) = CInt(Math.Round(value)).ToString(Globalization.CultureInfo.InvariantCulture)
+        Part(eOrderCodePart.Size) = String.Join("x", sizes)
+    End Sub
+
+    ''' <summary>
+    ''' Writes one "-"-separated value of the series part, counted as in PartOptions.
+    ''' </summary>
+    Private Sub SetSerieOption(index As Integer, value As String)
+        Dim tokens() As String = If(Part(eOrderCodePart.Serie), String.Empty).Split("-"c)
+        Dim iToken As Integer = index - If(Serie = "RKA", 2, 1)
+        If iToken < 1 OrElse iToken > tokens.GetUpperBound(0) Then Return
+        tokens(iToken) = value
+        Part(eOrderCodePart.Serie) = String.Join("-", tokens)
+    End Sub
 
 End Class

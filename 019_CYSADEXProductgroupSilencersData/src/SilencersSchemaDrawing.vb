@@ -82,7 +82,7 @@ Public Class SilencersSchemaDrawing
         End If
 
         ' SKTypeface aus der Schriftart und dem Stil erstellen
-        Dim skTypeface = SKTypeface.FromFamilyName(sysFont.FontFamily.Name, fontStyle)
+        Dim skTypeface = SkiaSharp.SKTypeface.FromFamilyName(sysFont.FontFamily.Name, fontStyle)
 
         ' SKFont aus dem SKTypeface und der Schriftgröße erstellen
         Dim skFont As New SKFont(skTypeface, sysFont.Size, 1, 0)
@@ -238,7 +238,7 @@ Public Class SilencersSchemaDrawing
 
 
         Dim attenuatorFrame = New List(Of IShape3D)()
-        Dim brushes = New Brush() {Brushes.Bisque, Brushes.Wheat, Brushes.Bisque, Brushes.Wheat, Brushes.Wheat, Brushes.Bisque}
+        Dim brushes = New Brush() {Drawing.Brushes.Bisque, Drawing.Brushes.Wheat, Drawing.Brushes.Bisque, Drawing.Brushes.Wheat, Drawing.Brushes.Wheat, Drawing.Brushes.Bisque}
         Dim skPaintArray As SKPaint() = CreateSKPaintArray(brushes)
         Dim attenuatorSlotWidth As Single
         If CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService).GetSettings(Of Core.Settings.Data.SettingsUnitsData)(Nothing).SystemOfUnitsEnum = CYSADEX.Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.Imperial Then

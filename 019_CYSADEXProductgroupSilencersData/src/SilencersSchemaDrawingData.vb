@@ -48,7 +48,7 @@ Public Class SilencersSchemaDrawingData
         _length = Integer.Parse(height.GetOption("03").CurrentPresentation)
         _withCasing = Not genericProduct.Ordercode.ProductType.Equals("Splitter")
         'slotwidth property 2494 is from H-part of ordercode that is not the slot width
-        Dim SlotWidth = genericProduct.TechnicalPropertiesByIdDict(1069)
+        Dim SlotWidth = genericProduct.TechnicalPropertiesByIdDict(PropertiesPool.SlotWidth)
         ' For these series the thickness comes from option 05, and the width falls back to that
         ' thickness when option 04 is absent.
         If _newThicknessLocation Then

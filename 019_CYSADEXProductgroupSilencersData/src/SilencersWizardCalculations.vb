@@ -1344,7 +1344,7 @@ WriteLog:
                                                        bPerfPlate, bBlindFlange, bAngleFrame)
         ' Weight is calculated from sizes converted from millimetres to metres.
         Dim dWeight As Double = SilencersCalculation.Weight(sProductType, nSplThickness / 1000, nSlotWidth / 1000, nSplitters, _
-                                                    nWidth / 1000, nHeight / 1000, nLength / 1000, bPerfPlate, bBlindFlange)
+                                                    nWidth / 1000, nHeight / 1000, nLength / 1000, bPerfPlate, bBlindFlange, bAngleFrame)
 
         Dim aResult As String() = AddResultToList(stlResults, sRetOrderCode, nSplThickness, nSplitters, nWidth, nHeight, nLength, _
                                                     dWeight, dRetDeltaP, dLw, dRetVelSlot, dDe, sSerie)

@@ -81,5 +81,10 @@ Public Enum OrderCodePart
     Complete = 57
     Description = 58
     Option3 = 59
+    StandardOption = 60
+    MaterialSplitter = 61
+    MaterialCore = 62
+    MaterialCover = 63
+    Invalid = UnKnown
 
 End Enum

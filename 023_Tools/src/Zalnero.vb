@@ -30,6 +30,7 @@ Public Module Zalnero
 		Both
 		Supply = SupplyAir
 		Extract = ExtractAir
+		ExhaustAir = ExtractAir
 	End Enum
 
 	''' <summary> Identifies the face design (e.g. 500x1000-we-90rf has face design "circular" because of "90rf")  </summary>

@@ -49,6 +49,7 @@ Public Enum PriceType
     SalesPrice = Complete
     EkNetPrice1 = Complete
     IncludingVAT_ExcludingHandlingCosts = Complete
+    Undefined = Complete
 End Enum
 
 ''' <summary>

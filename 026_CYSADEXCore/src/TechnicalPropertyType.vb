@@ -98,7 +98,41 @@ Public Enum TechnicalPropertyType
     [SoundPressureOctave8kHz]
     [AttenuationOctave]
     SoundPower = SoundPowerLevel
+    Upstream = UpstreamVelocity
+    Flow = Volumeflow
+    MaximumVolumeFlow = VolumeflowMax
+    PressureLoss = PressureDrop
 
+    Real = Volumeflow
+    DifferentialPressure = PressureDrop
+    DeltaP = PressureDrop
+    GeneratedLw = GeneratedSoundPowerLevel
+    RadiatedLw = RadiatedSoundPowerLevel
+    LpA = SoundPressureAFilter
+    GeneratedLwOctave1 = Octave0063
+    GeneratedLwOctave2 = Octave0125
+    GeneratedLwOctave3 = Octave0250
+    GeneratedLwOctave4 = Octave0500
+    GeneratedLwOctave5 = Octave1000
+    GeneratedLwOctave6 = Octave2000
+    GeneratedLwOctave7 = Octave4000
+    GeneratedLwOctave8 = Octave8000
+    LpAOctave1 = SoundPressureOctave63Hz
+    LpAOctave2 = SoundPressureOctave125Hz
+    LpAOctave3 = SoundPressureOctave250Hz
+    LpAOctave4 = SoundPressureOctave500Hz
+    LpAOctave5 = SoundPressureOctave1kHz
+    LpAOctave6 = SoundPressureOctave2kHz
+    LpAOctave7 = SoundPressureOctave4kHz
+    LpAOctave8 = SoundPressureOctave8kHz
+    InsertionLoss_Octave63Hz = InsulationLossOctave0063
+    InsertionLoss_Octave125Hz = InsulationLossOctave0125
+    InsertionLoss_Octave250Hz = InsulationLossOctave0250
+    InsertionLoss_Octave500Hz = InsulationLossOctave0500
+    InsertionLoss_Octave1000Hz = InsulationLossOctave1000
+    InsertionLoss_Octave2000Hz = InsulationLossOctave2000
+    InsertionLoss_Octave4000Hz = InsulationLossOctave4000
+    InsertionLoss_Octave8000Hz = InsulationLossOctave8000
 End Enum
 
 ''' <summary>
@@ -135,4 +169,9 @@ Public Enum TechnicalPropertyTypeDiscriminator
     ElementChange1
     ElementChange2
     General = [Default]
+    Volumeflow = [Default]
+    AirSide = [Default]
+    None = [Default]
+    all = [Default]
+    InsertionLoss = InsulationLoss
 End Enum

@@ -18,11 +18,11 @@ Public Class JalleDorWizardConverter
 
     Public Marketareas As String
 
-    Protected CurrentConverterHelper As Services.IConverterHelper
+    Protected CurrentConverterHelper As Core.Services.IConverterHelper
 
     Private _origData As MainWizardData
 
-    Protected Overrides Sub ConvertProjectItem(item As Core.IItem, ByRef sourceOrdercode As String, sourceXmlDocument As XDocument, target As Core.Model.Positions.IProductData, souvenirBag As List(Of Services.AbstractProjectItemConverter.ConversionEvent))
+    Protected Overrides Sub ConvertProjectItem(item As Core.IItem, ByRef sourceOrdercode As String, sourceXmlDocument As XDocument, target As Core.Model.Positions.IProductData, souvenirBag As List(Of Core.Services.AbstractProjectItemConverter.ConversionEvent))
     End Sub
 
     Protected Overrides Function GetTargetSerieId(sourceOrdercode As String) As Integer
@@ -52,9 +52,9 @@ End Class
 ''' keeps its original series.
 ''' </summary>
 Public Class JalleDorWizardConverterHelper
-    Implements Services.IConverterHelper
+    Implements Core.Services.IConverterHelper
 
-    Public Function TryGetOrigSerieBySerie(sourceOrdercode As String, ByRef origSerie As String) As Boolean Implements Services.IConverterHelper.TryGetOrigSerieBySerie
+    Public Function TryGetOrigSerieBySerie(sourceOrdercode As String, ByRef origSerie As String) As Boolean Implements Core.Services.IConverterHelper.TryGetOrigSerieBySerie
         Dim success As Boolean = True
         Dim boolValue As Boolean = True
         ' Select Case True: the first Case whose condition is True wins, so prefix order
@@ -118,7 +118,7 @@ Public Class JalleDorWizardConverterHelper
         Return success
     End Function
 
-    Public Function TryGetSerieNameBySerie(orderCode As String, ByRef targetSerie As String) As Boolean Implements Services.IConverterHelper.TryGetSerieNameBySerie
+    Public Function TryGetSerieNameBySerie(orderCode As String, ByRef targetSerie As String) As Boolean Implements Core.Services.IConverterHelper.TryGetSerieNameBySerie
         Dim success As Boolean = True
         Dim soucherItem As Boolean = True
         ' Same first-match rule as above. TVRK has to be tested before TVR.
@@ -166,11 +166,11 @@ Public Class JalleDorWizardConverterHelper
         Return success
     End Function
 
-    Public Function GetSerieName(sourceOrdercode As Core.Model.IOC.IOrderCode) As String Implements Services.IConverterHelper.GetSerieName
+    Public Function GetSerieName(sourceOrdercode As Core.Model.IOC.IOrderCode) As String Implements Core.Services.IConverterHelper.GetSerieName
         Return sourceOrdercode.SerieAlias
     End Function
 
-    Public Function GetSerieDueToMarketArea(origSerie As String) As String Implements Services.IConverterHelper.GetSerieDueToMarketArea
+    Public Function GetSerieDueToMarketArea(origSerie As String) As String Implements Core.Services.IConverterHelper.GetSerieDueToMarketArea
         Throw New NotImplementedException()
     End Function
 End Class

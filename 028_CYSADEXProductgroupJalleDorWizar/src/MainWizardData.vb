@@ -1241,7 +1241,7 @@ Public Class MainWizardData
         ' starts empty and the lookup runs again.
         If _dicELNOLORSignature.Count = 0 Then
 
-            Dim oWCD As IWhereCondition = New AndCondition(New IWhereCondition() {New EqualCondition(SerieLegacy.Column.ProductTypeName, _WizardName)})
+            Dim oWCD As IWhereCondition = New AndCondition(New IWhereCondition() {New EqualCondition(SerieLegacy.Column.ProductType, _WizardName)})
 
             Dim OrderCodeSeries = DirectCast(ServiceLocator.Current.GetInstance(Of ISerieRepository), IRepository(Of SerieLegacy)).Where(oWCD)
             ' Series are sorted by SerieText, and the first series to claim a signature key keeps

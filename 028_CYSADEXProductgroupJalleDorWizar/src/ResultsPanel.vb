@@ -181,7 +181,7 @@ Public Class ResultsPanel
 			' Rows without any photo keep Image as Nothing; otherwise the small image of the first
 			' media item is shown.
 			If mediaservice.GetMediaCollectionByPhotoKey(_dic.Key).Count > 0 Then
-				_di.Image = mediaservice.GetMediaCollectionByPhotoKey(_dic.Key)(0).GetSmallImage
+				_di.Image = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(mediaservice.GetMediaCollectionByPhotoKey(_dic.Key)(0).GetSmallImage)
 			End If
 			_di.Infotext = Translate("_Infotext_" & _dic.Key)
 			_di.Orderdetails = Translate("_Orderdetails_" & _dic.Key)

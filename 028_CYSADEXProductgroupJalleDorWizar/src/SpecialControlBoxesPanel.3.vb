@@ -304,7 +304,7 @@ Partial Public Class SpecialControlBoxesPanel
 
     Private Function GETControllerType() As String
 
-        Dim _ControllerType As String = Common.SpecialContolBoxStuff.GetJalleDorDPController
+        Dim _ControllerType = Common.SpecialContolBoxStuff.GetJalleDorDPController
 
     End Function
 

@@ -398,7 +398,7 @@ Partial Public Class StandardControlBoxesPanel
     If Me.gridViewBoxesAndComponents.FocusedRowHandle <> Integer.MinValue Then
       ' Read the focused row before deleting. After DeleteFentarioNetData and the refresh, the
       ' focused handle would point at a different row.
-      Dim currentFentarioNetData As Common.IFentarioNetData = DirectCast(gridViewBoxesAndComponents.GetFocusedRow(), Common.IFentarioNetData)
+      Dim currentFentarioNetData As IFentarioNetData = DirectCast(gridViewBoxesAndComponents.GetFocusedRow(), IFentarioNetData)
       currentRow = GetRowIndex()
       _BindingData.DeleteFentarioNetData(currentFentarioNetData)
       gridBoxesAndComponents.RefreshDataSource()
@@ -432,7 +432,7 @@ Partial Public Class StandardControlBoxesPanel
   End Sub
 
   Private Sub SetFentarioNetData()
-    _BindingData.SelectedFentarioNetData = DirectCast(gridViewBoxesAndComponents.GetFocusedRow(), Common.IFentarioNetData)
+    _BindingData.SelectedFentarioNetData = DirectCast(gridViewBoxesAndComponents.GetFocusedRow(), IFentarioNetData)
     ' Detach the page-changed handler while InitTab switches tabs. Otherwise that handler would
     ' set FocusedRowHandle to Integer.MinValue and drop the row the user just focused.
     RemoveHandler tcProductTypes.SelectedPageChanged, AddressOf tcProductTypes_SelectedPageChanged

@@ -74,9 +74,9 @@ Public Class WizardDataBinding
     End Property
 
 
-    Public Property WarningList() As List(Of CYSADEX.Productgroup.JalleDor.Common.ITNCWarning)
+    Public Property WarningList() As List(Of ITNCWarning)
 
-        Set(ByVal value As List(Of CYSADEX.Productgroup.JalleDor.Common.ITNCWarning))
+        Set(ByVal value As List(Of ITNCWarning))
             _WizardData.WarningsList = value
         End Set
 

@@ -65,7 +65,7 @@ Public Class WizardPanel
         ' The designer leaves components as Nothing when it adds no components. It must exist
         ' before the DisposerComponent is added.
         If components Is Nothing Then
-            components = New ComponentModel.Container()
+            components = New System.ComponentModel.Container()
         End If
 
         ' disposer component to clean up objects
@@ -161,7 +161,7 @@ Public Class WizardPanel
         ' Until a system is selected, only the first page may be shown. Returning here, before
         ' SuspendLayout, keeps the Suspend/Resume pair below balanced.
         If tcWizardPages.TabPages.Count() = 0 Then Exit Sub
-        If _BindingData.SelectedELNOLORSystem = Common.Constants.eSystemDefinition.none Then
+        If _BindingData.SelectedELNOLORSystem = MainWizardData.eSelectedELNOLORSystem.none Then
             tcWizardPages.SelectedTabPageIndex = 0 'this page info
             Exit Sub
         End If

@@ -16,6 +16,6 @@ Public Interface ISilencerData
   ReadOnly Property InsertionLoss As Octave
 
   ReadOnly Property Length As Integer
-  ReadOnly Property SilencerData As IProductDataBase
+  ReadOnly Property SilencerData As ProductData
 
 End Interface

@@ -715,7 +715,7 @@ Public MustInherit Class ProductData
 
 #Region "attributes for binding to the ui"
 
-    Private _Volumeflow As MinMaxValue
+    Protected _Volumeflow As MinMaxValue
 
     Public Overridable Property Volumeflow As MinMaxValue
         Get

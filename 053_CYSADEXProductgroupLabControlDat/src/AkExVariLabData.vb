@@ -233,20 +233,20 @@ Public Class AkExVariLabData
 				New List(Of CYSADEX.Core.Model.Enumeration.AccessState)({CYSADEX.Core.Model.Enumeration.AccessState.Visible, CYSADEX.Core.Model.Enumeration.AccessState.VisibleAndSelectable}), New List(Of CYSADEX.Core.Model.Enumeration.AccessState)({CYSADEX.Core.Model.Enumeration.AccessState.Visible, CYSADEX.Core.Model.Enumeration.AccessState.VisibleAndSelectable}))
 
 			Dim conditions = New List(Of IWhereCondition)
-			conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.PhotoKey, _newOrdercode.Serie))
-			conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.ControllerTypeKey, controllerComponentKey))
+			conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie))
+			conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Controller, controllerComponentKey))
 			' Safety narrows the lookup only when its option is visible and its signature
 			' state is not 2. Otherwise rows for every safety value stay candidates.
 			If safety IsNot Nothing AndAlso safety.State <> 2 Then
-				conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Safety, safety.SignaturKey))
+				conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, safety.SignaturKey))
 			End If
 			If control IsNot Nothing AndAlso control.State <> 2 Then
 				' OPEN maps to "NO" and CLOSED maps to "NZ", compared ignoring case. Any other
 				' key adds no control filter.
 				If String.Compare("OPEN", control.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-					conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Control, "NO"))
+					conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NO"))
 				ElseIf String.Compare("CLOSED", control.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-					conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Control, "NZ"))
+					conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NZ"))
 				End If
 			End If
 
@@ -285,16 +285,16 @@ Public Class AkExVariLabData
 				New List(Of CYSADEX.Core.Model.Enumeration.AccessState)({CYSADEX.Core.Model.Enumeration.AccessState.Visible, CYSADEX.Core.Model.Enumeration.AccessState.VisibleAndSelectable}), New List(Of CYSADEX.Core.Model.Enumeration.AccessState)({CYSADEX.Core.Model.Enumeration.AccessState.Visible, CYSADEX.Core.Model.Enumeration.AccessState.VisibleAndSelectable}))
 
 			Dim conditions = New List(Of IWhereCondition)
-			conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.PhotoKey, _newOrdercode.Serie))
-			conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.ControllerTypeKey, controllerComponentKey))
+			conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie))
+			conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Controller, controllerComponentKey))
 			If safety IsNot Nothing AndAlso safety.State <> 2 Then
-				conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Safety, safety.SignaturKey))
+				conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, safety.SignaturKey))
 			End If
 			If control IsNot Nothing AndAlso control.State <> 2 Then
 				If String.Compare("OPEN", control.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-					conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Control, "NO"))
+					conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NO"))
 				ElseIf String.Compare("CLOSED", control.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-					conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Control, "NZ"))
+					conditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NZ"))
 				End If
 			End If
 

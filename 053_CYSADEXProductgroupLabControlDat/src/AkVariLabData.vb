@@ -268,7 +268,7 @@ Public Class AkVariLabData
             Dim outgoingSignature As ISignature = Gets(_newOrdercode, "07", "01", New List(Of AccessState)() From {AccessState.NotDefined, AccessState.InDevelopment}, New List(Of AccessState)() From {AccessState.NotDefined, AccessState.InDevelopment})
 
             Dim whereConditions As New List(Of IWhereCondition)
-            Dim condition03 = New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Serie, _newOrdercode.Serie)
+            Dim condition03 = New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie)
             Dim condition04 = New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Controller, controllerSignatureKey)
             whereConditions.Add(condition03)
             whereConditions.Add(condition04)
@@ -283,10 +283,10 @@ Public Class AkVariLabData
             ' key, or a hidden or absent output, adds no output condition.
             If outgoingSignature IsNot Nothing AndAlso outgoingSignature.State <> CYSADEX.Core.Model.Enumeration.AccessStateSignature.Hidden Then
                 If String.Compare("OPEN", outgoingSignature.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-                    Dim condition212 = New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.OutgoingInformation, "NO")
+                    Dim condition212 = New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NO")
                     whereConditions.Add(condition212)
                 ElseIf String.Compare("CLOSED", outgoingSignature.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-                    whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.OutgoingInformation, "NZ"))
+                    whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NZ"))
                 End If
 
             End If
@@ -327,7 +327,7 @@ Public Class AkVariLabData
 
             Dim whereConditions As New List(Of IWhereCondition)
 
-            Dim condition03 = New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Serie, _newOrdercode.Serie)
+            Dim condition03 = New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie)
             Dim condition04 = New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Controller, controllerSignatureKey)
             whereConditions.Add(condition03)
             whereConditions.Add(condition04)
@@ -341,10 +341,10 @@ Public Class AkVariLabData
 
             If outgoingSignature IsNot Nothing AndAlso outgoingSignature.State <> CYSADEX.Core.Model.Enumeration.AccessStateSignature.Hidden Then
                 If String.Compare("OPEN", outgoingSignature.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-                    Dim condition212 = New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.OutgoingInformation, "NO")
+                    Dim condition212 = New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NO")
                     whereConditions.Add(condition212)
                 ElseIf String.Compare("CLOSED", outgoingSignature.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-                    whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.OutgoingInformation, "NZ"))
+                    whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NZ"))
 
                 End If
 

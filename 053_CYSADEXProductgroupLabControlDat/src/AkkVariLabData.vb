@@ -223,21 +223,21 @@ Public Class AkkVariLabData
 
             Dim conditions As New List(Of CYSADEX.Data.DataConditions.Interfaces.IWhereCondition)()
             conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.Series, _newordercode.Serie))
-            conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.Detail_Identifier, Explosionproof))
+            conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.Controller, Explosionproof))
             ' If the electronics signature is missing or hidden, no CodeForProVar condition is
             ' added. More rows may then match, and the lookup yields nothing unless exactly
             ' one is left.
             If ePos IsNot Nothing AndAlso ePos.State <> Core.Model.Enumeration.AccessStateSignature.Hidden Then
-                conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.CodeForProVar, ePos.SignaturKey))
+                conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.Actuator, ePos.SignaturKey))
             End If
 
             If mech IsNot Nothing AndAlso mech.State <> Core.Model.Enumeration.AccessStateSignature.Hidden Then
                 ' Fail-safe keys are compared ignoring case, with OPEN filtering on "NO" and
                 ' CLOSED on "NZ". Any other key adds no CodeforPZD condition.
                 If String.Compare("OPEN", mech.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-                    conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.CodeforPZD, "NO"))
+                    conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NO"))
                 ElseIf String.Compare("CLOSED", mech.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-                    conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.CodeforPZD, "NZ"))
+                    conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NZ"))
                 End If
             End If
 
@@ -276,16 +276,16 @@ Public Class AkkVariLabData
 
             Dim conditions As New List(Of CYSADEX.Data.DataConditions.Interfaces.IWhereCondition)()
             conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.Series, _newordercode.Serie))
-            conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.Detail_Identifier, Explosionproof))
+            conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.Controller, Explosionproof))
             If ePos IsNot Nothing AndAlso ePos.State <> Core.Model.Enumeration.AccessStateSignature.Hidden Then
-                conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.CodeForProVar, ePos.SignaturKey))
+                conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.Actuator, ePos.SignaturKey))
             End If
 
             If mech IsNot Nothing AndAlso mech.State <> Core.Model.Enumeration.AccessStateSignature.Hidden Then
                 If String.Compare("OPEN", mech.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-                    conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.CodeforPZD, "NO"))
+                    conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NO"))
                 ElseIf String.Compare("CLOSED", mech.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-                    conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.CodeforPZD, "NZ"))
+                    conditions.Add(New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NZ"))
                 End If
             End If
 

@@ -160,7 +160,7 @@ Public Class EnConstLabData
                 driveKey = If(_newOrdercode.Serie.StartsWith("LVC"), "", " ")
             End If
             Dim data As IEnumerable(Of VFC_ComponentsForSeriesLegacy)
-            data = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SeriesName, _newOrdercode.Serie), New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.ActuatorShort, driveKey)))
+            data = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie), New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, driveKey)))
             Dim translator As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
             ' The match must be exactly one row. Zero or several rows give an empty name,
             ' which also hides the Controller and UIActuator rows in the options table.
@@ -181,7 +181,7 @@ Public Class EnConstLabData
                 driveKey = If(_newOrdercode.Serie.StartsWith("LVC"), "", " ")
             End If
             Dim data As IEnumerable(Of VFC_ComponentsForSeriesLegacy)
-            data = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SeriesName, _newOrdercode.Serie), New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.ActuatorShort, driveKey)))
+            data = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie), New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, driveKey)))
             Dim translator As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
             If data.Count = 1 Then
                 actuatorname = translator.Translate(data.FirstOrDefault.Actuator)

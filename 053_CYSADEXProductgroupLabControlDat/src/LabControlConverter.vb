@@ -163,7 +163,7 @@ Public Class LabControlConverter
         ' unchanged, ignoring spaces. A successful rule-driven update is reported as a changed
         ' position. Otherwise the position is reported for removal.
         If isUpdateTargetOrdercode AndAlso Not MultipleVersionConversion AndAlso Not String.Equals(Me.OrigOrderCode.Replace(" ", ""), origOc.CurrentPresentation) Then
-            souvenir.eventType = ConversionEventType.ContainsSouvenir
+            souvenir.eventType = ConversionEventType.Conversion
             souvenir.id = item.Id
 
             If TypeOf item Is ProductItem Then
@@ -179,7 +179,7 @@ Public Class LabControlConverter
             souvenirBag.Add(souvenir)
 
         ElseIf Not MultipleVersionConversion AndAlso Not String.Equals(Me.OrigOrderCode.Replace(" ", ""), origOc.CurrentPresentation) Then
-            souvenir.eventType = ConversionEventType.Dropped
+            souvenir.eventType = ConversionEventType.Error
             souvenir.id = item.Id
 
             If TypeOf item Is ProductItem Then
@@ -403,7 +403,7 @@ Public Class LabControlConverter
 
             If Not origSerie.Equals("TAKE_ORIGINAL") Then
 
-                Dim whereCondSerierule As IWhereCondition = New AndCondition(New LikeCondition(SerieLegacy.Column.RootSerieName, origSerie, LikePlaceholder.After), New NotNullCondition(SerieLegacy.Column.SerieAlias))
+                Dim whereCondSerierule As IWhereCondition = New AndCondition(New LikeCondition(SerieLegacy.Column.Serie, origSerie, LikePlaceholder.Right), New NotNullCondition(SerieLegacy.Column.SerieAlias))
                 ' SingleOrDefault requires exactly one matching serie with an alias. More than one
                 ' match throws, and none leaves Nothing to dereference.
                 Dim serieAliass As String = serieRepository.Where(whereCondSerierule).Select(Function(s) s).SingleOrDefault.SerieAlias
@@ -575,7 +575,7 @@ Public Class LabControlConverter
 
                         If items IsNot Nothing Then
                             ' Alle anyType-Elemente abrufen
-                            Dim anytypes As IEnumerable(Of XElement) = GetSubElementsByName(items, "anyType")
+                            Dim anytypes As IEnumerable(Of XElement) = Extensions.XmlDocuments.GetSubElementsByName(items, "anyType")
 
                             'Orderlookup Dictionary with KeyLeaf
                             Dim orderLookup As New Dictionary(Of String, XElement)
@@ -585,22 +585,22 @@ Public Class LabControlConverter
 
                             For Each itemElement As XElement In anytypes
 
-                                Dim xetriebeleaf As XElement = (From x In GetSubElementsByName(itemElement, "_KeyParent")
+                                Dim xetriebeleaf As XElement = (From x In Extensions.XmlDocuments.GetSubElementsByName(itemElement, "_KeyParent")
                                                                 Where x.Attributes.FirstOrDefault.Name.LocalName.Equals("nil")
                                                                 ).FirstOrDefault
 
                                 ' First time parentKeyOptionLab is still empty, cause is set by the Xetriebefamily '
                                 If Not String.IsNullOrEmpty(parentKeyOptionLab) Then
-                                    If GetSubElementsByName(itemElement, "_KeyParent")?.Attributes?.FirstOrDefault?.Value.Equals(parentKeyOptionLab) Then
+                                    If Extensions.XmlDocuments.GetSubElementsByName(itemElement, "_KeyParent")?.Attributes?.FirstOrDefault?.Value.Equals(parentKeyOptionLab) Then
 
-                                        Dim keyLeaf As String = GetSubElementsByName(itemElement, "_KeyLeaf").Value
+                                        Dim keyLeaf As String = Extensions.XmlDocuments.GetSubElementsByName(itemElement, "_KeyLeaf").Value
                                         Dim tmp As XElement = Nothing
 
                                         orderLookup.TryGetValue(keyLeaf, tmp)
                                         If tmp IsNot Nothing Then
                                             orderLookup.Add(keyLeaf, itemElement)
                                         End If
-                                        Dim preSelected As IEnumerable(Of XElement) = GetSubElementsByName(itemElement, "_Presentation")
+                                        Dim preSelected As IEnumerable(Of XElement) = Extensions.XmlDocuments.GetSubElementsByName(itemElement, "_Presentation")
 
                                         If preSelected IsNot Nothing Then
                                             Try
@@ -623,15 +623,15 @@ Public Class LabControlConverter
                                         End If
 
                                         If keyLeaf <> String.Empty Then
-                                            state2 = GetState(GetSubElementsByName(itemElement, "_StateLeaf").FirstOrDefault.Value)
+                                            state2 = GetState(Extensions.XmlDocuments.GetSubElementsByName(itemElement, "_StateLeaf").FirstOrDefault.Value)
                                             targetOC.GetPart("08").GetOption(keyLeaf).SetState(state2)
                                         End If
                                     End If
                                 End If
 
-                                If xetriebeleaf IsNot Nothing AndAlso GetSubElementsByName(itemElement, "_KeyLeaf").Value.Equals("08") Then
-                                    parentKeyOptionLab = GetSubElementsByName(itemElement, "_KeyLeaf").Attributes.FirstOrDefault.Value
-                                    Dim tmp As String = GetSubElementsByName(itemElement, "_StateLeaf").FirstOrDefault.Value
+                                If xetriebeleaf IsNot Nothing AndAlso Extensions.XmlDocuments.GetSubElementsByName(itemElement, "_KeyLeaf").Value.Equals("08") Then
+                                    parentKeyOptionLab = Extensions.XmlDocuments.GetSubElementsByName(itemElement, "_KeyLeaf").Attributes.FirstOrDefault.Value
+                                    Dim tmp As String = Extensions.XmlDocuments.GetSubElementsByName(itemElement, "_StateLeaf").FirstOrDefault.Value
 
                                     state1 = GetState(tmp)
                                     targetOC.GetPart("08").SetState(state1)
@@ -650,9 +650,9 @@ Public Class LabControlConverter
         ' These root values are applied after the leaf walk and outside its Try, so they win for
         ' options 01-03. The walk's values remain only when an element is missing (Value is
         ' Nothing) or holds "NaN".
-        Dim volumeflowMin As String = GetSubElementsByName(sourceXmlDocument.Root, "_VolumeFlowMin").Value
-        Dim volumeFlow2 As String = GetSubElementsByName(sourceXmlDocument.Root, "_VolumeFlow2").Value
-        Dim volumeFlowMax As String = GetSubElementsByName(sourceXmlDocument.Root, "_VolumeFlowMax").Value
+        Dim volumeflowMin As String = Extensions.XmlDocuments.GetSubElementsByName(sourceXmlDocument.Root, "_VolumeFlowMin").Value
+        Dim volumeFlow2 As String = Extensions.XmlDocuments.GetSubElementsByName(sourceXmlDocument.Root, "_VolumeFlow2").Value
+        Dim volumeFlowMax As String = Extensions.XmlDocuments.GetSubElementsByName(sourceXmlDocument.Root, "_VolumeFlowMax").Value
 
         'Volumenstromwerte unterschlagen in OC
         If volumeflowMin IsNot Nothing AndAlso volumeflowMin <> "NaN" Then

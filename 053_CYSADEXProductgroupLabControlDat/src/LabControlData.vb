@@ -601,7 +601,7 @@ Public Class LabControlData
         Return result
     End Function
 
-    Public Function GetMedia() As MediaCollection
+    Public Function GetMedia() As MediaCollection Implements CYSADEX.Core.Model.Media.IMediaSearch.GetMedia
         ' Media are looked up per series without "-Vari" and cached in a shared field. All
         ' instances of that series share one collection until the series changes or the media
         ' viewer is disposed.
@@ -635,7 +635,7 @@ Public Class LabControlData
     ''' Spezifisch für Lab Geräte, da diese variieren.
     ''' </summary>
     ''' <remarks>Wird für die Technikliste verwendet.</remarks>
-    Public Overrides Function CreateOptionsTable(Optional ByVal target As EOptionTableTarget = EOptionTableTarget.Undefined) As DataTable
+    Public Overrides Function CreateOptionsTable(Optional ByVal target As EOptionTableTarget = EOptionTableTarget.SPECIFICATION_TEXT) As DataTable
         Return SpezificData.CreateOptionsTable()
     End Function
 
@@ -735,7 +735,7 @@ Public Class LabControlData
     End Property
 
     <Browsable(False)>
-    Public ReadOnly Property CanHaveCladding As Boolean
+    Public ReadOnly Property CanHaveCladding As Boolean Implements IVolumeFlowControllerData.CanHaveCladding
         Get
             ' False until series data has been set.
             Return _SeriesData IsNot Nothing AndAlso _SeriesData.CanHaveCladding
@@ -743,7 +743,7 @@ Public Class LabControlData
     End Property
 
     <Browsable(False)>
-    Public ReadOnly Property CanHaveSilencer As Boolean
+    Public ReadOnly Property CanHaveSilencer As Boolean Implements IVolumeFlowControllerData.CanHaveSilencer
         Get
             ' Both the series data and the series object must allow a silencer. Silencer
             ' series never receive series data, so for them this is always false.
@@ -758,21 +758,21 @@ Public Class LabControlData
     End Property
 
     <Browsable(False)>
-    Public ReadOnly Property HasConstantVolumeFlow() As Boolean
+    Public ReadOnly Property HasConstantVolumeFlow() As Boolean Implements IVolumeFlowControllerData.HasConstantVolumeFlow
         Get
             Return SpezificData.HasConstantVolumeFlow
         End Get
     End Property
 
     <Browsable(False)>
-    Public ReadOnly Property HasControllerOutput() As Boolean
+    Public ReadOnly Property HasControllerOutput() As Boolean Implements IVolumeFlowControllerData.HasControllerOutput
         Get
             Return SpezificData.HasControllerOutput
         End Get
     End Property
 
     <Browsable(False)>
-    Public ReadOnly Property HasSilencer() As Boolean
+    Public ReadOnly Property HasSilencer() As Boolean Implements IVolumeFlowControllerData.HasSilencer
         Get
             Return _SilencerData IsNot Nothing
         End Get
@@ -797,7 +797,7 @@ Public Class LabControlData
     End Property
 
     <Browsable(False)>
-    Public ReadOnly Property IsSilencer() As Boolean
+    Public ReadOnly Property IsSilencer() As Boolean Implements IVolumeFlowControllerData.IsSilencer
         Get
             ' Any series whose name starts with "TX" or "TS" counts as a silencer.
             Return NewOrdercode.Serie.StartsWith("TX") OrElse NewOrdercode.Serie.StartsWith("TS")
@@ -923,7 +923,7 @@ Public Class LabControlData
         End If
     End Sub
 
-    Public Sub SetSilencerData(ByVal silencer As ISilencerData)
+    Public Sub SetSilencerData(ByVal silencer As ISilencerData) Implements IVolumeFlowControllerData.SetSilencerData
         ' Any other silencer type becomes Nothing, which removes the silencer.
         _SilencerData = TryCast(silencer, LabControlSilencerData)
 
@@ -986,7 +986,7 @@ Public Class LabControlData
         Get
             ' Lab products are exported as universal, everything else as volume-flow
             ' controller.
-            Return If(IsLabControlProduct(), eProductGroupType.FentarioUniversal.ToString(), eProductGroupType.FentarioVolumeflowController.ToString())
+            Return If(IsLabControlProduct(), eProductGroupType.LabControl.ToString(), eProductGroupType.VFController.ToString())
         End Get
     End Property
 
@@ -1025,12 +1025,12 @@ Public Class LabControlData
         Return result
     End Function
 
-    Public Function GetOrderCode() As IOrderCode
+    Public Function GetOrderCode() As IOrderCode Implements IVolumeFlowControllerData.GetOrderCode
         ' Returns a clone so that changes made by the caller do not reach this object.
         Return CType(NewOrdercode.Clone, IOrderCode)
     End Function
 
-    Public Property CladdingType() As Integer
+    Public Property CladdingType() As Integer Implements IVolumeFlowControllerData.CladdingType
         Get
             Return _CladdingType
         End Get
@@ -1039,7 +1039,7 @@ Public Class LabControlData
         End Set
     End Property
 
-    Public Property ConstantVolumeFlow() As Boolean
+    Public Property ConstantVolumeFlow() As Boolean Implements IVolumeFlowControllerData.ConstantVolumeFlow
         Get
             Return _ConstantVolumeFlow
         End Get
@@ -1054,7 +1054,7 @@ Public Class LabControlData
         End Set
     End Property
 
-    Public Property DeltaP() As Double
+    Public Property DeltaP() As Double Implements IVolumeFlowControllerData.DeltaP
         Get
             Return _DeltaP
         End Get
@@ -1068,25 +1068,25 @@ Public Class LabControlData
         End Set
     End Property
 
-    Public Overloads ReadOnly Property HasCladding() As Boolean
+    Public Overloads ReadOnly Property HasCladding() As Boolean Implements IVolumeFlowControllerData.HasCladding
         Get
             Return SpezificData.HasCladding
         End Get
     End Property
 
-    Public Overloads ReadOnly Property HasControllerComponent() As Boolean
+    Public Overloads ReadOnly Property HasControllerComponent() As Boolean Implements IVolumeFlowControllerData.HasControllerComponent
         Get
             Return SpezificData.HasControllerComponent
         End Get
     End Property
 
-    Public Overloads ReadOnly Property HasVolumeFlow() As Boolean
+    Public Overloads ReadOnly Property HasVolumeFlow() As Boolean Implements IVolumeFlowControllerData.HasVolumeFlow
         Get
             Return SpezificData.HasVolumeFlow
         End Get
     End Property
 
-    Public Sub InitSeriesDataRepository()
+    Public Sub InitSeriesDataRepository() Implements IVolumeFlowControllerData.InitSeriesDataRepository
         Dim serie = String.Empty
         ' "AK-Ex-Vari" is mapped to "AK-Vari" instead of being stripped like the others.
         If NewOrdercode.Serie = "AK-Ex-Vari" Then
@@ -1106,9 +1106,9 @@ Public Class LabControlData
         Dim cond As IWhereCondition
         ' Plain RN also loads the RNS rows; the ATEX variant of RN does not.
         If String.Compare(serie, "RN", StringComparison.InvariantCultureIgnoreCase) = 0 AndAlso Not exGroup Then
-            cond = New OrCondition(New EqualCondition(VFC_SeriesLegacy.Column.Serie, "RN"), New EqualCondition(VFC_SeriesLegacy.Column.Serie, "RNS"))
+            cond = New OrCondition(New EqualCondition(VFC_SeriesLegacy.Column.Series, "RN"), New EqualCondition(VFC_SeriesLegacy.Column.Series, "RNS"))
         Else
-            cond = New AndCondition(New EqualCondition(VFC_SeriesLegacy.Column.Serie, serie))
+            cond = New AndCondition(New EqualCondition(VFC_SeriesLegacy.Column.Series, serie))
         End If
 
         seriesTable = GetLegacy_VFC_Series(cond)
@@ -1168,7 +1168,7 @@ Public Class LabControlData
         End Set
     End Property
 
-    Public ReadOnly Property ControlPanelData As LabControlAccessoriesData Implements IVolumeFlowControllerData.ControlPanelData
+    Public ReadOnly Property ControlPanelData As LabControlAccessoriesData
         Get
             ' Reading clears the stored control-panel data when the series does not allow
             ' accessories.
@@ -1180,7 +1180,7 @@ Public Class LabControlData
         End Get
     End Property
 
-    Public ReadOnly Property TransducerData As LabControlAccessoriesData Implements IVolumeFlowControllerData.TransducerData
+    Public ReadOnly Property TransducerData As LabControlAccessoriesData
         Get
             ' Reading clears the stored transducer data when the series does not allow
             ' accessories.
@@ -1192,7 +1192,7 @@ Public Class LabControlData
         End Get
     End Property
 
-    Public Property AdditionalDeviceData As LabControlAccessoriesData Implements IVolumeFlowControllerData.AdditionalDeviceData
+    Public Property AdditionalDeviceData As LabControlAccessoriesData
         Get
             ' Reading clears the stored additional-device data when the series does not allow
             ' accessories.
@@ -1226,7 +1226,7 @@ Public Class LabControlData
     End Property
 
     <Browsable(False)>
-    Public Property SilencerfilterResult As String
+    Public Property SilencerfilterResult As String Implements IVolumeFlowControllerData.SilencerfilterResult
         Get
             ' Reading resets the filter to its initial value when no silencer is possible.
             If Not CanHaveSilencer Then
@@ -1258,8 +1258,8 @@ Public Class LabControlData
         End Get
     End Property
 
-    <GridBrowsable(False)>
-    Public Property VolumeFlowMax() As Double
+    <System.ComponentModel.Browsable(False)>
+    Public Property VolumeFlowMax() As Double Implements IVolumeFlowControllerData.VolumeFlowMax
         Get
             Return _VolumeFlowMax
         End Get
@@ -1293,7 +1293,7 @@ Public Class LabControlData
     Public ReadOnly Property VolumeFlowMaxMapping As Double
         Get
             ' Rounded to a whole number after conversion to the display unit system.
-            Return Math.Round(ServiceLocator.Current.GetInstance(Of ISystemOfUnitsConversionService).ConvertFromSItoUI(VolumeFlowMaxMappingInternal, CType(0, clsUnits.eUnit)))
+            Return System.Math.Round(ServiceLocator.Current.GetInstance(Of ISystemOfUnitsConversionService).ConvertFromSItoUI(VolumeFlowMaxMappingInternal, CType(0, clsUnits.eUnit)))
         End Get
     End Property
 
@@ -1372,8 +1372,8 @@ Public Class LabControlData
         End Get
     End Property
 
-    <GridBrowsable(False)>
-    Public Property VolumeFlowMin() As Double
+    <System.ComponentModel.Browsable(False)>
+    Public Property VolumeFlowMin() As Double Implements IVolumeFlowControllerData.VolumeFlowMin
         Get
             Return _VolumeFlowMin
         End Get
@@ -1391,8 +1391,8 @@ Public Class LabControlData
         End Set
     End Property
 
-    <GridBrowsable(False)>
-    Public Property VolumeFlowMaxCold() As Double
+    <System.ComponentModel.Browsable(False)>
+    Public Property VolumeFlowMaxCold() As Double Implements IVolumeFlowControllerData.VolumeFlowMaxCold
         Get
             Return _VolumeFlowMaxCold
         End Get
@@ -1401,8 +1401,8 @@ Public Class LabControlData
         End Set
     End Property
 
-    <GridBrowsable(False)>
-    Public Property VolumeFlowMinCold() As Double
+    <System.ComponentModel.Browsable(False)>
+    Public Property VolumeFlowMinCold() As Double Implements IVolumeFlowControllerData.VolumeFlowMinCold
         Get
             Return _VolumeFlowMinCold
         End Get
@@ -1954,7 +1954,7 @@ Public Class LabControlData
                     Dim accessoryData = SpezificData.GetAccessoryData()
                     Dim ctrlPanels = accessoryData.Groups.Single(Function(acc) acc.Name = "Control panels").Accessories
                     Dim ctrlPans = ctrlPanels.Where(Function(ctrlPan) ctrlPan.Name = "ControllerBeSeg02")
-                    Dim moduleProvider = ServiceLocator.Current.GetInstance(Of IModuleProvider)(eProductGroupType.FentarioVolumeflowController.ToString)
+                    Dim moduleProvider = ServiceLocator.Current.GetInstance(Of IModuleProvider)(eProductGroupType.VFController.ToString)
                     Dim product = moduleProvider.GetDataByOrderCode(ctrlPans.FirstOrDefault().Ordercode)
                     contrPanelName = product.OrderCodePresentation
                     _ControlPanelData = CType(product, LabControlAccessoriesData)
@@ -2301,7 +2301,7 @@ Public Class LabControlData
                 ' option is set here from code.
                 part.SetState(AccessState.ReadOnly)
                 If part.Title.Equals("Additional functions", StringComparison.CurrentCultureIgnoreCase) Then
-                    For Each codeOption As OrderCodeOption In part.GetOptions()
+                    For Each codeOption As CYSADEX.Core.Model.OC.OrderCodeOption In part.GetOptions()
                         If codeOption.Title.Equals("Additional functions", StringComparison.CurrentCultureIgnoreCase) Then
 
                             ' The LAB selection wins over CLR when both groups have one. With

@@ -34,9 +34,9 @@ Public Class LabControlDataDetailReport
 
 
 #Region "Optionlist"
-    Protected Overrides Function CreateOptionsTable(Optional ByVal target As EOptionTableTarget = EOptionTableTarget.Combined) As DataTable
+    Protected Overrides Function CreateOptionsTable(Optional ByVal target As EOptionTableTarget = EOptionTableTarget.LoadCaption) As DataTable
         ' The target argument is ignored, and the combined option table is always built.
-        Return _DataObject.CreateOptionsTable(EOptionTableTarget.Combined)
+        Return _DataObject.CreateOptionsTable(EOptionTableTarget.REPORT)
     End Function
 
 #End Region
@@ -460,7 +460,7 @@ Public Class LabControlDataDetailReport
         ' rows give 34 - 44 = -10, while 5 rows give -27, which is clamped to -17. The later
         ' sections follow at +90, +35, +25 and +25, so 10 rows put them at 80, 115, 140 and
         ' 165.
-        Dim part0Top As Double = Math.Max(-xSpace, ((3.4 * m_dtOCOptionsTable.Rows.Count) - 44))
+        Dim part0Top As Double = System.Math.Max(-xSpace, ((3.4 * m_dtOCOptionsTable.Rows.Count) - 44))
         Dim part1Top As Double = part0Top + 90
         Dim part2Top As Double = part1Top + 35
         Dim part3Top As Double = part2Top + 25

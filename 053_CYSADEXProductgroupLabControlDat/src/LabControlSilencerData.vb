@@ -42,7 +42,7 @@ Public Class LabControlSilencerData
     Private _InsertionLoss As Octave
 
     <DataMember()>
-    Private _SilencerData As IProductDataBase
+    Private _SilencerData As ProductData
 
 
     ''' <summary>
@@ -57,7 +57,7 @@ Public Class LabControlSilencerData
     ''' </summary>
     ''' <param name="silencer"></param>
     ''' <param name="positionName"></param>
-    Public Sub New(silencer As IProductDataBase, positionName As String)
+    Public Sub New(silencer As ProductData, positionName As String)
         ' VB array bounds are inclusive, so (7) gives eight slots, one per octave band from 63
         ' Hz to 8 kHz.
         Dim tempSilencerGeneratedNoise(7) As Double
@@ -70,7 +70,7 @@ Public Class LabControlSilencerData
 
         ' SMD silencers keep only series, order code, position and product. Width, length,
         ' volume flow and both octaves stay at their defaults.
-        If silencer.OrderCode.PlugInName = Global.Tools.Interchange.OrderCode.eProductGroupType.SMD.ToString Then
+        If silencer.OrderCode.PlugInName = Global.Tools.Interchange.OrderCode.eProductGroupType.SilencersVfc.ToString Then
             _VFCSilencer = True
         Else
             _VFCSilencer = False
@@ -161,7 +161,7 @@ Public Class LabControlSilencerData
         End Get
     End Property
 
-    Public ReadOnly Property SilencerData As IProductDataBase Implements ISilencerData.SilencerData
+    Public ReadOnly Property SilencerData As ProductData Implements ISilencerData.SilencerData
         Get
             Return _SilencerData
         End Get

@@ -311,8 +311,8 @@ Public Class RnRnsConstData
             End If
 
             Dim l As IEnumerable(Of CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy) = Tools.Zalnero.GetLegacy_VFC_ComponentsForSeries(New CYSADEX.Data.DataConditions.Implementations.AndCondition(
-                New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.Serie, _newOrdercode.Serie),
-                New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.SeriesIncludingController, seriesIncludingController)))
+                New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie),
+                New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.ControlComponent, seriesIncludingController)))
 
             Dim t As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)
 
@@ -343,8 +343,8 @@ Public Class RnRnsConstData
             End If
 
             Dim l As IEnumerable(Of CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy) = Tools.Zalnero.GetLegacy_VFC_ComponentsForSeries(New CYSADEX.Data.DataConditions.Implementations.AndCondition(
-                New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.Serie, _newOrdercode.Serie),
-                New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.SeriesIncludingController, seriesIncludingController)))
+                New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie),
+                New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.ControlComponent, seriesIncludingController)))
 
             Dim t As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)
 

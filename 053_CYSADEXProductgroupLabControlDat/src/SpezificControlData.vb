@@ -215,10 +215,10 @@ Public Class TvlkVariLabData
 
             Dim wcs As New List(Of DataConditions.Interfaces.IWhereCondition)
             wcs.Add(New DataConditions.Implementations.EqualCondition(Models.VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie))
-            wcs.Add(New DataConditions.Implementations.EqualCondition(Models.VFC_ComponentsForSeriesLegacy.Column.ControlMode, controlMode))
+            wcs.Add(New DataConditions.Implementations.EqualCondition(Models.VFC_ComponentsForSeriesLegacy.Column.ControlComponent, controlMode))
 
             If ucSignature IsNot Nothing AndAlso ucSignature.State <> AccessStateSignature.Hidden Then
-                wcs.Add(New DataConditions.Implementations.EqualCondition(Models.VFC_ComponentsForSeriesLegacy.Column.UC, ucSignature.SignaturKey))
+                wcs.Add(New DataConditions.Implementations.EqualCondition(Models.VFC_ComponentsForSeriesLegacy.Column.Actuator, ucSignature.SignaturKey))
             End If
 
             Dim cmps = Tools.Zalnero.GetLegacy_VFC_ComponentsForSeries(New DataConditions.Implementations.AndCondition(wcs.ToArray()))
@@ -252,7 +252,7 @@ Public Class TvlkVariLabData
 
             Dim cmps = Tools.Zalnero.GetLegacy_VFC_ComponentsForSeries(New DataConditions.Implementations.AndCondition(New DataConditions.Interfaces.IWhereCondition() {
                                   New DataConditions.Implementations.EqualCondition(Models.VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie),
-                                  New DataConditions.Implementations.EqualCondition(Models.VFC_ComponentsForSeriesLegacy.Column.ControlMode, controlMode)}))
+                                  New DataConditions.Implementations.EqualCondition(Models.VFC_ComponentsForSeriesLegacy.Column.ControlComponent, controlMode)}))
 
             ' Unlike Controller, this lookup has no drive filter, so a series and control mode
             ' with several drive rows gives an empty actuator even when Controller finds one
@@ -470,14 +470,14 @@ Public Class TvmVariData
 
             If controlMode.CurrentSignature.SignaturKey = "None" Then
                 If _newOrdercode.Serie.StartsWith("LVC") Then
-                    wcs.Add(New DataConditions.Implementations.EqualCondition(VFC_ComponentsForSeriesLegacy.Column.ControlMode, ""))
+                    wcs.Add(New DataConditions.Implementations.EqualCondition(VFC_ComponentsForSeriesLegacy.Column.ControlComponent, ""))
                 Else
-                    wcs.Add(New DataConditions.Implementations.EqualCondition(VFC_ComponentsForSeriesLegacy.Column.ControlMode, " "))
+                    wcs.Add(New DataConditions.Implementations.EqualCondition(VFC_ComponentsForSeriesLegacy.Column.ControlComponent, " "))
                 End If
             Else
                 ' This compares against the presentation, while the "None" test above uses the
                 ' signature key.
-                wcs.Add(New DataConditions.Implementations.EqualCondition(VFC_ComponentsForSeriesLegacy.Column.ControlMode, controlMode.CurrentPresentation))
+                wcs.Add(New DataConditions.Implementations.EqualCondition(VFC_ComponentsForSeriesLegacy.Column.ControlComponent, controlMode.CurrentPresentation))
             End If
         End If
 
@@ -485,7 +485,7 @@ Public Class TvmVariData
         If uc.AccessState = AccessState.Undefined OrElse uc.AccessState = AccessState.Releasable Then
             ' LikeCondition with both placeholders matches any UC value that contains the
             ' drive presentation, so a short presentation can match several rows.
-            wcs.Add(New DataConditions.Implementations.LikeCondition(VFC_ComponentsForSeriesLegacy.Column.UC, uc.CurrentPresentation, DataConditions.Implementations.LikePlaceholder.Both))
+            wcs.Add(New DataConditions.Implementations.LikeCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, uc.CurrentPresentation, DataConditions.Implementations.LikePlaceholder.Both))
         End If
 
         ' Several rows may match. The first one returned is used, so the result depends on the

@@ -51,7 +51,7 @@ Public MustInherit Class SpezificVariControlDataBase
             Dim ts = ServiceLocator.Current.GetInstance(Of ITranslatingService)
 
             Dim listselect As IEnumerable(Of CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy) = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New IWhereCondition() {
-                                                   New EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.ProductId, _newOrdercode.SerieAlias)}))
+                                                   New EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.SerieAlias)}))
 
             For Each comp In listselect
                 ' In Visual Basic a Nothing string compares equal to "", so such a row counts
@@ -80,7 +80,7 @@ Public MustInherit Class SpezificVariControlDataBase
             Dim ts = ServiceLocator.Current.GetInstance(Of ITranslatingService)
 
             Dim listselect As IEnumerable(Of CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy) = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New IWhereCondition() {
-                                                   New EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.ProductId, _newOrdercode.SerieAlias)}))
+                                                   New EqualCondition(CYSADEX.Data.Models.VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.SerieAlias)}))
 
             For Each comp In listselect
                 If comp.ControlComponent = _newOrdercode.GetPart("04").GetOption("01").CurrentPresentation And comp.SignalOption = "" Then

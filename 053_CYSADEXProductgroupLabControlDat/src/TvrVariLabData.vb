@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 Imports System.Runtime.Serialization
-Imports CYSADEX.Core.ITranslatingService
+Imports CYSADEX.Core
 Imports CYSADEX.Core.Model
 Imports CYSADEX.Core.Model.Enumeration
 Imports CYSADEX.Core.Model.IOC

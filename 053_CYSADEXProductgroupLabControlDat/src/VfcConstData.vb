@@ -145,7 +145,7 @@ Public Class VfcConstData
                 driveKey = If(_newOrdercode.Serie.StartsWith("LVC"), "", " ")
             End If
             Dim data As IEnumerable(Of VFC_ComponentsForSeriesLegacy)
-            data = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SeriesName, _newOrdercode.Serie), New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.ActuatorShort, driveKey)))
+            data = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie), New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, driveKey)))
             Dim translator As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
             ' Zero or several matching rows give an empty name, which suppresses the
             ' controller rows in the options table.
@@ -166,7 +166,7 @@ Public Class VfcConstData
                 driveKey = If(_newOrdercode.Serie.StartsWith("LVC"), "", " ")
             End If
             Dim data As IEnumerable(Of VFC_ComponentsForSeriesLegacy)
-            data = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SeriesName, _newOrdercode.Serie), New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.ActuatorShort, driveKey)))
+            data = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie), New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, driveKey)))
             Dim translator As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
             If data.Count = 1 Then
                 actuatorname = translator.Translate(data.FirstOrDefault.Actuator)

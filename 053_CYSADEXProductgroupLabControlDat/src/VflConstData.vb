@@ -125,7 +125,7 @@ Public Class VflConstData
             If driveKey = "None" Then
                 driveKey = If(_newOrdercode.Serie.StartsWith("LVC"), "", " ")
             End If
-            Dim data As VFC_ComponentsForSeriesLegacy = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SeriesName, _newOrdercode.Serie), New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.ActuatorShort, driveKey))).FirstOrDefault()
+            Dim data As VFC_ComponentsForSeriesLegacy = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie), New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, driveKey))).FirstOrDefault()
             Dim controllername As String = If(data Is Nothing, String.Empty, translator.Translate(data.Controller))
             Return controllername
         End Get
@@ -138,7 +138,7 @@ Public Class VflConstData
             If driveKey = "None" Then
                 driveKey = If(_newOrdercode.Serie.StartsWith("LVC"), "", " ")
             End If
-            Dim data As VFC_ComponentsForSeriesLegacy = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SeriesName, _newOrdercode.Serie), New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.ActuatorShort, driveKey))).FirstOrDefault()
+            Dim data As VFC_ComponentsForSeriesLegacy = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie), New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, driveKey))).FirstOrDefault()
             Dim actuatorname As String = If(data Is Nothing, String.Empty, translator.Translate(data.Actuator))
 
             Return actuatorname

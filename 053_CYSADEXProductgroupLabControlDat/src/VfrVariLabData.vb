@@ -226,20 +226,20 @@ Public Class VfrVariLabData
             Dim [and] As New List(Of IWhereCondition)
 
             [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie))
-            [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Repertoire, antriebsart))
+            [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Controller, antriebsart))
 
             ' A hidden or missing actor signature adds no Actor filter. The query then covers
             ' every actor of the series and repertoire, so it is more likely to return several
             ' rows and fall back to empty.
-            If actor IsNot Nothing AndAlso Not actor.State = Core.Model.Enumeration.AccessStateSignature.Hidden Then [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actor, actor.SignaturKey))
+            If actor IsNot Nothing AndAlso Not actor.State = Core.Model.Enumeration.AccessStateSignature.Hidden Then [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, actor.SignaturKey))
 
             If switch IsNot Nothing AndAlso Not switch.State = Core.Model.Enumeration.AccessStateSignature.Hidden Then
                 ' Switch key OPEN filters SignalType "NO" and CLOSED filters "NZ", both compared
                 ' case-insensitively. Any other key adds no signal filter, so the match is wider.
                 If String.Compare("OPEN", switch.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-                    [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalType, "NO"))
+                    [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NO"))
                 ElseIf String.Compare("CLOSED", switch.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-                    [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalType, "NZ"))
+                    [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NZ"))
                 End If
             End If
 
@@ -280,15 +280,15 @@ Public Class VfrVariLabData
             Dim [and] As New List(Of IWhereCondition)
 
             [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie))
-            [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Repertoire, antriebsart))
+            [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Controller, antriebsart))
 
-            If actor IsNot Nothing AndAlso Not actor.State = Core.Model.Enumeration.AccessStateSignature.Hidden Then [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actor, actor.SignaturKey))
+            If actor IsNot Nothing AndAlso Not actor.State = Core.Model.Enumeration.AccessStateSignature.Hidden Then [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, actor.SignaturKey))
 
             If switch IsNot Nothing AndAlso Not switch.State = Core.Model.Enumeration.AccessStateSignature.Hidden Then
                 If String.Compare("OPEN", switch.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-                    [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalType, "NO"))
+                    [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NO"))
                 ElseIf String.Compare("CLOSED", switch.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0 Then
-                    [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalType, "NZ"))
+                    [and].Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NZ"))
                 End If
             End If
 

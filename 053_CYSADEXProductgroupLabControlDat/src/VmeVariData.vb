@@ -211,18 +211,18 @@ Public Class VmeVariData
 
 
             Dim whereConditions As New List(Of IWhereCondition)
-            whereConditions.Add(New EqualCondition(DV.Column.Serie, _newOrdercode.Serie))
+            whereConditions.Add(New EqualCondition(DV.Column.Series, _newOrdercode.Serie))
             whereConditions.Add(New EqualCondition(DV.Column.Controller, ControllerPart))
             ' A hidden or unavailable connection type adds no Comp3 filter, which widens the query
             ' and makes several matches more likely.
-            If Not signySize Is Nothing AndAlso Not signySize.State = AccessStateSignature.Hidden Then whereConditions.Add(New EqualCondition(DV.Column.Comp3, signySize.SignaturKey))
+            If Not signySize Is Nothing AndAlso Not signySize.State = AccessStateSignature.Hidden Then whereConditions.Add(New EqualCondition(DV.Column.Actuator, signySize.SignaturKey))
             If Not signyTop Is Nothing AndAlso Not signyTop.State = AccessStateSignature.Hidden Then
                 ' The fail-safe key maps to a Comp4 code, ignoring case: OPEN gives "NO" and
                 ' CLOSED gives "NZ". Any other key adds no Comp4 filter.
                 If String.Compare("OPEN", signyTop.SignaturKey, System.StringComparison.OrdinalIgnoreCase) = 0 Then
-                    whereConditions.Add(New EqualCondition(DV.Column.Comp4, "NO"))
+                    whereConditions.Add(New EqualCondition(DV.Column.SignalOption, "NO"))
                 ElseIf String.Compare("CLOSED", signyTop.SignaturKey, System.StringComparison.OrdinalIgnoreCase) = 0 Then
-                    whereConditions.Add(New EqualCondition(DV.Column.Comp4, "NZ"))
+                    whereConditions.Add(New EqualCondition(DV.Column.SignalOption, "NZ"))
                 End If
 
             End If
@@ -252,14 +252,14 @@ Public Class VmeVariData
             Dim signyTop As ISignature = Gets(_newOrdercode, "07", "01", {AccessState.Open, AccessState.OpenReadOnly}.ToList, {AccessState.Open, AccessState.OpenReadOnly}.ToList)
 
             Dim whereConditions As New List(Of IWhereCondition)
-            whereConditions.Add(New EqualCondition(DV.Column.Serie, _newOrdercode.Serie))
+            whereConditions.Add(New EqualCondition(DV.Column.Series, _newOrdercode.Serie))
             whereConditions.Add(New EqualCondition(DV.Column.Controller, ControllerPart))
-            If Not signySize Is Nothing AndAlso Not signySize.State = AccessStateSignature.Hidden Then whereConditions.Add(New EqualCondition(DV.Column.Comp3, signySize.SignaturKey))
+            If Not signySize Is Nothing AndAlso Not signySize.State = AccessStateSignature.Hidden Then whereConditions.Add(New EqualCondition(DV.Column.Actuator, signySize.SignaturKey))
             If Not signyTop Is Nothing AndAlso Not signyTop.State = AccessStateSignature.Hidden Then
                 If String.Compare("OPEN", signyTop.SignaturKey, System.StringComparison.OrdinalIgnoreCase) = 0 Then
-                    whereConditions.Add(New EqualCondition(DV.Column.Comp4, "NO"))
+                    whereConditions.Add(New EqualCondition(DV.Column.SignalOption, "NO"))
                 ElseIf String.Compare("CLOSED", signyTop.SignaturKey, System.StringComparison.OrdinalIgnoreCase) = 0 Then
-                    whereConditions.Add(New EqualCondition(DV.Column.Comp4, "NZ"))
+                    whereConditions.Add(New EqualCondition(DV.Column.SignalOption, "NZ"))
                 End If
 
             End If

@@ -234,18 +234,18 @@ Public Class VmrVariData
                                         New List(Of AccessState) From {AccessState.Shown, AccessState.Undefined})
             Dim whereConditions As New List(Of IWhereCondition)
             whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie))
-            whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Component, componentDeviceKey))
+            whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Controller, componentDeviceKey))
             If (signatureOp1 IsNot Nothing AndAlso signatureOp1.State <> AccessStateSignature.Void) Then
-                whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Code1, signatureOp1.SignaturKey))
+                whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, signatureOp1.SignaturKey))
             End If
             If (signatureOp2 IsNot Nothing AndAlso signatureOp2.State <> AccessStateSignature.Void) Then
                 ' The match ignores case. "OPEN" filters Assigned to "NO" and "CLOSED" to
                 ' "NZ". Any other key adds no Assigned filter, which can leave several rows
                 ' and so an empty name.
                 If (String.Compare("OPEN", signatureOp2.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0) Then
-                    whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Assigned, "NO"))
+                    whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NO"))
                 ElseIf (String.Compare("CLOSED", signatureOp2.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0) Then
-                    whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Assigned, "NZ"))
+                    whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NZ"))
                 End If
             End If
             Dim deviceComponentData = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(whereConditions.ToArray))
@@ -283,15 +283,15 @@ Public Class VmrVariData
                                         New List(Of AccessState) From {AccessState.Shown, AccessState.Undefined})
             Dim whereConditions As New List(Of IWhereCondition)
             whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie))
-            whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Component, componentDeviceKey))
+            whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Controller, componentDeviceKey))
             If (signatureOp1 IsNot Nothing AndAlso signatureOp1.State <> AccessStateSignature.Void) Then
-                whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Code1, signatureOp1.SignaturKey))
+                whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, signatureOp1.SignaturKey))
             End If
             If (signatureOp2 IsNot Nothing AndAlso signatureOp2.State <> AccessStateSignature.Void) Then
                 If (String.Compare("OPEN", signatureOp2.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0) Then
-                    whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Assigned, "NO"))
+                    whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NO"))
                 ElseIf (String.Compare("CLOSED", signatureOp2.SignaturKey, StringComparison.OrdinalIgnoreCase) = 0) Then
-                    whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Assigned, "NZ"))
+                    whereConditions.Add(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.SignalOption, "NZ"))
                 End If
             End If
             Dim deviceComponentData = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(whereConditions.ToArray))

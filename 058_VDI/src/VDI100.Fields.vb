@@ -1,8 +1,8 @@
 ''' <summary>
 ''' The record fields under the names that the geometry families read them by. Every name reads
-''' the parsed line (sArray): numbered names (V(n), i1, s3, ...) the field at position n as the
-''' code counts it (0 the record type, 1 the record index), the others the field that holds that
-''' value in the record.
+''' the parsed line (sArray): V(n) the field at position n as the code counts it (0 the record
+''' type, 1 the record index), the numbered names (i1, s3, ...) the n-th of Felder, the others
+''' the field that holds that value in the record.
 ''' </summary>
 Partial Public Class VDI000
 
@@ -18,6 +18,13 @@ Partial Public Class VDI000
         Get
             If sArray Is Nothing OrElse n < 0 OrElse n > sArray.GetUpperBound(0) Then Return Nothing
             Return sArray(n)
+        End Get
+    End Property
+
+    ''' <summary>The n-th data field (Felder, counted from 1), Nothing where the line is shorter.</summary>
+    Public ReadOnly Property Feld(n As Integer) As String
+        Get
+            Return V(n + 1)
         End Get
     End Property
 
@@ -395,47 +402,47 @@ Partial Public Class VDI100
 
         Public ReadOnly Property i1 As String
             Get
-                Return V(1)
+                Return Feld(1)
             End Get
         End Property
         Public ReadOnly Property i15 As String
             Get
-                Return V(15)
+                Return Feld(15)
             End Get
         End Property
         Public ReadOnly Property i19 As String
             Get
-                Return V(19)
+                Return Feld(19)
             End Get
         End Property
         Public ReadOnly Property i20 As String
             Get
-                Return V(20)
+                Return Feld(20)
             End Get
         End Property
         Public ReadOnly Property s2 As String
             Get
-                Return V(2)
+                Return Feld(2)
             End Get
         End Property
         Public ReadOnly Property s3 As String
             Get
-                Return V(3)
+                Return Feld(3)
             End Get
         End Property
         Public ReadOnly Property s4 As String
             Get
-                Return V(4)
+                Return Feld(4)
             End Get
         End Property
         Public ReadOnly Property s8 As String
             Get
-                Return V(8)
+                Return Feld(8)
             End Get
         End Property
         Public ReadOnly Property s9 As String
             Get
-                Return V(9)
+                Return Feld(9)
             End Get
         End Property
     End Class

@@ -4,4 +4,9 @@
 Public Enum AttenuatorCategory
     SplitterAttenuator
     CircularAttenuator
+    DASagreed
+    Splitter = SplitterAttenuator
+    Normal = SplitterAttenuator
+    DAS = SplitterAttenuator
+    Circular = CircularAttenuator
 End Enum

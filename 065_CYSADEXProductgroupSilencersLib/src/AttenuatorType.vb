@@ -11,4 +11,19 @@ Public Enum AttenuatorType
     CircularPlastic
     SplitterSet
     CircularWithSplitter
+    Rectangular
+    Circular
+    ERS_Pro
+    Ordinary = SplitterWithCasing
+    WithCasing = SplitterWithCasing
+    AbsorptionSplitter = SplitterWithoutCasing
+    WithoutCasing = SplitterWithoutCasing
+    SplitMountingCaseual = SplitterWithoutCasing
+    FinStabilized = SplitterSet
+    FlexibleConnection = CircularFlexible
+    RoundWithRaster = CircularStiff
+    Stiff = CircularFreeCrossSection
+    Bulge = CircularWithCenterPod
+    StiffPlastic = CircularPlastic
+    Plastic = CircularWithSplitter
 End Enum

@@ -10,4 +10,12 @@ Public Enum SelectionStrategy
     FixedLength
     FixedLengthAndWidth
     FixedWidth
+    AllFixed = FixedAll
+    DiameterFixed = FixedDiameter
+    HeightFixed = FixedHeight
+    HeightAndLengthFixed = FixedHeightAndLength
+    HeightAndWidthFixed = FixedHeightAndWidth
+    LengthFixed = FixedLength
+    LengthAndWidthFixed = FixedLengthAndWidth
+    WidthFixed = FixedWidth
 End Enum

@@ -31,5 +31,33 @@ Public Module SilencersHeaders
         PriceKey
         SerieAlias
         OrdercodeState
+        eOrdercodeRight
+        eType
+        eGroup
+        eDeterminationDe
+        eWarnings
+        eWarnings16
+        eOrdercodeLeft = Ordercode
+        eThickness = SplThickness
+        eSplitter = SplAmount
+        eMinLength = NominalSize
+        eMaxLength = Width
+        eHeight = Height
+        eLength = Length
+        eWeight = Weight
+        eAirPressureDrop = PressureDrop
+        eSoundPowerLevel = LWA
+        eAirVelSlot = v_Slot
+        eDe1 = dB63Hz
+        eDe2 = dB125Hz
+        eDe3 = dB250Hz
+        eDe4 = dB500Hz
+        eDe5 = dB1kHz
+        eDe6 = dB2kHz
+        eDe7 = dB4kHz
+        eDe8 = dB8kHz
+        eIndexNumber = Index
+        eSerie = Serie
+        eKey = [Key]
     End Enum
 End Module

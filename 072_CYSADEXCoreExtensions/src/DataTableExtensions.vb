@@ -8,7 +8,7 @@ Public Module DataTableExtensions
     ''' it is space-padded text. No columns gives an empty string.
     ''' </summary>
     <Extension()>
-    Public Function AsTextTable(self As DataTable, html As Boolean, firstrowisheader As Boolean) As String
+    Public Function AsTextTable(self As DataTable, html As Boolean, Optional firstrowisheader As Boolean = False) As String
         If self.Columns.Count = 0 Then Return String.Empty
 
         Dim result As New StringBuilder

@@ -7,4 +7,6 @@ Public Enum ControllerNumber
     Doppelcontroller
     [Single] = Einzelcontroller
     [Double] = Doppelcontroller
+    _1 = Einzelcontroller
+    _2 = Doppelcontroller
 End Enum

@@ -5,4 +5,10 @@ Public Enum CrossLinking
     DP
     Ethernet
     DoppeltXVerlinkt = DP
+    DISPLAY = DP
+    ControllerAssemblyForDatapoints = DP
+    ControllerAssemblyForTCP = Ethernet
+    [On] = DP
+    None = 2
+    CLP = 3
 End Enum

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 <Global.System.ComponentModel.ToolboxItem(False)> _
-Partial Class DuctInstallationPage : Inherits Productgroup.Services.ProductPage
+Partial Class DuctInstallationPage : Inherits ProductPage
 
     Private components As System.ComponentModel.IContainer
 

@@ -121,7 +121,7 @@ Public Class KSFDuctInstallationResultControl
         dataSource = New BindingList(Of FilterViewModel)()
         Dim currentDataSource As FilterViewModel = Nothing
 
-        For Each filter In filterList
+        For Each filter As Filter_KSFLegacy In filterList
             Dim filterModel As New FilterViewModel(filter)
             dataSource.Add(filterModel)
 
@@ -275,7 +275,7 @@ Public Class KSFDuctInstallationResultControl
     End Sub
 
     Protected Overrides Sub RefreshVolumeflowsInProductView(datalist As BindingList(Of FilterViewModel))
-        For Each filter In datalist
+        For Each filter As FilterViewModel In datalist
             Dim model = filter
             ' These are hard-coded nominal flows per width, height and depth. Other types only
             ' list height 520, with higher flows than triple for the same dimensions.

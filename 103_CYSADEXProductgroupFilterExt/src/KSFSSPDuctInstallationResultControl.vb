@@ -128,7 +128,7 @@ Public Class KSFSSPDuctInstallationResultControl
 
         ' No Exit For here, so if several rows match, the last one wins. SelectRow takes the
         ' first.
-        For Each filter In filters
+        For Each filter As Filter_KSFSSPLegacy In filters
             Dim item = New FilterViewModel(filter)
             datasource.Add(item)
             If DuctInstallationData.OrderCode.GetPart("02").GetOption("01").CurrentPresentation = item.Nenngroesse And DuctInstallationData.OrderCode.GetPart("02").GetOption("02").CurrentPresentation = item.Casings.ToString Then

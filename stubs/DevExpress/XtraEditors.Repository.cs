@@ -81,6 +81,7 @@ namespace DevExpress.XtraEditors.Controls
     public delegate void ChangingEventHandler(object sender, ChangingEventArgs e);
     public class ConvertEditValueEventArgs : EventArgs
     {
+        public ConvertEditValueEventArgs() { }
         public ConvertEditValueEventArgs(object value) { Value = value; }
         public object Value { get; set; }
         public bool Handled { get; set; }
@@ -369,6 +370,7 @@ namespace DevExpress.XtraEditors.Repository
     }
     public class RepositoryItemPopupBase : RepositoryItemButtonEdit
     {
+        public DefaultBoolean AllowDropDownWhenReadOnly { get; set; }
         public ShowDropDown ShowDropDown { get; set; }
         public bool PopupSizeable { get; set; } = true;
         public Size PopupFormSize { get; set; }
@@ -500,6 +502,7 @@ namespace DevExpress.XtraEditors.Repository
         public AppearanceObject AppearanceDropDownHeader { get; } = new AppearanceObject();
         public AppearanceObject AppearanceDropDown { get; } = new AppearanceObject();
         public bool HotTrackItems { get; set; } = true;
+        public int BestFitRowCount { get; set; }
         public void PopulateColumns()
         {
             Columns.Clear();

@@ -540,6 +540,8 @@ namespace DevExpress.XtraGrid.Views.Base
         public bool IsLoading => false;
         public virtual int RowCount => 0;
         public virtual object DataSource => grid?.DataSource;
+        public object GetViewInfo() => GetViewInfoCore();
+        protected virtual object GetViewInfoCore() => null;
         public bool IsDetailView => false;
         protected virtual string ViewName => GetType().Name;
         protected virtual int CheckRowHandle(int currentRowHandle, int newRowHandle) => newRowHandle;
@@ -1187,7 +1189,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public int HorzScrollStep { get; set; }
         public ScrollVisibility VertScrollVisibility { get; set; }
         public ScrollVisibility HorzScrollVisibility { get; set; }
-        public int GroupCount => 0;
+        public int GroupCount { get; set; }
         public bool IsEditing => GridControl?.Grid.IsCurrentCellInEditMode ?? false;
         public XtraEditors.BaseEdit ActiveEditor => null;
         public ColumnViewOptionsSelection OptionsSelectionBase => OptionsSelection;
@@ -1475,7 +1477,11 @@ namespace DevExpress.XtraGrid.Views.Grid
             return info;
         }
         public GridHitInfo CalcHitInfo(int x, int y) => CalcHitInfo(new Point(x, y));
-        public ViewInfo.GridViewInfo GetViewInfo() => new ViewInfo.GridViewInfo(this);
+        public new ViewInfo.GridViewInfo GetViewInfo() => new ViewInfo.GridViewInfo(this);
+        protected override object GetViewInfoCore() => GetViewInfo();
+        XtraGrid.EditForm.Helpers.EditFormController editFormController;
+        void EnsureEditFormController() { if (editFormController == null) editFormController = new XtraGrid.EditForm.Helpers.EditFormController(this); }
+        XtraGrid.EditForm.Helpers.EditFormController EditFormController => editFormController;
         internal DataGridView InnerGrid => Dgv;
         public string GetGroupRowDisplayText(int rowHandle) => "";
         public object GetGroupRowValue(int rowHandle) => null;
@@ -1512,6 +1518,7 @@ namespace DevExpress.XtraGrid.Views.Grid
 
 namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
 {
+    public class GridRowInfo { public int RowHandle { get; set; } public object RowKey { get; set; } }
     public enum GridHitTest { None, Column, ColumnEdge, ColumnButton, ColumnFilterButton, ColumnPanel, RowCell, RowIndicator, RowGroupButton, Row, RowPreview, RowDetail, EmptyRow, GroupPanel, Footer, VScrollBar, HScrollBar, FilterPanel, Band, BandPanel }
     public class GridHitInfo
     {
@@ -1572,6 +1579,7 @@ namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
             ColumnRowHeight = header;
         }
         public GridRowsLoadInfo RowsLoadInfo { get; }
+        public List<GridRowInfo> RowsInfo => Enumerable.Range(0, view.RowCount).Select(h => new GridRowInfo { RowHandle = h, RowKey = view.GetRow(h) }).ToList();
         public GridViewRects ViewRects { get; }
         public int RowHeight { get; }
         public int ColumnRowHeight { get; }
@@ -1686,5 +1694,15 @@ namespace DevExpress.XtraGrid.Registrator
     public class BaseInfoRegistrator { public virtual string ViewName => "BaseView"; public virtual Views.Base.BaseView CreateView(GridControl grid) => null; }
     public class GridInfoRegistrator : BaseInfoRegistrator { public override string ViewName => "GridView"; public override Views.Base.BaseView CreateView(GridControl grid) => new Views.Grid.GridView(grid); }
     public class InfoCollection : Collection<BaseInfoRegistrator> { }
+}
+namespace DevExpress.XtraGrid.EditForm.Helpers
+{
+    public class EditFormController
+    {
+        public EditFormController(Views.Grid.GridView view) { View = view; }
+        public Views.Grid.GridView View { get; }
+        public event EventHandler CloseEditForm;
+        internal void RaiseCloseEditForm() => CloseEditForm?.Invoke(this, EventArgs.Empty);
+    }
 }
 namespace DevExpress.XtraGrid.EditForm.Helpers.Controls { public class EditFormContainer : XtraEditors.XtraUserControl { } }

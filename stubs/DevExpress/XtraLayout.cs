@@ -90,8 +90,12 @@ namespace DevExpress.XtraLayout
     }
     public class OptionsToolTip { public string ToolTip { get; set; } public string ToolTipTitle { get; set; } public ToolTipIconType ToolTipIconType { get; set; } public bool EnableIconToolTip { get; set; } public string IconToolTip { get; set; } }
 
-    public abstract class BaseLayoutItem : Component
+    public abstract class BaseLayoutItem : Component, IBindableComponent
     {
+        ControlBindingsCollection dataBindings;
+        BindingContext bindingContext;
+        public ControlBindingsCollection DataBindings => dataBindings ?? (dataBindings = new ControlBindingsCollection(this));
+        public BindingContext BindingContext { get => bindingContext ?? (bindingContext = new BindingContext()); set => bindingContext = value; }
         string text = "";
         LayoutVisibility visibility;
         Size size;

@@ -79,6 +79,7 @@ namespace DevExpress.XtraTreeList.Columns
 
 namespace DevExpress.XtraTreeList.Nodes
 {
+    public class TreeListAutoFilterNode : TreeListNode { internal TreeListAutoFilterNode(int id, TreeListNodes owner) : base(id, owner) { } }
     public class TreeListNode
     {
         internal readonly Dictionary<object, object> Values = new Dictionary<object, object>();
@@ -248,6 +249,8 @@ namespace DevExpress.XtraTreeList
     public delegate void BeforeExpandEventHandler(object sender, BeforeExpandEventArgs e);
     public class CellValueChangedEventArgs : NodeEventArgs { public CellValueChangedEventArgs(TreeListNode node, TreeListColumn column, object value) : base(node) { Column = column; Value = value; } public TreeListColumn Column { get; } public object Value { get; } }
     public delegate void CellValueChangedEventHandler(object sender, CellValueChangedEventArgs e);
+    public class CustomRowFilterEventArgs : NodeEventArgs { public CustomRowFilterEventArgs(TreeListNode node) : base(node) { Visible = node.Visible; } public object Row => Node.DataRecord; public bool Visible { get; set; } public bool Handled { get; set; } }
+    public delegate void CustomRowFilterEventHandler(object sender, CustomRowFilterEventArgs e);
     public class GetCustomNodeCellStyleEventArgs : NodeEventArgs { public GetCustomNodeCellStyleEventArgs(TreeListNode node, TreeListColumn column, AppearanceObject appearance) : base(node) { Column = column; Appearance = appearance; } public TreeListColumn Column { get; } public AppearanceObject Appearance { get; } }
     public delegate void GetCustomNodeCellStyleEventHandler(object sender, GetCustomNodeCellStyleEventArgs e);
     public class CustomDrawNodeCellEventArgs : EventArgs
@@ -399,6 +402,8 @@ namespace DevExpress.XtraTreeList
         public event BeforeExpandEventHandler BeforeExpand;
         public event NodeEventHandler AfterCheckNode;
         public event CellValueChangedEventHandler CellValueChanged;
+        public event CellValueChangedEventHandler CellValueChanging;
+        public event CustomRowFilterEventHandler CustomRowFilter;
         public event GetCustomNodeCellStyleEventHandler NodeCellStyle;
         public event CustomDrawNodeCellEventHandler CustomDrawNodeCell;
         public event CustomDrawNodeImagesEventHandler CustomDrawNodeImages;
@@ -444,7 +449,7 @@ namespace DevExpress.XtraTreeList
         }
         public TreeListNode AppendNode(object nodeData, TreeListNode parentNode) => (parentNode?.Nodes ?? Nodes).Add(nodeData);
         public TreeListNode AppendNode(object nodeData, int parentNodeId) => AppendNode(nodeData, FindNodeByID(parentNodeId));
-        public TreeListNode AppendNode(object nodeData, TreeListNode parentNode, object tag) { var n = AppendNode(nodeData, parentNode); n.Tag = tag; return n; }
+        public virtual TreeListNode AppendNode(object nodeData, TreeListNode parentNode, object tag) { var n = AppendNode(nodeData, parentNode); n.Tag = tag; return n; }
         public void DeleteNode(TreeListNode node) => node?.Owner.Remove(node);
         public void ClearNodes() => Nodes.Clear();
         public TreeListNode FindNodeByID(int id) => byId.TryGetValue(id, out var n) ? n : null;
@@ -540,6 +545,7 @@ namespace DevExpress.XtraTreeList
         public void LockReloadNodes() => BeginUpdate();
         public void UnlockReloadNodes() => EndUpdate();
         public void ForceInitialize() => RefreshView();
+        public void Refresh(bool reloadNodes) { if (reloadNodes) RefreshDataSource(); else RefreshView(); }
         public void ExpandAll() { foreach (var n in byId.Values) n.Expanded = true; }
         public void CollapseAll() { foreach (var n in byId.Values) n.Expanded = false; }
         public void ExpandToLevel(int level) { foreach (var n in byId.Values) n.Expanded = n.Level < level; }
@@ -552,10 +558,25 @@ namespace DevExpress.XtraTreeList
         public void BestFitColumns() { }
         public void ShowPrintPreview() { }
         public void Print() { }
+        internal void RaiseCellValueChanging(TreeListNode n, TreeListColumn c, object v) => CellValueChanging?.Invoke(this, new CellValueChangedEventArgs(n, c, v));
         internal void RaiseCellValueChanged(TreeListNode n, TreeListColumn c, object v) => CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(n, c, v));
         internal void RefreshView()
         {
             if (updateCount > 0) return;
+            if (CustomRowFilter != null)
+            {
+                updateCount++;
+                try
+                {
+                    foreach (var n in byId.Values.ToList())
+                    {
+                        var a = new CustomRowFilterEventArgs(n);
+                        CustomRowFilter(this, a);
+                        if (a.Handled) n.Visible = a.Visible;
+                    }
+                }
+                finally { updateCount--; }
+            }
             syncing = true;
             view.BeginUpdate();
             try
@@ -603,6 +624,8 @@ namespace DevExpress.XtraTreeList
     {
         readonly TreeList tree;
         public NodesIterator(TreeList tree) { this.tree = tree; }
+        public IEnumerable<TreeListNode> All { get { foreach (var n in tree.Nodes) foreach (var x in Descendants(n)) yield return x; } }
+        static IEnumerable<TreeListNode> Descendants(TreeListNode n) { yield return n; foreach (var c in n.Nodes) foreach (var x in Descendants(c)) yield return x; }
         public void DoOperation(Nodes.Operations.TreeListOperation op) { foreach (var n in tree.Nodes) if (!Visit(n, op)) break; op.FinalizeOperation(); }
         public void DoLocalOperation(Nodes.Operations.TreeListOperation op, TreeListNodes nodes) { foreach (var n in nodes) if (!Visit(n, op)) break; op.FinalizeOperation(); }
         bool Visit(TreeListNode n, Nodes.Operations.TreeListOperation op)

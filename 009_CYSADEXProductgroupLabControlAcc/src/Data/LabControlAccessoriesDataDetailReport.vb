@@ -51,7 +51,7 @@ Namespace Data
 
 		Protected Overrides Sub DefineVariables(ByVal LL As ListLabel, ByVal WizardDataAvailable As Boolean)
 			Dim translationService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
-			Dim media = _DataObject.GetMedia().FirstOrDefault(Function(medium As MediaItem) medium.Type = MediaType.Picture AndAlso medium.IsValid)
+			Dim media = _DataObject.GetMedia().FirstOrDefault(Function(medium As MediaItem) medium.Type = MediaType.ProductPhoto AndAlso medium.IsValid)
 			With LL.Variables
 				.Add("Picture_0.Show", media IsNot Nothing)
 				.Add("Picture_0.DrawBitmap", media IsNot Nothing)

@@ -22,6 +22,12 @@ Public Enum CYSADEXSystemOfUnits
     English = Imperial
     Undefined = INVALID
     universal = INVALID
+    IP = Imperial
+    USCS = Imperial
+    US = Imperial
+    FP = Imperial
+    SI_M3 = SI_with_Meter3PerHour
+    SIBaseUnitsBagFilter = SI_with_LiterPerSeconds
 End Enum
 
 ''' <summary>

@@ -70,5 +70,7 @@ Public Enum eUnit
     CubicMeterPerHour = AirVolumeflowDiffuser
     PressureDrop = AirPressureDrop
     DecibelB = Decibel
+    PressureLoss = AirPressureDrop
+    Frequency = SoundPowerLevel
 End Enum
 End Namespace

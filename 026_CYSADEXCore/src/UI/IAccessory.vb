@@ -30,6 +30,9 @@ Public Interface IAccessory
         Technical = SPECIFICATION_TEXT_INFO
         OnlyTextifSelectedProductData = UI_RESOURCE
         ProductDataSpecificationText = SPECIFICATION_TEXT_INFO
+        PlainText = UI_RESOURCE
+        None = UI_RESOURCE
+        Unassigned = UI_RESOURCE
     End Enum
     ReadOnly Property Info As InfoType
 

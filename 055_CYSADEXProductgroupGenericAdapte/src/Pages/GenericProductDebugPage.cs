@@ -21,8 +21,6 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
     using GenericAdapter.Data;
     using GenericAdapter.Module;
     using GenericAdapter.Properties;
-    using GenericProduct;
-    using Units;
 
     /// <summary>
     ///  This class serves to show the product page for debugging with the input and resulting output.

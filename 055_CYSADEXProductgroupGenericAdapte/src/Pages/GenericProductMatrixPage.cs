@@ -23,8 +23,6 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
     using GenericAdapter.Data;
     using GenericAdapter.Module;
     using GenericAdapter.Properties;
-    using GenericProduct;
-    using Units;
     using Business.Product.Objects;
 
     /// <summary>

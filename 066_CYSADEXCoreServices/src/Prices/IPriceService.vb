@@ -63,7 +63,7 @@ Namespace Prices
         Function GetELNOLORServicesForMarketArea(ByVal handleAuthFailure As Boolean) As List(Of ITNCService)
         Function TryGenerateQuote(ByRef quoteData As Quotation) As Boolean
 
-        Function ConnectOrdercodeWithPrices(ByVal code As IOrdercodeBase, ByVal prices As IDictionary(Of PriceKey, IPrice), ByRef price As IPrice) As Boolean
+        Function ConnectOrdercodeWithPrices(ByVal code As IOrdercodeBase, ByVal prices As IDictionary(Of PriceKey, IPrice), <System.Runtime.InteropServices.Out()> ByRef price As IPrice) As Boolean
         Function ConnectOrdercodeWithStandardVariants(ByVal code As IOrdercodeBase, ByVal standardVariants As IDictionary(Of PriceKey, IStandardVariant), ByRef standardVariant As IStandardVariant) As Boolean
 
         Sub CancelGetPrices(ByVal taskId As String)

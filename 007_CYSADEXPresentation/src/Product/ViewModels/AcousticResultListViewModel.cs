@@ -75,7 +75,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
 
                 foreach (ITechnicalProperty tp in tps.Properties)
                 {
-                    items.Add(new ResultCellTechnicalProperty(this.Business, tp, TechnicalPropertyTarget.Display));
+                    items.Add(new ResultCellTechnicalProperty(this.Business, tp, TechnicalPropertyTarget.Value));
                 }
 
                 _ListItems.Add(items);

@@ -250,20 +250,20 @@ namespace CYSADEX.Presentation.Product.ViewModels
 
             _columnHeaders.Add(new ResultListHeader(Translate("Order code")));
 
-            bool bHasSilencers = Business.Filter is IListFilterSilencers filterSilencers && filterSilencers.SilencerType != ListProductSelectorFilterType.None;
+            bool bHasSilencers = Business.Filter is IListFilterSilencers filterSilencers && filterSilencers.SilencerType != ListProductSelectorFilterType.Without;
 
             if (bHasSilencers)
             {
                 _columnHeaders.Add(new ResultListHeader(Translate("Order code") + ' ' + Translate("Silencer")));
             }
 
-            bool bHasPrefilter = Business.Filter is IListFilterFilterMedia filterMedia && filterMedia.PreFilterType != ListProductSelectorFilterType.None;
+            bool bHasPrefilter = Business.Filter is IListFilterFilterMedia filterMedia && filterMedia.PreFilterType != ListProductSelectorFilterType.Without;
             if (bHasPrefilter)
             {
                 _columnHeaders.Add(new ResultListHeader(Translate("Order code") + ' ' + Translate("Pre filter")));
             }
 
-            bool bHasMainFilter = Business.Filter is IListFilterFilterMedia mediaFilter && mediaFilter.MainFilterType != ListProductSelectorFilterType.None;
+            bool bHasMainFilter = Business.Filter is IListFilterFilterMedia mediaFilter && mediaFilter.MainFilterType != ListProductSelectorFilterType.Without;
             if (bHasMainFilter)
             {
                 _columnHeaders.Add(new ResultListHeader(Translate("Order code") + ' ' + Translate("Main filter")));
@@ -369,7 +369,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
 
                 // The silencer column shows the first accessory of any group. Filter columns
                 // instead look up their fixed group ids.
-                if (Business.Filter is IListFilterSilencers filterSilencers && filterSilencers.SilencerType != ListProductSelectorFilterType.None)
+                if (Business.Filter is IListFilterSilencers filterSilencers && filterSilencers.SilencerType != ListProductSelectorFilterType.Without)
                 {
                     // Bei Bedarf den Ordercode des Schalldämpfers eintragen
                     if (entry.Accessories.Any())
@@ -386,7 +386,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
                 }
 
 
-                if (Business.Filter is IListFilterFilterMedia filterMedia && filterMedia.PreFilterType != ListProductSelectorFilterType.None)
+                if (Business.Filter is IListFilterFilterMedia filterMedia && filterMedia.PreFilterType != ListProductSelectorFilterType.Without)
                 {
                     // Bei Bedarf den Ordercode des Vorfilters eintragen
                     if (entry.Accessories.TryGetValue(ID_PREFILTER_GROUP, out IProduct preFilter))
@@ -401,7 +401,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
                 }
 
 
-                if (Business.Filter is IListFilterFilterMedia filterMedia2 && filterMedia2.MainFilterType != ListProductSelectorFilterType.None)
+                if (Business.Filter is IListFilterFilterMedia filterMedia2 && filterMedia2.MainFilterType != ListProductSelectorFilterType.Without)
                 {
                     // Bei Bedarf den Ordercode des Hauptfilters eintragen
                     if (entry.Accessories.TryGetValue(ID_MAINFILTER_GROUP, out IProduct mainFilter))
@@ -437,7 +437,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
 
 
                     entryRowItems.Add(new ResultListCellPrice(entry, price));
-                    if (Business.Filter is IListFilterSilencers silencerFilter && silencerFilter.SilencerType != ListProductSelectorFilterType.None)
+                    if (Business.Filter is IListFilterSilencers silencerFilter && silencerFilter.SilencerType != ListProductSelectorFilterType.Without)
                     {
                         if (entry.Accessories.Any())
                         {
@@ -453,7 +453,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
                         }
                     }
 
-                    if (Business.Filter is IListFilterFilterMedia filterMedia3 && filterMedia3.PreFilterType != ListProductSelectorFilterType.None)
+                    if (Business.Filter is IListFilterFilterMedia filterMedia3 && filterMedia3.PreFilterType != ListProductSelectorFilterType.Without)
                     {
                         if (entry.Accessories.TryGetValue(ID_PREFILTER_GROUP, out IProduct preFilter))
                         {
@@ -468,7 +468,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
                     }
 
 
-                    if (Business.Filter is IListFilterFilterMedia filterMedia4 && filterMedia4.MainFilterType != ListProductSelectorFilterType.None)
+                    if (Business.Filter is IListFilterFilterMedia filterMedia4 && filterMedia4.MainFilterType != ListProductSelectorFilterType.Without)
                     {
                         if (entry.Accessories.TryGetValue(ID_MAINFILTER_GROUP, out IProduct mainFilter))
                         {

@@ -195,7 +195,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
               // Every valid product must hold the selected property id, or the dictionary indexer
               // throws KeyNotFoundException.
               ITechnicalProperty t = p.TechnicalPropertiesByIdDict[_tabPropertySelectedId];
-              resultCell = new ResultListCellTechnicalPropertyMatrix(p, t, TechnicalPropertyTarget.Unknown) { Row = line.Key, Column = matrixEntry.Key };
+              resultCell = new ResultListCellTechnicalPropertyMatrix(p, t, TechnicalPropertyTarget.Value) { Row = line.Key, Column = matrixEntry.Key };
               matrixLines.Add(resultCell);
               break;
             case MatrixEntryState.ExtraNonSelectable:
@@ -265,7 +265,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
           if (resultCell is ResultListCellTechnicalPropertyMatrix resultListCellTechnicalPropertyMatrix)
           {
             ITechnicalProperty t = resultListCellTechnicalPropertyMatrix.Business.TechnicalPropertiesByIdDict[technicalPropertyId];
-            resultListCellTechnicalPropertyMatrix.SetTechnicalProperty(t, TechnicalPropertyTarget.Unknown);
+            resultListCellTechnicalPropertyMatrix.SetTechnicalProperty(t, TechnicalPropertyTarget.Value);
           }
         }
       }

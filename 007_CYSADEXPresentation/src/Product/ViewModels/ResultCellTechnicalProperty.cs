@@ -37,8 +37,8 @@ namespace CYSADEX.Presentation.Product.ViewModels
                 case TechnicalPropertyTarget.ValueMax:
                 case TechnicalPropertyTarget.ValueMinWarn:
                 case TechnicalPropertyTarget.ValueMaxWarn:
-                case TechnicalPropertyTarget.ExternalValidity:
-                case TechnicalPropertyTarget.ExternalValidityMessage:
+                case TechnicalPropertyTarget.ExternalValidation:
+                case TechnicalPropertyTarget.ExtValMessage:
                 case TechnicalPropertyTarget.ValueDefault:
                     if (e.PropertyName == _targetName)
                     {
@@ -198,7 +198,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
 
             // Both external targets show the external validation message as the cell value,
             // without an icon.
-            if (_target == TechnicalPropertyTarget.ExternalValidity || _target == TechnicalPropertyTarget.ExternalValidityMessage)
+            if (_target == TechnicalPropertyTarget.ExternalValidation || _target == TechnicalPropertyTarget.ExtValMessage)
             {
                 this.Value = _technicalProperty.ExternalValidation.Message;
                 this.ErrorIcon = null;

@@ -53,8 +53,8 @@ namespace CYSADEX.Presentation.Product.ViewModels
                 }
             }
 
-            // Targets ordered after CustomSpecification are rejected.
-            if ((int)target > (int)TechnicalPropertyTarget.CustomSpecification)
+            // Targets ordered after ValueDefault, the last target, are rejected.
+            if ((int)target > (int)TechnicalPropertyTarget.ValueDefault)
                 throw new NotSupportedException();
 
             SetTechnicalProperty(technicalProperty, target);
@@ -171,7 +171,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
                     sb.AppendLine(valueInvalidResult.Message);
                     break;
                 default:
-                    if (_target == TechnicalPropertyTarget.Display)
+                    if (_target == TechnicalPropertyTarget.Value)
                         newValue = _technicalProperty.DisplayValue;
                     else
                         newValue = Math.Round(_technicalProperty.GetValue(_target), _technicalProperty.Precision);

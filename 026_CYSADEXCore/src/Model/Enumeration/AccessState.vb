@@ -44,5 +44,32 @@ Public Enum AccessState
     Relevant = RelevantChangeable
     NonEditable = RelevantNotChangeable
     Show = Visible
+    Disabled = NotRelevant
+    Valid = RelevantChangeable
+    NewValid = RelevantNotChangeable
+    VisibleAndSelectable = RelevantNotChangeable
+    NotDefined = RelevantChangeable
+    InDevelopment = RelevantNotChangeable
+    Shown = RelevantChangeable
+    Open = RelevantChangeable
+    OpenReadOnly = RelevantNotChangeable
+    Mandatory = RelevantNotChangeable
+    Releasable = RelevantNotChangeable
+    Locked = RelevantNotChangeable
+    Editable = RelevantChangeable
+    AccessState_Editable = RelevantChangeable
+    AccessState_Fixed = RelevantNotChangeable
+    A = RelevantChangeable
+    V = RelevantNotChangeable
+    Checked = RelevantChangeable
+    [Default] = RelevantNotChangeable
+    NotAvailable = Hidden
+    UnSelectable = Hidden
+    AccessState_Disabled = Hidden
+    denied = Hidden
+    Void = Hidden
+    Deleted = Hidden
+    Invalid = Hidden
+    Unchecked = Hidden
 End Enum
 End Namespace

@@ -26,5 +26,12 @@ Public Enum AccessStateSignature
     Accessible = Selectable
     Active = Selectable
     [Default] = UnSelectable
+    Present = Selectable
+    Invisible = Hidden
+    Invalid = Hidden
+    denied = Hidden
+    Void = Hidden
+    Unchecked = Hidden
+    AccessStateSignature_Disabled = Hidden
 End Enum
 End Namespace

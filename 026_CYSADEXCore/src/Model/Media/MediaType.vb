@@ -30,5 +30,21 @@ Public Enum MediaType
     StaticModelView = SchematicView
     DynamicModelView = DynamicPainting
     Schematic = SchematicView
+    Icon = 10
+    Preview = 11
+    Silhouette = 12
+    CAD = 13
+    Product = ProductPhoto
+    PrinciplePhoto = SchematicView
+    mounting = Assembly
+    Diagram = LanguageDependentImage
+    Sketch = ConnectionSketch
+    imgGeneral = ProductPhoto
+    imgTechnical = ConnectionSketch
+    Image = ProductPhoto
+    PartPhoto = ProductPhoto
+    SerieImage = ProductPhoto
+    Picture = ProductPhoto
+    Drawing2d = ConnectionSketch
 End Enum
 End Namespace

@@ -6,5 +6,6 @@ Public Enum TextRegion
     Standard
     Last
     PossiblyControlled
+    PositionList
 End Enum
 End Namespace

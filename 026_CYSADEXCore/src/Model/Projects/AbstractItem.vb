@@ -47,6 +47,16 @@ Namespace Model.Projects
             Product = ProductItem
             Wizard = WizardItem
             SubPosition = ProductSubItem
+            ItemType_ProjectFolder = ProjectItem
+            ItemType_ProductFolder = ClassificationItem
+            ''' <summary>
+            ''' A customer level above the projects; no item of this type is made.
+            ''' </summary>
+            ItemType_CustomerFolder = 7
+            TypeOs = ProductItem
+            TYPE_CATEGORY = ClassificationItem
+            TYPE_CONTAINER = WizardItem
+            TYPE_PRODUCT = ProductItem
         End Enum
 
         Public Enum ItemAction

@@ -198,8 +198,8 @@ Friend Class PartsListForm
                 Catch ex As Exception
                     Log.Error(ex)
                 End Try
-#End If
             End If
+#End If
             If TypeOf gridAttribute Is GridBrowsableAttribute Then
                 Dim propertyInfo As Reflection.PropertyInfo = GetPropertyInfoByGridAttribute(productData, DirectCast(gridAttribute, GridBrowsableAttribute))
                 If propertyInfo IsNot Nothing AndAlso propertyInfo.DeclaringType.IsInstanceOfType(productData) Then

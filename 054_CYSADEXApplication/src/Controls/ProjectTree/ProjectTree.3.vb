@@ -173,12 +173,12 @@ Partial Public Class ProjectTree
         tvwProject.OrderChanged = True
 
         ' newNode belongs to the list of the current view mode, so a grid node is found only in
-#If PRESENTATION_COMMON Then
         ' grid view.
+#If PRESENTATION_COMMON Then
         If egNode IsNot Nothing Then
             egProject.FocusedNode = egNode
-#End If
         End If
+#End If
 
         If IsAutoSave() Then
             CYSADEX.Common.Utils.FileManager.SaveProject(True)
