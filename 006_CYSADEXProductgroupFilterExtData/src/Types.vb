@@ -18,4 +18,7 @@ End Enum
 Public Enum Construction
 	Aluminiumprofil
 	MDF
+	Metal = Aluminiumprofil
+	Wood = MDF
+	MiniPlaitFilter = Aluminiumprofil
 End Enum

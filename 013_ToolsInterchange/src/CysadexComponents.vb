@@ -16,6 +16,22 @@ Public Enum eOctavos
     O2000 = 6
     O4000 = 7
     O8000 = 8
+    OCTAVO_63 = O0063
+    OCTAVO_125 = O0125
+    OCTAVO_250 = O0250
+    OCTAVO_500 = O0500
+    OCTAVO_1000 = O1000
+    OCTAVO_2000 = O2000
+    OCTAVO_4000 = O4000
+    OCTAVO_8000 = O8000
+    Band63Hz = O0063
+    Band125Hz = O0125
+    Band250Hz = O0250
+    Band500Hz = O0500
+    Band1kHz = O1000
+    Band2kHz = O2000
+    Band4kHz = O4000
+    Band8kHz = O8000
 End Enum
 
 Public Enum eOrderCodePart

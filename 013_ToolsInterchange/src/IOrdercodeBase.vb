@@ -379,6 +379,7 @@ Namespace OrderCode
         AirDiffuserXCube = CInt(2 ^ 25) + 107
         AirDiffuserSidewall = WallDiffuser
         AirGrilles = Grilles
+        SILENCERS_RK1_PRODUCT_TYPE = Silencers
 
 
     End Enum

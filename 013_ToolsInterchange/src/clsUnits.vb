@@ -172,6 +172,11 @@ Imports CYSADEX.Core.Extensions
         DoubleNumber = Number
         speed = AirVelocity
         mass = Weight
+        insertion_loss = Decibel
+        power_level_weighted_no_unit = SoundPowerLevel
+        velocity_air_speed = AirVelocity
+        weight_wet = Weight
+        air_pressure_delta_supply_exhaust = AirPressureDrop
         Millimeter = DistanceMilliMeter
         l_per_s = AirVolumeflowDiffuser
         kleinelength = DistanceMeter

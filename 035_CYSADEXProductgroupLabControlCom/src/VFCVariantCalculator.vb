@@ -684,7 +684,7 @@ Public Class VFCVariantCalculator
                     Me.AddResult(table, indeces, seriesData, [variant].Key, [variant].Value, silencer.Key, silencer.Value, vfData, resolvedVolumeflow, m_DeltaP)
                   Next
                 End If
-              Case seriesBase & "D" & seriesSfx, seriesBase & "-D"
+              Case seriesBase & "D" & seriesSfx, seriesBase & "-D" & seriesSfx
                 If (addWithoutCladding) Then
                   Me.AddResult(table, indeces, seriesData, [variant].Key, [variant].Value, Nothing, Nothing, vfData, resolvedVolumeflow, m_DeltaP)
                 End If

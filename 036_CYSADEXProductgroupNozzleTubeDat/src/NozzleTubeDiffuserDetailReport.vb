@@ -99,7 +99,7 @@ Friend Class NozzleTubeDiffuserDetailReport
         dr = dt.NewRow
         dr("Parameter") = _translatingService.Translate("Blow-off direction") & " :"
         ' Any direction other than Down is printed as "up".
-        dr("Value1") = If(_DataObject.BlowDirection = Core.Model.Positions.NozzleTube.Enums.eDirection.Down, _translatingService.Translate("down"), _translatingService.Translate("up"))
+        dr("Value1") = If(_DataObject.BlowDirection = direction.down, _translatingService.Translate("down"), _translatingService.Translate("up"))
         dt.Rows.Add(dr)
 
         dr = dt.NewRow
@@ -536,7 +536,7 @@ Friend Class NozzleTubeDiffuserDetailReport
 
             .Add("Picture_0.Show", True)
             .Add("Picture_0.Path", String.Empty)
-            .Add("Picture_0.Bitmap", New Drawing.Bitmap(Picture_0_Items(0).ImageSmall))
+            .Add("Picture_0.Bitmap", New Drawing.Bitmap(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(Picture_0_Items(0).ImageSmall)))
             .Add("Picture_0.DrawBitmap", True)
 
             'Picture_1
@@ -546,7 +546,7 @@ Friend Class NozzleTubeDiffuserDetailReport
             .Add("Picture_1.Path", String.Empty)
             ' As in DefineVariables, this needs a valid "DR-TopView" diagram or First throws. The
             ' image is drawn onto a fresh 800 x 600 bitmap.
-            .Add("Picture_1.Bitmap", DiagrammItems.First.GetLargeImage.DrawOnCanvas(New Drawing.Bitmap(800, 600), 10))
+            .Add("Picture_1.Bitmap", CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(DiagrammItems.First.GetLargeImage).DrawOnCanvas(New Drawing.Bitmap(800, 600), 10))
             .Add("Picture_1.DrawBitmap", True)
 
             'Picture_2
@@ -554,7 +554,7 @@ Friend Class NozzleTubeDiffuserDetailReport
 
             .Add("Picture_2.Show", True)
             .Add("Picture_2.Path", String.Empty)
-            .Add("Picture_2.Bitmap", PhotoItems.First.GetLargeImage.DrawOnCanvas(New Drawing.Bitmap(800, 600), 10))
+            .Add("Picture_2.Bitmap", CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(PhotoItems.First.GetLargeImage).DrawOnCanvas(New Drawing.Bitmap(800, 600), 10))
             .Add("Picture_2.DrawBitmap", True)
 
             'Picture_3

@@ -21,6 +21,7 @@ Public Enum EOptionTableTarget
     SpecificationText = SPECIFICATION_TEXT
     XML = REPORT
     Programm = SPECIFICATION_TEXT
+    Language = SPECIFICATION_TEXT
 End Enum
 
 ''' <summary>

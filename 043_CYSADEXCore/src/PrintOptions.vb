@@ -33,4 +33,12 @@ Public Enum PrintOptions
     LabControlProjectBalance = 14
     FreePositionPrint = 15
     FreePositionPreview = 16
+    Print = PositionsPrint
+    Preview = PositionsPreview
+    Standard = PositionsPrintAll
+    StandardPreview = PositionsPreviewAll
+    Comments = PositionsWithCommentsPrintAll
+    CommentsPreview = PositionsWithCommentsPreviewAll
+    Specification = SpecificationsPrint
+    SpecificationPreview = SpecificationsPreview
 End Enum

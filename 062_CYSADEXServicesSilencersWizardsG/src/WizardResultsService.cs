@@ -457,9 +457,9 @@ namespace CYSADEX.Services.SilencersWizards.Generic
         {
 
             string countryCode = SettingsTransporter.GetCountry().Marketarea4Country;
-            MarketAreaLegacy marketArea = (MarketAreaLegacy)_marketAreaRepository.SingleWhere(new EqualCondition(MarketAreaLegacy.Column.Marketarea, countryCode));
+            MarketAreaLegacy marketArea = (MarketAreaLegacy)_marketAreaRepository.SingleWhere(new EqualCondition(MarketAreaLegacy.Column.Name, countryCode));
             int marketAreaId = marketArea.Id;
-            var raw_series = _marketAreaMapping.Where(new EqualCondition(MarketAreaMappingLegacy.Column.MarketAreaId, marketAreaId)).Select(mam => mam.SerieID);
+            var raw_series = _marketAreaMapping.Where(new EqualCondition(MarketAreaMappingLegacy.Column.MarketAreaID, marketAreaId)).Select(mam => mam.SerieID);
             ISet<int> eligibleSeries = new SortedSet<int>(raw_series);
 
             var productConfigurations = _productConfigurations.LoadProductsConfigurations(selectedProduct == null, productType).Where(s => IsValidProduct(wizardData.Type, s.CasingType) && IsValidSerie(s.Serie, wizardData));
@@ -487,9 +487,9 @@ namespace CYSADEX.Services.SilencersWizards.Generic
         /// </summary>
         protected WizardWrapper BuildWrapper(IProduct selectedProduct, SilencerConfigurationSettings configurationSettings, ProductSelectionData wizardData)
         {
-            SerieLegacy serie = _serieRepository.Where(new EqualCondition(SerieLegacy.Column.SerieText, configurationSettings.Serie)).Single();
-            var product = ProductFactory.GetProduct(serie.SerieID, CYSADEXSystemOfUnits.METRE);
-            _dataObject = ProductFactory.GetProduct(serie.SerieID, CYSADEXSystemOfUnits.METRE);
+            SerieLegacy serie = _serieRepository.Where(new EqualCondition(SerieLegacy.Column.Serie, configurationSettings.Serie)).Single();
+            var product = ServiceLocator.Current.GetInstance<IProductFactory>().GetProduct(serie.SerieID, systemOfUnits: CYSADEXSystemOfUnits.METRE);
+            _dataObject = ServiceLocator.Current.GetInstance<IProductFactory>().GetProduct(serie.SerieID, systemOfUnits: CYSADEXSystemOfUnits.METRE);
 
             if (selectedProduct != null)
             {
@@ -764,7 +764,7 @@ namespace CYSADEX.Services.SilencersWizards.Generic
                 item[(int)SilencersHeaders.eHeaders.Length] = wizardDatResult.Value.Length.ToString();
                 item[(int)SilencersHeaders.eHeaders.Weight] = units.DisplayValue(double.IsNaN(wizardDatResult.Value.Weight) ? 0.0 : wizardDatResult.Value.Weight, clsUnits.eUnit.weight_wet, 0);
                 item[(int)SilencersHeaders.eHeaders.PressureDrop] = units.DisplayValue(double.IsNaN(wizardDatResult.Value.PressureDrop) ? 0.0 : wizardDatResult.Value.PressureDrop, clsUnits.eUnit.air_pressure_delta_supply_exhaust, default(clsUnits.eLimit));
-                item[(int)SilencersHeaders.eHeaders.LWa] = units.DisplayValue(double.IsNaN(wizardDatResult.Value.LWa) ? 0.0 : wizardDatResult.Value.LWa, clsUnits.eUnit.power_level_weighted_no_unit, default(clsUnits.eLimit));
+                item[(int)SilencersHeaders.eHeaders.LWA] = units.DisplayValue(double.IsNaN(wizardDatResult.Value.LWa) ? 0.0 : wizardDatResult.Value.LWa, clsUnits.eUnit.power_level_weighted_no_unit, default(clsUnits.eLimit));
                 item[(int)SilencersHeaders.eHeaders.AirVelocity] = units.DisplayValue(double.IsNaN(wizardDatResult.Value.AirVelocity) ? 0.0 : wizardDatResult.Value.AirVelocity, clsUnits.eUnit.velocity_air_speed, default(clsUnits.eLimit));
                 // This assumes the eight attenuation headers are consecutive enum values from 63Hz
                 // to 8kHz.
@@ -801,7 +801,7 @@ namespace CYSADEX.Services.SilencersWizards.Generic
                 // Price is always shown as the translated "on request" text, whatever TotalPrice
                 // holds.
                 item[(int)SilencersHeaders.eHeaders.Price] = translatingService.Translate("on request");
-                item[(int)SilencersHeaders.eHeaders.PriceState] = "";
+                item[(int)SilencersHeaders.eHeaders.Pricestate] = "";
                 item[(int)SilencersHeaders.eHeaders.Index] = wizardDatResult.Value.Index.ToString();
                 item[(int)SilencersHeaders.eHeaders.Serie] = wizardDatResult.Value.Serie;
                 item[(int)SilencersHeaders.eHeaders.SerieAlias] = wizardDatResult.Value.SerieAlias;

@@ -9,4 +9,5 @@ Public Enum AttenuatorCategory
     Normal = SplitterAttenuator
     DAS = SplitterAttenuator
     Circular = CircularAttenuator
+    Dissipative = SplitterAttenuator
 End Enum

@@ -14,12 +14,34 @@ Public Enum AttenuatorType
     Rectangular
     Circular
     ERS_Pro
+    BasicCasing
+    GaCasing
+    CylindricalCasing
+    Round
+    TwoChambersCasing
+    CubeCasing
+    VsCylindricalCasing
+    RoundProtectedWithMineralWool
+    RectangularCasing
+    LCasing
+    RoundSupplyReturn
+    RoundSupplyExhaust
+    RoundProtectedWithSteel
+    RectangularSupplyReturnOffset
+    RectangularSupplyReturnComingTogear
+    RectangularSupplyReturn
+    RectangularProtectedWithSteel
+    RectangularProtectedWithMineralWoolCz
+    RectangularProtectedWithMineralWool
+    CommercialCylindricalCasing
+    None
     Ordinary = SplitterWithCasing
     WithCasing = SplitterWithCasing
     AbsorptionSplitter = SplitterWithoutCasing
     WithoutCasing = SplitterWithoutCasing
     SplitMountingCaseual = SplitterWithoutCasing
     FinStabilized = SplitterSet
+    Splitted = SplitterWithCasing
     FlexibleConnection = CircularFlexible
     RoundWithRaster = CircularStiff
     Stiff = CircularFreeCrossSection

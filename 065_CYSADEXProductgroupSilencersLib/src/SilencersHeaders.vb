@@ -37,6 +37,7 @@ Public Module SilencersHeaders
         eDeterminationDe
         eWarnings
         eWarnings16
+        IOC
         eOrdercodeLeft = Ordercode
         eThickness = SplThickness
         eSplitter = SplAmount
@@ -59,5 +60,18 @@ Public Module SilencersHeaders
         eIndexNumber = Index
         eSerie = Serie
         eKey = [Key]
+        Connection = Ordercode
+        Thickness = SplThickness
+        NumberSplitters = SplAmount
+        AirVelocity = v_Slot
+        AttenuationAt63Hz = dB63Hz
+        AttenuationAt125Hz = dB125Hz
+        AttenuationAt250Hz = dB250Hz
+        AttenuationAt500Hz = dB500Hz
+        AttenuationAt1kHz = dB1kHz
+        AttenuationAt2kHz = dB2kHz
+        AttenuationAt4kHz = dB4kHz
+        AttenuationAt8kHz = dB8kHz
+        Price = TotalPrice
     End Enum
 End Module

@@ -127,12 +127,24 @@ Imports CYSADEX.Core.UI.UserControls
         Properties = 64
         CreateTestProject = 128
         CreateProject = 999
+        Rename = 256
+        InsertFreePosition = 512
+        CutNode = Cut
+        CopyNode = Copy
+        PasteNode = Paste
+        DeleteNode = Delete
+        Insert = AddChild
+        Duplicate = CreateSimilar
+        TestProject = CreateTestProject
     End Enum
     Public Enum NodeRelation
         None
         [On]
         Above
         Below
+        OnSameLevel
+        SubOrdinated = [On]
+        Child = [On]
     End Enum
     Public Sub New()
         MyBase.New()

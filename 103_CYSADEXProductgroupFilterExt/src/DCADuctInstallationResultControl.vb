@@ -72,7 +72,7 @@ Public Class DCADuctInstallationResultControl
                                                              .GetInstance(Of IFilter_UCARepository)() _
                                                              .Where(
                                                                     New EqualCondition(
-                                                                        Filter_UCALegacy.Column.UCA_Type, "DCA"
+                                                                        Filter_UCALegacy.Column.Variante, "DCA"
                                                                         )
                                                                    )
 

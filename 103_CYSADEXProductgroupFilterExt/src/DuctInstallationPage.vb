@@ -249,9 +249,10 @@ Partial Public MustInherit Class DuctInstallationPage : Inherits ProductPage
         ' images reflect the data at the time of the call.
         Dim filterCasingSchemaPainter = New FilterCasingSchemaPainter(DuctInstallationData.CasingDepth, DuctInstallationData.CasingBorder, DuctInstallationData.EdgeLength, DuctInstallationData.Brace, DuctInstallationData.CellFrameHorizontal, DuctInstallationData.CellFrameMelnolial, DuctInstallationData.HasTopLeftOrigin)
 
-        mediaItem.ImageSmall = filterCasingSchemaPainter.DrawSmallImage()
+        Dim converter = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)()
+        mediaItem.ImageSmall = Global.SkiaSharp.SKImage.FromBitmap(converter.ConvertToSKBitmap(filterCasingSchemaPainter.DrawSmallImage()))
 
-        mediaItem.ImageLarge = filterCasingSchemaPainter.DrawLargeImage()
+        mediaItem.ImageLarge = Global.SkiaSharp.SKImage.FromBitmap(converter.ConvertToSKBitmap(filterCasingSchemaPainter.DrawLargeImage()))
 
     End Sub
 

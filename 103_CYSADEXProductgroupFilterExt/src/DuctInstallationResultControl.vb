@@ -72,7 +72,7 @@ Public Class DuctInstallationResultControl
     End Sub
 
     Private Sub InitializePriceBroker()
-        _PriceBroker = DirectCast(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of Services.Prices.IPriceService)(), Services.Prices.IPriceService).GetBroker()
+        _PriceBroker = DirectCast(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Services.Prices.IPriceService)(), CYSADEX.Core.Services.Prices.IPriceService).GetBroker()
         _priceTaskId = String.Empty
         _priceListAdapter = New PriceListAdapter(Me)
     End Sub
@@ -184,7 +184,7 @@ Public Class DuctInstallationResultControl
     Private Sub UpdatePriceColumnVisibility()
         Dim priceIsVisible As Boolean
         ' A single DoGetPrices answer controls the price bands of both views.
-        priceIsVisible = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of Services.Prices.IPriceService).DoGetPrices(False)
+        priceIsVisible = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Services.Prices.IPriceService).DoGetPrices(False)
         Me.gridBandPrice.Visible = priceIsVisible
         Me.gridBandPriceFilterView.Visible = priceIsVisible
     End Sub

@@ -53,7 +53,7 @@ Public Class FilterViewModel
         Get
             ' The internal flow is converted to the user's system of units and floored. The
             ' settings are read again on every get.
-            Return New Tools.Interchange.clsUnits(ServiceLocator.Current.GetInstance(Of ISettingsService)().GetSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData).SystemOfUnitsShortCut).[GetFloor](Tools.Interchange.clsUnits.eUnit.Volumeflow, InternalVolumeflow)
+            Return New Tools.Interchange.clsUnits(ServiceLocator.Current.GetInstance(Of ISettingsService)().GetSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData).SystemOfUnitsShortCut).Value(InternalVolumeflow, Tools.Interchange.clsUnits.eUnit.Volumeflow).GetFloor()
         End Get
     End Property
 

@@ -293,7 +293,7 @@ Public Class HEPAFilterInputControl
             subItemData = Me.GetSubItem
 
             ' Check if ComboEditValue is different from the subItemData, or if their orderCodes vary or the availability differs (if both exist)
-            If Not subItemData.IsNothing AndAlso Not ComboEditValueChanged(comboEditValue, subItemData) Then
+            If subItemData IsNot Nothing AndAlso Not ComboEditValueChanged(comboEditValue, subItemData) Then
                 HEPAFilterData.FilterMedium = subItemData.OrderCode
             Else
                 ' ComboEditValue changes (or it's the first time the Filter Medium is configured (subItemData is Nothing)). Because of this, entry data for the filter medium needs to be updated.
@@ -323,8 +323,8 @@ Public Class HEPAFilterInputControl
             Dim width As Integer = CInt(HEPAFilterData.OrderCode.GetPart("02").GetOption("03").CurrentPresentation)
             Dim andCondition As New AndCondition(New IWhereCondition() {
                 New EqualCondition(Filter_MediaByCasingLegacy.Column.Serie, HEPAFilterData.OrderCode.Serie),
-                New EqualCondition(Filter_MediaByCasingLegacy.Column.Casing, HEPAFilterData.OrderCode.GetPart("02").GetOption("01").CurrentPresentation),
-                New EqualCondition(Filter_MediaByCasingLegacy.Column.Width, width)})
+                New EqualCondition(Filter_MediaByCasingLegacy.Column.FilterSize, HEPAFilterData.OrderCode.GetPart("02").GetOption("01").CurrentPresentation),
+                New EqualCondition(Filter_MediaByCasingLegacy.Column.Construction, width)})
             availableMedia = filterMediumRepository.Where(andCondition).Where(Function(i) i.ClassNumber > 11)
         End If
 
@@ -337,7 +337,7 @@ Public Class HEPAFilterInputControl
             ' write FilterMedium. An existing sub item's order code is written explicitly below
             ' instead.
             Me.AvailableMediaTabularCombo.EditValue = HEPAFilterMediaConverter.SelectByOrderCode(availableMedia, HEPAFilterData.FilterMedium)
-            If Not filterMediaData.IsNothing Then
+            If filterMediaData IsNot Nothing Then
                 HEPAFilterData.FilterMedium = filterMediaData.OrderCode
             End If
         Else
@@ -351,7 +351,7 @@ Public Class HEPAFilterInputControl
     ''' </summary>
     Private Function GetSubItem() As FilterMediaData
         Dim projectItem As AbstractItem = ServiceLocator.Current.GetInstance(Of IProjectService)().GetItemById(HEPAFilterData.Id)
-        If Not projectItem.IsNothing Then
+        If projectItem IsNot Nothing Then
             For Each item As AbstractItem In projectItem.Items
                 If TypeOf item Is ProductSubItem Then
                     Return ServiceLocator.Current.GetInstance(Of IProjectService)().GetDataById(Of FilterMediaData)(item.Id)

@@ -15,7 +15,7 @@ Public Class KSFSDuctInstallationPage
     Protected Overrides Function CreateResultLeftControl() As Control
         Dim translatingService As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
         Dim result = New GroupControl()
-        result.Location = New Drawing.Point(3, 3)
+        result.Location = New System.Drawing.Point(3, 3)
         result.Text = translatingService.Translate("Results")
         result.Controls.Add(Me.resultControl)
         resultControl.Dock = DockStyle.Fill

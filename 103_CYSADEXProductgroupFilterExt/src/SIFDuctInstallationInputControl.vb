@@ -88,7 +88,7 @@ Public Class SIFDuctInstallationInputControl
 
         ' Both volume flows are given in internal units and formatted in the user's unit system
         ' with its unit label.
-        Return translator.Translate("Pocket filter") & ", " & units.valueWithUnitsToString(944.4444444444445, eUnit.UnitVolumenStrom, " ") & vbCrLf & translator.Translate("Minipleat filter") & ", " & units.valueWithUnitsToString(1180.5555555555554, eUnit.UnitVolumenStrom, " ")
+        Return translator.Translate("Pocket filter") & ", " & units.valueWithUnitsToString(944.4444444444445, clsUnits.eUnit.UnitVolumenStrom, " ") & vbCrLf & translator.Translate("Minipleat filter") & ", " & units.valueWithUnitsToString(1180.5555555555554, clsUnits.eUnit.UnitVolumenStrom, " ")
     End Function
 
     ''' <summary>

@@ -22,7 +22,7 @@ Partial Class SpecialDimensionFilterResultControl
     Private Sub InitializeComponent()
         Me.SpecialDimensionFilterTabControl = New DevExpress.XtraTab.XtraTabControl()
         Me.detailsTabPage = New DevExpress.XtraTab.XtraTabPage()
-        Me.detailsResultGrid = New CYSADEX.Productgroup.ucFilterResultGridResult()
+        Me.detailsResultGrid = New ucFilterResultGridResult()
         Me.pressureDropTabPage = New DevExpress.XtraTab.XtraTabPage()
         Me.degreeTabPage = New DevExpress.XtraTab.XtraTabPage()
         Me.pressuredropDiagramm = New CYSADEX.Productgroup.FilterExt.SpecialDimensionFilterDiagramm()

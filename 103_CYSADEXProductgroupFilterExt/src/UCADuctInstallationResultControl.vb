@@ -163,7 +163,7 @@ Public Class UCADuctInstallationResultControl
         variantenFilter = DuctInstallationData.OrderCode.GetPart("01").GetOption("01").CurrentPresentation
         inputVolumeflowFilter = If(DuctInstallationData.InputAirVolumeFlow, Double.NaN)
 
-        Dim data As List(Of FilterViewModel) = dataSource.Where(Of FilterViewModel)(Function(f) f.Variante = variantenFilter).OrderBy(Function(x) x.Width).ThenBy(Function(y) y.Height).ToList()
+        Dim data As List(Of FilterViewModel) = dataSource.Where(Function(f) f.Variante = variantenFilter).OrderBy(Function(x) x.Width).ThenBy(Function(y) y.Height).ToList()
 
         If HaveToRemoveHalfCellFilters(DuctInstallationData.FilterType, variantenFilter) Then
             ' A row is kept when at least one frame count is whole. For example, 1.5 x 2 stays and

@@ -66,7 +66,7 @@ namespace DevExpress.XtraCharts
     }
     public class SeriesLabelBase : TextElement
     {
-        public PointOptions PointOptions { get; } = new PointOptions();
+        public PointOptions PointOptions { get; set; } = new PointOptions();
         public string TextPattern { get; set; }
         public ResolveOverlappingMode ResolveOverlappingMode { get; set; }
         public DefaultBoolean LineVisibility { get; set; } = DefaultBoolean.Default;
@@ -145,7 +145,7 @@ namespace DevExpress.XtraCharts
         public ScaleType ValueScaleType { get; set; } = ScaleType.Numerical;
         public string ArgumentDataMember { get; set; }
         public ValueDataMemberCollection ValueDataMembers { get; } = new ValueDataMemberCollection();
-        public string[] ValueDataMembersSerializable { get => ValueDataMembers.ToArray(); set { ValueDataMembers.Clear(); ValueDataMembers.AddRange(value); } }
+        public string ValueDataMembersSerializable { get => string.Join(";", ValueDataMembers); set { ValueDataMembers.Clear(); ValueDataMembers.AddRange(value.Split(';')); } }
         public DefaultBoolean LabelsVisibility { get; set; } = DefaultBoolean.Default;
         public TopNOptions TopNOptions { get; } = new TopNOptions();
     }
@@ -255,6 +255,7 @@ namespace DevExpress.XtraCharts
         public DefaultBoolean Visibility { get; set; } = DefaultBoolean.Default;
         public int MinorCount { get; set; } = 2;
         public bool Reverse { get; set; }
+        public bool Logarithmic { get; set; }
         public string VisibleInPanesSerializable { get; set; }
         public int Thickness { get; set; } = 1;
         public string Name { get; set; }

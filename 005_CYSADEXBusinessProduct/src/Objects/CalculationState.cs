@@ -9,5 +9,7 @@ namespace CYSADEX.Business.Product.Objects
         ActivatedOnlyDependentItems,
         ActivatedWithoutSolvers,
         Deactivated,
+        Active = Activated,
+        Modified = Deactivated,
     }
 }

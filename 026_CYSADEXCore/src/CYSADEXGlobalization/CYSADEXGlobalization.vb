@@ -28,6 +28,7 @@ Public Enum CYSADEXSystemOfUnits
     FP = Imperial
     SI_M3 = SI_with_Meter3PerHour
     SIBaseUnitsBagFilter = SI_with_LiterPerSeconds
+    METRE = SI_with_LiterPerSeconds
 End Enum
 
 ''' <summary>

@@ -25,6 +25,7 @@ Namespace Draw3D
 			Right
 			Left
 			Middle
+			None = Right
 		End Enum
 
 		Public Sub New(ByVal parent As IModel3D, ByVal oPoint As Point3D, ByVal zPoint As Point3D, ByVal spaceVector As Point3D, textFont As SKFont, Optional ByVal name As String = Nothing, Optional sidestep As TextSideStep = TextSideStep.Right, Optional ByVal isPartOfChain As Boolean = False)

@@ -22,14 +22,14 @@ namespace CYSADEX.Services.SilencersWizards.Generic.PatternConfiguration
             // Values are truncated to whole dB by the int cast, so 12.9 becomes 12.
             _insertionLossInput = new Dictionary<eOctavos, int>
             {
-                {eOctavos.Octavo_63, (int) wizardData.AttenuationAt63Hz.Value},
-                {eOctavos.Octavo_125, (int) wizardData.AttenuationAt125Hz.Value},
-                {eOctavos.Octavo_250, (int) wizardData.AttenuationAt250Hz.Value},
-                {eOctavos.Octavo_500, (int) wizardData.AttenuationAt500Hz.Value},
-                {eOctavos.Octavo_1000, (int) wizardData.AttenuationAt1kHz.Value},
-                {eOctavos.Octavo_2000, (int) wizardData.AttenuationAt2kHz.Value},
-                {eOctavos.Octavo_4000, (int) wizardData.AttenuationAt4kHz.Value},
-                {eOctavos.Octavo_8000, (int) wizardData.AttenuationAt8kHz.Value}
+                {eOctavos.OCTAVO_63, (int) wizardData.AttenuationAt63Hz.Value},
+                {eOctavos.OCTAVO_125, (int) wizardData.AttenuationAt125Hz.Value},
+                {eOctavos.OCTAVO_250, (int) wizardData.AttenuationAt250Hz.Value},
+                {eOctavos.OCTAVO_500, (int) wizardData.AttenuationAt500Hz.Value},
+                {eOctavos.OCTAVO_1000, (int) wizardData.AttenuationAt1kHz.Value},
+                {eOctavos.OCTAVO_2000, (int) wizardData.AttenuationAt2kHz.Value},
+                {eOctavos.OCTAVO_4000, (int) wizardData.AttenuationAt4kHz.Value},
+                {eOctavos.OCTAVO_8000, (int) wizardData.AttenuationAt8kHz.Value}
             };
 
             // The lowest octave band with a positive requirement is the first one in insertion
@@ -69,7 +69,7 @@ namespace CYSADEX.Services.SilencersWizards.Generic.PatternConfiguration
         {
             var bestInputValue = _insertionLossInput[_minOctavosInput];
             var bestValue = (int) GenericProduct.InsertionLossProperty[_minOctavosInput].Value;
-            for (var octavo = _minOctavosInput; octavo < eOctavos.Octavo_8000; octavo++)
+            for (var octavo = _minOctavosInput; octavo < eOctavos.OCTAVO_8000; octavo++)
             {
                 if (_insertionLossInput[octavo] <= 0 ||
                     _insertionLossInput[octavo] - (int) GenericProduct.InsertionLossProperty[octavo].Value <=

@@ -1161,6 +1161,7 @@ CREATE TABLE [DR_JetAngleFactor] (
     [DiameterMax] INTEGER,
     [Factor] INTEGER,
     [Valid] INTEGER,
+    [Diameter] INTEGER,
     PRIMARY KEY ([JetRow])
 );
 CREATE TABLE [DR_JetAngles] (
@@ -1169,6 +1170,7 @@ CREATE TABLE [DR_JetAngles] (
     [Angle] REAL,
     [Delta_H] REAL,
     [Valid] INTEGER,
+    [SlotWidth] INTEGER,
     PRIMARY KEY ([Diameter], [Row])
 );
 CREATE TABLE [DR_VRoomMax] (

@@ -28,7 +28,8 @@ namespace CYSADEX.Data.Models
             JetRow = 0,
             Factor = 1,
             DiameterMax = 2,
-            Valid = 3
+            Valid = 3,
+            Diameter = 4
 
         }
 

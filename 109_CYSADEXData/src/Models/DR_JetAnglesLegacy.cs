@@ -30,7 +30,8 @@ namespace CYSADEX.Data.Models
             Row = 1,
             Angle = 2,
             Delta_H = 3,
-            Valid = 4
+            Valid = 4,
+            SlotWidth = 5
 
         }
 

@@ -57,6 +57,17 @@ Namespace Model.Projects
             TYPE_CATEGORY = ClassificationItem
             TYPE_CONTAINER = WizardItem
             TYPE_PRODUCT = ProductItem
+            Project = ProjectItem
+            Root = ProjectItem
+            [Function] = ClassificationItem
+            GroupItem = ClassificationItem
+            Positions = ProductItem
+            SubItem = ProductSubItem
+            ContainerItem = WizardItem
+            Container = WizardItem
+            Text = FreePositionItem
+            AMA = 8
+            ConfigurationResult = 9
         End Enum
 
         Public Enum ItemAction

@@ -57,7 +57,7 @@ Namespace Controls.ProjectTree
                 ' Ende **** 26.10.17 Noticket ****
 
                 ' Dont Paste on Root Product
-                If (GetAllowedActions(item) And ExplorerTree.Actions.Paste) = ExplorerTree.Actions.Paste Then
+                If (GetAllowedActions(item) And ExplorerTree.NodeActions.Paste) = ExplorerTree.NodeActions.Paste Then
                     ' The container is searched in tvwProject by item Id, so new nodes land in the
                     ' tree view whichever node was passed in. The searched nodes must hold a Guid
                     ' in Tag, or the cast throws.

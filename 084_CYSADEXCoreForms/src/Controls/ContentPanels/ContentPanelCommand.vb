@@ -10,5 +10,10 @@ Public Enum ContentPanelCommand
     ExportToClient
     Undo
     Redo
+    Add = AddToProject
+    Save = UpdatePosition
+    Selection = ReplacePosition
+    NewPosition = RevertPosition
+    Print = ExportToClient
 End Enum
 End Namespace

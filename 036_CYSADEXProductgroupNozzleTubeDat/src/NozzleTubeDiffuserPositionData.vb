@@ -1,0 +1,50 @@
+Imports System.Runtime.Serialization
+Imports CYSADEX.Core.Model.Positions
+Imports CYSADEX.Core.ProductData
+Imports CYSADEX.Core.ProductData.Services
+Imports Tools.Interchange
+Imports Tools.Interchange.OrderCode
+
+''' <summary>
+''' One tube of a nozzle tube row as a sub-item of the row's position: the left tube, the middle
+''' tubes or the right tube, each with the order code that NozzleTubeDiffuserData keeps for it.
+''' </summary>
+<Serializable()> <DataContract()>
+Public Class NozzleTubeDiffuserPositionData
+    Inherits EmptyProductData
+
+    <DataMember()> Private _orderCode As IOrderCode
+    <DataMember()> Private _side As CalculatorSide
+
+    Public Sub New(ByVal nozzleTube As NozzleTubeDiffuserData, ByVal side As CalculatorSide)
+        MyBase.New(nozzleTube.PlugInName)
+        _side = side
+        Select Case side
+            Case CalculatorSide.Left
+                _orderCode = nozzleTube.OrderCodeLeftNozzleTube
+            Case CalculatorSide.Middle
+                _orderCode = nozzleTube.OrderCodeCenterNozzleTube
+            Case Else
+                _orderCode = nozzleTube.OrderCodeRightNozzleTube
+        End Select
+    End Sub
+
+    Public ReadOnly Property Side As CalculatorSide
+        Get
+            Return _side
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property Code As ICode
+        Get
+            Return New OrderCodeWrapper(_orderCode)
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property OrderCodePresentation As String
+        Get
+            Return _orderCode.PrettyString
+        End Get
+    End Property
+
+End Class
