@@ -30,6 +30,9 @@ Public Enum eFormatOptions
     cShowStandardRestrictions = Standard
     eNoSalesKey = Standard
     PositionList = Standard
+    LongVersion = Standard
+    IncludeLineFeedAndDescription = Standard
+    TreatEmptyAsOption = Standard
 End Enum
 
 Namespace OrderCode
@@ -382,6 +385,9 @@ Namespace OrderCode
         SILENCERS_RK1_PRODUCT_TYPE = Silencers
 
 
+        SILENCER = CInt(2 ^ 25) + 108
+        SILENCER_LAB = CInt(2 ^ 25) + 109
+        CONTROL_UNIT = CInt(2 ^ 25) + 110
     End Enum
 
 End Namespace

@@ -197,6 +197,44 @@ Imports CYSADEX.Core.Extensions
         Permeability = Percent
         PRATIO = Percent
         Dimensionless = Percent
+        A = Area
+        Celsius = TemperatureAbsolute
+        L = DistanceMeter
+        LWA = SoundPowerLevel
+        NC = LWNC
+        Pascals = AirPressureDrop
+        T = TemperatureAbsolute
+        V = AirVelocity
+        Vdot = AirVolumeflowDiffuser
+        VolumenstromLperH = WaterVolumeflow
+        VolumenstromLperSec = AirVolumeflowDiffuser
+        c = Decibel
+        eAngle = Angle
+        eDeltaK = TemperatureRelativ
+        eK = TemperatureRelativ
+        eLength = DistanceMeter
+        eM = DistanceMeter
+        eM3_H = AirVolumeflowDiffuser
+        eMC = TemperatureAbsolute
+        eNumber = Number
+        eSpeedMeterperS = AirVelocity
+        eUDelta = TemperatureAbsolute
+        eUDist = DistanceMeter
+        eUPower = CoolLoad
+        eUVolflow = AirVolumeflowDiffuser
+        eUnitDegreeAngle = Angle
+        eUnitVolFlow = AirVolumeflowDiffuser
+        eUnone = Number
+        iGridSmallL = DistanceMeter
+        iNA = Number
+        iQNormVal = AirVolumeflowDiffuser
+        iUandAL_DeltaTK = TemperatureRelativ
+        kelvin = TemperatureRelativ
+        percentRel = Percent
+        pieces = Number
+        qm = AirVolumeflowDiffuser
+        u_Flow = AirVolumeflowDiffuser
+        u_Special = Number
     End Enum
 
 #End Region
@@ -226,6 +264,8 @@ Imports CYSADEX.Core.Extensions
         eNothing = None
         NotDefined = None
         Surface = None
+        Min = Low
+        Max = High
     End Enum
 
     Public Enum eRoundMethod

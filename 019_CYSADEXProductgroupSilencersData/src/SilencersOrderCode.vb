@@ -911,6 +911,10 @@ Public Class SilencersOrderCode
     Public Function OrderCodesOfSplitProducts() As Tools.OrderCode.Ordercode()
         Dim parts() As Integer = SplitSizePartsForSplitters()
         Dim result As New List(Of Tools.OrderCode.Ordercode)
+        If Not IsSplit Then
+            result.Add(New SilencersOrderCode(ToStringUnmodified(), Me.PreviousOrdercode))
+            Return result.ToArray()
+        End If
         Dim totalWidth As Integer = CInt(Math.Round(Width))
         Dim totalLength As Integer = CInt(Math.Round(Length))
         Dim amount As Integer
@@ -935,13 +939,12 @@ Public Class SilencersOrderCode
     End Function
 
     ''' <summary>
-    ''' Splitters without casing are priced one splitter at a time: slot width 0, count 1 and
-    ''' width 0, so that the code reads as a single splitter (see IsSplitterOnly).
+    ''' Splitters without casing are priced per splitter, which does not depend on the slot width
+    ''' or the unit width: both are set to 0, the splitter count stays for the quantity.
     ''' </summary>
     Public Sub PrepareOrderCodeForPrice(oc As SilencersOrderCode)
-        If oc.AttenuatorType = AttenuatorType.AbsorptionSplitter AndAlso Not oc.IsSplitterOnly Then
+        If oc.AttenuatorType = AttenuatorType.AbsorptionSplitter Then
             oc.SetSerieOption(oc.SlotWidthIndex, "0")
-            oc.SetSerieOption(oc.SlotWidthIndex + 1, "1")
             oc.SetSizeValue(0, 0)
         End If
     End Sub

@@ -58,19 +58,19 @@ Partial Public Module SilencersWizardCalculations
                     End If
                 End If
 
-                aValues(SilencersHeaders.eHeaders.eOrdercodeLeft) = sOrderCode
-                aValues(SilencersHeaders.eHeaders.eThickness) = nSplThickness
-                aValues(SilencersHeaders.eHeaders.eSplitter) = nSplitters
+                aValues(SilencersHeaders.eHeaders.Ordercode) = sOrderCode
+                aValues(SilencersHeaders.eHeaders.SplThickness) = nSplThickness
+                aValues(SilencersHeaders.eHeaders.SplAmount) = nSplitters
                 ' The width is written to both eMinLength and eMaxLength.
                 ' CountInvalidOrdercodes reads the width back from eMaxLength.
-                aValues(SilencersHeaders.eHeaders.eMinLength) = nWidth
-                aValues(SilencersHeaders.eHeaders.eMaxLength) = nWidth
-                aValues(SilencersHeaders.eHeaders.eHeight) = nHeight
-                aValues(SilencersHeaders.eHeaders.eLength) = nLength
-                aValues(eHeaders.eWeight) = Units.DisplayValue(dWeight, eUnit.mass)
-                aValues(eHeaders.eAirPressureDrop) = Units.DisplayValue(dDeltaP, eUnit.pressure)
-                aValues(eHeaders.eSoundPowerLevel) = Units.DisplayValue(dLw(0), eUnit.powerLevel)
-                aValues(eHeaders.eAirVelSlot) = Units.DisplayValue(dVelSlot, eUnit.velocity)
+                aValues(SilencersHeaders.eHeaders.NominalSize) = nWidth
+                aValues(SilencersHeaders.eHeaders.Width) = nWidth
+                aValues(SilencersHeaders.eHeaders.Height) = nHeight
+                aValues(SilencersHeaders.eHeaders.Length) = nLength
+                aValues(eHeaders.Weight) = Units.DisplayValue(dWeight, eUnit.mass)
+                aValues(eHeaders.PressureDrop) = Units.DisplayValue(dDeltaP, eUnit.pressure)
+                aValues(eHeaders.LWA) = Units.DisplayValue(dLw(0), eUnit.powerLevel)
+                aValues(eHeaders.v_Slot) = Units.DisplayValue(dVelSlot, eUnit.velocity)
                 ' Columns 11 to 18 receive the eight octave-band losses dDe(0) to dDe(7). This
                 ' relies on the eDe headers occupying those enum positions.
                 For iBand As Integer = 11 To 18
@@ -78,11 +78,11 @@ Partial Public Module SilencersWizardCalculations
                 Next
                 aValues(eHeaders.eWarnings) = ""
                 aValues(eHeaders.eWarnings16) = ""
-                aValues(eHeaders.eIndexNumber) = stlResults.Count.ToString()
-                aValues(eHeaders.eSerie) = sSerie
-                aValues(eHeaders.eKey) = sKey
+                aValues(eHeaders.Index) = stlResults.Count.ToString()
+                aValues(eHeaders.Serie) = sSerie
+                aValues(eHeaders.[Key]) = sKey
 
-                stlResults(aValues(eHeaders.eKey)) = aValues
+                stlResults(aValues(eHeaders.[Key])) = aValues
                 Return aValues
             End If
         End SyncLock
@@ -870,7 +870,7 @@ WriteLog:
                     Dim nCurrCount As Integer = stlResults.Count
                     For Each sKey As String In dWrongResults.Keys
                         Dim sValues() As String = dWrongResults(sKey)
-                        sValues(SilencersHeaders.eHeaders.eIndexNumber) = (CInt(sValues(SilencersHeaders.eHeaders.eIndexNumber)) + nCurrCount).ToString()
+                        sValues(SilencersHeaders.eHeaders.Index) = (CInt(sValues(SilencersHeaders.eHeaders.Index)) + nCurrCount).ToString()
                         stlResults.Add(sKey, sValues)
                     Next
                 End If
@@ -973,9 +973,9 @@ WriteLog:
         CountInvalidOrdercodes = 0
         For Each key As String In stlResults.Keys
             Try
-                Dim sSerie As String = stlResults(key)(SilencersHeaders.eHeaders.eSerie)
-                Dim nMinLength As Integer = CInt(stlResults(key)(SilencersHeaders.eHeaders.eMaxLength))
-                Dim nSplitters As Integer = CInt(stlResults(key)(SilencersHeaders.eHeaders.eSplitter))
+                Dim sSerie As String = stlResults(key)(SilencersHeaders.eHeaders.Serie)
+                Dim nMinLength As Integer = CInt(stlResults(key)(SilencersHeaders.eHeaders.Width))
+                Dim nSplitters As Integer = CInt(stlResults(key)(SilencersHeaders.eHeaders.SplAmount))
                 If IsSplittedAttenuatorTooBig(sSerie, nMinLength, nSplitters) Then CountInvalidOrdercodes += 1
             Catch ex As Exception
                 CountInvalidOrdercodes += 1
@@ -1372,7 +1372,7 @@ WriteLog:
         Filter = False
 
         With filterData
-            sSerie = sRow(SilencersHeaders.eHeaders.eSerie)
+            sSerie = sRow(SilencersHeaders.eHeaders.Serie)
             Dim nCounterSerie = 1
             If counterForSeries.ContainsKey(sSerie) Then
                 nCounterSerie = counterForSeries(sSerie) + 1
@@ -1404,10 +1404,10 @@ WriteLog:
                 Do
                     For Each kvp In stlWrongResults
                         passes = True
-                        If .AirVelocity.Value < CDbl(kvp.Value(eHeaders.eAirVelSlot)) Then passes = False
+                        If .AirVelocity.Value < CDbl(kvp.Value(eHeaders.v_Slot)) Then passes = False
                         ' A sound power shown with "<" is read as 0, so it always passes.
-                        If .SoundPowerLevel.Value < If(kvp.Value(eHeaders.eSoundPowerLevel).Contains("<"), 0, CDbl(kvp.Value(eHeaders.eSoundPowerLevel))) Then passes = False
-                        If .AirPressureDrop.Value < CDbl(kvp.Value(eHeaders.eAirPressureDrop)) Then passes = False
+                        If .SoundPowerLevel.Value < If(kvp.Value(eHeaders.LWA).Contains("<"), 0, CDbl(kvp.Value(eHeaders.LWA))) Then passes = False
+                        If .AirPressureDrop.Value < CDbl(kvp.Value(eHeaders.PressureDrop)) Then passes = False
                         If passes AndAlso Not correctRedWrongResults.ContainsKey(kvp.Key) Then correctRedWrongResults.Add(kvp.Key, kvp.Value)
                     Next
                     If correctRedWrongResults.Count <= 5 Then
@@ -1421,14 +1421,14 @@ WriteLog:
             Dim dDe() As Double
             Do
                 For Each kvp In stlWrongResults
-                    dDe = {CDbl(kvp.Value(eHeaders.eDe1)),
-                           CDbl(kvp.Value(eHeaders.eDe2)),
-                           CDbl(kvp.Value(eHeaders.eDe3)),
-                           CDbl(kvp.Value(eHeaders.eDe4)),
-                           CDbl(kvp.Value(eHeaders.eDe5)),
-                           CDbl(kvp.Value(eHeaders.eDe6)),
-                           CDbl(kvp.Value(eHeaders.eDe7)),
-                           CDbl(kvp.Value(eHeaders.eDe8))}
+                    dDe = {CDbl(kvp.Value(eHeaders.dB63Hz)),
+                           CDbl(kvp.Value(eHeaders.dB125Hz)),
+                           CDbl(kvp.Value(eHeaders.dB250Hz)),
+                           CDbl(kvp.Value(eHeaders.dB500Hz)),
+                           CDbl(kvp.Value(eHeaders.dB1kHz)),
+                           CDbl(kvp.Value(eHeaders.dB2kHz)),
+                           CDbl(kvp.Value(eHeaders.dB4kHz)),
+                           CDbl(kvp.Value(eHeaders.dB8kHz))}
                     passes = CheckResults(wizardDataClone, dDe)
                     If passes AndAlso Not correctInsertionLossWrongResults.ContainsKey(kvp.Key) Then correctInsertionLossWrongResults.Add(kvp.Key, kvp.Value)
                 Next
@@ -1469,12 +1469,13 @@ WriteLog:
         InitializeDataTable = New DataTable()
         For idx As Integer = 0 To System.Enum.GetValues(GetType(SilencersHeaders.eHeaders)).Length - 1
             Select Case idx
-                Case eHeaders.eThickness, eHeaders.eSplitter, eHeaders.eMinLength, eHeaders.eMaxLength, eHeaders.eHeight, eHeaders.eLength,
-                     eHeaders.eDe1, eHeaders.eDe2, eHeaders.eDe3, eHeaders.eDe4, eHeaders.eDe5, eHeaders.eDe6, eHeaders.eDe7, eHeaders.eDe8, eHeaders.eIndexNumber
+                Case eHeaders.SplThickness, eHeaders.SplAmount, eHeaders.NominalSize, eHeaders.Width, eHeaders.Height, eHeaders.Length,
+                     eHeaders.dB63Hz, eHeaders.dB125Hz, eHeaders.dB250Hz, eHeaders.dB500Hz, eHeaders.dB1kHz, eHeaders.dB2kHz, eHeaders.dB4kHz, eHeaders.dB8kHz, eHeaders.Index
                     InitializeDataTable.Columns.Add(GetColumnName(idx), GetType(Integer))
-                Case eHeaders.eOrdercodeLeft, eHeaders.eOrdercodeRight, eHeaders.eWarnings, eHeaders.eWarnings16, eHeaders.eSerie, eHeaders.eKey, eHeaders.eDeterminationDe, eHeaders.eGroup, eHeaders.eType
+                Case eHeaders.Ordercode, eHeaders.eOrdercodeRight, eHeaders.eWarnings, eHeaders.eWarnings16, eHeaders.Serie, eHeaders.[Key], eHeaders.eDeterminationDe, eHeaders.eGroup, eHeaders.eType, _
+                     eHeaders.TotalPrice, eHeaders.Pricestate, eHeaders.PriceKey, eHeaders.SerieAlias, eHeaders.OrdercodeState, eHeaders.IOC
                     InitializeDataTable.Columns.Add(GetColumnName(idx), GetType(String))
-                Case eHeaders.eWeight, eHeaders.eAirPressureDrop, eHeaders.eSoundPowerLevel, eHeaders.eAirVelSlot
+                Case eHeaders.Weight, eHeaders.PressureDrop, eHeaders.LWA, eHeaders.v_Slot
                     InitializeDataTable.Columns.Add(GetColumnName(idx), GetType(String))
             End Select
         Next idx

@@ -86,5 +86,27 @@ Public Enum OrderCodePart
     MaterialCore = 62
     MaterialCover = 63
     Invalid = UnKnown
+    Accessory = Accessories
+    _04_Surface = Surface
+    _05_RalColor = RALColor
+    Undefined = UnKnown
+    Bezeichnung = Description
+    Nenngroesse = Size
+    NennGrose = Size
+    Variante = [Variant]
+    PaintFinish = Surface
+    PartAll = Complete
+    Ordercode = Complete
+    cSerie = Options
+    cSize = Size
+    cAttachments = Attachment
+    cAccessories = Accessories
+    cSurface = Surface
+    cOptions = Options
+    cBox = InstallationBlock
+    cLeuchte = LightFitting
+    cHeatExchangerConnection = HEConnection
+    cOutlet = AirDischarge
+    cLouvre = AirLeadingBlades
 
 End Enum

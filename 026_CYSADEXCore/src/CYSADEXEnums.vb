@@ -50,6 +50,7 @@ Public Enum PriceType
     EkNetPrice1 = Complete
     IncludingVAT_ExcludingHandlingCosts = Complete
     Undefined = Complete
+    Surchage = Complete
 End Enum
 
 ''' <summary>
@@ -99,6 +100,7 @@ Public Enum PriceModification
     UnitPrice = [Default]
     PriceUnit = [Default]
     Normal = [Default]
+    Value = [Default]
 End Enum
 
 ''' <summary>

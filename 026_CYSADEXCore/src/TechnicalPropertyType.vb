@@ -133,6 +133,8 @@ Public Enum TechnicalPropertyType
     InsertionLoss_Octave2000Hz = InsulationLossOctave2000
     InsertionLoss_Octave4000Hz = InsulationLossOctave4000
     InsertionLoss_Octave8000Hz = InsulationLossOctave8000
+    AirPressureDrop = PressureDrop
+    SoundPowerLevelLWA = SoundPowerLevel
 End Enum
 
 ''' <summary>
@@ -174,4 +176,5 @@ Public Enum TechnicalPropertyTypeDiscriminator
     None = [Default]
     all = [Default]
     InsertionLoss = InsulationLoss
+    Auto = [Default]
 End Enum

@@ -39,6 +39,13 @@ Public Class Pastime
 
   End Sub
 
+  ''' <summary>
+  ''' Shows a new description, as given, on the open wait form.
+  ''' </summary>
+  Public Sub UpdateDescription(ByVal description As String)
+    If splashManager IsNot Nothing AndAlso Not disposedValue Then splashManager.SetWaitFormDescription(description)
+  End Sub
+
   Private disposedValue As Boolean     '// To detect redundant calls
 
   '// This code added by Visual Basic to correctly implement the disposable pattern.

@@ -3,7 +3,7 @@ Imports CYSADEX.Core.Model.Positions
 Imports CYSADEX.Core.ProductData
 Imports CYSADEX.Core.ProductData.Services
 Imports Tools.Interchange
-Imports Tools.Interchange.OrderCode
+Imports CYSADEX.Core.Model.IOC
 
 ''' <summary>
 ''' One tube of a nozzle tube row as a sub-item of the row's position: the left tube, the middle
@@ -14,22 +14,22 @@ Public Class NozzleTubeDiffuserPositionData
     Inherits EmptyProductData
 
     <DataMember()> Private _orderCode As IOrderCode
-    <DataMember()> Private _side As CalculatorSide
+    <DataMember()> Private _side As NozzleTubeDiffuserData.CalculatorSide
 
-    Public Sub New(ByVal nozzleTube As NozzleTubeDiffuserData, ByVal side As CalculatorSide)
+    Public Sub New(ByVal nozzleTube As NozzleTubeDiffuserData, ByVal side As NozzleTubeDiffuserData.CalculatorSide)
         MyBase.New(nozzleTube.PlugInName)
         _side = side
         Select Case side
-            Case CalculatorSide.Left
+            Case NozzleTubeDiffuserData.CalculatorSide.Left
                 _orderCode = nozzleTube.OrderCodeLeftNozzleTube
-            Case CalculatorSide.Middle
+            Case NozzleTubeDiffuserData.CalculatorSide.Middle
                 _orderCode = nozzleTube.OrderCodeCenterNozzleTube
             Case Else
                 _orderCode = nozzleTube.OrderCodeRightNozzleTube
         End Select
     End Sub
 
-    Public ReadOnly Property Side As CalculatorSide
+    Public ReadOnly Property Side As NozzleTubeDiffuserData.CalculatorSide
         Get
             Return _side
         End Get
@@ -43,7 +43,7 @@ Public Class NozzleTubeDiffuserPositionData
 
     Public Overrides ReadOnly Property OrderCodePresentation As String
         Get
-            Return _orderCode.PrettyString
+            Return _orderCode.CurrentPresentation
         End Get
     End Property
 

@@ -22,6 +22,13 @@ Public Enum EOptionTableTarget
     XML = REPORT
     Programm = SPECIFICATION_TEXT
     Language = SPECIFICATION_TEXT
+    ProductText = SPECIFICATION_TEXT
+    OfferText = SPECIFICATION_TEXT
+    DiagramText = REPORT
+    OrderCode = REPORT
+    Default_ListLabel = REPORT
+    ListLabel = REPORT
+    OC = REPORT
 End Enum
 
 ''' <summary>

@@ -37,37 +37,37 @@ Public MustInherit Class BaseTechnicalData(Of CT, CO, TD)
 
     End Sub
 
-    Public ReadOnly Property Width() As Integer
+    Public ReadOnly Property Width() As Integer Implements IBaseTechnicalData(Of CT).Width
         Get
             Return _Width
         End Get
     End Property
 
-    Public ReadOnly Property Height() As Integer
+    Public ReadOnly Property Height() As Integer Implements IBaseTechnicalData(Of CT).Height
         Get
             Return _Height
         End Get
     End Property
 
-    Public ReadOnly Property Volumeflow() As Double
+    Public ReadOnly Property Volumeflow() As Double Implements IBaseTechnicalData(Of CT).Volumeflow
         Get
             Return _Volumeflow
         End Get
     End Property
 
-    Public ReadOnly Property DuctVelocity() As Double
+    Public ReadOnly Property DuctVelocity() As Double Implements IBaseTechnicalData(Of CT).DuctVelocity
         Get
             Return _DuctVelocity
         End Get
     End Property
 
-    Public ReadOnly Property PressureDrop() As Double
+    Public ReadOnly Property PressureDrop() As Double Implements IBaseTechnicalData(Of CT).PressureDrop
         Get
             Return _PressureDrop
         End Get
     End Property
 
-    Public ReadOnly Property SoundPowerLevel() As Double
+    Public ReadOnly Property SoundPowerLevel() As Double Implements IBaseTechnicalData(Of CT).SoundPowerLevel
         Get
             Return _SoundPowerLevel
         End Get
@@ -78,7 +78,7 @@ Public MustInherit Class BaseTechnicalData(Of CT, CO, TD)
     ''' setting 12.5 keeps 25. _Splitting must be set before the weight, since changing it later
     ''' does not recompute the stored value.
     ''' </summary>
-    Public Property Weight() As Double
+    Public Property Weight() As Double Implements IBaseTechnicalData(Of CT).Weight
         Get
             Return _Weight
         End Get
@@ -91,11 +91,13 @@ Public MustInherit Class BaseTechnicalData(Of CT, CO, TD)
         End Set
     End Property
 
-    Public ReadOnly Property Splitting() As SplitDirection
+    Public ReadOnly Property Splitting() As SplitDirection Implements IBaseTechnicalData(Of CT).Splitting
         Get
             Return _Splitting
         End Get
     End Property
+
+    Public MustOverride ReadOnly Property Area As Double Implements IBaseTechnicalData(Of CT).Area
 
     Public MustOverride Sub SetVolumeflow(ByVal volumeflow As Double) Implements IBaseTechnicalData(Of CT).SetVolumeflow
 

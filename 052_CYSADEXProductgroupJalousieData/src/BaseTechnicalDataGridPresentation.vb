@@ -155,9 +155,11 @@ Public MustInherit Class BaseTechnicalDataGridPresentation(Of D As IBaseTechnica
         End Get
     End Property
 
-    Public Function get_TechnicalData() As D Implements IBaseTechnicalDataGridPresentation(Of D, CT).get_TechnicalData
-        Return _TechnicalData
-    End Function
+    Public ReadOnly Property TechnicalData As D Implements IBaseTechnicalDataGridPresentation(Of D, CT).TechnicalData
+        Get
+            Return _TechnicalData
+        End Get
+    End Property
 #End Region
 #Region "Result Table"
     Public ReadOnly Property VolumeflowResult As String Implements IBaseTechnicalDataGridPresentation(Of D, CT).VolumeflowResult

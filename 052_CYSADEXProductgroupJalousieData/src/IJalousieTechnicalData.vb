@@ -70,6 +70,15 @@ Public Interface IBaseTechnicalDataGridPresentationNG
 End Interface
 
 Public Interface IBaseTechnicalData(Of CT)
+	ReadOnly Property Width() As Integer
+	ReadOnly Property Height() As Integer
+	ReadOnly Property Volumeflow() As Double
+	ReadOnly Property DuctVelocity() As Double
+	ReadOnly Property PressureDrop() As Double
+	ReadOnly Property SoundPowerLevel() As Double
+	Property Weight() As Double
+	ReadOnly Property Splitting() As SplitDirection
+	ReadOnly Property Area() As Double
 	Sub SetVolumeflow(ByVal volumeflow As Double)
 	Sub SetDuctVelocity(ByVal ductVelocity As Double, ByVal volumeflowBase As Double)
 	Sub SetConstructionType(ByVal constructionType As CT)
@@ -124,4 +133,5 @@ Public Enum SplitDirection
 	None
 	Width
 	Height
+	[Not] = None
 End Enum

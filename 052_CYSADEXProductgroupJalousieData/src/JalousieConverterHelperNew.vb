@@ -57,4 +57,11 @@ Public Class JalousieConverterHelperNew
     Public Function GetSerieName(ByVal sourceOrdercode As CYSADEX.Core.Model.IOC.IOrderCode) As String Implements IConverterHelper.GetSerieName
         Return sourceOrdercode.SerieAlias
     End Function
+
+    ''' <summary>
+    ''' The louvre series do not differ by market area.
+    ''' </summary>
+    Public Function GetSerieDueToMarketArea(origSerie As String) As String Implements IConverterHelper.GetSerieDueToMarketArea
+        Throw New NotSupportedException()
+    End Function
 End Class

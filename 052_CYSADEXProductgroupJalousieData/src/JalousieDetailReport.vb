@@ -181,7 +181,7 @@ Public Class JalousieDetailReport
 
 		Dim table As DataTable = MyBase.CreateResultDataTable(ll, WizardDataAvailable)
 		Dim row As DataRow = Nothing
-		Dim textforlayout As New Text.StringBuilder
+		Dim textforlayout As New System.Text.StringBuilder
 		Dim valuesoutofrange As Boolean = False
 		Dim velocityTooHigh As Boolean = False
 		Dim unitsMetric As clsUnits = UnitsHelper.GetMetricShortCut()

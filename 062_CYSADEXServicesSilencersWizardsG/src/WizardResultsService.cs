@@ -754,10 +754,10 @@ namespace CYSADEX.Services.SilencersWizards.Generic
             {
                 var item = new string[Enum.GetValues(typeof(SilencersHeaders.eHeaders)).Length];
 
-                item[(int)SilencersHeaders.eHeaders.Connection] = wizardDatResult.Value.OrderCode;
+                item[(int)SilencersHeaders.eHeaders.Ordercode] = wizardDatResult.Value.OrderCode;
                 item[(int)SilencersHeaders.eHeaders.IOC] = OCService.GetInstance().GetSerializedState(wizardDatResult.Value.Product.OrdercodeState);
-                item[(int)SilencersHeaders.eHeaders.Thickness] = wizardDatResult.Value.Thickness.ToString();
-                item[(int)SilencersHeaders.eHeaders.NumberSplitters] = wizardDatResult.Value.Splitters.ToString();
+                item[(int)SilencersHeaders.eHeaders.SplThickness] = wizardDatResult.Value.Thickness.ToString();
+                item[(int)SilencersHeaders.eHeaders.SplAmount] = wizardDatResult.Value.Splitters.ToString();
                 item[(int)SilencersHeaders.eHeaders.NominalSize] = wizardDatResult.Value.NominalSize.ToString();
                 item[(int)SilencersHeaders.eHeaders.Width] = wizardDatResult.Value.Width.ToString();
                 item[(int)SilencersHeaders.eHeaders.Height] = wizardDatResult.Value.Height.ToString();
@@ -765,42 +765,42 @@ namespace CYSADEX.Services.SilencersWizards.Generic
                 item[(int)SilencersHeaders.eHeaders.Weight] = units.DisplayValue(double.IsNaN(wizardDatResult.Value.Weight) ? 0.0 : wizardDatResult.Value.Weight, clsUnits.eUnit.weight_wet, 0);
                 item[(int)SilencersHeaders.eHeaders.PressureDrop] = units.DisplayValue(double.IsNaN(wizardDatResult.Value.PressureDrop) ? 0.0 : wizardDatResult.Value.PressureDrop, clsUnits.eUnit.air_pressure_delta_supply_exhaust, default(clsUnits.eLimit));
                 item[(int)SilencersHeaders.eHeaders.LWA] = units.DisplayValue(double.IsNaN(wizardDatResult.Value.LWa) ? 0.0 : wizardDatResult.Value.LWa, clsUnits.eUnit.power_level_weighted_no_unit, default(clsUnits.eLimit));
-                item[(int)SilencersHeaders.eHeaders.AirVelocity] = units.DisplayValue(double.IsNaN(wizardDatResult.Value.AirVelocity) ? 0.0 : wizardDatResult.Value.AirVelocity, clsUnits.eUnit.velocity_air_speed, default(clsUnits.eLimit));
+                item[(int)SilencersHeaders.eHeaders.v_Slot] = units.DisplayValue(double.IsNaN(wizardDatResult.Value.AirVelocity) ? 0.0 : wizardDatResult.Value.AirVelocity, clsUnits.eUnit.velocity_air_speed, default(clsUnits.eLimit));
                 // This assumes the eight attenuation headers are consecutive enum values from 63Hz
                 // to 8kHz.
-                for (SilencersHeaders.eHeaders header = SilencersHeaders.eHeaders.AttenuationAt63Hz; header <= SilencersHeaders.eHeaders.AttenuationAt8kHz; header++)
+                for (SilencersHeaders.eHeaders header = SilencersHeaders.eHeaders.dB63Hz; header <= SilencersHeaders.eHeaders.dB8kHz; header++)
                 {
                     switch (header)
                     {
-                        case SilencersHeaders.eHeaders.AttenuationAt63Hz:
+                        case SilencersHeaders.eHeaders.dB63Hz:
                             item[(int)header] = units.DisplayValue(double.IsInfinity(wizardDatResult.Value.Db63Hz.Key) ? 0.0 : wizardDatResult.Value.Db63Hz.Key, clsUnits.eUnit.insertion_loss, default(clsUnits.eLimit));
                             break;
-                        case SilencersHeaders.eHeaders.AttenuationAt125Hz:
+                        case SilencersHeaders.eHeaders.dB125Hz:
                             item[(int)header] = units.DisplayValue(double.IsInfinity(wizardDatResult.Value.Db125Hz.Key) ? 0.0 : wizardDatResult.Value.Db125Hz.Key, clsUnits.eUnit.insertion_loss, default(clsUnits.eLimit));
                             break;
-                        case SilencersHeaders.eHeaders.AttenuationAt250Hz:
+                        case SilencersHeaders.eHeaders.dB250Hz:
                             item[(int)header] = units.DisplayValue(double.IsInfinity(wizardDatResult.Value.Db250Hz.Key) ? 0.0 : wizardDatResult.Value.Db250Hz.Key, clsUnits.eUnit.insertion_loss, default(clsUnits.eLimit));
                             break;
-                        case SilencersHeaders.eHeaders.AttenuationAt500Hz:
+                        case SilencersHeaders.eHeaders.dB500Hz:
                             item[(int)header] = units.DisplayValue(double.IsInfinity(wizardDatResult.Value.Db500Hz.Key) ? 0.0 : wizardDatResult.Value.Db500Hz.Key, clsUnits.eUnit.insertion_loss, default(clsUnits.eLimit));
                             break;
-                        case SilencersHeaders.eHeaders.AttenuationAt1kHz:
+                        case SilencersHeaders.eHeaders.dB1kHz:
                             item[(int)header] = units.DisplayValue(double.IsInfinity(wizardDatResult.Value.Db1kHz.Key) ? 0.0 : wizardDatResult.Value.Db1kHz.Key, clsUnits.eUnit.insertion_loss, default(clsUnits.eLimit));
                             break;
-                        case SilencersHeaders.eHeaders.AttenuationAt2kHz:
+                        case SilencersHeaders.eHeaders.dB2kHz:
                             item[(int)header] = units.DisplayValue(double.IsInfinity(wizardDatResult.Value.Db2kHz.Key) ? 0.0 : wizardDatResult.Value.Db2kHz.Key, clsUnits.eUnit.insertion_loss, default(clsUnits.eLimit));
                             break;
-                        case SilencersHeaders.eHeaders.AttenuationAt4kHz:
+                        case SilencersHeaders.eHeaders.dB4kHz:
                             item[(int)header] = units.DisplayValue(double.IsInfinity(wizardDatResult.Value.Db4kHz.Key) ? 0.0 : wizardDatResult.Value.Db4kHz.Key, clsUnits.eUnit.insertion_loss, default(clsUnits.eLimit));
                             break;
-                        case SilencersHeaders.eHeaders.AttenuationAt8kHz:
+                        case SilencersHeaders.eHeaders.dB8kHz:
                             item[(int)header] = units.DisplayValue(double.IsInfinity(wizardDatResult.Value.Db8kHz.Key) ? 0.0 : wizardDatResult.Value.Db8kHz.Key, clsUnits.eUnit.insertion_loss, default(clsUnits.eLimit));
                             break;
                     }
                 }
                 // Price is always shown as the translated "on request" text, whatever TotalPrice
                 // holds.
-                item[(int)SilencersHeaders.eHeaders.Price] = translatingService.Translate("on request");
+                item[(int)SilencersHeaders.eHeaders.TotalPrice] = translatingService.Translate("on request");
                 item[(int)SilencersHeaders.eHeaders.Pricestate] = "";
                 item[(int)SilencersHeaders.eHeaders.Index] = wizardDatResult.Value.Index.ToString();
                 item[(int)SilencersHeaders.eHeaders.Serie] = wizardDatResult.Value.Serie;

@@ -1045,6 +1045,11 @@ namespace CYSADEX.Core.Converter.ProjectConverter
             return element.Elements().Where(el => el.Name.LocalName == elmtName).SingleOrDefault();
         }
 
+        protected virtual IEnumerable<XElement> GetSubElementsByName(XElement element, string elmtName)
+        {
+            return element.Elements().Where(el => el.Name.LocalName == elmtName);
+        }
+
         protected virtual Dictionary<SerieLegacy, string> TryGetSerieByAlias(string serieAlias)
         {
             Dictionary<SerieLegacy, string> series = new Dictionary<SerieLegacy, string>();

@@ -10,4 +10,8 @@ Public Enum AttenuatorCategory
     DAS = SplitterAttenuator
     Circular = CircularAttenuator
     Dissipative = SplitterAttenuator
+    SplitterSilencer = SplitterAttenuator
+    Rectangular = SplitterAttenuator
+    Square = SplitterAttenuator
+    CircularSilencer = CircularAttenuator
 End Enum

@@ -42,6 +42,14 @@ Public Enum AttenuatorType
     SplitMountingCaseual = SplitterWithoutCasing
     FinStabilized = SplitterSet
     Splitted = SplitterWithCasing
+    Splitter = SplitterWithCasing
+    RC = SplitterWithCasing
+    RCB = SplitterWithoutCasing
+    CF = CircularFlexible
+    CS = CircularStiff
+    CA = CircularFreeCrossSection
+    CB = CircularWithCenterPod
+    CAK = CircularPlastic
     FlexibleConnection = CircularFlexible
     RoundWithRaster = CircularStiff
     Stiff = CircularFreeCrossSection

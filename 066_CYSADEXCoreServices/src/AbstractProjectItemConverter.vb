@@ -17,6 +17,25 @@ Public MustInherit Class AbstractProjectItemConverter
         [Error]
         Info
         Conversion
+        Removed
+        Failed = [Error]
+        NoPossibleConversion = [Error]
+        PositionCouldNotBeConverted = [Error]
+        MismatchOver = [Error]
+        Warning = Info
+        Confirm = Info
+        ConfirmwarningElnolor = Info
+        InformationConverted = Info
+        Converted = Conversion
+        OrderCodeConverted = Conversion
+        OrdercodeReplaced = Conversion
+        OrderCodeChanged = Conversion
+        differentOrdercode = Conversion
+        PositionsConvertedWithDifferentsOrdercodeConverted = Conversion
+        PositionRemmoved = Removed
+        Information = Info
+        ConversionNotPossible = [Error]
+        Modified = Conversion
     End Enum
 
     ''' <summary>

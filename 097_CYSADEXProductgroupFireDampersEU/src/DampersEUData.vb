@@ -87,7 +87,7 @@ Public MustInherit Class DampersEUData : Inherits CYSADEX.Core.ProductData.Produ
             Dim d As Double = _Volumeflow.Value
             Dim settings = ServiceLocator.Current.GetInstance(Of ISettingsService).GetSettings(Of SettingsUnitsData)()
             Dim u As New clsUnits(settings.SystemOfUnitsShortCut)
-            Return u.DisplayValue(u:=clsUnits.eUnit.VolumeFlow, Value:=d)
+            Return u.DisplayValue(d, clsUnits.eUnit.VolumeFlow)
         End Get
     End Property
 
@@ -112,7 +112,7 @@ Public MustInherit Class DampersEUData : Inherits CYSADEX.Core.ProductData.Produ
             Dim u As New clsUnits(settings.SystemOfUnitsShortCut)
             ' The number of digits comes from the pressure precision of the chosen unit
             ' system.
-            Return u.DisplayValue(u:=clsUnits.eUnit.Pressure, Value:=d, Digits:=u.Precision(clsUnits.eUnit.Pressure))
+            Return u.DisplayValue(d, clsUnits.eUnit.Pressure, u.Precision(clsUnits.eUnit.Pressure))
         End Get
     End Property
 
@@ -799,12 +799,12 @@ Public MustInherit Class DampersEUData : Inherits CYSADEX.Core.ProductData.Produ
     ''' Uses the default ProductText target.
     ''' </summary>
     Public Function CreateCustomizedOptionsTable() As DataTable _
-        Implements ICustomizedTextProvider.CreateOptionsTable
+        Implements ICustomizedTextProvider.CreateCustomizedOptionsTable
         Return CreateOptionsTable()
     End Function
 
     Public Overridable Function GetCustomizedSpecificationText(xml As System.Xml.XmlDocument) As String _
-        Implements ICustomizedTextProvider.GetSpecificationText
+        Implements ICustomizedTextProvider.GetCustomizedSpecificationText
         Dim specificationText As ISpecification =
             ServiceLocator.Current.GetInstance(Of ISpecificationTextService)().GetSpecification(Me, xml)
         Return GetSpecificationMainText(specificationText)

@@ -1,7 +1,7 @@
 Imports CYSADEX.Core
 
-Public Class FireDampersAirTransferConverterHelper : Implements Services.IConverterHelper
-    Public Function TryGetOrigSerieBySerie(sourceOrdercode As String, ByRef origSerie As String) As Boolean Implements Services.IConverterHelper.TryGetOrigSerieBySerie
+Public Class FireDampersAirTransferConverterHelper : Implements Core.Services.IConverterHelper
+    Public Function TryGetOrigSerieBySerie(sourceOrdercode As String, ByRef origSerie As String) As Boolean Implements Core.Services.IConverterHelper.TryGetOrigSerieBySerie
         Dim result = True
 
         ' Every FK-EU code is taken as an air transfer item. The match is case-sensitive.
@@ -15,7 +15,7 @@ Public Class FireDampersAirTransferConverterHelper : Implements Services.IConver
         Return result
     End Function
 
-    Public Function TryGetSerieNameBySerie(orderCode As String, ByRef targetSerie As String) As Boolean Implements Services.IConverterHelper.TryGetSerieNameBySerie
+    Public Function TryGetSerieNameBySerie(orderCode As String, ByRef targetSerie As String) As Boolean Implements Core.Services.IConverterHelper.TryGetSerieNameBySerie
         Dim result = True
 
         If orderCode.StartsWith("FK-EU") Then
@@ -32,7 +32,7 @@ Public Class FireDampersAirTransferConverterHelper : Implements Services.IConver
     ''' Returns an empty string when the code is not FK-EU. The caller then strips only the
     ''' precharacter prefix.
     ''' </summary>
-    Public Function GetSerieName(sourceOrdercode As Core.Model.IOC.IOrderCode) As String Implements Services.IConverterHelper.GetSerieName
+    Public Function GetSerieName(sourceOrdercode As Core.Model.IOC.IOrderCode) As String Implements Core.Services.IConverterHelper.GetSerieName
         If sourceOrdercode.CurrentPresentation.StartsWith("FK-EU") Then
             Return "FK-EU"
         Else
@@ -40,7 +40,7 @@ Public Class FireDampersAirTransferConverterHelper : Implements Services.IConver
         End If
     End Function
 
-    Public Function GetSerieDueToMarketArea(origSerie As String) As String Implements Services.IConverterHelper.GetSerieDueToMarketArea
+    Public Function GetSerieDueToMarketArea(origSerie As String) As String Implements Core.Services.IConverterHelper.GetSerieDueToMarketArea
         ' Market area mapping is not supported and always throws.
         Throw New NotSupportedException()
     End Function

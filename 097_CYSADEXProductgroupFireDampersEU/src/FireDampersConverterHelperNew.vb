@@ -1,7 +1,7 @@
 Imports CYSADEX.Core
 
-Public Class FireDampersConverterHelperNew : Implements Services.IConverterHelper
-    Public Function TryGetOrigSerieBySerie(sourceOrdercode As String, ByRef origSerie As String) As Boolean Implements Services.IConverterHelper.TryGetOrigSerieBySerie
+Public Class FireDampersConverterHelperNew : Implements Core.Services.IConverterHelper
+    Public Function TryGetOrigSerieBySerie(sourceOrdercode As String, ByRef origSerie As String) As Boolean Implements Core.Services.IConverterHelper.TryGetOrigSerieBySerie
         Dim result = True
 
         ' Each prefix differs from the others within its first four characters, so no code matches
@@ -23,7 +23,7 @@ Public Class FireDampersConverterHelperNew : Implements Services.IConverterHelpe
         Return result
     End Function
 
-    Public Function TryGetSerieNameBySerie(orderCode As String, ByRef targetSerie As String) As Boolean Implements Services.IConverterHelper.TryGetSerieNameBySerie
+    Public Function TryGetSerieNameBySerie(orderCode As String, ByRef targetSerie As String) As Boolean Implements Core.Services.IConverterHelper.TryGetSerieNameBySerie
         Dim result = True
 
         If orderCode.StartsWith("FKRS-EU") Then
@@ -42,7 +42,7 @@ Public Class FireDampersConverterHelperNew : Implements Services.IConverterHelpe
         Return result
     End Function
 
-    Public Function GetSerieName(sourceOrdercode As Core.Model.IOC.IOrderCode) As String Implements Services.IConverterHelper.GetSerieName
+    Public Function GetSerieName(sourceOrdercode As Core.Model.IOC.IOrderCode) As String Implements Core.Services.IConverterHelper.GetSerieName
         ' The serie name comes from the order code's SerieAlias, not from a prefix check.
         Return sourceOrdercode.SerieAlias
     End Function
@@ -50,7 +50,7 @@ Public Class FireDampersConverterHelperNew : Implements Services.IConverterHelpe
     ''' <summary>
     ''' Market area mapping is not supported and always throws.
     ''' </summary>
-    Public Function GetSerieDueToMarketArea(origSerie As String) As String Implements Services.IConverterHelper.GetSerieDueToMarketArea
+    Public Function GetSerieDueToMarketArea(origSerie As String) As String Implements Core.Services.IConverterHelper.GetSerieDueToMarketArea
         Throw New NotSupportedException()
     End Function
 End Class

@@ -29,7 +29,7 @@ Public Class FireDampersConverterNew
     ''' sourceOrdercode is ByRef. On return it holds the target order code, whether or not the
     ''' update succeeded.
     ''' </summary>
-    Protected Overrides Sub ConvertProjectItem(item As Core.IItem, ByRef sourceOrdercode As String, sourceXmlDocument As XDocument, target As IProductData, souvenirBag As List(Of Services.AbstractProjectItemConverter.ConversionEvent))
+    Protected Overrides Sub ConvertProjectItem(item As Core.IItem, ByRef sourceOrdercode As String, sourceXmlDocument As XDocument, target As IProductData, souvenirBag As List(Of Core.Services.AbstractProjectItemConverter.ConversionEvent))
         Dim translator = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)()
         Dim targetOrderCode As OrderCode = DirectCast(target.Code.GetOriginalOrderCode(Of IOrderCode)(), OrderCode)
         Dim targetVersion As String = String.Empty
@@ -122,7 +122,7 @@ Public Class FireDampersConverterNew
     End Function
 
     Protected Overrides Function CreateProductData(sourceProductItem As Core.IProductItem, targetSerieId As Integer) As Positions.IProductData
-        Dim ds = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of Services.UI.IDataService)()
+        Dim ds = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of Core.Services.UI.IDataService)()
         Dim defaultSerieOc = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ISerieRepository)().GetByKey(targetSerieId)
         ' Starts from the default order code of the target serie. The source Id is then copied so
         ' the converted item keeps its identity.

@@ -22,6 +22,7 @@ Public Interface IFireDamperTechnicalData
     ''' </summary>
     ReadOnly Property GeneratedOctave As Double()
     ReadOnly Property CoverGrilleInstallationEnd As KindOfCoverGrille
+    ReadOnly Property Serie As String
 
     ''' <summary>
     ''' Entries are looked up by string key, so readers and writers must agree on the names.

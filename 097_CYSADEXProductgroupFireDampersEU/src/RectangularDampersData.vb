@@ -83,7 +83,7 @@ Public MustInherit Class RectangularDampersData
     ''' Always the installation end, whatever the order code says.
     ''' </summary>
     Public Overrides Function KindOfCoverGrille() As KindOfCoverGrille
-        Return Data.KindOfCoverGrille.CoverGrilleInstallationEnd
+        Return CoverGrilleInstallationEnd
     End Function
 
     Public Overrides Function HasConnectingSubframe() As Boolean

@@ -30,9 +30,9 @@ Public Class SmokeExtrDampersConverter
     ''' <summary>
     ''' sourceOrdercode is ByRef. On return it holds the target order code.
     ''' </summary>
-    Protected Overrides Sub ConvertProjectItem(item As Core.IItem, ByRef sourceOrdercode As String, sourceXmlDocument As XDocument, target As IProductData, souvenirBag As List(Of Services.AbstractProjectItemConverter.ConversionEvent))
+    Protected Overrides Sub ConvertProjectItem(item As Core.IItem, ByRef sourceOrdercode As String, sourceXmlDocument As XDocument, target As IProductData, souvenirBag As List(Of Core.Services.AbstractProjectItemConverter.ConversionEvent))
         Dim translator = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)()
-        Dim targetOrderCode As OrderCode = DirectCast(target.Code.GetOriginalOrderCode(Of IOrderCode)(), OrderCode)
+        Dim targetOrderCode As Core.Model.OC.OrderCode = DirectCast(target.Code.GetOriginalOrderCode(Of IOrderCode)(), Core.Model.OC.OrderCode)
         Dim targetVersion As String = String.Empty
         Dim ocUpdated As Boolean = UpdateTargetOrdercode(sourceOrdercode, sourceXmlDocument, targetOrderCode, targetVersion)
         Dim positionInfoMessage As String = String.Empty
@@ -119,7 +119,7 @@ Public Class SmokeExtrDampersConverter
     End Function
 
     Protected Overrides Function CreateProductData(sourceProductItem As Core.IProductItem, targetSerieId As Integer) As Positions.IProductData
-        Dim ds = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of Services.UI.IDataService)()
+        Dim ds = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of Core.Services.UI.IDataService)()
         ' targetSerieId is not used. The default order code of EK-EU is always the starting point.
         Dim defaultOrderCode = ds.GetDefaultOrderCodeBySerie("EK-EU", "FireDampersEU")
         Dim result = ds.GetDataBySerie(Of IProductData)(defaultOrderCode, "FireDampersEU")

@@ -1,7 +1,7 @@
 Imports CYSADEX.Core
 
-Public Class SmokeExtrDampersConverterHelper : Implements Services.IConverterHelper
-    Public Function TryGetOrigSerieBySerie(sourceOrdercode As String, ByRef origSerie As String) As Boolean Implements Services.IConverterHelper.TryGetOrigSerieBySerie
+Public Class SmokeExtrDampersConverterHelper : Implements Core.Services.IConverterHelper
+    Public Function TryGetOrigSerieBySerie(sourceOrdercode As String, ByRef origSerie As String) As Boolean Implements Core.Services.IConverterHelper.TryGetOrigSerieBySerie
         Dim result = True
 
         ' Only EK-EU codes are recognised. The check is case-sensitive.
@@ -15,7 +15,7 @@ Public Class SmokeExtrDampersConverterHelper : Implements Services.IConverterHel
         Return result
     End Function
 
-    Public Function TryGetSerieNameBySerie(orderCode As String, ByRef targetSerie As String) As Boolean Implements Services.IConverterHelper.TryGetSerieNameBySerie
+    Public Function TryGetSerieNameBySerie(orderCode As String, ByRef targetSerie As String) As Boolean Implements Core.Services.IConverterHelper.TryGetSerieNameBySerie
         Dim result = True
 
         If orderCode.StartsWith("EK-EU") Then
@@ -29,14 +29,14 @@ Public Class SmokeExtrDampersConverterHelper : Implements Services.IConverterHel
         Return result
     End Function
 
-    Public Function GetSerieName(sourceOrdercode As Core.Model.IOC.IOrderCode) As String Implements Services.IConverterHelper.GetSerieName
+    Public Function GetSerieName(sourceOrdercode As Core.Model.IOC.IOrderCode) As String Implements Core.Services.IConverterHelper.GetSerieName
         Return sourceOrdercode.SerieAlias
     End Function
 
     ''' <summary>
     ''' Market area mapping is not supported and always throws.
     ''' </summary>
-    Public Function GetSerieDueToMarketArea(origSerie As String) As String Implements Services.IConverterHelper.GetSerieDueToMarketArea
+    Public Function GetSerieDueToMarketArea(origSerie As String) As String Implements Core.Services.IConverterHelper.GetSerieDueToMarketArea
         Throw New NotSupportedException()
     End Function
 End Class

@@ -426,6 +426,9 @@ namespace DevExpress.XtraSplashScreen
 
 namespace DevExpress.XtraPrinting
 {
+    public enum TextExportMode { Value, Text }
+    public class XlsxExportOptions { public XlsxExportOptions() { } public XlsxExportOptions(TextExportMode mode) { TextExportMode = mode; } public TextExportMode TextExportMode { get; set; } }
+    public class XlsExportOptions { public XlsExportOptions() { } public XlsExportOptions(TextExportMode mode) { TextExportMode = mode; } public TextExportMode TextExportMode { get; set; } }
     public interface IPrintable { }
     public class PrintingSystemBase : Component { }
     public class PrintingSystem : PrintingSystemBase { public PrintingSystem() { } public PrintingSystem(IContainer container) { container?.Add(this); } }

@@ -128,6 +128,7 @@ namespace DevExpress.XtraBars
         public bool AllowAllUp { get; set; }
         public bool ActAsDropDown { get; set; }
         public PopupMenu DropDownControl { get; set; }
+        public string ShortcutKeyDisplayString { get; set; }
         public bool DropDownEnabled { get; set; } = true;
         public bool Down { get => down; set { if (down == value) return; down = value; Update(); DownChanged?.Invoke(this, new ItemClickEventArgs(this, null)); } }
         public event ItemClickEventHandler DownChanged;
@@ -190,6 +191,7 @@ namespace DevExpress.XtraBars
     public class BarStaticItem : BarItem
     {
         public BarStaticItemSize AutoSize { get; set; } = BarStaticItemSize.Content;
+        public XtraEditors.Controls.BorderStyles Border { get; set; }
         public int Width { get; set; }
         public StringAlignment TextAlignment { get; set; }
         internal override ToolStripItem CreateView(bool inMenu) => Register(new ToolStripLabel());
@@ -298,6 +300,7 @@ namespace DevExpress.XtraBars
         public LinkPersistInfo() { }
         public LinkPersistInfo(BarItem item) { Item = item; }
         public LinkPersistInfo(BarItem item, bool beginGroup) : this(item) { BeginGroup = beginGroup; }
+        public LinkPersistInfo(BarLinkUserDefines userDefine, bool visible, BarItem item, bool beginGroup) : this(item, beginGroup) { UserDefine = userDefine; Visible = visible; }
         public LinkPersistInfo(BarLinkUserDefines userDefine, BarItem item, BarItemPaintStyle paintStyle) : this(item) { UserDefine = userDefine; PaintStyle = paintStyle; }
         public LinkPersistInfo(BarLinkUserDefines userDefine, BarItem item, bool beginGroup, BarItemPaintStyle paintStyle) : this(item, beginGroup) { UserDefine = userDefine; PaintStyle = paintStyle; }
         public LinkPersistInfo(BarLinkUserDefines userDefine, BarItem item, string caption, bool beginGroup, bool mostRecentlyUsed, bool visible, int width, Image glyph, BarItemPaintStyle paintStyle)
@@ -593,6 +596,10 @@ namespace DevExpress.XtraBars.Docking
         public Image Image { get; set; }
         public int Index { get; set; }
         public DockPanel ParentPanel => Parent as DockPanel;
+        public XtraBars.BarItemImageOptions ImageOptions { get; } = new XtraBars.BarItemImageOptions();
+        public bool Tabbed { get; set; }
+        public bool FloatVertical { get; set; }
+        public DockPanel ActiveChild { get; set; }
         public override string Text { get => base.Text; set { base.Text = value; caption.Text = value; } }
         public new DockingStyle Dock
         {
@@ -658,7 +665,8 @@ namespace DevExpress.XtraBars.Docking
         public DockPanelCollection Panels { get; } = new DockPanelCollection();
         public BarAndDockingController Controller { get; set; }
         public object Images { get; set; }
-        public string[] TopZIndexControls { get; set; } = new string[0];
+        public List<string> TopZIndexControls { get; set; } = new List<string>();
+        public object MenuManager { get; set; }
         public DockManagerOptions DockingOptions { get; } = new DockManagerOptions();
         public DockPanel ActivePanel { get; set; }
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();

@@ -258,7 +258,7 @@ namespace DevExpress.XtraEditors.Repository
 {
     public enum ExportMode { Default, Value, DisplayText }
 
-    public class RepositoryItem : Component
+    public class RepositoryItem : Component, ISupportInitialize
     {
         internal BaseEdit OwnerEditInternal;
         public RepositoryItem() { }
@@ -515,7 +515,9 @@ namespace DevExpress.XtraEditors.Repository
     {
         XtraGrid.Views.Grid.GridView view;
         public XtraGrid.Views.Grid.GridView View { get => view ?? (view = new XtraGrid.Views.Grid.GridView()); set => view = value; }
-        public XtraGrid.Views.Grid.GridView PopupView => View;
+        public XtraGrid.Views.Grid.GridView PopupView { get => View; set => View = value; }
+        public bool ShowClearButton { get; set; } = true;
+        public bool ShowFooter { get; set; } = true;
         public bool AutoComplete { get; set; }
         public override BaseEdit CreateEditor() => new GridLookUpEdit();
     }
@@ -537,7 +539,9 @@ namespace DevExpress.XtraEditors.Repository
         public DateTime MaxValue { get; set; } = DateTime.MaxValue;
         public DefaultBoolean VistaDisplayMode { get; set; } = DefaultBoolean.Default;
         public DefaultBoolean VistaEditTime { get; set; } = DefaultBoolean.Default;
+        public RepositoryItemTimeEdit CalendarTimeProperties { get; } = new RepositoryItemTimeEdit();
     }
+    public class RepositoryItemTimeEdit : RepositoryItemButtonEdit { }
     public class RepositoryItemCheckEdit : RepositoryItem
     {
         string caption = "Check";

@@ -16,6 +16,13 @@ using DevExpress.XtraEditors.Repository;
 
 namespace DevExpress.XtraEditors
 {
+    public enum SettingsCompatibilityMode { Latest, v22_2, v21_2, v20_2, v19_2, v18_2 }
+    public static class WindowsFormsSettings
+    {
+        public static SettingsCompatibilityMode DefaultSettingsCompatibilityMode { get; set; }
+        public static bool IsDirectXPaintForced { get; private set; }
+        public static void ForceDirectXPaint() => IsDirectXPaintForced = true;
+    }
     public enum LabelAutoSizeMode { Default, None, Horizontal, Melnolial, Vertical }
     public enum ImageLocation { Default, TopCenter, TopLeft, TopRight, MiddleCenter, MiddleLeft, MiddleRight, BottomCenter, BottomLeft, BottomRight }
     public enum ImageAlignToText { None, LeftTop, LeftCenter, LeftBottom, RightTop, RightCenter, RightBottom, TopLeft, TopCenter, TopRight, BottomLeft, BottomCenter, BottomRight }

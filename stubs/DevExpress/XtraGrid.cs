@@ -543,6 +543,7 @@ namespace DevExpress.XtraGrid.Views.Base
         public object GetViewInfo() => GetViewInfoCore();
         protected virtual object GetViewInfoCore() => null;
         public bool IsDetailView => false;
+        public object GetRow(int rowHandle) => (this as ColumnView)?.GetRow(rowHandle);
         protected virtual string ViewName => GetType().Name;
         protected virtual int CheckRowHandle(int currentRowHandle, int newRowHandle) => newRowHandle;
         protected virtual void OnEnter() { }
@@ -1046,6 +1047,7 @@ namespace DevExpress.XtraGrid.Views.Grid
     public class GridOptionsPrint : ViewOptionsBase
     {
         public bool AutoWidth { get; set; } = true;
+        public bool UsePrintStyles { get; set; }
         public bool PrintHeader { get; set; } = true;
         public bool PrintHorzLines { get; set; } = true;
         public bool PrintVertLines { get; set; } = true;
@@ -1160,6 +1162,8 @@ namespace DevExpress.XtraGrid.Views.Grid
         bool syncing;
         public GridView() { }
         public GridView(GridControl grid) : base(grid) { }
+        public void UpdateSummary() => RefreshData();
+        public void UpdateGroupSummary() => RefreshData();
         public GridViewAppearances Appearance { get; } = new GridViewAppearances();
         public GridViewAppearances AppearancePrint { get; } = new GridViewAppearances();
         readonly GridOptionsView optionsView = new GridOptionsView();

@@ -200,7 +200,7 @@ namespace DevExpress.XtraTreeList
 {
     public enum SummaryItemType { Sum, Min, Max, Count, Average, Custom, None }
     public enum TreeListMultiSelectMode { RowSelect, CellSelect }
-    public enum HitInfoType { None, Empty, Cell, Button, Column, ColumnEdge, RowIndicator, Row, StateImage, SelectImage, Check, SummaryFooter, HScrollBar, VScrollBar }
+    public enum HitInfoType { None, Empty, Cell, Button, Column, ColumnEdge, RowIndicator, Row, StateImage, SelectImage, Check, SummaryFooter, HScrollBar, VScrollBar, SideBorder, FixedSideBorder }
     public enum TreeListMenuType { Column, Node, Summary, User }
 
     public enum TreeListEditorShowMode { Default, MouseDown, MouseUp, Click, MouseDownFocused, DoubleClick }
@@ -220,6 +220,7 @@ namespace DevExpress.XtraTreeList
         public AppearanceObject FocusedRow { get; } = new AppearanceObject();
         public AppearanceObject FocusedCell { get; } = new AppearanceObject();
         public AppearanceObject SelectedRow { get; } = new AppearanceObject();
+        public AppearanceObject Preview { get; } = new AppearanceObject();
         public AppearanceObject HideSelectionRow { get; } = new AppearanceObject();
         public AppearanceObject HeaderPanel { get; } = new AppearanceObject();
         public AppearanceObject Empty { get; } = new AppearanceObject();
@@ -276,6 +277,8 @@ namespace DevExpress.XtraTreeList
         public Graphics Graphics { get; set; }
         public Utils.Drawing.GraphicsCache Cache { get; set; }
         public bool Handled { get; set; }
+        public Point SelectImageLocation => SelectRect.Location;
+        public void DefaultDraw() => Handled = true;
     }
     public delegate void CustomDrawNodeImagesEventHandler(object sender, CustomDrawNodeImagesEventArgs e);
     public class GetNodeDisplayValueEventArgs : EventArgs

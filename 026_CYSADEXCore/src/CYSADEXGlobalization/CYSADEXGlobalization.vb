@@ -29,6 +29,7 @@ Public Enum CYSADEXSystemOfUnits
     SI_M3 = SI_with_Meter3PerHour
     SIBaseUnitsBagFilter = SI_with_LiterPerSeconds
     METRE = SI_with_LiterPerSeconds
+    NationalSOU = [Default]
 End Enum
 
 ''' <summary>

@@ -33,6 +33,7 @@ Public Interface IAccessory
         PlainText = UI_RESOURCE
         None = UI_RESOURCE
         Unassigned = UI_RESOURCE
+        [Variant] = UI_RESOURCE
     End Enum
     ReadOnly Property Info As InfoType
 

@@ -213,7 +213,7 @@ Partial Public Class MainForm
             RemoveHandler tvwProduct.NodeSelecting, AddressOf tvwProduct_NodeSelecting
             Dim ps = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IProjectService)()
             ps.Clear()
-            ShowProject(Nothing)
+            ShowProject()
             AddHandler tvwProject.ItemSelecting, AddressOf tvwProject_ItemSelecting
             AddHandler tvwProduct.NodeSelecting, AddressOf tvwProduct_NodeSelecting
 
@@ -328,9 +328,11 @@ Partial Public Class MainForm
             ' Path.GetTempFileName creates an empty file in the temp folder; the web shop export
             ' writes into that file.
             Dim resultFileInfo As New FileInfo(Path.GetTempFileName())
+#If MYFENTARIO Then
             If resultFileInfo IsNot Nothing Then
                 tvwProject.ExportToWebShop(resultFileInfo)
             End If
+#End If
         End If
     End Sub
 
@@ -423,6 +425,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Shared Sub SynchronizeData(projectService As IProjectService, item As AbstractItem)
         If TypeOf item Is WizardItem Then
+#If PRODUCTGROUP_LABCONTROL_WIZARDS Then
             Dim wizardData As IWizardData = projectService.GetDataById(Of IWizardData)(item.Id)
 
             If TypeOf wizardData Is LabControlWizardData AndAlso CType(wizardData, LabControlWizardData).IsSynchronizedWithProject = False Then
@@ -434,6 +437,7 @@ Partial Public Class MainForm
                 End Using
                 wizardData = projectService.GetDataById(Of IWizardData)(item.Id)
             End If
+#End If
         ElseIf TypeOf item Is ClassificationItem Then
             ' Children of a classification can be wizard items themselves, so each one goes
             ' through the same check.

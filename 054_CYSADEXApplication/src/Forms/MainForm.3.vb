@@ -439,7 +439,7 @@ Namespace Forms
             ' This calls the refresh handler directly with Nothing arguments. That handler reads
             ' neither sender nor e.
             mnuRefreshPrices_ItemClick(Nothing, Nothing)
-            SetCaption(Nothing)
+            SetCaption()
         End Sub
 
         ''' <summary>
@@ -457,6 +457,7 @@ Namespace Forms
         ''' <param name="e"></param>
         ''' <remarks></remarks>
         Private Sub mnuQuotationExport_ItemClick(sender As Object, e As ItemClickEventArgs) Handles mnuQuotationExport.ItemClick
+#If QUOTATION_SERVICE Then
             Try
                 Dim quoteService = New QuotationService()
                 Dim value As Core.Services.Prices.Quotation
@@ -482,6 +483,7 @@ Namespace Forms
                 ' Failures are logged, and the user sees a fixed, untranslated message.
                 XtraMessageBox.Show("Export failed with Exception!")
             End Try
+#End If
         End Sub
 
         ''' <summary>
@@ -726,7 +728,7 @@ Namespace Forms
             ' Das aktuell selektierte Produkt aufzeichnen
             Dim selectedProductName = tvwProduct.GetSelectProduct()
             AllowLeave()
-            ShowProject(Nothing)
+            ShowProject()
             Try
                 tvwProduct.SetDataSource()
                 tvwProduct.ActivateNode(selectedProductName)

@@ -83,7 +83,7 @@ Namespace Forms
           If Not forceInitialization Then
             projectService.Clear()
           End If
-          Me.ShowProject(Nothing)
+          Me.ShowProject()
         End If
       Catch ex As IO.FileLoadException
         XtraMessageBox.Show(String.Format(
@@ -94,7 +94,7 @@ Namespace Forms
         If Not forceInitialization Then
           projectService.Clear()
         End If
-        Me.ShowProject(Nothing)
+        Me.ShowProject()
       End Try
     End Sub
 
@@ -122,18 +122,18 @@ Namespace Forms
         If DirectCast(Me.tvwProject.DataSource, AbstractItem).IsDirty Then
           Dim selResult = UserRequest.Show(
             message,
-            UserRequest.RequestType.SaveCancelUndo)
+            UserRequest.RequestType.Save Or UserRequest.RequestType.DontSave)
           Select Case selResult
-            Case UserRequest.UserResponse.Save
+            Case UserRequest.RequestType.Save
               Return FileManager.SaveProject(True)
 
             ' Undo discards the changes by clearing the project without saving.
-            Case UserRequest.UserResponse.Undo
+            Case UserRequest.RequestType.DontSave
               Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
               projectService.Clear()
               Return True
 
-            Case UserRequest.UserResponse.Cancel
+            Case UserRequest.RequestType.Cancel
               Return False
           End Select
         End If
@@ -426,6 +426,7 @@ Namespace Forms
             System.Windows.Forms.SendKeys.Send("{F4}") 'Workaround
           End If
           Return True
+#If MYFENTARIO Then
         Case (Keys.Control Or Keys.T)
           ' The environment is set before the click so the export uses it. Ctrl+T selects
           ' Integration, Ctrl+Shift+T selects Test and Ctrl+Alt+T selects Production. After use
@@ -444,6 +445,7 @@ Namespace Forms
           Me.mnuFileWebShopExport.PerformClick()
           Me.mnuFileWebShopExport.Visibility = BarItemVisibility.Always
           Return True
+#End If
         ' keyData must match exactly, so any other modifier combination goes to the base handler.
         Case Else
           Return MyBase.ProcessCmdKey(msg, keyData)
@@ -511,11 +513,11 @@ Namespace Forms
           Me.ShowProject(_LoadFile, True)
         Catch ex As Exception
           ExceptionDialog.Show(ex, True)
-          Me.ShowProject(Nothing)
+          Me.ShowProject()
         End Try
       Else
         Bootstrap.Bootstrapper.CurrentTask = "Initializing CYSADEX project…"
-        Me.ShowProject(Nothing)
+        Me.ShowProject()
       End If
 
     End Sub

@@ -139,6 +139,7 @@ Partial Public Class MainForm
                     Dim wizard = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Services.UI.IWizard)(containerData.WizardName)
                     ' A LabControl room that is out of step with the project is synchronized, and
                     ' its tree node is replaced, before the wizard page is built.
+#If PRODUCTGROUP_LABCONTROL_WIZARDS Then
                     If TypeOf containerData Is LabControlWizardData AndAlso DirectCast(containerData, LabControlWizardData).IsSynchronizedWithProject = False Then
                         Dim text = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService).TranslateFormat("Synchronizing room {0}", True, wizard.Title)
                         Using New Pastime(text, True)
@@ -150,6 +151,7 @@ Partial Public Class MainForm
                         ' synchronized.
                         containerData = .GetDataById(Of IWizardData)(item.Id)
                     End If
+#End If
 
                     Dim message = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService).TranslateFormat("Starting {0} ...", True, wizard.Title)
                     mnuViewSingleSelection.Enabled = False
@@ -203,9 +205,11 @@ Partial Public Class MainForm
                             ' LabControl rooms are skipped here. They are synchronized only when
                             ' the room itself is selected, and only if IsSynchronizedWithProject
                             ' is False.
+#If PRODUCTGROUP_LABCONTROL_WIZARDS Then
                             If TypeOf wizardData Is LabControlWizardData Then
                                 Continue For
                             End If
+#End If
                             wizardData.SynchronizeWithProject(wizardItem)
                             tvwProject.ReplaceWizardItem(wizardData)
                         Next

@@ -86,7 +86,7 @@ Partial Public Class MainForm
 
         Select Case e.Command
             Case ContentPanelCommand.Add, ContentPanelCommand.Save, ContentPanelCommand.Selection, ContentPanelCommand.Print
-                If Not data.IsNothing Then
+                If Not IsNothing(data) Then
                     ' Add, Save, Selection and Print are all refused while the data still needs
                     ' calculating, and the cursor is reset before leaving.
                     If data.NeedsCalculation Then
@@ -185,7 +185,7 @@ Partial Public Class MainForm
                 If ExportToClientWithReport Then
                     ' A clone is inserted so the tree does not hold the same object the panel
                     ' keeps editing.
-                    Dim tempData = data.CloneDataContract(Of IProductData)()
+                    Dim tempData = data.CloneDataContract()
                     Dim newNode = tvwProject.InsertNewItem(IProjectDisplay.InsertableItemType.Product, tempData)
                     If Not e.AvoidChangingFocus Then
                         RemoveHandler tvwProject.ItemSelecting, AddressOf tvwProject_ItemSelecting
@@ -234,11 +234,13 @@ Partial Public Class MainForm
                 If data.Id <> Guid.Empty Then
                     newData.Id = Guid.Empty
                 End If
+#If PRODUCTGROUP_LABCONTROL_WIZARDS Then
                 If TypeOf data Is LabControlWizardData Then
                     ' Flagged before insertion so the inserted data is already marked as
                     ' synchronized.
                     CType(data, LabControlWizardData).IsSynchronizedWithProject = True
                 End If
+#End If
 
                 RemoveHandler tvwProject.ItemSelecting, AddressOf tvwProject_ItemSelecting
                 ' Unlike the product panel, both ItemSelecting and ItemSelected are detached here.
@@ -420,7 +422,7 @@ Partial Public Class MainForm
                 Dim idSerie = oldestStandardVariant.SerieId
                 ' Single throws unless exactly one serie or node matches, which ends up in the
                 ' exception dialog.
-                Dim serie = serieRepository.Where(New EqualCondition(SerieLegacy.Column.ID, idSerie)).Single()
+                Dim serie = serieRepository.Where(New EqualCondition(SerieLegacy.Column.SerieID, idSerie)).Single()
                 Dim plugin = projectLegacyRepository.Where(New EqualCondition(NodeDescriptionLegacy.Column.Name, serie.SerieText)).Single()
                 Dim dataService = ServiceLocator.Current.GetInstance(Of IDataService)()
                 Dim code = New OrderCodeWrapper(ServiceLocator.Current.GetInstance(Of IOCService)().GetOrdercode(New OrderCodeString(oldestStandardVariant.InitString)))

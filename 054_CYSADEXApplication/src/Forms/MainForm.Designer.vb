@@ -846,7 +846,7 @@ Partial Class MainForm
         '
         'searchItemBindingSource
         '
-        Me.searchItemBindingSource.DataSource = GetType(CYSADEX.Application.Forms.SearchItem)
+        Me.searchItemBindingSource.DataSource = GetType(CYSADEX.Application.SearchItem)
         '
         'repositoryItemSearchLookUpEditView
         '
@@ -1035,7 +1035,7 @@ Partial Class MainForm
         '
         Me.DockingPanelFavorites.Controls.Add(Me.ControlContainer1)
         Me.DockingPanelFavorites.Dock = DevExpress.XtraBars.Docking.DockingStyle.Fill
-        Me.DockingPanelFavorites.FloatMelnolial = True
+        Me.DockingPanelFavorites.FloatVertical = True
         Me.DockingPanelFavorites.ID = New System.Guid("81f93e8a-5c9b-4666-af67-5370673a762d")
         Me.DockingPanelFavorites.ImageOptions.ImageIndex = 2
         Me.DockingPanelFavorites.Location = New System.Drawing.Point(4, 25)

@@ -20,6 +20,7 @@ using CYSADEX.Productgroup.AirDiffuserExt.Data;
 using CYSADEX.Productgroup.GenericAdapter.Data;
 using Tools.Interchange;
 using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
+using OrderCode = CYSADEX.Core.Model.OC.OrderCode;
 
 
 namespace CYSADEX.Productgroup.GenericAdapter.Converter
@@ -466,10 +467,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             ISerieRepository serieRepository = ServiceLocator.Current.GetInstance<ISerieRepository>();
             var serieCondition = new AndCondition(
                  new LikeCondition(SerieLegacy.Column.SerieAlias, serieAlias),
-                 new NotNullCondition(SerieLegacy.Column.SerieProductGroup),
-                 new LikeCondition(SerieLegacy.Column.SerieProductGroup, "GENERIC_ADAPTER"),
+                 new NotNullCondition(SerieLegacy.Column.ProductType),
+                 new LikeCondition(SerieLegacy.Column.ProductType, "GENERIC_ADAPTER"),
 
-                 new EqualCondition(SerieLegacy.Column.SerieHideCondition, false));
+                 new EqualCondition(SerieLegacy.Column.OnlyWeb, false));
 
             foreach (var serie in serieRepository.Where(serieCondition))
             {
@@ -481,7 +482,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     var ocRepo = ServiceLocator.Current.GetInstance<IOrderCodeRepository>();
                     var ocCondition = new AndCondition(
                         new EqualCondition(OrderCodeLegacy.Column.SerieID, serie.SerieID),
-                        new EqualCondition(OrderCodeLegacy.Column.OrderCodeActualVersion, true));
+                        new EqualCondition(OrderCodeLegacy.Column.Valid, true));
 
                     var oc = ocRepo.Where(ocCondition).SingleOrDefault();
 

@@ -130,12 +130,12 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 // souvenirBag may be null, in which case no event is kept.
                 if (souvenirBag != null)
                 {
-                    souvenirBag.Add(new ConversionEvent { eventType = ConversionEventType.PositionRemmoved, id = item.Id, title = item.Title, originalOrdercode = sourceOrdercode, convertedOrdercode = translatingService.Translate("conversion not possible, position will be removed"), message = "error" });
+                    souvenirBag.Add(new ConversionEvent { eventType = ConversionEventType.PositionRemmoved, id = item.Id, title = ((IProductItem)item).Title, originalOrdercode = sourceOrdercode, convertedOrdercode = translatingService.Translate("conversion not possible, position will be removed"), message = "error" });
                 }
             }
             else if (!string.Equals(OrigOrderCode, orderCode.CurrentPresentation))
             {
-                souvenirBag?.Add(new ConversionEvent { eventType = ConversionEventType.OrderCodeConverted, id = item.Id, title = item.Title, originalOrdercode = OrigOrderCode, convertedOrdercode = orderCode.CurrentPresentation, message = string.Empty });
+                souvenirBag?.Add(new ConversionEvent { eventType = ConversionEventType.OrderCodeConverted, id = item.Id, title = ((IProductItem)item).Title, originalOrdercode = OrigOrderCode, convertedOrdercode = orderCode.CurrentPresentation, message = string.Empty });
             }
         }
 
@@ -308,7 +308,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             // and the calculation state is still set to Never afterwards.
             try
             {
-                dUnits = new Tools.Interchange.clsUnits(GetCurrentMetric());
+                dd = new Tools.Interchange.clsUnits(GetCurrentMetric());
                 // The cast truncates toward zero, so a stored 2.9 becomes 2.
                 target.Quantity = (Int32)GetDoubleValue(sourceXmlDocument, "_Quantity");
                 double temp1 = GetDoubleValue(sourceXmlDocument, "_Volumeflow", "_Value");

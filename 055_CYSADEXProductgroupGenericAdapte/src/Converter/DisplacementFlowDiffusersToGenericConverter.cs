@@ -200,7 +200,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             string targetPart = potentialRelevantOptionReference.PartKey;
             // Source pieces are matched to target parts by position. The target part with Index n
             // reads source piece n-1.
-            sourceOCPartIdx = targetOrderCode.GetPart(targetPart).Index - 1;
+            sourceOCPartIdx = ((CYSADEX.Core.Model.OC.OrderCodePart)targetOrderCode.GetPart(targetPart)).Index - 1;
 
             string targetOptionKey = string.Empty;
             targetOptionKey = potentialRelevantOptionReference.OptionKey;
@@ -356,7 +356,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             string localOrigSerie = GetOrigSerie(sourceProductItem.OrderCode);
             ISerieRepository serieRepository = ServiceLocator.Current.GetInstance<ISerieRepository>();
             var where = new AndCondition(
-                              new LikeCondition(CYSADEX.Data.Models.SerieLegacy.Column.Text, localOrigSerie),
+                              new LikeCondition(CYSADEX.Data.Models.SerieLegacy.Column.Serie, localOrigSerie),
                               new NotNullCondition(CYSADEX.Data.Models.SerieLegacy.Column.SerieAlias)
                               );
 

@@ -238,8 +238,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
             var whereCondition = new AndCondition(
                 new LikeCondition(SerieLegacy.Column.SerieAlias, serieAlias, LikePlaceholder.Start),
-                new NotNullCondition(SerieLegacy.Column.Name),
-                new EqualCondition(SerieLegacy.Column.IsOCDBList, false));
+                new NotNullCondition(SerieLegacy.Column.Serie),
+                new EqualCondition(SerieLegacy.Column.OnlyWeb, false));
 
             foreach (var s in serieRepository.Where(whereCondition))
             {

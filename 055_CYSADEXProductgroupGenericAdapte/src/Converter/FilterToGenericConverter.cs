@@ -144,7 +144,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         }
 
                         // temperatureDifferenceSupplyAir
-                        this.SetTarget(value, clsUnits.eUnit.length, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("e19bb103-99bc-4d49-a691-6ac3a5f6503c")]);
+                        this.SetTarget(value, clsUnits.eUnit.Length, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("e19bb103-99bc-4d49-a691-6ac3a5f6503c")]);
 
                         target.Business.StrategyId = Guid.Parse("67c03682-b66c-4b13-8d7f-013016b5ea96");
                     }
@@ -168,7 +168,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             // distanceB is written to the same property id that
                             // Set_V_A_H1_X_dtz_value used for x. Because that call ran first, this
                             // value overwrites x.
-                            this.SetTarget(distanceB, clsUnits.eUnit.length, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000004")]);
+                            this.SetTarget(distanceB, clsUnits.eUnit.Length, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000004")]);
                         }
                     }
                     else if (new[] { "DLQ", "ADLQ", "DLQL" }.Contains(filterClass))
@@ -184,7 +184,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     double airVolumeflow = this.GetDoubleValue(sourceXmlDocument, "_airVolumeflow");
 
                     // v
-                    this.SetTarget(airVolumeflow, clsUnits.eUnit.airFlow, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000001")]);
+                    this.SetTarget(airVolumeflow, clsUnits.eUnit.airflow, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000001")]);
                 }
             }
             catch (Exception)
@@ -201,26 +201,26 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
         private void Set_V_A_H1_X_dtz_value(CYSADEX.Business.Product.Objects.IProduct targetProduct, XDocument sourceXmlDocument, double temperatureDifferenceSupplyAir)
         {
             // temperatureDifferenceSupplyAir
-            this.SetTarget(temperatureDifferenceSupplyAir, clsUnits.eUnit.length, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000007")]);
+            this.SetTarget(temperatureDifferenceSupplyAir, clsUnits.eUnit.Length, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000007")]);
 
             double airVolumeflow = this.GetDoubleValue(sourceXmlDocument, "_airVolumeflow", "_Value");
 
             // v
-            this.SetTarget(airVolumeflow, clsUnits.eUnit.airFlow, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000001")]);
+            this.SetTarget(airVolumeflow, clsUnits.eUnit.airflow, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000001")]);
 
             double distanceA = this.GetDoubleValue(sourceXmlDocument, "_distanceA", "_Value");
 
             // a
-            this.SetTarget(distanceA, clsUnits.eUnit.length, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000002")]);
+            this.SetTarget(distanceA, clsUnits.eUnit.Length, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000002")]);
 
             double distanceH1 = this.GetDoubleValue(sourceXmlDocument, "_distanceH1", "_Value");
 
             // h1
-            this.SetTarget(distanceH1, clsUnits.eUnit.length, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000003")]);
+            this.SetTarget(distanceH1, clsUnits.eUnit.Length, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000003")]);
 
             // x
             double distanceX = this.GetDoubleValue(sourceXmlDocument, "_distanceX", "_Value");
-            this.SetTarget(distanceX, clsUnits.eUnit.length, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000004")]);
+            this.SetTarget(distanceX, clsUnits.eUnit.Length, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000004")]);
         }
 
         /// <summary>
@@ -427,7 +427,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     XElement serieElement = this.GetSubElementByName(stateElement, "_Serie");
 
                     // Serie verändern
-                    this.TryGetOrigSerieBySerie(sourceProductItemOrderCode, out origSerie);
+                    this.dc.TryGetOrigSerieBySerie(sourceProductItemOrderCode, out origSerie);
                     // Only TAKE_ORIGINAL keeps the stored serie and skips the order code
                     // carry-over below.
                     if (!origSerie.Equals("TAKE_ORIGINAL"))
@@ -511,7 +511,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     //Check whether there is a custom generation override
                     if (!string.IsNullOrWhiteSpace(signature.GenConvTargetReference))
                     {
-                        parser.ParseTargetPartAndOption(signature.GenConvTargetReference, (CYSADEX.Core.Model.OC.OrderCode)targetOC, ref partKey, ref optionKey);
+                        parser.ParseTargetPartAndOption(signature.GenConvTargetReference, (CYSADEX.Core.Model.OC.OrderCode)targetOC, out partKey, out optionKey);
                     }
 
                     var targetOption = targetOC.GetPart(partKey).GetOption(optionKey);
@@ -572,14 +572,14 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
                     // Beutel auf entsprechendes Gehäuse prüfen
                     CYSADEX.Core.UI.IAccessoryGroup accessoryGroup = target.GetAccessoryData().GetGroup("Filter");
-                    string def = accessoryGroup.Definition;
+                    string def = accessoryGroup.Definition?.ToString();
 
                     // Single throws when no accessory or more than one accessory matches. The
                     // catch below then reports the medium as removed.
                     CYSADEX.Core.UI.IAccessory accessory = accessoryGroup.Accessories.Single(a => a.Ordercode != null && a.Ordercode.OrderCodeAsString.StartsWith(oc));
                     var accessorySelectionData = this.CreateAccessorySelectionData(accessoryGroup.GroupId, accessory.Id, accessory.Ordercode.OriginalOrderCode as IOrderCode, 1);
 
-                    target.Business.AddOrUpdateAccessory(accessorySelectionData);
+                    target.Business.AddOrUpdateAccessory(accessorySelectionData, null);
                 }
                 catch (Exception)
                 {

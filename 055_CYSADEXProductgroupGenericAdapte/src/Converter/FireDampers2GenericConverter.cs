@@ -309,7 +309,7 @@ public class FireDampersToGenericConverter : LegacyToGenericConverterBase
         var serieRepository = ServiceLocator.Current.GetInstance<ISerieRepository>();
         var whereCondition = new AndCondition(new IWhereCondition[]
         {
-            new LikeCondition(SerieLegacy.Column.Text, serieAlias),
+            new LikeCondition(SerieLegacy.Column.Serie, serieAlias),
             new NotNullCondition(SerieLegacy.Column.SerieType),
             new LikeCondition(SerieLegacy.Column.SerieType, "GENERIC_ADAPTER" ),
             new EqualCondition(SerieLegacy.Column.OldDataStructure, false)
@@ -347,7 +347,7 @@ public class FireDampersToGenericConverter : LegacyToGenericConverterBase
 
         whereCondition = new AndCondition(new IWhereCondition[]
         {
-            new LikeCondition(SerieLegacy.Column.Text, countryAlias),
+            new LikeCondition(SerieLegacy.Column.Serie, countryAlias),
             new NotNullCondition(SerieLegacy.Column.SerieType),
             new LikeCondition(SerieLegacy.Column.SerieType, "GENERIC_ADAPTER" ),
             new EqualCondition(SerieLegacy.Column.OldDataStructure, false)

@@ -79,7 +79,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
                 // Single throws when the property list lacks this id, which skips the strategy
                 // selection below.
-                this.SetTarget(airVolumeflow, clsUnits.eUnit.airFlow, targetProperties.Single(tp => (tp as IBusinessObjectBase).Id.ToString() == "ba195867-7ccc-4932-0002-000000000001")); // v
+                this.SetTarget(airVolumeflow, clsUnits.eUnit.airflow, targetProperties.Single(tp => (tp as IBusinessObjectBase).Id.ToString() == "ba195867-7ccc-4932-0002-000000000001")); // v
 
                 //
                 //  Calcmode

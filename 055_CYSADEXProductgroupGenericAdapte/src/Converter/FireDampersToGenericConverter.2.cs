@@ -38,6 +38,7 @@ using CYSADEX.Core.Model.Positions;
 using CYSADEX.Core.Converter;
 using CYSADEX.Core.ProductData.Services;
 using CYSADEX.Data.Product;
+using OrderCode = CYSADEX.Core.Model.OC.OrderCode;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Converter
 {   
@@ -57,7 +58,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             // Calculation is switched off while order code and properties are filled, so each
             // single change does not trigger a recalculation, then switched back on.
             target.Business.SetCalculationState(CalculationState.NoCalculation);
-            bool isUpdated = UpdateTargetOrdercode(sourceOrdercode, sourceXmlDocument, target.OrderCode, out string updatedOrdercode);
+            bool isUpdated = UpdateTargetOrdercode(sourceOrdercode, sourceXmlDocument, (OrderCode)target.OrderCode, out string updatedOrdercode);
             this.RetrieveDataObject(target.Business.TechnicalPropertiesByIdDict, sourceXmlDocument, ref target);
             target.Business.SetCalculationState(CalculationState.Calculation);
             var calculationErrorMessage = string.Empty;           
@@ -70,7 +71,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 {
                     eventType = ConversionEventType.Converted,
                     id = item.Id,
-                    title = item.Title,
+                    title = ((IProductItem)item).Title,
                     originalOrdercode = OrigOrderCode,
                     convertedOrdercode = target.OrderCode.CurrentPresentation,
                     message = calculationErrorMessage                    
@@ -82,7 +83,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 {
                     eventType = ConversionEventType.Removed,
                     id = item.Id,
-                    title = item.Title,
+                    title = ((IProductItem)item).Title,
                     originalOrdercode = sourceOrdercode,
                     convertedOrdercode = translationService.Translate("conversion not possible, position will be removed"),
                     message = calculationErrorMessage
@@ -104,8 +105,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             SyntaxParser syntaxParser = new SyntaxParser();
             IOrderCode orderCode = null;
             
-            // Relies on GetTargetSerieId having set ci first; otherwise ci is not set here.
-            this.ci.TryGetOrigSerieBySerie(sourceProductItemOrderCode, out serieAlias);
+            // Relies on GetTargetSerieId having set dc first; otherwise dc is not set here.
+            this.dc.TryGetOrigSerieBySerie(sourceProductItemOrderCode, out serieAlias);
 
             var legacyOCElement = base.GetOCElement(sourceXmlDocument);
             if (legacyOCElement is XElement)
@@ -200,7 +201,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 {
                     serieId = GetSerieIdBySerie(targetSerie);
                     // Remembers the matching helper for later lookups of the original series.
-                    this.ci = converterHelper;
+                    this.dc = converterHelper;
                     break;
                 }
             }
@@ -221,9 +222,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             }
 
             // Looks up generic adapter series whose text starts with the unmapped alias.
-            var andCondition1 = new AndCondition(new LikeCondition(SerieLegacy.Column.SerieText, serieAlias, LikePlaceholder.End),
-                                                new NotNullCondition(SerieLegacy.Column.PrefixArticleID),
-                                                new LikeCondition(SerieLegacy.Column.PrefixArticleID, "GENERIC_ADAPTER"));
+            var andCondition1 = new AndCondition(new LikeCondition(SerieLegacy.Column.Serie, serieAlias, LikePlaceholder.End),
+                                                new NotNullCondition(SerieLegacy.Column.PlugInName),
+                                                new LikeCondition(SerieLegacy.Column.PlugInName, "GENERIC_ADAPTER"));
 
             var enumera1 = serieRepository.Where(andCondition1);
 
@@ -236,8 +237,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     IOrderCodeRepository orderCodeRepository = ServiceLocator.Current.GetInstance<IOrderCodeRepository>();
                     // Last() throws if nothing matched; that exception, like a duplicate from
                     // SingleOrDefault, is reported as a duplicated version.
-                    var secondAndCondition = new AndCondition(new EqualCondition(OrderCodeLegacy.Column.SerieId, enumera1.Last().SerieID),
-                                                      new EqualCondition(OrderCodeLegacy.Column.IsAvailable, true));
+                    var secondAndCondition = new AndCondition(new EqualCondition(OrderCodeLegacy.Column.SerieID, enumera1.Last().SerieID),
+                                                      new EqualCondition(OrderCodeLegacy.Column.Valid, true));
 
                     // At most one available order code per series is allowed; more than one
                     // throws.
@@ -253,9 +254,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 }
             }
 
-            var andCondition = new AndCondition(new LikeCondition(SerieLegacy.Column.SerieText, localSerieAlias, LikePlaceholder.End),
-                                                new NotNullCondition(SerieLegacy.Column.PrefixArticleID),
-                                                new LikeCondition(SerieLegacy.Column.PrefixArticleID, "GENERIC_ADAPTER"));
+            var andCondition = new AndCondition(new LikeCondition(SerieLegacy.Column.Serie, localSerieAlias, LikePlaceholder.End),
+                                                new NotNullCondition(SerieLegacy.Column.PlugInName),
+                                                new LikeCondition(SerieLegacy.Column.PlugInName, "GENERIC_ADAPTER"));
 
             var sourceSerie = serieRepository.Where(andCondition);
 
@@ -264,8 +265,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 try
                 {
                     IOrderCodeRepository orderCodeRepository = ServiceLocator.Current.GetInstance<IOrderCodeRepository>();
-                    var secondAndCondition = new AndCondition(new EqualCondition(OrderCodeLegacy.Column.SerieId, item.SerieID),
-                                                      new EqualCondition(OrderCodeLegacy.Column.IsAvailable, true));
+                    var secondAndCondition = new AndCondition(new EqualCondition(OrderCodeLegacy.Column.SerieID, item.SerieID),
+                                                      new EqualCondition(OrderCodeLegacy.Column.Valid, true));
 
                     var legacyOrdercodeh = orderCodeRepository.Where(secondAndCondition).SingleOrDefault();
                     // Series whose text ends in "Gen" are left out.
@@ -296,7 +297,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
         {
             try
             {
-                cj = new clsUnits(this.GetCurrentMetric());
+                dd = new clsUnits(this.GetCurrentMetric());
 
                 // The cast truncates the fraction: 2.7 becomes quantity 2.
                 target.Quantity = (int)this.GetDoubleValue(sourceXmlDocument, "_Quantity");

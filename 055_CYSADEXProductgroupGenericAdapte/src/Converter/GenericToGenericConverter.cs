@@ -39,6 +39,8 @@ using CYSADEX.Productgroup.GenericAdapter.Data;
 
 using GenericProduct = CYSADEX.Business.Product.Objects.Product;
 using System.Security.Cryptography;
+using OrderCode = CYSADEX.Core.Model.OC.OrderCode;
+using Signature = CYSADEX.Core.Model.OC.Signature;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Converter
 {
@@ -90,10 +92,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
             var serieRepo = ServiceLocator.Current.GetInstance<ISerieRepository>();
             var whereSerieCondition = new AndCondition(
-                new LikeCondition(SerieLegacy.Column.SerieText, serieAlias, LikePlaceholder.Both),
-                new NotNullCondition(SerieLegacy.Column.Productgroup),
-                new LikeCondition(SerieLegacy.Column.Productgroup, "GENERIC_ADAPTER", LikePlaceholder.Both),
-                new EqualCondition(SerieLegacy.Column.SerieSuccessor, false));
+                new LikeCondition(SerieLegacy.Column.Serie, serieAlias, LikePlaceholder.Both),
+                new NotNullCondition(SerieLegacy.Column.ProductType),
+                new LikeCondition(SerieLegacy.Column.ProductType, "GENERIC_ADAPTER", LikePlaceholder.Both),
+                new EqualCondition(SerieLegacy.Column.OnlyWeb, false));
 
             foreach (var serieItem in serieRepo.Where(whereSerieCondition))
             {
@@ -102,8 +104,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     var ocRepo = ServiceLocator.Current.GetInstance<IOrderCodeRepository>();
 
                     var whereOCCondition = new AndCondition(
-                            new EqualCondition(OrderCodeLegacy.Column.KeySerie, serieItem.SerieID),
-                            new EqualCondition(OrderCodeLegacy.Column.IsValid, true)
+                            new EqualCondition(OrderCodeLegacy.Column.SerieID, serieItem.SerieID),
+                            new EqualCondition(OrderCodeLegacy.Column.Valid, true)
                             );
 
                     if (serieItem.SerieText.StartsWith("<") && serieItem.SerieText.EndsWith("Gen"))
@@ -235,7 +237,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     {
                         data.Id = item.Id;
 
-                        souvenirBag.Add(itemCreatedEvent = new ConversionEvent { eventType = ConversionEventType.error, id = item.Id, title = item.Title, originalOrdercode = origOrderCodeForBasket, convertedOrdercode = translateService.Translate("There is something wrong with the project file. Please save it before continue with the work"), message = string.Empty });
+                        souvenirBag.Add(itemCreatedEvent = new ConversionEvent { eventType = ConversionEventType.Error, id = item.Id, title = ((IProductItem)item).Title, originalOrdercode = origOrderCodeForBasket, convertedOrdercode = translateService.Translate("There is something wrong with the project file. Please save it before continue with the work"), message = string.Empty });
                     }
 
                     // Subproduct was migrated
@@ -249,7 +251,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     if (origSerie.Equals("DISCONTINUED"))
                     {
                         // position wird entfernt
-                        souvenirBag.Add(itemCreatedEvent = new ConversionEvent { eventType = ConversionEventType.error, id = item.Id, title = item.Title, originalOrdercode = origOrderCodeForBasket, convertedOrdercode = translateService.Translate("Product is already discontinued, position will be removed"), message = "error" });
+                        souvenirBag.Add(itemCreatedEvent = new ConversionEvent { eventType = ConversionEventType.Error, id = item.Id, title = ((IProductItem)item).Title, originalOrdercode = origOrderCodeForBasket, convertedOrdercode = translateService.Translate("Product is already discontinued, position will be removed"), message = "error" });
                         return;
                     }
 
@@ -411,7 +413,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                         }
                                         else
                                         {
-                                            souvenirBag.Add(new ConversionEvent { eventType = ConversionEventType.error, id = item.Id, title = item.Title, originalOrdercode = origOrderCodeForBasket, convertedOrdercode = GetInfotext(translateService, infoText), message = "error" });
+                                            souvenirBag.Add(new ConversionEvent { eventType = ConversionEventType.Error, id = item.Id, title = ((IProductItem)item).Title, originalOrdercode = origOrderCodeForBasket, convertedOrdercode = GetInfotext(translateService, infoText), message = "error" });
                                             return;
                                         }
                                     }
@@ -453,7 +455,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             // is already visible in the order code event below.
                             if (productAfterSyncHasBeenChanged && data.OrderCode.SerieAlias == theProduct.Ordercode.SerieAlias)
                             {
-                                souvenirBag.Add(new ConversionEvent { eventType = ConversionEventType.confirm, id = item.Id, title = item.Title, originalOrdercode = origOrderCodeForBasket, convertedOrdercode = translateService.Translate("Selection strategy changed. Please check."), message = string.Empty });
+                                souvenirBag.Add(new ConversionEvent { eventType = ConversionEventType.Confirm, id = item.Id, title = ((IProductItem)item).Title, originalOrdercode = origOrderCodeForBasket, convertedOrdercode = translateService.Translate("Selection strategy changed. Please check."), message = string.Empty });
                             }
                             var targetOrderCode = theProduct.Ordercode;
                             // targetOrderCode is the same object, so the comparison below already
@@ -461,7 +463,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             OCService.GetInstance().AdaptDynamicalSignaturePresentationsByDefautOC(theProduct.Ordercode);
                             if (origOrderCodeForBasket != targetOrderCode.CurrentPresentation)
                             {
-                                souvenirBag.Add(new ConversionEvent { eventType = ConversionEventType.confirm, id = item.Id, title = item.Title, originalOrdercode = origOrderCodeForBasket, convertedOrdercode = targetOrderCode.CurrentPresentation, message = string.Empty });
+                                souvenirBag.Add(new ConversionEvent { eventType = ConversionEventType.Confirm, id = item.Id, title = ((IProductItem)item).Title, originalOrdercode = origOrderCodeForBasket, convertedOrdercode = targetOrderCode.CurrentPresentation, message = string.Empty });
                             }
 
                             // Under unit tests no new product data is built, no subpositions are
@@ -499,13 +501,13 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                 // replaced by one with the stored order code.
                                 if (!string.IsNullOrEmpty(targetOrderCode.CurrentPresentation) && targetOrderCode.CurrentPresentation != data2.OrderCodePresentation)
                                 {
-                                    var conversionEvent = new ConversionEvent { eventType = ConversionEventType.confirm, id = item.Id, title = item.Title, originalOrdercode = origOrderCodeForBasket, convertedOrdercode = data2.OrderCode.CurrentPresentation, message = string.Empty };
+                                    var conversionEvent = new ConversionEvent { eventType = ConversionEventType.Confirm, id = item.Id, title = ((IProductItem)item).Title, originalOrdercode = origOrderCodeForBasket, convertedOrdercode = data2.OrderCode.CurrentPresentation, message = string.Empty };
                                     souvenirBag.AddOrReplace(conversionItem => conversionItem.id == item.Id && conversionItem.convertedOrdercode == targetOrderCode.CurrentPresentation, conversionEvent);
                                 }
 
                                 if (isUpdated is true)
                                 {
-                                    souvenirBag.Add(new ConversionEvent { eventType = ConversionEventType.confirm, id = item.Id, title = item.Title, originalOrdercode = data2.OrderCode.CurrentPresentation, convertedOrdercode = translateService.Translate("Accessories have been changed. Pease check"), message = string.Empty });
+                                    souvenirBag.Add(new ConversionEvent { eventType = ConversionEventType.Confirm, id = item.Id, title = ((IProductItem)item).Title, originalOrdercode = data2.OrderCode.CurrentPresentation, convertedOrdercode = translateService.Translate("Accessories have been changed. Pease check"), message = string.Empty });
                                 }
                             }
                         }
@@ -623,13 +625,13 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
         {
             if (!string.IsNullOrEmpty(infoText))
             {
-                souvenirBag.Add(new ConversionEvent { eventType = ConversionEventType.confirm, id = item.Id, title = item.Title, originalOrdercode = translateService.Translate("Important note"), convertedOrdercode = translateService.Translate(infoText), message = string.Empty });
+                souvenirBag.Add(new ConversionEvent { eventType = ConversionEventType.Confirm, id = item.Id, title = ((IProductItem)item).Title, originalOrdercode = translateService.Translate("Important note"), convertedOrdercode = translateService.Translate(infoText), message = string.Empty });
             }
         }
 
         private static void AddMessageToSouvenirBag(IItem item, List<ConversionEvent> souvenirBag, ITranslatingService translateService, string origOrderCodeForBasket, string converterText, string message)
         {
-            souvenirBag.Add(new ConversionEvent { eventType = ConversionEventType.error, id = item.Id, title = item.Title, originalOrdercode = origOrderCodeForBasket, convertedOrdercode = translateService.Translate(converterText), message = message });
+            souvenirBag.Add(new ConversionEvent { eventType = ConversionEventType.Error, id = item.Id, title = ((IProductItem)item).Title, originalOrdercode = origOrderCodeForBasket, convertedOrdercode = translateService.Translate(converterText), message = message });
         }
 
         /// <summary>
@@ -1068,7 +1070,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             if (silencer != null)
                             {
                                 selectedAccessory = CreateAccessorySelectionData(accessoryGroup.GroupId, silencer.Id, silencer.Ordercode.OriginalOrderCode as IOrderCode, 1);
-                                target.Business.AddOrUpdateAccessory(selectedAccessory);
+                                target.Business.AddOrUpdateAccessory(selectedAccessory, null);
                             }
                         }
                     }
@@ -1096,7 +1098,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         {
                             var toBeModifyControlpanel = accountrollerGroup.Accessories.Single(a => a.Ordercode != null && a.Ordercode.OrderCodeAsString.StartsWith(selectedCOntrolPanelOrderCode.CurrentPresentation));
                             selectedAccessory = CreateAccessorySelectionData(accountrollerGroup.GroupId, toBeModifyControlpanel.Id, toBeModifyControlpanel.Ordercode.OriginalOrderCode as IOrderCode, 1);
-                            target.Business.AddOrUpdateAccessory(selectedAccessory);
+                            target.Business.AddOrUpdateAccessory(selectedAccessory, null);
                         }
                     }
                 }
@@ -1231,10 +1233,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     {
 
                         accessorySelectionData = CreateAccessorySelectionData(accessoryGroupII.GroupId, suitableAccessory.Id, suitableAccessory.Ordercode.OriginalOrderCode as IOrderCode, 1);
-                        target.Business.AddOrUpdateAccessory(accessorySelectionData);
+                        target.Business.AddOrUpdateAccessory(accessorySelectionData, null);
                         // Subitems are rebuilt right after the selection changes so they follow
                         // the new accessory.
-                        target.CreateOrUpdateProductSubItems();
+                        target.CreateOrUpdateProductSubItems(null);
                         Log.Debug("  {0}.{1}: accessory has been updated in business", LogTypeName, methodName);
                     }
 

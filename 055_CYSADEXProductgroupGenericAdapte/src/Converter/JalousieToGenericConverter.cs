@@ -199,16 +199,16 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 switch (tmpString)
                 {
                     case "A": // Durchgängig
-                        this.SetTarget(1d, Tools.Interchange.clsUnits.eUnit.NoUnit, targetProperties[Guid.Parse("3d55ef86-55e3-4c82-bc68-bf1ef71e5242")]);
+                        this.SetTarget(1d, Tools.Interchange.clsUnits.eUnit.NOUNIT, targetProperties[Guid.Parse("3d55ef86-55e3-4c82-bc68-bf1ef71e5242")]);
                         break;
                     case "B": // Mittelteil geteilt
-                        this.SetTarget(2d, Tools.Interchange.clsUnits.eUnit.NoUnit, targetProperties[Guid.Parse("3d55ef86-55e3-4c82-bc68-bf1ef71e5242")]);
+                        this.SetTarget(2d, Tools.Interchange.clsUnits.eUnit.NOUNIT, targetProperties[Guid.Parse("3d55ef86-55e3-4c82-bc68-bf1ef71e5242")]);
                         break;
                     case "C": // Mittelteil versetzt
-                        this.SetTarget(3d, Tools.Interchange.clsUnits.eUnit.NoUnit, targetProperties[Guid.Parse("3d55ef86-55e3-4c82-bc68-bf1ef71e5242")]);
+                        this.SetTarget(3d, Tools.Interchange.clsUnits.eUnit.NOUNIT, targetProperties[Guid.Parse("3d55ef86-55e3-4c82-bc68-bf1ef71e5242")]);
                         break;
                     case "D": // Mittelteil geknickt
-                        this.SetTarget(4d, Tools.Interchange.clsUnits.eUnit.NoUnit, targetProperties[Guid.Parse("3d55ef86-55e3-4c82-bc68-bf1ef71e5242")]);
+                        this.SetTarget(4d, Tools.Interchange.clsUnits.eUnit.NOUNIT, targetProperties[Guid.Parse("3d55ef86-55e3-4c82-bc68-bf1ef71e5242")]);
                         break;
                 }
 

@@ -35,6 +35,7 @@ using CYSADEX.Data.Product;
 using CYSADEX.Core.ProductData;
 using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 using OrderCode = CYSADEX.Core.Model.OC.OrderCode;
+using AccessoryGroupDefinition = CYSADEX.Business.Product.Accessories.AccessoryGroupDefinition;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Converter
 {
@@ -93,7 +94,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             {
                 souvenirBag.Add(new ConversionEvent()
                 {
-                    eventType = ConversionEventType.info,
+                    eventType = ConversionEventType.Info,
                     id = item.Id,
                     title = ((IProductItem)item).Title,
                     originalOrdercode = locator.Translate("Important note"),
@@ -133,7 +134,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             {
                 souvenirBag.Add(new ConversionEvent()
                 {
-                    eventType = ConversionEventType.error,
+                    eventType = ConversionEventType.Error,
                     id = item.Id,
                     title = ((IProductItem)item).Title,
                     originalOrdercode = sourceOrdercode,
@@ -145,7 +146,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             {
                 souvenirBag.Add(new ConversionEvent()
                 {
-                    eventType = ConversionEventType.info,
+                    eventType = ConversionEventType.Info,
                     id = item.Id,
                     title = ((IProductItem)item).Title,
                     originalOrdercode = this.OrigOrderCode,
@@ -232,7 +233,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     {
                         souvenirBag.Add(new ConversionEvent()
                         {
-                            eventType = ConversionEventType.error,
+                            eventType = ConversionEventType.Error,
                             id = item.Id,
                             title = ((IProductItem)item).Title,
                             originalOrdercode = origSerie,
@@ -860,16 +861,16 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         switch (value.Key)
                         {
                             case "Vmax":
-                                this.SetTarget(value.Value, clsUnits.eUnit.none, targetProperties[Guid.Parse("BA195867-7CCC-4932-0002-000000000001")]);
+                                this.SetTarget(value.Value, clsUnits.eUnit.None, targetProperties[Guid.Parse("BA195867-7CCC-4932-0002-000000000001")]);
                                 break;
                             case "V1":
-                                this.SetTarget(value.Value, clsUnits.eUnit.none, targetProperties[Guid.Parse("E01746B0-9342-444F-A9FE-50C81768B90D")]);
+                                this.SetTarget(value.Value, clsUnits.eUnit.None, targetProperties[Guid.Parse("E01746B0-9342-444F-A9FE-50C81768B90D")]);
                                 break;
                             case "V2":
-                                this.SetTarget(value.Value, clsUnits.eUnit.none, targetProperties[Guid.Parse("4FB3B8ED-3A9C-48AE-A294-853C01BCD309")]);
+                                this.SetTarget(value.Value, clsUnits.eUnit.None, targetProperties[Guid.Parse("4FB3B8ED-3A9C-48AE-A294-853C01BCD309")]);
                                 break;
                             case "V3":
-                                this.SetTarget(value.Value, clsUnits.eUnit.none, targetProperties[Guid.Parse("9D71D015-5BE9-4F2D-8517-29217714DA17")]);
+                                this.SetTarget(value.Value, clsUnits.eUnit.None, targetProperties[Guid.Parse("9D71D015-5BE9-4F2D-8517-29217714DA17")]);
                                 break;
                             default: break;
                         }
@@ -898,7 +899,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             {
                                 oldData = projectService.Load<LabControlData>(sourceXmlDocument);
                                 var mappingValue = (double)Math.Round((double)this.GetVolumeFlowFactor(double.Parse(oldData.NewOrdercode?.GetPart("08").GetOption("03").CurrentPresentation), unit).Value, 0);
-                                this.SetTarget(mappingValue, clsUnits.eUnit.none, targetProperties[Guid.Parse("BA195867-7CCC-4932-0002-000000000001")]);
+                                this.SetTarget(mappingValue, clsUnits.eUnit.None, targetProperties[Guid.Parse("BA195867-7CCC-4932-0002-000000000001")]);
                             }
                             catch (Exception)
                             {
@@ -909,7 +910,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         {
                             handOverMappingValue = true;
                             double resultingMappingValue = Math.Round((double)this.GetVolumeFlowFactor(double.Parse(target.OrderCode.GetPart("08").GetOption("09").CurrentPresentation), unit).Value, 0);
-                            this.SetTarget(resultingMappingValue, clsUnits.eUnit.none, targetProperties[Guid.Parse("BA195867-7CCC-4932-0002-000000000001")]);
+                            this.SetTarget(resultingMappingValue, clsUnits.eUnit.None, targetProperties[Guid.Parse("BA195867-7CCC-4932-0002-000000000001")]);
                         }
                         else
                         {
@@ -917,7 +918,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             // option's range maximum.
                             double vfBaseValueMax = (double)target.OrderCode.GetPart("08").GetOption("02").Range.Max;
                             double vfOrderCodeValueMax = double.Parse(target.OrderCode.GetPart("08").GetOption("02").CurrentPresentation);
-                            SetTarget(Math.Min(vfOrderCodeValueMax, vfBaseValueMax), clsUnits.eUnit.none, targetProperties[Guid.Parse("BA195867-7CCC-4932-0002-000000000001")]);
+                            SetTarget(Math.Min(vfOrderCodeValueMax, vfBaseValueMax), clsUnits.eUnit.None, targetProperties[Guid.Parse("BA195867-7CCC-4932-0002-000000000001")]);
                         }
 
                         //Prevent target data updater from using standard procedure
@@ -934,8 +935,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             avg = (double)Math.Round((double)this.GetVolumeFlowFactor(double.Parse(target.OrderCode.GetPart("08").GetOption("02").CurrentPresentation), unit).Value, 0);
                         }
 
-                        this.SetTarget(peak, clsUnits.eUnit.none, targetProperties[Guid.Parse("4701ED82-4B8B-4B5F-852F-5BC723BB8BF6")]);
-                        this.SetTarget(avg, clsUnits.eUnit.none, targetProperties[Guid.Parse("75ABF422-D86A-4A32-8614-4160196BCFF6")]);
+                        this.SetTarget(peak, clsUnits.eUnit.None, targetProperties[Guid.Parse("4701ED82-4B8B-4B5F-852F-5BC723BB8BF6")]);
+                        this.SetTarget(avg, clsUnits.eUnit.None, targetProperties[Guid.Parse("75ABF422-D86A-4A32-8614-4160196BCFF6")]);
                     }
                 }
                 //3. differential pressure
@@ -1047,7 +1048,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
                 AccessorySelectionData asd = CreateAccessorySelectionData(accessories.GroupId, newAcc.Id, newAcc.Ordercode.OriginalOrderCode as IOrderCode, 1);
 
-                target.Business.AddOrUpdateAccessory(asd);
+                target.Business.AddOrUpdateAccessory(asd, null);
 
                 //now set list filter
                 //_silencerType (Häufig) und _silencerTyp – SpacerCover und Schalldämmer
@@ -1060,17 +1061,17 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     case "TX":
                     case "TS":
                     case "CAK":
-                        ListFilterSimpleSilencers silencerSet = new ListFilterSimpleSilencers(target.OrderCode, accDef);
-                        silencerSet.CladdingType = ListProductSelectorFilterType.Dynamic;
-                        silencerSet.SilencerType = ListProductSelectorFilterType.Deactivated;
+                        ListFilterSimpleSilencers silencerSet = new ListFilterSimpleSilencers(target.OrderCode, accDef, null);
+                        silencerSet.CladdingType = ListProductSelectorFilterType.Both;
+                        silencerSet.SilencerType = ListProductSelectorFilterType.Without;
                         sldFilter = silencerSet.GetData();
                         break;
                     case "CA":
                     case "CS":
                     case "CF":
-                        ListFilterComplexSilencers csilencerSet = new ListFilterComplexSilencers(target.OrderCode, accDef);
-                        csilencerSet.CladdingType = ListProductSelectorFilterType.Dynamic;
-                        csilencerSet.SilencerType = ListProductSelectorFilterType.Deactivated;
+                        ListFilterComplexSilencers csilencerSet = new ListFilterComplexSilencers(target.OrderCode, accDef, null);
+                        csilencerSet.CladdingType = ListProductSelectorFilterType.Both;
+                        csilencerSet.SilencerType = ListProductSelectorFilterType.Without;
                         csilencerSet.SetAllowedValues(new List<string> { series + "-2014" },
                             new List<string> { plateType },
                             new List<string> { devValueReplacement });
@@ -1105,7 +1106,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
                         var selectionData = CreateAccessorySelectionData(cpGroup.GroupId, appliedAccessory.Id, appliedAccessory.Ordercode.OriginalOrderCode as IOrderCode, 1);
 
-                        target.Business.AddOrUpdateAccessory(selectionData);
+                        target.Business.AddOrUpdateAccessory(selectionData, null);
 
                         if (OriginData.HasAdditionalDevice)
                         {
@@ -1118,7 +1119,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
                             AccessorySelectionData adSelData = CreateAccessorySelectionData(adGroup.GroupId, applAccessory.Id, applAccessory.Ordercode.OriginalOrderCode as IOrderCode, 1);
 
-                            target.Business.AddOrUpdateAccessory(adSelData);
+                            target.Business.AddOrUpdateAccessory(adSelData, null);
                         }
                         if (OriginData.HasTransducer)
                         {
@@ -1131,7 +1132,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
                             AccessorySelectionData adTData = CreateAccessorySelectionData(tGroup.GroupId, usedAccessory.Id, usedAccessory.Ordercode.OriginalOrderCode as IOrderCode, 1);
 
-                            target.Business.AddOrUpdateAccessory(adTData);
+                            target.Business.AddOrUpdateAccessory(adTData, null);
 
                         }
                     }
@@ -1190,7 +1191,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             // This break leaves only the option loop. The next part is still
                             // processed, so for Easy targets each part with index above 3 is
                             // skipped separately.
-                            if ((targetOrdercode.CurrentPresentation.Contains("Easy") && s.Index > 3)
+                            if ((targetOrdercode.CurrentPresentation.Contains("Easy") && ((CYSADEX.Core.Model.OC.OrderCodePart)s).Index > 3)
                                 || (targetOrdercode.Serie.StartsWith("EN") && srcPart == "08"))
                             {
                                 break;
@@ -1219,7 +1220,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             string tgtRef = this._origOrderCode.GetPart(srcPart).GetOption(srcOption).CurrentSignature.GenConvTargetReference;
                             if (!string.IsNullOrWhiteSpace(tgtRef) && !tgtRef.Equals("DummySigGenConvTargetReference"))
                             {
-                                sp.ParseTargetPartAndOption(tgtRef, targetOrdercode, ref tgtPart, ref tgtOption);
+                                sp.ParseTargetPartAndOption(tgtRef, targetOrdercode, out tgtPart, out tgtOption);
                             }
                             IOrderCodeOption target = targetOrdercode.GetPart(tgtPart).GetOption(tgtOption);
                             if (target.CurrentSignature.SignaturKey == "DYNAMIC" || tgtVal.Contains("DYNAMIC"))

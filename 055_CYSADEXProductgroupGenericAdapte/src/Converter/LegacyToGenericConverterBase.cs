@@ -41,6 +41,7 @@ using CYSADEX.Productgroup.FireDampersEU.Data;
 using CYSADEX.Productgroup.Silencers.Data;
 using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 using OrderCode = CYSADEX.Core.Model.OC.OrderCode;
+using TechnicalProperty = CYSADEX.Business.Product.Objects.TechnicalProperty;
 
 #endregion
 
@@ -206,7 +207,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                 // option keys.
                                 if (!String.IsNullOrWhiteSpace(targetreference) && !targetreference.Equals("DummySigGenConvTargetReference"))
                                 {
-                                    syntaxParser.ParseTargetPartAndOption(targetreference, targetOrdercode, ref targetpart, ref targetoption);
+                                    syntaxParser.ParseTargetPartAndOption(targetreference, targetOrdercode, out targetpart, out targetoption);
 
                                 }
 
@@ -511,7 +512,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 var settRep = ServiceLocator.Current.GetInstance<CYSADEX.Data.DataAccess.Interfaces.ISerieRepository>();
 
                 var cond = new CYSADEX.Data.DataConditions.Implementations.AndCondition(
-                        new LikeCondition(SerieLegacy.Column.SerieText, origSerie, LikePlaceholder.End)
+                        new LikeCondition(SerieLegacy.Column.Serie, origSerie, LikePlaceholder.End)
                         , new NotNullCondition(SerieLegacy.Column.PlugInName));
 
                 // Single requires exactly one serie with a plugin whose text matches origSerie in
@@ -610,7 +611,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 new LikeCondition(SerieLegacy.Column.SerieAlias, serieAlias, LikePlaceholder.End)
                 , new NotNullCondition(SerieLegacy.Column.PlugInName)
                 , new LikeCondition(SerieLegacy.Column.PlugInName, "GENERIC_ADAPTER")
-                , new EqualCondition(SerieLegacy.Column.IsNotGenerated, false));
+                , new EqualCondition(SerieLegacy.Column.OnlyWeb, false));
 
             var sererris = settRep.Where(cond);
 
@@ -630,7 +631,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     var ocRepository = ServiceLocator.Current.GetInstance<IOrderCodeRepository>();
                     var ocCondition = new AndCondition(
                         new EqualCondition(OrderCodeLegacy.Column.SerieID, s.SerieID)
-                        , new EqualCondition(OrderCodeLegacy.Column.IsCurrentRevision, true));
+                        , new EqualCondition(OrderCodeLegacy.Column.Valid, true));
 
                     //----------------------------------
                     //       very special Series that should be handled independt from "normal" serienames
@@ -648,8 +649,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     }
                     else
                     {
-                        var marketArea = ServiceLocator.Current.GetInstance<ISettingsService>().GetSettings<SettingsUnitsData>()
-                            .CountryObject.Iso2LetterCode.GetMarketAreaForCountry();
+                        var marketArea = SettingsUnitsValues.GetMarketAreaForCountry(ServiceLocator.Current.GetInstance<ISettingsService>().GetSettings<SettingsUnitsData>()
+                            .CountryObject.Iso2LetterCode);
 
                         CreaterelevantSerieDictionary(serieDict, s,ocRepository, ocCondition, marketArea);
                     }

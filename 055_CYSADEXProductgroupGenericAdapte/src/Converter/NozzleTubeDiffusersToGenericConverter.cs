@@ -28,6 +28,8 @@ using CYSADEX.Productgroup.NozzleTube.Data;
 using CYSADEX.Core.ProductData;
 using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 using OrderCodeOptionReference = CYSADEX.Core.Model.OC.OrderCodeOptionReference;
+using OrderCode = CYSADEX.Core.Model.OC.OrderCode;
+using TechnicalProperty = CYSADEX.Business.Product.Objects.TechnicalProperty;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Converter
 {
@@ -67,9 +69,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 if (aConverterHelper.TryGetOrigSerieBySerie(sourceOrdercode, out origSerie))
                 {
                     sRet = origSerie;
-                    // GetCompleteSourceOrderCode calls currentHelper without a null check, so a
+                    // GetCompleteSourceOrderCode calls dc without a null check, so a
                     // helper must have matched here before it runs.
-                    this.currentHelper = aConverterHelper;
+                    this.dc = aConverterHelper;
                     break;
                 }
             }
@@ -141,7 +143,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             {
                 souvenirBag.Add(new ConversionEvent
                 {
-                    eventType = ConversionEventType.removed,
+                    eventType = ConversionEventType.Removed,
 
                     id = item.Id,
                     title = (item as ProductItem).Title,
@@ -167,8 +169,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 
                 var seriesRepository = ServiceLocator.Current.GetInstance<ISerieRepository>();
                 IWhereCondition whereCondition = new AndCondition(
-                    new LikeCondition(SerieLegacy.Column.SerieText, origSerie),
-                    new NotNullCondition(SerieLegacy.Column.VersionNumberChild));
+                    new LikeCondition(SerieLegacy.Column.Serie, origSerie),
+                    new NotNullCondition(SerieLegacy.Column.PlugInName));
 
                 // Single throws unless exactly one series row matches the LIKE condition and has a
                 // child version number.
@@ -230,7 +232,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     XElement serieSection = GetSubElementByName(stateSection, "_Serie");
                     // Overwrites _Serie in the caller's document, so the load below reads it with
                     // the old series.
-                    currentHelper.TryGetOrigSerieBySerie(sourceProductItemOrderCode, out origSerie);
+                    dc.TryGetOrigSerieBySerie(sourceProductItemOrderCode, out origSerie);
                     if (!origSerie.Equals("TAKE_ORIGINAL"))
                     {
                         serieSection.SetValue(origSerie);
@@ -266,7 +268,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             // but calculation is still resumed at the end.
             try
             {
-                _clsUnits = new clsUnits(GetCurrentMetric());
+                dd = new clsUnits(GetCurrentMetric());
 
                 // The cast truncates toward zero, so 2.9 becomes 2. A missing value throws and
                 // stops the remaining transfer.

@@ -27,6 +27,7 @@ using System.Reflection;
 using System.Runtime.Serialization;
 using System.Text.RegularExpressions;
 using AccessoryGroupDefinition = CYSADEX.Business.Product.Accessories.AccessoryGroupDefinition;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Data
 {
@@ -34,6 +35,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
     [DataContract]
     public class GenericProductData : GenericProductDataBase, IDeserializationCallback, ISerializationCallback
     {
+        private static CYSADEX.Business.Product.IProductFactory _factory => ServiceLocator.Current.GetInstance<CYSADEX.Business.Product.IProductFactory>();
+
         /// <summary>
         /// These series match accessories by the first two order code segments instead of the full
         /// code.
@@ -323,7 +326,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                         {
                             _accessories.Remove(accessoryGroupData.GroupId);
                         }
-                        Business.RemoveAccessory(accessoryGroupData.GroupId);
+                        Business.RemoveAccessory(accessoryGroupData.GroupId, false);
                     }
                     else
                     {
@@ -343,7 +346,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                         }
                         else
                         {
-                            Business.AddOrUpdateAccessory(selection);
+                            Business.AddOrUpdateAccessory(selection, null);
                         }
                     }
                 }

@@ -23,6 +23,7 @@ using CYSADEX.Core.Settings;
 using System.Drawing.Imaging;
 using CYSADEX.Core.Services;
 using System.IO;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Data
 {
@@ -101,7 +102,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             foreach (ITechnicalPropertySet item in this._Data.Business.TechnicalPropertySetsOutput)
             {
                 List<ITechnicalProperty> source = (from x in item.Properties
-                                                   where TechnicalPropertyRelevanceHelper.IsRelevant(x.Relevance)
+                                                   where TechnicalPropertyRelevanceHelper.IsRelevant(x.Relevance, TechnicalPropertyRelevance.Report)
                                                    select x).ToList();
                 // For decentralized ventilation series, each set with at least one relevant
                 // property gets a blank spacer row and then a heading row holding the set name.
@@ -124,7 +125,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                 {
                     string text = string.Empty;
 
-                    if (TechnicalPropertyRelevanceHelper.IsRelevant(property.Relevance))
+                    if (TechnicalPropertyRelevanceHelper.IsRelevant(property.Relevance, TechnicalPropertyRelevance.Report))
                     {
                         if (property.ValidateProperty("Value").Type != 0)
                         {
@@ -276,7 +277,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             {
                 foreach (ITechnicalProperty property in item.Properties)
                 {
-                    if (TechnicalPropertyRelevanceHelper.IsRelevant(property.Relevance))
+                    if (TechnicalPropertyRelevanceHelper.IsRelevant(property.Relevance, TechnicalPropertyRelevance.Report))
                     {
                         ValidationResult validationResult = property.ValidateProperty("Value");
                         // Each relevant property that fails validation lists its message here. The
@@ -356,7 +357,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             {
                 foreach (ITechnicalProperty property in item.Properties)
                 {
-                    if (!TechnicalPropertyRelevanceHelper.IsRelevant(property.Relevance))
+                    if (!TechnicalPropertyRelevanceHelper.IsRelevant(property.Relevance, TechnicalPropertyRelevance.Report))
                     {
                         continue;
                     }
@@ -450,7 +451,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                 ITechnicalPropertySet first = _Data.Business.TechnicalPropertySetsOutputAcoustic.First();
                 foreach (ITechnicalProperty property in first.Properties)
                 {
-                    if (!TechnicalPropertyRelevanceHelper.IsRelevant(property.Relevance))
+                    if (!TechnicalPropertyRelevanceHelper.IsRelevant(property.Relevance, TechnicalPropertyRelevance.Report))
                     {
                         continue;
                     }
@@ -523,7 +524,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                         num2++;
                     }
 
-                    if (TechnicalPropertyRelevanceHelper.IsRelevant(property2.Relevance))
+                    if (TechnicalPropertyRelevanceHelper.IsRelevant(property2.Relevance, TechnicalPropertyRelevance.Report))
                     {
                         dataRow[string.Format("Col{0:X}", num2)] = property2.DisplayValue;
                         num2++;

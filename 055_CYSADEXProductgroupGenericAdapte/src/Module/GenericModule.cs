@@ -36,6 +36,7 @@ using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
+using TechnicalProperty = CYSADEX.Business.Product.Objects.TechnicalProperty;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Module
 {
@@ -443,8 +444,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
             notificationService.Publish(new MsgChannel(MESSAGE_CHANNEL_KEY),
                                         DimensionsFactory.GetDimensionsDefinition(genericProductData.OrderCode.OrdercodeID) == null &&
                                         genericProductData.ErpCategory != "Silencers" ?
-                                            new SingleSelectionMessage(singleSelectionActive: false) :
-                                            new SingleSelectionMessage(singleSelectionActive: true));
+                                            new SingleSelectionMessage(enableStatus: false) :
+                                            new SingleSelectionMessage(enableStatus: true));
 
             // Rule sets whose name contains "Subproduct" always use the single selection page,
             // whatever the user prefers.
@@ -674,13 +675,13 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
                 var orderCodeOld = (_productDataObject as GenericProductData).OrderCode;
                 var orderCodeNew = editForm.Ordercode;
 
-                var newState = ocService.GetState(baseCode: orderCodeNew,
-                                                  comparisonCode: null);
+                var newState = ocService.GetState(oc: orderCodeNew,
+                                                  workOC: null);
 
                 // partOrdercode is null because the whole code was edited, not a single part.
-                ocService.SetState(orderCode: orderCodeOld,
+                ocService.SetState(oc: orderCodeOld,
                                    state: newState,
-                                   partOrdercode: null);
+                                   workOC: null);
 
                 RefreshOrderCodeButtonsText();
                 SetDirtyFlag();
@@ -688,7 +689,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
                 // The page is told about the code change before the data change.
                 var message = new OrderCodeChangedMessage(ProductDataObject.Code);
                 _productPage?.OnOrderCodeChanged(message);
-                _productPage?.OnDataChangedMessage(productData: ProductDataObject);
+                _productPage?.OnDataChangedMessage(productdataobject: ProductDataObject);
             }
         }
 
@@ -707,9 +708,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
                        {
                            Ordercode = orderCodeNew
                        };
-            form.Init(ordercodeParts: orderCodeNew.GetParts(),
-                      selectedPart: null,
-                      isSubpart: false);
+            form.Init(partList: orderCodeNew.GetParts(),
+                      initialSelection: null,
+                      ShowAllOptions: false);
 
             return form;
         }
@@ -727,12 +728,12 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
                 var orderCodeOld = (_productDataObject as GenericProductData).OrderCode;
                 var orderCodeNew = editForm.Ordercode;
 
-                var newState = ocService.GetState(baseCode: orderCodeNew,
-                                                  comparisonCode: null);
+                var newState = ocService.GetState(oc: orderCodeNew,
+                                                  workOC: null);
                 // Unlike the full edit, the edited code is passed as the part order code.
-                ocService.SetState(orderCode: orderCodeOld,
+                ocService.SetState(oc: orderCodeOld,
                                    state: newState,
-                                   partOrdercode: orderCodeNew);
+                                   workOC: orderCodeNew);
 
                 RefreshOrderCodeButtonsText();
                 SetDirtyFlag();
@@ -796,9 +797,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
                        {
                            Ordercode = orderCodeNew
                        };
-            form.Init(ordercodeParts: allParts,
-                      selectedPart: partToEdit,
-                      isSubpart: false);
+            form.Init(partList: allParts,
+                      initialSelection: partToEdit,
+                      ShowAllOptions: false);
 
             return form;
         }
@@ -821,8 +822,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
             }
 
             // This relies on InitOrderCodeButtons having created the buttons.
-            _buttonDescriptions.SetButtonProperties(orderCode: orderCode,
-                                                    requestStandardVariant: requestStandardVariant);
+            _buttonDescriptions.SetButtonProperties(oc: orderCode,
+                                                    requestStdVariant: requestStandardVariant);
         }
 
         /// <summary>
@@ -953,7 +954,6 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
             var serieId = _productDataObject.Code.GetOriginalOrderCode<IOrderCode>().SerieId;
             var enviromentService = ServiceLocator.Current.GetInstance<IEnvironmentService>();
             var numVdiFiles = new DirectoryInfo(Path.Combine(enviromentService.ApplicationStartupPath.FullName,
-                                                             enviromentService.ProductPath,
                                                              "data",
                                                              "VDI_Light")).GetFiles(searchPattern: serieId + "-*.txt",
                                                                                     searchOption: SearchOption.TopDirectoryOnly).Length;

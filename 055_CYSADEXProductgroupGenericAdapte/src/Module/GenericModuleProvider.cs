@@ -18,6 +18,7 @@ using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.Models;
 using CYSADEX.Productgroup.GenericAdapter.Data;
 using NLog;
+using OrderCode = CYSADEX.Core.Model.OC.OrderCode;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Module
 {

@@ -56,7 +56,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             // added first.
             this.components.Add(new DisposerComponent(this.OnDisposing));
 
-            this.ProductSelector = this.ProductFactory.GetDefaultProductSelector();
+            this.ProductSelector = ServiceLocator.Current.GetInstance<CYSADEX.Business.Product.IProductFactory>().GetDefaultProductSelector();
 
             this.ProductSelector.PropertyChanged += this.ProductSelector_PropertyChanged;
 
@@ -197,7 +197,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
         {
             // A strategy change re-runs the setter with the same data, so the selector and all
             // three controls are set up again for the new strategy.
-            if (e.PropertyName == nameof(ProductData.StrategyId))
+            if (e.PropertyName == nameof(IProduct.StrategyId))
             {
                 this.SetProductData(this.ProductData);
 

@@ -72,7 +72,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             // the second call do nothing.
             this.components.Add(new DisposerComponent(this.OnDisposing));
 
-            this.ProductSelector = this.ProductFactory.GetDefaultProductSelector();
+            this.ProductSelector = ServiceLocator.Current.GetInstance<CYSADEX.Business.Product.IProductFactory>().GetDefaultProductSelector();
             this.ProductSelector.PropertyChanged += this.ProductSelector_PropertyChanged;
 
             this.ControlInput = new GenericInput() { Dock = DockStyle.Fill, AutoScroll = true };
@@ -161,7 +161,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             this.ProductDataGeneric.Business.InputChanged += this.Business_InputChanged;
             this.ProductDataGeneric.Business.AccessoryChanged += this.Business_AccessoryChanged;
 
-            this.ProductSelector.Init(this.ProductDataGeneric.Business, settingsEntries: null);
+            this.ProductSelector.Init(this.ProductDataGeneric.Business, legacySettings: null);
 
             this.ControlInput.SetData(this.ProductDataGeneric, TechnicalPropertyMode.Input);
             this.ControlOutput.SetData(this.ProductDataGeneric, TechnicalPropertyMode.Output);
@@ -233,7 +233,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
         {
             // A strategy change rebinds the page to the current data. This reruns selector init,
             // panel SetData and width balancing.
-            if (e.PropertyName == nameof(GenericBusinessObject.StrategyId))
+            if (e.PropertyName == nameof(CYSADEX.Business.Product.Objects.IProduct.StrategyId))
             {
                 SetProductData(ProductData);
                 return;

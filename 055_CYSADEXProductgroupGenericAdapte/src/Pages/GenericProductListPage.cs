@@ -91,6 +91,19 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
       _pastime = null;
     }
 
+    private void ProductSelector_PropertyChanged(object sender, PropertyChangedEventArgs e)
+    {
+      if (e.PropertyName != "CurrentItem")
+      {
+        return;
+      }
+
+      // Only a new CurrentItem is passed on. It is reported as a data change and also as an
+      // order code change on the module channel.
+      OnDataChangedMessage(ProductData);
+      SendOrderCodeChangedMessage(GenericModule.MESSAGE_CHANNEL_KEY);
+    }
+
     private void ProductSelector_NextProductHandler(object sender, string e)
     {
       // Progress text is ignored while no progress display is open.
@@ -108,7 +121,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
       // later call.
       if (ProductSelector == null)
       {
-        ProductSelector = ProductFactory.GetListProductSelector(value.Code.GetOriginalOrderCode<IOrderCode>());
+        ProductSelector = ServiceLocator.Current.GetInstance<CYSADEX.Business.Product.IProductFactory>().GetListProductSelector(value.Code.GetOriginalOrderCode<IOrderCode>());
         ProductSelector.PropertyChanged += new System.ComponentModel.PropertyChangedEventHandler(ProductSelector_PropertyChanged);
         ProductSelector.NextProductHandler += new System.EventHandler<string>(ProductSelector_NextProductHandler);
         ProductSelector.BeforeUpdateList += new System.EventHandler<System.EventArgs>(ProductSelector_BeforeUpdateList);

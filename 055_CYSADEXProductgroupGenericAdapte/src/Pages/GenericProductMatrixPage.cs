@@ -62,7 +62,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             // disposed after the controls added below.
             this.components.Add(new DisposerComponent(this.OnDisposing));
 
-            this.ProductSelector = this.ProductFactory.GetMatrixProductSelector();
+            this.ProductSelector = ServiceLocator.Current.GetInstance<CYSADEX.Business.Product.IProductFactory>().GetMatrixProductSelector();
 
             this.ProductSelector.PropertyChanged += this.ProductSelector_PropertyChanged;
             this.ProductSelector.NextProductHandler += this.ProductSelector_NextProductHandler;
@@ -271,7 +271,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
         public void Business_PropertyChanged(object sender, PropertyChangedEventArgs e)
         {
             // A strategy change rebuilds the matrix as well as setting up the controls again.
-            if (e.PropertyName == nameof(ProductData.StrategyId))
+            if (e.PropertyName == nameof(IProduct.StrategyId))
             {
                 this.SetProductData(this.ProductData, true);
 

@@ -23,6 +23,11 @@ namespace CYSADEX.Common.Enums
         Write = Input,
         WriteNumeric = InputFilter,
         WriteBlocked = Internal,
-        Read = Output
+        Read = Output,
+        Debug = Input,
+        Value = Input,
+        InAndOut = Input,
+        HardwareTypeAbs = InputFilter,
+        Selection = Output
     }
 }

@@ -17,7 +17,9 @@ namespace CYSADEX.Common.Enums
         Report = 1, //Default
         BillOfMaterials = 2,
         SpecificationText = 4,
-        Combined = Report | BillOfMaterials | SpecificationText
+        Combined = Report | BillOfMaterials | SpecificationText,
+        Always = Report,
+        PdfOutput = Report
     }
 
     public static class TechnicalPropertyRelevanceHelper

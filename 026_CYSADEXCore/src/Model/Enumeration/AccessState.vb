@@ -71,5 +71,8 @@ Public Enum AccessState
     Deleted = Hidden
     Invalid = Hidden
     Unchecked = Hidden
+    Opened = RelevantChangeable
+    Closed = RelevantNotChangeable
+    Read_Write = RelevantChangeable
 End Enum
 End Namespace

@@ -33,5 +33,15 @@ Public Enum AccessStateSignature
     Void = Hidden
     Unchecked = Hidden
     AccessStateSignature_Disabled = Hidden
+    Opened = Selectable
+    Free = Selectable
+    Releasable = Selectable
+    Closed = UnSelectable
+    NotSelectable = UnSelectable
+    notlicenced = UnSelectable
+    Removed = Hidden
+    Enable = Selectable
+    Disable = UnSelectable
+    DisabledDynamic = UnSelectable
 End Enum
 End Namespace

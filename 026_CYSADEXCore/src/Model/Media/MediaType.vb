@@ -46,5 +46,9 @@ Public Enum MediaType
     SerieImage = ProductPhoto
     Picture = ProductPhoto
     Drawing2d = ConnectionSketch
+    Phototype = ProductPhoto
+    Tab1 = ProductPhoto
+    WatergrilleDrawing = LanguageDependentImage
+    CompanyLogo = 14
 End Enum
 End Namespace

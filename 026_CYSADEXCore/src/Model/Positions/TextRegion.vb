@@ -7,5 +7,7 @@ Public Enum TextRegion
     Last
     PossiblyControlled
     PositionList
+    DACH
+    GERMANY
 End Enum
 End Namespace

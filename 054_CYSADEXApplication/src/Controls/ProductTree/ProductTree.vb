@@ -315,9 +315,11 @@ Public Class ProductTree
         End If
         Dim code = position.Code.GetOriginalOrderCode(Of CYSADEX.Core.Model.IOC.IOrderCode)()
 
+#If PRODUCTREPLICATOR Then
         Dim productReplicator = ServiceLocator.Current.GetInstance(Of IProductReplicator)()
 
         productReplicator.CreateTestProject(position)
+#End If
 #End If
     End Sub
 

@@ -126,7 +126,7 @@ Friend Class PartsListForm
                 link.Component = grdData
                 link.PaperKind = PaperKind.A4
                 ' Margins are in hundredths of an inch, so 35 is about 9 mm on each side.
-                link.Margins = New Margins(35, 35, 35, 35)
+                link.Margins = New System.Drawing.Printing.Margins(35, 35, 35, 35)
                 link.Landscape = True
                 link.EnablePageDialog = False
                 ' Print appearance is set before CreateDocument so the document uses it.
@@ -218,10 +218,10 @@ Friend Class PartsListForm
                         ' always happens. For example, 12.3456 with precision 2 becomes 12.35 in
                         ' both the value and the display text.
                         If Not VBLang.IsNothing(precision) Then
-                            value = Math.Round(CDbl(value), precision)
+                            value = System.Math.Round(CDbl(value), precision)
                         End If
                         If Not VBLang.IsNothing(precision) Then
-                            displayValue = Math.Round(CDbl(value), precision).ToString()
+                            displayValue = System.Math.Round(CDbl(value), precision).ToString()
                         End If
                         Return New KeyValuePair(Of Object, String)(value, displayValue)
                     Catch ex As Exception
@@ -771,7 +771,7 @@ Friend Class PartsListForm
     Private Sub PartsListForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Prices are refreshed once when the form loads.
         Using refresher As New PriceRefresher()
-            refresher.TryUpdateProjectPrices()
+            refresher.TryUpdateProjectPrices(Nothing)
         End Using
     End Sub
 

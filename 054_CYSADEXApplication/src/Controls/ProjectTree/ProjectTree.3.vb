@@ -89,7 +89,9 @@ Partial Public Class ProjectTree
             AppendNodes(retVal, item.Items, False)
         End If
         If toRefresh Then
+#If PRESENTATION_COMMON Then
             egProject.AppendData(DataSource)
+#End If
             RefreshGridData()
         End If
 

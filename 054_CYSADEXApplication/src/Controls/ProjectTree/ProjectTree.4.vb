@@ -106,7 +106,7 @@ Namespace Controls.ProjectTree
                             ' Reads replacedIDsDict, so it has to run before the dictionary is
                             ' cleared at the end of this iteration. Only WizardData values are
                             ' synchronized and saved again.
-                            For Each data In (From d In datas Where TypeOf d.Value Is WizardData)
+                            For Each data As KeyValuePair(Of Guid, IData) In (From d In datas Where TypeOf d.Value Is WizardData)
                                 CType(data.Value, WizardData).SynchronizeWizardsSubItems(Me.replacedIDsDict)
                                 ProjectService.UpdateData(data.Value)
                             Next
@@ -532,6 +532,7 @@ Namespace Controls.ProjectTree
         ''' even when saving fails.
         ''' </summary>
         Public Sub Export(exportFile As IO.FileInfo) Implements IProjectDisplay.Export
+#If SERVICES_FEATURELIST Then
 
             Dim mainWindow = TryCast(Me.FindForm(), MainForm)
             If mainWindow IsNot Nothing Then mainWindow.mnuRefreshPrices.PerformClick()
@@ -596,12 +597,14 @@ Namespace Controls.ProjectTree
             End Using
 
 
+#End If
         End Sub
 
         ''' <summary>
         ''' Exportiert die Systemelemente als XML Datei im System File Format
         ''' </summary>
         Public Sub ExportSystemFile(exportFile As IO.FileInfo) Implements IProjectDisplay.ExportSystemFile
+#If SERVICES_FEATURELIST Then
 
             Dim translator As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)
             Dim nodeDescriptions As INodeDescriptionRepository = ServiceLocator.Current.GetInstance(Of INodeDescriptionRepository)
@@ -648,6 +651,7 @@ Namespace Controls.ProjectTree
 
             End Using
 
+#End If
         End Sub
 
 #End Region

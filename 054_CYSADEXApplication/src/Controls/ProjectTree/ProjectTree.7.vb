@@ -182,7 +182,9 @@ Namespace Controls.ProjectTree
             ctxCreateSimilar.Tag = node
             ' The replicator decides whether the item can be copied. Non-product items are passed
             ' as Nothing.
+#If PRODUCTREPLICATOR Then
             ctxCreateSimilar.Enabled = ServiceLocator.Current.GetInstance(Of IProductReplicator).IsItemAllowed(TryCast(item, ProductItem))
+#End If
         End Sub
 
         Private Sub SetReplaceEntry(node As TreeListNode, item As AbstractItem)
@@ -360,6 +362,7 @@ Namespace Controls.ProjectTree
 
         Private Shared Function GetDataObjectFromItemBase(itemBase As IItem) As IData
             Dim itemData As IData = ServiceLocator.Current.GetInstance(Of IProjectService)().GetDataById(Of IData)(itemBase.Id)
+#If PRODUCTGROUP_GENERICADAPTER Then
 
             Dim gProduct = TryCast(itemData, GenericProductData)
             ' The exact type name is compared, so only objects whose runtime type is named
@@ -371,6 +374,7 @@ Namespace Controls.ProjectTree
                 gProduct.Quantity = item.Quantity
                 Return gProduct
             End If
+#End If
 
             Return itemData
         End Function
@@ -496,6 +500,14 @@ Namespace Controls.ProjectTree
 #If PRESENTATION_COMMON Then
             egProject.Nodes.LoopNodes(AddressOf RefreshNodeValues)
 #End If
+        End Sub
+
+        ''' <summary>
+        ''' A node shows its item's own properties (Title, Quantity, ...), so a changed item is
+        ''' shown by redrawing its node.
+        ''' </summary>
+        Private Sub RefreshNodeValues(node As TreeListNode)
+            If node IsNot Nothing Then node.TreeList?.RefreshNode(node)
         End Sub
 
         Public Sub RefreshNodeAndAllSubNodes(node As TreeListNode)

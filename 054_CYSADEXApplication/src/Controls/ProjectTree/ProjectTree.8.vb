@@ -63,7 +63,7 @@ Namespace Controls.ProjectTree
             End If
             ' The prefix test is case-sensitive: only order codes starting with upper-case
             ' "X-CUBE" suppress the title side.
-            If Not hvcOrderCode.IsNothing AndAlso hvcOrderCode.StartsWith("X-CUBE") Then
+            If Not IsNothing(hvcOrderCode) AndAlso hvcOrderCode.StartsWith("X-CUBE") Then
                 service.DoNotPrintTitleSide = True
             End If
 
@@ -141,6 +141,7 @@ Namespace Controls.ProjectTree
         End Sub
 
         Private Sub CreateSimilar(node As TreeListNode)
+#If PRODUCTREPLICATOR Then
             Dim hvcProduct As ProductItem = CType(node.GetItem(), ProductItem)
             Dim hvcCancelArgs As ItemCancelEventArgs = New ItemCancelEventArgs(hvcProduct)
             OnItemSelecting(hvcCancelArgs)
@@ -186,6 +187,7 @@ Namespace Controls.ProjectTree
                     End If
                 End If
             End If
+#End If
         End Sub
 
 #End Region
@@ -288,9 +290,11 @@ Namespace Controls.ProjectTree
                     Dim hvcValue As Integer = CInt(e.Value)
                     ' "Quantity" is committed while typing only when the sender is an
                     ' ExplorerGrid. "gcQuantity" is committed on every valid change.
+#If PRESENTATION_COMMON Then
                     If TypeOf (sender) Is ExplorerGrid Then
                         CellValueChanged(e)
                     End If
+#End If
                 Catch ex As Exception
                     tvwProject.CancelCurrentEdit()
                 End Try

@@ -162,7 +162,9 @@ Partial Public Class ProjectTree
     End Sub
 
     Private Sub ProjectTree_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+#If PRESENTATION_COMMON Then
         egProject.TranslateCaptions()
+#End If
     End Sub
 #End Region
 

@@ -76,7 +76,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data.ERP
             {
                 return string.Empty;
             }
-            return OrdercodeHelper.DiffuserType(_product.Ordercode.Serie).ToString();
+            return OrdercodeHelper.get_DiffuserType(_product.Ordercode.Serie).ToString();
         }
 
         protected virtual TextRegion GetRegion()

@@ -16,6 +16,7 @@ using CYSADEX.Core.Extensions;
 using System.Data;
 using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Core.Caching;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Data.ERP
 {

@@ -13,6 +13,7 @@ using System.Linq;
 using System.Text;
 using Tools.Interchange.OrderCode;
 using CommonServiceLocator;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 
 namespace CYSADEX.Productgroup.GenericAdapter.Data.ERP
 {

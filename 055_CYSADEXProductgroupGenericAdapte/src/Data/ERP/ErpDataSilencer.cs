@@ -123,20 +123,20 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data.ERP
 
             // The column widths add up to 67 characters.
             sb.Append(StringExtensions.Fit(positionName, 16));
-            sb.Append(StringExtensions.Fit(clengthWeight, 5, TextAlignment.Right));
-            sb.Append(StringExtensions.Fit(clengthAtKgmh, 7, TextAlignment.Right));
-            sb.Append(StringExtensions.Fit(clengthAtms, 5, TextAlignment.Right));
-            sb.Append(StringExtensions.Fit(clengthAtPa, 4, TextAlignment.Right));
-            sb.Append(StringExtensions.Fit(clengthAtLwa, 4, TextAlignment.Right));
-            sb.Append(StringExtensions.Fit(string.Empty, 2, TextAlignment.Right));
-            sb.Append(StringExtensions.Fit(clengthL63, 3, TextAlignment.Right));
-            sb.Append(StringExtensions.Fit(clengthL125, 3, TextAlignment.Right));
-            sb.Append(StringExtensions.Fit(clengthL250, 3, TextAlignment.Right));
-            sb.Append(StringExtensions.Fit(clengthL500, 3, TextAlignment.Right));
-            sb.Append(StringExtensions.Fit(clengthL1000, 3, TextAlignment.Right));
-            sb.Append(StringExtensions.Fit(clengthL2000, 3, TextAlignment.Right));
-            sb.Append(StringExtensions.Fit(clengthL4000, 3, TextAlignment.Right));
-            sb.Append(StringExtensions.Fit(clengthL8000, 3, TextAlignment.Right));
+            sb.Append(StringExtensions.Fit(clengthWeight, 5, System.Drawing.StringAlignment.Far));
+            sb.Append(StringExtensions.Fit(clengthAtKgmh, 7, System.Drawing.StringAlignment.Far));
+            sb.Append(StringExtensions.Fit(clengthAtms, 5, System.Drawing.StringAlignment.Far));
+            sb.Append(StringExtensions.Fit(clengthAtPa, 4, System.Drawing.StringAlignment.Far));
+            sb.Append(StringExtensions.Fit(clengthAtLwa, 4, System.Drawing.StringAlignment.Far));
+            sb.Append(StringExtensions.Fit(string.Empty, 2, System.Drawing.StringAlignment.Far));
+            sb.Append(StringExtensions.Fit(clengthL63, 3, System.Drawing.StringAlignment.Far));
+            sb.Append(StringExtensions.Fit(clengthL125, 3, System.Drawing.StringAlignment.Far));
+            sb.Append(StringExtensions.Fit(clengthL250, 3, System.Drawing.StringAlignment.Far));
+            sb.Append(StringExtensions.Fit(clengthL500, 3, System.Drawing.StringAlignment.Far));
+            sb.Append(StringExtensions.Fit(clengthL1000, 3, System.Drawing.StringAlignment.Far));
+            sb.Append(StringExtensions.Fit(clengthL2000, 3, System.Drawing.StringAlignment.Far));
+            sb.Append(StringExtensions.Fit(clengthL4000, 3, System.Drawing.StringAlignment.Far));
+            sb.Append(StringExtensions.Fit(clengthL8000, 3, System.Drawing.StringAlignment.Far));
 
             result.Add(sb.ToString());
 

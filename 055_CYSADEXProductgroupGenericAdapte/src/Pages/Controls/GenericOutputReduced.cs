@@ -16,6 +16,7 @@ using CYSADEX.Common.Enums;
 using CYSADEX.Presentation.Product.ViewModels;
 using CYSADEX.Presentation.Win.Views;
 using CYSADEX.Productgroup.GenericAdapter.Data;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 
 
 namespace CYSADEX.Productgroup.GenericAdapter.Pages.Controls

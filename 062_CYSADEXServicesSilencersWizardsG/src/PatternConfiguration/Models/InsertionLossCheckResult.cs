@@ -5,6 +5,8 @@ namespace CYSADEX.Services.SilencersWizards.Generic.PatternConfiguration.Models
     /// </summary>
     public enum InsertionLossCheckResult
     {
+        Unknown,
+
         Low,
 
         Equal,

@@ -14,7 +14,7 @@ namespace CYSADEX.Data.DataConditions.Implementations
         /// <summary>
         /// The value is typed string, so only text patterns are accepted; null is rejected.
         /// </summary>
-        public LikeCondition(Enum field, string value, LikePlaceholder placeholder) : base(field, value)
+        public LikeCondition(Enum field, string value, LikePlaceholder placeholder = LikePlaceholder.None) : base(field, value)
         {
             if (Value == null)
                 throw new ArgumentNullException("value");

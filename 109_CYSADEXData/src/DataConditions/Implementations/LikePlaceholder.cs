@@ -9,6 +9,8 @@ namespace CYSADEX.Data.DataConditions.Implementations
         Left = 1,
         Right = 2,
         Both = 3,
-        BeforeAndAfter = Both
+        BeforeAndAfter = Both,
+        End = Right,
+        Start = Left
     }
 }
