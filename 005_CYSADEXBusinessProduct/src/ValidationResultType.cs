@@ -15,5 +15,6 @@ namespace CYSADEX.Business.Product
         Ok = Information,
         Error = Critical,
         Infeasible = Critical,
+        Valid = None,
     }
 }

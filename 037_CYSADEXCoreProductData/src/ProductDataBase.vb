@@ -29,6 +29,7 @@ Public Enum EOptionTableTarget
     Default_ListLabel = REPORT
     ListLabel = REPORT
     OC = REPORT
+    PDF = REPORT
 End Enum
 
 ''' <summary>

@@ -41,4 +41,10 @@ Public Enum PrintOptions
     CommentsPreview = PositionsWithCommentsPreviewAll
     Specification = SpecificationsPrint
     SpecificationPreview = SpecificationsPreview
+    ''' <summary>
+    ''' Content flags of a PrintConfiguration, combined with Or: texts, project info, pictures.
+    ''' </summary>
+    PrintTexts = 32
+    PrintProjectInfo = 64
+    PrintPictures = 128
 End Enum

@@ -9,7 +9,7 @@ Imports CYSADEX.Core.Model.IOC
 ''' Basisklasse für alle produktspezifischen TechnicalDataController klassen
 ''' zur Erfassung der Technischen Daten 
 ''' </summary>
-Public MustInherit Class BaseTechnicalDataController(Of D As IBaseTechnicalData(Of CT), P As IBaseTechnicalDataGridPresentation(Of D, CT), CT, CO, TD)
+Public MustInherit Class BaseTechnicalDataController(Of D As {Class, IBaseTechnicalData(Of CT)}, P As IBaseTechnicalDataGridPresentation(Of D, CT), CT, CO, TD)
     Implements IBaseTechnicalDataController(Of D, CT)
 
     Public Enum CalculationType As Integer

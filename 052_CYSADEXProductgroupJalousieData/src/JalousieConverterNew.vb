@@ -96,15 +96,15 @@ Public Class JalousieConverterNew
         Dim targetSerie As String = String.Empty
         For Each converterHelper In ConverterHelpers
             If converterHelper.TryGetSerieNameBySerie(sourceOrdercode, targetSerie) Then
-                ' The loop only records the matching helper. The returned id always comes from the
-                ' base implementation.
+                ' The loop records the matching helper; the id is looked up from the series name it
+                ' gives.
                 Dim targetSerieId = GetSerieIdBySerie(targetSerie)
                 CurrentConverterHelper = converterHelper
                 Exit For
             End If
         Next
 
-        Return MyBase.GetTargetSerieId(sourceOrdercode)
+        Return GetSerieIdBySerie(targetSerie)
 
     End Function
 

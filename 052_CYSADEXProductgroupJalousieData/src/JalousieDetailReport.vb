@@ -744,7 +744,7 @@ Public Class JalousieDetailReport
 			ll.Variables.Add("Picture_0.Path", String.Empty)
 			ll.Variables.Add("Picture_0.DrawBitmap", True)
 			' A new Bitmap is built from the small image for the report.
-			ll.Variables.Add("Picture_0.Bitmap", New Bitmap(defaultPhoto.ImageSmall))
+			ll.Variables.Add("Picture_0.Bitmap", New Bitmap(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(defaultPhoto.ImageSmall)))
 			ll.Variables.Add("Picture_0Titel.Text", _TranslationService.Translate(defaultPhoto.Text))
 		Else
 			ll.Variables.Add("Picture_0.Show", False)
@@ -766,7 +766,7 @@ Public Class JalousieDetailReport
 					ll.Variables.Add("Picture_1Titel.Text", $"{ts.Translate(defaultPhoto1.Text)} ({ts.Translate("höhengeteilt")})")
 
 					' Bild vergrößern am Canvas 636x686
-					ll.Variables.Add("Picture_1.Bitmap", Utilities.ImageExtensions.DrawOnCanvas(New Bitmap(defaultPhoto1.ImageSmall), New Bitmap(636, 686), 10))
+					ll.Variables.Add("Picture_1.Bitmap", Utilities.ImageExtensions.DrawOnCanvas(New Bitmap(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(defaultPhoto1.ImageSmall)), New Bitmap(636, 686), 10))
 
 					ll.Variables.Add("Picture_1Titel.Show", True)
 					ll.Variables.Add("Picture_1.Show", True)
@@ -777,7 +777,7 @@ Public Class JalousieDetailReport
 					ll.Variables.Add("Picture_1Titel.Text", $"{ts.Translate(defaultPhoto1.Text)} ({ts.Translate("breitengeteilt")})")
 
 					' Bild vergrößern am Canvas 636x686
-					ll.Variables.Add("Picture_1.Bitmap", Utilities.ImageExtensions.DrawOnCanvas(New Bitmap(defaultPhoto1.ImageSmall), New Bitmap(636, 686), 10))
+					ll.Variables.Add("Picture_1.Bitmap", Utilities.ImageExtensions.DrawOnCanvas(New Bitmap(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(defaultPhoto1.ImageSmall)), New Bitmap(636, 686), 10))
 
 					ll.Variables.Add("Picture_1Titel.Show", True)
 					ll.Variables.Add("Picture_1.Show", True)

@@ -22,7 +22,7 @@ Public Class JalousieTechnicalDataGridPresentation
 
             ' A split damper shows the count doubled as text. For example, NumberOfBlades 7
             ' gives "2 x 7".
-            If _TechnicalData.Splitting = clsEnums.eJZ_Splitting.None Then
+            If _TechnicalData.Splitting = SplitDirection.None Then
                 numberOfBlades = _TechnicalData.NumberOfBlades.ToString()
             Else
                 numberOfBlades = String.Format("2 x {0}", _TechnicalData.NumberOfBlades)

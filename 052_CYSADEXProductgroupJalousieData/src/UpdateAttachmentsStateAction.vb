@@ -62,11 +62,11 @@ Public Class UpdateAttachmentsStateAction
 				If Not anbauteil Is Nothing Then
 					'Disable attachment based on motor situation
 					If Not motorActive AndAlso Not anbauteil Is Nothing AndAlso anbauteil.Explosion = "EX" Then
-						CType(signature, Signature).SetState(AccessStateSignature.Disabled)
+						CType(signature, Core.Model.OC.Signature).SetState(AccessStateSignature.Disabled)
 					ElseIf Not anbauteil.Drehmoment.HasValue OrElse drehmomentDaten.Drehmoment <= anbauteil.Drehmoment.Value Then
-						CType(signature, Signature).SetState(AccessStateSignature.Selectable)
+						CType(signature, Core.Model.OC.Signature).SetState(AccessStateSignature.Selectable)
 					Else
-						CType(signature, Signature).SetState(AccessStateSignature.Disabled)
+						CType(signature, Core.Model.OC.Signature).SetState(AccessStateSignature.Disabled)
 					End If
 				End If
 			Next

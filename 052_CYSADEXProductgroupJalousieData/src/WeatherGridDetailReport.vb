@@ -182,7 +182,7 @@ Public Class WeatherGridDetailReport
         Dim dt = MyBase.CreateResultDataTable(ll, WizardDataAvailable)
         Dim row As DataRow = Nothing
 
-        Dim sb = New Text.StringBuilder()
+        Dim sb = New System.Text.StringBuilder()
 
         ' This is set by any row whose value lies outside its range, and it decides whether the
         ' footnote text is printed.
@@ -263,7 +263,7 @@ Public Class WeatherGridDetailReport
         sb.AppendFormat("{0}:", _TranslationService.Translate("Volume flow"))
         ' Unlike the other ranges, the volume flow range check is delegated to the data object's
         ' Between property.
-        If Not _DataObject.AirVolumeflow.Between Then
+        If Not MinMaxValue.between(_DataObject.AirVolumeflow) Then
             sb.Append(" *1)") : isLimitOutside = True
         End If
         row("Name") = sb.ToString
@@ -738,7 +738,7 @@ Public Class WeatherGridDetailReport
                 .Add("Picture_0.Show", True)
                 .Add("Picture_0.Path", String.Empty)
                 .Add("Picture_0.DrawBitmap", True)
-                .Add("Picture_0.Bitmap", New Bitmap(logo.ImageSmall))
+                .Add("Picture_0.Bitmap", New Bitmap(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(logo.ImageSmall)))
                 .Add("Picture_0Titel.Text", translationService.Translate(logo.Text))
             Else
                 .Add("Picture_0.Show", False)
@@ -768,7 +768,7 @@ Public Class WeatherGridDetailReport
                         .Add("Picture_1Titel.Text", String.Format("{0} ({1})", translationService.Translate(deviceImageHeight.Text), translationService.Translate("höhengeteilt")))
                         ' The drawing is placed on a fixed 636 x 686 canvas, so every drawing is
                         ' handed to the layout at the same pixel size.
-                        .Add("Picture_1.Bitmap", New Bitmap(deviceImageHeight.ImageSmall).DrawOnCanvas(New Bitmap(636, 686), 10))
+                        .Add("Picture_1.Bitmap", New Bitmap(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(deviceImageHeight.ImageSmall)).DrawOnCanvas(New Bitmap(636, 686), 10))
                         .Add("Picture_1Titel.Show", True)
                         .Add("Picture_1.Show", True)
 
@@ -781,7 +781,7 @@ Public Class WeatherGridDetailReport
                         AndAlso deviceImageWidth.ImageSmall IsNot Nothing Then
 
                         .Add("Picture_1Titel.Text", String.Format("{0} ({1})", translationService.Translate(deviceImageWidth.Text), translationService.Translate("breitengeteilt")))
-                        .Add("Picture_1.Bitmap", New Bitmap(deviceImageWidth.ImageSmall).DrawOnCanvas(New Bitmap(636, 686), 10))
+                        .Add("Picture_1.Bitmap", New Bitmap(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(deviceImageWidth.ImageSmall)).DrawOnCanvas(New Bitmap(636, 686), 10))
                         .Add("Picture_1Titel.Show", True)
                         .Add("Picture_1.Show", True)
 

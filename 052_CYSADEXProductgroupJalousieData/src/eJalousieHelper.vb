@@ -4,12 +4,12 @@ Public Class eJalousieHelper
 
     End Sub
 
-    Public Shared Function GetEnumBySeries(series As String) As eJalousieSeries
+    Public Shared Function GetEnumBySeries(serie As String) As eJalousieSeries
         Dim currentSeries As eJalousieSeries = eJalousieSeries.Unknown
 
         ' "JZ-luftdicht" is looked up as "JZ_LUFTDICHT". Names that do not parse give Unknown. A
         ' series of Nothing throws.
-        If Not [Enum].TryParse(Of eJalousieSeries)(series.Replace("-", "_").ToUpperInvariant(), currentSeries) Then
+        If Not [Enum].TryParse(Of eJalousieSeries)(serie.Replace("-", "_").ToUpperInvariant(), currentSeries) Then
             currentSeries = eJalousieSeries.Unknown
         End If
 

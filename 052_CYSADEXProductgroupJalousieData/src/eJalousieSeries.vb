@@ -21,4 +21,6 @@ Public Enum eJalousieSeries
        NL_2014 '/Notluftklappe
 
        WGF
+
+       NA = Unknown
 End Enum

@@ -74,6 +74,14 @@ namespace DevExpress.XtraRichEdit
         public RichEditControl() { Document = new Document(this); BorderStyle = System.Windows.Forms.BorderStyle.None; }
         public Document Document { get; }
         public RichEditControlOptions Options { get; } = new RichEditControlOptions();
+        public void Print()
+        {
+            using (var doc = new System.Drawing.Printing.PrintDocument())
+            {
+                doc.PrintPage += (s, e) => e.Graphics.DrawString(Text, Font, Brushes.Black, e.MarginBounds);
+                doc.Print();
+            }
+        }
         public RichEditViews Views { get; } = new RichEditViews();
         public RichEditAppearance Appearance { get; } = new RichEditAppearance();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();

@@ -117,7 +117,8 @@ namespace DevExpress.XtraBars
         public void Refresh() => Update();
         public void ResetSuperTip() => SuperTip = null;
     }
-    public class BarButtonItem : BarItem
+    public class BarBaseButtonItem : BarItem { }
+    public class BarButtonItem : BarBaseButtonItem
     {
         bool down;
         public BarButtonItem() { }
@@ -204,6 +205,7 @@ namespace DevExpress.XtraBars
         public BarEditItem(BarManager manager, RepositoryItem edit) { Manager = manager; Edit = edit; }
         public RepositoryItem Edit { get; set; }
         public int EditWidth { get; set; } = 100;
+        public bool CanOpenEdit => Edit != null && Enabled;
         public int EditHeight { get; set; }
         public object EditValue
         {
@@ -268,6 +270,12 @@ namespace DevExpress.XtraBars
     public class ListItemClickEventArgs : EventArgs { public ListItemClickEventArgs(int i) { Index = i; } public int Index { get; } }
     public delegate void ListItemClickEventHandler(object sender, ListItemClickEventArgs e);
 
+    public class BarBaseButtonItemLink : BarItemLink
+    {
+        internal BarBaseButtonItemLink(BarItem item) : base(item) { }
+        public new BarButtonItem Item => (BarButtonItem)base.Item;
+    }
+    public class BarButtonItemLink : BarBaseButtonItemLink { internal BarButtonItemLink(BarItem item) : base(item) { } }
     public class BarItemLink
     {
         internal BarItemLink(BarItem item) { Item = item; }
@@ -286,10 +294,10 @@ namespace DevExpress.XtraBars
     {
         readonly object owner;
         public BarItemLinkCollection(object owner) { this.owner = owner; }
-        public BarItemLink Add(BarItem item) { var l = new BarItemLink(item); Add(l); return l; }
+        public BarItemLink Add(BarItem item) { var l = item is BarButtonItem ? new BarButtonItemLink(item) : new BarItemLink(item); Add(l); return l; }
         public BarItemLink Add(BarItem item, bool beginGroup) { var l = Add(item); l.BeginGroup = beginGroup; return l; }
         public void AddRange(BarItem[] items) { foreach (var i in items) Add(i); }
-        public BarItemLink Insert(int index, BarItem item) { var l = new BarItemLink(item); Insert(index, l); return l; }
+        public BarItemLink Insert(int index, BarItem item) { var l = item is BarButtonItem ? new BarButtonItemLink(item) : new BarItemLink(item); Insert(index, l); return l; }
         public void Remove(BarItem item) { var l = this.FirstOrDefault(x => x.Item == item); if (l != null) Remove(l); }
         protected override void InsertItem(int index, BarItemLink item) { base.InsertItem(index, item); (owner as Bar)?.Rebuild(); }
         protected override void RemoveItem(int index) { base.RemoveItem(index); (owner as Bar)?.Rebuild(); }

@@ -1710,3 +1710,9 @@ namespace DevExpress.XtraGrid.EditForm.Helpers
     }
 }
 namespace DevExpress.XtraGrid.EditForm.Helpers.Controls { public class EditFormContainer : XtraEditors.XtraUserControl { } }
+
+namespace DevExpress.XtraGrid.Editors
+{
+    // The popup window of a search look-up editor.
+    public class SearchEditLookUpPopup : System.Windows.Forms.Panel { }
+}

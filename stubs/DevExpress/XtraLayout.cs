@@ -262,6 +262,7 @@ namespace DevExpress.XtraLayout
 
     public class LayoutControl : Panel, XtraEditors.IStyleController
     {
+        public Control GetControlByName(string name) => Controls.Find(name, true).FirstOrDefault();
         LayoutControlGroup root;
         int updateCount;
         bool laying;

@@ -248,7 +248,8 @@ namespace DevExpress.XtraTreeList
     public delegate void NodeEventHandler(object sender, NodeEventArgs e);
     public class BeforeExpandEventArgs : NodeEventArgs { public BeforeExpandEventArgs(TreeListNode node) : base(node) { } public bool CanExpand { get; set; } = true; }
     public delegate void BeforeExpandEventHandler(object sender, BeforeExpandEventArgs e);
-    public class CellValueChangedEventArgs : NodeEventArgs { public CellValueChangedEventArgs(TreeListNode node, TreeListColumn column, object value) : base(node) { Column = column; Value = value; } public TreeListColumn Column { get; } public object Value { get; } }
+    public enum TreeListState { Regular, Editing, ColumnDragging, NodeDragging, Design }
+    public class CellValueChangedEventArgs : NodeEventArgs { public CellValueChangedEventArgs(TreeListNode node, TreeListColumn column, object value) : base(node) { Column = column; Value = value; } public CellValueChangedEventArgs(TreeListColumn column, TreeListNode node, object value, bool changedByUser) : this(node, column, value) { } public TreeListColumn Column { get; } public object Value { get; } }
     public delegate void CellValueChangedEventHandler(object sender, CellValueChangedEventArgs e);
     public class CustomRowFilterEventArgs : NodeEventArgs { public CustomRowFilterEventArgs(TreeListNode node) : base(node) { Visible = node.Visible; } public object Row => Node.DataRecord; public bool Visible { get; set; } public bool Handled { get; set; } }
     public delegate void CustomRowFilterEventHandler(object sender, CustomRowFilterEventArgs e);
@@ -556,6 +557,10 @@ namespace DevExpress.XtraTreeList
         public void MakeNodeVisible(TreeListNode node) => node?.View?.EnsureVisible();
         public void PostEditor() { }
         public void CloseEditor() { }
+        public void CancelCurrentEdit() { }
+        public TreeListState State => TreeListState.Regular;
+        public XtraEditors.BaseEdit ActiveEditor => null;
+        public object MenuManager { get; set; }
         public virtual void ShowEditor() { }
         public void HideEditor() { }
         public void BestFitColumns() { }
@@ -627,6 +632,7 @@ namespace DevExpress.XtraTreeList
     {
         readonly TreeList tree;
         public NodesIterator(TreeList tree) { this.tree = tree; }
+        public void DoLocal(Action<TreeListNode> operation, TreeListNodes nodes) { foreach (var n in nodes.ToList()) foreach (var x in Descendants(n).ToList()) operation(x); }
         public IEnumerable<TreeListNode> All { get { foreach (var n in tree.Nodes) foreach (var x in Descendants(n)) yield return x; } }
         static IEnumerable<TreeListNode> Descendants(TreeListNode n) { yield return n; foreach (var c in n.Nodes) foreach (var x in Descendants(c)) yield return x; }
         public void DoOperation(Nodes.Operations.TreeListOperation op) { foreach (var n in tree.Nodes) if (!Visit(n, op)) break; op.FinalizeOperation(); }

@@ -602,7 +602,7 @@ Namespace Forms
         ''' <remarks></remarks>
         Private Sub mnuDebugProperties_ItemClick(sender As Object, e As ItemClickEventArgs) Handles mnuDebugProperties.ItemClick
             ' The cast gives access to the Down state of the item.
-            ShowHidePanel(DockPanelProperties, CType(mnuDebugProperties, BarBaseButtonItem).Down)
+            ShowHidePanel(DockPanelProperties, CType(mnuDebugProperties, BarButtonItem).Down)
         End Sub
 
         ''' <summary>

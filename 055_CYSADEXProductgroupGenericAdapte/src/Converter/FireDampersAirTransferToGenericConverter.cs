@@ -9,7 +9,6 @@ using CYSADEX.Core.Model.IOC;
 using CYSADEX.Core.ProductData.Services;
 using CYSADEX.Business.Product.Objects;
 
-using CYSADEX.Productgroup.FireDampersEU.Services;
 
 using CYSADEX.Productgroup.GenericAdapter.Data;
 

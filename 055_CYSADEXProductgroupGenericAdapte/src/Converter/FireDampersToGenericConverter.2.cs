@@ -103,7 +103,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             var projectService = ServiceLocator.Current.GetInstance<IProjectService>();
             string serieAlias = string.Empty;            
             SyntaxParser syntaxParser = new SyntaxParser();
-            IOrderCode orderCode = null;
+            OrderCode orderCode = null;
             
             // Relies on GetTargetSerieId having set dc first; otherwise dc is not set here.
             this.dc.TryGetOrigSerieBySerie(sourceProductItemOrderCode, out serieAlias);

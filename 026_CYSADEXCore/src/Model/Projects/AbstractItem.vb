@@ -80,6 +80,7 @@ Namespace Model.Projects
             Move
             Delete
             Replace
+            Insert = AddChild
         End Enum
 
         ''' <summary>

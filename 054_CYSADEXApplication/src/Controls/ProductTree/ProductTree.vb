@@ -171,7 +171,7 @@ Public Class ProductTree
         Dim notificationService = ServiceLocator.Current.GetInstance(Of INotificationService)()
         Dim node = nodeDescriptionService.GetByName(currentProduct)
         ' Remove any presentation of current selected product if exist on any project.
-        notificationService.Publish(Of CYSADEX.Core.DataIdChangedMessage)(New CYSADEX.Core.DataIdChangedMessage())
+        notificationService.Publish(Of CYSADEX.Core.DataIdChangedMessage)(New CYSADEX.Core.DataIdChangedMessage(Guid.Empty))
         OnNodeSelected(New NodeSelectedEventArgs(node))
     End Sub
 
@@ -356,7 +356,7 @@ Public Class ProductTree
         With tvwProduct
             .SingleClickFocus = True
             .KeyFieldName = NodeDescriptionLegacy.Column.[Serie].ToString
-            .ParentFieldName = NodeDescriptionLegacy.Column.ParentName.ToString
+            .ParentFieldName = NodeDescriptionLegacy.Column.Parent.ToString
             ' Requires at least one visible node.
             .FocusedNode = .Nodes(0)
             .FocusedNode.Expanded = True
@@ -406,7 +406,7 @@ Public Class ProductTree
 
     Private Sub tvwProduct_GetNodeDisplayValue(sender As Object, e As GetNodeDisplayValueEventArgs) Handles tvwProduct.GetNodeDisplayValue
         If EnvironmentHelper.InDevelopmentEnvironment Then Return
-        Dim nodeDescription As String = _translatingService.Translate(e.Node.GetValue(NodeDescriptionLegacy.Column.NodeLanguage.ToString()).ToString())
+        Dim nodeDescription As String = _translatingService.Translate(e.Node.GetValue(NodeDescriptionLegacy.Column.Titel.ToString()).ToString())
 
         ' Only for this market area and users with internal rights is the second description
         ' appended. For example, "Pump" becomes "Pump (Pompe)". Settings are read once per

@@ -154,7 +154,7 @@ Partial Public Class ProjectTree
                 item = CreateWizardItem(data, parentItem)
                 ' Only wizards are repositioned in the item model here. Products get nextItem
                 ' through their creator, and classifications get no model position.
-                item.Rearrange(nextItem, ArrowDirection.Up)
+                item.Rearrange(nextItem, System.Windows.Forms.ArrowDirection.Up)
             Case IProjectDisplay.InsertableItemType.Classification
                 item = CreateClassificationItem(data, parentItem, title)
         End Select
@@ -485,8 +485,10 @@ Partial Public Class ProjectTree
             Return True
         End If
 
+#If PRESENTATION_COMMON Then
         Dim dlgDelete As New Dialogs.DeleteDialog(many)
         Return dlgDelete.ShowDialog = DialogResult.OK
+#End If
     End Function
 
     Private Sub DeleteNode(node As TreeListNode, resetClip As Boolean, Optional toRefresh As Boolean = True)

@@ -322,7 +322,7 @@ Namespace Controls.ProjectTree
                         ' earlier one is removed and the new one goes to the end, so the order
                         ' follows the last occurrence. Every collected object must be
                         ' IProductData, or the cast throws.
-                        Dim existingProductInCollection = printableObjects.FirstOrDefault(Function(i) CType(i, IProductData).Ordercode = selectedItemData.Ordercode)
+                        Dim existingProductInCollection = printableObjects.FirstOrDefault(Function(i) CType(i, IProductData).OrderCodePresentation = CType(selectedItemData, IProductData).OrderCodePresentation)
                         If existingProductInCollection Is Nothing Then
                             printableObjects.Add(selectedItemData)
                         Else
@@ -334,7 +334,7 @@ Namespace Controls.ProjectTree
                     For Each subItem In item.Items.ItemBaseItems
                         Dim subItemData = GetDataObjectFromItemBase(subItem)
 
-                        Dim existingProductInCollection = printableObjects.FirstOrDefault(Function(i) CType(i, IProductData).Ordercode = subItemData.Ordercode)
+                        Dim existingProductInCollection = printableObjects.FirstOrDefault(Function(i) CType(i, IProductData).OrderCodePresentation = CType(subItemData, IProductData).OrderCodePresentation)
                         If existingProductInCollection Is Nothing Then
                             printableObjects.Add(subItemData)
                         Else
@@ -345,7 +345,7 @@ Namespace Controls.ProjectTree
 
                 Else
                     Dim itemData = GetDataObjectFromItemBase(item)
-                    Dim existingProductInCollection = printableObjects.FirstOrDefault(Function(i) CType(i, IProductData).Ordercode = itemData.Ordercode)
+                    Dim existingProductInCollection = printableObjects.FirstOrDefault(Function(i) CType(i, IProductData).OrderCodePresentation = CType(itemData, IProductData).OrderCodePresentation)
                     If existingProductInCollection Is Nothing Then
                         printableObjects.Add(itemData)
                     Else

@@ -654,4 +654,50 @@ Namespace Controls.ProjectTree
 
     End Class
 
+    ''' <summary>
+    ''' Moves of an item among its siblings, kept both in the sibling chain and in the parent's
+    ''' Items, as the tree shows them.
+    ''' </summary>
+    Friend Module ItemMoveExtensions
+
+        ''' <summary>
+        ''' Up moves the item before its previous sibling, Down after its next sibling; at either
+        ''' end, and for Left and Right, nothing changes.
+        ''' </summary>
+        <System.Runtime.CompilerServices.Extension()>
+        Friend Sub Move(item As AbstractItem, direction As ArrowDirection)
+            If direction = ArrowDirection.Up Then
+                item.Rearrange(item.PreviousSibling, direction)
+            ElseIf direction = ArrowDirection.Down Then
+                item.Rearrange(item.NextSibling, direction)
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Puts the item before (Up) or after (any other direction) the sibling target.
+        ''' </summary>
+        <System.Runtime.CompilerServices.Extension()>
+        Friend Sub Rearrange(item As AbstractItem, target As AbstractItem, direction As ArrowDirection)
+            If target Is Nothing OrElse target Is item OrElse item.Parent Is Nothing Then Return
+            If item.PreviousSibling IsNot Nothing Then item.PreviousSibling.NextSibling = item.NextSibling
+            If item.NextSibling IsNot Nothing Then item.NextSibling.PreviousSibling = item.PreviousSibling
+            Dim items = item.Parent.Items
+            items.Remove(item)
+            If direction = ArrowDirection.Up Then
+                item.PreviousSibling = target.PreviousSibling
+                item.NextSibling = target
+                If target.PreviousSibling IsNot Nothing Then target.PreviousSibling.NextSibling = item
+                target.PreviousSibling = item
+                items.Insert(items.IndexOf(target), item)
+            Else
+                item.NextSibling = target.NextSibling
+                item.PreviousSibling = target
+                If target.NextSibling IsNot Nothing Then target.NextSibling.PreviousSibling = item
+                target.NextSibling = item
+                items.Insert(items.IndexOf(target) + 1, item)
+            End If
+        End Sub
+
+    End Module
+
 End Namespace
