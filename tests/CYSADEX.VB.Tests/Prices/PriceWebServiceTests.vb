@@ -24,7 +24,7 @@ Namespace Prices
             probe.Start()
             Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
             probe.Stop()
-            _server = New PriceServer.SoapPriceServer(PriceServer.PriceData.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "prices.xml")))
+            _server = New PriceServer.SoapPriceServer(PriceServer.PriceData.Load(Path.Combine(Path.GetDirectoryName(GetType(PriceWebServiceTests).Assembly.Location), "prices.xml")))
             _server.Start(port)
             _client = New zalneroWebService()
             _client.Url = _server.Url & "products/service.asmx"

@@ -36,7 +36,7 @@ Namespace Services
         Private _prices As IPriceService
 
         Public Sub New()
-            _server = New PriceServer.SoapPriceServer(PriceServer.PriceData.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "prices.xml")))
+            _server = New PriceServer.SoapPriceServer(PriceServer.PriceData.Load(Path.Combine(Path.GetDirectoryName(GetType(PriceServiceTests).Assembly.Location), "prices.xml")))
             _server.Start(Port)
             Dim ocService As New OCService(Nothing)
             Dim locator = TestServiceLocator.Install() _
