@@ -26,4 +26,8 @@ Public Interface IPriceList
     ''' </summary>
     Property CompanyCountryIso2Letter As String
     ReadOnly Property CurrencyIso As String
+    ''' <summary>
+    ''' The list that applies when none has been chosen: one valid today.
+    ''' </summary>
+    ReadOnly Property IsDefault As Boolean
 End Interface

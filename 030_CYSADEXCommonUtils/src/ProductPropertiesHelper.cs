@@ -17,6 +17,7 @@ using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.EFCore.Interfaces;
 using CYSADEX.Data.Models;
 using CYSADEX.Productgroup.GenericAdapter.Data;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 
 namespace CYSADEX.Common.Utils
 {
@@ -104,7 +105,7 @@ namespace CYSADEX.Common.Utils
             return pd ?? throw new ArgumentException("Property not found");
         }
 
-        public static double GetVolumeFlow(IProductData productData)
+        public static double GetVolumeFlow(this IProductData productData)
         {
             // Attribute lookup can throw for malformed attribute data; that is treated as no
             // attribute.
@@ -209,7 +210,7 @@ namespace CYSADEX.Common.Utils
                         break;
                     }
 
-                case CYSADEXSystemOfUnits.Metric:
+                case CYSADEXSystemOfUnits.SI_M3:
                     {
                         unitVolume = Physics.UnitSystems.UnitFromSymbol("m³") / Physics.UnitSystems.UnitFromSymbol("h");
                         break;

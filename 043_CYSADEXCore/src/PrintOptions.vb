@@ -42,9 +42,49 @@ Public Enum PrintOptions
     Specification = SpecificationsPrint
     SpecificationPreview = SpecificationsPreview
     ''' <summary>
-    ''' Content flags of a PrintConfiguration, combined with Or: texts, project info, pictures.
+    ''' The project balance's texts, project info and pictures, combined with Or; each is the
+    ''' project balance itself, which is what the printing service dispatches on.
     ''' </summary>
-    PrintTexts = 32
-    PrintProjectInfo = 64
-    PrintPictures = 128
+    PrintTexts = LabControlProjectBalance
+    PrintProjectInfo = LabControlProjectBalance
+    PrintPictures = LabControlProjectBalance
+
+    ' Names the printing service and its reports dispatch on.
+    [Structure] = PositionsDesign
+    PositionSheet = PositionsPrint
+    WarrantyCard = PositionsPreview
+    ExportPSData = PositionsPrintAll
+    LineHeader = PositionsPreviewAll
+    NetPriceList = PositionsWithCommentsPrintAll
+    ListPriceList = PositionsWithCommentsPreviewAll
+    PrintCurrentPositionNow = PositionsPrint
+    PrintCurrentPosition = PositionsPreview
+    PrintAllPositionsNow = PositionsPrintAll
+    PrintAllPositions = PositionsPreviewAll
+    PrintListWithImageNow = PositionsWithCommentsPrintAll
+    PrintListWithImage = PositionsWithCommentsPreviewAll
+    PrintCurrent = PositionsPrint
+    PreviewCurrent = PositionsPreview
+    PrintAll = PositionsPrintAll
+    PreviewAll = PositionsPreviewAll
+    PrintSelection = PositionsWithCommentsPrintAll
+    PreviewSelection = PositionsWithCommentsPreviewAll
+    SpecificationText = SpecificationsDesign
+    SpecificationTextList = SpecificationsPrint
+    SpecificationTextItem = SpecificationsPreview
+    RoomBalancePressurePdf = LabControlRoomBalanceDesign
+    RoomBalanceFanPdf = LabControlRoomBalancePrint
+    RoomBalancePressureFanPdf = LabControlRoomBalancePreview
+    RoomBalanceSummary = LabControlRoomBalanceExport
+    Take3 = LabControlRoomBalancePrint
+    Take5 = LabControlRoomBalancePreview
+    Take4 = LabControlRoomBalanceExport
+    PrintFromCurrPointToEndAlSub = LabControlRoomBalanceExport
+    ProjectSummary = LabControlProjectBalance
+    XCubeProductCompare = FreePositionPrint
+    XCubeProductCompareExport = FreePositionPreview
+    PrintFreePosition = FreePositionPrint
+    PreviewFreePosition = FreePositionPreview
+    PrintCurrPointPage = FreePositionPrint
+    PrintCurrPointPageWithSub = FreePositionPreview
 End Enum

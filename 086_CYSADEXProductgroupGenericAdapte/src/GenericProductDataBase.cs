@@ -578,6 +578,27 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
         }
 
         /// <summary>
+        /// Hands out the product's volume-flow property before a report or export reads the
+        /// properties. The value is read as the product holds it, so nothing is converted and the
+        /// result is false; ResetVolumeFlowTechnicalPropertyValue then leaves it as it is.
+        /// </summary>
+        public static bool AdaptVolumeFlowTechnicalPropertyValue(IProduct business, out ITechnicalProperty volumeFlowProperty)
+        {
+            volumeFlowProperty = null;
+            business?.TechnicalPropertiesByIdDict.TryGetValue(Guid.Parse("ba195867-7ccc-4932-0002-000000000001"), out volumeFlowProperty);
+            return false;
+        }
+
+        /// <summary>Puts back the value AdaptVolumeFlowTechnicalPropertyValue converted, if it did.</summary>
+        public static void ResetVolumeFlowTechnicalPropertyValue(bool adapted, ITechnicalProperty volumeFlowProperty)
+        {
+            if (adapted && volumeFlowProperty != null)
+            {
+                volumeFlowProperty.Value = volumeFlowProperty.PreviousValue;
+            }
+        }
+
+        /// <summary>
         /// Builds the exported value list keyed by property id. Where two calls target the same id,
         /// the earlier one wins.
         /// </summary>

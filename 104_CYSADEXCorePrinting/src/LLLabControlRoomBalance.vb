@@ -31,7 +31,7 @@ Public Class LLLabControlRoomBalance
         Get
             ' A new unit converter is built on every read, so the volume unit follows the unit
             ' configuration in force at that moment.
-            Return New Tools.Interchange.clsUnits(New Tools.Interchange.clsUnits.clsUnitsConfig).Unit(Tools.Interchange.clsUnits.eUnit.Volume)
+            Return New Tools.Interchange.clsUnits(ServiceLocator.Current.GetInstance(Of ISettingsService)().GetSettings(Of SettingsUnitsData)(Nothing).SystemOfUnitsShortCut).Unit(Tools.Interchange.clsUnits.eUnit.Volume)
         End Get
     End Property
 

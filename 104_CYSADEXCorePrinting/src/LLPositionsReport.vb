@@ -108,7 +108,7 @@ Public Class LLPositionsReport
 
         LL.Core.LlPrintEnableObject(":Tree", True)
 
-        Dim dvRow As Data.DataRowView
+        Dim dvRow As DataRowView
 
         ' Iterates Rows.Count but reads DefaultView(i), so the view must expose as many rows as
         ' the table. Its sort decides the tree order.
@@ -227,7 +227,7 @@ Public Class LLPositionsReport
 
         ' Wizard placeholders are defined only when there is no wizard data, so layout expressions
         ' using them still resolve.
-        If IsNothing(WizardData) Then
+        If IsNothing(TryCast(currentPrintableDataObject.GetWizardPrintObject, WizardDataBase)) Then
             LL.Variables.Add("WizardDataAvailable", False)
             LL.Variables.Add("Wizard.Text", "")
             LL.Variables.Add("Wizard.Values", "")

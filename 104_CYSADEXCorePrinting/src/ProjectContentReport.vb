@@ -15,7 +15,7 @@ Public Class ProjectContentReport
 
 #Region "Public Methods"
 
-    Public Sub Print(printer As Printing.Printer, projectInfos As DataTable)
+    Public Sub Print(printer As Printer, projectInfos As DataTable)
         CreateProjectContent(projectInfos)
     End Sub
 

@@ -400,7 +400,7 @@ Public Class Report
         With _printer.ListLabel
             Dim vorabDictionary = New Dictionary(Of String, String)
 
-            For Each data In GetDatas
+            For Each data As IData In GetDatas
                 Dim pData = TryCast(data, IProductData)
                 ' Data that is not product data, or has no preliminary text, is skipped.
                 If (pData IsNot Nothing) AndAlso (pData.HasPreliminaryText) AndAlso (Not vorabDictionary.ContainsKey(pData.PreliminaryTextType)) Then

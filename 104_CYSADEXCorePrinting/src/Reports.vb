@@ -58,7 +58,7 @@ Public Class ProductDataReport
                 ' cutting after the first backslash leaves "Hall \ Pos 1". The inserted " \ "
                 ' means IndexOf always finds a backslash. With no backslash in Path, only " Pos 1"
                 ' remains.
-                Dim groupPath As String = $"{item.Path} \ {item.Title}"
+                Dim groupPath As String = $"{CType(item, IProductItem).Path} \ {item.Title}"
                 groupPath = groupPath.Substring(groupPath.IndexOf("\") + 1)
 
                 .Add("ReportName", translationService.Translate(settingsProvider.GetSettings(Of CYSADEX.Core.Settings.Data.SettingsGlobalData)(Nothing).ProgramTitel))
@@ -201,7 +201,7 @@ Public Class LLFreePositionReport
             Dim item As AbstractItem = projectService.GetItemById(CType(m_psCurrPosition, IProductData).Id)
             ' Same trimming as in ProductDataReport. The first path segment is dropped, e.g.
             ' "Proj\Hall \ Pos 1" becomes "Hall \ Pos 1".
-            Dim groupPath As String = $"{item.Path} \ {item.Title}"
+            Dim groupPath As String = $"{CType(item, IProductItem).Path} \ {item.Title}"
             groupPath = groupPath.Substring(groupPath.IndexOf("\") + 1)
 
             .Add("ReportName", translationService.Translate(settingsProvider.GetSettings(Of CYSADEX.Core.Settings.Data.SettingsGlobalData)(Nothing).ProgramTitel))
@@ -279,7 +279,7 @@ Public Class LLFreePositionReport
 
             ' cnt becomes posIndex. Only index 0 opens the job and sets its options; later calls
             ' only redefine the data and reset object states.
-            For Each productData In allPositions
+            For Each productData As IProductData In allPositions
                 m_psCurrPosition = productData
                 PrintPage(bpreview, wHandle, cnt, prvFile, TargetFormat, bprintStarted, True)
                 cnt += 1

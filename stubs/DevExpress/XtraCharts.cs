@@ -18,7 +18,8 @@ using DevExpress.Utils;
 namespace DevExpress.XtraCharts
 {
     public enum ScaleType { Qualitative, Numerical, DateTime, Auto }
-    public enum ViewType { Bar, Line, Point, Spline, StackedBar, FullStackedBar, SideBySideRangeBar, Gantt, Area }
+    public enum ViewType { Bar, Line, Point, Spline, StackedBar, FullStackedBar, SideBySideRangeBar, Gantt, Area, ScatterLine, RangeArea }
+    public enum LegendMarkerMode { Marker, CheckBox, CheckBoxAndMarker, MarkerAndCheckBox, None }
     public enum AxisAlignment { Near, Far, Zero, Center }
     public enum LegendAlignmentHorizontal { Left, LeftOutside, Center, Right, RightOutside }
     public enum LegendAlignmentMelnolial { Top, TopOutside, Center, Bottom, BottomOutside }
@@ -84,7 +85,7 @@ namespace DevExpress.XtraCharts
     public class StackedBarSeriesLabel : BarSeriesLabel { }
 
     public class MarkerOptions { public MarkerKind Kind { get; set; } public int Size { get; set; } = 8; public bool Visible { get; set; } = true; public Color Color { get; set; } public Color BorderColor { get; set; } public FillStyle FillStyle { get; } = new FillStyle(); }
-    public abstract class SeriesViewBase { public Color Color { get; set; } internal abstract SeriesLabelBase CreateLabel(); }
+    public abstract class SeriesViewBase { public Color Color { get; set; } internal abstract SeriesLabelBase CreateLabel(); public string TypeNameSerializable => GetType().Name; }
     public class PointSeriesView : SeriesViewBase
     {
         public MarkerOptions PointMarkerOptions { get; } = new MarkerOptions();
@@ -98,6 +99,9 @@ namespace DevExpress.XtraCharts
         public DefaultBoolean MarkerVisibility { get; set; } = DefaultBoolean.Default;
     }
     public class SplineSeriesView : LineSeriesView { public int LineTensionPercent { get; set; } = 80; }
+    /// <summary>Drawn as the line of its first values.</summary>
+    public class RangeAreaSeriesView : LineSeriesView { public int Transparency { get; set; } public BorderOptions Border1 { get; } = new BorderOptions(); public BorderOptions Border2 { get; } = new BorderOptions(); }
+    public class XYMarkerWidenAnimation { public TimeSpan PointDelay { get; set; } }
     public class BarSeriesView : SeriesViewBase
     {
         public double BarWidth { get; set; } = 0.6;
@@ -149,12 +153,12 @@ namespace DevExpress.XtraCharts
         public DefaultBoolean LabelsVisibility { get; set; } = DefaultBoolean.Default;
         public TopNOptions TopNOptions { get; } = new TopNOptions();
     }
-    public class Series : SeriesBase
+    public class Series : SeriesBase, DevExpress.Charts.Native.ISeries
     {
         public Series() { }
         public Series(string name, ViewType type) { Name = name; View = Create(type); }
         static SeriesViewBase Create(ViewType t) =>
-            t == ViewType.Line ? new LineSeriesView() : t == ViewType.Spline ? new SplineSeriesView() : t == ViewType.Point ? new PointSeriesView()
+            t == ViewType.Line || t == ViewType.ScatterLine ? new LineSeriesView() : t == ViewType.RangeArea ? new RangeAreaSeriesView() : t == ViewType.Spline ? new SplineSeriesView() : t == ViewType.Point ? new PointSeriesView()
             : t == ViewType.StackedBar ? new StackedBarSeriesView() : t == ViewType.FullStackedBar ? new FullStackedBarSeriesView()
             : t == ViewType.SideBySideRangeBar ? new SideBySideRangeBarSeriesView() : t == ViewType.Gantt ? new OverlappedGanttSeriesView() : (SeriesViewBase)new SideBySideBarSeriesView();
         public string Name { get; set; }
@@ -275,7 +279,10 @@ namespace DevExpress.XtraCharts
         public bool EnableAxisYScrolling { get; set; }
         public bool EnableAxisYZooming { get; set; }
         public int PaneDistance { get; set; } = 10;
+        public ZoomingOptions2D ZoomingOptions { get; } = new ZoomingOptions2D();
     }
+    public class ZoomingOptions2D { public bool UseMouseWheel { get; set; } }
+    public class ChartToolTipOptions { public bool ShowForSeries { get; set; } = true; public bool ShowForPoints { get; set; } = true; }
     public class XYDiagram : XYDiagram2D { public bool Rotated { get; set; } }
     public class GanttDiagram : XYDiagram { public GanttDiagram() { Rotated = true; } }
 
@@ -289,6 +296,12 @@ namespace DevExpress.XtraCharts
         public string Name { get; set; }
         public Shadow Shadow { get; } = new Shadow();
         public BorderOptions Border { get; } = new BorderOptions();
+        public double MaxHorizontalPercentage { get; set; } = 100;
+        public int HorizontalIndent { get; set; }
+        public int MelnolialIndent { get; set; }
+        public bool EquallySpacedItems { get; set; }
+        public bool UseCheckBoxes { get; set; }
+        public LegendMarkerMode MarkerMode { get; set; }
     }
     public class PaletteEntry
     {
@@ -323,6 +336,7 @@ namespace DevExpress.XtraCharts
         public string LegendText { get; set; }
         public bool LegendMarkerVisible { get; set; } = true;
         public bool LegendTextVisible { get; set; } = true;
+        public SeriesDrawOptions LegendDrawOptions => SeriesDrawOptions;
     }
     public delegate void CustomDrawSeriesEventHandler(object sender, CustomDrawSeriesEventArgs e);
     public class CustomDrawSeriesPointEventArgs : CustomDrawSeriesEventArgs
@@ -383,6 +397,7 @@ namespace DevExpress.XtraCharts
         public bool RuntimeHitTesting { get; set; }
         public DefaultBoolean CrosshairEnabled { get; set; } = DefaultBoolean.Default;
         public DefaultBoolean ToolTipEnabled { get; set; } = DefaultBoolean.Default;
+        public ChartToolTipOptions ToolTipOptions { get; } = new ChartToolTipOptions();
         public event CustomDrawSeriesEventHandler CustomDrawSeries;
         public event CustomDrawSeriesPointEventHandler CustomDrawSeriesPoint;
         public event CustomDrawAxisLabelEventHandler CustomDrawAxisLabel;
@@ -657,4 +672,4 @@ namespace DevExpress.XtraCharts
 
 namespace DevExpress.XtraCharts.Native { public static class ChartNativeHelper { } }
 namespace DevExpress.XtraCharts.Designer { public class ChartDesigner { public ChartDesigner(XtraCharts.ChartControl chart) { } public DialogResult ShowDialog() => DialogResult.Cancel; } }
-namespace DevExpress.Charts.Native { public static class ChartsNativeHelper { } }
+namespace DevExpress.Charts.Native { public static class ChartsNativeHelper { } public interface ISeries { string Name { get; } } }

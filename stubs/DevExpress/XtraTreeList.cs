@@ -463,6 +463,8 @@ namespace DevExpress.XtraTreeList
         public object GetDataRecordByNode(TreeListNode node) => node?.DataRecord;
         public TreeListNode GetNodeByVisibleIndex(int index) { var all = VisibleNodes().ToList(); return index >= 0 && index < all.Count ? all[index] : null; }
         public int GetVisibleIndexByNode(TreeListNode node) => VisibleNodes().ToList().IndexOf(node);
+        public int VisibleNodesCount => VisibleNodes().Count();
+        public int FooterPanelHeight { get; set; } = -1;
         internal TreeListNode GetNextVisible(TreeListNode node) { var all = VisibleNodes().ToList(); int i = all.IndexOf(node); return i >= 0 && i + 1 < all.Count ? all[i + 1] : null; }
         IEnumerable<TreeListNode> VisibleNodes() { foreach (var n in Nodes) foreach (var x in Walk(n, true)) yield return x; }
         static IEnumerable<TreeListNode> Walk(TreeListNode n, bool onlyExpanded)

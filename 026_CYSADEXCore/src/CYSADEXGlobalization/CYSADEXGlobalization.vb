@@ -30,6 +30,7 @@ Public Enum CYSADEXSystemOfUnits
     SIBaseUnitsBagFilter = SI_with_LiterPerSeconds
     METRE = SI_with_LiterPerSeconds
     NationalSOU = [Default]
+    Imperial_US = Imperial
 End Enum
 
 ''' <summary>

@@ -60,7 +60,7 @@ namespace CYSADEX.Presentation.Common.IteratorSetup
                 return;
             }
 
-            var parts = ordercode.OrderCodeParts;
+            var parts = ((CYSADEX.Data.Models.OrderCode)ordercode).OrderCodeParts;
 
 			tlOrdercodeParts.Nodes.Clear();
 

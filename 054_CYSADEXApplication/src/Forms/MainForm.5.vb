@@ -202,7 +202,7 @@ Partial Public Class MainForm
       Try
         ' When no list is marked last-known, or none is current or default, the Id comparisons
         ' below throw. The Catch logs it, and the visibility settings after the Try still run.
-        Dim _LastKnownPricelist As IPriceList = _SettingsPriceData.PriceLists.FirstOrDefault(Function(pl) pl.IsLastKnown)
+        Dim _LastKnownPricelist As IPriceList = _SettingsPriceData.PriceLists.FirstOrDefault(Function(pl) pl.Id = _SettingsPriceData.RecentPriceListId)
         Dim _CurrentPricelist As IPriceList = If(_PriceService.CurrentPriceList, _SettingsPriceData.PriceLists.FirstOrDefault(Function(pl) pl.IsDefault))
         Dim _PriceListText As String = ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate("Price List")
 

@@ -19,7 +19,8 @@ namespace CYSADEX.Common.Enums
         SpecificationText = 4,
         Combined = Report | BillOfMaterials | SpecificationText,
         Always = Report,
-        PdfOutput = Report
+        PdfOutput = Report,
+        PartsList = BillOfMaterials
     }
 
     public static class TechnicalPropertyRelevanceHelper

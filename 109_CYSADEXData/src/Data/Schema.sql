@@ -2114,6 +2114,7 @@ CREATE TABLE [NodeDescription] (
     [Titel] TEXT,
     [ToolTip] TEXT,
     [WizardsList] TEXT,
+    [DescriptionLang4Country] TEXT,
     PRIMARY KEY ([Name])
 );
 CREATE TABLE [NodeDescriptionsByMarketArea] (

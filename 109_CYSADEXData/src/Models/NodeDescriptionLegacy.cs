@@ -269,6 +269,7 @@ namespace CYSADEX.Data.Models
             SortOrder,
             OnlyTest,
             CountryOfOrigin,
+            DescriptionLang4Country,
         }
 
         #endregion

@@ -43,5 +43,6 @@ Public Enum AccessStateSignature
     Enable = Selectable
     Disable = UnSelectable
     DisabledDynamic = UnSelectable
+    Viable = Selectable
 End Enum
 End Namespace

@@ -23,22 +23,22 @@ Namespace Model.Projects
         Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
         Public Enum ItemType
-            <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)>
+            <Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Advanced)>
             Unknown = 0
 
-            <System.ComponentModel.Description("Ein CYSADEX Projekt.")>
+            <Global.System.ComponentModel.Description("Ein CYSADEX Projekt.")>
             ProjectItem = 1
 
-            <System.ComponentModel.Description("Eine Gliederungsebene.")>
+            <Global.System.ComponentModel.Description("Eine Gliederungsebene.")>
             ClassificationItem = 2
 
-            <System.ComponentModel.Description("Ein Produkt mit eigener Datenhaltung.")>
+            <Global.System.ComponentModel.Description("Ein Produkt mit eigener Datenhaltung.")>
             ProductItem = 3
 
-            <System.ComponentModel.Description("Eine Zusammenfassung mehrerer Produkte zu einer Einheit. Z. B. ein Raum aus einem Assistenten.")>
+            <Global.System.ComponentModel.Description("Eine Zusammenfassung mehrerer Produkte zu einer Einheit. Z. B. ein Raum aus einem Assistenten.")>
             WizardItem = 4
 
-            <System.ComponentModel.Description("Ein Produkt ohne eigene Datenhaltung unterhalb eines übergeordneten Produktes oder Raumes.")>
+            <Global.System.ComponentModel.Description("Ein Produkt ohne eigene Datenhaltung unterhalb eines übergeordneten Produktes oder Raumes.")>
             ProductSubItem = 5
 
             FreePositionItem = 6
@@ -68,6 +68,14 @@ Namespace Model.Projects
             Text = FreePositionItem
             AMA = 8
             ConfigurationResult = 9
+            Equipment = ProductItem
+            Accessory = ProductSubItem
+            ControlModule = ProductSubItem
+            Room = WizardItem
+            ''' <summary>
+            ''' A system level of the printed project tree; no item of this type is made.
+            ''' </summary>
+            [System] = 10
         End Enum
 
         Public Enum ItemAction

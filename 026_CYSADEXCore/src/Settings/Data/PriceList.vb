@@ -120,6 +120,12 @@ Namespace Settings.Data
             End Get
         End Property
 
+        Public ReadOnly Property IsDefault As Boolean Implements IPriceList.IsDefault
+            Get
+                Return _ValidFrom <= Date.Today AndAlso Date.Today <= _ValidTo
+            End Get
+        End Property
+
         ''' <summary>
         ''' Names the list, so that a text made of it (such as a cache key) differs from list to list.
         ''' </summary>

@@ -355,7 +355,7 @@ Public Class ProductTree
     Private Sub InitializeProductTree()
         With tvwProduct
             .SingleClickFocus = True
-            .KeyFieldName = NodeDescriptionLegacy.Column.[Serie].ToString
+            .KeyFieldName = NodeDescriptionLegacy.Column.Name.ToString
             .ParentFieldName = NodeDescriptionLegacy.Column.Parent.ToString
             ' Requires at least one visible node.
             .FocusedNode = .Nodes(0)

@@ -8,6 +8,7 @@ Imports DevExpress.XtraEditors
 Imports DevExpress.Utils
 Imports DevExpress.XtraPrinting
 Imports CYSADEX.Business.Product.Objects
+Imports ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty
 Imports CYSADEX.Common.Enums
 Imports CYSADEX.Common.Utils
 Imports CYSADEX.Core
