@@ -48,8 +48,10 @@ namespace DevExpress.Data
     public delegate void UnboundSourceValueNeededEventHandler(object sender, UnboundSourceValueNeededEventArgs e);
     public delegate void UnboundSourceValuePushedEventHandler(object sender, UnboundSourceValuePushedEventArgs e);
 
-    public class UnboundSource : Component, IListSource, ITypedList
+    public class UnboundSource : Component, IListSource, ITypedList, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         readonly ArrayList rows = new ArrayList();
         public UnboundSource() { }
         public UnboundSource(IContainer container) { container?.Add(this); }

@@ -229,8 +229,10 @@ namespace DevExpress.XtraNavBar
     }
     public class OptionsNavPane { public int ExpandedWidth { get; set; } = 200; public bool ShowOverflowPanel { get; set; } = true; public bool ShowExpandButton { get; set; } = true; }
 
-    public class NavBarControl : Panel
+    public class NavBarControl : Panel, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         public NavBarControl() { Groups = new NavBarGroupCollection(this); AutoScroll = true; }
         public NavBarGroupCollection Groups { get; }
         public NavBarItemCollection Items { get; } = new NavBarItemCollection();

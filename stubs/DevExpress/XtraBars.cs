@@ -410,8 +410,10 @@ namespace DevExpress.XtraBars
     {
         public void AddRange(BarDockControl[] controls) { foreach (var c in controls) Add(c); }
     }
-    public class BarAndDockingController : Component
+    public class BarAndDockingController : Component, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         public BarAndDockingController() { }
         public BarAndDockingController(IContainer container) { container?.Add(this); }
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
@@ -422,7 +424,7 @@ namespace DevExpress.XtraBars
     }
     public class BarAndDockingControllerPropertiesBar { public bool AllowLinkLighting { get; set; } public DefaultBoolean ScaleIcons { get; set; } = DefaultBoolean.Default; }
 
-    public class BarManager : Component
+    public class BarManager : Component, ISupportInitialize
     {
         Control form;
         bool built;
@@ -501,8 +503,10 @@ namespace DevExpress.XtraBars
         public void RestoreFromRegistry(string path) { }
     }
 
-    public class PopupMenu : Component
+    public class PopupMenu : Component, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         ContextMenuStrip strip;
         public PopupMenu() { ItemLinks = new BarItemLinkCollection(this); }
         public PopupMenu(IContainer container) : this() { container?.Add(this); }
@@ -538,8 +542,10 @@ namespace DevExpress.XtraBars
         protected override void Dispose(bool disposing) { if (disposing) strip?.Dispose(); base.Dispose(disposing); }
     }
 
-    public class PopupControlContainer : Panel
+    public class PopupControlContainer : Panel, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         ToolStripDropDown dropDown;
         public PopupControlContainer() { Visible = false; }
         public PopupControlContainer(IContainer container) : this() { container?.Add(this); }
@@ -663,7 +669,7 @@ namespace DevExpress.XtraBars.Docking
         public bool ShowAutoHideButton { get; set; } = true;
         public bool ShowMaximizeButton { get; set; } = true;
     }
-    public class DockManager : Component
+    public class DockManager : Component, ISupportInitialize
     {
         ContainerControl form;
         public DockManager() { }
@@ -801,8 +807,10 @@ namespace DevExpress.XtraBars.Ribbon
         internal void RaiseLeave(GalleryItem item) => GalleryItemLeave?.Invoke(this, new GalleryItemEventArgs(this, item));
     }
 
-    public class GalleryControl : Control
+    public class GalleryControl : Control, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         readonly FlowLayoutPanel panel = new FlowLayoutPanel { Dock = DockStyle.Fill, AutoScroll = true };
         public GalleryControl()
         {

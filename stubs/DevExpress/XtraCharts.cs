@@ -371,7 +371,7 @@ namespace DevExpress.XtraCharts
     public class LegendItemCheckedEventArgs : EventArgs { public LegendItemCheckedEventArgs(object item, bool isChecked) { CheckedElement = item; NewCheckState = isChecked; } public object CheckedElement { get; } public bool NewCheckState { get; } }
     public delegate void LegendItemCheckedEventHandler(object sender, LegendItemCheckedEventArgs e);
 
-    public class ChartControl : Control, ICloneable
+    public class ChartControl : Control, ICloneable, ISupportInitialize
     {
         Diagram diagram;
         object lastHot;

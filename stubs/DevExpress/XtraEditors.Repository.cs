@@ -673,8 +673,10 @@ namespace DevExpress.XtraEditors.DXErrorProvider
         void GetPropertyError(string propertyName, ErrorInfo info);
         void GetError(ErrorInfo info);
     }
-    public class DXErrorProvider : Component
+    public class DXErrorProvider : Component, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         readonly ErrorProvider provider = new ErrorProvider { BlinkStyle = ErrorBlinkStyle.NeverBlink };
         readonly Dictionary<Control, ErrorInfo> errors = new Dictionary<Control, ErrorInfo>();
         public DXErrorProvider() { }
@@ -742,8 +744,10 @@ namespace DevExpress.XtraEditors.DXErrorProvider
             }
         }
     }
-    public class DXValidationProvider : Component
+    public class DXValidationProvider : Component, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         readonly Dictionary<Control, ValidationRule> rules = new Dictionary<Control, ValidationRule>();
         readonly DXErrorProvider errors = new DXErrorProvider();
         public DXValidationProvider() { }

@@ -820,8 +820,10 @@ namespace DevExpress.XtraEditors
     }
 
     // ---------------- labels and buttons ----------------
-    public class LabelControl : Label
+    public class LabelControl : Label, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         LabelAutoSizeMode autoSizeMode;
         string toolTip;
         public LabelControl() { AutoSize = true; }
@@ -981,8 +983,10 @@ namespace DevExpress.XtraEditors
     }
 
     // ---------------- containers ----------------
-    public class PanelControl : Panel
+    public class PanelControl : Panel, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         BorderStyles borderStyle;
         public PanelControl() { BorderStyle = BorderStyles.Default; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();

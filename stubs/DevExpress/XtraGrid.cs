@@ -80,7 +80,7 @@ namespace DevExpress.XtraGrid
         public GridGroupSummaryItem Add(SummaryItemType type, string fieldName, GridColumn showInColumn, string displayFormat) { var i = new GridGroupSummaryItem(type, fieldName, showInColumn, displayFormat); Add(i); return i; }
     }
 
-    public class GridControl : UserControl
+    public class GridControl : UserControl, ISupportInitialize
     {
         internal readonly DataGridView Grid;
         BaseView mainView;
@@ -526,7 +526,7 @@ namespace DevExpress.XtraGrid.Views.Base
     }
     public delegate void SelectionChangedEventHandler(object sender, SelectionChangedEventArgs e);
 
-    public abstract class BaseView : Component
+    public abstract class BaseView : Component, ISupportInitialize
     {
         GridControl grid;
         int updateCount;

@@ -90,7 +90,7 @@ namespace DevExpress.XtraLayout
     }
     public class OptionsToolTip { public string ToolTip { get; set; } public string ToolTipTitle { get; set; } public ToolTipIconType ToolTipIconType { get; set; } public bool EnableIconToolTip { get; set; } public string IconToolTip { get; set; } }
 
-    public abstract class BaseLayoutItem : Component, IBindableComponent
+    public abstract class BaseLayoutItem : Component, IBindableComponent, ISupportInitialize
     {
         ControlBindingsCollection dataBindings;
         BindingContext bindingContext;
@@ -260,7 +260,7 @@ namespace DevExpress.XtraLayout
         public void AddRange(BaseLayoutItem[] items) { foreach (var i in items) Add(i); }
     }
 
-    public class LayoutControl : Panel, XtraEditors.IStyleController
+    public class LayoutControl : Panel, XtraEditors.IStyleController, ISupportInitialize
     {
         public Control GetControlByName(string name) => Controls.Find(name, true).FirstOrDefault();
         LayoutControlGroup root;

@@ -104,8 +104,11 @@ namespace DevExpress.XtraTab
     }
     public enum XtraTabHitTest { None, PageHeader, PageClient, PageHeaderButtons }
 
-    public class XtraTabControl : TabControl
+    public class XtraTabControl : TabControl, ISupportInitialize
     {
+        int initCount;
+        public void BeginInit() => initCount++;
+        public void EndInit() { if (initCount > 0 && --initCount == 0) lastSelected = SelectedTabPage; }
         public new Padding Padding { get; set; }
         internal readonly List<XtraTabPage> AllPages = new List<XtraTabPage>();
         XtraTabPage lastSelected;
@@ -159,7 +162,7 @@ namespace DevExpress.XtraTab
         void RaiseChanged()
         {
             var page = SelectedTabPage;
-            if (page == lastSelected) return;
+            if (page == lastSelected || initCount > 0) return;
             var prev = lastSelected;
             lastSelected = page;
             SelectedPageChanged?.Invoke(this, new TabPageChangedEventArgs(prev, page));

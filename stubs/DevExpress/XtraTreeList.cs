@@ -313,8 +313,10 @@ namespace DevExpress.XtraTreeList
     }
     public class TreeListDragDropSource { }
 
-    public class TreeList : Control
+    public class TreeList : Control, ISupportInitialize
     {
+        public void BeginInit() => BeginUpdate();
+        public void EndInit() => EndUpdate();
         readonly TreeView view = new TreeView { Dock = DockStyle.Fill, HideSelection = false, FullRowSelect = true, BorderStyle = System.Windows.Forms.BorderStyle.None };
         readonly Dictionary<int, TreeListNode> byId = new Dictionary<int, TreeListNode>();
         object dataSource;
