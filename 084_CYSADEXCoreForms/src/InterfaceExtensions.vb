@@ -30,7 +30,11 @@ Public Module InterfaceExtensions
     ''' <param name="self"></param>
     <Runtime.CompilerServices.Extension> Public Sub SetForeground(self As IWin32Window)
         ' Windows may refuse a foreground change. The result is not checked, so a refused request
-        ' goes unnoticed.
+        ' goes unnoticed. Where user32 is not at hand, the window's form is activated instead.
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then
+            Control.FromHandle(self.Handle)?.FindForm()?.Activate()
+            Return
+        End If
         SetForegroundWindow(self.Handle)
     End Sub
 

@@ -648,6 +648,21 @@ namespace DevExpress.XtraBars.Docking
         public void DockTo(DockingStyle style) => Dock = style;
         public DockPanel AddPanel() { var p = new DockPanel { Dock = DockingStyle.Fill, DockManager = DockManager }; p.ControlContainer = new ControlContainer(); Controls.Add(p); p.BringToFront(); return p; }
         public void MakeFloat() => Dock = DockingStyle.Float;
+        // A container stacks its panels (tabbed: shows the active one); a panel fills with its control container.
+        protected override void OnLayout(LayoutEventArgs e)
+        {
+            var kids = added.Where(k => k.Parent == this).ToList();
+            var content = kids.Count > 0 ? (Control)(Tabbed ? ActiveChild ?? kids[0] : kids[kids.Count - 1]) : Controls.OfType<ControlContainer>().FirstOrDefault();
+            caption.Visible = kids.Count == 0;
+            foreach (var k in kids)
+                if (k != content && !Tabbed) { k.SetBaseDock(DockStyle.Top); if (k.OriginalSize.Height > 0 && k.Height != k.OriginalSize.Height) k.Height = k.OriginalSize.Height; }
+            if (content is DockPanel cp) cp.SetBaseDock(DockStyle.Fill); else if (content != null && content.Dock != DockStyle.Fill) content.Dock = DockStyle.Fill;
+            if (content != null && Controls.GetChildIndex(content) != 0) content.BringToFront();
+            base.OnLayout(e);
+        }
+        void SetBaseDock(DockStyle style) { if (base.Dock != style) base.Dock = style; }
+        readonly List<DockPanel> added = new List<DockPanel>();
+        protected override void OnControlAdded(ControlEventArgs e) { base.OnControlAdded(e); if (e.Control is DockPanel p && !added.Contains(p)) added.Add(p); }
         public void HideSliding() { }
         public void ShowSliding() { }
     }

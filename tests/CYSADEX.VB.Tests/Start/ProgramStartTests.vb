@@ -1,5 +1,6 @@
 Imports System.IO
 Imports CommonServiceLocator
+Imports CYSADEX.Application.Forms
 Imports CYSADEX.Core
 Imports CYSADEX.Core.Boostrapper.Bootstrap
 Imports CYSADEX.Core.Model.Constrain
@@ -18,6 +19,7 @@ Namespace Start
     Public Class ProgramStartTests
         Implements IDisposable
 
+        Private ReadOnly _projectFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".cysadex")
         Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.Start." & Guid.NewGuid().ToString("N"))
 
         Public Sub New()
@@ -29,6 +31,7 @@ Namespace Start
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
+            If File.Exists(_projectFile) Then File.Delete(_projectFile)
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
             Directory.Delete(_settingsHome, True)
@@ -45,6 +48,20 @@ Namespace Start
             Assert.NotNull(locator.GetInstance(Of IDataService)())
             ' The localisation task has set the market area of the default country.
             Assert.False(String.IsNullOrEmpty(locator.GetInstance(Of RuleParser)().GetMarketArea()))
+        End Sub
+
+        ''' <summary>The file a start with "load:<file>" hands to the main window is opened as its project.</summary>
+        <Fact>
+        Public Sub MainWindow_OpensTheProjectFileGivenAtTheStart()
+            Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            projectService.CreateProjectItem("Office building")
+            projectService.SaveProject(New FileInfo(_projectFile))
+            projectService.CreateProjectItem("Project 1")
+
+            Using form As New MainForm(New FileInfo(_projectFile))
+                Assert.Equal("Office building", projectService.GetProjectItem().Title)
+                Assert.Contains(Path.GetFileName(_projectFile), form.Text)
+            End Using
         End Sub
 
     End Class
