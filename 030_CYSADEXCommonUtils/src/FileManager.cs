@@ -124,12 +124,15 @@ namespace CYSADEX.Common.Utils
             return System.Text.RegularExpressions.Regex.Replace(input, @"[\\/:*?""<>|]", string.Empty);
         }
 
+        // A system without a shared public Documents folder gives an empty path; the user's own Documents folder stands in.
+        private static string PublicDocuments => Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments) is var common && common.Length > 0 ? common : Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments);
+
         public static DirectoryInfo DataFolder()
         {
             // Empty or missing setting falls back to the shared public Documents folder.
             if (string.IsNullOrEmpty(DefaultFolder))
             {
-                return new DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments));
+                return new DirectoryInfo(PublicDocuments);
             }
             DirectoryInfo folder;
             // The DirectoryInfo constructor throws on malformed paths; any such failure is treated
@@ -149,7 +152,7 @@ namespace CYSADEX.Common.Utils
                 folder = null;
             }
             return folder 
-                ?? new DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments));
+                ?? new DirectoryInfo(PublicDocuments);
         }
 
         /// <summary>

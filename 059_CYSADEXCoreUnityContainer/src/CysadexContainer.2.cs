@@ -643,6 +643,7 @@ namespace CYSADEX.Core.Unity.Container
             // converter an item meets first. Each string must match a registration name exactly,
             // including case and hyphens as in "RN-D-P1-Remover". Unity cannot build the interface
             // by itself, so a mismatched name fails during this method.
+            container.RegisterType<IUserSettingsService, UserSettingsService>();
             container.RegisterType<IProjectItemConverterService, ProjectItemConverterService>(
                       new SingletonLifetimeManager(),
                       new InjectionProperty("ProjectItemConverters", new IProjectItemConverter[] { 
