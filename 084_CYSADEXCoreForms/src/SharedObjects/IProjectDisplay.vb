@@ -38,11 +38,12 @@ Public Interface IProjectDisplay
     Enum ViewMode
         TreeView
         GridView
-        DataGrid
-        FullProject
+        FullProject = 3
         ListView
         ProductGroupSelection
-        TreeStructure
+        ' The names the view switch uses for the tree and the grid.
+        TreeStructure = TreeView
+        DataGrid = GridView
     End Enum
 
     Enum InsertableItemType
