@@ -125,7 +125,9 @@ namespace DevExpress.Data
         public static PropertyDescriptorCollection ItemProperties(object dataSource, string dataMember)
         {
             if (dataSource == null) return PropertyDescriptorCollection.Empty;
-            var list = System.Windows.Forms.ListBindingHelper.GetList(dataSource, dataMember ?? "");
+            object list;
+            try { list = System.Windows.Forms.ListBindingHelper.GetList(dataSource, dataMember ?? ""); }
+            catch (ArgumentException) { return PropertyDescriptorCollection.Empty; }
             if (list is ITypedList typed) return typed.GetItemProperties(null);
             if (list is IList l && l.Count > 0 && l[0] != null) return TypeDescriptor.GetProperties(l[0]);
             var t = list?.GetType();

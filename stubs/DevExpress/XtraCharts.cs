@@ -65,8 +65,9 @@ namespace DevExpress.XtraCharts
         public string TextPattern { get; set; }
         public int Angle { get; set; }
     }
-    public class SeriesLabelBase : TextElement
+    public class SeriesLabelBase : TextElement, ISupportInitialize
     {
+        void ISupportInitialize.BeginInit() { } void ISupportInitialize.EndInit() { }
         public PointOptions PointOptions { get; set; } = new PointOptions();
         public string TextPattern { get; set; }
         public ResolveOverlappingMode ResolveOverlappingMode { get; set; }
@@ -85,7 +86,7 @@ namespace DevExpress.XtraCharts
     public class StackedBarSeriesLabel : BarSeriesLabel { }
 
     public class MarkerOptions { public MarkerKind Kind { get; set; } public int Size { get; set; } = 8; public bool Visible { get; set; } = true; public Color Color { get; set; } public Color BorderColor { get; set; } public FillStyle FillStyle { get; } = new FillStyle(); }
-    public abstract class SeriesViewBase { public Color Color { get; set; } internal abstract SeriesLabelBase CreateLabel(); public string TypeNameSerializable => GetType().Name; }
+    public abstract class SeriesViewBase : ISupportInitialize { void ISupportInitialize.BeginInit() { } void ISupportInitialize.EndInit() { } public Color Color { get; set; } internal abstract SeriesLabelBase CreateLabel(); public string TypeNameSerializable => GetType().Name; }
     public class PointSeriesView : SeriesViewBase
     {
         public MarkerOptions PointMarkerOptions { get; } = new MarkerOptions();
@@ -140,8 +141,9 @@ namespace DevExpress.XtraCharts
     }
     public class TopNOptions { public bool Enabled { get; set; } public int Count { get; set; } = 5; }
     public class ValueDataMemberCollection : List<string> { public void AddRange(string[] members) => base.AddRange(members); }
-    public class SeriesBase
+    public class SeriesBase : ISupportInitialize
     {
+        void ISupportInitialize.BeginInit() { } void ISupportInitialize.EndInit() { }
         SeriesViewBase view = new SideBySideBarSeriesView();
         public SeriesViewBase View { get => view; set { view = value ?? new SideBySideBarSeriesView(); Label = view.CreateLabel(); } }
         public SeriesLabelBase Label { get; set; } = new SideBySideBarSeriesLabel();
@@ -268,7 +270,7 @@ namespace DevExpress.XtraCharts
     public class AxisY : Axis { }
     public class ScrollBarOptions { public int BarThickness { get; set; } = 10; public bool XAxisScrollBarVisible { get; set; } = true; public bool YAxisScrollBarVisible { get; set; } = true; public ScrollBarAlignment YAxisScrollBarAlignment { get; set; } public ScrollBarAlignment XAxisScrollBarAlignment { get; set; } }
     public class XYDiagramPane { public ScrollBarOptions ScrollBarOptions { get; } = new ScrollBarOptions(); public int SizeInPixels { get; set; } = -1; public PaneSizeMode SizeMode { get; set; } public Color BackColor { get; set; } }
-    public abstract class Diagram { }
+    public abstract class Diagram : ISupportInitialize { void ISupportInitialize.BeginInit() { } void ISupportInitialize.EndInit() { } }
     public class XYDiagram2D : Diagram
     {
         public AxisX AxisX { get; } = new AxisX();
@@ -377,7 +379,7 @@ namespace DevExpress.XtraCharts
         object lastHot;
         readonly List<(RectangleF rect, Series s, SeriesPoint p)> hits = new List<(RectangleF, Series, SeriesPoint)>();
         static readonly Color[] defaultPalette = { Color.FromArgb(91, 155, 213), Color.FromArgb(237, 125, 49), Color.FromArgb(165, 165, 165), Color.FromArgb(255, 192, 0), Color.FromArgb(68, 114, 196), Color.FromArgb(112, 173, 71), Color.FromArgb(38, 68, 120), Color.FromArgb(158, 72, 14) };
-        public ChartControl() { SetStyle(ControlStyles.OptimizedDoubleBuffer | ControlStyles.AllPaintingInWmPaint | ControlStyles.ResizeRedraw | ControlStyles.UserPaint, true); BackColor = Color.White; }
+        public ChartControl() { SetStyle(ControlStyles.OptimizedDoubleBuffer | ControlStyles.AllPaintingInWmPaint | ControlStyles.ResizeRedraw | ControlStyles.UserPaint | ControlStyles.SupportsTransparentBackColor, true); BackColor = Color.White; }
         public SeriesCollection Series { get; } = new SeriesCollection();
         public Series[] SeriesSerializable { get => Series.ToArray(); set { Series.Clear(); if (value != null) Series.AddRange(value); } }
         public SeriesBase SeriesTemplate { get; } = new SeriesBase();

@@ -854,10 +854,13 @@ namespace DevExpress.XtraEditors
         public ToolTipController ToolTipController { get; set; }
         public event HyperlinkClickEventHandler HyperlinkClick;
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); FitHeight(); }
-        protected override void OnResize(EventArgs e) { base.OnResize(e); if (autoSizeMode == LabelAutoSizeMode.Melnolial || autoSizeMode == LabelAutoSizeMode.Vertical) FitHeight(); }
+        int fittedWidth = -1;
+        // The height follows a new width only: a layout that sets the height back is left alone, so the two do not take turns.
+        protected override void OnResize(EventArgs e) { base.OnResize(e); if ((autoSizeMode == LabelAutoSizeMode.Melnolial || autoSizeMode == LabelAutoSizeMode.Vertical) && Width != fittedWidth) FitHeight(); }
         void FitHeight()
         {
             if (autoSizeMode != LabelAutoSizeMode.Melnolial && autoSizeMode != LabelAutoSizeMode.Vertical) return;
+            fittedWidth = Width;
             var h = TextRenderer.MeasureText(Text ?? "", Font, new Size(Math.Max(1, Width), int.MaxValue), TextFormatFlags.WordBreak).Height;
             if (h > 0 && h != Height) Height = h;
         }
@@ -875,6 +878,15 @@ namespace DevExpress.XtraEditors
             if (AllowHtmlString || this is HyperlinkLabelControl) HyperlinkClick?.Invoke(this, new HyperlinkClickEventArgs { Text = Text, Link = Tag as string ?? Text });
         }
         public Size CalcBestSize() => GetPreferredSize(Size.Empty);
+        // Text taller than a fixed-size label is cut at its edge rather than left out.
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            if (Image != null || AutoSize) { base.OnPaint(e); return; }
+            var a = (int)TextAlign;
+            var flags = TextFormatFlags.WordBreak | ((a & 0x444) != 0 ? TextFormatFlags.Right : (a & 0x222) != 0 ? TextFormatFlags.HorizontalCenter : TextFormatFlags.Left)
+                | ((a & 0x700) != 0 ? TextFormatFlags.Bottom : (a & 0x70) != 0 ? TextFormatFlags.VerticalCenter : TextFormatFlags.Top);
+            TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, Enabled ? ForeColor : SystemColors.GrayText, flags);
+        }
     }
     public enum LabelLineOrientation { Default, Horizontal, Melnolial }
     public class LabelImageOptions { public Image Image { get; set; } public ContentAlignment Alignment { get; set; } }

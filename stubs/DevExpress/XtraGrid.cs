@@ -152,12 +152,20 @@ namespace DevExpress.XtraGrid
         public virtual object DataSource { get => dataSource; set { if (dataSource is IBindingList ob) ob.ListChanged -= OnListChanged; dataSource = value; if (ListSource is IBindingList nb) nb.ListChanged += OnListChanged; RefreshDataSource(); DataSourceChanged?.Invoke(this, EventArgs.Empty); } }
         public event EventHandler DataSourceChanged;
         public string DataMember { get => dataMember; set { dataMember = value ?? ""; RefreshDataSource(); } }
-        object ListSource => dataSource == null ? null : ListBindingHelper.GetList(dataSource, dataMember);
+        // A data member the source does not (yet) hold gives no rows, as while a designer sets DataMember first.
+        object ListSource
+        {
+            get
+            {
+                if (dataSource == null) return null;
+                try { return ListBindingHelper.GetList(dataSource, dataMember); }
+                catch (ArgumentException) { return null; }
+            }
+        }
         void OnListChanged(object sender, ListChangedEventArgs e) { if (updateCount == 0) mainView?.RefreshData(); }
         internal IList GetList()
         {
-            if (dataSource == null) return new object[0];
-            var l = ListBindingHelper.GetList(dataSource, dataMember);
+            var l = ListSource;
             if (l is IList list) return list;
             if (l is IEnumerable en) { var a = new ArrayList(); foreach (var o in en) a.Add(o); return a; }
             return new object[0];

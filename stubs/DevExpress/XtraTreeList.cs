@@ -116,9 +116,9 @@ namespace DevExpress.XtraTreeList.Nodes
         {
             var col = TreeList?.ResolveColumn(columnId);
             var key = (object)col?.FieldName ?? columnId;
-            if (DataRecord != null && col != null && col.UnboundType == Data.UnboundColumnType.Bound)
+            if (DataRecord != null && (col == null ? columnId is string : col.UnboundType == Data.UnboundColumnType.Bound))
             {
-                var p = TypeDescriptor.GetProperties(DataRecord).Find(col.FieldName ?? "", true);
+                var p = TypeDescriptor.GetProperties(DataRecord).Find(key as string ?? "", true);
                 if (p != null) return p.GetValue(DataRecord);
             }
             if (key != null && Values.TryGetValue(key, out var v)) return v;
@@ -354,6 +354,7 @@ namespace DevExpress.XtraTreeList
             };
             view.Click += (s, e) => OnClick(e);
             view.DoubleClick += (s, e) => OnDoubleClick(e);
+            view.MouseClick += (s, e) => OnMouseClick(e);
             view.MouseDown += (s, e) => OnMouseDown(e);
             view.MouseUp += (s, e) => OnMouseUp(e);
             view.MouseMove += (s, e) => OnMouseMove(e);
@@ -488,7 +489,10 @@ namespace DevExpress.XtraTreeList
                 if (focused == value) return;
                 var old = focused;
                 focused = value;
-                if (!OptionsSelection.MultiSelect) { Selection.Clear(); if (value != null) Selection.Add(value); SelectionChanged?.Invoke(this, EventArgs.Empty); }
+                // Moving the focus selects the focused node alone; with MultiSelect, Ctrl or Shift adds it to the selection.
+                if (!OptionsSelection.MultiSelect || (Control.ModifierKeys & (Keys.Control | Keys.Shift)) == 0) Selection.Clear();
+                if (value != null && !Selection.Contains(value)) Selection.Add(value);
+                SelectionChanged?.Invoke(this, EventArgs.Empty);
                 syncing = true;
                 try { view.SelectedNode = value?.View; } finally { syncing = false; }
                 FocusedNodeChanged?.Invoke(this, new FocusedNodeChangedEventArgs(old, value));

@@ -3,6 +3,7 @@
 // window that lists the file, view point and language it was sent, and the number of records in
 // the file. It reads the same commands, one a line on its standard input:
 // LOAD;file;detail;viewpoint;language, POSITION;x;y;width;height, LANGUAGE;language and CLOSE.
+// It cannot show itself inside the program's window, so it stays hidden until a file is loaded.
 using System;
 using System.Drawing;
 using System.IO;
@@ -19,6 +20,7 @@ namespace VdiViewer
         {
             Application.EnableVisualStyles();
             var form = new ViewerForm();
+            var handle = form.Handle; // the window exists, hidden, before the first command
             var reader = new Thread(() =>
             {
                 string line;
@@ -28,10 +30,11 @@ namespace VdiViewer
                     if (form.IsHandleCreated) form.BeginInvoke(new Action(() => form.Execute(command)));
                     if (command == "CLOSE") return;
                 }
-                if (form.IsHandleCreated) form.BeginInvoke(new Action(form.Close));
+                if (form.IsHandleCreated) form.BeginInvoke(new Action(Application.ExitThread));
             }) { IsBackground = true };
-            form.Load += (s, e) => reader.Start();
-            Application.Run(form);
+            form.FormClosed += (s, e) => Application.ExitThread();
+            reader.Start();
+            Application.Run();
         }
     }
 
@@ -54,6 +57,7 @@ namespace VdiViewer
             {
                 case "LOAD":
                     file = parts[1]; view = parts[3]; language = parts[4];
+                    Show();
                     break;
                 case "POSITION":
                     Bounds = new Rectangle(int.Parse(parts[1]), int.Parse(parts[2]), int.Parse(parts[3]), int.Parse(parts[4]));
@@ -62,7 +66,7 @@ namespace VdiViewer
                     language = parts[1];
                     break;
                 case "CLOSE":
-                    Close();
+                    Application.ExitThread();
                     return;
             }
             var records = File.Exists(file) ? File.ReadLines(file).Count(l => l.Length > 0) : 0;

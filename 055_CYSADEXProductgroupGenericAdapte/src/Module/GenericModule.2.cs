@@ -761,7 +761,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
             var vdiData = ((_productDataObject as GenericProductData)?.GetVDIData());
             var orgOrdercode = _productDataObject.Code.GetOriginalOrderCode<IOrderCode>();
 
-            return (Directory.GetFiles(new DirectoryInfo(Path.Combine(ServiceLocator.Current.GetInstance<CYSADEX.Core.IEnvironmentService>().ApplicationStartupPath.FullName, "data", "VDI_Light")).FullName, $"{orgOrdercode.SerieId}-*.txt", SearchOption.TopDirectoryOnly).Length > 0 && vdiData != null)
+            return (Directory.GetFiles(new DirectoryInfo(Path.Combine(ServiceLocator.Current.GetInstance<CYSADEX.Core.IEnvironmentService>().ApplicationStartupPath.FullName, "Data", "VDI_Light")).FullName, $"{orgOrdercode.SerieId}-*.txt", SearchOption.TopDirectoryOnly).Length > 0 && vdiData != null)
                         ? true
                         : vdiData != null;
         }

@@ -943,7 +943,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
 
         /// <summary>
         /// This is true if the product has VDI data or if at least one "&lt;serieId&gt;-*.txt" file
-        /// exists directly in data/VDI_Light. For a serieId of 123 the pattern is "123-*.txt".
+        /// exists directly in Data/VDI_Light. For a serieId of 123 the pattern is "123-*.txt".
         /// GetFiles throws when that folder is missing.
         /// </summary>
         public bool CanShowVDIGraphic()
@@ -954,7 +954,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
             var serieId = _productDataObject.Code.GetOriginalOrderCode<IOrderCode>().SerieId;
             var enviromentService = ServiceLocator.Current.GetInstance<IEnvironmentService>();
             var numVdiFiles = new DirectoryInfo(Path.Combine(enviromentService.ApplicationStartupPath.FullName,
-                                                             "data",
+                                                             "Data",
                                                              "VDI_Light")).GetFiles(searchPattern: serieId + "-*.txt",
                                                                                     searchOption: SearchOption.TopDirectoryOnly).Length;
 

@@ -26,7 +26,7 @@ namespace CYSADEX.Tests.Product
     [Collection(nameof(StartUpTaskTests))]
     public class GenericProductTests : IDisposable
     {
-        /// <summary>The air grille series AG, whose product definition computes the face velocity.</summary>
+        /// <summary>The air grille series AGS-2014, whose product definition computes the face velocity.</summary>
         private const int AirGrilleSerieId = 5;
 
         /// <summary>The WaveStream series W, whose front size option holds "600x500".</summary>
@@ -58,7 +58,7 @@ namespace CYSADEX.Tests.Product
             var product = ServiceLocator.Current.GetInstance<IProductFactory>().GetProduct(AirGrilleSerieId);
             var width = product.AllTechnicalProperties.Single(tp => tp.Symbol == "B");
             var velocity = product.AllTechnicalProperties.Single(tp => tp.Symbol == "v");
-            Assert.Equal("AG", product.Ordercode.Serie);
+            Assert.Equal("AGS-2014", product.Ordercode.Serie);
             Assert.Equal("Default", product.Strategies.Single(s => s.Id == product.StrategyId).Name);
 
             width.Value = 600;

@@ -1,8 +1,10 @@
 Imports System.IO
 Imports CommonServiceLocator
+Imports CYSADEX.Application.Controls.ProductTree
 Imports CYSADEX.Application.Forms
 Imports CYSADEX.Core
 Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Forms.Controls.ContentPanels
 Imports CYSADEX.Core.Model.Constrain
 Imports CYSADEX.Core.Services
 Imports CYSADEX.Core.Settings
@@ -61,6 +63,21 @@ Namespace Start
             Using form As New MainForm(New FileInfo(_projectFile))
                 Assert.Equal("Office building", projectService.GetProjectItem().Title)
                 Assert.Contains(Path.GetFileName(_projectFile), form.Text)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A series chosen in the product tree is shown in the product panel with its default order
+        ''' code, through the plug-in its node names (the generic adapter for the air grille).
+        ''' </summary>
+        <Fact>
+        Public Sub ProductTree_ShowsTheChosenSeriesInTheProductPanel()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("AGS-2014")
+
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Assert.Equal("AGS/400x200", panel.DataObject.OrderCodePresentation)
             End Using
         End Sub
 
