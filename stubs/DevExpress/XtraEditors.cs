@@ -1026,7 +1026,8 @@ namespace DevExpress.XtraEditors
         public GroupStyle GroupStyle { get; set; }
         public CaptionImageOptions CaptionImageOptions { get; } = new CaptionImageOptions();
         public Image CaptionImage { get => CaptionImageOptions.Image; set => CaptionImageOptions.Image = value; }
-        public int CaptionHeight => showCaption ? Font.Height + 8 : 0;
+        // A group without caption text gives its caption band to the content.
+        public int CaptionHeight => showCaption && !string.IsNullOrEmpty(Text) ? Font.Height + 8 : 0;
         public event CustomButtonEventHandler CustomButtonClick;
         public override Rectangle DisplayRectangle
         {
