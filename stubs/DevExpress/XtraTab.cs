@@ -81,7 +81,7 @@ namespace DevExpress.XtraTab
         public void Add(XtraTabPage page) { if (owner.AllPages.Contains(page)) return; page.OwnerInternal = owner; owner.AllPages.Add(page); if (page.PageVisible) owner.BaseInsert(page); }
         public void AddRange(XtraTabPage[] pages) { foreach (var p in pages) Add(p); }
         public void Insert(int index, XtraTabPage page) { page.OwnerInternal = owner; owner.AllPages.Insert(Math.Min(index, owner.AllPages.Count), page); if (page.PageVisible) owner.BaseInsert(page); }
-        public void Remove(XtraTabPage page) { owner.AllPages.Remove(page); owner.BaseRemove(page); }
+        public void Remove(XtraTabPage page) { if (!owner.AllPages.Remove(page)) return; owner.BaseRemove(page); }
         public void RemoveAt(int index) => Remove(this[index]);
         public void Clear() { owner.AllPages.Clear(); owner.BaseClear(); }
         public bool Contains(XtraTabPage page) => owner.AllPages.Contains(page);
