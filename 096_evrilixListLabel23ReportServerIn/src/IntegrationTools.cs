@@ -33,7 +33,7 @@ namespace evrilix.ListLabel23.ReportServerIntegration
                 // is rethrown afterwards so the caller still sees it.
                 if (ds.IsCreatedOnServer)
                 {
-                    await ds.DeleteAsync(recursive: true);
+                    await ds.DeleteAsync(ignoreRemainingReferences: true);
                 }
 
                 throw;

@@ -5,6 +5,7 @@ namespace evrilix.ReportServer.ClientApi.Objects
 		/// <summary>
 		/// Starts at 1, so the default value 0 is not a named member.
 		/// </summary>
-		SerializedDataProvider = 1
+		SerializedDataProvider = 1,
+		SerializedData = SerializedDataProvider
     }
 }
