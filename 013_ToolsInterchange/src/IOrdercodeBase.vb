@@ -33,6 +33,8 @@ Public Enum eFormatOptions
     LongVersion = Standard
     IncludeLineFeedAndDescription = Standard
     TreatEmptyAsOption = Standard
+    NoSerie = Standard
+    NoIndex = Standard
 End Enum
 
 Namespace OrderCode

@@ -235,6 +235,12 @@ Imports CYSADEX.Core.Extensions
         qm = AirVolumeflowDiffuser
         u_Flow = AirVolumeflowDiffuser
         u_Special = Number
+        experimentalHeatrecoveryRegisterUse = AirVolumeflowDiffuser
+        hPa = AirPressureDrop
+        Length_mm = DistanceMilliMeter
+        mmUnit = DistanceMilliMeter
+        ValueNoUnit = Number
+        eNONE = None
     End Enum
 
 #End Region

@@ -241,7 +241,7 @@ End Property
 
 
     Private Sub SendOrderCodeChangedEvent()
-        Dim orderCodeWrapper = New OrderCodeWrapper(ProductDataObject.OrderCode)
+        Dim orderCodeWrapper = New OrderCodeWrapper(_SilencerData.OrderCode)
         Dim message = New OrderCodeChangedMessage(orderCodeWrapper)
         Dim messenger = ServiceLocator.Current.GetInstance(Of INotificationService)()
         messenger.Publish(message)

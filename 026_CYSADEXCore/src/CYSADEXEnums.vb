@@ -51,6 +51,7 @@ Public Enum PriceType
     IncludingVAT_ExcludingHandlingCosts = Complete
     Undefined = Complete
     Surchage = Complete
+    BasicPrice = BaseProduct
 End Enum
 
 ''' <summary>
@@ -98,6 +99,7 @@ Public Enum PriceModification
     SurchargeOnly = Surcharge
     BothModifications = RebateAndSurcharge
     UnitPrice = [Default]
+    QuantityBasedPrice = [Default]
     PriceUnit = [Default]
     Normal = [Default]
     Value = [Default]

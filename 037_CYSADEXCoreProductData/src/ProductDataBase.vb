@@ -30,6 +30,9 @@ Public Enum EOptionTableTarget
     ListLabel = REPORT
     OC = REPORT
     PDF = REPORT
+    DetailReport = REPORT
+    OcView = SPECIFICATION_TEXT
+    CustomizedProductText = SPECIFICATION_TEXT
 End Enum
 
 ''' <summary>

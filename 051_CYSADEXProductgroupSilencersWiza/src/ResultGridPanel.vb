@@ -487,7 +487,8 @@ Public Class ResultGridPanel
             End If
 
             If critical Then
-                e.Appearance.BackColor = settingsService.GetUnsavedSettings(Of SettingsApplicationData)().WarningColor
+                Dim warning = settingsService.GetUnsavedSettings(Of SettingsApplicationData)().WarningColor
+                e.Appearance.BackColor = System.Drawing.Color.FromArgb(warning.Alpha, warning.Red, warning.Green, warning.Blue)
                 ' The foreground is the inverse of the warning colour, so the text stays readable
                 ' whatever colour is configured.
                 e.Appearance.ForeColor = e.Appearance.BackColor.Invert()

@@ -173,10 +173,10 @@ Public Class SilencerWizardData
         End Set
     End Property
 
-    Public Overrides Function GetPositionData() As IProductData
+    Public Overrides Function GetProductData() As IProductData
         ' A generic product takes precedence over the catalogue product when both are set.
         If _selectedGenericProduct IsNot Nothing Then
-            Dim product As IProduct = Business.Product.ProductFactory.GetProduct(_selectedGenericProduct, Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.SystemBase)
+            Dim product As IProduct = ServiceLocator.Current.GetInstance(Of Business.Product.IProductFactory)().GetProduct(_selectedGenericProduct, systemOfUnits:=Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.SystemBase)
             Dim genProductData = New GenericProductData(product)
             genProductData.WizardData = Me
             genProductData.UpdateQuantity()

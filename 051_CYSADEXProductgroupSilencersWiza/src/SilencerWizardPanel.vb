@@ -697,7 +697,7 @@ Partial Public Class SilencerWizardPanel
                     item.IsValid = _WizardData.SelectedProduct.PhotoKeyIsValid(item.PhotoKey)
                 Else
                     ' from offer
-                    Dim genericP As GenericAdapter.Data.GenericProductData = New GenericAdapter.Data.GenericProductData(Business.Product.ProductFactory.GetClonedProduct(Business.Product.ProductFactory.GetProduct(_WizardData.SelectedGenericProduct, CYSADEXGlobalization.CYSADEXSystemOfUnits.Current)))
+                    Dim genericP As GenericAdapter.Data.GenericProductData = New GenericAdapter.Data.GenericProductData(ServiceLocator.Current.GetInstance(Of Business.Product.IProductFactory)().GetClonedProduct(ServiceLocator.Current.GetInstance(Of Business.Product.IProductFactory)().GetProduct(_WizardData.SelectedGenericProduct, systemOfUnits:=CYSADEXGlobalization.CYSADEXSystemOfUnits.Current)))
                     item.IsValid = genericP.IsPhotoKeyValid(item.PhotoKey, item.Type)
                 End If
             Next
@@ -742,22 +742,22 @@ Partial Public Class SilencerWizardPanel
     ''' </summary>
     Private Sub _MediaViewer_DynamicPaintingRequired(sender As Object, e As DynamicPaintingRequiredEventArgs)
         If Not _WizardData.SelectedGenericProduct Is Nothing Then
-            Dim product As Business.Product.Objects.IProduct = Business.Product.ProductFactory.GetProduct(_WizardData.SelectedGenericProduct, CYSADEXGlobalization.CYSADEXSystemOfUnits.Current)
+            Dim product As Business.Product.Objects.IProduct = ServiceLocator.Current.GetInstance(Of Business.Product.IProductFactory)().GetProduct(_WizardData.SelectedGenericProduct, systemOfUnits:=CYSADEXGlobalization.CYSADEXSystemOfUnits.Current)
             ' The painter is resolved by the product type name, so every product type needs an
             ' IMediaPainter registered under that name.
             Dim painter As Business.Product.Objects.IMediaPainter = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of Business.Product.Objects.IMediaPainter)(product.Ordercode.ProductType)
 
             With e.MediaItem
-                .ImageSmall = painter.SmallImage(product)
-                .ImageLarge = painter.LargeImage(product)
+                .ImageSmall = Global.SkiaSharp.SKImage.FromBitmap(painter.SmallImage(product))
+                .ImageLarge = Global.SkiaSharp.SKImage.FromBitmap(painter.LargeImage(product))
             End With
         ElseIf Not _WizardData.SelectedProduct Is Nothing AndAlso Not _WizardData.SelectedProduct.OrderCode Is Nothing Then
             Dim rOrdercode As SilencersOrderCode = CType(_WizardData.SelectedProduct.OrderCode, SilencersOrderCode)
             If Not rOrdercode Is Nothing Then
                 With e.MediaItem
                     Dim rPainter As SilencersMediaPainter = New SilencersMediaPainter(rOrdercode)
-                    .ImageLarge = rPainter.DrawLargeImage()
-                    .ImageSmall = rPainter.DrawSmallImage()
+                    .ImageLarge = Global.SkiaSharp.SKImage.FromBitmap(New CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb().ConvertToSKBitmap(rPainter.DrawLargeImage()))
+                    .ImageSmall = Global.SkiaSharp.SKImage.FromBitmap(New CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb().ConvertToSKBitmap(rPainter.DrawSmallImage()))
                 End With
 
             End If

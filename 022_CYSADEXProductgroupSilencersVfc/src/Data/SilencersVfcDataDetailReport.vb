@@ -307,7 +307,7 @@ Namespace Data
                     .Add("Picture_0.Show", True)
                     .Add("Picture_0.DrawBitmap", True)
                     .Add("Picture_0Titel.Text", translator.Translate(schematic.Text))
-                    .Add("Picture_0.Bitmap", New Bitmap(schematic.ImageSmall))
+                    .Add("Picture_0.Bitmap", New Bitmap(New CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb().ConvertToBitmap(schematic.ImageSmall)))
                 Else
                     .Add("Picture_0.Show", False)
                     .Add("Picture_0.DrawBitmap", False)

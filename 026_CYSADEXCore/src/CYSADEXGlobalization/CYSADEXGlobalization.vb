@@ -31,6 +31,8 @@ Public Enum CYSADEXSystemOfUnits
     METRE = SI_with_LiterPerSeconds
     NationalSOU = [Default]
     Imperial_US = Imperial
+    Current = INVALID
+    SystemBase = Internal
 End Enum
 
 ''' <summary>

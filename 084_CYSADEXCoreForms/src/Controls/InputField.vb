@@ -678,6 +678,7 @@ Namespace Controls
             ComboBoxWithCheckbox
             ComboBoxWithCheckboxBehind
             ComboBoxWithRadiobutton
+            Min_Max_ValueComboBoxNew = ComboBoxWithCheckbox
         End Enum
 
         Public Enum eFields
@@ -693,6 +694,9 @@ Namespace Controls
             Formula = 0
             Full = 1
             Cut = 2
+            Symbol = Formula
+            Title = Full
+            LCLanguage = Cut
         End Enum
 
 #End Region
