@@ -276,7 +276,7 @@ Public Class AirDiffuserExtLayout
         End If
 
         ' For HKS and SB the field is created without a unit label.
-        _InputVolumeflow = New InputField("InputVolumeFlow", , lunits, laireinheit, If(HKSSB, InputField.eLabelDimensions.eLabelNone, InputField.eLabelDimensions.eLabelNormal),, 46, L_Padding, l_LabelWidth, l_EditWidth)
+        _InputVolumeflow = New InputField("InputVolumeFlow", InputField.eInputFieldStyle.Standard, lunits, laireinheit, If(HKSSB, InputField.eLabelDimensions.eLabelNone, InputField.eLabelDimensions.eLabelNormal),, 46, L_Padding, l_LabelWidth, l_EditWidth)
 
         If Me._dataObject.NewOrdercode.Serie.Equals("HKS") Or Me._dataObject.OrderCode.Serie.Equals("SB") Then
 
@@ -346,7 +346,7 @@ Public Class AirDiffuserExtLayout
         Me.grpVolumeflow.Height = _InputVolumeflow.Bottom + 8
 
 
-        _InputDistanceA = New InputField("InputDistanceA", , lunits, Tools.Interchange.clsUnits.eUnit.eUnitLength, InputField.eLabelDimensions.eLabelNormal,, 46, L_Padding, l_LabelWidth, l_EditWidth)
+        _InputDistanceA = New InputField("InputDistanceA", InputField.eInputFieldStyle.Standard, lunits, Tools.Interchange.clsUnits.eUnit.eUnitLength, InputField.eLabelDimensions.eLabelNormal,, 46, L_Padding, l_LabelWidth, l_EditWidth)
         With Me._InputDistanceA
             .Name = "InputDistanceA"
             .Titel = "a"
@@ -359,8 +359,8 @@ Public Class AirDiffuserExtLayout
 
         ' H1 and HD are both always constructed, but only one is put on the form. InitValues calls
         ' GetValueFrom on every field, so none of them may be Nothing.
-        _InputDistanceH1 = New InputField("InputDistanceH", , lunits, Tools.Interchange.clsUnits.eUnit.eUnitLength, InputField.eLabelDimensions.eLabelNormal,, 46, L_Padding, l_LabelWidth, l_EditWidth)
-        _InputDistanceHD = New InputField("InputDistanceHD", , lunits, Tools.Interchange.clsUnits.eUnit.eUnitLength, InputField.eLabelDimensions.eLabelNormal,, 46, L_Padding, l_LabelWidth, l_EditWidth)
+        _InputDistanceH1 = New InputField("InputDistanceH", InputField.eInputFieldStyle.Standard, lunits, Tools.Interchange.clsUnits.eUnit.eUnitLength, InputField.eLabelDimensions.eLabelNormal,, 46, L_Padding, l_LabelWidth, l_EditWidth)
+        _InputDistanceHD = New InputField("InputDistanceHD", InputField.eInputFieldStyle.Standard, lunits, Tools.Interchange.clsUnits.eUnit.eUnitLength, InputField.eLabelDimensions.eLabelNormal,, 46, L_Padding, l_LabelWidth, l_EditWidth)
 
         ' PCD uses the outlet height hD instead of h1.
         If Not {"PCD"}.Contains(Me._dataObject.NewOrdercode.Serie) Then
@@ -387,7 +387,7 @@ Public Class AirDiffuserExtLayout
             End With
         End If
 
-        _InputDistanceX = New InputField("InputDistanceX", , lunits, Tools.Interchange.clsUnits.eUnit.eUnitLength, InputField.eLabelDimensions.eLabelNormal,, 46, L_Padding, l_LabelWidth, l_EditWidth)
+        _InputDistanceX = New InputField("InputDistanceX", InputField.eInputFieldStyle.Standard, lunits, Tools.Interchange.clsUnits.eUnit.eUnitLength, InputField.eLabelDimensions.eLabelNormal,, 46, L_Padding, l_LabelWidth, l_EditWidth)
         With Me._InputDistanceX
             .Name = "InputDistanceX"
             .Titel = "x"
@@ -400,7 +400,7 @@ Public Class AirDiffuserExtLayout
 
         ' Created even for series without b, for the same reason as H1 and HD: InitValues reads
         ' into every field.
-        _InputDistanceB = New InputField("InputDistanceB", , lunits, Tools.Interchange.clsUnits.eUnit.eUnitLength, InputField.eLabelDimensions.eLabelNormal,, 46, L_Padding, l_LabelWidth, l_EditWidth)
+        _InputDistanceB = New InputField("InputDistanceB", InputField.eInputFieldStyle.Standard, lunits, Tools.Interchange.clsUnits.eUnit.eUnitLength, InputField.eLabelDimensions.eLabelNormal,, 46, L_Padding, l_LabelWidth, l_EditWidth)
         ' Spacing b is not offered for HKS, SB and PCD.
         If Not {"HKS", "SB", "PCD"}.Contains(Me._dataObject.NewOrdercode.Serie) Then
             With Me._InputDistanceB
@@ -415,7 +415,7 @@ Public Class AirDiffuserExtLayout
 
         End If
 
-        _InputDistanceH = New InputField("InputDistanceH", , lunits, Tools.Interchange.clsUnits.eUnit.eUnitLength, InputField.eLabelDimensions.eLabelNormal,, 46, L_Padding, l_LabelWidth, l_EditWidth)
+        _InputDistanceH = New InputField("InputDistanceH", InputField.eInputFieldStyle.Standard, lunits, Tools.Interchange.clsUnits.eUnit.eUnitLength, InputField.eLabelDimensions.eLabelNormal,, 46, L_Padding, l_LabelWidth, l_EditWidth)
 
         ' PCD also has no room height hR.
         If Not {"PCD"}.Contains(Me._dataObject.NewOrdercode.Serie) Then
@@ -458,7 +458,7 @@ Public Class AirDiffuserExtLayout
 
         End If
 
-        _InputTempDiff = New InputField("InputTempDiff", , lunits, Tools.Interchange.clsUnits.eUnit.eUnitTemperatureDifference, InputField.eLabelDimensions.eLabelNormal,, 46, L_Padding, l_LabelWidth, l_EditWidth)
+        _InputTempDiff = New InputField("InputTempDiff", InputField.eInputFieldStyle.Standard, lunits, Tools.Interchange.clsUnits.eUnit.eUnitTemperatureDifference, InputField.eLabelDimensions.eLabelNormal,, 46, L_Padding, l_LabelWidth, l_EditWidth)
         With Me._InputTempDiff
             .Name = "InputTempDiff"
             .Titel = "Δt\z"
@@ -651,9 +651,9 @@ Public Class AirDiffuserExtLayout
         Dim lOutput As New List(Of AcousticDataControlOutput)
         ' Fixed values that stay on screen until a calculation with a connection box replaces
         ' them.
-        lOutput.Add(New AcousticDataControlOutput("L\WA", "36", Tools.Interchange.clsUnits.eUnit.eUnitAUnbewerteterSchallleistungspegel))
-        lOutput.Add(New AcousticDataControlOutput("L\WNC", "23", Tools.Interchange.clsUnits.eUnit.eUnitSchalleistungskorrektur))
-        lOutput.Add(New AcousticDataControlOutput("Δp\t", "10", Tools.Interchange.clsUnits.eUnit.eUnitDruckabfall))
+        lOutput.Add(New AcousticDataControlOutput("L\WA", "36", Tools.Interchange.clsUnits.eUnit.eUnitAUnbewerteterSchallleistungspegel, Nothing))
+        lOutput.Add(New AcousticDataControlOutput("L\WNC", "23", Tools.Interchange.clsUnits.eUnit.eUnitSchalleistungskorrektur, Nothing))
+        lOutput.Add(New AcousticDataControlOutput("Δp\t", "10", Tools.Interchange.clsUnits.eUnit.eUnitDruckabfall, Nothing))
 
         Dim Values() As String = {"36", "23", "10"}
 

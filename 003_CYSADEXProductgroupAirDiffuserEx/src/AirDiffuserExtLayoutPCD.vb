@@ -513,8 +513,9 @@ Public Class AirDiffuserExtLayoutPCD
         Dim data = CreateDiagramData()
         With e.MediaItem
             .IsValid = True
-            .ImageSmall = CreateSmallImage(data)
-            .ImageLarge = CreateLargeImage(data)
+            Dim converter = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)()
+            .ImageSmall = Global.SkiaSharp.SKImage.FromBitmap(converter.ConvertToSKBitmap(CreateSmallImage(data)))
+            .ImageLarge = Global.SkiaSharp.SKImage.FromBitmap(converter.ConvertToSKBitmap(CreateLargeImage(data)))
         End With
     End Sub
 

@@ -129,7 +129,7 @@ Public Class AirDiffuserExtModule
     Private Function CreateLayout() As IAirDiffuserExtLayout
         Dim layout As IAirDiffuserExtLayout
         ' Series "PCD" gets its own layout, and every other series uses the default one.
-        Select Case ProductDataObject.OrderCode.Serie
+        Select Case _dataObjectPosition.OrderCode.Serie
             Case "PCD"
                 layout = New AirDiffuserExtLayoutPCD()
             Case Else

@@ -166,20 +166,20 @@ Public Class XGrilleAcousticResultControl
         ' created.
         Select Case dataSourceName
             Case "exhaustAirDataSource"
-                pressureDropKvsFullOpening = XGrilleData.AirPressureDropDisplay(XGrilleData.AirPressureDropExhaustAir100Percent)
-                pressureLevelKvsFullOpening = XGrilleData.SoundPowerLevelDisplay(XGrilleData.SoundPowerLevelExhaustAir100Percent)
-                pressureDropKvsHalfOpening = XGrilleData.AirPressureDropDisplay(XGrilleData.AirPressureDropExhaustAir50Percent)
-                pressureLevelKvsHalfOpening = XGrilleData.SoundPowerLevelDisplay(XGrilleData.SoundPowerLevelExhaustAir50Percent)
-                pressureDropKvsQuarterOpening = XGrilleData.AirPressureDropDisplay(XGrilleData.AirPressureDropExhaustAir25Percent)
-                pressureLevelKvsQuarterOpening = XGrilleData.SoundPowerLevelDisplay(XGrilleData.SoundPowerLevelExhaustAir25Percent)
+                pressureDropKvsFullOpening = XGrilleData.AirPressureDropDisplay(XGrilleData.AirPressureDropExhaustAir100Percent.Value)
+                pressureLevelKvsFullOpening = XGrilleData.SoundPowerLevelDisplay(XGrilleData.SoundPowerLevelExhaustAir100Percent.Value)
+                pressureDropKvsHalfOpening = XGrilleData.AirPressureDropDisplay(XGrilleData.AirPressureDropExhaustAir50Percent.Value)
+                pressureLevelKvsHalfOpening = XGrilleData.SoundPowerLevelDisplay(XGrilleData.SoundPowerLevelExhaustAir50Percent.Value)
+                pressureDropKvsQuarterOpening = XGrilleData.AirPressureDropDisplay(XGrilleData.AirPressureDropExhaustAir25Percent.Value)
+                pressureLevelKvsQuarterOpening = XGrilleData.SoundPowerLevelDisplay(XGrilleData.SoundPowerLevelExhaustAir25Percent.Value)
 
             Case "supplyAirDataSource"
-                pressureDropKvsFullOpening = XGrilleData.AirPressureDropDisplay(XGrilleData.AirPressureDropSupplyAir100Percent)
-                pressureLevelKvsFullOpening = XGrilleData.SoundPowerLevelDisplay(XGrilleData.SoundPowerLevelSupplyAir100Percent)
-                pressureDropKvsHalfOpening = XGrilleData.AirPressureDropDisplay(XGrilleData.AirPressureDropSupplyAir50Percent)
-                pressureLevelKvsHalfOpening = XGrilleData.SoundPowerLevelDisplay(XGrilleData.SoundPowerLevelSupplyAir50Percent)
-                pressureDropKvsQuarterOpening = XGrilleData.AirPressureDropDisplay(XGrilleData.AirPressureDropSupplyAir25Percent)
-                pressureLevelKvsQuarterOpening = XGrilleData.SoundPowerLevelDisplay(XGrilleData.SoundPowerLevelSupplyAir25Percent)
+                pressureDropKvsFullOpening = XGrilleData.AirPressureDropDisplay(XGrilleData.AirPressureDropSupplyAir100Percent.Value)
+                pressureLevelKvsFullOpening = XGrilleData.SoundPowerLevelDisplay(XGrilleData.SoundPowerLevelSupplyAir100Percent.Value)
+                pressureDropKvsHalfOpening = XGrilleData.AirPressureDropDisplay(XGrilleData.AirPressureDropSupplyAir50Percent.Value)
+                pressureLevelKvsHalfOpening = XGrilleData.SoundPowerLevelDisplay(XGrilleData.SoundPowerLevelSupplyAir50Percent.Value)
+                pressureDropKvsQuarterOpening = XGrilleData.AirPressureDropDisplay(XGrilleData.AirPressureDropSupplyAir25Percent.Value)
+                pressureLevelKvsQuarterOpening = XGrilleData.SoundPowerLevelDisplay(XGrilleData.SoundPowerLevelSupplyAir25Percent.Value)
         End Select
 
         ' These column names must match the FieldName values of the designer's grid columns, or

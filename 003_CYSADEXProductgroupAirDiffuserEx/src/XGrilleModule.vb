@@ -33,7 +33,7 @@ Public Class XGrilleModule
     ''' </summary>
     ''' <param name="productData">The model to use for initialization</param>
     ''' <returns>A new instance of <see cref="XGrillePage" />. This will never return null.</returns>
-    Protected Overrides Function CreateProductPage(ByVal productData As IProductData) As Core.Services.UI.ProductPage
+    Protected Overrides Function CreateProductPage(ByVal productData As IProductData) As ProductPage
 
         If productData Is Nothing Then
             Throw New ArgumentNullException(NameOf(productData))

@@ -241,6 +241,46 @@ Imports CYSADEX.Core.Extensions
         mmUnit = DistanceMilliMeter
         ValueNoUnit = Number
         eNONE = None
+        eUnitVolumeFlowNormal = AirVolumeflowDiffuser
+        eVolumenstrom = AirVolumeflowDiffuser
+        eVolumeflow = AirVolumeflowDiffuser
+        eVolumetricFlow = AirVolumeflowDiffuser
+        MASSEFLUSS = AirVolumeflowDiffuser
+        eUnitAirspecificVolumeflow = AirVolumeflowSlot
+        eVolumenstromstrahlklassisch = AirVolumeflowSlot
+        eVolumeflowPerMeter = AirVolumeflowSlot
+        eVolumetricFlowPerM = AirVolumeflowSlot
+        eUnitLength = DistanceMeter
+        eLaenge = DistanceMeter
+        LAENGE = DistanceMeter
+        eDistanceDuct = DistanceMeter
+        m = DistanceMeter
+        eLength_mm = DistanceMilliMeter
+        eUnitTemperatureDifference = TemperatureRelativ
+        eTemperaturdifferenz = TemperatureRelativ
+        TEMPERATURDIFFERENZ = TemperatureRelativ
+        eTemperatureDifference = TemperatureRelativ
+        eTemperatureDiff = TemperatureRelativ
+        eTemperature = TemperatureRelativ
+        eUnitAirTemp = TemperatureRelativ
+        u_Deltat = TemperatureRelativ
+        u_Temperatur_d = TemperatureRelativ
+        eUnitVelocity = AirVelocity
+        eGeschwindigkeit = AirVelocity
+        eAirVelocity = AirVelocity
+        u_Geschwindigkeit = AirVelocity
+        u_Geschwindigkeit_l = AirVelocity
+        eUnitAUnbewerteterSchallleistungspegel = SoundPowerLevel
+        eSchallleistungspegel = SoundPowerLevel
+        eSoundPressure = SoundPowerLevel
+        eUnitSchalleistungskorrektur = LWNC
+        eNC = LWNC
+        eUnitDruckabfall = AirPressureDrop
+        eDruckabfall = AirPressureDrop
+        eArea = Area
+        u_AreaGeo = Area
+        eNothing = Number
+        _1_Jahr = AirChangeRate
     End Enum
 
 #End Region

@@ -19,7 +19,7 @@ Imports System.Runtime.Serialization
 <Serializable()>
 <DataContract()>
 Public Class AirDiffusersOrdercode
-    Inherits Ordercode
+    Inherits Tools.OrderCode.Ordercode
 
     ''' <summary>
     ''' Holds the VSD front as "adjustment/length x active x offset x offset/cover", for example
@@ -1347,6 +1347,36 @@ Public Class AirDiffusersOrdercode
 
         Return bResult
     End Function
+
+    Public Overrides ReadOnly Property Valid(Serie As String) As Boolean
+        Get
+            Return True
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property VDI730_Filename As String
+        Get
+            Return String.Empty
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property VDI800 As String
+        Get
+            Return String.Empty
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property VDI900_Filename As String
+        Get
+            Return String.Empty
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property VDI970_Filename As String
+        Get
+            Return String.Empty
+        End Get
+    End Property
 
     Public Overrides Function UnlockOCSignatureForWizardObject(part As Integer, partOption As OrdercodeOptionsLegacy, signature As String) As Boolean
         Select Case Me.Serie

@@ -14,7 +14,7 @@ Public Class VolumeFlowSlots
 
     End Sub
 
-    Public Property ll As Panel
+    Public Property VolumeFlowSlots As Panel
         Get
             Return pnlVolumeFlowSlots
         End Get

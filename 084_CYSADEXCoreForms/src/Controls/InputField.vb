@@ -662,11 +662,17 @@ Namespace Controls
         Public Enum eLabelDimensions
             WithDimensions
             WithOutDimensions
+            eLabelNormal = WithDimensions
+            eDisplayUnit = WithDimensions
+            eDefaultWidth = WithDimensions
+            eLabelNone = WithOutDimensions
+            eNone = WithOutDimensions
         End Enum
 
         Public Enum eLabelRange
             WithRange
             WithOutRange
+            eLeft = WithRange
         End Enum
 
         Public Enum eInputFieldStyle
@@ -679,6 +685,7 @@ Namespace Controls
             ComboBoxWithCheckboxBehind
             ComboBoxWithRadiobutton
             Min_Max_ValueComboBoxNew = ComboBoxWithCheckbox
+            eUnitType = Standard
         End Enum
 
         Public Enum eFields

@@ -32,6 +32,10 @@ Partial Public Class AirDiffuserCalculator
         Punkt
         Linie
         Kugel
+        eReiheDrall = Punkt
+        eReiheGemischt = Linie
+        eReiheWandstrahl = Linie
+        eReiheFreistrahl = Kugel
     End Enum
 
     ''' <summary>

@@ -74,5 +74,6 @@ Public Enum AccessState
     Opened = RelevantChangeable
     Closed = RelevantNotChangeable
     Read_Write = RelevantChangeable
+    AvailableToFreeSelect = RelevantChangeable
 End Enum
 End Namespace
