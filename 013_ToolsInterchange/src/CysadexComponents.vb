@@ -231,6 +231,7 @@ Public Enum eOrderCodePart
     MaterialSplitter = 157
     MaterialCore = 158
     MaterialCover = 159
+    O_Code_Part_O = Attachment
 End Enum
 
 #End Region

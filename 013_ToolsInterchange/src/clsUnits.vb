@@ -281,6 +281,16 @@ Imports CYSADEX.Core.Extensions
         u_AreaGeo = Area
         eNothing = Number
         _1_Jahr = AirChangeRate
+        VOLL = AirVolumeflowDiffuser
+        UnitVolumeFlow = AirVolumeflowDiffuser
+        m3_s = AirVolumeflowDiffuser
+        STANDARD = AirVolumeflowDiffuser
+        pascl = AirPressureDropLabControl
+        UnitPressuredrop = AirPressureDropLabControl
+        UnitSoundPower = SoundPowerLevel
+        dB_A = SoundPowerLevel
+        DB_LPA = SoundPowerLevel
+        UnitDecibel = Decibel
     End Enum
 
 #End Region
@@ -312,6 +322,7 @@ Imports CYSADEX.Core.Extensions
         Surface = None
         Min = Low
         Max = High
+        Up = High
     End Enum
 
     Public Enum eRoundMethod

@@ -108,5 +108,6 @@ Public Enum OrderCodePart
     cHeatExchangerConnection = HEConnection
     cOutlet = AirDischarge
     cLouvre = AirLeadingBlades
+    O_Code_Part_O = Attachment
 
 End Enum

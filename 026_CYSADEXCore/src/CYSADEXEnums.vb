@@ -52,6 +52,7 @@ Public Enum PriceType
     Undefined = Complete
     Surchage = Complete
     BasicPrice = BaseProduct
+    Extern = Complete
 End Enum
 
 ''' <summary>
@@ -103,6 +104,7 @@ Public Enum PriceModification
     PriceUnit = [Default]
     Normal = [Default]
     Value = [Default]
+    Unit = [Default]
 End Enum
 
 ''' <summary>

@@ -401,7 +401,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' The order code of the product; each product group keeps its own.
     ''' </summary>
-    Public MustOverride Property OrderCode As Tools.Interchange.OrderCode.IOrdercodeBase
+    Public MustOverride Property OrderCode As Tools.Interchange.OrderCode.IOrdercodeBase Implements IProductDataBase.OrderCode
 
     ''' <summary>
     ''' The order code as the project sees it.
@@ -660,7 +660,7 @@ Public MustInherit Class ProductData
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Property QuantityForCalculation As Integer
+    Public Property QuantityForCalculation As Integer Implements IProductDataBase.QuantityForCalculation
         Get
             Return _QuantityForCalculation
         End Get
@@ -684,7 +684,7 @@ Public MustInherit Class ProductData
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Property Quantity As Integer Implements IProductData.Quantity
+    Public Property Quantity As Integer Implements IProductData.Quantity, IProductDataBase.Quantity
         Get
             Return _Quantity
         End Get
@@ -717,7 +717,7 @@ Public MustInherit Class ProductData
 
     Protected _Volumeflow As MinMaxValue
 
-    Public Overridable Property Volumeflow As MinMaxValue
+    Public Overridable Property Volumeflow As MinMaxValue Implements IProductDataBase.Volumeflow
         Get
             Return _Volumeflow
         End Get

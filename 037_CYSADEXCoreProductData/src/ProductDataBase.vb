@@ -87,4 +87,12 @@ Public Interface IProductDataBase
     ''' implementation.
     ''' </summary>
     Function SetSubProductPrices(prices As IDictionary(Of PriceKey, IPrice)) As Integer
+
+    ''' <summary>
+    ''' The order code, the volume flow and the quantities the calculation reads.
+    ''' </summary>
+    Property OrderCode As Tools.Interchange.OrderCode.IOrdercodeBase
+    Property Volumeflow As MinMaxValue
+    Property QuantityForCalculation As Integer
+    Property Quantity As Integer
 End Interface

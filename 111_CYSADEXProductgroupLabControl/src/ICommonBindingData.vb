@@ -7,4 +7,7 @@ Public Interface ICommonBindingData
     Inherits INotifyPropertyChanged
 
     Sub RemoveEventHandler()
+
+    ReadOnly Property IsPanelExpanded As Boolean
+    ReadOnly Property IsProductSubItem As Boolean
 End Interface

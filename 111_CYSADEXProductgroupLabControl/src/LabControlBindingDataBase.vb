@@ -388,6 +388,27 @@ Public MustInherit Class LabControlBindingDataBase
     Protected MustOverride Sub SetSeriesData()
 
     ''' <summary>
+    ''' Series with cladding and silencer, the size, and title and visibility of the volume-flow slots
+    ''' V1 to V6, as each series reads them from its order code.
+    ''' </summary>
+    Public MustOverride Property SerieCladdingAndSilencer As String Implements ILabControlBindingData.SerieCladdingAndSilencer
+    Public MustOverride Property Size As String Implements ILabControlBindingData.Size
+    Public MustOverride ReadOnly Property V1Visible As Boolean Implements ILabControlBindingData.V1Visible
+    Public MustOverride ReadOnly Property V1Titel As String Implements ILabControlBindingData.V1Titel
+    Public MustOverride ReadOnly Property V2Visible As Boolean Implements ILabControlBindingData.V2Visible
+    Public MustOverride ReadOnly Property V2Titel As String Implements ILabControlBindingData.V2Titel
+    Public MustOverride ReadOnly Property V3Visible As Boolean Implements ILabControlBindingData.V3Visible
+    Public MustOverride ReadOnly Property V3Titel As String Implements ILabControlBindingData.V3Titel
+    Public MustOverride ReadOnly Property V3RangeMin As Double Implements ILabControlBindingData.V3RangeMin
+    Public MustOverride ReadOnly Property V3RangeMax As Double Implements ILabControlBindingData.V3RangeMax
+    Public MustOverride ReadOnly Property V4Visible As Boolean Implements ILabControlBindingData.V4Visible
+    Public MustOverride ReadOnly Property V4Titel As String Implements ILabControlBindingData.V4Titel
+    Public MustOverride ReadOnly Property V5Visible As Boolean Implements ILabControlBindingData.V5Visible
+    Public MustOverride ReadOnly Property V5Titel As String Implements ILabControlBindingData.V5Titel
+    Public MustOverride ReadOnly Property V6Visible As Boolean Implements ILabControlBindingData.V6Visible
+    Public MustOverride ReadOnly Property V6Titel As String Implements ILabControlBindingData.V6Titel
+
+    ''' <summary>
     ''' Returns the visibility state of the control V1
     ''' </summary>
     ''' <returns>Boolean</returns>
@@ -1175,7 +1196,7 @@ Public MustInherit Class LabControlBindingDataBase
             If silencerIsNotValid Then
                 ' The silencer and its filter are reset together so the next calculation no
                 ' longer filters on the rejected silencer.
-                _model.SetSilencer(Nothing)
+                _model.SetSilencerData(Nothing)
                 _model.SilencerfilterResult = "o"
             End If
             _AdjustmentsMadeDuringCalculation = True

@@ -198,7 +198,7 @@ Friend Class LabControlControlComponentLayout
         ' cmbModule_EditValueChanged stores the selection instead.
         Me.cmbModule.DataBindings.Add("EditValue", Me._BindingData, "CurrentModule",
                                       formattingEnabled:=False,
-                                      dataSourceUpdateMode:=DataSourceUpdateMode.Never)
+                                      updateMode:=DataSourceUpdateMode.Never)
         Me.cmbModule.Properties.DisplayMember = "Description"
 
         Me.cmbModule.Properties.Columns.Clear()
@@ -224,7 +224,7 @@ Friend Class LabControlControlComponentLayout
         ' the selection.
         Me.cmbController.DataBindings.Add("EditValue", Me._BindingData, "CurrentDeviceFunction",
                                           formattingEnabled:=False,
-                                          dataSourceUpdateMode:=DataSourceUpdateMode.Never)
+                                          updateMode:=DataSourceUpdateMode.Never)
         Me.cmbController.Properties.DisplayMember = "Description"
 
         Me.cmbController.Properties.Columns.Clear()
@@ -247,7 +247,7 @@ Friend Class LabControlControlComponentLayout
         ' the same property.
         Me.cmbAdditionalFunctions.DataBindings.Add("EditValue", Me._BindingData, "CurrentAdditionalFunction",
                                                    formattingEnabled:=False,
-                                                   dataSourceUpdateMode:=DataSourceUpdateMode.OnPropertyChanged)
+                                                   updateMode:=DataSourceUpdateMode.OnPropertyChanged)
         Me.cmbAdditionalFunctions.Properties.DisplayMember = "Description"
 
         Me.cmbAdditionalFunctions.Properties.Columns.Clear()
@@ -268,7 +268,7 @@ Friend Class LabControlControlComponentLayout
         Me.cmbExtFlowRateSignatures.Properties.DataSource = Me._BindingData.ExtFlowRateSpecSignatures
         Me.cmbExtFlowRateSignatures.DataBindings.Add("EditValue", Me._BindingData, "CurrentExtFlowRateSpecification",
                                                    formattingEnabled:=False,
-                                                   dataSourceUpdateMode:=DataSourceUpdateMode.OnPropertyChanged)
+                                                   updateMode:=DataSourceUpdateMode.OnPropertyChanged)
         Me.cmbExtFlowRateSignatures.Properties.DisplayMember = "Description"
 
         Me.cmbExtFlowRateSignatures.Properties.Columns.Clear()

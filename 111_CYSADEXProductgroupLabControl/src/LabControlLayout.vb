@@ -685,7 +685,7 @@ Partial Class LabControlLayout
             For Each band As DevExpress.XtraGrid.Views.BandedGrid.GridBand In Me.gridviewVFCSelection.Bands
                 For Each col As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn In band.Columns
                     If col.Name.Contains("Serie") Then
-                        bandwidth = CInt(Math.Floor((setwidth - col.GetBestWidth()) / counter))
+                        bandwidth = CInt(System.Math.Floor((setwidth - col.GetBestWidth()) / counter))
                         sizewidth = col.GetBestWidth()
                         GoTo exitloop
                     End If
@@ -899,7 +899,7 @@ exitloop:
         If isWithinLabControl Then
             ' For example, a nominal width range of 100 to 251 gives floor(175.5) = 175 for every
             ' option whose signature key is not "Unit".
-            midNominalWidth = CInt(Math.Floor((nominalWidthMinInt + nominalWidthMaxInt) / 2))
+            midNominalWidth = CInt(System.Math.Floor((nominalWidthMinInt + nominalWidthMaxInt) / 2))
             For Each nominalWidthOrderCodeOption As IOrderCodeOption In newControllerOrdercode.GetPart("08").GetOptions()
                 If nominalWidthOrderCodeOption.CurrentSignature.SignaturKey <> "Unit" Then
                     nominalWidthOrderCodeOption.SetCurrentSignatureValue(midNominalWidth, True)

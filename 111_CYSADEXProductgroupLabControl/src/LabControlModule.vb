@@ -113,6 +113,7 @@ Public Class LabControlModule
                 res.QuantityForCalculation = 1
                 res.Quantity = 1
 
+#If PRODUCTGROUP_SILENCERS Then
                 Dim calc As New clsSilencers
 
                 If calc.Calculate(res) = False Then
@@ -120,6 +121,7 @@ Public Class LabControlModule
                 End If
 
                 calc.Dispose()
+#End If
 
             End If
             Return res
@@ -166,7 +168,7 @@ Public Class LabControlModule
 
         Dim ds = ServiceLocator.Current.GetInstance(Of IDataService)
 
-        Dim code = ds.GetDefaultOrderCodeBySerie(series, OrderCode.eProductGroupType.SilencersVFC.ToString)
+        Dim code = ds.GetDefaultOrderCodeBySerie(series, Tools.Interchange.OrderCode.eProductGroupType.SilencersVFC.ToString)
         Dim originalOrderCode = CType(code.OriginalOrderCode, IOrderCode)
         ' Options und Spheres auf Subproduct umstellen
         For Each name As String In OCService.GetInstance.GetAllRuleSetNames(originalOrderCode)
@@ -174,7 +176,7 @@ Public Class LabControlModule
         Next
         originalOrderCode.GetPart("02").GetOption("01").SetCurrentSignatureValue(size, True)
 
-        Return ds.GetDataBySerie(Of IProductData)(code, OrderCode.eProductGroupType.SilencersVFC.ToString).CloneDataContract
+        Return ds.GetDataBySerie(Of IProductData)(code, Tools.Interchange.OrderCode.eProductGroupType.SilencersVFC.ToString).CloneDataContract
 
     End Function
 
@@ -473,7 +475,7 @@ Public Class LabControlModule
 
             Dim silencerData = GetSilencersData(series, insulationThickness, nominalWidth, length, volumeFlow, connection)
 
-            _LabControlData.SetSilencer(New LabControlSilencerData(silencerData, "SubPosition"))
+            _LabControlData.SetSilencerData(New LabControlSilencerData(silencerData, "SubPosition"))
 
             RefreshAccessoriesButtonsText()
             SetDirtyFlag()
@@ -488,7 +490,7 @@ Public Class LabControlModule
 
         Try
 
-            _LabControlData.SetSilencer(New LabControlSilencerData(GetSilencersVfcData(series, size), "SubPosition"))
+            _LabControlData.SetSilencerData(New LabControlSilencerData(GetSilencersVfcData(series, size), "SubPosition"))
             RefreshAccessoriesButtonsText()
             SetDirtyFlag()
 
@@ -501,7 +503,7 @@ Public Class LabControlModule
     Private Sub ModuleLayout_SelectionWithoutSilencer() Handles _ModuleLayout.SelectionWithoutSilencer
 
         ' Nothing means "without silencer", which the button text shows after the refresh.
-        _LabControlData.SetSilencer(Nothing)
+        _LabControlData.SetSilencerData(Nothing)
         RefreshAccessoriesButtonsText()
         SetDirtyFlag()
 

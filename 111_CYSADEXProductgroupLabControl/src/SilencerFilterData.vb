@@ -79,7 +79,7 @@ Friend Class SilencerFilterData
 		' "-Ex" is removed before matching, so a series and its "-Ex" variant find the same
 		' rows. A row matches when the VFC column contains the series followed by a semicolon
 		' anywhere.
-		Dim vfcSilencers As IEnumerable(Of VFC_SilencersLegacy) = Zalnero.GetLegacy_VFC_Silencers(New AndCondition(New LikeCondition(VFC_SilencersLegacy.Column.VFC, Series.Replace("-Ex", "") & ";", LikePlaceholder.Both)))
+		Dim vfcSilencers As IEnumerable(Of VFC_SilencersLegacy) = Zalnero.GetLegacy_VFC_Silencers(New AndCondition(New LikeCondition(VFC_SilencersLegacy.Column.InternalName, Series.Replace("-Ex", "") & ";", LikePlaceholder.Both)))
 		Dim res As OrdercodeOptionsLegacy
 		Dim vfcSilencerData As IEnumerable(Of OrdercodeOptionsLegacy)
 
@@ -97,7 +97,7 @@ Friend Class SilencerFilterData
 			'CSL should not be used for silencer calculation
                If Not vfcSilencerItem.VFCOnly Then
                    vfcSilencerData = Zalnero.GetLegacy_OrdercodeOptions(
-                       New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.SeriesName, vfcSilencerItem.DisplayName)))
+                       New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, vfcSilencerItem.DisplayName)))
                    ' Expects at least one option row for the display name. Serie is taken from
                    ' the first row.
                    res = vfcSilencerData.FirstOrDefault()

@@ -84,7 +84,7 @@ Friend Class SilencerLayout
 		End If
 
 		' binding data previously created
-		Me.ctlSilencer.BindingData(False) = _BindingData
+		Me.ctlSilencer.DataBindingObject(False) = _BindingData
 
 		' Handlers and bindings must exist before the forced refresh below. An empty property
 		' name stands for all properties.
@@ -139,7 +139,7 @@ Friend Class SilencerLayout
 		If Not _refreshing Then
 			_refreshing = True
 
-			Me.ctlSilencer.BindingData(False) = _BindingData
+			Me.ctlSilencer.DataBindingObject(False) = _BindingData
 
 			RaiseEvent Recalculate()
 

@@ -5,6 +5,8 @@
 Public Class TvmVariBindingData
   Inherits LabControlBindingDataBase
 
+  Private ReadOnly translator As CYSADEX.Core.ITranslatingService
+
 #Region "CONSTRUCTION"
   Public Sub New(ByVal model As Data.LabControlData)
     MyBase.New(model)

@@ -19,7 +19,7 @@ Public Class TvrVariBindingData
         CurrentSilencerFilterResult = _model.SilencerfilterResult
 
         ' validate after database values were set
-        Me.AdjustOrdercodeChanges(initialize:=True)
+        Me.AdjustOrdercodeChanges(True)
     End Sub
     'Modelbindung
 #Region "Filter-Dropdowns"

@@ -349,6 +349,10 @@ End Class
 Friend Class TvmVariControlComponentBindingData
     Inherits VariControlControlComponentBindingDataBase
 
+    Public Sub New(Model As LabControlData)
+        MyBase.New(Model)
+    End Sub
+
     Private sigAirquality As ISignature
 
     Protected Overrides ReadOnly Property AirQualitySignatures As List(Of ISignature)

@@ -118,8 +118,8 @@ Friend Class VariControlDecisionMachine
 				' Table literals are mapped to stored values: 'None' to ' ', 'False' to '0',
 				' 'True' to '1'. For example, "X = 'True'" becomes "X = '1'".
 				conditions.Add(
-					AndCondition.[New](
-						StringCondition.[New](
+					New AndCondition(
+						New StringCondition(
 						DirectCast(Nothing, [Enum]),
 						selectedOption.Selection.Replace("'None'", "' '").Replace("'False'", "'0'").Replace("'True'", "'1'")
 						)
@@ -132,10 +132,10 @@ Friend Class VariControlDecisionMachine
 		' remain. Otherwise no air filter applies.
 		If isAirContaminated Then
 			conditions.Add(
-			AndCondition.[New](
-				OrCondition.[New](
-					EqualCondition.[New](VFC_ComponentsLegacy.Column.AirQuality, "c"),
-					NullCondition.[New](VFC_ComponentsLegacy.Column.AirQuality)
+			New AndCondition(
+				New OrCondition(
+					New EqualCondition(VFC_ComponentsLegacy.Column.AirQuality, "c"),
+					New NullCondition(VFC_ComponentsLegacy.Column.AirQuality)
 				)
 			)
 		)
@@ -150,23 +150,23 @@ Friend Class VariControlDecisionMachine
 			TorqueMin = "0"
 		Else
 			MotorIsPresent = Zalnero.GetLegacy_VFC_Series(
-					AndCondition.[New](
-						EqualCondition.[New](VFC_SeriesLegacy.Column.Series, _series),
-						EqualCondition.[New](VFC_SeriesLegacy.Column.Size, size)
+					New AndCondition(
+						New EqualCondition(VFC_SeriesLegacy.Column.Series, _series),
+						New EqualCondition(VFC_SeriesLegacy.Column.Size, size)
 					)).FirstOrDefault().Torque
 
 			TorqueMin = MotorIsPresent.ToString
 		End If
 
 		conditions.Add(
-		AndCondition.[New](
-			LikeCondition.[New](VFC_ComponentsLegacy.Column.Usage, _series, LikePlaceholder.Both),
-			GreaterThanCondition.[New](VFC_ComponentsLegacy.Column.Torque, TorqueMin, True, True)
+		New AndCondition(
+			New LikeCondition(VFC_ComponentsLegacy.Column.Usage, _series, LikePlaceholder.Both),
+			New GreaterThanCondition(VFC_ComponentsLegacy.Column.Torque, TorqueMin, True)
 		)
 	)
 
 		For Each comp As VFC_ComponentsLegacy In Zalnero.GetLegacy_VFC_Components(
-		AndCondition.[New](
+		New AndCondition(
 			conditions.ToArray
 		)
 	)
@@ -204,9 +204,9 @@ Friend Class VariControlDecisionMachine
 
 			' The trailing ";" stops a series from matching longer names that start with it.
 			' For example, "AB" matches "AB;" but not "ABC;".
-			Dim conditions As IWhereCondition = AndCondition.[New](
-			LikeCondition.[New](VFC_OptionsLegacy.Column.Series, (series & ";"), LikePlaceholder.Both),
-			EqualCondition.[New](VFC_OptionsLegacy.Column.Sequence, (i + 1).ToString)
+			Dim conditions As IWhereCondition = New AndCondition(
+			New LikeCondition(VFC_OptionsLegacy.Column.Series, (series & ";"), LikePlaceholder.Both),
+			New EqualCondition(VFC_OptionsLegacy.Column.Sequence, (i + 1).ToString)
 			)
 
 			For Each irow As VFC_OptionsLegacy In Zalnero.GetLegacy_VFC_Options(
@@ -245,7 +245,7 @@ Friend Class VariControlDecisionMachine
 	''' the row type must expose those property names.
 	''' </summary>
 	Private Sub loadDefaultOptions(series As String)
-		For Each defaultComponentFilter As VFC_DefaultComponentFilterLegacy In Zalnero.GetLegacy_VFC_DefaultComponentFilter(AndCondition.[New](LikeCondition.[New](VFC_DefaultComponentFilterLegacy.Column.Series, series & ";", LikePlaceholder.Both)))
+		For Each defaultComponentFilter As VFC_DefaultComponentFilterLegacy In Zalnero.GetLegacy_VFC_DefaultComponentFilter(New AndCondition(New LikeCondition(VFC_DefaultComponentFilterLegacy.Column.Series, series & ";", LikePlaceholder.Both)))
 			Dim componentOptions As New List(Of VariControlOption)()
 
 			Dim previousCode As String = getInitialPreviousCode()

@@ -251,7 +251,7 @@ Partial Class VolumeflowLayout
     ''' InternalValue of 1.234.
     ''' </summary>
     Private Sub ResetInvalidInputData(ByRef value As Double, ByVal field As InputControl)
-        If If(Double.IsNaN(value), Double.NaN, Math.Round(value, field.DecimalPlaces)) <> field.EditValueAsInternalUnit OrElse value <> field.InternalValue Then
+        If If(Double.IsNaN(value), Double.NaN, System.Math.Round(value, field.DecimalPlaces)) <> field.EditValueAsInternalUnit OrElse value <> field.InternalValue Then
             value = Double.NaN
         End If
     End Sub

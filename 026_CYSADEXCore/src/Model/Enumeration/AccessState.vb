@@ -75,5 +75,22 @@ Public Enum AccessState
     Closed = RelevantNotChangeable
     Read_Write = RelevantChangeable
     AvailableToFreeSelect = RelevantChangeable
+    r = Hidden
+    Hide = Hidden
+    HideMe = Hidden
+    HideDeactivate = Hidden
+    Suppressed = Hidden
+    Forbidden = Hidden
+    ACS_HIDDEN = Hidden
+    [Optional] = RelevantChangeable
+    ACS_AVAILABLE = RelevantChangeable
+    Freely = RelevantChangeable
+    PartlyFreely = NotRelevantChangeable
+    Rules = RelevantNotChangeable
+    Obligate = RelevantNotChangeable
+    ACS_MANDATORY = RelevantNotChangeable
+    PreConfigured = RelevantNotChangeable
+    PRESELECTED = RelevantNotChangeable
+    Inactive = NotRelevant
 End Enum
 End Namespace

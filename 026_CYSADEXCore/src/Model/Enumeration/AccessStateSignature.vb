@@ -44,5 +44,6 @@ Public Enum AccessStateSignature
     Disable = UnSelectable
     DisabledDynamic = UnSelectable
     Viable = Selectable
+    AccessStateSignatureAvailable = Selectable
 End Enum
 End Namespace
