@@ -903,7 +903,7 @@ Public Class ProjectService
 
     Private Function ReadDataFromXml(xmlData As String) As Positions.IData
         Dim serializer As New NetDataContractSerializer With {.AssemblyFormat = Formatters.FormatterAssemblyStyle.Simple}
-        Using stringReaderOrdercodes As New StringReader(xmlData.ToString)
+        Using stringReaderOrdercodes As New StringReader(WithClrTypes(xmlData))
             Using xmlReaderOrdercodes As XmlReader = XmlReader.Create(stringReaderOrdercodes)
                 Try
                     Return DirectCast(serializer.ReadObject(xmlReaderOrdercodes), Positions.IData)
@@ -913,6 +913,35 @@ Public Class ProjectService
             End Using
         End Using
         Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The CLR types of the strings, numbers and other primitives that an Object member holds, by
+    ''' the xsi:type name the serializer writes for them under Mono.
+    ''' </summary>
+    Private Shared ReadOnly PrimitiveTypes As New Dictionary(Of String, Type) From {
+        {"string", GetType(String)}, {"int", GetType(Integer)}, {"long", GetType(Long)}, {"short", GetType(Short)},
+        {"unsignedByte", GetType(Byte)}, {"double", GetType(Double)}, {"float", GetType(Single)},
+        {"decimal", GetType(Decimal)}, {"boolean", GetType(Boolean)}, {"dateTime", GetType(Date)},
+        {"guid", GetType(Guid)}, {"char", GetType(Char)}}
+
+    ''' <summary>
+    ''' Mono's NetDataContractSerializer writes a primitive held in an Object member with its xsi:type
+    ''' only, but reads such a member by its z:Type and z:Assembly; these are added where missing.
+    ''' </summary>
+    Private Shared Function WithClrTypes(xmlData As String) As String
+        Dim z As XNamespace = "http://schemas.microsoft.com/2003/10/Serialization/"
+        Dim xsi As XNamespace = "http://www.w3.org/2001/XMLSchema-instance"
+        Dim xdoc = XDocument.Parse(xmlData, LoadOptions.PreserveWhitespace)
+        For Each element In xdoc.Descendants().Where(Function(e) e.Attribute(xsi + "type") IsNot Nothing AndAlso e.Attribute(z + "Type") Is Nothing)
+            Dim name = element.Attribute(xsi + "type").Value.Split(":"c)
+            Dim ns = If(name.Length > 1, element.GetNamespaceOfPrefix(name(0)), element.GetDefaultNamespace())
+            Dim clrType As Type = Nothing
+            If (ns = "http://www.w3.org/2001/XMLSchema" OrElse ns = z) AndAlso PrimitiveTypes.TryGetValue(name.Last, clrType) Then
+                element.Add(New XAttribute(z + "Type", clrType.FullName), New XAttribute(z + "Assembly", "0"))
+            End If
+        Next
+        Return xdoc.ToString(SaveOptions.DisableFormatting)
     End Function
 
     Private Function ConvertToString(data As Positions.IData) As String
