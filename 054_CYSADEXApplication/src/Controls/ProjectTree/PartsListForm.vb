@@ -346,12 +346,19 @@ Friend Class PartsListForm
         ' Visibility of the three price columns follows DoGetPrices(False).
         Dim showPrices As Boolean = _priceService.DoGetPrices(False)
         Dim unitsSettings As SettingsUnitsData = ServiceLocator.Current.GetInstance(Of ISettingsService)().GetSettings(Of SettingsUnitsData)(Nothing)
-        Dim culture As New Globalization.CultureInfo(String.Format("{0}-{1}", unitsSettings.TwoLetterISOLanguageName, If(_priceService?.CurrentPriceList?.CompanyCountryIso2Letter, unitsSettings.CountryObject.Iso2LetterCode)))
+        Dim country As String = If(_priceService?.CurrentPriceList?.CompanyCountryIso2Letter, unitsSettings.CountryObject.Iso2LetterCode)
+        Dim culture As Globalization.CultureInfo
+        Try
+            culture = New Globalization.CultureInfo(String.Format("{0}-{1}", unitsSettings.TwoLetterISOLanguageName, country))
+        Catch ex As Globalization.CultureNotFoundException
+            ' A language and country that form no known culture ("en-DE" under Mono) take the
+            ' number and currency format of a culture of the country.
+            culture = Globalization.CultureInfo.GetCultures(Globalization.CultureTypes.SpecificCultures).First(Function(c) c.Name.EndsWith("-" & country))
+        End Try
         culture.NumberFormat.NumberDecimalSeparator = unitsSettings.Separator
         culture.NumberFormat.CurrencyDecimalSeparator = unitsSettings.Separator
         ' This changes the culture of the whole UI thread, not just this grid, until Closed
-        ' restores _currentCulture. The combined name, for example "de" and "AT" giving "de-AT",
-        ' must be a culture .NET knows, or the constructor throws.
+        ' restores _currentCulture. The combined name is, for example, "de" and "AT" giving "de-AT".
         Threading.Thread.CurrentThread.CurrentCulture = culture
         ' Cloned so the NaN symbol below applies only to the price columns and not to the thread
         ' culture.
