@@ -38,6 +38,7 @@ Public Enum CommunicationInterfaceOptions
     <OrderCodeOption("M", "M"), Description("with EM-BAC-MOD-01 expansion module Option Modbus RTU MSTP")> EMBACRTU
     <OrderCodeOption("I", "I"), Description("EM-IP for BACnet-, Modbus-IP or Web server")> EMIP
     <OrderCodeOption("R", "R"), Description("EM-IP with Real Time Clock")> EMIPRTC
+    AMLAN
 End Enum
 
 ''' <summary>
@@ -51,6 +52,8 @@ Public Enum Actuator
     ''' </summary>
     <OrderCodeOption("S", "S"), Description("Fast-running actuator 3sec.")> S
     <OrderCodeOption("SD", "SD"), Description("Fast-running actuator 3sec. with a digital interface")> SD
+    <OrderCodeOption(Undefined:=True), Description("Not Set")> NotSet
+    Fixed
 End Enum
 
 ''' <summary>
@@ -106,6 +109,8 @@ Public Enum PowerSupplyOptions
     <OrderCodeOption("-", "-"), Description("with 24 V AC")> V24
     <OrderCodeOption("U", "U"), Description("with 230 V AC and UPS via expansion module EM-TRF-USV")> V240USV
     <OrderCodeOption("T", "T"), Description("with 230 V AC via EM-TRF expansion module")> V240
+    Wall
+    RS232
 End Enum
 
 ''' <summary>
@@ -137,6 +142,8 @@ Public Enum AccessoiresOptions
     ''' </summary>
     <OrderCodeOption("D1", "D1"), OrderCodeOption("D2", "D2"), Description("Lip seal")> Lipseal
     <OrderCodeOption("G2", "G2"), OrderCodeOption("GK", "GK"), Description("Matching flange")> Counterflange
+    Containers
+    Load
 End Enum
 
 ''' <summary>
@@ -175,4 +182,9 @@ Public Enum MaterialOptions
     <OrderCodeOption("VS2", "VS2"), Description("do not use")> GalvSteelContaminatedAir
     <OrderCodeOption("P1", "P1"), Description("Powder coated")> PowderCoated
     <OrderCodeOption("PP", "PP"), Description("do not use")> PP
+    PP2
+    PVC
+    Plastic
+    Silicon
+    ElabFunctions
 End Enum

@@ -348,6 +348,13 @@
 		AdditionalSupply
 		RoomControlOutput
 		RoomControlInput
+		AnalogMeasuring
+		Communication
+		Hardware
+		UserInterface
+		Modules
+		Other
+		DeviceDB
 	End Enum
 
 End Class

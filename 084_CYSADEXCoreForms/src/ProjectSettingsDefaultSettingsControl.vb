@@ -142,7 +142,7 @@ Public Class ProjectSettingsDefaultSettingsControl
     Public Sub SetDefaultValues()
 
         ' The defaults run only once per project. Afterwards FumeCupboard.Cladding holds
-        ' CladdingOptions.NO, so later calls skip everything.
+        ' CladdingOptions.FalseValue, so later calls skip everything.
         If Not CType(project.Settings("FumeCupboard"), ProjectSetting).Cladding.HasValue Then
             For Each kvp As KeyValuePair(Of String, IProjectSetting) In project.Settings
                 ' These literal keys must match the LabControlParts names used as keys in
@@ -152,33 +152,33 @@ Public Class ProjectSettingsDefaultSettingsControl
                     Case "FumeCupboard"
                         CType(kvp.Value, ProjectSetting).Accessoires = AccessoiresOptions.Containers
                         CType(kvp.Value, ProjectSetting).Material = MaterialOptions.PP
-                        CType(kvp.Value, ProjectSetting).AutoZero = AutoZeroOptions.Software
+                        CType(kvp.Value, ProjectSetting).AutoZero = AutoZeroOptions.TrueValue
                         CType(kvp.Value, ProjectSetting).PowerSupply = PowerSupplyOptions.Wall
                         CType(kvp.Value, ProjectSetting).CommunicationInterface = CommunicationInterfaceOptions.AMLAN
-                        CType(kvp.Value, ProjectSetting).Cladding = CladdingOptions.NO
-                        CType(kvp.Value, ProjectSetting).Flange = FlangeOptions.NO
+                        CType(kvp.Value, ProjectSetting).Cladding = CladdingOptions.FalseValue
+                        CType(kvp.Value, ProjectSetting).Flange = FlangeOptions.FalseValue
                         CType(kvp.Value, ProjectSetting).Actuator = Actuator.Fixed
                     Case "VariableSupply", "RoomControlInput"
                         CType(kvp.Value, ProjectSetting).Material = MaterialOptions.PP2
-                        CType(kvp.Value, ProjectSetting).Accessoires = AccessoiresOptions.None
-                        CType(kvp.Value, ProjectSetting).AutoZero = AutoZeroOptions.Software
+                        CType(kvp.Value, ProjectSetting).Accessoires = AccessoiresOptions.Without
+                        CType(kvp.Value, ProjectSetting).AutoZero = AutoZeroOptions.TrueValue
                         CType(kvp.Value, ProjectSetting).PowerSupply = PowerSupplyOptions.Wall
                         CType(kvp.Value, ProjectSetting).CommunicationInterface = CommunicationInterfaceOptions.AMLAN
-                        CType(kvp.Value, ProjectSetting).Cladding = CladdingOptions.NO
-                        CType(kvp.Value, ProjectSetting).Flange = FlangeOptions.NO
+                        CType(kvp.Value, ProjectSetting).Cladding = CladdingOptions.FalseValue
+                        CType(kvp.Value, ProjectSetting).Flange = FlangeOptions.FalseValue
                         CType(kvp.Value, ProjectSetting).Actuator = Actuator.Fixed
                     ' Constant supply gets no AutoZero, PowerSupply, CommunicationInterface or
                     ' Actuator default.
                     Case "ConstantSupply"
                         CType(kvp.Value, ProjectSetting).Material = MaterialOptions.PVC
-                        CType(kvp.Value, ProjectSetting).Accessoires = AccessoiresOptions.None
-                        CType(kvp.Value, ProjectSetting).Cladding = CladdingOptions.NO
-                        CType(kvp.Value, ProjectSetting).Flange = FlangeOptions.NO
+                        CType(kvp.Value, ProjectSetting).Accessoires = AccessoiresOptions.Without
+                        CType(kvp.Value, ProjectSetting).Cladding = CladdingOptions.FalseValue
+                        CType(kvp.Value, ProjectSetting).Flange = FlangeOptions.FalseValue
                     ' Room exhaust gets no Cladding or Flange default.
                     Case "RoomControlOutput"
                         CType(kvp.Value, ProjectSetting).Material = MaterialOptions.PP2
-                        CType(kvp.Value, ProjectSetting).Accessoires = AccessoiresOptions.None
-                        CType(kvp.Value, ProjectSetting).AutoZero = AutoZeroOptions.Software
+                        CType(kvp.Value, ProjectSetting).Accessoires = AccessoiresOptions.Without
+                        CType(kvp.Value, ProjectSetting).AutoZero = AutoZeroOptions.TrueValue
                         CType(kvp.Value, ProjectSetting).PowerSupply = PowerSupplyOptions.Wall
                         CType(kvp.Value, ProjectSetting).CommunicationInterface = CommunicationInterfaceOptions.AMLAN
                         CType(kvp.Value, ProjectSetting).Actuator = Actuator.Fixed

@@ -123,36 +123,36 @@ Public Class ProjectSettingsDefaultSettingsEditControl
         RadioGroupCommunicationInterface.DataBindings.Add("EditValue", BindingSource, "CommunicationInterface", False, DataSourceUpdateMode.Never)
         RadioGroupCommunicationInterface.Properties.Items.Clear()
         ' NoItem is left out so it cannot be picked as a communication interface.
-        For Each e As System.Enum In (From x As System.Enum In ProjectSettingsHelper.GetEnumValues(GetType(CommunicationInterfaceOptions)) _
-                                   Where Not x.Equals(CommunicationInterfaceOptions.NoItem))
+        For Each e As System.Enum In (From x As System.Enum In CYSADEX.Core.ProjectSettingsHelper.GetEnumValues(GetType(CommunicationInterfaceOptions)) _
+                                   Where Not x.Equals(CommunicationInterfaceOptions.NotSet))
             RadioGroupCommunicationInterface.Properties.Items.Add(
-                New Controls.RadioGroupItem(e, ProjectSettingsHelper.GetDescription(e)))
+                New XtraEditors.Controls.RadioGroupItem(e, CYSADEX.Core.ProjectSettingsHelper.GetDescription(e)))
         Next
 
         RadioGroupPowerSupply.DataBindings.Clear()
         RadioGroupPowerSupply.DataBindings.Add("EditValue", BindingSource, "PowerSupply", False, DataSourceUpdateMode.Never)
         RadioGroupPowerSupply.Properties.Items.Clear()
-        For Each e As System.Enum In ProjectSettingsHelper.GetEnumValues(GetType(PowerSupplyOptions))
+        For Each e As System.Enum In CYSADEX.Core.ProjectSettingsHelper.GetEnumValues(GetType(PowerSupplyOptions))
             RadioGroupPowerSupply.Properties.Items.Add(
-                New Controls.RadioGroupItem(e, ProjectSettingsHelper.GetDescription(e)))
+                New XtraEditors.Controls.RadioGroupItem(e, CYSADEX.Core.ProjectSettingsHelper.GetDescription(e)))
         Next
 
         RadioGroupMaterial.DataBindings.Clear()
         RadioGroupMaterial.DataBindings.Add("EditValue", BindingSource, "Material", False, DataSourceUpdateMode.Never)
         RadioGroupMaterial.Properties.Items.Clear()
-        For Each e As System.Enum In ProjectSettingsHelper.GetEnumValues(GetType(MaterialOptions))
+        For Each e As System.Enum In CYSADEX.Core.ProjectSettingsHelper.GetEnumValues(GetType(MaterialOptions))
             ' AnalogMeasuring gets a narrower material list without ElabFunctions.
             If lcPart = ProjectSetting.LabControlParts.AnalogMeasuring Then
                 Select Case CType(e, MaterialOptions)
-                    Case MaterialOptions.Plastic, MaterialOptions.StainlessSteel, MaterialOptions.Silicon
+                    Case MaterialOptions.Plastic, MaterialOptions.Steel, MaterialOptions.Silicon
                         RadioGroupMaterial.Properties.Items.Add(
-                            New Controls.RadioGroupItem(e, ProjectSettingsHelper.GetDescription(e)))
+                            New XtraEditors.Controls.RadioGroupItem(e, CYSADEX.Core.ProjectSettingsHelper.GetDescription(e)))
                 End Select
             Else
                 Select Case CType(e, MaterialOptions)
-                    Case MaterialOptions.Plastic, MaterialOptions.StainlessSteel, CType(2, MaterialOptions), MaterialOptions.ElabFunctions
+                    Case MaterialOptions.Plastic, MaterialOptions.Steel, CType(2, MaterialOptions), MaterialOptions.ElabFunctions
                         RadioGroupMaterial.Properties.Items.Add(
-            New Controls.RadioGroupItem(e, ProjectSettingsHelper.GetDescription(e)))
+            New XtraEditors.Controls.RadioGroupItem(e, CYSADEX.Core.ProjectSettingsHelper.GetDescription(e)))
                 End Select
             End If
 
@@ -161,11 +161,11 @@ Public Class ProjectSettingsDefaultSettingsEditControl
         RadioGroupAccesoires.DataBindings.Clear()
         RadioGroupAccesoires.DataBindings.Add("EditValue", BindingSource, "Accessoires", False, DataSourceUpdateMode.Never)
         RadioGroupAccesoires.Properties.Items.Clear()
-        For Each e As System.Enum In ProjectSettingsHelper.GetEnumValues(GetType(AccessoiresOptions))
+        For Each e As System.Enum In CYSADEX.Core.ProjectSettingsHelper.GetEnumValues(GetType(AccessoiresOptions))
             RadioGroupAccesoires.Properties.Items.Add(
-                New Controls.RadioGroupItem(e, ProjectSettingsHelper.GetDescription(e)))
+                New XtraEditors.Controls.RadioGroupItem(e, CYSADEX.Core.ProjectSettingsHelper.GetDescription(e)))
         Next
-        Dim indexFlange As Integer = RadioGroupAccesoires.Properties.Items.GetItemIndexByValue(AccessoiresOptions.Flange)
+        Dim indexFlange As Integer = RadioGroupAccesoires.Properties.Items.GetItemIndexByValue(AccessoiresOptions.Counterflange)
         RadioGroupAccesoires.Properties.Items.Item(indexFlange).Enabled = False
 
         Translate()
@@ -174,9 +174,9 @@ Public Class ProjectSettingsDefaultSettingsEditControl
         RadioGroupActuator.DataBindings.Clear()
         RadioGroupActuator.DataBindings.Add("EditValue", BindingSource, "Actuator", False, DataSourceUpdateMode.Never)
         RadioGroupActuator.Properties.Items.Clear()
-        For Each e As System.Enum In ProjectSettingsHelper.GetEnumValues(GetType(Actuator))
+        For Each e As System.Enum In CYSADEX.Core.ProjectSettingsHelper.GetEnumValues(GetType(Actuator))
             RadioGroupActuator.Properties.Items.Add(
-                New Controls.RadioGroupItem(e, ProjectSettingsHelper.GetDescription(e)))
+                New XtraEditors.Controls.RadioGroupItem(e, CYSADEX.Core.ProjectSettingsHelper.GetDescription(e)))
         Next
     End Sub
 
@@ -241,7 +241,7 @@ Public Class ProjectSettingsDefaultSettingsEditControl
         ' disabled.
         Dim index2 As Integer = RadioGroupAccesoires.Properties.Items.GetItemIndexByValue(AccessoiresOptions.Load)
         RadioGroupAccesoires.Properties.Items.Item(index2).Enabled = True
-        Dim index3 As Integer = RadioGroupAccesoires.Properties.Items.GetItemIndexByValue(AccessoiresOptions.Flange)
+        Dim index3 As Integer = RadioGroupAccesoires.Properties.Items.GetItemIndexByValue(AccessoiresOptions.Counterflange)
         RadioGroupAccesoires.Properties.Items.Item(index3).Enabled = False
     End Sub
 
@@ -281,7 +281,7 @@ Public Class ProjectSettingsDefaultSettingsEditControl
     ''' as a flange; grayed behaves like unchecked.
     ''' </summary>
     Private Sub OnFlangeChanged(sender As Object, e As EventArgs) Handles chkFlange.CheckedChanged, chkFlange.CheckStateChanged
-        Dim index3 As Integer = RadioGroupAccesoires.Properties.Items.GetItemIndexByValue(AccessoiresOptions.Flange)
+        Dim index3 As Integer = RadioGroupAccesoires.Properties.Items.GetItemIndexByValue(AccessoiresOptions.Counterflange)
         If index3 >= 0 Then
             ' The Flange accessory stays disabled unless chkFlange is checked. In that case Load
             ' is disabled instead, and a Load selection is reset to NoItem.
@@ -289,12 +289,12 @@ Public Class ProjectSettingsDefaultSettingsEditControl
             If Me.chkFlange.CheckState = CheckState.Checked Then
                 Dim index2 As Integer = RadioGroupAccesoires.Properties.Items.GetItemIndexByValue(AccessoiresOptions.Load)
                 RadioGroupAccesoires.Properties.Items(index2).Enabled = False
-                Dim index4 As Integer = RadioGroupAccesoires.Properties.Items.GetItemIndexByValue(AccessoiresOptions.Flange)
+                Dim index4 As Integer = RadioGroupAccesoires.Properties.Items.GetItemIndexByValue(AccessoiresOptions.Counterflange)
                 RadioGroupAccesoires.Properties.Items(index4).Enabled = True
                 If Not RadioGroupAccesoires.EditValue Is Nothing AndAlso
                    Not RadioGroupAccesoires.EditValue.Equals(DBNull.Value) Then
                     If CInt(RadioGroupAccesoires.EditValue) = AccessoiresOptions.Load Then
-                        RadioGroupAccesoires.EditValue = AccessoiresOptions.NoItem
+                        RadioGroupAccesoires.EditValue = AccessoiresOptions.Without
                     End If
                 End If
             Else

@@ -54,7 +54,7 @@ Public Module ProjectSettingsHelper
 
         Dim orderCodeCladding As CladdingOptions? = Nothing
         For Each projectItem In wizard.Items.Where(
-                Function(a) a.TypeCode = AbstractItem.ItemType.ITEM OrElse a.TypeCode = AbstractItem.ItemType.PRODUCT_SUB_ITEM
+                Function(a) a.TypeCode = AbstractItem.ItemType.ProductItem OrElse a.TypeCode = AbstractItem.ItemType.ProductSubItem
                 )
             Dim orderCode = projectService.GetDataById(Of CYSADEX.Core.Model.Positions.IProductData)(projectItem.Id) _
                 .Code.GetOriginalOrderCode(Of CYSADEX.Core.Model.IOC.IOrderCode)()
@@ -69,7 +69,7 @@ Public Module ProjectSettingsHelper
                 ' Stops at the first mismatch, so later children are not read. For example, values
                 ' TRUE, TRUE, FALSE return NOT_DEFINED while the third child is being read.
                 If orderCodeCladding <> CYSADEX.Core.ProjectSettingsHelper.GetCladding(orderCode) Then
-                    Return CladdingOptions.NOT_DEFINED
+                    Return CladdingOptions.NotSet
                 End If
             End If
         Next
@@ -118,7 +118,7 @@ Public Module ProjectSettingsHelper
 
         Dim orderCodeAutozero As AutoZeroOptions? = Nothing
         For Each projectItem In wizard.Items.Where(
-                Function(a) a.TypeCode = AbstractItem.ItemType.ITEM OrElse a.TypeCode = AbstractItem.ItemType.PRODUCT_SUB_ITEM
+                Function(a) a.TypeCode = AbstractItem.ItemType.ProductItem OrElse a.TypeCode = AbstractItem.ItemType.ProductSubItem
                 )
             Dim orderCode = projectService.GetDataById(Of CYSADEX.Core.Model.Positions.IProductData)(projectItem.Id) _
                 .Code.GetOriginalOrderCode(Of CYSADEX.Core.Model.IOC.IOrderCode)()
@@ -129,7 +129,7 @@ Public Module ProjectSettingsHelper
                 orderCodeAutozero = CYSADEX.Core.ProjectSettingsHelper.GetAutozero(orderCode)
             Else
                 If orderCodeAutozero <> CYSADEX.Core.ProjectSettingsHelper.GetAutozero(orderCode) Then
-                    Return AutoZeroOptions.NOT_DEFINED
+                    Return AutoZeroOptions.NotSet
                 End If
             End If
         Next
@@ -180,8 +180,8 @@ Public Module ProjectSettingsHelper
 
         Dim orderCodeLightSwitch As LightSwitchOptions? = Nothing
         For Each projectItem In wizard.Items.Where(
-                Function(a) a.TypeCode = AbstractItem.ItemType.ITEM OrElse
-                            a.TypeCode = AbstractItem.ItemType.PRODUCT_SUB_ITEM
+                Function(a) a.TypeCode = AbstractItem.ItemType.ProductItem OrElse
+                            a.TypeCode = AbstractItem.ItemType.ProductSubItem
                 )
             Dim orderCode = projectService.GetDataById(Of CYSADEX.Core.Model.Positions.IProductData)(projectItem.Id) _
                 .Code.GetOriginalOrderCode(Of CYSADEX.Core.Model.IOC.IOrderCode)()
@@ -192,7 +192,7 @@ Public Module ProjectSettingsHelper
                 orderCodeLightSwitch = CYSADEX.Core.ProjectSettingsHelper.GetLightSwitch(orderCode)
             Else
                 If orderCodeLightSwitch <> CYSADEX.Core.ProjectSettingsHelper.GetLightSwitch(orderCode) Then
-                    Return LightSwitchOptions.NOT_DEFINED
+                    Return LightSwitchOptions.NotSet
                 End If
             End If
         Next
@@ -246,7 +246,7 @@ Public Module ProjectSettingsHelper
 
         Dim orderCodePowerSupply As PowerSupplyOptions? = Nothing
         For Each projectItem In wizard.Items.Where(
-                Function(a) a.TypeCode = AbstractItem.ItemType.ITEM OrElse a.TypeCode = AbstractItem.ItemType.PRODUCT_SUB_ITEM
+                Function(a) a.TypeCode = AbstractItem.ItemType.ProductItem OrElse a.TypeCode = AbstractItem.ItemType.ProductSubItem
                 )
             Dim orderCode = projectService.GetDataById(Of CYSADEX.Core.Model.Positions.IProductData)(projectItem.Id) _
                 .Code.GetOriginalOrderCode(Of CYSADEX.Core.Model.IOC.IOrderCode)()
@@ -257,7 +257,7 @@ Public Module ProjectSettingsHelper
                 orderCodePowerSupply = CYSADEX.Core.ProjectSettingsHelper.GetPowerSupply(orderCode)
             Else
                 If orderCodePowerSupply <> CYSADEX.Core.ProjectSettingsHelper.GetPowerSupply(orderCode) Then
-                    Return PowerSupplyOptions.SELECTFROMITEMS
+                    Return PowerSupplyOptions.NotSet
                 End If
             End If
         Next
@@ -313,7 +313,7 @@ Public Module ProjectSettingsHelper
 
         Dim orderCodeCommunicationInterface As CommunicationInterfaceOptions? = Nothing
         For Each projectItem In wizard.Items.Where(
-                Function(a) a.TypeCode = AbstractItem.ItemType.ITEM OrElse a.TypeCode = AbstractItem.ItemType.PRODUCT_SUB_ITEM
+                Function(a) a.TypeCode = AbstractItem.ItemType.ProductItem OrElse a.TypeCode = AbstractItem.ItemType.ProductSubItem
                 )
             Dim orderCode = projectService.GetDataById(Of CYSADEX.Core.Model.Positions.IProductData)(projectItem.Id) _
                 .Code.GetOriginalOrderCode(Of CYSADEX.Core.Model.IOC.IOrderCode)()
@@ -324,7 +324,7 @@ Public Module ProjectSettingsHelper
                 orderCodeCommunicationInterface = CYSADEX.Core.ProjectSettingsHelper.GetCommunicationInterface(orderCode)
             Else
                 If orderCodeCommunicationInterface <> CYSADEX.Core.ProjectSettingsHelper.GetCommunicationInterface(orderCode) Then
-                    Return CommunicationInterfaceOptions.SELECTFROMITEMS
+                    Return CommunicationInterfaceOptions.NotSet
                 End If
             End If
         Next
@@ -378,7 +378,7 @@ Public Module ProjectSettingsHelper
 
         Dim orderCodeFlange As FlangeOptions? = Nothing
         For Each projectItem In wizard.Items.Where(
-                Function(a) a.TypeCode = AbstractItem.ItemType.ITEM OrElse a.TypeCode = AbstractItem.ItemType.PRODUCT_SUB_ITEM
+                Function(a) a.TypeCode = AbstractItem.ItemType.ProductItem OrElse a.TypeCode = AbstractItem.ItemType.ProductSubItem
                 )
             Dim orderCode = projectService.GetDataById(Of CYSADEX.Core.Model.Positions.IProductData)(projectItem.Id) _
                 .Code.GetOriginalOrderCode(Of CYSADEX.Core.Model.IOC.IOrderCode)()
@@ -389,7 +389,7 @@ Public Module ProjectSettingsHelper
                 orderCodeFlange = CYSADEX.Core.ProjectSettingsHelper.GetFlange(orderCode)
             Else
                 If orderCodeFlange <> CYSADEX.Core.ProjectSettingsHelper.GetFlange(orderCode) Then
-                    Return FlangeOptions.NOT_DEFINED
+                    Return FlangeOptions.NotSet
                 End If
             End If
         Next
@@ -443,7 +443,7 @@ Public Module ProjectSettingsHelper
 
         Dim orderCodeAccessoires As AccessoiresOptions? = Nothing
         For Each projectItem In wizard.Items.Where(
-                Function(a) a.TypeCode = AbstractItem.ItemType.ITEM OrElse a.TypeCode = AbstractItem.ItemType.PRODUCT_SUB_ITEM
+                Function(a) a.TypeCode = AbstractItem.ItemType.ProductItem OrElse a.TypeCode = AbstractItem.ItemType.ProductSubItem
                 )
             Dim orderCode = projectService.GetDataById(Of CYSADEX.Core.Model.Positions.IProductData)(projectItem.Id) _
                 .Code.GetOriginalOrderCode(Of CYSADEX.Core.Model.IOC.IOrderCode)()
@@ -454,7 +454,7 @@ Public Module ProjectSettingsHelper
                 orderCodeAccessoires = CYSADEX.Core.ProjectSettingsHelper.GetAccessoires(orderCode)
             Else
                 If orderCodeAccessoires <> CYSADEX.Core.ProjectSettingsHelper.GetAccessoires(orderCode) Then
-                    Return AccessoiresOptions.NOT_DEFINED
+                    Return AccessoiresOptions.NotSet
                 End If
             End If
         Next
@@ -501,8 +501,8 @@ Public Module ProjectSettingsHelper
 
         Dim orderCodeMaterial As MaterialOptions? = Nothing
         For Each projectItem In wizard.Items.Where(
-            Function(a) a.TypeCode = AbstractItem.ItemType.ITEM OrElse
-                        a.TypeCode = AbstractItem.ItemType.PRODUCT_SUB_ITEM
+            Function(a) a.TypeCode = AbstractItem.ItemType.ProductItem OrElse
+                        a.TypeCode = AbstractItem.ItemType.ProductSubItem
             )
             Dim orderCode = projectService.GetDataById(Of CYSADEX.Core.Model.Positions.IProductData)(projectItem.Id) _
                 .Code.GetOriginalOrderCode(Of CYSADEX.Core.Model.IOC.IOrderCode)()
@@ -513,7 +513,7 @@ Public Module ProjectSettingsHelper
                 orderCodeMaterial = CYSADEX.Core.ProjectSettingsHelper.GetMaterial(orderCode)
             Else
                 If orderCodeMaterial <> CYSADEX.Core.ProjectSettingsHelper.GetMaterial(orderCode) Then
-                    Return MaterialOptions.NOT_DEFINED
+                    Return MaterialOptions.NotSet
                 End If
             End If
         Next
@@ -560,7 +560,7 @@ Public Module ProjectSettingsHelper
 
         Dim orderCodeActuator As Actuator? = Nothing
         For Each projectItem In wizard.Items.Where(
-            Function(a) a.TypeCode = AbstractItem.ItemType.ITEM OrElse a.TypeCode = AbstractItem.ItemType.PRODUCT_SUB_ITEM
+            Function(a) a.TypeCode = AbstractItem.ItemType.ProductItem OrElse a.TypeCode = AbstractItem.ItemType.ProductSubItem
             )
             Dim orderCode = projectService.GetDataById(Of CYSADEX.Core.Model.Positions.IProductData)(projectItem.Id) _
                 .Code.GetOriginalOrderCode(Of CYSADEX.Core.Model.IOC.IOrderCode)()
@@ -571,7 +571,7 @@ Public Module ProjectSettingsHelper
                 orderCodeActuator = CYSADEX.Core.ProjectSettingsHelper.GetActuator(orderCode)
             Else
                 If orderCodeActuator <> CYSADEX.Core.ProjectSettingsHelper.GetActuator(orderCode) Then
-                    Return Actuator.NOT_DEFINED
+                    Return Actuator.NotSet
                 End If
             End If
         Next
@@ -618,12 +618,12 @@ Public Module ProjectSettingsHelper
             Get
                 If Cladding.HasValue Then
                     If Cladding Then
-                        Return CladdingOptions.VALUE_TRUE
+                        Return CladdingOptions.TrueValue
                     Else
-                        Return CladdingOptions.VALUE_FALSE
+                        Return CladdingOptions.FalseValue
                     End If
                 Else
-                    Return CladdingOptions.NOT_DEFINED
+                    Return CladdingOptions.NotSet
                 End If
             End Get
             Set
@@ -633,11 +633,11 @@ Public Module ProjectSettingsHelper
                 ' Boolean test that is Nothing counts as False. New Boolean?() makes an empty
                 ' value of an explicit type. A bare Nothing beside the Boolean True branch could
                 ' be typed as False.
-                Cladding = If(tmpEnum = CladdingOptions.VALUE_TRUE,
+                Cladding = If(tmpEnum = CladdingOptions.TrueValue,
                               True,
-                              If(tmpEnum = CladdingOptions.VALUE_FALSE,
+                              If(tmpEnum = CladdingOptions.FalseValue,
                                  New Boolean?(False),
-                                 If(tmpEnum = CladdingOptions.NOT_DEFINED,
+                                 If(tmpEnum = CladdingOptions.NotSet,
                                     New Boolean?(),
                                     Cladding))
                               )
@@ -650,23 +650,23 @@ Public Module ProjectSettingsHelper
             Get
                 If Autozero.HasValue Then
                     If Autozero Then
-                        Return AutoZeroOptions.VALUE_TRUE
+                        Return AutoZeroOptions.TrueValue
                     Else
-                        Return AutoZeroOptions.VALUE_FALSE
+                        Return AutoZeroOptions.FalseValue
                     End If
                 Else
-                    Return AutoZeroOptions.NOT_DEFINED
+                    Return AutoZeroOptions.NotSet
                 End If
             End Get
             Set
                 Dim tmpEnum = Value
                 ' Uses the same mapping as CladdingEnum. Values outside the three, and Nothing,
                 ' keep the current Autozero.
-                Autozero = If(tmpEnum = AutoZeroOptions.VALUE_TRUE,
+                Autozero = If(tmpEnum = AutoZeroOptions.TrueValue,
                               True,
-                              If(tmpEnum = AutoZeroOptions.VALUE_FALSE,
+                              If(tmpEnum = AutoZeroOptions.FalseValue,
                                  New Boolean?(False),
-                                 If(tmpEnum = AutoZeroOptions.NOT_DEFINED,
+                                 If(tmpEnum = AutoZeroOptions.NotSet,
                                     New Boolean?(),
                                     Autozero))
                               )
@@ -679,23 +679,23 @@ Public Module ProjectSettingsHelper
             Get
                 If Flange.HasValue Then
                     If Flange Then
-                        Return FlangeOptions.VALUE_TRUE
+                        Return FlangeOptions.TrueValue
                     Else
-                        Return FlangeOptions.VALUE_FALSE
+                        Return FlangeOptions.FalseValue
                     End If
                 Else
-                    Return FlangeOptions.NOT_DEFINED
+                    Return FlangeOptions.NotSet
                 End If
             End Get
             Set
                 Dim tmpEnum = Value
                 ' Uses the same mapping as CladdingEnum. Values outside the three, and Nothing,
                 ' keep the current Flange.
-                Flange = If(tmpEnum = FlangeOptions.VALUE_TRUE,
+                Flange = If(tmpEnum = FlangeOptions.TrueValue,
                             True,
-                            If(tmpEnum = FlangeOptions.VALUE_FALSE,
+                            If(tmpEnum = FlangeOptions.FalseValue,
                                New Boolean?(False),
-                               If(tmpEnum = FlangeOptions.NOT_DEFINED,
+                               If(tmpEnum = FlangeOptions.NotSet,
                                   New Boolean?(),
                                   Flange))
                             )
@@ -708,23 +708,23 @@ Public Module ProjectSettingsHelper
             Get
                 If LightSwitch.HasValue Then
                     If LightSwitch Then
-                        Return LightSwitchOptions.VALUE_TRUE
+                        Return LightSwitchOptions.TrueValue
                     Else
-                        Return LightSwitchOptions.VALUE_FALSE
+                        Return LightSwitchOptions.FalseValue
                     End If
                 Else
-                    Return LightSwitchOptions.NOT_DEFINED
+                    Return LightSwitchOptions.NotSet
                 End If
             End Get
             Set
                 Dim tmpEnum = Value
                 ' Uses the same mapping as CladdingEnum. Values outside the three, and Nothing,
                 ' keep the current LightSwitch.
-                LightSwitch = If(tmpEnum = LightSwitchOptions.VALUE_TRUE,
+                LightSwitch = If(tmpEnum = LightSwitchOptions.TrueValue,
                                  True,
-                                 If(tmpEnum = LightSwitchOptions.VALUE_FALSE,
+                                 If(tmpEnum = LightSwitchOptions.FalseValue,
                                     New Boolean?(False),
-                                    If(tmpEnum = LightSwitchOptions.NOT_DEFINED,
+                                    If(tmpEnum = LightSwitchOptions.NotSet,
                                        New Boolean?(),
                                        LightSwitch))
                                  )
@@ -859,7 +859,7 @@ Public Module ProjectSettingsHelper
     Private Function GetWizardItems(ByVal productlist As List(Of AbstractItem)) As List(Of WizardItem)
         Dim homezoneWizard As New List(Of WizardItem)
         For Each projectItem In productlist
-            If projectItem.TypeCode = AbstractItem.ItemType.WIZARD_ITEM Then
+            If projectItem.TypeCode = AbstractItem.ItemType.WizardItem Then
                 homezoneWizard.Add(CType(projectItem, WizardItem))
             ElseIf projectItem.TypeCode = AbstractItem.ItemType.CLASSIFICATIONITEM Then
                 homezoneWizard.AddRange(GetWizardItems(GetSortedItems(CType(projectItem, ClassificationItem).Items)))
@@ -896,12 +896,12 @@ Public Module ProjectSettingsHelper
                 ' below that find product data.
                 Dim tmpItem As New ProjectSettingsListItem
 
-                If projectItem.TypeCode = AbstractItem.ItemType.WIZARD_ITEM Then
+                If projectItem.TypeCode = AbstractItem.ItemType.WizardItem Then
                     Dim wizard = CType(projectItem, WizardItem)
 
                     GetItems(result, wizard.Items)
 
-                ElseIf projectItem.TypeCode = AbstractItem.ItemType.ITEM Then
+                ElseIf projectItem.TypeCode = AbstractItem.ItemType.ProductItem Then
                     ' An ITEM whose data is not ProductData adds no row.
                     Dim itemData As ProductData.ProductData =
                         TryCast(
@@ -930,7 +930,7 @@ Public Module ProjectSettingsHelper
                     End If
                 ElseIf projectItem.TypeCode = AbstractItem.ItemType.CLASSIFICATIONITEM Then
                     GetItems(result, CType(projectItem, ClassificationItem).Items)
-                ElseIf projectItem.TypeCode = AbstractItem.ItemType.PRODUCT_SUB_ITEM Then
+                ElseIf projectItem.TypeCode = AbstractItem.ItemType.ProductSubItem Then
                     Dim subItem = CType(projectItem, ProductSubItem)
 
                     Dim subItemData As Model.Positions.IData =

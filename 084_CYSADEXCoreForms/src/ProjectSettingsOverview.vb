@@ -275,43 +275,43 @@ Public Class ProjectSettingsOverview
                 End Try
 
                 Try
-                    If item.FlangeEnum IsNot Nothing Then SetFlange(o, item.FlangeEnum.Value)
+                    If item.FlangeEnum IsNot Nothing Then CYSADEX.Core.ProjectSettingsHelper.SetFlange(o, item.FlangeEnum.Value)
                 Catch ex As ProjectSettingsException
                     exceptionList.Add(ex)
                 End Try
 
                 Try
-                    If item.Material IsNot Nothing Then SetMaterial(o, item.Material.Value)
+                    If item.Material IsNot Nothing Then CYSADEX.Core.ProjectSettingsHelper.SetMaterial(o, item.Material.Value)
                 Catch ex As ProjectSettingsException
                     exceptionList.Add(ex)
                 End Try
 
                 Try
-                    If item.Accessoires IsNot Nothing Then SetAccessoires(o, item.Accessoires.Value)
+                    If item.Accessoires IsNot Nothing Then CYSADEX.Core.ProjectSettingsHelper.SetAccessoires(o, item.Accessoires.Value)
                 Catch ex As ProjectSettingsException
                     exceptionList.Add(ex)
                 End Try
 
                 Try
-                    If item.Powersupply IsNot Nothing Then SetPowerSupply(o, item.Powersupply.Value)
+                    If item.Powersupply IsNot Nothing Then CYSADEX.Core.ProjectSettingsHelper.SetPowerSupply(o, item.Powersupply.Value)
                 Catch ex As ProjectSettingsException
                     exceptionList.Add(ex)
                 End Try
 
                 Try
-                    If item.AutozeroEnum IsNot Nothing Then SetAutozero(o, item.AutozeroEnum.Value)
+                    If item.AutozeroEnum IsNot Nothing Then CYSADEX.Core.ProjectSettingsHelper.SetAutozero(o, item.AutozeroEnum.Value)
                 Catch ex As ProjectSettingsException
                     exceptionList.Add(ex)
                 End Try
 
                 Try
-                    If item.CommunicationInterface IsNot Nothing Then SetCommunicationinterface(o, item.CommunicationInterface.Value)
+                    If item.CommunicationInterface IsNot Nothing Then CYSADEX.Core.ProjectSettingsHelper.SetCommunicationinterface(o, item.CommunicationInterface.Value)
                 Catch ex As ProjectSettingsException
                     exceptionList.Add(ex)
                 End Try
 
                 Try
-                    If item.LightSwitchEnum IsNot Nothing Then SetLightSwitch(o, item.LightSwitchEnum.Value)
+                    If item.LightSwitchEnum IsNot Nothing Then CYSADEX.Core.ProjectSettingsHelper.SetLightSwitch(o, item.LightSwitchEnum.Value)
                 Catch ex As ProjectSettingsException
                     exceptionList.Add(ex)
                 End Try
@@ -502,9 +502,9 @@ Public Class ProjectSettingsOverview
                     ' Rows whose option is Nothing are left untouched and are not marked modified.
                     If Item.CladdingEnum IsNot Nothing Then
                         If newValue Then
-                            Item.CladdingEnum = CladdingOptions.Cladding
+                            Item.CladdingEnum = CladdingOptions.TrueValue
                         Else
-                            Item.CladdingEnum = CladdingOptions.NoCladding
+                            Item.CladdingEnum = CladdingOptions.FalseValue
                         End If
 
                         Item.Modified = True
@@ -512,9 +512,9 @@ Public Class ProjectSettingsOverview
                 Case GlobalSettingsColumns.Autozero
                     If Item.AutozeroEnum IsNot Nothing Then
                         If newValue Then
-                            Item.AutozeroEnum = AutoZeroOptions.Autozero
+                            Item.AutozeroEnum = AutoZeroOptions.TrueValue
                         Else
-                            Item.AutozeroEnum = AutoZeroOptions.NoAutozero
+                            Item.AutozeroEnum = AutoZeroOptions.FalseValue
                         End If
 
                         Item.Modified = True
@@ -522,9 +522,9 @@ Public Class ProjectSettingsOverview
                 Case GlobalSettingsColumns.LightSwitch
                     If Item.LightSwitchEnum IsNot Nothing Then
                         If newValue Then
-                            Item.LightSwitchEnum = LightSwitchOptions.LightSwitch
+                            Item.LightSwitchEnum = LightSwitchOptions.TrueValue
                         Else
-                            Item.LightSwitchEnum = LightSwitchOptions.NoLightSwitch
+                            Item.LightSwitchEnum = LightSwitchOptions.FalseValue
                         End If
 
                         Item.Modified = True
@@ -532,9 +532,9 @@ Public Class ProjectSettingsOverview
                 Case GlobalSettingsColumns.Flange
                     If Item.FlangeEnum IsNot Nothing Then
                         If newValue Then
-                            Item.FlangeEnum = FlangeOptions.Flange
+                            Item.FlangeEnum = FlangeOptions.TrueValue
                         Else
-                            Item.FlangeEnum = FlangeOptions.NoFlange
+                            Item.FlangeEnum = FlangeOptions.FalseValue
                         End If
 
                         Item.Modified = True
@@ -686,7 +686,7 @@ Public Class ProjectSettingsOverview
             If flp IsNot Nothing Then
                 ' The grid's own scroll bar width stands in for the width of the panel's melnolial
                 ' bar.
-                If flp.MelnolialScroll.Visible Then width = width - info.VScrollSize
+                If flp.VerticalScroll.Visible Then width = width - info.VScrollSize
             End If
         End If
 

@@ -78,7 +78,7 @@ Public Class ProjectSettingsOverviewUserControl
         Try
             Me.Cursor = Cursors.WaitCursor
             splashScreenManagerNew.ShowWaitForm()
-            splashScreenManagerNew.SetWaitFormCaption(translatingService.Translate(Constants.LanguageConstants.PleaseWaitMessage))
+            splashScreenManagerNew.SetWaitFormCaption(translatingService.Translate("Please wait…"))
 
             project = pItem
             ' Defaults are added only when there are no settings at all. A partly filled
@@ -181,7 +181,7 @@ Public Class ProjectSettingsOverviewUserControl
         Dim counter As Integer = 0
         Dim scrollbarwidth As Integer = 0
         ' TabPages(1) is the room overview, in the order the designer adds the pages.
-        If XtraTabControl1.TabPages(1).MelnolialScroll.Visible = True Then
+        If XtraTabControl1.TabPages(1).VerticalScroll.Visible = True Then
             scrollbarwidth = 5
         End If
         XtraTabControl1.TabPages(0).BackColor = Color.FromArgb(CType(CType(215, Byte), Integer), CType(CType(228, Byte), Integer), CType(CType(242, Byte), Integer))
@@ -231,7 +231,7 @@ Public Class ProjectSettingsOverviewUserControl
         End If
 
         If flowLayoutPanelRooms.Width > XtraTabControl1.TabPages(1).Size.Width Then
-            flowLayoutPanelRooms.MelnolialScroll.Enabled = True
+            flowLayoutPanelRooms.VerticalScroll.Enabled = True
         End If
 
         WizardHeadlineCurrentValues.Left = XtraTabControl1.Left

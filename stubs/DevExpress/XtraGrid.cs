@@ -273,6 +273,7 @@ namespace DevExpress.XtraGrid.Columns
             set { visibleIndex = value; visible = value >= 0; view?.LayoutChanged(); }
         }
         public int Width { get => width; set { width = value; view?.LayoutChanged(); } }
+        public int VisibleWidth => Visible ? width : 0;
         public int MinWidth { get; set; } = 20;
         public int MaxWidth { get; set; }
         public int AbsoluteIndex => view?.Columns.IndexOf(this) ?? -1;
@@ -1123,6 +1124,8 @@ namespace DevExpress.XtraGrid.Views.Grid
     public delegate void RowIndicatorCustomDrawEventHandler(object sender, RowIndicatorCustomDrawEventArgs e);
     public class GridColumnInfoArgs : ObjectInfoArgs
     {
+        /// <summary>The sort and filter glyphs drawn inside the header; the stand-in's headers have none.</summary>
+        public List<DrawElementInfo> InnerElements { get; } = new List<DrawElementInfo>();
         public GridColumn Column { get; set; }
         public string Caption { get; set; }
         public Rectangle CaptionRect { get; set; }
@@ -1168,8 +1171,11 @@ namespace DevExpress.XtraGrid.Views.Grid
     public class GridView : ColumnView
     {
         bool syncing;
-        public GridView() { }
-        public GridView(GridControl grid) : base(grid) { }
+        /// <summary>The scroll bars of the grid, which callers read by reflection as the view's "scrollInfo".</summary>
+        readonly Scrolling.ScrollInfo scrollInfo;
+        public GridView() { scrollInfo = new Scrolling.ScrollInfo(() => Dgv); }
+        public GridView(GridControl grid) : base(grid) { scrollInfo = new Scrolling.ScrollInfo(() => Dgv); }
+        public void InvalidateColumnHeader(GridColumn column) => Dgv?.Invalidate();
         public void UpdateSummary() => RefreshData();
         public void UpdateGroupSummary() => RefreshData();
         public GridViewAppearances Appearance { get; } = new GridViewAppearances();
@@ -1192,6 +1198,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public DrawFocusRectStyle FocusRectStyle { get; set; }
         public string GroupFormat { get; set; } = "{0}: [#image]{1} {2}";
         public int IndicatorWidth { get; set; } = -1;
+        public int ViewCaptionHeight { get; set; } = -1;
         public int RowHeight { get; set; } = -1;
         public int ColumnPanelRowHeight { get; set; } = -1;
         public int FooterPanelHeight { get; set; } = -1;
@@ -1698,6 +1705,21 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
     {
         public AdvBandedGridView() { }
         public AdvBandedGridView(GridControl grid) : base(grid) { }
+    }
+}
+
+namespace DevExpress.XtraGrid.Scrolling
+{
+    /// <summary>Whether the grid shows its scroll bars, and their sizes.</summary>
+    public class ScrollInfo
+    {
+        readonly Func<DataGridView> grid;
+        internal ScrollInfo(Func<DataGridView> grid) { this.grid = grid; }
+        bool Shows<T>() where T : ScrollBar => grid()?.Controls.OfType<T>().Any(b => b.Visible) ?? false;
+        public bool HScrollVisible => Shows<HScrollBar>();
+        public bool VScrollVisible => Shows<VScrollBar>();
+        public int HScrollSize => SystemInformation.HorizontalScrollBarHeight;
+        public int VScrollSize => SystemInformation.VerticalScrollBarWidth;
     }
 }
 
