@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Text
 Imports System.Threading
 Imports CYSADEX.Core
@@ -29,15 +27,10 @@ Namespace Services
     Public Class PriceServiceTests
         Implements IDisposable
 
-        ''' <summary>The web communication reads the service address once per process.</summary>
-        Private Shared ReadOnly Port As Integer = FreePort()
-        Private ReadOnly _server As PriceServer.SoapPriceServer
         Private ReadOnly _settings As SettingsService
         Private _prices As IPriceService
 
-        Public Sub New()
-            _server = New PriceServer.SoapPriceServer(PriceServer.PriceData.Load(Path.Combine(Path.GetDirectoryName(GetType(PriceServiceTests).Assembly.Location), "prices.xml")))
-            _server.Start(Port)
+        Public Sub New(server As LocalPriceServer)
             Dim ocService As New OCService(Nothing)
             Dim locator = TestServiceLocator.Install() _
                 .Register(Of ILaendercodesRepository)(Function() New LaendercodesRepository()) _
@@ -54,7 +47,7 @@ Namespace Services
                 .Register(Of IOCService)(Function() ocService)
             Dim notifications As New NotificationService()
             ContainerKnownTypes.Install()
-            _settings = New LocalPriceSettings(_server.Url & "products/service.asmx")
+            _settings = New LocalPriceSettings(server.Url)
             Dim translations As New TranslationService()
             Dim crypto As New CryptoService()
             Dim environment As New EnvironmentService()
@@ -78,7 +71,6 @@ Namespace Services
 
         Public Sub Dispose() Implements IDisposable.Dispose
             DirectCast(_prices, IDisposable).Dispose()
-            _server.Dispose()
         End Sub
 
         <Fact>
@@ -120,36 +112,6 @@ Namespace Services
         Private Shared Function ServiceLocatorOC() As IOCService
             Return CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IOCService)()
         End Function
-
-        Private Shared Function FreePort() As Integer
-            Dim probe As New TcpListener(IPAddress.Loopback, 0)
-            probe.Start()
-            Dim result As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
-            probe.Stop()
-            Return result
-        End Function
-
-        ''' <summary>
-        ''' The settings service with the address of the price service that the program's
-        ''' configuration file gives; the test process has no such file.
-        ''' </summary>
-        Private Class LocalPriceSettings
-            Inherits SettingsService
-            Implements ISettingsService
-
-            Private ReadOnly _url As String
-
-            Public Sub New(url As String)
-                MyBase.New(New MemoryStorageController(), New ISettingsController() {New SettingsUnitsController(), New SettingsPricesController(), New SettingsGlobalController()})
-                _url = url
-            End Sub
-
-            Public ReadOnly Property LocalPriceServiceUrl As String Implements ISettingsService.PriceServiceUrl
-                Get
-                    Return _url
-                End Get
-            End Property
-        End Class
 
     End Class
 
