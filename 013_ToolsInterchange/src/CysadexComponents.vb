@@ -232,6 +232,14 @@ Public Enum eOrderCodePart
     MaterialCore = 158
     MaterialCover = 159
     O_Code_Part_O = Attachment
+    productDetails_00 = Serie
+    productDetails_01 = Size
+    productDetails_02 = StandardOption
+    ProductTyp = Serie
+    SolutionNo = Serie
+    ProductConfig = Size
+    SignSystem = MaterialSplitter
+    AccessoryNo = StandardOption
 End Enum
 
 #End Region

@@ -35,6 +35,8 @@ Public Enum eFormatOptions
     TreatEmptyAsOption = Standard
     NoSerie = Standard
     NoIndex = Standard
+    DefaultFormat = Standard
+    completeNumber = Standard
 End Enum
 
 Namespace OrderCode
@@ -241,6 +243,8 @@ Namespace OrderCode
         Software = 512
         DisplacementFlowDiffuser = 1024
         Silencers = 2048
+        SilencersSeries = Silencers
+        unknown = Undefined
 
         'Do not put anything added after this line, as this will break all products
         'being added after this enum value

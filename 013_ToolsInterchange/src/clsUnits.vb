@@ -291,6 +291,16 @@ Imports CYSADEX.Core.Extensions
         dB_A = SoundPowerLevel
         DB_LPA = SoundPowerLevel
         UnitDecibel = Decibel
+        Linear = Decibel
+        Pascal = AirPressureDrop
+        ud3dt = AirVolumeflowDiffuser
+        mos = AirVelocity
+        Wdb = SoundPowerLevel
+        deltapd = AirPressureDrop
+        w = DistanceMilliMeter
+        e__Wave = Decibel
+        velocity_0_5 = AirVelocity
+        weight_1 = Weight
     End Enum
 
 #End Region

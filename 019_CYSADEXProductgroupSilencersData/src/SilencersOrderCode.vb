@@ -869,39 +869,65 @@ Public Class SilencersOrderCode
     End Property
 
     ''' <summary>
-    ''' The options of one part. The series part is split as described at SplitterThickness, the
-    ''' size part at its "x", any other part at its "-". Missing positions read as empty, so every
-    ''' result has at least eight positions.
+    ''' The options of one part. The series part is split as described at SplitterThickness and,
+    ''' for splitter series, followed by width, height and length, the size part at its "x", any
+    ''' other part at its "-". Missing positions read as empty, so every result has at least eight
+    ''' positions. The option dialog writes a part back in the same order, its position 0 left
+    ''' empty.
     ''' </summary>
-    Public Function PartOptions(n As eOrderCodePart) As String()
-        Dim result As New List(Of String)
-        Dim sPart As String = If(Part(n), String.Empty)
-        Select Case n
-            Case eOrderCodePart.Serie
-                Dim tokens() As String = sPart.Split("-"c)
-                Dim sSerie As String = Serie
-                result.Add(sSerie)
-                Dim rest As String = tokens(0).Substring(Math.Min(sSerie.Length, tokens(0).Length))
-                Dim digits As New String(rest.TakeWhile(Function(c) Char.IsDigit(c)).ToArray())
-                result.Add(digits)
-                If rest.Length > digits.Length Then result.Add(rest.Substring(digits.Length))
-                For i = 1 To tokens.GetUpperBound(0)
-                    If AttenuatorCategory <> AttenuatorCategory.Circular AndAlso i = tokens.GetUpperBound(0) AndAlso tokens(i).Length > 0 AndAlso tokens(i).All(Function(c) Char.IsLetter(c)) Then
-                        result.AddRange(tokens(i).Select(Function(c) c.ToString()))
-                    Else
-                        result.Add(tokens(i))
+    Public Property PartOptions(n As eOrderCodePart) As String()
+        Get
+            Dim result As New List(Of String)
+            Dim sPart As String = If(Part(n), String.Empty)
+            Select Case n
+                Case eOrderCodePart.Serie
+                    Dim tokens() As String = sPart.Split("-"c)
+                    Dim sSerie As String = Serie
+                    result.Add(sSerie)
+                    Dim rest As String = tokens(0).Substring(Math.Min(sSerie.Length, tokens(0).Length))
+                    Dim digits As New String(rest.TakeWhile(Function(c) Char.IsDigit(c)).ToArray())
+                    result.Add(digits)
+                    If rest.Length > digits.Length Then result.Add(rest.Substring(digits.Length))
+                    For i = 1 To tokens.GetUpperBound(0)
+                        If AttenuatorCategory <> AttenuatorCategory.Circular AndAlso i = tokens.GetUpperBound(0) AndAlso tokens(i).Length > 0 AndAlso tokens(i).All(Function(c) Char.IsLetter(c)) Then
+                            result.AddRange(tokens(i).Select(Function(c) c.ToString()))
+                        Else
+                            result.Add(tokens(i))
+                        End If
+                    Next
+                    If AttenuatorCategory <> AttenuatorCategory.Circular Then result.AddRange(If(Part(eOrderCodePart.Size), String.Empty).Split("x"c))
+                Case eOrderCodePart.Size
+                    result.AddRange(sPart.Split("x"c))
+                Case Else
+                    result.AddRange(sPart.Split("-"c))
+            End Select
+            While result.Count < 8
+                result.Add(String.Empty)
+            End While
+            Return result.ToArray()
+        End Get
+        Set(values As String())
+            Dim v = values.Skip(1).Select(Function(x) If(x, String.Empty)).ToList()
+            Select Case n
+                Case eOrderCodePart.Serie
+                    If AttenuatorCategory = AttenuatorCategory.Circular Then
+                        Part(n) = Serie & String.Concat(v)
+                        Return
                     End If
-                Next
-            Case eOrderCodePart.Size
-                result.AddRange(sPart.Split("x"c))
-            Case Else
-                result.AddRange(sPart.Split("-"c))
-        End Select
-        While result.Count < 8
-            result.Add(String.Empty)
-        End While
-        Return result.ToArray()
-    End Function
+                    Dim sizes = v.Skip(v.Count - 3).ToArray()
+                    Dim body = v.Take(v.Count - 3).ToList()
+                    Dim head As String = Serie & body(0)
+                    If Serie = "RKA" Then head &= body(1) : body.RemoveAt(1)
+                    Dim letters As String = String.Concat(body.Skip(3))
+                    Part(n) = head & "-" & body(1) & "-" & body(2) & If(letters.Length > 0, "-" & letters, String.Empty)
+                    Part(eOrderCodePart.Size) = String.Join("x", sizes)
+                Case eOrderCodePart.Size
+                    Part(n) = String.Join("x", v.Where(Function(x) x.Length > 0))
+                Case Else
+                    Part(n) = String.Join("-", v.Where(Function(x) x.Length > 0))
+            End Select
+        End Set
+    End Property
 
     ''' <summary>
     ''' One order code per part of a unit that is delivered split (see SplitSizePartsForSplitters):

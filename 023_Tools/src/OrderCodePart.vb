@@ -109,5 +109,13 @@ Public Enum OrderCodePart
     cOutlet = AirDischarge
     cLouvre = AirLeadingBlades
     O_Code_Part_O = Attachment
+    productDetails_00 = Options
+    productDetails_01 = Size
+    productDetails_02 = StandardOption
+    ProductTyp = Options
+    SolutionNo = Options
+    ProductConfig = Size
+    SignSystem = MaterialSplitter
+    AccessoryNo = StandardOption
 
 End Enum

@@ -53,6 +53,7 @@ Public Enum PriceType
     Surchage = Complete
     BasicPrice = BaseProduct
     Extern = Complete
+    Standard = Complete
 End Enum
 
 ''' <summary>

@@ -84,7 +84,7 @@ namespace CYSADEX.Application.API.GenericSilencers
 
             // Bootstrapping runs last, after culture and directory are set, so it starts in that
             // state.
-            Bootstrap.Bootstrapper.Run();
+            CYSADEX.Core.Boostrapper.Bootstrap.Bootstrapper.Run();
         }
 
         public double CalculateAirPressureDrop(string sSerie, double dVolumeflow, double dSplThickness, double dSlotWidth, double dWidth, double dHeight, double dLength)

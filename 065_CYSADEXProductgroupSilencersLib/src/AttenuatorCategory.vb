@@ -14,4 +14,7 @@ Public Enum AttenuatorCategory
     Rectangular = SplitterAttenuator
     Square = SplitterAttenuator
     CircularSilencer = CircularAttenuator
+    Sound = SplitterAttenuator
+    Sound_Heat = CircularAttenuator
+    Resonator = SplitterAttenuator
 End Enum

@@ -35,6 +35,7 @@ Public Enum AttenuatorType
     RectangularProtectedWithMineralWool
     CommercialCylindricalCasing
     None
+    Muff
     Ordinary = SplitterWithCasing
     WithCasing = SplitterWithCasing
     AbsorptionSplitter = SplitterWithoutCasing
@@ -56,4 +57,13 @@ Public Enum AttenuatorType
     Bulge = CircularWithCenterPod
     StiffPlastic = CircularPlastic
     Plastic = CircularWithSplitter
+    Hospital = SplitterWithCasing
+    Silencer = SplitterWithoutCasing
+    StandardFlow = CircularStiff
+    Manual = CircularFreeCrossSection
+    Rated = CircularWithCenterPod
+    EnhancedPerformance = CircularPlastic
+    CommercialFlow = CircularFlexible
+    Stack_Single = SplitterWithCasing
+    Other = None
 End Enum

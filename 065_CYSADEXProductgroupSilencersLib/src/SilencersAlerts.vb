@@ -9,6 +9,7 @@ Public Module SilencersAlerts
     Public Enum eAlerts
         OK
         AirVelocity2High
+        AirVelocityMin = AirVelocity2High
     End Enum
 
     Public ReadOnly Property LongAlert(ByVal nAlert As eAlerts) As String

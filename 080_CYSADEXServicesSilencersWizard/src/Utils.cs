@@ -22,27 +22,27 @@ namespace CYSADEX.Services.SilencersWizard {
             // data.
             var serieLegacy = ServiceLocator.Current.GetInstance<ISerieRepository>()
                 .Where(new AndCondition(
-                    new EqualCondition(SerieLegacy.Column.SerieCode, serie),
-                    new EqualCondition(SerieLegacy.Column.ProductLine, "GENERIC_ADAPTER"),
+                    new EqualCondition(SerieLegacy.Column.Serie, serie),
+                    new EqualCondition(SerieLegacy.Column.PlugInName, "GENERIC_ADAPTER"),
                     new OrCondition(
-                        new EqualCondition(SerieLegacy.Column.ProductGroup, "Attenuator"),
-                        new EqualCondition(SerieLegacy.Column.ProductGroup, "Splitter")
+                        new EqualCondition(SerieLegacy.Column.ProductType, "Attenuator"),
+                        new EqualCondition(SerieLegacy.Column.ProductType, "Splitter")
                     ),
-                    new NotNullCondition(SerieLegacy.Column.TechData)
+                    new NotNullCondition(SerieLegacy.Column.ProductDefinitionId)
                 )).Single();
 
-            return ProductFactory.GetProduct(serieLegacy.SerieID, CYSADEXSystemOfUnits.Metric);
+            return ServiceLocator.Current.GetInstance<IProductFactory>().GetProduct(serieLegacy.SerieID, systemOfUnits: CYSADEXSystemOfUnits.Metric);
         }
 
         public static void SetOrdercodeOption(IProduct product, string partKey, string optionKey, string value) {
-            var optionRef = new OrderCodeOptionReference(partKey, optionKey);
+            var optionRef = new CYSADEX.Core.Model.OC.OrderCodeOptionReference(partKey, optionKey);
             var option = product.Ordercode.GetOptionByReference(optionRef);
             // A value not in the option's signature list gets a dynamic signature, so free numeric
             // values such as dimensions can still be set.
             var signature = option.GetSignature(value) ?? option.CreateDynamicSignature();
 
             signature.SetValue(value);
-            (signature as Signature).SetPresentation(value.ToString());
+            (signature as CYSADEX.Core.Model.OC.Signature).SetPresentation(value.ToString());
             option.SetCurrent(signature);
         }
 

@@ -469,8 +469,8 @@ Public Partial Class SilencerGenericLayout
         Dim ServiceLocator = CommonServiceLocator.ServiceLocator.Current
         ' The painter is resolved by the product type of the current order code.
         mediaPainter = ServiceLocator.GetInstance (Of CYSADEX.Business.Product.Objects.IMediaPainter)(_DataObject.OrderCode.ProductType)
-        MI.ImageSmall = CType(mediaPainter.SmallImage (_DataObject.Business), System.Drawing.Image)
-        MI.ImageLarge = CType(mediaPainter.LargeImage (_DataObject.Business), System.Drawing.Image)
+        MI.ImageSmall = Global.SkiaSharp.SKImage.FromBitmap(mediaPainter.SmallImage (_DataObject.Business))
+        MI.ImageLarge = Global.SkiaSharp.SKImage.FromBitmap(mediaPainter.LargeImage (_DataObject.Business))
     End Sub
 
     Private Sub SetTranslatedTexts()
@@ -708,7 +708,7 @@ Public Partial Class SilencerGenericLayout
         ' Only splitters without casing copy the calculated technical properties back into the
         ' product and recompute the quantity.
         If _SelectionData.ProductSelectionData.IsSplitterWithoutCasingType Then
-            SynchronizeTechnicalProperties (CYSADEX.Business.Product.ProductFactory.GetProduct (_wizardResults(e.ResultKey).Product, CYSADEX.Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.Si))
+            SynchronizeTechnicalProperties (CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Business.Product.IProductFactory)().GetProduct (_wizardResults(e.ResultKey).Product, systemOfUnits:=CYSADEX.Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.Si))
             _DataObject.UpdateQuantity ()
         End If
         SendProductDataChangedEvent ()

@@ -295,8 +295,8 @@ Partial Public Class SilencerLayout
     ''' </summary>
     Private Sub _MediaViewer_DynamicPaintingRequired(sender As Object, e As DynamicPaintingRequiredEventArgs)
         Dim dp As SilencersMediaPainter = New SilencersMediaPainter(_DataObject.OrderCode)
-        e.MediaItem.ImageLarge = dp.DrawLargeImage
-        e.MediaItem.ImageSmall = dp.DrawSmallImage
+        e.MediaItem.ImageLarge = Global.SkiaSharp.SKImage.FromBitmap(New CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb().ConvertToSKBitmap(dp.DrawLargeImage))
+        e.MediaItem.ImageSmall = Global.SkiaSharp.SKImage.FromBitmap(New CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb().ConvertToSKBitmap(dp.DrawSmallImage))
     End Sub
 
     Private Sub SetTranslatedTexts()

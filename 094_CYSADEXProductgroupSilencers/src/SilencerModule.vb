@@ -81,7 +81,7 @@ Public Class SilencerModule
     Private Sub InitializeLegacyProduct(dataObject As IProductData)
         ' The legacy module needs IProductDataBase. Any other data type is rejected here,
         ' before a module is built.
-        Dim source = TryCast(dataObject, ProductData.IProductDataBase)
+        Dim source = TryCast(dataObject, CYSADEX.Core.ProductData.IProductDataBase)
 
         If source Is Nothing Then
             Throw New ArgumentException("Wrong datatype for this operation.")

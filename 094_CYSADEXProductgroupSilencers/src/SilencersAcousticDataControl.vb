@@ -264,11 +264,11 @@ Public Class SilencersAcousticDataControl
     End Function
 
     Public Function GetInsertionLossImage() As Image
-        Return GetChartImage(ChartControl2, CompatibilityConstants.ChartImageFormat)
+        Return GetChartImage(ChartControl2, ImageFormat.Png)
     End Function
 
     Public Overloads Function GetLwImage() As Image
-        Return GetChartImage(ChartControl1, CompatibilityConstants.ChartImageFormat)
+        Return GetChartImage(ChartControl1, ImageFormat.Png)
     End Function
 
 #End Region
@@ -279,7 +279,7 @@ Public Class SilencersAcousticDataControl
         If Not EnvironmentHelper.InDevelopmentEnvironment Then
             ' The top of the axis is the larger of min + 10 and max + 10 %. With min 15, a max of
             ' 60 gives 66, and a max of 20 gives 25.
-            DirectCast(ChartControl1.Diagram, XYDiagram).AxisY.WholeRange.SetMinMaxValues(min, Math.Max(min + 10, max + 0.1 * max))
+            DirectCast(ChartControl1.Diagram, XYDiagram).AxisY.WholeRange.SetMinMaxValues(min, System.Math.Max(min + 10, max + 0.1 * max))
         End If
     End Sub
 

@@ -493,8 +493,8 @@ Public Class frmSilencersOrderCode
   ''' 2000 is returned.
   ''' </summary>
   Private Function NearestValue(valueA As Double, valueB As Double, closeToValue As Double) As Double
-    Dim deltA As Double = Math.Abs(valueA - closeToValue)
-    Dim deltB As Double = Math.Abs(valueB - closeToValue)
+    Dim deltA As Double = System.Math.Abs(valueA - closeToValue)
+    Dim deltB As Double = System.Math.Abs(valueB - closeToValue)
     If deltA < deltB Then
       Return valueA
     Else

@@ -159,6 +159,8 @@ namespace DevExpress.XtraCharts
     {
         public Series() { }
         public Series(string name, ViewType type) { Name = name; View = Create(type); }
+        public void BeginInit() { }
+        public void EndInit() { }
         static SeriesViewBase Create(ViewType t) =>
             t == ViewType.Line || t == ViewType.ScatterLine ? new LineSeriesView() : t == ViewType.RangeArea ? new RangeAreaSeriesView() : t == ViewType.Spline ? new SplineSeriesView() : t == ViewType.Point ? new PointSeriesView()
             : t == ViewType.StackedBar ? new StackedBarSeriesView() : t == ViewType.FullStackedBar ? new FullStackedBarSeriesView()
@@ -395,6 +397,7 @@ namespace DevExpress.XtraCharts
         public bool AutoLayout { get; set; } = true;
         public double SideBySideBarDistanceVariable { get; set; } = 0.1;
         public int SideBySideBarDistanceFixed { get; set; } = 1;
+        public bool SideBySideEqualBarWidth { get; set; }
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public bool RuntimeHitTesting { get; set; }
         public DefaultBoolean CrosshairEnabled { get; set; } = DefaultBoolean.Default;

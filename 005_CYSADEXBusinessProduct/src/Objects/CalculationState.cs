@@ -32,5 +32,8 @@ namespace CYSADEX.Business.Product.Objects
         go = Activated,
         TechnicalProperties = Activated,
         Calculation = Activated,
+        Calculating = Activated,
+        Initializing = Deactivated,
+        Initialized = Activated,
     }
 }

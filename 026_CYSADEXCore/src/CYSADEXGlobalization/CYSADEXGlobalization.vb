@@ -33,6 +33,7 @@ Public Enum CYSADEXSystemOfUnits
     Imperial_US = Imperial
     Current = INVALID
     SystemBase = Internal
+    Iso = Internal
 End Enum
 
 ''' <summary>

@@ -28,6 +28,7 @@ namespace CYSADEX.Common.Enums
         Value = Input,
         InAndOut = Input,
         HardwareTypeAbs = InputFilter,
+        Impulse = Input,
         Selection = Output
     }
 }

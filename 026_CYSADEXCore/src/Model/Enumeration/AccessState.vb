@@ -21,6 +21,7 @@ Public Enum AccessState
     Selectable = RelevantChangeable
     ReadWrite = RelevantChangeable
     Available = RelevantChangeable
+    Avaliable = RelevantChangeable
     Fix = RelevantNotChangeable
     InformationOnly = RelevantNotChangeable
     Limited = RelevantNotChangeable
