@@ -301,6 +301,45 @@ Imports CYSADEX.Core.Extensions
         e__Wave = Decibel
         velocity_0_5 = AirVelocity
         weight_1 = Weight
+        AirPressure = AirPressureDrop
+        Humidity = Percent
+        HumidityAbsoluteStd = Number
+        SoundPowerLevelNC = LWNC
+        Temperatur = TemperatureAbsolute
+        TemperaturDifference = TemperatureRelativ
+        TemperatureDiff = TemperatureRelativ
+        TemperatureDifference = TemperatureRelativ
+        WaterPressure = WaterPressureDrop
+        convDeltaTemp = TemperatureRelativ
+        convLength = DistanceMilliMeter
+        convPower = Power
+        convPressDrop = AirPressureDrop
+        convRelativHumidity = Percent
+        convTemp = TemperatureAbsolute
+        convVol = AirVolumeflowDiffuser
+        Flow = AirVolumeflowDiffuser
+        Geschwindigkeit = AirVelocity
+        Height = DistanceMilliMeter
+        Hoehe = DistanceMilliMeter
+        K = TemperatureRelativ
+        NCRating = LWNC
+        NotSet = Number
+        Percentage = Percent
+        Prozent = Percent
+        TEMP = TemperatureAbsolute
+        TEMPDIFF = TemperatureRelativ
+        bar_ = WaterPressureDrop
+        degC = TemperatureAbsolute
+        degC_ = TemperatureAbsolute
+        degree = Angle
+        kPa = WaterPressureDrop
+        kW = Power
+        m3_kg = Number
+        BAR = WaterPressureDrop
+        LS = WaterVolumeflow
+        PER = Percent
+        USCubicFeetperMinute = AirVolumeflowDiffuser
+        PressureDeltaF = TemperatureRelativ
     End Enum
 
 #End Region

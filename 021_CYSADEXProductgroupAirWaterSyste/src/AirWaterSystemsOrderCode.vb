@@ -140,7 +140,10 @@ Public Class AirWaterSystemsOrderCode
     End Property
 
     <DataMember()>
-    Public Overrides WriteOnly Property Height() As Double
+    Public Overrides Property Height() As Double
+        Get
+            Return MyBase.Height
+        End Get
         Set(value As Double)
         End Set
     End Property
@@ -151,7 +154,12 @@ Public Class AirWaterSystemsOrderCode
     End Property
 
     ' define part setter
-    Default Public Overrides WriteOnly Property Part(n As Interchange.eOrderCodePart) As String
+    Default Public Overrides Property Part(n As Interchange.eOrderCodePart) As String
+        Get
+            ' Parts that are not mapped for this series give an empty string.
+            If Me.IndexFromPart(n) > -1 Then Return MyBase._Part(Me.IndexFromPart(n))
+            Return String.Empty
+        End Get
         Set(value As String)
             If Me.IndexFromPart(n) > -1 Then
                 Select Case n

@@ -33,6 +33,8 @@ Public Enum EOptionTableTarget
     DetailReport = REPORT
     OcView = SPECIFICATION_TEXT
     CustomizedProductText = SPECIFICATION_TEXT
+    UserInterface = SPECIFICATION_TEXT
+    OptionsGrid = REPORT
 End Enum
 
 ''' <summary>

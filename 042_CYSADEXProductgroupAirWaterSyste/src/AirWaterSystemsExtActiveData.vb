@@ -40,6 +40,11 @@ Public Class AirWaterSystemsExtActiveData
         C = 1
         H = 2
         CH = 3
+        Cooling = C
+        Heating = H
+        CoolingHeating = CH
+        Both = CH
+        CooledDown = C
     End Enum
 
     ''' <summary>
@@ -49,6 +54,12 @@ Public Class AirWaterSystemsExtActiveData
     Public Enum eStrategy
         VolumeFlowWaterConst = 0
         DeltaTWaterConst = 1
+        Vwater_konst = VolumeFlowWaterConst
+        DeltaT_konst = DeltaTWaterConst
+        Q = VolumeFlowWaterConst
+        V = DeltaTWaterConst
+        CalculateWithVolumeFlow = VolumeFlowWaterConst
+        CalculateWithDeltaT = DeltaTWaterConst
     End Enum
 
     ''' <summary>
@@ -60,6 +71,10 @@ Public Class AirWaterSystemsExtActiveData
         Fifteen = 15
         Thirty = 30
         FourteenFive = 45
+        Angle_0 = Zero
+        Angle_15 = Fifteen
+        Angle_30 = Thirty
+        Angle_45 = FourteenFive
     End Enum
 
 #Region "properties"

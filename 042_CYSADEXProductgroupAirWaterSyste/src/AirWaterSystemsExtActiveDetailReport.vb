@@ -356,10 +356,10 @@ Public Class AirWaterSystemsExtActiveDetailReport
     With lo_units
       ' Produces a single line such as "A = <len>, H1 = <len>, L = <len>, X = <len>". Each
       ' length is formatted in the user's unit system, with a space between number and unit.
-      lsTempTab &= _TranslationService.Translate("A") & " = " & .valueWithUnitsToString(_DataObject.DistanceA, .eUnit.Length, " ") & ", " &
-       _TranslationService.Translate("H1") & " = " & .valueWithUnitsToString(_DataObject.DistanceH1, .eUnit.Length, " ") & ", " &
+      lsTempTab &= _TranslationService.Translate("A") & " = " & .valueWithUnitsToString(_DataObject.DistanceA.Value, .eUnit.Length, " ") & ", " &
+       _TranslationService.Translate("H1") & " = " & .valueWithUnitsToString(_DataObject.DistanceH1.Value, .eUnit.Length, " ") & ", " &
        _TranslationService.Translate("L") & " = " & .valueWithUnitsToString(_DataObject.DistanceL, .eUnit.Length, " ") & ", " &
-       _TranslationService.Translate("X") & " = " & .valueWithUnitsToString(_DataObject.DistanceX, .eUnit.Length, " ")
+       _TranslationService.Translate("X") & " = " & .valueWithUnitsToString(_DataObject.DistanceX.Value, .eUnit.Length, " ")
 
     End With
 
@@ -490,27 +490,27 @@ Public Class AirWaterSystemsExtActiveDetailReport
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Temperatur primary air") & " (t{VPr})"
-          lo_row("Value1") = .valueWithUnitsToString(_DataObject.PrimaryAirTemperatureCooling, .eUnit.Temperature, " ")
+          lo_row("Value1") = .valueWithUnitsToString(_DataObject.PrimaryAirTemperatureCooling.Value, .eUnit.Temperature, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Temperatur water supply") & " (t{WS})"
-          lo_row("Value1") = .valueWithUnitsToString(_DataObject.WaterSupplyTemperatureCooling, .eUnit.Temperature, " ")
+          lo_row("Value1") = .valueWithUnitsToString(_DataObject.WaterSupplyTemperatureCooling.Value, .eUnit.Temperature, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Water volume flow") & " (V{W})"
-          lo_row("Value1") = .valueWithUnitsToString(_DataObject.WaterVolumeFlowCooling, .eUnit.VolumeFlow, " ")
+          lo_row("Value1") = .valueWithUnitsToString(_DataObject.WaterVolumeFlowCooling.Value, .eUnit.VolumeFlow, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Reference temperature") & " (t{R})"
-          lo_row("Value1") = .valueWithUnitsToString(_DataObject.ReferenceTemperatureCooling, .eUnit.Temperature, " ")
+          lo_row("Value1") = .valueWithUnitsToString(_DataObject.ReferenceTemperatureCooling.Value, .eUnit.Temperature, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Humidity") & " (φ)"
-          lo_row("Value1") = .valueWithUnitsToString(_DataObject.RelativeHumidityCooling, .eUnit.HumidityAbsoluteStd, " ")
+          lo_row("Value1") = .valueWithUnitsToString(_DataObject.RelativeHumidityCooling.Value, .eUnit.HumidityAbsoluteStd, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
@@ -530,7 +530,7 @@ Public Class AirWaterSystemsExtActiveDetailReport
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Water return temp. diff.") & " (Δt{WR})"
-          lo_row("Value1") = .valueWithUnitsToString(_DataObject.DeltaTWaterCooling, .eUnit.TemperaturDifference, " ")
+          lo_row("Value1") = .valueWithUnitsToString(_DataObject.DeltaTWaterCooling.Value, .eUnit.TemperaturDifference, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
@@ -542,27 +542,27 @@ Public Class AirWaterSystemsExtActiveDetailReport
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Temperatur primary air") & " (t{VPr})"
-          lo_row("Value2") = .valueWithUnitsToString(_DataObject.PrimaryAirTemperatureHeating, .eUnit.Temperature, " ")
+          lo_row("Value2") = .valueWithUnitsToString(_DataObject.PrimaryAirTemperatureHeating.Value, .eUnit.Temperature, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Temperatur water supply") & " (t{WS})"
-          lo_row("Value2") = .valueWithUnitsToString(_DataObject.WaterSupplyTemperatureHeating, .eUnit.Temperature, " ")
+          lo_row("Value2") = .valueWithUnitsToString(_DataObject.WaterSupplyTemperatureHeating.Value, .eUnit.Temperature, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Water volume flow") & " (V{W})"
-          lo_row("Value2") = .valueWithUnitsToString(_DataObject.WaterVolumeFlowHeating, .eUnit.VolumeFlow, " ")
+          lo_row("Value2") = .valueWithUnitsToString(_DataObject.WaterVolumeFlowHeating.Value, .eUnit.VolumeFlow, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Reference temperature") & " (t{R})"
-          lo_row("Value2") = .valueWithUnitsToString(_DataObject.ReferenceTemperatureHeating, .eUnit.Temperature, " ")
+          lo_row("Value2") = .valueWithUnitsToString(_DataObject.ReferenceTemperatureHeating.Value, .eUnit.Temperature, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Humidity") & " (φ)"
-          lo_row("Value2") = .valueWithUnitsToString(_DataObject.RelativeHumidityHeating, .eUnit.HumidityAbsoluteStd, " ")
+          lo_row("Value2") = .valueWithUnitsToString(_DataObject.RelativeHumidityHeating.Value, .eUnit.HumidityAbsoluteStd, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
@@ -582,39 +582,39 @@ Public Class AirWaterSystemsExtActiveDetailReport
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Water return temp. diff.") & " (Δt{WR})"
-          lo_row("Value2") = .valueWithUnitsToString(_DataObject.DeltaTWaterHeating, .eUnit.TemperaturDifference, " ")
+          lo_row("Value2") = .valueWithUnitsToString(_DataObject.DeltaTWaterHeating.Value, .eUnit.TemperaturDifference, " ")
           dt.Rows.Add(lo_row)
 
         Case AirWaterSystemsExtActiveData.eOperation.CH
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Temperatur primary air") & " (t{VPr})"
-          lo_row("Value1") = .valueWithUnitsToString(_DataObject.PrimaryAirTemperatureCooling, .eUnit.Temperature, " ")
-          lo_row("Value2") = .valueWithUnitsToString(_DataObject.PrimaryAirTemperatureHeating, .eUnit.Temperature, " ")
+          lo_row("Value1") = .valueWithUnitsToString(_DataObject.PrimaryAirTemperatureCooling.Value, .eUnit.Temperature, " ")
+          lo_row("Value2") = .valueWithUnitsToString(_DataObject.PrimaryAirTemperatureHeating.Value, .eUnit.Temperature, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Temperatur water supply") & " (t{WS})"
-          lo_row("Value1") = .valueWithUnitsToString(_DataObject.WaterSupplyTemperatureCooling, .eUnit.Temperature, " ")
-          lo_row("Value2") = .valueWithUnitsToString(_DataObject.WaterSupplyTemperatureHeating, .eUnit.Temperature, " ")
+          lo_row("Value1") = .valueWithUnitsToString(_DataObject.WaterSupplyTemperatureCooling.Value, .eUnit.Temperature, " ")
+          lo_row("Value2") = .valueWithUnitsToString(_DataObject.WaterSupplyTemperatureHeating.Value, .eUnit.Temperature, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Water volume flow") & " (V{W})"
-          lo_row("Value1") = .valueWithUnitsToString(_DataObject.WaterVolumeFlowCooling, .eUnit.VolumeFlow, " ")
-          lo_row("Value2") = .valueWithUnitsToString(_DataObject.WaterVolumeFlowHeating, .eUnit.VolumeFlow, " ")
+          lo_row("Value1") = .valueWithUnitsToString(_DataObject.WaterVolumeFlowCooling.Value, .eUnit.VolumeFlow, " ")
+          lo_row("Value2") = .valueWithUnitsToString(_DataObject.WaterVolumeFlowHeating.Value, .eUnit.VolumeFlow, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Reference temperature") & " (t{R})"
-          lo_row("Value1") = .valueWithUnitsToString(_DataObject.ReferenceTemperatureCooling, .eUnit.Temperature, " ")
-          lo_row("Value2") = .valueWithUnitsToString(_DataObject.ReferenceTemperatureHeating, .eUnit.Temperature, " ")
+          lo_row("Value1") = .valueWithUnitsToString(_DataObject.ReferenceTemperatureCooling.Value, .eUnit.Temperature, " ")
+          lo_row("Value2") = .valueWithUnitsToString(_DataObject.ReferenceTemperatureHeating.Value, .eUnit.Temperature, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Humidity") & " (φ)"
-          lo_row("Value1") = .valueWithUnitsToString(_DataObject.RelativeHumidityCooling, .eUnit.HumidityAbsoluteStd, " ")
-          lo_row("Value2") = .valueWithUnitsToString(_DataObject.RelativeHumidityHeating, .eUnit.HumidityAbsoluteStd, " ")
+          lo_row("Value1") = .valueWithUnitsToString(_DataObject.RelativeHumidityCooling.Value, .eUnit.HumidityAbsoluteStd, " ")
+          lo_row("Value2") = .valueWithUnitsToString(_DataObject.RelativeHumidityHeating.Value, .eUnit.HumidityAbsoluteStd, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
@@ -637,8 +637,8 @@ Public Class AirWaterSystemsExtActiveDetailReport
 
           lo_row = dt.NewRow()
           lo_row("Parameter") = lo_translation.Translate("Water return temp. diff.") & " (Δt{WR})"
-          lo_row("Value1") = .valueWithUnitsToString(_DataObject.DeltaTWaterCooling, .eUnit.TemperaturDifference, " ")
-          lo_row("Value2") = .valueWithUnitsToString(_DataObject.DeltaTWaterHeating, .eUnit.TemperaturDifference, " ")
+          lo_row("Value1") = .valueWithUnitsToString(_DataObject.DeltaTWaterCooling.Value, .eUnit.TemperaturDifference, " ")
+          lo_row("Value2") = .valueWithUnitsToString(_DataObject.DeltaTWaterHeating.Value, .eUnit.TemperaturDifference, " ")
           dt.Rows.Add(lo_row)
 
           lo_row = dt.NewRow()
@@ -673,7 +673,7 @@ Public Class AirWaterSystemsExtActiveDetailReport
 
       lo_row = dt.NewRow()
       lo_row("Parameter") = lo_translation.Translate("Primary air volume flow") & " (V{Pr})"
-      lo_row("Value") = .valueWithUnitsToString(_DataObject.PrimaryAirVolumeFlow, .eUnit.AirVolumeFlow, " ")
+      lo_row("Value") = .valueWithUnitsToString(_DataObject.PrimaryAirVolumeFlow.Value, .eUnit.AirVolumeFlow, " ")
       dt.Rows.Add(lo_row)
 
       ' The nozzle row appears only when part "01", option "03" is presented as "DA".

@@ -15,6 +15,16 @@ Imports CommonServiceLocator
 
 
 ''' <summary>
+''' The result a CoolingMode calculates, numbered as the input tabs: 0 (water volume flow
+''' constant) gives the water temperature difference, 1 (temperature difference constant) the
+''' water volume flow.
+''' </summary>
+Public Enum eCoolingMode
+    deltaT = 0
+    waterVolumeFlow = 1
+End Enum
+
+''' <summary>
 ''' Product data for the air-water systems group. It holds the design inputs as MinMaxValue
 ''' fields, the two result sets, and warnings, all serialized as a data contract.
 ''' </summary>

@@ -335,7 +335,7 @@ Public Class AirWaterSystemsExtDetailReport
                 .Add("Picture_0.Show", True)
                 .Add("Picture_0.Path", String.Empty)
                 .Add("Picture_0.DrawBitmap", True)
-                .Add("Picture_0.Bitmap", New System.Drawing.Bitmap(medium.ImageSmall))
+                .Add("Picture_0.Bitmap", New System.Drawing.Bitmap(ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)().ConvertToBitmap(medium.ImageSmall)))
                 .Add("Picture_0Titel.Text", _TranslationService.Translate(medium.Text))
             Else
                 .Add("Picture_0.Show", False)

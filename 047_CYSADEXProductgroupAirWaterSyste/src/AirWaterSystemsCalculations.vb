@@ -37,16 +37,16 @@ Friend Module AirWaterSystemsCalculations
             ' The nozzle lookup key is "Serie-CoilAmount1", for example "IDH-2", for every
             ' series here.
             dNozzlesNominal =
-                AirWaterSystemsDataProvider.get_NozzlesNominal(String.Format("{0}-{1}", cOptions.Serie, cOptions.CoilAmount1),
+                AirWaterSystemsDataProvider.NozzlesNominal(String.Format("{0}-{1}", cOptions.Serie, cOptions.CoilAmount1),
                                                                cOptions.LengthN, cOptions.CoilType, cOptions.NozzleType)
 
             Dim deltaTemp, deltaTempMitte As Double
             Dim dAirTemperature, dAirTemperatureRoom As Double
 
-            dAirTemperature = AirWaterSystemsDataManager.get_TAir(cOptions.Serie, eCoolHeat.Heat).Value
+            dAirTemperature = AirWaterSystemsDataManager.TAir(cOptions.Serie, eCoolHeat.Heat).Value
 
             dAirTemperatureRoom =
-                AirWaterSystemsDataManager.get_TAirRoom(cOptions.Serie, eCoolHeat.Heat, cOptions.NozzleType).Value
+                AirWaterSystemsDataManager.TAirRoom(cOptions.Serie, eCoolHeat.Heat, cOptions.NozzleType).Value
 
             ' This is the air temperature rise from the heating capacity. For example, 500 W
             ' over 108 m³/h (0.09 m³/s after ×3/3600) at 20 °C gives 500/(1004.8·0.09·1.205) =
@@ -128,38 +128,38 @@ Friend Module AirWaterSystemsCalculations
                             ' rounds each value, halves to even.
                             nozzles =
                                 CInt(
-                                    AirWaterSystemsDataProvider.get_NozzlesNominal(
+                                    AirWaterSystemsDataProvider.NozzlesNominal(
                                         String.Format("{0}-{1}", cOptions.Serie, cOptions.CoilAmount1),
                                         cOptions.LengthN,
                                         cOptions.CoilType, cOptions.NozzleType))
 
                             aT =
                                 CInt(
-                                    AirWaterSystemsDataProvider.get_SpigotNumber(
+                                    AirWaterSystemsDataProvider.SpigotNumber(
                                         String.Format("{0}-{1}", cOptions.Serie, cOptions.CoilAmount1),
                                         cOptions.LengthN,
                                         cOptions.CoilType))
 
                             di_T =
                                 CInt(
-                                    AirWaterSystemsDataProvider.get_SpigotDiameter(
+                                    AirWaterSystemsDataProvider.SpigotDiameter(
                                         String.Format("{0}-{1}", cOptions.Serie, cOptions.CoilAmount1),
                                         cOptions.LengthN,
                                         cOptions.CoilType))
                         Case "BID"
                             nozzles =
                                 CInt(
-                                    AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
+                                    AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
                                                                                    cOptions.NozzleType))
-                            aT = CInt(AirWaterSystemsDataProvider.get_SpigotNumber(cOptions.Serie, cOptions.LengthN, cOptions.CoilType))
+                            aT = CInt(AirWaterSystemsDataProvider.SpigotNumber(cOptions.Serie, cOptions.LengthN, cOptions.CoilType))
                             di_T = cOptions.SpigotDiameter
                         Case Else
                             nozzles =
                                 CInt(
-                                    AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
+                                    AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
                                                                                    cOptions.NozzleType))
-                            aT = CInt(AirWaterSystemsDataProvider.get_SpigotNumber(cOptions.Serie, cOptions.LengthN, cOptions.CoilType))
-                            di_T = CInt(AirWaterSystemsDataProvider.get_SpigotDiameter(cOptions.Serie, cOptions.LengthN, cOptions.CoilType))
+                            aT = CInt(AirWaterSystemsDataProvider.SpigotNumber(cOptions.Serie, cOptions.LengthN, cOptions.CoilType))
+                            di_T = CInt(AirWaterSystemsDataProvider.SpigotDiameter(cOptions.Serie, cOptions.LengthN, cOptions.CoilType))
                     End Select
 
                     Select Case cOptions.Serie
@@ -190,17 +190,17 @@ Friend Module AirWaterSystemsCalculations
                             dL = (1.58 * w ^ 2 + 1.164 * w0 ^ 2) * 0.6 - 0.175
 
                         Case "DID-R" 'Siehe Kapitel 8 WA Formel Seite 78
-                            Dim DPParameters As Double() = AirWaterSystemsDataProvider.get_DPParameters(cOptions.Serie, cOptions.NozzleType)
+                            Dim DPParameters As Double() = AirWaterSystemsDataProvider.DPParameters(cOptions.Serie, cOptions.NozzleType)
                             dL = DPParameters(0) * (dVAir * 3.6) ^ DPParameters(1)
 
                         Case "DID300"
                             dL = 144500 * dVAir ^ 2 *
-                                 (1 / (AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
+                                 (1 / (AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
                                                                                       cOptions.NozzleType) * di ^ 2)) ^ 1.722
 
                         Case "DID612"
                             dL = 9423902.2 * dVAir ^ 2 * (1 / di_T ^ 0.6) *
-                                 (1 / (AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
+                                 (1 / (AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
                                                                                       cOptions.NozzleType) * di ^ 2)) ^
                                  1.91662
 
@@ -210,7 +210,7 @@ Friend Module AirWaterSystemsCalculations
                             Dim Ad As Double
                             Dim w0 As Double = Luk / (di_Luk / 1000) ^ 2 / Math.PI * 4 / 3600
 
-                            Ad = AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
+                            Ad = AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
                                                                                 cOptions.NozzleType) * (di / 1000) ^ 2 * Math.PI / 4
                             Dim w As Double = Luk / Ad / 3600
                             dL = (5.002 * w0 ^ 2 + 0.946 * w ^ 2) * 0.6 + 0.225
@@ -221,7 +221,7 @@ Friend Module AirWaterSystemsCalculations
                             Dim Ad As Double
                             Dim w0 As Double = Luk / (di_Luk / 1000) ^ 2 / Math.PI * 4 / 3600
 
-                            Ad = AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
+                            Ad = AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
                                                                                 cOptions.NozzleType) * (di / 1000) ^ 2 * Math.PI / 4
                             Dim w As Double = Luk / Ad / 3600
                             dL = (1.241 * w0 ^ 2 + 1.108 * w ^ 2) * 0.6 + 0.437
@@ -244,7 +244,7 @@ Friend Module AirWaterSystemsCalculations
                                 m = 0.6504 * Length ^ 0.0949
                             End If
 
-                            Dim Ad As Double = AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
+                            Dim Ad As Double = AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
                                                                                               cOptions.NozzleType) * (di / 1000) ^ 2 * Math.PI / 4
                             Dim w As Double = dVAir * 3.6 / 3600 / Ad
 
@@ -266,7 +266,7 @@ Friend Module AirWaterSystemsCalculations
                                 m = 0.6504 * Length ^ 0.0949
                             End If
 
-                            Dim Ad As Double = AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
+                            Dim Ad As Double = AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
                                                                                               cOptions.NozzleType) * (di / 1000) ^ 2 * Math.PI / 4
                             Dim w As Double = dVAir * 3.6 / 3600 / Ad
 
@@ -652,7 +652,7 @@ Friend Module AirWaterSystemsCalculations
                     Vna = dAeffNozzles(cOptions)
 
                     Dim L As Double = CDbl(
-                        AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType, cOptions.NozzleType))
+                        AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType, cOptions.NozzleType))
 
                     eta = -0.009718 * di ^ 2 + 0.117914 * di - 0.066024
                     AirVelocityH1 = (dVAirValue * 3.6 / Vna / 3600 * eta * Math.Sqrt(Math.Sqrt(Vna) / (dDistA / 2))) ^ 1.184 *
@@ -994,9 +994,9 @@ Friend Module AirWaterSystemsCalculations
                     Select Case cOptions.Serie
                         Case "PKV"
                             Dim dLength As Double = cOptions.LengthNInt - 40
-                            Dim dPipeDistance As Double = AirWaterSystemsDataProvider.get_CoilCopperPipeDistanceT(cOptions.Serie, cOptions.CoilType)
-                            Dim dDistanceX As Double = AirWaterSystemsDataProvider.get_CoilDistanceX(cOptions.Serie, cOptions.CoilType)
-                            Dim dDistanceY As Double = AirWaterSystemsDataProvider.get_CoilDistanceY(cOptions.Serie, cOptions.CoilType)
+                            Dim dPipeDistance As Double = AirWaterSystemsDataProvider.CoilCopperPipeDistanceT(cOptions.Serie, cOptions.CoilType)
+                            Dim dDistanceX As Double = AirWaterSystemsDataProvider.CoilDistanceX(cOptions.Serie, cOptions.CoilType)
+                            Dim dDistanceY As Double = AirWaterSystemsDataProvider.CoilDistanceY(cOptions.Serie, cOptions.CoilType)
                             ' The number of pipes follows from the pipe pitch over the finned
                             ' length, which is LengthNInt − 40. For example, 1160 with X = Y =
                             ' 30 and a pitch of 50 gives 1100/50 + 1 = 23. Math.Round rounds
@@ -1011,36 +1011,36 @@ Friend Module AirWaterSystemsCalculations
                             If IsTwoPipeDIDE(cOptions) Then
                                 nCoolHeat = eOperationPipes.C2
                             End If
-                            n = AirWaterSystemsDataProvider.get_PipeCount(cOptions.Serie, cOptions.CoilType, nCoolHeat)
+                            n = AirWaterSystemsDataProvider.PipeCount(cOptions.Serie, cOptions.CoilType, nCoolHeat)
                         Case Else
-                            n = AirWaterSystemsDataProvider.get_PipeCount(cOptions.Serie, cOptions.CoilType, nCoolHeat)
+                            n = AirWaterSystemsDataProvider.PipeCount(cOptions.Serie, cOptions.CoilType, nCoolHeat)
                     End Select
 
                     'Spaltzahl der Rohre eines Registers
-                    nSp = AirWaterSystemsDataProvider.get_PipeZeta(cOptions.Serie, cOptions.CoilType, nCoolHeat)
+                    nSp = AirWaterSystemsDataProvider.PipeZeta(cOptions.Serie, cOptions.CoilType, nCoolHeat)
 
                     'Innendurchmesser der Rohre eines Registers
-                    diR = AirWaterSystemsDataProvider.get_PipeDiameterInside(cOptions.Serie, cOptions.CoilType)
+                    diR = AirWaterSystemsDataProvider.PipeDiameterInside(cOptions.Serie, cOptions.CoilType)
 
                     'Länge-Abzug eines Rohres eines Registers
-                    dL0 = AirWaterSystemsDataProvider.get_PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
+                    dL0 = AirWaterSystemsDataProvider.PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
 
                     ' DID632 counts one bend loss per pipe. DID312 does the same in heating,
                     ' but in cooling it uses a fixed 7 bends. All other series use two bends
                     ' per pipe gap plus the pipe zeta.
                     Select Case cOptions.Serie
                         Case "DID632"
-                            nk = AirWaterSystemsDataProvider.get_ZetaPerBend(cOptions.Serie, cOptions.CoilType) * n
+                            nk = AirWaterSystemsDataProvider.ZetaPerBend(cOptions.Serie, cOptions.CoilType) * n
                         Case "DID312"
                             If cOptions.CoilPipes = "4" And nCH = eCoolHeat.Heat Then
-                                nk = AirWaterSystemsDataProvider.get_ZetaPerBend(cOptions.Serie, cOptions.CoilType) * n
+                                nk = AirWaterSystemsDataProvider.ZetaPerBend(cOptions.Serie, cOptions.CoilType) * n
                             ElseIf cOptions.CoilPipes = "2" And nCH = eCoolHeat.Heat Then
-                                nk = AirWaterSystemsDataProvider.get_ZetaPerBend(cOptions.Serie, cOptions.CoilType) * n
+                                nk = AirWaterSystemsDataProvider.ZetaPerBend(cOptions.Serie, cOptions.CoilType) * n
                             Else
-                                nk = AirWaterSystemsDataProvider.get_ZetaPerBend(cOptions.Serie, cOptions.CoilType) * 7
+                                nk = AirWaterSystemsDataProvider.ZetaPerBend(cOptions.Serie, cOptions.CoilType) * 7
                             End If
                         Case Else
-                            nk = AirWaterSystemsDataProvider.get_ZetaPerBend(cOptions.Serie, cOptions.CoilType) * (n - 1) * 2 + nSp
+                            nk = AirWaterSystemsDataProvider.ZetaPerBend(cOptions.Serie, cOptions.CoilType) * (n - 1) * 2 + nSp
                     End Select
 
                     'Spaltzahl des Anschlusses eines Registers
@@ -1049,11 +1049,11 @@ Friend Module AirWaterSystemsCalculations
                     ' Series with a nozzle table take this path and leave through Exit
                     ' Property. Only series without one reach the PKV block below. Any other
                     ' such series returns 0.
-                    If AirWaterSystemsDataProvider.get_NozzlesTypeCount(cOptions.Serie) > -1 Then
+                    If AirWaterSystemsDataProvider.NozzlesTypeCount(cOptions.Serie) > -1 Then
                         Dim countRegister As Integer
 
                         countRegister =
-                            AirWaterSystemsDataProvider.get_CoilAmount(cOptions.Serie, cOptions.CoilType, State(nCH, cOptions.CoilPipes))
+                            AirWaterSystemsDataProvider.CoilAmount(cOptions.Serie, cOptions.CoilType, State(nCH, cOptions.CoilPipes))
 
                         Dim nSpA, ZK_A As Double
                         Dim votWater(1) As Double
@@ -1065,13 +1065,13 @@ Friend Module AirWaterSystemsCalculations
                         dDeltaTWater = dTWater - dTWaterReturn
 
                         'Spaltzahl der Anschlussrohre eines Registers
-                        nSpA = AirWaterSystemsDataProvider.get_ConnectionCount(cOptions.Serie, cOptions.CoilType, nCoolHeat)
+                        nSpA = AirWaterSystemsDataProvider.ConnectionCount(cOptions.Serie, cOptions.CoilType, nCoolHeat)
 
                         'Spaltzahl eines Anschlussrohres eines Registers
-                        aT = AirWaterSystemsDataProvider.get_ConnectionZeta(cOptions.Serie, cOptions.CoilType, nCoolHeat)
+                        aT = AirWaterSystemsDataProvider.ConnectionZeta(cOptions.Serie, cOptions.CoilType, nCoolHeat)
 
                         'Innendurchmesser des Anschlusses
-                        diA = AirWaterSystemsDataProvider.get_ConnectionDiameterInside(cOptions.Serie, cOptions.CoilType)
+                        diA = AirWaterSystemsDataProvider.ConnectionDiameterInside(cOptions.Serie, cOptions.CoilType)
 
                         Select Case cOptions.Serie
                             Case "IDH"
@@ -1083,8 +1083,8 @@ Friend Module AirWaterSystemsCalculations
                                 votWater(1) = dVWaterIn / (3 * countRegister)
                                 dLA = 0
 
-                                lA = AirWaterSystemsDataProvider.get_ConnectionLenght(cOptions.Serie, cOptions.CoilType) / 1000 * 2
-                                ZK_A = AirWaterSystemsDataProvider.get_ZetaPerConnection(cOptions.Serie, cOptions.CoilType) * nSpA + aT
+                                lA = AirWaterSystemsDataProvider.ConnectionLenght(cOptions.Serie, cOptions.CoilType) / 1000 * 2
+                                ZK_A = AirWaterSystemsDataProvider.ZetaPerConnection(cOptions.Serie, cOptions.CoilType) * nSpA + aT
 
                             Case "DID312"
                                 ' DID312 in four-pipe heating carries the whole flow through a
@@ -1096,7 +1096,7 @@ Friend Module AirWaterSystemsCalculations
                                     diA = diR
                                 Else
                                     votWater(0) = dVWaterIn / 2
-                                    lA = AirWaterSystemsDataProvider.get_ConnectionLenght(cOptions.Serie, cOptions.CoilType) / 1000 / 2
+                                    lA = AirWaterSystemsDataProvider.ConnectionLenght(cOptions.Serie, cOptions.CoilType) / 1000 / 2
                                 End If
 
                                 votWater(1) = dVWaterIn
@@ -1108,7 +1108,7 @@ Friend Module AirWaterSystemsCalculations
                                 votWater(1) = dVWaterIn
                                 dLA = 0.08
 
-                                lA = AirWaterSystemsDataProvider.get_ConnectionLenght(cOptions.Serie, cOptions.CoilType) / 1000 / 2
+                                lA = AirWaterSystemsDataProvider.ConnectionLenght(cOptions.Serie, cOptions.CoilType) / 1000 / 2
                                 ZK_A = aT
                                 ' DID-E replaces the table pipe offset with a fixed 68 mm.
                                 dL0 = 68
@@ -1118,8 +1118,8 @@ Friend Module AirWaterSystemsCalculations
                                 votWater(1) = dVWaterIn / countRegister
                                 dLA = 0
 
-                                lA = AirWaterSystemsDataProvider.get_ConnectionLenght(cOptions.Serie, cOptions.CoilType) / 1000 * 2
-                                ZK_A = AirWaterSystemsDataProvider.get_ZetaPerConnection(cOptions.Serie, cOptions.CoilType) * nSpA + aT
+                                lA = AirWaterSystemsDataProvider.ConnectionLenght(cOptions.Serie, cOptions.CoilType) / 1000 * 2
+                                ZK_A = AirWaterSystemsDataProvider.ZetaPerConnection(cOptions.Serie, cOptions.CoilType) * nSpA + aT
                         End Select
 
                         'Gesamtlänge eines Rohres für Hauptrohr
@@ -1192,7 +1192,7 @@ Friend Module AirWaterSystemsCalculations
                 Dim dDTmittel As Double
                 Dim Vw, DQdpt, Qslb, Tm, Qr, dL0 As Double
 
-                dL0 = CInt(cOptions.Length1) - AirWaterSystemsDataProvider.get_PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
+                dL0 = CInt(cOptions.Length1) - AirWaterSystemsDataProvider.PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
 
                 Vw = dVWater
                 DQdpt = fC43(cOptions, dDistanceZ, dTWater, dVWater)
@@ -1237,10 +1237,10 @@ Friend Module AirWaterSystemsCalculations
                 Dim di, dCorrectionFactor, Vw, Length, VLu, Tm, Tw, Qdpt, dV_Re, Kx, dL0, nozzleA, nozzleB As Double
 
                 Dim nozzleParameters As AirWaterSystemsDataProvider.NozzleData =
-                    AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
+                    AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
                                                                      State(nCH, cOptions.CoilPipes).ToString())
                 di = nozzleParameters.di
-                CoilAmount = AirWaterSystemsDataProvider.get_CoilAmount(cOptions.Serie, cOptions.CoilType, State(nCH, cOptions.CoilPipes))
+                CoilAmount = AirWaterSystemsDataProvider.CoilAmount(cOptions.Serie, cOptions.CoilType, State(nCH, cOptions.CoilPipes))
                 Length = CDbl(cOptions.LengthN)
                 Vw = dVWater
                 VLu = dVAir * 3.6
@@ -1248,8 +1248,8 @@ Friend Module AirWaterSystemsCalculations
                 Tw = dTWater
                 nozzleA = nozzleParameters.a
                 nozzleB = nozzleParameters.b
-                dL0 = AirWaterSystemsDataProvider.get_PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
-                dCorrectionFactor = AirWaterSystemsDataProvider.get_CorrectionFactor(cOptions.Serie, cOptions.CoilType,
+                dL0 = AirWaterSystemsDataProvider.PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
+                dCorrectionFactor = AirWaterSystemsDataProvider.CorrectionFactor(cOptions.Serie, cOptions.CoilType,
                                                                                      State(nCH, cOptions.CoilPipes))
                 Qdpt = fWater(cOptions, nCH, Vw)
 
@@ -1413,7 +1413,7 @@ Friend Module AirWaterSystemsCalculations
         Get
             Dim dFactorLR, dVariantFactor, dVw As Double
 
-            If AirWaterSystemsDataProvider.get_NozzlesTypeCount(cOptions.Serie) > -1 Then
+            If AirWaterSystemsDataProvider.NozzlesTypeCount(cOptions.Serie) > -1 Then
                 Dim countRegister As Integer
                 Dim aT, dDeltaTWater, di, lTC, vC, Qdpt, dV_Re, dFw_DN, dL0, nozzleA, nozzleB As Double
                 ' A two-pipe DID-E reads its nozzle data as cooling. VWater and fWater apply
@@ -1422,7 +1422,7 @@ Friend Module AirWaterSystemsCalculations
                 Dim Kz, dVWaterAct, dDTAverage As Double
 
                 'Parameter der Anschlussrohre
-                di = AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
+                di = AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
                                                                       State(nCoolHeat, cOptions.CoilPipes).ToString()).di
                 'Anzahl der Register
                 aT = 1
@@ -1431,13 +1431,13 @@ Friend Module AirWaterSystemsCalculations
                 vC = dVAir * 3.6
                 dFw_DN = vC / (lTC / 1000)
 
-                dL0 = AirWaterSystemsDataProvider.get_PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
+                dL0 = AirWaterSystemsDataProvider.PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
 
-                nozzleA = AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
+                nozzleA = AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
                                                                            State(nCoolHeat, cOptions.CoilPipes).ToString()).a
-                nozzleB = AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
+                nozzleB = AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
                                                                            State(nCoolHeat, cOptions.CoilPipes).ToString()).b
-                Kz = AirWaterSystemsDataProvider.get_CorrectionFactor(cOptions.Serie, cOptions.CoilType, State(nCoolHeat, cOptions.CoilPipes))
+                Kz = AirWaterSystemsDataProvider.CorrectionFactor(cOptions.Serie, cOptions.CoilType, State(nCoolHeat, cOptions.CoilPipes))
 
                 dDeltaTWater = dTWater - dTWaterReturn
 
@@ -1552,7 +1552,7 @@ Friend Module AirWaterSystemsCalculations
 
                     Case "BID"
                         Dim nozzle As AirWaterSystemsDataProvider.NozzleData =
-                            AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
+                            AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
                                                                              State(nCH, cOptions.CoilPipes).ToString())
 
                         If cOptions.NozzleType = "2U" Then
@@ -1781,7 +1781,7 @@ Friend Module AirWaterSystemsCalculations
                 Case "PKV"
                     Dim dL, DQdpt, dL0 As Double
 
-                    dL0 = CInt(cOptions.Length1) - AirWaterSystemsDataProvider.get_PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
+                    dL0 = CInt(cOptions.Length1) - AirWaterSystemsDataProvider.PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
 
                     DQdpt = fC43(cOptions, dDistanceZ, dTWater, dVWater)
 
@@ -1813,7 +1813,7 @@ Friend Module AirWaterSystemsCalculations
                     Dim Kz As Double
                     Dim dNozzleFactor As Double
 
-                    nozzleParameters = AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
+                    nozzleParameters = AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
                                                                                         State(nCH, cOptions.CoilPipes).ToString())
 
                     dDTmittel = DTRoomWaterAverageVwConst(cOptions, nCH, dDistanceZ, dVAir, dTAirSupply,
@@ -1822,17 +1822,17 @@ Friend Module AirWaterSystemsCalculations
                     di = nozzleParameters.di
 
                     'Anzahl der Register
-                    countRegister = AirWaterSystemsDataProvider.get_CoilAmount(cOptions.Serie, cOptions.CoilType, State(nCH, cOptions.CoilPipes))
+                    countRegister = AirWaterSystemsDataProvider.CoilAmount(cOptions.Serie, cOptions.CoilType, State(nCH, cOptions.CoilPipes))
 
                     aT = 1
                     Length = CDbl(cOptions.LengthN)
                     Vw = dVWater
                     vC = dVAir * 3.6
                     dFw_DN = vC / (Length / 1000)
-                    dL0 = AirWaterSystemsDataProvider.get_PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
+                    dL0 = AirWaterSystemsDataProvider.PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
                     nozzleA = nozzleParameters.a
                     nozzleB = nozzleParameters.b
-                    Kz = AirWaterSystemsDataProvider.get_CorrectionFactor(cOptions.Serie, cOptions.CoilType, State(nCH, cOptions.CoilPipes))
+                    Kz = AirWaterSystemsDataProvider.CorrectionFactor(cOptions.Serie, cOptions.CoilType, State(nCH, cOptions.CoilPipes))
                     dFactorLR = 1
                     Qdpt = fWater(cOptions, nCH, Vw)
 
@@ -1952,7 +1952,7 @@ Friend Module AirWaterSystemsCalculations
                     Re = Double.NaN
                 Case Else
                     nCoilAmount =
-                        AirWaterSystemsDataProvider.get_CoilAmount(cOptions.Serie, cOptions.CoilType, State(nCH, cOptions.CoilPipes))
+                        AirWaterSystemsDataProvider.CoilAmount(cOptions.Serie, cOptions.CoilType, State(nCH, cOptions.CoilPipes))
 
                     Dim dDeltaTWater As Double = dTWater - dTWaterReturn
                     Dim dVWater As Double
@@ -1969,7 +1969,7 @@ Friend Module AirWaterSystemsCalculations
                             dVWater = dVWaterIn / nCoilAmount
                     End Select
 
-                    Re = Formulas.ReW(dVWater, AirWaterSystemsDataProvider.get_PipeDiameterInside(cOptions.Serie, cOptions.CoilType) / 1000,
+                    Re = Formulas.ReW(dVWater, AirWaterSystemsDataProvider.PipeDiameterInside(cOptions.Serie, cOptions.CoilType) / 1000,
                                       dTWater - dDeltaTWater / 2, 0)
             End Select
         End Get
@@ -2065,23 +2065,23 @@ Friend Module AirWaterSystemsCalculations
                     Select Case cOptions.Serie
                         Case "IDH"
                             spigotsNominal =
-                                AirWaterSystemsDataProvider.get_NozzlesNominal(
+                                AirWaterSystemsDataProvider.NozzlesNominal(
                                     String.Format("{0}-{1}", cOptions.Serie, cOptions.CoilAmount1),
                                     cOptions.LengthN, cOptions.CoilType, cOptions.NozzleType)
 
                             spigotCount =
-                                AirWaterSystemsDataProvider.get_SpigotNumber(
+                                AirWaterSystemsDataProvider.SpigotNumber(
                                     String.Format("{0}-{1}", cOptions.Serie, cOptions.CoilAmount1),
                                     cOptions.LengthN, cOptions.CoilType)
 
                             spigotDi =
-                                AirWaterSystemsDataProvider.get_SpigotDiameter(
+                                AirWaterSystemsDataProvider.SpigotDiameter(
                                     String.Format("{0}-{1}", cOptions.Serie, cOptions.CoilAmount1),
                                     cOptions.LengthN, cOptions.CoilType)
                         Case Else
-                            spigotsNominal = AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType, cOptions.NozzleType)
-                            spigotCount = AirWaterSystemsDataProvider.get_SpigotNumber(cOptions.Serie, cOptions.LengthN, cOptions.CoilType)
-                            spigotDi = AirWaterSystemsDataProvider.get_SpigotDiameter(cOptions.Serie, cOptions.LengthN, cOptions.CoilType)
+                            spigotsNominal = AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType, cOptions.NozzleType)
+                            spigotCount = AirWaterSystemsDataProvider.SpigotNumber(cOptions.Serie, cOptions.LengthN, cOptions.CoilType)
+                            spigotDi = AirWaterSystemsDataProvider.SpigotDiameter(cOptions.Serie, cOptions.LengthN, cOptions.CoilType)
                     End Select
 
                     dNozzleArea = spigotsNominal * (di / 1000) ^ 2 * Math.PI / 4
@@ -2113,7 +2113,7 @@ Friend Module AirWaterSystemsCalculations
 
                         ' DID-R reads a power law in the m³/h flow from the table.
                         Case "DID-R"
-                            Dim LWADParameters As Double() = AirWaterSystemsDataProvider.get_LWAParameters(cOptions.Serie, cOptions.NozzleType)
+                            Dim LWADParameters As Double() = AirWaterSystemsDataProvider.LWAParameters(cOptions.Serie, cOptions.NozzleType)
                             SoundPowerLevel = LWADParameters(0) * (dVAir * 3.6) ^ LWADParameters(1)
 
                         Case "DID300"
@@ -2139,7 +2139,7 @@ Friend Module AirWaterSystemsCalculations
                             di_Luk = spigotDi
                             Dim w0 As Double = VSys / (di_Luk / 1000) ^ 2 / Math.PI * 4 / 3600
 
-                            Ad = AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
+                            Ad = AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
                                                                                 cOptions.NozzleType) * (di / 1000) ^ 2 * Math.PI / 4
                             w = VSys / Ad / 3600
 
@@ -2160,7 +2160,7 @@ Friend Module AirWaterSystemsCalculations
                             ' uses spigotDi itself.
                             di_Luk = spigotDi + 2
                             Dim w0 As Double = Luk / ((di_Luk - 2) / 1000) ^ 2 / Math.PI * 4 / 3600
-                            Ad = AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
+                            Ad = AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
                                                                                 cOptions.NozzleType) * (di / 1000) ^ 2 * Math.PI / 4
                             w = Luk / Ad / 3600
 
@@ -2181,7 +2181,7 @@ Friend Module AirWaterSystemsCalculations
                                               (1.296 * di ^ 2 - 8.8905 * di + 27.309) * Math.Log(iLength) +
                                               (29.873 * Math.Log(iLength) - 211.93) - 59.811 * Math.Log(iLength) -
                                               (8.0919 * di ^ 2 - 45.728 * di + 64.191) + 270.19 +
-                                              AirWaterSystemsDataProvider.get_KNozzle(cOptions.Serie, cOptions.CasingArrangements.Substring(0, 1),
+                                              AirWaterSystemsDataProvider.KNozzle(cOptions.Serie, cOptions.CasingArrangements.Substring(0, 1),
                                                                                       cOptions.LengthNInt > 1800,
                                                                                       cOptions.NozzleType)
 
@@ -2189,7 +2189,7 @@ Friend Module AirWaterSystemsCalculations
                             SoundPowerLevel = 27.11 * Math.Log(dVAir * 3.6) +
                                               (0.5559 * di ^ 2 - 6.0193 * di + 19.599) * Math.Log(dL) -
                                               47.618 * di ^ -1.1379 * Math.Log(dVAir * 3.6) - (5.555 * di + 38.702) +
-                                              AirWaterSystemsDataProvider.get_KNozzle(cOptions.Serie, cOptions.CasingArrangements.Substring(0, 1),
+                                              AirWaterSystemsDataProvider.KNozzle(cOptions.Serie, cOptions.CasingArrangements.Substring(0, 1),
                                                                                       cOptions.LengthNInt > 1800,
                                                                                       cOptions.NozzleType)
 
@@ -2392,7 +2392,7 @@ Friend Module AirWaterSystemsCalculations
         Get
             ' The supply air temperature comes from the table for the mode, not from the
             ' caller.
-            Dim dTAirSupply As Double = AirWaterSystemsDataProvider.get_TAir(cOptions.Serie, nCH).Value
+            Dim dTAirSupply As Double = AirWaterSystemsDataProvider.TAir(cOptions.Serie, nCH).Value
 
             Dim dDTRoomWaterAverageTarget As Double = (dTWater + dTWaterReturn) / 2 - dTAirRoom
             Dim VWrel0, VWrel1 As Double
@@ -2452,13 +2452,13 @@ Friend Module AirWaterSystemsCalculations
                 Case "DID604"
 
                 Case Else
-                    If AirWaterSystemsDataProvider.get_NozzlesTypeCount(cOptions.Serie) > -1 Then
+                    If AirWaterSystemsDataProvider.NozzlesTypeCount(cOptions.Serie) > -1 Then
                         Dim countRegister As Integer
                         Dim aT, Qdpt, VWmin, VWmax, dDeltaTWater As Double
 
-                        Dim di As Double = AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
+                        Dim di As Double = AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
                                                                                             State(nCH, cOptions.CoilPipes).ToString()).di
-                        countRegister = AirWaterSystemsDataProvider.get_CoilAmount(cOptions.Serie, cOptions.CoilType, State(nCH, cOptions.CoilPipes))
+                        countRegister = AirWaterSystemsDataProvider.CoilAmount(cOptions.Serie, cOptions.CoilType, State(nCH, cOptions.CoilPipes))
                         aT = 1
 
                         Dim lTC As Double = CDbl(cOptions.LengthN)
@@ -2466,12 +2466,12 @@ Friend Module AirWaterSystemsCalculations
                         Dim tw As Double = dTWater
                         vC = dVAir * 3.6
                         Dim dFw_DN As Double = vC / (lTC / 1000)
-                        Dim dL0 As Double = AirWaterSystemsDataProvider.get_PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
-                        Dim nozzleA As Double = AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
+                        Dim dL0 As Double = AirWaterSystemsDataProvider.PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
+                        Dim nozzleA As Double = AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
                                                                                                  State(nCH, cOptions.CoilPipes).ToString()).a
-                        Dim nozzleB As Double = AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
+                        Dim nozzleB As Double = AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
                                                                                                  State(nCH, cOptions.CoilPipes).ToString()).b
-                        Dim Kz As Double = AirWaterSystemsDataProvider.get_CorrectionFactor(cOptions.Serie, cOptions.CoilType, State(nCH, cOptions.CoilPipes))
+                        Dim Kz As Double = AirWaterSystemsDataProvider.CorrectionFactor(cOptions.Serie, cOptions.CoilType, State(nCH, cOptions.CoilPipes))
 
                         dDeltaTWater = dTWater - dTWaterReturn
 
@@ -2517,7 +2517,7 @@ Friend Module AirWaterSystemsCalculations
                                             ' minus the pipe offset is at least 2100.
                                             ' DTRoomWaterAverageVwConst tests LengthNInt > 2100
                                             ' instead.
-                                            aT = If(CDbl(cOptions.LengthN) - AirWaterSystemsDataProvider.get_PipeLenghtOffset(cOptions.Serie, cOptions.CoilType) >= 2100, 0.9, 1)
+                                            aT = If(CDbl(cOptions.LengthN) - AirWaterSystemsDataProvider.PipeLenghtOffset(cOptions.Serie, cOptions.CoilType) >= 2100, 0.9, 1)
                                         End If
 
                                         VwCalc = nozzleA * vC ^ nozzleB * (CInt(cOptions.LengthN) / 1000) ^ (1 - nozzleB) * dDTAverage *
@@ -2605,7 +2605,7 @@ Friend Module AirWaterSystemsCalculations
                             ByVal dTWater As Double, ByVal dTWaterReturn As Double,
                             ByRef dVWater As Double, ByRef dQWater As Double)
         Dim coil As AirWaterSystemsDataProvider.CoilData =
-            AirWaterSystemsDataProvider.get_CoilParameters(cOptions.Serie, eCoolHeat.Cool, cOptions.CoilType)
+            AirWaterSystemsDataProvider.CoilParameters(cOptions.Serie, eCoolHeat.Cool, cOptions.CoilType)
 
         Dim dL0, Length_K, dHeight, dCoilHeight, H1, dFreeArea, diR, Tw, TwReturn, TwMittel, Vw, dTMittel As Double
         Dim A1 As Double = coil._A1
@@ -2613,13 +2613,13 @@ Friend Module AirWaterSystemsCalculations
         Dim x0 As Double = coil._x0
         Dim p As Double = coil._p
 
-        dL0 = CInt(cOptions.Length1) - AirWaterSystemsDataProvider.get_PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
+        dL0 = CInt(cOptions.Length1) - AirWaterSystemsDataProvider.PipeLenghtOffset(cOptions.Serie, cOptions.CoilType)
         Length_K = cOptions.LengthNInt - 40
         dHeight = CInt(cOptions.Height)
-        dCoilHeight = AirWaterSystemsDataProvider.get_CoilHeight(cOptions.Serie, cOptions.CoilType)
+        dCoilHeight = AirWaterSystemsDataProvider.CoilHeight(cOptions.Serie, cOptions.CoilType)
         H1 = dDistanceZ * 1000
         dFreeArea = FreeAreaFrontFace(cOptions)
-        diR = AirWaterSystemsDataProvider.get_PipeDiameterInside(cOptions.Serie, cOptions.CoilType)
+        diR = AirWaterSystemsDataProvider.PipeDiameterInside(cOptions.Serie, cOptions.CoilType)
         Tw = dTWater
         TwReturn = dTWaterReturn
         TwMittel = (dTWater + dTWaterReturn) / 2
@@ -2678,13 +2678,13 @@ Friend Module AirWaterSystemsCalculations
     Private Function dAeffNozzles(ByVal cOptions As OrderCodeOptions) As Double
         ' The result is the nozzle count times the single bore area in m². For example, 40
         ' nozzles of 4 mm give 40·1.257E-05 = 5.03E-04 m².
-        Return AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType, cOptions.NozzleType) *
+        Return AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType, cOptions.NozzleType) *
                (dNozzleDi(cOptions) / 1000) ^ 2 * Math.PI / 4
     End Function
 
     Private Function dNozzleDi(ByVal cOptions As OrderCodeOptions) As Double
         ' The diameter always comes from the C2 row, whatever mode the caller is in.
-        Return AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
+        Return AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
                                                                 eOperationPipes.C2.ToString()).di
     End Function
 
@@ -2697,37 +2697,37 @@ Friend Module AirWaterSystemsCalculations
                                       ByVal cOptions As OrderCodeOptions) As Double
         Select Case cOptions.Serie
             Case "AKV"
-                Dim Vnna As Double = AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
+                Dim Vnna As Double = AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
                                                                                       State(nCH, cOptions.CoilPipes).ToString()).di *
-                                     AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
+                                     AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN, cOptions.CoilType,
                                                                                     cOptions.NozzleType) * 16.67 / 1000000
                 dvEffectivNozzle = dVAirValue / Vnna / 1000
             Case "IDH"
                 Dim Vnna As Double =
-                    AirWaterSystemsDataProvider.get_NozzlesNominal(String.Format("{0}-{1}", cOptions.Serie, cOptions.CoilAmount1), cOptions.LengthN,
+                    AirWaterSystemsDataProvider.NozzlesNominal(String.Format("{0}-{1}", cOptions.Serie, cOptions.CoilAmount1), cOptions.LengthN,
                                                                    cOptions.CoilType, cOptions.NozzleType) *
-                    ((AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
+                    ((AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType,
                                                                        State(nCH, cOptions.CoilPipes).ToString()).di / 1000) ^ 2 * Math.PI / 4)
                 dvEffectivNozzle = dVAirValue / Vnna / 1000
             Case "DID-R"
-                dvEffectivNozzle = dVAirValue / (AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType,
+                dvEffectivNozzle = dVAirValue / (AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType,
                                                                                                   cOptions.NozzleType,
                                                                                                   State(nCH, cOptions.CoilPipes).ToString()).aeff *
-                                                 AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN,
+                                                 AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN,
                                                                                                 cOptions.CoilType,
                                                                                                 cOptions.NozzleType)) / 1000
             Case "BID"
-                dvEffectivNozzle = dVAirValue / (AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType,
+                dvEffectivNozzle = dVAirValue / (AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType,
                                                                                                   cOptions.NozzleType,
                                                                                                   State(nCH, cOptions.CoilPipes).ToString()).aeff *
-                                                 AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN,
+                                                 AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN,
                                                                                                 cOptions.CoilType,
                                                                                                 cOptions.NozzleType)) / 1000
             Case Else
-                dvEffectivNozzle = dVAirValue / (AirWaterSystemsDataProvider.get_NozzleParameters(cOptions.Serie, cOptions.CoilType,
+                dvEffectivNozzle = dVAirValue / (AirWaterSystemsDataProvider.NozzleParameters(cOptions.Serie, cOptions.CoilType,
                                                                                                   cOptions.NozzleType,
                                                                                                   State(nCH, cOptions.CoilPipes).ToString()).aeff *
-                                                 AirWaterSystemsDataProvider.get_NozzlesNominal(cOptions.Serie, cOptions.LengthN,
+                                                 AirWaterSystemsDataProvider.NozzlesNominal(cOptions.Serie, cOptions.LengthN,
                                                                                                 cOptions.CoilType,
                                                                                                 cOptions.NozzleType)) / 1000
         End Select
@@ -2737,7 +2737,7 @@ Friend Module AirWaterSystemsCalculations
         Dim Length_K, dHeight, dCoilHeight, H1, dFreeArea, diR, Tw, A1, A2, x0, p As Double
         Dim Vw As Double = dVWater
         Dim coil As AirWaterSystemsDataProvider.CoilData =
-            AirWaterSystemsDataProvider.get_CoilParameters(cOptions.Serie, eCoolHeat.Cool, cOptions.CoilType)
+            AirWaterSystemsDataProvider.CoilParameters(cOptions.Serie, eCoolHeat.Cool, cOptions.CoilType)
 
         A1 = coil._A1
         A2 = coil._A2
@@ -2746,10 +2746,10 @@ Friend Module AirWaterSystemsCalculations
 
         Length_K = cOptions.LengthNInt - 40
         dHeight = CInt(cOptions.Height)
-        dCoilHeight = AirWaterSystemsDataProvider.get_CoilHeight(cOptions.Serie, cOptions.CoilType)
+        dCoilHeight = AirWaterSystemsDataProvider.CoilHeight(cOptions.Serie, cOptions.CoilType)
         H1 = dDistanceZ * 1000
         dFreeArea = FreeAreaFrontFace(cOptions)
-        diR = AirWaterSystemsDataProvider.get_PipeDiameterInside(cOptions.Serie, cOptions.CoilType)
+        diR = AirWaterSystemsDataProvider.PipeDiameterInside(cOptions.Serie, cOptions.CoilType)
         Tw = dTWater
 
         ' The Re term ranges from about 0.709 at very low Re through 0.854 at Re 2320 to 1 at
@@ -2799,7 +2799,7 @@ Friend Module AirWaterSystemsCalculations
         End If
 
         Dim coil As AirWaterSystemsDataProvider.CoilData =
-            AirWaterSystemsDataProvider.get_CoilParameters(cOptions.Serie, nCH, cOptions.CoilType)
+            AirWaterSystemsDataProvider.CoilParameters(cOptions.Serie, nCH, cOptions.CoilType)
         Dim dCA As Double
 
         If cOptions.CoilPipes = "2" Then

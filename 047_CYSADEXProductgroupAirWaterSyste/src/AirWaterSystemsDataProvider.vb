@@ -60,7 +60,8 @@ Friend Module AirWaterSystemsDataProvider
   ''' A call with the same series, coil type and pipe mode returns the stored count without
   ''' reading the table again.
   ''' </summary>
-  Private nCA%, sZalneroCA$, sZalneroCAT$, nOZalneroCA As enums.eOperationPipes
+  Private nCA%, sZalneroCA$, sZalneroCAT$
+  Private nOZalneroCA As enums.eOperationPipes
   Public ReadOnly Property CoilAmount(sSerie As String, sCoilType As String, nOPs As enums.eOperationPipes) As Integer
     Get
       If sSerie <> sZalneroCA OrElse sCoilType <> sZalneroCAT OrElse nOPs <> nOZalneroCA Then
@@ -143,7 +144,8 @@ Friend Module AirWaterSystemsDataProvider
     End Get
   End Property
 
-  Private nZalneroC As CoilData, sZalneroC$, sZalneroCCt$, nZalneroCCH As enums.eCoolHeat
+  Private nZalneroC As CoilData, sZalneroC$, sZalneroCCt$
+  Private nZalneroCCH As enums.eCoolHeat
   ''' <summary>
   ''' Coil coefficients for one mode, copied from a heat exchanger row. The fields without a
   ''' suffix and the _2100 fields both come from the same row.
@@ -288,7 +290,8 @@ Friend Module AirWaterSystemsDataProvider
     End Get
   End Property
 
-  Private nZalneroCZ#, sZalneroCZ$, sZalneroCZT$, nCZ As enums.eOperationPipes
+  Private nZalneroCZ#, sZalneroCZ$, sZalneroCZT$
+  Private nCZ As enums.eOperationPipes
   Public ReadOnly Property ConnectionZeta(sSerie As String, sCoilType As String, nOPs As enums.eOperationPipes) As Double
     Get
       If sSerie <> sZalneroCZ OrElse sCoilType <> sZalneroCZT OrElse nOPs <> nCZ Then
@@ -652,7 +655,8 @@ Friend Module AirWaterSystemsDataProvider
   End Property
 
   Private nOPc2#
-  Private sZalneroPC$, sZalneroPCT$, nPC2 As enums.eOperationPipes
+  Private sZalneroPC$, sZalneroPCT$
+  Private nPC2 As enums.eOperationPipes
   Public ReadOnly Property PipeCount(sSerie As String, sCoilType As String, nOPs As enums.eOperationPipes) As Double
     Get
       If sSerie <> sZalneroPC OrElse sCoilType <> sZalneroPCT OrElse nOPs <> nPC2 Then
@@ -714,7 +718,8 @@ Friend Module AirWaterSystemsDataProvider
     End Get
   End Property
 
-  Private nZalneroPZ#, sZalneroPZ$, sZalneroPZT$, nOPz As enums.eOperationPipes
+  Private nZalneroPZ#, sZalneroPZ$, sZalneroPZT$
+  Private nOPz As enums.eOperationPipes
   Public ReadOnly Property PipeZeta(sSerie As String, sCoilType As String, nOPs As enums.eOperationPipes) As Double
     Get
       If sSerie <> sZalneroPZ OrElse sCoilType <> sZalneroPZT OrElse nOPs <> nOPz Then
@@ -855,7 +860,7 @@ Friend Module AirWaterSystemsDataProvider
       ' The lookup filters on both series and nozzle type. TAir, TWaterReturn and Humidity
       ' filter on series only and take the first row.
       Dim oDID As DIDLegacy : oDID = Zalnero.GetDID(New AndCondition(New EqualCondition(DIDLegacy.Column.Serie, CStr(sSerie)),
-                                                                 New EqualCondition(DIDLegacy.Column.NozzleType, CStr(nozzleTyp)))).FirstOrDefault()
+                                                                 New EqualCondition(DIDLegacy.Column.Nozzle, CStr(nozzleTyp)))).FirstOrDefault()
 
       If oDID IsNot Nothing Then
         If nCH = enums.eCoolHeat.Cool Then
@@ -879,7 +884,7 @@ Friend Module AirWaterSystemsDataProvider
     Get
       Dim oResult As New MinMaxValue
       Dim oDID As DIDLegacy : oDID = Zalnero.GetDID(New AndCondition(New EqualCondition(DIDLegacy.Column.Serie, CStr(sSerie)),
-                                                                 New EqualCondition(DIDLegacy.Column.NozzleType, CStr(nozzleTyp)))).FirstOrDefault()
+                                                                 New EqualCondition(DIDLegacy.Column.Nozzle, CStr(nozzleTyp)))).FirstOrDefault()
 
       If oDID IsNot Nothing Then
         If ch = enums.eCoolHeat.Cool Then
@@ -931,7 +936,7 @@ Friend Module AirWaterSystemsDataProvider
 
       If sSerie <> s_fTyp OrElse nOPs <> nO_s_OPs Then
         Dim oDID As DIDLegacy : oDID = Zalnero.GetDID(New AndCondition(New EqualCondition(DIDLegacy.Column.Serie, CStr(sSerie)),
-                                                                   New EqualCondition(DIDLegacy.Column.NozzleType, CStr(nozzleTyp)))).FirstOrDefault()
+                                                                   New EqualCondition(DIDLegacy.Column.Nozzle, CStr(nozzleTyp)))).FirstOrDefault()
         If oDID IsNot Nothing Then
           ' Column names come from the enum name, so C2 reads VWaterC2Min. Each value goes
           ' through ToString and then CDbl, which parses with the current culture.
@@ -986,17 +991,17 @@ Friend Module AirWaterSystemsDataProvider
       Case "TDE"
         oWhereCondition = New AndCondition(
           New EqualCondition(AWS_AeroDynamicDataLegacy.Column.Serie, CStr(cOptions.Serie)),
-          New EqualCondition(AWS_AeroDynamicDataLegacy.Column.LengthN, "1000"),
+          New EqualCondition(AWS_AeroDynamicDataLegacy.Column.Length, "1000"),
           New EqualCondition(AWS_AeroDynamicDataLegacy.Column.NozzleType, cOptions.NozzleType))
       Case "BID"
         oWhereCondition = New AndCondition(
           New EqualCondition(AWS_AeroDynamicDataLegacy.Column.Serie, CStr(cOptions.Serie)),
-          New EqualCondition(AWS_AeroDynamicDataLegacy.Column.LengthN, "900"),
+          New EqualCondition(AWS_AeroDynamicDataLegacy.Column.Length, "900"),
           New EqualCondition(AWS_AeroDynamicDataLegacy.Column.NozzleType, cOptions.NozzleType))
       Case Else
         oWhereCondition = New AndCondition(
           New EqualCondition(AWS_AeroDynamicDataLegacy.Column.Serie, CStr(cOptions.Serie)),
-          New LikeCondition(AWS_AeroDynamicDataLegacy.Column.LengthN, cOptions.LengthN, LikePlaceholder.RightSide),
+          New LikeCondition(AWS_AeroDynamicDataLegacy.Column.Length, cOptions.LengthN, LikePlaceholder.Right),
           New EqualCondition(AWS_AeroDynamicDataLegacy.Column.NozzleType, cOptions.NozzleType))
     End Select
     Dim oWSList = Zalnero.GetAWS_AeroDynamicData(oWhereCondition)
@@ -1011,7 +1016,7 @@ Friend Module AirWaterSystemsDataProvider
   Private Function GetDataFromAKNozzlesTable(sSerie As String, sNozzleType As String, sState As String) As AK_NozzlesLegacy
     Dim oAKNozzlesList = Zalnero.GetLegacy_AK_Nozzles(New AndCondition(New EqualCondition(AK_NozzlesLegacy.Column.Serie, CStr(sSerie)),
                                                                    New EqualCondition(AK_NozzlesLegacy.Column.State, CStr(sState)),
-                                                                   New EqualCondition(AK_NozzlesLegacy.Column.NozzleType, CStr(sNozzleType))))
+                                                                   New EqualCondition(AK_NozzlesLegacy.Column.Type, CStr(sNozzleType))))
     If oAKNozzlesList.Count > 0 Then
       Return oAKNozzlesList.FirstOrDefault
     End If
@@ -1026,7 +1031,7 @@ Friend Module AirWaterSystemsDataProvider
   Private Function GetDataFromHeatExchangerTable(sSerie As String, sCoilType As String) As HeatExchangerLegacy
 
     Dim oHeatExchangersList = Zalnero.GetLegacy_HeatExchanger(New AndCondition(New EqualCondition(HeatExchangerLegacy.Column.Serie, CStr(sSerie)),
-                                                                        New EqualCondition(HeatExchangerLegacy.Column.CoilType, CStr(sCoilType))))
+                                                                        New EqualCondition(HeatExchangerLegacy.Column.HXType, CStr(sCoilType))))
 
     If oHeatExchangersList.Count > 0 Then
       Return oHeatExchangersList.FirstOrDefault
@@ -1042,7 +1047,7 @@ Friend Module AirWaterSystemsDataProvider
   Private Function GetDataFromKNozzlesTable(sSerie As String, VH As String, LN As Boolean) As KNozzlesLegacy
     Dim oKNozzlesList = Zalnero.GetLegacy_KNozzles(New AndCondition(New EqualCondition(KNozzlesLegacy.Column.Serie, CStr(sSerie)),
                                                                    New EqualCondition(KNozzlesLegacy.Column.VH, CStr(VH)),
-                                                                New EqualCondition(KNozzlesLegacy.Column.LN, CBool(LN))
+                                                                New EqualCondition(KNozzlesLegacy.Column.Long, CBool(LN))
                                                                    ))
     If oKNozzlesList.Count > 0 Then
       Return oKNozzlesList.FirstOrDefault
@@ -1056,8 +1061,8 @@ Friend Module AirWaterSystemsDataProvider
   ''' </summary>
   Private Function GetDataFromLNNozzlesTable(sSerie As String, sLengthN As String, CoilType As String) As LNNozzlesLegacy
     Dim oLNNozzlesList = Zalnero.GetLegacy_LNNozzles(New AndCondition(New EqualCondition(LNNozzlesLegacy.Column.Serie, CStr(sSerie)),
-                                                                   New EqualCondition(LNNozzlesLegacy.Column.LengthN, CStr(sLengthN)),
-                                                                  New EqualCondition(LNNozzlesLegacy.Column.CoilType, CStr(CoilType))))
+                                                                   New EqualCondition(LNNozzlesLegacy.Column.LN, CStr(sLengthN)),
+                                                                  New EqualCondition(LNNozzlesLegacy.Column.HXType, CStr(CoilType))))
     If oLNNozzlesList.Count > 0 Then
       Return oLNNozzlesList.FirstOrDefault
     End If
@@ -1070,8 +1075,8 @@ Friend Module AirWaterSystemsDataProvider
   ''' </summary>
   Private Function GetDataFromNozzlesTable(sSerie As String, sCoilType As String, sNozzleType As String, sState As String) As NozzlesLegacy
     Dim oNozzlesList = Zalnero.GetLegacy_Nozzles(New AndCondition(New EqualCondition(NozzlesLegacy.Column.Serie, CStr(sSerie)),
-                                                                   New EqualCondition(NozzlesLegacy.Column.CoilType, CStr(sCoilType)),
-                                                                   New EqualCondition(NozzlesLegacy.Column.NozzleType, CStr(sNozzleType)),
+                                                                   New EqualCondition(NozzlesLegacy.Column.HXType, CStr(sCoilType)),
+                                                                   New EqualCondition(NozzlesLegacy.Column.Type, CStr(sNozzleType)),
                                                                    New EqualCondition(NozzlesLegacy.Column.State, CStr(sState))))
     If oNozzlesList.Count > 0 Then
       Return oNozzlesList.FirstOrDefault

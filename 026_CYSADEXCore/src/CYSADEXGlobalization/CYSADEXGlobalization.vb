@@ -34,6 +34,8 @@ Public Enum CYSADEXSystemOfUnits
     Current = INVALID
     SystemBase = Internal
     Iso = Internal
+    USCustom = Imperial
+    UK = Imperial
 End Enum
 
 ''' <summary>

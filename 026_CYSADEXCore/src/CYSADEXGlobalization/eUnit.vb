@@ -72,5 +72,9 @@ Public Enum eUnit
     DecibelB = Decibel
     PressureLoss = AirPressureDrop
     Frequency = SoundPowerLevel
+    AirVolumeFlow = AirVolumeflowDiffuser
+    AirFlowDensity = AirVelocity
+    SoundPower = SoundPowerLevel
+    TemperatureDiff = TemperatureRelativ
 End Enum
 End Namespace

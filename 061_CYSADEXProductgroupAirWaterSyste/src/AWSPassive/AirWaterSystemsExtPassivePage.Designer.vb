@@ -2,7 +2,7 @@ Namespace AWSPassive
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 <Global.System.ComponentModel.ToolboxItem(False)>
 Partial Class AirWaterSystemsExtPassivePage
-    Inherits CYSADEX.Core.Forms.ProductPage
+    Inherits CYSADEX.Productgroup.ProductPage
 
     'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
     <Global.System.Diagnostics.DebuggerNonUserCode()> _

@@ -4,7 +4,7 @@ Imports CommonServiceLocator
 
 Namespace AWSPassive
 Public Class AirWaterSystemsExtPassivePage
-    Inherits Core.Forms.ProductPage
+    Inherits CYSADEX.Productgroup.ProductPage
 #Region "Variables"
 
     Private WithEvents inputControl As New AWSPassive.LayoutComponents.AirWaterSystemsExtInputControl

@@ -82,13 +82,13 @@ Public Class AirWaterExtPowerTabpages
         For Each PowerControlControl In New AirWaterSystemsExtPowerControl() {AWSPowerControlCooling, AWSPowerControlHeating}
             With PowerControlControl
                 .inpTPrimaryAir.LabelID = $"{"t"}\{translatingService.Translate("Pr")}"
-                .inpTPrimaryAir.Unit = eUnit.C
+                .inpTPrimaryAir.Unit = eUnit.degC
                 .inpTWaterSupply.LabelID = $"{"t"}\{translatingService.Translate("WS")}"
-                .inpTWaterSupply.Unit = eUnit.C
+                .inpTWaterSupply.Unit = eUnit.degC
                 .inpVWater.LabelID = $"{"V"}\{translatingService.Translate("W")}"
                 .inpVWater.Unit = eUnit.LS
                 .inpTReference.LabelID = $"{"t"}\{translatingService.Translate("R")}"
-                .inpTReference.Unit = eUnit.C
+                .inpTReference.Unit = eUnit.degC
                 .inpRelativeHumidity.LabelID = $"{"RH"} {"φ"}"
                 .inpRelativeHumidity.Unit = eUnit.PER
                 .inpDeltaTWater.LabelID = $"{"Δt"}\{translatingService.Translate("WR")}"
@@ -129,7 +129,7 @@ Public Class AirWaterExtPowerTabpages
                     If PowerControlControl Is AWSPowerControlCooling Then
 
                         .LabelID = $"{"t"}\{"Dewpoint"}"
-                        .Unit = eUnit.C
+                        .Unit = eUnit.degC
 
                     End If
 
@@ -587,7 +587,7 @@ Public Class AirWaterExtPowerTabpages
         ' checks below apply.
         If _AWSData.Operation = AirWaterSystemsExtActiveData.eOperation.Cooling AndAlso _AWSData.WaterSupplyTemperatureCooling.Value < _AWSData.TDewRoint Then
 
-            warningMessage = String.Format(translationService.Translate("Temp. Water supply less ({0}) then dew point ({1})"), units.DisplayValue(_AWSData.WaterSupplyTemperatureCooling.Value, eUnit.C), units.DisplayValue(_AWSData.TDewRoint, eUnit.C))
+            warningMessage = String.Format(translationService.Translate("Temp. Water supply less ({0}) then dew point ({1})"), units.DisplayValue(_AWSData.WaterSupplyTemperatureCooling.Value, eUnit.degC), units.DisplayValue(_AWSData.TDewRoint, eUnit.degC))
 
             AddWarning(warningMessage, AWSPowerControlCooling.inpTWaterSupply.ID.ToString, result)
         End If
@@ -596,7 +596,7 @@ Public Class AirWaterExtPowerTabpages
 
             ' The message is built before the range test. It is used only if the value lies
             ' outside the limits.
-            warningMessage = String.Format(translationService.Translate("Achtung: Der Wert {0} ist außerhalb des zulässigen Bereichs."), units.DisplayValue(_AWSData.DeltaTWaterCooling.Value, eUnit.C))
+            warningMessage = String.Format(translationService.Translate("Achtung: Der Wert {0} ist außerhalb des zulässigen Bereichs."), units.DisplayValue(_AWSData.DeltaTWaterCooling.Value, eUnit.degC))
 
 
             ' Only one of the two cases can match, so a control gets at most one range warning per
@@ -613,7 +613,7 @@ Public Class AirWaterExtPowerTabpages
 
         If _AWSData.Operation = AirWaterSystemsExtActiveData.eOperation.Heating Or _AWSData.Operation = AirWaterSystemsExtActiveData.eOperation.Both Then
 
-            warningMessage = String.Format(translationService.Translate("Achtung: Der Wert {0} ist außerhalb des zulässigen Bereichs."), units.DisplayValue(_AWSData.DeltaTWaterHeating.Value, eUnit.C))
+            warningMessage = String.Format(translationService.Translate("Achtung: Der Wert {0} ist außerhalb des zulässigen Bereichs."), units.DisplayValue(_AWSData.DeltaTWaterHeating.Value, eUnit.degC))
 
             Select Case True
                 Case AWSPowerControlHeating.inpDeltaTWater.InternalValue < AWSPowerControlHeating.inpDeltaTWater.MinValue

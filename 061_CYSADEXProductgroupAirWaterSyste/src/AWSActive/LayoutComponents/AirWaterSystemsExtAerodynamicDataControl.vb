@@ -360,7 +360,7 @@ Public Class AirWaterSystemsExtAerodynamicDataControl
                 .CommentIsVisible = True
                 .CommentToolTipTitle = String.Empty
                 .CommentToolTip = warning.Message
-                .CommentImageAlignment = Drawing.ContentAlignment.MiddleLeft
+                .CommentImageAlignment = System.Drawing.ContentAlignment.MiddleLeft
                 .CommentShowToolTips = True
                 .CommentImage = My.Resources.Warning
                 .CommentToolTipType = ToolTipIconType.Warning

@@ -33,7 +33,7 @@ Public Class AirWaterSystemsExtPowerControl
         Get
             ' The calculator is built from AirWaterSystemsExtData on first access, so that
             ' property must be set before Calc is read.
-            If _calc.IsNothing Then
+            If IsNothing(_calc) Then
                 _calc = New AWSExt_DID614_Calculator(AirWaterSystemsExtData)
             End If
             Return _calc
@@ -169,7 +169,7 @@ Public Class AirWaterSystemsExtPowerControl
     Public Function ReCalculate(ByVal AirWaterSystemsExtData As AirWaterSystemsExtActiveData) As Boolean
         Dim bReturn As Boolean
 
-        If Calc.IsNothing Then Calc = New AWSExt_DID614_Calculator(AirWaterSystemsExtData)
+        If IsNothing(Calc) Then Calc = New AWSExt_DID614_Calculator(AirWaterSystemsExtData)
 
         If oldNozzle <> AirWaterSystemsExtData.Nozzle Then
             oldNozzle = AirWaterSystemsExtData.Nozzle
