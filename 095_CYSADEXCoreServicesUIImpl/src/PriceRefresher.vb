@@ -272,9 +272,9 @@ Public Class PriceRefresher
             Log.Error(ex)
             Return False
         Finally
-            ' Set in Finally so that the waiting caller is released even when GetPrices
-            ' throws.
-            _CalculationFinished.Set()
+            ' Without a started task no event will come, so the waiting caller is released here,
+            ' also when GetPrices throws; a started task releases it with its prices.
+            If String.IsNullOrEmpty(_TaskIdForRefreshPrices) Then _CalculationFinished.Set()
         End Try
         Return result
     End Function

@@ -1,10 +1,12 @@
 // Stand-in for the vendor's price web service, which this machine can't reach: the answers to the
 // operations the program calls, looked up in the server's own data file (see prices.xml). Only the
 // one user the file names is signed in; its credentials are compared as the bytes the program
-// sends, never decrypted. The stand-in grants no quotation or internal rights and holds no offer
-// infos, so no rights check is passed through it.
+// sends, never decrypted. That user alone has quotation rights: a quote it sends is priced line by
+// line from the price list of its market area and kept as a file in the quotes folder. The stand-in
+// grants no internal rights and holds no offer infos.
 using System;
 using System.Collections.Generic;
+using System.IO;
 using System.Linq;
 using System.Xml;
 using System.Xml.Linq;
@@ -34,6 +36,9 @@ namespace PriceServer
             return new PriceData(XDocument.Load(file).Root);
         }
 
+        /// <summary>The folder the quotes are written to, one file per quote number.</summary>
+        public string QuotesFolder { get; set; } = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "quotes");
+
         /// <summary>The result element of the operation, or null for one this server does not serve.</summary>
         public XElement Answer(string operation, XElement call)
         {
@@ -53,6 +58,8 @@ namespace PriceServer
                     return Prices(request, true);
                 case "GetELNOLORServices":
                     return Services(request);
+                case "GenerateQuote":
+                    return Quote(request);
                 default:
                     return null;
             }
@@ -103,7 +110,7 @@ namespace PriceServer
                         new XElement(Fe + "Groups", list.Elements("Group").Select(g => new XElement(Fe + "ServerPriceGroup", Fields(g, GroupFields)))),
                         Fields(list, PriceListFields2)))));
             }
-            result.Add(Field("HasQuotationRights", "false"), Field("HasInternalRights", "false"));
+            result.Add(Field("HasQuotationRights", XmlConvert.ToString(signedIn)), Field("HasInternalRights", "false"));
             if (startUp)
             {
                 string state = signedIn ? "Success" : "AuthenticationFailed";
@@ -184,6 +191,60 @@ namespace PriceServer
                 result.Add(new XElement(Fe + "Services", _root.Elements("Service")
                     .Where(s => string.Equals((string)s.Attribute("MarketArea"), marketArea, StringComparison.OrdinalIgnoreCase))
                     .Select(s => new XElement(Fe + "ELNOLORService", Fields(s, ServiceFields)))));
+            }
+            return result;
+        }
+
+        /// <summary>
+        /// A line succeeds when its order code has a price in the price list of its market area (the
+        /// first list when the line names none);
+        /// the quote, with each line's state, is written to "number.xml" in the quotes folder.
+        /// </summary>
+        XElement Quote(XElement request)
+        {
+            bool signedIn;
+            var result = Result("GenerateQuote", request, out signedIn);
+            string number = (string)request.Element(Fe + "QuoteNumber");
+            result.Add(Field("QuoteNumber", number));
+            if (!signedIn) return result;
+
+            var succeeded = new List<XElement>();
+            var failed = new List<XElement>();
+            var quote = new XElement("Quote", new XAttribute("Number", number ?? string.Empty));
+            int position = 0;
+            foreach (var line in request.Elements(Fe + "QuoteLines").Elements(Fe + "QuoteRequestLine"))
+            {
+                position++;
+                var item = line.Element(Fe + "Item");
+                string ordercode = (string)item?.Element(Fe + "Ordercode");
+                var list = _root.Elements("PriceList").FirstOrDefault(l => string.Equals((string)l.Attribute("MarketArea"), (string)item?.Element(Fe + "MarketArea"), StringComparison.OrdinalIgnoreCase))
+                           ?? _root.Elements("PriceList").OrderBy(l => (int?)l.Attribute("Sort") ?? 0).FirstOrDefault();
+                var price = list?.Elements("Price").FirstOrDefault(p => (string)p.Attribute("Ordercode") == ordercode);
+                var id = Field("Id", (string)line.Element(Fe + "Id"));
+                var positionField = Field("Position", position.ToString(System.Globalization.CultureInfo.InvariantCulture));
+                var alternative = Field("Alternative", (string)line.Element(Fe + "IsAlternative"));
+                if (price != null)
+                    succeeded.Add(new XElement(Fe + "QuoteResultPositionSuccess", id, positionField, alternative));
+                else
+                    failed.Add(new XElement(Fe + "QuoteResultPositionFail", id, positionField, alternative,
+                        Field("Specification", ordercode), Field("Reason", "No entry for this order code in the price list.")));
+                quote.Add(new XElement("Line",
+                    new XAttribute("Title", (string)line.Element(Fe + "Title") ?? string.Empty),
+                    new XAttribute("Quantity", (string)line.Element(Fe + "Quantity") ?? string.Empty),
+                    new XAttribute("Ordercode", ordercode ?? string.Empty),
+                    new XAttribute("Price", price == null ? string.Empty : (string)price.Attribute("PriceComplete")),
+                    new XAttribute("PriceGroup", price == null ? string.Empty : (string)price.Attribute("Group")),
+                    new XAttribute("State", price != null ? "Success" : "Failed")));
+            }
+            quote.Add(request.Elements(Fe + "QuoteFootText").Elements().Select(t => new XElement("FootText", t.Value)));
+            Directory.CreateDirectory(QuotesFolder);
+            quote.Save(Path.Combine(QuotesFolder, number + ".xml"));
+
+            result.Add(new XElement(Fe + "PositionsSucceeded", succeeded), new XElement(Fe + "PositionsFailed", failed));
+            if (failed.Count > 0)
+            {
+                result.Element(Fe + "State").Value = "NotAvailable";
+                result.Element(Fe + "StateMessage").Value = failed.Count + " of " + position + " positions have no price.";
             }
             return result;
         }

@@ -74,6 +74,8 @@ Namespace Prices
             Dim startUp As StartUpInfosResult = _client.GetStartUpInfos(Signed(New StartUpInfosRequest With {.MarketArea = "Germany"}, stranger))
             Assert.Equal(MessageStates.AuthenticationFailed, startUp.PriceListState)
             Assert.Null(startUp.PriceLists)
+            Assert.False(startUp.HasQuotationRights)
+            Assert.True(_client.GetStartUpInfos(Signed(New StartUpInfosRequest With {.MarketArea = "Germany"}, _user)).HasQuotationRights)
         End Sub
 
     End Class

@@ -26,11 +26,12 @@ Namespace Services
     Public Class LocalPriceServer
         Implements IDisposable
 
+        Public ReadOnly Property Data As PriceServer.PriceData = PriceServer.PriceData.Load(Path.Combine(Path.GetDirectoryName(GetType(LocalPriceServer).Assembly.Location), "prices.xml"))
         Public ReadOnly Property Server As PriceServer.SoapPriceServer
         Public ReadOnly Property Url As String
 
         Public Sub New()
-            Server = New PriceServer.SoapPriceServer(PriceServer.PriceData.Load(Path.Combine(Path.GetDirectoryName(GetType(LocalPriceServer).Assembly.Location), "prices.xml")))
+            Server = New PriceServer.SoapPriceServer(Data)
             Dim probe As New TcpListener(IPAddress.Loopback, 0)
             probe.Start()
             Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
