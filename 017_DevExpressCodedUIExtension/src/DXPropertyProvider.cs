@@ -140,7 +140,7 @@ namespace DevExpress.CodedUIExtension {
             propertyMap.Add(DXTestControlsLib.PropertyNames.RowCount, new UITestPropertyDescriptor(typeof(int), attrsReadOnly));
             propertyMap.Add(DXTestControlsLib.PropertyNames.ColumnCount, new UITestPropertyDescriptor(typeof(int), attrsReadOnly));
             propertyMap.Add(DXTestControlsLib.PropertyNames.TagAsString, new UITestPropertyDescriptor(typeof(String), attrsReadOnly));
-            propertyMap.Add(AccordionControl.PropertyNames.TabPageCount, new UITestPropertyDescriptor(typeof(int), attrsReadOnly));
+            propertyMap.Add(DXTestControlsLib.PropertyNames.TabPageCount, new UITestPropertyDescriptor(typeof(int), attrsReadOnly));
             return propertyMap;
         }
 

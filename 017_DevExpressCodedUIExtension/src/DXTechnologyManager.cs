@@ -247,7 +247,7 @@ namespace DevExpress.CodedUIExtension {
 
         public override IUITechnologyElement GetParent(IUITechnologyElement element) {
             if(element is DXTechnologyElement) {
-                DXTechnologyElement parent = (element as DXTechnologyElement).Parent;
+                UITechnologyElement parent = (element as DXTechnologyElement).Parent;
                 return parent;
             }
             // Parents of non-DX elements are delegated to MSAA. This throws if no MSAA manager

@@ -23,7 +23,7 @@ namespace DevExpress.CodedUIExtension {
 		/// </summary>
 		public PivotFieldHeaderExpandButtonTechnologyElement(PivotFieldHeaderTechnologyElement fieldHeader)
 			: base(fieldHeader.PivotGrid, fieldHeader.ElementInfo) {
-			SetElementType(ref elementInfoInternal);
+			SetElementType(ref ElementInfo);
 			parentInternal = fieldHeader;
 		}
 		/// <summary>

@@ -22,7 +22,7 @@ namespace DevExpress.CodedUIExtension {
 		/// </summary>
 		public PivotFieldHeaderFilterButtonTechnologyElement(PivotFieldHeaderTechnologyElement fieldHeader)
 			: base(fieldHeader.PivotGrid, fieldHeader.ElementInfo) {
-			SetElementType(ref elementInfoInternal);
+			SetElementType(ref ElementInfo);
 			parentInternal = fieldHeader;
 		}
 		/// <summary>

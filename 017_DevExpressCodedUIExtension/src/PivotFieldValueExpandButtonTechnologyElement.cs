@@ -25,7 +25,7 @@ namespace DevExpress.CodedUIExtension {
 		/// </summary>
 		public PivotFieldValueExpandButtonTechnologyElement(PivotFieldValueTechnologyElement fieldValue)
 			: base(fieldValue.PivotGrid, fieldValue.ElementInfo) {
-			SetElementType(ref elementInfoInternal);
+			SetElementType(ref ElementInfo);
 			parentInternal = fieldValue;
 		}
 		/// <summary>

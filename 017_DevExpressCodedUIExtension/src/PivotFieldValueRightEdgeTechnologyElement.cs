@@ -26,7 +26,7 @@ namespace DevExpress.CodedUIExtension {
 		/// </summary>
 		public PivotFieldValueRightEdgeTechnologyElement(PivotFieldValueTechnologyElement fieldValue)
 			: base(fieldValue.PivotGrid, fieldValue.ElementInfo) {
-			SetElementType(ref elementInfoInternal);
+			SetElementType(ref ElementInfo);
 			parentInternal = fieldValue;
 		}
 		/// <summary>

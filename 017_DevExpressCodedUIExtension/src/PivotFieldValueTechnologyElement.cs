@@ -50,10 +50,10 @@ namespace DevExpress.CodedUIExtension {
 		/// index.
 		/// </summary>
 		protected override string GetName() {
-			if(elementInfoInternal.FieldValueType != PivotFieldValueType.Unknown) {
-				return elementInfoInternal.FieldValueType.ToString();
+			if(ElementInfo.FieldValueType != PivotFieldValueType.Unknown) {
+				return ElementInfo.FieldValueType.ToString();
 			} else {
-				return "[Field]" + elementInfoInternal.FieldName + "[LastLevelIndex]" + elementInfoInternal.FieldValueLastLevelIndex;
+				return "[Field]" + ElementInfo.FieldName + "[LastLevelIndex]" + ElementInfo.FieldValueLastLevelIndex;
 			}
 		}
 		protected override string GetFriendlyName() {

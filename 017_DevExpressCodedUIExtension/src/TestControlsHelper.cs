@@ -163,6 +163,12 @@ namespace DevExpress.CodedUIExtension {
         /// literal strings. Only some of these names are added to the table; the others resolve to
         /// DXTestControl.
         /// </summary>
+        /// <summary>The class names the elements report, as ClassNames holds them.</summary>
+        public class DXClassNames : ClassNames { }
+        /// <summary>The names of the values the elements report, as the test controls' property names hold them.</summary>
+        public class DXValues : DXMelnolialGridRow.PropertyNames { }
+        /// <summary>The names of the properties read from the controls.</summary>
+        public class DXPropertyNames : DXTestControl.PropertyNames { }
         public class DXControlTypes {
             /// <summary>
             /// These fields are static and not readonly. Reassigning one after the table is built

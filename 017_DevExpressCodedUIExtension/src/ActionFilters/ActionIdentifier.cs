@@ -1,6 +1,7 @@
 namespace DevExpress.CodedUIExtension.ActionFilters {
 	using System.Windows.Forms;
 	using Microsoft.VisualStudio.TestTools.UITest.Common;
+	using DragAction = Microsoft.VisualStudio.TestTools.UITest.Common.DragAction;
 	using Microsoft.VisualStudio.TestTools.UITest.Extension;
 	class ActionIdentifier {
 		public static bool IsMouseClickOrDoubleClick(UITestAction action) {

@@ -214,6 +214,56 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
 			[EditorBrowsable(EditorBrowsableState.Never)]
 			public const string CellIndex = "CellIndex";
 			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string AccessKey = "AccessKey";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string Area = "Area";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string AutoSearchText = "AutoSearchText";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string CellLengths = "CellLengths";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string CellWidth = "CellWidth";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string ColumnCount = "ColumnCount";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string ControlName = "ControlName";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string FieldWidth = "FieldWidth";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string HeaderCellLengths = "HeaderCellLengths";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string ItemCount = "ItemCount";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string Location = "Location";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string PopupSizeAsString = "PopupSizeAsString";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string RecordWidth = "RecordWidth";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string RecordsInterval = "RecordsInterval";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string RowCount = "RowCount";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string RowHeaderWidth = "RowHeaderWidth";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string RowHeight = "RowHeight";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string RowName = "RowName";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string SortIndex = "SortIndex";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string SortOrder = "SortOrder";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string StateImageIndex = "StateImageIndex";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string Style = "Style";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string SubItemCount = "SubItemCount";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string Tabbed = "Tabbed";
+			[EditorBrowsable(EditorBrowsableState.Never)]
+			public const string TagAsString = "TagAsString";
+			[EditorBrowsable(EditorBrowsableState.Never)]
 			public const string ChildrenCount = "ChildrenCount";
 			[EditorBrowsable(EditorBrowsableState.Never)]
 			public const string DisplayedProperty = "DisplayedProperty";
