@@ -1,0 +1,98 @@
+using System;
+using System.Windows.Forms;
+using DevExpress.CodedUIExtension;
+using DevExpress.XtraEditors;
+using Microsoft.VisualStudio.TestTools.UITest.Extension;
+using Xunit;
+
+namespace CYSADEX.Tests.CodedUI
+{
+    /// <summary>The Coded UI extension as the test framework loads it, on a window of DevExpress editors in this process.</summary>
+    public class CodedUIExtensionTests : IDisposable
+    {
+        readonly Form form = new Form { Name = "customerForm" };
+        readonly TextEdit cityEdit = new TextEdit { Name = "cityEdit" };
+        readonly TextBox noteBox = new TextBox { Name = "noteBox" };
+        readonly DevExpressExtensionPackagev22_2 package = new DevExpressExtensionPackagev22_2();
+
+        public CodedUIExtensionTests()
+        {
+            form.Controls.Add(cityEdit);
+            form.Controls.Add(noteBox);
+            cityEdit.EditValue = "Stuttgart";
+        }
+
+        public void Dispose() => form.Dispose();
+
+        UITechnologyManager Manager => (UITechnologyManager)package.GetService(typeof(UITechnologyManager));
+
+        [Fact]
+        public void Package_GivesItsThreeServices_TheSameOnEachRequest()
+        {
+            Assert.IsType<DXPropertyProvider>(package.GetService(typeof(UITestPropertyProvider)));
+            Assert.Equal("DXActionFilter", package.GetService(typeof(UITestActionFilter)).GetType().Name);
+            Assert.IsType<DXTechnologyManager>(Manager);
+            Assert.Same(Manager, package.GetService(typeof(UITechnologyManager)));
+            Assert.Null(package.GetService(typeof(string)));
+        }
+
+        [Fact]
+        public void TechnologyManager_SupportsTheDevExpressWindowOnly()
+        {
+            Assert.Equal(200, Manager.GetControlSupportLevel(cityEdit.Handle));
+            Assert.Equal(0, Manager.GetControlSupportLevel(noteBox.Handle));
+        }
+
+        [Fact]
+        public void Element_ReadsTheEditorsPropertiesFromTheControl()
+        {
+            var element = Assert.IsType<TextEditTechnologyElement>(Manager.GetElementFromWindowHandle(cityEdit.Handle));
+            Assert.Equal("TextEdit", element.ClassName);
+            Assert.Equal("cityEdit", element.Name);
+            Assert.Equal("Stuttgart", element.GetPropertyValue("Text"));
+            cityEdit.EditValue = "Ulm";
+            Assert.Equal("Ulm", element.GetPropertyValue("Text"));
+        }
+
+        [Fact]
+        public void Element_OfTwoEditorsOfOneName_IsNamedWithItsIndex()
+        {
+            var panel = new PanelControl { Name = "addressPanel" };
+            var first = new TextEdit { Name = "streetEdit" };
+            var second = new TextEdit { Name = "streetEdit" };
+            panel.Controls.Add(first);
+            panel.Controls.Add(second);
+            form.Controls.Add(panel);
+            Assert.Equal("streetEdit[0]", ((DXTechnologyElement)Manager.GetElementFromWindowHandle(first.Handle)).Name);
+            Assert.Equal("streetEdit[1]", ((DXTechnologyElement)Manager.GetElementFromWindowHandle(second.Handle)).Name);
+        }
+
+        [Fact]
+        public void ParsedQuery_MatchesTheElementByNameAndClass_AndAMalformedOneIsLeftToTheEngine()
+        {
+            var element = Manager.GetElementFromWindowHandle(cityEdit.Handle);
+            object cookie;
+            bool useEngine;
+            Manager.ParseQueryId("Name='cityEdit' && ClassName='TextEdit'", out cookie);
+            Assert.True(Manager.MatchElement(element, cookie, out useEngine));
+            Assert.False(useEngine);
+            Manager.ParseQueryId("Name='streetEdit' && ClassName='TextEdit'", out cookie);
+            Assert.False(Manager.MatchElement(element, cookie, out useEngine));
+            Assert.Equal("Name=cityEdit", Manager.ParseQueryId("Name=cityEdit", out cookie));
+            Assert.Null(cookie);
+            Assert.False(Manager.MatchElement(element, cookie, out useEngine));
+            Assert.True(useEngine);
+        }
+
+        [Fact]
+        public void GetStringBetweenTwoSubstrings_TakesAGridCellNameApart()
+        {
+            const string cell = "[View]gridView1[Row]3[Column]Price";
+            Assert.Equal("gridView1", Utilities.GetStringBetweenTwoSubstrings(cell, "[View]", "[Row]"));
+            Assert.Equal("3", Utilities.GetStringBetweenTwoSubstrings(cell, "[Row]", "[Column]"));
+            Assert.Equal("Price", Utilities.GetStringBetweenTwoSubstrings(cell, "[Column]", null));
+            Assert.Equal("[View]gridView1", Utilities.GetStringBetweenTwoSubstrings(cell, null, "[Row]"));
+            Assert.Null(Utilities.GetStringBetweenTwoSubstrings(cell, "[BandName]", null));
+        }
+    }
+}
