@@ -240,6 +240,33 @@ Public Enum eOrderCodePart
     ProductConfig = Size
     SignSystem = MaterialSplitter
     AccessoryNo = StandardOption
+    P_0 = Serie
+    General = Serie
+    eSerie = Serie
+    P_1 = Size
+    Sizes_Formats = Size
+    Airflow = Size
+    CoverSheet = Attachment
+    Lid = Attachment
+    eVersion = Attachment
+    P_3 = Accessories
+    eAccessories = Accessories
+    ColorIdentificationNumber = Accessories
+    ForSealing = Surface
+    eMaterial = Surface
+    eColor = RALColor
+    AlignedColor = RALColor
+    ForFunctioning = RALColor
+    P_6 = AirDischarge
+    Actuation = AirDischarge
+    Pressure = AirDischarge
+    eOptions = AirDischarge
+    ActiveLength = WhiteBlades
+    CounterPressure = WhiteBlades
+    b19_Rather_Optional = FaceSize
+    eAirdirection = FaceSize
+    ID_Bladings = FaceSize
+    Housing = FaceSize
 End Enum
 
 #End Region

@@ -37,6 +37,10 @@ Public Enum eFormatOptions
     NoIndex = Standard
     DefaultFormat = Standard
     completeNumber = Standard
+    ShortVersion = 12
+    [Short] = ShortVersion
+    Report = 13
+    Translated = 14
 End Enum
 
 Namespace OrderCode
@@ -394,6 +398,25 @@ Namespace OrderCode
         SILENCER = CInt(2 ^ 25) + 108
         SILENCER_LAB = CInt(2 ^ 25) + 109
         CONTROL_UNIT = CInt(2 ^ 25) + 110
+        eComfortDiffuser = Terminals
+        eComfortDiffuserMelnolial = VentilationTypesA
+        eGrill = VariableDischarge
+        eAirGrill = AirTerminals
+        eFloorSeries = VariableSupplyDiffusers
+        eCeilingSeries = CeilingDiffuser
+        eSilenceSeries = Silencers
+        SlotDiffusers = VariableSupplyDiffusers
+        OpposedBladeActionVolumeControlDampers = AirTerminals
+        AirDiffPendant = WallLouvers
+        AirDiffSwing = VariableSupplyDiffusers
+        AirDiffRadial = AirTerminals
+        AirDiffDisplacement = DisplacementFlowDiffuser
+        AirDiffVSlot = VentilationTypesA
+        AirDiffCeiling = Terminals
+        DoorInductionUnitSystemIV = CInt(2 ^ 25) + 111
+        MixingBoxSystemIV = CInt(2 ^ 25) + 112
+        VentilationModuleSystemIV = CInt(2 ^ 25) + 113
+        VentilationUnitSystemIV = CInt(2 ^ 25) + 114
     End Enum
 
 End Namespace

@@ -1037,7 +1037,7 @@ Public Class AirDiffusersOrdercode
 
         Dim aPart As String() = Nothing
         Select Case FormatOption
-            Case eFormatOptions.Standard
+            Case eFormatOptions.Standard, eFormatOptions.ShowOnlyTransmittedOptions, eFormatOptions.ShowInvisibleCodes
                 aPart = Me.__Part
                 If Me.ProductType = eProductGroupType.SlotDiffusers AndAlso Me.Serie <> "VSD15" Then
                     If Me.Adjustment <> "B" Then
@@ -1120,7 +1120,7 @@ Public Class AirDiffusersOrdercode
             Case Else ' Entfall der Prod.Grp.
 
                 For Each i As Tools.OrderCodePart In [Enum].GetValues(GetType(Tools.OrderCodePart))
-                    MyBase._PartIndex.Add(i, i)
+                    MyBase._PartIndex(i) = i
                 Next
 
         End Select
@@ -1347,6 +1347,109 @@ Public Class AirDiffusersOrdercode
 
         Return bResult
     End Function
+
+    ''' <summary>
+    ''' Key of the aerodynamic data row (table AeroDynamicData), ending in the air direction "S-"
+    ''' or "E-". Air grilles are keyed by series and size ("AT/600x300"), as the grille
+    ''' calculations read them; slot diffusers by series and slot count ("VSD35-1-S-"); the other
+    ''' diffusers by series and first size ("DLQL-1200-S-").
+    ''' </summary>
+    Public ReadOnly Property LTKey As String
+        Get
+            Dim sDirection As String = If(Me.Airdirection = Zalnero.eAirDirection.ExtractAir, "E-", "S-")
+            Select Case Me.ProductType
+                Case eProductGroupType.AirTerminals
+                    Return Me.Serie & "/" & Part(eOrderCodePart.Sizes_Formats)
+                Case eProductGroupType.VariableSupplyDiffusers
+                    Return String.Format("{0}-{1}-{2}", Me.Serie, Part(eOrderCodePart.Serie).Split("-"c).ElementAtOrDefault(1), sDirection)
+                Case Else
+                    Return String.Format("{0}-{1}-{2}", Me.Serie, Part(eOrderCodePart.Sizes_Formats).Split("x"c)(0), sDirection)
+            End Select
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Key of the pressure-drop and sound data, in the form CalculateSeriesResult splits it: air
+    ''' grilles "AT-AG-600-300" (series, damper, width, height); VSD35/50 "VSD35-1-158-1050"
+    ''' (slots, spigot, length); VSD15 "VSD15-1500" (length); jet nozzles the series part; other
+    ''' diffusers the data row key "DLQL-1200-", with "M-" for a damper.
+    ''' </summary>
+    Public ReadOnly Property DPKey As String
+        Get
+            Dim aSize As String() = Part(eOrderCodePart.Sizes_Formats).Split("x"c)
+            Select Case Me.ProductType
+                Case eProductGroupType.AirTerminals
+                    Return Part(eOrderCodePart.Serie) & "-" & String.Join("-", aSize)
+                Case eProductGroupType.VariableSupplyDiffusers
+                    If Me.Serie = "VSD15" Then Return String.Format("VSD15-{0}", aSize(0))
+                    Return String.Format("{0}-{1}-{2}-{3}", Me.Serie, Part(eOrderCodePart.Serie).Split("-"c)(1), aSize(aSize.Length - 1), aSize(0))
+                Case eProductGroupType.WallLouvers
+                    Return Part(eOrderCodePart.Serie) & "-"
+                Case Else
+                    Return String.Format("{0}-{1}-{2}", Me.Serie, aSize(0), If(Me.Query("M"), "M-", ""))
+            End Select
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Photo key of the media rows: the series as Serie normalises it.
+    ''' </summary>
+    Public ReadOnly Property PhotoKey As String
+        Get
+            Return Me.Serie
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Second photo key: the whole series part with its options, e.g. "AT-AG".
+    ''' </summary>
+    Public ReadOnly Property PhotoKey2 As String
+        Get
+            Return Part(eOrderCodePart.Serie)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Extract for the extract versions ("A", for grilles the extract damper "AS"); otherwise the
+    ''' discharge direction the series part names ("V" melnolial, "H" horizontal) or, without one,
+    ''' selectable. Grilles without the extract damper take supply and extract air.
+    ''' </summary>
+    Public ReadOnly Property Airdirection As Zalnero.eAirDirection
+        Get
+            If Me.ProductType = eProductGroupType.AirTerminals Then
+                Return If(Me.Query("AS"), Zalnero.eAirDirection.ExtractAir, Zalnero.eAirDirection.Both)
+            End If
+            Select Case True
+                Case Me.Query("A")
+                    Return Zalnero.eAirDirection.ExtractAir
+                Case Me.Query("V")
+                    Return Zalnero.eAirDirection.Melnolial
+                Case Me.Query("H")
+                    Return Zalnero.eAirDirection.Horizontal
+                Case Else
+                    Return Zalnero.eAirDirection.Selectable
+            End Select
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A VSD slot ordered as front only ("F" in the series part) has no plenum and no front
+    ''' extension.
+    ''' </summary>
+    Public ReadOnly Property IsFrontOnly As Boolean
+        Get
+            Return Me.Serie.StartsWith("VSD") AndAlso Me.Query("F")
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The first size in metres, e.g. 0.6 for "600x600".
+    ''' </summary>
+    Public ReadOnly Property Dimension As Double
+        Get
+            Return Convert.ToDouble(Part(eOrderCodePart.Sizes_Formats).Split("x"c)(0), CultureInfo.InvariantCulture) / 1000
+        End Get
+    End Property
 
     Public Overrides ReadOnly Property Valid(Serie As String) As Boolean
         Get

@@ -117,5 +117,32 @@ Public Enum OrderCodePart
     ProductConfig = Size
     SignSystem = MaterialSplitter
     AccessoryNo = StandardOption
+    P_0 = Options
+    General = Options
+    eSerie = Options
+    P_1 = Size
+    Sizes_Formats = Size
+    Airflow = Size
+    CoverSheet = Attachment
+    Lid = Attachment
+    eVersion = Attachment
+    P_3 = Accessories
+    eAccessories = Accessories
+    ColorIdentificationNumber = Accessories
+    ForSealing = Surface
+    eMaterial = Surface
+    eColor = RALColor
+    AlignedColor = RALColor
+    ForFunctioning = RALColor
+    P_6 = AirDischarge
+    Actuation = AirDischarge
+    Pressure = AirDischarge
+    eOptions = AirDischarge
+    ActiveLength = WhiteBlades
+    CounterPressure = WhiteBlades
+    b19_Rather_Optional = FaceSize
+    eAirdirection = FaceSize
+    ID_Bladings = FaceSize
+    Housing = FaceSize
 
 End Enum

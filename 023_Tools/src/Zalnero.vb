@@ -31,6 +31,13 @@ Public Module Zalnero
 		Supply = SupplyAir
 		Extract = ExtractAir
 		ExhaustAir = ExtractAir
+		eAirDummy = NoAir
+		eAirSupply = SupplyAir
+		eAirExtract = ExtractAir
+		eAirBoth = Both
+		Horizontal = 4
+		Melnolial = 5
+		Selectable = 6
 	End Enum
 
 	''' <summary> Identifies the face design (e.g. 500x1000-we-90rf has face design "circular" because of "90rf")  </summary>
@@ -127,6 +134,12 @@ Public Module Zalnero
 		Undefined = 0
 		BlowingToOtherSlot = 1
 		BlowingToTheWall = 2
+		NotSet = Undefined
+		eStandard = BlowingToOtherSlot
+		ColiidationAir = BlowingToOtherSlot
+		eReversed = BlowingToTheWall
+		HitWall = BlowingToTheWall
+		Win = BlowingToTheWall
 	End Enum
 
 	''' <summary>Identifies if the device has a side or back spigot</summary>

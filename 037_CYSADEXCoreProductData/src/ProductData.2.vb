@@ -850,7 +850,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' The Id
     ''' </summary>
-    Public Property Id() As System.Guid Implements IProductData.Id
+    Public Property Id() As System.Guid Implements IProductData.Id, IProductDataBase.Id
         Get
             Return _id
         End Get

@@ -97,4 +97,5 @@ Public Interface IProductDataBase
     Property Volumeflow As MinMaxValue
     Property QuantityForCalculation As Integer
     Property Quantity As Integer
+    Property Id As Guid
 End Interface

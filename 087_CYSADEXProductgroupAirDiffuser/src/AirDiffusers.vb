@@ -118,6 +118,59 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
   End Sub
 
   ''' <summary>
+  ''' Option dialog of the DLQL blanking plates: the accessory code DLQL-AB carries the current
+  ''' plate count; on OK its count becomes the accessory of the order code.
+  ''' </summary>
+  Private Sub ShowDlqlAccessoriesOrderCodeOptionDialog(ByVal isWizardMode As Boolean)
+    Dim ordercode = ProductDataObject.AirDiffusersOrdercode
+    Dim plates As New Data.AirDiffusersOrdercode(New String() {KeyDLQLAccessories, ordercode.Accessories(KeyDLQLAccessories).ToString(), ordercode.Part(eOrderCodePart.Sizes_Formats)})
+    Using frmOC As New frmAirDiffusersOrderCode(eOrderCodePart.General)
+      frmOC.Ordercode(True) = plates
+      frmOC.IsWizardItem = isWizardMode
+      frmOC.DeleteWizardData = AddressOf Ask_DeleteWizardData
+      frmOC.dtOptions = Global.Tools.Zalnero.GetOrdercodeOptions(plates.Serie, eOrderCodePart.General).ToArray()
+      If frmOC.ShowDialog() = DialogResult.OK Then
+        ordercode.Accessories(KeyDLQLAccessories) = CInt(frmOC.Ordercode(False).Part(eOrderCodePart.General).Split("-"c)(2))
+        AccessoriesChanged(ordercode)
+      End If
+    End Using
+  End Sub
+
+  ''' <summary>
+  ''' Option dialog of the VSD35/50 front: a VSDfront code is built from the front extension
+  ''' (adjustment, length x active length x offsets, cover sheet); on OK its values become the
+  ''' extension of the order code.
+  ''' </summary>
+  Private Sub ShowVsdOrderCodeExtensionOptionDialog(ByVal isWizardMode As Boolean)
+    Dim ordercode = ProductDataObject.AirDiffusersOrdercode
+    Dim extension As String() = ordercode.FrontOrdercodeExtension.Split("/"c)
+    Dim front As New Data.AirDiffusersOrdercode("VSDfront")
+    front.Adjustment = extension(0)
+    front.Part(eOrderCodePart.Sizes_Formats) = extension(1)
+    front.Part(eOrderCodePart.CoverSheet) = extension(2)
+    Using frmOC As New frmAirDiffusersOrderCode(eOrderCodePart.General)
+      frmOC.Ordercode(True) = front
+      frmOC.IsWizardItem = isWizardMode
+      frmOC.DeleteWizardData = AddressOf Ask_DeleteWizardData
+      frmOC.dtOptions = Global.Tools.Zalnero.GetOrdercodeOptions(front.Serie, eOrderCodePart.General).ToArray()
+      If frmOC.ShowDialog() = DialogResult.OK Then
+        Dim result = CType(frmOC.Ordercode(False), Data.AirDiffusersOrdercode)
+        ordercode.FrontOrdercodeExtension = String.Join("/", result.Adjustment, result.Part(eOrderCodePart.Sizes_Formats), result.Part(eOrderCodePart.CoverSheet))
+        ordercode.UpdateFront()
+        AccessoriesChanged(ordercode)
+      End If
+    End Using
+  End Sub
+
+  Private Sub AccessoriesChanged(ByVal ordercode As IOrdercodeBase)
+    SetDirtyFlag()
+    SendProductDataChangedEvent(ProductDataObject, Nothing)
+    SendOrderCodeChangedEvent(ordercode, ordercode)
+    RefreshAccessoriesButtonsText()
+    UpdateControls()
+  End Sub
+
+  ''' <summary>
   ''' No-op until GetAccessoryControl has created the button. Prices are refreshed together with the
   ''' caption, but only for the three series with an accessory button.
   ''' </summary>
@@ -140,7 +193,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
     With Me
       .Parent = parent
       .Dock = DockStyle.Fill
-      .ForeColor = Drawing.Color.FromKnownColor(KnownColor.ControlText)
+      .ForeColor = System.Drawing.Color.FromKnownColor(KnownColor.ControlText)
       ' DiffuserType is assigned only after InitForm. Init_ComfortDiffuser_ControlText,
       ' Init_ComfortDiffuser_InputControls and Init_ComfortDiffuser_ResultControls return at once
       ' when the group passed equals DiffuserType, so a group that already matches is not built
@@ -331,7 +384,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
     If Calculate = True Then
       Key = ProductDataObject.AirDiffusersOrdercode.DPKey
       If Key.Length > 0 Then
-        Acoustic = [Lib].CalculateAcoustics.txDP(ProductDataObject.AirDiffusersOrdercode.LTKey,
+        Acoustic = [Lib].CalculateAcoustics.CalculateSeriesResult(ProductDataObject.AirDiffusersOrdercode.LTKey,
                     Key,
                     ProductDataObject.Volumeflow.Value,
                     1, 0, 0, 1)
@@ -342,9 +395,9 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
           ' one per damper column. LoadList reads them as index + ey with ey = 0 or 3. The NaN
           ' tests below take Dp(0) as the supply marker and Dp(3) as the extract marker.
           For i = 0 To 5
-            .Dp(i) = Acoustic.dp(i)
+            .Dp(i) = Acoustic.PressureDrop(i)
             .LWA(i) = Acoustic.LWA(i)
-            .NC(i) = Acoustic.NC(i)
+            .NC(i) = Acoustic.NoiseCriterion(i)
           Next
         End With
       End If
@@ -845,8 +898,8 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
     ' Cancel set, the previous results stay in the data object untouched.
     If ProductDataObject.Cancel = False And (ProductDataObject.AirDirection And eAirDirection.eAirSupply) = eAirDirection.eAirSupply Then
       With ProductDataObject
-        .DTH1 = [Lib].CalculateAeroDynamics.txDTH1(ProductDataObject.AirDiffusersOrdercode.LTKey, .DistanceA.Value, .DistanceB.Value, .DistanceH1.Value, .DeltaT.Value, .CeilingEffect, .SingleRowArrangement)
-        .DTL = [Lib].CalculateAeroDynamics.txDTL(ProductDataObject.AirDiffusersOrdercode.LTKey, .DistanceX.Value, .DistanceH1.Value, .DeltaT.Value, .CeilingEffect)
+        .DTH1 = [Lib].CalculateAeroDynamics.GetTemperatureDifferenceH1(ProductDataObject.AirDiffusersOrdercode.LTKey, .DistanceA.Value, .DistanceB.Value, .DistanceH1.Value, .DeltaT.Value, .CeilingEffect, .SingleRowArrangement)
+        .DTL = [Lib].CalculateAeroDynamics.GetTemperatureDifferenceLow(ProductDataObject.AirDiffusersOrdercode.LTKey, .DistanceX.Value, .DistanceH1.Value, .DeltaT.Value, .CeilingEffect)
       End With
     End If
   End Sub
@@ -859,11 +912,11 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
         ' reset to black on every run.
         Grill = [Lib].CalculateAeroDynamics.txGetGrillData(.AirDiffusersOrdercode.Serie, .AirDiffusersOrdercode.Length, .AirDiffusersOrdercode.Height, ProductDataObject.Volumeflow.Value, False, .DistanceL.Value, .DistanceB.Value, .DistanceH.Value, .DeltaT.Value, .CeilingEffect, .SingleGrilleArrangement)
 
-        .VEff = Grill.vEff
+        .VEff = Grill.EffectiveVelocity
         .DTL = Grill.deltaTL
         .Induction = Grill.Induction
         .VL = Grill.MaxvL
-        .B02 = Grill.b02
+        .B02 = Grill.Exponent02
         .VEffCritical = Grill.vEffCritical
         .AirDropAt = Grill.AirDropatL
         .Aeff = Grill.AEff
@@ -879,7 +932,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
       With ProductDataObject
         ' The heating height uses LMaxKey with DeltaT and an angle of 0. CalculateLMax uses
         ' DeltaT_Heat and the chosen discharge angle instead.
-        .DistanceH1Max_Heat = [Lib].CalculateAeroDynamics.txLMax(.AirDiffusersOrdercode.LMaxKey, ProductDataObject.Volumeflow.Value, .DeltaT.Value, 0)
+        .DistanceH1Max_Heat = [Lib].CalculateAeroDynamics.GetMaxVolumeFlow(.AirDiffusersOrdercode.LMaxKey, ProductDataObject.Volumeflow.Value, .DeltaT.Value, 0)
       End With
     End If
   End Sub
@@ -887,7 +940,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
   Private Sub CalculateLMax()
     If ProductDataObject.Cancel = False And (ProductDataObject.AirDirection And eAirDirection.eAirSupply) = eAirDirection.eAirSupply Then
       With ProductDataObject
-        .DistanceLMax = [Lib].CalculateAeroDynamics.txLMax(.AirDiffusersOrdercode.LMaxKey, ProductDataObject.Volumeflow.Value, .DeltaT_Heat.Value, .DischargeAngle)
+        .DistanceLMax = [Lib].CalculateAeroDynamics.GetMaxVolumeFlow(.AirDiffusersOrdercode.LMaxKey, ProductDataObject.Volumeflow.Value, .DeltaT_Heat.Value, .DischargeAngle)
       End With
     End If
   End Sub
@@ -898,7 +951,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
       With ProductDataObject
         ' The volume flow is raised to at least VMin_old. Example: with a flow of 80 and a
         ' VMin_old of 100, the velocity is computed for 100.
-        .VH1 = [Lib].CalculateAeroDynamics.txvh1(.AirDiffusersOrdercode.LTKey,
+        .VH1 = [Lib].CalculateAeroDynamics.GetVelocityH1(.AirDiffusersOrdercode.LTKey,
           Math.Max(ProductDataObject.Volumeflow.Value, ProductDataObject.VMin_old),
           .DistanceA.Value,
           .DistanceB.Value,
@@ -915,7 +968,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
   Private Sub CalculateVL()
     If ProductDataObject.Cancel = False And (ProductDataObject.AirDirection And eAirDirection.eAirSupply) = eAirDirection.eAirSupply Then
       With ProductDataObject
-        .VL = [Lib].CalculateAeroDynamics.txvL(.AirDiffusersOrdercode.LTKey,
+        .VL = [Lib].CalculateAeroDynamics.GetVolumeFlowLow(.AirDiffusersOrdercode.LTKey,
           Math.Max(ProductDataObject.Volumeflow.Value, ProductDataObject.VMin_old), .DistanceA.Value, .DistanceB.Value, .DistanceX.Value, .DistanceH1.Value, .CeilingEffect, .SingleRowArrangement)
       End With
     End If
@@ -2724,6 +2777,15 @@ Handles ocButtons.ButtonClick
   Private Sub SetDirtyFlag()
     ProductDataObject.IsDirty = True
   End Sub
+
+  ''' <summary>
+  ''' A VSD35/50 code with a shortened front ends with its front extension, three more "/"
+  ''' parts that the accessory button shows; the order code bar has buttons only for the parts
+  ''' before it.
+  ''' </summary>
+  Public Overrides Function OrderCodeButtonsText() As String()
+    Return MyBase.OrderCodeButtonsText().Take(ocButtons.Count).ToArray()
+  End Function
 
   Public Overrides Sub DisplayOrderCodeButtons(ByVal parentPanel As XtraPanel)
     MyBase.DisplayOrderCodeButtons(parentPanel)

@@ -949,7 +949,7 @@ Namespace OrderCode
             _PartIndex = New Dictionary(Of OrderCodePart, Integer)
 
             For Each oKey As OrderCodePart In [Enum].GetValues(GetType(OrderCodePart))
-                _PartIndex.Add(oKey, CInt(oKey))
+                _PartIndex(oKey) = CInt(oKey)
 
             Next
 

@@ -50,5 +50,7 @@ Public Enum MediaType
     Tab1 = ProductPhoto
     WatergrilleDrawing = LanguageDependentImage
     CompanyLogo = 14
+    TECHNICALDATA = ConnectionSketch
+    HANDBOOK = Assembly
 End Enum
 End Namespace

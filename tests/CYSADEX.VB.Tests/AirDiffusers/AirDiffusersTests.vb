@@ -1,0 +1,183 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports CommonServiceLocator
+Imports CYSADEX.Application.Controls.ProductTree
+Imports CYSADEX.Application.Forms
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Forms.Controls.ContentPanels
+Imports CYSADEX.Core.Services.UI
+Imports CYSADEX.Productgroup.AirDiffuser
+Imports CYSADEX.Productgroup.AirDiffuser.Data
+Imports Tools.Interchange
+Imports Xunit
+
+Namespace AirDiffusers
+
+    ''' <summary>
+    ''' The air diffusers of the "AirDiffusers" plug-in (the air grille AT, the linear diffuser DLQL
+    ''' and the slot diffuser VSD35), opened from the product tree as the program's container
+    ''' registers them, over the shipped database.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class AirDiffusersTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.AirDiffusers." & Guid.NewGuid().ToString("N"))
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        Private Shared Function OpenSeries(form As MainForm, nodeName As String) As AirDiffusersData
+            form.Show()
+            form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode(nodeName)
+            Return Assert.IsAssignableFrom(Of AirDiffusersData)(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject)
+        End Function
+
+        ''' <summary>The product page calculates again, as for a position opened anew.</summary>
+        Private Shared Function Recalculate(data As AirDiffusersData, volumeflow As Double) As ICysadexModule
+            data.Volumeflow.Value = volumeflow
+            Return ServiceLocator.Current.GetInstance(Of IModuleProvider)(data.PlugInName).GetModulByData(data)
+        End Function
+
+        ''' <summary>
+        ''' The linear diffuser's page reads its aerodynamic and pressure-drop rows: the velocity at
+        ''' h1 follows the row's power law and the sound power its logarithmic fit, both rising with
+        ''' the volume flow.
+        ''' </summary>
+        <Fact>
+        Public Sub Dlql_VelocityAndSoundPowerFollowTheVolumeFlow()
+            Using form As New MainForm()
+                Dim data = OpenSeries(form, "DLQL")
+                Assert.Equal("DLQL-1-Q-V/1200x98/0/0/RAL 9010", data.OrderCodePresentation)
+                Assert.Equal(120.0, data.Volumeflow.Value)
+
+                ' vh1 = 0.004 · a^-0.5 · V / h1 with a = 3 m, h1 = 1 m; LWA = 25 · ln V − 80.
+                Assert.Equal(0.004 / Math.Sqrt(3) * 120, data.VH1, 6)
+                Assert.Equal(25 * Math.Log(120) - 80, data.LWA(0), 6)
+                Assert.Equal(0.004 * 120 * 120, data.Dp(0), 6)
+
+                Recalculate(data, 200)
+                Assert.Equal(0.004 / Math.Sqrt(3) * 200, data.VH1, 6)
+                Assert.Equal(25 * Math.Log(200) - 80, data.LWA(0), 6)
+                ' Temperature difference at the wall: 0.5 · (h1 + x)^-1 · Δtz with h1 + x = 2 m.
+                Assert.Equal(0.5 / 2 * data.DeltaT.Value, data.DTL, 6)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The air grille calculates from its size alone: the throw velocity at L and the sound
+        ''' power rise with the volume flow, and its limits come from the effective area.
+        ''' </summary>
+        <Fact>
+        Public Sub Grille_ThrowVelocityAndSoundPowerRiseWithTheVolumeFlow()
+            Using form As New MainForm()
+                Dim data = OpenSeries(form, "AT")
+                ' 2 and 7.2 m/s over the effective area (600 − 25) · (300 − 25) mm · 0.7147.
+                Dim aeff = 0.575 * 0.275 * 0.714652778
+                Assert.Equal(2000 * aeff, data.Volumeflow.MinValue, 6)
+                Assert.Equal(7200 * aeff, data.Volumeflow.MaxValue, 6)
+
+                Recalculate(data, 300)
+                Dim throw300 = data.VL
+                Dim sound300 = data.LWA(0)
+                Assert.Equal(300 / (aeff * 1000), data.VEff, 6)
+                Recalculate(data, 600)
+                Assert.True(data.VL > throw300)
+                Assert.True(data.LWA(0) > sound300)
+                ' The opposed blade damper gives pressure drop and sound at 50 % and 25 % opening too.
+                Assert.True(data.Dp(0) < data.Dp(1) AndAlso data.Dp(1) < data.Dp(2))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The option dialog of the grille's damper: the extract damper AS is forbidden with the
+        ''' 150 mm height, and free with 300 mm.
+        ''' </summary>
+        <Theory>
+        <InlineData("AT-AG/600x300/0/0/0/E6-C-0", True)>
+        <InlineData("AT-AG/400x150/0/0/0/E6-C-0", False)>
+        Public Sub Grille_ExtractDamperIsForbiddenWithTheLowHeight(ordercode As String, extractDamperAllowed As Boolean)
+            Using dialog As New frmAirDiffusersOrderCode(eOrderCodePart.General)
+                dialog.Ordercode(True) = New AirDiffusersOrdercode(ordercode)
+                dialog.dtOptions = Tools.Zalnero.GetOrdercodeOptions("AT", eOrderCodePart.General).ToArray()
+
+                Dim dampers = AllControls(dialog).OfType(Of DevExpress.XtraEditors.RadioGroup)().Single()
+                Dim extract = dampers.Properties.Items.Cast(Of DevExpress.XtraEditors.Controls.RadioGroupItem)().Single(Function(item) CStr(item.Value) = "AS")
+                Assert.Equal(extractDamperAllowed, extract.Enabled)
+                Assert.Equal("AG", CStr(dampers.EditValue))
+            End Using
+        End Sub
+
+        Private Shared Iterator Function AllControls(parent As Control) As IEnumerable(Of Control)
+            For Each child As Control In parent.Controls
+                Yield child
+                For Each grandChild In AllControls(child)
+                    Yield grandChild
+                Next
+            Next
+        End Function
+
+        ''' <summary>
+        ''' The DLQL's blanking plates are an accessory of its order code: the accessory control
+        ''' names them and the price request splits them off as DLQL-AB codes.
+        ''' </summary>
+        <Fact>
+        Public Sub Dlql_BlankingPlatesAreAnAccessoryOfTheOrderCode()
+            Using form As New MainForm()
+                Dim data = OpenSeries(form, "DLQL")
+                Dim provider = ServiceLocator.Current.GetInstance(Of IModuleProvider)("AirDiffusers")
+                Assert.Equal("Select blanking plates", CType(provider.GetModulByData(data).GetAccessoryControl(), Control).Text)
+
+                data.OrderCode.Accessories("DLQL-AB") = 2
+                Dim m = provider.GetModulByData(data)
+                Assert.True(m.HasAccessoryControl())
+                Assert.Equal("2 x DLQL-AB / 0", m.GetAccessoryTitle())
+
+                Dim codes As New Dictionary(Of OrderCode.IOrdercodeBase, Integer)
+                data.OrderCode.TryGetSplitOrdercodes(codes)
+                Assert.Equal(2, codes.Count)
+                Dim plates = codes.Single(Function(c) c.Key.Serie = "DLQL-AB")
+                Assert.Equal(2, plates.Value)
+                Assert.Equal("DLQL-AB-2/1200x98", plates.Key.ToString())
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A VSD35 slot with a shorter active length gets a centred front: the extension carries the
+        ''' two offsets and the accessory control shows the active length; a standard-size B front
+        ''' keeps its full active length.
+        ''' </summary>
+        <Fact>
+        Public Sub Vsd35_ShorterActiveLengthGivesACentredFront()
+            Using form As New MainForm()
+                Dim data = OpenSeries(form, "VSD35")
+                Dim ordercode = data.AirDiffusersOrdercode
+                Assert.Equal("B/1050x1050x0x0/0", ordercode.FrontOrdercodeExtension)
+                ordercode.ActiveLength = 900
+                Assert.Equal("B/1050x1050x0x0/0", ordercode.FrontOrdercodeExtension)
+
+                ' As the front's option dialog hands it back: centred, 900 mm active.
+                ordercode.FrontOrdercodeExtension = "C/1050x900x0x0/0"
+                ordercode.UpdateFront()
+                Assert.Equal("C/1050x900x75x75/0", ordercode.FrontOrdercodeExtension)
+                Assert.Equal("VSD35-1/1050x123x158/0/0/0/E6-C-0/HR/0/C/1050x900x75x75/0", ordercode.ToString())
+
+                Dim m = ServiceLocator.Current.GetInstance(Of IModuleProvider)("AirDiffusers").GetModulByData(data)
+                Assert.Equal("Active Length", m.GetAccessoryCaption())
+                Assert.Equal("900", CType(m.GetAccessoryControl(), Control).Text)
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace
