@@ -94,13 +94,7 @@ namespace Microsoft.VisualStudio.TestTools.UITest.Extension
         public abstract void StartSession(bool recordingSession);
         public abstract void StopSession();
 
-        /// <summary>A setting the playback engine reads from the manager.</summary>
-        public virtual object GetTechnologyManagerProperty(UITechnologyManagerProperty propertyName)
-        {
-            object value;
-            return properties.TryGetValue(propertyName, out value) ? value : null;
-        }
-
+        /// <summary>A setting of the manager that the playback engine reads.</summary>
         protected void SetTechnologyManagerProperty(UITechnologyManagerProperty propertyName, object propertyValue)
         {
             properties[propertyName] = propertyValue;
@@ -178,11 +172,6 @@ namespace Microsoft.VisualStudio.TestTools.UITest.Extension
         public IQueryCondition Condition { get; set; }
         public string[] SearchConfigurations { get; set; }
         public UITechnologyElement Ancestor { get; set; }
-
-        public override string ToString()
-        {
-            return Condition == null ? string.Empty : Condition.ToString();
-        }
     }
 
     public interface IQueryCondition
