@@ -95,7 +95,7 @@ Public MustInherit Class FireDampersEUBindingData
     ''' Setting the WithEvents fields to Nothing also detaches the Handles subscriptions.
     ''' Forwarded members must not be used afterwards.
     ''' </summary>
-    Protected Sub Dispose() Implements IDisposable.Dispose
+    Public Sub Dispose() Implements IDisposable.Dispose
         _DataSource = Nothing
         _Ordercode = Nothing
     End Sub
@@ -135,19 +135,19 @@ Public MustInherit Class FireDampersEUBindingData
 
     Public Property VolumeflowEUMin As Double
         Get
-            Return _DataSource.VolumeflowEUMin
+            Return _DataSource.VolumeflowMin
         End Get
         Set(ByVal value As Double)
-            _DataSource.VolumeflowEUMin = value
+            _DataSource.VolumeflowMin = value
         End Set
     End Property
 
     Public Property VolumeflowEUMax As Double
         Get
-            Return _DataSource.VolumeflowEUMax
+            Return _DataSource.VolumeflowMax
         End Get
         Set(ByVal value As Double)
-            _DataSource.VolumeflowEUMax = value
+            _DataSource.VolumeflowMax = value
         End Set
     End Property
 
@@ -276,26 +276,26 @@ Public MustInherit Class FireDampersEUBindingData
     ''' </summary>
     Public Property CalculationModeByVolumeflow As Boolean
         Get
-            Return CalculationMode = EFireDamperCalculationMode.VolumeFlowEU
+            Return CalculationMode = EFireDamperCalculationMode.BY_VOLUMEFLOW
         End Get
         Set(ByVal value As Boolean)
             If value Then
-                CalculationMode = EFireDamperCalculationMode.VolumeFlowEU
+                CalculationMode = EFireDamperCalculationMode.BY_VOLUMEFLOW
             Else
-                CalculationMode = EFireDamperCalculationMode.UpstreamVelocity
+                CalculationMode = EFireDamperCalculationMode.BY_UPSTREAM_VELOCITY
             End If
         End Set
     End Property
 
     Public Property CalculationModeByUpstreamVelocity As Boolean
         Get
-            Return CalculationMode = EFireDamperCalculationMode.UpstreamVelocity
+            Return CalculationMode = EFireDamperCalculationMode.BY_UPSTREAM_VELOCITY
         End Get
         Set(ByVal value As Boolean)
             If value Then
-                CalculationMode = EFireDamperCalculationMode.UpstreamVelocity
+                CalculationMode = EFireDamperCalculationMode.BY_UPSTREAM_VELOCITY
             Else
-                CalculationMode = EFireDamperCalculationMode.VolumeFlowEU
+                CalculationMode = EFireDamperCalculationMode.BY_VOLUMEFLOW
             End If
         End Set
     End Property
@@ -441,9 +441,9 @@ Public MustInherit Class FireDampersEUBindingData
             SetCalculationInProgress(True)
             _CalculatorController.SetCoverGrilleInstallationEnd(_DataSource.CoverGrilleInstallationEnd)
             Select Case Me.CalculationMode
-                Case EFireDamperCalculationMode.VolumeFlowEU
+                Case EFireDamperCalculationMode.BY_VOLUMEFLOW
                     _CalculatorController.SetVolumeflow(_DataSource.VolumeflowEU)
-                Case EFireDamperCalculationMode.UpstreamVelocity
+                Case EFireDamperCalculationMode.BY_UPSTREAM_VELOCITY
                     _CalculatorController.SetUpstreamVelocity(_DataSource.UpstreamVelocity)
                 Case Else
                     Throw New NotSupportedException(String.Format("Unknown calculation mode: {0}", Me.CalculationMode.ToString()))

@@ -178,7 +178,7 @@ Public Class FireDampersEULayout
             ' profile. Adding or reordering a tab means changing both arrays, or the grid shows
             ' the wrong column or throws IndexOutOfRangeException.
             .CellErrorBinding = {"VolumeflowWarningMessages", "UpstreamVelocityWarningMessages", "PressureDropWarningMessages", "SoundPowerLevelWarningMessages", "WeightWarningMessages", "EffectiveFreeProfileWarningMessages"}(tabSelection.SelectedTabPageIndex)
-            .CellValueBinding = {"Volumeflow", "UpStreamVelocity", "PressureDrop", "SoundPowerLevel", "Weight", "EffectiveFreeProfile"}(tabSelection.SelectedTabPageIndex)
+            .CellValueBinding = {"Volumeflow", "UpstreamVelocity", "PressureDrop", "SoundPowerLevel", "Weight", "EffectiveFreeProfile"}(tabSelection.SelectedTabPageIndex)
             .RefreshDataSource()
             .EndUpdate()
         End With

@@ -198,6 +198,7 @@ Imports CYSADEX.Core.Extensions
         PRATIO = Percent
         Dimensionless = Percent
         A = Area
+        m2 = Area
         Celsius = TemperatureAbsolute
         L = DistanceMeter
         LWA = SoundPowerLevel

@@ -177,6 +177,24 @@ Public Class DamperPresentationValidator
         Return ValueWithExceedanceOfLimit
     End Function
 
+    ''' <summary>
+    ''' The shown value, or "&lt;" / "&gt;" where the pressure drop, the sound power level or the
+    ''' upstream velocity lies outside the limits of the validation parameters.
+    ''' </summary>
+    Protected Function getValueWithinLimits(technicalData As IFireDamperTechnicalData, presentationType As PresentationType) As String
+        Dim value = GetUnvalidatedValue(technicalData, presentationType)
+        If technicalData.Context <> TechnicalContext.Standard Then Return value
+        Select Case presentationType
+            Case PresentationType.PressureDrop
+                Return getExceedanceOfLimitValue(_ValidationParameters.PressureDropMin, _ValidationParameters.PressureDropMax, technicalData.PressureDrop, value)
+            Case PresentationType.SoundPowerLevel
+                Return getExceedanceOfLimitValue(_ValidationParameters.SoundPowerMin, _ValidationParameters.SoundPowerMax, System.Math.Max(technicalData.SoundPowerLevel, 0), value)
+            Case PresentationType.UpstreamVelocity
+                Return getExceedanceOfLimitValue(_ValidationParameters.UpstreamVelocityMin, _ValidationParameters.UpstreamVelocityMax, technicalData.UpStreamVelocity, value)
+        End Select
+        Return value
+    End Function
+
     Private Function isUndercutOfBoundaryValue(boundaryValueMin As Double, cellValue As Double) As Boolean
         Return boundaryValueMin > cellValue
     End Function

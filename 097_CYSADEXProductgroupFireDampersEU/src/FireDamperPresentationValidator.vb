@@ -9,4 +9,16 @@ Public Class FireDamperPresentationValidator
         MyBase.New(validationParameters)
     End Sub
 
+    ''' <summary>
+    ''' The value within its limits; a star follows it where the upstream velocity is above what
+    ''' the attachment allows (the warning messages of the cell say which).
+    ''' </summary>
+    Public Overrides Function GetValidatedValue(technicalData As IFireDamperTechnicalData, presentationType As PresentationType) As String
+        Dim value = getValueWithinLimits(technicalData, presentationType)
+        If technicalData.Context <> TechnicalContext.Standard Then Return value
+        If _ValidationParameters.HasSpringReturnActuatorSchischek Then Return value & getStarPresentationValueWithActuatorOfTypeSchichek(technicalData)
+        If _ValidationParameters.HasSpringReturnActuator Then Return value & getStarPresentationValueWithActuator(technicalData)
+        Return value & getStarPresentationValueWithoutActuator(technicalData)
+    End Function
+
 End Class

@@ -28,7 +28,7 @@ Partial Public MustInherit Class FireDamperTechnicalData
     Protected K6 As Double
     Protected K7 As Double
 
-    Protected MustOverride ReadOnly Property HasCalcData As Boolean
+    Protected MustOverride ReadOnly Property HasCalcData As Boolean Implements IFireDamperTechnicalData.HasCalcData
 
     Protected MustOverride ReadOnly Property HasSmokeDetector As Boolean
 

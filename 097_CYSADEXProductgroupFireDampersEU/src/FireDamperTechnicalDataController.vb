@@ -71,7 +71,7 @@ Public Class FireDamperTechnicalDataController
     ''' <param name="width">Equals horizontal dimension.</param>
     ''' <param name="heigth">Equals melnolial dimension.</param>
     ''' <returns>True when TechnicalData exists for given width and height.</returns>
-    Public ReadOnly Property HasSize(ByVal width As Integer, ByVal heigth As Integer) As Boolean
+    Public ReadOnly Property HasSize(ByVal width As Integer, ByVal heigth As Integer) As Boolean Implements IFireDamperTechnicalDataController.HasSize
         Get
             Return _TechnicalDataMatrix.ContainsKey(width) AndAlso _TechnicalDataMatrix(width).ContainsKey(heigth)
         End Get
@@ -82,7 +82,7 @@ Public Class FireDamperTechnicalDataController
     ''' </summary>
     ''' <param name="diameter">Equals horizontal and vertcal dimension.</param>
     ''' <returns>True when TechnicalData exists for given diameter.</returns>
-    Public ReadOnly Property HasSize(ByVal diameter As Integer) As Boolean
+    Public ReadOnly Property HasSize(ByVal diameter As Integer) As Boolean Implements IFireDamperTechnicalDataController.HasSize
         Get
             Return _TechnicalDataMatrix.ContainsKey(1) AndAlso _TechnicalDataMatrix(1).ContainsKey(diameter)
         End Get

@@ -15,6 +15,7 @@ Public Interface IFireDamperTechnicalData
     ReadOnly Property SoundPowerLevel As Double
     ReadOnly Property EffectiveFreeCrossSection As Double
     ReadOnly Property IsLipSealRegion As Boolean
+    ReadOnly Property HasCalcData As Boolean
     ReadOnly Property GeneratedNoise As Double
     ''' <summary>
     ''' Holds one value per octave band, as produced by CalculateGeneratedOctave in implementations

@@ -14,6 +14,9 @@ Public Interface IFireDamperTechnicalDataController
 
     Sub RemoveSpecialSizes()
 
+    ReadOnly Property HasSize(width As Integer, height As Integer) As Boolean
+    ReadOnly Property HasSize(diameter As Integer) As Boolean
+
     ''' <summary>
     ''' The overloads follow the same rectangular and round split as AddSpecialSize.
     ''' </summary>

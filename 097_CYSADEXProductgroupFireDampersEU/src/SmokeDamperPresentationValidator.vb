@@ -9,4 +9,8 @@ Public Class SmokeDamperPresentationValidator
         MyBase.New(validationParameters)
     End Sub
 
+    Public Overrides Function GetValidatedValue(technicalData As IFireDamperTechnicalData, presentationType As PresentationType) As String
+        Return getValueWithinLimits(technicalData, presentationType)
+    End Function
+
 End Class

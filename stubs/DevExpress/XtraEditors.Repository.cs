@@ -301,8 +301,10 @@ namespace DevExpress.XtraEditors.Repository
         public event CancelEventHandler Validating;
         public void BeginUpdate() { }
         public void EndUpdate() => OnPropertiesChanged();
-        public void BeginInit() { }
-        public void EndInit() => OnPropertiesChanged();
+        public void BeginInit() { IsLoading = true; }
+        public void EndInit() { IsLoading = false; OnPropertiesChanged(); }
+        /// <summary>Between BeginInit and EndInit: the editor takes values without raising its events.</summary>
+        public bool IsLoading { get; private set; }
         protected internal virtual void OnPropertiesChanged() { PropertiesChanged?.Invoke(this, EventArgs.Empty); OwnerEditInternal?.OnPropertiesChanged(); }
         internal void RaiseEditValueChanged(object sender, EventArgs e) => EditValueChanged?.Invoke(sender, e);
         internal void RaiseEditValueChanging(object sender, ChangingEventArgs e) => EditValueChanging?.Invoke(sender, e);

@@ -166,6 +166,7 @@ namespace DevExpress.XtraEditors
         protected void SetEditValue(object value, bool byUser)
         {
             if (ValuesEqual(editValue, value)) { if (!byUser) RefreshInner(); return; }
+            if (properties.IsLoading) { OldEditValue = editValue; editValue = value; RefreshInner(); return; }
             var args = new ChangingEventArgs(editValue, value);
             EditValueChanging?.Invoke(this, args);
             properties.RaiseEditValueChanging(this, args);
@@ -744,6 +745,8 @@ namespace DevExpress.XtraEditors
         protected override void OnEditValueChanged()
         {
             base.OnEditValueChanged();
+            // A value that no item holds leaves the index where it was (-1): no index change is raised.
+            if (Properties.Items.GetItemIndexByValue(OldEditValue) == SelectedIndex) return;
             SelectedIndexChanged?.Invoke(this, EventArgs.Empty);
             Properties.RaiseSelectedIndexChanged(this, EventArgs.Empty);
         }

@@ -269,9 +269,11 @@ namespace DevExpress.XtraGrid.Columns
         }
         public int VisibleIndex
         {
-            get => visible ? visibleIndex : -1;
+            // The position among the view's visible columns, whatever number placed it there.
+            get => !visible ? -1 : view != null ? view.VisibleColumnsList.IndexOf(this) : visibleIndex;
             set { visibleIndex = value; visible = value >= 0; view?.LayoutChanged(); }
         }
+        internal int PlacedVisibleIndex => visibleIndex;
         public int Width { get => width; set { width = value; view?.LayoutChanged(); } }
         public int VisibleWidth => Visible ? width : 0;
         public int MinWidth { get; set; } = 20;
@@ -656,7 +658,7 @@ namespace DevExpress.XtraGrid.Views.Base
         internal override void SetGridControl(GridControl g) { base.SetGridControl(g); }
         public virtual GridColumn CreateColumn() => new GridColumn();
         internal Type GetFieldType(string fieldName) => props.Find(fieldName ?? "", true)?.PropertyType;
-        internal List<GridColumn> VisibleColumnsList => Columns.Where(c => c.Visible).OrderBy(c => c.VisibleIndex).ThenBy(c => c.AbsoluteIndex).ToList();
+        internal List<GridColumn> VisibleColumnsList => Columns.Where(c => c.Visible).OrderBy(c => c.PlacedVisibleIndex).ThenBy(c => c.AbsoluteIndex).ToList();
         public IList<GridColumn> VisibleColumns => VisibleColumnsList;
 
         public override void PopulateColumns()
@@ -829,7 +831,8 @@ namespace DevExpress.XtraGrid.Views.Base
         protected virtual bool OptionsSelectionMulti => false;
         public GridColumn FocusedColumn
         {
-            get => focusedColumn;
+            // Without a focused column of its own the view focuses its first visible column.
+            get => focusedColumn != null && Columns.Contains(focusedColumn) ? focusedColumn : Columns.FirstOrDefault(c => c.Visible);
             set { if (focusedColumn == value) return; var prev = focusedColumn; focusedColumn = value; SyncFocus(); FocusedColumnChanged?.Invoke(this, new FocusedColumnChangedEventArgs(prev, value)); }
         }
         internal void SetFocusedColumnFromGrid(GridColumn value)
@@ -1278,7 +1281,8 @@ namespace DevExpress.XtraGrid.Views.Grid
                     col.HeaderCell.Style.WrapMode = c.AppearanceHeader.TextOptions.WordWrap == WordWrap.Wrap ? DataGridViewTriState.True : DataGridViewTriState.NotSet;
                     g.Columns.Add(col);
                 }
-                g.RowCount = RowCount;
+                // Rows need a column under Mono (it adds none by itself); without columns the grid stays empty.
+                g.RowCount = g.ColumnCount > 0 ? RowCount : 0;
             }
             finally { syncing = false; }
             SyncFocus();

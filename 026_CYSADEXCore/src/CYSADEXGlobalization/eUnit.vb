@@ -76,5 +76,8 @@ Public Enum eUnit
     AirFlowDensity = AirVelocity
     SoundPower = SoundPowerLevel
     TemperatureDiff = TemperatureRelativ
+    kg = Weight
+    Pa = AirPressureDrop
+    m2 = Area
 End Enum
 End Namespace

@@ -1,0 +1,110 @@
+Imports System.IO
+Imports CommonServiceLocator
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Model.IOC
+Imports CYSADEX.Core.Model.Positions
+Imports CYSADEX.Core.Service
+Imports CYSADEX.Core.Services.UI
+Imports CYSADEX.Productgroup.FireDampersEU.Data
+Imports Xunit
+
+Namespace FireDampers
+
+    ''' <summary>
+    ''' Fire and smoke-extract dampers through the providers the container registers, on the rows
+    ''' of the shipped database; the settings go to a folder of the test's own.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class FireDampersTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.FireDampers." & Guid.NewGuid().ToString("N"))
+        Private ReadOnly _modules As New List(Of ICysadexModule)
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _modules.ForEach(Sub(m) m.Dispose())
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        ''' <summary>The series' default data with its product page open, as the product tree opens it.</summary>
+        Private Function Open(plugIn As String, serie As String) As DampersEUData
+            Dim provider = ServiceLocator.Current.GetInstance(Of IModuleProvider)(plugIn)
+            Dim data = DirectCast(provider.GetDataBySerie(provider.GetDefaultOrderCodeBySerie(serie)), DampersEUData)
+            Dim productModule = provider.GetModulByData(data)
+            _modules.Add(productModule)
+            Assert.NotNull(productModule.GetProductPage())
+            Return data
+        End Function
+
+        <Fact>
+        Public Sub FkEu_OpensOnItsSizeGrid_AndTheTypedVolumeFlowAndTheChosenWidthGiveTheResults()
+            Dim data = Open("FireDampersEU", "FK-EU")
+            Assert.Equal("FK-EU-0/400x300x500/0/00/Z01", data.OrderCodePresentation)
+            ' The default upstream velocity of 5 m/s on 400 x 300 mm.
+            Assert.Equal(600.0, data.VolumeflowEU, 6)
+            Assert.Equal(6.69, data.PressureDropResult, 2)
+            Assert.Equal(32.35, data.SoundPowerLevelResult, 2)
+            Assert.Equal(12.1, data.WeightResult, 6)
+
+            data.VolumeflowEU = 900
+            Assert.Equal(7.5, data.UpstreamVelocity, 6)
+            Assert.Equal(15.06, data.PressureDropResult, 2)
+            Assert.Equal(44.44, data.SoundPowerLevelResult, 2)
+
+            ' As the option dialog hands its choice back to the order code.
+            Dim service = OCService.GetInstance()
+            Dim choice = DirectCast(DirectCast(data.NewOrdercode, ICloneable).Clone(), IOrderCode)
+            choice.GetPart("03").GetOption("01").SetCurrent("600")
+            service.SetState(data.NewOrdercode, service.GetState(choice))
+            Assert.Equal("FK-EU-0/600x300x500/0/00/Z01", data.OrderCodePresentation)
+            Assert.Equal(15.1, data.WeightResult, 6)
+            Assert.Equal(5.09, data.PressureDropResult, 2)
+        End Sub
+
+        <Fact>
+        Public Sub SizeGrid_TakesSpecialSizesInsideTheStandardSizesOnly_AndInterpolatesTheirWeight()
+            Dim data = Open("FireDampersEU", "FK-EU")
+            Dim controller As New FireDamperTechnicalDataController(DirectCast(data, RectangularDampersData))
+
+            Assert.Throws(Of ArgumentOutOfRangeException)(Sub() controller.AddSpecialSize(150, 300))
+            Assert.Throws(Of ArgumentOutOfRangeException)(Sub() controller.AddSpecialSize(400, 650))
+            controller.AddSpecialSize(410, 320)
+            Assert.True(controller.HasSize(410, 320))
+            ' Between the weights of 400/450 x 300/350 mm: 12.1, 12.9 and 12.9, 13.7 kg.
+            Assert.Equal(12.58, controller.GetTechnicalData(410, 320).Weight, 6)
+        End Sub
+
+        <Fact>
+        Public Sub SmokeExtractDamper_GivesTheOctaveBandsOfItsAcousticChart()
+            Dim data = Open("SmokeExtractDampers", "EK-EU")
+            Assert.Equal("SmokeExtractDampers", data.PlugInName)
+            Assert.Equal("EK-EU/0/400x300x600/00/B24", data.OrderCodePresentation)
+            Assert.Equal(14.04, data.SoundPowerLevelResult, 2)
+            ' One level per octave band, 63 Hz to 8 kHz, falling with the coefficients of the bands.
+            Assert.Equal({16.03, 15.03, 13.03, 11.03, 9.03, 6.03, 2.03, -3.97}, data.GeneratedOctave.Select(Function(l) Math.Round(l, 2)).ToArray())
+        End Sub
+
+        <Fact>
+        Public Sub CircularDamper_HasAGridOfDiameters()
+            Dim data = Open("FireDampersEU", "FKR-EU")
+            Dim controller As New FireDamperTechnicalDataController(DirectCast(data, CircularFireDampersData))
+            Assert.Equal("FKR-EU/200/0/00/Z01", data.OrderCodePresentation)
+            Assert.Equal(4.7, data.WeightResult, 6)
+            ' One row per diameter, in a single column.
+            Assert.Equal(8, controller.PresentationData.Count)
+            Assert.Equal(1, controller.PresentationData(0).Count)
+            Assert.Throws(Of ArgumentOutOfRangeException)(Sub() controller.AddSpecialSize(90))
+        End Sub
+
+    End Class
+
+End Namespace
