@@ -341,6 +341,13 @@ Imports CYSADEX.Core.Extensions
         PER = Percent
         USCubicFeetperMinute = AirVolumeflowDiffuser
         PressureDeltaF = TemperatureRelativ
+        PowerBig = PowerK
+        PressureBig = WaterPressureDrop
+        AirVelocityDisplay = AirVelocity
+        TemperatureDifferenceDiffuser = TemperatureRelativ
+        SoundPowerLevelClass = LWNC
+        PercentFactor = Percent
+        AirWaterSystemDistances = DistanceMilliMeter
     End Enum
 
 #End Region

@@ -916,7 +916,7 @@ Public Class AirWaterSystemsData
 
         ' Settings supply the default operation and strategy. Each data object picks them up once,
         ' at creation or deserialization.
-        _Cancel = False
+        Cancel = False
 
         'Get settings data
         Dim settingsService As Core.Settings.ISettingsService = ServiceLocator.Current.GetInstance(Of Core.Settings.ISettingsService)()

@@ -27,7 +27,7 @@ Public Class AirWaterSystemsOrderCode
         Me._PreviousOrdercode = PreviousOrdercode
 
         SplitOrdercode(Value)
-        _PreviousOrdercode = BuildOrdercode()
+        _PreviousOrdercode = BuildOrdercode(eFormatOptions.Standard)
     End Sub
 
     Public Overrides Function CreateNewOrderCode(PreviousOrdercode As String, VolumeFlow As Double) As Tools.Interchange.OrderCode.IOrdercodeBase
@@ -176,7 +176,7 @@ Public Class AirWaterSystemsOrderCode
 
                 ' The previous code is rebuilt after every part change so it tracks the current
                 ' parts.
-                _PreviousOrdercode = BuildOrdercode()
+                _PreviousOrdercode = BuildOrdercode(eFormatOptions.Standard)
             End If
         End Set
     End Property
@@ -346,4 +346,166 @@ Public Class AirWaterSystemsOrderCode
             Return String.Empty
         End Get
     End Property
+    ''' <summary>
+    ''' The parts joined by "/" as they stand; every format gives the same code.
+    ''' </summary>
+    Protected Overrides Function BuildOrdercode(FormatOption As eFormatOptions, Optional bWithOutStandardOptions As Boolean = False) As String
+        Return String.Join("/", __Part)
+    End Function
+
+    ''' <summary>
+    ''' The options of the series part as the option dialog reads them: each character of each "-" field
+    ''' after the series name, so "DID300B-2-G-B-0H00" gives 2, G, B, 0, H, 0, 0.
+    ''' </summary>
+    Private ReadOnly Property SerieOptions As String()
+        Get
+            Dim fields = OptionsPart.Split("-"c)
+            Dim nameFields = If(OptionsPart.StartsWith(Serie & "-") OrElse OptionsPart = Serie, Serie.Split("-"c).Length, 1)
+            Return fields.Skip(nameFields).SelectMany(Function(f) f.Select(Function(c) c.ToString())).ToArray()
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The series option at the given place, "" where the code has fewer options.
+    ''' </summary>
+    Private Function SerieOption(index As Integer) As String
+        Dim values = SerieOptions
+        Return If(index < values.Length, values(index), String.Empty)
+    End Function
+
+    ''' <summary>
+    ''' Pipes and nozzle lead the series options; AKV's mounting (D, F) stands before them.
+    ''' </summary>
+    Private ReadOnly Property FirstCoilOption As Integer
+        Get
+            Return If(Serie = "AKV", 1, 0)
+        End Get
+    End Property
+
+    Public ReadOnly Property CoilPipes As String
+        Get
+            Return SerieOption(FirstCoilOption)
+        End Get
+    End Property
+
+    Public ReadOnly Property NozzleType As String
+        Get
+            Return SerieOption(FirstCoilOption + 1)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' IDH carries its number of coils as the first series option ("IDH-2..."); the other series have
+    ''' one.
+    ''' </summary>
+    Public ReadOnly Property CoilAmount As Integer
+        Get
+            Dim n As Integer
+            If Serie = "IDH" AndAlso Integer.TryParse(SerieOption(0), n) Then Return n
+            Return 1
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The size part reads total length x nominal length in mm, e.g. "1500x1200"; a single value is
+    ''' both.
+    ''' </summary>
+    Private ReadOnly Property Lengths As String()
+        Get
+            Dim values = Part(eOrderCodePart.SOCKET).Split("x"c)
+            Return {values(0), values(values.Length - 1)}
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property Length As Double
+        Get
+            Return CDbl(Lengths(0))
+        End Get
+    End Property
+
+    Public ReadOnly Property SpigotCasingArrangement As String
+        Get
+            Return Part(eOrderCodePart.HorizontalLayout)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The country the series is made for ("-DE", "-UK") as it follows the series name, "" when none.
+    ''' </summary>
+    Public ReadOnly Property MakerCountry As String
+        Get
+            Dim fields = OptionsPart.Split("-"c)
+            Return If(fields.Length > 1 AndAlso (fields(1) = "DE" OrElse fields(1) = "UK"), "-" & fields(1), String.Empty)
+        End Get
+    End Property
+
+    Public ReadOnly Property PhotoKey As String
+        Get
+            Return Serie
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The options the calculation library reads for this code.
+    ''' </summary>
+    Public ReadOnly Property Options As CYSADEX.Productgroup.AirWaterSystems.Lib.AirWaterSystemsDataManager.OrderCodeOptions
+        Get
+            Return New CYSADEX.Productgroup.AirWaterSystems.Lib.AirWaterSystemsDataManager.OrderCodeOptions(
+                Serie, NozzleType, CoilAmount, Lengths(1), CoilType, Lengths(0), CoilPipes, ConstructionVariant,
+                SpigotCasingArrangement, Height, Part(eOrderCodePart.SOCKET))
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' An operand with "=", "<" or ">" is evaluated after its parameters are replaced ("L1>1200"). Any
+    ''' other operand, led by "!" to negate it, is looked for among the fields and single option
+    ''' characters of the series part, or among the "x" and "-" fields of another part.
+    ''' </summary>
+    Public Overrides ReadOnly Property Query(sOption As String, Optional oPart As eOrderCodePart = eOrderCodePart.Serie) As Boolean
+        Get
+            If sOption.IndexOfAny({"="c, "<"c, ">"c}) > -1 Then
+                Return CBool(New NCalc.Expression(ReplaceQueryAndRangeParameters(sOption)).Evaluate())
+            End If
+            Dim negate = sOption.StartsWith("!")
+            sOption = sOption.TrimStart("!"c)
+            Dim values As IEnumerable(Of String)
+            If oPart = eOrderCodePart.Serie Then
+                values = OptionsPart.Split("-"c).Skip(1).Concat(SerieOptions)
+            Else
+                values = Part(oPart).Split("x"c, "-"c)
+            End If
+            Return values.Contains(sOption) Xor negate
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property VDI800 As String
+        Get
+            Return String.Empty
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' One row per part of the code: the title of its option table, the part as written and the text
+    ''' of the option it holds.
+    ''' </summary>
+    Public Overrides Function CreateOptionsTable(Optional isShortVersion As Boolean = False, Optional isForReport As Boolean = False) As DataTable
+        Dim translator = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ITranslatingService)()
+        Dim table As New DataTable("OCOptionsTable")
+        table.Columns.Add("Titel", GetType(String))
+        table.Columns.Add("Part", GetType(String))
+        table.Columns.Add("Text", GetType(String))
+        table.Columns.Add("OrderCodePart", GetType(Integer))
+        For i As Integer = 0 To __Part.GetUpperBound(0)
+            Dim p = PartFromIndex(i)
+            Dim rows = Zalnero.GetOrdercodeOptions(Serie, p).ToArray()
+            Dim text As String = String.Empty
+            For n As Integer = 0 To rows.GetUpperBound(0)
+                Dim k = Array.IndexOf((If(rows(n).Options, String.Empty)).Split(";"c), __Part(i))
+                If k > -1 Then text = GetOptionsText(rows, n, p).ElementAtOrDefault(k)
+            Next
+            table.Rows.Add(translator.Translate(If(rows.FirstOrDefault()?.Titel, p.ToString())), __Part(i), translator.Translate(If(text, String.Empty)), CInt(p))
+        Next
+        Return table
+    End Function
+
 End Class

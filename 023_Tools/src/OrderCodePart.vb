@@ -145,4 +145,18 @@ Public Enum OrderCodePart
     ID_Bladings = FaceSize
     Housing = FaceSize
 
+    HorizontalLayout = 190
+    Pipe = 191
+    OptimalInterval = 192
+    Waehrung = 193
+    XFactor = 194
+    Accessoires = Accessories
+    NOTDEFINED = Options
+    SOCKET = Width
+    RAL = Height
+    DESIGN = Height
+    Optionspage = OptimalInterval
+    INFO = HorizontalLayout
+    Operation = Pipe
+    SCHALT = Waehrung
 End Enum

@@ -177,4 +177,5 @@ Public Enum TechnicalPropertyTypeDiscriminator
     all = [Default]
     InsertionLoss = InsulationLoss
     Auto = [Default]
+    Normal = [Default]
 End Enum

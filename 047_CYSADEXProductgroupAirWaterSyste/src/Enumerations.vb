@@ -28,9 +28,17 @@ Public Enum eOperation
     Cooling
     Heating
     CoolingHeating
+    Cool = Cooling
+    oCooling = Cooling
+    oHeating = Heating
+    oHeatingAndCooling = CoolingHeating
 End Enum
 
 Public Enum eStrategy
     V_WaterConst
     dT_WaterConst
+    V_Water_Constant = V_WaterConst
+    DT_Water_Constant = dT_WaterConst
+    m3_h = V_WaterConst
+    K = dT_WaterConst
 End Enum

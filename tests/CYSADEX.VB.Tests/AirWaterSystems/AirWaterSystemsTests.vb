@@ -1,0 +1,100 @@
+Imports System.IO
+Imports System.Xml.Linq
+Imports CYSADEX.Core
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Model.Projects
+Imports CYSADEX.Productgroup.AirWaterSystems.Data
+Imports CYSADEX.Productgroup.AirWaterSystems.Lib
+Imports CYSADEX.Productgroup.AirWaterSystems.Lib.enums
+Imports Tools.Interchange
+Imports Xunit
+
+Namespace AirWaterSystems
+
+    ''' <summary>
+    ''' The air-water systems' order code, the physics library's rules over the shipped database and
+    ''' the remover of the discontinued UK items.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class AirWaterSystemsTests
+        Implements IDisposable
+
+        Private Const InductionUnit As String = "DID300B-2-G-B-0H00/1500x1200/0/RAL 9010/0/0"
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.AWS." & Guid.NewGuid().ToString("N"))
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        ''' <summary>
+        ''' The series part carries pipes and nozzle, the size part total and nominal length; the
+        ''' series part is written back behind its series name.
+        ''' </summary>
+        <Fact>
+        Public Sub OrderCode_ReadsItsOptions_AndQueriesItsParts()
+            Dim oc As New AirWaterSystemsOrderCode(InductionUnit)
+
+            Dim options = oc.Options
+            Assert.Equal({"DID300B", "2", "G", "1500", "1200"}, {options.Serie, options.CoilPipes, options.NozzleType, options.Length1, options.LengthN})
+            Assert.Equal("RAL 9010", oc.Part(eOrderCodePart.RAL))
+            Assert.True(oc.Query("H") AndAlso oc.Query("!V") AndAlso Not oc.Query("4"))
+            Assert.True(oc.Query("L1>=1500") AndAlso Not oc.Query("L1>1500"))
+
+            oc.Part(eOrderCodePart.NOTDEFINED) = "4-M-B-0H00"
+            Assert.Equal("DID300B-4-M-B-0H00/1500x1200/0/RAL 9010/0/0", oc.ToString())
+            Assert.Equal("M", oc.Options.NozzleType)
+        End Sub
+
+        ''' <summary>The induction unit's water side takes up more heat the warmer the room is.</summary>
+        <Fact>
+        Public Sub CoolingCapacity_RisesWithTheTemperatureDifference()
+            Dim options = New AirWaterSystemsOrderCode(InductionUnit).Options
+
+            Dim at24 = AirWaterSystemsDataManager.QWaterVwConst(options, eCoolHeat.Cool, 0.15, 16.7, 16, 24, 16, 150)
+            Dim at28 = AirWaterSystemsDataManager.QWaterVwConst(options, eCoolHeat.Cool, 0.15, 16.7, 16, 28, 16, 150)
+
+            Assert.True(at24 < 0)
+            Assert.True(at28 < at24)
+        End Sub
+
+        ''' <summary>
+        ''' The checks pass a sound operating point and fail water colder than the room's dew point,
+        ''' and an air flow too small for the nozzles.
+        ''' </summary>
+        <Fact>
+        Public Sub CheckWarnings_FailsWaterBelowTheDewPointAndTooLittleAir()
+            Dim options = New AirWaterSystemsOrderCode(InductionUnit).Options
+            Dim water As New MinMaxValue(150, 50, 400)
+
+            Assert.True(AirWaterSystemsDataManager.CheckWarnings(eCoolHeat.Cool, eStrategy.V_WaterConst, options, 16.7, 26, 16, water, 50))
+            Assert.False(AirWaterSystemsDataManager.CheckWarnings(eCoolHeat.Cool, eStrategy.V_WaterConst, options, 16.7, 26, 16, water, 75))
+            Assert.False(AirWaterSystemsDataManager.CheckWarnings(eCoolHeat.Cool, eStrategy.V_WaterConst, options, 5, 26, 16, water, 50))
+        End Sub
+
+        ''' <summary>Only the discontinued UK items are taken out of a project, and no other.</summary>
+        <Fact>
+        Public Sub UKRemover_TakesOnlyTheItemsItNames()
+            Dim project As New ProjectItem("Project")
+            Dim codes = {"TD-UK-PF-192-30-0-000-15-V/1200", "DID612-UK-0-0-0/1500", "DID-E-UK-2/1200", InductionUnit, "TDE-1/1200"}
+            Dim documents As New Dictionary(Of Guid, XDocument)
+            For Each code In codes
+                documents(project.Items.AddProduct(code, code, 1).Id) = New XDocument()
+            Next
+
+            Call New AWSUKRemover With {.ShowDialog = False}.ConvertProjectItems(project, documents)
+
+            Assert.Equal({InductionUnit, "TDE-1/1200"}, project.Items.OfType(Of ProductItem)().Select(Function(i) i.OrderCode).ToArray())
+        End Sub
+
+    End Class
+
+End Namespace
