@@ -687,9 +687,53 @@ namespace DevExpress.XtraEditors.DXErrorProvider
         public DXErrorProvider() { }
         public DXErrorProvider(IContainer container) { container?.Add(this); }
         public DXErrorProvider(ContainerControl parentControl) { ContainerControl = parentControl; }
-        public ContainerControl ContainerControl { get => provider.ContainerControl; set => provider.ContainerControl = value; }
-        public object DataSource { get => provider.DataSource; set => provider.DataSource = value; }
-        public string DataMember { get => provider.DataMember; set => provider.DataMember = value; }
+        object dataSource;
+        INotifyPropertyChanged followed;
+        public ContainerControl ContainerControl { get => provider.ContainerControl; set { provider.ContainerControl = value; UpdateErrors(); } }
+        /// <summary>
+        /// The source whose object, where it is an IDXDataErrorInfo, gives the errors of the
+        /// controls bound to it; they are read again whenever the object reports a change.
+        /// </summary>
+        public object DataSource
+        {
+            get => dataSource;
+            set
+            {
+                if (followed != null) followed.PropertyChanged -= OnSourceChanged;
+                dataSource = value;
+                followed = (value is BindingSource source ? source.DataSource : value) as INotifyPropertyChanged;
+                if (followed != null) followed.PropertyChanged += OnSourceChanged;
+                UpdateErrors();
+            }
+        }
+        public string DataMember { get; set; }
+        void OnSourceChanged(object sender, PropertyChangedEventArgs e)
+        {
+            var container = ContainerControl;
+            if (container != null && container.InvokeRequired) container.BeginInvoke((Action)UpdateErrors); else UpdateErrors();
+        }
+        void UpdateErrors()
+        {
+            var container = ContainerControl;
+            var item = (dataSource is BindingSource source ? source.DataSource : dataSource) as IDXDataErrorInfo;
+            if (container == null || item == null || container.IsDisposed) return;
+            foreach (var control in BoundControls(container))
+                foreach (Binding binding in control.DataBindings)
+                    if (binding.DataSource == dataSource)
+                    {
+                        var info = new ErrorInfo();
+                        item.GetPropertyError(binding.BindingMemberInfo.BindingField, info);
+                        SetError(control, info.ErrorText, info.ErrorType);
+                    }
+        }
+        static IEnumerable<Control> BoundControls(Control parent)
+        {
+            foreach (Control child in parent.Controls)
+            {
+                yield return child;
+                foreach (var grandChild in BoundControls(child)) yield return grandChild;
+            }
+        }
         public bool HasErrors { get { foreach (var e in errors.Values) if (!string.IsNullOrEmpty(e.ErrorText)) return true; return false; } }
         public void SetError(Control control, string errorText) => SetError(control, errorText, ErrorType.Default);
         public void SetError(Control control, string errorText, ErrorType errorType)
@@ -701,9 +745,9 @@ namespace DevExpress.XtraEditors.DXErrorProvider
         public string GetError(Control control) => control != null && errors.TryGetValue(control, out var e) ? e.ErrorText : "";
         public ErrorType GetErrorType(Control control) => control != null && errors.TryGetValue(control, out var e) ? e.ErrorType : ErrorType.None;
         public void ClearErrors() { foreach (var c in errors.Keys) provider.SetError(c, ""); errors.Clear(); }
-        public void UpdateBinding() => provider.UpdateBinding();
-        public void RefreshControls() { }
-        protected override void Dispose(bool disposing) { if (disposing) provider.Dispose(); base.Dispose(disposing); }
+        public void UpdateBinding() => UpdateErrors();
+        public void RefreshControls() => UpdateErrors();
+        protected override void Dispose(bool disposing) { if (disposing) { if (followed != null) followed.PropertyChanged -= OnSourceChanged; provider.Dispose(); } base.Dispose(disposing); }
     }
     public abstract class ValidationRule
     {

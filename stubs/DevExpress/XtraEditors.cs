@@ -66,11 +66,36 @@ namespace DevExpress.XtraEditors
         }
     }
 
+    /// <summary>
+    /// Reads a bound value again when its source reports that the property changed: Mono's
+    /// bindings do not follow INotifyPropertyChanged, which the project's view models raise.
+    /// </summary>
+    static class BindingRefresh
+    {
+        internal static void Follow(Control control)
+        {
+            control.DataBindings.CollectionChanged += (s, e) =>
+            {
+                if (e.Action != CollectionChangeAction.Add || !(e.Element is Binding binding)) return;
+                var source = binding.DataSource is BindingSource bindingSource ? bindingSource.DataSource : binding.DataSource;
+                if (!(source is INotifyPropertyChanged notifying)) return;
+                string member = binding.BindingMemberInfo.BindingMember;
+                notifying.PropertyChanged += (o, args) =>
+                {
+                    var bound = binding.Control;
+                    if (bound == null || bound.IsDisposed) return;
+                    if (!string.IsNullOrEmpty(args.PropertyName) && args.PropertyName != member) return;
+                    if (bound.InvokeRequired) bound.BeginInvoke((Action)binding.ReadValue); else binding.ReadValue();
+                };
+            };
+        }
+    }
+
     // ---------------- base of the editors ----------------
     public class BaseControl : Control
     {
         string toolTip;
-        public BaseControl() { SetStyle(ControlStyles.SupportsTransparentBackColor, true); }
+        public BaseControl() { SetStyle(ControlStyles.SupportsTransparentBackColor, true); BindingRefresh.Follow(this); }
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public IStyleController StyleController { get; set; }
         public ToolTipController ToolTipController { get; set; }
@@ -829,7 +854,7 @@ namespace DevExpress.XtraEditors
         public void EndInit() { }
         LabelAutoSizeMode autoSizeMode;
         string toolTip;
-        public LabelControl() { AutoSize = true; }
+        public LabelControl() { AutoSize = true; BindingRefresh.Follow(this); }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
         public AppearanceObject AppearanceHovered { get; } = new AppearanceObject();
@@ -1037,6 +1062,12 @@ namespace DevExpress.XtraEditors
             get { var r = base.DisplayRectangle; int h = CaptionHeight; r.Y += h; r.Height = Math.Max(0, r.Height - h); return r; }
         }
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); Invalidate(); }
+        // An auto-sized group fits its content below the caption band.
+        public override Size GetPreferredSize(Size proposedSize)
+        {
+            var size = base.GetPreferredSize(proposedSize);
+            return AutoSize ? new Size(size.Width, size.Height + CaptionHeight) : size;
+        }
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);

@@ -11,7 +11,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
     /// Base of the view models over one business object: follows its PropertyChanged and the
     /// language change message, raises PropertyChanging/PropertyChanged and translates texts.
     /// </summary>
-    public abstract class ViewModelBase<T> : INotifyPropertyChanging, INotifyPropertyChanged, IDisposable where T : class
+    public abstract class ViewModelBase<T> : INotifyPropertyChanging, INotifyPropertyChanged, IDXDataErrorInfo, IDisposable where T : class
     {
         private T _business;
         private bool _disposed;
