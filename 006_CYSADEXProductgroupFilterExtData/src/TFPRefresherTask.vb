@@ -48,16 +48,14 @@ Public Class TFPRefresherTask
                         Throw (New InvalidOperationException(String.Format("Filter data missing: Serie: '{0}', Variante: '{1}', Size: '{2}', Diameter: '{3}', Caseheight: '{4}'", "TFC", serieVariante, nominalSize, diameter, caseheight)))
                     End If
 
-                    ' These must be set before Calculate, which passes data.Vmin and data.Vmax
-                    ' to the calculator.
+                    ' These must be set before Calculate, which passes data.Vmin, data.Vmax and
+                    ' the filter element's size to the calculator.
                     dataTFP.Vmin = dataFilter.VMin
                     dataTFP.Vmax = dataFilter.VMax
+                    dataTFP.NominalsizeFilterelement = dataFilter.Nenngroesse_Filterelement
 
-                    ' This runs before NominalsizeFilterelement is assigned below, so the
-                    ' calculation uses the value the data held before this refresh.
                     Dim result = Calculate(dataTFP)
 
-                    dataTFP.NominalsizeFilterelement = dataFilter.Nenngroesse_Filterelement
                     dataTFP.Diameter = dataFilter.Durchmesser
                     dataTFP.Caseheight = dataFilter.Gehausehoehe
 

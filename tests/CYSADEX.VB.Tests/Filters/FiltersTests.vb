@@ -1,0 +1,91 @@
+Imports System.IO
+Imports CommonServiceLocator
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Model.Positions
+Imports CYSADEX.Core.Services.UI
+Imports CYSADEX.Productgroup.FilterExt
+Imports CYSADEX.Productgroup.FilterExt.Data
+Imports Xunit
+
+Namespace Filters
+
+    ''' <summary>
+    ''' Filters through the providers the container registers, on the rows of the shipped database.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class FiltersTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.Filters." & Guid.NewGuid().ToString("N"))
+        Private ReadOnly _modules As New List(Of ICysadexModule)
+        Private ReadOnly _window As New System.Windows.Forms.Form()
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _window.Dispose()
+            _modules.ForEach(Sub(m) m.Dispose())
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        ''' <summary>The series' default data with its product page shown, as the product tree opens it.</summary>
+        Private Function Open(Of T)(serie As String) As T
+            Dim provider = ServiceLocator.Current.GetInstance(Of IModuleProvider)(serie)
+            Dim data = provider.GetDataBySerie(provider.GetDefaultOrderCodeBySerie(serie))
+            Dim productModule = provider.GetModulByData(data)
+            _modules.Add(productModule)
+            _window.Controls.Add(productModule.GetProductPage())
+            _window.Show()
+            Return DirectCast(data, T)
+        End Function
+
+        <Fact>
+        Public Sub PocketFilter_PressureDropFollowsTheVolumeFlow()
+            Dim data = Open(Of FilterMediaData)("PFC")
+            Assert.Equal("PFC-F7-K/592x592", data.OrderCodePresentation)
+            ' It opens at its largest volume flow, with the pressure drop of its class's polynomial.
+            Assert.Equal(944.44, data.AirVolumeflow, 6)
+            Assert.Equal(93.0, data.AirPressureDrop)
+
+            ' Half the volume flow, as the page refreshes the filter after the input.
+            data.AirVolumeflow = 472.22
+            Dim refresher As New FilterRefresher()
+            refresher.RefreshData(data)
+            Assert.Equal(36.0, data.AirPressureDrop)
+
+            ' Above the largest volume flow the filter is held at it.
+            data.AirVolumeflow = 2000
+            refresher.RefreshData(data)
+            Assert.Equal(944.44, data.AirVolumeflow, 6)
+        End Sub
+
+        <Fact>
+        Public Sub Casing_HoldsTheCellsOfItsSize_AndItsDrawingShowsThem()
+            Dim data = Open(Of DuctInstallationData)("UCA")
+            Assert.Equal("UCA-1SPF-0/1220x610x600/F", data.OrderCodePresentation)
+            Assert.Equal({2.0, 1.0, 600.0F}, {data.CellFrameHorizontal, data.CellFrameMelnolial, data.CasingDepth})
+
+            Dim image = New FilterCasingSchemaPainter(data.CasingDepth, data.CasingBorder, data.EdgeLength, data.Brace, data.CellFrameHorizontal, data.CellFrameMelnolial, data.HasTopLeftOrigin).DrawLargeImage()
+            ' Something is drawn on the empty canvas.
+            Dim background = image.GetPixel(0, 0)
+            Assert.Contains(Enumerable.Range(0, image.Width).SelectMany(Function(x) {image.GetPixel(x, image.Height \ 2)}), Function(p) p <> background)
+        End Sub
+
+        <Fact>
+        Public Sub HepaTerminal_TakesItsLimitsAndItsFilterElementFromItsSize()
+            Dim data = Open(Of HEPAFilterData)("TFP")
+            Assert.Equal("TFP-P-DLQL-H/625x250x300", data.OrderCodePresentation)
+            Assert.Equal("610x610x78", data.NominalsizeFilterelement)
+            Assert.Equal({42.0, 250.0}, {data.Vmin, data.Vmax})
+        End Sub
+
+    End Class
+
+End Namespace
