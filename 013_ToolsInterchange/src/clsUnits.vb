@@ -199,6 +199,16 @@ Imports CYSADEX.Core.Extensions
         Dimensionless = Percent
         A = Area
         m2 = Area
+        Volumenstrom = AirVolumeflowDiffuser
+        Geschwindigkeit_L = AirVelocity
+        Velocity_m_s = AirVelocity
+        Pressure_dbA = SoundPowerLevel
+        m_h_ = AirVelocity
+        dB_ = SoundPowerLevel
+        newton_meter = Torque
+        Loudness = SoundPowerLevel
+        NoiseCriterion = LWNC
+        Distance = DistanceMilliMeter
         Celsius = TemperatureAbsolute
         L = DistanceMeter
         LWA = SoundPowerLevel

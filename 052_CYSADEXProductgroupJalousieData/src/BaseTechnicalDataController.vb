@@ -60,7 +60,7 @@ Public MustInherit Class BaseTechnicalDataController(Of D As {Class, IBaseTechni
 
     Public MustOverride Sub SetVariant(ByVal ocCoefficientVariant As String, ByVal ocTechnicalDataVariant As String) Implements IBaseTechnicalDataControllerNG.SetVariant
 
-    Public ReadOnly Property HasSize(ByVal width As Integer, ByVal height As Integer) As Boolean
+    Public ReadOnly Property HasSize(ByVal width As Integer, ByVal height As Integer) As Boolean Implements IBaseTechnicalDataControllerNG.HasSize
         Get
             Return _TechnicalDataMatrix.ContainsKey(width) AndAlso _TechnicalDataMatrix(width).ContainsKey(height)
         End Get

@@ -8,6 +8,7 @@ Public Interface IBaseTechnicalDataControllerNG
 	''' member drops a single size.
 	''' </summary>
 	Sub AddSpecialSize(ByVal width As Integer, ByVal height As Integer)
+	ReadOnly Property HasSize(ByVal width As Integer, ByVal height As Integer) As Boolean
 	Sub RemoveSpecialSizes()
 	Sub SetDuctVelocity(ByVal DuctVelocity As Double, ByVal VolumeflowBase As Double)
 	Sub SetVolumeflow(ByVal volumeflow As Double)
@@ -134,4 +135,7 @@ Public Enum SplitDirection
 	Width
 	Height
 	[Not] = None
+	No = None
+	NoSplit = None
+	Horizontal = Width
 End Enum

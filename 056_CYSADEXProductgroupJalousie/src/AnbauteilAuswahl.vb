@@ -40,7 +40,7 @@ Public Class AnbauteilAuswahl
 
     Private Class SystematicDropDownSource : Inherits List(Of SystematicDropDownItem)
         Friend Sub New(ByVal source As IEnumerable(Of JZ_SystematikLegacy))
-            For Each item In source
+            For Each item As JZ_SystematikLegacy In source
                 Me.Add(New SystematicDropDownItem(item))
             Next
         End Sub
@@ -65,7 +65,7 @@ Public Class AnbauteilAuswahl
 
     Private Class SparePartDropDownSource : Inherits List(Of SparePartDropDownItem)
         Friend Sub New(ByVal source As List(Of JZ_AnbauteileLegacy), ByVal pressure As Double)
-            For Each item In source
+            For Each item As JZ_AnbauteileLegacy In source
                 Me.Add(New SparePartDropDownItem(item, pressure))
             Next
         End Sub

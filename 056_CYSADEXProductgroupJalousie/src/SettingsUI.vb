@@ -60,7 +60,7 @@ Public Class SettingsUI : Implements Core.Settings.ISettingsUI(Of SettingsData)
     Me.iptUpstreamVelocityMin.InternalValue = Me.ActiveSet.UpstreamVelocityMin
   End Sub
 
-  Public Sub Translate(ByVal service As Core.ITranslatingService)
+  Public Sub Translate(ByVal service As Core.ITranslatingService) Implements Core.Settings.ISettingsUI(Of SettingsData).Translate
     Me.grpInput.Text = service.Translate("Product")
     Me.grpThreshold.Text = service.Translate("Threshold values")
     Me.btnReset.Text = service.Translate("Default")
@@ -129,29 +129,29 @@ Public Class SettingsUI : Implements Core.Settings.ISettingsUI(Of SettingsData)
   End Sub
   Private Function FormatSerie(ByVal serie As eJalousieSeries) As String
     Select Case serie
-      Case eJalousieSeries.JZ_ST_
+      Case eJalousieSeries.JZ_ST
         Return "JZ ST"
-      Case eJalousieSeries.JZ_AL_ML_
+      Case eJalousieSeries.JZ_AL
         Return "JZ AL"
-      Case eJalousieSeries.JZ_L_ST_
+      Case eJalousieSeries.JZ_LUFTDICHT
         Return "JZ L ST"
-      Case eJalousieSeries.JZ_L_Alu_
+      Case eJalousieSeries.JZ_LUFTDICHT_ALU
         Return "JZ L Alu"
       Case eJalousieSeries.WG
         Return "WG"
       Case eJalousieSeries.WGK
         Return "WGK"
-      Case eJalousieSeries.JZ
+      Case eJalousieSeries.JZ_2014
         Return "JZ"
-      Case eJalousieSeries.JZ_AL
+      Case eJalousieSeries.JZ_AL_2014
         Return "JZ-AL"
-      Case eJalousieSeries.JP_LL
+      Case eJalousieSeries.JZ_LL_2014
         Return "JJ-LL"
-      Case eJalousieSeries.JZ_HL
+      Case eJalousieSeries.JZ_HL_2014
         Return "JZ-HL"
-      Case eJalousieSeries.JJ_LL_AL
+      Case eJalousieSeries.JZ_LL_AL_2014
         Return "JJ-LL-AL"
-      Case eJalousieSeries.JZ_HL_AL
+      Case eJalousieSeries.JZ_HL_AL_2014
         Return "JZ-HL-AL"
 
       ' Any series without its own caption is shown by its enum name.

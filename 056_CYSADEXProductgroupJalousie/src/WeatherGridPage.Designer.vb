@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class WeatherGridPage
-    Inherits CYSADEX.Productgroup.Jalousie.ProductPage
+    Inherits CYSADEX.Productgroup.ProductPage
 
     'UserControl overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -410,4 +410,23 @@ Partial Public Class WeatherGridPage
         matrixControl.DataSource = Me.gridController.PresentationData
     End Sub
 
+    ''' <summary>
+    ''' Takes the results of the cell selected in the matrix into the data and shows them.
+    ''' </summary>
+    Private Sub UpdateResultControl()
+        Dim cell As Data.IBaseTechnicalDataGridPresentationNG = matrixControl.GetSelectedCell(Of Data.IBaseTechnicalDataGridPresentationNG)()
+        Dim presCell = CType(cell, Data.IWeatherGridTechnicalDataGridPresentation)
+        WeatherGridData.AirVolumeflow.Value = presCell.TechnicalData.Volumeflow
+        WeatherGridData.AirVelocity.Value = presCell.TechnicalData.DuctVelocity
+        WeatherGridData.AirPressureDrop.Value = presCell.TechnicalData.PressureDrop
+        WeatherGridData.SoundPowerLevel.Value = presCell.TechnicalData.SoundPowerLevel
+        WeatherGridData.Weight.Value = presCell.TechnicalData.Weight
+        WeatherGridData.SplitDirection = presCell.TechnicalData.Splitting
+
+        resultControl.CurrentCell = cell
+        resultControl.UpdateData(True)
+
+        OnDataChangedMessage(ProductData)
+    End Sub
+
 End Class

@@ -166,7 +166,7 @@ Public Class NozzleTubeDiagram
         'Tabelle mit den JetAngles lesen
         Dim lJetAnglesLegacy = Tools.Zalnero.GetLegacy_DR_JetAngles(
             New CYSADEX.Data.DataConditions.Implementations.AndCondition(New CYSADEX.Data.DataConditions.Interfaces.IWhereCondition() {
-            New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.DR_JetAnglesLegacy.Column.Array, "2")
+            New CYSADEX.Data.DataConditions.Implementations.EqualCondition(CYSADEX.Data.Models.DR_JetAnglesLegacy.Column.Row, "2")
                            }))
 
         Dim lJetAngles As New Hashtable()

@@ -10,6 +10,7 @@ Module NozzleTubeDiffuserExtensions
     ''' Diameter and nozzle distance fields take the whole MinMaxValue as their range source. Other
     ''' fields copy min, max and value one by one. A NaN or Nothing leaves that setting unchanged.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Friend Sub GetValueFrom(ByVal ctl As InputField, val As MinMaxValue)
         Select Case ctl.Name
             Case "InputDiameter", "InputNozzleDistance"
@@ -37,6 +38,7 @@ Module NozzleTubeDiffuserExtensions
     ''' <summary>
     ''' Returns True only when the field value differed and was written back. Nothing returns False.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Friend Function PutValueInto(ByVal ctl As InputField, val As MinMaxValue) As Boolean
         If val Is Nothing Then
           return False
@@ -51,6 +53,7 @@ Module NozzleTubeDiffuserExtensions
     ''' <summary>
     ''' The checkbox is enabled only with more than one tube; zero or negative counts disable it.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Friend Sub changeVisibility(Byval ctl As InputField, nbrTubes As Integer)
         If nbrTubes > 1 Then
             ctl.CheckboxEnabled = True

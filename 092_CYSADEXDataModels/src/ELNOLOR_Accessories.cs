@@ -83,6 +83,28 @@ namespace CYSADEX.Data.Models
         [NotMapped]
         public override string net_space_in_k { get { return NetSpaceInKField?.ToString(); } }
 
+        public override string cat1 { get; set; }
+
+        public override string cat2 { get; set; }
+
+        public override string Category { get; set; }
+
+        public override string type_text { get; set; }
+
+        public override string component { get; set; }
+
+        public override string cabinet_identifier { get; set; }
+
+        [NotMapped]
+        public override string ck_is_sale { get { return CkIsSaleField?.ToString(); } }
+
+        [NotMapped]
+        public override string option_number_of_displays { get { return OptionNumberOfDisplaysField?.ToString(); } }
+
+        public override string control_panel { get; set; }
+
+        public override string dp_display { get; set; }
+
         /// <summary>
         /// These typed properties own the real columns through Column attributes; writes go here,
         /// since the string views have no setter.
@@ -110,5 +132,11 @@ namespace CYSADEX.Data.Models
 
         [Column("net_space_in_k")]
         public virtual int? NetSpaceInKField { get; set; }
+
+        [Column("ck_is_sale")]
+        public virtual int? CkIsSaleField { get; set; }
+
+        [Column("option_number_of_displays")]
+        public virtual int? OptionNumberOfDisplaysField { get; set; }
     }
 }

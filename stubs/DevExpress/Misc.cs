@@ -119,7 +119,7 @@ namespace DevExpress.XtraNavBar
     public enum NavBarGroupStyle { Default, LargeIconsText, SmallIconsText, LargeIconsList, SmallIconsList, ControlContainer }
     public enum SkinExplorerBarViewScrollStyle { Default, ScrollBar, Buttons }
     [Flags] public enum NavBarDragDrop { None = 0, AllowDrag = 1, AllowDrop = 2, AllowOuterDrop = 4, Default = 8 }
-    public class NavBarGroupControlContainer : Panel { }
+    public class NavBarGroupControlContainer : Panel { public NavBarGroup OwnerGroup { get; internal set; } }
     public class NavBarItem : Component
     {
         public NavBarItem() { }
@@ -172,7 +172,8 @@ namespace DevExpress.XtraNavBar
         public bool Visible { get; set; } = true;
         public bool Expanded { get => expanded; set { if (expanded == value) return; expanded = value; NavBar?.OnGroupExpandedChanged(this); } }
         public NavBarGroupStyle GroupStyle { get; set; }
-        public NavBarGroupControlContainer ControlContainer { get; set; }
+        NavBarGroupControlContainer controlContainer;
+        public NavBarGroupControlContainer ControlContainer { get => controlContainer; set { controlContainer = value; if (value != null) value.OwnerGroup = this; } }
         public int GroupClientHeight { get; set; } = 100;
         public NavBarItemLinkCollection ItemLinks { get; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();

@@ -79,5 +79,6 @@ Public Enum eUnit
     kg = Weight
     Pa = AirPressureDrop
     m2 = Area
+    newton_meter = Torque
 End Enum
 End Namespace

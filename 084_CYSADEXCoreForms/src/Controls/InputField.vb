@@ -667,12 +667,14 @@ Namespace Controls
             eDefaultWidth = WithDimensions
             eLabelNone = WithOutDimensions
             eNone = WithOutDimensions
+            None = WithOutDimensions
         End Enum
 
         Public Enum eLabelRange
             WithRange
             WithOutRange
             eLeft = WithRange
+            None = WithOutRange
         End Enum
 
         Public Enum eInputFieldStyle
@@ -686,6 +688,8 @@ Namespace Controls
             ComboBoxWithRadiobutton
             Min_Max_ValueComboBoxNew = ComboBoxWithCheckbox
             eUnitType = Standard
+            TextEdit = Standard
+            ComboBoxEdit = ComboBox
         End Enum
 
         Public Enum eFields

@@ -148,6 +148,66 @@ namespace CYSADEX.Data.Models
             set{}
         }
         
+        public virtual string cat1 
+        {
+            get{ return GetNullOrStringValue((int)Column.cat1); }
+            set{}
+        }
+        
+        public virtual string cat2 
+        {
+            get{ return GetNullOrStringValue((int)Column.cat2); }
+            set{}
+        }
+        
+        public virtual string Category 
+        {
+            get{ return GetNullOrStringValue((int)Column.Category); }
+            set{}
+        }
+        
+        public virtual string type_text 
+        {
+            get{ return GetNullOrStringValue((int)Column.type_text); }
+            set{}
+        }
+        
+        public virtual string component 
+        {
+            get{ return GetNullOrStringValue((int)Column.component); }
+            set{}
+        }
+        
+        public virtual string cabinet_identifier 
+        {
+            get{ return GetNullOrStringValue((int)Column.cabinet_identifier); }
+            set{}
+        }
+        
+        public virtual string ck_is_sale 
+        {
+            get{ return GetNullOrStringValue((int)Column.ck_is_sale); }
+            set{}
+        }
+        
+        public virtual string option_number_of_displays 
+        {
+            get{ return GetNullOrStringValue((int)Column.option_number_of_displays); }
+            set{}
+        }
+        
+        public virtual string control_panel 
+        {
+            get{ return GetNullOrStringValue((int)Column.control_panel); }
+            set{}
+        }
+        
+        public virtual string dp_display 
+        {
+            get{ return GetNullOrStringValue((int)Column.dp_display); }
+            set{}
+        }
+        
         #endregion
         #region Enumerations
         /// <summary>

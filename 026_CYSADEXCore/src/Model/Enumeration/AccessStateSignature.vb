@@ -12,6 +12,7 @@ Public Enum AccessStateSignature
     OutOfRange
     NotAvailable = UnSelectable
     Available = Selectable
+    Allowed = Selectable
     NotExist = UnSelectable
     Customized = OutOfRange
     Valid = Selectable
