@@ -1910,10 +1910,12 @@ Imports CYSADEX.Core.Extensions
     ''' <summary>
     ''' This is the default property, so indexing an instance by a unit returns that unit's factor.
     ''' eUnit.None indexes -1 and throws IndexOutOfRangeException. The same holds for every per-unit
-    ''' accessor except Unit.
+    ''' accessor except Unit, Factor, Offset, InputRangeFormat and Precision.
     ''' </summary>
     Default Public ReadOnly Property Factor(ByVal nUnit As eUnit) As Double
         Get
+            ' A value without a unit (None) is converted one to one.
+            If nUnit = eUnit.None Then Return 1
             Return _Factor(nUnit)
         End Get
     End Property
@@ -1934,6 +1936,8 @@ Imports CYSADEX.Core.Extensions
 
     Public ReadOnly Property InputRangeFormat(ByVal nUnit As eUnit) As String
         Get
+            ' A field without a unit (None) has no range format.
+            If nUnit = eUnit.None Then Return Nothing
             Return _InputRangeFormat(nUnit)
         End Get
     End Property
@@ -1946,12 +1950,16 @@ Imports CYSADEX.Core.Extensions
 
     Public ReadOnly Property Offset(ByVal nUnit As eUnit) As Double
         Get
+            ' A value without a unit (None) is converted one to one.
+            If nUnit = eUnit.None Then Return 0
             Return _Offset(nUnit)
         End Get
     End Property
 
     Public ReadOnly Property Precision(ByVal nUnit As eUnit) As Integer
         Get
+            ' A field without a unit (None) shows whole numbers.
+            If nUnit = eUnit.None Then Return 0
             Return _Precision(nUnit)
         End Get
     End Property

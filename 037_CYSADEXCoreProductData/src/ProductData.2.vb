@@ -676,6 +676,7 @@ Public MustInherit Class ProductData
     ''' Quantity
     ''' </summary>
     <NonSerialized()>
+    <DataMember()>
     Dim _Quantity As Integer = If(CYSADEX.Core.CrossPlatform.Transporters.SettingsTransporter.GetSettingsGlobalData.IsBaanAccessible, 0, 1)
 
     ''' <summary>
@@ -845,6 +846,7 @@ Public MustInherit Class ProductData
     ''' <summary>
     ''' The Id
     ''' </summary>
+    <DataMember()>
     Dim _id As System.Guid
 
     ''' <summary>
@@ -1249,6 +1251,7 @@ Public MustInherit Class ProductData
         End Set
     End Property
 
+    <DataMember()>
     Private _canShowActionBar As Boolean = True
 
     Public Overridable Property CanShowActionBar As Boolean Implements IProductData.CanShowActionBar

@@ -279,6 +279,10 @@ Public MustInherit Class clsAirDiffusersBase
 
         ' The base initialisation runs first, since Init_tabProduct builds into _productPage.
         MyBase.InitializeComponent(Me)
+        ' The page holds a binding context of its own, as the input fields (user controls) do: the
+        ' result labels are bound before the page joins the main window, and Mono checks a label's
+        ' binding only when its binding context changes.
+        _productPage.BindingContext = New BindingContext()
         Init_tabProduct(_productPage, DiffuserGroup)
 
         If txtInputField IsNot Nothing Then

@@ -904,7 +904,9 @@ Public Class ProjectService
     Private Function ReadDataFromXml(xmlData As String) As Positions.IData
         Dim serializer As New NetDataContractSerializer With {.AssemblyFormat = Formatters.FormatterAssemblyStyle.Simple}
         Using stringReaderOrdercodes As New StringReader(WithClrTypes(xmlData))
-            Using xmlReaderOrdercodes As XmlReader = XmlReader.Create(stringReaderOrdercodes)
+            ' Read through a dictionary reader: from a plain XmlReader, Mono's serializer registers
+            ' the id of an array of numbers twice and refuses the data.
+            Using xmlReaderOrdercodes As XmlReader = XmlDictionaryReader.CreateDictionaryReader(XmlReader.Create(stringReaderOrdercodes))
                 Try
                     Return DirectCast(serializer.ReadObject(xmlReaderOrdercodes), Positions.IData)
                 Catch ex As Exception

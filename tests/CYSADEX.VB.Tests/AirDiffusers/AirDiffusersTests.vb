@@ -5,6 +5,7 @@ Imports CYSADEX.Application.Controls.ProductTree
 Imports CYSADEX.Application.Forms
 Imports CYSADEX.Core.Boostrapper.Bootstrap
 Imports CYSADEX.Core.Forms.Controls.ContentPanels
+Imports CYSADEX.Core.Services
 Imports CYSADEX.Core.Services.UI
 Imports CYSADEX.Productgroup.AirDiffuser
 Imports CYSADEX.Productgroup.AirDiffuser.Data
@@ -75,6 +76,32 @@ Namespace AirDiffusers
         End Sub
 
         ''' <summary>
+        ''' A DLQL position is saved with its project and read back with its id, its typed volume flow
+        ''' its sound power and quantity, and keeps its action bar.
+        ''' </summary>
+        <Fact>
+        Public Sub Dlql_PositionIsReadBackFromTheSavedProject()
+            Dim projectFile = Path.Combine(_settingsHome, "diffusers.txpx")
+            Using form As New MainForm()
+                Dim data = OpenSeries(form, "DLQL")
+                Recalculate(data, 150)
+                Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim project = projectService.CreateProjectItem("Office building")
+                Dim item = projectService.CreateProductItem(project.Id, Nothing, 2, data)
+                projectService.SaveProject(New FileInfo(projectFile))
+
+                projectService.LoadProject(New FileInfo(projectFile))
+                Dim loaded = projectService.GetDataById(Of AirDiffusersData)(item.Id)
+                Assert.Equal(item.Id, loaded.Id)
+                Assert.Equal("DLQL-1-Q-V/1200x98/0/0/RAL 9010", loaded.OrderCodePresentation)
+                Assert.Equal(150.0, loaded.Volumeflow.Value)
+                Assert.Equal(25 * Math.Log(150) - 80, loaded.LWA(0), 6)
+                Assert.True(loaded.CanShowActionBar)
+                Assert.Equal(2, loaded.Quantity)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The air grille calculates from its size alone: the throw velocity at L and the sound
         ''' power rise with the volume flow, and its limits come from the effective area.
         ''' </summary>
@@ -116,6 +143,18 @@ Namespace AirDiffusers
                 Assert.Equal(extractDamperAllowed, extract.Enabled)
                 Assert.Equal("AG", CStr(dampers.EditValue))
             End Using
+        End Sub
+
+        ''' <summary>
+        ''' The settings page of File > Options opens with its fields; the number of results per
+        ''' series has no unit, so it shows no range.
+        ''' </summary>
+        <Fact>
+        Public Sub SettingsPage_OpensWithTheUnitlessResultCount()
+            Dim controller = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsController)("SettingsAirDiffusers")
+            Assert.Equal("Settings_AirDiffusers", controller.SettingsName)
+            Dim count = AllControls(controller.SettingsControl).Single(Function(c) c.Name = "ResultCountInput")
+            Assert.Equal("", count.Controls.Find("LabelRange", True).Single().Text)
         End Sub
 
         Private Shared Iterator Function AllControls(parent As Control) As IEnumerable(Of Control)
