@@ -50,6 +50,9 @@ namespace CYSADEX.Data.Models
         /// </summary>
         [DisplayName("Valid")]
         public override bool Valid { get; set; }
+
+        [DisplayName("Diameter")]
+        public override int Diameter { get; set; }
         #endregion
     }
 

@@ -53,6 +53,9 @@ namespace CYSADEX.Data.Models
         /// </summary>
         [DisplayName("Valid")]
         public override bool Valid { get; set; }
+
+        [DisplayName("SlotWidth")]
+        public override int SlotWidth { get; set; }
         #endregion
     }
 

@@ -667,14 +667,14 @@ Namespace Controls
             eDefaultWidth = WithDimensions
             eLabelNone = WithOutDimensions
             eNone = WithOutDimensions
-            None = WithOutDimensions
+            None = WithDimensions
         End Enum
 
         Public Enum eLabelRange
             WithRange
             WithOutRange
             eLeft = WithRange
-            None = WithOutRange
+            None = WithRange
         End Enum
 
         Public Enum eInputFieldStyle

@@ -76,6 +76,13 @@ namespace CYSADEX.Data.Models
             set { }
         } 
 
+		[DisplayName("Diameter")]
+		public virtual System.Int32 Diameter
+		{
+            get { return GetNonNullableValue<System.Int32>((int) Column.Diameter); }
+            set { }
+        } 
+
 		   
 
         /// <summary>

@@ -82,6 +82,13 @@ namespace CYSADEX.Data.Models
             set { }
         } 
 
+		[DisplayName("SlotWidth")]
+		public virtual System.Int32 SlotWidth
+		{
+            get { return GetNonNullableValue<System.Int32>((int) Column.SlotWidth); }
+            set { }
+        } 
+
 		   
 
         internal static DataCollection<DR_JetAnglesLegacy> GetList(DbConnection cn)

@@ -1,0 +1,61 @@
+Imports System.IO
+Imports CommonServiceLocator
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Model.Positions
+Imports CYSADEX.Core.Services.UI
+Imports CYSADEX.Productgroup.NozzleTube.Data
+Imports Xunit
+
+Namespace NozzleTubes
+
+    ''' <summary>
+    ''' The nozzle tube diffuser through the provider the container registers, on the rows of the
+    ''' shipped database.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class NozzleTubeTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.NozzleTubes." & Guid.NewGuid().ToString("N"))
+        Private ReadOnly _window As New System.Windows.Forms.Form()
+        Private _module As ICysadexModule
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _window.Dispose()
+            _module?.Dispose()
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        <Fact>
+        Public Sub NozzleTube_OpensWithTheRoomOfItsRows_AndItsPressureDropFollowsTheAirFlow()
+            Dim provider = ServiceLocator.Current.GetInstance(Of IModuleProvider)("NozzleTubeDiffuser")
+            Dim data = DirectCast(provider.GetDataBySerie(provider.GetDefaultOrderCodeBySerie("DR")), NozzleTubeDiffuserData)
+            _module = provider.GetModulByData(data)
+            _window.Controls.Add(_module.GetProductPage())
+            _window.Show()
+
+            Assert.Equal("DR-0-01-2-2/315x3000x150/0/0/0", data.OrderCodeLeftNozzleTube.CurrentPresentation)
+            Assert.Equal({20.0, 30.0, 7.0, 2.0}, {data.RoomSide1.Value, data.RoomSide2.Value, data.RoomHeight.Value, data.NumberOfOutlets.Value})
+            ' The page shows the results of its left tube for the room's default air flow (500 m³/h).
+            Assert.Equal(12.92, data.AirPressureDrop, 2)
+            Assert.Equal(31.45, data.LWA, 2)
+
+            ' Twice the air flow through the same nozzles: four times the pressure drop.
+            data.VRoom.Value = 2 * data.VRoom.Value
+            Dim calculator = data.GetCalculator(0)
+            Assert.Equal(4 * 12.9216, calculator.Druckabfall, 3)
+            Assert.Equal(44.32, calculator.Schallleistungspegel, 2)
+        End Sub
+
+    End Class
+
+End Namespace
