@@ -492,9 +492,11 @@ namespace DevExpress.XtraEditors
         {
             var c = new ComboBox { DropDownStyle = ComboBoxStyle.DropDown, FlatStyle = FlatStyle.Flat };
             c.SelectedIndexChanged += (s, e) => { if (!Updating) { SetEditValue(c.SelectedIndex < 0 ? null : ItemValue(c.SelectedIndex), true); OnSelectedIndexChanged(); } };
-            c.TextUpdate += (s, e) => { if (!Updating && c.DropDownStyle == ComboBoxStyle.DropDown) SetEditValue(ParseText(c.Text), true); };
+            c.TextUpdate += (s, e) => { if (!Updating && !PopupItem.ReadOnly && c.DropDownStyle == ComboBoxStyle.DropDown) SetEditValue(ParseText(c.Text), true); };
             c.TextChanged += (s, e) => OnTextChanged(e);
-            c.DropDown += (s, e) => { if (!RaiseQueryPopUp()) BeginInvoke((Action)(() => c.DroppedDown = false)); else RaisePopup(); };
+            // A read-only editor shows its value, takes no typed keys and opens no list.
+            c.KeyPress += (s, e) => { if (PopupItem.ReadOnly) e.Handled = true; };
+            c.DropDown += (s, e) => { if (PopupItem.ReadOnly || !RaiseQueryPopUp()) BeginInvoke((Action)(() => c.DroppedDown = false)); else RaisePopup(); };
             c.DropDownClosed += (s, e) => RaiseCloseUp(new CloseUpEventArgs(EditValue, false));
             return c;
         }
@@ -512,7 +514,7 @@ namespace DevExpress.XtraEditors
         {
             if (Combo != null)
             {
-                bool listOnly = PopupItem.TextEditStyle != TextEditStyles.Standard || PopupItem.ReadOnly;
+                bool listOnly = PopupItem.TextEditStyle != TextEditStyles.Standard;
                 var wanted = listOnly ? ComboBoxStyle.DropDownList : ComboBoxStyle.DropDown;
                 if (Combo.DropDownStyle != wanted) Combo.DropDownStyle = wanted;
                 Combo.MaxDropDownItems = Math.Max(1, DropDownRows);

@@ -47,6 +47,9 @@ Namespace AirDiffusers
             Using form As New MainForm()
                 Dim steel = Assert.IsType(Of XGrilleData)(OpenSeries(form, "X-GRILLE"))
                 Assert.Equal("X-GRILLE-AG/625x125", steel.OrderCode.CurrentPresentation)
+                ' The page shows the outlet velocity in its read-only result field.
+                Dim velocity = form.Controls.Find("resultVelocityInputControl", True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single()
+                Assert.Equal(steel.ResultVelocityGeometrisch.Value.ToString("0.00"), velocity.TextInput.Text)
                 Dim cover = Assert.IsType(Of XGrilleData)(OpenSeries(form, "X-GRILLE-Cover"))
 
                 Assert.True(cover.SoundPowerLevelSupplyAir100Percent.Value > steel.SoundPowerLevelSupplyAir100Percent.Value)
