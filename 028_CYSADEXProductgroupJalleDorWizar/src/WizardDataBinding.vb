@@ -1041,6 +1041,24 @@ CountSelectedRelayModules + LightSwitches
     End Property
 
     Private _currentSelectedLooseComponentOptionDP As LooseComponentItem
+    Public Property CurrentSelectedLooseComponentOptionDP() As LooseComponentItem
+        Get
+            If _currentSelectedLooseComponentOptionDP Is Nothing Then
+                If _WizardData.CurrentLooseComponentOptionDP Is Nothing Then
+                    _currentSelectedLooseComponentOptionDP = LooseComponentsOptionsDP(0)
+                    _WizardData.CurrentLooseComponentOptionDP = _currentSelectedLooseComponentOptionDP
+                Else
+                    _currentSelectedLooseComponentOptionDP = _WizardData.CurrentLooseComponentOptionDP
+                End If
+            End If
+            Return _currentSelectedLooseComponentOptionDP
+        End Get
+        Set(value As LooseComponentItem)
+            _currentSelectedLooseComponentOptionDP = value
+            _WizardData.CurrentLooseComponentOptionDP = value
+            RaisePropertyChangedEvent("CurrentSelectedLooseComponentOptionDP")
+        End Set
+    End Property
 
     Private _looseComponentsOptionsEthernet As BindingList(Of LooseComponentItem)
     Public ReadOnly Property LooseComponentsOptionsEthernet() As BindingList(Of LooseComponentItem)
