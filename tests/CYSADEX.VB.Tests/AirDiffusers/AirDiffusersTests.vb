@@ -157,6 +157,26 @@ Namespace AirDiffusers
             Assert.Equal("", count.Controls.Find("LabelRange", True).Single().Text)
         End Sub
 
+        ''' <summary>
+        ''' The converter the container registers for opened projects takes out the KS items it names
+        ''' and keeps the other air diffusers.
+        ''' </summary>
+        <Fact>
+        Public Sub Converter_RemovesOnlyTheKsItems()
+            Dim project As New CYSADEX.Core.Model.Projects.ProjectItem("Project")
+            Dim codes = {"KS-1/600", "DLQL-1-Q-V/1200x98/0/0/RAL 9010", "KS-2-R/1200", "AT-AG/600x300/0/0/0/E6-C-0"}
+            Dim documents As New Dictionary(Of Guid, System.Xml.Linq.XDocument)
+            For Each code In codes
+                documents(project.Items.AddProduct(code, code, 1).Id) = New System.Xml.Linq.XDocument()
+            Next
+            Dim converter = Assert.IsType(Of AirDiffuserConverter)(ServiceLocator.Current.GetInstance(Of IProjectItemConverter)("AirDiffuserConverter"))
+            converter.ShowDialog = False
+
+            converter.ConvertProjectItems(project, documents)
+
+            Assert.Equal({"DLQL-1-Q-V/1200x98/0/0/RAL 9010", "AT-AG/600x300/0/0/0/E6-C-0"}, project.Items.OfType(Of CYSADEX.Core.Model.Projects.ProductItem)().Select(Function(i) i.OrderCode).ToArray())
+        End Sub
+
         Private Shared Iterator Function AllControls(parent As Control) As IEnumerable(Of Control)
             For Each child As Control In parent.Controls
                 Yield child

@@ -1,0 +1,98 @@
+Imports System.IO
+Imports CommonServiceLocator
+Imports CYSADEX.Application.Controls.ProductTree
+Imports CYSADEX.Application.Forms
+Imports CYSADEX.Core
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Forms.Controls.ContentPanels
+Imports CYSADEX.Core.Model.Positions
+Imports CYSADEX.Core.Printing
+Imports CYSADEX.Core.Services
+Imports CYSADEX.Productgroup.AirDiffuser.Data
+Imports Xunit
+
+Namespace AirDiffusers
+
+    ''' <summary>
+    ''' The data sheet of a DLQL position, printed as File > Print prints the project: the report is
+    ''' built by LLReportFactory up to the hidden licence placeholder, and prints from there through
+    ''' the List &amp; Label stand-in to its export file.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class AirDiffusersDataSheetTests
+        Implements IDisposable
+
+        Private Const LicensingInfo As String = "<LL-LICENSING-INFO>"
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.AirDiffusers." & Guid.NewGuid().ToString("N"))
+        Private ReadOnly _started As Date = Date.Now.AddSeconds(-1)
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            ' LLReport keeps the settings folder of the first report in a Static local, as the
+            ' program, whose folder never changes, may; it is let go so that the reports of a later
+            ' test take that test's folder.
+            For Each field In GetType(LLReport).GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Where(Function(f) f.Name.Contains("$LocalApplicationDataFolder$"))
+                field.SetValue(Nothing, If(field.FieldType Is GetType(String), Nothing, Activator.CreateInstance(field.FieldType)))
+            Next
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        ''' <summary>The position's page: its inputs, results, sound power and chosen options.</summary>
+        <Fact>
+        Public Sub TheDataSheet_PrintsTheDiffusersResults()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("DLQL")
+                Dim data = Assert.IsAssignableFrom(Of AirDiffusersData)(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject)
+                Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim project = projectService.CreateProjectItem("Office building")
+                projectService.CreateProductItem(project.Id, "Open-plan office", 4, data)
+                Dim datas = projectService.GetData().OfType(Of IProductData)().Cast(Of IData)().ToDictionary(Function(d) d.GetHashCode(), Function(d) d)
+
+                Assert.Throws(Of FormatException)(Function() LLReportFactory.GetPositionsReport(LicensingInfo, projectService.GetProjectInfo(project), datas, False))
+                Reports.Positions.StartPrinting(PrintOptions.Standard, IntPtr.Zero)
+
+                Dim text = PrintedText().Replace(vbCrLf, vbLf)
+                Assert.Contains("PositionName =  Open-plan office", text)
+                Assert.Contains("  Project.Text = DLQL-1-Q-V/1200x98/0/0/RAL 9010", text)
+                ' The inputs, the throw results and the sound power the page calculated.
+                Assert.Contains("InputDataTable.Parameter = Volume flow V:" & vbLf & "  InputDataTable.Value = 432 m³/h*m", text)
+                Assert.Contains("InputDataTable.Parameter = Air velocity v{H1}:" & vbLf & "  InputDataTable.Value = 0.28 m/s", text)
+                Assert.Contains("InputDataTable.Parameter = Temperature difference Δt{L}:" & vbLf & "  InputDataTable.Value = -2.0 °C", text)
+                Assert.Contains("layoutValues.Text = a = 3000 mm, x = 1000 mm, L = 2000 mm", text)
+                Assert.Contains("  ResultTable.par1 = 40", text)
+                Assert.Contains("  OCOptionsTable.Text = Square front", text)
+            End Using
+        End Sub
+
+        ''' <summary>The reports the factory has built up to the licence line.</summary>
+        Private Class Reports
+            Inherits LLReportFactory
+
+            Public Shared ReadOnly Property Positions As LLReport
+                Get
+                    Return _llPositionsReport
+                End Get
+            End Property
+        End Class
+
+        ''' <summary>The export file the stand-in wrote for this test's job.</summary>
+        Private Function PrintedText() As String
+            Dim printed = New DirectoryInfo(Path.GetTempPath()).GetFiles("*.tmp").Where(Function(f) f.LastWriteTime >= _started).OrderByDescending(Function(f) f.LastWriteTime).
+                First(Function(f) File.ReadAllText(f.FullName).StartsWith("List & Label stand-in output"))
+            Dim text = File.ReadAllText(printed.FullName)
+            printed.Delete()
+            Return text
+        End Function
+
+    End Class
+
+End Namespace
