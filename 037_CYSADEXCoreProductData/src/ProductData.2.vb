@@ -716,6 +716,7 @@ Public MustInherit Class ProductData
 
 #Region "attributes for binding to the ui"
 
+    <DataMember()>
     Protected _Volumeflow As MinMaxValue
 
     Public Overridable Property Volumeflow As MinMaxValue Implements IProductDataBase.Volumeflow
