@@ -47,6 +47,7 @@ Imports CYSADEX.Core.CYSADEXGlobalization
 ''' </summary>
 <Serializable()>
 <DataContract>
+<KnownType(GetType(LabControlSeriesData))>
 Public Class LabControlData
     Inherits CYSADEX.Core.ProductData.ProductData
     Implements IVolumeFlowControllerData, CYSADEX.Core.Model.Media.IMediaSearch, CYSADEX.Core.ICustomizedTextProvider

@@ -10,7 +10,7 @@ Imports Tools.Interchange
 ''' Technical data of one series and size, read from the legacy series table, plus values
 ''' derived from it: cladding and silencer capability, internal series and spectral size.
 ''' </summary>
-<Serializable, System.Runtime.Serialization.DataContract()>
+<Serializable>
 Public Class LabControlSeriesData
     Implements ISeriesData
 

@@ -53,7 +53,7 @@ Friend Interface ILabControlModuleExpansionBindingData
 
     'Addon
     ReadOnly Property IPExpModuleSignatures() As List(Of ISignature)
-    Property CurrentlIPExpModule() As ISignature
+    Property CurrentIPExpModule() As ISignature
 
     ReadOnly Property HasAnyIPExpModule() As Boolean
     ReadOnly Property IsIPExpModuleRelevant() As Boolean

@@ -550,7 +550,7 @@ Partial Class LabControlLayout
             currentlySelectedRowSerie = CStr(gridviewVFCSelection.GetFocusedDataRow()(0))
             currentlySelectedRowSize = CStr(gridviewVFCSelection.GetFocusedDataRow()(1))
         End If
-        gridVFCSelection.DataSource = _BindingData.ResultTable.AsDataView()
+        gridVFCSelection.DataSource = New DataView(_BindingData.ResultTable)
         gridVFCSelection.RefreshDataSource()
 
         ' True only when SelectGridRow fell back to the first row and already raised the silencer

@@ -624,7 +624,7 @@ Friend Class LabControlModuleExpansionBindingData
         End Get
     End Property
 
-    Public Property CurrentlIPExpModule As ISignature Implements ILabControlModuleExpansionBindingData.CurrentlIPExpModule
+    Public Property CurrentIPExpModule As ISignature Implements ILabControlModuleExpansionBindingData.CurrentIPExpModule
         Get
             Return _currentIPExpModule
         End Get

@@ -85,7 +85,7 @@ Friend Class LabControlModuleExpansionLayout
     End Sub
 
     Private Sub cmbIPExpModul_EditValueChanged(sender As Object, e As EventArgs) Handles cmbIPExpModule.EditValueChanged
-        If Not IsDBNull(cmbIPExpModule.EditValue) Then _BindingData.CurrentlIPExpModule = DirectCast(cmbIPExpModule.EditValue, Core.Model.IOC.ISignature)
+        If Not IsDBNull(cmbIPExpModule.EditValue) Then _BindingData.CurrentIPExpModule = DirectCast(cmbIPExpModule.EditValue, Core.Model.IOC.ISignature)
     End Sub
 
     Private Sub cmbItem1_EditValueChanged(sender As Object, e As EventArgs) Handles cmbItem1.EditValueChanged

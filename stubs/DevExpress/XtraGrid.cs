@@ -83,6 +83,8 @@ namespace DevExpress.XtraGrid
     public class GridControl : UserControl, ISupportInitialize
     {
         internal readonly DataGridView Grid;
+        // An equal font is no change (so a font set again while cells are drawn repaints nothing).
+        public override Font Font { get => base.Font; set { if (!Equals(base.Font, value)) base.Font = value; } }
         BaseView mainView;
         object dataSource;
         string dataMember = "";
@@ -274,7 +276,7 @@ namespace DevExpress.XtraGrid.Columns
             set { visibleIndex = value; visible = value >= 0; view?.LayoutChanged(); }
         }
         internal int PlacedVisibleIndex => visibleIndex;
-        public int Width { get => width; set { width = value; view?.LayoutChanged(); } }
+        public int Width { get => width; set { if (width == value) return; width = value; if (!(view is Views.Grid.GridView g && g.ResizeShownColumn(this))) view?.LayoutChanged(); } }
         public int VisibleWidth => Visible ? width : 0;
         public int MinWidth { get; set; } = 20;
         public int MaxWidth { get; set; }
@@ -1239,6 +1241,13 @@ namespace DevExpress.XtraGrid.Views.Grid
         DataGridView Dgv => GridControl != null && GridControl.MainView == this ? GridControl.Grid : null;
         internal virtual List<GridColumn> DisplayColumns => VisibleColumnsList;
         List<GridColumn> shown = new List<GridColumn>();
+        internal bool ResizeShownColumn(GridColumn c)
+        {
+            var g = Dgv; int i = shown.IndexOf(c);
+            if (g == null || i < 0 || i >= g.Columns.Count) return false;
+            g.Columns[i].Width = Math.Max(g.Columns[i].MinimumWidth, c.Width);
+            return true;
+        }
 
         public override void LayoutChanged()
         {
@@ -1250,6 +1259,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             {
                 shown = DisplayColumns;
                 g.CancelEdit();
+                g.Rows.Clear();
                 g.Columns.Clear();
                 g.RowHeadersVisible = OptionsView.ShowIndicator;
                 if (IndicatorWidth > 4) g.RowHeadersWidth = IndicatorWidth;
@@ -1311,7 +1321,7 @@ namespace DevExpress.XtraGrid.Views.Grid
                     if (ci < 0) ci = g.CurrentCell?.ColumnIndex ?? 0;
                     if (ci < 0 || ci >= g.ColumnCount) ci = 0;
                     if (g.CurrentCell == null || g.CurrentCell.RowIndex != h || g.CurrentCell.ColumnIndex != ci)
-                        try { g.CurrentCell = g.Rows[h].Cells[ci]; } catch (InvalidOperationException) { }
+                        try { g.CurrentCell = g.Rows[h].Cells[ci]; } catch (Exception e) when (e is InvalidOperationException || e is ArgumentOutOfRangeException) { }
                 }
                 else if (h < 0) { try { g.CurrentCell = null; } catch (InvalidOperationException) { } }
             }
@@ -1477,7 +1487,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public override bool UpdateCurrentRow() { Dgv?.EndEdit(); return true; }
         public void BestFitColumns() { var g = Dgv; if (g == null || OptionsView.ColumnAutoWidth) return; g.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells); for (int i = 0; i < shown.Count; i++) shown[i].Width = g.Columns[i].Width; }
         public void BestFitColumns(bool applyAutoWidth) => BestFitColumns();
-        internal override void BestFitColumn(GridColumn column) { var g = Dgv; int i = shown.IndexOf(column); if (g != null && i >= 0) { g.AutoResizeColumn(i, DataGridViewAutoSizeColumnMode.AllCells); column.Width = g.Columns[i].Width; } }
+        internal override void BestFitColumn(GridColumn column) { var g = Dgv; int i = shown.IndexOf(column); if (g != null && i >= 0 && i < g.Columns.Count) column.Width = g.Columns[i].GetPreferredWidth(DataGridViewAutoSizeColumnMode.AllCells, true); }
         internal override int GetColumnBestWidth(GridColumn column)
         {
             var font = GridControl?.Font ?? Control.DefaultFont;
@@ -1662,7 +1672,7 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
         readonly GridBand band;
         public GridBandColumnCollection(GridBand band) { this.band = band; }
         public void AddRange(BandedGridColumn[] columns) { foreach (var c in columns) Add(c); }
-        protected override void InsertItem(int index, BandedGridColumn item) { item.OwnerBandInternal?.Columns.Remove(item); item.OwnerBandInternal = band; base.InsertItem(index, item); band.view?.LayoutChanged(); }
+        protected override void InsertItem(int index, BandedGridColumn item) { if (item.OwnerBandInternal == band && Contains(item)) { base.RemoveItem(IndexOf(item)); index = Math.Min(index, Count); } else item.OwnerBandInternal?.Columns.Remove(item); item.OwnerBandInternal = band; base.InsertItem(index, item); band.view?.LayoutChanged(); }
         protected override void RemoveItem(int index) { this[index].OwnerBandInternal = null; base.RemoveItem(index); band.view?.LayoutChanged(); }
     }
     public class GridBandCollection : Collection<GridBand>

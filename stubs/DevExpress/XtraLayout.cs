@@ -208,7 +208,10 @@ namespace DevExpress.XtraLayout
         public LayoutGroupItemCollection Items { get; }
         public bool GroupBordersVisible { get; set; } = true;
         public DefaultBoolean EnableIndentsWithoutBorders { get; set; } = DefaultBoolean.Default;
-        public bool Expanded { get; set; } = true;
+        bool expanded = true;
+        public bool Expanded { get => expanded; set { if (expanded == value) return; expanded = value; Changed(); } }
+        // Where the layout last placed the group (a collapsible group takes the height of its content).
+        internal Rectangle Placed;
         public bool ExpandButtonVisible { get; set; }
         public ExpandButtonMode ExpandButtonMode { get; set; }
         public bool ExpandOnDoubleClick { get; set; }
@@ -336,6 +339,8 @@ namespace DevExpress.XtraLayout
             int side = border ? 6 : 0;
             var inner = new Rectangle(area.X + side, area.Y + top, Math.Max(0, area.Width - 2 * side), Math.Max(0, area.Height - top - side));
             IList<BaseLayoutItem> items = g.Items;
+            g.Placed = area;
+            if (g.ExpandButtonVisible && !g.Expanded) visible = false;
             if (g is TabbedGroup tg)
             {
                 if (!tabHeaders.TryGetValue(tg, out var header))
@@ -364,12 +369,24 @@ namespace DevExpress.XtraLayout
             {
                 int rowHeight = row.Max(i => i.Height);
                 bool rowShown = row.Any(i => i.Visible);
+                int grow = 0;
                 foreach (var item in row)
                 {
-                    var r = new Rectangle(inner.X + item.X, inner.Y + item.Y - shift, item.Width, item.Height);
-                    PlaceItem(item, r, visible && item.Visible);
-                    if (item.Visible) bottom = Math.Max(bottom, item.Y - shift + item.Height);
+                    // A single item of its row spans the group's width.
+                    var r = new Rectangle(inner.X + item.X, inner.Y + item.Y - shift, row.Count() == 1 ? Math.Max(item.Width, inner.Width - item.X) : item.Width, item.Height);
+                    if (item is LayoutGroup sub && sub.ExpandButtonVisible)
+                    {
+                        // A collapsible group takes the height its content needs, or its caption alone when collapsed.
+                        int h = PlaceGroup(sub, r, visible && item.Visible);
+                        if (sub.Expanded) h = Math.Max(h, item.Height);
+                        sub.Placed = new Rectangle(r.X, r.Y, r.Width, h);
+                        PlaceGroup(sub, sub.Placed, visible && item.Visible);
+                        grow = Math.Max(grow, h - item.Height);
+                    }
+                    else PlaceItem(item, r, visible && item.Visible);
+                    if (item.Visible) bottom = Math.Max(bottom, item.Y - shift + item.Height + grow);
                 }
+                shift -= grow;
                 if (!rowShown && visible) shift += rowHeight;
                 flowY = Math.Max(flowY, bottom);
             }
@@ -380,6 +397,7 @@ namespace DevExpress.XtraLayout
                 PlaceItem(item, new Rectangle(inner.X, inner.Y + flowY, inner.Width, hgt), visible && item.Visible);
                 if (item.Visible) flowY += hgt;
             }
+            if (g.ExpandButtonVisible && !g.Expanded) return top;
             return top + Math.Max(bottom, flowY) + side;
         }
         void PlaceItem(BaseLayoutItem item, Rectangle r, bool visible)
@@ -422,6 +440,13 @@ namespace DevExpress.XtraLayout
             c.Bounds = new Rectangle(cell.X, cell.Y + (cell.Height - ch) / 2, cell.Width, ch);
             c.Visible = visible && li.ContentVisible;
         }
+        // A click on the caption of a collapsible group expands or collapses it.
+        protected override void OnMouseClick(MouseEventArgs e)
+        {
+            base.OnMouseClick(e);
+            var g = Items.OfType<LayoutGroup>().FirstOrDefault(i => i.ExpandButtonVisible && i.Visible && new Rectangle(i.Placed.X, i.Placed.Y, i.Placed.Width, Font.Height + 8).Contains(e.Location));
+            if (g != null) { g.Expanded = !g.Expanded; Invalidate(); }
+        }
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
@@ -431,12 +456,14 @@ namespace DevExpress.XtraLayout
         {
             foreach (var sub in g.Items.OfType<LayoutGroup>().Where(s => s.Visible && !(s is TabbedGroup)))
             {
-                var r = new Rectangle(offset.X + sub.X, offset.Y + sub.Y, sub.Width, sub.Height);
+                var r = sub.ExpandButtonVisible && !sub.Placed.IsEmpty ? sub.Placed : new Rectangle(offset.X + sub.X, offset.Y + sub.Y, sub.Width, sub.Height);
                 if (sub.GroupBordersVisible && !sub.Size.IsEmpty)
                 {
                     using (var p = new Pen(SystemColors.ControlDark)) gr.DrawRectangle(p, r.X + 1, r.Y + 1, r.Width - 3, r.Height - 3);
-                    if (sub.TextVisible) TextRenderer.DrawText(gr, sub.Text, Font, new Rectangle(r.X + 6, r.Y + 2, r.Width - 12, Font.Height + 4), ForeColor, TextFormatFlags.Left | TextFormatFlags.VerticalCenter);
+                    var text = sub.ExpandButtonVisible ? (sub.Expanded ? "\u25BE " : "\u25B8 ") + sub.Text : sub.Text;
+                    if (sub.TextVisible) TextRenderer.DrawText(gr, text, Font, new Rectangle(r.X + 6, r.Y + 2, r.Width - 12, Font.Height + 4), ForeColor, TextFormatFlags.Left | TextFormatFlags.VerticalCenter);
                 }
+                if (sub.ExpandButtonVisible && !sub.Expanded) continue;
                 int top = sub.GroupBordersVisible ? (sub.TextVisible ? Font.Height + 8 : 6) : 0, side = sub.GroupBordersVisible ? 6 : 0;
                 PaintGroups(gr, sub, new Point(r.X + side, r.Y + top));
             }

@@ -3000,7 +3000,7 @@ CREATE TABLE [VFC_Options] (
     [Successor] INTEGER,
     [Valid] INTEGER,
     [Visible] INTEGER,
-    PRIMARY KEY ([Series], [Sequence])
+    PRIMARY KEY ([Series], [Sequence], [PreviousCode], [Code])
 );
 CREATE TABLE [VFC_Series] (
     [Series] TEXT,
