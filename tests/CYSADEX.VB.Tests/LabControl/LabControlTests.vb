@@ -2,7 +2,7 @@ Imports System.IO
 Imports CommonServiceLocator
 Imports CYSADEX.Application.Controls.ProductTree
 Imports CYSADEX.Application.Forms
-Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Unity.Container
 Imports CYSADEX.Core.Forms.Controls.ContentPanels
 Imports CYSADEX.Core.Services.UI
 Imports CYSADEX.Productgroup.LabControl
@@ -25,7 +25,7 @@ Namespace LabControl
             Directory.CreateDirectory(_settingsHome)
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
-            Bootstrapper.Run()
+            CysadexContainer.CreateAndRequest()
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
