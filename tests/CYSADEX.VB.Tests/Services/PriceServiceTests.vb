@@ -58,8 +58,6 @@ Namespace Services
                 .Register(Of IEnvironmentService)(Function() environment)
             Dim network As New NetworkService()
             locator.Register(Of INetworkService)(Function() network)
-            ' A test that ran before may have fixed the address already; it is set to this server's.
-            GetType(WebCommunicationService).GetField("SERVICE_URL", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, _server.Url & "products/service.asmx")
             Dim web As New WebCommunicationService()
             locator.Register(Of IWebCommunicationService)(Function() web) _
                 .Register(Of IPriceService)(Function() _prices)
