@@ -47,7 +47,7 @@ Public Class SilencersData
     Public Overrides ReadOnly Property Code As CYSADEX.Core.Model.Positions.ICode
         Get
             ' A new wrapper is created on every read.
-            Return New OrderCodeWrapper(_NewOrderCode)
+            Return New OrderCodeWrapper(_OrderCode)
         End Get
     End Property
 

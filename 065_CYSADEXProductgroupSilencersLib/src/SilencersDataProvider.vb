@@ -65,7 +65,7 @@ Public Class SilencersDataProvider
     Public Shared Function GetValidDiameters(ByVal serie As String) As Object()
         ' The series is split into its first character and the rest, so "CAK" queries Main "C"
         ' and Variant "AK". An empty series throws in Substring.
-        Dim measuredvalues = Tools.Zalnero.GetLegacy_SIL_MeasuredValues(New AndCondition(New EqualCondition(SIL_MeasuredValuesLegacy.Column.Main, serie.Substring(0, 1).ToUpperInvariant), New EqualCondition(SIL_MeasuredValuesLegacy.Column.Variant, serie.Substring(1).ToUpperInvariant())))
+        Dim measuredvalues = Tools.Zalnero.GetLegacy_SIL_MeasuredValues(New AndCondition(New EqualCondition(SIL_MeasuredValuesLegacy.Column.ProductType, serie.Substring(0, 1).ToUpperInvariant), New EqualCondition(SIL_MeasuredValuesLegacy.Column.Construction, serie.Substring(1).ToUpperInvariant())))
 
         Dim result As New List(Of Double)
 
@@ -92,7 +92,7 @@ Public Class SilencersDataProvider
     End Function
 
     Public Shared Function GetValidHeights(ByVal sSerie As String) As String()
-        Dim p As OrdercodeOptionsLegacy = Tools.Zalnero.GetLegacy_OrdercodeOptions(New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, sSerie), New EqualCondition(OrdercodeOptionsLegacy.Column.Articlesubitem, "H"))).FirstOrDefault()
+        Dim p As OrdercodeOptionsLegacy = Tools.Zalnero.GetLegacy_OrdercodeOptions(New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, sSerie), New EqualCondition(OrdercodeOptionsLegacy.Column.Attribute, "H"))).FirstOrDefault()
 
         If (Not p Is Nothing) Then
             ' A row with no Options yields {""}, not an empty array. A missing row yields
@@ -115,7 +115,7 @@ Public Class SilencersDataProvider
         ' 100.00000000000001 still matches slot width 100.
         Dim slotwidht As Integer = diameterInMeter * 1000
 
-        Dim measuredvalues = Tools.Zalnero.GetLegacy_SIL_MeasuredValues(New AndCondition(New EqualCondition(SIL_MeasuredValuesLegacy.Column.Main, serie.Substring(0, 1).ToUpperInvariant), New EqualCondition(SIL_MeasuredValuesLegacy.Column.Variant, serie.Substring(1).ToUpperInvariant()), New EqualCondition(SIL_MeasuredValuesLegacy.Column.SlotWidth, slotwidht)))
+        Dim measuredvalues = Tools.Zalnero.GetLegacy_SIL_MeasuredValues(New AndCondition(New EqualCondition(SIL_MeasuredValuesLegacy.Column.ProductType, serie.Substring(0, 1).ToUpperInvariant), New EqualCondition(SIL_MeasuredValuesLegacy.Column.Construction, serie.Substring(1).ToUpperInvariant()), New EqualCondition(SIL_MeasuredValuesLegacy.Column.SlotWidth, slotwidht)))
 
         Dim result As New List(Of Double)
 
@@ -148,7 +148,7 @@ Public Class SilencersDataProvider
             End If
         End If
 
-        Dim p As OrdercodeOptionsLegacy = Tools.Zalnero.GetLegacy_OrdercodeOptions(New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, sSerie), New EqualCondition(OrdercodeOptionsLegacy.Column.Articlesubitem, "L"))).FirstOrDefault()
+        Dim p As OrdercodeOptionsLegacy = Tools.Zalnero.GetLegacy_OrdercodeOptions(New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, sSerie), New EqualCondition(OrdercodeOptionsLegacy.Column.Attribute, "L"))).FirstOrDefault()
         If (Not p Is Nothing) Then
             Return (If(p.Options, String.Empty).Split(";"c))
         Else
@@ -163,7 +163,7 @@ Public Class SilencersDataProvider
             End If
         End If
 
-        Dim p As OrdercodeOptionsLegacy = Tools.Zalnero.GetLegacy_OrdercodeOptions(New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, sSerie), New EqualCondition(OrdercodeOptionsLegacy.Column.Articlesubitem, "O"))).FirstOrDefault()
+        Dim p As OrdercodeOptionsLegacy = Tools.Zalnero.GetLegacy_OrdercodeOptions(New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, sSerie), New EqualCondition(OrdercodeOptionsLegacy.Column.Attribute, "O"))).FirstOrDefault()
 
         If (Not p Is Nothing) Then
             Return (If(p.Options, String.Empty).Split(";"c))
@@ -181,7 +181,7 @@ Public Class SilencersDataProvider
             End If
         End If
 
-        Dim p As OrdercodeOptionsLegacy = Tools.Zalnero.GetLegacy_OrdercodeOptions(New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, sSerie), New EqualCondition(OrdercodeOptionsLegacy.Column.Articlesubitem, "S"))).FirstOrDefault()
+        Dim p As OrdercodeOptionsLegacy = Tools.Zalnero.GetLegacy_OrdercodeOptions(New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, sSerie), New EqualCondition(OrdercodeOptionsLegacy.Column.Attribute, "S"))).FirstOrDefault()
         If (Not p Is Nothing) Then
             Dim restrictions() As String = (If(p.Restriction, String.Empty).Split(";"c))
             Dim options() As String = (If(p.Options, String.Empty).Split(";"c))
@@ -210,7 +210,7 @@ Public Class SilencersDataProvider
             End If
         End If
 
-        Dim p As OrdercodeOptionsLegacy = Tools.Zalnero.GetLegacy_OrdercodeOptions(New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, sSerie), New EqualCondition(OrdercodeOptionsLegacy.Column.Articlesubitem, "T"))).FirstOrDefault()
+        Dim p As OrdercodeOptionsLegacy = Tools.Zalnero.GetLegacy_OrdercodeOptions(New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, sSerie), New EqualCondition(OrdercodeOptionsLegacy.Column.Attribute, "T"))).FirstOrDefault()
         If (Not p Is Nothing) Then
             Return (If(p.Options, String.Empty).Split(";"c))
         Else
@@ -227,7 +227,7 @@ Public Class SilencersDataProvider
 
         Dim p As OrdercodeOptionsLegacy
 
-        p = Tools.Zalnero.GetLegacy_OrdercodeOptions(New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, sSerie), New EqualCondition(OrdercodeOptionsLegacy.Column.Articlesubitem, "W"))).FirstOrDefault()
+        p = Tools.Zalnero.GetLegacy_OrdercodeOptions(New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, sSerie), New EqualCondition(OrdercodeOptionsLegacy.Column.Attribute, "W"))).FirstOrDefault()
         If (Not p Is Nothing) Then
             Dim Range As String = If(p.Range, String.Empty)
             ' The "T" placeholder in the range is replaced by the requested thickness before
@@ -382,7 +382,7 @@ Public Class SilencersDataProvider
 #End Region
 
     Public Shared Function GetSIL_SpecificationsByType(ByVal type As AttenuatorType) As SIL_SpecificationsLegacy
-        Return Tools.Zalnero.GetLegacy_SIL_Specifications(New AndCondition(New EqualCondition(SIL_SpecificationsLegacy.Column.Type, type.ToString()))).FirstOrDefault()
+        Return Tools.Zalnero.GetLegacy_SIL_Specifications(New AndCondition(New EqualCondition(SIL_SpecificationsLegacy.Column.AttenuatorType, type.ToString()))).FirstOrDefault()
     End Function
 
     Public Shared Function GetSIL_SpecificationsBySerie(ByVal serie As String) As SIL_SpecificationsLegacy
@@ -479,7 +479,7 @@ Public Class SilencersDataProvider
     Friend Shared Function GetSIL_MeasuredValues(ByVal sType As String, ByVal sThickness As String, ByVal sConstruction As String) As IEnumerable(Of SIL_MeasuredValuesLegacy)
         ' A thickness of "%" selects every splitter thickness through an empty pattern
         ' wildcarded on both sides. Any other value is matched with no wildcards added.
-        Return Tools.Zalnero.GetLegacy_SIL_MeasuredValues(New AndCondition(New EqualCondition(SIL_MeasuredValuesLegacy.Column.Main, sType), If(sThickness <> "%", New LikeCondition(SIL_MeasuredValuesLegacy.Column.SplitterThickness, sThickness, LikePlaceholder.None), New LikeCondition(SIL_MeasuredValuesLegacy.Column.SplitterThickness, String.Empty, LikePlaceholder.BeforeAndAfter)), New EqualCondition(SIL_MeasuredValuesLegacy.Column.Variant, sConstruction)))
+        Return Tools.Zalnero.GetLegacy_SIL_MeasuredValues(New AndCondition(New EqualCondition(SIL_MeasuredValuesLegacy.Column.ProductType, sType), If(sThickness <> "%", New LikeCondition(SIL_MeasuredValuesLegacy.Column.Thickness, sThickness, LikePlaceholder.None), New LikeCondition(SIL_MeasuredValuesLegacy.Column.Thickness, String.Empty, LikePlaceholder.BeforeAndAfter)), New EqualCondition(SIL_MeasuredValuesLegacy.Column.Construction, sConstruction)))
     End Function
 
 End Class

@@ -2695,9 +2695,6 @@ CREATE TABLE [SIL_MeasuredValues] (
     [Thickness] INTEGER,
     [Valid] INTEGER,
     [Weight] REAL,
-    [Main] TEXT,
-    [Variant] TEXT,
-    [SplitterThickness] TEXT,
     PRIMARY KEY ([ID])
 );
 CREATE TABLE [SIL_Specifications] (
@@ -2723,7 +2720,6 @@ CREATE TABLE [SIL_Specifications] (
     [PressureDropFactor] REAL,
     [Serie] TEXT,
     [Valid] INTEGER,
-    [Type] TEXT,
     PRIMARY KEY ([Id])
 );
 CREATE TABLE [SmokeDamper_TechnicalData] (

@@ -222,9 +222,6 @@ namespace CYSADEX.Data.Models
             De8kHz,
             Weight,
             AccessoryWeight,
-            Main,
-            Variant,
-            SplitterThickness,
 
         }    
         

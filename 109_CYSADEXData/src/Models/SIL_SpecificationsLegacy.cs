@@ -243,7 +243,6 @@ namespace CYSADEX.Data.Models
             DefLength,
             PressureDropFactor,
             AreaFactor,
-            Type,
 
         }
 
