@@ -281,6 +281,19 @@ Public Enum eOrderCodePart
     INFO = HorizontalLayout
     Operation = Pipe
     SCHALT = Waehrung
+    'Parts of the displacement flow diffusers' order code
+    WingType = Serie
+    Spigot = Attachment
+    Paint = Surface
+    Suffix = Surface
+    Colors = Surface
+    Lackierung = RALColor
+    Material = RALColor
+    Distribution = AirDischarge
+    Damper = WhiteBlades
+    Waterconnection = WhiteBlades
+    Empfühler = WhiteBlades
+    Finish = [Variant]
 End Enum
 
 #End Region

@@ -41,6 +41,10 @@ Public Enum eFormatOptions
     [Short] = ShortVersion
     Report = 13
     Translated = 14
+    BigBox = ShowOnlyTransmittedOptions
+    ForDisplay_Full = ShowOnlyTransmittedOptions
+    WithTransfiguration = 15
+    CalculationPages = 16
 End Enum
 
 Namespace OrderCode
@@ -417,6 +421,7 @@ Namespace OrderCode
         MixingBoxSystemIV = CInt(2 ^ 25) + 112
         VentilationModuleSystemIV = CInt(2 ^ 25) + 113
         VentilationUnitSystemIV = CInt(2 ^ 25) + 114
+        Seriebased = Undefined
     End Enum
 
 End Namespace

@@ -146,7 +146,7 @@ Imports CYSADEX.Core.Extensions
         ip = AirPressureDrop
         UpstreamVelocity = AirVelocity
         Fraction = Percent
-        Temperature = TemperatureAbsolute
+        Temperature = TemperatureRelativ
         utPercent = Percent
         utTemp = TemperatureAbsolute
         utAirVelocity = AirVelocity
@@ -319,7 +319,6 @@ Imports CYSADEX.Core.Extensions
         Temperatur = TemperatureAbsolute
         TemperaturDifference = TemperatureRelativ
         TemperatureDiff = TemperatureRelativ
-        TemperatureDifference = TemperatureRelativ
         WaterPressure = WaterPressureDrop
         convDeltaTemp = TemperatureRelativ
         convLength = DistanceMilliMeter
@@ -358,6 +357,22 @@ Imports CYSADEX.Core.Extensions
         SoundPowerLevelClass = LWNC
         PercentFactor = Percent
         AirWaterSystemDistances = DistanceMilliMeter
+        Leq = SoundPowerLevel
+        VolumeFlowRoom = AirVolumeflowRoom
+        VolumeFlowPerDiffuser = AirVolumeflowDiffuser
+        VelocityOrDepth = AirVelocity
+        LengthOrWidth = DistanceMeter
+        NoDimension = Number
+        TemperatureDifference = TemperatureAbsolute
+        Temperature_Difference = TemperatureAbsolute
+        Density = AirDensity
+        RhoAir = AirDensity
+        SpecificPower = CoolLoad
+        SpecifcPower = CoolLoad
+        rho = AirDensity
+        Sone = SoundPowerLevel
+        SonePhonAs = LWNC
+        PressureGradientPa = AirPressureDrop
     End Enum
 
 #End Region
@@ -2163,6 +2178,13 @@ Imports CYSADEX.Core.Extensions
     ''' </summary>
     Public Function Value(ByVal val As Double, ByVal nUnit As eUnit) As Double
         Return val * _Factor(nUnit) + _Offset(nUnit)
+    End Function
+
+    ''' <summary>
+    ''' A temperature in °C in the unit set's temperature unit: °C itself in "DE", °F in "US".
+    ''' </summary>
+    Public Function C2F(ByVal celsius As Double) As Double
+        Return Value(celsius, eUnit.TemperatureRelativ)
     End Function
 
     Public Function Round(ByVal val As Double, ByVal nUnit As eUnit) As Double

@@ -144,6 +144,18 @@ Public Enum OrderCodePart
     eAirdirection = FaceSize
     ID_Bladings = FaceSize
     Housing = FaceSize
+    WingType = Options
+    Spigot = Attachment
+    Paint = Surface
+    Suffix = Surface
+    Colors = Surface
+    Lackierung = RALColor
+    Material = RALColor
+    Distribution = AirDischarge
+    Damper = WhiteBlades
+    Waterconnection = WhiteBlades
+    Empfühler = WhiteBlades
+    Finish = [Variant]
 
     HorizontalLayout = 190
     Pipe = 191

@@ -6,5 +6,5 @@ Public Module CompatibilityConstants
     ''' </summary>
     Public ReadOnly cLeft As Integer = 6
     Public ReadOnly cTop As Integer = 6
-    Public ReadOnly ChartImageFormat As SKEncodedImageFormat = SKEncodedImageFormat.Png
+    Public ReadOnly ChartImageFormat As System.Drawing.Imaging.ImageFormat = System.Drawing.Imaging.ImageFormat.Png
 End Module

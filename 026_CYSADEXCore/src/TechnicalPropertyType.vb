@@ -135,6 +135,8 @@ Public Enum TechnicalPropertyType
     InsertionLoss_Octave8000Hz = InsulationLossOctave8000
     AirPressureDrop = PressureDrop
     SoundPowerLevelLWA = SoundPowerLevel
+    Value = Volumeflow
+    Pressure = PressureDrop
 End Enum
 
 ''' <summary>

@@ -677,7 +677,7 @@ Public MustInherit Class ProductData
     ''' </summary>
     <NonSerialized()>
     <DataMember()>
-    Dim _Quantity As Integer = If(CYSADEX.Core.CrossPlatform.Transporters.SettingsTransporter.GetSettingsGlobalData.IsBaanAccessible, 0, 1)
+    Protected _Quantity As Integer = If(CYSADEX.Core.CrossPlatform.Transporters.SettingsTransporter.GetSettingsGlobalData.IsBaanAccessible, 0, 1)
 
     ''' <summary>
     ''' The Quantity 

@@ -24,6 +24,7 @@ Public Enum EOptionTableTarget
     Language = SPECIFICATION_TEXT
     ProductText = SPECIFICATION_TEXT
     OfferText = SPECIFICATION_TEXT
+    Calculation = SPECIFICATION_TEXT
     DiagramText = REPORT
     OrderCode = REPORT
     Default_ListLabel = REPORT
@@ -50,6 +51,7 @@ Public Interface IProductDataBase
 
 #Enable Warning BC60000 ' Type is not CLS-compliant.
     Sub UpdateData()
+    Property OrderCode As Tools.Interchange.OrderCode.IOrdercodeBase
     ''' <summary>
     ''' Besides the place holder strings replacement, performs a data update according to the given ordercode.
     ''' </summary>

@@ -370,7 +370,7 @@ Public Class AirTechnicalData
 
                 ' The exported image is always 320 x 240, whatever the size of the control on
                 ' screen.
-                myChartControlClone.Size = New Drawing.Size(320, 240)
+                myChartControlClone.Size = New System.Drawing.Size(320, 240)
                 myChartControlClone.Refresh()
                 Using ms As New IO.MemoryStream()
                     myChartControlClone.ExportToImage(ms, Format)

@@ -63,7 +63,7 @@ Public Class SettingsUI
 
     End Sub
 
-    Public Sub Translate(service As ITranslatingService)
+    Public Sub Translate(service As ITranslatingService) Implements ISettingsUI(Of SettingsData).Translate
         grpAirDensity.Text = service.Translate("Air density")
         grpResidentialHeight.Text = service.Translate("Height above floor")
 

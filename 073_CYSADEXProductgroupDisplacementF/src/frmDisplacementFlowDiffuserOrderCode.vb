@@ -1134,4 +1134,89 @@ Public Class frmDisplacementFlowDiffuserOrderCode
         End If
 
     End Sub
+
+    Private m_Loading As Boolean
+
+    ''' <summary>
+    ''' Radio groups and check boxes write the part at once; the size combos do it in
+    ''' cmbOptions_SelectedIndexChanged and cmbOptions_Validated.
+    ''' </summary>
+    Protected Overrides Sub ControlOptions_click(Sender As Object, e As EventArgs)
+        If m_Loading OrElse TypeOf Sender Is ComboBoxEdit Then Return
+        UpdateOrderCode(grbOptions, _Part, Sender)
+        lblOrdercode.Text = _Ordercode.ToString(eFormatOptions.ForDisplay_Full, False, eProductGroupType.Seriebased)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the current part in the controls: each radio group and check box takes the option
+    ''' found among the part's fields, and the size combos take the size values in the layout
+    ''' AdjustStandardSizeCombobox builds from them.
+    ''' </summary>
+    Protected Overrides Sub SetOptions()
+        m_Loading = True
+        Dim fields As String() = _Ordercode.Part(_Part).Split(If(_Part = eOrderCodePart.Size, New Char() {"x"c, "-"c}, New Char() {"-"c}))
+        If rbtOptionsGroup2 IsNot Nothing Then
+            For Each rb As RadioGroup In rbtOptionsGroup2
+                For Each item As RadioGroupItem In rb.Properties.Items
+                    If Array.IndexOf(fields, CStr(item.Value)) > -1 Then rb.EditValue = item.Value
+                Next
+            Next
+        End If
+        If chkOptions IsNot Nothing Then
+            For Each chk As CheckEdit In chkOptions
+                chk.Checked = Array.IndexOf(fields, chk.Tag.ToString().Split(";"c)(0)) > -1
+            Next
+        End If
+        If _Part = eOrderCodePart.Size AndAlso cmbOptions IsNot Nothing Then
+            Dim slots As Integer()
+            Select Case _Ordercode.Serie
+                Case "QL-WV-RO", "QL-WQT-RO" : slots = {0, 1, 3, 4}
+                Case "QL-WR-RO" : slots = {0, 1, 2, 3}
+                Case Else : slots = {0, 1, 2, 3, 4}
+            End Select
+            cmbOptions(cmbSize.Standard).Text = _Ordercode.Part(_Part)
+            For i As Integer = 0 To slots.GetUpperBound(0)
+                If i + 1 <= cmbOptions.GetUpperBound(0) AndAlso slots(i) <= fields.GetUpperBound(0) Then cmbOptions(i + 1).Text = fields(slots(i))
+            Next
+        End If
+        m_Loading = False
+    End Sub
+
+    ''' <summary>
+    ''' Rebuilds the items of the size combo at target from its option row, keeping the options
+    ''' whose restriction holds for the order code after the combo at source changed. A value that
+    ''' no longer fits is replaced by the first one left.
+    ''' </summary>
+    Private Sub AdjustValues4ComboBoxes(target As Integer, source As Integer)
+        If cmbOptions Is Nothing OrElse target > cmbOptions.GetUpperBound(0) Then Return
+        Dim rows = _ocOptions.Where(Function(r) {"CB", "CBX", "CB1", "CBT"}.Contains(r.Control.ToString().Trim())).ToArray()
+        If target > rows.GetUpperBound(0) Then Return
+        Dim options As String() = (rows(target).Options & String.Empty).Split(";"c)
+        Dim restrictions As String() = (rows(target).Restriction & String.Empty).Split(";"c)
+        If restrictions.Length <> options.Length Then restrictions = options.Select(Function(o) String.Empty).ToArray()
+        Dim items As String() = GetDataForComboBoxEdit(options, {String.Empty}, restrictions, If(rows(target).RestrictionPart, eOrderCodePart.cSerie.ToString()), (rows(target).Range & String.Empty).Replace("...", "…"))
+        Dim combo As ComboBoxEdit = cmbOptions(target)
+        If items.Length = 0 OrElse ArraysAreEqual(items, combo.Properties.Items) Then Return
+        combo.Properties.Items.Clear()
+        combo.Properties.Items.AddRange(items)
+        AdjustRangeLabel(combo, LblRange(target), items)
+        Dim value As Integer
+        If Not Integer.TryParse(combo.Text, value) OrElse Not IsInRange(value, combo, items) Then combo.Text = items(0)
+    End Sub
+
+    ''' <summary>
+    ''' A size that the series' "SI" rows do not allow keeps the dialog open: the message names
+    ''' the standard size, which is then set.
+    ''' </summary>
+    Protected Overrides Sub frmOptions_FormClosing(sender As Object, e As FormClosingEventArgs)
+        If DialogResult <> DialogResult.OK OrElse _Part <> eOrderCodePart.Size Then Return
+        Dim standardSize As String = ValidateDimension4QL()
+        If String.IsNullOrEmpty(standardSize) Then Return
+        Dim translator = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
+        XtraMessageBox.Show(String.Format(translator.Translate("The selected size is not available. The standard size {0} is set."), standardSize), Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        _Ordercode.Part(eOrderCodePart.Size) = standardSize
+        SetOptions()
+        lblOrdercode.Text = _Ordercode.ToString(eFormatOptions.ForDisplay_Full, False, eProductGroupType.Seriebased)
+        e.Cancel = True
+    End Sub
 End Class

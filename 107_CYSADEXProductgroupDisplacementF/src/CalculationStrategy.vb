@@ -22,4 +22,6 @@ Public Enum CalculationStrategy
     ''' use calculation strategy 3 (room with inhabitants)
     ''' </summary>
     Strategy3
+    WithProducts = Product
+    RoomData = Strategy1
 End Enum

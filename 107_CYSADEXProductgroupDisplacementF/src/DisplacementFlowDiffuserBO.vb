@@ -138,11 +138,11 @@ Public Class DisplacementFlowDiffuserBO
 	''' <summary>
 	''' The event is raised on every set, even when the value is unchanged.
 	''' </summary>
-	Public Property Geometrie As CYSADEX.Data.DisplacementFlowDiffuserOrderCodeItems.GeometrieCode
+	Public Property Geometrie As GeometrieCode
 		Get
 			Return m_Geometrie
 		End Get
-		Set(value As CYSADEX.Data.DisplacementFlowDiffuserOrderCodeItems.GeometrieCode)
+		Set(value As GeometrieCode)
 			m_Geometrie = value
 			RaiseEvent GeometrieChanged()
 		End Set
@@ -564,7 +564,7 @@ Public Class DisplacementFlowDiffuserBO
 		Try
 			'Art des düsenbodens ermitteln
 			If m_PositionData.Geometrie = GeometrieCode.Circular Then
-				SpigotDataCircular = CType(orderCode.Spigot, CYSADEX.Data.SpigotDataCircular)
+				SpigotDataCircular = CType(orderCode.Spigot, SpigotDataCircular)
 				Output.Add(Calculator.CalcNozzleFrameEffectiveWidthForCircularGeometrie(SpigotDataCircular.SpigotDiameter / 1000.0,
 				m_PositionData.InactiveNozzleFrameWidth))
 			Else
@@ -588,11 +588,11 @@ Public Class DisplacementFlowDiffuserBO
 			' data class throws InvalidCastException, which is caught below.
 			Select Case orderCode.SpigotType
 				Case SpigotTypeCode.E
-					SpigotDataRectangular = CType(orderCode.Spigot, CYSADEX.Data.SpigotDataRectangular)
+					SpigotDataRectangular = CType(orderCode.Spigot, SpigotDataRectangular)
 					m_V1.Value = Calculator.CalcSpigotVelocityRectangular(SpigotDataRectangular.SpigotDepth / 1000, SpigotDataRectangular.SpigotWidth / 1000, m_VolumeFlow.Value)
 
 				Case SpigotTypeCode.RO, SpigotTypeCode.RU
-					SpigotDataCircular = CType(orderCode.Spigot, CYSADEX.Data.SpigotDataCircular)
+					SpigotDataCircular = CType(orderCode.Spigot, SpigotDataCircular)
 					If m_PositionData.Geometrie = GeometrieCode.Segmented Then
 						m_V1.Value = Calculator.CalcSpigotVelocitySegmented(SpigotDataCircular.SpigotDiameter / 1000, SpigotDataCircular.SpigotQuantity, m_VolumeFlow.Value,
 						orderCode.Width / 1000.0, orderCode.Depth / 1000.0)

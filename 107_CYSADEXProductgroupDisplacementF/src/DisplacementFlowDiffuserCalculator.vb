@@ -25,10 +25,11 @@ Public Class DisplacementFlowDiffuserCalculator
         End Set
     End Property
 
-    Public WriteOnly Property Serie As String
-        Set(value As String)
-        End Set
-    End Property
+    Public Property Serie As String Implements Core.Math.Calculators.ICalculator.Serie
+
+    Public Function GetAvailableSeries() As ICollection(Of String) Implements Core.Math.Calculators.ICalculator.GetAvailableSeries
+        Return Tools.Zalnero.GetLegacy_QLD_AeroDynamicsData(Nothing).Select(Function(row) row.Serie).Distinct().ToList()
+    End Function
 
 #End Region
     Friend Function CalcAirChangeRate(ByVal VolumeflowRoom As Double,

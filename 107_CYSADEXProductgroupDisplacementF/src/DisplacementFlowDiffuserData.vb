@@ -786,8 +786,8 @@ Public Class DisplacementFlowDiffuserData
         ' IndexOutOfRangeException. With several matching rows only the first is used; with
         ' none, the InitData defaults stay.
         result = Tools.Zalnero.GetLegacy_QLD_AeroDynamicsData(
-                                      New AndCondition(New EqualCondition(QLD_AeroDynamicsDataLegacy.Column.Series, OrderCode.Serie),
-                                                       New EqualCondition(QLD_AeroDynamicsDataLegacy.Column.position, Split(OrderCode.Part(eOrderCodePart.WingType), "-")(2)))).FirstOrDefault
+                                      New AndCondition(New EqualCondition(QLD_AeroDynamicsDataLegacy.Column.Serie, OrderCode.Serie),
+                                                       New EqualCondition(QLD_AeroDynamicsDataLegacy.Column.Inlet_type, Split(OrderCode.Part(eOrderCodePart.WingType), "-")(2)))).FirstOrDefault
 
         If Not result Is Nothing Then
 

@@ -358,7 +358,7 @@ Public Class DisplacementFlowDiffuserDetailReport
                 ' CDbl parses with the current culture, so the band text must be a number in that
                 ' culture's format. An empty string throws. Math.Round defaults to
                 ' round-half-to-even, so 62.5 prints as 62 and 63.5 as 64.
-                row.Item(octaveString) = Math.Round(CDbl(_DataObject.OctaveBand(octaveString)), 0).ToString()
+                row.Item(octaveString) = System.Math.Round(CDbl(_DataObject.OctaveBand(octaveString)), 0).ToString()
             End If
         Next
         newDataTable.Rows.Add(row)
@@ -390,7 +390,7 @@ Public Class DisplacementFlowDiffuserDetailReport
             ' 3.4, with a floor of -17. With no rows the result is -17 and part 1 starts at 68.
             ' With 10 rows it is 34 - 44 = -10 and part 1 starts at 75. The floor applies up to 7
             ' rows, since 7 × 3.4 - 44 = -20.2.
-            Dim UOCTableHeight = Math.Max(-17, 3.4 * m_dtOCOptionsTable.Rows.Count - 44)
+            Dim UOCTableHeight = System.Math.Max(-17, 3.4 * m_dtOCOptionsTable.Rows.Count - 44)
             .Add("UOCTableHeight", UOCTableHeight)
 
             'PART 1

@@ -6,4 +6,6 @@ Public Enum SpigotTypeCode
     E
     RO
     RU
+    Circular = RO
+    Circular_02 = RU
 End Enum

@@ -244,7 +244,8 @@ namespace DevExpress.XtraCharts
         public ConstantLineTitle Title { get; } = new ConstantLineTitle();
     }
     public class ConstantLineCollection : Collection<ConstantLine> { public void AddRange(ConstantLine[] lines) { foreach (var l in lines) Add(l); } }
-    public class Axis
+    public class AxisBase { public string Name { get; set; } }
+    public class Axis : AxisBase
     {
         public AxisTitle Title { get; } = new AxisTitle { Visible = false };
         public AxisLabel Label { get; } = new AxisLabel();
@@ -266,7 +267,6 @@ namespace DevExpress.XtraCharts
         public bool Logarithmic { get; set; }
         public string VisibleInPanesSerializable { get; set; }
         public int Thickness { get; set; } = 1;
-        public string Name { get; set; }
     }
     public class AxisX : Axis { }
     public class AxisY : Axis { }

@@ -80,5 +80,6 @@ Public Enum eUnit
     Pa = AirPressureDrop
     m2 = Area
     newton_meter = Torque
+    Leq = SoundPowerLevel
 End Enum
 End Namespace

@@ -1,0 +1,134 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports CommonServiceLocator
+Imports CYSADEX.Application.Controls.ProductTree
+Imports CYSADEX.Application.Forms
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Forms.Controls.ContentPanels
+Imports CYSADEX.Productgroup.DisplacementFlowDiffuser
+Imports CYSADEX.Productgroup.DisplacementFlowDiffuser.Data
+Imports Tools.Interchange
+Imports Xunit
+
+Namespace DisplacementFlowDiffuser
+
+    ''' <summary>
+    ''' The displacement flow diffusers as the program joins them: the container built by the
+    ''' bootstrapper, the shipped database and a settings folder of the test's own.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class DisplacementFlowDiffuserTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.QL." & Guid.NewGuid().ToString("N"))
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        ''' <summary>The series chosen in the product tree opens its page with its default order code.</summary>
+        <Fact>
+        Public Sub ProductTree_OpensTheDisplacementFlowDiffuserPage()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("QL-WF-E")
+
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim data = Assert.IsType(Of DisplacementFlowDiffuserData)(panel.DataObject)
+                Assert.Equal("QL-WF-EU-0/600x1000x250-200x150/0/0/0/RAL 9010/0/0", data.OrderCode.ToString())
+                Assert.True(data.l02.Value > 0)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The near zone (non comfort zone) grows in step with the discharge velocity, that is with
+        ''' the diffuser's volume flow; the temperatures stay as they are.
+        ''' </summary>
+        <Fact>
+        Public Sub NearZoneLength_GrowsWithTheVolumeFlow()
+            Dim data As New DisplacementFlowDiffuserData("QL-WF-EU-0/600x1000x250-200x150/0/0/0/RAL 9010/0/0")
+            Dim bo As New DisplacementFlowDiffuserBO With {.PositionData = data}
+
+            bo.Volumeflow.Value = 100
+            bo.Calculate()
+            Dim nearZoneAt100 = bo.l02.Value
+            Dim deltaTAt100 = bo.DeltaT.Value
+            bo.Volumeflow.Value = 140
+            bo.Calculate()
+
+            Assert.Equal(1.4, nearZoneAt100, 6)
+            Assert.Equal(2.0, bo.l02.Value, 6)
+            Assert.Equal(deltaTAt100, bo.DeltaT.Value, 6)
+            Assert.Equal(2.0, data.l02.Value, 6)
+        End Sub
+
+        ''' <summary>
+        ''' The detail report of a position, built as 104's Report.PrintPage builds it behind the
+        ''' licence line, printed to a text export through the List &amp; Label stand-in.
+        ''' </summary>
+        <Fact>
+        Public Sub DetailReport_PrintsTheResultsOfThePosition()
+            Dim data As New DisplacementFlowDiffuserData("QL-WF-EU-0/600x1000x250-200x150/0/0/0/RAL 9010/0/0")
+            Dim bo As New DisplacementFlowDiffuserBO With {.PositionData = data}
+            Dim report = DirectCast(data.GetLLPrintObject(), CYSADEX.Core.ProductData.ProductDataDetailReportBase)
+
+            Using ll As New evrilix.ListLabel23.ListLabel()
+                report.PreDefineLLVariables(ll)
+                report.LLDefineDataForPrint(ll, False)
+                ll.Core.LlPrintWithBoxStart(evrilix.ListLabel23.LlProject.List, "QL.lst", evrilix.ListLabel23.LlPrintMode.Export, evrilix.ListLabel23.LlBoxType.None, IntPtr.Zero, "")
+                ll.Core.LlPrintSetOptionString(evrilix.ListLabel23.LlPrintOptionString.Export, "TXT")
+                ll.Core.LlXSetParameter(evrilix.ListLabel23.LlExtensionType.Export, "TXT", "Export.Path", _settingsHome)
+                ll.Core.LlXSetParameter(evrilix.ListLabel23.LlExtensionType.Export, "TXT", "Export.File", "QL.txt")
+                report.LLDeclareDiagramTables(ll, True)
+                ll.Core.LlPrint()
+                report.LLPrintDiagramTables(ll, True)
+                report.LLPrintTables(ll, True)
+                ll.Core.LlPrintEnd(0)
+            End Using
+
+            Dim sheet = File.ReadAllText(Path.Combine(_settingsHome, "QL.txt"))
+            Assert.Contains("Non comfort zone", sheet)
+            Assert.Contains("DataTable.Value1 = ≈1.40 m", sheet)
+        End Sub
+
+        Private Shared Iterator Function AllControls(parent As Control) As IEnumerable(Of Control)
+            For Each child As Control In parent.Controls
+                Yield child
+                For Each grandChild In AllControls(child)
+                    Yield grandChild
+                Next
+            Next
+        End Function
+
+        ''' <summary>The option dialog of the series part writes the chosen spigot position and cover.</summary>
+        <Fact>
+        Public Sub OptionDialog_WritesTheChosenOptionsIntoTheSeriesPart()
+            Dim orderCode As New DisplacementFlowDiffuserOrderCode("QL-WF-EU-0/600x1000x250-200x150/0/0/0/RAL 9010/0/0")
+            Using dialog As New frmDisplacementFlowDiffuserOrderCode(eOrderCodePart.Serie)
+                dialog.Ordercode = orderCode
+                dialog.dtOptions = Tools.Zalnero.GetOrdercodeOptions(orderCode.Serie, eOrderCodePart.Serie).ToArray()
+                dialog.Show()
+                Dim groups = AllControls(dialog).OfType(Of DevExpress.XtraEditors.RadioGroup)().ToList()
+                Dim position = groups.Single(Function(g) g.Properties.Items.Cast(Of DevExpress.XtraEditors.Controls.RadioGroupItem)().Any(Function(i) "EO".Equals(i.Value)))
+                Dim cover = groups.Single(Function(g) g.Properties.Items.Cast(Of DevExpress.XtraEditors.Controls.RadioGroupItem)().Any(Function(i) "K".Equals(i.Value)))
+                Assert.Equal("EU", position.EditValue)
+                position.EditValue = "EO"
+                cover.EditValue = "K"
+            End Using
+
+            Assert.Equal("QL-WF-EO-K/600x1000x250-200x150/0/0/0/RAL 9010/0/0", orderCode.ToString())
+            Assert.Equal("QL-WF-E", orderCode.Serie)
+        End Sub
+
+    End Class
+
+End Namespace
