@@ -422,6 +422,8 @@ Namespace OrderCode
         VentilationModuleSystemIV = CInt(2 ^ 25) + 113
         VentilationUnitSystemIV = CInt(2 ^ 25) + 114
         Seriebased = Undefined
+        Diffusor = Nozzles
+        JetPlate = JetNozzleExt
     End Enum
 
 End Namespace

@@ -373,6 +373,15 @@ Imports CYSADEX.Core.Extensions
         Sone = SoundPowerLevel
         SonePhonAs = LWNC
         PressureGradientPa = AirPressureDrop
+        mPs = AirVelocity
+        dm3PerS = AirVolumeflowDiffuser
+        gradient = Angle
+        VolFlow = AirVolumeflowDiffuser
+        LengthMeterSmall = DistanceMeter
+        VelInDucts = DuctVelocity
+        DeltaT = TemperatureAbsolute
+        Alpha = Angle
+        AirspeedActiveLength = AirVelocity
     End Enum
 
 #End Region

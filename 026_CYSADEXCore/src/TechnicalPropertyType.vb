@@ -137,6 +137,8 @@ Public Enum TechnicalPropertyType
     SoundPowerLevelLWA = SoundPowerLevel
     Value = Volumeflow
     Pressure = PressureDrop
+    SystemPressuredrop = PressureDrop
+    SOUND = SoundPowerLevel
 End Enum
 
 ''' <summary>

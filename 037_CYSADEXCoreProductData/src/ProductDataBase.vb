@@ -25,6 +25,7 @@ Public Enum EOptionTableTarget
     ProductText = SPECIFICATION_TEXT
     OfferText = SPECIFICATION_TEXT
     Calculation = SPECIFICATION_TEXT
+    auto = REPORT
     DiagramText = REPORT
     OrderCode = REPORT
     Default_ListLabel = REPORT
@@ -51,7 +52,6 @@ Public Interface IProductDataBase
 
 #Enable Warning BC60000 ' Type is not CLS-compliant.
     Sub UpdateData()
-    Property OrderCode As Tools.Interchange.OrderCode.IOrdercodeBase
     ''' <summary>
     ''' Besides the place holder strings replacement, performs a data update according to the given ordercode.
     ''' </summary>

@@ -91,7 +91,7 @@ Public Class JetNozzleExtData
     <DataMember> Private _SoundPowerBranchHeating As Double
     <DataMember> Private _PressureDropBranchHeating As Double
 
-    <GridBrowsable("Volumeflow", Simple:=True, DisplayName:="Volumeflow", DisplayUnit:=CYSADEXGlobalization.eUnit.m3_h, Precision:=0, Type:=GetType(String))>
+    <GridBrowsable("Volumeflow", Simple:=True, DisplayName:="Volumeflow", DisplayUnit:=CYSADEXGlobalization.eUnit.AirVolumeflowDiffuser, Precision:=0, Type:=GetType(String))>
     <NumericData(True, 0, False)>
     Public Overridable ReadOnly Property AirVolumeflowDisplay As String
         Get
@@ -104,7 +104,7 @@ Public Class JetNozzleExtData
     End Property
 
 
-    <GridBrowsable("Pressure drop axial installation cooling", DisplayName:="Pressure drop axial installation cooling", DisplayUnit:=CYSADEXGlobalization.eUnit.hPa, Precision:= -1, Type:=GetType(String))>
+    <GridBrowsable("Pressure drop axial installation cooling", DisplayName:="Pressure drop axial installation cooling", DisplayUnit:=CYSADEXGlobalization.eUnit.AirPressureDrop, Precision:= -1, Type:=GetType(String))>
     <NumericData(True, 0, False)>
     Public Overridable ReadOnly Property PressureDropAxialCoolingDisplay As String
         Get
@@ -125,7 +125,7 @@ Public Class JetNozzleExtData
         End Get
     End Property
 
-    <GridBrowsable("Sound power axial installation cooling", DisplayName:="Sound power axial installation cooling", DisplayUnit:=CYSADEXGlobalization.eUnit.dBA, Precision:=0, Type:=GetType(String))>
+    <GridBrowsable("Sound power axial installation cooling", DisplayName:="Sound power axial installation cooling", DisplayUnit:=CYSADEXGlobalization.eUnit.SoundPowerLevel, Precision:=0, Type:=GetType(String))>
     <NumericData(True, 0, False)>
     Public Overridable ReadOnly Property SoundPowerAxialCoolingDisplay As String
         Get
@@ -140,7 +140,7 @@ Public Class JetNozzleExtData
         End Get
     End Property
 
-    <GridBrowsable("Pressure drop axial installation heating", DisplayName:="Pressure drop axial installation heating", DisplayUnit:=CYSADEXGlobalization.eUnit.hPa, Precision:= -1, Type:=GetType(String))>
+    <GridBrowsable("Pressure drop axial installation heating", DisplayName:="Pressure drop axial installation heating", DisplayUnit:=CYSADEXGlobalization.eUnit.AirPressureDrop, Precision:= -1, Type:=GetType(String))>
     <NumericData(True, 0, False)>
     Public Overridable ReadOnly Property PressureDropAxialHeatingDisplay As String
         Get
@@ -155,7 +155,7 @@ Public Class JetNozzleExtData
         End Get
     End Property
 
-    <GridBrowsable("Sound power axial installation heating", DisplayName:="Sound power axial installation heating", DisplayUnit:=CYSADEXGlobalization.eUnit.dBA, Precision:=0, Type:=GetType(String))>
+    <GridBrowsable("Sound power axial installation heating", DisplayName:="Sound power axial installation heating", DisplayUnit:=CYSADEXGlobalization.eUnit.SoundPowerLevel, Precision:=0, Type:=GetType(String))>
     <NumericData(True, 0, False)>
     Public Overridable ReadOnly Property SoundPowerAxialHeatingDisplay As String
         Get
@@ -170,7 +170,7 @@ Public Class JetNozzleExtData
         End Get
     End Property
 
-    <GridBrowsable("Pressure drop branch installation cooling", DisplayName:="Pressure drop branch installation cooling", DisplayUnit:=CYSADEXGlobalization.eUnit.hPa, Precision:= -1, Type:=GetType(String))>
+    <GridBrowsable("Pressure drop branch installation cooling", DisplayName:="Pressure drop branch installation cooling", DisplayUnit:=CYSADEXGlobalization.eUnit.AirPressureDrop, Precision:= -1, Type:=GetType(String))>
     <NumericData(True, 0, False)>
     Public Overridable ReadOnly Property PressureDropBranchCoolingDisplay As String
         Get
@@ -183,7 +183,7 @@ Public Class JetNozzleExtData
         End Get
     End Property
 
-    <GridBrowsable("Sound power branch installation cooling", DisplayName:="Sound power branch installation cooling", DisplayUnit:=CYSADEXGlobalization.eUnit.dBA, Precision:=0, Type:=GetType(String))>
+    <GridBrowsable("Sound power branch installation cooling", DisplayName:="Sound power branch installation cooling", DisplayUnit:=CYSADEXGlobalization.eUnit.SoundPowerLevel, Precision:=0, Type:=GetType(String))>
     <NumericData(True, 0, False)>
     Public Overridable ReadOnly Property SoundPowerBranchCoolingDisplay As String
         Get
@@ -194,7 +194,7 @@ Public Class JetNozzleExtData
         End Get
     End Property
 
-    <GridBrowsable("Pressure drop branch installation heating", DisplayName:="Pressure drop branch installation heating", DisplayUnit:=CYSADEXGlobalization.eUnit.hPa, Precision:= -1, Type:=GetType(String))>
+    <GridBrowsable("Pressure drop branch installation heating", DisplayName:="Pressure drop branch installation heating", DisplayUnit:=CYSADEXGlobalization.eUnit.AirPressureDrop, Precision:= -1, Type:=GetType(String))>
     <NumericData(True, 0, False)>
     Public Overridable ReadOnly Property PressureDropBranchHeatingDisplay As String
         Get
@@ -205,7 +205,7 @@ Public Class JetNozzleExtData
         End Get
     End Property
 
-    <GridBrowsable("Sound power branch installation heating", DisplayName:="Sound power branch installation heating", DisplayUnit:=CYSADEXGlobalization.eUnit.dBA, Precision:=0, Type:=GetType(String))>
+    <GridBrowsable("Sound power branch installation heating", DisplayName:="Sound power branch installation heating", DisplayUnit:=CYSADEXGlobalization.eUnit.SoundPowerLevel, Precision:=0, Type:=GetType(String))>
     <NumericData(True, 0, False)>
     Public Overridable ReadOnly Property SoundPowerBranchHeatingDisplay As String
         Get

@@ -55,7 +55,7 @@ Public Class JetNozzleExtDetailReport
     Protected Overrides Sub DefineLayout(LL As ListLabel, WizardDataAvailable As Boolean)
 
         ' Bug 18578
-        Dim pt As OrderCode.eProductGroupType = OrderCode.eProductGroupType.Diffusor
+        Dim pt As Tools.Interchange.OrderCode.eProductGroupType = Tools.Interchange.OrderCode.eProductGroupType.Diffusor
 
         ' This value is also published to the layout. It moves height between parts 2 and 4
         ' and narrows the wizard-mode pictures by 4/3 of its value.
@@ -98,7 +98,7 @@ Public Class JetNozzleExtDetailReport
         LL.Variables.Add("Picture_1Titel.Left", 17)
         ' The title sits 5 above Picture_1, whose Top uses the same expression, so change both
         ' together.
-        LL.Variables.Add("Picture_1Titel.Top", If((pt = OrderCode.eProductGroupType.Diffusor) And WizardDataAvailable, part3Top, If(WizardDataAvailable, part2Top, part1Top)) - 5)
+        LL.Variables.Add("Picture_1Titel.Top", If((pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor) And WizardDataAvailable, part3Top, If(WizardDataAvailable, part2Top, part1Top)) - 5)
         ' With wizard data the width shrinks by 15 × 4 / 3 = 20, from 80 to 60.
         LL.Variables.Add("Picture_1Titel.Width", 80 - If(WizardDataAvailable, UEnlargeCeiling * 4 / 3, 0))
 
@@ -111,9 +111,9 @@ Public Class JetNozzleExtDetailReport
         LL.Variables.Add("Picture_2Titel.Show", True)
 
         ' Shown only for operation "A" with wizard data.
-        LL.Variables.Add("Picture_3Titel.Show", (pt = OrderCode.eProductGroupType.Diffusor) And WizardDataAvailable And hasCoolingOperation And hasHeatingOperation)
+        LL.Variables.Add("Picture_3Titel.Show", (pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor) And WizardDataAvailable And hasCoolingOperation And hasHeatingOperation)
         LL.Variables.Add("Picture_3Titel.Left", 112)
-        LL.Variables.Add("Picture_3Titel.Top", If((pt = OrderCode.eProductGroupType.Diffusor) And WizardDataAvailable, part3Top, If(WizardDataAvailable, part2Top, part1Top)) - 5)
+        LL.Variables.Add("Picture_3Titel.Top", If((pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor) And WizardDataAvailable, part3Top, If(WizardDataAvailable, part2Top, part1Top)) - 5)
         LL.Variables.Add("Picture_3Titel.Width", 80 - If(WizardDataAvailable, UEnlargeCeiling * 4 / 3, 0))
 
         'Locate the photos above the pictures
@@ -125,7 +125,7 @@ Public Class JetNozzleExtDetailReport
 
         'Melnolial heating, Variant '
         LL.Variables.Add("Picture_1.Left", 17)
-        LL.Variables.Add("Picture_1.Top", If((pt = OrderCode.eProductGroupType.Diffusor) And WizardDataAvailable, part3Top, If(WizardDataAvailable, part2Top, part1Top)))
+        LL.Variables.Add("Picture_1.Top", If((pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor) And WizardDataAvailable, part3Top, If(WizardDataAvailable, part2Top, part1Top)))
         LL.Variables.Add("Picture_1.Width", 80 - If(WizardDataAvailable, UEnlargeCeiling * 4 / 3, 0))
         ' The height drops from 60 to 45 with wizard data.
         LL.Variables.Add("Picture_1.Height", 60 - If(WizardDataAvailable, UEnlargeCeiling, 0))
@@ -171,7 +171,7 @@ Public Class JetNozzleExtDetailReport
 
         ' "A" shows both heating tables, "B" only the melnolial heating table, and any other
         ' type hides both.
-        If pt = OrderCode.eProductGroupType.Diffusor OrElse pt = OrderCode.eProductGroupType.JetPlate Then
+        If pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor OrElse pt = Tools.Interchange.OrderCode.eProductGroupType.JetPlate Then
             Select Case Me._DataObject.OperationType
 
                 Case "A"
@@ -267,26 +267,26 @@ Public Class JetNozzleExtDetailReport
         LL.Variables.Add("ResultFirstTable.Left", 17)
         ' The table starts at part5Top only when wizard data is present and the type is "A";
         ' otherwise it starts at part4Top. Specification follows the same rule one part lower.
-        LL.Variables.Add("ResultFirstTable.Top", If(pt = OrderCode.eProductGroupType.JetPlate Or pt = OrderCode.eProductGroupType.Diffusor, If(WizardDataAvailable And hasCoolingOperation And hasHeatingOperation, part5Top, part4Top), part3Top))
+        LL.Variables.Add("ResultFirstTable.Top", If(pt = Tools.Interchange.OrderCode.eProductGroupType.JetPlate Or pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor, If(WizardDataAvailable And hasCoolingOperation And hasHeatingOperation, part5Top, part4Top), part3Top))
 
         LL.Variables.Add("ResultFirstTable.Width", 80)
 
         LL.Variables.Add("ResultFirstTable.NameWidth", 31)
         ' Example for a Diffusor: with heating, the cooling column is 0 + 6 + 12 = 18 wide;
         ' without heating, it widens to 18 + 6 + 12 = 36.
-        LL.Variables.Add("ResultFirstTable.par1Width", If(pt = OrderCode.eProductGroupType.Diffusor, (If(hasHeatingOperation, 0, 18) + 6), 0) + 12.0)
-        LL.Variables.Add("ResultFirstTable.par1Show", If(pt = OrderCode.eProductGroupType.Diffusor, hasCoolingOperation, True))
+        LL.Variables.Add("ResultFirstTable.par1Width", If(pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor, (If(hasHeatingOperation, 0, 18) + 6), 0) + 12.0)
+        LL.Variables.Add("ResultFirstTable.par1Show", If(pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor, hasCoolingOperation, True))
 
         ' For "B" cooling is false, so this heating column is 36 wide while par1 is hidden.
         ' For "A" both columns are 18.
-        LL.Variables.Add("ResultFirstTable.par2Width", If(pt = OrderCode.eProductGroupType.Diffusor, (If(hasCoolingOperation, 0, 18) + 6), 0) + 12.0)
-        LL.Variables.Add("ResultFirstTable.par2Show", If(pt = OrderCode.eProductGroupType.Diffusor, hasHeatingOperation, True))
-        LL.Variables.Add("ResultFirstTable.par3Show", Not (pt = OrderCode.eProductGroupType.Diffusor))
+        LL.Variables.Add("ResultFirstTable.par2Width", If(pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor, (If(hasCoolingOperation, 0, 18) + 6), 0) + 12.0)
+        LL.Variables.Add("ResultFirstTable.par2Show", If(pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor, hasHeatingOperation, True))
+        LL.Variables.Add("ResultFirstTable.par3Show", Not (pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor))
 
         LL.Variables.Add("ResultSecondTable.Show", True)
         LL.Variables.Add("ResultSecondTable.ShowGrid", True)
         LL.Variables.Add("ResultSecondTable.Left", If(bIsOneResultTable, 17, 112))
-        LL.Variables.Add("ResultSecondTable.Top", If(pt = OrderCode.eProductGroupType.JetPlate Or pt = OrderCode.eProductGroupType.Diffusor, If(WizardDataAvailable And hasCoolingOperation And hasHeatingOperation, part5Top, part4Top), part3Top))
+        LL.Variables.Add("ResultSecondTable.Top", If(pt = Tools.Interchange.OrderCode.eProductGroupType.JetPlate Or pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor, If(WizardDataAvailable And hasCoolingOperation And hasHeatingOperation, part5Top, part4Top), part3Top))
 
         LL.Variables.Add("ResultSecondTable.Width", 80)
         LL.Variables.Add("ResultSecondTable.NameShow", True)
@@ -310,14 +310,14 @@ Public Class JetNozzleExtDetailReport
         LL.Variables.Add("ResultSecondTable.Header1Width", 80)
         LL.Variables.Add("ResultSecondTable.Header1Show", True)
 
-        LL.Variables.Add("ResultSecondTable.par1Width", If(pt = OrderCode.eProductGroupType.Diffusor, (If(hasHeatingOperation, 0, 18) + 6), 0) + 12.0)
-        LL.Variables.Add("ResultSecondTable.par1Show", If(pt = OrderCode.eProductGroupType.Diffusor, hasCoolingOperation, True))
+        LL.Variables.Add("ResultSecondTable.par1Width", If(pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor, (If(hasHeatingOperation, 0, 18) + 6), 0) + 12.0)
+        LL.Variables.Add("ResultSecondTable.par1Show", If(pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor, hasCoolingOperation, True))
 
-        LL.Variables.Add("ResultSecondTable.par2Width", If(pt = OrderCode.eProductGroupType.Diffusor, (If(hasCoolingOperation, 0, 18) + 6), 0) + 12.0)
-        LL.Variables.Add("ResultSecondTable.par2Show", If(pt = OrderCode.eProductGroupType.Diffusor, hasHeatingOperation, True))
+        LL.Variables.Add("ResultSecondTable.par2Width", If(pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor, (If(hasCoolingOperation, 0, 18) + 6), 0) + 12.0)
+        LL.Variables.Add("ResultSecondTable.par2Show", If(pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor, hasHeatingOperation, True))
 
         LL.Variables.Add("ResultSecondTable.par3Width", 12.0)
-        LL.Variables.Add("ResultSecondTable.par3Show", Not (pt = OrderCode.eProductGroupType.Diffusor))
+        LL.Variables.Add("ResultSecondTable.par3Show", Not (pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor))
 
         LL.Variables.Add("layout.Show", WizardDataAvailable)
         LL.Variables.Add("layout.Align", 2)
@@ -329,11 +329,11 @@ Public Class JetNozzleExtDetailReport
         LL.Variables.Add("layout.Height", If(WizardDataAvailable, 45 + 27, 32))
         LL.Variables.Add("layoutValues.Show", False)
         LL.Variables.Add("layoutValues.Left", 112)
-        LL.Variables.Add("layoutValues.Top", If(Not (pt = OrderCode.eProductGroupType.Diffusor) And Not WizardDataAvailable, part2Top, part1Top))
+        LL.Variables.Add("layoutValues.Top", If(Not (pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor) And Not WizardDataAvailable, part2Top, part1Top))
         LL.Variables.Add("layoutValues.Width", 80)
         LL.Variables.Add("Specification.Show", True)
         LL.Variables.Add("Specification.Left", 17)
-        LL.Variables.Add("Specification.Top", If(pt = OrderCode.eProductGroupType.JetPlate Or pt = OrderCode.eProductGroupType.Diffusor, If(WizardDataAvailable And hasCoolingOperation And hasHeatingOperation, part6Top, part5Top), part4Top))
+        LL.Variables.Add("Specification.Top", If(pt = Tools.Interchange.OrderCode.eProductGroupType.JetPlate Or pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor, If(WizardDataAvailable And hasCoolingOperation And hasHeatingOperation, part6Top, part5Top), part4Top))
 
         LL.Variables.Add("InfoText.Top", 0)
 
@@ -344,7 +344,7 @@ Public Class JetNozzleExtDetailReport
 
     Protected Overrides Sub DefineVariables(LL As ListLabel, WizardDataAvailable As Boolean)
 
-        Dim pt As OrderCode.eProductGroupType = OrderCode.eProductGroupType.Diffusor
+        Dim pt As Tools.Interchange.OrderCode.eProductGroupType = Tools.Interchange.OrderCode.eProductGroupType.Diffusor
 
         LL.Variables.Add("DiffuserType", CInt(pt))
 
@@ -388,7 +388,7 @@ Public Class JetNozzleExtDetailReport
         ' Wizard results take precedence over the Diffusor title.
         If WizardDataAvailable Then
             picture2TitleText = _translationService.Translate("Room wizard results")
-        ElseIf pt = OrderCode.eProductGroupType.Diffusor Then
+        ElseIf pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor Then
             picture2TitleText = _translationService.Translate("Heating")
         Else
             picture2TitleText = _translationService.Translate("Diffusers arrangement")

@@ -204,7 +204,7 @@ Public Class DisplacementFlowDiffuserData
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    <GridBrowsable("SoundPowerLevel", DisplayName:="Sound power level", DisplayUnit:=CYSADEXGlobalization.eUnit.Leq, Precision:=0, Type:=GetType(String))>
+    <GridBrowsable("SoundPowerLevel", DisplayName:="Sound power level", DisplayUnit:=CYSADEXGlobalization.eUnit.SoundPowerLevel, Precision:=0, Type:=GetType(String))>
     <GridEditable(False)>
     <NumericData(0)>
     Public ReadOnly Property DisplayLWA() As String
