@@ -294,6 +294,8 @@ Public Enum eOrderCodePart
     Waterconnection = WhiteBlades
     Empfühler = WhiteBlades
     Finish = [Variant]
+    Series = Options
+    SizeLxWxNxF = Width
 End Enum
 
 #End Region

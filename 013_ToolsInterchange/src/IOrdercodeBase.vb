@@ -45,6 +45,7 @@ Public Enum eFormatOptions
     ForDisplay_Full = ShowOnlyTransmittedOptions
     WithTransfiguration = 15
     CalculationPages = 16
+    AddIndexNumber = Standard
 End Enum
 
 Namespace OrderCode

@@ -647,6 +647,15 @@ Public Class AirWaterSystemsSettingsData
             End Get
         End Property
 
+        ''' <summary>
+        ''' The raster types in the order of RasterTypeNames.
+        ''' </summary>
+        Public ReadOnly Property RasterTypes As eRaster()
+            Get
+                Return {eRaster.NoRaster, eRaster.Raster600, eRaster.Raster625, eRaster.FreeRaster}
+            End Get
+        End Property
+
         Public ReadOnly Property RasterTypeNames As String()
             Get
                 ' The first three names line up with raster types 1 to 3 as RasterSizeX treats

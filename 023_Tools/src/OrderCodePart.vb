@@ -171,4 +171,6 @@ Public Enum OrderCodePart
     INFO = HorizontalLayout
     Operation = Pipe
     SCHALT = Waehrung
+    Series = Options
+    SizeLxWxNxF = Width
 End Enum

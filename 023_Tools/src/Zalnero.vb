@@ -67,6 +67,7 @@ Public Module Zalnero
 		None = Undefined
 		eLongitudinal = Lengthwise
 		eTransversal = Widthwise
+	    [Default] = Undefined
 	End Enum
 
 	''' <summary> Identifies the slot type </summary>
@@ -77,6 +78,8 @@ Public Module Zalnero
 		eContinuousSlot = Continuous
 		Concrete = Discrete
 		None = Undefined
+	    Slot_Single = Discrete
+	    Slotted = Continuous
 	End Enum
 
 	''' <summary> Identifies if the outlet is punctual or slot (e.g. VSD has outlet type slot) </summary>
@@ -87,6 +90,9 @@ Public Module Zalnero
 		Light = Punctual
 		eUncompact = Slot
 		None = Undefined
+	    LinearBar = Slot
+	    LinearSlot = Slot
+	    PerforatedPlates = Punctual
 	End Enum
 
 	''' <summary> Identifies the raster </summary>
@@ -111,6 +117,14 @@ Public Module Zalnero
 		TriangularScale5 = Raster600
 		TriangularScale8 = Raster625
 		TriangularVarial = FreeRaster
+	    Manual = FreeRaster
+	    RL_30020093 = Raster600
+	    RL_30020118 = Raster625
+	    Raster_600 = Raster600
+	    Raster_625 = Raster625
+	    Raster_Manual = FreeRaster
+	    Raster_NO = NoRaster
+	    Raster_Special = ChannelCeiling
 	End Enum
 
 	''' <summary> Identifies the blow out direction </summary>

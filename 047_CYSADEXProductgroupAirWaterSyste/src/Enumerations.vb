@@ -21,6 +21,8 @@ Public Module enums
     Public Enum eCoolHeat As Byte
         Cool
         Heat
+        Cooling = Cool
+        Heating = Heat
     End Enum
 End Module
 
@@ -32,6 +34,9 @@ Public Enum eOperation
     oCooling = Cooling
     oHeating = Heating
     oHeatingAndCooling = CoolingHeating
+    CooolOnly = Cooling
+    HeatOnly = Heating
+    CoolAndHeat = CoolingHeating
 End Enum
 
 Public Enum eStrategy
@@ -39,6 +44,6 @@ Public Enum eStrategy
     dT_WaterConst
     V_Water_Constant = V_WaterConst
     DT_Water_Constant = dT_WaterConst
-    m3_h = V_WaterConst
-    K = dT_WaterConst
+    m3_h = dT_WaterConst
+    K = V_WaterConst
 End Enum

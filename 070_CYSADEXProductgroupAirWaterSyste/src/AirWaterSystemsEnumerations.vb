@@ -27,6 +27,10 @@ Friend Enum eRAero
     v_L
     dt_L
     PenetrationDepth
+    VH1 = v_H1
+    DTH1 = dt_H1
+    VL = v_L
+    DTL = dt_L
 End Enum
 
 ''' <summary>

@@ -19,7 +19,7 @@ Public Class AirWaterSystemsModule
             ' CType throws if the value is not AirWaterSystemsData. Init and SetData use the
             ' existing legacy module, so Initialize must have run first.
             _legacyAirWaterSystemsData = CType(value, CYSADEX.Productgroup.AirWaterSystems.Data.AirWaterSystemsData)
-            _legacyAirWaterSystemsModule.Init()
+            _legacyAirWaterSystemsModule.Init(Nothing)
             _legacyAirWaterSystemsModule.SetData()
         End Set
     End Property
@@ -89,7 +89,7 @@ Public Class AirWaterSystemsModule
         _legacyAirWaterSystemsModule = New clsAirWaterSystems With {
             .ProductDataObject = productData
     }
-        _legacyAirWaterSystemsModule.Init()
+        _legacyAirWaterSystemsModule.Init(Nothing)
         _legacyAirWaterSystemsModule.SetData()
     End Sub
 

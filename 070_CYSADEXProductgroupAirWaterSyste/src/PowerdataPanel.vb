@@ -49,7 +49,7 @@ Partial Friend Class PowerdataPanel
     ''' <summary>
     ''' Index by eIPower. Init_Controls fills every slot.
     ''' </summary>
-    Default Public ReadOnly Property PowerInputField(ByVal index As Integer) As InputField
+    Default Public ReadOnly Property PowerInputValue(ByVal index As Integer) As InputField
         Get
             Return _iPower(index)
         End Get

@@ -333,6 +333,7 @@ Partial Public Class clsAirWaterSystems
 
 
         Init_Controls()
+        Init_DataBinding(DiffuserGroup)
     End Sub
 
     Protected Overrides Sub Init_FormLayout(p As DevExpress.XtraEditors.XtraPanel)
@@ -761,7 +762,7 @@ Partial Public Class clsAirWaterSystems
     End Sub
 
     Private Sub SendOrderCodeChangedEvent(oldOrderCode As Tools.Interchange.OrderCode.IOrdercodeBase, ordercodeBase As Tools.Interchange.OrderCode.IOrdercodeBase)
-        CommonServiceLocator.ServiceLocator.Current.GetInstance(Of INotificationService)().Publish(New OrderCodeChangedMessage(New ProductData.OrderCodeWrapper(ordercodeBase)))
+        CommonServiceLocator.ServiceLocator.Current.GetInstance(Of INotificationService)().Publish(New OrderCodeChangedMessage(New Core.ProductData.OrderCodeWrapper(ordercodeBase)))
     End Sub
 
     ''' <summary>

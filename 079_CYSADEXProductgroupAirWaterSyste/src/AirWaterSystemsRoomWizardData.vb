@@ -37,12 +37,12 @@ Imports Tools.Zalnero
     <DataMember> Private _ProductSelectionData As ProductSelectionDataObject
     <DataMember> Private _ProductKey As String
     <DataMember> Private _RasterData As RasterDataObject
-    <DataMember> Private _selectedResult As Services.Wizard.Data.AirWaterSystem.RoomWizardResult
+    <DataMember> Private _selectedResult As Global.CYSADEX.Services.Wizard.Data.AirWaterSystem.RoomWizardResult
     ''' <summary>
     ''' Not serialized. After loading, the Results getter starts with an empty list, while
     ''' SelectedResult, being a DataMember, is restored.
     ''' </summary>
-    <NonSerialized> Private _Results As System.Collections.Generic.SortedList(Of String, Services.Wizard.Data.AirWaterSystem.RoomWizardResult)
+    <NonSerialized> Private _Results As System.Collections.Generic.SortedList(Of String, Global.CYSADEX.Services.Wizard.Data.AirWaterSystem.RoomWizardResult)
     ''' <summary>
     ''' Has no DataMember, so DataContract serialization skips it. Under binary serialization it
     ''' is written, because it lacks NonSerialized.
@@ -268,12 +268,12 @@ Imports Tools.Zalnero
         End Set
     End Property
 
-    Public Property Results() As System.Collections.Generic.SortedList(Of String, Services.Wizard.Data.AirWaterSystem.RoomWizardResult)
+    Public Property Results() As System.Collections.Generic.SortedList(Of String, Global.CYSADEX.Services.Wizard.Data.AirWaterSystem.RoomWizardResult)
         Get
             ' Created on first access. Since the field is not serialized, this also yields an
             ' empty list after loading.
             If _Results Is Nothing Then
-                _Results = New SortedList(Of String, Services.Wizard.Data.AirWaterSystem.RoomWizardResult)
+                _Results = New SortedList(Of String, Global.CYSADEX.Services.Wizard.Data.AirWaterSystem.RoomWizardResult)
             End If
             Return _Results
         End Get
@@ -282,7 +282,7 @@ Imports Tools.Zalnero
         End Set
     End Property
 
-    Public Property SelectedResult() As Services.Wizard.Data.AirWaterSystem.RoomWizardResult
+    Public Property SelectedResult() As Global.CYSADEX.Services.Wizard.Data.AirWaterSystem.RoomWizardResult
         Get
             Return _selectedResult
         End Get

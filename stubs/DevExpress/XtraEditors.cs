@@ -1099,6 +1099,11 @@ namespace DevExpress.XtraEditors
         public bool AlwaysScrollActiveControlIntoView { get; set; } = true;
         public bool FireScrollEventOnMouseWheel { get; set; }
         public VScrollProperties MelnolialScroll => VerticalScroll;
+        // Mono's scrolling leaves a scroll bar's Maximum below zero when the panel shrinks under a
+        // scroll bar's width, and its next size change then throws; the range is mended first.
+        void MendScrollRange() { if (HorizontalScroll.Maximum < 0) HorizontalScroll.Maximum = 0; if (VerticalScroll.Maximum < 0) VerticalScroll.Maximum = 0; }
+        protected override void OnSizeChanged(EventArgs e) { MendScrollRange(); base.OnSizeChanged(e); }
+        protected override void OnLayout(LayoutEventArgs e) { MendScrollRange(); base.OnLayout(e); }
     }
     public class XtraUserControl : UserControl
     {

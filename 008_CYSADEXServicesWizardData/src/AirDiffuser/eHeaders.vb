@@ -53,6 +53,24 @@ Namespace AirDiffuser
         Serie
         SeriePos
         QTYHidden
+        Type = Ordercode
+        AirVolumeFlow = V
+        dt = dtH1
+        DPt = dp
+        L = ActiveL
+        L1 = FaceL
+        Price = UnitPrice
+        PriceTotal = TotalPrice
+        TypeSorted = OrderKeySorted
+        dtSorted = dtH1Sorted
+        LSorted = ActiveLSorted
+        LogoPath = ProductPicture
+        IndexSorted = Index
+        KeyHidden = Key
+        OutletType = OutletTypeNo
+        Orientation = OrientationNo
+        DiffInWidth = ElementsInWidth
+        DiffInLength = ElementsInLength
     End Enum
 
 End Namespace

@@ -60,37 +60,37 @@ Namespace AirWaterSystem
                 ' Air volume flow is passed through unrounded.
                 values(eHeaders.V) = Me.AirVolumeFlow
 
-                values(eHeaders.dp) = dPt.round(unit.Precision(unit.ePressure))
+                values(eHeaders.dp) = dPt.round(unit.Precision(Tools.Interchange.clsUnits.eUnit.ePressure))
 
-                values(eHeaders.LWA) = LWA.round(unit.Precision(unit.eSoundPowerLevel))
+                values(eHeaders.LWA) = LWA.round(unit.Precision(Tools.Interchange.clsUnits.eUnit.eSoundPowerLevel))
 
                 ' The loads are integers, so they need no rounding. coolQsec is the water side
                 ' only, and coolQges adds the air side.
                 values(eHeaders.coolQsec) = Me.dCoolQWater
                 values(eHeaders.coolQges) = Me.dCoolQWater + Me.dCoolQAir
-                values(eHeaders.coolVw) = dCoolVWater.round(unit.Precision(unit.eWaterFlow))
-                values(eHeaders.coolDpW) = dCoolDPWater.round(unit.Precision(unit.eWaterPressure))
-                values(eHeaders.coolTwr) = dCoolTWaterRet.round(unit.Precision(unit.eTemperature))
+                values(eHeaders.coolVw) = dCoolVWater.round(unit.Precision(Tools.Interchange.clsUnits.eUnit.eWaterFlow))
+                values(eHeaders.coolDpW) = dCoolDPWater.round(unit.Precision(Tools.Interchange.clsUnits.eUnit.eWaterPressure))
+                values(eHeaders.coolTwr) = dCoolTWaterRet.round(unit.Precision(Tools.Interchange.clsUnits.eUnit.eTemperature))
 
                 ' The sign flips for display: dHeatQWater = -400 and dHeatQAir = -100 give
                 ' heatQges 500 and heatQsec 400.
                 values(eHeaders.heatQges) = -1 * (Me.dHeatQWater + Me.dHeatQAir)
                 values(eHeaders.heatQsec) = -1 * Me.dHeatQWater
-                values(eHeaders.heatVw) = dHeatVWater.round(unit.Precision(unit.eWaterFlow))
-                values(eHeaders.heatDpW) = dHeatDPWater.round(unit.Precision(unit.eWaterPressure))
-                values(eHeaders.heatTwr) = dHeatTWaterRet.round(unit.Precision(unit.eTemperature))
+                values(eHeaders.heatVw) = dHeatVWater.round(unit.Precision(Tools.Interchange.clsUnits.eUnit.eWaterFlow))
+                values(eHeaders.heatDpW) = dHeatDPWater.round(unit.Precision(Tools.Interchange.clsUnits.eUnit.eWaterPressure))
+                values(eHeaders.heatTwr) = dHeatTWaterRet.round(unit.Precision(Tools.Interchange.clsUnits.eUnit.eTemperature))
 
 
                 ' NaN becomes 0.0 for these six columns only; dPt, LWA and the water values are
                 ' rounded without that check.
-                values(eHeaders.A) = If(Double.IsNaN(Me.A), 0.0, Me.A.round(unit.Precision(unit.eLength)))
-                values(eHeaders.B) = If(Double.IsNaN(Me.B), 0.0, Me.B.round(unit.Precision(unit.eLength)))
-                values(eHeaders.vH1) = If(Double.IsNaN(Me.vH1), 0.0, Me.vH1.round(unit.Precision(unit.eLongvelocity)))
-                values(eHeaders.vL) = If(Double.IsNaN(Me.vL), 0.0, Me.vL.round(unit.Precision(unit.eLongvelocity)))
+                values(eHeaders.A) = If(Double.IsNaN(Me.A), 0.0, Me.A.round(unit.Precision(Tools.Interchange.clsUnits.eUnit.eLength)))
+                values(eHeaders.B) = If(Double.IsNaN(Me.B), 0.0, Me.B.round(unit.Precision(Tools.Interchange.clsUnits.eUnit.eLength)))
+                values(eHeaders.vH1) = If(Double.IsNaN(Me.vH1), 0.0, Me.vH1.round(unit.Precision(Tools.Interchange.clsUnits.eUnit.eLongvelocity)))
+                values(eHeaders.vL) = If(Double.IsNaN(Me.vL), 0.0, Me.vL.round(unit.Precision(Tools.Interchange.clsUnits.eUnit.eLongvelocity)))
                 ' Uses a fixed two decimals, not the unit system's temperature-difference
                 ' precision used for dtL.
                 values(eHeaders.dtH1) = If(Double.IsNaN(Me.dtH1), 0.0, Me.dtH1.round(2))
-                values(eHeaders.dtL) = If(Double.IsNaN(Me.dtL), 0.0, Me.dtL.round(unit.Precision(unit.eDeltaTemperature)))
+                values(eHeaders.dtL) = If(Double.IsNaN(Me.dtL), 0.0, Me.dtL.round(unit.Precision(Tools.Interchange.clsUnits.eUnit.eDeltaTemperature)))
 
                 values(eHeaders.UnitPrice) = Me.Price
                 values(eHeaders.TotalPrice) = Me.PriceTotal

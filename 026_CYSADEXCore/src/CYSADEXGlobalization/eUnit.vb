@@ -75,7 +75,7 @@ Public Enum eUnit
     AirVolumeFlow = AirVolumeflowDiffuser
     AirFlowDensity = AirVelocity
     SoundPower = SoundPowerLevel
-    TemperatureDiff = TemperatureRelativ
+    TemperatureDiff = TemperatureAbsolute
     kg = Weight
     Pa = AirPressureDrop
     m2 = Area

@@ -668,6 +668,7 @@ Namespace Controls
             eLabelNone = WithOutDimensions
             eNone = WithOutDimensions
             None = WithDimensions
+            Horizontal = WithDimensions
         End Enum
 
         Public Enum eLabelRange
@@ -675,6 +676,7 @@ Namespace Controls
             WithOutRange
             eLeft = WithRange
             None = WithRange
+            Full = WithRange
         End Enum
 
         Public Enum eInputFieldStyle
@@ -690,6 +692,9 @@ Namespace Controls
             eUnitType = Standard
             TextEdit = Standard
             ComboBoxEdit = ComboBox
+            [Double] = Standard
+            AllowDecimals = Standard
+            Percentage = Standard
         End Enum
 
         Public Enum eFields

@@ -1,7 +1,11 @@
 Imports System.IO
+Imports System.Windows.Forms
 Imports System.Xml.Linq
 Imports CYSADEX.Core
+Imports CYSADEX.Application.Controls.ProductTree
+Imports CYSADEX.Application.Forms
 Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Forms.Controls.ContentPanels
 Imports CYSADEX.Core.Model.Projects
 Imports CYSADEX.Productgroup.AirWaterSystems.Data
 Imports CYSADEX.Productgroup.AirWaterSystems.Lib
@@ -34,6 +38,33 @@ Namespace AirWaterSystems
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
             Directory.Delete(_settingsHome, True)
         End Sub
+
+        ''' <summary>
+        ''' The induction unit's page, opened from the product tree, calculates its default unit and
+        ''' shows the cooling capacity, of which the water side takes the greater part.
+        ''' </summary>
+        <Fact>
+        Public Sub InductionUnit_PageShowsTheCoolingCapacity()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("DID300B")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim data = Assert.IsType(Of AirWaterSystemsData)(panel.DataObject)
+
+                Assert.Equal(InductionUnit, data.OrderCode.ToString())
+                Assert.True(data.TotalCapacity_Cool < data.WaterCapacity_Cool AndAlso data.WaterCapacity_Cool < 0)
+                Assert.Equal(data.TotalCapacity_Cool.ToString("0"), ResultLabel(panel, "TotalCapacity_Cool").Text)
+            End Using
+        End Sub
+
+        Private Shared Function ResultLabel(parent As Control, member As String) As Control
+            For Each child As Control In parent.Controls
+                If child.DataBindings.Count > 0 AndAlso child.DataBindings(0).BindingMemberInfo.BindingMember = member Then Return child
+                Dim found = ResultLabel(child, member)
+                If found IsNot Nothing Then Return found
+            Next
+            Return Nothing
+        End Function
 
         ''' <summary>
         ''' The series part carries pipes and nozzle, the size part total and nominal length; the
