@@ -32,7 +32,7 @@ Partial Friend Class PowerdataPanel
             ' Any other value changes nothing.
             Select Case value
                 Case eStrategy.m3_h
-                    _iPower(eIPower.V_wT_wr).Application = clsUnits.eUnit.m3_h
+                    _iPower(eIPower.V_wT_wr).Application = clsUnits.eUnit.WaterVolumeflow
                     _iPower(eIPower.V_wT_wr).Titel = "V\W"
                     _rPower.Title(eRPower.dt_wV_w) = "Δt\W\"
                     _rPower.Unit(eRPower.dt_wV_w) = clsUnits.eUnit.K
@@ -41,7 +41,7 @@ Partial Friend Class PowerdataPanel
                     _iPower(eIPower.V_wT_wr).Application = clsUnits.eUnit.K
                     _iPower(eIPower.V_wT_wr).Titel = "∆t\W\"
                     _rPower.Title(eRPower.dt_wV_w) = "V\W\"
-                    _rPower.Unit(eRPower.dt_wV_w) = clsUnits.eUnit.m3_h
+                    _rPower.Unit(eRPower.dt_wV_w) = clsUnits.eUnit.WaterVolumeflow
             End Select
         End Set
     End Property
@@ -229,7 +229,7 @@ Partial Friend Class PowerdataPanel
                     _iPower(i) = New InputField("", InputField.eInputFieldStyle.Double, MyUnits, clsUnits.eUnit.degC, Nothing, Nothing, 60, 45, 60, 100, Nothing, "")
                     _iPower(i).Titel = "t\WV\"
                 Case eIPower.V_wT_wr
-                    _iPower(i) = New InputField("", InputField.eInputFieldStyle.Double, MyUnits, clsUnits.eUnit.m3_h, Nothing, Nothing, 60, 45, 60, 100, Nothing, "")
+                    _iPower(i) = New InputField("", InputField.eInputFieldStyle.Double, MyUnits, clsUnits.eUnit.WaterVolumeflow, Nothing, Nothing, 60, 45, 60, 100, Nothing, "")
                     _iPower(i).Titel = "V\W\"
                 Case eIPower.t_r
                     _iPower(i) = New InputField("", InputField.eInputFieldStyle.Double, MyUnits, clsUnits.eUnit.degC, Nothing, Nothing, 60, 45, 60, 100, Nothing, "")

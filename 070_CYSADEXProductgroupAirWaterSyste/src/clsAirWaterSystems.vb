@@ -73,7 +73,7 @@ Partial Public Class clsAirWaterSystems
             If flowIsInput Then
                 BindResult(.PowerResultValue(eRPower.dt_wV_w), "WaterTemperatureDiff" & suffix, clsUnits.eUnit.K)
             Else
-                BindResult(.PowerResultValue(eRPower.dt_wV_w), "WaterVolumeFlow" & suffix, clsUnits.eUnit.m3_h)
+                BindResult(.PowerResultValue(eRPower.dt_wV_w), "WaterVolumeFlow" & suffix, clsUnits.eUnit.WaterVolumeflow)
             End If
             BindResult(.PowerResultValue(eRPower.t_tau), "AirTemperatureDew", clsUnits.eUnit.degC)
 

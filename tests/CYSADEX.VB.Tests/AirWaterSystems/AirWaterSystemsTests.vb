@@ -2,11 +2,13 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports System.Xml.Linq
 Imports CYSADEX.Core
+Imports CommonServiceLocator
 Imports CYSADEX.Application.Controls.ProductTree
 Imports CYSADEX.Application.Forms
 Imports CYSADEX.Core.Boostrapper.Bootstrap
 Imports CYSADEX.Core.Forms.Controls.ContentPanels
 Imports CYSADEX.Core.Model.Projects
+Imports CYSADEX.Core.Services
 Imports CYSADEX.Productgroup.AirWaterSystems.Data
 Imports CYSADEX.Productgroup.AirWaterSystems.Lib
 Imports CYSADEX.Productgroup.AirWaterSystems.Lib.enums
@@ -41,10 +43,11 @@ Namespace AirWaterSystems
 
         ''' <summary>
         ''' The induction unit's page, opened from the product tree, calculates its default unit and
-        ''' shows the cooling capacity, of which the water side takes the greater part.
+        ''' shows the cooling capacity, of which the water side takes the greater part; added to the
+        ''' project, the position opens again with the same result.
         ''' </summary>
         <Fact>
-        Public Sub InductionUnit_PageShowsTheCoolingCapacity()
+        Public Sub InductionUnit_PageShowsTheCoolingCapacity_AndTheAddedPositionKeepsIt()
             Using form As New MainForm()
                 form.Show()
                 form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("DID300B")
@@ -54,6 +57,14 @@ Namespace AirWaterSystems
                 Assert.Equal(InductionUnit, data.OrderCode.ToString())
                 Assert.True(data.TotalCapacity_Cool < data.WaterCapacity_Cool AndAlso data.WaterCapacity_Cool < 0)
                 Assert.Equal(data.TotalCapacity_Cool.ToString("0"), ResultLabel(panel, "TotalCapacity_Cool").Text)
+
+                DirectCast(panel.Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim position = projects.GetDataByIds(projects.GetIds()).OfType(Of AirWaterSystemsData)().Single()
+                Assert.NotSame(data, position)
+                Assert.Equal(InductionUnit, position.OrderCode.ToString())
+                Assert.Equal(data.AirVolumeFlow.Value, position.AirVolumeFlow.Value)
+                Assert.Equal(data.TotalCapacity_Cool, position.TotalCapacity_Cool, 6)
             End Using
         End Sub
 
