@@ -392,6 +392,7 @@ Imports CYSADEX.Core.Extensions
         SpecificThermalCapacity = CoolLoad
         ThermalCapacity = Power
         Velocity3 = AirVelocity
+        VelocityMs = AirVelocity
     End Enum
 
 #End Region
