@@ -145,9 +145,9 @@ Public Class Area
         End Property
         Private _Signatur As String
         ''' <summary>
-        ''' Stored under the name "bb". Keep the name to stay compatible with saved data.
+        ''' Stored under the name "bb", which stays compatible with saved data.
         ''' </summary>
-        <DataMember()> Public Property bb() As LabControlAccessoriesData
+        <DataMember(Name:="bb")> Public Property SelectedXAirAccessoriesData() As LabControlAccessoriesData
             Get
                 Return _SelectedXAirAccessoriesData
             End Get

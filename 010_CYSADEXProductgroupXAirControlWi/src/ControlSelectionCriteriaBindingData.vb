@@ -510,7 +510,7 @@ Partial Public Class ControlSelectionCriteriaBindingData
                             End If
 
                             labControlProductData.IsXAirControlWizardMember = True
-                            labControlProductData.CladdingType = EnumCladdingType.none
+                            labControlProductData.CladdingType = LabControlBindingDataBase.CladdingChoise.WithoutCladding
 
                             'define which controller was selected
                             Dim tag As Integer = Me.GetSelectedControllerTag()

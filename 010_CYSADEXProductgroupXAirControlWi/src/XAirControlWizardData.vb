@@ -384,7 +384,7 @@ Public Class XAirControlWizardData
                Else
                    ' One overnight per full 8 hours, rounded down. 15.4 h gives 1 and 16.0 h
                    ' gives 2. The overnight line multiplies this by the 150 constant.
-                   _Overnights = (Math.Floor(_CommissioningHours / 8))
+                   _Overnights = (System.Math.Floor(_CommissioningHours / 8))
                    _results.Add("XAir_Arrival flat cost", CDbl(_costs_arrival_flat))
                    _results.Add("XAir_Overnight flat cost", CDbl(_costs_overhight_flat * _Overnights))
                    _results.Add("XAir_Business cost", CDbl(_CommissioningHours * _costs_per_hour))
@@ -490,15 +490,15 @@ Public Class XAirControlWizardData
                                    If zone.XAirOperationUnits.Count > 0 Then
                                        zoneOperatingClassificationItem = projectService.CreateClassificationItem(zoneClassificationItem.Id, String.Format(_Translator.Translate("XAir_{0} , operating units (Zone {1})"), zone.ZoneName, zone.ZoneNumber))
                                        For Each xairOperation In zone.XAirOperationUnits
-                                           SetPreliminaryTextAccessory(xairOperation.Value.Accessories)
-                                           projectService.CreateSubItem(zoneOperatingClassificationItem.Id, xairOperation.Value.Signatur, 1, xairOperation.Value.Accessories, 1)
+                                           SetPreliminaryTextAccessory(xairOperation.Value.SelectedXAirAccessoriesData)
+                                           projectService.CreateSubItem(zoneOperatingClassificationItem.Id, xairOperation.Value.Signatur, 1, xairOperation.Value.SelectedXAirAccessoriesData, 1)
                                        Next
                                    End If
                                    If zone.XAirSensors.Count > 0 Then
                                        zoneSensorClassificationItem = projectService.CreateClassificationItem(zoneClassificationItem.Id, String.Format(_Translator.Translate("XAir_{0}, sensors (Zone {1})"), zone.ZoneName, zone.ZoneNumber))
                                        For Each xairSensor In zone.XAirSensors
-                                           SetPreliminaryTextAccessory(xairSensor.Value.Accessories)
-                                           projectService.CreateSubItem(zoneSensorClassificationItem.Id, xairSensor.Value.Signatur, 1, xairSensor.Value.Accessories, 1)
+                                           SetPreliminaryTextAccessory(xairSensor.Value.SelectedXAirAccessoriesData)
+                                           projectService.CreateSubItem(zoneSensorClassificationItem.Id, xairSensor.Value.Signatur, 1, xairSensor.Value.SelectedXAirAccessoriesData, 1)
                                        Next
                                    End If
 
@@ -578,15 +578,15 @@ Public Class XAirControlWizardData
                        If zone.XAirOperationUnits.Count > 0 Then
                            zoneOperatingClassificationItem = projectService.CreateClassificationItem(zoneClassificationItem.Id, String.Format(_Translator.Translate("XAir_{0} , operating units (Zone {1})"), zone.ZoneName, zone.ZoneNumber))
                            For Each xairOperation In zone.XAirOperationUnits
-                               SetPreliminaryTextAccessory(xairOperation.Value.Accessories)
-                               projectService.CreateSubItem(zoneOperatingClassificationItem.Id, xairOperation.Value.Signatur, 1, xairOperation.Value.Accessories, 1)
+                               SetPreliminaryTextAccessory(xairOperation.Value.SelectedXAirAccessoriesData)
+                               projectService.CreateSubItem(zoneOperatingClassificationItem.Id, xairOperation.Value.Signatur, 1, xairOperation.Value.SelectedXAirAccessoriesData, 1)
                            Next
                        End If
                        If zone.XAirSensors.Count > 0 Then
                            zoneSensorClassificationItem = projectService.CreateClassificationItem(zoneClassificationItem.Id, String.Format(_Translator.Translate("XAir_{0}, sensors (Zone {1})"), zone.ZoneName, zone.ZoneNumber))
                            For Each xairSensor In zone.XAirSensors
-                               SetPreliminaryTextAccessory(xairSensor.Value.Accessories)
-                               projectService.CreateSubItem(zoneSensorClassificationItem.Id, xairSensor.Value.Signatur, 1, xairSensor.Value.Accessories, 1)
+                               SetPreliminaryTextAccessory(xairSensor.Value.SelectedXAirAccessoriesData)
+                               projectService.CreateSubItem(zoneSensorClassificationItem.Id, xairSensor.Value.Signatur, 1, xairSensor.Value.SelectedXAirAccessoriesData, 1)
                            Next
                        End If
 

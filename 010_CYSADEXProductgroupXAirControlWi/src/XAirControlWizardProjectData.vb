@@ -27,6 +27,13 @@ Public Class XAirControlWizardProjectData
         X3_AIRCONTROL = 2
         X4_AIRCONTROL = 3
         X5_AIRCONTROL = 4
+        WITHOUT_ZONE = X1_AIRCONTROL
+        SingleZone = X1_AIRCONTROL
+        OneZone = X1_AIRCONTROL
+        Central = X1_AIRCONTROL
+        XAir = X1_AIRCONTROL
+        Standard = X2_AIRCONTROL
+        Unknown = -1
     End Enum
 
     ''' <summary>

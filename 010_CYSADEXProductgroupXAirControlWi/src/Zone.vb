@@ -956,6 +956,13 @@ Public Enum EnumVolumeFlowControllers
     VolumeFlowController2
     VolumeFlowController3
     SegmentVolumeFlowController
+    Auto = VolumeFlowController1
+    ARV = VolumeFlowController1
+    I2CModBus = VolumeFlowController2
+    X_AIR_CB_VAV = VolumeFlowController2
+    ModBus = VolumeFlowController3
+    X_AIR_CP_2T = VolumeFlowController3
+    VAV = SegmentVolumeFlowController
 End Enum
 
 ''' <summary>

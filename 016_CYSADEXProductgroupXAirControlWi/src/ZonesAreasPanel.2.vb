@@ -32,9 +32,9 @@ Partial Public Class ZonesAreasPanel
     ''' Field initializers run on every construction, before the rest of the constructor body,
     ''' so this product is fetched for each new panel.
     ''' </summary>
-    Private WithEvents _LastSelectedCurrentItem As IProduct = Business.Product.ProductFactory.GetProduct(1327, CYSADEXSystemOfUnits.Metric)
+    Private WithEvents _LastSelectedCurrentItem As IProduct = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Business.Product.IProductFactory)().GetProduct(1327, systemOfUnits:=CYSADEXSystemOfUnits.Metric)
     Private list As List(Of MyRecord) = New List(Of MyRecord)
-    Private WithEvents _ProductSelector As ListProductSelectorLabControl = New ListProductSelectorLabControl
+    Private WithEvents _ProductSelector As ListProductSelectorLabControl = New ListProductSelectorLabControl(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Business.Product.IProductFactory)())
     Private _LastSelectedSerie As String = String.Empty
 
     ''' <summary>
@@ -139,7 +139,7 @@ Partial Public Class ZonesAreasPanel
         ' Codes ending in 0 map to 0-10V and codes ending in 2 to 2-10V. Add throws
         ' ArgumentException on a duplicate key, so each code may appear only once.
         _MappingForCurrentControl = New Dictionary(Of String, String)
-        _ProductSelector = New ListProductSelectorLabControl()
+        _ProductSelector = New ListProductSelectorLabControl(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Business.Product.IProductFactory)())
         _MappingForCurrentControl.Add("E0", "0-10V")
         _MappingForCurrentControl.Add("F0", "0-10V")
         _MappingForCurrentControl.Add("E2", "2-10V")

@@ -236,7 +236,7 @@ Partial Public Class ZonesAreasPanel
                         ' serie is loaded. Otherwise the zone's stored product is reused, together
                         ' with its earlier configuration.
                         If _GetDefaultList = True Then
-                            _LastSelectedCurrentItem = CYSADEX.Business.Product.ProductFactory.GetProduct(_oc.OriginalOrderCode.SerieId, CYSADEX.Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.Current)
+                            _LastSelectedCurrentItem = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Business.Product.IProductFactory)().GetProduct(CInt(_oc.OriginalOrderCode.SerieId), systemOfUnits:=CYSADEX.Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.Current)
                         Else
                             _LastSelectedCurrentItem = _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag).GenericProductData.Business
                         End If
@@ -244,7 +244,7 @@ Partial Public Class ZonesAreasPanel
                     Else
                         Dim _CurrentCladdingTypeCode As String = _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag).CladdingType
                         Dim _SelectedSilencerType As String = _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag).SilencerType
-                        _LastSelectedCurrentItem = CYSADEX.Business.Product.ProductFactory.GetProduct(_oc.OriginalOrderCode.SerieId, CYSADEX.Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.Current)
+                        _LastSelectedCurrentItem = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Business.Product.IProductFactory)().GetProduct(CInt(_oc.OriginalOrderCode.SerieId), systemOfUnits:=CYSADEX.Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.Current)
                     End If
                     Dim _currentVMin As Int32 = _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag).SelectedVMin
                     Dim _currentVMax As Int32 = _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag).SelectedVMax
@@ -253,7 +253,7 @@ Partial Public Class ZonesAreasPanel
                     ' The zone has no controller under the selected tag yet, so the list starts
                     ' from the serie's default product.
                     _SetZoneData = True
-                    _LastSelectedCurrentItem = CYSADEX.Business.Product.ProductFactory.GetProduct(_oc.OriginalOrderCode.SerieId, CYSADEX.Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.Current)
+                    _LastSelectedCurrentItem = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Business.Product.IProductFactory)().GetProduct(CInt(_oc.OriginalOrderCode.SerieId), systemOfUnits:=CYSADEX.Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.Current)
 
                 End If
 

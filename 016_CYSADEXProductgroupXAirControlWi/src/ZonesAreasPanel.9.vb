@@ -220,7 +220,7 @@ Partial Public Class ZonesAreasPanel
     ''' </summary>
     Private Sub SetSelectedVolumeController(_s As IProduct)
         Try
-            Dim clonedProduct As IProduct = ProductFactory.GetClonedProduct(viewModel.CurrentItem)
+            Dim clonedProduct As IProduct = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Business.Product.IProductFactory)().GetClonedProduct(viewModel.CurrentItem)
             Dim productData As New GenericProductData(clonedProduct)
             Dim filter As ProductResultListFilterSilencersViewModel = CType(viewModel.Filter, ProductResultListFilterSilencersViewModel)
             ' An existing entry is updated in place only when a controller is already

@@ -54,6 +54,7 @@ Public Enum PriceType
     BasicPrice = BaseProduct
     Extern = Complete
     Standard = Complete
+    MaterialPurchase = Complete
 End Enum
 
 ''' <summary>
@@ -106,6 +107,7 @@ Public Enum PriceModification
     Normal = [Default]
     Value = [Default]
     Unit = [Default]
+    Gross = None
 End Enum
 
 ''' <summary>

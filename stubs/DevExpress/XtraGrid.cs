@@ -1525,6 +1525,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public bool GetRowExpanded(int rowHandle) => false;
         public void ExpandAllGroups() { }
         public void CollapseAllGroups() { }
+        public void CollapseGroupLevel(int level) { }
         public void ExpandGroupRow(int rowHandle) { }
         public void CollapseGroupRow(int rowHandle) { }
         public void ShowCustomization() { }
@@ -1618,6 +1619,7 @@ namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
         public int ColumnRowHeight { get; }
         public int CalcRowHeight(Graphics g, int rowHandle, int min, int level, bool useCache, GridColumn column) => view.RaiseCalcRowHeight(rowHandle, RowHeight);
         public int CalcRowHeight(Graphics g, int rowHandle, int level) => view.RaiseCalcRowHeight(rowHandle, RowHeight);
+        public int CalcRowHeight(Graphics g, int rowHandle, int min, int level) => view.RaiseCalcRowHeight(rowHandle, Math.Max(min, RowHeight));
         public GridCellInfo GetGridCellInfo(int rowHandle, GridColumn column)
         {
             var g = view.InnerGrid;

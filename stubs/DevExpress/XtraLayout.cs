@@ -119,6 +119,8 @@ namespace DevExpress.XtraLayout
         public LayoutVisibility Visibility { get => visibility; set { visibility = value; Changed(); } }
         public bool Visible => visibility == LayoutVisibility.Always || visibility == LayoutVisibility.OnlyInRuntime;
         public bool IsHidden => !Visible;
+        bool enabled = true;
+        public bool Enabled { get => enabled; set { enabled = value; foreach (var c in OwnedControls()) c.Enabled = value; } }
         public Utils.Padding Padding { get; set; } = new Utils.Padding(2);
         public Utils.Padding Spacing { get; set; }
         public virtual bool TextVisible { get => textVisible; set { textVisible = value; Changed(); } }
@@ -212,7 +214,10 @@ namespace DevExpress.XtraLayout
         public bool Expanded { get => expanded; set { if (expanded == value) return; expanded = value; Changed(); } }
         // Where the layout last placed the group (a collapsible group takes the height of its content).
         internal Rectangle Placed;
+        public event EventHandler Click;
+        internal void OnClick() => Click?.Invoke(this, EventArgs.Empty);
         public bool ExpandButtonVisible { get; set; }
+        public bool ShowTabPageCloseButton { get; set; }
         public ExpandButtonMode ExpandButtonMode { get; set; }
         public bool ExpandOnDoubleClick { get; set; }
         public GroupElementLocation ExpandButtonLocation { get; set; }
@@ -440,12 +445,14 @@ namespace DevExpress.XtraLayout
             c.Bounds = new Rectangle(cell.X, cell.Y + (cell.Height - ch) / 2, cell.Width, ch);
             c.Visible = visible && li.ContentVisible;
         }
-        // A click on the caption of a collapsible group expands or collapses it.
+        // A click on a group's caption raises its Click; a collapsible group expands or collapses first.
         protected override void OnMouseClick(MouseEventArgs e)
         {
             base.OnMouseClick(e);
-            var g = Items.OfType<LayoutGroup>().FirstOrDefault(i => i.ExpandButtonVisible && i.Visible && new Rectangle(i.Placed.X, i.Placed.Y, i.Placed.Width, Font.Height + 8).Contains(e.Location));
-            if (g != null) { g.Expanded = !g.Expanded; Invalidate(); }
+            var g = Items.OfType<LayoutGroup>().FirstOrDefault(i => i.Visible && new Rectangle(i.Placed.X, i.Placed.Y, i.Placed.Width, Font.Height + 8).Contains(e.Location));
+            if (g == null) return;
+            if (g.ExpandButtonVisible) { g.Expanded = !g.Expanded; Invalidate(); }
+            g.OnClick();
         }
         protected override void OnPaint(PaintEventArgs e)
         {

@@ -46,6 +46,8 @@ namespace DevExpress.XtraTab
         internal int HiddenIndex;
         public XtraTabPage() { UseVisualStyleBackColor = true; }
         public PageAppearance Appearance { get; } = new PageAppearance();
+        // A hidden page is out of the tab control's pages but still belongs to it.
+        public new Control Parent { get => (Control)OwnerInternal ?? base.Parent; set => base.Parent = value; }
         public bool PageEnabled { get => Enabled; set => Enabled = value; }
         public bool PageVisible
         {

@@ -46,5 +46,6 @@ Public Enum AccessStateSignature
     DisabledDynamic = UnSelectable
     Viable = Selectable
     AccessStateSignatureAvailable = Selectable
+    Shown = Selectable
 End Enum
 End Namespace
