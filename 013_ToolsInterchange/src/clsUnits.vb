@@ -393,6 +393,15 @@ Imports CYSADEX.Core.Extensions
         ThermalCapacity = Power
         Velocity3 = AirVelocity
         VelocityMs = AirVelocity
+        Unknown = None
+        cm = DistanceMeter
+        temp_diff = TemperatureAbsolute
+        heat_flux_density = CoolLoad
+        PacuPressurePa = AirPressureDrop
+        NoiseDezibel = SoundPowerLevel
+        AngleDeg = Angle
+        DELTA_T = TemperatureAbsolute
+        V_MEAN = AirVelocity
     End Enum
 
 #End Region

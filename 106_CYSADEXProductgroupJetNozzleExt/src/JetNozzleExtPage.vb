@@ -259,13 +259,13 @@ Public Class JetNozzleExtPage
       With Me.Data
 
 
-        Dim vEff As Double = TJN_Calculator.vEff(VolumeFlow, Aeff_PositionOrderCode)
+        Dim vEff As Double = TJN_Calculator.CalculateVelocityFromVolumeFlow(VolumeFlow, Aeff_PositionOrderCode)
 
         ' The order matters: L feeds y, H2 feeds H1, and H1 feeds the velocity and temperature
         ' results below.
-        .DistanceLCool = TJN_Calculator.L(.DistanceA.Value, .AlphaCool.Value)
+        .DistanceLCool = TJN_Calculator.CalculateInclinedLength(.DistanceA.Value, .AlphaCool.Value)
 
-        .DistanceYCool = TJN_Calculator.y(DeltaTCool, dEff_PositionOrderCode, .DistanceLCool, tRaum, VolumeFlow)
+        .DistanceYCool = TJN_Calculator.CalculateThermalRatio(DeltaTCool, dEff_PositionOrderCode, .DistanceLCool, tRaum, VolumeFlow)
         Dim distanceH2Cool = TJN_Calculator.getDistanceH2Cool(.DistanceA.Value, .DistanceLCool)
         Dim distanceH1Cool = TJN_Calculator.getDistanceH1Cool(.BlowingAgainstEachOther, .DistanceYCool, .DistanceH.Value + distanceH2Cool)
         .DistanceH1Cool = distanceH1Cool
@@ -274,10 +274,10 @@ Public Class JetNozzleExtPage
         ' added to the path the jet travels.
         Dim vLDistance As Double = If(.BlowingAgainstEachOther, .DistanceLCool, .DistanceLCool + distanceH1Cool)
 
-        .AirVelocityAtLCool = TJN_Calculator.vL(vEff, VolumeFlow, Aeff_PositionOrderCode, vLDistance) * AdjustmentFactorAirVelocity * .BobcupFactorAirVelocity
+        .AirVelocityAtLCool = TJN_Calculator.CalculateVelocityAtLength(vEff, VolumeFlow, Aeff_PositionOrderCode, vLDistance) * AdjustmentFactorAirVelocity * .BobcupFactorAirVelocity
         .DeltaTAtLCool = TJN_Calculator.DeltaTL(DeltaTCool, Aeff_PositionOrderCode, vLDistance) * AdjustmentFactorAirVelocity * .BobcupFactorAirVelocity
         .DeltaTAtH1Cool = TJN_Calculator.DeltaTH1(DeltaTCool, Aeff_PositionOrderCode, .DistanceLCool, distanceH1Cool) * AdjustmentFactorAirVelocity * .BobcupFactorAirVelocity
-        .AirVelocityAtH1Cool = TJN_Calculator.vH1(distanceH1Cool, .AirVelocityAtLCool)
+        .AirVelocityAtH1Cool = TJN_Calculator.CalculateVelocityAtHeightH1(distanceH1Cool, .AirVelocityAtLCool)
 
         .DistanceLHeat = TJN_Calculator.EvaluateL(DeltaTHeat, dEff_PositionOrderCode, tRaum, VolumeFlow, Math.Abs(.AlphaHeat.Value), .DistanceH.Value)
         ' Tooltips are reset on every run so a warning from an earlier input does not stay after
@@ -304,10 +304,10 @@ Public Class JetNozzleExtPage
           ' This needs DistanceLHeat from above, so keep it after the throw and any angle
           ' search.
           .DistanceLsHeat = TJN_Calculator.EvaluateLZenith(DeltaTHeat, dEff_PositionOrderCode, tRaum, VolumeFlow, .AlphaHeat.Value, .DistanceH.Value, .BobcupFactorAirVelocity, .DistanceLHeat, .DistanceH1sHeat)
-          .DistanceYHeat = TJN_Calculator.y(DeltaTHeat, dEff_PositionOrderCode, .DistanceLHeat, tRaum, VolumeFlow)
+          .DistanceYHeat = TJN_Calculator.CalculateThermalRatio(DeltaTHeat, dEff_PositionOrderCode, .DistanceLHeat, tRaum, VolumeFlow)
           .DistanceH1Heat = Me.Data.DistanceH.Value + .DistanceYHeat
           Dim vLDistanceHeat = If(.BlowingAgainstEachOther, .DistanceLHeat, .DistanceLHeat + .DistanceYHeat)
-          .AirVelocityAtLHeat = TJN_Calculator.vL(vEff, VolumeFlow, Aeff_PositionOrderCode, vLDistanceHeat) * AdjustmentFactorAirVelocity * .BobcupFactorAirVelocity
+          .AirVelocityAtLHeat = TJN_Calculator.CalculateVelocityAtLength(vEff, VolumeFlow, Aeff_PositionOrderCode, vLDistanceHeat) * AdjustmentFactorAirVelocity * .BobcupFactorAirVelocity
           .DeltaTAtLHeat = TJN_Calculator.DeltaTL(DeltaTHeat, Aeff_PositionOrderCode, vLDistanceHeat) * AdjustmentFactorAirVelocity * .BobcupFactorAirVelocity
         End If
 

@@ -1,0 +1,59 @@
+Imports System.IO
+Imports CYSADEX.Application.Controls.ProductTree
+Imports CYSADEX.Application.Forms
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Forms.Controls.ContentPanels
+Imports CYSADEX.Productgroup.JetNozzleExt.Data
+Imports Xunit
+
+Namespace JetNozzleExt
+
+    ''' <summary>
+    ''' The extended jet nozzles as the program joins them: the container built by the
+    ''' bootstrapper, the shipped database and a settings folder of the test's own.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class JetNozzleExtTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.TJN." & Guid.NewGuid().ToString("N"))
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        ''' <summary>
+        ''' The series chosen in the product tree opens its page, which computes the throws of
+        ''' the default nozzle: in cooling the inclined throw to the distance a, in heating the
+        ''' throw at which the warm jet, rising less than it bends down, reaches the floor.
+        ''' </summary>
+        <Fact>
+        Public Sub ProductTree_OpensTheJetNozzlePage_WithTheThrowsForCoolingAndHeating()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TJN")
+
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim data = Assert.IsType(Of JetNozzleExtData)(panel.DataObject)
+                Assert.Equal("TJN/250/V", data.OrderCodePresentation)
+                ' Cooling: a = 10 m at 30° gives 10 / cos 30° = 11.55 m; the cold jet drops 0.61 m on it.
+                Assert.Equal(11.547, data.DistanceLCool, 3)
+                Assert.Equal(-0.613, data.DistanceYCool, 3)
+                ' Heating (Δt 4 K, 15°, h 2.2 m): the warm jet rises and comes down after 9.07 m.
+                Assert.Equal(9.07, data.DistanceLHeat, 2)
+                Assert.Equal(18.04, data.DistanceLMax, 2)
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace
