@@ -56,7 +56,8 @@ Public Class SilencersVfcLayout
         If _refreshing Then Exit Sub
 
         _refreshing = True
-
+        ' A changed value of the model (such as its order code) refreshes the order-code buttons.
+        If Not String.IsNullOrEmpty(e.PropertyName) Then RaiseEvent RefreshOrderCodeButtons()
         _refreshing = False
 
     End Sub
