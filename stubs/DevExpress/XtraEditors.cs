@@ -72,7 +72,7 @@ namespace DevExpress.XtraEditors
     /// </summary>
     static class BindingRefresh
     {
-        internal static void Follow(Control control)
+        internal static void Follow(IBindableComponent control)
         {
             control.DataBindings.CollectionChanged += (s, e) =>
             {
@@ -83,9 +83,9 @@ namespace DevExpress.XtraEditors
                 notifying.PropertyChanged += (o, args) =>
                 {
                     var bound = binding.Control;
-                    if (bound == null || bound.IsDisposed) return;
+                    if (binding.BindableComponent == null || bound != null && bound.IsDisposed) return;
                     if (!string.IsNullOrEmpty(args.PropertyName) && args.PropertyName != member) return;
-                    if (bound.InvokeRequired) bound.BeginInvoke((Action)binding.ReadValue); else binding.ReadValue();
+                    if (bound != null && bound.InvokeRequired) bound.BeginInvoke((Action)binding.ReadValue); else binding.ReadValue();
                 };
             };
         }
@@ -937,7 +937,7 @@ namespace DevExpress.XtraEditors
     public class SimpleButton : Button
     {
         string toolTip;
-        public SimpleButton() { }
+        public SimpleButton() { BindingRefresh.Follow(this); }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
         public AppearanceObject AppearanceHovered { get; } = new AppearanceObject();

@@ -102,7 +102,7 @@ namespace DevExpress.XtraLayout
         Point location;
         bool textVisible = true;
         internal LayoutControl OwnerInternal;
-        public BaseLayoutItem() { }
+        public BaseLayoutItem() { XtraEditors.BindingRefresh.Follow(this); }
         public string Name { get; set; } = "";
         public virtual string Text { get => text; set { text = value ?? ""; Changed(); } }
         public string CustomizationFormText { get; set; }

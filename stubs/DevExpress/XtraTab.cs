@@ -143,7 +143,7 @@ namespace DevExpress.XtraTab
         public XtraTabPage SelectedTabPage
         {
             get => SelectedTab as XtraTabPage;
-            set { if (value != null && value.Parent == this) SelectedTab = value; }
+            set { if (value != null && value.Parent == this && base.TabPages.Contains(value)) SelectedTab = value; }
         }
         public int SelectedTabPageIndex { get => SelectedTabPage == null ? -1 : AllPages.IndexOf(SelectedTabPage); set { if (value >= 0 && value < AllPages.Count) SelectedTabPage = AllPages[value]; } }
         protected override void OnControlAdded(ControlEventArgs e)
