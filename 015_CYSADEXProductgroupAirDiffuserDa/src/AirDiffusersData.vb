@@ -379,6 +379,9 @@ Public Class AirDiffusersData
                 CalculateAcoustics.VolumeFlowMinMaxValue(sLTKey, AirDiffusersOrdercode.DPKey, eProductGroupType.Grid, dMin, dMax, FloorInstallation)
             Case eProductGroupType.VariableSupplyDiffusers
                 CalculateAcoustics.VolumeFlowMinMaxValue(sLTKey.Substring(0, sLTKey.Length - 2), AirDiffusersOrdercode.DPKey, eProductGroupType.Slot, dMin, dMax)
+            Case eProductGroupType.WallLouvers
+                If AeroDynamicRow() Is Nothing Then Return
+                CalculateAcoustics.VolumeFlowMinMaxValue(sLTKey, AirDiffusersOrdercode.DPKey, eProductGroupType.Linie, dMin, dMax)
             Case Else
                 If AeroDynamicRow() Is Nothing Then Return
                 CalculateAcoustics.VolumeFlowMinMaxValue(sLTKey.Substring(0, sLTKey.Length - 2), AirDiffusersOrdercode.DPKey, eProductGroupType.Drall, dMin, dMax)
@@ -417,6 +420,9 @@ Public Class AirDiffusersData
             SetLimits(_DistanceH1, row.VH1_BEST_H1, row.VH1_MIN_H1, row.VH1_MAX_H1, reset)
             SetLimits(_DistanceX, row.X_BEST, row.X_MIN, Double.NaN, reset)
             SetLimits(_DeltaT, Nothing, row.TMIN, row.TMAX, False)
+            ' A jet nozzle's height limits are those of its installation height above the occupied
+            ' zone.
+            If AirDiffusersOrdercode.ProductType = eProductGroupType.WallLouvers Then SetLimits(_DistanceH, row.VH1_BEST_H1, row.VH1_MIN_H1, row.VH1_MAX_H1, reset)
             If reset Then SingleRowArrangement = row.VH1_BEST_B.GetValueOrDefault(-1) = -1
         End If
 
@@ -430,6 +436,65 @@ Public Class AirDiffusersData
         If min.HasValue Then value.MinValue = min.Value
         value.MaxValue = If(max, Double.NaN)
         If reset AndAlso best.HasValue AndAlso best.Value >= 0 Then value.Value = best.Value
+    End Sub
+
+#End Region
+
+#Region "Jet nozzles"
+
+    ''' <summary>
+    ''' Results of a jet nozzle (DUK) for its operation, from the nozzle functions of the air
+    ''' diffuser library and the effective area of its aerodynamic data row: the cooling case
+    ''' searches the discharge angle at which the jet reaches the occupied zone with the project's
+    ''' maximum air velocity (isothermal with no temperature difference; at zero angle without a
+    ''' search), the horizontal heating case the angle at which the warm jet still reaches the
+    ''' occupied zone, the melnolial heating case the penetration depth. Pressure drop and sound
+    ''' power follow at the angles found: slots 0 and 1 (cooling, heating) on the spigot, 3 and 4
+    ''' mounted on the side of a duct. A case the operation does not calculate stays NaN.
+    ''' </summary>
+    Public Sub CalculateNozzles()
+        VH1 = Double.NaN : VL = Double.NaN : DTH1 = Double.NaN : DTL = Double.NaN : Induction = Double.NaN
+        Alpha_Cool = Double.NaN : DistanceH1_Cool = Double.NaN
+        Alpha_Heat = Double.NaN : VL_Heat = Double.NaN : DTL_Heat = Double.NaN : DistanceL_Heat = Double.NaN : DistanceLMax = Double.NaN
+        Dim row = AeroDynamicRow()
+        If row Is Nothing Then Return
+
+        Dim aeff As Double = row.A_EFF.Value
+        Dim volumeflow As Double = _AirVolumeflow.Value
+        Dim height, velocityH1, velocity, angle, differenceL, differenceH1, length, induct As Double
+        Select Case CoolHeatOperationID
+            Case CoolHeatOperation.Cooling, CoolHeatOperation.CoolingHeating, CoolHeatOperation.Isothermal, CoolHeatOperation.IsothermalZeroAngle
+                Dim settings As SettingsData = ServiceLocator.Current.GetInstance(Of ISettingsService)().GetSettings(Of SettingsData)(Nothing)
+                velocityH1 = If(settings Is Nothing, SettingsValues.DefaultMaxAirVelocity, settings.MaxAirVelocity)
+                If CoolHeatOperationID = CoolHeatOperation.IsothermalZeroAngle Then
+                    CalculateAeroDynamics.CalculateNozzlesCoolingCase(Not SingleRowArrangement, _DistanceA.Value, _DistanceB.Value, _DistanceH.Value, aeff, volumeflow, height, velocityH1, velocity, differenceL, differenceH1, length, induct)
+                Else
+                    CalculateAeroDynamics.CalculateNozzlesCoolingCase(Not SingleRowArrangement, _DistanceA.Value, _DistanceB.Value, _DistanceH.Value, If(CoolHeatOperationID = CoolHeatOperation.Isothermal, 0, _DeltaT.Value), aeff, volumeflow, height, velocityH1, velocity, angle, differenceL, differenceH1, length, induct)
+                End If
+                Alpha_Cool = angle * 180 / Math.PI
+                DistanceH1_Cool = height : VH1 = velocityH1 : VL = velocity : DTH1 = differenceH1 : DTL = differenceL : Induction = induct
+        End Select
+        Select Case CoolHeatOperationID
+            Case CoolHeatOperation.Heating_Horizontal, CoolHeatOperation.CoolingHeating
+                If Not CalculateAeroDynamics.CalculateNozzlesHeatingCase(_DistanceA.Value, _DistanceB.Value, _DistanceH.Value, _DeltaT_Heat.Value, aeff, volumeflow, velocity, angle, differenceL, length, induct) Then
+                    Alpha_Heat = angle * 180 / Math.PI
+                    VL_Heat = velocity : DTL_Heat = differenceL : DistanceL_Heat = length
+                End If
+            Case CoolHeatOperation.Heating_Melnolial
+                CalculateAeroDynamics.CalculateNozzlesHeatingMelnolialCase(AirDiffusersOrdercode.LTKey, volumeflow, _DeltaT_Heat.Value, aeff, length)
+                Alpha_Heat = 90
+                DistanceLMax = length
+        End Select
+
+        ' The nozzle's key names its version and size, e.g. "DUK-V-160".
+        Dim nozzleKey As String = String.Join("-", AirDiffusersOrdercode.Part(eOrderCodePart.Serie).Split("-"c).Take(2)) & "-" & AirDiffusersOrdercode.Part(eOrderCodePart.Sizes_Formats).Split("x"c)(0)
+        Dim acoustic = CalculateAcoustics.AcousticNozzles(nozzleKey, AirDiffusersOrdercode.DPKey, volumeflow, _V_DuctBefore.Value, _V_DuctAfter.Value, Alpha_Cool, Alpha_Heat, OrderCode.Query("E"))
+        For n As Integer = 0 To 5
+            Dim calculated As Boolean = Not Double.IsNaN(If(n Mod 3 = 0, Alpha_Cool, Alpha_Heat))
+            _Pressures(n) = If(calculated, acoustic.PressureDrop(n), Double.NaN)
+            _Levels(n) = If(calculated, acoustic.LWA(n), Double.NaN)
+            _NC(n) = If(calculated, acoustic.NoiseCriterion(n), Double.NaN)
+        Next
     End Sub
 
 #End Region
@@ -454,11 +519,18 @@ Public Class AirDiffusersData
             .Add("SupplyAir", GetType(Boolean))
         End With
 
-        Dim directions = {0, 3}.Where(Function(n) Not Double.IsNaN(_Pressures(n))).ToList()
+        ' A jet nozzle's columns are its cooling and its heating case; one that only heats has
+        ' values in the heating column alone.
+        Dim nozzle As Boolean = AirDiffusersOrdercode.ProductType = eProductGroupType.WallLouvers
+        Dim directions = {0, 3}.Where(Function(n) Not Double.IsNaN(_Pressures(n)) OrElse (nozzle AndAlso Not Double.IsNaN(_Pressures(n + 1)))).ToList()
         oneTable = directions.Count < 2
         For Each first As Integer In directions
             Dim supply As Boolean = (first = 0)
-            table.Rows.Add(translator.Translate("Damper settings"), "100%", "50%", "25%", Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, supply)
+            If nozzle Then
+                table.Rows.Add(translator.Translate("Operation"), translator.Translate("Cooling"), translator.Translate("Heating"), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, supply)
+            Else
+                table.Rows.Add(translator.Translate("Damper settings"), "100%", "50%", "25%", Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, supply)
+            End If
             table.Rows.Add("Δpt", Format(_Pressures, first, units, clsUnits.eUnit.AirPressureDrop, 0), Format(_Pressures, first, units, clsUnits.eUnit.AirPressureDrop, 1), Format(_Pressures, first, units, clsUnits.eUnit.AirPressureDrop, 2), Nothing, Nothing, Nothing, Nothing, Nothing, units.Unit(clsUnits.eUnit.AirPressureDrop), supply)
             table.Rows.Add("LWA", Format(_Levels, first, units, clsUnits.eUnit.SoundPowerLevel, 0), Format(_Levels, first, units, clsUnits.eUnit.SoundPowerLevel, 1), Format(_Levels, first, units, clsUnits.eUnit.SoundPowerLevel, 2), Nothing, Nothing, Nothing, Nothing, Nothing, units.Unit(clsUnits.eUnit.SoundPowerLevel), supply)
             table.Rows.Add("LWNC", Format(_NC, first, units, clsUnits.eUnit.LWNC, 0), Format(_NC, first, units, clsUnits.eUnit.LWNC, 1), Format(_NC, first, units, clsUnits.eUnit.LWNC, 2), Nothing, Nothing, Nothing, Nothing, Nothing, "", supply)

@@ -1412,13 +1412,15 @@ Public Class AirDiffusersOrdercode
     ''' <summary>
     ''' Extract for the extract versions ("A", for grilles the extract damper "AS"); otherwise the
     ''' discharge direction the series part names ("V" melnolial, "H" horizontal) or, without one,
-    ''' selectable. Grilles without the extract damper take supply and extract air.
+    ''' selectable. Grilles without the extract damper take supply and extract air; a jet nozzle,
+    ''' whose "A" is its spigot connection, is selectable.
     ''' </summary>
     Public ReadOnly Property Airdirection As Zalnero.eAirDirection
         Get
             If Me.ProductType = eProductGroupType.AirTerminals Then
                 Return If(Me.Query("AS"), Zalnero.eAirDirection.ExtractAir, Zalnero.eAirDirection.Both)
             End If
+            If Me.ProductType = eProductGroupType.WallLouvers Then Return Zalnero.eAirDirection.Selectable
             Select Case True
                 Case Me.Query("A")
                     Return Zalnero.eAirDirection.ExtractAir

@@ -22,6 +22,11 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
   ''' </summary>
   Const KeyDLQLAccessories = "DLQL-AB"
 
+  ''' <summary>
+  ''' Operation of a jet nozzle (cooling, heating, isothermal); its items follow CoolHeatOperation.
+  ''' </summary>
+  Private WithEvents cmbCoolHeatOperation As ComboBoxEdit
+
   Public Overrides ReadOnly Property Thumb() As System.Drawing.Bitmap
     Get
       Return My.Resources.AD_16
@@ -254,7 +259,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
     ' Extract air, or a selected extract tab, disables the spacing and temperature groups
     ' (grbInput 2 and 3) and hides the aerodynamic results. Special codes starting with "AIRNAMIC"
     ' keep those inputs enabled.
-    If ProductDataObject.AirDiffusersOrdercode.Airdirection = Global.Tools.Zalnero.eAirDirection.eAirExtract Or TabAcoustic.SelectedTabPage Is TabExtractAir Then
+    If (ProductDataObject.AirDiffusersOrdercode.Airdirection = Global.Tools.Zalnero.eAirDirection.eAirExtract Or TabAcoustic.SelectedTabPage Is TabExtractAir) AndAlso ProductDataObject.AirDiffusersOrdercode.ProductType <> eProductGroupType.AirDiffPendant Then
       If ProductDataObject.SpezialOrderCode.StartsWith("AIRNAMIC") = False Then
         ChangeStateOfInputControlsForExtractAir(2, False)
         ChangeStateOfInputControlsForExtractAir(3, False)
@@ -383,7 +388,9 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
 
     If Calculate = True Then
       Key = ProductDataObject.AirDiffusersOrdercode.DPKey
-      If Key.Length > 0 Then
+      If Key.Length > 0 AndAlso ProductDataObject.AirDiffusersOrdercode.ProductType = eProductGroupType.AirDiffPendant Then
+        ProductDataObject.CalculateNozzles()
+      ElseIf Key.Length > 0 Then
         Acoustic = [Lib].CalculateAcoustics.CalculateSeriesResult(ProductDataObject.AirDiffusersOrdercode.LTKey,
                     Key,
                     ProductDataObject.Volumeflow.Value,
@@ -426,17 +433,19 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
       ' Both markers NaN means there are neither supply nor extract values. This is the only
       ' branch that leaves tabPages empty, so the "Acoustic Data on request" label further down
       ' appears only in this case.
-      bErr = Double.IsNaN(ProductDataObject.Dp(3)) And Double.IsNaN(ProductDataObject.Dp(0))
+      ' A jet nozzle that only heats has its values in the heating slots 1 and 4.
+      Dim first As Integer = If(ProductDataObject.AirDiffusersOrdercode.ProductType = eProductGroupType.AirDiffPendant AndAlso Double.IsNaN(ProductDataObject.Dp(0)) AndAlso Double.IsNaN(ProductDataObject.Dp(3)), 1, 0)
+      bErr = Double.IsNaN(ProductDataObject.Dp(3 + first)) And Double.IsNaN(ProductDataObject.Dp(0 + first))
       If bErr Then
         ProductDataObject.AirDirection = eAirDirection.eAirDummy ' keine Luftrichtung
         TabSupplyAir.PageVisible = False
         TabExtractAir.PageVisible = False
-      ElseIf Double.IsNaN(ProductDataObject.Dp(3)) Then ' nur Zuluft vorhanden
+      ElseIf Double.IsNaN(ProductDataObject.Dp(3 + first)) Then ' nur Zuluft vorhanden
         TabSupplyAir.PageVisible = True
         TabExtractAir.PageVisible = False
         tabPages = {lsvAcousticSupplyAir}
         ProductDataObject.AirDirection = eAirDirection.eAirSupply
-      ElseIf Double.IsNaN(ProductDataObject.Dp(0)) Then
+      ElseIf Double.IsNaN(ProductDataObject.Dp(0 + first)) Then
         ' Air grilles with the AS option show both tabs even without supply values. LoadList then
         ' replaces the list on those tabs with "Acoustic data not available".
         If ProductDataObject.AirDiffusersOrdercode.ProductType = eProductGroupType.eAirGrill And
@@ -462,6 +471,9 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
         Select Case ProductDataObject.AirDiffusersOrdercode.ProductType
           Case eProductGroupType.eFloorSeries
             TabExtractAir.Text = $"{L.Translate("Extract air", True)} *1)"
+          Case eProductGroupType.AirDiffPendant
+            TabSupplyAir.Text = L.Translate("Spigot connection")
+            TabExtractAir.Text = L.Translate("Side duct mounted")
           Case Else
             TabExtractAir.Text = $"{L.Translate("Extract air", True)}"
         End Select
@@ -530,7 +542,12 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
     ci.Visible = True
 
     ' The header row depends on the damper option, and the branches are tested in this order:
-    If ordercode.Query("M") Or ordercode.Query("MN") Or ordercode.Serie = "XARTO" Then
+    If ProductDataObject.AirDiffusersOrdercode.ProductType = eProductGroupType.AirDiffPendant Then
+      ci.Columns(0).Text = L.Translate("Operation")
+      ci.Columns(1).Text = L.Translate("Cooling")
+      ci.Columns(2).Text = L.Translate("Heating")
+      ci.Columns(3).Text = ""
+    ElseIf ordercode.Query("M") Or ordercode.Query("MN") Or ordercode.Serie = "XARTO" Then
       ci.Columns(0).Text = L.Translate("Damper angle")
       ci.Columns(1).Text = "0" & Chr(176)
       ci.Columns(2).Text = "45" & Chr(176)
@@ -574,7 +591,17 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
         If ci Is lsvAcousticExtractAir Then ey = 3
         ' Values are written only while the request label for this list is hidden. The "not
         ' available" and "on request" branches above therefore suppress all numbers.
-        If lblRequest(i).Visible = False Then
+        If lblRequest(i).Visible = False AndAlso ProductDataObject.AirDiffusersOrdercode.ProductType = eProductGroupType.AirDiffPendant Then
+          ' A case that the nozzle's operation does not calculate stays empty.
+          For column As Integer = 1 To 3
+            Dim n As Integer = column - 1 + ey
+            ci.Items(0).SubItems(column).Text = If(column = 3 OrElse Double.IsNaN(.Dp(n)), "", (.Dp(n) * UnitConversion.Factor(clsUnits.eUnit.ePressure)).ToString(UnitConversion.Format(clsUnits.eUnit.ePressure)))
+            ci.Items(1).SubItems(column).Text = If(column = 3 OrElse Double.IsNaN(.LWA(n)), "", If(.LWA(n) < 15, "<15", .LWA(n).ToString("0")))
+            ci.Items(2).SubItems(column).Text = If(column = 3 OrElse Double.IsNaN(.NC(n)), "", If(.NC(n) < 9, "< 9", .NC(n).ToString("0")))
+          Next
+          ci.Items(0).SubItems(4).Text = UnitConversion.Unit(clsUnits.eUnit.ePressure)
+          ci.Items(1).SubItems(4).Text = UnitConversion.Unit(clsUnits.eUnit.eSoundPressure)
+        ElseIf lblRequest(i).Visible = False Then
           Dim sFactorDP As Double = UnitConversion.Factor(clsUnits.eUnit.ePressure)
           Dim sFormatDP As String = UnitConversion.Format(clsUnits.eUnit.ePressure)
 
@@ -717,7 +744,8 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
              eProductGroupType.eComfortDiffuserMelnolial,
              eProductGroupType.eFloorSeries,
              eProductGroupType.eAirGrill,
-             eProductGroupType.eGrill
+             eProductGroupType.eGrill,
+             eProductGroupType.AirDiffPendant
             .pnlInputVolumeFlow.Enabled = True
             .pnlInputDistances.Enabled = True
             .pnlInputTemperatures.Enabled = True
@@ -737,7 +765,8 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
              eProductGroupType.eComfortDiffuserMelnolial,
              eProductGroupType.eFloorSeries,
              eProductGroupType.eAirGrill,
-             eProductGroupType.eGrill
+             eProductGroupType.eGrill,
+             eProductGroupType.AirDiffPendant
           .pnlInputVolumeFlow.Enabled = False
           .pnlInputDistances.Enabled = False
           .pnlInputTemperatures.Enabled = False
@@ -860,6 +889,10 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
         ProductDataObject.SingleRowArrangement = bChecked
       Case eProductGroupType.eGrill
         ProductDataObject.CeilingEffect = bChecked
+      Case eProductGroupType.AirDiffPendant
+        ProductDataObject.SingleRowArrangement = bChecked
+        SetDirtyFlag()
+        UpdateDataDependences()
 
       Case eProductGroupType.eAirGrill
         ProductDataObject.CeilingEffect = bChecked
@@ -1013,6 +1046,12 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
         txtInputField(1).Titel = L.Translate("L")
         txtInputField(2).Titel = L.Translate("H")
         txtInputField(3).Titel = L.Translate("B")
+      Case eProductGroupType.AirDiffPendant
+        txtInputField(1).Titel = L.Translate("a")
+        txtInputField(2).Titel = L.Translate("h")
+        txtInputField(3).Titel = L.Translate("b")
+        txtInputField(7).Titel = L.Translate("v\k1\")
+        txtInputField(8).Titel = L.Translate("v\k2\")
       Case Else
         txtInputField(1).Titel = L.Translate("a")
         txtInputField(2).Titel = L.Translate("h\1\")
@@ -1031,7 +1070,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
       rbtBlowingTo(1).Text = L.Translate("Discharge to wall")
     End If
 
-    If DiffuserGroup <> eProductGroupType.eAirGrill Then
+    If DiffuserGroup <> eProductGroupType.eAirGrill AndAlso DiffuserGroup <> eProductGroupType.AirDiffPendant Then
       ' The whole Tag, numeric unit prefix included, goes through Translate. FormatLabel splits it
       ' at "|" and formats with "{0:%1}", so a translation must keep the "unit|" prefix and the
       ' placeholder.
@@ -1039,8 +1078,13 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
       lblDistanceLH1A.Tag = L.Translate(CInt(clsUnits.eUnit.eDistanceDuct).ToString & "|l = h\1\ + a/2 = {0:%1}")
     End If
 
-    grbInput(4).Visible = (DiffuserGroup = eProductGroupType.eGrill)
+    grbInput(4).Visible = (DiffuserGroup = eProductGroupType.eGrill Or DiffuserGroup = eProductGroupType.AirDiffPendant)
     Select Case DiffuserGroup
+      Case eProductGroupType.AirDiffPendant
+        chkInputComfortdata.Text = L.Translate("single row arrangement")
+        grbInput(4).Text = L.Translate("Operation")
+        ' In the order of CoolHeatOperation.
+        cmbCoolHeatOperation.Properties.Items.AddRange(New String() {L.Translate("Cooling"), L.Translate("Horizontal heating"), L.Translate("Melnolial heating"), L.Translate("Isothermal"), L.Translate("Isothermal") & " α = 0°", L.Translate("Cooling and heating")})
       Case eProductGroupType.eGrill
         chkInputComfortdata.Text = L.Translate("flush installation")
         grbInput(4).Text = L.Translate("Heating")
@@ -1059,7 +1103,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
         chkFloorInstallation.Text = L.Translate("floor installation")
     End Select
 
-    If DiffuserGroup = eProductGroupType.eGrill Then
+    If DiffuserGroup = eProductGroupType.eGrill Or DiffuserGroup = eProductGroupType.AirDiffPendant Then
       txtInputField(5).Titel = L.Translate("Δt\ZC\")
       txtInputField(6).Titel = L.Translate("Δt\ZH\")
     Else
@@ -1076,6 +1120,15 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
       lblResult(4).Text = L.Translate("B0.2")
       lblResult(5).Text = L.Translate("v\eff\(critical)")
       lblResult(6).Text = L.Translate("A\eff\")
+    ElseIf DiffuserGroup = eProductGroupType.AirDiffPendant Then
+      ' Cooling case (rows 0 to 5), horizontal heating (6 to 9), melnolial heating (10).
+      Dim titles = {"α\c\", "v\h1\", "Δt\h1\", "v\l\", "Δt\l\", "h\1\", "α\h\", "v\l,h\", "Δt\l,h\", "L\h\", "L\max\"}
+      Dim units = {clsUnits.eUnit.eAngle, clsUnits.eUnit.eVelocity, clsUnits.eUnit.eTemperatureDiff, clsUnits.eUnit.eVelocity, clsUnits.eUnit.eTemperatureDiff, clsUnits.eUnit.eDistanceDuct, clsUnits.eUnit.eAngle, clsUnits.eUnit.eVelocity, clsUnits.eUnit.eTemperatureDiff, clsUnits.eUnit.eDistanceDuct, clsUnits.eUnit.eDistanceDuct}
+      For i As Integer = 0 To titles.GetUpperBound(0)
+        lblResult(i).Text = L.Translate(titles(i))
+        lblResultDimension(i).Unit = units(i)
+        lblResultValue(i).Tag = units(i)
+      Next
     Else
       lblResult(0).Text = L.Translate("v\h1\")
       lblResult(1).Text = L.Translate("Δt\h1\")
@@ -1091,6 +1144,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
     Next
 
     Select Case DiffuserGroup
+      Case eProductGroupType.AirDiffPendant
       Case eProductGroupType.eAirGrill
         lblResultDimension(0).Unit = clsUnits.eUnit.eVelocity
         lblResultDimension(1).Unit = clsUnits.eUnit.eTemperatureDiff
@@ -1155,7 +1209,8 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
 
     If DiffuserGroup = DiffuserType Then Exit Sub
 
-    ReDim txtInputField(6)
+    ' A jet nozzle has the duct velocities in fields 7 and 8.
+    ReDim txtInputField(If(DiffuserGroup = eProductGroupType.AirDiffPendant, 8, 6))
     k = 0
 
     If DiffuserGroup = eProductGroupType.eFloorSeries Then
@@ -1207,7 +1262,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
       Case eProductGroupType.eAirGrill
         StartIndex = 1
         StopIndex = 3
-      Case eProductGroupType.eCeilingSeries
+      Case eProductGroupType.eCeilingSeries, eProductGroupType.AirDiffPendant
         StartIndex = 1
         StopIndex = 3
     End Select
@@ -1263,7 +1318,8 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
            eProductGroupType.eComfortDiffuserMelnolial,
            eProductGroupType.eFloorSeries,
            eProductGroupType.eGrill,
-           eProductGroupType.eCeilingSeries
+           eProductGroupType.eCeilingSeries,
+           eProductGroupType.AirDiffPendant
 
         chkInputComfortdata = New DevExpress.XtraEditors.CheckEdit()
         With chkInputComfortdata
@@ -1422,11 +1478,48 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
       tlpComfortDiffuser(1).RowStyles(2).Height = txtInputField(6).Bottom + 26
     End If
 
+    If DiffuserGroup = eProductGroupType.AirDiffPendant Then
+      ' The heating temperature difference, then the operation and the duct velocities before and
+      ' after a nozzle mounted on the side of a duct.
+      For k = 6 To 8
+        txtInputField(k) = New InputField(String.Format("{0}({1})", If(k = 6, "Temperature", "Velocity"), k),
+                                InputField.eInputFieldStyle.Standard,
+                                UnitConversion,
+                                If(k = 6, clsUnits.eUnit.eTemperature, clsUnits.eUnit.eVelocity),
+                                InputField.eLabelDimensions.eDisplayUnit,
+                                exclude, Nothing)
+        With txtInputField(k)
+          .Parent = If(k = 6, pnlInputTemperatures, pnlDischargeAngle)
+          .Dock = DockStyle.Top
+          .BringToFront()
+          .Name = String.Format("txtInputField({0})", k)
+          .Text = .Name
+          .PositivOnly = k > 6
+          AddHandler .Validating, AddressOf txtInputField_Validating
+          AddHandler .Validated, AddressOf txtInputField_Validated
+        End With
+        If k = 6 Then
+          cmbCoolHeatOperation = New ComboBoxEdit
+          With cmbCoolHeatOperation
+            .Parent = pnlDischargeAngle
+            .Dock = DockStyle.Top
+            .BringToFront()
+            .Properties.TextEditStyle = Global.DevExpress.XtraEditors.Controls.TextEditStyles.HideTextEditor
+            .Name = "cmbCoolHeatOperation"
+          End With
+        End If
+      Next
+      tlpComfortDiffuser(1).RowStyles(2).Height = txtInputField(6).Bottom + 26
+      ' The input group grows by the operation's group.
+      tlpComfortDiffuser(0).RowStyles(0).Height += txtInputField(8).Bottom
+    End If
+
     ' Only groups that use a control get its handler. The floor series check box has none, and
     ' UpdateDataDependences hides it.
     Select Case DiffuserGroup
       Case eProductGroupType.eComfortDiffuser,
-           eProductGroupType.eComfortDiffuserMelnolial
+           eProductGroupType.eComfortDiffuserMelnolial,
+           eProductGroupType.AirDiffPendant
         AddHandler chkInputComfortdata.CheckStateChanged, AddressOf chkInputComfortdata_CheckStateChanged
       Case eProductGroupType.eAirGrill
         AddHandler chkInputComfortdata.CheckStateChanged, AddressOf chkInputComfortdata_CheckStateChanged
@@ -1485,6 +1578,19 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
         ReDim lblEqualSign(j)
         ReDim lblResultValue(j)
         ReDim lblResultDimension(j)
+      Case eProductGroupType.AirDiffPendant
+        j = 10
+        ReDim lblResult(j)
+        ReDim BindX(j)
+        ReDim lblEqualSign(j)
+        ReDim lblResultValue(j)
+        ReDim lblResultDimension(j)
+        ' A row for each result; the rows of the cases the operation leaves out collapse.
+        tlpComfortDiffuser(2).RowStyles.Clear()
+        For Each row In lblResult
+          tlpComfortDiffuser(2).RowStyles.Add(New RowStyle(SizeType.AutoSize))
+        Next
+        tlpComfortDiffuser(2).RowCount = j + 1
       Case eProductGroupType.eAirGrill
         j = 6
         ReDim lblResult(j)
@@ -1939,6 +2045,18 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
         Me.txtInputField(2).DataBindings.Add(New System.Windows.Forms.Binding("txtMinMaxValue", Me.ComfortDiffuser_Binding, "DistanceH", False, System.Windows.Forms.DataSourceUpdateMode.Never))
         Me.txtInputField(3).DataBindings.Add(New System.Windows.Forms.Binding("txtMinMaxValue", Me.ComfortDiffuser_Binding, "DistanceB", False, System.Windows.Forms.DataSourceUpdateMode.Never))
 
+      Case eProductGroupType.AirDiffPendant
+        Dim inputs = {"DistanceA", "DistanceH", "DistanceB", Nothing, Nothing, "DeltaT_Heat", "V_DuctBefore", "V_DuctAfter"}
+        For i = 1 To 8
+          If inputs(i - 1) IsNot Nothing Then Me.txtInputField(i).DataBindings.Add(New System.Windows.Forms.Binding("txtMinMaxValue", Me.ComfortDiffuser_Binding, inputs(i - 1), False, System.Windows.Forms.DataSourceUpdateMode.Never))
+        Next
+        Dim results = {"Alpha_Cool", "VH1", "DTH1", "VL", "DTL", "DistanceH1_Cool", "Alpha_Heat", "VL_Heat", "DTL_Heat", "DistanceL_Heat", "DistanceLMax"}
+        For i = 0 To results.GetUpperBound(0)
+          BindX(i) = New Binding("Text", ComfortDiffuser_Binding, results(i), True, System.Windows.Forms.DataSourceUpdateMode.Never)
+          AddHandler BindX(i).Format, AddressOf FormatLabel
+          lblResultValue(i).DataBindings.Add(BindX(i))
+        Next
+
       Case Else
         Me.txtInputField(1).DataBindings.Add(New System.Windows.Forms.Binding("txtMinMaxValue", Me.ComfortDiffuser_Binding, "DistanceA", False, System.Windows.Forms.DataSourceUpdateMode.Never))
         Me.txtInputField(2).DataBindings.Add(New System.Windows.Forms.Binding("txtMinMaxValue", Me.ComfortDiffuser_Binding, "DistanceH1", False, System.Windows.Forms.DataSourceUpdateMode.Never))
@@ -2330,7 +2448,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
 
   Protected Overridable Sub TabAcoustic_SelectedIndexChanged(sender As Object, e As EventArgs)
 
-    If CType(sender, DevExpress.XtraTab.XtraTabControl).SelectedTabPage Is TabExtractAir Then
+    If CType(sender, DevExpress.XtraTab.XtraTabControl).SelectedTabPage Is TabExtractAir AndAlso ProductDataObject.AirDiffusersOrdercode.ProductType <> eProductGroupType.AirDiffPendant Then
       Select Case ProductDataObject.AirDiffusersOrdercode.ProductType
         Case Else
           ChangeStateOfInputControlsForExtractAir(2, False)
@@ -2466,6 +2584,33 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
 
         Case eProductGroupType.eSilenceSeries
 
+        Case eProductGroupType.AirDiffPendant
+          chkInputComfortdata.Visible = True
+          chkInputComfortdata.Checked = .SingleRowArrangement
+          ' The selection is set without its handler, which would mark the item dirty.
+          RemoveHandler cmbCoolHeatOperation.SelectedIndexChanged, AddressOf cmbCoolHeatOperation_SelectedIndexChanged
+          cmbCoolHeatOperation.SelectedIndex = .CoolHeatOperationID
+          AddHandler cmbCoolHeatOperation.SelectedIndexChanged, AddressOf cmbCoolHeatOperation_SelectedIndexChanged
+
+          Dim cooling As Boolean = .CoolHeatOperationID <> Data.CoolHeatOperation.Heating_Horizontal AndAlso .CoolHeatOperationID <> Data.CoolHeatOperation.Heating_Melnolial
+          Dim heating As Boolean = .CoolHeatOperationID = Data.CoolHeatOperation.Heating_Horizontal OrElse .CoolHeatOperationID = Data.CoolHeatOperation.CoolingHeating
+          txtInputField(5).Enabled = .CoolHeatOperationID = Data.CoolHeatOperation.Cooling OrElse .CoolHeatOperationID = Data.CoolHeatOperation.CoolingHeating
+          txtInputField(6).Enabled = Not cooling OrElse heating
+          ' The duct velocities count for a nozzle mounted on the side of a duct.
+          txtInputField(7).Visible = Not .OrderCode.Query("A")
+          txtInputField(8).Visible = Not .OrderCode.Query("A")
+          ' A single row of nozzles blows to the wall, so the velocity and the temperature
+          ' difference at h1 are those at l.
+          Dim rows = {cooling, cooling AndAlso Not .SingleRowArrangement, cooling AndAlso Not .SingleRowArrangement, cooling, cooling, cooling, heating, heating, heating, heating, .CoolHeatOperationID = Data.CoolHeatOperation.Heating_Melnolial}
+          ' The rows of the other cases collapse; their labels stay shown, as the names, painted
+          ' by hand, are not painted again on a resize.
+          lblEqualSign(4).Visible = True
+          lblResultDimension(4).Visible = True
+          For i As Integer = 0 To rows.GetUpperBound(0)
+            tlpComfortDiffuser(2).RowStyles(i) = If(rows(i), New RowStyle(SizeType.AutoSize), New RowStyle(SizeType.Absolute, 0))
+            lblResult(i).Invalidate()
+          Next
+
         Case Else
           chkInputComfortdata.Visible = False
           ' rbtBlowingTo exists only after a floor-series build, hence the guard.
@@ -2511,6 +2656,15 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
     UpdateControls()
   End Sub
 
+
+  Private Sub cmbCoolHeatOperation_SelectedIndexChanged(ByVal Sender As Object,
+                                                        ByVal e As System.EventArgs) Handles cmbCoolHeatOperation.SelectedIndexChanged
+    ProductDataObject.CoolHeatOperationID = CType(cmbCoolHeatOperation.SelectedIndex, Data.CoolHeatOperation)
+    SetDirtyFlag()
+    UpdateDataDependences()
+    UpdateControls()
+    SendProductDataChangedEvent(ProductDataObject, Nothing)
+  End Sub
 
   Private Sub picCeiling_Paint(ByVal Sender As Object,
                              ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -2567,6 +2721,8 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
             Case 5
               ccr = .DeltaT
           End Select
+        Case eProductGroupType.AirDiffPendant
+          ccr = {.Volumeflow, .DistanceA, .DistanceH, .DistanceB, ccr, .DeltaT, .DeltaT_Heat, .V_DuctBefore, .V_DuctAfter}(index)
         Case eProductGroupType.eComfortDiffuser,
              eProductGroupType.eComfortDiffuserMelnolial,
              eProductGroupType.eFloorSeries,

@@ -14,7 +14,8 @@ Imports Xunit
 Namespace AirDiffusers
 
     ''' <summary>
-    ''' The data sheet of a DLQL position, printed as File > Print prints the project: the report is
+    ''' The data sheets of a DLQL and a jet nozzle position, printed as File > Print prints the
+    ''' project: the report is
     ''' built by LLReportFactory up to the hidden licence placeholder, and prints from there through
     ''' the List &amp; Label stand-in to its export file.
     ''' </summary>
@@ -70,6 +71,35 @@ Namespace AirDiffusers
                 Assert.Contains("layoutValues.Text = a = 3000 mm, x = 1000 mm, L = 2000 mm", text)
                 Assert.Contains("  ResultTable.par1 = 40", text)
                 Assert.Contains("  OCOptionsTable.Text = Square front", text)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A jet nozzle's data sheet: its inputs, the cooling and the heating case side by side and
+        ''' its sound on the spigot for both.
+        ''' </summary>
+        <Fact>
+        Public Sub TheJetNozzleDataSheet_PrintsTheCoolingAndTheHeatingCase()
+            Using form As New MainForm()
+                ' The series' default code, as the product tree opens it.
+                Dim data As New JetNozzlesData("DUK-V-A/160/0/P0/0/RAL 9010") With {.CoolHeatOperationID = CoolHeatOperation.CoolingHeating}
+                data.CalculateNozzles()
+                Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim project = projectService.CreateProjectItem("Sports hall")
+                projectService.CreateProductItem(project.Id, "Hall", 6, data)
+                Dim datas = projectService.GetData().OfType(Of IProductData)().Cast(Of IData)().ToDictionary(Function(d) d.GetHashCode(), Function(d) d)
+
+                Assert.Throws(Of FormatException)(Function() LLReportFactory.GetPositionsReport(LicensingInfo, projectService.GetProjectInfo(project), datas, False))
+                Reports.Positions.StartPrinting(PrintOptions.Standard, IntPtr.Zero)
+
+                Dim text = PrintedText().Replace(vbCrLf, vbLf)
+                Assert.Contains("  Project.Text = DUK-V-A/160/0/P0/0/RAL 9010", text)
+                Assert.Contains("InputDataTable.Parameter = Discharging:" & vbLf & "  InputDataTable.Value = towards each other", text)
+                ' The discharge angles and the throw the nozzle functions found for both cases.
+                Assert.Contains("DataTable.Parameter = Discharge angle α:" & vbLf & "  DataTable.Value1 = 7 °" & vbLf & "  DataTable.Value2 = 21 °", text)
+                Assert.Contains("DataTable.Parameter = Air velocity v{H1}:" & vbLf & "  DataTable.Value1 = 0.15 m/s", text)
+                Assert.Contains("DataTable.Parameter = Distance L:" & vbLf & "  DataTable.Value1 = " & vbLf & "  DataTable.Value2 = 8491 mm", text)
+                Assert.Contains("ResultTable.Name = L{WA}" & vbLf & "  ResultTable.par1 = 20" & vbLf & "  ResultTable.par2 = 21", text)
             End Using
         End Sub
 
