@@ -135,6 +135,9 @@ Public Class ProductPage
 
     Protected Overridable Sub InitializeResultLeftControl()
 
+        ' Row 1 takes the results; the split container stays hidden and leaves the grid, since
+        ' Mono's table layout keeps a cell for a hidden control.
+        TableLayoutPanel.Controls.Remove(SplitContainerCtrl)
         Dim resultLeftControl As Control = CreateResultLeftControl()
 
         If resultLeftControl IsNot Nothing Then TableLayoutPanel.Controls.Add(resultLeftControl, 0, 1)

@@ -149,6 +149,9 @@ Public Class JetNozzleExtPage
     Me.resultAcoustic.Name = Trans_Service.Translate("Acoustic result")
     Me.resultAcoustic.Location = New System.Drawing.Point(3, 3)
 
+    ' The page builds this control again on every order-code change, so the tables start empty.
+    _AcousticResultTableAxial.Reset()
+    _AcousticResultTableBranch.Reset()
     ' The first and last columns have blank headers of different length because a DataTable
     ' needs unique column names.
     _AcousticResultTableAxial.Columns.Add(" ")

@@ -54,6 +54,40 @@ Namespace JetNozzleExt
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The data sheet of the opened nozzle, built as 104's Report.PrintPage builds it behind
+        ''' the licence line, printed to a text export through the List &amp; Label stand-in.
+        ''' </summary>
+        <Fact>
+        Public Sub DataSheet_PrintsTheThrowsOfTheNozzle()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TJN")
+                Dim data = DirectCast(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject, JetNozzleExtData)
+                Dim report = DirectCast(data.GetPrintObject(), CYSADEX.Core.ProductData.ProductDataDetailReportBase)
+
+                Using ll As New evrilix.ListLabel23.ListLabel()
+                    report.PreDefineLLVariables(ll)
+                    report.LLDefineDataForPrint(ll, False)
+                    ll.Core.LlPrintWithBoxStart(evrilix.ListLabel23.LlProject.List, "TJN.lst", evrilix.ListLabel23.LlPrintMode.Export, evrilix.ListLabel23.LlBoxType.None, IntPtr.Zero, "")
+                    ll.Core.LlPrintSetOptionString(evrilix.ListLabel23.LlPrintOptionString.Export, "TXT")
+                    ll.Core.LlXSetParameter(evrilix.ListLabel23.LlExtensionType.Export, "TXT", "Export.Path", _settingsHome)
+                    ll.Core.LlXSetParameter(evrilix.ListLabel23.LlExtensionType.Export, "TXT", "Export.File", "TJN.txt")
+                    report.LLDeclareDiagramTables(ll, True)
+                    ll.Core.LlPrint()
+                    report.LLPrintDiagramTables(ll, True)
+                    report.LLPrintTables(ll, True)
+                    ll.Core.LlPrintEnd(0)
+                End Using
+
+                Dim sheet = File.ReadAllText(Path.Combine(_settingsHome, "TJN.txt"))
+                ' Cooling: the drop height H1 and the jet velocity there; heating: the velocity at L.
+                Assert.Contains("DataTable.Value1 = 7.36 m" & vbLf, sheet)
+                Assert.Contains("DataTable.Value1 = 0.72 m/s", sheet)
+                Assert.Contains("DataTable.Value2 = 1.47 m/s", sheet)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
