@@ -50,7 +50,7 @@ Partial Public Class FieldModulesPanel
     ''' button is enabled only when the sender's tag differs from the stored system. The postal
     ''' code check runs only for the checked button while the group is visible.
     ''' </summary>
-    Private Sub rbtnELNOLORSystem_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub rbtnELNOLORSystem_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles rbtnELNOLORSystemClassic.CheckedChanged, rbtnELNOLORSystemXCube.CheckedChanged, rbtnELNOLORSystemEasyControl.CheckedChanged
 
         If _BindingData.SelectedELNOLORSystem = CInt(CType(sender, RadioButton).Tag) Then
             btnApplyTroxnetSystem.Enabled = False
@@ -79,7 +79,7 @@ Partial Public Class FieldModulesPanel
         End If
 
     End Sub
-    Private Sub txeWithSpringReturnAttenuator_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txeWithSpringReturnAttenuator_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txeWithSpringReturnAttenuator.Validated
         ChangeASIPower()
     End Sub
 
@@ -88,7 +88,7 @@ Partial Public Class FieldModulesPanel
     ''' -1) gives an error, and tag 1 in the DE market with zone 0 gives an error. Only then is
     ''' the user asked to confirm. The selection is stored only on Yes.
     ''' </summary>
-    Private Sub btnApplyTroxnetSystem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnApplyTroxnetSystem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApplyTroxnetSystem.Click
         If _BindingData.TotalModuleCount = 0 Then
             DevExpress.XtraEditors.XtraMessageBox.Show(Translate("ELNOLORMsgNoModulesSelected"), "INFO", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
@@ -184,7 +184,7 @@ Partial Public Class FieldModulesPanel
     ''' Leaving the field empty puts "JALLEDOR" back, so the name is never blank after focus
     ''' leaves.
     ''' </summary>
-    Private Sub txeName_LostFocus(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub txeName_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles txeName.LostFocus
         If txeName.Text = "" Then
             txeName.Text = "JALLEDOR"
         End If

@@ -67,25 +67,29 @@ namespace DevExpress.XtraEditors
     }
 
     /// <summary>
-    /// Reads a bound value again when its source reports that the property changed: Mono's
-    /// bindings do not follow INotifyPropertyChanged, which the project's view models raise.
+    /// Reads a bound value again when its source reports that a property changed: Mono's
+    /// bindings do not follow INotifyPropertyChanged, which the project's view models raise. As in
+    /// .NET, a change of any property that something is bound to reads every binding of that
+    /// source again.
     /// </summary>
     static class BindingRefresh
     {
-        internal static void Follow(IBindableComponent control)
+        static readonly System.Runtime.CompilerServices.ConditionalWeakTable<object, HashSet<string>> boundMembers = new System.Runtime.CompilerServices.ConditionalWeakTable<object, HashSet<string>>();
+        internal static void Follow(IBindableComponent component)
         {
-            control.DataBindings.CollectionChanged += (s, e) =>
+            component.DataBindings.CollectionChanged += (s, e) =>
             {
                 if (e.Action != CollectionChangeAction.Add || !(e.Element is Binding binding)) return;
                 var source = binding.DataSource is BindingSource bindingSource ? bindingSource.DataSource : binding.DataSource;
                 if (!(source is INotifyPropertyChanged notifying)) return;
-                string member = binding.BindingMemberInfo.BindingMember;
+                var members = boundMembers.GetOrCreateValue(source);
+                members.Add(binding.BindingMemberInfo.BindingMember);
                 notifying.PropertyChanged += (o, args) =>
                 {
-                    var bound = binding.Control;
-                    if (binding.BindableComponent == null || bound != null && bound.IsDisposed) return;
-                    if (!string.IsNullOrEmpty(args.PropertyName) && args.PropertyName != member) return;
-                    if (bound != null && bound.InvokeRequired) bound.BeginInvoke((Action)binding.ReadValue); else binding.ReadValue();
+                    var bound = binding.BindableComponent;
+                    if (bound == null || (bound as Control)?.IsDisposed == true) return;
+                    if (!string.IsNullOrEmpty(args.PropertyName) && !members.Contains(args.PropertyName)) return;
+                    if (bound is Control control && control.InvokeRequired) control.BeginInvoke((Action)binding.ReadValue); else binding.ReadValue();
                 };
             };
         }

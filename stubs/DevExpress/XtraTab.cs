@@ -1,11 +1,13 @@
 // Stand-in for DevExpress WinForms 22.2: DevExpress.XtraTab. XtraTabControl and XtraTabPage derive
-// from TabControl and TabPage and raise the page-change events.
+// from TabControl and TabPage and raise the page-change events. A hidden page leaves the tabs, as a
+// TabControl shows each of its children as a tab, and keeps its control as its parent.
 using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using DevExpress.LookAndFeel;
 using DevExpress.Utils;
@@ -58,7 +60,7 @@ namespace DevExpress.XtraTab
                 pageVisible = value;
                 var owner = OwnerInternal ?? TabControl;
                 if (owner == null) return;
-                if (!value) { HiddenIndex = owner.AllPages.IndexOf(this); owner.BaseRemove(this); }
+                if (!value) { HiddenIndex = owner.AllPages.IndexOf(this); owner.BaseRemove(this); owner.KeepHidden(this); }
                 else owner.BaseInsert(this);
             }
         }
@@ -80,9 +82,9 @@ namespace DevExpress.XtraTab
         public XtraTabPage this[int index] => owner.AllPages[index];
         public XtraTabPage Add() { var p = new XtraTabPage(); Add(p); return p; }
         public XtraTabPage Add(string text) { var p = new XtraTabPage { Text = text }; Add(p); return p; }
-        public void Add(XtraTabPage page) { if (owner.AllPages.Contains(page)) return; page.OwnerInternal = owner; owner.AllPages.Add(page); if (page.PageVisible) owner.BaseInsert(page); }
+        public void Add(XtraTabPage page) { if (owner.AllPages.Contains(page)) return; page.OwnerInternal = owner; owner.AllPages.Add(page); if (page.PageVisible) owner.BaseInsert(page); else owner.KeepHidden(page); }
         public void AddRange(XtraTabPage[] pages) { foreach (var p in pages) Add(p); }
-        public void Insert(int index, XtraTabPage page) { page.OwnerInternal = owner; owner.AllPages.Insert(Math.Min(index, owner.AllPages.Count), page); if (page.PageVisible) owner.BaseInsert(page); }
+        public void Insert(int index, XtraTabPage page) { page.OwnerInternal = owner; owner.AllPages.Insert(Math.Min(index, owner.AllPages.Count), page); if (page.PageVisible) owner.BaseInsert(page); else owner.KeepHidden(page); }
         public void Remove(XtraTabPage page) { if (!owner.AllPages.Remove(page)) return; owner.BaseRemove(page); }
         public void RemoveAt(int index) => Remove(this[index]);
         public void Clear() { owner.AllPages.Clear(); owner.BaseClear(); }
@@ -180,6 +182,14 @@ namespace DevExpress.XtraTab
         }
         internal void BaseRemove(XtraTabPage page) { if (base.TabPages.Contains(page)) base.TabPages.Remove(page); }
         internal void BaseClear() { base.TabPages.Clear(); lastSelected = null; }
+        static readonly FieldInfo parentField = typeof(Control).GetField("parent", BindingFlags.Instance | BindingFlags.NonPublic);
+        /// <summary>The hidden page stays this control's child, as DevExpress keeps it, without a tab.</summary>
+        internal void KeepHidden(XtraTabPage page) => parentField.SetValue(page, this);
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing) foreach (var page in AllPages.Where(p => !p.PageVisible).ToList()) page.Dispose();
+            base.Dispose(disposing);
+        }
         public XtraTabHitInfo CalcHitInfo(Point point)
         {
             var hi = new XtraTabHitInfo();
