@@ -11,7 +11,7 @@ Imports CYSADEX.Data.Models
 ''' </summary>
 Public Module SpecialContolBoxStuff
     ''' <summary>
-    ''' Returns power supplies whose Sort column equals _sFilter exactly. The inner AndCondition
+    ''' Returns power supplies whose identifier equals _sFilter exactly. The inner AndCondition
     ''' holds only that one condition.
     ''' </summary>
     Public Function GetJalleDorFilteredPowerSupply(_sFilter As String) As List(Of ELNOLOR_AccessoriesLegacy)
@@ -19,7 +19,7 @@ Public Module SpecialContolBoxStuff
         Dim _whereCondition As IWhereCondition = New AndCondition(New IWhereCondition() {
                                 New EqualCondition(ELNOLOR_AccessoriesLegacy.Column.Type, "power_supply"),
                                 New AndCondition(New IWhereCondition() {
-                                                    New EqualCondition(ELNOLOR_AccessoriesLegacy.Column.Sort, _sFilter)
+                                                    New EqualCondition(ELNOLOR_AccessoriesLegacy.Column.identifier, _sFilter)
                                                  })
                                 })
 
@@ -30,7 +30,7 @@ Public Module SpecialContolBoxStuff
     End Function
 
     ''' <summary>
-    ''' Returns all power supplies, without the Sort filter of GetJalleDorFilteredPowerSupply.
+    ''' Returns all power supplies, without the identifier filter of GetJalleDorFilteredPowerSupply.
     ''' </summary>
     Public ReadOnly Property GetJalleDorPowerSupply As List(Of ELNOLOR_AccessoriesLegacy)
         Get

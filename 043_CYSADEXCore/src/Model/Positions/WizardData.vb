@@ -34,6 +34,7 @@ Namespace Model.Positions
         ''' returns unique ID for every wizard data
         ''' </summary>
         ''' <value>Wizard unique Id.</value>
+        <DataMember()>
         Public Property Id As Guid Implements IData.Id
 
         ''' <summary>
@@ -151,7 +152,7 @@ Namespace Model.Positions
         End Property
 
         ''' <summary>
-        ''' Not a DataMember, like Id, so its value is not kept through data-contract serialization.
+        ''' Not a DataMember, so its value is not kept through data-contract serialization.
         ''' </summary>
         Public Property WizardData As Object Implements IData.WizardData
 

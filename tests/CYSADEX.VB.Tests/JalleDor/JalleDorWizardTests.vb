@@ -1,0 +1,184 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports CommonServiceLocator
+Imports CYSADEX.Application.Forms
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Forms.Controls.ContentPanels
+Imports CYSADEX.Core.Forms.Controls.MediaViewer
+Imports CYSADEX.Core.Model.Positions
+Imports CYSADEX.Core.Model.Projects
+Imports CYSADEX.Core.Services
+Imports CYSADEX.Productgroup.JalleDor.Common
+Imports CYSADEX.Productgroup.JalleDor.Wizards
+Imports DevExpress.XtraEditors
+Imports Xunit
+
+Namespace JalleDor
+
+    ''' <summary>
+    ''' The JALLEDOR wizard, opened from the main window's Wizards menu as the container registers
+    ''' it, over the ELNOLOR series and accessories of the shipped database; message boxes are
+    ''' answered as the user answers them.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class JalleDorWizardTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.JalleDor." & Guid.NewGuid().ToString("N"))
+        Private ReadOnly _messages As New List(Of String)
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        ''' <summary>
+        ''' Ten fusible links and four spring-return actuators at postcode 70 on the classic system:
+        ''' the standard configuration takes one control box, Ethernet-linked with one I/O module; a
+        ''' double controller changes its order code and photo; finishing adds the field modules and
+        ''' the box to the project, which is saved and opened again with the wizard's values.
+        ''' </summary>
+        <Fact>
+        Public Sub TheClassicSystem_GivesItsControlBox_AndItsPositionsAreAddedToTheProject()
+            Dim projectFile = Path.Combine(_settingsHome, "jalledor.txpx")
+            Using form As New MainForm(), answers = Answering(DialogResult.Yes)
+                Dim wizard = OpenWizard(form)
+                TypeValue(wizard, "txeFusibleLinkOneSwitch", 10)
+                TypeValue(wizard, "txeWithSpringReturnAttenuator", 4)
+                TypeValue(wizard, "txeZipCode", "70")
+                ApplySystem(wizard, "rbtnELNOLORSystemClassic")
+                Assert.Equal({"Field modules", "Standard control boxes and components", "Special control boxes", "Cables and accessories", "Results"}, VisiblePages(wizard).Select(Function(p) p.Text))
+
+                ' The standard configuration, linked over Ethernet.
+                Dim page = SelectPage(wizard, "Standard control boxes and components")
+                Assert.Equal("Create the standard configuration of control boxes?", _messages(1))
+                Dim box = DirectCast(wizard.BindingData.ControlBoxDataSource.Single(), ControlBoxData)
+                Assert.Equal({"1 x ELNOLOR-SVC02MBR", "1 x ELNOLOR-A1412   ", "1 x ELNOLOR-A1258", "1 x ELNOLOR-Z0094"}, {box.ControlBox, box.Controller, box.ASiNetzteil, box.Relaymodule})
+
+                ' The box, chosen in the list, with a double controller and one I/O module: the
+                ' photo and, applied, the box's order code follow the choice.
+                Dim boxes = DirectCast(DirectCast(page.Controls.Find("gridBoxesAndComponents", True).Single(), DevExpress.XtraGrid.GridControl).MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                boxes.FocusedRowHandle = DevExpress.XtraGrid.GridControl.InvalidRowHandle
+                boxes.FocusedRowHandle = 0
+                Dim relays = DirectCast(page.Controls.Find("lueSCBRelayModule", True).Single(), LookUpEdit)
+                relays.EditValue = DirectCast(relays.Properties.DataSource, IEnumerable(Of RelayOptionItem)).Single(Function(r) r.Number = 1)
+                Dim controller = DirectCast(page.Controls.Find("lueSCBController", True).Single(), LookUpEdit)
+                controller.EditValue = DirectCast(controller.Properties.DataSource, IEnumerable(Of ControllerNumberItem)).Single(Function(c) c.ControllerNumber = ControllerNumber.Double)
+                Dim photo = DirectCast(page.Controls.Find("mevSCBProduct", True).Single(), MediaViewer).Media.Cast(Of CYSADEX.Core.Model.Media.MediaItem)().Single()
+                Assert.Equal("ELNOLOR-SVC04MBR", photo.PhotoKey)
+                Assert.NotNull(photo.ImageSmall)
+                DirectCast(page.Controls.Find("btnSCBApply", True).Single(), Button).PerformClick()
+                Assert.Equal("1 x ELNOLOR-SVC04MBR", wizard.BindingData.ControlBoxDataSource.Single().ControlBox)
+
+                DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim added = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single()
+                Assert.Equal({"AS-EP x3", "AS-EM (ZA07) x4", "ELNOLOR-SVC04MBR x1"}, Positions(added).Take(3))
+
+                projects.SaveProject(New FileInfo(projectFile))
+                projects.LoadProject(New FileInfo(projectFile))
+                Dim loaded = projects.GetDataById(Of MainWizardData)(added.Id)
+                Assert.Equal({10, 4, 70}, {loaded.FusibleLinkOneSwitch, loaded.WithSpringReturnAttenuator, CInt(loaded.ZipCode)})
+                Assert.Equal(MainWizardData.eSelectedELNOLORSystem.classic, loaded.SelectedELNOLORSystem)
+                Assert.Equal("1 x ELNOLOR-SVC04MBR", loaded.FentarioNetMainComponents.Single().ControlBox)
+                Assert.Equal(Positions(added), Positions(projects.GetItemById(added.Id)))
+            End Using
+        End Sub
+
+        ''' <summary>The classic system without the postcode of the site is refused with its message.</summary>
+        <Fact>
+        Public Sub TheClassicSystem_WithoutAPostcode_IsRefused()
+            Using form As New MainForm(), answers = Answering(DialogResult.Yes)
+                Dim wizard = OpenWizard(form)
+                TypeValue(wizard, "txeWithSpringReturnAttenuator", 4)
+                ApplySystem(wizard, "rbtnELNOLORSystemClassic")
+
+                Assert.Equal("JALLEDOR classic needs the postcode of the site.", _messages.Single())
+                Assert.Equal("JALLEDOR classic needs the postcode of the site.", DirectCast(wizard.Controls.Find("txeZipCode", True).Single(), TextEdit).ErrorText)
+                Assert.Equal(MainWizardData.eSelectedELNOLORSystem.none, wizard.BindingData.SelectedELNOLORSystem)
+                Assert.Equal({"Field modules"}, VisiblePages(wizard).Select(Function(p) p.Text))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A control box's order code follows its cross-linking, controller and I/O modules; the
+        ''' power supplies follow the drive supply, two for a double controller.
+        ''' </summary>
+        <Theory>
+        <InlineData(CrossLinking.DP, True, ControllerNumber.Single, 1, "2 x ELNOLOR-SVC02DPR", "2 x ELNOLOR-A1258")>
+        <InlineData(CrossLinking.DP, False, ControllerNumber.Double, 2, "2 x ELNOLOR-SVC03DPRR", "4 x ELNOLOR-A1256")>
+        <InlineData(CrossLinking.Ethernet, False, ControllerNumber.Double, 0, "2 x ELNOLOR-SVC01MB", "4 x ELNOLOR-A1256")>
+        Public Sub AControlBox_TakesItsOrderCodeFromLinkingControllerAndModules(linking As CrossLinking, driveSupply As Boolean, controller As ControllerNumber, modules As Integer, orderCode As String, powerSupplies As String)
+            Dim box As New ControlBoxData(linking, driveSupply, controller, modules, 2)
+            Assert.Equal(orderCode, box.ControlBox)
+            Assert.Equal(powerSupplies, box.ASiNetzteil)
+            Assert.Equal(If(modules = 0, "", (2 * modules) & " x ELNOLOR-Z0094"), box.Relaymodule)
+        End Sub
+
+        ''' <summary>Wizards > JALLEDOR wizard, as the user opens it.</summary>
+        Private Shared Function OpenWizard(form As MainForm) As WizardPanel
+            form.Show()
+            Dim wizards = DirectCast(GetType(MainForm).GetProperty("mnuWizard", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), DevExpress.XtraBars.BarSubItem)
+            Dim item = wizards.ItemLinks.Cast(Of DevExpress.XtraBars.BarItemLink)().Single(Function(l) CStr(l.Item.Tag) = "JalleDor").Item
+            Assert.Equal("JALLEDOR wizard", item.Caption)
+            item.PerformClick()
+            Return Descendants(form).OfType(Of WizardPanel)().Single()
+        End Function
+
+        ''' <summary>Types a value into the field and leaves it.</summary>
+        Private Shared Sub TypeValue(panel As Control, name As String, value As Object)
+            Dim edit = DirectCast(panel.Controls.Find(name, True).Single(), TextEdit)
+            edit.EditValue = value
+            edit.DataBindings("EditValue").WriteValue()
+            GetType(Control).GetMethod("OnValidated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(edit, {EventArgs.Empty})
+        End Sub
+
+        Private Shared Sub ApplySystem(wizard As WizardPanel, system As String)
+            DirectCast(wizard.Controls.Find(system, True).Single(), RadioButton).Checked = True
+            DirectCast(wizard.Controls.Find("btnApplyTroxnetSystem", True).Single(), Button).PerformClick()
+        End Sub
+
+        Private Shared Function VisiblePages(wizard As WizardPanel) As IEnumerable(Of DevExpress.XtraTab.XtraTabPage)
+            Return DirectCast(wizard.Controls.Find("tcWizardPages", True).Single(), DevExpress.XtraTab.XtraTabControl).TabPages.Where(Function(p) p.PageVisible)
+        End Function
+
+        Private Shared Function SelectPage(wizard As WizardPanel, title As String) As Control
+            Dim page = VisiblePages(wizard).Single(Function(p) p.Text = title)
+            page.TabControl.SelectedTabPage = page
+            Return page.Controls(0)
+        End Function
+
+        ''' <summary>The product positions below the item, with their quantities, in the project's order.</summary>
+        Private Shared Function Positions(item As AbstractItem) As IEnumerable(Of String)
+            Return item.Items.OfType(Of AbstractItem)().SelectMany(Function(child) If(TypeOf child Is ProductItem, {child.Title & " x" & DirectCast(child, ProductItem).Quantity}, Positions(child))).ToList()
+        End Function
+
+        ''' <summary>Answers each message box as the user does, and keeps its text.</summary>
+        Private Function Answering(answer As DialogResult) As Timer
+            Dim closer As New Timer With {.Interval = 100}
+            AddHandler closer.Tick, Sub()
+                                        For Each box In System.Windows.Forms.Application.OpenForms.OfType(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                            _messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box)))
+                                            box.DialogResult = answer
+                                        Next
+                                    End Sub
+            closer.Start()
+            Return closer
+        End Function
+
+        Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
+            Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+        End Function
+
+    End Class
+
+End Namespace
