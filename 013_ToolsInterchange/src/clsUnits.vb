@@ -350,7 +350,7 @@ Imports CYSADEX.Core.Extensions
         PER = Percent
         USCubicFeetperMinute = AirVolumeflowDiffuser
         PressureDeltaF = TemperatureAbsolute
-        PowerBig = PowerK
+        PowerBig = Power
         PressureBig = WaterPressureDrop
         AirVelocityDisplay = AirVelocity
         TemperatureDifferenceDiffuser = TemperatureAbsolute
