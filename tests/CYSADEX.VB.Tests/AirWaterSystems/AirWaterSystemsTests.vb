@@ -44,10 +44,10 @@ Namespace AirWaterSystems
         ''' <summary>
         ''' The induction unit's page, opened from the product tree, calculates its default unit and
         ''' shows the cooling capacity, of which the water side takes the greater part; added to the
-        ''' project, the position opens again with the same result.
+        ''' project, saved and opened again, the position keeps its air flow and result.
         ''' </summary>
         <Fact>
-        Public Sub InductionUnit_PageShowsTheCoolingCapacity_AndTheAddedPositionKeepsIt()
+        Public Sub InductionUnit_PageShowsTheCoolingCapacity_AndTheSavedPositionKeepsIt()
             Using form As New MainForm()
                 form.Show()
                 form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("DID300B")
@@ -60,7 +60,11 @@ Namespace AirWaterSystems
 
                 DirectCast(panel.Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
                 Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
-                Dim position = projects.GetDataByIds(projects.GetIds()).OfType(Of AirWaterSystemsData)().Single()
+                Dim positionId = projects.GetDataByIds(projects.GetIds()).OfType(Of AirWaterSystemsData)().Single().Id
+                Dim projectFile = New FileInfo(Path.Combine(_settingsHome, "Office.txpx"))
+                projects.SaveProject(projectFile)
+                projects.LoadProject(projectFile)
+                Dim position = projects.GetDataById(Of AirWaterSystemsData)(positionId)
                 Assert.NotSame(data, position)
                 Assert.Equal(InductionUnit, position.OrderCode.ToString())
                 Assert.Equal(data.AirVolumeFlow.Value, position.AirVolumeFlow.Value)
