@@ -784,7 +784,7 @@ Public MustInherit Class ProductData
 
 
     <NonSerialized()>
-    Protected _LWA() As Double = New Double(0) {}
+    <DataMember()> Protected _LWA() As Double = New Double(0) {}
     Public Overridable Property LWA(n As Integer) As Double Implements IProductDataBase.LWA
         Get
             ' Reading past the end, or with no array, gives NaN. Only the upper bound is

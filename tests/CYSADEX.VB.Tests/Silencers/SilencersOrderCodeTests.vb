@@ -48,6 +48,20 @@ Namespace Silencers
             Assert.False(oc.Query("XSA300"))
         End Sub
 
+        ''' <summary>
+        ''' The series part as the option dialog reads it (thickness, slot width, splitters, letters,
+        ''' then width, height and length) and writes it back with position 0 left empty.
+        ''' </summary>
+        <Fact>
+        Public Sub OptionDialog_ReadsAndWritesTheSeriesPartWithTheDimensions()
+            Dim oc As New SilencersOrderCode("MSA200-100-4-PL/1200x600x1500")
+            Assert.Equal({"MSA", "200", "100", "4", "P", "L", "1200", "600", "1500"}, oc.PartOptions(Tools.Interchange.eOrderCodePart.Serie))
+
+            oc.PartOptions(Tools.Interchange.eOrderCodePart.Serie) = {"", "100", "200", "4", "P", "F", "1200", "900", "1000"}
+
+            Assert.Equal("MSA100-200-4-PF/1200x900x1000", oc.ToString())
+        End Sub
+
     End Class
 
 End Namespace
