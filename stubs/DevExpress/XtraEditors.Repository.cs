@@ -740,7 +740,13 @@ namespace DevExpress.XtraEditors.DXErrorProvider
         {
             if (control == null) return;
             errors[control] = new ErrorInfo(errorText ?? "", errorType);
+            // The icon stands inside the editor's right edge, as DevExpress draws it, so that an
+            // editor in a panel of its own size still shows it; Mono's icon window is a control
+            // beside the editor, brought in front of it.
+            provider.SetIconPadding(control, -SystemInformation.SmallIconSize.Width - 2);
             provider.SetError(control, errorText ?? "");
+            if (control.Parent != null)
+                foreach (Control icon in new ArrayList(control.Parent.Controls)) if (icon.GetType().Name == "ErrorWindow") icon.BringToFront();
         }
         public string GetError(Control control) => control != null && errors.TryGetValue(control, out var e) ? e.ErrorText : "";
         public ErrorType GetErrorType(Control control) => control != null && errors.TryGetValue(control, out var e) ? e.ErrorType : ErrorType.None;

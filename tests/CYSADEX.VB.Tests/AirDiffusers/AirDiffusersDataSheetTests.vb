@@ -24,7 +24,7 @@ Namespace AirDiffusers
         Implements IDisposable
 
         Private Const LicensingInfo As String = "<LL-LICENSING-INFO>"
-        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.AirDiffusers." & Guid.NewGuid().ToString("N"))
+        Private ReadOnly _settingsHome As String = PrintingSettings.Home
         Private ReadOnly _started As Date = Date.Now.AddSeconds(-1)
 
         Public Sub New()
@@ -35,12 +35,6 @@ Namespace AirDiffusers
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            ' LLReport keeps the settings folder of the first report in a Static local, as the
-            ' program, whose folder never changes, may; it is let go so that the reports of a later
-            ' test take that test's folder.
-            For Each field In GetType(LLReport).GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Where(Function(f) f.Name.Contains("$LocalApplicationDataFolder$"))
-                field.SetValue(Nothing, If(field.FieldType Is GetType(String), Nothing, Activator.CreateInstance(field.FieldType)))
-            Next
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
             Directory.Delete(_settingsHome, True)

@@ -23,7 +23,7 @@ Namespace MainWindow
 
         ''' <summary>The hidden licence placeholder that PrintingService hands to the reports.</summary>
         Private Const LicensingInfo As String = "<LL-LICENSING-INFO>"
-        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.MainWindow." & Guid.NewGuid().ToString("N"))
+        Private ReadOnly _settingsHome As String = PrintingSettings.Home
         Private ReadOnly _started As Date = Date.Now.AddSeconds(-1)
         Private _projectInfo As DataTable
         Private _datas As Dictionary(Of Integer, IData)
