@@ -502,6 +502,8 @@ namespace DevExpress.XtraEditors
             c.KeyPress += (s, e) => { if (PopupItem.ReadOnly) e.Handled = true; };
             c.DropDown += (s, e) => { if (PopupItem.ReadOnly || !RaiseQueryPopUp()) BeginInvoke((Action)(() => c.DroppedDown = false)); else RaisePopup(); };
             c.DropDownClosed += (s, e) => RaiseCloseUp(new CloseUpEventArgs(EditValue, false));
+            // Mono's list-only combo box opens its list on the press and raises no MouseClick.
+            c.MouseDown += (s, e) => { if (c.DropDownStyle == ComboBoxStyle.DropDownList) OnMouseClick(e); };
             return c;
         }
         protected virtual void OnSelectedIndexChanged()

@@ -192,7 +192,32 @@ namespace DevExpress.XtraGrid
         public void ShowRibbonPrintPreview() { }
         public void Print() { }
         public void ExportToXls(string path) => ExportToCsvCore(path, "\t");
-        public void ExportToXlsx(string path) => ExportToCsvCore(path, "\t");
+        public void ExportToXlsx(string path)
+        {
+            // The visible rows as shown, one sheet, the captions in the first row (Open XML SDK).
+            if (!(mainView is ColumnView v)) return;
+            var cols = v.VisibleColumnsList;
+            using (var doc = DocumentFormat.OpenXml.Packaging.SpreadsheetDocument.Create(path, DocumentFormat.OpenXml.SpreadsheetDocumentType.Workbook))
+            {
+                var book = doc.AddWorkbookPart();
+                book.Workbook = new DocumentFormat.OpenXml.Spreadsheet.Workbook();
+                var part = book.AddNewPart<DocumentFormat.OpenXml.Packaging.WorksheetPart>();
+                var data = new DocumentFormat.OpenXml.Spreadsheet.SheetData();
+                part.Worksheet = new DocumentFormat.OpenXml.Spreadsheet.Worksheet(data);
+                data.Append(XlsxRow(cols.Select(c => c.GetCaption())));
+                for (int r = 0; r < v.RowCount; r++) data.Append(XlsxRow(cols.Select(c => v.GetRowCellDisplayText(r, c))));
+                var sheets = book.Workbook.AppendChild(new DocumentFormat.OpenXml.Spreadsheet.Sheets());
+                sheets.Append(new DocumentFormat.OpenXml.Spreadsheet.Sheet { Id = book.GetIdOfPart(part), SheetId = 1, Name = "Sheet1" });
+                book.Workbook.Save();
+            }
+        }
+        static DocumentFormat.OpenXml.Spreadsheet.Row XlsxRow(IEnumerable<string> texts)
+        {
+            var row = new DocumentFormat.OpenXml.Spreadsheet.Row();
+            foreach (var t in texts)
+                row.Append(new DocumentFormat.OpenXml.Spreadsheet.Cell { DataType = DocumentFormat.OpenXml.Spreadsheet.CellValues.InlineString, InlineString = new DocumentFormat.OpenXml.Spreadsheet.InlineString(new DocumentFormat.OpenXml.Spreadsheet.Text(t ?? "")) });
+            return row;
+        }
         public void ExportToCsv(string path) => ExportToCsvCore(path, ";");
         public void ExportToXls(string path, object options) => ExportToXls(path);
         public void ExportToXlsx(string path, object options) => ExportToXlsx(path);

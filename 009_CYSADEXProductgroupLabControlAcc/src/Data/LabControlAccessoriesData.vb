@@ -472,7 +472,7 @@ Namespace Data
 		End Function
 
 		Public Function GetSpecificationText() As String
-			Dim manufacturerInfoText As String = ManufacturerInfoText
+			Dim manufacturerInfoText As String = Me.ManufacturerInfoText
 			'#6798 SpecificationText separate in two parts
 			Dim trans = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 

@@ -46,6 +46,6 @@ Public Enum AccessStateSignature
     DisabledDynamic = UnSelectable
     Viable = Selectable
     AccessStateSignatureAvailable = Selectable
-    Shown = Selectable
+    Shown = 4
 End Enum
 End Namespace
