@@ -176,11 +176,32 @@ namespace DevExpress.XtraTab
             if (base.TabPages.Contains(page)) return;
             int pos = 0;
             foreach (var p in AllPages) { if (p == page) break; if (base.TabPages.Contains(p)) pos++; }
+            // Showing a page keeps the selected one; hiding the selected page selects another.
+            var selected = SelectedTab;
             silent = true;
-            try { base.TabPages.Insert(pos, page); } finally { silent = false; }
-            if (lastSelected == null) RaiseChanged();
+            try { base.TabPages.Insert(pos, page); if (selected != null && SelectedTab != selected) SelectedTab = selected; } finally { silent = false; }
+            ShowSelected();
         }
-        internal void BaseRemove(XtraTabPage page) { if (base.TabPages.Contains(page)) base.TabPages.Remove(page); }
+        // Hiding the selected page selects another one; as DevExpress does on its next layout,
+        // the page change is reported once the caller's work is done.
+        internal void BaseRemove(XtraTabPage page)
+        {
+            if (!base.TabPages.Contains(page)) return;
+            silent = true;
+            try { base.TabPages.Remove(page); } finally { silent = false; }
+            if (SelectedTabPage == lastSelected) ShowSelected();
+            else if (IsHandleCreated) { ShowSelected(false); BeginInvoke((Action)RaiseLater); }
+            else { ShowSelected(false); changePending = true; }
+        }
+        bool changePending;
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); if (changePending) { changePending = false; BeginInvoke((Action)RaiseLater); } }
+        void RaiseLater() { if (!IsDisposed) RaiseChanged(); }
+        // Mono leaves the page that a removal selects hidden: only the selected page shows.
+        void ShowSelected(bool raise = true)
+        {
+            foreach (TabPage p in base.TabPages) ((Control)p).Visible = p == SelectedTab;
+            if (raise) RaiseChanged();
+        }
         internal void BaseClear() { base.TabPages.Clear(); lastSelected = null; }
         static readonly FieldInfo parentField = typeof(Control).GetField("parent", BindingFlags.Instance | BindingFlags.NonPublic);
         /// <summary>The hidden page stays this control's child, as DevExpress keeps it, without a tab.</summary>
