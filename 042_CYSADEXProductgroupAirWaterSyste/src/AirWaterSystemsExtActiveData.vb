@@ -699,10 +699,10 @@ Public Class AirWaterSystemsExtActiveData
                 t.Rows.Add(translatingService.Translate("ACB"), String.Format("{0}°", CStr(CInt(ACB))), String.Empty)
             End If
             t.Rows.Add(translatingService.Translate("Air velocity") & " (vH1)", .valueWithUnitsToString(AirVelocityH1, clsUnits.eUnit.AirVelocity, " "), String.Empty)
-            t.Rows.Add(translatingService.Translate("Temperature difference") & " (ΔTH1)", .valueWithUnitsToString(DeltaTH1, clsUnits.eUnit.Temperaturedifference, " "), String.Empty)
+            t.Rows.Add(translatingService.Translate("Temperature difference") & " (ΔTH1)", .valueWithUnitsToString(DeltaTH1, clsUnits.eUnit.TemperaturDifference, " "), String.Empty)
 
             t.Rows.Add(translatingService.Translate("Air velocity") & " (vL)", .valueWithUnitsToString(AirVelocityL, clsUnits.eUnit.AirVelocity, " "), String.Empty)
-            t.Rows.Add(translatingService.Translate("Temperature difference") & " (ΔTL)", .valueWithUnitsToString(DeltaTL, clsUnits.eUnit.Temperaturedifference, " "), String.Empty)
+            t.Rows.Add(translatingService.Translate("Temperature difference") & " (ΔTL)", .valueWithUnitsToString(DeltaTL, clsUnits.eUnit.TemperaturDifference, " "), String.Empty)
             ' All-empty rows act as spacers between the sections of the printed table.
             t.Rows.Add(String.Empty, String.Empty, String.Empty)
 
@@ -737,7 +737,7 @@ Public Class AirWaterSystemsExtActiveData
                     t.Rows.Add(translatingService.Translate("Water pressure drop") & " (ΔpW)", String.Empty, .valueWithUnitsToString(DeltaPWaterHeating, clsUnits.eUnit.WaterPressure, " "))
                     ' The heating difference is formatted as a temperature difference, so a
                     ' stored -10 is shown with the difference unit.
-                    t.Rows.Add(translatingService.Translate("Water return temp. diff.") & " (ΔtWR)", String.Empty, .valueWithUnitsToString(DeltaTWaterHeating.Value, clsUnits.eUnit.Temperaturedifference, " "))
+                    t.Rows.Add(translatingService.Translate("Water return temp. diff.") & " (ΔtWR)", String.Empty, .valueWithUnitsToString(DeltaTWaterHeating.Value, clsUnits.eUnit.TemperaturDifference, " "))
 
                 ' Both columns are filled in this case. The dew point row has a cooling value
                 ' only.

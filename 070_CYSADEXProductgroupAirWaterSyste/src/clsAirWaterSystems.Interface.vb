@@ -533,9 +533,9 @@ Partial Public Class clsAirWaterSystems
             .Title(eRAero.PenetrationDepth) = translate.Translate("Penetration depth")
             ' Set units
             .Unit(eRAero.VH1) = clsUnits.eUnit.Velocity
-            .Unit(eRAero.DTH1) = clsUnits.eUnit.Temperature
+            .Unit(eRAero.DTH1) = clsUnits.eUnit.K
             .Unit(eRAero.VL) = clsUnits.eUnit.Velocity
-            .Unit(eRAero.DTL) = clsUnits.eUnit.Temperature
+            .Unit(eRAero.DTL) = clsUnits.eUnit.K
             .Unit(eRAero.PenetrationDepth) = clsUnits.eUnit.Height
         End With
 

@@ -314,14 +314,14 @@ Public Class DisplacementFlowDiffuserDetailReport
             '5 Temperature difference Δt
             row = dt.NewRow()
             row("Key") = String.Format("{0} {1}", tranService.Translate("Temperature difference"), tranService.Translate("Δt"))
-            row("Value") = .valueWithUnitsToString(_DataObject.DeltaT.Value, clsUnits.eUnit.TemperatureDifference, " ")
+            row("Value") = .valueWithUnitsToString(_DataObject.DeltaT.Value, clsUnits.eUnit.Temperature_Difference, " ")
             dt.Rows.Add(row)
 
             If roomDataAvailable Then
                 '6 Comfort temperature difference
                 row = dt.NewRow()
                 row("Key") = String.Format("{0} {1}", tranService.Translate("Comfort"), tranService.Translate("Δt{C}"))
-                row("Value") = .valueWithUnitsToString(_DataObject.tRtB.Value, clsUnits.eUnit.TemperatureDifference, " ")
+                row("Value") = .valueWithUnitsToString(_DataObject.tRtB.Value, clsUnits.eUnit.Temperature_Difference, " ")
                 dt.Rows.Add(row)
             End If
 

@@ -57,7 +57,7 @@ Public Enum eUnit
     NoiseLevel = SoundPowerLevel
     NoiseDecibelDb = SoundPowerLevel
     temperature = TemperatureRelativ
-    resmDeltaTemperatureL = TemperatureRelativ
+    resmDeltaTemperatureL = TemperatureAbsolute
     distanceMM = DistanceMilliMeter
     resmSquareCentimeter = Area
     resmInduction = Number

@@ -484,7 +484,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                   SetTarget(roomHeight, clsUnits.eUnit.eUDist, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("d95663d6-3aa0-4bcc-a8ef-2172b0df2595")]);
                   // The source value is written with its sign reversed, for example 4.0 becomes
                   // -4.0.
-                  SetTarget(temperatureDiffernece * -1d, clsUnits.eUnit.eUDelta, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("754a3c78-c46f-44ac-8e52-5a29cdbbd891")]);
+                  SetTarget(temperatureDiffernece * -1d, clsUnits.eUnit.eDeltaK, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("754a3c78-c46f-44ac-8e52-5a29cdbbd891")]);
 
                   break;
 

@@ -61,7 +61,7 @@ Namespace AirDiffusers
                 ' The inputs, the throw results and the sound power the page calculated.
                 Assert.Contains("InputDataTable.Parameter = Volume flow V:" & vbLf & "  InputDataTable.Value = 432 m³/h*m", text)
                 Assert.Contains("InputDataTable.Parameter = Air velocity v{H1}:" & vbLf & "  InputDataTable.Value = 0.28 m/s", text)
-                Assert.Contains("InputDataTable.Parameter = Temperature difference Δt{L}:" & vbLf & "  InputDataTable.Value = -2.0 °C", text)
+                Assert.Contains("InputDataTable.Parameter = Temperature difference Δt{L}:" & vbLf & "  InputDataTable.Value = -2.0 K", text)
                 Assert.Contains("layoutValues.Text = a = 3000 mm, x = 1000 mm, L = 2000 mm", text)
                 Assert.Contains("  ResultTable.par1 = 40", text)
                 Assert.Contains("  OCOptionsTable.Text = Square front", text)

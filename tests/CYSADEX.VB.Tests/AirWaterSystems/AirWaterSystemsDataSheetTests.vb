@@ -67,6 +67,9 @@ Namespace AirWaterSystems
                 Assert.Contains("InputDataTable.Parameter = Volume flow (V{Pr})" & vbLf & "  InputDataTable.Value = 60 m³/h", text)
                 Assert.Contains("DataTable.Parameter = Total thermal capacity (Q{ges.})" & vbLf & "  DataTable.Value1 = " & data.TotalCapacity_Cool.ToString("0") & " W", text)
                 Assert.Contains("DataTable.Parameter = Water volume flow (V{W})" & vbLf & "  DataTable.Value1 = " & data.WaterVolumeFlow_Cool.Value.ToString("0") & " l/h", text)
+                ' A temperature prints in °C, a temperature difference in K.
+                Assert.Contains("DataTable.Parameter = Primary air temperature (t{Pr})" & vbLf & "  DataTable.Value1 = 16.0 °C", text)
+                Assert.Matches("Temperature difference at L \(Δt\{L\}\)\n  \w+\.Value = -?[0-9.]+ K", text)
             End Using
         End Sub
 

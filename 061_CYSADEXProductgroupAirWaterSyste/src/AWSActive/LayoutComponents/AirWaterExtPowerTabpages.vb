@@ -596,7 +596,7 @@ Public Class AirWaterExtPowerTabpages
 
             ' The message is built before the range test. It is used only if the value lies
             ' outside the limits.
-            warningMessage = String.Format(translationService.Translate("Achtung: Der Wert {0} ist außerhalb des zulässigen Bereichs."), units.DisplayValue(_AWSData.DeltaTWaterCooling.Value, eUnit.degC))
+            warningMessage = String.Format(translationService.Translate("Achtung: Der Wert {0} ist außerhalb des zulässigen Bereichs."), units.DisplayValue(_AWSData.DeltaTWaterCooling.Value, eUnit.K))
 
 
             ' Only one of the two cases can match, so a control gets at most one range warning per
@@ -613,7 +613,7 @@ Public Class AirWaterExtPowerTabpages
 
         If _AWSData.Operation = AirWaterSystemsExtActiveData.eOperation.Heating Or _AWSData.Operation = AirWaterSystemsExtActiveData.eOperation.Both Then
 
-            warningMessage = String.Format(translationService.Translate("Achtung: Der Wert {0} ist außerhalb des zulässigen Bereichs."), units.DisplayValue(_AWSData.DeltaTWaterHeating.Value, eUnit.degC))
+            warningMessage = String.Format(translationService.Translate("Achtung: Der Wert {0} ist außerhalb des zulässigen Bereichs."), units.DisplayValue(_AWSData.DeltaTWaterHeating.Value, eUnit.K))
 
             Select Case True
                 Case AWSPowerControlHeating.inpDeltaTWater.InternalValue < AWSPowerControlHeating.inpDeltaTWater.MinValue
