@@ -109,7 +109,9 @@ namespace DevExpress.XtraTreeList.Nodes
         public bool Selected { get => TreeList?.Selection.Contains(this) ?? false; set { if (TreeList == null) return; if (value) TreeList.Selection.Add(this); else TreeList.Selection.Remove(this); } }
         public bool Focused => TreeList?.FocusedNode == this;
         public bool Visible { get => visible; set { visible = value; TreeList?.RefreshView(); } }
-        public bool Expanded { get => expanded; set { expanded = value; if (View != null) { if (value) View.Expand(); else View.Collapse(); } } }
+        // Expanded inside an update: Mono then repaints the tree instead of scrolling its window, a scroll that
+        // waits for an X event which the wait form's or splash screen's thread may take first, and hangs.
+        public bool Expanded { get => expanded; set { expanded = value; if (View != null) { var tv = View.TreeView; tv?.BeginUpdate(); try { if (value) View.Expand(); else View.Collapse(); } finally { tv?.EndUpdate(); } } } }
         public bool Checked { get => isChecked; set { isChecked = value; if (View != null) View.Checked = value; } }
         public CheckState CheckState { get => isChecked ? CheckState.Checked : CheckState.Unchecked; set => Checked = value == CheckState.Checked; }
         public object this[object columnId] { get => GetValue(columnId); set => SetValue(columnId, value); }
