@@ -56,6 +56,38 @@ Namespace LabControl
             End Using
         End Sub
 
+        ''' <summary>
+        ''' A controller's volume-flow range (minimum from-to, maximum from-to, m³/h) follows its
+        ''' size and its control component: the static compact controller (BP0) takes a higher
+        ''' minimum than the dynamic one (BC0); a given maximum flow caps the minimum range and
+        ''' drops the size that cannot reach it.
+        ''' </summary>
+        <Fact>
+        Public Sub AControllersVolumeFlowRange_FollowsItsSizeAndControlComponent()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Vari")
+                Dim data = Assert.IsType(Of LabControlData)(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject)
+                Dim binding = Facade(data).LabControlModule.BindingData
+                Assert.Equal("72/324/72/324", Range(binding, "100"))
+                Assert.Equal("234/1260/252/1260", Range(binding, "200"))
+
+                data.NewOrdercode.GetPart("04").GetOption("01").SetCurrent("BP0")
+                Assert.Equal("72/324/90/324", Range(binding, "100"))
+                Assert.Equal("252/1260/378/1260", Range(binding, "200"))
+
+                data.NewOrdercode.GetPart("04").GetOption("01").SetCurrent("BC0")
+                binding.VolumeFlowMax = 500 / 3.6
+                Assert.Equal("234/504/252/1260", Range(binding, "200"))
+                Assert.DoesNotContain("100", binding.ResultTable.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Size"))))
+            End Using
+        End Sub
+
+        Private Shared Function Range(binding As ILabControlBindingData, size As String) As String
+            Dim row = binding.ResultTable.Rows.Cast(Of DataRow)().Single(Function(r) CStr(r("Size")) = size)
+            Return String.Join("/", {"VMinVon", "VMinBis", "VMaxVon", "VMaxBis"}.Select(Function(c) row(c)))
+        End Function
+
         Private Shared Function Facade(data As LabControlData) As LabcontrolModulFacade
             Return CType(ServiceLocator.Current.GetInstance(Of IDataService)().GetModulByData(data, "LabControl"), LabcontrolModulFacade)
         End Function

@@ -1,0 +1,185 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports CommonServiceLocator
+Imports CYSADEX.Application.Forms
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Model.Projects
+Imports CYSADEX.Core.Services
+Imports CYSADEX.Productgroup.XAirControl.Wizards
+Imports CYSADEX.Productgroup.XAirControl.Wizards.Data
+Imports DevExpress.XtraEditors
+Imports Xunit
+
+Namespace XAirControl
+
+    ''' <summary>
+    ''' The X-AIRCONTROL wizard, opened from the main window's Wizards menu as the container
+    ''' registers it, over the control-selection order code and the X-AIR accessories of the
+    ''' shipped database; message boxes are answered as the user answers them.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class XAirControlWizardTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.XAirControl." & Guid.NewGuid().ToString("N"))
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        ''' <summary>
+        ''' Two zones without areas: the supply button builds them, the first zone takes the zone
+        ''' module, the overview lists it and its operating unit and writes them to a workbook,
+        ''' and finishing adds them to the project, which is saved and opened again.
+        ''' </summary>
+        <Fact>
+        Public Sub TwoZones_AreListedInTheOverview_ExportedAndAddedToTheProject()
+            Dim projectFile = Path.Combine(_settingsHome, "xair.txpx")
+            Dim workbook = Path.Combine(_settingsHome, "xair.xlsx")
+            Using form As New MainForm(), answers = Answering(DialogResult.Yes)
+                Dim wizard = OpenWizard(form)
+                Dim edit = DirectCast(wizard.Controls.Find("txeTotalNumbersOfZones", True).Single(), TextEdit)
+                edit.EditValue = 2
+                edit.DataBindings("EditValue").WriteValue()
+                DirectCast(wizard.Controls.Find("btnBordingSupply", True).Single(), SimpleButton).PerformClick()
+                Assert.Equal(2, wizard.BindingData.Zones.Count)
+
+                Dim tree = DirectCast(wizard.Controls.Find("trlAerasZones", True).Single(), DevExpress.XtraTreeList.TreeList)
+                tree.FocusedNode = tree.Nodes(0)
+                Assert.Equal("X-AIR-ZMO", wizard.BindingData.Zones(0).MyDataBindingSupply.CurentZoneModuleKey)
+
+                Dim overview = Descendants(wizard).OfType(Of OverviewPanel)().Single()
+                Dim pages = DirectCast(overview.Parent.Parent, DevExpress.XtraTab.XtraTabControl)
+                pages.SelectedTabPage = DirectCast(overview.Parent, DevExpress.XtraTab.XtraTabPage)
+                ' The export button writes this grid to the file its save dialog names.
+                Dim grid = DirectCast(GetType(OverviewPanel).GetField("_exdg", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(overview), DevExpress.XtraGrid.GridControl)
+                grid.ExportToXlsx(workbook)
+                Assert.Equal({"X-AIR-ZMO 1 on request", "X-AIR-CP-2T 1 on request"}, WorkbookRows(workbook).Skip(1).Select(Function(r) String.Join(" ", r.Skip(1))))
+
+                DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim added = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single()
+                Assert.Equal({"X-AIR-ZMO", "X-AIR-CP-2T"}, Positions(added))
+
+                projects.SaveProject(New FileInfo(projectFile))
+                projects.LoadProject(New FileInfo(projectFile))
+                Dim loaded = projects.GetDataById(Of XAirControlWizardData)(added.Id)
+                Assert.Equal(2, loaded.ProjectData.TotalNumberOfZones)
+                Assert.Equal({"X-AIR-ZMO", "none"}, loaded.ProjectData.Zones.Select(Function(z) z.MyDataBindingSupply.CurentZoneModuleKey))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The wizard data count one zone master an area, one zone module a zone whose supply or
+        ''' exhaust side has a module, and each sensor of a zone; a project without areas counts
+        ''' its zones' modules and no masters.
+        ''' </summary>
+        <Theory>
+        <InlineData(XAirControlWizardProjectData.ProjectTypeEnum.X2_AIRCONTROL, 3, 4, 2, 3, 9, 6)>
+        <InlineData(XAirControlWizardProjectData.ProjectTypeEnum.X1_AIRCONTROL, 0, 5, 1, 0, 4, 1)>
+        Public Sub TheZoneCounts_FollowAreasModulesAndSensors(type As XAirControlWizardProjectData.ProjectTypeEnum, areas As Integer, zones As Integer, sensors As Integer, masters As Integer, modules As Integer, sensorCount As Integer)
+            Dim data = Project(type, areas, zones, sensors)
+            Assert.Equal(masters, data.ZoneMastereCount())
+            Assert.Equal(modules, data.ZoneModuleCount())
+            Dim commissioning = data.SystemXMLCamosCommissioning
+            Assert.Equal({masters, modules, sensorCount}, {"ZMAS", "ZMO", "XAIRSensor"}.Select(Function(n) CInt(commissioning.Element(n).Value)))
+        End Sub
+
+        ''' <summary>
+        ''' Commissioning takes an hour a zone master and half an hour a zone module, plus a tenth:
+        ''' under eight hours it costs the flat rate, from eight hours the arrival, one overnight
+        ''' stay for each full eight hours and the hours at 100; without commissioning there is
+        ''' no price.
+        ''' </summary>
+        <Theory>
+        <InlineData(2, 6, True, "XAir_Commissioning total cost=1458")>
+        <InlineData(4, 6, True, "XAir_Arrival flat cost=710|XAir_Overnight flat cost=150|XAir_Business cost=1540|XAir_Commissioning total cost=2400")>
+        <InlineData(4, 6, False, "")>
+        Public Sub TheCommissioningPrice_FollowsTheHoursOfMastersAndModules(areas As Integer, zones As Integer, commissioning As Boolean, costs As String)
+            Dim data = Project(XAirControlWizardProjectData.ProjectTypeEnum.X2_AIRCONTROL, areas, zones, 0)
+            data.ProjectData.Commissioning = commissioning
+            Assert.Equal(costs, String.Join("|", data.CommissioningTotalCosts.Select(Function(c) c.Key & "=" & Math.Round(c.Value, 6))))
+        End Sub
+
+        ''' <summary>
+        ''' A project of the type with the areas (or, without areas, the zones) given, each zone but
+        ''' the last with a zone module on its supply side, the first zone with the sensors given.
+        ''' </summary>
+        Private Shared Function Project(type As XAirControlWizardProjectData.ProjectTypeEnum, areas As Integer, zones As Integer, sensors As Integer) As XAirControlWizardData
+            Dim data As New XAirControlWizardData()
+            data.ProjectData.ProjectType = type
+            ' The zones page makes both lists when it builds the project.
+            data.ProjectData.Areas = New List(Of Area)
+            data.ProjectData.Zones = New List(Of Zone)
+            Dim makeZones = Function() Enumerable.Range(1, zones).Select(Function(i)
+                                                                              Dim zone As New Zone With {.ZoneNumber = i}
+                                                                              If i < zones Then zone.MyDataBindingSupply.CurentZoneModuleKey = "X-AIR-ZMO"
+                                                                              If i = 1 Then
+                                                                                  For s = 1 To sensors
+                                                                                      zone.XAirSensors.Add("X-SENS-" & s, New Zone.SelectedXAirAccessoriesData With {.Signatur = "X-SENS-T"})
+                                                                                  Next
+                                                                              End If
+                                                                              Return zone
+                                                                          End Function).ToList()
+            If areas = 0 Then
+                data.ProjectData.Zones.AddRange(makeZones())
+            Else
+                For a = 1 To areas
+                    Dim area As New Area With {.AreaNumber = a}
+                    area.Zones.AddRange(makeZones())
+                    data.ProjectData.Areas.Add(area)
+                Next
+            End If
+            Return data
+        End Function
+
+        ''' <summary>Wizards > X-AIRCONTROL wizard, as the user opens it.</summary>
+        Private Shared Function OpenWizard(form As MainForm) As XAirControlWizardPanel
+            form.Show()
+            Dim wizards = DirectCast(GetType(MainForm).GetProperty("mnuWizard", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), DevExpress.XtraBars.BarSubItem)
+            wizards.ItemLinks.Cast(Of DevExpress.XtraBars.BarItemLink)().Single(Function(l) CStr(l.Item.Tag) = "XAirControl").Item.PerformClick()
+            Return Descendants(form).OfType(Of XAirControlWizardPanel)().Single()
+        End Function
+
+        ''' <summary>The cells of each row of the workbook's first sheet, as text.</summary>
+        Private Shared Function WorkbookRows(file As String) As List(Of String())
+            Using document = DocumentFormat.OpenXml.Packaging.SpreadsheetDocument.Open(file, False)
+                Dim sheet = document.WorkbookPart.WorksheetParts.Single().Worksheet
+                Return sheet.Descendants(Of DocumentFormat.OpenXml.Spreadsheet.Row)().Select(Function(r) r.Elements(Of DocumentFormat.OpenXml.Spreadsheet.Cell)().Select(Function(c) c.InnerText).ToArray()).ToList()
+            End Using
+        End Function
+
+        ''' <summary>The product positions below the item, in the project's order.</summary>
+        Private Shared Function Positions(item As AbstractItem) As IEnumerable(Of String)
+            Return item.Items.OfType(Of AbstractItem)().SelectMany(Function(child) If(TypeOf child Is ProductSubItem, {child.Title}, Positions(child))).ToList()
+        End Function
+
+        ''' <summary>Answers each message box as the user does.</summary>
+        Private Shared Function Answering(answer As DialogResult) As Timer
+            Dim closer As New Timer With {.Interval = 100}
+            AddHandler closer.Tick, Sub()
+                                        For Each box In System.Windows.Forms.Application.OpenForms.OfType(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                            box.DialogResult = answer
+                                        Next
+                                    End Sub
+            closer.Start()
+            Return closer
+        End Function
+
+        Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
+            Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+        End Function
+
+    End Class
+
+End Namespace
