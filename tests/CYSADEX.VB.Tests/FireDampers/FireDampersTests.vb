@@ -105,6 +105,21 @@ Namespace FireDampers
             Assert.Throws(Of ArgumentOutOfRangeException)(Sub() controller.AddSpecialSize(90))
         End Sub
 
+
+        ''' <summary>File > Options shows the fire dampers' page with the limits of its first series.</summary>
+        <Fact>
+        Public Sub SettingsPage_ShowsTheLimitsOfItsSeries()
+            Dim controller = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsController)("SettingsFireDampersEU")
+            Assert.Equal("Settings_FireDampersEU", controller.SettingsName)
+            Dim fields = Descendants(controller.SettingsControl).ToList()
+            Assert.Equal("FK-EU", fields.OfType(Of DevExpress.XtraEditors.ComboBoxEdit)().First().Text)
+            Assert.Equal({"0.0", "12.0", "5.0", "0", "60", "0", "60", "500", "35000"}, fields.OfType(Of CYSADEX.Core.Forms.InputControl)().Select(Function(f) f.TextInput.Text))
+        End Sub
+
+        Private Shared Function Descendants(parent As System.Windows.Forms.Control) As IEnumerable(Of System.Windows.Forms.Control)
+            Return parent.Controls.Cast(Of System.Windows.Forms.Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+        End Function
+
     End Class
 
 End Namespace

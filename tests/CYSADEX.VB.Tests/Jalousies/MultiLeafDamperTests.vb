@@ -66,6 +66,30 @@ Namespace Jalousies
             Assert.Equal(SplitDirection.Width, JalousieTechnicalData.CalculateSplitting(2100, 2000, 2200, 2500, True))
         End Sub
 
+
+        ''' <summary>
+        ''' File > Options shows the page of the multi-leaf dampers and weather louvres: the limits and
+        ''' default velocity of the series chosen (the page offers the weather grilles and the 2014
+        ''' dampers).
+        ''' </summary>
+        <Fact>
+        Public Sub SettingsPage_ShowsTheLimitsOfTheSeriesChosen()
+            Dim controller = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsController)("SettingsJalousie")
+            Assert.Equal("Settings_Jalousie", controller.SettingsName)
+            Dim page = controller.SettingsControl
+            Dim series = DirectCast(page.Controls.Find("cboSerie", True).Single(), DevExpress.XtraEditors.ComboBoxEdit)
+            Assert.Equal("10.00", Field(page, "iptUpstreamVelocityMax"))
+            ' Picked in the list, as the user picks it.
+            Dim list = series.Controls.OfType(Of System.Windows.Forms.ComboBox)().Single()
+            list.SelectedIndex = series.Properties.Items.Cast(Of CYSADEX.Productgroup.Jalousie.FormattedEnumValue(Of eJalousieSeries))().ToList().FindIndex(Function(i) i.Value = eJalousieSeries.JZ_2014)
+            Assert.Equal("8.00", Field(page, "iptUpstreamVelocityMax"))
+            Assert.Equal("1.19", Field(page, "iptUpstreamVelocityDef"))
+        End Sub
+
+        Private Shared Function Field(page As System.Windows.Forms.Control, name As String) As String
+            Return DirectCast(page.Controls.Find(name, True).Single(), CYSADEX.Core.Forms.InputControl).TextInput.Text
+        End Function
+
     End Class
 
 End Namespace
