@@ -11,11 +11,8 @@ Public Enum AttenuatorType
     CircularPlastic
     SplitterSet
     CircularWithSplitter
-    Rectangular
     Circular
     ERS_Pro
-    BasicCasing
-    GaCasing
     CylindricalCasing
     Round
     TwoChambersCasing
@@ -26,7 +23,6 @@ Public Enum AttenuatorType
     LCasing
     RoundSupplyReturn
     RoundSupplyExhaust
-    RoundProtectedWithSteel
     RectangularSupplyReturnOffset
     RectangularSupplyReturnComingTogear
     RectangularSupplyReturn
@@ -66,4 +62,8 @@ Public Enum AttenuatorType
     CommercialFlow = CircularFlexible
     Stack_Single = SplitterWithCasing
     Other = None
+    Rectangular = SplitterWithCasing
+    BasicCasing = SplitterWithCasing
+    RoundProtectedWithSteel = CircularFlexible
+    GaCasing = CircularFlexible
 End Enum
