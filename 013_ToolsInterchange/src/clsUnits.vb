@@ -251,7 +251,7 @@ Imports CYSADEX.Core.Extensions
         Length_mm = DistanceMilliMeter
         mmUnit = DistanceMilliMeter
         ValueNoUnit = Number
-        eNONE = None
+        eNONE = AirVolumeflowDiffuser
         eUnitVolumeFlowNormal = AirVolumeflowDiffuser
         eVolumenstrom = AirVolumeflowDiffuser
         eVolumeflow = AirVolumeflowDiffuser

@@ -415,6 +415,7 @@ Partial Public Class SilencerWizardPanel
                 filterProductData.GetProductSelectionData
 
             _wizardResultsService = New WizardResultsService()
+            AddHandler _wizardResultsService.OnNextPatternMessage, AddressOf OnNextPatternMessage
             _wizardResults = _wizardResultsService.BuildWizardGridData(Nothing, productSelectionData)
             ' The rows in _ResultList carry the result key that later lookups into _wizardResults
             ' depend on.

@@ -1429,10 +1429,13 @@ namespace DevExpress.XtraGrid.Views.Grid
                 }
                 if (!args.Handled)
                 {
-                    e.PaintBackground(e.CellBounds, (e.State & DataGridViewElementStates.Selected) != 0);
+                    var sel = (e.State & DataGridViewElementStates.Selected) != 0;
+                    e.PaintBackground(e.CellBounds, sel);
+                    // Mono paints the cell's own back colour here, so the focused row is filled with
+                    // its selection colour, as the text drawn on it is the selection's.
+                    if (sel) using (var b = new SolidBrush(e.CellStyle.SelectionBackColor)) e.Graphics.FillRectangle(b, Rectangle.Inflate(e.CellBounds, -1, -1));
                     if (!(c.ColumnEdit is RepositoryItemCheckEdit))
                     {
-                        var sel = (e.State & DataGridViewElementStates.Selected) != 0;
                         var fore = sel ? e.CellStyle.SelectionForeColor : a.ForeColor;
                         if (!sel && a.BackColor != e.CellStyle.BackColor) using (var b = new SolidBrush(a.BackColor)) e.Graphics.FillRectangle(b, Rectangle.Inflate(e.CellBounds, -1, -1));
                         var h = a.TextOptions.HAlignment;

@@ -211,14 +211,27 @@ namespace CYSADEX.Data.MakeProductDefinitions
             internal void Output(Guid id, string symbol, string name, string unit, int precision, string expression, params string[] parameters) =>
                 Formula(Add(_air, id, symbol, name, unit, precision, 3), expression, parameters);
 
+            /// <summary>
+            /// The sound power level and the insertion loss per octave. An insertion loss shows as
+            /// it is: its lower threshold is 0, where a level in dB shows below 15 as "&lt; 15".
+            /// </summary>
             internal void Acoustics(string lwa, string[] lwaParameters, Func<int, string> insertionLoss, params string[] parameters)
             {
                 Formula(Add(_acoustics, Lwa, "LWA", "Sound power level", "dB(A)", 0, 3), lwa, lwaParameters);
                 for (var f = 0; f < 8; f++)
-                    Formula(Add(_acoustics, InsertionLoss[f], "IL" + Octaves[f], "Insertion loss " + Octaves[f] + "Hz", "dB", 1, 3), insertionLoss(f), parameters);
+                {
+                    var property = Add(_acoustics, InsertionLoss[f], "IL" + Octaves[f], "Insertion loss " + Octaves[f] + "Hz", "dB", 1, 3);
+                    Formula(property, insertionLoss(f), parameters);
+                    Formula(property, "0.0", ThresholdLower);
+                }
             }
 
-            private void Formula(TechnicalPropertyDefinitionData target, string expression, params string[] parameters)
+            private const int ThresholdLower = 9;
+
+            private void Formula(TechnicalPropertyDefinitionData target, string expression, params string[] parameters) =>
+                Formula(target, expression, 0, parameters);
+
+            private void Formula(TechnicalPropertyDefinitionData target, string expression, int targetValue, params string[] parameters)
             {
                 var all = Data.TechnicalPropertySets.SelectMany(s => s.TechnicalProperties).ToList();
                 var formula = Set<FormulaDefinitionData>(target.Name);
@@ -235,6 +248,7 @@ namespace CYSADEX.Data.MakeProductDefinitions
                 var strategyFormula = Set<StrategyFormulaDefinitionData>(null);
                 strategyFormula.FormulaId = formula.Id;
                 strategyFormula.TechnicalPropertyId = target.Id;
+                strategyFormula.Target = targetValue;
                 _strategy.StrategyFormulas.Add(strategyFormula);
             }
         }
