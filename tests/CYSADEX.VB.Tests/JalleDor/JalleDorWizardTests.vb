@@ -25,7 +25,8 @@ Namespace JalleDor
     Public Class JalleDorWizardTests
         Implements IDisposable
 
-        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.JalleDor." & Guid.NewGuid().ToString("N"))
+        Private ReadOnly _settingsHome As String = PrintingSettings.Home
+        Private ReadOnly _started As Date = Date.Now.AddSeconds(-1)
         Private ReadOnly _messages As New List(Of String)
 
         Public Sub New()
@@ -91,6 +92,15 @@ Namespace JalleDor
                 Assert.Equal(MainWizardData.eSelectedELNOLORSystem.classic, loaded.SelectedELNOLORSystem)
                 Assert.Equal("1 x ELNOLOR-SVC04MBR", loaded.FentarioNetMainComponents.Single().ControlBox)
                 Assert.Equal(Positions(added), Positions(projects.GetItemById(added.Id)))
+
+                ' The positions' data sheets, printed as File > Print prints them: the report is
+                ' built up to the hidden licence placeholder and prints from there.
+                Dim datas = projects.GetData().OfType(Of IProductData)().Cast(Of IData)().Distinct().ToDictionary(Function(d) d.GetHashCode(), Function(d) d)
+                Assert.Throws(Of FormatException)(Function() CYSADEX.Core.Printing.LLReportFactory.GetPositionsReport("<LL-LICENSING-INFO>", projects.GetProjectInfo(projects.GetProjectItem()), datas, False))
+                Reports.Positions.StartPrinting(CYSADEX.Core.PrintOptions.Standard, IntPtr.Zero)
+                Dim sheet = PrintedText()
+                Assert.Contains("  Project.Text = ELNOLOR-SVC04MBR", sheet)
+                Assert.Contains("  Project.Text = AS-EP", sheet)
             End Using
         End Sub
 
@@ -123,6 +133,26 @@ Namespace JalleDor
             Assert.Equal(powerSupplies, box.ASiNetzteil)
             Assert.Equal(If(modules = 0, "", (2 * modules) & " x ELNOLOR-Z0094"), box.Relaymodule)
         End Sub
+
+        ''' <summary>The reports the factory has built up to the licence line.</summary>
+        Private Class Reports
+            Inherits CYSADEX.Core.Printing.LLReportFactory
+
+            Public Shared ReadOnly Property Positions As CYSADEX.Core.Printing.LLReport
+                Get
+                    Return _llPositionsReport
+                End Get
+            End Property
+        End Class
+
+        ''' <summary>The export file the stand-in wrote for this test's job.</summary>
+        Private Function PrintedText() As String
+            Dim printed = New DirectoryInfo(Path.GetTempPath()).GetFiles("*.tmp").Where(Function(f) f.LastWriteTime >= _started).OrderByDescending(Function(f) f.LastWriteTime).
+                First(Function(f) File.ReadAllText(f.FullName).StartsWith("List & Label stand-in output"))
+            Dim text = File.ReadAllText(printed.FullName)
+            printed.Delete()
+            Return text
+        End Function
 
         ''' <summary>Wizards > JALLEDOR wizard, as the user opens it.</summary>
         Private Shared Function OpenWizard(form As MainForm) As WizardPanel
