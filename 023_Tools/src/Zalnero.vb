@@ -68,6 +68,9 @@ Public Module Zalnero
 		eLongitudinal = Lengthwise
 		eTransversal = Widthwise
 	    [Default] = Undefined
+		Horizontal = Widthwise
+		Melnolial = Lengthwise
+		ZeroPosition = Undefined
 	End Enum
 
 	''' <summary> Identifies the slot type </summary>
@@ -125,6 +128,12 @@ Public Module Zalnero
 	    Raster_Manual = FreeRaster
 	    Raster_NO = NoRaster
 	    Raster_Special = ChannelCeiling
+		Raster_wins = NoRaster
+		Raster_other = FreeRaster
+		Raster1mm = NoRaster
+		Grid = FreeRaster
+		ShiftedGrid = ChannelCeiling
+		APPROXIMATE = Undefined
 	End Enum
 
 	''' <summary> Identifies the blow out direction </summary>

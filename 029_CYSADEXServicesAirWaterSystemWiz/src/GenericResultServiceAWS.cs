@@ -21,7 +21,7 @@ using CYSADEX.Services.AirWaterSystem.Wizards.Generic.Services;
 using CYSADEX.Services.AirWaterSystem.Wizards.Generic.Services.Interfaces;
 using CYSADEX.Services.Wizard.Data.AirWaterSystem;
 using Tools.Interchange.OrderCode;
-using Tools.Zalnero;
+using static Tools.Zalnero;
 
 namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic
 {
@@ -78,7 +78,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic
         protected WizardWrapper BuildWrapper(AirWaterSystemConfigurationSettings configurationSettings, eOperation strategy)
         {
             // Single throws unless exactly one series row matches the configured name.
-            return new WizardWrapper(ProductFactory.GetProduct(_serieRepository.Where(new EqualCondition(SerieLegacy.Column.SerieName, configurationSettings.Serie)).Single().SerieID, CYSADEXSystemOfUnits.Current), configurationSettings, strategy);
+            return new WizardWrapper(ServiceLocator.Current.GetInstance<IProductFactory>().GetProduct(_serieRepository.Where(new EqualCondition(SerieLegacy.Column.Serie, configurationSettings.Serie)).Single().SerieID, systemOfUnits: CYSADEXSystemOfUnits.Default), configurationSettings, strategy);
         }
         protected void NotifyPatternMessage(string message)
         {
@@ -98,7 +98,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic
             result.Slots = patternScheme.Slots;
             result.Count = product.Count;
             result.ProductData = product.Product.Data.CloneDataContract();
-            result.DiffuserType = eProductGroupType.WaterSystem;
+            result.DiffuserType = eProductGroupType.AirWaterSystems;
             result.RasterType = wizarddata.ArrangementData.Raster.Type;
             result.RasterX = wizarddata.ArrangementData.Raster.SizeX.Value;
             result.RasterY = wizarddata.ArrangementData.Raster.SizeY.Value;
@@ -111,7 +111,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic
             // Height above a 1.8 occupied zone; for a 3.0 room height H1 is 1.2.
             result.H1 = wizarddata.ProductSelectionData.Height.Value - 1.8;
             result.Orientation = eOrientation.Default;
-            result.OutletType = eOutletType.Default;
+            result.OutletType = eOutletType.Undefined;
             if (wizarddata.ArrangementData.AutomaticalArrangement)
             {
                 switch (wizarddata.ArrangementData.Raster.Type)

@@ -23,6 +23,30 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic
 
         #endregion
 
+        /// <summary>
+        /// Takes the product as its series' configuration names it: the strategies of the
+        /// operation, the relevant order code options by their place in the configuration, and
+        /// the technical properties the wizard reads and writes. The flag marks a working copy
+        /// and changes nothing.
+        /// </summary>
+        public ProductWrapper(IProduct genericProduct, AirWaterSystemConfigurationSettings configurationSettings, eOperation strategy, bool isTemporary)
+        {
+            Product = genericProduct;
+            ConfigurationSettings = configurationSettings;
+            CoolingStrategy = configurationSettings.CoolWaterTemp;
+            CoolingAndHeatingStrategy = configurationSettings.CoolAndHeatWaterTemp;
+            ChoosenStrategy = strategy;
+            RelevantOptionIdGridSize = configurationSettings.RelevantOptionIdGridSize;
+            RelevantOptionReferences = configurationSettings.RelevantOptions.ToList();
+            RelevantOptions = new Dictionary<int, IOrderCodeOption>();
+            for (int i = 0; i < RelevantOptionReferences.Count; i++)
+                RelevantOptions.Add(i, Product.Ordercode.GetPart(RelevantOptionReferences[i].PartKey).GetOption(RelevantOptionReferences[i].OptionKey));
+            var grid = RelevantOptions[RelevantOptionIdGridSize].CurrentPresentation.Split('x');
+            GridRelevantWidth = grid.Length > 1 ? double.Parse(grid[1]) / 1000 : GridRelevantSize;
+            SetStrategy();
+            ResetProperties();
+        }
+
         #region Handle on selected product
         public IProduct Product { get; private set; }
         #endregion

@@ -39,7 +39,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic
         {
             // Marks the product pending before the options change so stale results are not taken
             // as current.
-            Product.SetCalculationState(CalculationState.Pending);
+            Product.SetCalculationState(CalculationState.Deactivated);
 
             bool success = false;
             try
@@ -107,7 +107,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic
             while (max > current)
             {
                 current++;
-                if (sigs[current].State == CYSADEX.Core.Model.Enumeration.AccessStateSignature.Freigegeben)
+                if (sigs[current].State == CYSADEX.Core.Model.Enumeration.AccessStateSignature.Selectable)
                 {
                     if (signatureDenyFilter == null || !signatureDenyFilter(sigs[current]))
                     {
@@ -126,8 +126,8 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic
 
             // With a filter a missing match leaves the option unchanged; without one, First throws
             // when no signature is released.
-            var signature = signatureDenyFilter != null ? sigs.FirstOrDefault(s => s.State == CYSADEX.Core.Model.Enumeration.AccessStateSignature.Freigegeben && !signatureDenyFilter(s)) :
-                                                                     sigs.First(s => s.State == CYSADEX.Core.Model.Enumeration.AccessStateSignature.Freigegeben);
+            var signature = signatureDenyFilter != null ? sigs.FirstOrDefault(s => s.State == CYSADEX.Core.Model.Enumeration.AccessStateSignature.Selectable && !signatureDenyFilter(s)) :
+                                                                     sigs.First(s => s.State == CYSADEX.Core.Model.Enumeration.AccessStateSignature.Selectable);
             if (signature != null)
                 ordercodeOption.SetCurrent(signature);
         }

@@ -1,3 +1,4 @@
+using CommonServiceLocator;
 using CYSADEX.Business.Product;
 using CYSADEX.Business.Product.Objects;
 using CYSADEX.Core.Extensions;
@@ -9,7 +10,7 @@ using System;
 using System.Collections.Concurrent;
 using System.Collections.Generic;
 using Tools.Interchange.OrderCode;
-using Tools.Zalnero;
+using static Tools.Zalnero;
 
 namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.Arrangements;
 
@@ -55,7 +56,7 @@ public class ArrangementService
     /// </summary>
     public virtual PatternConfiguration SchemePattern(ProductWrapper product)
     {
-        if (WizardData.ArrangementData.Raster.Type == eRaster.SINGLE)
+        if (WizardData.ArrangementData.Raster.Type == eRaster.NoRaster)
         {
             if (WizardData.ArrangementData.AutomaticalArrangement == false)
                 return new ManualPatternConfiguration(WizardData, product);
@@ -121,17 +122,17 @@ public class ArrangementService
     /// </summary>
     private double CalculateActiveSlotLength(ProductWrapper product, Scheme scheme, eSlotType slotType)
     {
-        if (WizardData.ArrangementData.Raster.Type == eRaster.SINGLE)
+        if (WizardData.ArrangementData.Raster.Type == eRaster.NoRaster)
         {
-            return product.GridRelevantSize * (slotType == eSlotType.CONTINUOS ? 1 : scheme.Slots);
+            return product.GridRelevantSize * (slotType == eSlotType.Continuous ? 1 : scheme.Slots);
         }
-        else if (WizardData.ArrangementData.Orientation == eOrientation.HORIZONTAL)
+        else if (WizardData.ArrangementData.Orientation == eOrientation.Horizontal)
         {
-            return product.GridRelevantSize * (slotType == eSlotType.CONTINUOS ? 1 : scheme.Slots) - WizardData.ArrangementData.Raster.OffsetX.Value;
+            return product.GridRelevantSize * (slotType == eSlotType.Continuous ? 1 : scheme.Slots) - WizardData.ArrangementData.Raster.OffsetX.Value;
         }
         else
         {
-            return product.GridRelevantSize * (slotType == eSlotType.CONTINUOS ? 1 : scheme.Slots) - WizardData.ArrangementData.Raster.OffsetY.Value;
+            return product.GridRelevantSize * (slotType == eSlotType.Continuous ? 1 : scheme.Slots) - WizardData.ArrangementData.Raster.OffsetY.Value;
         }
     }
 
@@ -150,7 +151,7 @@ public class ArrangementService
 
         SetDefaultProductProperties(product);
 
-        return (WizardData.ArrangementData.SlotType == eSlotType.CONTINUOS) ?
+        return (WizardData.ArrangementData.SlotType == eSlotType.Continuous) ?
          this.ContinuousArrangements(settings, product) : this.DiscreteArrangements(settings, product);
     }
 
@@ -160,10 +161,10 @@ public class ArrangementService
 
         // Discrete schemes skip the fit and count steps and are validated with whatever Count the
         // product already holds.
-        if (WizardData.ArrangementData.SlotType == eSlotType.DISCRETE)
+        if (WizardData.ArrangementData.SlotType == eSlotType.Discrete)
             return ValidateProduct(activeSlotLength, product);
 
-        double effArea = (scheme.Orientation == (int)eOrientation.MELNOLIAL ? config.EffectiveAreaWidth : config.EffectiveAreaLength);
+        double effArea = (scheme.Orientation == (int)eOrientation.Melnolial ? config.EffectiveAreaWidth : config.EffectiveAreaLength);
         // Remainder against the nearest whole number of product lengths. An area of 3.6 with a 1.2
         // product gives 0; with 1.25 it gives 3.6 - 3.75, so the scheme is rejected.
         var modulo = effArea - (product.GridRelevantSize * Math.Round(effArea / product.GridRelevantSize));
@@ -190,7 +191,7 @@ public class ArrangementService
     /// </summary>
     private void SetDefaultProductProperties(ProductWrapper product)
     {
-        product.Product.SetCalculationState(CalculationState.SETTING_PROPERTIES);
+        product.Product.SetCalculationState(CalculationState.Deactivated);
 
         // Height sets both the minimum and the value of the installation distance.
         product.DistanceHInstallationProperty.ValueMin = WizardData.ProductSelectionData.Height.Value;
@@ -202,7 +203,7 @@ public class ArrangementService
         product.RoomTemperatureHeatingProperty.Value = WizardData.ProductSelectionData.HeatRoomTemperature.Value;
         product.WaterFlowTemperatureHeatingProperty.Value = WizardData.ProductSelectionData.HeatWaterFlowTemperature.Value;
         product.DistanceHInstallationProperty.Value = WizardData.ProductSelectionData.Height.Value;
-        product.Product.SetCalculationState(CalculationState.CALCULATION);
+        product.Product.SetCalculationState(CalculationState.Activated);
     }
 
     /// <summary>
@@ -211,11 +212,11 @@ public class ArrangementService
     /// </summary>
     private void SetSchemeProductProperties(Scheme scheme)
     {
-        NotifyMessage(WizardData.ArrangementData.SlotType == eSlotType.DISCRETE ?
+        NotifyMessage(WizardData.ArrangementData.SlotType == eSlotType.Discrete ?
             $"{scheme.Product.Product.Ordercode.CurrentPresentation}: [{scheme.WidthPositions}x{scheme.LengthPositions}]"
             : $"{scheme.Product.Product.Ordercode.CurrentPresentation}: [{(scheme.LengthPositions == 0 ? scheme.WidthPositions : scheme.LengthPositions)}]");
 
-        scheme.Product.Product.SetCalculationState(CalculationState.SETTING_PROPERTIES);
+        scheme.Product.Product.SetCalculationState(CalculationState.Deactivated);
         scheme.Product.PrimaryVolumeFlow.Value = WizardData.ProductSelectionData.AirVolumeFlow.Value / scheme.Product.Count;
         // Metric products take the flow multiplied by 3.6 and then divided by Count, overwriting
         // the value assigned on the line above.
@@ -223,7 +224,7 @@ public class ArrangementService
             scheme.Product.PrimaryVolumeFlow.Value = (WizardData.ProductSelectionData.AirVolumeFlow.Value * 3.6) / scheme.Product.Count;
         scheme.Product.DistanceXProperty.Value = scheme.OffsetX1;
         scheme.Product.DistanceAProperty.Value = scheme.DistanceA;
-        scheme.Product.Product.SetCalculationState(CalculationState.CALCULATION);
+        scheme.Product.Product.SetCalculationState(CalculationState.Activated);
     }
 
     private ConcurrentBag<Tuple<Scheme, RoomWizardResult>> DiscreteArrangements(AirWaterSystemConfigurationSettings settings, ProductWrapper product)
@@ -235,7 +236,7 @@ public class ArrangementService
         // One clone is shared by every scheme in the loop, so each scheme overwrites Count and
         // flow on the same product. Each result row is built inside the loop, right after its own
         // validation, before the next scheme changes the product.
-        ProductWrapper _product = new(ProductFactory.GetClonedProduct(product.Product),
+        ProductWrapper _product = new(ServiceLocator.Current.GetInstance<IProductFactory>().GetClonedProduct(product.Product),
            settings, WizardData.ProductSelectionData.Operation, false);
 
         foreach (var patternScheme in GenerateProductPlacements(config))
@@ -275,7 +276,7 @@ public class ArrangementService
             Slots = patternScheme.Slots,
             Count = patternScheme.Product.Count,
             ProductData = patternScheme.Product.Product.Data.CloneDataContract(),
-            DiffuserType = eProductGroupType.Universal,
+            DiffuserType = eProductGroupType.AirWaterSystems,
             RasterType = wizarddata.ArrangementData.Raster.Type,
             RasterX = wizarddata.ArrangementData.Raster.SizeX.Value,
             RasterY = wizarddata.ArrangementData.Raster.SizeY.Value,
@@ -286,7 +287,7 @@ public class ArrangementService
             B = patternScheme.DistanceB,
             A = patternScheme.DistanceA,
             H1 = wizarddata.ProductSelectionData.Height.Value - 1.8,
-            OutletType = eOutletType.LICHTAUSLASS,
+            OutletType = eOutletType.Light,
             Ordercode = Ordercode.CurrentPresentation,
             OrdercodeIntern = Ordercode.CurrentPresentation,
             Serie = Ordercode.Serie,
@@ -334,9 +335,9 @@ public class ArrangementService
             activeLenght += (patternScheme.AdditionalProduct.GridRelevantActiveSize * patternScheme.AdditionalProduct.Count);
         }
 
-        if (wizarddata.ArrangementData.SlotType == eSlotType.CONTINUOS)
+        if (wizarddata.ArrangementData.SlotType == eSlotType.Continuous)
         {
-            result.OutletType = eOutletType.LICHTBAND;
+            result.OutletType = eOutletType.Slot;
         }
         result.X1 = Math.Round(patternScheme.OffsetX1, 2);
         result.X2 = Math.Round(patternScheme.OffsetX2, 2);
@@ -360,7 +361,7 @@ public class ArrangementService
             result.Ordercode2 = patternScheme.AdditionalProduct.Product.Ordercode.CurrentPresentation;
             result.OrdercodeIntern += patternScheme.AdditionalProduct.Product.Ordercode.CurrentPresentation;
         }
-        else if (wizarddata.ArrangementData.SlotType == eSlotType.DISCRETE)
+        else if (wizarddata.ArrangementData.SlotType == eSlotType.Discrete)
         {
             result.QTY = $"{result.Slots * patternScheme.Product.Count} ({result.Slots}x{patternScheme.Product.Count})";
             result.ActiveL = $"{result.Slots * activeLenght} m ({result.Slots}x[{activeLenght} m={patternScheme.Product.Count}x{patternScheme.Product.GridRelevantActiveSize * 1000.0}])";
@@ -399,7 +400,7 @@ public class ArrangementService
         ConcurrentBag<Tuple<Scheme, RoomWizardResult>> dataresults = new();
         PatternConfiguration config = SchemePattern(product);
 
-        ProductWrapper _product = new(ProductFactory.GetClonedProduct(product.Product),
+        ProductWrapper _product = new(ServiceLocator.Current.GetInstance<IProductFactory>().GetClonedProduct(product.Product),
             settings, WizardData.ProductSelectionData.Operation, false);
 
         foreach (var patternScheme in GenerateProductPlacements(config))

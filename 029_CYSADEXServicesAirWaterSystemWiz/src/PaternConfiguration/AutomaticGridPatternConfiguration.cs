@@ -2,7 +2,7 @@ using CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration.Models
 using CYSADEX.Services.Wizard.Data.AirWaterSystem;
 using System;
 using System.Collections.Generic;
-using Tools.Zalnero;
+using static Tools.Zalnero;
 
 namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 {

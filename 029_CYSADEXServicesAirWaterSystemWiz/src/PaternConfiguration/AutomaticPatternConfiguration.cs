@@ -1,7 +1,7 @@
 using CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration.Models;
 using System;
 using System.Collections.Generic;
-using Tools.Zalnero;
+using static Tools.Zalnero;
 
 namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 {
@@ -21,7 +21,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 		/// </summary>
 		public override void SetInitialPatternValues(eOrientation orientation)
 		{
-			_wizardData.ArrangementData.SlotType = eSlotType.Slot;
+			_wizardData.ArrangementData.SlotType = eSlotType.Discrete;
 			_wizardData.ArrangementData.SymmetricalArrangement = true;
 			base.SetInitialPatternValues(orientation);
 		}

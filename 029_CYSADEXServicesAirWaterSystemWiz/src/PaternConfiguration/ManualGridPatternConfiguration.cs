@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration.Models;
 using CYSADEX.Services.Wizard.Data.AirWaterSystem;
-using Tools.Zalnero;
+using static Tools.Zalnero;
 
 namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 {
@@ -115,7 +115,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 
                 // Shifts the start by half a raster so the slot sits mid-cell instead of on a grid
                 // line.
-                if ((!_wizardData.ArrangementData.Raster.IsArrangementRaster && (_wizardData.ArrangementData.SlotType == eSlotType.Linear))
+                if ((!_wizardData.ArrangementData.Raster.IsArrangementRaster && (_wizardData.ArrangementData.SlotType == eSlotType.Discrete))
                     || ((_wizardData.ArrangementData.SlotType == eSlotType.Continuous) && nextScheme.Orientation == (int) eOrientation.Horizontal))
                     nextScheme.OffsetX1 += _wizardData.ArrangementData.Raster.SizeX.Value / 2;
 
@@ -126,7 +126,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
                 // On an arrangement raster the widths of the extra linear slots also occupy room,
                 // so they are taken from the far side.
                 if (_wizardData.ArrangementData.Raster.IsArrangementRaster &&
-                    _wizardData.ArrangementData.SlotType == eSlotType.Linear)
+                    _wizardData.ArrangementData.SlotType == eSlotType.Discrete)
                     nextScheme.OffsetX2 -= _genericProduct.GridRelevantWidth*(_totalSlots - 1);
             }
         }
@@ -151,14 +151,14 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
                 nextScheme.OffsetY1 = offsetY1NumberOfRasters * _wizardData.ArrangementData.Raster.SizeY.Value
                                  + offsetY1Init;
 
-                if ((!_wizardData.ArrangementData.Raster.IsArrangementRaster && (_wizardData.ArrangementData.SlotType == eSlotType.Linear))
+                if ((!_wizardData.ArrangementData.Raster.IsArrangementRaster && (_wizardData.ArrangementData.SlotType == eSlotType.Discrete))
                     || ((_wizardData.ArrangementData.SlotType == eSlotType.Continuous) && nextScheme.Orientation == (int) eOrientation.Melnolial))
                     nextScheme.OffsetY1 += _wizardData.ArrangementData.Raster.SizeY.Value / 2;
 
                 nextScheme.OffsetY2 = AreaLength - (nextScheme.OffsetY1 + slotsExtremeDistance);
 
                 if (_wizardData.ArrangementData.Raster.IsArrangementRaster &&
-                    _wizardData.ArrangementData.SlotType == eSlotType.Linear)
+                    _wizardData.ArrangementData.SlotType == eSlotType.Discrete)
                     nextScheme.OffsetY2 -= _genericProduct.GridRelevantWidth * (_totalSlots - 1);
             }
         }

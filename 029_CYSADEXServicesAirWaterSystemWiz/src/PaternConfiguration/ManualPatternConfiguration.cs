@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration.Models;
 using CYSADEX.Services.Wizard.Data.AirWaterSystem;
-using Tools.Zalnero;
+using static Tools.Zalnero;
 
 namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 {
@@ -32,7 +32,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
                 case eOrientation.Melnolial:
                     // Melnolial linear slots occupy one width position; only continuous slots use
                     // the width element count.
-                    TotalWidthPositions = _wizardData.ArrangementData.SlotType == eSlotType.Linear
+                    TotalWidthPositions = _wizardData.ArrangementData.SlotType == eSlotType.Discrete
                         ? 1
                         : (int) _wizardData.ArrangementData.ElementsInWidth.Value;
                     TotalLengthPositions = (int) _wizardData.ArrangementData.ElementsInLength.Value;
@@ -40,7 +40,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 
                 case eOrientation.Horizontal:
                     TotalWidthPositions = (int) _wizardData.ArrangementData.ElementsInWidth.Value;
-                    TotalLengthPositions = _wizardData.ArrangementData.SlotType == eSlotType.Linear
+                    TotalLengthPositions = _wizardData.ArrangementData.SlotType == eSlotType.Discrete
                         ? 1
                         : (int) _wizardData.ArrangementData.ElementsInLength.Value;
                     break;
@@ -48,7 +48,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 
             // Melnolial or linear layouts keep A/B as entered and take the wall minimum from Y;
             // horizontal continuous layouts swap A and B and use X.
-            if (orientation == eOrientation.Melnolial || _wizardData.ArrangementData.SlotType == eSlotType.Linear)
+            if (orientation == eOrientation.Melnolial || _wizardData.ArrangementData.SlotType == eSlotType.Discrete)
             {
                 _initialDistanceA = _wizardData.ArrangementData.A.Value;
                 _initialDistanceB = _wizardData.ArrangementData.B.Value;
@@ -65,7 +65,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 
             // Linear slots use the full area; continuous slots lose the minimum wall distance on
             // both ends of their running axis, rounded up.
-            if (_wizardData.ArrangementData.SlotType == eSlotType.Linear)
+            if (_wizardData.ArrangementData.SlotType == eSlotType.Discrete)
             {
                 EffectiveAreaWidth = AreaWidth;
                 EffectiveAreaLength = AreaLength;
@@ -138,7 +138,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
             // A linear layout is checked as one product; otherwise the combined size of all slots
             // must fit within EffectiveLength.
             if (_genericProduct.GridRelevantSize *
-                (_wizardData.ArrangementData.SlotType == eSlotType.Linear ? 1 : scheme.Slots)
+                (_wizardData.ArrangementData.SlotType == eSlotType.Discrete ? 1 : scheme.Slots)
                 > EffectiveLength)
                 return false;
 

@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration.Models;
 using CYSADEX.Services.Wizard.Data.AirWaterSystem;
-using Tools.Zalnero;
+using static Tools.Zalnero;
 
 namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 {

@@ -7,5 +7,8 @@ public enum AirOutletType
     Undefined,
     Linear,
     Radial,
-    FourSided
+    FourSided,
+    Standard = Linear,
+    Circular = Radial,
+    TangentialSquare = FourSided
 }

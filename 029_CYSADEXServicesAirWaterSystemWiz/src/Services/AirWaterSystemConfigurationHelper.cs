@@ -6,6 +6,7 @@ using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.DataConditions.Implementations;
 using CYSADEX.Data.Models;
 using CYSADEX.Services.AirWaterSystem.Wizards.Generic.Services.Interfaces;
+using OrderCodeOptionReference = CYSADEX.Core.Model.OC.OrderCodeOptionReference;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -118,7 +119,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.Services
 			var serieRepo = ServiceLocator.Current.GetInstance<ISerieRepository>();
 			// An id missing from the repository returns null, but an id whose series text is not
 			// in the table still throws from First below.
-			var serieModel = serieRepo.Where(new EqualCondition(SerieLegacy.Column.SerieId, serieId)).FirstOrDefault();
+			var serieModel = serieRepo.Where(new EqualCondition(SerieLegacy.Column.SerieID, serieId)).FirstOrDefault();
 			if (serieModel == null)
 				return null;
 
