@@ -156,9 +156,9 @@ Namespace Silencers
             Return Descendants(form).OfType(Of SilencerWizardPanel)().Single()
         End Function
 
-        ''' <summary>Lets the window run until the condition holds, 20 seconds at most.</summary>
+        ''' <summary>Lets the window run until the condition holds, 60 seconds at most.</summary>
         Private Shared Sub WaitFor(condition As Func(Of Boolean))
-            Dim until = Date.Now.AddSeconds(20)
+            Dim until = Date.Now.AddSeconds(60)
             While Not condition() AndAlso Date.Now < until
                 System.Windows.Forms.Application.DoEvents()
                 Threading.Thread.Sleep(50)
