@@ -220,6 +220,14 @@ Public Enum TechnicalPropertyTypeDiscriminator
 	BranchCooling
 	'discriminator for trajectory type "Zweig"
 	BranchHeating
+	'discriminators of a setting's value: a temperature difference, an angle, a number, a share
+	AirtemperatureDifference
+	Angle
+	[Decimal]
+	[Integer]
+	Quarter
+	Half
+	Percentage
 End Enum
 
 ''' <summary>
@@ -245,6 +253,14 @@ Public Enum AcousticType
 	F2000Hz
 	F4000Hz
 	F8000Hz
+	OctavFilteredSoundPressure63 = F0063Hz
+	OctavFilteredSoundPressure125 = F0125Hz
+	OctavFilteredSoundPressure250 = F0250Hz
+	OctavFilteredSoundPressure500 = F0500Hz
+	OctavFilteredSoundPressure1000 = F1000Hz
+	OctavFilteredSoundPressure2000 = F2000Hz
+	OctavFilteredSoundPressure4000 = F4000Hz
+	OctavFilteredSoundPressure8000 = F8000Hz
 End Enum
 
 #End Region

@@ -15,7 +15,7 @@ namespace CYSADEX.Services.FeatureList
     /// ParserGeneric or, by ProductType, to a family parser. The protected helpers copy order-code
     /// parts into ERP attribute dictionaries.
     /// </summary>
-    public abstract class ParserBase
+    public abstract partial class ParserBase
     {
         private static readonly ILogger Log = LogManager.GetLogger(typeof(ParserBase).FullName);
         private static readonly string LogTypeName = "ParserBase";
@@ -142,6 +142,10 @@ namespace CYSADEX.Services.FeatureList
 
                         case "silencers":
                             retVal = ParserSilencers.EvaluateRequest(request);
+                            break;
+
+                        case "labcontrol":
+                            retVal = ParserLabControl.EvaluateRequest(request, userGroup);
                             break;
 
                         // Only series containing FSL-ACC are priced. Other accessory series keep
@@ -719,7 +723,7 @@ namespace CYSADEX.Services.FeatureList
         /// one throws in that case.
         /// </summary>
         protected static void Map(string cysadexKey, Dictionary<string, string> cysadexData, string erpAttributeKey,
-            ref Dictionary<string, string> erpAttributeData, bool mandantoryMapping = true)
+            ref Dictionary<string, string> erpAttributeData, bool mandantoryMapping)
         {
             var cysadexAttributeValue = GetErpAttributeValue(cysadexKey, cysadexData, mandantoryMapping);
             if (mandantoryMapping || !string.IsNullOrWhiteSpace(cysadexAttributeValue))
@@ -818,7 +822,7 @@ namespace CYSADEX.Services.FeatureList
         /// </summary>
         protected static SurfaceOptions GetSurfaceOptions(IParserInput request, string surfaceOptionKey,
             string ralCodeKey,
-            int defaultRalCode)
+            int defaultRalCode = 9010)
         {
             try
             {

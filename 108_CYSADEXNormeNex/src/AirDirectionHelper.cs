@@ -32,13 +32,13 @@ namespace CYSADEX.NormeNex
                     return GetAirDirectionByStrategy(product);
 
                 case "Nozzles":
-                    return AirType.Supply;
+                    return AirType.supplyAir;
 
                 case "DisplacementFlowDiffuser":
-                    return AirType.Supply;
+                    return AirType.supplyAir;
 
                 case "IndustryDiffuser":
-                    return AirType.Supply;
+                    return AirType.supplyAir;
 
                 default:
                     return GetAirDirectionByOrdercode(product);
@@ -52,12 +52,12 @@ namespace CYSADEX.NormeNex
         private static AirType GetAirDirectionByStrategy(IProduct product)
         {
             if (string.IsNullOrWhiteSpace(product.CurrentStrategyName))
-                return AirType.Undefined;
+                return AirType.undefined;
             if (product.CurrentStrategyName.ToLowerInvariant().Contains("supply"))
-                return AirType.Supply;
+                return AirType.supplyAir;
             if (product.CurrentStrategyName.ToLowerInvariant().Contains("extract"))
-                return AirType.Extract;
-            return AirType.Undefined;
+                return AirType.extractAir;
+            return AirType.undefined;
         }
 
         /// <summary>
@@ -76,18 +76,18 @@ namespace CYSADEX.NormeNex
                 case "XARTO-2014":
                     var airtypeOc = new OrderCodeOptionReference("01", "02");
                     if (HasOptionCurrentValue(product.Ordercode, airtypeOc, "Z"))
-                        return AirType.Supply;
+                        return AirType.supplyAir;
                     if (HasOptionCurrentValue(product.Ordercode, airtypeOc, "A"))
-                        return AirType.Extract;
-                    return AirType.Undefined;
+                        return AirType.extractAir;
+                    return AirType.undefined;
 
                 case "SQUAIRLIGHT-2014":
                     var luftrichtungOc = new OrderCodeOptionReference("01", "01");
                     if (HasOptionCurrentValue(product.Ordercode, luftrichtungOc, "Z"))
-                        return AirType.Supply;
+                        return AirType.supplyAir;
                     if (HasOptionCurrentValue(product.Ordercode, luftrichtungOc, "A"))
-                        return AirType.Extract;
-                    return AirType.Undefined;
+                        return AirType.extractAir;
+                    return AirType.undefined;
 
                 // Two options are checked here. If they disagree, Supply wins over Extract.
                 case "TID-2014":
@@ -95,25 +95,25 @@ namespace CYSADEX.NormeNex
                     var tidLuftrichtungOc = new OrderCodeOptionReference("01", "01");
                     if (HasOptionCurrentValue(product.Ordercode, tidAirtypeOc, "Z")
                         || HasOptionCurrentValue(product.Ordercode, tidLuftrichtungOc, "Z"))
-                        return AirType.Supply;
+                        return AirType.supplyAir;
                     if (HasOptionCurrentValue(product.Ordercode, tidAirtypeOc, "A")
                         || HasOptionCurrentValue(product.Ordercode, tidLuftrichtungOc, "A"))
-                        return AirType.Extract;
-                    return AirType.Undefined;
+                        return AirType.extractAir;
+                    return AirType.undefined;
                 // The signatures compared here have two characters, so an option holding a single
                 // character never matches.
                 case "WD-2014":
                     var tDddhLuftrichtungOc = new OrderCodeOptionReference("01", "03");
                     if (HasOptionCurrentValue(product.Ordercode, tDddhLuftrichtungOc, "ZL"))
-                        return AirType.Supply;
+                        return AirType.supplyAir;
                     if (HasOptionCurrentValue(product.Ordercode, tDddhLuftrichtungOc, "AL"))
-                        return AirType.Extract;
-                    return AirType.Undefined;
+                        return AirType.extractAir;
+                    return AirType.undefined;
                 case "VD-2014":
                 case "RFD-2014":
                 case "DCS-2014":
                 case "VDL-2014":
-                    return AirType.Supply;
+                    return AirType.supplyAir;
 
                 // These series ignore the order code and use the strategy name, as slot diffusers
                 // do.
@@ -126,34 +126,34 @@ namespace CYSADEX.NormeNex
                     return GetAirDirectionByStrategy(product);
 
                 case "VDR-2014":
-                    return AirType.Supply;
+                    return AirType.supplyAir;
 
                 case "Z-LVS-2014":
-                    return AirType.Supply;
+                    return AirType.supplyAir;
 
                 case "LVS-2014":
-                    return AirType.Extract;
+                    return AirType.extractAir;
 
                 default:
-                    return AirType.Undefined;
+                    return AirType.undefined;
             }
         }
 
         /// <summary>
         /// The comparison is exact and case-sensitive. A missing part or option, or one in any
-        /// state other than Current or ReadOnly, gives false rather than throwing.
+        /// state other than RelevantChangeable or ReadOnly, gives false rather than throwing.
         /// </summary>
         internal static bool HasOptionCurrentValue(IOrderCode ordercode, OrderCodeOptionReference reference, string signatureValue)
         {
             var part = ordercode.GetPart(reference.PartKey);
             // Because && binds tighter than ||, this reads: part is null, or its state is neither
-            // Current nor ReadOnly.
-            if (part == null || part.AccessState != AccessState.Current && part.AccessState != AccessState.ReadOnly)
+            // RelevantChangeable nor ReadOnly.
+            if (part == null || part.AccessState != AccessState.RelevantChangeable && part.AccessState != AccessState.ReadOnly)
                 return false;
 
             var option = part.GetOption(reference.OptionKey);
 
-            if (option == null || option.AccessState != AccessState.Current && option.AccessState != AccessState.ReadOnly)
+            if (option == null || option.AccessState != AccessState.RelevantChangeable && option.AccessState != AccessState.ReadOnly)
                 return false;
 
             return option.CurrentSignature.GetValue <string>() == signatureValue;

@@ -20,6 +20,8 @@ using SerieLegacy = CYSADEX.Data.Models.SerieLegacy;
 using AbstractProductData = CYSADEX.Core.ProductData.Services.AbstractProductData;
 using CYSADEX.Services.OrdercodeService;
 using TechnicalPropertyType = CYSADEX.Application.Service.v1.TechnicalPropertyType;
+using TechnicalPropertyTypeDiscriminator = CYSADEX.Application.Service.v1.TechnicalPropertyTypeDiscriminator;
+using TechnicalProperty = CYSADEX.Application.Service.v1.DataContracts.TechnicalProperty;
 using IProduct = CYSADEX.Business.Product.Objects.IProduct;
 
 namespace CYSADEX.NormeNex
@@ -160,7 +162,7 @@ namespace CYSADEX.NormeNex
 
         public static string GetPimWebIdFrom(string serie)
         {
-            return ServiceLocator.Current.GetInstance<ISerieRepository>().Where(new EqualCondition(SerieLegacy.Column.Name, serie)).Single()?.PimWebId;
+            return ServiceLocator.Current.GetInstance<ISerieRepository>().Where(new EqualCondition(SerieLegacy.Column.Serie, serie)).Single()?.PimWebId;
         }
 
         /// <summary>
@@ -221,7 +223,7 @@ namespace CYSADEX.NormeNex
 
         private static int GetEUnitAsIntFrom(string displayUnit)
         {
-            return (int) displayUnit.GetEUnit();
+            return (int) EnumHelper.GetEUnit(displayUnit);
         }
 
         /// <summary>
@@ -255,13 +257,13 @@ namespace CYSADEX.NormeNex
                 VDI_Geometrie vdiGeometrie;
                 if (CheckIfVdiLight(productData))
                 {
-                    vdiGeometrie = VdiLiteGenerator.CreateVdiLiteGeo(productData);
+                    vdiGeometrie = VdiLiteGenerator.CreateVdiLiteGeo(productData, false);
 
                     resultState = ServiceResultState.Ok;
                 }
                 else
                 {
-                    vdiGeometrie = VdiGenerator.CreateVdiGeo(productData);
+                    vdiGeometrie = VdiGenerator.CreateVdiGeo(productData, false);
 
                     if (vdiGeometrie == null)
                     {

@@ -84,10 +84,10 @@ namespace CYSADEX.NormeNex
                 stepCount
             );
 
-            // Inputs are written while the state is InProgress. The state switches to Binary |
-            // NotInProgress only around the reads, then switches back. Keep the reads between
+            // Inputs are written while the calculation is deactivated. It calculates the dependent
+            // items only around the reads, then is deactivated again. Keep the reads between
             // those two state changes.
-            product.SetCalculationState(CalculationState.InProgress);
+            product.SetCalculationState(CalculationState.Deactivated);
 
             // Must run after the state is set to InProgress and before the first input is written.
             PrepareProductForCalculation(product);
@@ -100,7 +100,7 @@ namespace CYSADEX.NormeNex
                 {
                     staticDifferentialPressureRelevantProperty.SetValue(TechnicalPropertyTarget.Value, staticDifferentialPressureStep);
                     
-                    product.SetCalculationState(CalculationState.Binary | CalculationState.NotInProgress);
+                    product.SetCalculationState(CalculationState.ActivatedOnlyDependentItems);
 
                     IEnumerable<double> octavData;
                     double lwaData;
@@ -110,7 +110,7 @@ namespace CYSADEX.NormeNex
                     lwaData = GetPegelAValue(product.TechnicalPropertiesByIdDict);
                     LwaData.Add(lwaData);
 
-                    product.SetCalculationState(CalculationState.InProgress);
+                    product.SetCalculationState(CalculationState.Deactivated);
                 }
             }
 
@@ -164,7 +164,7 @@ namespace CYSADEX.NormeNex
                     stepCount
                 );
 
-            product.SetCalculationState(CalculationState.Default);
+            product.SetCalculationState(CalculationState.Activated);
 
             foreach (var volumeFlowStep in StepsVolumeFlow)
             {
@@ -228,7 +228,7 @@ namespace CYSADEX.NormeNex
             var vsBefore = volumeFlowtRelevantProperty.Value;
             var spBefore = staticDifferentialPressureRelevantProperty.Value;
 
-            product.SetCalculationState(CalculationState.Default);
+            product.SetCalculationState(CalculationState.Activated);
 
             foreach (var volumeFlowStep in StepsVolumeFlow)
             {

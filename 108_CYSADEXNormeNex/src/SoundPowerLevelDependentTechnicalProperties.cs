@@ -111,14 +111,14 @@ namespace CYSADEX.NormeNex
 
         /// <summary>
         /// Yields one key per listed ID, in list order, each with
-        /// TechnicalPropertyTarget.GenericHostTechnicalPropertyInfo. The sequence is never empty.
+        /// TechnicalPropertyTarget.Value. The sequence is never empty.
         /// </summary>
         internal static IEnumerable<CalculatorItemKey> GetCalculatorItemKeys()
         {
             // Select is deferred, so each enumeration builds new CalculatorItemKey instances.
             // Callers that enumerate more than once should materialise it with ToList.
             return SoundPowerLevelCalculatingDependentTechnicalPropertyIds
-                .Select(guid => new CalculatorItemKey(guid, TechnicalPropertyTarget.GenericHostTechnicalPropertyInfo));
+                .Select(guid => new CalculatorItemKey(guid, TechnicalPropertyTarget.Value));
         }
     }
 }

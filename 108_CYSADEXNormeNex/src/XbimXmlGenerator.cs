@@ -65,19 +65,19 @@ namespace CYSADEX.NormeNex
         static XElement CreateSchallleistungspegel(SoundPowerLevel soundPowerLevel, string dataSetIdAndDescription,
             List<double> dataValues, XElement additionalData = null)
         {
-            var dataSet = CreateDataSet(dataSetIdAndDescription, EUnit.eUnitDecibel.ToString());
+            var dataSet = CreateDataSet(dataSetIdAndDescription, EUnit.eUnitDb.ToString());
 
-            var merkmalDruckverlust = CreateMerkmalXElement("Druckverlust", EUnit.eUnitDecibel.ToString(),
+            var merkmalDruckverlust = CreateMerkmalXElement("Druckverlust", EUnit.eUnitDb.ToString(),
                 soundPowerLevel.StepsStaticDifferentialPressure.ToList(), false);
             var merkmalVolumenstrom = CreateMerkmalXElement(idAndDescription: "Volumenstrom",
-                unit: EUnit.eUnitCubicMeterPerHour.ToString(),
+                unit: EUnit.eUnitM3pH.ToString(),
                 values: soundPowerLevel.StepsVolumeFlow.ToList(), isIrrelevant: false);
             // Gas density and temperature fall back to isIrrelevant = true, while the pressure and
             // volume-flow steps are marked relevant.
             var merkmalGasdichte = CreateMerkmalXElement(idAndDescription: "Gasdichte",
-                unit: EUnit.eUnitCubicKiligramPerCubicMeter.ToString(),
+                unit: EUnit.eUnitKGpM3.ToString(),
                 values: new List<double> { 1.2 });
-            var merkmalTemperature = CreateMerkmalXElement("Temperatur", EUnit.eUnitKelvin.ToString(),
+            var merkmalTemperature = CreateMerkmalXElement("Temperatur", EUnit.eUnitAbsKelvin.ToString(),
                 new List<double> { 20.0 });
 
             var xDataElementOctavElement = CreateDataXElement(dataValues);
@@ -91,17 +91,17 @@ namespace CYSADEX.NormeNex
         static XElement CreateDataSetDruckverlust(SoundPowerLevel soundPowerLevel, string dataSetIdAndDescription,
             List<double> dataValues)
         {
-            var dataSet = CreateDataSet(dataSetIdAndDescription, EUnit.eUnitDecibel.ToString());
+            var dataSet = CreateDataSet(dataSetIdAndDescription, EUnit.eUnitDb.ToString());
 
             var merkmalVolumenstrom = CreateMerkmalXElement(VentilationDataConstants.MERKMAL_ID_VOLUMENSTROM,
-                EUnit.eUnitCubicMeterPerHour.ToString(), new List<double> { soundPowerLevel.VolumeFlowValues.Current });
+                EUnit.eUnitM3pH.ToString(), new List<double> { soundPowerLevel.VolumeFlowValues.Current });
             var merkmalGasdichte = CreateMerkmalXElement(VentilationDataConstants.MERKMAL_ID_GASDICHTE,
-                EUnit.eUnitCubicKiligramPerCubicMeter.ToString(), new List<double>
+                EUnit.eUnitKGpM3.ToString(), new List<double>
                 {
                     VentilationDataConstants.MERKMAL_VALUE_GASDICHTE
                 });
             var merkmalTemperature = CreateMerkmalXElement(VentilationDataConstants.MERKMAL_ID_TEMPERATUR,
-                EUnit.eUnitKelvin.ToString(), new List<double>
+                EUnit.eUnitAbsKelvin.ToString(), new List<double>
                 {
                     VentilationDataConstants.MERKMAL_VALUE_TEMPERATUR
                 });

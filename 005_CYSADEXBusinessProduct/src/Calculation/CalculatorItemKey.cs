@@ -16,7 +16,7 @@ namespace CYSADEX.Business.Product.Calculation
 
 		private CalculatorItemKey() { }
 
-		internal CalculatorItemKey(Guid technicalPropertyId, TechnicalPropertyTarget target)
+		public CalculatorItemKey(Guid technicalPropertyId, TechnicalPropertyTarget target)
 		{
 			this._technicalPropertyId = technicalPropertyId;
 			this._target = target;

@@ -80,6 +80,11 @@ Public Enum ServiceResultState
 	MissingGeo = 3
 	OldVdiGeometry = 4
 	Failed = 999
+	Ok = Success
+	Geometry = OldVdiGeometry
+	MissingData = MissingGeo
+	InvalidProduct = Failed
+	Exception = Failed
 End Enum
 
 #End Region

@@ -43,9 +43,9 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
             toStringConversionTable[0] = "l_s";
             toStringConversionTable[1] = "m3_h";
             toStringConversionTable[2] = "m3_h";
-            toUnitConversionTable[0] = OptionUnit.l_s;
-            toUnitConversionTable[1] = OptionUnit.m3_h;
-            toUnitConversionTable[2] = OptionUnit.m3_h;
+            toUnitConversionTable[0] = OptionUnit.LiterPerSek;
+            toUnitConversionTable[1] = OptionUnit.CubicMeterPerHour;
+            toUnitConversionTable[2] = OptionUnit.CubicMeterPerHour;
         }
     }
 }

@@ -41,6 +41,8 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
         [NonSerialized] private IAccessoryData _accessoryData;
         [NonSerialized] private IDictionary<Guid, IProductData> _accessories;
 
+        private static IProductFactory _factory => ServiceLocator.Current.GetInstance<IProductFactory>();
+        private static readonly Guid BLANKING_PLATES_GROUP_ID = Guid.Parse("afe1195f-d19e-4c19-baba-3d2e57ff9e60");
         private Func<IOrderCode, IList<OrdercodeOptionState>, bool> _applyStateFunc;
         private bool _ignoreAccessoryChanges;
         private bool _disposed;
@@ -131,7 +133,7 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
 
         IProductData CreateProductData(IOrderCode ordercode)
         {
-            SerieLegacy serie = ServiceLocator.Current.GetInstance<ISerieRepository>().Where(new EqualCondition(SerieLegacy.Column.SeriesNumber, ordercode.Serie)).Single();
+            SerieLegacy serie = ServiceLocator.Current.GetInstance<ISerieRepository>().Where(new EqualCondition(SerieLegacy.Column.Serie, ordercode.Serie)).Single();
             IProduct business = ServiceLocator.Current.GetInstance<IProductFactory>().GetProduct(serie.SerieID, ordercode?.RuleSetName);
 
             if (business == null)
@@ -319,7 +321,7 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
                         {
                             _accessories.Remove(group.GroupId);
                         }
-                        Business.RemoveAccessory(group.GroupId);
+                        Business.RemoveAccessory(group.GroupId, false);
                     }
                     else
                     {
@@ -622,6 +624,26 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
             };
         }
 
+        /// <summary>
+        /// The blanking-plates group lists "Without" and then one, two and three plates: the
+        /// accessory chosen at index n stands for n plates, so n is its quantity factor. Tells
+        /// whether the group is that group.
+        /// </summary>
+        private static bool IfBlankingPlatesGroupSetQuantityMultiplierByIndex(IAccessoryGroup group)
+        {
+            if (group == null || group.GroupId != BLANKING_PLATES_GROUP_ID)
+            {
+                return false;
+            }
+
+            if (group.SelectedAccessory != null && group.SelectedIndex > 0)
+            {
+                group.SelectedAccessory.QuantityFactor = group.SelectedIndex;
+            }
+
+            return true;
+        }
+
         private IProductData CreateAccessoryData(IAccessory accessory)
         {
             try
@@ -734,7 +756,7 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
 
                                 IOrderCode ordercodeToAdapt = null;
 
-                                IEnumerable<IOrderCodePart> partsToCompare = orderCode.GetParts().Where(p => p.AccessState == AccessState.Original);
+                                IEnumerable<IOrderCodePart> partsToCompare = orderCode.GetParts().Where(p => p.AccessState == AccessState.RelevantChangeable);
 
                                 foreach (IAccessory accessory in accessories)
                                 {
@@ -829,7 +851,7 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
                 return;
             }
 
-            var optionsWithNonDefaultSignature = generic16Child.OrderCode.GetParts(AccessState.SerieBased).SelectMany(p => p.GetOptions(AccessState.SerieBased));
+            var optionsWithNonDefaultSignature = generic16Child.OrderCode.GetParts(AccessState.RelevantNotChangeable).SelectMany(p => p.GetOptions(AccessState.RelevantNotChangeable));
             var updatedBusiness = Business.Accessories[generic16Child.AccessoryGroupId];
 
             foreach (IOrderCodeOption option in optionsWithNonDefaultSignature)

@@ -42,7 +42,7 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
             var repo = ServiceLocator.Current.GetInstance<ITranslationsRepository>();
 
             IWhereCondition cond
-                = new EqualCondition(TranslationsLegacy.Column.Iso2L, languageIso2L);
+                = new EqualCondition(TranslationsLegacy.Column.Language, languageIso2L);
 
             // Several rows can share one UI_ID; only the first per key is kept so ToDictionary
             // does not throw on duplicates.
@@ -79,7 +79,7 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
             var textLength = 0;
             // Surrounding spaces are stripped for the lookup and counted so they can be put back
             // around the translation.
-            var trimmedText = text.TrimSpaces(out trimCount, out textLength);
+            var trimmedText = text.TrimSpaces(ref trimCount, ref textLength);
 
             TranslationsLegacy item;
             string translation = null;

@@ -9,10 +9,9 @@ namespace CYSADEX.Services.FeatureList.Parser
     public class ParserException : Exception
     {
         public ParserException(IParserInput request, Exception innerException)
-            : base(string.Format("{0} - {1}", request.OrderCode,innerException.Message), innerException)
+            : base(string.Format("{0} - {1}", request.Ordercode,innerException.Message), innerException)
         {
-            OrderCode = request.OrderCode;
-            FullSystemPath = request.FullSystemPath;
+            OrderCode = request.Ordercode;
         }
         public string OrderCode { get; }
         public string FullSystemPath { get; }

@@ -10,7 +10,7 @@ namespace CYSADEX.Services.FeatureList.Parser
     /// Parse_DEFKR_EU also rewrites one entry of request.Parts, so that request is changed after it
     /// runs.
     /// </summary>
-    public class ParserGeneric : ParserBase
+    public partial class ParserGeneric : ParserBase
     {
         // Stahlumfassung Feuerbeständig EI30: Schraffur heraus - Türblatt EI30 Sonder-Türblatt EI30 (T55 / Blau)
         // Stahlumfassung Feuerbeständig EI60: Schraffur heraus - Türblatt EI60 Sonder-Türblatt EI60 (T55 / Blau)

@@ -34,7 +34,7 @@ namespace CYSADEX.Services.FeatureList.Parser
 
             // The surface attribute is built from options 07.01 and 07.02 together with the given
             // number. Only its Surface member is sent, as NO4.
-            CysadexAttribute<string> Surface = GetSurfaceOptions(request, "07.01", "07.02", 9003);
+            var Surface = GetSurfaceOptions(request, "07.01", "07.02", 9003);
 
             Map(Surface.Surface, "NO4", ref Parsed);
             return Parsed;
@@ -67,7 +67,7 @@ namespace CYSADEX.Services.FeatureList.Parser
 
             // The surface is built from 07.01 and 07.02 as for the other Tellus families. Only
             // Surface goes to NO4.
-            CysadexAttribute<string> Surface = GetSurfaceOptions(request, "07.01", "07.02", 9003);
+            var Surface = GetSurfaceOptions(request, "07.01", "07.02", 9003);
 
             Map(Surface.Surface, "NO4", ref Parsed);
             return Parsed;
@@ -99,7 +99,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             Map("03.04", request.Parts, "NO2", ref Parsed, DefaultValue: "0");
 
             // The surface is built from 07.01 and 07.02. Only Surface goes to NO4.
-            CysadexAttribute<string> Surface = GetSurfaceOptions(request, "07.01", "07.02", 9003);
+            var Surface = GetSurfaceOptions(request, "07.01", "07.02", 9003);
 
             Map(Surface.Surface, "NO4", ref Parsed);
             return Parsed;

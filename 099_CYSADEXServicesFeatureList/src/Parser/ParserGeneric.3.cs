@@ -8,7 +8,7 @@ namespace CYSADEX.Services.FeatureList.Parser
 	/// Entry point that maps a product series to the parser holding its feature rules. Several
 	/// series share one parser, and some series branch again on the market area or on option codes.
 	/// </summary>
-	public class ParserGeneric : ParserBase
+	public partial class ParserGeneric : ParserBase
 	{
 		#region Public Static Methods
 

@@ -10,7 +10,7 @@ namespace CYSADEX.Services.FeatureList.Parser
     /// values read from request.Parts, whose entries are keyed by "group.item" codes such as
     /// "01.01".
     /// </summary>
-    public class ParserGeneric : ParserBase
+    public partial class ParserGeneric : ParserBase
     {
         private static Dictionary<string, string> Parse_CZZLW(IParserInput request)
         {

@@ -7,7 +7,7 @@ namespace CYSADEX.Services.FeatureList.Parser
     /// <summary>
     /// Holds only static rules; the private constructor blocks instances.
     /// </summary>
-    public class ParserGeneric : ParserBase
+    public partial class ParserGeneric : ParserBase
     {
 
         private ParserGeneric()
