@@ -402,6 +402,23 @@ Imports CYSADEX.Core.Extensions
         AngleDeg = Angle
         DELTA_T = TemperatureAbsolute
         V_MEAN = AirVelocity
+        ' Names of the lab-control room wizard (063): room volume flows in l/s, room pressure,
+        ' room size and height, counts and shares.
+        ml = AirVolumeflowRoom
+        Lsec = AirVolumeflowRoom
+        eVolFlow = AirVolumeflowRoom
+        WithUnit = AirVolumeflowRoom
+        Text0 = AirVolumeflowRoom
+        mbar = AirPressureDropLabControl
+        PropertyPressure = AirPressureDropLabControl
+        AreaText = Area
+        Text = DistanceMeter
+        NumberInput = Number
+        Count = Number
+        eUnitUNDEFINED = None
+        eUnitNONE = AirVolumeflowRoom
+        eUnitM3Per3600S = AirVolumeflowRoom
+        eUnitKFW = AirPressureDropLabControl
     End Enum
 
 #End Region

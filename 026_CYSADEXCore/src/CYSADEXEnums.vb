@@ -55,6 +55,7 @@ Public Enum PriceType
     Extern = Complete
     Standard = Complete
     MaterialPurchase = Complete
+    GrossList = Complete
 End Enum
 
 ''' <summary>

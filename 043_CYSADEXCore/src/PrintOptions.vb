@@ -87,4 +87,9 @@ Public Enum PrintOptions
     PreviewFreePosition = FreePositionPreview
     PrintCurrPointPage = FreePositionPrint
     PrintCurrPointPageWithSub = FreePositionPreview
+    ' The lab-control room balance (063): its preview, in high resolution, and its print with the
+    ' logo.
+    ShowPrintPreview = LabControlRoomBalancePreview
+    HighResolution = LabControlRoomBalancePreview
+    ReportWithLogo = LabControlRoomBalancePrint
 End Enum

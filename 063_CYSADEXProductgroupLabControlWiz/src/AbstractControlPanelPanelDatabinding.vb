@@ -10,7 +10,7 @@ Public MustInherit Class AbstractControlPanelPanelDatabinding(Of T As AbstractCo
         Get
             ' The default depends on the room's system and on the context each subclass
             ' reports through ControlPanelContext.
-            Return If(_CurrentSupplyExtractAirItem Is Nothing, ControlPanelData.[get](_RoomData.System, ControlPanelContext), _CurrentSupplyExtractAirItem.ControlPanel)
+            Return If(_CurrentSupplyExtractAirItem Is Nothing, ControlPanelData.DefaultValue(_RoomData.System, ControlPanelContext), _CurrentSupplyExtractAirItem.ControlPanel)
         End Get
         Set(value As ControlPanelData)
             If _CurrentSupplyExtractAirItem IsNot Nothing Then

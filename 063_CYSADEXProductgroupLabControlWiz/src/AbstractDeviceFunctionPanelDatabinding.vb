@@ -12,7 +12,7 @@ Public MustInherit Class AbstractDeviceFunctionPanelDatabinding(Of T As Abstract
             ' The pressure-control flag is true when the wizard's input and output devices
             ' together hold at least one pressure-control device.
             Return If(_CurrentSupplyExtractAirItem Is Nothing,
-                      DeviceFunctionData.[get](_RoomData.System, _RoomData.ControlType, DeviceFunctionContext,
+                      DeviceFunctionData.DefaultValue(_RoomData.System, _RoomData.ControlType, DeviceFunctionContext,
                                                _RoomData.RoomPressureControl,
                                                (_WizardData.RoomControlInputDevices.PressureControlDeviceCount + _WizardData.RoomControlOutputDevices.PressureControlDeviceCount) > 0),
                       _CurrentSupplyExtractAirItem.DeviceFunction)
@@ -27,7 +27,7 @@ Public MustInherit Class AbstractDeviceFunctionPanelDatabinding(Of T As Abstract
     Public Overrides Property ControlPanelAdapter As ControlPanelAdapterData
         Get
             Return If(_CurrentSupplyExtractAirItem Is Nothing,
-                      ControlPanelAdapterData.[get](_RoomData.System),
+                      ControlPanelAdapterData.DefaultValue(_RoomData.System),
                       _CurrentSupplyExtractAirItem.ControlPanelAdapter)
         End Get
         Set(ByVal value As ControlPanelAdapterData)

@@ -24,7 +24,7 @@ Public MustInherit Class AbstractRoomControlInputOutputPanelDatabinding(Of T As 
             ' With no item selected, the default additional function is returned. It depends
             ' on system, control type, RMF presence and fume cupboards with FH.
             Return If(_CurrentSupplyExtractAirItem Is Nothing,
-                  AdditionalFunctionData.[get](_RoomData.System, _RoomData.ControlType, _WizardData.RmfExists, 
+                  AdditionalFunctionData.DefaultValue(_RoomData.System, _RoomData.ControlType, _WizardData.RmfExists, 
                   _WizardData.FumeCupboardWithFHExists, context),
                   _CurrentSupplyExtractAirItem.AdditionalFunction)
         End Get

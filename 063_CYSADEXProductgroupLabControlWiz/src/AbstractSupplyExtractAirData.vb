@@ -830,7 +830,7 @@ Public MustInherit Class AbstractSupplyExtractAirData
     ''' path fall through to the price request at the end. The cached path returns early, and its
     ''' prices follow once the background noise calculation completes.
     ''' </summary>
-    Protected Sub recalculateResultgrid(serieses As String())
+    Protected Sub recalculateResultgrid(ParamArray serieses As String())
         Dim s As String = DateTime.Now.ToString("hh.mm.ss.tt")
 
         If AreVolumeFlowsValid Then
@@ -947,7 +947,7 @@ Public MustInherit Class AbstractSupplyExtractAirData
             Dim CultureInfo As CultureInfo = Culture.GetLanguageCultureInfo(mysupport)
 
             Dim controller As ILabControlWizardResults_Repository = ServiceLocator.Current.GetInstance(Of ILabControlWizardResults_Repository)()
-            Dim rule As IWhereCondition = New EqualCondition(LabControlWizardResultsLegacy.Column.ControllerType, myType)
+            Dim rule As IWhereCondition = New EqualCondition(LabControlWizardResultsLegacy.Column.DataType, myType)
             Dim allsummary As IEnumerable(Of LabControlWizardResultsLegacy) = controller.Where(rule).OrderBy(Function(o) (o.SeriesSort))
             For Each obrowResult As LabControlWizardResultsLegacy In allsummary.ToList
                 Dim newrow As DataRow = resultDataTable.NewRow
@@ -956,12 +956,12 @@ Public MustInherit Class AbstractSupplyExtractAirData
                 newrow("Dimension") = obrowResult.Dimension
                 ' Repository volume flows are taken as metric values and wrapped in UnitValue for
                 ' the user's system of units and language.
-                newrow("Vmin") = New UnitValue(obrowResult.Vmin, eUnit.eUnitNONE, SystemOfUnits, SysOfUnits, CultureInfo, False)
-                newrow("Vmax") = New UnitValue(obrowResult.Vmax, eUnit.eUnitNONE, SystemOfUnits, SysOfUnits, CultureInfo, False)
-                newrow("Vminmin") = If(obrowResult.Vminmin.HasValue, New UnitValue(obrowResult.Vminmin, eUnit.eUnitNONE, SystemOfUnits, SysOfUnits, CultureInfo, False), Nothing)
-                newrow("Vminmax") = If(obrowResult.Vminmax.HasValue, New UnitValue(obrowResult.Vminmax, eUnit.eUnitNONE, SystemOfUnits, SysOfUnits, CultureInfo, False), Nothing)
-                newrow("Vmaxmin") = If(obrowResult.Vmaxmin.HasValue, New UnitValue(obrowResult.Vmaxmin, eUnit.eUnitNONE, SystemOfUnits, SysOfUnits, CultureInfo, False), Nothing)
-                newrow("Vmaxmax") = If(obrowResult.Vmaxmax.HasValue, New UnitValue(obrowResult.Vmaxmax, eUnit.eUnitNONE, SystemOfUnits, SysOfUnits, CultureInfo, False), Nothing)
+                newrow("Vmin") = New UnitValue(obrowResult.Vmin, clsUnits.eUnit.eUnitNONE, SystemOfUnits, SysOfUnits, CultureInfo, False)
+                newrow("Vmax") = New UnitValue(obrowResult.Vmax, clsUnits.eUnit.eUnitNONE, SystemOfUnits, SysOfUnits, CultureInfo, False)
+                newrow("Vminmin") = If(obrowResult.Vminmin.HasValue, New UnitValue(obrowResult.Vminmin, clsUnits.eUnit.eUnitNONE, SystemOfUnits, SysOfUnits, CultureInfo, False), Nothing)
+                newrow("Vminmax") = If(obrowResult.Vminmax.HasValue, New UnitValue(obrowResult.Vminmax, clsUnits.eUnit.eUnitNONE, SystemOfUnits, SysOfUnits, CultureInfo, False), Nothing)
+                newrow("Vmaxmin") = If(obrowResult.Vmaxmin.HasValue, New UnitValue(obrowResult.Vmaxmin, clsUnits.eUnit.eUnitNONE, SystemOfUnits, SysOfUnits, CultureInfo, False), Nothing)
+                newrow("Vmaxmax") = If(obrowResult.Vmaxmax.HasValue, New UnitValue(obrowResult.Vmaxmax, clsUnits.eUnit.eUnitNONE, SystemOfUnits, SysOfUnits, CultureInfo, False), Nothing)
                 newrow("RadiatedNoise") = obrowResult.RadiatedNoise
                 newrow("GeneratedNoise") = obrowResult.GeneratedNoise
                 newrow("Price") = obrowResult.Price
@@ -1038,7 +1038,7 @@ Public MustInherit Class AbstractSupplyExtractAirData
                 .CYSADEXSystemOfUnits = setting.SystemOfUnitsEnum
             }
 
-        Dim maxVolumeflowRange As New UnitValue(rangeList.Max(), eUnit.eUnitNONE, SystemOfUnits, SysOfUnits, CultureInfo, False)
+        Dim maxVolumeflowRange As New UnitValue(rangeList.Max(), clsUnits.eUnit.eUnitNONE, SystemOfUnits, SysOfUnits, CultureInfo, False)
         Dim resultDataTable As DataTable = Nothing
         Dim tmplDataTable As DataTable = Nothing
 
@@ -1148,10 +1148,10 @@ Public MustInherit Class AbstractSupplyExtractAirData
     ''' eUnitUNDEFINED means the value is already in the target's unit; any other unit is converted
     ''' with the current metric.
     ''' </summary>
-    Private Sub SetTarget(sourceValue As Double, sourceUnit As eUnit, targetProperty As ITechnicalProperty, currentMetric As clsUnits)
-        Dim target As TechnicalProperty = CType(targetProperty, TechnicalProperty)
+    Private Sub SetTarget(sourceValue As Double, sourceUnit As clsUnits.eUnit, targetProperty As Business.Product.Objects.ITechnicalProperty, currentMetric As clsUnits)
+        Dim target As Business.Product.Objects.TechnicalProperty = CType(targetProperty, Business.Product.Objects.TechnicalProperty)
 
-        target.Value = If(sourceUnit = eUnit.eUnitUNDEFINED, sourceValue, currentMetric.Value(sourceValue, sourceUnit))
+        target.Value = If(sourceUnit = clsUnits.eUnit.eUnitUNDEFINED, sourceValue, currentMetric.Value(sourceValue, sourceUnit))
     End Sub
 
     ''' <summary>
@@ -1358,44 +1358,44 @@ Public MustInherit Class AbstractSupplyExtractAirData
         ' the wizard's own order code. When there is no order code, the option loop below fails
         ' inside its Try for every row, and the products keep their own options.
         Dim myclonedOrderCode As Object = myMemoryStream.AirData.OrderCode?.Clone()
-        Dim refList As List(Of OrderCodeOptionReference)
+        Dim refList As List(Of Core.Model.OC.OrderCodeOptionReference)
 
         ' Define a custom list of options to copy
         Select Case myMemoryStream.AirData.GetType
             Case GetType(AdditionalSupplyExtractAirData)
-                refList = New List(Of OrderCodeOptionReference) From {
-                    New OrderCodeOptionReference("05", "01", Nothing), ' Actuator position
-                    New OrderCodeOptionReference("08", "01", Nothing), ' Actuator
-                    New OrderCodeOptionReference("08", "02", Nothing), ' Running time motor
-                    New OrderCodeOptionReference("08", "09", Nothing), ' UW Volume flow max.
-                    New OrderCodeOptionReference("08", "14", Nothing), ' Communication
-                    New OrderCodeOptionReference("08", "15", Nothing), ' Energy supply
-                    New OrderCodeOptionReference("08", "12", Nothing)  ' Sensor F1
+                refList = New List(Of Core.Model.OC.OrderCodeOptionReference) From {
+                    New Core.Model.OC.OrderCodeOptionReference("05", "01"), ' Actuator position
+                    New Core.Model.OC.OrderCodeOptionReference("08", "01"), ' Actuator
+                    New Core.Model.OC.OrderCodeOptionReference("08", "02"), ' Running time motor
+                    New Core.Model.OC.OrderCodeOptionReference("08", "09"), ' UW Volume flow max.
+                    New Core.Model.OC.OrderCodeOptionReference("08", "14"), ' Communication
+                    New Core.Model.OC.OrderCodeOptionReference("08", "15"), ' Energy supply
+                    New Core.Model.OC.OrderCodeOptionReference("08", "12")  ' Sensor F1
                 }
             Case Else
-                refList = New List(Of OrderCodeOptionReference) From {
-                    New OrderCodeOptionReference("12", "01", Nothing), ' Actuator position
-                    New OrderCodeOptionReference("12", "03", Nothing), ' Actuator mounting side
-                    New OrderCodeOptionReference("12", "04", Nothing), ' Cable entry
-                    New OrderCodeOptionReference("12", "05", Nothing), ' Cable length
-                    New OrderCodeOptionReference("07", "01", Nothing), ' Design casing
-                    New OrderCodeOptionReference("08", "01", Nothing), ' Actuator
-                    New OrderCodeOptionReference("08", "02", Nothing), ' Running time motor
-                    New OrderCodeOptionReference("08", "03", Nothing), ' Damper blade material
-                    New OrderCodeOptionReference("08", "16", Nothing), ' Stroke BASIC module
-                    New OrderCodeOptionReference("08", "31", Nothing), ' Stroke module softw. dependent 
-                    New OrderCodeOptionReference("08", "32", Nothing), ' Manual switch module softw. dep. 2
-                    New OrderCodeOptionReference("08", "33", Nothing), ' Terminals
-                    New OrderCodeOptionReference("08", "09", Nothing), ' UW Volume flow max.
-                    New OrderCodeOptionReference("08", "14", Nothing), ' Communication
-                    New OrderCodeOptionReference("08", "15", Nothing), ' Energy supply
-                    New OrderCodeOptionReference("08", "12", Nothing), ' Sensor F1
-                    New OrderCodeOptionReference("08", "19", Nothing), ' Sensor F2
-                    New OrderCodeOptionReference("08", "20", Nothing), ' Sensor set F1
-                    New OrderCodeOptionReference("08", "21", Nothing), ' Sensor set F2
-                    New OrderCodeOptionReference("08", "11", Nothing), ' Control
-                    New OrderCodeOptionReference("08", "10", Nothing), ' Pressure sensor PIU
-                    New OrderCodeOptionReference("08", "13", Nothing)  ' Performance module
+                refList = New List(Of Core.Model.OC.OrderCodeOptionReference) From {
+                    New Core.Model.OC.OrderCodeOptionReference("12", "01"), ' Actuator position
+                    New Core.Model.OC.OrderCodeOptionReference("12", "03"), ' Actuator mounting side
+                    New Core.Model.OC.OrderCodeOptionReference("12", "04"), ' Cable entry
+                    New Core.Model.OC.OrderCodeOptionReference("12", "05"), ' Cable length
+                    New Core.Model.OC.OrderCodeOptionReference("07", "01"), ' Design casing
+                    New Core.Model.OC.OrderCodeOptionReference("08", "01"), ' Actuator
+                    New Core.Model.OC.OrderCodeOptionReference("08", "02"), ' Running time motor
+                    New Core.Model.OC.OrderCodeOptionReference("08", "03"), ' Damper blade material
+                    New Core.Model.OC.OrderCodeOptionReference("08", "16"), ' Stroke BASIC module
+                    New Core.Model.OC.OrderCodeOptionReference("08", "31"), ' Stroke module softw. dependent 
+                    New Core.Model.OC.OrderCodeOptionReference("08", "32"), ' Manual switch module softw. dep. 2
+                    New Core.Model.OC.OrderCodeOptionReference("08", "33"), ' Terminals
+                    New Core.Model.OC.OrderCodeOptionReference("08", "09"), ' UW Volume flow max.
+                    New Core.Model.OC.OrderCodeOptionReference("08", "14"), ' Communication
+                    New Core.Model.OC.OrderCodeOptionReference("08", "15"), ' Energy supply
+                    New Core.Model.OC.OrderCodeOptionReference("08", "12"), ' Sensor F1
+                    New Core.Model.OC.OrderCodeOptionReference("08", "19"), ' Sensor F2
+                    New Core.Model.OC.OrderCodeOptionReference("08", "20"), ' Sensor set F1
+                    New Core.Model.OC.OrderCodeOptionReference("08", "21"), ' Sensor set F2
+                    New Core.Model.OC.OrderCodeOptionReference("08", "11"), ' Control
+                    New Core.Model.OC.OrderCodeOptionReference("08", "10"), ' Pressure sensor PIU
+                    New Core.Model.OC.OrderCodeOptionReference("08", "13")  ' Performance module
                 }
 
         End Select
@@ -1411,8 +1411,8 @@ Public MustInherit Class AbstractSupplyExtractAirData
             Log.Debug($" foreach loop: calculate serie '{seriescode}'")
             seriescode = CStr(row.Item("Series"))
             'get product
-            Dim mySerie As SerieLegacy = serie.Where(New EqualCondition(SerieLegacy.Column.Series, seriescode)).SingleOrDefault()
-            Dim myProduct As IProduct = ProductFactory.GetProduct(mySerie.SerieID, CYSADEXSystemOfUnits.SystemOfUnitsBritish)
+            Dim mySerie As SerieLegacy = serie.Where(New EqualCondition(SerieLegacy.Column.Serie, seriescode)).SingleOrDefault()
+            Dim myProduct As IProduct = ServiceLocator.Current.GetInstance(Of IProductFactory)().GetProduct(mySerie.SerieID, systemOfUnits:=CYSADEXSystemOfUnits.SystemOfUnitsBritish)
             myProduct.SetCalculationState(CalculationState.Calculation)
 
 
@@ -1463,17 +1463,17 @@ Public MustInherit Class AbstractSupplyExtractAirData
             ' The acoustic maximum and PaValue must be written before the calculation state is set
             ' to Finished. Otherwise the noise properties read below would not reflect this row's
             ' operating point.
-            SetTarget(maxProdAcFilter, eUnit.eUnitM3Per3600S, myProduct.TechnicalPropertiesByIdDict(Guid.Parse("ba195867-7ccc-4932-0002-000000000001")), clcm)
-            SetTarget(PaValue, eUnit.eUnitKFW, myProduct.TechnicalPropertiesByIdDict(Guid.Parse("79cd403b-3f03-4fcb-9c84-9045b45689bf")), clcm)
+            SetTarget(maxProdAcFilter, clsUnits.eUnit.eUnitM3Per3600S, myProduct.TechnicalPropertiesByIdDict(Guid.Parse("ba195867-7ccc-4932-0002-000000000001")), clcm)
+            SetTarget(PaValue, clsUnits.eUnit.eUnitKFW, myProduct.TechnicalPropertiesByIdDict(Guid.Parse("79cd403b-3f03-4fcb-9c84-9045b45689bf")), clcm)
             myProduct.SetCalculationState(CalculationState.Finished)
 
-            Dim priceGeneratedNoise As ITechnicalProperty = Nothing
+            Dim priceGeneratedNoise As Business.Product.Objects.ITechnicalProperty = Nothing
             If myProduct.TechnicalPropertiesByIdDict.TryGetValue(Guid.Parse("b0aaaac3-6526-47ed-b2c4-658d6e4c2aa8"), priceGeneratedNoise) Then
                 row.Item("GeneratedNoise") = priceGeneratedNoise.DisplayValue
             End If
 
             Dim ncv As Double = Double.NaN
-            Dim priceRadiatedNoise As ITechnicalProperty = Nothing
+            Dim priceRadiatedNoise As Business.Product.Objects.ITechnicalProperty = Nothing
             If myProduct.TechnicalPropertiesByIdDict.TryGetValue(Guid.Parse("4e9be57c-7f82-42b1-81a0-37d4176c1499"), priceRadiatedNoise) Then
                 row.Item("RadiatedNoise") = priceRadiatedNoise.DisplayValue
             End If
@@ -1820,7 +1820,7 @@ Public MustInherit Class AbstractSupplyExtractAirData
     Private Function TrySetNewDimension(ByVal ocOption As IOrderCodeOption, ByVal newSignatureKey As String) As Boolean
         Dim newDimension As ISignature = ocOption.GetSignature(newSignatureKey)
 
-        If newDimension IsNot Nothing AndAlso newDimension.State = ValidityState.Valid Then
+        If newDimension IsNot Nothing AndAlso newDimension.State = AccessStateSignature.Valid Then
             Return ocOption.SetCurrent(newDimension)
         End If
 

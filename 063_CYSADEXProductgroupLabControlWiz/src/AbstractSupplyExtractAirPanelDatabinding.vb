@@ -532,7 +532,7 @@ Public MustInherit Class AbstractSupplyExtractAirPanelDatabinding(Of T As Abstra
         End Get
     End Property
 
-    Public Overridable ReadOnly Property DoesOrderCodeMatch(ByVal series As String, ByVal dimension As String, Optional ByVal supplyExtractAirType As String = Nothing) As Boolean
+    Default Public Overridable ReadOnly Property DoesOrderCodeMatch(ByVal series As String, ByVal dimension As String, Optional ByVal supplyExtractAirType As String = Nothing) As Boolean Implements ISupplyExtractAirPanelDatabinding.DoesOrderCodeMatch
         Get
 			' False when there is no order code. Otherwise the series is compared with the order
 			' code's Serie and the dimension with the current item's Dimension, so dimension must

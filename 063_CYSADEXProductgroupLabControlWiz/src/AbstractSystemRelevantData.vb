@@ -34,7 +34,7 @@ Public MustInherit Class AbstractSystemRelevantData
                     If Me._Room.System Is SystemData.EASYLAB Then
                         systemOption.SetCurrent(Me._Room.System.SignatureKey)
                     Else
-                        systemOption.SetCurrent(Me._Room.System(systemOption.GetSignatures()))
+                        systemOption.SetCurrent(Me._Room.System.SignatureKey(systemOption.GetSignatures()))
                     End If
 
                     result = True

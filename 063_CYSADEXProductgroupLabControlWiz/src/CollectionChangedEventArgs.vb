@@ -54,6 +54,10 @@ Public Class CollectionChangedEventArgs(Of T)
     ''' Create a new event argument instance for the given property
     ''' </summary>
     ''' <param name="propertyName"></param>
+    Public Sub New(ByVal propertyName As String, ByVal affectedMember As T, ByVal operation As OperationType)
+        Me.New(propertyName, {affectedMember}, operation)
+    End Sub
+
     Public Sub New(ByVal propertyName As String, ByVal affectedMembers As T(), ByVal operation As OperationType)
         MyBase.New(propertyName)
         ' The array is kept by reference, not copied, so later changes to the caller's array

@@ -101,11 +101,11 @@ Public Class ControlPanelAdapterData
             If _Image Is Nothing Then
                 Dim t_MediaService As IMediaService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IMediaService)()
 
-                Dim t_MediaCollection As MediaCollection = t_MediaService.GetMediaCollectionByOrderCode(Me.Ordercode, MediaType.SmallImage)
+                Dim t_MediaCollection As MediaCollection = t_MediaService.GetMediaCollectionByOrderCode(Me.Ordercode, MediaType.ProductPhoto)
 
                 For Each t_MediaItem As CYSADEX.Core.Model.Media.MediaItem In t_MediaCollection
                     If t_MediaItem.IsValid Then
-                        Dim t_Bitmap As Bitmap = New Bitmap(t_MediaItem.ImageSmall)
+                        Dim t_Bitmap As Bitmap = New Bitmap(New CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb().ConvertToBitmap(t_MediaItem.ImageSmall))
                         Dim t_Ratio As Double = t_Bitmap.Width / t_Bitmap.Height
 
                         ' Scales to fit a 48x48 square and keeps the aspect ratio. A 96x48

@@ -112,7 +112,7 @@ Public Class ControlPanelData
                 Dim col As MediaCollection = medias.GetMediaCollectionByOrderCode(Ordercode, MediaType.Image)
                 For Each mItem As MediaItem In col
                     If mItem.IsValid Then
-                        Dim toClone As Bitmap = New Bitmap(mItem.ImageSmall)
+                        Dim toClone As Bitmap = New Bitmap(New CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb().ConvertToBitmap(mItem.ImageSmall))
                         Dim widthHeightFactor As Double = CDbl(toClone.Width) / CDbl(toClone.Height)
                         ' Scales to fit a 48x48 box while keeping the aspect ratio: a 96x64
                         ' picture has factor 1.5, so it is drawn 48 wide and 32 high at offset (0,

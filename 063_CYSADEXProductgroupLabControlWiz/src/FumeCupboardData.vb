@@ -166,25 +166,25 @@ Public Class FumeCupboardData
             ' value is rounded with Math.Round, which rounds halves to even, so 152.5 becomes
             ' 152 and 153.5 becomes 154.
             If {"DeviceFunction"}.Contains(propertyName) AndAlso HasVariableVolumeFlow Then
-                Dim factoredValue As Double = Math.Round(GetVolumeFlowFactor(localOrderCode, VolumeflowMin, presentation).Value, 0)
+                Dim factoredValue As Double = System.Math.Round(GetVolumeFlowFactor(localOrderCode, VolumeflowMin, presentation).Value, 0)
                 getVolumeflowMinOption(localOrderCode).SetCurrentSignatureValue(factoredValue, True)
                 result = True
             End If
 
             If {"DeviceFunction"}.Contains(propertyName) AndAlso HasVariableVolumeFlow Then
-                Dim factoredValue As Double = Math.Round(GetVolumeFlowFactor(localOrderCode, VolumeflowMax, presentation).Value, 0)
+                Dim factoredValue As Double = System.Math.Round(GetVolumeFlowFactor(localOrderCode, VolumeflowMax, presentation).Value, 0)
                 getVolumeflowMaxOption(localOrderCode).SetCurrentSignatureValue(factoredValue, True)
                 result = True
             End If
 
             If {"DeviceFunction"}.Contains(propertyName) AndAlso IsTwoPointControl Then
-                Dim factoredValue As Double = Math.Round(GetVolumeFlowFactor(localOrderCode, Volumeflow1, presentation).Value, 0)
+                Dim factoredValue As Double = System.Math.Round(GetVolumeFlowFactor(localOrderCode, Volumeflow1, presentation).Value, 0)
                 getVolumeflow1Option(localOrderCode).SetCurrentSignatureValue(factoredValue, True)
                 result = True
             End If
 
             If {"DeviceFunction"}.Contains(propertyName) AndAlso IsTwoPointControl Then
-                Dim factoredValue As Double = Math.Round(GetVolumeFlowFactor(localOrderCode, Volumeflow2, presentation).Value, 0)
+                Dim factoredValue As Double = System.Math.Round(GetVolumeFlowFactor(localOrderCode, Volumeflow2, presentation).Value, 0)
                 getVolumeflow3Option(localOrderCode).SetCurrentSignatureValue(factoredValue, True)
                 result = True
             End If
@@ -192,19 +192,19 @@ Public Class FumeCupboardData
 
             ' Three-point control writes flows 1, 2 and 3 to options 19, 20 and 21 of part 08.
             If {"DeviceFunction"}.Contains(propertyName) AndAlso IsThreePointControl Then
-                Dim factoredValue As Double = Math.Round(GetVolumeFlowFactor(localOrderCode, Volumeflow1, presentation).Value, 0)
+                Dim factoredValue As Double = System.Math.Round(GetVolumeFlowFactor(localOrderCode, Volumeflow1, presentation).Value, 0)
                 getVolumeflow1Option(localOrderCode).SetCurrentSignatureValue(factoredValue, True)
                 result = True
             End If
 
             If {"DeviceFunction"}.Contains(propertyName) AndAlso IsThreePointControl Then
-                Dim factoredValue As Double = Math.Round(GetVolumeFlowFactor(localOrderCode, Volumeflow2, presentation).Value, 0)
+                Dim factoredValue As Double = System.Math.Round(GetVolumeFlowFactor(localOrderCode, Volumeflow2, presentation).Value, 0)
                 getVolumeflow2Option(localOrderCode).SetCurrentSignatureValue(factoredValue, True)
                 result = True
             End If
 
             If {"DeviceFunction"}.Contains(propertyName) AndAlso IsThreePointControl Then
-                Dim factoredValue As Double = Math.Round(GetVolumeFlowFactor(localOrderCode, Volumeflow3, presentation).Value, 0)
+                Dim factoredValue As Double = System.Math.Round(GetVolumeFlowFactor(localOrderCode, Volumeflow3, presentation).Value, 0)
                 getVolumeflow3Option(localOrderCode).SetCurrentSignatureValue(factoredValue, True)
                 result = True
             End If

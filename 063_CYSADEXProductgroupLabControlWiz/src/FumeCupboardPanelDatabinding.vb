@@ -34,13 +34,13 @@ Public Class FumeCupboardPanelDatabinding
 
 #Region "Context"
 
-    Public Overrides ReadOnly Property DeviceFunctionContext As Model.NamedBaseData.Context
+    Public Overrides ReadOnly Property DeviceFunctionContext As NamedBaseData.Context
         Get
             Return NamedBaseData.Context.FumeCupboard
         End Get
     End Property
 
-    Public Overrides ReadOnly Property ControlPanelContext As Model.NamedBaseData.Context
+    Public Overrides ReadOnly Property ControlPanelContext As NamedBaseData.Context
         Get
             Return NamedBaseData.Context.FumeCupboard
         End Get
@@ -186,7 +186,7 @@ Public Class FumeCupboardPanelDatabinding
         ' one pressure control device. For example, 0 input plus 2 output gives True.
         Return New FumeCupboardData(roomData, (Me._WizardData.RoomControlInputDevices.PressureControlDeviceCount + Me._WizardData.RoomControlOutputDevices.PressureControlDeviceCount) > 0)
     End Function
-    Public Overrides Function getOrdercode(serie As String) As Model.IOC.IOrderCode
+    Public Overrides Function getOrdercode(serie As String) As Core.Model.IOC.IOrderCode
         Dim oc As CYSADEX.Core.Model.IOC.IOrderCode = MyBase.getOrdercode(serie)
         ' SetDefaultP1IfAvailable is applied for every series, unlike the variable controller
         ' panel, which does this for extract air only.

@@ -75,6 +75,8 @@ Public Interface ISupplyExtractAirPanelDatabinding
     ''' </summary>
     Property OrderCode As IOrderCode
     Property Dimension As String
+
+    Default ReadOnly Property DoesOrderCodeMatch(series As String, dimension As String, Optional supplyExtractAirType As String = Nothing) As Boolean
     Property DeviceVolumeflowMin As Double
     Property DeviceVolumeflowMax As Double
     Property DeviceRadiatedNoise As Double

@@ -1071,7 +1071,7 @@ Public Class LLRoomBalanceData
                         If Not IsNothing(tGenData) Then
                             tProduct = tGenData.Business
                         Else
-                            tProduct = ProductFactory.GetProduct(device.OrderCode.SerieId, CYSADEXSystemOfUnits.SI)
+                            tProduct = ServiceLocator.Current.GetInstance(Of IProductFactory)().GetProduct(device.OrderCode.SerieId, systemOfUnits:=CYSADEXSystemOfUnits.SI)
                         End If
                         Dim tAccLine As List(Of String) = New List(Of String)
                         tAccLine.Add(tProduct.Ordercode.CurrentPresentation)
@@ -1088,8 +1088,8 @@ Public Class LLRoomBalanceData
                         row("Ordercode") = GetFormatedOrdercode(tAccLine.ToArray)
                         row("Pst") = device.PaValue.ToString()
 
-                        Dim tTechPropSoundRadi As ITechnicalProperty = Nothing
-                        Dim tTechPropSoundGen As ITechnicalProperty = Nothing
+                        Dim tTechPropSoundRadi As Business.Product.Objects.ITechnicalProperty = Nothing
+                        Dim tTechPropSoundGen As Business.Product.Objects.ITechnicalProperty = Nothing
                         Dim bSoundRadi As Boolean = tProduct.TechnicalPropertiesByIdDict.TryGetValue(Guid.Parse("b0aaaac3-6526-47ed-b2c4-658d6e4c2aa8"), tTechPropSoundRadi)
                         Dim bSoundGen As Boolean = tProduct.TechnicalPropertiesByIdDict.TryGetValue(Guid.Parse("4e9be57c-7f82-42b1-81a0-37d4176c1499"), tTechPropSoundGen)
                         ' Missing or NaN noise values show the translated "n.def", and numbers are
@@ -1363,7 +1363,7 @@ Public Class LLRoomBalanceData
                             ' Gross list price for the row's quantity; CInt rounds a fractional
                             ' quantity to the nearest whole number, ties to even.
                             tMiniPrice = prices(tSingleOrdercode.Key).GetPriceDisplayString(Core.PriceType.GrossList,
-                                                                                            Core.PriceModification.[Dim], False,
+                                                                                            Core.PriceModification.None, False,
                                                                                             CInt(tRow.Item("Quantity")),
                                                                                             True) & vbCr
                         ElseIf tRow.Item("Price").ToString = "Nothing" OrElse tRowOrderCode.Equals(tOCstring) = False Then

@@ -141,7 +141,7 @@ Public Class LabControlWizardConverter
 					If (sa.Id.Equals(wizardSub.Id) AndAlso sa.OrderCode.PlugInName <> "GENERIC_ADAPTER") Then
 						Dim revConvTAD As New LabControlData(sa.OrderCode.Serie, sa.OrderCode)
 						revConvTAD.IsMemberOf = Nothing
-						revConvTAD.IsMemberOf = LabControlData.Membership.of_TAD
+						revConvTAD.IsMemberOf = LabControlData.Membership.VariableExtractSupplyAirControllers
 						revConvTAD.Id = wizardSub.Id
 						ProjectService.AddOrUpdateProductdata(wizardSub.Id, revConvTAD)
 						Exit For
@@ -250,7 +250,7 @@ Public Class LabControlWizardConverter
 				Exit For
 			End If
 		Next
-		Return MyBase.GetTargetSerieId(sourceOrdercode)
+		Return result
 	End Function
 
 	Protected Overrides Function GetOrigSerie(sourceOrdercode As String) As String

@@ -203,7 +203,7 @@ Public Class LabControlWizardData
     End Sub
 
     <NonSerialized()>
-    Public Shadows Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandler
+    Public Shadows Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
 
     Public Custom Event PropertyChangedWrapper As System.ComponentModel.PropertyChangedEventHandler
         AddHandler(value As System.ComponentModel.PropertyChangedEventHandler)
@@ -1041,32 +1041,32 @@ Public Class LabControlWizardData
         ' Clears the room, each collection and every device in each collection.
         Room.ResetDirty()
         _fumeCupboards.ResetDirty()
-        For Each data In _fumeCupboards
+        For Each data As FumeCupboardData In _fumeCupboards
             data.ResetDirty()
         Next
 
         _variableDevices.ResetDirty()
-        For Each data In _variableDevices
+        For Each data As VariableSupplyExtractAirData In _variableDevices
             data.ResetDirty()
         Next
 
         _constantDevices.ResetDirty()
-        For Each data In _constantDevices
+        For Each data As ConstantSupplyExtractAirData In _constantDevices
             data.ResetDirty()
         Next
 
         _additionalDevices.ResetDirty()
-        For Each data In _additionalDevices
+        For Each data As AdditionalSupplyExtractAirData In _additionalDevices
             data.ResetDirty()
         Next
 
         _outputDevices.ResetDirty()
-        For Each data In _outputDevices
+        For Each data As RoomControlOutputData In _outputDevices
             data.ResetDirty()
         Next
 
         _inputDevices.ResetDirty()
-        For Each data In _inputDevices
+        For Each data As RoomControlInputData In _inputDevices
             data.ResetDirty()
         Next
     End Sub
@@ -1171,7 +1171,7 @@ Public Class LabControlWizardData
                 ' child, and any child whose lookup throws, keeps sed at Nothing. Such a child is
                 ' deleted at the end, and its device stays in the list of devices to be created.
                 Try
-                    Dim productGroupTP As ITechnicalProperty = DirectCast(data, GenericProductData).Business.TechnicalPropertiesByIdDict(Guid.Parse("79cd403b-3f03-4fcb-9c84-9045b45689bf"))
+                    Dim productGroupTP As Business.Product.Objects.ITechnicalProperty = DirectCast(data, GenericProductData).Business.TechnicalPropertiesByIdDict(Guid.Parse("79cd403b-3f03-4fcb-9c84-9045b45689bf"))
 
 
                     If data IsNot Nothing AndAlso TypeOf data Is GenericProductData Then
@@ -1314,21 +1314,21 @@ Public Class LabControlWizardData
                     sed.Id = psi.Id
                     SetDetailData(psi, DirectCast(data, LabControlData), sed)
                     If TypeOf sed Is RoomControlInputData Then
-                        settingType = ProjectSetting.LabControlParts.Clr
+                        settingType = ProjectSetting.LabControlParts.RoomControlInput
 
                     ElseIf TypeOf sed Is RoomControlOutputData Then
-                        settingType = ProjectSetting.LabControlParts.Lab
+                        settingType = ProjectSetting.LabControlParts.RoomControlOutput
 
                     ElseIf TypeOf sed Is VariableSupplyExtractAirData Then
-                        settingType = ProjectSetting.LabControlParts.VolumeflowVariable
+                        settingType = ProjectSetting.LabControlParts.VariableSupply
                     ElseIf TypeOf sed Is ConstantSupplyExtractAirData Then
-                        settingType = ProjectSetting.LabControlParts.VolumeflowConstant
+                        settingType = ProjectSetting.LabControlParts.ConstantSupply
 
                     ElseIf TypeOf sed Is AdditionalSupplyExtractAirData Then
-                        settingType = ProjectSetting.LabControlParts.AdditionalDevices
+                        settingType = ProjectSetting.LabControlParts.AdditionalSupply
 
                     ElseIf TypeOf sed Is FumeCupboardData Then
-                        settingType = ProjectSetting.LabControlParts.Fumecupboard
+                        settingType = ProjectSetting.LabControlParts.FumeCupboard
                     End If
                     ' Project settings are looked up by the name of the LabControlParts value
                     ' chosen from the device type. A device of none of these types keeps the
@@ -1386,7 +1386,7 @@ Public Class LabControlWizardData
         Next
     End Sub
 
-    Private Sub SetTarget(ByVal sourceValue As Double, ByVal sourceUnit As clsUnits.eUnit, targetProperty As ITechnicalProperty)
+    Private Sub SetTarget(ByVal sourceValue As Double, ByVal sourceUnit As clsUnits.eUnit, targetProperty As Business.Product.Objects.ITechnicalProperty)
 
         Dim TP As Business.Product.Objects.TechnicalProperty = DirectCast(targetProperty, Business.Product.Objects.TechnicalProperty)
 
@@ -1419,7 +1419,7 @@ Public Class LabControlWizardData
                 ' additional device, and its order code is set on that group. Single requires
                 ' exactly one group with that name.
                 If conAdpt IsNot Nothing AndAlso conAdpt.Name.Equals("DeviceBeAdp21") Then
-                    Dim moduleProvider As IModuleProvider = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IModuleProvider)(Tools.Interchange.OrderCode.eProductGroupType.E_ProductGroupType_32.ToString)
+                    Dim moduleProvider As IModuleProvider = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IModuleProvider)(Tools.Interchange.OrderCode.eProductGroupType.LabControlAccessories.ToString)
                     Dim addAccessoryList = DirectCast(data, LabControlData).SpezificData.GetAccessoryData.Groups.Single(Function(acc) acc.Name = "Additional devices").Accessories
                     Dim addAccessoryDevice = addAccessoryList.Where(Function(addDev) addDev.Name = "ControllerBeAdp21")
                     Dim dev = moduleProvider.GetDataByOrderCode(addAccessoryDevice.FirstOrDefault.Ordercode)
@@ -1563,11 +1563,11 @@ Public Class LabControlWizardData
 
     Public Sub SetOperatingValues(data As GenericProductData, device As AbstractSupplyExtractAirData)
         Dim projectService As IProjectService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IProjectService)()
-        Dim genericVolumeflow As ITechnicalProperty = data.Business.TechnicalPropertiesByIdDict(Guid.Parse("ba195867-7ccc-4932-0002-000000000001"))
-        Dim genericPaValue As ITechnicalProperty = data.Business.TechnicalPropertiesByIdDict(Guid.Parse("79cd403b-3f03-4fcb-9c84-9045b45689bf"))
+        Dim genericVolumeflow As Business.Product.Objects.ITechnicalProperty = data.Business.TechnicalPropertiesByIdDict(Guid.Parse("ba195867-7ccc-4932-0002-000000000001"))
+        Dim genericPaValue As Business.Product.Objects.ITechnicalProperty = data.Business.TechnicalPropertiesByIdDict(Guid.Parse("79cd403b-3f03-4fcb-9c84-9045b45689bf"))
 
-        Dim volumeflow As TechnicalProperty = DirectCast(genericVolumeflow, TechnicalProperty)
-        Dim pavalue As TechnicalProperty = DirectCast(genericPaValue, TechnicalProperty)
+        Dim volumeflow As Business.Product.Objects.TechnicalProperty = DirectCast(genericVolumeflow, Business.Product.Objects.TechnicalProperty)
+        Dim pavalue As Business.Product.Objects.TechnicalProperty = DirectCast(genericPaValue, Business.Product.Objects.TechnicalProperty)
 
         Dim flowToCalculate As Double = EvaluateVolumeFlowToCalculate(device)
 

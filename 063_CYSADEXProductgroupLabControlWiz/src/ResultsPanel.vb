@@ -210,7 +210,7 @@ Public Class ResultsPanel
         Dim isUVRoom As Boolean = False
 
         ' True when at least one variable supply/extract device uses the standard controller.
-        Dim isTCULon As Boolean = If((_assistentData.VariableSupplyExtractAirDevices IsNot Nothing AndAlso _assistentData.VariableSupplyExtractAirDevices.Where(Function(device) device.ControllerType = Product.CControllerType.STANDARDCONTROLLER).Count() > 0), True, False)
+        Dim isTCULon As Boolean = If((_assistentData.VariableSupplyExtractAirDevices IsNot Nothing AndAlso _assistentData.VariableSupplyExtractAirDevices.Where(Function(device) device.ControllerType.Equals(ControllerTypeData.STANDARDCONTROLLER)).Count() > 0), True, False)
         If isTCULon Then
             isUVRoom = True
         End If

@@ -21,7 +21,7 @@ Public Class RoomControlOutputData
                    ByVal additionalSupplyExtractAirControllers As SupplyExtractAirDataCollection(Of AdditionalSupplyExtractAirData), _
                    ByVal pressureControllerExists As Boolean, ByVal rmfExists As Boolean, ByVal fhExists As Boolean)
 
-        MyBase.New(room, constantSupplyExtractAirControllers, additionalSupplyExtractAirControllers, Context.RoomControlOutput, Context.RoomControlOutput, pressureControllerExists, rmfExists, fhExists)
+        MyBase.New(room, constantSupplyExtractAirControllers, additionalSupplyExtractAirControllers, NamedBaseData.Context.RoomControlOutput, NamedBaseData.Context.RoomControlOutput, pressureControllerExists, rmfExists, fhExists)
 
     End Sub
 
@@ -262,7 +262,7 @@ Public Class RoomControlInputData
     Public Sub New(ByVal room As RoomData, ByVal constantSupplyExtractAirControllers As SupplyExtractAirDataCollection(Of ConstantSupplyExtractAirData), _
                    ByVal additionalSupplyExtractAirControllers As SupplyExtractAirDataCollection(Of AdditionalSupplyExtractAirData), _
                    ByVal pressureControllerExists As Boolean, ByVal rmfExists As Boolean, ByVal fhExists As Boolean, ByVal isFirstOfContext As Boolean)
-        MyBase.New(room, constantSupplyExtractAirControllers, additionalSupplyExtractAirControllers, Context.RoomControlInput, Context.RoomControlInput, pressureControllerExists, rmfExists, fhExists)
+        MyBase.New(room, constantSupplyExtractAirControllers, additionalSupplyExtractAirControllers, NamedBaseData.Context.RoomControlInput, NamedBaseData.Context.RoomControlInput, pressureControllerExists, rmfExists, fhExists)
     End Sub
 
 #End Region

@@ -100,7 +100,7 @@ Public MustInherit Class RoomControlInputOutputDataCollection(Of T As AbstractRo
   Protected ReadOnly Property AirSupplyExtractPartSum As Double
     Get
       Dim Sum As Double = 0
-      For Each Item In Me
+      For Each Item As T In Me
         Sum += Item.AirSupplyExtractPart
       Next
       Return Sum
@@ -117,7 +117,7 @@ Public MustInherit Class RoomControlInputOutputDataCollection(Of T As AbstractRo
       ' Reached only when DisplayEmerge is set. Otherwise 100 is returned, so the VInc
       ' percentage validation passes without summing the items.
       Dim Sum As Double = 0
-      For Each Item In Me
+      For Each Item As T In Me
         Sum += Item.AirSupplyExtractPartVInc
       Next
       Return Sum
@@ -134,7 +134,7 @@ Public MustInherit Class RoomControlInputOutputDataCollection(Of T As AbstractRo
       ' Reached only when DisplayStandby is set. Otherwise 100 is returned, so the VRed
       ' percentage validation passes without summing the items.
       Dim Sum As Double = 0
-      For Each Item In Me
+      For Each Item As T In Me
         Sum += Item.AirSupplyExtractPartVRed
       Next
       Return Sum
@@ -187,7 +187,7 @@ Public MustInherit Class RoomControlInputOutputDataCollection(Of T As AbstractRo
     Get
       Dim Counter = 0
 
-      For Each Item In Me
+      For Each Item As T In Me
         ' Each item adds at most one, so the result ranges from 0 to Count.
         If Item.isPressureControlDevice Then Counter += 1
       Next
@@ -200,7 +200,7 @@ Public MustInherit Class RoomControlInputOutputDataCollection(Of T As AbstractRo
   ''' </summary>
   Private ReadOnly Property AreAllControllersMatchingRequirements As Boolean
     Get
-      For Each Item In Me
+      For Each Item As T In Me
         If Not Item.IsControllerMatchingRequirements Then Return False
       Next
       Return True

@@ -78,7 +78,7 @@ Public Class RoomControlOutputDataCollection(Of T As RoomControlOutputData)
     Public Overridable ReadOnly Property IsDiversityFactorInRange As Boolean
         Get
             ' Every fume cupboard must be in range. With no fume cupboards, the check passes.
-            For Each item In Me._WizardData.FumeCupboards
+            For Each item As FumeCupboardData In Me._WizardData.FumeCupboards
                 If Not item.IsDiversityFactorInRange Then
                     Return False
                 End If

@@ -56,7 +56,7 @@ Partial Public Class RoomPanel
             Case NameOf(_bindingData.IsRoomPressureEnabled)
                 inpRoomPressure.Enabled = _bindingData.IsRoomPressureEnabled
 
-            Case NameOf(_bindingData.IsStandbyExhaustEnabled)
+            Case NameOf(_bindingData.IsStandbyExhaustSupplyEnabled)
                 inpStandbyExhaustSupply.Enabled = _bindingData.IsStandbyExhaustSupplyEnabled
 
             Case NameOf(_bindingData.IsEmergeExhaustEnabled)

@@ -519,7 +519,7 @@ Public Class RoomPanelDatabinding
         Select Case e.PropertyName
             ' Changing the selected panel re-queries whether system and control type may still
             ' be edited, since both depend on device counts.
-            Case NameOf(_WizardData.SelectedPanel)
+            Case "SelectedPanel"
                 RaiseEvent PropertyChangedWrapper(Me, New PropertyChangedEventArgs(NameOf(IsSystemsEnabled)))
                 RaiseEvent PropertyChangedWrapper(Me, New PropertyChangedEventArgs(NameOf(IsControlTypesEnabled)))
         End Select
@@ -558,7 +558,7 @@ Public Class RoomPanelDatabinding
             Case NameOf(_RoomData.MinimumRoomExhaust)
                 RaiseEvent PropertyChangedWrapper(Me, New PropertyChangedEventArgs(NameOf(IsExhaustBalanceOptimizationEnabled)))
             Case NameOf(_RoomData.DisplayStandby)
-                RaiseEvent PropertyChangedWrapper(Me, New PropertyChangedEventArgs("IsStandbyExhaustEnabled"))
+                RaiseEvent PropertyChangedWrapper(Me, New PropertyChangedEventArgs("IsStandbyExhaustSupplyEnabled"))
                 RaiseEvent PropertyChangedWrapper(Me, New PropertyChangedEventArgs("StandbyExhaust"))
             Case NameOf(_RoomData.DisplayEmerge)
                 RaiseEvent PropertyChangedWrapper(Me, New PropertyChangedEventArgs(NameOf(IsSimultaneousnessControlEnabled)))

@@ -73,7 +73,7 @@ Public Class SupplyExtractAirDataCollection(Of T As AbstractWizardData)
       ' scan.
       Dim result As Boolean = CollectiveValidations.isValid
       If result Then
-        For Each data In Me
+        For Each data As T In Me
           If Not data.IsValid Then
             result = False
             Exit For
@@ -88,7 +88,7 @@ Public Class SupplyExtractAirDataCollection(Of T As AbstractWizardData)
     Get
       Dim result As Boolean = CollectiveValidations.IsImmediateSolutionRequired
       If Not result Then
-        For Each data In Me
+        For Each data As T In Me
           ' A child counts only when it is itself invalid and also requires an immediate solution.
           If Not data.IsValid AndAlso data.IsImmediateSolutionRequired Then
             result = True
@@ -217,7 +217,7 @@ Public Class SupplyExtractAirDataCollection(Of T As AbstractWizardData)
   Public Sub Clear() Implements System.Collections.Generic.ICollection(Of T).Clear
 
     Dim itemsAvail = _SupplyExtractAirDataList.Count > 0
-    For Each item In _SupplyExtractAirDataList
+    For Each item As T In _SupplyExtractAirDataList
       'remove event handler
       If TypeOf (item) Is INotifyPropertyChanged Then RemoveHandler DirectCast(item, INotifyPropertyChanged).PropertyChanged, AddressOf OnDataChanged
       'dispose the ressources
@@ -380,7 +380,7 @@ Public Class SupplyExtractAirDataCollection(Of T As AbstractWizardData)
 
   Public Overridable Sub Clear1() Implements System.Collections.IList.Clear
 
-    For Each item In _SupplyExtractAirDataList
+    For Each item As T In _SupplyExtractAirDataList
       'remove event handler
       If TypeOf (item) Is INotifyPropertyChanged Then RemoveHandler DirectCast(item, INotifyPropertyChanged).PropertyChanged, AddressOf OnDataChanged
       'dispose the ressources
@@ -505,7 +505,7 @@ Public Class SupplyExtractAirDataCollection(Of T As AbstractWizardData)
   ''' <param name="items">The FumeCupboards to add to the collection</param>
   ''' <remarks>To ensure that the changed event of the collection got fired in the holding layout it's neccessary to call this method instead of calling AddRange directly</remarks>
   Public Sub AddRange(ByVal items As List(Of T))
-    For Each item In items
+    For Each item As T In items
       Add(item)
     Next
     ' Each Add already raised its own ADD change, and this adds one more notification for the

@@ -36,17 +36,5 @@ Partial Public Class SupplyExtractAirPanel
     ''' those handlers to it, and assigning Nothing detaches them.
     ''' </summary>
     Private WithEvents _bindingData As ISupplyExtractAirPanelDatabinding
-    ''' <summary>
-    ''' The template fields follow the same WithEvents rule: handlers bound with Handles run only
-    ''' for the instance currently held, and never while the field is Nothing.
-    ''' </summary>
-    Private WithEvents _AdditionalFunctionTemplate As AdditionalFunctionData
-    Private WithEvents _ConnectionTypeTemplate As ConnectionTypeData
-    Private WithEvents _ControlComponentTemplate As ControlComponentData
-    Private WithEvents _ControllerTypeTemplate As ControllerTypeData
-    Private WithEvents _ControlPanelTemplate As ControlPanelData
-    Private WithEvents _ControlPanelAdapterTemplate As ControlPanelAdapterData
-    Private WithEvents _DeviceFunctionTemplate As DeviceFunctionData
-    Private WithEvents _SupplyExtractAirTypeTemplate As SupplyExtractAirTypeData
 
 End Class

@@ -110,14 +110,14 @@ Partial Public Class SupplyExtractAirPanel
 #Region "identifiers and general test data"
 
     'Member variables to allow default values replacing values out of value sets.
-    Private ReadOnly _AdditionalFunctionTemplate As AdditionalFunctionData = AdditionalFunctionData.LAB
-    Private ReadOnly _ConnectionTypeTemplate As ConnectionTypeData = ConnectionTypeData.ANALOGUE
-    Private ReadOnly _ControlComponentTemplate As ControlComponentData = ControlComponentData.BB3
-    Private ReadOnly _ControllerTypeTemplate As ControllerTypeData = ControllerTypeData.LABCONTROLLER
-    Private ReadOnly _ControlPanelTemplate As ControlPanelData = ControlPanelData.BE_LCD_01
-    Private ReadOnly _ControlPanelAdapterTemplate As ControlPanelAdapterData = ControlPanelAdapterData.NO_CONTROLLERADAPTER
-    Private ReadOnly _DeviceFunctionTemplate As DeviceFunctionData = DeviceFunctionData.FH
-    Private ReadOnly _SupplyExtractAirTypeTemplate As SupplyExtractAirTypeData = SupplyExtractAirTypeData.EXTRACT
+    Private WithEvents _AdditionalFunctionTemplate As AdditionalFunctionData = AdditionalFunctionData.LAB
+    Private WithEvents _ConnectionTypeTemplate As ConnectionTypeData = ConnectionTypeData.ANALOGUE
+    Private WithEvents _ControlComponentTemplate As ControlComponentData = ControlComponentData.BB3
+    Private WithEvents _ControllerTypeTemplate As ControllerTypeData = ControllerTypeData.LABCONTROLLER
+    Private WithEvents _ControlPanelTemplate As ControlPanelData = ControlPanelData.BE_LCD_01
+    Private WithEvents _ControlPanelAdapterTemplate As ControlPanelAdapterData = ControlPanelAdapterData.NO_CONTROLLERADAPTER
+    Private WithEvents _DeviceFunctionTemplate As DeviceFunctionData = DeviceFunctionData.FH
+    Private WithEvents _SupplyExtractAirTypeTemplate As SupplyExtractAirTypeData = SupplyExtractAirTypeData.EXTRACT
     Private WithEvents _VolumeflowTypeTemplate As VolumeflowTypeData = VolumeflowTypeData.CONSTANT
     Private WithEvents _ExtItemSelectionTypeTemplate As ExtItemSelectionData = ExtItemSelectionData.TROXITEM
 

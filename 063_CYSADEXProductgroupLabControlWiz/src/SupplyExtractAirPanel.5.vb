@@ -46,7 +46,7 @@ Partial Public Class SupplyExtractAirPanel
           ' Empty text is never written into the order code. The previous signature value stays in
           ' place.
           If Not String.IsNullOrEmpty(txtExtItem.EditValue) Then
-            _bindingData.OrderCode.GetPart("01").GetOption("01").SetCurrentSignatureValue(txtExtItem.EditValue, True)
+            _bindingData.OrderCode.GetPart("01").GetOption("01").SetCurrentSignatureValue(CStr(txtExtItem.EditValue), True)
             ' The result grid is rebuilt because the order code it shows has just changed.
             UpdateResultGridData()
 
@@ -224,7 +224,7 @@ Partial Public Class SupplyExtractAirPanel
           SetLayoutControlVisibility( _
                              lciExtItemText, _bindingData.IsExtItemTextVisible, _bindingData.ExtItemTextVisibility)
           SetLayoutControlVisibility( _
-                              lciVolumeflowControllersGrid, Not _bindingData.IsExtItemTextVisible, Databinding.ISupplyExtractAirPanelDatabinding.Visibility.SOMETIMES)
+                              lciVolumeflowControllersGrid, Not _bindingData.IsExtItemTextVisible, ISupplyExtractAirPanelDatabinding.Visibility.SOMETIMES)
           ' The grid's layout caption stays hidden every time its visibility is reapplied.
           lciVolumeflowControllersGrid.TextVisible = False
 
@@ -299,7 +299,7 @@ Partial Public Class SupplyExtractAirPanel
           SetLayoutControlVisibility( _
                              lciExtItemText, _bindingData.IsExtItemTextVisible, _bindingData.ExtItemTextVisibility)
           SetLayoutControlVisibility( _
-                              lciVolumeflowControllersGrid, Not _bindingData.IsExtItemTextVisible, Databinding.ISupplyExtractAirPanelDatabinding.Visibility.SOMETIMES)
+                              lciVolumeflowControllersGrid, Not _bindingData.IsExtItemTextVisible, ISupplyExtractAirPanelDatabinding.Visibility.SOMETIMES)
           ' Complete shut-off and its info follow the grid: they can only appear when the external
           ' item text is hidden.
           SetContentVisibility( _

@@ -201,7 +201,8 @@ Partial Class SupplyExtractAirPanel
                     ElseIf _bindingData.KeepUnselectableOrdercode Then
                         ChangeSelectionAppearance(gridViewVolumeflowControllers, False)
                         Dim settings As Core.Settings.SettingsService = ServiceLocator.Current.GetInstance(Of Core.Settings.SettingsService)()
-                        txeOrdercode.ForeColor = settings.GetSettings(Of Core.Settings.Data.SettingsApplicationData)(Nothing).WarningColor
+                        Dim warningColor = settings.GetSettings(Of Core.Settings.Data.SettingsApplicationData)(Nothing).WarningColor
+                        txeOrdercode.ForeColor = Color.FromArgb(warningColor.Alpha, warningColor.Red, warningColor.Green, warningColor.Blue)
                     End If
                     SetMedia(OrderCode)
                 End If

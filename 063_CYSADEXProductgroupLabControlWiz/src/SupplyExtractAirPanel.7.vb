@@ -144,7 +144,7 @@ Partial Public Class SupplyExtractAirPanel
             Dim unitSettings As SettingsUnitsData = settingsService.GetSettings(Of SettingsUnitsData)
             ' SingleOrDefault throws if two languages share the shortcut, and passes Nothing
             ' on if none matches.
-            Dim languageCulture As CultureInfo = CYSADEXGlobalization.Culture.GetLanguageCultureInfo(SettingsUnitsValues.Languages.SingleOrDefault(Function(lang) lang.ShortCut = unitSettings.LanguageShortCut))
+            Dim languageCulture As CultureInfo = CYSADEXGlobalization.Culture.GetLanguageCultureInfo(SettingsUnitsValues.Languages.SingleOrDefault(Function(lang) lang.ISO2Letter = unitSettings.LanguageShortCut))
             Dim unitSystem As New CYSADEXGlobalization.SystemOfUnits() With {.CYSADEXSystemOfUnits = unitSettings.SystemOfUnitsEnum}
             For Each balance As IStaticBalance In _bindingData.RoomBalanceOverview
                 balance.VminUV.UpdateSystemOfUnits(unitSystem, languageCulture)
@@ -159,7 +159,7 @@ Partial Public Class SupplyExtractAirPanel
 
         If _bindingData.ResultGrid IsNot Nothing Then
             Dim unitSettings As SettingsUnitsData = settingsService.GetSettings(Of SettingsUnitsData)
-            Dim languageCulture As CultureInfo = CYSADEXGlobalization.Culture.GetLanguageCultureInfo(SettingsUnitsValues.Languages.SingleOrDefault(Function(lang) lang.ShortCut = unitSettings.LanguageShortCut))
+            Dim languageCulture As CultureInfo = CYSADEXGlobalization.Culture.GetLanguageCultureInfo(SettingsUnitsValues.Languages.SingleOrDefault(Function(lang) lang.ISO2Letter = unitSettings.LanguageShortCut))
             Dim unitSystem As New CYSADEXGlobalization.SystemOfUnits() With {.CYSADEXSystemOfUnits = unitSettings.SystemOfUnitsEnum}
             ' Each named column must exist, or the DataRow indexer throws. Cells that are not
             ' a UnitValue, such as DBNull, are skipped.

@@ -261,7 +261,8 @@ Partial Public Class SupplyExtractAirPanel
 
 
             Dim settingsApiService As CYSADEX.Core.Settings.ISettingsService = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService)()
-            Dim warningColor As Color = settingsApiService.GetSettings(Of CYSADEX.Core.Settings.Data.SettingsApplicationData)(Nothing).WarningColor
+            Dim warningSKColor = settingsApiService.GetSettings(Of CYSADEX.Core.Settings.Data.SettingsApplicationData)(Nothing).WarningColor
+            Dim warningColor As Color = Color.FromArgb(warningSKColor.Alpha, warningSKColor.Red, warningSKColor.Green, warningSKColor.Blue)
 
 
             ' The four checks cover input and output room control, each in the input and output

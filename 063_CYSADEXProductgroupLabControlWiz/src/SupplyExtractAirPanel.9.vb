@@ -54,6 +54,22 @@ Partial Class SupplyExtractAirPanel
         MyBase.SuspendLayout()
     End Sub
 
+    ''' <summary>
+    ''' Applies a changed binding property to the layout and to the editors and lists that show it
+    ''' (Nothing: all of them).
+    ''' </summary>
+    Private Sub ComboValidateAndAdd(ByVal propertyName As String)
+        UpdateControls(propertyName)
+        UpdateControlData(propertyName)
+    End Sub
+
+    ''' <summary>
+    ''' Redraws the devices' state images, which show whether each device is valid.
+    ''' </summary>
+    Private Sub ShowControlState()
+        gridViewFumeCupboards.RefreshData()
+    End Sub
+
     Private Sub EndLayoutChange()
         lcMain.ResumeLayout(False)
         scpVolumeflowOverview.ContentArea.ResumeLayout(False)
@@ -102,11 +118,11 @@ Partial Class SupplyExtractAirPanel
             If _fumeCupboardBindingData IsNot Nothing Then
                 Return CYSADEX.Core.ProjectSetting.LabControlParts.FumeCupboard
             ElseIf _variableSupplyExtractAirBindingData IsNot Nothing Then
-                Return CYSADEX.Core.ProjectSetting.LabControlParts.VariableSupplyExtractAir
+                Return CYSADEX.Core.ProjectSetting.LabControlParts.VariableSupply
             ElseIf _constantSupplyExtractAirBindingData IsNot Nothing Then
-                Return CYSADEX.Core.ProjectSetting.LabControlParts.ConstantSupplyExtractAir
+                Return CYSADEX.Core.ProjectSetting.LabControlParts.ConstantSupply
             ElseIf _additionalSupplyExtractAirBindingData IsNot Nothing Then
-                Return CYSADEX.Core.ProjectSetting.LabControlParts.AdditionalSupplyExtractAir
+                Return CYSADEX.Core.ProjectSetting.LabControlParts.AdditionalSupply
             ElseIf _roomControlInputData IsNot Nothing Then
                 Return CYSADEX.Core.ProjectSetting.LabControlParts.RoomControlInput
             ElseIf _roomControlOutputData IsNot Nothing Then

@@ -15,7 +15,7 @@ Public Class VariableSupplyExtractAirPanelDatabinding
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DeviceFunctionContext As Model.NamedBaseData.Context
+    Public Overrides ReadOnly Property DeviceFunctionContext As NamedBaseData.Context
         Get
             Return NamedBaseData.Context.VariableSupplyExtractAir
 
@@ -281,10 +281,10 @@ Public Class VariableSupplyExtractAirPanelDatabinding
 
 #Region "PublicOverrideMethods"
 
-    Public Overrides Function createSupplyExtractAirData(roomData As Model.RoomData) As VariableSupplyExtractAirData
+    Public Overrides Function createSupplyExtractAirData(roomData As RoomData) As VariableSupplyExtractAirData
         Return New VariableSupplyExtractAirData(roomData, (Me._WizardData.RoomControlInputDevices.PressureControlDeviceCount + Me._WizardData.RoomControlOutputDevices.PressureControlDeviceCount) > 0)
     End Function
-    Public Overrides Function getOrdercode(serie As String) As Model.IOC.IOrderCode
+    Public Overrides Function getOrdercode(serie As String) As Core.Model.IOC.IOrderCode
         Dim oc As CYSADEX.Core.Model.IOC.IOrderCode = MyBase.getOrdercode(serie)
 
         ' The P1 default is applied only for extract air. Every other air type gets the base order

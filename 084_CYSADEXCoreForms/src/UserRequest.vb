@@ -14,6 +14,9 @@ Public Class UserRequest
         ''' </summary>
         Save = Accept Or Reject
         DontSave = 4
+        YesNoCancel = Save
+        Yes = Accept
+        No = Reject
     End Enum
     ''' <summary>
     ''' Displays a message to the user.

@@ -519,8 +519,10 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemGridLookUpEdit : RepositoryItemLookUpEditBase
     {
         XtraGrid.Views.Grid.GridView view;
-        public XtraGrid.Views.Grid.GridView View { get => view ?? (view = new XtraGrid.Views.Grid.GridView()); set => view = value; }
+        // As in DevExpress, the popup view lives in a grid control of its own.
+        public XtraGrid.Views.Grid.GridView View { get => view ?? (View = new XtraGrid.Views.Grid.GridView()); set { view = value; if (value != null && value.GridControl == null) new XtraGrid.GridControl { MainView = value }; } }
         public XtraGrid.Views.Grid.GridView PopupView { get => View; set => View = value; }
+        public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
         public bool ShowClearButton { get; set; } = true;
         public bool ShowFooter { get; set; } = true;
         public bool AutoComplete { get; set; }

@@ -100,6 +100,7 @@ namespace DevExpress.XtraEditors
     {
         string toolTip;
         public BaseControl() { SetStyle(ControlStyles.SupportsTransparentBackColor, true); BindingRefresh.Follow(this); }
+        public DefaultBoolean AllowHtmlTextInToolTip { get; set; }
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public IStyleController StyleController { get; set; }
         public ToolTipController ToolTipController { get; set; }
@@ -1037,6 +1038,7 @@ namespace DevExpress.XtraEditors
         public void EndInit() { }
         BorderStyles borderStyle;
         public PanelControl() { BorderStyle = BorderStyles.Default; }
+        public bool AlwaysScrollActiveControlIntoView { get; set; } = true;
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public new BorderStyles BorderStyle

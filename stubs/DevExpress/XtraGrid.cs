@@ -415,6 +415,8 @@ namespace DevExpress.XtraGrid.Views.Base
         public bool AllowMRUFilterList { get; set; } = true;
         public bool AllowFilterIncrementalSearch { get; set; } = true;
         public bool AllowMultiSelectInCheckedFilterPopup { get; set; } = true;
+        public int ColumnFilterPopupRowCount { get; set; } = 20;
+        public int MRUFilterListCount { get; set; } = 5;
         public Columns.FilterPopupMode FilterPopupMode { get; set; }
     }
     public class ColumnViewOptionsSelection : ViewOptionsBase
@@ -1539,6 +1541,8 @@ namespace DevExpress.XtraGrid.Views.Grid
         }
         public GridHitInfo CalcHitInfo(int x, int y) => CalcHitInfo(new Point(x, y));
         public new ViewInfo.GridViewInfo GetViewInfo() => new ViewInfo.GridViewInfo(this);
+        // DevExpress declares its view info as a non-public property of the grid view, which callers read by reflection.
+        protected ViewInfo.GridViewInfo ViewInfo => GetViewInfo();
         protected override object GetViewInfoCore() => GetViewInfo();
         XtraGrid.EditForm.Helpers.EditFormController editFormController;
         void EnsureEditFormController() { if (editFormController == null) editFormController = new XtraGrid.EditForm.Helpers.EditFormController(this); }

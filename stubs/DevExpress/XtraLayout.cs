@@ -167,6 +167,8 @@ namespace DevExpress.XtraLayout
         public ContentAlignment ControlAlignment { get; set; }
         public bool TrimClientAreaToControl { get; set; } = true;
         public bool FillControlToClientArea { get; set; } = true;
+        public global::DevExpress.Utils.ToolTipItemImageOptions ImageOptions { get; } = new global::DevExpress.Utils.ToolTipItemImageOptions();
+        public bool Selected { get; set; }
         internal override IEnumerable<Control> OwnedControls() { if (control != null) yield return control; if (CaptionLabel != null) yield return CaptionLabel; }
         public override string ToString() => Text;
     }
@@ -221,6 +223,7 @@ namespace DevExpress.XtraLayout
         public ExpandButtonMode ExpandButtonMode { get; set; }
         public bool ExpandOnDoubleClick { get; set; }
         public GroupElementLocation ExpandButtonLocation { get; set; }
+        public GroupElementLocation HeaderButtonsLocation { get; set; }
         public LayoutType LayoutMode { get; set; }
         public OptionsItemText OptionsItemText { get; } = new OptionsItemText();
         public AppearanceObject AppearanceGroup { get; } = new AppearanceObject();

@@ -35,5 +35,7 @@ namespace CYSADEX.Business.Product.Objects
         Calculating = Activated,
         Initializing = Deactivated,
         Initialized = Activated,
+        Finished = Activated,
+        Calculated = Activated,
     }
 }

@@ -21,6 +21,9 @@ Public Enum CYSADEXSystemOfUnits
     [Default] = SI_with_Meter3PerHour
     English = Imperial
     Undefined = INVALID
+    SystemOfUnitsMetric = SI_with_LiterPerSeconds
+    SystemOfUnitsBritish = Imperial
+    UndefinedSystemOfUnits = INVALID
     universal = INVALID
     IP = Imperial
     USCS = Imperial

@@ -31,6 +31,20 @@ Namespace Validation
       MandatoryFieldGroup = MANDATORY_FIELD_GROUP
       MandatorySelection = MANDATORY_SELECTION
       Explicit = CUSTOM
+      ' Names of the lab-control room wizard (063): a missing or out-of-range field, and a rule
+      ' whose first text is the message key.
+      Mandatory = MANDATORY_FIELD
+      MandatoryWithParameter = MANDATORY_FIELD
+      MandatoriesWithParameter = MANDATORY_FIELD_GROUP
+      WarningMandatorySelection = MANDATORY_SELECTION
+      Validate = MANDATORY_FIELD
+      Range = MANDATORY_FIELD
+      Automatic = DONT_MENTION_IT
+      [Error] = CUSTOM
+      Warning = CUSTOM
+      CheckError = CUSTOM
+      CrossValidation = CUSTOM
+      Information = CUSTOM
     End Enum
 
 #End Region

@@ -79,7 +79,7 @@ Public Class ValidationCollection
     ''' Entries are added in array order. A Nothing element makes AddRange throw
     ''' ArgumentNullException.
     ''' </summary>
-    Public Sub New(validations As IEnumerable(Of Validation)())
+    Public Sub New(ParamArray validations As IEnumerable(Of Validation)())
         For Each ivalidations As IEnumerable(Of Validation) In validations
             Me._Validations.AddRange(ivalidations)
         Next

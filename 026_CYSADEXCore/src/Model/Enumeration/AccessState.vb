@@ -75,6 +75,8 @@ Public Enum AccessState
     Opened = RelevantChangeable
     Closed = RelevantNotChangeable
     Read_Write = RelevantChangeable
+    RW = RelevantChangeable
+    NotExist = NotRelevant
     AvailableToFreeSelect = RelevantChangeable
     r = Hidden
     Hide = Hidden
