@@ -155,7 +155,7 @@ Public Class CYSADEXApplication
                 ' extension. If it has not, OpenExisting throws, the error is shown and no
                 ' main form is set. Modify rights are enough to call Set.
                 Dim xws As EventWaitHandle = EventWaitHandle.OpenExisting(
-                    CYSADEX.Application.Service.v1.Tools.NamedEventTools.CreateEventWaitHandleName(_ServicePipeExtension), Security.AccessControl.EventWaitHandleRights.Modify)
+                    CYSADEX.Application.Service.v1.Tools.NamedEventTools.CreateEventWaitHandleName(_ServicePipeExtension), System.Security.AccessControl.EventWaitHandleRights.Modify)
 
                 xws.Set()
                 xws.Dispose()

@@ -60,6 +60,11 @@ Public Interface IServiceResult
 
 	Property ProjectPath As String
 
+	''' <summary>
+	''' The selected generic product, which the service reads back to build its XML; it is not sent.
+	''' </summary>
+	Property ProductItem As CYSADEX.Productgroup.GenericAdapter.Data.GenericProductDataBase
+
 End Interface
 
 #End Region
@@ -80,6 +85,8 @@ Public Enum ServiceResultState
 	MissingGeo = 3
 	OldVdiGeometry = 4
 	Failed = 999
+	Aborted = Cancelled
+	UnknownEnumeration = Undefined
 	Ok = Success
 	Geometry = OldVdiGeometry
 	MissingData = MissingGeo

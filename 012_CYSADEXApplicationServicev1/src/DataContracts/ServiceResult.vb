@@ -488,6 +488,8 @@ Namespace DataContracts
 
         Private _VentilationData As ServiceResultVentilationData
 
+        Public Property ProductItem As CYSADEX.Productgroup.GenericAdapter.Data.GenericProductDataBase Implements IServiceResult.ProductItem
+
 
     End Class
 
@@ -500,6 +502,16 @@ Namespace DataContracts
     Public Class ServiceResultWithReport
         Inherits ServiceResult
 
+
+    End Class
+
+    ''' <summary>
+    ''' The result of a selection whose XML is built from the selected product (ProductItem).
+    ''' </summary>
+    <Serializable()>
+    <DataContract()>
+    Public Class ServiceResultWithProductData
+        Inherits ServiceResult
 
     End Class
 
