@@ -709,24 +709,24 @@ Public Class JetNozzleExtData
                     lTable.Rows.Add({String.Empty, String.Empty})
                     lTable.Rows.Add({lTranslatingService.Translate("Cool."), String.Empty})
                     lTable.Rows.Add({$"α{coolingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.gradient) & "} {1}", .DisplayValue(AlphaCool.Value, clsUnits.eUnit.gradient), .Unit(clsUnits.eUnit.gradient))})
-                    lTable.Rows.Add({$"Δθ{coolingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.degC) & "} {1}", .DisplayValue(DeltaTCool.Value, clsUnits.eUnit.degC), .Unit(clsUnits.eUnit.degC))})
+                    lTable.Rows.Add({$"Δθ{coolingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.K) & "} {1}", .DisplayValue(DeltaTCool.Value, clsUnits.eUnit.K), .Unit(clsUnits.eUnit.K))})
                     lTable.Rows.Add({$"H1{coolingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.mm) & "} {1}", .DisplayValue(DistanceH1Cool, clsUnits.eUnit.mm), .Unit(clsUnits.eUnit.mm))})
                     ' Wall discharge reports velocity and temperature difference at distance
                     ' L. Opposed jets report them at H1 instead. The heating section always
                     ' reports values at L.
                     If Not BlowingAgainstEachOther Then
                         lTable.Rows.Add({$"vL{coolingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.mPs) & "} {1}", .DisplayValue(AirVelocityAtLCool, clsUnits.eUnit.mPs), .Unit(clsUnits.eUnit.mPs))})
-                        lTable.Rows.Add({$"ΔθL{coolingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.degC) & "} {1}", .DisplayValue(DeltaTAtLCool, clsUnits.eUnit.degC), .Unit(clsUnits.eUnit.degC))})
+                        lTable.Rows.Add({$"ΔθL{coolingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.K) & "} {1}", .DisplayValue(DeltaTAtLCool, clsUnits.eUnit.K), .Unit(clsUnits.eUnit.K))})
                     Else
                         lTable.Rows.Add({$"vH1{coolingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.mPs) & "} {1}", .DisplayValue(AirVelocityAtH1Cool, clsUnits.eUnit.mPs), .Unit(clsUnits.eUnit.mPs))})
-                        lTable.Rows.Add({$"ΔθH1{coolingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.degC) & "} {1}", .DisplayValue(DeltaTAtH1Cool, clsUnits.eUnit.degC), .Unit(clsUnits.eUnit.degC))})
+                        lTable.Rows.Add({$"ΔθH1{coolingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.K) & "} {1}", .DisplayValue(DeltaTAtH1Cool, clsUnits.eUnit.K), .Unit(clsUnits.eUnit.K))})
                     End If
                     lTable.Rows.Add({String.Empty, String.Empty})
                     lTable.Rows.Add({lTranslatingService.Translate("Heat."), String.Empty})
                     lTable.Rows.Add({$"α{heatingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.gradient) & "} {1}", .DisplayValue(AlphaHeat.Value, clsUnits.eUnit.gradient), .Unit(clsUnits.eUnit.gradient))})
-                    lTable.Rows.Add({$"Δθ{heatingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.degC) & "} {1}", .DisplayValue(DeltaTHeat.Value, clsUnits.eUnit.degC), .Unit(clsUnits.eUnit.degC))})
+                    lTable.Rows.Add({$"Δθ{heatingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.K) & "} {1}", .DisplayValue(DeltaTHeat.Value, clsUnits.eUnit.K), .Unit(clsUnits.eUnit.K))})
                     lTable.Rows.Add({$"vL{heatingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.mPs) & "} {1}", .DisplayValue(AirVelocityAtLHeat, clsUnits.eUnit.mPs), .Unit(clsUnits.eUnit.mPs))})
-                    lTable.Rows.Add({$"ΔθL{heatingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.degC) & "} {1}", .DisplayValue(DeltaTAtLHeat, clsUnits.eUnit.degC), .Unit(clsUnits.eUnit.degC))})
+                    lTable.Rows.Add({$"ΔθL{heatingText}", String.Format("{0:" & .StrFormat(clsUnits.eUnit.K) & "} {1}", .DisplayValue(DeltaTAtLHeat, clsUnits.eUnit.K), .Unit(clsUnits.eUnit.K))})
                     lTable.Rows.Add({String.Empty, String.Empty})
                     ' Axial rows are added only when no connection element is selected,
                     ' matching the blank axial display properties. Branch rows are always

@@ -164,7 +164,7 @@ Partial Class HEPAFilterResultControl
 		Me.temperatureDifferenceLOutputControl.TextInputBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
 		Me.temperatureDifferenceLOutputControl.Tooltip = ""
 		Me.temperatureDifferenceLOutputControl.ToolTipIcon = DevExpress.Utils.ToolTipIconType.WindLogo
-		Me.temperatureDifferenceLOutputControl.Unit = Tools.Interchange.clsUnits.eUnit.Temperature
+		Me.temperatureDifferenceLOutputControl.Unit = Tools.Interchange.clsUnits.eUnit.K
 		Me.temperatureDifferenceLOutputControl.UnitWidth = 50!
 		'
 		'VelocityAtLOutputControl
@@ -228,7 +228,7 @@ Partial Class HEPAFilterResultControl
 		Me.temperatureDifferenceH1OutputControl.TextInputBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
 		Me.temperatureDifferenceH1OutputControl.Tooltip = ""
 		Me.temperatureDifferenceH1OutputControl.ToolTipIcon = DevExpress.Utils.ToolTipIconType.WindLogo
-		Me.temperatureDifferenceH1OutputControl.Unit = Tools.Interchange.clsUnits.eUnit.Temperature
+		Me.temperatureDifferenceH1OutputControl.Unit = Tools.Interchange.clsUnits.eUnit.K
 		Me.temperatureDifferenceH1OutputControl.UnitWidth = 50!
 		'
 		'VelocityAtH1OutputControl

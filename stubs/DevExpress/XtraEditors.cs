@@ -496,7 +496,7 @@ namespace DevExpress.XtraEditors
         protected override Control CreateInnerControl()
         {
             var c = new ComboBox { DropDownStyle = ComboBoxStyle.DropDown, FlatStyle = FlatStyle.Flat };
-            c.SelectedIndexChanged += (s, e) => { if (!Updating) { SetEditValue(c.SelectedIndex < 0 ? null : ItemValue(c.SelectedIndex), true); OnSelectedIndexChanged(); } };
+            c.SelectedIndexChanged += (s, e) => { if (!Updating) SetEditValue(c.SelectedIndex < 0 ? null : ItemValue(c.SelectedIndex), true); };
             c.TextUpdate += (s, e) => { if (!Updating && !PopupItem.ReadOnly && c.DropDownStyle == ComboBoxStyle.DropDown) SetEditValue(ParseText(c.Text), true); };
             c.TextChanged += (s, e) => OnTextChanged(e);
             // A read-only editor shows its value, takes no typed keys and opens no list.
@@ -507,8 +507,17 @@ namespace DevExpress.XtraEditors
             c.MouseDown += (s, e) => { if (c.DropDownStyle == ComboBoxStyle.DropDownList) OnMouseClick(e); };
             return c;
         }
+        // The index last reported: a new value at another index, chosen or set by code, reports
+        // its index, as DevExpress does; a value set while the properties initialise does not.
+        int reportedIndex = -1;
+        protected override void OnEditValueChanged()
+        {
+            base.OnEditValueChanged();
+            if (IndexOf(EditValue) != reportedIndex) OnSelectedIndexChanged();
+        }
         protected virtual void OnSelectedIndexChanged()
         {
+            reportedIndex = IndexOf(EditValue);
             SelectedIndexChanged?.Invoke(this, EventArgs.Empty);
             SelectedValueChanged?.Invoke(this, EventArgs.Empty);
             ComboItem?.RaiseSelectedIndexChanged(this, EventArgs.Empty);

@@ -87,7 +87,7 @@ Namespace DataSheets
                 ll.Core.LlPrintEnd(0)
 
                 Dim text = PrintedText()
-                Assert.Contains("OrderCode = DR-0-01-2-2/315x3000x150/0/0/0", text)
+                Assert.Contains("OrderCode = DR-0-01-2-2/315x3000x100/0/0/0", text)
                 Assert.Contains("DataTable4.Header = Aerodynamic data", text)
                 Assert.Contains("Picture_2Titel.Text = Two rows of nozzles", text)
             End Using

@@ -83,6 +83,31 @@ Namespace LabControl
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The accessories module (provider "LabControlAccessories") opens an accessory of the
+        ''' controllers, the standard control box of the damper control system, on its page with its
+        ''' order-code button and media viewer.
+        ''' </summary>
+        <Fact>
+        Public Sub TheAccessoriesModule_OpensAnAccessoryOnItsPage()
+            Dim provider = ServiceLocator.Current.GetInstance(Of IModuleProvider)("LabControlAccessories")
+            Dim data = provider.GetDataBySerie(provider.GetDefaultOrderCodeBySerie("ELNOLOR-SV"))
+            Dim accessoryModule = provider.GetModulByData(data)
+            Using window As New System.Windows.Forms.Form()
+                window.Controls.Add(accessoryModule.GetProductPage())
+                window.Controls.Add(accessoryModule.OrderCodeControl())
+                window.Show()
+                Assert.Equal("ELNOLOR-SVR01", data.OrderCodePresentation)
+                Assert.Equal("ELNOLOR-SVR01", Descendants(accessoryModule.OrderCodeControl()).OfType(Of DevExpress.XtraEditors.SimpleButton)().First().Text)
+                Assert.Equal("ELNOLOR-SVR01", Descendants(window).OfType(Of CYSADEX.Core.Forms.Controls.MediaViewer.MediaViewer)().Single().Text)
+            End Using
+            accessoryModule.Dispose()
+        End Sub
+
+        Private Shared Function Descendants(parent As System.Windows.Forms.Control) As IEnumerable(Of System.Windows.Forms.Control)
+            Return parent.Controls.Cast(Of System.Windows.Forms.Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+        End Function
+
         Private Shared Function Range(binding As ILabControlBindingData, size As String) As String
             Dim row = binding.ResultTable.Rows.Cast(Of DataRow)().Single(Function(r) CStr(r("Size")) = size)
             Return String.Join("/", {"VMinVon", "VMinBis", "VMaxVon", "VMaxBis"}.Select(Function(c) row(c)))

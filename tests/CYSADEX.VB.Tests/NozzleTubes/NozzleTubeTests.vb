@@ -43,17 +43,17 @@ Namespace NozzleTubes
             _window.Controls.Add(_module.GetProductPage())
             _window.Show()
 
-            Assert.Equal("DR-0-01-2-2/315x3000x150/0/0/0", data.OrderCodeLeftNozzleTube.CurrentPresentation)
+            Assert.Equal("DR-0-01-2-2/315x3000x100/0/0/0", data.OrderCodeLeftNozzleTube.CurrentPresentation)
             Assert.Equal({20.0, 30.0, 7.0, 2.0}, {data.RoomSide1.Value, data.RoomSide2.Value, data.RoomHeight.Value, data.NumberOfOutlets.Value})
             ' The page shows the results of its left tube for the room's default air flow (500 m³/h).
-            Assert.Equal(12.92, data.AirPressureDrop, 2)
-            Assert.Equal(31.45, data.LWA, 2)
+            Assert.Equal(6.36, data.AirPressureDrop, 2)
+            Assert.Equal(26.48, data.LWA, 2)
 
             ' Twice the air flow through the same nozzles: four times the pressure drop.
             data.VRoom.Value = 2 * data.VRoom.Value
             Dim calculator = data.GetCalculator(0)
-            Assert.Equal(4 * 12.9216, calculator.Druckabfall, 3)
-            Assert.Equal(44.32, calculator.Schallleistungspegel, 2)
+            Assert.Equal(4 * 6.36052, calculator.Druckabfall, 3)
+            Assert.Equal(38.41, calculator.Schallleistungspegel, 2)
         End Sub
 
     End Class

@@ -49,6 +49,19 @@ Namespace Silencers
             Directory.Delete(_settingsHome, True)
         End Sub
 
+        ''' <summary>File > Options shows the silencers' page with the wizard's default limits.</summary>
+        <Fact>
+        Public Sub SettingsPage_ShowsTheWizardsDefaultLimits()
+            Dim controller = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsController)("SettingsSilencers")
+            Assert.Equal("Settings_Silencers", controller.SettingsName)
+            Dim fields = Descendants(controller.SettingsControl).ToList()
+            Assert.Equal({"10", "30", "80", "65", "20.00"}, fields.OfType(Of CYSADEX.Core.Forms.InputControl)().Select(Function(f) f.TextInput.Text))
+        End Sub
+
+        Private Shared Function Descendants(parent As System.Windows.Forms.Control) As IEnumerable(Of System.Windows.Forms.Control)
+            Return parent.Controls.Cast(Of System.Windows.Forms.Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+        End Function
+
         Private Shared Function OpenSeries(form As MainForm, node As String) As IProductData
             form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode(node)
             Return form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject

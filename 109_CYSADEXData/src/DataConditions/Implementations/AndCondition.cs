@@ -31,7 +31,7 @@ namespace CYSADEX.Data.DataConditions.Implementations
 		{
 			// The first child seeds the chain, so a single child yields its own expression
 			// unwrapped and an empty list yields null.
-			return left == null ? right : Expression.And(left, right);
+			return left == null ? right : Expression.AndAlso(left, right);
 		}
 	}
 }

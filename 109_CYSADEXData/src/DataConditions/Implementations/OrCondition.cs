@@ -28,7 +28,7 @@ namespace CYSADEX.Data.DataConditions.Implementations
         internal override Expression GetExpression(Expression left, Expression right)
         {
             // An empty list yields null; a single child is returned unwrapped.
-            return left == null ? right : Expression.Or(left, right);
+            return left == null ? right : Expression.OrElse(left, right);
         }
     }
 }
