@@ -303,6 +303,15 @@ Namespace OrderCode
         XSensSensors = CInt(2 ^ 25) + 19
         SCHALLDAEMPFER = Silencers
         VFC = VFController
+        DrallDiffusor = SwirlDiffuser
+        AirDiffuserSwirlDiffusers = SwirlDiffuser
+        HighThrowFlow = SwirlDiffuser
+        AirDiffuserCeilingDiffusers = WallDiffuser
+        AirDiffuserSlitDiffusers_Start = Slotdiffuser
+        cProductGroupSlotdiffuser = Slotdiffuser
+        ChilledCeiling = Slotdiffuser
+        AirDiffuserLinearDiffusers_Start = AirDiffuserSlot
+        AirFilter = FilterAirDiffuser
         AirTerminals = CInt(2 ^ 25) + 20
         ArtikFaceless2014 = CInt(2 ^ 25) + 21
         ArtikModular = CInt(2 ^ 25) + 22

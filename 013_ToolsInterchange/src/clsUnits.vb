@@ -419,6 +419,15 @@ Imports CYSADEX.Core.Extensions
         eUnitNONE = AirVolumeflowRoom
         eUnitM3Per3600S = AirVolumeflowRoom
         eUnitKFW = AirPressureDropLabControl
+        UnitLength = DistanceMeter
+        UnitTemperature = TemperatureRelativ
+        UnitRasterNumber = RasterUnit
+        UnitAirVolume = AirVolumeflowRoom
+        UnitUndefined = None
+        UnitThermalPower = CoolLoad
+        UnitSoundPressureLevel = SoundPowerLevel
+        UnitSoundPowerLevel = SoundPowerLevel
+        UnitVelocity = AirVelocity
     End Enum
 
 #End Region

@@ -33,6 +33,7 @@ Public Module Zalnero
 		ExhaustAir = ExtractAir
 		eAirDummy = NoAir
 		eAirSupply = SupplyAir
+		FreeAir = SupplyAir
 		eAirExtract = ExtractAir
 		eAirBoth = Both
 		Horizontal = 4
@@ -48,6 +49,7 @@ Public Module Zalnero
 		''' </summary>
 		circular = 1
 		square = 2
+		Inperf = square
 	End Enum
 
 	''' <summary> Identifies the orientation of the quadro nozzles.
@@ -71,6 +73,9 @@ Public Module Zalnero
 		Horizontal = Widthwise
 		Melnolial = Lengthwise
 		ZeroPosition = Undefined
+		w = Widthwise
+		l = Lengthwise
+		x = Undefined
 	End Enum
 
 	''' <summary> Identifies the slot type </summary>
@@ -83,6 +88,11 @@ Public Module Zalnero
 		None = Undefined
 	    Slot_Single = Discrete
 	    Slotted = Continuous
+		g = Continuous
+		s = Discrete
+		[Single] = Discrete
+		Segment = Discrete
+		Discontinuous = Discrete
 	End Enum
 
 	''' <summary> Identifies if the outlet is punctual or slot (e.g. VSD has outlet type slot) </summary>
@@ -96,6 +106,8 @@ Public Module Zalnero
 	    LinearBar = Slot
 	    LinearSlot = Slot
 	    PerforatedPlates = Punctual
+		All = Undefined
+		Linear = Punctual
 	End Enum
 
 	''' <summary> Identifies the raster </summary>
@@ -126,6 +138,16 @@ Public Module Zalnero
 	    Raster_600 = Raster600
 	    Raster_625 = Raster625
 	    Raster_Manual = FreeRaster
+		No = NoRaster
+		Active = FreeRaster
+		Standard = NoRaster
+		OPEN_STACK = NoRaster
+		ARRANGEMENT_FIELD = FreeRaster
+		GridCeilingSystemDefault = NoRaster
+		GridCeilingSystemUser = FreeRaster
+		GridCeilingSystemUser600 = Raster600
+		GridCeilingSystemUser625 = Raster625
+		GridCeilingSystemLinear = ChannelCeiling
 	    Raster_NO = NoRaster
 	    Raster_Special = ChannelCeiling
 		Raster_wins = NoRaster
@@ -150,6 +172,7 @@ Public Module Zalnero
 		OneSideHorizontalRight = 16
 		eNone = Undefined
 		eHomogen = OneSideHorizontal
+		BzD = OneSideHorizontal
 	End Enum
 
 	''' <summary>Identifies if the blowing direction is to to other slot or to the wall</summary>
@@ -169,12 +192,14 @@ Public Module Zalnero
 	Public Enum eSpigotPosition
 		horizontal = 1
 		melnolial = 2
+		M = horizontal
 	End Enum
 
 	''' <summary>Identifies the spigot diameter</summary>
 	Public Enum eSpigotDiameter
 		small = 1
 		large = 2
+		M = small
 	End Enum
 
 #End Region

@@ -40,6 +40,11 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic
         protected string MarketArea = "";
 
         /// <summary>
+        /// The program's product factory, which the calls below name as ProductFactory.
+        /// </summary>
+        protected static IProductFactory ProductFactory => ServiceLocator.Current.GetInstance<IProductFactory>();
+
+        /// <summary>
         /// Resolves dependencies from ServiceLocator.Current, so the locator must be configured
         /// before any instance is created.
         /// </summary>
@@ -133,7 +138,7 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic
         protected WizardWrapper BuildWrapper(ProductConfigurationSettings configurationSettings)
         {                        
             // Single throws unless exactly one series row matches the configured description.
-            return new WizardWrapper(ProductFactory.GetProduct(SerieRepository.Where(new EqualCondition(Data.Models.SerieLegacy.Column.SerieDescription, configurationSettings.Serie)).Single().SerieID), 
+            return new WizardWrapper(ProductFactory.GetProduct(SerieRepository.Where(new EqualCondition(Data.Models.SerieLegacy.Column.Serie, configurationSettings.Serie)).Single().SerieID), 
                 configurationSettings);
         }
 

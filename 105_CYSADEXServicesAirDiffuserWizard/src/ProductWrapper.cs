@@ -294,6 +294,14 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic
         /// </summary>
         public double GridRelevantActiveSize => _activeLength.Value / 1000;
 
+        /// <summary>
+        /// The form the wizard's services call; they pass false, and the flag changes nothing.
+        /// </summary>
+        public ProductWrapper(IProduct product, ProductConfigurationSettings configurationSettings, bool isTemporary)
+            : this(product, configurationSettings)
+        {
+        }
+
         public ProductWrapper(IProduct product, ProductConfigurationSettings configurationSettings)
         {
             _relevantOptionIdGridSize = configurationSettings.RelevantOptionIdGridSize;
@@ -332,8 +340,8 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic
                     foreach (var orderCodeOption in orderCodePart.GetOptions().Where(o => o.IsVariant))
                     {
                         RelevantOptionReferences
-                            .Where(o => o.PartKey == orderCodePart.PartKey &&
-                                        o.OptionKey == orderCodeOption.OptionKey).ForEach(
+                            .Where(o => o.PartKey == orderCodePart.Key &&
+                                        o.OptionKey == orderCodeOption.Key).ToList().ForEach(
                                 o =>
                                 {
                                     // A reference with a deny filter makes the product invalid
@@ -360,8 +368,8 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic
                         foreach (var orderCodeOption in orderCodePart.GetOptions().Where(o => o.IsVariant))
                         {
                             RelevantOptionReferences
-                                .Where(o => o.PartKey == orderCodePart.PartKey &&
-                                            o.OptionKey == orderCodeOption.OptionKey).ForEach(
+                                .Where(o => o.PartKey == orderCodePart.Key &&
+                                            o.OptionKey == orderCodeOption.Key).ToList().ForEach(
                                     o =>
                                     {
                                         // The first option found for each reference id is kept.

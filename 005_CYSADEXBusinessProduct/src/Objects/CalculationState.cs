@@ -22,6 +22,8 @@ namespace CYSADEX.Business.Product.Objects
         stop = Deactivated,
         Off = Deactivated,
         NoCalculation = Deactivated,
+        None = Deactivated,
+        Automatic = Activated,
         CalculateImmediately = Activated,
         Project = Activated,
         Never = Activated,
@@ -37,5 +39,14 @@ namespace CYSADEX.Business.Product.Objects
         Initialized = Activated,
         Finished = Activated,
         Calculated = Activated,
+    }
+
+    /// <summary>
+    /// How a product is calculated: its formulas only, or with its solvers (the wizards).
+    /// </summary>
+    public enum CalculationMode
+    {
+        Calculation,
+        SolverCalculation,
     }
 }

@@ -90,6 +90,8 @@ namespace CYSADEX.Business.Product.Objects
         /// </summary>
         CalculationState CalculationState { get; }
 
+        CalculationMode CalculationMode { get; set; }
+
         Country Country { get; }
 
         void Calculate(ITechnicalProperty property);

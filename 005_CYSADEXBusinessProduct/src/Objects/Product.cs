@@ -984,6 +984,8 @@ namespace CYSADEX.Business.Product.Objects
             get { return this._CalculationState; }
         }
 
+        public CalculationMode CalculationMode { get; set; }
+
         /// <summary>
         /// Sets the calc state.
         /// </summary>

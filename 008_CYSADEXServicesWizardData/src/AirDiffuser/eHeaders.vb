@@ -71,6 +71,13 @@ Namespace AirDiffuser
         Orientation = OrientationNo
         DiffInWidth = ElementsInWidth
         DiffInLength = ElementsInLength
+        VatM = V
+        VatH1 = vH1
+        dTatH1 = dtH1
+        Va_L = vL
+        dT_L = dtL
+        LessThenLw = NC
+        ActL = ActiveL
     End Enum
 
 End Namespace

@@ -9,7 +9,7 @@ using System;
 using System.Collections.Concurrent;
 using System.Collections.Generic;
 using System.Linq;
-using Tools.Zalnero;
+using static Tools.Zalnero;
 
 namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.Arrangements
 {
@@ -22,6 +22,11 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.Arrangements
 		public event EventHandler<string> OnNextPatternMessage;
 
 		protected RoomWizardDataBase WizardData;
+
+		/// <summary>
+		/// The program's product factory, which the calls below name as ProductFactory.
+		/// </summary>
+		protected static IProductFactory ProductFactory => CommonServiceLocator.ServiceLocator.Current.GetInstance<IProductFactory>();
 		
 		public ArrangementService(
 			RoomWizardDataBase wizardData) 

@@ -9,7 +9,7 @@ using NLog;
 using System;
 using System.Collections.Concurrent;
 using System.Collections.Generic;
-using Tools.Zalnero;
+using static Tools.Zalnero;
 
 namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.Arrangements
 {

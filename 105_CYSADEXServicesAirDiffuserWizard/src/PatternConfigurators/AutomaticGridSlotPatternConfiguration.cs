@@ -1,5 +1,5 @@
 using System.Collections.Generic;
-using Tools.Zalnero;
+using static Tools.Zalnero;
 using CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators.Models;
 using CYSADEX.Services.Wizard.Data.AirDiffuser;
 

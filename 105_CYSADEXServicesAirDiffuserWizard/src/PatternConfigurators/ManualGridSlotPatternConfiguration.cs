@@ -1,7 +1,7 @@
 using System.Collections.Generic;
 using CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators.Models;
 using CYSADEX.Services.Wizard.Data.AirDiffuser;
-using Tools.Zalnero;
+using static Tools.Zalnero;
 
 namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
 {

@@ -2,7 +2,7 @@ using CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators.Models;
 using CYSADEX.Services.Wizard.Data.AirDiffuser;
 using System;
 using System.Collections.Generic;
-using Tools.Zalnero;
+using static Tools.Zalnero;
 
 namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
 {

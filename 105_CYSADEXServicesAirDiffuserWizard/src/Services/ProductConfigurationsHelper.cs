@@ -10,6 +10,7 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.Services {
     using CYSADEX.Services.AirDiffuser.Wizards.Generic.Services.Interfaces;
 
     using Tools.Interchange.OrderCode;
+    using OrderCodeOptionReference = CYSADEX.Core.Model.OC.OrderCodeOptionReference;
 
     using System;
     using System.Collections.Generic;

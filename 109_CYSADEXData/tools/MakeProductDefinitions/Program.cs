@@ -12,7 +12,8 @@ namespace CYSADEX.Data.MakeProductDefinitions
 {
     /// <summary>
     /// MakeProductDefinitions &lt;ProductDefinition.tsv&gt;: writes the definitions of the generic
-    /// silencers (MS-2014 splitter silencer with casing, CF-2014 circular silencer) into the rows
+    /// silencers (MS-2014 splitter silencer with casing, CF-2014 circular silencer) and of the
+    /// generic air diffusers that the air-diffuser room wizard's configurations name into the rows
     /// file, in both columns DataService reads: the MessagePack bytes and the DataContract XML, each
     /// as base64. Rows of other definitions stay as they are.
     /// </summary>
@@ -44,7 +45,8 @@ namespace CYSADEX.Data.MakeProductDefinitions
                 Console.Error.WriteLine("MakeProductDefinitions <ProductDefinition.tsv>");
                 return 1;
             }
-            var definitions = new[] { SplitterSilencer(), CircularSilencer() };
+            var definitions = new[] { SplitterSilencer(), CircularSilencer() }
+                .Concat(RoomWizardSeries.Select((serie, i) => AirDiffuser(3 + i, serie))).ToArray();
             var ids = definitions.Select(d => d.Id.ToString()).ToList();
             var lines = File.ReadAllLines(args[0]).Where(l => !ids.Contains(l.Split('\t')[0])).ToList();
             lines.AddRange(definitions.Select(d => string.Join("\t", d.Id, ToMessagePack(d), ToXml(d), "2.0.0.0")));
@@ -110,6 +112,92 @@ namespace CYSADEX.Data.MakeProductDefinitions
 
         private static readonly double[] Circular = { 3.0, 6.0, 12.0, 22.0, 30.0, 28.0, 20.0, 14.0 };
 
+        // The ids the air-diffuser room wizard reads (PropertiesPool).
+        private static readonly Guid DistanceA = Guid.Parse("ba195867-7ccc-4932-0002-000000000002");
+        private static readonly Guid DistanceH1 = Guid.Parse("ba195867-7ccc-4932-0002-000000000003");
+        private static readonly Guid DistanceX = Guid.Parse("ba195867-7ccc-4932-0002-000000000004");
+        private static readonly Guid DistanceB = Guid.Parse("d20a29d9-5ac9-4643-87f6-428fb9fbe7b8");
+        private static readonly Guid DeltaT = Guid.Parse("ba195867-7ccc-4932-0002-000000000007");
+        private static readonly Guid LwA0Degree = Guid.Parse("ba195867-7ccc-4932-2002-000000015938");
+        private static readonly Guid LwNC0Degree = Guid.Parse("ba195867-7ccc-4932-2002-000000015939");
+        private static readonly Guid DeltaPt0Degree = Guid.Parse("2d99b5ea-09b1-4a6c-9086-50426ffee6cf");
+        private static readonly Guid VH1 = Guid.Parse("ba195867-7ccc-4932-9999-000000000001");
+        private static readonly Guid DeltaTh1 = Guid.Parse("ba195867-7ccc-4932-9999-000000000002");
+        private static readonly Guid VL = Guid.Parse("ba195867-7ccc-4932-9999-000000000003");
+        private static readonly Guid DeltaTL = Guid.Parse("ba195867-7ccc-4932-9999-000000000004");
+
+        /// <summary>
+        /// The series the room wizard's configurations name (105's ProductConfigurationsHelper):
+        /// the part and option of the size the wizard lays out, the share of the face that is free
+        /// area, and the single-row and multi-row strategies.
+        /// </summary>
+        private static readonly (string Serie, string Part, string Option, double FreeArea, string Single, string Multi)[] RoomWizardSeries =
+        {
+            ("AIRNAMIC-2014", "02", "01", 0.12, "ba195867-7ccc-4932-b232-000000000001", "1853afa9-ca3d-45f3-ab3b-1359be9de30d"),
+            ("FD-2014", "02", "01", 0.1, "ba195867-7ccc-4932-b232-000000000001", "1853afa9-ca3d-45f3-ab3b-1359be9de30d"),
+            ("RFD-2014", "02", "02", 0.1, "e4018b97-d7ff-4656-89af-0cafee2cb53d", "21c3d4dc-c5b5-4138-b9c9-18f4aed8bbe1"),
+            ("TDF-2014", "02", "01", 0.1, "ba195867-7ccc-4932-b232-000000000001", "1853afa9-ca3d-45f3-ab3b-1359be9de30d"),
+            ("TDV-2014", "02", "01", 0.1, "ba195867-7ccc-4932-b232-000000000001", "1853afa9-ca3d-45f3-ab3b-1359be9de30d"),
+            ("VDW-2014", "02", "01", 0.1, "ba195867-7ccc-4932-b232-000000000001", "1853afa9-ca3d-45f3-ab3b-1359be9de30d"),
+            ("XARTO-2014", "02", "01", 0.1, "ba195867-7ccc-4932-b232-000000000001", "1853afa9-ca3d-45f3-ab3b-1359be9de30d"),
+            ("TID-2014", "02", "01", 0.1, "ba195867-7ccc-4932-b232-000000000001", "1853afa9-ca3d-45f3-ab3b-1359be9de30d"),
+            ("WD-2014", "02", "01", 0.1, "ba195867-7ccc-4932-b232-000000000001", "1853afa9-ca3d-45f3-ab3b-1359be9de30d"),
+            ("Orion-LS-2014", "02", "01", 0.1, "b00263a5-ea82-4a17-b857-e5a88579d827", "890f2c8f-7d17-4575-ba49-e20d57764fef"),
+            ("Orion-LL-2014", "03", "05", 0.1, "769c70d6-a6cc-4b4e-89f4-2b6ab0d2d509", "0bc5f961-5215-4762-9862-7e4bd095dfd7"),
+            ("Orion-OL-2014", "03", "05", 0.1, "769c70d6-a6cc-4b4e-89f4-2b6ab0d2d509", "0bc5f961-5215-4762-9862-7e4bd095dfd7"),
+            ("Orion-OS-2014", "02", "01", 0.1, "b00263a5-ea82-4a17-b857-e5a88579d827", "890f2c8f-7d17-4575-ba49-e20d57764fef"),
+            ("ADLR-2014", "02", "02", 0.1, "af515597-1c2b-4348-9149-f2248f986fa2", null),
+            ("ADLQ-2014", "02", "01", 0.13, "af515597-1c2b-4348-9149-f2248f986fa2", null),
+            ("DLQ-2014", "02", "01", 0.1, "af515597-1c2b-4348-9149-f2248f986fa2", null),
+            ("DLQL-2014", "02", "01", 0.1, "af515597-1c2b-4348-9149-f2248f986fa2", null),
+            ("DLQ-AK-2014", "02", "01", 0.1, "af515597-1c2b-4348-9149-f2248f986fa2", null),
+            ("Orion-PTVL-2014", "03", "05", 0.1, "fcf3ff27-0d53-4152-bab9-733435f0fe3e", null),
+            ("DD-2014", "02", "01", 0.1, "26337657-fbe3-4597-83c2-9dba4a3b53e2", null),
+            ("ADT-2014", "02", "01", 0.1, "5408390d-8e27-42e8-b33e-184edfe5eb3f", null),
+            ("Tellus-LOEV-2014", "02", "01", 0.1, "fcf3ff27-0d53-4152-bab9-733435f0fe3e", null),
+            ("Tellus-LV-2014", "02", "01", 0.1, "a2cf6a6f-1e19-4f49-92c5-b1508e692dc9", null),
+            ("PL18-2014", "02", "02", 0.1, "622682B7-5253-4917-96B9-4F30C48F5606", null),
+            ("PL35-2014", "02", "02", 0.1, "622682B7-5253-4917-96B9-4F30C48F5606", null),
+            ("PL50-2014", "02", "02", 0.1, "622682B7-5253-4917-96B9-4F30C48F5606", null),
+            ("VSD15-2014", "02", "01", 0.02, "A99279F2-E8C5-469C-98A7-F5605ACE92C4", "C2A046A9-8C91-4645-8593-97F26DD3B218"),
+            ("VSD35-2014", "02", "01", 0.03, "A99279F2-E8C5-469C-98A7-F5605ACE92C4", "C2A046A9-8C91-4645-8593-97F26DD3B218"),
+            ("VSD50-2014", "02", "01", 0.04, "A99279F2-E8C5-469C-98A7-F5605ACE92C4", "C2A046A9-8C91-4645-8593-97F26DD3B218"),
+        };
+
+        /// <summary>
+        /// An air diffuser, order code such as "DLQ/600": the size option gives the free area.
+        /// Volume flow per diffuser, the distances A (between diffusers), H1 (ceiling to the
+        /// occupied zone) and X (to the wall) and the supply temperature difference are the
+        /// wizard's inputs; B follows A. The jet along the ceiling decays with its path to the
+        /// occupied zone: half the spacing plus H1 between two diffusers, the wall distance plus
+        /// H1 at the wall.
+        /// </summary>
+        private static ProductDefinitionData AirDiffuser(int product, (string Serie, string Part, string Option, double FreeArea, string Single, string Multi) serie)
+        {
+            var d = new Definition(product, serie.Serie, "Air diffuser (generic product)", serie.Single);
+            d.Input(VolumeFlow, "q", "Volume flow rate", "m³/h", 0, 300, 30, 1200);
+            d.Input(DistanceA, "A", "Distance A", "m", 2, 3, 0.6, 12);
+            d.Input(DistanceH1, "H1", "Distance H1", "m", 2, 1.2, 0.5, 6);
+            d.Input(DistanceX, "X", "Distance X", "m", 2, 1, 0.3, 6);
+            d.Input(DeltaT, "dT", "Temperature difference", "K", 1, -6, -12, 10);
+            d.Output(DistanceB, "B", "Distance B", "m", 2, "[A]", "A:m");
+            d.Output(d.Next(), "D", "Nominal size", "mm", 0, $"GetSignatureAsInt('{serie.Part}', '{serie.Option}')");
+            d.Output(d.Next(), "Ae", "Free area", "m²", 4, $"{F(serie.FreeArea)} * Pow([D] / 1000.0, 2)", "D:mm");
+            d.Output(d.Next(), "v0", "Discharge velocity", "m/s", 2, "[q] / 3600.0 / [Ae]", "q:m³/h", "Ae:m²");
+            d.Output(DeltaPt0Degree, "dpt", "Total pressure drop", "Pa", 0, "1.5 * Pow([v0], 2)", "v0:m/s");
+            d.Output(LwA0Degree, "LWA", "Sound power level", "dB(A)", 0, "10.0 + 50.0 * Log10([v0]) + 10.0 * Log10([Ae] * 100.0)", "v0:m/s", "Ae:m²");
+            d.Output(LwNC0Degree, "NC", "Noise criterion", "", 0, "[LWA] - 5.0", "LWA:dB(A)");
+            d.Output(VH1, "vH1", "Velocity at H1", "m/s", 2, "1.2 * [v0] * Sqrt([Ae]) / ([A] / 2.0 + [H1])", "v0:m/s", "Ae:m²", "A:m", "H1:m");
+            d.Output(VL, "vL", "Velocity at L", "m/s", 2, "1.2 * [v0] * Sqrt([Ae]) / ([X] + [H1])", "v0:m/s", "Ae:m²", "X:m", "H1:m");
+            d.Output(DeltaTh1, "dtH1", "Temperature difference at H1", "K", 1, "0.9 * [dT] * Sqrt([Ae]) / ([A] / 2.0 + [H1])", "dT:K", "Ae:m²", "A:m", "H1:m");
+            d.Output(DeltaTL, "dtL", "Temperature difference at L", "K", 1, "0.9 * [dT] * Sqrt([Ae]) / ([X] + [H1])", "dT:K", "Ae:m²", "X:m", "H1:m");
+            if (serie.Multi != null)
+            {
+                d.Strategy(serie.Multi);
+            }
+            return d.Data;
+        }
+
         private static string F(double value) => value.ToString("0.0", System.Globalization.CultureInfo.InvariantCulture);
 
         private static string ToMessagePack(ProductDefinitionData definition) =>
@@ -160,6 +248,41 @@ namespace CYSADEX.Data.MakeProductDefinitions
                 Data.Loaders = new List<DataLoaderDefinitionData>();
                 Data.Strategies = new List<StrategyDefinitionData> { _strategy };
                 Data.StrategyId = _strategy.Id;
+            }
+
+            /// <summary>
+            /// A further strategy under the id given, with the same properties and formulas.
+            /// </summary>
+            internal void Strategy(string strategyId)
+            {
+                var strategy = Set<StrategyDefinitionData>("Multi-row", Guid.Parse(strategyId));
+                strategy.StrategyDataLoaders = new List<StrategyDataLoaderDefinitionData>();
+                strategy.StrategyFormulas = _strategy.StrategyFormulas.Select(f =>
+                {
+                    var formula = Set<StrategyFormulaDefinitionData>(null);
+                    formula.FormulaId = f.FormulaId;
+                    formula.TechnicalPropertyId = f.TechnicalPropertyId;
+                    formula.Target = f.Target;
+                    return formula;
+                }).ToList();
+                strategy.StrategyTechnicalPropertySets = _strategy.StrategyTechnicalPropertySets.Select(s =>
+                {
+                    var set = Set<StrategyTechnicalPropertySetDefinitionData>(null);
+                    set.TechnicalPropertySetId = s.TechnicalPropertySetId;
+                    set.Sort = s.Sort;
+                    set.StrategyTechnicalProperties = s.StrategyTechnicalProperties.Select(p =>
+                    {
+                        var property = Set<StrategyTechnicalPropertyDefinitionData>(null);
+                        property.TechnicalPropertyId = p.TechnicalPropertyId;
+                        property.Mode = p.Mode;
+                        property.Relevance = p.Relevance;
+                        property.Sort = p.Sort;
+                        property.StrategyId = strategy.Id;
+                        return property;
+                    }).ToList();
+                    return set;
+                }).ToList();
+                Data.Strategies.Add(strategy);
             }
 
             internal Guid Next() => Guid.Parse($"00000016-{_product:D4}-4000-8000-{++_count + 100:D12}");

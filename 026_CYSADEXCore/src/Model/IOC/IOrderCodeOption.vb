@@ -28,6 +28,10 @@ Public Interface IOrderCodeOption
     ''' </summary>
     ReadOnly Property Range() As IRange
     ReadOnly Property GenConvRelevant() As Boolean
+    ''' <summary>
+    ''' True for an option that offers more than one signature to choose from.
+    ''' </summary>
+    ReadOnly Property IsVariant As Boolean
     ReadOnly Property VDIColourRelevant() As Boolean
     ReadOnly Property Vdi700Relevant() As Boolean
     ReadOnly Property CheckboxGroupId() As String

@@ -681,6 +681,12 @@ Namespace Model.OC
             End Get
         End Property
 
+        ReadOnly Property IsVariant As Boolean Implements IOrderCodeOption.IsVariant
+            Get
+                Return GetSignatures().Count() > 1
+            End Get
+        End Property
+
         Public Property LockUi As Boolean Implements IOrderCodeOption.LockUi
 
         ReadOnly Property VDIColourRelevant As Boolean Implements IOrderCodeOption.VDIColourRelevant

@@ -46,6 +46,11 @@ Namespace Model.OC
             Return Function(signature As ISignature) lambda(New SignatureDenyFilterContext() With {.S = signature.SignaturKey})
         End Function
 
+        ''' <summary>
+        ''' The reference's place among the options its caller numbers.
+        ''' </summary>
+        Public Property Id As Integer
+
         Public ReadOnly Property PartKey As String
             Get
                 Return _PartKey
