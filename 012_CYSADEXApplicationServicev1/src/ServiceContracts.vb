@@ -172,6 +172,11 @@ Public Enum TechnicalPropertyType
 	VolumeflowMin
 	VolumeflowMax
 	StaticDifferentialPressureMin
+	'names the service helpers use: pressures, the equivalent length
+	Pressure = PressureDrop
+	PressureMinimum = StaticDifferentialPressureMin
+	PressureMaximum
+	LenghtFEquivalent
 End Enum
 
 ''' <summary>
@@ -228,6 +233,34 @@ Public Enum TechnicalPropertyTypeDiscriminator
 	Quarter
 	Half
 	Percentage
+	'discriminators the service helpers give a value's display and its pressure measurement points
+	DisplayAngle
+	DisplayDegree
+	DisplayNegResistance
+	DisplayPercent
+	DisplayPosResistance
+	DisplayPositiv
+	DisplayRoundDiameter
+	DisplaySizeBeamFixation
+	DisplaySizeType
+	DisplayVolumeflow
+	GapNoInternet
+	NO_PROPERTY_SET
+	ZetaValue
+	DifferentialPressure
+	PressureL1
+	PressureL2
+	PressureL3
+	PressureL4
+	PressureL5
+	PressureL6
+	PressureL7
+	PressureL8
+	PressureL9
+	PressureL10
+	PressureG1
+	PressureG2
+	PressureG3
 End Enum
 
 ''' <summary>
@@ -237,6 +270,10 @@ Public Enum AirType
 	undefined = 0
 	supplyAir
 	extractAir
+	NO_TYPE = undefined
+	supply = supplyAir
+	extract = extractAir
+	ExhaustAir = extractAir
 End Enum
 
 ''' <summary>
@@ -261,6 +298,25 @@ Public Enum AcousticType
 	OctavFilteredSoundPressure2000 = F2000Hz
 	OctavFilteredSoundPressure4000 = F4000Hz
 	OctavFilteredSoundPressure8000 = F8000Hz
+	_63Hz = F0063Hz
+	_125Hz = F0125Hz
+	_250Hz = F0250Hz
+	_500Hz = F0500Hz
+	_1000Hz = F1000Hz
+	_2000Hz = F2000Hz
+	_4000Hz = F4000Hz
+	_8000Hz = F8000Hz
+	L63 = F0063Hz
+	L125 = F0125Hz
+	L250 = F0250Hz
+	L500 = F0500Hz
+	L1000 = F1000Hz
+	L2000 = F2000Hz
+	L4000 = F4000Hz
+	L8000 = F8000Hz
+	'a level with no octave spectrum
+	NONE
+	WithoutSpectrum = NONE
 End Enum
 
 #End Region

@@ -33,6 +33,10 @@ Imports CYSADEX.Core.GenericProduct
 Imports CYSADEX.Core.ProductData
 Imports CYSADEX.Core.Model.Constrain
 Imports ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty
+Imports TechnicalPropertyType = CYSADEX.Application.Service.v1.TechnicalPropertyType
+Imports TechnicalPropertyTypeDiscriminator = CYSADEX.Application.Service.v1.TechnicalPropertyTypeDiscriminator
+Imports TechnicalProperty = CYSADEX.Application.Service.v1.DataContracts.TechnicalProperty
+Imports AccessState = CYSADEX.Core.Model.Enumeration.AccessState
 
 Public Class CysadexServiceHelperNet
 
@@ -807,10 +811,10 @@ Public Class CysadexServiceHelperNet
         Dim serie = orderCode.SerieAlias
         Dim stringBuilder As New StringBuilder()
         stringBuilder.Append(serie).Append("|")
-        ' Only parts in the Default or Active state are listed. Example: alias "X" with part
+        ' Only parts in the Default or Visible state are listed. Example: alias "X" with part
         ' "01", option "03" set to "SE" gives "X|01_03=SE".
         Dim orderCodeParts As List(Of IOrderCodePart) = orderCode.GetParts(New AccessState() {AccessState.Default,
-                                                                                              AccessState.Active})
+                                                                                              AccessState.Visible})
         For Each orderCodePart As IOrderCodePart In orderCodeParts
             Dim keyPart As String = orderCodePart.Key
             Dim orderCodeOptions As List(Of IOrderCodeOption) = orderCodePart.GetOptions()
@@ -828,7 +832,7 @@ Public Class CysadexServiceHelperNet
     End Function
 
     Public Shared Sub SetPimWebId(serie As String, ByRef result As IServiceResult)
-        Dim serieLegacy As SerieLegacy = ServiceLocator.Current.GetInstance(Of ISerieRepository)().Where(New EqualCondition(SerieLegacy.Column.InternalName, serie)).Single()
+        Dim serieLegacy As SerieLegacy = ServiceLocator.Current.GetInstance(Of ISerieRepository)().Where(New EqualCondition(SerieLegacy.Column.Serie, serie)).Single()
         result.PimWebId = If(serieLegacy Is Nothing, Nothing, serieLegacy.PimWebId)
     End Sub
 
@@ -1027,7 +1031,7 @@ Public Class CysadexServiceHelperNet
             ' Airflow
             ' get the steps of value from the airflow data
             ' d = Operating range max - Operating range min
-            Dim stepSize As Double = Math.Round((itp.ValueMax - itp.ValueMin) / 10, 0)
+            Dim stepSize As Double = System.Math.Round((itp.ValueMax - itp.ValueMin) / 10, 0)
 
             result.VentilationData.OperatingRange = New List(Of Integer)
             result.VentilationData.OperatingRange.Add(CInt(itp.ValueMin))
@@ -1223,7 +1227,7 @@ Public Class CysadexServiceHelperNet
                             End If
 
                             If tp IsNot Nothing Then
-                                settData.PressureDiffCurveY.Add(Math.Round(tp.Value, tp.Precision))
+                                settData.PressureDiffCurveY.Add(System.Math.Round(tp.Value, tp.Precision))
                             End If
 
                             ' Sound level
@@ -1232,7 +1236,7 @@ Public Class CysadexServiceHelperNet
                                 ' i + 1 is cast to AcousticType, so values 1 to 8 must be the
                                 ' band keys created in SoundLevelCurveY above. A value outside
                                 ' those keys throws KeyNotFoundException.
-                                settData.SoundLevelCurveY(CType(i + 1, AcousticType)).Add(Math.Round(tps.Properties(offset + i).Value, tps.Properties(offset + i).Precision))
+                                settData.SoundLevelCurveY(CType(i + 1, AcousticType)).Add(System.Math.Round(tps.Properties(offset + i).Value, tps.Properties(offset + i).Precision))
                             Next
                         End If
 
@@ -1246,7 +1250,7 @@ Public Class CysadexServiceHelperNet
                             If offsetAttenuation IsNot Nothing Then
                                 Dim offsetCurve As Integer = tpsOutputAcoustic.Properties.IndexOf(offsetAttenuation)
                                 For i As Integer = 0 To 7
-                                    settData.AttenuationCurveY(CType(i + 1, AcousticType)).Add(Math.Round(tpsOutputAcoustic.Properties(offsetCurve + i).Value, tpsOutputAcoustic.Properties(offsetCurve + i).Precision))
+                                    settData.AttenuationCurveY(CType(i + 1, AcousticType)).Add(System.Math.Round(tpsOutputAcoustic.Properties(offsetCurve + i).Value, tpsOutputAcoustic.Properties(offsetCurve + i).Precision))
                                 Next
                             End If
                         End If

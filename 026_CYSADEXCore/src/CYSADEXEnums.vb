@@ -98,6 +98,7 @@ Public Enum PriceModification
     ApplySurchargeAlwaysAndRebateAlways = RebateAndSurcharge
     Undefined = None
     CompletePrice = [Default]
+    Total = [Default]
     NoModifications = None
     RebateOnly = Rebate
     SurchargeOnly = Surcharge

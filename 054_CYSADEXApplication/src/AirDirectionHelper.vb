@@ -68,7 +68,7 @@ Public NotInheritable Class AirDirectionHelper
     ' A series not listed here returns undefined.
     Select Case product.Ordercode.Serie
       Case "AIRNAMIC-2014", "FD-2014", "TDF-2014", "TDV-2014", "VDW-2014", "XARTO-2014"
-        Dim opRefAirstream = New OrderCodeOptionReference("01", "02", Nothing)
+        Dim opRefAirstream = New OrderCodeOptionReference("01", "02")
         If HasOptionCurrentValue(product.Ordercode, opRefAirstream, "Z") Then
           Return Service.v1.AirType.supply
         ElseIf HasOptionCurrentValue(product.Ordercode, opRefAirstream, "A") Then
@@ -78,7 +78,7 @@ Public NotInheritable Class AirDirectionHelper
         End If
       Case "SQUAIRLIGHT-2014"
         ' This series reads a different option reference than the series above.
-        Dim opRefAirstream = New OrderCodeOptionReference("01", "01", Nothing)
+        Dim opRefAirstream = New OrderCodeOptionReference("01", "01")
         If HasOptionCurrentValue(product.Ordercode, opRefAirstream, "Z") Then
           Return Service.v1.AirType.supply
         ElseIf HasOptionCurrentValue(product.Ordercode, opRefAirstream, "A") Then
@@ -87,8 +87,8 @@ Public NotInheritable Class AirDirectionHelper
           Return Service.v1.AirType.undefined
         End If
       Case "TID-2014"
-        Dim opRefAirstream As New OrderCodeOptionReference("01", "02", Nothing)
-        Dim opRefAirstream2 As New OrderCodeOptionReference("01", "01", Nothing)
+        Dim opRefAirstream As New OrderCodeOptionReference("01", "02")
+        Dim opRefAirstream2 As New OrderCodeOptionReference("01", "01")
         ' Supply is tested on both references first, so if either reference holds "Z" the result
         ' is supply, even when the other holds "A".
         If HasOptionCurrentValue(product.Ordercode, opRefAirstream, "Z") OrElse HasOptionCurrentValue(product.Ordercode, opRefAirstream2, "Z") Then
@@ -99,7 +99,7 @@ Public NotInheritable Class AirDirectionHelper
           Return Service.v1.AirType.undefined
         End If
       Case "WD-2014"
-        Dim opRefAirstream As New OrderCodeOptionReference("01", "03", Nothing)
+        Dim opRefAirstream As New OrderCodeOptionReference("01", "03")
         ' This series uses the values "ZL" and "AL" rather than "Z" and "A", under its own option
         ' reference.
         If HasOptionCurrentValue(product.Ordercode, opRefAirstream, "ZL") Then

@@ -31,6 +31,10 @@ Imports CYSADEX.Services.FeatureList.Parser
 Imports CYSADEX.Services.OrdercodeService
 Imports Tools.Interchange.OrderCode
 Imports VDI
+Imports TechnicalPropertyType = CYSADEX.Application.Service.v1.TechnicalPropertyType
+Imports TechnicalPropertyTypeDiscriminator = CYSADEX.Application.Service.v1.TechnicalPropertyTypeDiscriminator
+Imports TechnicalProperty = CYSADEX.Application.Service.v1.DataContracts.TechnicalProperty
+Imports AccessState = CYSADEX.Core.Model.Enumeration.AccessState
 
 Public Class CysadexServiceHelper
 
@@ -463,8 +467,8 @@ Public Class CysadexServiceHelper
             For Each techProperty As CYSADEX.Core.ITechnicalProperty In data.GetTechnicalProperties()
                 ' Converts between the two enums by member name. A name missing from the target
                 ' enum throws, and the catch stops the loop, keeping the properties added so far.
-                Dim tpType As TechnicalPropertyType = CType([Enum].Parse(GetType(TechnicalPropertyType), techProperty.Type.ToString()), TechnicalPropertyType)
-                Dim tpTd As TechnicalPropertyTypeDiscriminator = CType([Enum].Parse(GetType(TechnicalPropertyTypeDiscriminator), techProperty.TypeDiscriminator.ToString()), TechnicalPropertyTypeDiscriminator)
+                Dim tpType As TechnicalPropertyType = CType(System.Enum.Parse(GetType(TechnicalPropertyType), techProperty.Type.ToString()), TechnicalPropertyType)
+                Dim tpTd As TechnicalPropertyTypeDiscriminator = CType(System.Enum.Parse(GetType(TechnicalPropertyTypeDiscriminator), techProperty.TypeDiscriminator.ToString()), TechnicalPropertyTypeDiscriminator)
 
                 result.TechnicalProperties.Add(New TechnicalProperty() With {
                                    .Type = tpType,
@@ -542,7 +546,7 @@ Public Class CysadexServiceHelper
         Dim serieAlias As String = originalOrderCode.SerieAlias
         Dim sb As StringBuilder = New StringBuilder()
         sb.Append(serieAlias).Append("|")
-        Dim orderCodeParts As List(Of IOrderCodePart) = originalOrderCode.GetParts(AccessState.VISIBLE, AccessState.STANDARD)
+        Dim orderCodeParts As List(Of IOrderCodePart) = originalOrderCode.GetParts(AccessState.VISIBLE, AccessState.RelevantNotChangeable)
 
         For Each orderCodePart As IOrderCodePart In orderCodeParts
             Dim partKey As String = orderCodePart.Key
@@ -688,7 +692,7 @@ Public Class CysadexServiceHelper
             ' Airflow values are written into the object returned by GetClonedProduct, and every
             ' curve value below is read from that same object. airDirection is read from
             ' businessObject.
-            Dim clonedBusinessObject As IProduct = ProductFactory.GetClonedProduct(businessObject)
+            Dim clonedBusinessObject As IProduct = ServiceLocator.Current.GetInstance(Of IProductFactory)().GetClonedProduct(businessObject)
             Dim airDirection As AirType = AirDirectionHelper.GetAirDirection(businessObject)
 
             result.VentilationData = New ServiceResultVentilationData() With {
@@ -741,7 +745,7 @@ Public Class CysadexServiceHelper
             ' 1050. For 0..25 the step rounds to even (2.5 becomes 2), giving 0, 2, ..., 18, 25,
             ' so the last gap can differ from the others. If the volume flow property was not
             ' found, this line throws and the catch clears VentilationData.
-            Dim vFlowRange As Double = Math.Round((endVolumeFlowTechnicalProperty.ValueMax - endVolumeFlowTechnicalProperty.ValueMin) / 10, 0)
+            Dim vFlowRange As Double = System.Math.Round((endVolumeFlowTechnicalProperty.ValueMax - endVolumeFlowTechnicalProperty.ValueMin) / 10, 0)
             result.VentilationData.OperatingRange = New List(Of Integer)()
             ' First value
             result.VentilationData.OperatingRange.Add(CInt(endVolumeFlowTechnicalProperty.ValueMin))
@@ -872,7 +876,7 @@ Public Class CysadexServiceHelper
                             Dim tp1 As CYSADEX.Business.Product.Objects.ITechnicalProperty = If(propertySet.Properties.FirstOrDefault(Function(tp) tp.Name.Contains("Δ")), staticPressureDifferentialTechnicalProperty)
 
                             If tp1 IsNot Nothing Then
-                                currentSetting.PressureDiffCurveY.Add(Math.Round(tp1.Value, tp1.Precision))
+                                currentSetting.PressureDiffCurveY.Add(System.Math.Round(tp1.Value, tp1.Precision))
                             End If
 
                             ' Single throws when no name, or more than one name, in the set
@@ -885,7 +889,7 @@ Public Class CysadexServiceHelper
                                 ' ix + 1 must map onto the AcousticType keys created for the
                                 ' setting, _63Hz through _8000Hz in band order. Otherwise the
                                 ' dictionary lookup throws.
-                                currentSetting.SoundLevelCurveY(CType(ix + 1, AcousticType)).Add(Math.Round(propertySet.Properties((tpIndexc263Hz + ix)).Value, propertySet.Properties((tpIndexc263Hz + ix)).Precision))
+                                currentSetting.SoundLevelCurveY(CType(ix + 1, AcousticType)).Add(System.Math.Round(propertySet.Properties((tpIndexc263Hz + ix)).Value, propertySet.Properties((tpIndexc263Hz + ix)).Precision))
                             Next
                         End If
 
@@ -899,7 +903,7 @@ Public Class CysadexServiceHelper
                                 Dim tpIndexc As Integer = outputAcoustic.Properties.IndexOf(tp1)
 
                                 For ix As Integer = 0 To 8 - 1
-                                    currentSetting.AttenuationCurveY(CType(ix + 1, AcousticType)).Add(Math.Round(outputAcoustic.Properties((tpIndexc + ix)).Value, outputAcoustic.Properties((tpIndexc + ix)).Precision))
+                                    currentSetting.AttenuationCurveY(CType(ix + 1, AcousticType)).Add(System.Math.Round(outputAcoustic.Properties((tpIndexc + ix)).Value, outputAcoustic.Properties((tpIndexc + ix)).Precision))
                                 Next
                             End If
                         End If
@@ -1081,7 +1085,7 @@ Public Class CysadexServiceHelper
         ' Any series without a mapping throws, and ConvertToProductXElement lets that exception
         ' pass to its caller.
         If String.IsNullOrWhiteSpace(result) Then
-            Throw New NotSupportedException($"Series '{code.Serie}' with product group type '{[Enum].GetName(GetType(eProductGroupType), orderCode.ProductType)}' not yet supported!")
+            Throw New NotSupportedException($"Series '{code.Serie}' with product group type '{System.Enum.GetName(GetType(eProductGroupType), orderCode.ProductType)}' not yet supported!")
         End If
 
         Return result

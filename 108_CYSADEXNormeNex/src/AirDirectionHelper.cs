@@ -12,14 +12,14 @@ namespace CYSADEX.NormeNex
     /// Works out the air direction of a product, first from its product type and then, for any
     /// other type, from its series and order code options.
     /// </summary>
-    internal class AirDirectionHelper
+    public class AirDirectionHelper
     {
         /// <summary>
         /// Slot diffusers and grilles take the direction from the strategy name. Nozzles,
         /// displacement flow and industry diffusers are always Supply. Every other type falls
         /// through to the series lookup.
         /// </summary>
-        internal static AirType GetAirDirection(IProduct product)
+        public static AirType GetAirDirection(IProduct product)
         {
             switch (product.Ordercode.ProductType)
             {

@@ -92,6 +92,11 @@ Public Enum ServiceResultState
 	MissingData = MissingGeo
 	InvalidProduct = Failed
 	Exception = Failed
+	MissingGeomData = MissingGeo
+	VDI_GEO_ERROR = MissingGeo
+	VDI_GEO_GEN_ERROR = Failed
+	UnknownError = Failed
+	NotChecked = Undefined
 End Enum
 
 #End Region

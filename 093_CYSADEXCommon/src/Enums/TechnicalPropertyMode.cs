@@ -29,6 +29,15 @@ namespace CYSADEX.Common.Enums
         InAndOut = Input,
         HardwareTypeAbs = InputFilter,
         Impulse = Input,
-        Selection = Output
+        Selection = Output,
+        // names the service helpers use: ranges and limits are entered, computed values internal
+        MAX = Input,
+        RANGE = InputFilter,
+        CustomInput = Input,
+        STATIC = Output,
+        NaN = None,
+        Computed = Internal,
+        CalculatedExit = Internal,
+        CalculatedWidth = Internal
     }
 }

@@ -20,7 +20,8 @@ namespace CYSADEX.Common.Enums
         Combined = Report | BillOfMaterials | SpecificationText,
         Always = Report,
         PdfOutput = Report,
-        PartsList = BillOfMaterials
+        PartsList = BillOfMaterials,
+        Technical = Report
     }
 
     public static class TechnicalPropertyRelevanceHelper

@@ -95,5 +95,6 @@ Public Enum AccessState
     PreConfigured = RelevantNotChangeable
     PRESELECTED = RelevantNotChangeable
     Inactive = NotRelevant
+    Normal = RelevantChangeable
 End Enum
 End Namespace

@@ -28,6 +28,7 @@ Imports CYSADEX.Productgroup.JalleDor.Wizards
 Imports CYSADEX.Productgroup.XAirControl.Wizards.Data
 Imports CYSADEX.Services.OrdercodeService
 Imports CYSADEX.Application.Service.v1.DataContracts
+Imports ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty
 Imports CYSADEX.Core.Services.Prices
 Imports CYSADEX.Core.Services.SpecificationText
 Imports Tools
@@ -233,6 +234,7 @@ Partial Public Class ProjectTree
 
             End If
 
+#If PRODUCTGROUP_LABCONTROL_WIZARDS Then
             If (TypeOf prj Is LabControlWizardData) Then
                 Dim prjdata = DirectCast(prj, LabControlWizardData)
 
@@ -251,6 +253,7 @@ Partial Public Class ProjectTree
                 End If
                 CommissiomningElement = New XElement(prjdata.SystemXMLCamosCommissioning)
             End If
+#End If
 
             ClassificationElement.Add(CommissiomningElement)
             AddToXElement.Add(ClassificationElement)
@@ -311,10 +314,10 @@ Partial Public Class ProjectTree
                 ' LabControl accessories use the title of the node matching the series; other
                 ' products use the title of that node's parent.
                 If TypeOf product Is LabControlAccessoriesData Then
-                    productGroupTitle = translationService.Translate(nodeDescriptionRepository.Where(New EqualCondition(NodeDescriptionLegacy.Column.OCDescription, serviceResultData.Code.Serie)).Single.Titel)
+                    productGroupTitle = translationService.Translate(nodeDescriptionRepository.Where(New EqualCondition(NodeDescriptionLegacy.Column.Serie, serviceResultData.Code.Serie)).Single.Titel)
                 Else
-                    Dim productGroupparent As String = nodeDescriptionRepository.Where(New EqualCondition(NodeDescriptionLegacy.Column.OCDescription, serviceResultData.Code.Serie)).Single.Parent
-                    productGroupTitle = translationService.Translate(nodeDescriptionRepository.Where(New EqualCondition(NodeDescriptionLegacy.Column.Id, productGroupparent)).Single.Titel)
+                    Dim productGroupparent As String = nodeDescriptionRepository.Where(New EqualCondition(NodeDescriptionLegacy.Column.Serie, serviceResultData.Code.Serie)).Single.Parent
+                    productGroupTitle = translationService.Translate(nodeDescriptionRepository.Where(New EqualCondition(NodeDescriptionLegacy.Column.Name, productGroupparent)).Single.Titel)
                 End If
             Catch ex As Exception
 

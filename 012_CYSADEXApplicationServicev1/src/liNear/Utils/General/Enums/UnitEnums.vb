@@ -175,6 +175,9 @@ Public Enum EUnit
 	eUnitText = 1000001
 	eUnitInteger = 1000002
 	eUnitFloat = 1000003
+	'a text attribute's unit, and a unit sent as text beside its name
+	None = eUnitText
+	Custom = eUnitText
 End Enum
 
 ''' <summary>
