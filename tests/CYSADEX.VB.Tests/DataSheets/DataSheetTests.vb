@@ -49,6 +49,8 @@ Namespace DataSheets
         <InlineData("UCA", "DataTable.Value1 = 8500 m³/h")>
         <InlineData("WG", "ResultTable.par1 = 3944 m³/h")>
         <InlineData("JZ-luftdicht", "ResultTable.par1 = 1393 m³/h")>
+        <InlineData("TFP", "DataTable.Value1 = 558 m³/h")>
+        <InlineData("TVR-Vari", "InputDataTable.Parameter = Control range min. volume flow (V{min})")>
         Public Sub APosition_IsOpenedAgainFromTheSavedProject_AndItsDataSheetPrints(node As String, sheetLine As String)
             Using form As New MainForm()
                 Dim data = AddPosition(form, node)
