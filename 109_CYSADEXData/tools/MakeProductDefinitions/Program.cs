@@ -13,8 +13,8 @@ namespace CYSADEX.Data.MakeProductDefinitions
     /// <summary>
     /// MakeProductDefinitions &lt;ProductDefinition.tsv&gt;: writes the definitions of the generic
     /// silencers (MS-2014 splitter silencer with casing, CF-2014 circular silencer) and of the
-    /// generic air diffusers that the air-diffuser room wizard's configurations name into the rows
-    /// file, in both columns DataService reads: the MessagePack bytes and the DataContract XML, each
+    /// generic air diffusers and chilled beams that the room wizards' configurations name into the
+    /// rows file, in both columns DataService reads: the MessagePack bytes and the DataContract XML, each
     /// as base64. Rows of other definitions stay as they are.
     /// </summary>
     internal static class Program
@@ -46,7 +46,8 @@ namespace CYSADEX.Data.MakeProductDefinitions
                 return 1;
             }
             var definitions = new[] { SplitterSilencer(), CircularSilencer() }
-                .Concat(RoomWizardSeries.Select((serie, i) => AirDiffuser(3 + i, serie))).ToArray();
+                .Concat(RoomWizardSeries.Select((serie, i) => AirDiffuser(3 + i, serie)))
+                .Concat(ChilledBeamSeries.Select((serie, i) => ChilledBeam(40 + i, serie))).ToArray();
             var ids = definitions.Select(d => d.Id.ToString()).ToList();
             var lines = File.ReadAllLines(args[0]).Where(l => !ids.Contains(l.Split('\t')[0])).ToList();
             lines.AddRange(definitions.Select(d => string.Join("\t", d.Id, ToMessagePack(d), ToXml(d), "2.0.0.0")));
@@ -209,6 +210,73 @@ namespace CYSADEX.Data.MakeProductDefinitions
             using (var writer = XmlWriter.Create(text))
                 new DataContractSerializer(typeof(ProductDefinitionData)).WriteObject(writer, definition);
             return Convert.ToBase64String(Encoding.UTF8.GetBytes(text.ToString()));
+        }
+
+        /// <summary>
+        /// The chilled beams the air-water room wizard's configurations name (029's
+        /// AirWaterSystemConfigurationHelper) and their strategies for cooling and heating and for
+        /// cooling only. The nozzle size is option 01/02, the grid length the wizard lays out 02/01.
+        /// </summary>
+        private static readonly (string Serie, string CoolAndHeat, string Cool)[] ChilledBeamSeries =
+        {
+            ("DID614-2014", "CCEF8A2A-E7AA-40AE-A42F-59F349FAC591", "9B65475B-3779-45BD-B31C-28D76B3A6B2D"),
+            ("DID-R-2014", "9EB45161-DF2A-45F7-94B6-02DB542D46AE", "C3EC5379-F470-489A-8283-103591B985B5"),
+        };
+
+        // The ids of the air-water room wizard's properties (PropertiesPool).
+        private static Guid Pool(string id) => Guid.Parse(id);
+
+        /// <summary>
+        /// An active chilled beam, order code such as "DID614-2-..-1200-...": the primary air
+        /// (volume flow per beam) leaves its nozzles (size 1 to 3) and induces room air through the
+        /// water coil along its active length (grid length less 100 mm). The wizard sets the air
+        /// and water temperatures, the installation height and the distances A (between beams)
+        /// and X (to the wall); the coil's output grows with the temperature difference to the
+        /// room and the induction; the water warms by 3 K in cooling and cools by 10 K in
+        /// heating. The jet's velocity and temperature difference in the occupied zone (H1
+        /// between two beams, L at the wall) fall with the path from the nozzle.
+        /// </summary>
+        private static ProductDefinitionData ChilledBeam(int product, (string Serie, string CoolAndHeat, string Cool) serie)
+        {
+            var d = new Definition(product, serie.Serie, "Active chilled beam (generic product)", serie.CoolAndHeat);
+            d.Input(Pool("4719ed75-bd93-4285-9e53-d33e39b239e8"), "q", "Primary air volume flow", "m³/h", 0, 100, 20, 250);
+            d.Input(Pool("365b3561-f7f9-41ed-a706-87a7f6daf42e"), "tAc", "Primary air temperature cooling", "°C", 1, 16, 12, 22);
+            d.Input(Pool("fe292416-d526-469e-bda0-0858aef83e1b"), "tRc", "Room temperature cooling", "°C", 1, 26, 20, 30);
+            d.Input(Pool("a17af108-f9b4-4023-9045-53025c1e685a"), "phi", "Relative humidity cooling", "", 0, 50, 20, 80);
+            d.Input(Pool("af51d4e3-ede3-4fe3-9741-d9b9492bb114"), "tWc", "Water flow temperature cooling", "°C", 1, 16, 10, 20);
+            d.Input(Pool("0bd8d788-0e27-4ff3-a3df-30f158f32424"), "tAh", "Primary air temperature heating", "°C", 1, 20, 14, 30);
+            d.Input(Pool("256bbd8f-d59f-4fd5-acc7-192e0213bbd7"), "tRh", "Room temperature heating", "°C", 1, 20, 16, 26);
+            d.Input(Pool("0d329587-257e-41cb-be35-fedd77c51d26"), "tWh", "Water flow temperature heating", "°C", 1, 50, 30, 70);
+            d.Input(Pool("b45fc9f3-f000-4e40-a392-c0e7395ba090"), "H", "Installation height", "m", 2, 2.8, 2.2, 6);
+            d.Input(Pool("ba195867-7ccc-4932-0002-000000000002"), "A", "Distance A", "m", 2, 2.4, 0.6, 12);
+            d.Input(Pool("ba195867-7ccc-4932-0002-000000000004"), "X", "Distance X", "m", 2, 0.25, 0, 6);
+            d.Output(d.Next(), "n", "Nozzle size", "", 0, "GetSignatureAsInt('01', '02')");
+            d.Output(Pool("4dad14c7-f8db-4ed3-aa91-9afa1e8f19a0"), "L", "Active length", "mm", 0, "GetSignatureAsInt('02', '01') - 100");
+            d.Output(Pool("d20a29d9-5ac9-4643-87f6-428fb9fbe7b8"), "B", "Distance B", "m", 2, "[A]", "A:m");
+            d.Output(Pool("a4c1cffe-c2ef-447f-87b2-709ca84bc58a"), "Amin", "Minimum distance A", "m", 2, "[L] / 1000.0 + 0.6", "L:mm");
+            d.Output(Pool("ba195867-7ccc-4932-0002-000000000006"), "H1L", "Distance H1 to the occupied zone", "m", 2, "[H] - 1.8", "H:m");
+            d.Output(d.Next(), "v0", "Nozzle velocity", "m/s", 2, "[q] / 3600.0 / ([L] / 1000.0 * 0.0012 * ([n] + 1))", "q:m³/h", "L:mm", "n:");
+            d.Output(d.Next(), "ind", "Induction", "", 2, "Pow([q] / (25.0 * [L] / 1000.0), 0.35)", "q:m³/h", "L:mm");
+            d.Output(Pool("8b7403e5-8cd3-4fb4-b8cb-e33a56ebc51e"), "tWcR", "Water return temperature cooling", "°C", 1, "[tWc] + 3.0", "tWc:°C");
+            d.Output(Pool("f8d8f4aa-826a-4d51-9d6f-d9ce1290d465"), "QAc", "Cooling output of the primary air", "W", 0, "[q] / 3600.0 * 1.2 * 1006.0 * ([tRc] - [tAc])", "q:m³/h", "tRc:°C", "tAc:°C");
+            d.Output(Pool("6345f8e1-8182-4464-bf3b-a2779825efbe"), "QWc", "Cooling output of the water", "W", 0, "Max(0.0, 35.0 * [L] / 1000.0 * ([tRc] - [tWc] - 1.5) * [ind])", "L:mm", "tRc:°C", "tWc:°C", "ind:");
+            d.Output(Pool("bd7202fd-6ff4-4cbf-9db3-c732f575ebda"), "Qc", "Total cooling output", "W", 0, "[QAc] + [QWc]", "QAc:W", "QWc:W");
+            d.Output(Pool("c713cd25-3a5f-44f9-9d50-c084ee12b6ac"), "VWc", "Water flow cooling", "l/h", 0, "[QWc] * 3600.0 / (4190.0 * 3.0)", "QWc:W");
+            d.Output(Pool("257488b8-fb8e-4105-bde6-8a4bae78f304"), "dpWc", "Water pressure drop cooling", "kPa", 1, "0.00006 * Pow([VWc], 2) * [L] / 1000.0", "VWc:l/h", "L:mm");
+            d.Output(Pool("b3f0b9be-fb76-4b3b-8690-72c38ca015f1"), "tWhR", "Water return temperature heating", "°C", 1, "[tWh] - 10.0", "tWh:°C");
+            d.Output(Pool("def61116-b4f8-4fa7-b47a-5ebd09a9a0eb"), "QAh", "Heating output of the primary air", "W", 0, "[q] / 3600.0 * 1.2 * 1006.0 * ([tAh] - [tRh])", "q:m³/h", "tAh:°C", "tRh:°C");
+            d.Output(Pool("4347d6fb-87e6-492f-94bf-b5a712303b23"), "QWh", "Heating output of the water", "W", 0, "Max(0.0, 20.0 * [L] / 1000.0 * ([tWh] - 5.0 - [tRh]) * [ind])", "L:mm", "tWh:°C", "tRh:°C", "ind:");
+            d.Output(Pool("9d23bd47-c645-4926-be78-6f8a6eb1cf79"), "Qh", "Total heating output", "W", 0, "[QAh] + [QWh]", "QAh:W", "QWh:W");
+            d.Output(Pool("4d60457c-2b18-4ad6-ab6d-44a47ddc2c73"), "VWh", "Water flow heating", "l/h", 0, "[QWh] * 3600.0 / (4190.0 * 10.0)", "QWh:W");
+            d.Output(Pool("c53bc681-a590-4486-ab85-d3df535a17a3"), "dpWh", "Water pressure drop heating", "kPa", 1, "0.00006 * Pow([VWh], 2) * [L] / 1000.0", "VWh:l/h", "L:mm");
+            d.Output(Pool("2d99b5ea-09b1-4a6c-9086-50426ffee6cf"), "dpt", "Total pressure drop", "Pa", 0, "8.0 * Pow([v0], 2)", "v0:m/s");
+            d.Output(Pool("ba195867-7ccc-4932-2002-000000015938"), "LWA", "Sound power level", "dB(A)", 0, "10.0 + 50.0 * Log10([v0]) + 10.0 * Log10([L] / 1000.0)", "v0:m/s", "L:mm");
+            d.Output(Pool("ba195867-7ccc-4932-9999-000000000001"), "vH1", "Velocity at H1", "m/s", 2, "0.08 * [v0] / Sqrt([A] / 2.0 + [H1L])", "v0:m/s", "A:m", "H1L:m");
+            d.Output(Pool("ba195867-7ccc-4932-9999-000000000003"), "vL", "Velocity at L", "m/s", 2, "0.08 * [v0] / Sqrt([X] + [H1L])", "v0:m/s", "X:m", "H1L:m");
+            d.Output(Pool("ba195867-7ccc-4932-9999-000000000002"), "dtH1", "Temperature difference at H1", "K", 1, "0.08 * ([tAc] - [tRc]) / Sqrt([A] / 2.0 + [H1L])", "tAc:°C", "tRc:°C", "A:m", "H1L:m");
+            d.Output(Pool("ba195867-7ccc-4932-9999-000000000004"), "dtL", "Temperature difference at L", "K", 1, "0.08 * ([tAc] - [tRc]) / Sqrt([X] + [H1L])", "tAc:°C", "tRc:°C", "X:m", "H1L:m");
+            d.Strategy(serie.Cool);
+            return d.Data;
         }
 
         /// <summary>
