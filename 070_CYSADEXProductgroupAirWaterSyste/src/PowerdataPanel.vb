@@ -238,7 +238,7 @@ Partial Friend Class PowerdataPanel
                     _iPower(i) = New InputField("", InputField.eInputFieldStyle.Double, MyUnits, clsUnits.eUnit.K, Nothing, Nothing, 60, 45, 60, 100, Nothing, "")
                     _iPower(i).Titel = "Δt\AN\"
                 Case eIPower.phi
-                    _iPower(i) = New InputField("", InputField.eInputFieldStyle.Double, MyUnits, clsUnits.eUnit.degree, Nothing, Nothing, 60, 45, 60, 100, Nothing, "")
+                    _iPower(i) = New InputField("", InputField.eInputFieldStyle.Double, MyUnits, clsUnits.eUnit.Humidity, Nothing, Nothing, 60, 45, 60, 100, Nothing, "")
                     _iPower(i).Titel = "φ"
                     ' φ is an input only when the operation is the translated "Cooling".
                     _iPower(i).Visible = (String.Compare(Operation, translator.Translate("Cooling")) = 0)
