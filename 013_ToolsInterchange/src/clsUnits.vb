@@ -428,6 +428,21 @@ Imports CYSADEX.Core.Extensions
         UnitSoundPressureLevel = SoundPowerLevel
         UnitSoundPowerLevel = SoundPowerLevel
         UnitVelocity = AirVelocity
+        cl_Length_m = DistanceMeter
+        MillimeterK = DistanceMeter
+        simpleMetric_LengthLarge_Less3_1 = DistanceMeter
+        KilogramMinute = Number
+        cl_Temperature_K = TemperatureAbsolute
+        cl_RadiusOfAction = AirVelocity
+        cl_Velocity_ms = AirVelocity
+        cl_Pressure_Pa = AirPressureDrop
+        cl_Noise_dBA = SoundPowerLevel
+        cl_Flow_lps = AirVolumeflowDiffuser
+        Speed_mPs = AirVelocity
+        SPL = SoundPowerLevel
+        Damping_dB = Decibel
+        WattPerSquareMeter = CoolLoad
+        PerHour = AirChangeRate
     End Enum
 
 #End Region

@@ -34,4 +34,20 @@ Public Class SettingsData
     Public Property SoundPowerLevel As Double
     Public Property MaxAirVelocity As Double
     Public Property ResultCount As Double
+
+    ''' <summary>
+    ''' The room wizard's target air velocity is the maximum air velocity; the ranges below bound
+    ''' its comfort inputs.
+    ''' </summary>
+    Public ReadOnly Property AirVelocityTargetValue As Double
+        Get
+            Return MaxAirVelocity
+        End Get
+    End Property
+    Public Property AirVelocityMinValue As Double = 0.1
+    Public Property AirVelocityMaxValue As Double = 0.5
+    Public Property SoundPowerLevelMinValue As Double = 25
+    Public Property SoundPowerLevelMaxValue As Double = 60
+    Public Property RoomAttenuationMinValue As Double = 0
+    Public Property RoomAttenuationMaxValue As Double = 20
 End Class

@@ -93,6 +93,8 @@ Public Module Zalnero
 		[Single] = Discrete
 		Segment = Discrete
 		Discontinuous = Discrete
+		cl_TXSlot = Discrete
+		cl_TXActiveSlot = Continuous
 	End Enum
 
 	''' <summary> Identifies if the outlet is punctual or slot (e.g. VSD has outlet type slot) </summary>

@@ -56,6 +56,7 @@ Public Enum PriceType
     Standard = Complete
     MaterialPurchase = Complete
     GrossList = Complete
+    Customer = Complete
 End Enum
 
 ''' <summary>
@@ -109,6 +110,7 @@ Public Enum PriceModification
     Normal = [Default]
     Value = [Default]
     Unit = [Default]
+    PriceDelivery = [Default]
     Gross = None
 End Enum
 

@@ -697,7 +697,7 @@ Partial Public Class AirDiffuserWizardPanel
     Private Sub InitializeResultTabPage()
         UpdateLanguageResultTabPage()
         Try
-            Dim settings As SettingsData = ServiceLocator.Current.GetInstance(Of SettingsService).GetSettings(Of SettingsData)()
+            Dim settings As CYSADEX.Productgroup.AirDiffuser.Data.SettingsData = ServiceLocator.Current.GetInstance(Of ISettingsService).GetSettings(Of CYSADEX.Productgroup.AirDiffuser.Data.SettingsData)()
             Dim resultCount As Double = settings.ResultCount
             Dim itemString As String = CType(resultCount, String)
             ' A NaN ResultCount means no limit and selects the last item ("All"). Otherwise the
@@ -854,7 +854,7 @@ Partial Public Class AirDiffuserWizardPanel
             ' picture actually changes.
             If String.IsNullOrWhiteSpace(cts) OrElse String.Compare(cts, photoKey & serie, StringComparison.InvariantCulture) <> 0 Then
                 Dim cl = ServiceLocator.Current.GetInstance(Of IMediaService)().GetMediaCollectionUnique(photoKey, serie)
-                .Image = If(cl IsNot Nothing AndAlso cl.Count > 0, cl.First().GetCustomImage(New Size(.Width, .Height), Integer.MinValue), Nothing)
+                .Image = If(cl IsNot Nothing AndAlso cl.Count > 0, New CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb().ConvertToBitmap(cl.First().GetCustomImage(New Global.SkiaSharp.SKSize(.Width, .Height), Integer.MinValue)), Nothing)
                 .Tag = photoKey & serie
                 .Invalidate()
             End If
@@ -1153,7 +1153,7 @@ Partial Public Class AirDiffuserWizardPanel
             ' The column name, and therefore its FieldName, is always the V/m text. Only the
             ' caption changes with the diffuser type: velocity per metre for slot diffusers, flow
             ' per diffuser for all others.
-            Case eHeaders.VoverM ' V/m
+            Case eHeaders.V ' V/m
                 ' Two situations because value is in different units (m² -> m / Air diffuser -> per diffuser)
                 Dim column As String = $"V/m{Environment.NewLine}[{unit.Unit(clsUnits.eUnit.cl_Velocity_ms)}]"
                 Dim area As String = String.Empty
@@ -1165,26 +1165,26 @@ Partial Public Class AirDiffuserWizardPanel
                     area = $"V [{unit.Unit(clsUnits.eUnit.cl_Flow_lps)}]{Environment.NewLine}{pdText}"
                 End If
                 Return CreateGridColumn(column, area)
-            Case eHeaders.VatH1
+            Case eHeaders.vH1
                 Dim column As String = $"{Translate("v at H1")}{Environment.NewLine}[{unit.Unit(clsUnits.eUnit.cl_RadiusOfAction)}]"
                 Return CreateGridColumn(column)
 
-            Case eHeaders.DT_H1
+            Case eHeaders.dtH1
                 Dim column As String = $"{Translate("Δt at H1")}{Environment.NewLine}[{unit.Unit(clsUnits.eUnit.cl_Temperature_K)}]"
                 Return CreateGridColumn(column)
-            Case eHeaders.VatL
+            Case eHeaders.vL
                 Dim column As String = $"{Translate("v at L")}{Environment.NewLine}[{unit.Unit(clsUnits.eUnit.cl_RadiusOfAction)}]"
                 Return CreateGridColumn(column)
-            Case eHeaders.DT_L
+            Case eHeaders.dtL
                 Dim column As String = $"{Translate("Δt at L")}{Environment.NewLine}[{unit.Unit(clsUnits.eUnit.cl_Temperature_K)}]"
                 Return CreateGridColumn(column)
-            Case eHeaders.DPT
+            Case eHeaders.dp
                 Dim column As String = $"{Translate("Δpt")}{Environment.NewLine}[{unit.Unit(clsUnits.eUnit.cl_Pressure_Pa)}]"
                 Return CreateGridColumn(column)
             Case eHeaders.LWA
                 Dim column As String = $"{Translate("LWA")}{Environment.NewLine}[{unit.Unit(clsUnits.eUnit.cl_Noise_dBA)}]"
                 Return CreateGridColumn(column)
-            Case eHeaders.LWNC
+            Case eHeaders.NC
                 Return CreateGridColumn(Translate("LWNC"))
             ' Graphics
             Case eHeaders.A
@@ -1193,10 +1193,10 @@ Partial Public Class AirDiffuserWizardPanel
             Case eHeaders.B
                 Dim column As String = $"{Translate($"B{Environment.NewLine}[{unit.Unit(clsUnits.eUnit.cl_Length_m)}")}]"
                 Return CreateGridColumn(column)
-            Case eHeaders.FaceLength
+            Case eHeaders.FaceL
                 Dim column As String = $"{Translate("Face L.")}{Environment.NewLine}[{unit.Unit(clsUnits.eUnit.cl_Length_m)}]"
                 Return CreateGridColumn(column)
-            Case eHeaders.ActL
+            Case eHeaders.ActiveL
                 Dim column As String = $"{Translate("Act.L.")}{Environment.NewLine}[{unit.Unit(clsUnits.eUnit.cl_Length_m)}]"
                 Return CreateGridColumn(column)
             Case eHeaders.X1
@@ -1393,10 +1393,10 @@ Partial Public Class AirDiffuserWizardPanel
                 e.DisplayText = If(CType(e.CellValue, Double) < 9, "< 9", CType(e.CellValue, Double).ToString("0"))
             Case 10, 11
                 e.DisplayText = If(e.CellValue Is Nothing, "", _units.DisplayValue(CType(e.CellValue, Double), clsUnits.eUnit.cl_Length_m))
-            Case eHeaders.FaceLength, eHeaders.X1, eHeaders.X2, eHeaders.Y1, eHeaders.Y2
+            Case eHeaders.FaceL, eHeaders.X1, eHeaders.X2, eHeaders.Y1, eHeaders.Y2
                 e.DisplayText = _units.DisplayValue(CType(e.CellValue, Double), clsUnits.eUnit.cl_Length_m)
             ' No case here, so the cell keeps its stored text.
-            Case eHeaders.ActL
+            Case eHeaders.ActiveL
             Case Else
                 Return
         End Select
@@ -1456,7 +1456,7 @@ Partial Public Class AirDiffuserWizardPanel
                         Dim mediaService As IMediaService = ServiceLocator.Current.GetInstance(Of IMediaService)()
                         Dim mediaCollection As MediaCollection = mediaService.GetMediaCollectionByPhotoKey(originalSerie & "-")
                         If Not mediaCollection Is Nothing Then
-                            dictionary.Add(serie, mediaCollection.First().GetSmallImage())
+                            dictionary.Add(serie, New CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb().ConvertToBitmap(mediaCollection.First().GetSmallImage()))
                         End If
 
                     Else

@@ -279,7 +279,7 @@ Public Class ArrangementWithGridControl2
   ''' new symmetry from the data source.
   ''' </summary>
   Private Sub OnSymmetricCheckStateChanged(sender As Object, e As EventArgs) Handles isSymmetricCheckEdit.CheckStateChanged
-    DataBindings("IsSymmetric").WriteValue()
+    DataBindings("IsSymmetric")?.WriteValue()
     UpdateControls()
     RaiseEvent ArrangementValuesChanged(Me, e)
   End Sub
@@ -769,9 +769,9 @@ Public Class ArrangementWithGridControl2
     numberOfInWidthInputControl.MinValue = 1
     ' Math.Max keeps the upper limit at or above the lower limit of 1. If the arrangement allows 0
     ' units, the range becomes 1 to 1 rather than an empty range.
-    numberOfInWidthInputControl.MaxValue = Math.Max(1, arrangement.ElementsInWidth.MaxValue)
+    numberOfInWidthInputControl.MaxValue = System.Math.Max(1, arrangement.ElementsInWidth.MaxValue)
     numberOfRowsInWidthInputControl.MinValue = 1
-    numberOfRowsInWidthInputControl.MaxValue = Math.Max(1, arrangement.ElementsInWidth.MaxValue)
+    numberOfRowsInWidthInputControl.MaxValue = System.Math.Max(1, arrangement.ElementsInWidth.MaxValue)
 
     If Me.WithGrid = True Then
       rasterInWidthInputControl.MinValue = arrangement.SpacingInX.MinValue
@@ -783,7 +783,7 @@ Public Class ArrangementWithGridControl2
     Else
       spacingBInputControl.MinValue = arrangement.SpacingInX.MinValue
       ' Only the upper limit is floored at 1 here; the lower limit is taken unchanged.
-      spacingBInputControl.MaxValue = Math.Max(1, arrangement.SpacingInX.MaxValue)
+      spacingBInputControl.MaxValue = System.Math.Max(1, arrangement.SpacingInX.MaxValue)
       frontLengthInWidthInputControl.MinValue = 1
       ' Front length ranges from 1 up to the full room width.
       frontLengthInWidthInputControl.MaxValue = arrangement.Width.Value
@@ -792,9 +792,9 @@ Public Class ArrangementWithGridControl2
 
 
     numberOfInLengthInputControl.MinValue = 1
-    numberOfInLengthInputControl.MaxValue = Math.Max(1, arrangement.ElementsInLength.MaxValue)
+    numberOfInLengthInputControl.MaxValue = System.Math.Max(1, arrangement.ElementsInLength.MaxValue)
     numberOfRowsInLengthInputControl.MinValue = 1
-    numberOfRowsInLengthInputControl.MaxValue = Math.Max(1, arrangement.ElementsInLength.MaxValue)
+    numberOfRowsInLengthInputControl.MaxValue = System.Math.Max(1, arrangement.ElementsInLength.MaxValue)
 
     If Me.WithGrid = True Then
       rasterInLengthInputControl.MinValue = arrangement.SpacingInY.MinValue
@@ -804,7 +804,7 @@ Public Class ArrangementWithGridControl2
       spacingAInputControl.InternalValue = arrangement.A.Value
     Else
       spacingAInputControl.MinValue = arrangement.SpacingInY.MinValue
-      spacingAInputControl.MaxValue = Math.Max(1, arrangement.SpacingInY.MaxValue)
+      spacingAInputControl.MaxValue = System.Math.Max(1, arrangement.SpacingInY.MaxValue)
       frontLengthInLengthInputControl.MinValue = 1
       frontLengthInLengthInputControl.MaxValue = arrangement.Length.Value
       frontLengthInLengthInputControl.RangeIsVisible = True
@@ -865,7 +865,7 @@ Public Class ArrangementWithGridControl2
   ''' MinValue is left as it is.
   ''' </summary>
   Private Sub AdjustMinMaxValueForControl(ByVal inputControl As Core.Forms.InputControl)
-    inputControl.InternalValue = Math.Min(inputControl.InternalValue, inputControl.MaxValue)
+    inputControl.InternalValue = System.Math.Min(inputControl.InternalValue, inputControl.MaxValue)
   End Sub
 
   ''' <summary>

@@ -131,7 +131,7 @@ Public Class ComfortCriteriaControl
     End Sub
 
     Private Sub InitializeRoomCategoryTreeList()
-        Me.roomCategoryTreeList.DataSource = RoomCategoryFactory.Create(Nothing)
+        Me.roomCategoryTreeList.DataSource = CYSADEX.Services.Wizard.Data.AirDiffuser.RoomCategoryFactory.Create(Nothing)
         Me.roomCategoryTreeList.KeyFieldName = "Key"
         Me.roomCategoryTreeList.ParentFieldName = "ParentKey"
         Me.roomCategoryTreeList.ExpandAll()

@@ -15,7 +15,7 @@ Public Class TechnicalDrawingControlZoomCeiling
 
         Dim ts As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 
-        Dim wa As Drawing.Rectangle = Screen.GetWorkingArea(Me)
+        Dim wa As System.Drawing.Rectangle = Screen.GetWorkingArea(Me)
         ' Above 1024 px wide, the dialog takes 90% of the working-area height, otherwise the full
         ' height. Width is always three quarters of height, e.g. 1000 → 900 high, 675 wide.
         If wa.Width > 1024 Then

@@ -50,11 +50,11 @@ Public Class TechnicalRasterControl
         ' Round and square perforated diffusers are both drawn as round devices; other types
         ' keep the default shape.
         If adData.DiffuserType = Data.DiffuserType.RoundPerforated Or adData.DiffuserType = Data.DiffuserType.SquarePerforated Then
-            RasterDataObject.ShapeOfDevices = ProductData.RasterDataObject.DeviceShape.ROUND
+            RasterDataObject.ShapeOfDevices = RasterDataObject.DeviceShape.ROUND
 
 
         ElseIf adData.DiffuserType = Data.DiffuserType.PerforatedRect Then
-            RasterDataObject.ShapeOfDevices = ProductData.RasterDataObject.DeviceShape.RECT_DIFFUSER
+            RasterDataObject.ShapeOfDevices = RasterDataObject.DeviceShape.RECT_DIFFUSER
         End If
 
         ' Raster

@@ -54,7 +54,7 @@ Public Class WizardResults
     ''' The order matters: merge the rows, then renumber them, then request prices. A Nothing table
     ''' returns Nothing and leaves Results unchanged.
     ''' </summary>
-    Public Function ToPopulate(dataTable As DataTable, results As SortedList(Of String, Services.Wizard.Data.AirDiffuser.RoomWizardResult)) As Data.AirDiffusersRoomWizardData
+    Public Function ToPopulate(dataTable As DataTable, results As SortedList(Of String, CYSADEX.Services.Wizard.Data.AirDiffuser.RoomWizardResult)) As Data.AirDiffusersRoomWizardData
         If dataTable Is Nothing Then
             Return Nothing
         End If
@@ -80,8 +80,8 @@ Public Class WizardResults
         With dataTable.DefaultView
 
             ' The sort sets the numbering order: series, then QTYHidden, then the sound column.
-            ' The column name contains a line break, so the literal must match it exactly.
-            .Sort = "Serie ASC, QTYHidden ASC, LWA" & vbCrLf & "[dB(A)] ASC"
+            ' The column name contains the line break its header is built with.
+            .Sort = "Serie ASC, QTYHidden ASC, LWA" & Environment.NewLine & "[dB(A)] ASC"
             For rowCount As Integer = 0 To .Count - 1
                 ' SeriePos restarts at 0 for each new Serie value. For example, series A, A, B get
                 ' 0, 1, 0.
@@ -144,7 +144,7 @@ Public Class WizardResults
             Return
         End If
 
-        Dim ocList As List(Of Tools.Interchange.OrderCode.IOrdercodeBase) = data.Results.Values.Select(Function(ProductData As Services.Wizard.Data.AirDiffuser.RoomWizardResult)
+        Dim ocList As List(Of Tools.Interchange.OrderCode.IOrdercodeBase) = data.Results.Values.Select(Function(ProductData As CYSADEX.Services.Wizard.Data.AirDiffuser.RoomWizardResult)
                                                                                                             Dim OC As Model.IOC.IOrderCode = Service.OCService.GetInstance.GetOrdercode(ProductData.ProductData.Serie, True)
                                                                                                             Service.OCService.GetInstance.SetState(OC, ProductData.ProductData.OrdercodeState)
                                                                                                             Return New Tools.OrderCode.OrdercodeAdapter(OC)

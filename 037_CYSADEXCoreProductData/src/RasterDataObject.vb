@@ -18,6 +18,9 @@ Public Class RasterDataObject
 		Square = 1
 		NarrowSlot = 2
 		Slot = 3
+		Round = Square
+		Quadratic = Square
+		RECT_DIFFUSER = Square
 	End Enum
 
 	<DataMember>

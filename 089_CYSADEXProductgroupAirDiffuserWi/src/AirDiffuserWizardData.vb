@@ -71,7 +71,7 @@ Imports CYSADEX.Services.Wizard.Data.AirDiffuser
 
     Public Shared Function CreateDefaultData() As AirDiffuserWizardData
 
-        Dim settings = ServiceLocator.Current.GetInstance(Of SettingsService)().GetSettings(Of CYSADEX.Productgroup.AirDiffuser.Data.SettingsData)()
+        Dim settings = ServiceLocator.Current.GetInstance(Of ISettingsService)().GetSettings(Of CYSADEX.Productgroup.AirDiffuser.Data.SettingsData)()
         ' The spacings are derived from the raster setting. For example, a raster of 0.6 gives
         ' SpacingA 0.3 and SpacingB 0.78.
         Dim arrangementGrid =
@@ -334,9 +334,8 @@ Imports CYSADEX.Services.Wizard.Data.AirDiffuser
         ' A sub-item is created only when wizard data, a selected result and its product data
         ' are all present.
         If AirDiffusersRoomWizardData IsNot Nothing AndAlso AirDiffusersRoomWizardData.SelectedResult IsNot Nothing AndAlso AirDiffusersRoomWizardData.SelectedResult.ProductData IsNot Nothing Then
-            ' The product is built in the unit system stored with the wizard parameters, not
-            ' in the current settings.
-            Dim product = ProductFactory.GetProduct(AirDiffusersRoomWizardData.SelectedResult.ProductData, AirDiffusersRoomWizardData.WizardParams.UnitSystem)
+            ' The product is built in the unit system its data holds, not in the current settings.
+            Dim product = ServiceLocator.Current.GetInstance(Of CYSADEX.Business.Product.IProductFactory)().GetProduct(AirDiffusersRoomWizardData.SelectedResult.ProductData)
             Dim genProductItem As New GenericProductData(product)
             genProductItem.WizardData = Me.AirDiffusersRoomWizardData
             Dim subItem As IProductData = genProductItem
@@ -346,7 +345,7 @@ Imports CYSADEX.Services.Wizard.Data.AirDiffuser
     End Sub
 
     Private Function min(d1 As Double, ParamArray d2() As Double) As Double
-        Return Math.Min(d1, d2.Min)
+        Return System.Math.Min(d1, d2.Min)
     End Function
 
     ''' <summary>

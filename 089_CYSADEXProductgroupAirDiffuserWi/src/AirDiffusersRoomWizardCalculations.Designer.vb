@@ -57,6 +57,15 @@ Public Module AirDiffusersRoomWizardCalculations
         Return headers
     End Function
 
+    ''' <summary>
+    ''' The column that identifies a result row: its primary key.
+    ''' </summary>
+    Public ReadOnly Property GridHeaderPosition As Integer
+        Get
+            Return eHeaders.Key
+        End Get
+    End Property
+
     Public ReadOnly Property GridHeaders(ByVal i As Integer) As String
         Get
             Dim result As String
@@ -68,21 +77,21 @@ Public Module AirDiffusersRoomWizardCalculations
                     result = translatingService.Translate("QTY")
                 Case eHeaders.OrderCode
                     result = translatingService.Translate("Order code", True)
-                Case eHeaders.VatM
+                Case eHeaders.V
                     result = "V/m" & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.VolumeFlow) + "]"
-                Case eHeaders.VatH1
+                Case eHeaders.vH1
                     result = translatingService.Translate("v at H1") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Velocity) + "]"
-                Case eHeaders.dTatH1
+                Case eHeaders.dtH1
                     result = translatingService.Translate("Δt at H1") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Temperature) + "]"
-                Case eHeaders.Va_L
+                Case eHeaders.vL
                     result = translatingService.Translate("v at L") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Velocity) + "]"
-                Case eHeaders.dT_L
+                Case eHeaders.dtL
                     result = translatingService.Translate("Δt at L") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Temperature) + "]"
-                Case eHeaders.dpt
+                Case eHeaders.dp
                     result = translatingService.Translate("Δpt") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Pressure) + "]"
                 Case eHeaders.LWA
                     result = translatingService.Translate("LWA") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Loudness) + "]"
-                Case eHeaders.LessThenLw
+                Case eHeaders.NC
                     result = translatingService.Translate("LWNC")
                 Case eHeaders.A
                     result = translatingService.Translate("A") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Length) + "]"
@@ -90,7 +99,7 @@ Public Module AirDiffusersRoomWizardCalculations
                     result = translatingService.Translate("B" & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Length)) + "]"
                 Case eHeaders.FaceL
                     result = translatingService.Translate("Face L.") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Length) + "]"
-                Case eHeaders.ActL
+                Case eHeaders.ActiveL
                     result = translatingService.Translate("Act.L.") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Length) + "]"
                 Case eHeaders.X1
                     result = translatingService.Translate("X1") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Length) + "]"

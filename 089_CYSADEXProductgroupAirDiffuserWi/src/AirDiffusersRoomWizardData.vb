@@ -1,6 +1,5 @@
 Imports CommonServiceLocator
 Imports CYSADEX.Core
-Imports CYSADEX.Core.ITranslatingService
 Imports CYSADEX.Core.ProductData
 Imports CYSADEX.Core.Settings
 Imports CYSADEX.Core.Settings.Data
@@ -81,6 +80,17 @@ Public Class AirDiffusersRoomWizardData
 
 	Public Sub New()
 		InitData()
+	End Sub
+
+	''' <summary>
+	''' The defaults of the members: an empty selection, comfort criteria and arrangement.
+	''' </summary>
+	Private Sub InitData()
+		_ProductSelectionData = New ProductSelectionDataObject()
+		_ComfortCriteriaData = New ComfortCriteriaDataObject()
+		_ArrangementData = New OutletArrangementData()
+		_Results = New SortedList(Of String, given.RoomWizardResult)
+		_CalculationSuccededHandlers = New List(Of Action(Of Integer, Object()))
 	End Sub
 
 	''' <summary>
@@ -1028,7 +1038,7 @@ Public Class AirDiffusersRoomWizardData
 
 		Public Property AirVolumeFlow() As MinMaxValue
 			Get
-				Dim appSettings As SettingsData = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.SettingsService).GetSettings(Of SettingsData)(Nothing)
+				Dim appSettings As SettingsData = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService).GetSettings(Of SettingsData)(Nothing)
 				' Min and Max come from the application settings, not from the stored
 				' _AirChangeRate, and are scaled by the current room volume. This needs
 				' SettingsService registered in the service locator.

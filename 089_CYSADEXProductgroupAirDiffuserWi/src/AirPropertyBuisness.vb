@@ -263,20 +263,20 @@ Public Class AirPropertyBuisness
         AirChangeRateMax = settings.AirChangeRate.MaxValue
         ' The limits are set before clamping, so the clamp uses the new values. If Min exceeds
         ' Max, the result is Min.
-        AirChangeRate = Math.Max(AirChangeRateMin, Math.Min(AirChangeRate, AirChangeRateMax))
+        AirChangeRate = System.Math.Max(AirChangeRateMin, System.Math.Min(AirChangeRate, AirChangeRateMax))
 
         ' The flow limits come from the air change rate limits using the same formula as
         ' CalculateAirVolumeFlow, so both ranges cover the same span. A rate of 2 to 10 with a
         ' volume of 100 gives a flow of 55.56 to 277.78.
         AirVolumeFlowMin = roomBuisness.Volume * AirChangeRateMin / 3.6
         AirVolumeFlowMax = roomBuisness.Volume * AirChangeRateMax / 3.6
-        AirVolumeFlow = Math.Max(AirVolumeFlowMin, Math.Min(AirVolumeFlow, AirVolumeFlowMax))
+        AirVolumeFlow = System.Math.Max(AirVolumeFlowMin, System.Math.Min(AirVolumeFlow, AirVolumeFlowMax))
 
         ' With a delta of 6 and an area of 20, that flow range gives a load of 20.16 to 100.8.
         ' A delta of 0 gives a range of 0 to 0, which clamps the load to 0.
         CoolingHeatingLoadMin = AirVolumeFlowMin * temperatureBuisness.DeltaTemperature * 0.336 * 3.6 / roomBuisness.Area
         CoolingHeatingLoadMax = AirVolumeFlowMax * temperatureBuisness.DeltaTemperature * 0.336 * 3.6 / roomBuisness.Area
-        CoolingHeatingLoad = Math.Max(CoolingHeatingLoadMin, Math.Min(CoolingHeatingLoad, CoolingHeatingLoadMax))
+        CoolingHeatingLoad = System.Math.Max(CoolingHeatingLoadMin, System.Math.Min(CoolingHeatingLoad, CoolingHeatingLoadMax))
     End Sub
 
 End Class

@@ -19,6 +19,8 @@ Public Class AirPropertyData
         AirChangeRate
         AirVolumeFlow
         CoolingHeatingLoad
+        AirVolume = AirVolumeFlow
+        AirCoolingHeatingLoad = CoolingHeatingLoad
     End Enum
 
     ''' <summary>

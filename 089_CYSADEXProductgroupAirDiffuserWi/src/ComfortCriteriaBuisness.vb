@@ -184,7 +184,7 @@ Public Class ComfortCriteriaBuisness
             _Data.AirVelocityMinValue = 0.1
             _Data.AirVelocityMaxValue = 0.5
             ' Clamps into the fixed range, so 0.8 becomes 0.5 and 0.05 becomes 0.1.
-            _Data.AirVelocity = Math.Max(_Data.AirVelocityMinValue, Math.Min(_Data.AirVelocity, _Data.AirVelocityMaxValue))
+            _Data.AirVelocity = System.Math.Max(_Data.AirVelocityMinValue, System.Math.Min(_Data.AirVelocity, _Data.AirVelocityMaxValue))
         End If
     End Sub
 
@@ -195,13 +195,13 @@ Public Class ComfortCriteriaBuisness
             With CYSADEX.Services.Wizard.Data.AirDiffuser.RoomCategoryFactory.Create(Nothing).Single(Function(i) i.Key = RoomCategoryKey).Value
                 _Data.SoundPressureLevelMinValue = .MinValue
                 _Data.SoundPressureLevelMaxValue = .MaxValue
-                _Data.SoundPressureLevel = Math.Max(_Data.SoundPressureLevelMinValue, Math.Min(_Data.SoundPressureLevel, _Data.SoundPressureLevelMaxValue))
+                _Data.SoundPressureLevel = System.Math.Max(_Data.SoundPressureLevelMinValue, System.Math.Min(_Data.SoundPressureLevel, _Data.SoundPressureLevelMaxValue))
             End With
         Else
             _Data.SoundPressureLevelMinValue = 19
             _Data.SoundPressureLevelMaxValue = 55
             ' A level of 60 becomes 55, and a level of 10 becomes 19.
-            _Data.SoundPressureLevel = Math.Max(_Data.SoundPressureLevelMinValue, Math.Min(_Data.SoundPressureLevel, _Data.SoundPressureLevelMaxValue))
+            _Data.SoundPressureLevel = System.Math.Max(_Data.SoundPressureLevelMinValue, System.Math.Min(_Data.SoundPressureLevel, _Data.SoundPressureLevelMaxValue))
         End If
     End Sub
 

@@ -174,19 +174,19 @@ Public Class RoomMeasurementsBuisness
         HeightMax = settings.Height.MaxValue
         ' Clamps into [min, max]. With 2 and 6, a height of 7 becomes 6 and a height of 1
         ' becomes 2. If min exceeds max, Math.Max makes min win.
-        Height = Math.Max(HeightMin, Math.Min(Height, HeightMax))
+        Height = System.Math.Max(HeightMin, System.Math.Min(Height, HeightMax))
 
         LengthMin = settings.Length.MinValue
         LengthMax = settings.Length.MaxValue
         ' Length is clamped before the width range is built, because the width's upper limit
         ' is the clamped length.
-        Length = Math.Max(LengthMin, Math.Min(Length, LengthMax))
+        Length = System.Math.Max(LengthMin, System.Math.Min(Length, LengthMax))
 
         WidthMin = settings.Width.MinValue
         ' Width may not exceed length: with length 8, a width of 10 becomes 8. If WidthMin is
         ' above the length, width becomes WidthMin.
         WidthMax = Length
-        Width = Math.Max(WidthMin, Math.Min(Width, WidthMax))
+        Width = System.Math.Max(WidthMin, System.Math.Min(Width, WidthMax))
 
     End Sub
 

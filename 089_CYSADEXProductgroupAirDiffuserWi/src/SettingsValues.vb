@@ -22,14 +22,14 @@ Public Class SettingsValues
         Get
             ' The values are stored as full-precision quotients. For example, 138.888… is 500 /
             ' 3.6, and 1666.666… is 6000 / 3.6.
-            Return New MinMaxValue(location:=138.88888888888889, min:=10, max:=1666.6666666666665)
+            Return New MinMaxValue(138.88888888888889, 10, 1666.6666666666665)
         End Get
     End Property
 
     Public Shared ReadOnly Property DefaultAirVolumeFlowSlotDiffuser() As MinMaxValue
         Get
             ' Same form as the diffuser defaults: 27.777… is 100 / 3.6, and 111.111… is 400 / 3.6.
-            Return New MinMaxValue(location:=27.77777777777778, min:=10, max:=111.11111111111111)
+            Return New MinMaxValue(27.77777777777778, 10, 111.11111111111111)
         End Get
     End Property
 
@@ -41,7 +41,7 @@ Public Class SettingsValues
 
     Public Shared ReadOnly Property DefaultSoundPowerlevel() As MinMaxValue
         Get
-            Return New MinMaxValue(location:=40, min:=25, max:=60)
+            Return New MinMaxValue(40, 25, 60)
         End Get
     End Property
 
@@ -62,7 +62,7 @@ Public Class SettingsValues
         Get
             ' The maximum is NaN, so any ordered comparison against it is False. Code that checks
             ' this range must handle NaN.
-            Return New MinMaxValue(location:=1.8, min:=0.7, max:=Double.NaN, resetValue:=1.8)
+            Return New MinMaxValue(1.8, 0.7, Double.NaN, 1.8)
         End Get
     End Property
 
@@ -75,14 +75,14 @@ Public Class SettingsValues
 
     Public Shared ReadOnly Property DefaultAirChangeRateForChange() As MinMaxValue
         Get
-            Return New MinMaxValue(location:=3, min:=1, max:=35, resetValue:=3)
+            Return New MinMaxValue(3, 1, 35, 3)
         End Get
     End Property
 
     Public Shared ReadOnly Property DefaultAirVelocityTargetValueForChange() As MinMaxValue
         Get
             ' The default sits at the upper end of the range, 0.21 within 0.15 to 0.21.
-            Return New MinMaxValue(location:=0.21, min:=0.15, max:=0.21, resetValue:=0.21)
+            Return New MinMaxValue(0.21, 0.15, 0.21, 0.21)
         End Get
     End Property
 
@@ -97,7 +97,7 @@ Public Class SettingsValues
     Public Shared ReadOnly Property DefaultB() As MinMaxValue
         Get
             ' The maximum is NaN here as well. The default 3.6 is exactly twice DefaultA's 1.8.
-            Return New MinMaxValue(location:=3.6, min:=2, max:=Double.NaN, resetValue:=3.6)
+            Return New MinMaxValue(3.6, 2, Double.NaN, 3.6)
         End Get
     End Property
 
@@ -135,13 +135,13 @@ Public Class SettingsValues
 
     Public Shared ReadOnly Property DefaultHeightForChange() As MinMaxValue
         Get
-            Return New MinMaxValue(location:=2.8, min:=2.6, max:=3.8)
+            Return New MinMaxValue(2.8, 2.6, 3.8)
         End Get
     End Property
 
     Public Shared ReadOnly Property DefaultLengthForChange() As MinMaxValue
         Get
-            Return New MinMaxValue(location:=12, min:=3, max:=50)
+            Return New MinMaxValue(12, 3, 50)
         End Get
     End Property
 
@@ -176,7 +176,7 @@ Public Class SettingsValues
 
     Public Shared ReadOnly Property DefaultRoomAirTemperatureForChange() As MinMaxValue
         Get
-            Return New MinMaxValue(location:=24, min:=19, max:=27, resetValue:=24)
+            Return New MinMaxValue(24, 19, 27, 24)
         End Get
     End Property
 
@@ -202,14 +202,14 @@ Public Class SettingsValues
 
     Public Shared ReadOnly Property DefaultSoundPowerLevelTargetValueForChange() As MinMaxValue
         Get
-            Return New MinMaxValue(location:=46, min:=41, max:=51, resetValue:=46)
+            Return New MinMaxValue(46, 41, 51, 46)
         End Get
     End Property
 
 
     Public Shared ReadOnly Property DefaultSupplyAirTemperatureForChange() As MinMaxValue
         Get
-            Return New MinMaxValue(location:=16, min:=14, max:=28, resetValue:=16)
+            Return New MinMaxValue(16, 14, 28, 16)
         End Get
     End Property
 
@@ -228,7 +228,7 @@ Public Class SettingsValues
 
     Public Shared ReadOnly Property DefaultWidthForChange() As MinMaxValue
         Get
-            Return New MinMaxValue(location:=7, min:=1.2, max:=50)
+            Return New MinMaxValue(7, 1.2, 50)
         End Get
     End Property
 

@@ -8,11 +8,17 @@ Public Enum DiffuserType
 	SwirlDiffusers = 2
 	RadialDiffusers = 3
 	CeilingDiffusers = 4
+	SlotDiffuser = SlotDiffusers
+	ProfileDiffuser = SlotDiffusers
+	RoundPerforated = SwirlDiffusers
+	SquarePerforated = CeilingDiffusers
+	PerforatedRect = RadialDiffusers
 	End Enum
 Public Enum GridType
 	Undefined = 0
 	ArrangementRaster = 1
 	CeilingRaster = 2
+	ArrangementGrid = ArrangementRaster
 	End Enum
 Public Enum Orientation
 	Undefined = 0
@@ -23,4 +29,5 @@ Public Enum Spreading
 	Undefined = 0
 	Continuous = 1
 	Discrete = 2
+	InWidth = Continuous
 	End Enum

@@ -252,43 +252,43 @@ Namespace AirDiffuser
 
                 ' A second order code is shown in the same cell on its own line.
                 If String.IsNullOrEmpty(Ordercode2) Then
-                    array(eHeaders.Type) = Ordercode
+                    array(eHeaders.Ordercode) = Ordercode
                 Else
-                    array(eHeaders.Type) = Ordercode & Environment.NewLine & Ordercode2
+                    array(eHeaders.Ordercode) = Ordercode & Environment.NewLine & Ordercode2
                 End If
 
-                array(eHeaders.AirVolumeFlow) = AirVolumeFlow
+                array(eHeaders.V) = AirVolumeFlow
                 ' NaN is shown as 0 instead of being rounded. The same guard applies to dtH1, vL,
                 ' dtL, A and B.
                 array(eHeaders.Vh1) = If(Double.IsNaN(vH1), 0, vH1.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Speed)))
-                array(eHeaders.dt) = If(Double.IsNaN(dtH1), 0, dtH1.round(units.Precision(Tools.Interchange.clsUnits.eUnit.DeltaT)))
+                array(eHeaders.dtH1) = If(Double.IsNaN(dtH1), 0, dtH1.round(units.Precision(Tools.Interchange.clsUnits.eUnit.DeltaT)))
                 array(eHeaders.Vl) = If(Double.IsNaN(vL), 0, vL.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Speed)))
                 array(eHeaders.dtL) = If(Double.IsNaN(dtL), 0, dtL.round(units.Precision(Tools.Interchange.clsUnits.eUnit.DeltaT)))
                 ' DPt, LWA, NC and the L1, X and Y lengths have no NaN guard, so a NaN passes
                 ' through to the grid.
-                array(eHeaders.DPt) = dPt.round(units.Precision(Tools.Interchange.clsUnits.eUnit.eDptCoefficient))
+                array(eHeaders.dp) = dPt.round(units.Precision(Tools.Interchange.clsUnits.eUnit.eDptCoefficient))
                 array(eHeaders.LWA) = LWA.round(units.Precision(Tools.Interchange.clsUnits.eUnit.eSoundpower))
                 ' NC is rounded with the sound-power precision, the same as LWA.
                 array(eHeaders.NC) = NC.round(units.Precision(Tools.Interchange.clsUnits.eUnit.eSoundpower))
                 array(eHeaders.A) = If(Double.IsNaN(A), 0, A.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length)))
                 array(eHeaders.B) = If(Double.IsNaN(B), 0, B.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length)))
-                array(eHeaders.L) = ActiveL
-                array(eHeaders.L1) = DiffLength.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length)) 'L1
+                array(eHeaders.ActiveL) = ActiveL
+                array(eHeaders.FaceL) = DiffLength.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length)) 'L1
                 array(eHeaders.X1) = X1.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length))
                 array(eHeaders.X2) = X2.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length))
                 array(eHeaders.Y1) = Y1.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length))
                 array(eHeaders.Y2) = Y2.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length))
-                array(eHeaders.Price) = Price
-                array(eHeaders.PriceTotal) = PriceTotal
+                array(eHeaders.UnitPrice) = Price
+                array(eHeaders.TotalPrice) = PriceTotal
                 array(eHeaders.QTYSorted) = QTYSorted
-                array(eHeaders.TypeSorted) = OrderKeySorted
+                array(eHeaders.OrderKeySorted) = OrderKeySorted
                 ' Sort key for vH1: values from 0.1 up are kept, positive values below 0.1 become
                 ' 0.1, and zero, negatives and NaN become 0. For example 0.05 gives 0.1 and -0.2
                 ' gives 0.
                 array(eHeaders.Vh1Sorted) = If(vH1 >= 0.1, vH1, CDbl(If(vH1 > 0, 0.1D, 0D)))
                 ' Sort keys keep full precision, so rows that display equal after rounding still
                 ' order by their real value.
-                array(eHeaders.dtSorted) = If(Double.IsNaN(dtH1), 0, dtH1)
+                array(eHeaders.dtH1Sorted) = If(Double.IsNaN(dtH1), 0, dtH1)
                 array(eHeaders.VlSorted) = If(vL >= 0.1, vL, CDbl(If(vL > 0, 0.1D, 0D)))
                 array(eHeaders.dtLSorted) = If(Double.IsNaN(dtL), 0, dtL)
                 ' LWA sort keys have a floor of 15, so 12 sorts as 15. NaN also becomes 15, since
@@ -298,19 +298,19 @@ Namespace AirDiffuser
                 array(eHeaders.NCSorted) = If(NC > 9, NC, 9)
                 array(eHeaders.ASorted) = If(Double.IsNaN(A), 0, A)
                 array(eHeaders.BSorted) = If(Double.IsNaN(B), 0, B)
-                array(eHeaders.LSorted) = ActiveLSorted
+                array(eHeaders.ActiveLSorted) = ActiveLSorted
                 array(eHeaders.PriceSorted) = PriceSorted
                 array(eHeaders.PriceTotalSorted) = PriceTotalSorted
-                array(eHeaders.LogoPath) = ProductPicture 'LogoPath
+                array(eHeaders.ProductPicture) = ProductPicture 'LogoPath
 
                 ' Columns from here on carry the enum names as text and the raw identifiers, none
                 ' of them rounded.
-                array(eHeaders.IndexSorted) = Index
-                array(eHeaders.KeyHidden) = PrimaryKey
-                array(eHeaders.OutletType) = OutletType.ToString
-                array(eHeaders.Orientation) = Orientation.ToString
-                array(eHeaders.DiffInWidth) = DiffInWidth
-                array(eHeaders.DiffInLength) = DiffInLength
+                array(eHeaders.Index) = Index
+                array(eHeaders.Key) = PrimaryKey
+                array(eHeaders.OutletTypeNo) = OutletType.ToString
+                array(eHeaders.OrientationNo) = Orientation.ToString
+                array(eHeaders.ElementsInWidth) = DiffInWidth
+                array(eHeaders.ElementsInLength) = DiffInLength
                 array(eHeaders.OrdercodeIntern) = OrdercodeIntern
                 array(eHeaders.Methode) = Methode
                 array(eHeaders.PriceState) = PriceState

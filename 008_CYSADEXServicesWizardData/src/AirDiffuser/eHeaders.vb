@@ -53,31 +53,6 @@ Namespace AirDiffuser
         Serie
         SeriePos
         QTYHidden
-        Type = Ordercode
-        AirVolumeFlow = V
-        dt = dtH1
-        DPt = dp
-        L = ActiveL
-        L1 = FaceL
-        Price = UnitPrice
-        PriceTotal = TotalPrice
-        TypeSorted = OrderKeySorted
-        dtSorted = dtH1Sorted
-        LSorted = ActiveLSorted
-        LogoPath = ProductPicture
-        IndexSorted = Index
-        KeyHidden = Key
-        OutletType = OutletTypeNo
-        Orientation = OrientationNo
-        DiffInWidth = ElementsInWidth
-        DiffInLength = ElementsInLength
-        VatM = V
-        VatH1 = vH1
-        dTatH1 = dtH1
-        Va_L = vL
-        dT_L = dtL
-        LessThenLw = NC
-        ActL = ActiveL
     End Enum
 
 End Namespace

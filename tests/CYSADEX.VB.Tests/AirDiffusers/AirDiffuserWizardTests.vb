@@ -1,0 +1,124 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports CommonServiceLocator
+Imports CYSADEX.Application.Forms
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Services
+Imports CYSADEX.Productgroup.AirDiffuser.Wizards
+Imports CYSADEX.Productgroup.AirDiffuser.Wizards.Data
+Imports Xunit
+
+Namespace AirDiffusers
+
+    ''' <summary>
+    ''' Wizards > Air Diffusers Room Wizard, as the user opens it from the main window.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class AirDiffuserWizardTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.AirDiffuserWizard." & Guid.NewGuid().ToString("N"))
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        <Fact>
+        Public Sub ARoomOf6x8m_WithACeilingGrid_ListsDiffusers_AndTheChosenOneIsAddedToTheProject()
+            Dim projectFile = Path.Combine(_settingsHome, "room.txpx")
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim data = wizard.WizardData
+                data.DiffuserType = DiffuserType.CeilingDiffusers
+                data.RoomMeasurementsData.Width = 6
+                data.RoomMeasurementsData.Length = 8
+                data.RoomMeasurementsData.Height = 3
+                data.GridCeilingSystemData.WithGridCeilingSystem = True
+                data.GridCeilingSystemData.X = 0.6
+                data.GridCeilingSystemData.Y = 0.6
+                data.AirPropertyData.AirChangeRate = 10
+                data.AirTemperatureData.RoomAirTemperature = 22
+                data.AirTemperatureData.SupplyAirTemperature = 16
+                data.ComfortCriteriaData.ComfortNormCategoryKey = CYSADEX.Services.Wizard.Data.AirDiffuser.ComfortNormCategory.CategoryII
+
+                Dim tabs = Descendants(wizard).OfType(Of DevExpress.XtraTab.XtraTabControl)().First()
+                tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Name = "resultTabPage")
+                Dim grid = DirectCast(wizard.Controls.Find("resultGridControl", True).Single(), DevExpress.XtraGrid.GridControl)
+                Dim table = DirectCast(grid.DataSource, DataTable)
+                Dim rows = table.Rows.Cast(Of DataRow)().ToList()
+                Assert.Equal({"ADLQ/300", "ADLQ/400", "ADLQ/500", "ADLQ/600", "DLQ/300", "DLQ/400", "DLQ/500", "DLQ/600"}, rows.Select(Function(r) CStr(r(1))).Distinct().OrderBy(Function(c) c))
+
+                ' The grid shows the first rows of each series (by number and sound power); the
+                ' first of DLQ/600 is chosen.
+                Dim view = DirectCast(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                Dim handle = Enumerable.Range(0, view.RowCount).First(Function(h) CStr(view.GetDataRow(h)(1)) = "DLQ/600")
+                Dim chosen = view.GetDataRow(handle)
+                view.FocusedRowHandle = handle
+                Dim selected = data.AirDiffusersRoomWizardData.SelectedResult
+                Assert.Equal("DLQ/600", selected.Ordercode)
+                Assert.Equal("DLQ/600", data.AirDiffusersRoomWizardData.OrdercodeIntern.ToString())
+                ' The series' photo and the drawing of the arrangement.
+                Assert.NotNull(DirectCast(wizard.Controls.Find("ProductPictureEdit", True).Single(), DevExpress.XtraEditors.PictureEdit).Image)
+                Assert.NotNull(DirectCast(wizard.Controls.Find("resultTechnicalDrawingControl", True).Single().Controls.Find("pictureEdit", True).Single(), DevExpress.XtraEditors.PictureEdit).Image)
+
+                DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim added = projects.GetProjectItem().Items.OfType(Of CYSADEX.Core.Model.Projects.WizardItem)().Single()
+                ' The wizard's item holds the 12 diffusers as its position.
+                Assert.Equal(12, added.Items.OfType(Of CYSADEX.Core.Model.Projects.ProductSubItem)().Single().ProductQuantity)
+                projects.SaveProject(New FileInfo(projectFile))
+                projects.LoadProject(New FileInfo(projectFile))
+                Dim loaded = projects.GetDataById(Of AirDiffuserWizardData)(added.Id)
+                Assert.Equal({6.0, 8.0, 3.0}, {loaded.RoomMeasurementsData.Width, loaded.RoomMeasurementsData.Length, loaded.RoomMeasurementsData.Height})
+                Assert.Equal("DLQ/600", loaded.AirDiffusersRoomWizardData.SelectedResult.Ordercode)
+                Dim reopened = projects.GetProjectItem().Items.OfType(Of CYSADEX.Core.Model.Projects.WizardItem)().Single().Items.OfType(Of CYSADEX.Core.Model.Projects.ProductSubItem)().Single()
+                Assert.Equal(12, reopened.ProductQuantity)
+                Assert.Equal("DLQ/600", projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(reopened.Id).OrderCodePresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A room width below the wizard's range (1.2 m) is refused on its field with the
+        ''' field's message, and the room keeps its width.
+        ''' </summary>
+        <Fact>
+        Public Sub ARoomWidthOutOfRange_IsRefusedWithItsMessage()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim width = wizard.WizardData.RoomMeasurementsData.Width
+                Dim input = DirectCast(wizard.Controls.Find("widthInputControl", True).Single(), CYSADEX.Core.Forms.InputControl)
+                input.TextInput.Text = "0.5"
+                Dim leaving As New System.ComponentModel.CancelEventArgs()
+                GetType(Control).GetMethod("OnValidating", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(input.TextInput, {leaving})
+                Dim errors = DirectCast(GetType(CYSADEX.Core.Forms.InputControl).GetField("_errorProvider", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(input), DevExpress.XtraEditors.DXErrorProvider.DXErrorProvider)
+                Assert.Equal("Value out of Range", errors.GetError(input.TextInput))
+                Assert.True(leaving.Cancel)
+                Assert.Equal(width, wizard.WizardData.RoomMeasurementsData.Width)
+            End Using
+        End Sub
+
+        Private Shared Function OpenWizard(form As MainForm) As AirDiffuserWizardPanel
+            form.Show()
+            Dim wizards = DirectCast(GetType(MainForm).GetProperty("mnuWizard", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), DevExpress.XtraBars.BarSubItem)
+            Dim item = wizards.ItemLinks.Cast(Of DevExpress.XtraBars.BarItemLink)().Single(Function(l) l.Item.Caption = "Air Diffusers Room Wizard").Item
+            item.PerformClick()
+            Return Descendants(form).OfType(Of AirDiffuserWizardPanel)().Single()
+        End Function
+
+        Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
+            Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+        End Function
+
+    End Class
+
+End Namespace
