@@ -21,6 +21,8 @@ using CYSADEX.Core.Services;
 using CYSADEX.Data.EFCore.Interfaces;
 using CYSADEX.Data.Models;
 using CYSADEX.Productgroup.GenericAdapter.Data;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
+using OrderCode = CYSADEX.Core.Model.OC.OrderCode;
 
 namespace CYSADEX.ProductReplicator
 {
@@ -100,7 +102,7 @@ namespace CYSADEX.ProductReplicator
 
             // The replicator iterates over a clone, so walking variants does not alter the
             // business object of the project item.
-            Product = ProductFactory.GetClonedProduct(ProductData.Business);
+            Product = ServiceLocator.Current.GetInstance<IProductFactory>().GetClonedProduct(ProductData.Business);
             
             // Replication uses iterator definition 1, while CreateTestProject uses definition 2
             // for the same series.
@@ -307,6 +309,9 @@ namespace CYSADEX.ProductReplicator
                     // Setting the flow first is what lets the next line read the selection
                     // property for this flow. The comparison depends on this order.
                     valueProperty.Value = entry;
+                    // Only an input recalculates the product when it is set; a target property the
+                    // strategy keeps internal is calculated here.
+                    Product.Calculate(valueProperty);
                     // A variant is accepted when the acoustic value is at or below the user's
                     // limit. A flow that no variant satisfies keeps a null product in the result.
                     if (target.SelectionProperty.Value <= target.SelectionCriteriaValue)
@@ -314,7 +319,7 @@ namespace CYSADEX.ProductReplicator
                         // The product is cloned because the wrapper keeps changing Product on
                         // later variants. Storing Product itself would leave every entry pointing
                         // at the last variant.
-                        var data = new GenericProductData(ProductFactory.GetClonedProduct(Product));
+                        var data = new GenericProductData(ServiceLocator.Current.GetInstance<IProductFactory>().GetClonedProduct(Product));
                         // Every pair with the same flow is filled. For example, flows 200, 200,
                         // 350 give two entries for 200 that share one cloned product.
                         resultTemp.Where(r => r.First == entry).ToList().ForEach(r => r.Second = data);

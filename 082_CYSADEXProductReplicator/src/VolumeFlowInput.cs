@@ -8,6 +8,7 @@ using DevExpress.XtraEditors.DXErrorProvider;
 using DevExpress.XtraEditors;
 using CYSADEX.Common.Utils;
 using CYSADEX.Core;
+using ITechnicalProperty = CYSADEX.Business.Product.Objects.ITechnicalProperty;
 
 namespace CYSADEX.ProductReplicator
 {

@@ -818,7 +818,7 @@ namespace DevExpress.XtraEditors.DXErrorProvider
             if (rule == null) { rules.Remove(control); return; }
             bool isNew = !rules.ContainsKey(control);
             rules[control] = rule;
-            if (isNew) control.Validating += (s, e) => { if (ValidationMode == ValidationMode.Auto) Validate(control); };
+            if (isNew) control.Validating += (s, e) => { if (ValidationMode == ValidationMode.Auto && !Validate(control)) e.Cancel = true; };
         }
         public ValidationRule GetValidationRule(Control control) => rules.TryGetValue(control, out var r) ? r : null;
         public bool Validate()

@@ -239,7 +239,7 @@ namespace DevExpress.XtraEditors
             var e = new ConvertEditValueEventArgs(text);
             ParseEditValue?.Invoke(this, e);
             properties.RaiseParseEditValue(this, e);
-            if (e.Handled) return e.Value;
+            if (e.Handled || !Equals(e.Value, text)) return e.Value;
             return ConvertText(text);
         }
         protected virtual object ConvertText(string text)
@@ -297,6 +297,8 @@ namespace DevExpress.XtraEditors
         }
         protected TextBox TextBox => InnerControl as TextBox;
         public TextBox MaskBox => TextBox;
+        /// <summary>Text set in code is taken as typed: the editor parses it into its value.</summary>
+        public override string Text { get => base.Text; set { if (TextBox == null) base.Text = value; else TextBox.Text = value; } }
         protected internal override void OnPropertiesChanged()
         {
             if (TextBox != null)
@@ -1138,6 +1140,24 @@ namespace DevExpress.XtraEditors
         public DefaultBoolean AllowMdiBar { get; set; } = DefaultBoolean.Default;
         public string HtmlText { get => Text; set => Text = value; }
         protected override void OnLoad(EventArgs e) { if (IconOptions.Icon != null) Icon = IconOptions.Icon; base.OnLoad(e); }
+        /// <summary>
+        /// Mono leaves ContainerControl.Validate unimplemented (it reports success). As .NET does,
+        /// the control that holds the focus, and its containers, raise Validating; a cancelled
+        /// validation fails.
+        /// </summary>
+        public new bool Validate()
+        {
+            Control control = this;
+            while (control is ContainerControl container && container.ActiveControl != null) control = container.ActiveControl;
+            var onValidating = typeof(Control).GetMethod("OnValidating", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+            for (; control != null && control != this; control = control.Parent)
+            {
+                var e = new CancelEventArgs();
+                onValidating.Invoke(control, new object[] { e });
+                if (e.Cancel) return false;
+            }
+            return true;
+        }
     }
     public enum FormBorderEffect { Default, None, Shadow, Glow }
     public class FormIconOptions { public Icon Icon { get; set; } public Image Image { get; set; } public bool ShowIcon { get; set; } = true; }

@@ -173,6 +173,7 @@ Namespace Controls.ProjectTree
                                                Dim hvcClone As ProductItem = CType(hvcTuple.Item2.CreateSimilarTo(hvcProduct), ProductItem)
                                                hvcClone.AdjustQuantityInSet(hvcTuple.Item1)
                                                DataSource.Append(hvcClone)
+                                               AppendSingleNode(Nothing, hvcClone, False)
                                            End Sub)
                         ' The grid receives the whole data source once, after all clones have been
                         ' appended, rather than once per clone.
