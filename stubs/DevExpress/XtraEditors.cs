@@ -1158,6 +1158,8 @@ namespace DevExpress.XtraEditors
             }
             return true;
         }
+        // Mono disables a form that was shown before when it shows it again as a dialog; the dialog takes input, as on .NET.
+        protected override void OnVisibleChanged(EventArgs e) { if (Visible && Modal && !Enabled) Enabled = true; base.OnVisibleChanged(e); }
     }
     public enum FormBorderEffect { Default, None, Shadow, Glow }
     public class FormIconOptions { public Icon Icon { get; set; } public Image Image { get; set; } public bool ShowIcon { get; set; } = true; }

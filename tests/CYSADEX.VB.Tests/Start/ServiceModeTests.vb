@@ -1,0 +1,91 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports CommonServiceLocator
+Imports CYSADEX.Application
+Imports CYSADEX.Application.Forms
+Imports CYSADEX.Application.Service.v1.DataContracts
+Imports CYSADEX.Core
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports Xunit
+
+Namespace Start
+
+    ''' <summary>
+    ''' The program started with "service": Sub Main creates the service form, which opens its host
+    ''' on the pipe of its extension; the host hands each call of the service contract to the form.
+    ''' Mono opens the pipe but carries no call over it, so the test calls the contract on the form.
+    ''' A selection shows the main window as a dialog, which the product page's export button closes.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class ServiceModeTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.Service." & Guid.NewGuid().ToString("N"))
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+            Dim service = ServiceLocator.Current.GetInstance(Of IEnvironmentService)()
+            service.IsRunningAsService = True
+            service.ServicePipeExtension = Guid.NewGuid().ToString("N")
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Dim service = ServiceLocator.Current.GetInstance(Of IEnvironmentService)()
+            service.IsRunningAsService = False
+            service.ServicePipeExtension = String.Empty
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        <Fact>
+        Public Sub TheServiceForm_GivesItsClientTheProductChosenInTheMainWindow_AndShutsDown()
+            Using form = CreateServiceForm(), exporter As New Timer With {.Interval = 200}
+                AddHandler exporter.Tick, Sub()
+                                              For Each main In System.Windows.Forms.Application.OpenForms.OfType(Of MainForm)().Where(Function(f) f.Modal).ToList()
+                                                  Dim button = main.Controls.Find("ExportToClientButton", True).OfType(Of DevExpress.XtraEditors.SimpleButton)().FirstOrDefault(Function(b) b.Visible)
+                                                  button?.PerformClick()
+                                              Next
+                                          End Sub
+                form.Show()
+                Dim client = DirectCast(form, Service.v1.ICysadexService)
+                Assert.Contains("AGS-2014", client.GetSupportedProducts().Entries.Select(Function(e) e.InternalSeries))
+                exporter.Start()
+
+                Dim result = client.SelectProduct(IntPtr.Zero, "AGS-2014")
+
+                Assert.Equal("AGS/400x200", result.DisplayOrdercode)
+                Assert.Equal("AGS-2014", result.InternalSeries)
+                ' The air grille has no VDI geometry: the result says so.
+                Assert.Equal(ServiceResultState.VDI_GEO_ERROR, result.State)
+                Assert.Equal(ServiceResultState.UnknownEnumeration, client.SelectProduct(IntPtr.Zero, "NO-SUCH-SERIES").State)
+
+                ' Shutdown closes the host and the service form after its reply has gone.
+                client.Shutdown()
+                Dim until = DateTime.Now.AddSeconds(20)
+                Do While Not form.IsDisposed AndAlso DateTime.Now < until
+                    System.Windows.Forms.Application.DoEvents()
+                    Threading.Thread.Sleep(50)
+                Loop
+                Assert.True(form.IsDisposed)
+            End Using
+        End Sub
+
+        ''' <summary>The service form as Sub Main creates it, with the main window's creator.</summary>
+        Private Shared Function CreateServiceForm() As Form
+            Dim formType = GetType(MainForm).Assembly.GetType("CYSADEX.Application.Forms.CysadexServiceForm")
+            Dim creator = [Delegate].CreateDelegate(formType.GetNestedType("CreateMainForm", BindingFlags.NonPublic), GetType(ServiceModeTests).GetMethod(NameOf(NewMainForm), BindingFlags.Static Or BindingFlags.NonPublic))
+            Return DirectCast(Activator.CreateInstance(formType, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, {creator, False}, Nothing), Form)
+        End Function
+
+        Private Shared Function NewMainForm() As MainForm
+            Return New MainForm()
+        End Function
+
+    End Class
+
+End Namespace
