@@ -443,6 +443,22 @@ Imports CYSADEX.Core.Extensions
         Damping_dB = Decibel
         WattPerSquareMeter = CoolLoad
         PerHour = AirChangeRate
+        ' Names of the air-water room wizard (074).
+        metre = DistanceMeter
+        lengthMeter = DistanceMeter
+        eUnitNoUnitSpecified = DistanceMeter
+        eUnitNumber = Number
+        Rows = RasterUnit
+        Temp_K = TemperatureRelativ
+        TempDifference = TemperatureAbsolute
+        Heating = Power
+        UnitCoolingPower = Power
+        PowerPerLength = CoolLoad
+        dather = Decibel
+        MeterPerHour = AirVolumeflowRoom
+        FlowVolume = AirVolumeflowDiffuser
+        PressureKPA = WaterPressureDrop
+        SoundPressureLevel = SoundPowerLevel
     End Enum
 
 #End Region

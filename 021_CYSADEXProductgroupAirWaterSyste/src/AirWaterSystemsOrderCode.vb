@@ -408,11 +408,11 @@ Public Class AirWaterSystemsOrderCode
 
     ''' <summary>
     ''' The size part reads total length x nominal length in mm, e.g. "1500x1200"; a single value is
-    ''' both.
+    ''' both; what follows a "-" (a generic beam's "1500-600-158") is no length.
     ''' </summary>
     Private ReadOnly Property Lengths As String()
         Get
-            Dim values = Part(eOrderCodePart.SOCKET).Split("x"c)
+            Dim values = Part(eOrderCodePart.SOCKET).Split("-"c)(0).Split("x"c)
             Return {values(0), values(values.Length - 1)}
         End Get
     End Property

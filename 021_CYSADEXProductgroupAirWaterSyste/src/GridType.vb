@@ -6,4 +6,9 @@ Public Enum GridType
 
     ArrangementRaster
     CeilingRaster
+    DeckenRaster = CeilingRaster
+    Grid625
+    KdSANoGrid
+    FourWay
+    TwoWay
 End Enum

@@ -95,6 +95,8 @@ Public Module Zalnero
 		Discontinuous = Discrete
 		cl_TXSlot = Discrete
 		cl_TXActiveSlot = Continuous
+		Linear = Continuous
+		Slot_asterisk = Discrete
 	End Enum
 
 	''' <summary> Identifies if the outlet is punctual or slot (e.g. VSD has outlet type slot) </summary>
@@ -158,6 +160,8 @@ Public Module Zalnero
 		Grid = FreeRaster
 		ShiftedGrid = ChannelCeiling
 		APPROXIMATE = Undefined
+		kein_raster = NoRaster
+		nicht_umlaufendes_hindernis = FreeRaster
 	End Enum
 
 	''' <summary> Identifies the blow out direction </summary>

@@ -57,6 +57,7 @@ Public Enum PriceType
     MaterialPurchase = Complete
     GrossList = Complete
     Customer = Complete
+    UnitNetPrice = Complete
 End Enum
 
 ''' <summary>

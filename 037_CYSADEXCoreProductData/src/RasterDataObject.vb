@@ -21,6 +21,9 @@ Public Class RasterDataObject
 		Round = Square
 		Quadratic = Square
 		RECT_DIFFUSER = Square
+		quadratisch = Square
+		rechteckig = Slot
+		Rectangle = Slot
 	End Enum
 
 	<DataMember>
@@ -294,10 +297,10 @@ Public Class RasterDataObject
 
 	Public Property Types As Tools.Zalnero.eRaster()
 		Get
-			Return _Types
+			Return _Types?.Select(Function(t) CType(t, Tools.Zalnero.eRaster)).ToArray()
 		End Get
 		Set(value As Tools.Zalnero.eRaster())
-			_Types = value
+			_Types = value?.Select(Function(t) CInt(t)).ToArray()
 			CalculateRasterOffsets()
 		End Set
 	End Property

@@ -18,6 +18,9 @@ using CYSADEX.Productgroup.AirWaterSystems;
 #if PRODUCTGROUP_AIRWATERSYSTEMSEXT
 using CYSADEX.Productgroup.AirWaterSystemsExt;
 #endif
+#if PRODUCTGROUP_AIRWATERSYSTEMS_WIZARDS
+using CYSADEX.Productgroup.AirWaterSystems.Wizards;
+#endif
 #if PRODUCTGROUP_DISPLACEMENTFLOWDIFFUSER
 using CYSADEX.Productgroup.DisplacementFlowDiffuser;
 #endif
@@ -261,6 +264,9 @@ namespace CYSADEX.Core.Unity.Container
 #endif
 #if PRODUCTGROUP_AIRDIFFUSER_WIZARDS
             container.RegisterType(typeof(IWizard), typeof(AirDiffuserWizard), "AirDiffusers", new InjectionProperty("Name", "AirDiffusers"), new InjectionProperty("Title", "Air Diffusers Room Wizard"));
+#endif
+#if PRODUCTGROUP_AIRWATERSYSTEMS_WIZARDS
+            container.RegisterType(typeof(IWizard), typeof(AirWaterSystemsWizard), "AirWaterSystems", new InjectionProperty("Name", "AirWaterSystems"), new InjectionProperty("Title", "Air-Water Systems Room Wizard"));
 #endif
 
             // WizardProvider is registered as an IWizard under JalleDor; its Name and Title

@@ -128,7 +128,7 @@ Partial Public Class AirWaterSystemsAirPropertyControl
 
     End Sub
 
-    Public Sub UpdateValues(airVolumeFlow As Double?, airChangeRate As Double?)
+    Public Sub UpdateValues(Optional airVolumeFlow As Double? = Nothing, Optional airChangeRate As Double? = Nothing)
 
         ' Volume flow wins if both are given. Neither given throws. Properties and bindings
         ' are not updated here.
@@ -244,8 +244,8 @@ Partial Public Class AirWaterSystemsAirPropertyControl
     Public Sub UpdateValues(airVolumeFlow As MinMaxValue, airChangeRate As MinMaxValue)
 
         ' Properties are set first so the WriteValue calls below push these values.
-        AirVolumeFlow = airVolumeFlow.Value
-        AirChangeRate = airChangeRate.Value
+        Me.AirVolumeFlow = airVolumeFlow.Value
+        Me.AirChangeRate = airChangeRate.Value
 
         airVolumFlowInputControl.MinValue = airVolumeFlow.MinValue
         airVolumFlowInputControl.MaxValue = airVolumeFlow.MaxValue
@@ -289,7 +289,7 @@ Partial Public Class AirWaterSystemsAirPropertyControl
 
         ' Clamp the current value into the new range. A zero room volume gives 0..0 and sets
         ' the value to 0.
-        airVolumFlowInputControl.InternalValue = Math.Max(minVolumeFlow, Math.Min(maxVolumeFlow, airVolumFlowInputControl.InternalValue))
+        airVolumFlowInputControl.InternalValue = System.Math.Max(minVolumeFlow, System.Math.Min(maxVolumeFlow, airVolumFlowInputControl.InternalValue))
 
         ' Listeners are told only when the air change rate is the selected mode.
         If Not IsAirVolumeFlow Then

@@ -186,7 +186,7 @@ Public Class AirWaterSystemsWizardData
         End If
 
         ' The product is always built in SI, whatever unit system the user has chosen.
-        Dim AirWaterSystems = ProductFactory.GetProduct(AirWaterSystemsRoomWizardData.SelectedResult.ProductData, CYSADEXGlobalization.CYSADEXSystemOfUnits.SI)
+        Dim AirWaterSystems = ServiceLocator.Current.GetInstance(Of IProductFactory)().GetProduct(AirWaterSystemsRoomWizardData.SelectedResult.ProductData, systemOfUnits:=CYSADEXGlobalization.CYSADEXSystemOfUnits.SI)
 
         Dim AirWaterSystemsVents As IProductData = New GenericProductData(AirWaterSystems) With {.WizardData = AirWaterSystemsRoomWizardData}
         ' The quantity comes from QTYHidden on the selected result.

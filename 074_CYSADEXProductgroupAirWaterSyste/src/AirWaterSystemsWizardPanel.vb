@@ -97,14 +97,14 @@ Public Class AirWaterSystemsWizardPanel
             If AirWaterSystemsRoomWizardData IsNot Nothing Then
                 ' Captured after _ControlsInitialized is set. UpdateResultPage uses these two
                 ' values to refocus the previously chosen product once the grid is first filled.
-                _reloadedOrdercode = CType(AirWaterSystemsRoomWizardData.OrderCode, Ordercode).ToString()
+                _reloadedOrdercode = CType(AirWaterSystemsRoomWizardData.OrderCode, Tools.OrderCode.Ordercode).ToString()
                 _reloadedQuantity = _wizardData.Number.ToString()
             End If
         End If
     End Sub
 
     Private Sub InitializeLayoutControl()
-        LoopControls(Of DevExpress.XtraLayout.LayoutControl)(Me, Sub(ctl)
+        Me.LoopControls(Of DevExpress.XtraLayout.LayoutControl)(Sub(ctl)
                                                                   ctl.AllowCustomizationMenu = False
                                                               End Sub)
     End Sub
@@ -868,7 +868,7 @@ Public Class AirWaterSystemsWizardPanel
         filterImageList.Images.Clear()
 
         If dt.Rows.Count > 0 Then
-            filterImageList.ImageSize = New Drawing.Size(160, 160)
+            filterImageList.ImageSize = New System.Drawing.Size(160, 160)
 
             For Each thumb As KeyValuePair(Of String, Image) In GetThumbs(GetDistinctSeries(dt))
                 filterImageList.Images.Add(thumb.Key, thumb.Value)
@@ -1024,7 +1024,7 @@ Public Class AirWaterSystemsWizardPanel
 		' The width follows the translated text, so longer translations are not clipped.
 		filterLabel.Width = filterLabel.CalcBestSize().Width()
 
-		filterGalleryComboEdit.FixedImageSize = New Drawing.Size(160, 120)
+		filterGalleryComboEdit.FixedImageSize = New System.Drawing.Size(160, 120)
 
 		countLabel.Text = language.Translate("Products displayed per Series") & ":"
 		countLabel.Width = countLabel.CalcBestSize().Width()
@@ -1103,7 +1103,7 @@ Public Class AirWaterSystemsWizardPanel
 
             ' A missing or empty media collection clears the picture instead of keeping the
             ' previous product's image.
-            control.Image = If(mediaCollection Is Nothing OrElse mediaCollection.Count <= 0, Nothing, mediaCollection(0).GetCustomImage(New Size(control.Width, control.Height)))
+            control.Image = If(mediaCollection Is Nothing OrElse mediaCollection.Count <= 0, Nothing, New CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb().ConvertToBitmap(mediaCollection(0).GetCustomImage(New Global.SkiaSharp.SKSize(control.Width, control.Height))))
 
             control.Tag = photoKey & serie
             control.Invalidate()

@@ -185,7 +185,7 @@ Public Class ArrangementControl2
     ''' exist for WriteValue.
     ''' </summary>
     Private Sub OnOrientationRadioIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles orientationRadioGroup.SelectedIndexChanged
-        Me.DataBindings("Orientation").WriteValue()
+        Me.DataBindings("Orientation")?.WriteValue()
         If IsInitOrientation Then
             IsInitOrientation = False
         Else
@@ -197,7 +197,7 @@ Public Class ArrangementControl2
     ''' The first change is not reported. A binding named "Spreading" must exist for WriteValue.
     ''' </summary>
     Private Sub OnSpreadingRadioIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles spreadingRadioGroup.SelectedIndexChanged
-        Me.DataBindings("Spreading").WriteValue()
+        Me.DataBindings("Spreading")?.WriteValue()
         If IsInitSpreading Then
             IsInitSpreading = False
         Else

@@ -615,10 +615,10 @@ Public Class ArrangementWithGridControl
         ' Math.Max keeps the maximum at or above the minimum of 1. Example: if
         ' ElementsInWidth.MaxValue is 0, the range becomes 1 to 1.
         Me.numberOfInWidthInputControl.MinValue = 1
-        Me.numberOfInWidthInputControl.MaxValue = Math.Max(1, outletData.ElementsInWidth.MaxValue)
+        Me.numberOfInWidthInputControl.MaxValue = System.Math.Max(1, outletData.ElementsInWidth.MaxValue)
 
         Me.numberOfRowsInWidthInputControl.MinValue = 1
-        Me.numberOfRowsInWidthInputControl.MaxValue = Math.Max(1, outletData.ElementsInWidth.MaxValue)
+        Me.numberOfRowsInWidthInputControl.MaxValue = System.Math.Max(1, outletData.ElementsInWidth.MaxValue)
 
         Me.rasterInWidthInputControl.MinValue = outletData.SpacingInX.MinValue
         Me.rasterInWidthInputControl.MaxValue = outletData.SpacingInX.MaxValue
@@ -629,10 +629,10 @@ Public Class ArrangementWithGridControl
         Me.spacingBInputControl.InternalValue = outletData.B.Value
 
         Me.numberOfInLengthInputControl.MinValue = 1
-        Me.numberOfInLengthInputControl.MaxValue = Math.Max(1, outletData.ElementsInLength.MaxValue)
+        Me.numberOfInLengthInputControl.MaxValue = System.Math.Max(1, outletData.ElementsInLength.MaxValue)
 
         Me.numberOfRowsInLengthInputControl.MinValue = 1
-        Me.numberOfRowsInLengthInputControl.MaxValue = Math.Max(1, outletData.ElementsInLength.MaxValue)
+        Me.numberOfRowsInLengthInputControl.MaxValue = System.Math.Max(1, outletData.ElementsInLength.MaxValue)
 
         Me.rasterInLengthInputControl.MinValue = outletData.SpacingInY.MinValue
         Me.rasterInLengthInputControl.MaxValue = outletData.SpacingInY.MaxValue
@@ -679,7 +679,7 @@ Public Class ArrangementWithGridControl
     ''' with max 3 becomes 3; value 0 with min 1 stays 0.
     ''' </summary>
     Private Shared Sub AdjustMinMaxValueForControl(ByVal inputControl As InputControl)
-        inputControl.InternalValue = Math.Min(inputControl.InternalValue, inputControl.MaxValue)
+        inputControl.InternalValue = System.Math.Min(inputControl.InternalValue, inputControl.MaxValue)
 
     End Sub
 

@@ -270,7 +270,7 @@ Public Class ArrangementWithGridControl2
         ' Every DataBindings("...") lookup in this class needs a binding for that exact property
         ' name on this control. Without one, the indexer returns Nothing and WriteValue fails.
         ' Renaming a bound property means changing these strings too.
-        Me.DataBindings("IsSymmetric").WriteValue()
+        Me.DataBindings("IsSymmetric")?.WriteValue()
 
         Me.UpdateControls()
 
@@ -661,10 +661,10 @@ Public Class ArrangementWithGridControl2
         ' Math.Max keeps the maximum from falling below the fixed minimum of 1. For example, an
         ' ElementsInWidth.MaxValue of 0 gives a range of 1 to 1. Counts and rows in one direction
         ' share the same maximum.
-        numberOfInWidthInputControl.MaxValue = Math.Max(1, arrangementData.ElementsInWidth.MaxValue)
+        numberOfInWidthInputControl.MaxValue = System.Math.Max(1, arrangementData.ElementsInWidth.MaxValue)
 
         numberOfRowsInWidthInputControl.MinValue = 1
-        numberOfRowsInWidthInputControl.MaxValue = Math.Max(1, arrangementData.ElementsInWidth.MaxValue)
+        numberOfRowsInWidthInputControl.MaxValue = System.Math.Max(1, arrangementData.ElementsInWidth.MaxValue)
 
         rasterInWidthInputControl.MinValue = arrangementData.SpacingInX.MinValue
         rasterInWidthInputControl.MaxValue = arrangementData.SpacingInX.MaxValue
@@ -673,10 +673,10 @@ Public Class ArrangementWithGridControl2
         spacingBInputControl.InternalValue = arrangementData.B.Value
 
         numberOfInLengthInputControl.MinValue = 1
-        numberOfInLengthInputControl.MaxValue = Math.Max(1, arrangementData.ElementsInLength.MaxValue)
+        numberOfInLengthInputControl.MaxValue = System.Math.Max(1, arrangementData.ElementsInLength.MaxValue)
 
         numberOfRowsInLengthInputControl.MinValue = 1
-        numberOfRowsInLengthInputControl.MaxValue = Math.Max(1, arrangementData.ElementsInLength.MaxValue)
+        numberOfRowsInLengthInputControl.MaxValue = System.Math.Max(1, arrangementData.ElementsInLength.MaxValue)
 
         rasterInLengthInputControl.MinValue = arrangementData.SpacingInY.MinValue
         rasterInLengthInputControl.MaxValue = arrangementData.SpacingInY.MaxValue
@@ -725,7 +725,7 @@ Public Class ArrangementWithGridControl2
     ''' Applies the upper bound only.
     ''' </summary>
     Private Shared Sub AdjustMinMaxValueForControl(ByVal inputControl As InputControl)
-        inputControl.InternalValue = Math.Min(inputControl.InternalValue, inputControl.MaxValue)
+        inputControl.InternalValue = System.Math.Min(inputControl.InternalValue, inputControl.MaxValue)
     End Sub
 
     ''' <summary>

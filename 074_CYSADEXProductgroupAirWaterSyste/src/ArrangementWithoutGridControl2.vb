@@ -197,7 +197,7 @@ Public Class ArrangementWithoutGridControl2
         IsSymmetric = isSymmetricCheckEdit.CheckState = CheckState.Checked
         ' IsSymmetric is assigned before WriteValue so that the binding pushes the new state, not
         ' the old one. This needs a binding on the IsSymmetric property.
-        DataBindings("IsSymmetric").WriteValue()
+        DataBindings("IsSymmetric")?.WriteValue()
         ' Refresh the distance controls before notifying, so listeners see X1 and Y1 already
         ' locked or unlocked.
         UpdateControls()
@@ -502,15 +502,15 @@ Public Class ArrangementWithoutGridControl2
         Me.numberOfInWidthInputControl.MinValue = 1
         ' Math.Max keeps the maximum at or above the fixed minimum of 1. For example, a data
         ' maximum of 0 still allows exactly one element.
-        Me.numberOfInWidthInputControl.MaxValue = Math.Max(1, arrangementData.ElementsInWidth.MaxValue)
+        Me.numberOfInWidthInputControl.MaxValue = System.Math.Max(1, arrangementData.ElementsInWidth.MaxValue)
 
         Me.numberOfRowsInWidthInputControl.MinValue = 1
-        Me.numberOfRowsInWidthInputControl.MaxValue = Math.Max(1, arrangementData.ElementsInWidth.MaxValue)
+        Me.numberOfRowsInWidthInputControl.MaxValue = System.Math.Max(1, arrangementData.ElementsInWidth.MaxValue)
 
         Me.spacingBInputControl.MinValue = arrangementData.SpacingInX.MinValue
         ' Only the maximum is lifted to at least 1; the data minimum is used as is. With a data
         ' range of 1.2 to 0.8, the control gets 1.2 to 1.
-        Me.spacingBInputControl.MaxValue = Math.Max(1, arrangementData.SpacingInX.MaxValue)
+        Me.spacingBInputControl.MaxValue = System.Math.Max(1, arrangementData.SpacingInX.MaxValue)
 
         ' The front-length minimum is fixed at 1, replacing the designer value of 0.
         Me.frontLengthInWidthInputControl.MinValue = 1
@@ -520,13 +520,13 @@ Public Class ArrangementWithoutGridControl2
 
         ' Length
         Me.numberOfInLengthInputControl.MinValue = 1
-        Me.numberOfInLengthInputControl.MaxValue = Math.Max(1, arrangementData.ElementsInLength.MaxValue)
+        Me.numberOfInLengthInputControl.MaxValue = System.Math.Max(1, arrangementData.ElementsInLength.MaxValue)
 
         Me.numberOfRowsInLengthInputControl.MinValue = 1
-        Me.numberOfRowsInLengthInputControl.MaxValue = Math.Max(1, arrangementData.ElementsInLength.MaxValue)
+        Me.numberOfRowsInLengthInputControl.MaxValue = System.Math.Max(1, arrangementData.ElementsInLength.MaxValue)
 
         Me.spacingAInputControl.MinValue = arrangementData.SpacingInY.MinValue
-        Me.spacingAInputControl.MaxValue = Math.Max(1, arrangementData.SpacingInY.MaxValue)
+        Me.spacingAInputControl.MaxValue = System.Math.Max(1, arrangementData.SpacingInY.MaxValue)
 
         Me.frontLengthInLengthInputControl.MinValue = 1
         Me.frontLengthInLengthInputControl.MaxValue = arrangementData.Length.Value
@@ -574,7 +574,7 @@ Public Class ArrangementWithoutGridControl2
     ''' a maximum of 4.5 becomes 4.5, while 0.5 with a minimum of 1 stays 0.5.
     ''' </summary>
     Private Shared Sub AdjustMinMaxValueForControl(inputControl As Core.Forms.InputControl)
-        inputControl.InternalValue = Math.Min(inputControl.InternalValue, inputControl.MaxValue)
+        inputControl.InternalValue = System.Math.Min(inputControl.InternalValue, inputControl.MaxValue)
     End Sub
 
     ''' <summary>

@@ -96,7 +96,7 @@ Public Class RoomMeasurementsControl
     Private Sub UpdateRanges()
         If Not SkipRangeValidation Then
             widthInputControl.MaxValue = RoomLength
-            widthInputControl.InternalValue = Math.Min(widthInputControl.MaxValue, widthInputControl.InternalValue)
+            widthInputControl.InternalValue = System.Math.Min(widthInputControl.MaxValue, widthInputControl.InternalValue)
         End If
     End Sub
 End Class

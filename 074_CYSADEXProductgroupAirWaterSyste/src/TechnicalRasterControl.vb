@@ -33,7 +33,7 @@ Public Class TechnicalRasterControl
 
         'Grid Ceiling is used .
         If airDiffuserWizardData.GridCeilingSystemData.WithGridCeilingSystem = True Then
-            bitmap = Tools.Drawing.DrawingTools.GetDiffusersArrangementPicture(commonOutletArrangementData, width, height, Me.Font, False, False, False)
+            bitmap = DrawingTools.GetDiffusersArrangementPicture(commonOutletArrangementData, width, height, Me.Font, False, False, False)
             Me.PictureEdit1.Image = bitmap
             Me.PictureEdit1.Properties.SizeMode = DevExpress.XtraEditors.Controls.PictureSizeMode.Zoom
 

@@ -377,9 +377,9 @@ Public Class WizardResults
         Dim lastSerie As String = String.Empty
         Dim newPos As Integer = 0
         Dim dataView As DataView = dataTable.DefaultView
-        ' The sort name must match the column name exactly, including its CR LF. The sort
+        ' The sort name must match the column name exactly, including its line break. The sort
         ' stays on DefaultView, so views bound to it show this order.
-        dataView.Sort = "Serie ASC, QTYHidden ASC, LWA" & vbCr & vbLf & "[dB(A)] ASC"
+        dataView.Sort = "Serie ASC, QTYHidden ASC, LWA" & Environment.NewLine & "[dB(A)] ASC"
 
         For i As Integer = 0 To dataView.Count - 1
 

@@ -28,7 +28,7 @@ Public Class ZoomCeiling
         End If
         Me.CenterToParent()
         Me.FormBorderStyle = FormBorderStyle.Sizable
-        Me.MinimumSize = New Drawing.Size(200, 300)
+        Me.MinimumSize = New System.Drawing.Size(200, 300)
         ' rahmen und Größe
         Me.Name = "ZoomCeiling"
         Me.Text = translatingService.Translate("Outlet arrangement")
@@ -49,7 +49,7 @@ Public Class ZoomCeiling
             With pbtClose
                 .Parent = picRoom
                 .Text = translatingService.Translate("Close")
-                .Size = New Drawing.Size(85, 30)
+                .Size = New System.Drawing.Size(85, 30)
                 ' The button is placed from the parent's size at creation time. The anchor
                 ' keeps it at the bottom right after resizing.
                 .Left = .Parent.Width - .Width - 3

@@ -1066,17 +1066,17 @@ Public Module AirWaterSystemsRoomWizardCalculations
                                                                     ' eHeaders.
                                                                     ReDim sRow(dResultTable.Columns.Count - 1)
                                                                     sRow(AirWaterSystem.eHeaders.Index) = nResultCount.ToString
-                                                                    sRow(AirWaterSystem.eHeaders.Amount) = String. _
+                                                                    sRow(AirWaterSystem.eHeaders.QTY) = String. _
                                                                              Format("{0} ({1}x{2})", nQty, iB, iA)
                                                                     sRow(AirWaterSystem.eHeaders.Ordercode) = sOrderCode
-                                                                    sRow(AirWaterSystem.eHeaders.Orientation) = CInt(.Orientation).ToString
+                                                                    sRow(AirWaterSystem.eHeaders.OrientationNo) = CInt(.Orientation).ToString
                                                                     If .Orientation = eOrientation.Lengthwise Then
-                                                                        sRow(AirWaterSystem.eHeaders.Orientationtext) = translationService.Translate("Lengthwise")
+                                                                        sRow(AirWaterSystem.eHeaders.Orientation) = translationService.Translate("Lengthwise")
                                                                     ElseIf .Orientation = eOrientation.Widthwise Then
-                                                                        sRow(AirWaterSystem.eHeaders.Orientationtext) = translationService.Translate("Widthwise")
+                                                                        sRow(AirWaterSystem.eHeaders.Orientation) = translationService.Translate("Widthwise")
                                                                     End If
-                                                                    sRow(AirWaterSystem.eHeaders.OutletType) = CInt(.OutletType).ToString
-                                                                    sRow(AirWaterSystem.eHeaders.L) = units.DisplayValue(.ActiveL.Value, clsUnits.eUnit.Length)
+                                                                    sRow(AirWaterSystem.eHeaders.OutletTypeNo) = CInt(.OutletType).ToString
+                                                                    sRow(AirWaterSystem.eHeaders.ActiveL) = units.DisplayValue(.ActiveL.Value, clsUnits.eUnit.Length)
                                                                     ' A and B are written in room terms. When nOrientL1
                                                                     ' was toggled by a bar swap, the two values are
                                                                     ' swapped back here.
@@ -1088,38 +1088,38 @@ Public Module AirWaterSystemsRoomWizardCalculations
                                                                         units.DisplayValue(If(
                                                                         nOrientL1 = eOrientation.Widthwise Or .SlotType = eSlotType.Slotted,
                                                                         dB, dA), clsUnits.eUnit.Length)
-                                                                    sRow(AirWaterSystem.eHeaders.PrimaryAirVolumeFlow) = units.DisplayValue(dVAir, clsUnits.eUnit.VolumeFlow)
-                                                                    sRow(AirWaterSystem.eHeaders.CoolingWaterVolumeFlow) = units.DisplayValue(dVWCool, clsUnits.eUnit.WaterVolumeFlow)
+                                                                    sRow(AirWaterSystem.eHeaders.V) = units.DisplayValue(dVAir, clsUnits.eUnit.VolumeFlow)
+                                                                    sRow(AirWaterSystem.eHeaders.coolVw) = units.DisplayValue(dVWCool, clsUnits.eUnit.WaterVolumeFlow)
                                                                     ' Capacities are shown with their sign flipped.
-                                                                    sRow(AirWaterSystem.eHeaders.CoolingWaterThermalCapacity) = units.DisplayValue(-1 * dQWCool, clsUnits.eUnit.Power)
-                                                                    sRow(AirWaterSystem.eHeaders.CoolingTotalThermalCapacity) =
+                                                                    sRow(AirWaterSystem.eHeaders.coolQsec) = units.DisplayValue(-1 * dQWCool, clsUnits.eUnit.Power)
+                                                                    sRow(AirWaterSystem.eHeaders.coolQges) =
                                                                         units.DisplayValue(-1 * (dQWCool + dQAirCool), clsUnits.eUnit.Power)
-                                                                    sRow(AirWaterSystem.eHeaders.CoolingWaterReturnTemperature) _
+                                                                    sRow(AirWaterSystem.eHeaders.coolTwr) _
                                                                         = units.DisplayValue(dTWRetCool, clsUnits.eUnit.Temperature)
-                                                                    sRow(AirWaterSystem.eHeaders.CoolingDeltaPW) = units.DisplayValue(dDPWCool, clsUnits.eUnit.WaterPressure)
-                                                                    sRow(AirWaterSystem.eHeaders.HeatingWaterVolumeFlow) = units.DisplayValue(dVWHeat, clsUnits.eUnit.WaterVolumeFlow)
-                                                                    sRow(AirWaterSystem.eHeaders.HeatingWaterThermalCapacity) = units.DisplayValue(-1 * dQWHeat, clsUnits.eUnit.Power)
-                                                                    sRow(AirWaterSystem.eHeaders.HeatingTotalThermalCapacity) = units.DisplayValue(-1 * (dQWHeat + dQAirHeat), clsUnits.eUnit.Power)
-                                                                    sRow(AirWaterSystem.eHeaders.HeatingWaterReturnTemperature) _
+                                                                    sRow(AirWaterSystem.eHeaders.coolDpW) = units.DisplayValue(dDPWCool, clsUnits.eUnit.WaterPressure)
+                                                                    sRow(AirWaterSystem.eHeaders.heatVw) = units.DisplayValue(dVWHeat, clsUnits.eUnit.WaterVolumeFlow)
+                                                                    sRow(AirWaterSystem.eHeaders.heatQsec) = units.DisplayValue(-1 * dQWHeat, clsUnits.eUnit.Power)
+                                                                    sRow(AirWaterSystem.eHeaders.heatQges) = units.DisplayValue(-1 * (dQWHeat + dQAirHeat), clsUnits.eUnit.Power)
+                                                                    sRow(AirWaterSystem.eHeaders.heatTwr) _
                                                                         = units.DisplayValue(dTWRetHeat, clsUnits.eUnit.Temperature)
-                                                                    sRow(AirWaterSystem.eHeaders.HeatingDeltaPW) = units.DisplayValue(dDPWHeat, clsUnits.eUnit.WaterPressure)
-                                                                    sRow(AirWaterSystem.eHeaders.DifferenceTAtL) = units.DisplayValue(dDTL, clsUnits.eUnit.AirTempDiff2)
-                                                                    sRow(AirWaterSystem.eHeaders.VelocityL) = units.DisplayValue(dVL, clsUnits.eUnit.Velocity3)
-                                                                    sRow(AirWaterSystem.eHeaders.DifferenceTAtH1) = units.DisplayValue(dDTH1, clsUnits.eUnit.AirTempDiff2)
-                                                                    sRow(AirWaterSystem.eHeaders.VelocityH1) = units.DisplayValue(dVH1, clsUnits.eUnit.Velocity3)
-                                                                    sRow(AirWaterSystem.eHeaders.OverallSoundPowerLevel) = units.DisplayValue(dLWA, clsUnits.eUnit.SoundPowerLevel)
-                                                                    sRow(AirWaterSystem.eHeaders.PressureDrop) = units.DisplayValue(dDPtot, clsUnits.eUnit.Pressure)
+                                                                    sRow(AirWaterSystem.eHeaders.heatDpW) = units.DisplayValue(dDPWHeat, clsUnits.eUnit.WaterPressure)
+                                                                    sRow(AirWaterSystem.eHeaders.dtL) = units.DisplayValue(dDTL, clsUnits.eUnit.AirTempDiff2)
+                                                                    sRow(AirWaterSystem.eHeaders.vL) = units.DisplayValue(dVL, clsUnits.eUnit.Velocity3)
+                                                                    sRow(AirWaterSystem.eHeaders.dtH1) = units.DisplayValue(dDTH1, clsUnits.eUnit.AirTempDiff2)
+                                                                    sRow(AirWaterSystem.eHeaders.vH1) = units.DisplayValue(dVH1, clsUnits.eUnit.Velocity3)
+                                                                    sRow(AirWaterSystem.eHeaders.LWA) = units.DisplayValue(dLWA, clsUnits.eUnit.SoundPowerLevel)
+                                                                    sRow(AirWaterSystem.eHeaders.dp) = units.DisplayValue(dDPtot, clsUnits.eUnit.Pressure)
                                                                     sRow(AirWaterSystem.eHeaders.UnitPrice) = String.Empty
                                                                     sRow(AirWaterSystem.eHeaders.TotalPrice) = String.Empty
-                                                                    sRow(AirWaterSystem.eHeaders.LBH) = iA
-                                                                    sRow(AirWaterSystem.eHeaders.LBV) = iB
+                                                                    sRow(AirWaterSystem.eHeaders.ElementsInLength) = iA
+                                                                    sRow(AirWaterSystem.eHeaders.ElementsInWidth) = iB
                                                                     sRow(AirWaterSystem.eHeaders.Serie) = sSerie
-                                                                    sRow(AirWaterSystem.eHeaders.Size) = nNominalLength
-                                                                    sRow(AirWaterSystem.eHeaders.Number) = nQty.ToString
+                                                                    sRow(AirWaterSystem.eHeaders.LengthN) = nNominalLength
+                                                                    sRow(AirWaterSystem.eHeaders.QTYHidden) = nQty.ToString
                                                                     ' Rows that agree in series, quantity, nozzle
                                                                     ' restriction, spacing A and displayed length share
                                                                     ' one key and collapse into one entry.
-                                                                    sRow(AirWaterSystem.eHeaders.RowKey) = String.Format("{0}_{1:000}_{2}_{3}_{4}_{5}", sSerie, nQty, sRestriction, AirWaterSystem.eHeaders.Orientation, dA, sRow(AirWaterSystem.eHeaders.L))
+                                                                    sRow(AirWaterSystem.eHeaders.Key) = String.Format("{0}_{1:000}_{2}_{3}_{4}_{5}", sSerie, nQty, sRestriction, AirWaterSystem.eHeaders.OrientationNo, dA, sRow(AirWaterSystem.eHeaders.ActiveL))
 
                                                                 End With
 
@@ -1133,25 +1133,25 @@ Public Module AirWaterSystemsRoomWizardCalculations
                                                                 ' velocity at H1 is kept. The stored row keeps its
                                                                 ' original index, and the result count does not
                                                                 ' rise.
-                                                                If stlResults.ContainsKey(sRow(AirWaterSystem.eHeaders.RowKey)) Then
+                                                                If stlResults.ContainsKey(sRow(AirWaterSystem.eHeaders.Key)) Then
                                                                     ' The comparison parses the display strings, so it
                                                                     ' depends on the unit rounding and the current
                                                                     ' culture.
-                                                                    If CDbl(stlResults(sRow(AirWaterSystem.eHeaders.RowKey))(AirWaterSystem.eHeaders.VelocityH1)) > CDbl(sRow(AirWaterSystem.eHeaders.VelocityH1)) Then
-                                                                        sRow(AirWaterSystem.eHeaders.Index) = stlResults(sRow(AirWaterSystem.eHeaders.RowKey))(AirWaterSystem.eHeaders.Index)
-                                                                        stlResults(sRow(AirWaterSystem.eHeaders.RowKey)) = sRow
+                                                                    If CDbl(stlResults(sRow(AirWaterSystem.eHeaders.Key))(AirWaterSystem.eHeaders.vH1)) > CDbl(sRow(AirWaterSystem.eHeaders.vH1)) Then
+                                                                        sRow(AirWaterSystem.eHeaders.Index) = stlResults(sRow(AirWaterSystem.eHeaders.Key))(AirWaterSystem.eHeaders.Index)
+                                                                        stlResults(sRow(AirWaterSystem.eHeaders.Key)) = sRow
                                                                     End If
                                                                 Else
                                                                     ' Index takes the count before it is raised, so the
                                                                     ' first row gets index 0.
                                                                     nResultCount = nResultCount + 1
-                                                                    stlResults.Add(sRow(AirWaterSystem.eHeaders.RowKey), sRow)
+                                                                    stlResults.Add(sRow(AirWaterSystem.eHeaders.Key), sRow)
                                                                 End If
 
                                                                 ' A matching row is passed on and the search moves
                                                                 ' to the next count.
                                                                 If Filter(wizardData.WizradData, sRow, sFilterSerie) Then
-                                                                    wizardData.OnCalculationSucceded(nResultCount, stlResults(sRow(AirWaterSystem.eHeaders.RowKey)))
+                                                                    wizardData.OnCalculationSucceded(nResultCount, stlResults(sRow(AirWaterSystem.eHeaders.Key)))
                                                                     Exit While
                                                                 End If
                                                                 wizardData.OnCalculationSucceded(nResultCount, Nothing)
@@ -1230,11 +1230,11 @@ Public Module AirWaterSystemsRoomWizardCalculations
 
         For i As Integer = 0 To _GridHeaders.Length - 1
             Select Case i
-                Case AirWaterSystem.eHeaders.Index, AirWaterSystem.eHeaders.Orientation, AirWaterSystem.eHeaders.OutletType, AirWaterSystem.eHeaders.LBH, AirWaterSystem.eHeaders.LBV, AirWaterSystem.eHeaders.Size, AirWaterSystem.eHeaders.Number, 35
+                Case AirWaterSystem.eHeaders.Index, AirWaterSystem.eHeaders.OrientationNo, AirWaterSystem.eHeaders.OutletTypeNo, AirWaterSystem.eHeaders.ElementsInLength, AirWaterSystem.eHeaders.ElementsInWidth, AirWaterSystem.eHeaders.LengthN, AirWaterSystem.eHeaders.QTYHidden, 35
                     tbl.Columns.Add(_GridHeaders(i), GetType(Integer))
-                Case AirWaterSystem.eHeaders.Amount, AirWaterSystem.eHeaders.Ordercode, AirWaterSystem.eHeaders.OverallSoundPowerLevel, AirWaterSystem.eHeaders.VelocityH1, AirWaterSystem.eHeaders.UnitPrice, AirWaterSystem.eHeaders.TotalPrice, 23, AirWaterSystem.eHeaders.Orientationtext, AirWaterSystem.eHeaders.L, AirWaterSystem.eHeaders.Serie, AirWaterSystem.eHeaders.RowKey, 36
+                Case AirWaterSystem.eHeaders.QTY, AirWaterSystem.eHeaders.Ordercode, AirWaterSystem.eHeaders.LWA, AirWaterSystem.eHeaders.vH1, AirWaterSystem.eHeaders.UnitPrice, AirWaterSystem.eHeaders.TotalPrice, 23, AirWaterSystem.eHeaders.Orientation, AirWaterSystem.eHeaders.ActiveL, AirWaterSystem.eHeaders.Serie, AirWaterSystem.eHeaders.Key, 36
                     tbl.Columns.Add(_GridHeaders(i), GetType(String))
-                Case AirWaterSystem.eHeaders.PrimaryAirVolumeFlow, AirWaterSystem.eHeaders.PressureDrop, AirWaterSystem.eHeaders.CoolingTotalThermalCapacity, AirWaterSystem.eHeaders.CoolingWaterThermalCapacity, AirWaterSystem.eHeaders.CoolingWaterVolumeFlow, AirWaterSystem.eHeaders.CoolingDeltaPW, AirWaterSystem.eHeaders.CoolingWaterReturnTemperature, AirWaterSystem.eHeaders.HeatingTotalThermalCapacity, AirWaterSystem.eHeaders.HeatingWaterThermalCapacity, AirWaterSystem.eHeaders.HeatingWaterVolumeFlow, AirWaterSystem.eHeaders.HeatingDeltaPW, AirWaterSystem.eHeaders.HeatingWaterReturnTemperature, AirWaterSystem.eHeaders.A, AirWaterSystem.eHeaders.B, AirWaterSystem.eHeaders.VelocityL, AirWaterSystem.eHeaders.DifferenceTAtH1, AirWaterSystem.eHeaders.DifferenceTAtL
+                Case AirWaterSystem.eHeaders.V, AirWaterSystem.eHeaders.dp, AirWaterSystem.eHeaders.coolQges, AirWaterSystem.eHeaders.coolQsec, AirWaterSystem.eHeaders.coolVw, AirWaterSystem.eHeaders.coolDpW, AirWaterSystem.eHeaders.coolTwr, AirWaterSystem.eHeaders.heatQges, AirWaterSystem.eHeaders.heatQsec, AirWaterSystem.eHeaders.heatVw, AirWaterSystem.eHeaders.heatDpW, AirWaterSystem.eHeaders.heatTwr, AirWaterSystem.eHeaders.A, AirWaterSystem.eHeaders.B, AirWaterSystem.eHeaders.vL, AirWaterSystem.eHeaders.dtH1, AirWaterSystem.eHeaders.dtL
                     tbl.Columns.Add(_GridHeaders(i), GetType(Double))
             End Select
         Next
@@ -1257,7 +1257,7 @@ Public Module AirWaterSystemsRoomWizardCalculations
             Select Case i
                 Case AirWaterSystem.eHeaders.Index
                     _GridHeaders(i) = translationService.Translate("Index")
-                Case AirWaterSystem.eHeaders.Amount
+                Case AirWaterSystem.eHeaders.QTY
                     _GridHeaders(i) = translationService.Translate("QTY")
                 Case AirWaterSystem.eHeaders.Ordercode
                     _GridHeaders(i) = translationService.Translate("Order code")
@@ -1306,7 +1306,7 @@ Public Module AirWaterSystemsRoomWizardCalculations
                 Case AirWaterSystem.eHeaders.TotalPrice
                     Dim currencyIso As String = ServiceLocator.Current.GetInstance(Of IPriceService)()?.CurrentPriceList?.CurrencyIso
                     _GridHeaders(i) = translationService.Translate("Total price") & $"{Environment.NewLine}[{currencyIso}]"
-                Case AirWaterSystem.eHeaders.Orientationtext
+                Case AirWaterSystem.eHeaders.Orientation
                     _GridHeaders(i) = translationService.Translate("Orientation")
                 ' Headers without a translation show the enum member name.
                 Case Else

@@ -321,6 +321,8 @@ namespace DevExpress.XtraGrid.Columns
         public ColumnSortMode SortMode { get; set; }
         public ColumnFilterMode FilterMode { get; set; }
         public FixedStyle Fixed { get; set; }
+        // The column's own filter condition; an empty one filters nothing.
+        public ColumnFilterInfo FilterInfo { get; set; } = new ColumnFilterInfo();
         public OptionsColumn OptionsColumn { get; } = new OptionsColumn();
         public OptionsColumnFilter OptionsFilter { get; } = new OptionsColumnFilter();
         public OptionsColumnEditForm OptionsEditForm { get; } = new OptionsColumnEditForm();
@@ -341,6 +343,7 @@ namespace DevExpress.XtraGrid.Columns
             t == UnboundColumnType.Integer ? typeof(int) : t == UnboundColumnType.Decimal ? typeof(decimal) : t == UnboundColumnType.DateTime ? typeof(DateTime)
             : t == UnboundColumnType.String ? typeof(string) : t == UnboundColumnType.Boolean ? typeof(bool) : typeof(object);
     }
+    public class ColumnFilterInfo { }
     public class GridSummaryItemCollection : Collection<GridColumnSummaryItem>
     {
         public GridColumnSummaryItem Add(SummaryItemType type, string fieldName, string displayFormat) { var i = new GridColumnSummaryItem(type, fieldName, displayFormat); Add(i); return i; }
@@ -350,6 +353,7 @@ namespace DevExpress.XtraGrid.Columns
     {
         readonly ColumnView view;
         public GridColumnCollection(ColumnView view) { this.view = view; }
+        public ColumnView View => view;
         public GridColumn this[string fieldName] => ColumnByFieldName(fieldName);
         public GridColumn ColumnByFieldName(string fieldName) => this.FirstOrDefault(c => string.Equals(c.FieldName, fieldName, StringComparison.OrdinalIgnoreCase));
         public GridColumn ColumnByName(string name) => this.FirstOrDefault(c => c.Name == name);

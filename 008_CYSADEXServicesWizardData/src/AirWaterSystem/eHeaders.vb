@@ -62,32 +62,6 @@ Namespace AirWaterSystem
 
         PriceKey
 
-        Amount = QTY
-        Orientationtext = Orientation
-        OutletType = OutletTypeNo
-        L = ActiveL
-        PrimaryAirVolumeFlow = V
-        CoolingWaterVolumeFlow = coolVw
-        CoolingWaterThermalCapacity = coolQsec
-        CoolingTotalThermalCapacity = coolQges
-        CoolingWaterReturnTemperature = coolTwr
-        CoolingDeltaPW = coolDpW
-        HeatingWaterVolumeFlow = heatVw
-        HeatingWaterThermalCapacity = heatQsec
-        HeatingTotalThermalCapacity = heatQges
-        HeatingWaterReturnTemperature = heatTwr
-        HeatingDeltaPW = heatDpW
-        DifferenceTAtL = dtL
-        VelocityL = vL
-        DifferenceTAtH1 = dtH1
-        VelocityH1 = vH1
-        OverallSoundPowerLevel = LWA
-        PressureDrop = dp
-        LBH = ElementsInLength
-        LBV = ElementsInWidth
-        Size = LengthN
-        Number = Index
-        RowKey = Key
     End Enum
 
 End Namespace

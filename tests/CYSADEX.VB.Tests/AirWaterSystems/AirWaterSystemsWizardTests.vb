@@ -1,0 +1,110 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports CommonServiceLocator
+Imports CYSADEX.Application.Forms
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Services
+Imports CYSADEX.Productgroup.AirWaterSystems.Wizards
+Imports Xunit
+
+Namespace AirWaterSystems
+
+    ''' <summary>
+    ''' Wizards > Air-Water Systems Room Wizard, as the user opens it from the main window.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class AirWaterSystemsWizardTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.AirWaterSystemsWizard." & Guid.NewGuid().ToString("N"))
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        ''' <summary>
+        ''' A room of 6 x 8 m under a 625 mm ceiling grid with the wizard's loads and temperatures
+        ''' lists chilled beams; the chosen one is added to the project, saved and opened again.
+        ''' </summary>
+        <Fact>
+        Public Sub ARoomOf6x8m_UnderA625Grid_ListsChilledBeams_AndTheChosenOneIsAddedToTheProject()
+            Dim projectFile = Path.Combine(_settingsHome, "room.txpx")
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim data = wizard.WizardData
+                data.RoomMeasurementsData.RoomWidth = 6
+                data.RoomMeasurementsData.RoomLength = 8
+                data.GridCeilingSystemData.WithGridCeilingSystem = True
+
+                Dim tabs = Descendants(wizard).OfType(Of DevExpress.XtraTab.XtraTabControl)().First()
+                tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Name = "resultTabPage")
+                Dim grid = DirectCast(wizard.Controls.Find("resultGridControl", True).Single(), DevExpress.XtraGrid.GridControl)
+                Dim rows = DirectCast(grid.DataSource, DataTable).Rows.Cast(Of DataRow)().ToList()
+                Assert.NotEmpty(rows)
+                Assert.All(rows, Sub(r) Assert.StartsWith("DID614-", CStr(r(1))))
+
+                Dim view = DirectCast(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                view.FocusedRowHandle = 1
+                Dim chosen = view.GetDataRow(1)
+                Dim selected = data.AirWaterSystemsRoomWizardData.SelectedResult
+                Assert.Equal(CStr(chosen(1)), selected.Ordercode)
+
+                DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim added = projects.GetProjectItem().Items.OfType(Of CYSADEX.Core.Model.Projects.WizardItem)().Single()
+                Assert.Equal(selected.QTYHidden, added.Items.OfType(Of CYSADEX.Core.Model.Projects.ProductSubItem)().Single().ProductQuantity)
+                projects.SaveProject(New FileInfo(projectFile))
+                projects.LoadProject(New FileInfo(projectFile))
+                Dim loaded = projects.GetDataById(Of AirWaterSystemsWizardData)(added.Id)
+                Assert.Equal({6.0, 8.0}, {loaded.RoomMeasurementsData.RoomWidth, loaded.RoomMeasurementsData.RoomLength})
+                Dim reopened = projects.GetProjectItem().Items.OfType(Of CYSADEX.Core.Model.Projects.WizardItem)().Single().Items.OfType(Of CYSADEX.Core.Model.Projects.ProductSubItem)().Single()
+                Assert.Equal(selected.QTYHidden, reopened.ProductQuantity)
+                Assert.Equal(selected.Ordercode, projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(reopened.Id).OrderCodePresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A room width below the wizard's range (1.2 m) is refused on its field with the
+        ''' field's message, and the room keeps its width.
+        ''' </summary>
+        <Fact>
+        Public Sub ARoomWidthOutOfRange_IsRefusedWithItsMessage()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim width = wizard.WizardData.RoomMeasurementsData.RoomWidth
+                Dim input = DirectCast(wizard.Controls.Find("widthInputControl", True).Single(), CYSADEX.Core.Forms.InputControl)
+                input.TextInput.Text = "0.5"
+                Dim leaving As New System.ComponentModel.CancelEventArgs()
+                GetType(Control).GetMethod("OnValidating", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(input.TextInput, {leaving})
+                Dim errors = DirectCast(GetType(CYSADEX.Core.Forms.InputControl).GetField("_errorProvider", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(input), DevExpress.XtraEditors.DXErrorProvider.DXErrorProvider)
+                Assert.Equal("Value out of Range", errors.GetError(input.TextInput))
+                Assert.True(leaving.Cancel)
+                Assert.Equal(width, wizard.WizardData.RoomMeasurementsData.RoomWidth)
+            End Using
+        End Sub
+
+        Private Shared Function OpenWizard(form As MainForm) As AirWaterSystemsWizardPanel
+            form.Show()
+            Dim wizards = DirectCast(GetType(MainForm).GetProperty("mnuWizard", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), DevExpress.XtraBars.BarSubItem)
+            Dim item = wizards.ItemLinks.Cast(Of DevExpress.XtraBars.BarItemLink)().Single(Function(l) l.Item.Caption = "Air-Water Systems Room Wizard").Item
+            item.PerformClick()
+            Return Descendants(form).OfType(Of AirWaterSystemsWizardPanel)().Single()
+        End Function
+
+        Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
+            Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+        End Function
+
+    End Class
+
+End Namespace
