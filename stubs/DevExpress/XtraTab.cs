@@ -194,7 +194,8 @@ namespace DevExpress.XtraTab
             else { ShowSelected(false); changePending = true; }
         }
         bool changePending;
-        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); if (changePending) { changePending = false; BeginInvoke((Action)RaiseLater); } }
+        // A page that code selected before the control was shown is the only one that shows.
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ShowSelected(false); if (changePending) { changePending = false; BeginInvoke((Action)RaiseLater); } }
         void RaiseLater() { if (!IsDisposed) RaiseChanged(); }
         // Mono leaves the page that a removal selects hidden: only the selected page shows.
         void ShowSelected(bool raise = true)

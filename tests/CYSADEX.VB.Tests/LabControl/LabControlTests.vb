@@ -108,6 +108,26 @@ Namespace LabControl
             Return parent.Controls.Cast(Of System.Windows.Forms.Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
         End Function
 
+        ''' <summary>
+        ''' TVR-Easy opens on its constant volume flow: that page alone shows, with its field; 500 m³/h
+        ''' leaves out the size 100, which reaches 324 m³/h at most.
+        ''' </summary>
+        <Fact>
+        Public Sub TvrEasy_OpensOnItsConstantVolumeFlow_AndAFlowLeavesOutTheSizesBelowIt()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Easy")
+                Dim data = Assert.IsType(Of LabControlData)(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject)
+                Dim tabs = Descendants(form).OfType(Of DevExpress.XtraTab.XtraTabControl)().Single(Function(t) t.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Any(Function(p) p.Text = "Constant"))
+                Assert.Equal({"Constant"}, tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Where(Function(p) p.Visible).Select(Function(p) p.Text))
+                Assert.Equal("_InputVolumeFlowConstant", Descendants(tabs.SelectedTabPage).OfType(Of CYSADEX.Core.Forms.InputControl)().Single().Name)
+
+                Dim binding = Facade(data).LabControlModule.BindingData
+                binding.VolumeFlowConstant = 500 / 3.6
+                Assert.Equal({"125", "160", "200", "250"}, binding.ResultTable.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Size"))))
+            End Using
+        End Sub
+
         Private Shared Function Range(binding As ILabControlBindingData, size As String) As String
             Dim row = binding.ResultTable.Rows.Cast(Of DataRow)().Single(Function(r) CStr(r("Size")) = size)
             Return String.Join("/", {"VMinVon", "VMinBis", "VMaxVon", "VMaxBis"}.Select(Function(c) row(c)))
