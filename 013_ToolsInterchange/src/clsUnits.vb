@@ -434,7 +434,7 @@ Imports CYSADEX.Core.Extensions
         KilogramMinute = Number
         cl_Temperature_K = TemperatureAbsolute
         cl_RadiusOfAction = AirVelocity
-        cl_Velocity_ms = AirVelocity
+        cl_Velocity_ms = AirVolumeflowDiffuser
         cl_Pressure_Pa = AirPressureDrop
         cl_Noise_dBA = SoundPowerLevel
         cl_Flow_lps = AirVolumeflowDiffuser

@@ -82,11 +82,11 @@ Public Module AirDiffusersRoomWizardCalculations
                 Case eHeaders.vH1
                     result = translatingService.Translate("v at H1") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Velocity) + "]"
                 Case eHeaders.dtH1
-                    result = translatingService.Translate("Δt at H1") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Temperature) + "]"
+                    result = translatingService.Translate("Δt at H1") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.TemperatureAbsolute) + "]"
                 Case eHeaders.vL
                     result = translatingService.Translate("v at L") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Velocity) + "]"
                 Case eHeaders.dtL
-                    result = translatingService.Translate("Δt at L") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Temperature) + "]"
+                    result = translatingService.Translate("Δt at L") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.TemperatureAbsolute) + "]"
                 Case eHeaders.dp
                     result = translatingService.Translate("Δpt") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Pressure) + "]"
                 Case eHeaders.LWA

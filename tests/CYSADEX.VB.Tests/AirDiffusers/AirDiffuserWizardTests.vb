@@ -56,11 +56,13 @@ Namespace AirDiffusers
                 Dim grid = DirectCast(wizard.Controls.Find("resultGridControl", True).Single(), DevExpress.XtraGrid.GridControl)
                 Dim table = DirectCast(grid.DataSource, DataTable)
                 Dim rows = table.Rows.Cast(Of DataRow)().ToList()
+                ' Each column the grid shows is one of the result table's, so its cells show the values.
+                Dim view = DirectCast(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                Assert.All(view.Columns.Cast(Of DevExpress.XtraGrid.Columns.GridColumn)().Where(Function(c) c.Visible), Sub(c) Assert.True(table.Columns.Contains(c.FieldName), c.FieldName))
                 Assert.Equal({"ADLQ/300", "ADLQ/400", "ADLQ/500", "ADLQ/600", "DLQ/300", "DLQ/400", "DLQ/500", "DLQ/600"}, rows.Select(Function(r) CStr(r(1))).Distinct().OrderBy(Function(c) c))
 
                 ' The grid shows the first rows of each series (by number and sound power); the
                 ' first of DLQ/600 is chosen.
-                Dim view = DirectCast(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
                 Dim handle = Enumerable.Range(0, view.RowCount).First(Function(h) CStr(view.GetDataRow(h)(1)) = "DLQ/600")
                 Dim chosen = view.GetDataRow(handle)
                 view.FocusedRowHandle = handle
