@@ -452,7 +452,7 @@ Namespace OrderCode
         BSKE = CInt(2 ^ 25) + 214
         BSK_EXT = CInt(2 ^ 25) + 215
         BSK_K = CInt(2 ^ 25) + 216
-        GR = Grilles
+        GR = CInt(2 ^ 25) + 234
         DRL = CInt(2 ^ 25) + 217
         WWD = CInt(2 ^ 25) + 218
         LSK = VFController
