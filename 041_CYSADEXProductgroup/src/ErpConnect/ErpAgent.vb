@@ -33,10 +33,11 @@ Namespace ErpConnect
         End Property
 
         ''' <summary>
-        ''' The identifier of a position in the ERP file: its position number.
+        ''' The identifier of a position in the prices table: its id, as positions need not be
+        ''' numbered.
         ''' </summary>
         Public Shared Function GetIdentifier(item As Core.IProductItem) As String
-            Return item.PositionNumber.ToString(Globalization.CultureInfo.InvariantCulture)
+            Return item.Id.ToString()
         End Function
 
         ''' <summary>
