@@ -1311,7 +1311,6 @@ Public MustInherit Class AbstractSupplyExtractAirData
 
         If _backgroundWorker Is Nothing Then
             _backgroundWorker = New BackgroundWorker
-            AddHandler _backgroundWorker.DoWork, AddressOf DoCalculateNoise
             AddHandler _backgroundWorker.RunWorkerCompleted, AddressOf BackgroundWorker_RunWorkerCompleted
             _backgroundWorker.WorkerReportsProgress = False
             _backgroundWorker.WorkerSupportsCancellation = True

@@ -1,6 +1,6 @@
 // Stand-in for DevExpress WinForms 22.2: DevExpress.XtraRichEdit (a RichTextBox), DevExpress.XtraNavBar
 // (groups stacked with their header buttons), DevExpress.XtraSplashScreen / DevExpress.XtraWaitForm
-// (a wait form shown on its own thread) and DevExpress.XtraPrinting (a link that prints a control's image).
+// (a wait form shown on the calling thread) and DevExpress.XtraPrinting (a link that prints a control's image).
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -385,8 +385,6 @@ namespace DevExpress.XtraSplashScreen
     {
         readonly Type formType;
         Form form;
-        Thread thread;
-        readonly ManualResetEvent shown = new ManualResetEvent(false);
         public SplashScreenManager() { }
         public SplashScreenManager(Form parentForm, Type splashFormType, bool useFadeIn, bool useFadeOut) { ParentForm = parentForm; formType = splashFormType; }
         public SplashScreenManager(Form parentForm, Type splashFormType, bool useFadeIn, bool useFadeOut, bool throwExceptionIfAlreadyOpened) : this(parentForm, splashFormType, useFadeIn, useFadeOut) { }
@@ -395,32 +393,28 @@ namespace DevExpress.XtraSplashScreen
         public bool IsSplashFormVisible => form != null;
         public SplashFormStartPosition SplashFormStartPosition { get; set; }
         public Point SplashFormLocation { get; set; }
+        // Shown on the calling thread, without a message loop of its own (a second loop is not safe
+        // under Mono's X11 driver); it is painted whenever its text changes.
         public void ShowWaitForm()
         {
             if (form != null || formType == null) return;
             Default = this;
-            shown.Reset();
-            thread = new Thread(() =>
-            {
-                form = (Form)Activator.CreateInstance(formType, true);
-                form.Shown += (s, e) => shown.Set();
-                Application.Run(form);
-            }) { IsBackground = true };
-            thread.SetApartmentState(ApartmentState.STA);
-            thread.Start();
-            shown.WaitOne(5000);
+            form = (Form)Activator.CreateInstance(formType, true);
+            form.Show();
+            form.Update();
         }
         void Invoke(Action<Form> action)
         {
             var f = form;
-            if (f == null || !f.IsHandleCreated) return;
-            try { f.Invoke((MethodInvoker)(() => action(f))); } catch (ObjectDisposedException) { } catch (InvalidOperationException) { }
+            if (f == null || f.IsDisposed) return;
+            action(f);
+            f.Update();
         }
         public void CloseWaitForm()
         {
-            Invoke(f => f.Close());
-            thread?.Join(2000);
-            form = null; thread = null;
+            var f = form;
+            form = null;
+            if (f != null && !f.IsDisposed) { f.Close(); f.Dispose(); }
             if (Default == this) Default = null;
         }
         public void SetWaitFormCaption(string caption) => Invoke(f => (f as XtraWaitForm.WaitForm)?.SetCaption(caption));

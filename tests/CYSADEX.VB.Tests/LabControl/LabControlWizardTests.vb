@@ -1,0 +1,236 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports CommonServiceLocator
+Imports CYSADEX.Application.Forms
+Imports CYSADEX.Core
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Model.Positions
+Imports CYSADEX.Core.Model.Projects
+Imports CYSADEX.Core.Printing
+Imports CYSADEX.Core.Services
+Imports CYSADEX.Productgroup.LabControl.Wizards
+Imports CYSADEX.Productgroup.LabControl.Wizards.RoomBalance
+Imports DevExpress.XtraEditors
+Imports Xunit
+
+Namespace LabControl
+
+    ''' <summary>
+    ''' The lab-control room wizard, opened from the main window's Wizards menu as the container
+    ''' registers it, over the controller results of the shipped database; its room and project
+    ''' balances are printed behind the licence line.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class LabControlWizardTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = PrintingSettings.Home
+        Private ReadOnly _started As DateTime = DateTime.Now.AddSeconds(-1)
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        ''' <summary>
+        ''' A room with a fume cupboard and a variable supply and extract controller: a room
+        ''' without its short description is refused with its message, each controller's result
+        ''' list offers the sizes that take its volume flows, the room balance sets the sum of the
+        ''' extract air against the supply air, a device without a chosen controller keeps the room
+        ''' from being finished, and the room balance prints.
+        ''' </summary>
+        <Fact>
+        Public Sub ARoom_IsBalancedFromItsDevices_AndItsBalancePrints()
+            Using form As New MainForm()
+                Dim data = OpenWizard(form).WizardData
+                data.Room.RoomSize = 40
+                Assert.False(data.IsValid())
+                Assert.Contains("ShortDescription", ValidationMessages(data))
+                data.Room.ShortDescription = "Lab 1"
+
+                Dim fumeCupboard As New FumeCupboardData(data.Room, False) With {.Name = "Lab 1 fume cupboard"}
+                data.addSupplyExtractAirDevice(fumeCupboard)
+                fumeCupboard.VolumeflowMin = 100
+                fumeCupboard.VolumeflowMax = 200
+                Dim supply = Controller(data, "Lab 1 supply", SupplyExtractAirTypeData.SUPPLY, 120, 250)
+                Dim extract = Controller(data, "Lab 1 extract", SupplyExtractAirTypeData.EXTRACT, 60, 250)
+                ' 120 (60) to 250 l/s are 432 (216) to 900 m³/h, which sizes 200 and 250 take.
+                Assert.Equal({"TVR-Vari 200", "TVR-Vari 250", "TVR-Easy 200", "TVR-Easy 250"}, Offered(supply))
+                Assert.Equal(Offered(supply), Offered(extract))
+
+                Dim calculator As New RoomBalanceCalculator()
+                calculator.Init(data)
+                Dim balances = calculator.GetSubBalances(data.Room.ControlType).ToList()
+                Assert.Equal(450, balances.OfType(Of CommonLed.SumTechnicalExtractAirBalance)().Single().Vmax)
+                Assert.Equal(250, balances.OfType(Of CommonLed.SumTechnicalSupplyAirBalance)().Single().Vmax)
+                Assert.False(data.IsSavable())
+
+                Dim roomBalance As New LLRoomBalanceData(data)
+                Assert.Throws(Of FormatException)(Function() LLReportFactory.GetLabControlRommBalanceReport("<LL-LICENSING-INFO>", roomBalance.LLRoomDataHeaderTable, roomBalance.ListDetailsTables))
+                Reports.RoomBalance.StartPrinting(PrintOptions.ReportWithLogo, IntPtr.Zero)
+                Dim printed = PrintedText()
+                Assert.Contains("Lab 1", printed)
+                Assert.Contains("LLRoomBalance.SumtechnicalextractairVmax = 1620", printed)
+                Assert.Contains("LLRoomBalance.SumtechnicalsupplyairVmax = 900", printed)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Two rooms finished from the wizard are added to the project, and the project balance
+        ''' (File > Projekt Bilanz) prints them.
+        ''' </summary>
+        <Fact>
+        Public Sub TwoRooms_AreAddedToTheProject_AndTheProjectBalancePrintsThem()
+            Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Using form As New MainForm(), answers = Answering(DialogResult.OK)
+                For Each room In {"Lab 1", "Lab 2"}
+                    Dim data = OpenWizard(form).WizardData
+                    data.Room.ShortDescription = room
+                    data.Room.RoomSize = 40
+                    Assert.True(data.IsSavable())
+                    AddButton(form).PerformClick()
+                Next
+                Dim rooms = projects.GetProjectItem().Items.OfType(Of WizardItem)().ToList()
+                Assert.Equal({"Lab 1", "Lab 2"}, rooms.Select(Function(r) r.Title))
+
+                ' File > Projekt Bilanz hands the printing service the project's positions with the rooms.
+                Dim factory = ServiceLocator.Current.GetInstance(Of CYSADEX.Business.Product.IProductFactory)()
+                projects.CreateProductItem(projects.GetProjectItem().Id, "Corridor", 2, New CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData(factory.GetProduct(5)))
+                Dim positions = projects.GetData().OfType(Of IProductData)().Cast(Of IData)().Distinct().ToDictionary(Function(d) d.GetHashCode(), Function(d) d)
+                Dim wizards = rooms.Select(Function(r) DirectCast(projects.GetDataById(Of IWizardData)(r.Id), WizardData)).ToList()
+                Assert.Throws(Of FormatException)(Function() LLReportFactory.GetLabControlProjectReport("<LL-LICENSING-INFO>", projects.GetProjectInfo(projects.GetProjectItem()), positions, wizards))
+                Reports.ProjectBalance.StartPrinting(PrintOptions.ProjectSummary, IntPtr.Zero)
+                Dim printed = PrintedText()
+                Assert.Contains("Lab 1", printed)
+                Assert.Contains("Lab 2", printed)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The room balance leads with the extract air for a room controlled on its extract side
+        ''' (OUTPUT) and with the supply air otherwise, each list closing with the air transfer; the
+        ''' technical sums add the fume cupboards to the extract devices, and the room supply air
+        ''' still required is the extract air less the supply air and the air transfer, negative
+        ''' where the supply air exceeds it.
+        ''' </summary>
+        <Fact>
+        Public Sub TheRoomBalance_FollowsTheControlledSide_AndItsRequiredSupplyTurnsNegativeOnASurplus()
+            Dim data As New LabControlWizardData()
+            data.Room.ShortDescription = "Lab 3"
+            data.Room.RoomSize = 40
+            data.Room.Overflow = 100
+            Dim fumeCupboard As New FumeCupboardData(data.Room, False)
+            data.addSupplyExtractAirDevice(fumeCupboard)
+            fumeCupboard.VolumeflowMin = 100
+            fumeCupboard.VolumeflowMax = 200
+            Controller(data, "extract", SupplyExtractAirTypeData.EXTRACT, 60, 250)
+            Dim supply = Controller(data, "supply", SupplyExtractAirTypeData.SUPPLY, 120, 250)
+
+            Dim calculator As New RoomBalanceCalculator()
+            calculator.Init(data)
+            Dim extractLed = calculator.GetSubBalances(ControlTypeData.OUTPUT).ToList()
+            Assert.IsType(Of ExtractLed.Exhaust.MinimumRequiredExtractAirBalance)(extractLed.First())
+            Assert.IsType(Of AirTransferBalance)(extractLed.Last())
+            Assert.IsType(Of SupplyLed.Supply.MinimumRequiredSupplyAirBalance)(calculator.GetSubBalances(ControlTypeData.INPUT).First())
+
+            Dim technicalExtract = extractLed.OfType(Of CommonLed.SumTechnicalExtractAirBalance)().Single()
+            Assert.Equal({160.0, 450.0}, {technicalExtract.Vmin, technicalExtract.Vmax})
+            Dim required = extractLed.OfType(Of ExtractLed.Supply.RequiredRoomSupplyAirBalance)().Single()
+            Assert.Equal(450 - 250 - 100, required.Vmax)
+            supply.VolumeflowMax = 600
+            Assert.Equal(450 - 600 - 100, required.Vmax)
+        End Sub
+
+        ''' <summary>
+        ''' A variable controller of the air type with the volume flows given (l/s), and the
+        ''' controllers its result list offers for them.
+        ''' </summary>
+        Private Shared Function Controller(data As LabControlWizardData, name As String, airType As SupplyExtractAirTypeData, min As Double, max As Double) As VariableSupplyExtractAirData
+            Dim device As New VariableSupplyExtractAirData(data.Room, False) With {.Name = name}
+            data.addSupplyExtractAirDevice(device)
+            device.ControllerType = ControllerTypeData.STANDARDCONTROLLER
+            device.SupplyExtractAirType = airType
+            device.VolumeflowMin = min
+            device.VolumeflowMax = max
+            device.recalculate()
+            Return device
+        End Function
+
+        Private Shared Function Offered(device As VariableSupplyExtractAirData) As IEnumerable(Of String)
+            Return device.ResultGrid.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Series")) & " " & CStr(r("Dimension"))).ToList()
+        End Function
+
+        ''' <summary>The messages of the wizard's tabs, as their tooltips show them.</summary>
+        Private Shared Function ValidationMessages(data As LabControlWizardData) As String
+            Return String.Concat([Enum].GetValues(GetType(LabControlWizardData.DataType)).Cast(Of LabControlWizardData.DataType)().
+                Select(Function(t) CYSADEX.Core.Forms.Validation.ValidationTextBuilder.GetInstance().GetTooltipMessage(data(t))))
+        End Function
+
+        ''' <summary>The reports the factory has built up to the licence line.</summary>
+        Private Class Reports
+            Inherits LLReportFactory
+
+            Public Shared ReadOnly Property RoomBalance As LLReport
+                Get
+                    Return _llLabControlRoomBalance
+                End Get
+            End Property
+
+            Public Shared ReadOnly Property ProjectBalance As LLReport
+                Get
+                    Return _llLabControlProjectBalance
+                End Get
+            End Property
+        End Class
+
+        ''' <summary>The export or preview file the stand-in wrote for this test's job.</summary>
+        Private Function PrintedText() As String
+            Dim printed = New DirectoryInfo(Path.GetTempPath()).GetFiles("*.tmp").Concat(New DirectoryInfo(_settingsHome).GetFiles("*", SearchOption.AllDirectories)).Concat(New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)).GetFiles()).Where(Function(f) f.LastWriteTime >= _started).OrderByDescending(Function(f) f.LastWriteTime).
+                First(Function(f) File.ReadAllText(f.FullName).StartsWith("List & Label stand-in output"))
+            Dim text = File.ReadAllText(printed.FullName)
+            printed.Delete()
+            Return text
+        End Function
+
+        ''' <summary>Wizards > lab-control room wizard, as the user opens it.</summary>
+        Private Shared Function OpenWizard(form As MainForm) As LabControlWizardPanel
+            form.Show()
+            Dim wizards = DirectCast(GetType(MainForm).GetProperty("mnuWizard", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), DevExpress.XtraBars.BarSubItem)
+            wizards.ItemLinks.Cast(Of DevExpress.XtraBars.BarItemLink)().Single(Function(l) CStr(l.Item.Tag) = "LabControl").Item.PerformClick()
+            Return Descendants(form).OfType(Of LabControlWizardPanel)().Last()
+        End Function
+
+        ''' <summary>The wizard header's action button that adds the room to the project.</summary>
+        Private Shared Function AddButton(form As MainForm) As SimpleButton
+            Dim header = Descendants(form.Controls.Find("pnlwizard", True).Single()).Except(Descendants(form).OfType(Of LabControlWizardPanel)().SelectMany(Function(p) Descendants(p)))
+            Return header.OfType(Of SimpleButton)().First(Function(b) b.Name = "AddNewPositionButton")
+        End Function
+
+        ''' <summary>Answers each message box as the user does.</summary>
+        Private Shared Function Answering(answer As DialogResult) As Timer
+            Dim closer As New Timer With {.Interval = 100}
+            AddHandler closer.Tick, Sub()
+                                        For Each box In System.Windows.Forms.Application.OpenForms.OfType(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                            box.DialogResult = answer
+                                        Next
+                                    End Sub
+            closer.Start()
+            Return closer
+        End Function
+
+        Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
+            Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+        End Function
+
+    End Class
+
+End Namespace
