@@ -22,7 +22,10 @@ namespace CYSADEX.Services.SilencersWizard {
             // data.
             var serieLegacy = ServiceLocator.Current.GetInstance<ISerieRepository>()
                 .Where(new AndCondition(
-                    new EqualCondition(SerieLegacy.Column.Serie, serie),
+                    new OrCondition(
+                        new EqualCondition(SerieLegacy.Column.Serie, serie),
+                        new EqualCondition(SerieLegacy.Column.SerieAlias, serie)
+                    ),
                     new EqualCondition(SerieLegacy.Column.PlugInName, "GENERIC_ADAPTER"),
                     new OrCondition(
                         new EqualCondition(SerieLegacy.Column.ProductType, "Attenuator"),
@@ -75,6 +78,11 @@ namespace CYSADEX.Services.SilencersWizard {
 
             if (!double.IsNaN(width))
                 SetProductWidth(product, width);
+
+            // The new splitter layout holds no slot width: a given slot width sets the number of
+            // splitters that fit the width.
+            if (double.IsNaN(splitters) && IsNewSplitterType(product.Ordercode.Serie))
+                splitters = Math.Round(GetProductWidth(product) / (GetProductThickness(product) + slotWidth));
 
             // Width is set before splitters. For some types width writes the same order code
             // option as slot width, so a given width overrides a given slot width.
@@ -365,7 +373,8 @@ namespace CYSADEX.Services.SilencersWizard {
 
             switch (attenuatorType) {
                 case AttenuatorType.Hospital:
-                    SetOrdercodeOption(product, "01", "02", value.ToString());
+                    if (!IsNewSplitterType(product.Ordercode.Serie))
+                        SetOrdercodeOption(product, "01", "02", value.ToString());
                     break;
 
                 case AttenuatorType.Silencer:
