@@ -13,7 +13,8 @@ namespace CYSADEX.Data.MakeProductDefinitions
     /// <summary>
     /// MakeProductDefinitions &lt;ProductDefinition.tsv&gt;: writes the definitions of the generic
     /// silencers (MS-2014 splitter silencer with casing, CF-2014 circular silencer) and of the
-    /// generic air diffusers and chilled beams that the room wizards' configurations name into the
+    /// generic air diffusers and chilled beams that the room wizards' configurations name and of the
+    /// lab controllers that the lab-control room wizard adds into the
     /// rows file, in both columns DataService reads: the MessagePack bytes and the DataContract XML, each
     /// as base64. Rows of other definitions stay as they are.
     /// </summary>
@@ -47,7 +48,8 @@ namespace CYSADEX.Data.MakeProductDefinitions
             }
             var definitions = new[] { SplitterSilencer(), CircularSilencer() }
                 .Concat(RoomWizardSeries.Select((serie, i) => AirDiffuser(3 + i, serie)))
-                .Concat(ChilledBeamSeries.Select((serie, i) => ChilledBeam(40 + i, serie))).ToArray();
+                .Concat(ChilledBeamSeries.Select((serie, i) => ChilledBeam(40 + i, serie)))
+                .Concat(LabControllerSeries.Select((serie, i) => LabController(63 + i, serie))).ToArray();
             var ids = definitions.Select(d => d.Id.ToString()).ToList();
             var lines = File.ReadAllLines(args[0]).Where(l => !ids.Contains(l.Split('\t')[0])).ToList();
             lines.AddRange(definitions.Select(d => string.Join("\t", d.Id, ToMessagePack(d), ToXml(d), "2.0.0.0")));
@@ -276,6 +278,28 @@ namespace CYSADEX.Data.MakeProductDefinitions
             d.Output(Pool("ba195867-7ccc-4932-9999-000000000002"), "dtH1", "Temperature difference at H1", "K", 1, "0.08 * ([tAc] - [tRc]) / Sqrt([A] / 2.0 + [H1L])", "tAc:°C", "tRc:°C", "A:m", "H1L:m");
             d.Output(Pool("ba195867-7ccc-4932-9999-000000000004"), "dtL", "Temperature difference at L", "K", 1, "0.08 * ([tAc] - [tRc]) / Sqrt([X] + [H1L])", "tAc:°C", "tRc:°C", "X:m", "H1L:m");
             d.Strategy(serie.Cool);
+            return d.Data;
+        }
+
+        /// <summary>
+        /// The volume-flow controllers the lab-control room wizard adds for its devices (063's
+        /// LabControlWizardData): the nominal size is option 02/01.
+        /// </summary>
+        private static readonly string[] LabControllerSeries = { "TVR-Lab-2014" };
+
+        /// <summary>
+        /// A lab controller, order code such as "TVR-Lab/200/Elab/...": the wizard sets the volume
+        /// flow and the pressure difference of its device; the velocity in the nominal size, the
+        /// pressure drop and the sound power follow.
+        /// </summary>
+        private static ProductDefinitionData LabController(int product, string serie)
+        {
+            var d = new Definition(product, serie, "Volume flow controller for laboratories (generic product)", $"00000063-{product:D4}-4000-8000-000000000001");
+            d.Input(VolumeFlow, "q", "Volume flow rate", "m³/h", 0, 500, 20, 10000);
+            d.Input(PressureDrop, "dpa", "Differential pressure", "Pa", 0, 150, 20, 1000);
+            d.Output(d.Next(), "D", "Nominal size", "mm", 0, "GetSignatureAsInt('02', '01')");
+            d.Output(Velocity, "v", "Air velocity", "m/s", 2, "[q] / 3600.0 / (3.14159265 * Pow([D] / 1000.0, 2) / 4.0)", "q:m³/h", "D:mm");
+            d.Output(Lwa, "LWA", "Sound power level", "dB(A)", 0, "10.0 + 50.0 * Log10(Max([v], 0.1)) + 10.0 * Log10(Pow([D] / 1000.0, 2) * 0.785) + 10.0 * Log10([dpa])", "v:m/s", "D:mm", "dpa:Pa");
             return d.Data;
         }
 

@@ -116,6 +116,41 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' A room whose supply and extract lab controllers take the first size their result lists
+        ''' offer is finished with the action button: the room is added to the project with the
+        ''' generic controllers TVR-Lab-2014 as its positions, each with the order code of its
+        ''' device and the device's maximum volume flow.
+        ''' </summary>
+        <Fact>
+        Public Sub ARoomWithItsControllersChosen_AddsThemToTheProject()
+            Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Using form As New MainForm(), answers = Answering(DialogResult.OK)
+                Dim data = OpenWizard(form).WizardData
+                data.Room.ShortDescription = "Lab 4"
+                data.Room.RoomSize = 40
+                Dim supply = Controller(data, "Lab 4 supply", SupplyExtractAirTypeData.SUPPLY, 120, 250, ControllerTypeData.LABCONTROLLER)
+                Dim extract = Controller(data, "Lab 4 extract", SupplyExtractAirTypeData.EXTRACT, 60, 200, ControllerTypeData.LABCONTROLLER)
+                ' 432 to 900 m³/h leave out size 160 (up to 828 m³/h), 216 to 720 m³/h take it.
+                Assert.Equal({"TVR-Lab-2014 200", "TVR-Lab-2014 250"}, Offered(supply))
+                Assert.Equal({"TVR-Lab-2014 160", "TVR-Lab-2014 200", "TVR-Lab-2014 250"}, Offered(extract))
+                For Each device In {supply, extract}
+                    Dim row = device.ResultGrid.Rows(0)
+                    device.OrderCode = device.getOrdercode(CStr(row("Series")))
+                    device.Dimension = CStr(row("Dimension"))
+                Next
+                Assert.True(data.IsSavable())
+                AddButton(form).PerformClick()
+
+                Dim room = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single(Function(r) r.Title = "Lab 4")
+                Dim controllers = room.Items.OfType(Of ProductSubItem)().ToList()
+                Assert.Equal({"Lab 4 supply", "Lab 4 extract"}, controllers.Select(Function(c) c.Title))
+                Assert.Equal({"TVR-Lab/200/Elab/120-250-m3/h/IC-SC-E0", "TVR-Lab/160/Elab/60-200-m3/h/IC-EC-E0"}, controllers.Select(Function(c) c.OrderCode))
+                Dim flows = controllers.Select(Function(c) projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(c.Id).Business.TechnicalPropertiesByIdDict(Guid.Parse("ba195867-7ccc-4932-0002-000000000001")).Value)
+                Assert.Equal({900.0, 720.0}, flows.Select(Function(f) System.Math.Round(f, 1)))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The room balance leads with the extract air for a room controlled on its extract side
         ''' (OUTPUT) and with the supply air otherwise, each list closing with the air transfer; the
         ''' technical sums add the fume cupboards to the extract devices, and the room supply air
@@ -151,16 +186,21 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
-        ''' A variable controller of the air type with the volume flows given (l/s), and the
-        ''' controllers its result list offers for them.
+        ''' A variable controller of the air type with the volume flows given (l/s), a standard
+        ''' controller unless another type is given.
         ''' </summary>
-        Private Shared Function Controller(data As LabControlWizardData, name As String, airType As SupplyExtractAirTypeData, min As Double, max As Double) As VariableSupplyExtractAirData
+        Private Shared Function Controller(data As LabControlWizardData, name As String, airType As SupplyExtractAirTypeData, min As Double, max As Double, Optional type As ControllerTypeData = Nothing) As VariableSupplyExtractAirData
+            ' The supply and extract tabs set the air type their new devices take their function from.
+            DeviceFunctionData.AirType = airType
             Dim device As New VariableSupplyExtractAirData(data.Room, False) With {.Name = name}
             data.addSupplyExtractAirDevice(device)
-            device.ControllerType = ControllerTypeData.STANDARDCONTROLLER
+            device.ControllerType = If(type, ControllerTypeData.STANDARDCONTROLLER)
             device.SupplyExtractAirType = airType
             device.VolumeflowMin = min
             device.VolumeflowMax = max
+            ' A lab controller also keeps the standby and emergency flows.
+            device.VolumeflowStandby = min
+            device.VolumeflowEmerge = max
             device.recalculate()
             Return device
         End Function
