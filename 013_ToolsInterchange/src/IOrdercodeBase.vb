@@ -46,6 +46,7 @@ Public Enum eFormatOptions
     WithTransfiguration = 15
     CalculationPages = 16
     AddIndexNumber = Standard
+    PresentationWithFreeValues = Standard
 End Enum
 
 Namespace OrderCode

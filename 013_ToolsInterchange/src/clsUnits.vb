@@ -459,6 +459,25 @@ Imports CYSADEX.Core.Extensions
         FlowVolume = AirVolumeflowDiffuser
         PressureKPA = WaterPressureDrop
         SoundPressureLevel = SoundPowerLevel
+        unit = Percent
+        RelHumidity = Percent
+        VolumePercent = Percent
+        Assembly = DistanceMilliMeter
+        ms = AirVelocity
+        ElectricalPower = Power
+        FilterArea = Area
+        MediumPressureDrop = WaterPressureDrop
+        MediumVolumeFlowRate = WaterVolumeflow
+        uTemperature = TemperatureRelativ
+        uRelFeuchte = Percent
+        unit_degree_kelvin = TemperatureAbsolute
+        unit_percent = Percent
+        unbekannt = None
+        m3 = AirVolumeflowDiffuser
+        cum = AirVolumeflowDiffuser
+        eDb = SoundPowerLevel
+        PercentRH = Percent
+        VolumenfluidExternVER = WaterVolumeflow
     End Enum
 
 #End Region

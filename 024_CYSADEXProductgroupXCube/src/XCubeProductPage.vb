@@ -647,8 +647,8 @@ Partial Public Class XCubeProductPage
             graph.DataSource = GetEfficencyData()
 
             'Generate the small and large graph image for the media item
-            mediaItem.ImageSmall = graph.GetImage(320, 240, EfficencyGraph.GanttLegendStyle.Small)
-            mediaItem.ImageLarge = graph.GetImage(1000, 660, EfficencyGraph.GanttLegendStyle.Normal)
+            mediaItem.ImageSmall = Global.SkiaSharp.SKImage.FromBitmap(New Global.CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb().ConvertToSKBitmap(graph.GetImage(320, 240, EfficencyGraph.GanttLegendStyle.Small)))
+            mediaItem.ImageLarge = Global.SkiaSharp.SKImage.FromBitmap(New Global.CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb().ConvertToSKBitmap(graph.GetImage(1000, 660, EfficencyGraph.GanttLegendStyle.Normal)))
         End Using
         Log.Trace("{0}.{1}: Exit.", LogTypeName, MethodBase.GetCurrentMethod().Name)
     End Sub

@@ -58,6 +58,15 @@ Public Enum PriceType
     GrossList = Complete
     Customer = Complete
     UnitNetPrice = Complete
+    StandardPrice = Complete
+    Accessories = AccessoriesOnly
+    Accessories1 = Attachments1Only
+    Accessories2 = Attachments2Only
+    AttachedAccessoires = AttachmentsOnly
+    Attachments = AttachmentsOnly
+    Attachments1 = Attachments1Only
+    Attachments2 = Attachments2Only
+    NetPortoNetPacking = Complete
 End Enum
 
 ''' <summary>
@@ -113,6 +122,7 @@ Public Enum PriceModification
     Unit = [Default]
     PriceDelivery = [Default]
     Gross = None
+    Calculated = [Default]
 End Enum
 
 ''' <summary>

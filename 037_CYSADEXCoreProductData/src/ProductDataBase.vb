@@ -37,6 +37,7 @@ Public Enum EOptionTableTarget
     CustomizedProductText = SPECIFICATION_TEXT
     UserInterface = SPECIFICATION_TEXT
     OptionsGrid = REPORT
+    OptionDialog = REPORT
 End Enum
 
 ''' <summary>

@@ -20,6 +20,11 @@ Public Class AccessoryFactory
         PWW_Duct
         PWW_Modul
         PWW_PKW_Modul
+        ElectricHeater = Electric
+        HeaterPWWDuctCooler400V = PWW_Duct
+        HeaterPWWModuleCooler230VPKW = PWW_Modul
+        HeaterPWWModulePKW = PWW_PKW_Modul
+        Heater = ElectricPreHeater
     End Enum
 
     Private Shared _Sender As Integer = 0

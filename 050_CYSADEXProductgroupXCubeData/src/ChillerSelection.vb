@@ -5,4 +5,7 @@
 Public Enum ChillerSelection
     None = 0
     Chiller = 1
+    NoSelection = None
+    CoolerPKWModul = Chiller
+    Water = Chiller
 End Enum

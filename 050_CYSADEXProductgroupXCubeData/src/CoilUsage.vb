@@ -6,4 +6,8 @@ Public Enum CoilUsage
     None = 0
     Heating
     Cooling
+    Unknown = None
+    NoSelection = None
+    Heater = Heating
+    HeaterChiller = Cooling
 End Enum

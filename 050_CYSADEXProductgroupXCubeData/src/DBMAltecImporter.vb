@@ -2,7 +2,9 @@ Imports DBMDLL
 
 Public Class DBMAltecImporter
 
-    Public Declare Sub InitLib Lib "calcdll.dll" Alias "InitLib" ()
+    Public Shared Sub InitLib()
+        CalcDll.InitLib()
+    End Sub
 
     ''' <summary>
     ''' Returns Nothing when the input or PwwIn is missing, when there is no coil usage, when the
@@ -29,7 +31,7 @@ Public Class DBMAltecImporter
         ' Runs on every call, even when the checks below return early.
         InitLib()
 
-        Dim pwwin As PwwIn
+        Dim pwwin As CoilIn
         pwwin = dbmaltecin.PwwIn
 
         If dbmaltecin.CoilUsage = CoilUsage.None Then

@@ -9,4 +9,8 @@ Public Enum DeviceDivisionEnums
     P1
     <EnumMember()>
     P3
+    <EnumMember()>
+    P2
+    device_1phase = P1
+    device_3phase = P3
 End Enum

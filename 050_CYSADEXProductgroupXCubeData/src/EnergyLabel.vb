@@ -7,4 +7,6 @@ Public Enum EnergyLabel
     APlus = 1
     A = 2
     B = 3
+    C = 4
+    Fehler = 0
 End Enum

@@ -11,4 +11,7 @@ Public Enum FeetEnum
     feetsIndoorInstallation
     <EnumMember()>
     feetsOutdoorInstallation
+    FI = feetsIndoorInstallation
+    FO = feetsOutdoorInstallation
+    none = withoutFeets
 End Enum

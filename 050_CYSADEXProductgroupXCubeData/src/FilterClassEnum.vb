@@ -13,4 +13,7 @@ Public Enum FilterClassEnum
     F7
     <EnumMember()>
     F9
+    f1 = M6
+    f2 = F7
+    f3 = F9
 End Enum

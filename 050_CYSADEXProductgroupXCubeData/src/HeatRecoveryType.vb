@@ -9,4 +9,11 @@ Public Enum HeatRecoveryType
     Rotor = 1 ' Rotorer
     <EnumMember()>
     Plate = 2 ' Kreuzstroma
+    Rotationswärmeübertrager = Rotor
+    R = Rotor
+    P = Plate
+    rrg = Rotor
+    wrg = Plate
+    PlateHeatExchanger = Plate
+    CounterFlow = Plate
 End Enum

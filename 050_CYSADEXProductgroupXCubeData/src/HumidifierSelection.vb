@@ -5,4 +5,6 @@
 Public Enum HumidifierSelection
     None = 0
     Humidifier = 1
+    Undefined = None
+    Steam = Humidifier
 End Enum

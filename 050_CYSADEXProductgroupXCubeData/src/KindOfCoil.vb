@@ -8,4 +8,12 @@ Public Enum KindOfCoil
     PWW_Duct
     PWW_Modul
     PWW_PKW_Modul
+    No_Selection = None
+    NoSelection = None
+    ElectricHeater = electric
+    DuctHeaterPWW = PWW_Duct
+    HeaterModulPWW = PWW_Modul
+    HeaterPWWChillerPKW = PWW_PKW_Modul
+    Chilled_Water_Cooling_Coil = PWW_PKW_Modul
+    Glycol = PWW_Modul
 End Enum

@@ -5,4 +5,6 @@
 Public Enum KindOfHeatRecovery
     Plate
     Rotor
+    RRG = Rotor
+    WRG = Plate
 End Enum

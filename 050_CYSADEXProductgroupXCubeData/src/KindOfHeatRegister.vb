@@ -5,4 +5,9 @@
 Public Enum KindOfHeatRegister
     None = 0
     PreheatRegister
+    No_Selection = None
+    without = None
+    electric = PreheatRegister
+    Electronic = PreheatRegister
+    Water = PreheatRegister
 End Enum

@@ -12,8 +12,8 @@ Public Class KlingenburgImporter
     ''' The native routine writes its results into the caller's arrays, so both arrays must be
     ''' allocated at full size before the call.
     ''' </summary>
-    <DllImport("ROT_TRX.dll", EntryPoint:="ROTOR_CALCULATION_EX")>
     Private Shared Sub ROTOR_CALCULATION_EX(ByVal inputData As Double(), ByVal outputData As Double(), <MarshalAs(UnmanagedType.VBByRefStr)> ByRef key As String)
+        RotTrx.ROTOR_CALCULATION_EX(inputData, outputData, key)
     End Sub
 
     <DllImport("rekPlus.dll", EntryPoint:="process", CharSet:=CharSet.Auto, SetLastError:=True)>

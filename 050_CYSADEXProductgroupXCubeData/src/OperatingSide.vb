@@ -9,4 +9,9 @@ Public Enum OperatingSide
     Left = 1
     <EnumMember()>
     Right = 2
+    A = Right
+    B = Left
+    Rechts = Right
+    LeftSidedOperation = Left
+    RightSidedOperation = Right
 End Enum

@@ -183,7 +183,7 @@ Public Class XCube
 
     Private Shared Sub GetData(xcubetype As XCubeType, ByRef entry As XCube_DataCompilationLegacy)
 
-        Dim condition As IWhereCondition = New EqualCondition(XCube_DataCompilationLegacy.Column.CClass, xcubetype.ToString())
+        Dim condition As IWhereCondition = New EqualCondition(XCube_DataCompilationLegacy.Column.TypGehaeuse, xcubetype.ToString())
         Dim search As IEnumerable(Of XCube_DataCompilationLegacy) = ServiceLocator.Current.GetInstance(Of IXCube_DataCompilationRepository)().Where(condition)
 
         ' Exactly one row must match. Both zero rows and duplicate rows throw a DatabaseData

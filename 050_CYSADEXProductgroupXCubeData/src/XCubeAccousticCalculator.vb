@@ -254,7 +254,7 @@ Public Class XCubeAccousticCalculator
         For i As Integer = 0 To fanfacoustics_ds.Length - 2
             ' This is a log10 area ratio. With a fan section of 0.5 and a chamber section of 1.0,
             ' the term adds 3.01 dB. A zero section gives an infinite result.
-            result(i) = result(i) - 10 * Math.Log10(FanAccoustics.TransversalSection / ChamberAccoustics.TransversalSection) - arrayCorrectiondBzp(i)
+            result(i) = result(i) - 10 * Math.Log10(Me.FanAccoustics.TransversalSection / ChamberAccoustics.TransversalSection) - arrayCorrectiondBzp(i)
         Next
 
         ra.Acoustics625 = result(0)

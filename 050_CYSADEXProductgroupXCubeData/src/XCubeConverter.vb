@@ -97,19 +97,18 @@ Public Class XCubeConverter
         Return origSerie
     End Function
     ''' <summary>
-    ''' Records the first matching helper as CurrentConverterHelper. The returned id always
-    ''' comes from the base implementation.
+    ''' Records the first matching helper as CurrentConverterHelper and returns the id of the
+    ''' series it names, 0 when no helper knows the source order code.
     ''' </summary>
     Protected Overrides Function GetTargetSerieId(sourceOrdercode As String) As Integer
         Dim tempTargetSerie As String = String.Empty
         For Each converterHelper In ConverterHelpers
             If converterHelper.TryGetSerieNameBySerie(sourceOrdercode, tempTargetSerie) Then
-                Dim targetSerieId As Integer = MyBase.GetSerieIdBySerie(tempTargetSerie)
                 CurrentConverterHelper = converterHelper
-                Exit For
+                Return MyBase.GetSerieIdBySerie(tempTargetSerie)
             End If
         Next
-        Return MyBase.GetTargetSerieId(sourceOrdercode)
+        Return 0
 
     End Function
     Protected Overrides Function GetOcVersion(sourceXmlDocument As XDocument) As String
@@ -150,7 +149,7 @@ Public Class XCubeConverter
     ''' When _origOrderCode is Nothing, the base class updates the target and the result stays
     ''' False.
     ''' </summary>
-    Protected Overrides Function UpdateTargetOrdercode(sourceOrdercode As String, sourceXmlDocument As XDocument, targetOrdercode As OrderCode, ByRef infoText As String) As Boolean
+    Protected Overrides Function UpdateTargetOrdercode(sourceOrdercode As String, sourceXmlDocument As XDocument, targetOrdercode As CYSADEX.Core.Model.OC.OrderCode, ByRef infoText As String) As Boolean
         Dim converted As Boolean = False
         Dim NewSignature As String = String.Empty
         If Not _origOrderCode Is Nothing Then

@@ -640,11 +640,11 @@ Public Class XCubeData
 
     Private Sub AddLogos2ReportDataPictures(subitem As KeyValuePair(Of String, Core.Model.Positions.IProductData))
 
-        ' Example: an Eurovent label "A" is looked up as section "Label_Eurovent__A" in
-        ' product group "XCUBE".
+        ' Example: an Eurovent label "A" is looked up as photo key "Label_Eurovent__A" of
+        ' series "XCUBE".
         Dim value As String = String.Format("Label_Eurovent__{0}", XCubeResultData.CurrentResultSelection.EuroventLabel)
 
-        Dim and1 As AndCondition = New AndCondition(New IWhereCondition() {New EqualCondition(MediumLegacy.Column.SECTION, value), New EqualCondition(MediumLegacy.Column.PRODUCTGROUP, "XCUBE")})
+        Dim and1 As AndCondition = New AndCondition(New IWhereCondition() {New EqualCondition(MediumLegacy.Column.PhotoKey, value), New EqualCondition(MediumLegacy.Column.Serie, "XCUBE")})
         Dim result As IEnumerable(Of MediumLegacy) = ServiceLocator.Current.GetInstance(Of IMediumRepository)().Where(and1)
 
         ' For the Eurovent label, the first match is used when there are several.
@@ -658,7 +658,7 @@ Public Class XCubeData
 
         value = String.Format("Efficiency{0}", XCubeResultData.CurrentResultSelection.EnergyLabel)
 
-        and1 = New AndCondition(New IWhereCondition() {New EqualCondition(MediumLegacy.Column.SECTION, value), New EqualCondition(MediumLegacy.Column.PRODUCTGROUP, "XCUBE")})
+        and1 = New AndCondition(New IWhereCondition() {New EqualCondition(MediumLegacy.Column.PhotoKey, value), New EqualCondition(MediumLegacy.Column.Serie, "XCUBE")})
         result = ServiceLocator.Current.GetInstance(Of IMediumRepository)().Where(and1)
         If Not result Is Nothing Then
             ' The efficiency picture is added only when exactly one medium matches. Zero

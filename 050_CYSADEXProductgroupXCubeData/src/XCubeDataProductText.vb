@@ -818,7 +818,7 @@ Public Class XCubeDataProductText
 
         ' Any division other than Single is shown as the three-piece variant delivered as one
         ' unit.
-        If _XCubeOptionsData.DeviceDivision = XCube.DeviceDivision.Single Then
+        If _XCubeOptionsData.DeviceDivision = DeviceDivisionEnums.P1 Then
             DeviceDivision = String.Format("{0} {1}", t.Translate("one-piece"), "(1P)")
         Else
             DeviceDivision = String.Format("{0} {1} - {2}", t.Translate("treefold"), "(3P)", t.Translate("Delivery as one complete unit (undivided)"))

@@ -45,7 +45,7 @@ Public Class XCubeDetailReport
     ''' <summary>
     ''' The target is ignored: every target gets the same table from the data object.
     ''' </summary>
-    Protected Overrides Function CreateOptionsTable(Optional target As EOptionTableTarget = EOptionTableTarget.ReportDataView) As DataTable
+    Protected Overrides Function CreateOptionsTable(Optional target As EOptionTableTarget = EOptionTableTarget.REPORT) As DataTable
         Return _DataObject.CreateOptionsTable()
     End Function
 
@@ -240,7 +240,7 @@ Public Class XCubeDetailReport
         LL.Variables.Add("Picture_1Titel.Height", Picture_1TitelHeight)
         'Masse
         ' Bitmap 
-        If _DataObject.OrderCode.GetHeatRecoveryOption().CurrentPresentation = "P" Then
+        If XCubeOrderCodeHelper.GetHeatRecoveryOption(_DataObject.OrderCode).CurrentPresentation = "P" Then
             ' With the preset widths both branches produce the same size. Round(64 × 1.3) + 3
             ' = 83 + 3 = 86 and Round(64 × 1.5) - 10 = 96 - 10 = 86, and the height in both is
             ' CInt(48 × 1.5) = 72. The branches only differ once DataTable3_0ValueWidth
@@ -647,12 +647,12 @@ Public Class XCubeDetailReport
         Dim ApplicationMediaFilter = Function(medium As MediaItem) medium.Type = MediaType.Application AndAlso medium.IsValid
 
         ' The lookup keys are built from the current result selection. An Eurovent label "A",
-        ' for example, looks for Value "Label_Eurovent__A" with ProductID "XCUBE"; the energy
+        ' for example, looks for PhotoKey "Label_Eurovent__A" with Serie "XCUBE"; the energy
         ' label key is "Efficiency" followed by the label.
         Dim EuroventLabelValue = $"Label_Eurovent__{_DataObject.XCubeResultData.CurrentResultSelection.EuroventLabel}"
         Dim condEuroveneMedia = New AndCondition(
-            New EqualCondition(MediumLegacy.Column.Value, EuroventLabelValue),
-            New EqualCondition(MediumLegacy.Column.ProductID, "XCUBE")
+            New EqualCondition(MediumLegacy.Column.PhotoKey, EuroventLabelValue),
+            New EqualCondition(MediumLegacy.Column.Serie, "XCUBE")
             )
         Dim currenMedia = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IMediumRepository)().
                    Where(condEuroveneMedia)
@@ -660,8 +660,8 @@ Public Class XCubeDetailReport
         Dim EnergyLabelValue = $"Efficiency{_DataObject.XCubeResultData.CurrentResultSelection.EnergyLabel}"
 
         Dim condEnergyMedia = New AndCondition(
-            New EqualCondition(MediumLegacy.Column.Value, EnergyLabelValue),
-            New EqualCondition(MediumLegacy.Column.ProductID, "XCUBE")
+            New EqualCondition(MediumLegacy.Column.PhotoKey, EnergyLabelValue),
+            New EqualCondition(MediumLegacy.Column.Serie, "XCUBE")
             )
         Dim currenEnergyMedia = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IMediumRepository)().
                    Where(condEnergyMedia)

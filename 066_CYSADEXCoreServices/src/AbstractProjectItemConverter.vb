@@ -36,6 +36,7 @@ Public MustInherit Class AbstractProjectItemConverter
         Information = Info
         ConversionNotPossible = [Error]
         Modified = Conversion
+        NotConverted = Info
     End Enum
 
     ''' <summary>

@@ -48,6 +48,8 @@ Public Class EfficencyGraph
         Standard
         Bottom
         None
+        Small = Bottom
+        Normal = Standard
     End Enum
 
     ''' <summary>

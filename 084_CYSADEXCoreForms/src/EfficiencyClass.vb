@@ -7,4 +7,5 @@ Public Enum EfficiencyClass
     A
     B
     C
+    Ass = None
 End Enum

@@ -14,4 +14,6 @@ Public Enum EuroventClass
     Darrow
     E
     Earrow
+    Modern = APlus
+    KeineClass = APlus
 End Enum

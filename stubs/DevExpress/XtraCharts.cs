@@ -202,6 +202,7 @@ namespace DevExpress.XtraCharts
     {
         public bool Auto { get; set; } = true;
         public bool AutoSideMargins { get; set; } = true;
+        public bool AlwaysShowZeroLevel { get; set; } = true;
         public double SideMarginsValue { get; set; }
         object min, max;
         public object MinValue { get => min; set { min = value; Auto = false; } }

@@ -116,7 +116,8 @@ namespace DevExpress.XtraLayout
         public Size MinSize { get; set; }
         public Size MaxSize { get; set; }
         public SizeConstraintsType SizeConstraintsType { get; set; }
-        public LayoutVisibility Visibility { get => visibility; set { visibility = value; Changed(); } }
+        public LayoutVisibility Visibility { get => visibility; set { bool was = Visible; visibility = value; Changed(); if (was != Visible) (Visible ? Shown : Hidden)?.Invoke(this, EventArgs.Empty); } }
+        public event EventHandler Shown, Hidden;
         public bool Visible => visibility == LayoutVisibility.Always || visibility == LayoutVisibility.OnlyInRuntime;
         public bool IsHidden => !Visible;
         bool enabled = true;

@@ -80,5 +80,6 @@ Public Enum eUnit
     Pa = AirPressureDrop
     m2 = Area
     newton_meter = Torque
+    Speed = AirVelocity
 End Enum
 End Namespace

@@ -34,6 +34,8 @@ Public Interface IAccessory
         None = UI_RESOURCE
         Unassigned = UI_RESOURCE
         [Variant] = UI_RESOURCE
+        Database = UI_RESOURCE
+        OrderCode = SPECIFICATION_TEXT_INFO
     End Enum
     ReadOnly Property Info As InfoType
 

@@ -220,7 +220,7 @@ Public Class XCubeAccessoryData
         Return ""
     End Function
 
-    Public Overrides Function CreateOptionsTable(Optional target As EOptionTableTarget = EOptionTableTarget.Report) As DataTable
+    Public Overrides Function CreateOptionsTable(Optional target As EOptionTableTarget = EOptionTableTarget.SPECIFICATION_TEXT) As DataTable
         ' For heater/cooler series, CreateReportTables stores the merged table from
         ' CreateOptionsTableHeaterCooler under this key, because that table is named
         ' "OCOptionsTable". That cached table is then returned here instead of the one-row table
@@ -414,7 +414,11 @@ Public Class XCubeAccessoryData
         result.Add(subLine.Substring(0, lastSpace))
     End Sub
 
-    Public Function GetMedia() As MediaCollection
+    Public Overrides Function SynchronizeWithProject(productData As CYSADEX.Core.Model.Projects.AbstractItem) As IData Implements IProductConglomeration.SynchronizeWithProject
+        Return MyBase.SynchronizeWithProject(productData)
+    End Function
+
+    Public Function GetMedia() As MediaCollection Implements IMediaSearch.GetMedia
         Dim service = ServiceLocator.Current.GetInstance(Of IMediumRepository)()
         Dim photo = NewOrdercode.GetPart(0).CurrentPresentation
         Dim mc = MediaCollection.Parse(service.GetBySeries(photo))
@@ -476,7 +480,7 @@ Public Class XCubeAccessoryData
         End If
     End Function
 
-    Public Function GetSpecificationText() As String Implements ICustomizedTextProvider.GetSpecificationText
+    Public Function GetSpecificationText() As String
         ' The order-details key is "_Orderdetails_" plus the current presentation. The
         ' manufacturer text follows on a new line.
         Return ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate(_OrderDetailsPre & NewOrdercode.CurrentPresentation) & VBLang.ControlChars.NewLine & removeLineFeed(ManufacturerInfoText)
@@ -621,12 +625,12 @@ Public Class XCubeAccessoryData
             Dim heaterCoolerData As IEnumerable(Of XCube_HeaterCooler_DimensionsLegacy) = GetHeaterCoolerData(NewOrdercode)
             If Not (heaterCoolerData Is Nothing) Then
                 Dim heaterCoolerTable As DataTable = CreateAccessoryOptionsTable(heaterCoolerData)
-                result &= heaterCoolerTable.AsTextTable()
+                result &= heaterCoolerTable.AsTextTable(html)
             End If
 
             For Each kvp As KeyValuePair(Of String, DataTable) In ReportDataTables
                 If kvp.Key <> "OCOptionsTable" Then
-                    result &= kvp.Value.AsTextTable()
+                    result &= kvp.Value.AsTextTable(html)
                 End If
             Next
             result = result.Trim
@@ -636,7 +640,7 @@ Public Class XCubeAccessoryData
     End Function
 
     Private Function GetProductDataTextForFilter() As String
-        Return CreateFilterDataTable().AsTextTable()
+        Return CreateFilterDataTable().AsTextTable(False)
     End Function
 
     ''' <summary>
@@ -649,13 +653,13 @@ Public Class XCubeAccessoryData
         ' that Nothing as the series test.
         If Not IsHeaterCooler(oc) Then Return Nothing
 
-        ' The parent machine's signature key must equal the Type column of the dimensions table to
+        ' The parent machine's signature key must equal the ParentMachine column of the dimensions table to
         ' find a match.
         Dim parentMachine As String = oc.GetPart("01").GetOption("PARENTMACHINE").CurrentSignature.SignaturKey
 
         Dim andCondition = New AndCondition(
-                                            New CYSADEX.Data.DataConditions.Implementations.EqualCondition(XCube_HeaterCooler_DimensionsLegacy.Column.Serie, oc.Serie),
-                                            New CYSADEX.Data.DataConditions.Implementations.EqualCondition(XCube_HeaterCooler_DimensionsLegacy.Column.Type, parentMachine)
+                                            New CYSADEX.Data.DataConditions.Implementations.EqualCondition(XCube_HeaterCooler_DimensionsLegacy.Column.Series, oc.Serie),
+                                            New CYSADEX.Data.DataConditions.Implementations.EqualCondition(XCube_HeaterCooler_DimensionsLegacy.Column.ParentMachine, parentMachine)
                                             )
         Dim heaterCooler_Repository As IRepository(Of XCube_HeaterCooler_DimensionsLegacy) = ServiceLocator.Current.GetInstance(Of IXCube_HeaterCooler_DimensionsRepository)()
         Return heaterCooler_Repository.Where(andCondition)
@@ -882,7 +886,7 @@ Public Class XCubeAccessoryData
         result.Rows.Add(row)
     End Sub
 
-    Public Function GetAccessoryData(oc As IOrderCode) As IAccessoryData Implements ICustomizedTextProvider.GetAccessoryData
+    Public Function GetAccessoryData(oc As IOrderCode) As IAccessoryData
 
         Dim retValue As IAccessoryData = Nothing
 
@@ -915,7 +919,7 @@ Public Class XCubeAccessoryData
         End If
         Dim andCondition = New AndCondition(
                                             New CYSADEX.Data.DataConditions.Implementations.EqualCondition(MediumLegacy.Column.Serie, serie),
-                                            New CYSADEX.Data.DataConditions.Implementations.EqualCondition(MediumLegacy.Column.MediaCatalogID, 4)
+                                            New CYSADEX.Data.DataConditions.Implementations.EqualCondition(MediumLegacy.Column.Typ, 4)
                                             )
 
         Dim mediumRepo = ServiceLocator.Current.GetInstance(Of IMediumRepository)

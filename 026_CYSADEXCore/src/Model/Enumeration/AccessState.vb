@@ -96,5 +96,7 @@ Public Enum AccessState
     PRESELECTED = RelevantNotChangeable
     Inactive = NotRelevant
     Normal = RelevantChangeable
+    Automatic = RelevantNotChangeable
+    Active = RelevantChangeable
 End Enum
 End Namespace

@@ -47,5 +47,6 @@ Public Enum AccessStateSignature
     Viable = Selectable
     AccessStateSignatureAvailable = Selectable
     Shown = 4
+    Changeable = Selectable
 End Enum
 End Namespace

@@ -52,5 +52,11 @@ Public Enum MediaType
     CompanyLogo = 14
     TECHNICALDATA = ConnectionSketch
     HANDBOOK = Assembly
+    Orderdetail = 15
+    OrderdetailInklPreheater = 16
+    ProductCornerPicture = 17
+    Application = 18
+    Graph = 19
+    Photo_Small = ProductPhoto
 End Enum
 End Namespace

@@ -9,5 +9,6 @@ Public Enum TextRegion
     PositionList
     DACH
     GERMANY
+    XCubeAccessories = Standard
 End Enum
 End Namespace
