@@ -338,6 +338,8 @@ Public Class XCubeResultEffiziencyControl
         Dim effiziencyClass As EfficiencyClass
 
         Select Case label
+            Case EnergyLabel.APlus
+                effiziencyClass = EfficiencyClass.APlus
             Case EnergyLabel.A
                 effiziencyClass = EfficiencyClass.A
             Case EnergyLabel.B

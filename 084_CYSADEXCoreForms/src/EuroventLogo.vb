@@ -49,7 +49,7 @@ Public Class EuroventLogo
         End Get
     End Property
 
-    Private _Text As String
+    Private _Text As String = String.Empty
 
     ''' <summary>
     ''' The value stays in a private field and is never passed to the base Control.

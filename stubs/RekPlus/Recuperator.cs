@@ -76,8 +76,8 @@ namespace RekPlus
             r.relHumidity_exhaustOut = Air.RelativeHumidity(r.temperature_exhaustOut, r.absHumidity_exhaustOut);
 
             double dt = r.temperature_exhaustIn - r.temperature_supplyIn;
-            r.exchangeEfficiencyDry_supply = dt == 0 ? 0 : (r.temperature_supplyOut - r.temperature_supplyIn) / dt;
-            r.exchangeEfficiencyDry_exhaust = dt == 0 ? 0 : (r.temperature_exhaustIn - r.temperature_exhaustOut) / dt;
+            r.exchangeEfficiencyDry_supply = dt == 0 ? 0 : 100 * (r.temperature_supplyOut - r.temperature_supplyIn) / dt;     // [%]
+            r.exchangeEfficiencyDry_exhaust = dt == 0 ? 0 : 100 * (r.temperature_exhaustIn - r.temperature_exhaustOut) / dt;
             // Latent heat of the condensate (2500 kJ/kg) goes to the supply air as well.
             double latent = r.condensation_exhaustOut_gkg / 1000 * ce / Air.Cp * 2500e3;
             r.heatRecoveryWet_supply = r.heatRecoveryWet_exhaust = (Math.Abs(q) + latent) / 1000;

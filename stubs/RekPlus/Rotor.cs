@@ -55,8 +55,8 @@ namespace RekPlus
         {
             o[i] = v; o[i + 1] = xin; o[i + 2] = v * (273.15 + tout) / (273.15 + tin);
             o[i + 3] = tout; o[i + 4] = Air.RelativeHumidity(tout, xout, p); o[i + 5] = xout;
-            o[i + 6] = dt == 0 ? 0 : Math.Abs(tout - tin) / Math.Abs(dt);
-            o[i + 7] = dx == 0 ? 0 : Math.Abs(xout - xin) / Math.Abs(dx);
+            o[i + 6] = dt == 0 ? 0 : 100 * Math.Abs(tout - tin) / Math.Abs(dt);           // temperature efficiency [%]
+            o[i + 7] = dx == 0 ? 0 : 100 * Math.Abs(xout - xin) / Math.Abs(dx);           // humidity efficiency [%]
             double sensible = c * (tout - tin) / 1000, latent = c / Air.Cp * (xout - xin) / 1000 * 2500;
             o[i + 8] = sensible; o[i + 9] = latent; o[i + 10] = sensible + latent;
             o[i + 11] = xout - xin; o[i + 12] = 0; o[i + 13] = vFace;

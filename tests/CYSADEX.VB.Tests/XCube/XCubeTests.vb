@@ -1,0 +1,96 @@
+Imports System.IO
+Imports CommonServiceLocator
+Imports CYSADEX.Application.Controls.ProductTree
+Imports CYSADEX.Application.Forms
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Forms.Controls.ContentPanels
+Imports CYSADEX.Core.Services
+Imports CYSADEX.Productgroup.XCube.Data
+Imports Xunit
+
+Namespace XCube
+
+    ''' <summary>
+    ''' The X-CUBE air-handling unit as the program joins it: the container built by the
+    ''' bootstrapper, the shipped database and a settings folder of the test's own.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class XCubeTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.XCube." & Guid.NewGuid().ToString("N"))
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        ''' <summary>
+        ''' The series chosen in the product tree opens its page, which calculates the rotor units
+        ''' whose air-volume range holds the default 1300 m³/h; a larger air volume typed and
+        ''' Calculate give other results; the action button adds the unit to the project.
+        ''' </summary>
+        <Fact>
+        Public Sub ProductTree_OpensTheXCubePage_AndCalculateFillsTheVariants()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim data = Assert.IsType(Of XCubeData)(panel.DataObject)
+                Assert.Equal("XCUBE-R-R/1300/1P/F7/FI", data.OrderCodePresentation)
+                Assert.Equal({"R1300", "R2000", "R3000"}, data.XCubeResultData.XCubeResults.Select(Function(r) r.XCubeType.ToString()))
+                Assert.Equal(EnergyLabel.APlus, data.XCubeResultData.CurrentResultSelection.EnergyLabel)
+                Dim first = data.XCubeResultData.XCubeResults.Single(Function(r) r.XCubeType = XCubeType.R3000)
+                Assert.Equal(CYSADEX.Core.Forms.EfficiencyClass.APlus, form.Controls.Find("EfficiencyLogo", True).OfType(Of CYSADEX.Core.Forms.EfficiencyLogo)().First().Class)
+                Dim acoustics = form.Controls.Find("xcubeAcousticControl", True).OfType(Of CYSADEX.Productgroup.XCube.XCubeResultAcousticsControl)().Single()
+                Assert.True(acoustics.FrequencyZULValues.Max() > 0)
+
+                ' 2000 m³/h on both sides: the air moves faster through the rotor, which recovers less.
+                data.XCubeInputData.SupplyAirVolumeflow = 2000 / 3.6
+                data.XCubeInputData.ExtractAirVolumeflow = 2000 / 3.6
+                Dim page = form.Controls.Find("xcubeResultGridControl", True).Single().Parent
+                While Not TypeOf page Is CYSADEX.Productgroup.XCube.XCubeProductPage : page = page.Parent : End While
+                DirectCast(page, CYSADEX.Productgroup.XCube.XCubeProductPage).OnCalculateButtonClick(form.Controls.Find("calculateButton", True).Single(), EventArgs.Empty)
+                Dim second = data.XCubeResultData.XCubeResults.Single(Function(r) r.XCubeType = first.XCubeType)
+                Assert.True(second.WrgValuesWinter.SupplyTemperaturHinterWRG < first.WrgValuesWinter.SupplyTemperaturHinterWRG)
+
+                DirectCast(panel.Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Assert.Equal(data.OrderCodePresentation, projects.GetDataByIds(projects.GetIds()).OfType(Of XCubeData)().Single().OrderCodePresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Behind the rotor the outdoor air of the default unit takes up heat from the extract air
+        ''' in winter (-12 °C outside, 22 °C extract) and gives heat to it in summer (32 °C outside,
+        ''' 26 °C extract): the supply temperature lies between the two, nearer the extract air the
+        ''' higher the recovery.
+        ''' </summary>
+        <Fact>
+        Public Sub SupplyTemperatureAfterHeatRecovery_LiesBetweenOutdoorAndExtractAir()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+                Dim data = DirectCast(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject, XCubeData)
+
+                Dim result = data.XCubeResultData.CurrentResultSelection
+                Dim winter = result.WrgValuesWinter.SupplyTemperaturHinterWRG
+                Dim summer = result.WrgValuesSummer.SupplyTemperaturHinterWRG
+                Assert.InRange(winter, -12 + 34 * 0.5, -12 + 34 * 0.95)
+                Assert.InRange(summer, 26, 32 - 6 * 0.5)
+                Assert.True(result.WrgValuesWinter.TrockeneRueckwaermzahl > 50)
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace
