@@ -232,7 +232,7 @@ Public Class XCubeData
         End Get
     End Property
 
-    <GridBrowsable("Supply air speed", DisplayName:="ZUL Luftgeschwindigkeit", DisplayUnit:=CYSADEXGlobalization.eUnit.Speed, Precision:=0)>
+    <GridBrowsable("Supply air speed", DisplayName:="ZUL Luftgeschwindigkeit", DisplayUnit:=CYSADEXGlobalization.eUnit.AirVelocity, Precision:=0)>
     <NumericDataAttribute(True)>
     Public ReadOnly Property SupplyAirSpeed() As Double
         Get
@@ -249,7 +249,7 @@ Public Class XCubeData
         End Get
     End Property
 
-    <GridBrowsable("Extract air speed", DisplayName:="ABL Luftgeschwindigkeit", DisplayUnit:=CYSADEXGlobalization.eUnit.Speed, Precision:=0)>
+    <GridBrowsable("Extract air speed", DisplayName:="ABL Luftgeschwindigkeit", DisplayUnit:=CYSADEXGlobalization.eUnit.AirVelocity, Precision:=0)>
     <NumericDataAttribute(True)>
     Public ReadOnly Property ExtractAirSpeed() As Double
         Get

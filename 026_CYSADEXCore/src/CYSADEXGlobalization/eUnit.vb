@@ -80,6 +80,5 @@ Public Enum eUnit
     Pa = AirPressureDrop
     m2 = Area
     newton_meter = Torque
-    Speed = AirVelocity
 End Enum
 End Namespace

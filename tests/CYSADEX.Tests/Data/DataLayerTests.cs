@@ -77,7 +77,7 @@ namespace CYSADEX.Tests.Data
             {
                 var efCore = new EFCoreRepositories.NodeDescriptionRepository(context).Where(condition).Select(n => n.Name).OrderBy(n => n).ToList();
 
-                Assert.Equal(new[] { "AirDiffusers", "AirWaterSystems", "DampersLouvres", "DisplacementFlowDiffusers", "Filters", "FireProtection", "Silencers", "VolumeFlowControl" }, legacy);
+                Assert.Equal(new[] { "AirDiffusers", "AirHandlingUnits", "AirWaterSystems", "DampersLouvres", "DisplacementFlowDiffusers", "Filters", "FireProtection", "Silencers", "VolumeFlowControl" }, legacy);
                 Assert.Equal(legacy, efCore);
             }
         }
