@@ -752,7 +752,7 @@ Public MustInherit Class ProductDataDetailReportBase
         row("Titel") = titel
         row("Part") = part
         row("Text") = text
-        row("OrderCodePart") = orderCodePart
+        row("OrderCodePart") = If(orderCodePart, DBNull.Value)
         optionsTable.Rows.Add(row)
     End Sub
 

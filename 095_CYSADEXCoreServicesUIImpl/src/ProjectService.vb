@@ -928,8 +928,9 @@ Public Class ProjectService
         {"guid", GetType(Guid)}, {"char", GetType(Char)}}
 
     ''' <summary>
-    ''' Mono's NetDataContractSerializer writes a primitive held in an Object member with its xsi:type
-    ''' only, but reads such a member by its z:Type and z:Assembly; these are added where missing.
+    ''' Mono's NetDataContractSerializer writes a primitive or an object of the program's own types
+    ''' held in an Object member with its xsi:type only, but reads such a member by its z:Type and
+    ''' z:Assembly; these are added where missing.
     ''' </summary>
     Private Shared Function WithClrTypes(xmlData As String) As String
         Dim z As XNamespace = "http://schemas.microsoft.com/2003/10/Serialization/"
@@ -941,6 +942,10 @@ Public Class ProjectService
             Dim clrType As Type = Nothing
             If (ns = "http://www.w3.org/2001/XMLSchema" OrElse ns = z) AndAlso PrimitiveTypes.TryGetValue(name.Last, clrType) Then
                 element.Add(New XAttribute(z + "Type", clrType.FullName), New XAttribute(z + "Assembly", "0"))
+            ElseIf ns.NamespaceName.StartsWith("http://schemas.datacontract.org/2004/07/") Then
+                Dim fullName = ns.NamespaceName.Substring(40) & "." & name.Last
+                clrType = AppDomain.CurrentDomain.GetAssemblies().Select(Function(a) a.GetType(fullName, False)).FirstOrDefault(Function(t) t IsNot Nothing)
+                If clrType IsNot Nothing Then element.Add(New XAttribute(z + "Type", fullName), New XAttribute(z + "Assembly", clrType.Assembly.FullName))
             End If
         Next
         Return xdoc.ToString(SaveOptions.DisableFormatting)

@@ -51,6 +51,7 @@ Namespace DataSheets
         <InlineData("JZ-luftdicht", "ResultTable.par1 = 1393 m³/h")>
         <InlineData("TFP", "DataTable.Value1 = 558 m³/h")>
         <InlineData("TVR-Vari", "InputDataTable.Parameter = Control range min. volume flow (V{min})")>
+        <InlineData("XCUBE", "DataTableXCube4.Value1 = R14G_2810KR")>
         Public Sub APosition_IsOpenedAgainFromTheSavedProject_AndItsDataSheetPrints(node As String, sheetLine As String)
             Using form As New MainForm()
                 Dim data = AddPosition(form, node)
