@@ -65,6 +65,7 @@ Imports CYSADEX.Core.Extensions
         InsertionLoss  'IL
         m_h = AirVolumeflowRoom
         Pa = AirPressureDrop
+        EVA_c_Detail = None
         Raster = RasterUnit
         TechnicalUnit = DistanceMeter
         m3ph = AirVolumeflowDiffuser

@@ -84,6 +84,8 @@ namespace CYSADEX.Core.Unity.Container
             container.RegisterType<IProductWizardSearch_2_UnitVariantsRepository, ProductWizardSearch_2_UnitVariantsRepository>();
             container.RegisterType<IProductWizardSearch_3_ControlComponentsRepository, ProductWizardSearch_3_ControlComponentsRepository>();
             container.RegisterType<IProductWizardSearch_SilencerVariantsRepository, ProductWizardSearch_SilencerVariantsRepository>();
+            container.RegisterType<IProductWizardSearch_1_SilencerTypesRepository, ProductWizardSearch_1_SilencerTypesRepository>();
+            container.RegisterType<IProductWizardSearch_2_SilencerVariantsRepository, ProductWizardSearch_2_SilencerVariantsRepository>();
             container.RegisterType<IProductWizardSearchResultingListStructureRepository, ProductWizardSearchResultingListStructureRepository>();
         }
 

@@ -350,7 +350,7 @@ namespace CYSADEX.ProductWizard
                 // This runs once per entry of SuitableSeriesList, so a serie listed twice yields
                 // its types twice with new Ids. Ids count up across all series and both passes, in
                 // series order.
-                foreach (var item in ProductWizardData.Search_1_TypesData.Where(x => x.SerieId == serie).ToList()) // step1: find relevant types
+                foreach (var item in ProductWizardData.Search_1_TypesData.Where(x => x.Type == serie).ToList()) // step1: find relevant types
                 {
                     var searchType1 = new ProductWizardSearch_1_Types_with_silencersAndControlUnit(item);
                     searchType1.Id = ID++; // 'ID' is used from 'searchType1' to 'ProductWizard_result'. 'ID' is needed afterwards for the calculation DataTable
@@ -379,7 +379,7 @@ namespace CYSADEX.ProductWizard
                 // instead of option 20.
                 if ((Vmin_alter != Vmin) || (Vmax_alter != Vmax))
                 {
-                    foreach (var item in ProductWizardData.Search_1_TypesData.Where(x => x.SerieId == serie).ToList()) // step1: find relevant types NEW DEFINITION WITH NEW PARTS
+                    foreach (var item in ProductWizardData.Search_1_TypesData.Where(x => x.Type == serie).ToList()) // step1: find relevant types NEW DEFINITION WITH NEW PARTS
                     {
                         var searchType1 = new ProductWizardSearch_1_Types_with_silencersAndControlUnit(item);
                         searchType1.Id = ID++; // 'ID' is used from 'searchType1' to 'ProductWizard_result'. 'ID' is needed afterwards for the calculation DataTable
@@ -415,7 +415,7 @@ namespace CYSADEX.ProductWizard
                         .GroupJoin(search1SilencerTypesData,
                             // join on
                             first => new { unitType = first.Type, construction = first.Oc2_p01_o01, size = first.Oc2_p02_o01 }, //oc2_t01 - > construction, size
-                            second => new { unitType = second.UnitType, construction = second.Construction, size = second.Size },
+                            second => new { unitType = second.Type, construction = second.Oc_p01_o01, size = second.Oc_p02_o01 },
                             // into joined table
                             (first, second) => new { first, second })
                         .SelectMany(p => p.second.DefaultIfEmpty(), (p, sub) => new
@@ -440,11 +440,11 @@ namespace CYSADEX.ProductWizard
                             p.first.Velocity,
                             p.first.Room_Lp,
                             p.first.Dp_st,
-                            Silencer_category = sub is null ? string.Empty : sub.SilencerCategory,
+                            Silencer_category = sub is null ? string.Empty : sub.Silencer_category,
                             p.first.Market,
                             Silencer_group_id = sub is null ? Guid.Empty : sub.SilencerGroupId,
-                            Silencer_id = sub is null ? Guid.Empty : sub.SilencerId,
-                            Silencer_serie_id = sub is null ? 0 : sub.SilencerSerieId,
+                            Silencer_id = sub is null ? Guid.Empty : sub.Silencer_id,
+                            Silencer_serie_id = sub is null ? 0 : sub.Silencer_serie_id,
                             p.first.Oc2_text,
                             Unit_image = p.first.Unit_image2,
                             Type2 = sub is null ? string.Empty : sub.SilencerType,
@@ -622,12 +622,12 @@ namespace CYSADEX.ProductWizard
                     second => new
                     {
                         type = second.Type,
-                        oc_p01_o00 = second.OcP01O00,
-                        oc_p01_o01 = second.OcP01O01,
-                        oc_p02_o01 = second.OcP02O01,
-                        oc_p02_o02 = second.OcP02O02,
-                        oc_p02_o03 = second.OcP02O03,
-                        oc_p04_o01 = second.OcP04O01
+                        oc_p01_o00 = second.Oc_p01_o00,
+                        oc_p01_o01 = second.Oc_p01_o01,
+                        oc_p02_o01 = second.Oc_p02_o01,
+                        oc_p02_o02 = second.Oc_p02_o02,
+                        oc_p02_o03 = second.Oc_p02_o03,
+                        oc_p04_o01 = second.Oc_p04_o01
                     },
                     (search1, variants) => new { search1, variants })
                 .SelectMany(
@@ -685,8 +685,8 @@ namespace CYSADEX.ProductWizard
                             search2.OcText2,
                             search2.Construction,
                             search2.Size,
-                            search2.Propellertype,
-                            search2.Hsv,
+                            Propellertype = search2.VDI6022,
+                            Hsv = search2.Upstream,
                             search2.Vli,
                             search2.Vre,
                             search2.Vin,
@@ -783,11 +783,11 @@ namespace CYSADEX.ProductWizard
                                             Room_check = silr is null ? string.Empty : silr.RoomChk,
                                             V_min = silr is null ? string.Empty : silr.OutleVMin,
                                             V_max = silr is null ? string.Empty : silr.OutleVMax,
-                                            Air_Lw = silr is null ? string.Empty : silr.AirLw,
-                                            Air_Lp = silr is null ? string.Empty : silr.AirLp,
-                                            Case_Lw = silr is null ? string.Empty : silr.CaseLw,
-                                            Case_Lp = silr is null ? string.Empty : silr.CaseLp,
-                                            Dp_st_min = silr is null ? string.Empty : silr.Dp_st_min,
+                                            Air_Lw = silr is null ? double.NaN : silr.AirLw,
+                                            Air_Lp = silr is null ? double.NaN : silr.AirLp,
+                                            Case_Lw = silr is null ? double.NaN : silr.CaseLw,
+                                            Case_Lp = silr is null ? double.NaN : silr.CaseLp,
+                                            Dp_st_min = silr is null ? double.NaN : silr.Dp_st_min,
                                             Construction = unit.Construction,
                                             Size = unit.Size,
                                             VDI6022 = unit.Propellertype,
@@ -812,7 +812,7 @@ namespace CYSADEX.ProductWizard
                                             Voltage = silr is null ? string.Empty : unit.Voltage,
                                             Spring_return = silr is null ? string.Empty : unit.Spring_return,
                                             ClosingDamper = silr is null ? string.Empty : silr.ClosingDamper,
-                                            QvRangeGroup = silr is null ? string.Empty : translationService.Translate(silr.QvRangeGroup),
+                                            QvRangeGroup = silr is null ? string.Empty : translationService.Translate(silr.qvRangeGroup),
                                             Transducer = silr is null ? string.Empty : translationService.Translate(silr.Transducer),
                                             Characteristic = silr is null ? string.Empty : silr.Characteristic,
                                             EM_supply = silr is null ? string.Empty : translationService.Translate(silr.EM_supply),
@@ -874,7 +874,7 @@ namespace CYSADEX.ProductWizard
             // property names, order and types, or the join no longer compiles.
             var resultsTemp = resultsTemp0.GroupJoin(search2SilencerVariantsData,
                                                      second => new { second.Oc2_p01_o01, second.Oc2_p01_o02, second.Oc2_p01_o03, second.Oc2_p02_o01, second.Oc2_p02_o02, second.Oc2_p02_o03, second.Oc2_p02_o04, second.Oc2_p03_o01 },
-                                                     first => new { first.Oc2_p01_o01, first.Oc2_p01_o02, first.Oc2_p01_o03, first.Oc2_p02_o01, first.Oc2_p02_o02, first.Oc2_p02_o03, first.Oc2_p02_o04, first.Oc2_p03_o01 },
+                                                     first => new { Oc2_p01_o01 = first.Oc_p01_o01, Oc2_p01_o02 = first.Oc_p01_o02, Oc2_p01_o03 = first.Oc_p01_o03, Oc2_p02_o01 = first.Oc_p02_o01, Oc2_p02_o02 = first.Oc_p02_o02, Oc2_p02_o03 = first.Oc_p02_o03, Oc2_p02_o04 = first.Oc_p02_o04, Oc2_p03_o01 = first.Oc_p03_o01 },
                                                      (unit, silr) => new { unit, silr }).SelectMany(p => p.silr.DefaultIfEmpty(),
                                                                                                     (p, sub) =>
                                                                                                                 new ResultData

@@ -1,7 +1,5 @@
 using CYSADEX.Business.Product;
-using CYSADEX.Core.ConfigurableProduct;
 using CYSADEX.Core.Extensions;
-using CYSADEX.Core.Helper;
 using CYSADEX.Core.Model.IOC;
 using CYSADEX.Data.Models;
 using CYSADEX.Data.Product;
@@ -14,8 +12,6 @@ using System.Data;
 using System.Linq;
 using System.Threading;
 using Tools.Interchange;
-using CYSADEX.Core.Model.Searching;
-using CYSADEX.Core.Model.Search.Product;
 using CYSADEX.Core.Settings;
 
 namespace CYSADEX.ProductWizard

@@ -6,13 +6,11 @@ using System.Threading;
 using NLog;
 using System.Collections.Concurrent;
 using System.ComponentModel;
-using CYSADEX.Business.Product.Export;
 using CYSADEX.Business.Product.Objects;
 using CYSADEX.Core.Extensions;
 using CYSADEX.Core.Model.IOC;
 using CYSADEX.Core.Settings;
 using CYSADEX.Data.DataAccess.Interfaces;
-using CYSADEX.ProductWizard.Util;
 using CommonServiceLocator;
 
 namespace CYSADEX.ProductWizard
@@ -117,6 +115,12 @@ namespace CYSADEX.ProductWizard
                 _threadList = value;
             }
         }
+
+        /// <summary>
+        /// The variant filter code: unit variants whose filter is this code (or lists it) are
+        /// searched beside those for all types, the code it starts with ("04.012.A").
+        /// </summary>
+        public string SelectedFilter { get; set; } = "04.012.A";
 
         public ProductWizard()
         {

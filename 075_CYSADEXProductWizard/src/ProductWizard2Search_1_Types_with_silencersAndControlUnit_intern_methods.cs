@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
 using System.Linq;
-using CYSADEX.Business.Product.Calculation.DynamicTables;
 using CYSADEX.Core.Extensions;
 using CYSADEX.Core.Model.IOC;
 

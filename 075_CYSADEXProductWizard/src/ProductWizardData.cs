@@ -1,11 +1,7 @@
 using System;
 using System.Collections.Generic;
-using CYSADEX.Data.Repositories;
-using CYSADEX.Data.Product.ViewRepositories;
 using CYSADEX.Data.Models;
 using CYSADEX.Core;
-using CYSADEX.Business.Product.Helpers;
-using CYSADEX.Data.Product.ViewRepositories.TableValuedFunctions;
 using NLog;
 using CYSADEX.Core.Extensions;
 

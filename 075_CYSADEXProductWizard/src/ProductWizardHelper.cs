@@ -360,7 +360,7 @@ namespace CYSADEX.ProductWizard
                 {
                     Log.Debug($" thread = '{ix}' serie  = '{o.Item2.CurrentPresentation}'  will be calculated");
                     // First throws if no series has this Type.
-                    SerieLegacy serie = rep.Where(new EqualCondition(SerieLegacy.Column.MyKey, o.Item1.Type)).First();
+                    SerieLegacy serie = rep.Where(new EqualCondition(SerieLegacy.Column.Serie, o.Item1.Type)).First();
                     BusinessObjects.IProduct product = _productFactory.GetProduct(serie.SerieID, null, CYSADEXSystemOfUnits.CGS);
                     // Targets are written between Calculating and Pending. Keep any new SetTarget
                     // call inside this bracket, here and for the silencer.

@@ -5,7 +5,7 @@ namespace CYSADEX.ProductWizard
     /// and can be overwritten later through the public setters. Nothing here validates, trims or
     /// converts a value; nulls and out-of-range numbers are kept exactly as passed.
     /// </summary>
-    internal class ResultData
+    internal partial class ResultData
     {
         #region Public Enumerations
 

@@ -9,7 +9,7 @@ namespace CYSADEX.ProductWizard
     /// type or a string. A copy made with the constructor below therefore shares no mutable state
     /// with its source, and changing one instance never shows up in the other.
     /// </summary>
-    public class SearchData
+    public partial class SearchData
     {
         /// <summary>
         /// Column positions for the record's values. No member sets its own number except the

@@ -16,6 +16,13 @@ namespace CYSADEX.ProductWizard
         }
 
         /// <summary>
+        /// The order-code part and option of Key.
+        /// </summary>
+        public string PartKey => Key.Item1;
+
+        public string OptionKey => Key.Item2;
+
+        /// <summary>
         /// Copying the struct copies only this reference, so every copy adds to and removes from
         /// the same list.
         /// </summary>

@@ -72,5 +72,11 @@ namespace CYSADEX.Data.Models
     public override int Silencer_serie_id{get;set;}
 
 
+    [DisplayName("SilencerGroupId")]
+    public override System.Guid SilencerGroupId{get;set;}
+
+    [DisplayName("SilencerType")]
+    public override string SilencerType{get;set;}
+
   }
 }

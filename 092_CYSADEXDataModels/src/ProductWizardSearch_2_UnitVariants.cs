@@ -95,5 +95,53 @@ namespace CYSADEX.Data.Models
     public override string Silencer_variant{get;set;}
 
 
+    [DisplayName("OcFilter")]
+    public override string OcFilter{get;set;}
+
+    [DisplayName("VariantImg")]
+    public override string VariantImg{get;set;}
+
+    [DisplayName("Configurable")]
+    public override string Configurable{get;set;}
+
+    [DisplayName("SubPos")]
+    public override string SubPos{get;set;}
+
+    [DisplayName("OcText1")]
+    public override string OcText1{get;set;}
+
+    [DisplayName("OcText2")]
+    public override string OcText2{get;set;}
+
+    [DisplayName("Vli")]
+    public override string Vli{get;set;}
+
+    [DisplayName("Vre")]
+    public override string Vre{get;set;}
+
+    [DisplayName("Vin")]
+    public override string Vin{get;set;}
+
+    [DisplayName("Vribl")]
+    public override string Vribl{get;set;}
+
+    [DisplayName("Ac_speed")]
+    public override string Ac_speed{get;set;}
+
+    [DisplayName("Ac_speed_overwrite")]
+    public override string Ac_speed_overwrite{get;set;}
+
+    [DisplayName("Voltage")]
+    public override string Voltage{get;set;}
+
+    [DisplayName("Spring_return")]
+    public override string Spring_return{get;set;}
+
+    [DisplayName("Oc2_p02_o01")]
+    public override string Oc2_p02_o01{get;set;}
+
+    [DisplayName("Oc2_p04_o01")]
+    public override string Oc2_p04_o01{get;set;}
+
   }
 }

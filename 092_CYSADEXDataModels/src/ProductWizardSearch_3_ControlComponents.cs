@@ -127,5 +127,59 @@ namespace CYSADEX.Data.Models
     public override string Oc_text{get;set;}
 
 
+    [DisplayName("Counter")]
+    public override int Counter{get;set;}
+
+    [DisplayName("Action")]
+    public override string Action{get;set;}
+
+    [DisplayName("AirChk")]
+    public override string AirChk{get;set;}
+
+    [DisplayName("CaseChk")]
+    public override string CaseChk{get;set;}
+
+    [DisplayName("DpMinChk")]
+    public override string DpMinChk{get;set;}
+
+    [DisplayName("RoomChk")]
+    public override string RoomChk{get;set;}
+
+    [DisplayName("OutleVMin")]
+    public override string OutleVMin{get;set;}
+
+    [DisplayName("OutleVMax")]
+    public override string OutleVMax{get;set;}
+
+    [DisplayName("AirLw")]
+    public override double AirLw{get;set;}
+
+    [DisplayName("AirLp")]
+    public override double AirLp{get;set;}
+
+    [DisplayName("CaseLw")]
+    public override double CaseLw{get;set;}
+
+    [DisplayName("CaseLp")]
+    public override double CaseLp{get;set;}
+
+    [DisplayName("Dp_st_min")]
+    public override double Dp_st_min{get;set;}
+
+    [DisplayName("AirSpeed")]
+    public override string AirSpeed{get;set;}
+
+    [DisplayName("ClosingDamper")]
+    public override string ClosingDamper{get;set;}
+
+    [DisplayName("IsSetByUser")]
+    public override bool IsSetByUser{get;set;}
+
+    [DisplayName("UserInputValue")]
+    public override string UserInputValue{get;set;}
+
+    [DisplayName("Type")]
+    public override string Type{get;set;}
+
   }
 }

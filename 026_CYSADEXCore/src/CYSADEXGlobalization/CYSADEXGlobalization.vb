@@ -32,6 +32,7 @@ Public Enum CYSADEXSystemOfUnits
     SI_M3 = SI_with_Meter3PerHour
     SIBaseUnitsBagFilter = SI_with_LiterPerSeconds
     METRE = SI_with_LiterPerSeconds
+    CGS = SI_with_LiterPerSeconds
     NationalSOU = [Default]
     Imperial_US = Imperial
     Current = INVALID

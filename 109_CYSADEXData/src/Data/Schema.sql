@@ -2385,6 +2385,8 @@ CREATE TABLE [ProductWizardSearch_1_SilencerTypes] (
     [Silencer_serie_id] INTEGER,
     [Type] TEXT,
     [Unit_image] TEXT,
+    [SilencerGroupId] TEXT,
+    [SilencerType] TEXT,
     PRIMARY KEY ([Id])
 );
 CREATE TABLE [ProductWizardSearch_1_Types] (
@@ -2450,6 +2452,22 @@ CREATE TABLE [ProductWizardSearch_2_UnitVariants] (
     [Unit_image] TEXT,
     [Upstream] TEXT,
     [VDI6022] TEXT,
+    [OcFilter] TEXT,
+    [VariantImg] TEXT,
+    [Configurable] TEXT,
+    [SubPos] TEXT,
+    [OcText1] TEXT,
+    [OcText2] TEXT,
+    [Vli] TEXT,
+    [Vre] TEXT,
+    [Vin] TEXT,
+    [Vribl] TEXT,
+    [Ac_speed] TEXT,
+    [Ac_speed_overwrite] TEXT,
+    [Voltage] TEXT,
+    [Spring_return] TEXT,
+    [Oc2_p02_o01] TEXT,
+    [Oc2_p04_o01] TEXT,
     PRIMARY KEY ([Id])
 );
 CREATE TABLE [ProductWizardSearch_3_ControlComponents] (
@@ -2487,6 +2505,24 @@ CREATE TABLE [ProductWizardSearch_3_ControlComponents] (
     [Transducer] TEXT,
     [Variant_configurable] TEXT,
     [qvRangeGroup] TEXT,
+    [Counter] INTEGER,
+    [Action] TEXT,
+    [AirChk] TEXT,
+    [CaseChk] TEXT,
+    [DpMinChk] TEXT,
+    [RoomChk] TEXT,
+    [OutleVMin] TEXT,
+    [OutleVMax] TEXT,
+    [AirLw] REAL,
+    [AirLp] REAL,
+    [CaseLw] REAL,
+    [CaseLp] REAL,
+    [Dp_st_min] REAL,
+    [AirSpeed] TEXT,
+    [ClosingDamper] TEXT,
+    [IsSetByUser] INTEGER,
+    [UserInputValue] TEXT,
+    [Type] TEXT,
     PRIMARY KEY ([Id])
 );
 CREATE TABLE [ProductWizardSearch_SilencerVariants] (
@@ -2506,7 +2542,9 @@ CREATE TABLE [ProductWizardSearch_SilencerVariants] (
     [Oc_text] TEXT,
     [Market] TEXT,
     [Silencer_id] TEXT,
-    [Silencer_serie_id] INTEGER
+    [Silencer_serie_id] INTEGER,
+    [SilencerGroupId] TEXT,
+    [SilencerType] TEXT
 );
 CREATE TABLE [ProductWizardSelectionCriteria] (
     [Id] INTEGER,

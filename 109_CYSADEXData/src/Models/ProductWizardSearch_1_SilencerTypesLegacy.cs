@@ -143,6 +143,12 @@ namespace CYSADEX.Data.Models
             set {} 
         }
 
+        [DisplayName("SilencerGroupId")]
+        public virtual System.Guid SilencerGroupId { get { return GetNonNullableValue<System.Guid>((int)Column.SilencerGroupId); } set {} }
+
+        [DisplayName("SilencerType")]
+        public virtual string SilencerType { get { return GetNullOrStringValue((int)Column.SilencerType); } set {} }
+
         internal static DataCollection<ProductWizardSearch_1_SilencerTypesLegacy> GetList(DbConnection cn)
         {
             return new DataCollection<ProductWizardSearch_1_SilencerTypesLegacy>(sql, cn);
@@ -186,6 +192,8 @@ namespace CYSADEX.Data.Models
             Market,
             Silencer_id,
             Silencer_serie_id,
+            SilencerGroupId,
+            SilencerType,
         }
 
         /// <summary>

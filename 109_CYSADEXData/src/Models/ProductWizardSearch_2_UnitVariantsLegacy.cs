@@ -194,6 +194,54 @@ namespace CYSADEX.Data.Models
             set {} 
         }
 
+        [DisplayName("OcFilter")]
+        public virtual string OcFilter { get { return GetNullOrStringValue((int)Column.OcFilter); } set {} }
+
+        [DisplayName("VariantImg")]
+        public virtual string VariantImg { get { return GetNullOrStringValue((int)Column.VariantImg); } set {} }
+
+        [DisplayName("Configurable")]
+        public virtual string Configurable { get { return GetNullOrStringValue((int)Column.Configurable); } set {} }
+
+        [DisplayName("SubPos")]
+        public virtual string SubPos { get { return GetNullOrStringValue((int)Column.SubPos); } set {} }
+
+        [DisplayName("OcText1")]
+        public virtual string OcText1 { get { return GetNullOrStringValue((int)Column.OcText1); } set {} }
+
+        [DisplayName("OcText2")]
+        public virtual string OcText2 { get { return GetNullOrStringValue((int)Column.OcText2); } set {} }
+
+        [DisplayName("Vli")]
+        public virtual string Vli { get { return GetNullOrStringValue((int)Column.Vli); } set {} }
+
+        [DisplayName("Vre")]
+        public virtual string Vre { get { return GetNullOrStringValue((int)Column.Vre); } set {} }
+
+        [DisplayName("Vin")]
+        public virtual string Vin { get { return GetNullOrStringValue((int)Column.Vin); } set {} }
+
+        [DisplayName("Vribl")]
+        public virtual string Vribl { get { return GetNullOrStringValue((int)Column.Vribl); } set {} }
+
+        [DisplayName("Ac_speed")]
+        public virtual string Ac_speed { get { return GetNullOrStringValue((int)Column.Ac_speed); } set {} }
+
+        [DisplayName("Ac_speed_overwrite")]
+        public virtual string Ac_speed_overwrite { get { return GetNullOrStringValue((int)Column.Ac_speed_overwrite); } set {} }
+
+        [DisplayName("Voltage")]
+        public virtual string Voltage { get { return GetNullOrStringValue((int)Column.Voltage); } set {} }
+
+        [DisplayName("Spring_return")]
+        public virtual string Spring_return { get { return GetNullOrStringValue((int)Column.Spring_return); } set {} }
+
+        [DisplayName("Oc2_p02_o01")]
+        public virtual string Oc2_p02_o01 { get { return GetNullOrStringValue((int)Column.Oc2_p02_o01); } set {} }
+
+        [DisplayName("Oc2_p04_o01")]
+        public virtual string Oc2_p04_o01 { get { return GetNullOrStringValue((int)Column.Oc2_p04_o01); } set {} }
+
         internal static DataCollection<ProductWizardSearch_2_UnitVariantsLegacy> GetList(DbConnection cn)
         {
             return new DataCollection<ProductWizardSearch_2_UnitVariantsLegacy>(sql, cn);
@@ -245,6 +293,22 @@ namespace CYSADEX.Data.Models
             Silencer_variant,
             Oc_text,
             SerieAlias,
+            OcFilter,
+            VariantImg,
+            Configurable,
+            SubPos,
+            OcText1,
+            OcText2,
+            Vli,
+            Vre,
+            Vin,
+            Vribl,
+            Ac_speed,
+            Ac_speed_overwrite,
+            Voltage,
+            Spring_return,
+            Oc2_p02_o01,
+            Oc2_p04_o01,
         }
 
         /// <summary>

@@ -76,7 +76,25 @@ namespace CYSADEX.Data.Models
             EM_comm = 30,
             EM_zero = 31,
             Attachment_image = 32,
-            Oc_text = 33
+            Oc_text = 33,
+            Counter = 34,
+            Action = 35,
+            AirChk = 36,
+            CaseChk = 37,
+            DpMinChk = 38,
+            RoomChk = 39,
+            OutleVMin = 40,
+            OutleVMax = 41,
+            AirLw = 42,
+            AirLp = 43,
+            CaseLw = 44,
+            CaseLp = 45,
+            Dp_st_min = 46,
+            AirSpeed = 47,
+            ClosingDamper = 48,
+            IsSetByUser = 49,
+            UserInputValue = 50,
+            Type = 51
         }
 
         [DisplayName("Id")]
@@ -432,6 +450,60 @@ namespace CYSADEX.Data.Models
         /// so it resolves against the connection's default schema.
         /// </summary>
         private static string sql = string.Format("select {0} from [ProductWizardSearch_3_ControlComponents]", string.Join(", ", Enum.GetNames(typeof(Column))));
+
+        [DisplayName("Counter")]
+        public virtual int Counter { get { return GetNonNullableValue<int>((int)Column.Counter); } set {} }
+
+        [DisplayName("Action")]
+        public virtual string Action { get { return GetNullOrStringValue((int)Column.Action); } set {} }
+
+        [DisplayName("AirChk")]
+        public virtual string AirChk { get { return GetNullOrStringValue((int)Column.AirChk); } set {} }
+
+        [DisplayName("CaseChk")]
+        public virtual string CaseChk { get { return GetNullOrStringValue((int)Column.CaseChk); } set {} }
+
+        [DisplayName("DpMinChk")]
+        public virtual string DpMinChk { get { return GetNullOrStringValue((int)Column.DpMinChk); } set {} }
+
+        [DisplayName("RoomChk")]
+        public virtual string RoomChk { get { return GetNullOrStringValue((int)Column.RoomChk); } set {} }
+
+        [DisplayName("OutleVMin")]
+        public virtual string OutleVMin { get { return GetNullOrStringValue((int)Column.OutleVMin); } set {} }
+
+        [DisplayName("OutleVMax")]
+        public virtual string OutleVMax { get { return GetNullOrStringValue((int)Column.OutleVMax); } set {} }
+
+        [DisplayName("AirLw")]
+        public virtual double AirLw { get { return GetNonNullableValue<double>((int)Column.AirLw); } set {} }
+
+        [DisplayName("AirLp")]
+        public virtual double AirLp { get { return GetNonNullableValue<double>((int)Column.AirLp); } set {} }
+
+        [DisplayName("CaseLw")]
+        public virtual double CaseLw { get { return GetNonNullableValue<double>((int)Column.CaseLw); } set {} }
+
+        [DisplayName("CaseLp")]
+        public virtual double CaseLp { get { return GetNonNullableValue<double>((int)Column.CaseLp); } set {} }
+
+        [DisplayName("Dp_st_min")]
+        public virtual double Dp_st_min { get { return GetNonNullableValue<double>((int)Column.Dp_st_min); } set {} }
+
+        [DisplayName("AirSpeed")]
+        public virtual string AirSpeed { get { return GetNullOrStringValue((int)Column.AirSpeed); } set {} }
+
+        [DisplayName("ClosingDamper")]
+        public virtual string ClosingDamper { get { return GetNullOrStringValue((int)Column.ClosingDamper); } set {} }
+
+        [DisplayName("IsSetByUser")]
+        public virtual bool IsSetByUser { get { return GetNonNullableValue<bool>((int)Column.IsSetByUser); } set {} }
+
+        [DisplayName("UserInputValue")]
+        public virtual string UserInputValue { get { return GetNullOrStringValue((int)Column.UserInputValue); } set {} }
+
+        [DisplayName("Type")]
+        public virtual string Type { get { return GetNullOrStringValue((int)Column.Type); } set {} }
 
         internal static DataCollection<ProductWizardSearch_3_ControlComponentsLegacy> GetList(DbConnection cn)
         {

@@ -14,7 +14,8 @@ namespace CYSADEX.Data.MakeProductDefinitions
     /// MakeProductDefinitions &lt;ProductDefinition.tsv&gt;: writes the definitions of the generic
     /// silencers (MS-2014 splitter silencer with casing, CF-2014 circular silencer) and of the
     /// generic air diffusers and chilled beams that the room wizards' configurations name and of the
-    /// lab controllers that the lab-control room wizard adds into the
+    /// lab controllers that the lab-control room wizard adds and of the VAV terminal unit the
+    /// product-wizard search calculates into the
     /// rows file, in both columns DataService reads: the MessagePack bytes and the DataContract XML, each
     /// as base64. Rows of other definitions stay as they are.
     /// </summary>
@@ -49,7 +50,8 @@ namespace CYSADEX.Data.MakeProductDefinitions
             var definitions = new[] { SplitterSilencer(), CircularSilencer() }
                 .Concat(RoomWizardSeries.Select((serie, i) => AirDiffuser(3 + i, serie)))
                 .Concat(ChilledBeamSeries.Select((serie, i) => ChilledBeam(40 + i, serie)))
-                .Concat(LabControllerSeries.Select((serie, i) => LabController(63 + i, serie))).ToArray();
+                .Concat(LabControllerSeries.Select((serie, i) => LabController(63 + i, serie)))
+                .Concat(new[] { VariableAirVolumeUnit() }).ToArray();
             var ids = definitions.Select(d => d.Id.ToString()).ToList();
             var lines = File.ReadAllLines(args[0]).Where(l => !ids.Contains(l.Split('\t')[0])).ToList();
             lines.AddRange(definitions.Select(d => string.Join("\t", d.Id, ToMessagePack(d), ToXml(d), "2.0.0.0")));
@@ -278,6 +280,36 @@ namespace CYSADEX.Data.MakeProductDefinitions
             d.Output(Pool("ba195867-7ccc-4932-9999-000000000002"), "dtH1", "Temperature difference at H1", "K", 1, "0.08 * ([tAc] - [tRc]) / Sqrt([A] / 2.0 + [H1L])", "tAc:°C", "tRc:°C", "A:m", "H1L:m");
             d.Output(Pool("ba195867-7ccc-4932-9999-000000000004"), "dtL", "Temperature difference at L", "K", 1, "0.08 * ([tAc] - [tRc]) / Sqrt([X] + [H1L])", "tAc:°C", "tRc:°C", "X:m", "H1L:m");
             d.Strategy(serie.Cool);
+            return d.Data;
+        }
+
+        // The ids the product-wizard search reads (075's ProductWizardHelper).
+        private static readonly Guid AirLw = Guid.Parse("ba195867-7ccc-4932-2002-200000015938");
+        private static readonly Guid AirLp = Guid.Parse("b0aaaac3-6526-47ed-b2c4-658d6e4c2aa8");
+        private static readonly Guid CaseLw = Guid.Parse("1fa25004-9d06-4491-97e3-6f210aae0620");
+        private static readonly Guid CaseLp = Guid.Parse("4e9be57c-7f82-42b1-81a0-37d4176c1499");
+        private static readonly Guid DpStMin = Guid.Parse("efc69561-793f-477d-8460-2af4629414da");
+        private static readonly Guid DuctVelocity = Guid.Parse("88a8561e-03ec-4ddb-a777-dc6243f08ae0");
+
+        /// <summary>
+        /// VAV-2014, order code "VAV-S/200/E/V": a circular VAV terminal unit of nominal diameter
+        /// 02/01. The search sets the acoustic volume flow and the duct static pressure; the
+        /// velocity in the spigot gives the minimum static pressure and the air-regenerated sound
+        /// power, the casing radiates 12 dB less, and the room takes 8 dB (air) and 10 dB (casing)
+        /// off to the sound pressure level.
+        /// </summary>
+        private static ProductDefinitionData VariableAirVolumeUnit()
+        {
+            var d = new Definition(50, "VAV-2014", "Variable air volume terminal unit (generic product)", "5A1F0C3E-7B2D-4E68-9C41-2F8D6B0E7A15");
+            d.Input(VolumeFlow, "q", "Volume flow rate", "m³/h", 0, 500, 20, 5000);
+            d.Input(PressureDrop, "dpst", "Duct static pressure", "Pa", 0, 200, 20, 1500);
+            d.Output(d.Next(), "D", "Nominal diameter", "mm", 0, "GetSignatureAsInt('02', '01')");
+            d.Output(DuctVelocity, "v", "Air velocity", "m/s", 2, "[q] / 3600.0 / (3.14159265 * Pow([D] / 1000.0, 2) / 4.0)", "q:m³/h", "D:mm");
+            d.Output(DpStMin, "dpmin", "Minimum static pressure", "Pa", 0, "5.0 + 0.6 * Pow([v], 2)", "v:m/s");
+            d.Output(AirLw, "LWA", "Air-regenerated sound power level", "dB(A)", 0, "50.0 * Log10([v]) + 10.0 * Log10([dpst] / 100.0)", "v:m/s", "dpst:Pa");
+            d.Output(AirLp, "LpA", "Air-regenerated sound pressure level", "dB(A)", 0, "[LWA] - 8.0", "LWA:dB(A)");
+            d.Output(CaseLw, "LWAc", "Casing-radiated sound power level", "dB(A)", 0, "[LWA] - 12.0", "LWA:dB(A)");
+            d.Output(CaseLp, "LpAc", "Casing-radiated sound pressure level", "dB(A)", 0, "[LWAc] - 10.0", "LWAc:dB(A)");
             return d.Data;
         }
 
