@@ -811,10 +811,17 @@ namespace DevExpress.XtraEditors
         PictureBox Box => InnerControl as PictureBox;
         public event EventHandler ImageChanged;
         protected override Control CreateInnerControl() => new PictureBox();
+        // The box shows a 32-bit copy of a 24-bit image: Mono paints no 24-bit image on screen
+        // that is as large as its box, as a drawing made to the size of the editor is.
+        Bitmap shownCopy;
         protected override void UpdateInner()
         {
             if (Box == null) return;
-            Box.Image = Image;
+            var previousCopy = shownCopy;
+            var image = Image;
+            shownCopy = image?.PixelFormat == System.Drawing.Imaging.PixelFormat.Format24bppRgb ? new Bitmap(image) : null;
+            Box.Image = shownCopy ?? image;
+            previousCopy?.Dispose();
             var m = Properties.SizeMode;
             Box.SizeMode = m == PictureSizeMode.Stretch || m == PictureSizeMode.StretchHorizontal || m == PictureSizeMode.StretchMelnolial ? PictureBoxSizeMode.StretchImage
                 : m == PictureSizeMode.Zoom ? PictureBoxSizeMode.Zoom

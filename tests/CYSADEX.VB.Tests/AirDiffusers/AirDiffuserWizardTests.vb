@@ -71,7 +71,19 @@ Namespace AirDiffusers
                 Assert.Equal("DLQ/600", data.AirDiffusersRoomWizardData.OrdercodeIntern.ToString())
                 ' The series' photo and the drawing of the arrangement.
                 Assert.NotNull(DirectCast(wizard.Controls.Find("ProductPictureEdit", True).Single(), DevExpress.XtraEditors.PictureEdit).Image)
-                Assert.NotNull(DirectCast(wizard.Controls.Find("resultTechnicalDrawingControl", True).Single().Controls.Find("pictureEdit", True).Single(), DevExpress.XtraEditors.PictureEdit).Image)
+                Dim arrangementPicture = DirectCast(wizard.Controls.Find("resultTechnicalDrawingControl", True).Single().Controls.Find("pictureEdit", True).Single(), DevExpress.XtraEditors.PictureEdit)
+                Assert.NotNull(arrangementPicture.Image)
+                ' The drawing, as large as its box, shows on the screen: its white ground at the
+                ' corner (the window is moved so that the corner lies on the screen).
+                Dim corner = arrangementPicture.PointToScreen(Drawing.Point.Empty)
+                form.Location = New Drawing.Point(form.Left - corner.X, form.Top - corner.Y)
+                arrangementPicture.Controls(0).Refresh()
+                Using shot As New Drawing.Bitmap(4, 4)
+                    Using g = Drawing.Graphics.FromImage(shot)
+                        g.CopyFromScreen(arrangementPicture.PointToScreen(Drawing.Point.Empty), Drawing.Point.Empty, shot.Size)
+                    End Using
+                    Assert.Equal(Drawing.Color.White.ToArgb(), shot.GetPixel(2, 2).ToArgb())
+                End Using
 
                 DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
                 Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
