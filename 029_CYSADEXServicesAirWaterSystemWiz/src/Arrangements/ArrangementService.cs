@@ -374,9 +374,10 @@ public class ArrangementService
             result.ActiveL = $"{result.Slots * activeLenght} m ({result.Slots}x[{activeLenght} m={patternScheme.Product.Count}x{patternScheme.Product.GridRelevantActiveSize * 1000.0}])";
         }
 
-        result.QTYHidden = (patternScheme.Slots * patternScheme.Product.Count);
+        // A continuous row's Count already covers all its slots, as its QTY shows.
+        result.QTYHidden = wizarddata.ArrangementData.SlotType == eSlotType.Continuous && patternScheme.AdditionalProduct == null ? patternScheme.Product.Count : (patternScheme.Slots * patternScheme.Product.Count);
         // Fixed-width zero-padded fields make this string sort by quantity and then grid length.
-        result.QTYSorted = string.Format("{0:0000}x{1:0000}{2}{3}", (result.Slots * patternScheme.Product.Count), gridLenght, patternScheme.Product.Product.Ordercode.Serie, (patternScheme.Product.GridRelevantSize * 1000.0));
+        result.QTYSorted = string.Format("{0:0000}x{1:0000}{2}{3}", result.QTYHidden, gridLenght, patternScheme.Product.Product.Ordercode.Serie, (patternScheme.Product.GridRelevantSize * 1000.0));
         result.PrimaryKey = $"{result.OrdercodeIntern}_{result.DiffInWidth:000}_{result.A:000}";
         // Thermal outputs are cast to int, so the fraction is truncated rather than rounded.
         result.dCoolQWater = (int)patternScheme.Product.ThermalOutputWaterCoolingProperty.Value;

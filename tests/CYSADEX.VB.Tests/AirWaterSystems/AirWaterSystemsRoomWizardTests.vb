@@ -80,7 +80,8 @@ Namespace AirWaterSystems
 
         ''' <summary>
         ''' A continuous row fills the 6 m width with beams of one grid length, so a row holds
-        ''' 6 m / length beams and the solution counts rows times that (1200 mm: 5 a row).
+        ''' 6 m / length beams and the solution counts rows times that (1200 mm: 5 a row), the
+        ''' quantity of its position too.
         ''' </summary>
         <Fact>
         Public Sub TheNumberOfBeams_FillsTheRoomWidthWithRows()
@@ -92,6 +93,8 @@ Namespace AirWaterSystems
                                            Dim perRow = CInt(6.0 / length)
                                            Assert.Equal(r.Slots * perRow, r.Count)
                                            Assert.Equal($"{r.Count} ({r.Slots}x{perRow})", r.QTY)
+                                           ' The quantity the position takes is the number shown.
+                                           Assert.Equal(r.Count, r.QTYHidden)
                                        End Sub)
         End Sub
 
