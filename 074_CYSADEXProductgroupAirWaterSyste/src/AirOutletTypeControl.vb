@@ -18,7 +18,11 @@ Public Class AirOutletTypeControl
         End Set
     End Property
 
-    Private Sub OnAirOutletTypeChanged(sender As Object, e As EventArgs) Handles airOutletTypeRadioGroup.EditValueChanged
+    ''' <summary>
+    ''' Loading with the bound outlet raises the change once, which the wizard panel takes as its
+    ''' initialisation; each choice after it is a change of the outlet.
+    ''' </summary>
+    Private Sub OnAirOutletTypeChanged(sender As Object, e As EventArgs) Handles airOutletTypeRadioGroup.EditValueChanged, MyBase.Load
         RaiseEvent AirOutletTypeChanged(Me, New EventArgs())
     End Sub
 

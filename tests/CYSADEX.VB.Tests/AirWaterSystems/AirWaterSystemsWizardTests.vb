@@ -74,6 +74,34 @@ Namespace AirWaterSystems
         End Sub
 
         ''' <summary>
+        ''' The four-sided outlet, chosen after the first results, lists the four-way beams
+        ''' DID-R-2014 in place of the linear DID614-2014.
+        ''' </summary>
+        <Fact>
+        Public Sub AFourSidedOutlet_ChosenAfterTheFirstResults_ListsTheFourWayBeams()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                wizard.WizardData.RoomMeasurementsData.RoomWidth = 6
+                wizard.WizardData.RoomMeasurementsData.RoomLength = 8
+                wizard.WizardData.GridCeilingSystemData.WithGridCeilingSystem = True
+                Dim tabs = Descendants(wizard).OfType(Of DevExpress.XtraTab.XtraTabControl)().First()
+                Dim grid = DirectCast(wizard.Controls.Find("resultGridControl", True).Single(), DevExpress.XtraGrid.GridControl)
+                Dim showPage = Function(name As String) As IEnumerable(Of String)
+                                   tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Name = name)
+                                   Return DirectCast(grid.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(1))).ToList()
+                               End Function
+                Assert.All(showPage("resultTabPage"), Sub(c) Assert.StartsWith("DID614-", c))
+
+                showPage("comfortDataTabPage")
+                DirectCast(wizard.Controls.Find("airOutletTypeRadioGroup", True).Single(), DevExpress.XtraEditors.RadioGroup).EditValue = CInt(CYSADEX.Productgroup.AirWaterSystems.Wizards.AirOutletType.FourSided)
+
+                Dim fourWay = showPage("resultTabPage")
+                Assert.NotEmpty(fourWay)
+                Assert.All(fourWay, Sub(c) Assert.StartsWith("DID-R-", c))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A room width below the wizard's range (1.2 m) is refused on its field with the
         ''' field's message, and the room keeps its width.
         ''' </summary>
