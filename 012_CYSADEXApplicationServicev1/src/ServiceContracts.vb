@@ -177,6 +177,64 @@ Public Enum TechnicalPropertyType
 	PressureMinimum = StaticDifferentialPressureMin
 	PressureMaximum
 	LenghtFEquivalent
+	'the core's types of generic products: temperatures, velocities, sound pressure
+	Temperature
+	FrontFaceVelocity
+	CoreVelocity
+	EffectiveCrossSection
+	PressureDropDifferenceHeatRecovery
+	PowerConsumption
+	SoundPressureAFilter
+	SoundPressureOctave63Hz
+	SoundPressureOctave125Hz
+	SoundPressureOctave250Hz
+	SoundPressureOctave500Hz
+	SoundPressureOctave1kHz
+	SoundPressureOctave2kHz
+	SoundPressureOctave4kHz
+	SoundPressureOctave8kHz
+	AttenuationOctave
+	'the other names of the core's types, as a type is converted by the name it writes
+	LpA = SoundPressureAFilter
+	LpAOctave1 = SoundPressureOctave63Hz
+	LpAOctave2 = SoundPressureOctave125Hz
+	LpAOctave3 = SoundPressureOctave250Hz
+	LpAOctave4 = SoundPressureOctave500Hz
+	LpAOctave5 = SoundPressureOctave1kHz
+	LpAOctave6 = SoundPressureOctave2kHz
+	LpAOctave7 = SoundPressureOctave4kHz
+	LpAOctave8 = SoundPressureOctave8kHz
+	SoundPower = SoundPowerLevel
+	Upstream = UpstreamVelocity
+	Flow = Volumeflow
+	MaximumVolumeFlow = VolumeflowMax
+	PressureLoss = PressureDrop
+	Real = Volumeflow
+	DifferentialPressure = PressureDrop
+	DeltaP = PressureDrop
+	GeneratedLw = GeneratedSoundPowerLevel
+	RadiatedLw = RadiatedSoundPowerLevel
+	GeneratedLwOctave1 = Octave0063
+	GeneratedLwOctave2 = Octave0125
+	GeneratedLwOctave3 = Octave0250
+	GeneratedLwOctave4 = Octave0500
+	GeneratedLwOctave5 = Octave1000
+	GeneratedLwOctave6 = Octave2000
+	GeneratedLwOctave7 = Octave4000
+	GeneratedLwOctave8 = Octave8000
+	InsertionLoss_Octave63Hz = InsulationLossOctave0063
+	InsertionLoss_Octave125Hz = InsulationLossOctave0125
+	InsertionLoss_Octave250Hz = InsulationLossOctave0250
+	InsertionLoss_Octave500Hz = InsulationLossOctave0500
+	InsertionLoss_Octave1000Hz = InsulationLossOctave1000
+	InsertionLoss_Octave2000Hz = InsulationLossOctave2000
+	InsertionLoss_Octave4000Hz = InsulationLossOctave4000
+	InsertionLoss_Octave8000Hz = InsulationLossOctave8000
+	AirPressureDrop = PressureDrop
+	SoundPowerLevelLWA = SoundPowerLevel
+	Value = Volumeflow
+	SystemPressuredrop = PressureDrop
+	SOUND = SoundPowerLevel
 End Enum
 
 ''' <summary>
@@ -261,6 +319,27 @@ Public Enum TechnicalPropertyTypeDiscriminator
 	PressureG1
 	PressureG2
 	PressureG3
+	'the core's discriminators of generic products' acoustic sets
+	PacketRobur
+	Robur
+	Robur2
+	FanOutlet
+	FanSuction
+	FanMantle
+	Duct1
+	Duct2
+	Component
+	ElementChange1
+	ElementChange2
+	'the other names of the core's discriminators
+	General = [Default]
+	Volumeflow = [Default]
+	AirSide = [Default]
+	None = [Default]
+	all = [Default]
+	InsertionLoss = InsulationLoss
+	Auto = [Default]
+	Normal = [Default]
 End Enum
 
 ''' <summary>

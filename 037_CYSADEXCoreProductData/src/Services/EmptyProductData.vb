@@ -25,8 +25,8 @@ Namespace Services
 		Implements IDeserializationCallback
 
 		''' <summary>
-		''' Only fields marked DataMember take part in data-contract serialization. Quantity,
-		''' QuantityFactor, IsDirty, NeedsCalculation, WizardData and the preliminary text are not
+		''' Only members marked DataMember take part in data-contract serialization, the quantity
+		''' among them. QuantityFactor, IsDirty, NeedsCalculation, WizardData and the preliminary text are not
 		''' marked. EmitDefaultValue False means a null headline is not written.
 		''' </summary>
 		<DataMember(EmitDefaultValue:=False, IsRequired:=False)>
@@ -368,6 +368,7 @@ Namespace Services
 		''' <summary>
 		''' Defaults to 0, which makes TotalPrice the price for zero pieces until a quantity is set.
 		''' </summary>
+		<DataMember()>
 		Public Property Quantity As Integer Implements IProductData.Quantity
 
 		''' <summary>

@@ -41,14 +41,16 @@ Namespace ErpConnect
         End Function
 
         ''' <summary>
-        ''' Shows the prices of the positions for checking and, on OK, writes them to the ERP file.
+        ''' Shows the prices of the positions the ERP system takes for checking and, on OK, writes
+        ''' them to the ERP file.
         ''' </summary>
         Public Sub WriteDataToFile(parameter As ErpParameterBase, projectName As String, items As ProjectItems)
+            Dim projectService = ServiceLocator.Current.GetInstance(Of Core.Services.IProjectService)()
             Using dialog As New PricesDialog(parameter)
                 With dialog.PricesDialogData
                     .BaanProject = projectName
                     .BaanFile = ExportFileOf(parameter)
-                    .FillTable(items.ProductItems.ToList())
+                    .FillTable(items.ProductItems.Where(Function(i) projectService.GetDataById(Of IProductData)(i.Id).IsExportableToErp).ToList())
                 End With
 
                 If dialog.ShowDialog() = DialogResult.OK Then

@@ -13,15 +13,18 @@ Namespace ErpConnect
         End Function
 
         ''' <summary>
-        ''' One position line for each row of the prices table.
+        ''' One position line for each row of the prices table: its order code as the table shows
+        ''' it, and the cost position of its product.
         ''' </summary>
         Friend Sub WriteDataToFile(parameter As ErpParameterBase, data As PricesDialogDataObject)
             Dim builder As IErpLineBuilder = GetLineBuilder(parameter)
+            Dim projectService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of Core.Services.IProjectService)()
             Dim lines As New List(Of String)
 
             For Each row As DataRow In data.DataTable.Rows
-                lines.Add(builder.PositionLine(data.BaanProject, CStr(row("PositionsName")), CStr(row("PositionsOrderCode")),
-                                               CStr(row("OrderCode")), CDbl(row("Amount")), CDbl(row("UnitPrice")), CStr(row("PriceGroup"))))
+                Dim position As IErpData = projectService.GetDataById(Of IProductData)(Guid.Parse(CStr(row("PositionsID"))))
+                lines.Add(builder.PositionLine(data.BaanProject, CStr(row("PositionsName")), CStr(row("OrderCode")),
+                                               position.ErpKostenpositionsName, CDbl(row("Amount")), CDbl(row("UnitPrice")), CStr(row("PriceGroup"))))
             Next
 
             File.WriteAllLines(data.BaanFile, lines, Encoding.Default)

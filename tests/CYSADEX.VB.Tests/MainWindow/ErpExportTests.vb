@@ -67,13 +67,17 @@ Namespace MainWindow
             Return timer
         End Function
 
+        ''' <summary>
+        ''' The circular silencer CF-2014 goes to the LN file with its quantity, cost position and
+        ''' order code; the air grille is no position of the ERP system and stays out.
+        ''' </summary>
         <Fact>
         Public Sub TheProposal_IsWrittenToTheLnFile_WithItsPositionsAndText()
             Assert.False(ErpAgent.Instance.IsActivated)
             Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
             Dim project = projectService.CreateProjectItem("100200300")
             Dim factory = ServiceLocator.Current.GetInstance(Of IProductFactory)()
-            projectService.CreateProductItem(project.Id, "Entrance", 2, New GenericProductData(factory.GetProduct(5)))
+            projectService.CreateProductItem(project.Id, "Supply duct", 2, New GenericProductData(factory.GetProduct(16011)))
             projectService.CreateProductItem(project.Id, "Office", 5, New GenericProductData(factory.GetProduct(5)))
             ' The prices the user types into the dialog's table.
             Using ClickWhenShown("PricesDialog", "btnWriteToBaaN",
@@ -86,12 +90,13 @@ Namespace MainWindow
                 ErpAgent.Instance.WriteDataToFile(New LNParameter(), project.Title, project.Items)
             End Using
 
-            Dim lines = File.ReadAllLines(_lnFile)
-            Assert.Equal(2, lines.Length)
-            Assert.All(lines, Sub(l) Assert.StartsWith("100200300", l))
-            Assert.Contains("Entrance", lines(0))
-            Assert.Contains("Office", lines(1))
-            Assert.All(lines, Sub(l) Assert.Contains("000086.00", l))
+            Dim line = Assert.Single(File.ReadAllLines(_lnFile))
+            Assert.Equal("100200300", line.Substring(0, 9))
+            Assert.Equal("Supply duct", line.Substring(9, 30).Trim())
+            Assert.Equal("KOCF", line.Substring(39, 47).Trim())
+            Assert.Equal("P0000002.000000086.00", line.Substring(86, 21))
+            Assert.Equal("CF-A/200x1000", line.Substring(107, 60).Trim())
+            Assert.Equal("NETTO", line.Substring(167).Trim())
 
             Using ClickWhenShown("CommentsDialog", "btnWriteToERP", Sub(d) d.Controls.Find("txtComments", True).OfType(Of MemoEdit)().Single().Text = "Delivery in two parts")
                 ErpAgent.Instance.WriteCommentsToFile(New LNParameter(), project.Title)

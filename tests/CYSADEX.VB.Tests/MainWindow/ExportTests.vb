@@ -58,7 +58,8 @@ Namespace MainWindow
 
         ''' <summary>
         ''' One product element per position, with its VDI 3805 product group (silencer, grille),
-        ''' its attributes and its specification text.
+        ''' its attributes (order code, technical properties) and its specification text; the generic
+        ''' grille's ventilation data.
         ''' </summary>
         <Fact>
         Public Sub XBimExport_WritesAProductForEachPosition()
@@ -73,10 +74,35 @@ Namespace MainWindow
                 Assert.Equal({"L_SDL", "L_GI"}, products.Select(Function(p) p.Element("typeVentilation").Value).ToArray())
                 Assert.Equal({"Supply duct", "Entrance"}, products.Select(Function(p) p.Element("shortDescription").Value).ToArray())
                 Assert.Contains("LWA [dB(A)]26", products(0).Element("longDescription").Value)
-                Dim grilleAttributes = products(1).Element("attributes").Elements("attribute").ToDictionary(Function(a) a.Element("name").Value, Function(a) a.Element("value").Value)
-                Assert.Equal("AGS/400x200", grilleAttributes("TX_Ordercode"))
-                Assert.Equal("AGS|02_01=400x200", grilleAttributes("ocState"))
+                Dim attributes = products.Select(Function(p) p.Element("attributes").Elements("attribute").ToDictionary(Function(a) a.Element("name").Value, Function(a) a.Element("value").Value)).ToList()
+                ' The silencer's technical properties: volume flow, pressure drop, sound power, insertion loss.
+                Assert.Equal("900", attributes(0)("TX_Volumeflow"))
+                Assert.Equal("57", attributes(0)("TX_Pressure_drop"))
+                Assert.Equal("26", attributes(0)("TX_Sound_power_level [dB(A)]"))
+                Assert.Equal("14", attributes(0)("TX_Insertion_loss_Octave_8000_Hz [dB]"))
+                Assert.Equal("AGS/400x200", attributes(1)("TX_Ordercode"))
+                Assert.Equal("AGS|02_01=400x200", attributes(1)("ocState"))
+                ' The generic grille's volume flow and face velocity, and its ventilation data over the volume-flow range.
+                Assert.Equal("1080", attributes(1)("TX_Volume_flow_rate"))
+                Assert.Equal("1", attributes(1)("TX_Face_velocity"))
+                Assert.Equal("10;20000", products(1).Element("ventilationData").Element("airflowMinMax").Value)
             End Using
+        End Sub
+
+        ''' <summary>
+        ''' A technical property is handed to the service contract by the name its type writes: every
+        ''' name of the core's types is one of the contract's, with the same number where both hold it.
+        ''' </summary>
+        <Fact>
+        Public Sub EveryTechnicalPropertyType_IsKnownToTheServiceContract()
+            For Each type As CYSADEX.Core.TechnicalPropertyType In [Enum].GetValues(GetType(CYSADEX.Core.TechnicalPropertyType))
+                Dim contractType = CInt([Enum].Parse(GetType(CYSADEX.Application.Service.v1.TechnicalPropertyType), type.ToString()))
+                If type <= CYSADEX.Core.TechnicalPropertyType.StaticDifferentialPressureMin Then Assert.Equal(CInt(type), contractType)
+            Next
+            For Each discriminator As CYSADEX.Core.TechnicalPropertyTypeDiscriminator In [Enum].GetValues(GetType(CYSADEX.Core.TechnicalPropertyTypeDiscriminator))
+                Dim contractDiscriminator = CInt([Enum].Parse(GetType(CYSADEX.Application.Service.v1.TechnicalPropertyTypeDiscriminator), discriminator.ToString()))
+                If discriminator <= CYSADEX.Core.TechnicalPropertyTypeDiscriminator.BranchHeating Then Assert.Equal(CInt(discriminator), contractDiscriminator)
+            Next
         End Sub
 
         ''' <summary>

@@ -62,7 +62,7 @@ Namespace Services
         Private ReadOnly _url As String
 
         Public Sub New(url As String)
-            MyBase.New(New MemoryStorageController(), New ISettingsController() {New SettingsUnitsController(), New SettingsPricesController(), New SettingsGlobalController()})
+            MyBase.New(New MemoryStorageController(), New ISettingsController() {New SettingsUnitsController(), New SettingsPricesController(), New SettingsGlobalController(), New SettingsApplicationController()})
             _url = url
         End Sub
 
