@@ -32,6 +32,10 @@ Public Class ProjectSettingsDefaultSettingsControl
         End Get
         Set(value As Boolean)
             _ModifiedDefaultSettings = value
+            ' The action buttons bound to ModifiedDefaultSettings read it again (Mono reads a bound
+            ' value again only on the change event of that value).
+            WizardHeadlineDefaultSettings.frmActionButtons.AcceptChangesButton.DataBindings("Enabled")?.ReadValue()
+            WizardHeadlineDefaultSettings.frmActionButtons.RevertChangesButton.DataBindings("Enabled")?.ReadValue()
         End Set
     End Property
 

@@ -31,8 +31,12 @@ Public Class ProjectSettingsDefaultSettingsEditControl
         Set(ByVal value As Boolean)
             _Modified = value
             NotifyPropertyChanged()
+            RaiseEvent ModifiedChanged(Me, EventArgs.Empty)
         End Set
     End Property
+
+    ''' <summary>Raised with PropertyChanged, for bindings that follow only the property's own event.</summary>
+    Public Event ModifiedChanged As EventHandler
 
     Public Property ShowEMLight As Boolean
         Get

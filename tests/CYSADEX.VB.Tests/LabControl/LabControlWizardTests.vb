@@ -144,9 +144,62 @@ Namespace LabControl
                 Dim room = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single(Function(r) r.Title = "Lab 4")
                 Dim controllers = room.Items.OfType(Of ProductSubItem)().ToList()
                 Assert.Equal({"Lab 4 supply", "Lab 4 extract"}, controllers.Select(Function(c) c.Title))
-                Assert.Equal({"TVR-Lab/200/Elab/120-250-m3/h/IC-SC-E0", "TVR-Lab/160/Elab/60-200-m3/h/IC-EC-E0"}, controllers.Select(Function(c) c.OrderCode))
+                Assert.Equal({"TVR-Lab/200/Elab/120-250-m3/h/IC-SC-E0/S", "TVR-Lab/160/Elab/60-200-m3/h/IC-EC-E0/S"}, controllers.Select(Function(c) c.OrderCode))
                 Dim flows = controllers.Select(Function(c) projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(c.Id).Business.TechnicalPropertiesByIdDict(Guid.Parse("ba195867-7ccc-4932-0002-000000000001")).Value)
                 Assert.Equal({900.0, 720.0}, flows.Select(Function(f) System.Math.Round(f, 1)))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' With a lab-control room in the project, its menu entries open the project defaults and
+        ''' the overview: the actuator chosen there for the variable devices is kept in the
+        ''' project's settings, a controller picked afterwards takes it into its order code, and the
+        ''' overview shows it for the room.
+        ''' </summary>
+        <Fact>
+        Public Sub TheProjectDefaults_AreKeptInTheProject_AndTheOverviewShowsThemForTheRoom()
+            Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Using form As New MainForm(), answers = Answering(DialogResult.OK)
+                Dim data = OpenWizard(form).WizardData
+                data.Room.ShortDescription = "Lab 5"
+                data.Room.RoomSize = 40
+                AddButton(form).PerformClick()
+                ' The room clicked in the project tree opens again, and its menu entries show.
+                Dim explorer = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
+                Dim room = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single(Function(r) r.Title = "Lab 5")
+                explorer.FocusedNode = explorer.Nodes(0)
+                explorer.FocusedNode = explorer.FindNode(Function(n) room.Id.Equals(n.Tag))
+                Dim defaults = MenuItem(form, "mnuProjectSettingsDefaultSettings")
+                Assert.Equal(DevExpress.XtraBars.BarItemVisibility.Always, defaults.Visibility)
+                defaults.PerformClick()
+                Dim view = Descendants(form).OfType(Of CYSADEX.Core.Forms.ProjectSettingsDefaultSettingsControl)().Single()
+                Dim variable = view.Controls.Find("ProjectSettingsEditControlVariableSupply", True).Single()
+                DirectCast(view.Controls.Find("XtraTabControl", True).Single(), DevExpress.XtraTab.XtraTabControl).SelectedTabPage = DirectCast(view.Controls.Find("XtraTabPageVariable", True).Single(), DevExpress.XtraTab.XtraTabPage)
+                DirectCast(variable.Controls.Find("RadioGroupActuator", True).Single(), RadioGroup).EditValue = Actuator.SD
+                Dim accept = DirectCast(view.Controls.Find("AcceptChangesButton", True).Single(), SimpleButton)
+                ' The change enables the accept button.
+                Assert.True(accept.Enabled)
+                accept.PerformClick()
+                Assert.Equal(Actuator.SD, DirectCast(projects.GetProjectItem().Settings("VariableSupply"), ProjectSetting).Actuator)
+
+                ' A second room: its supply lab controller takes the project's defaults when picked, as the results grid applies them.
+                data = OpenWizard(form).WizardData
+                data.Room.ShortDescription = "Lab 6"
+                data.Room.RoomSize = 40
+                Dim supply = Controller(data, "Lab 6 supply", SupplyExtractAirTypeData.SUPPLY, 120, 250, ControllerTypeData.LABCONTROLLER)
+                supply.OrderCode = supply.getOrdercode("TVR-Lab-2014")
+                supply.Dimension = "200"
+                DirectCast(projects.GetProjectItem().Settings("VariableSupply"), ProjectSetting).ApplySettings(supply.OrderCode)
+                AddButton(form).PerformClick()
+
+                MenuItem(form, "mnuProjectSettingsOverview").PerformClick()
+                Dim overview = Descendants(form).OfType(Of CYSADEX.Core.Forms.ProjectSettingsOverviewUserControl)().Single()
+                Dim rooms = DirectCast(overview.Controls.Find("ProjectSettingsOverviewProject", True).Single(), CYSADEX.Core.Forms.ProjectSettingsOverview)
+                Dim grid = DirectCast(rooms.Controls.Find("GridControl1", True).Single(), DevExpress.XtraGrid.GridControl)
+                Dim shown = DirectCast(DirectCast(grid.DataSource, BindingSource).List, IList).Cast(Of Object)().
+                    ToDictionary(Function(r) CStr(CallByName(r, "Name", CallType.Get)), Function(r) CallByName(r, "Actuator", CallType.Get))
+                Assert.Equal({"Lab 5", "Lab 6"}, shown.Keys)
+                Assert.Equal(Actuator.SD, shown("Lab 6"))
             End Using
         End Sub
 
@@ -262,9 +315,17 @@ Namespace LabControl
                                         For Each box In System.Windows.Forms.Application.OpenForms.OfType(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
                                             box.DialogResult = answer
                                         Next
+                                        For Each request In System.Windows.Forms.Application.OpenForms.OfType(Of CYSADEX.Core.Forms.UserRequest)().ToList()
+                                            DirectCast(request.Controls.Find("btnLeft", True).Single(), Control).Select()
+                                            request.Controls.Find("btnLeft", True).OfType(Of IButtonControl)().Single().PerformClick()
+                                        Next
                                     End Sub
             closer.Start()
             Return closer
+        End Function
+
+        Private Shared Function MenuItem(form As MainForm, name As String) As DevExpress.XtraBars.BarItem
+            Return DirectCast(GetType(MainForm).GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), DevExpress.XtraBars.BarItem)
         End Function
 
         Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
