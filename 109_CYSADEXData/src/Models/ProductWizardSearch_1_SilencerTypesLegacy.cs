@@ -198,7 +198,8 @@ namespace CYSADEX.Data.Models
 
         /// <summary>
         /// Built once, when the type is initialised. It yields "select Id, Type, Oc_p01_o01, ...,
-        /// Silencer_serie_id from [ProductWizardSearch_SilencerVariants]", 17 unquoted columns.
+        /// Silencer_serie_id, SilencerGroupId, SilencerType from [ProductWizardSearch_SilencerVariants]", 19
+        /// unquoted columns.
         /// </summary>
         private static string sql = string.Format("select {0} from [ProductWizardSearch_SilencerVariants]", string.Join(", ", Enum.GetNames(typeof(Column))));
 

@@ -10,7 +10,7 @@ using CYSADEX.Data.DataCollections;
 namespace CYSADEX.Data.Models
 {
     /// <summary>
-    /// Read-only row of the view named in sql, with 24 columns. Unlike the silencer views it has no
+    /// Read-only row of the view named in sql, with 40 columns. Unlike the silencer views it has no
     /// Silencer_id or Silencer_serie_id, and SerieAlias is the last column.
     /// </summary>
     public class ProductWizardSearch_2_UnitVariantsLegacy : DataCollectionItem
@@ -313,7 +313,7 @@ namespace CYSADEX.Data.Models
 
         /// <summary>
         /// Built once when the type is initialised, e.g. "select Id, Type, Oc_p01_o00, ...,
-        /// Oc_text, SerieAlias from [ProductWizardSearch_2_UnitVariants]".
+        /// Oc_text, SerieAlias, OcFilter, ..., Oc2_p04_o01 from [ProductWizardSearch_2_UnitVariants]".
         /// </summary>
         private static string sql = string.Format("select {0} from [ProductWizardSearch_2_UnitVariants]", string.Join(", ", Enum.GetNames(typeof(Column))));
 

@@ -446,7 +446,7 @@ namespace CYSADEX.Data.Models
         #region static methods
         /// <summary>
         /// Built once, when the type is first used. The result is "select Id, Oc_p04_o01, ...,
-        /// Oc_text from [ProductWizardSearch_3_ControlComponents]". The table name has no schema,
+        /// Oc_text, Counter, ..., Type from [ProductWizardSearch_3_ControlComponents]". The table name has no schema,
         /// so it resolves against the connection's default schema.
         /// </summary>
         private static string sql = string.Format("select {0} from [ProductWizardSearch_3_ControlComponents]", string.Join(", ", Enum.GetNames(typeof(Column))));
