@@ -667,7 +667,9 @@ Public Class AirWaterSystemsWizardPanel
 			' Reattached before focusing row 0, so the explicit focus change selects the first
 			' visible row through the normal handler.
 			AddHandler gridView.FocusedRowChanged, AddressOf GridViewFocusedRowChanged
-			gridView.FocusedRowHandle = 0
+			' Focusing the row that already has focus raises no FocusedRowChanged, so the first row
+			' of a new table is then selected directly.
+			If gridView.FocusedRowHandle = 0 Then SetSelectedProduct(0) Else gridView.FocusedRowHandle = 0
 		End If
 	End Sub
 

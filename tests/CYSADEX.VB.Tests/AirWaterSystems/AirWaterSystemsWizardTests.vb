@@ -75,7 +75,7 @@ Namespace AirWaterSystems
 
         ''' <summary>
         ''' The four-sided outlet, chosen after the first results, lists the four-way beams
-        ''' DID-R-2014 in place of the linear DID614-2014.
+        ''' DID-R-2014 in place of the linear DID614-2014, and the first of them is added.
         ''' </summary>
         <Fact>
         Public Sub AFourSidedOutlet_ChosenAfterTheFirstResults_ListsTheFourWayBeams()
@@ -98,6 +98,10 @@ Namespace AirWaterSystems
                 Dim fourWay = showPage("resultTabPage")
                 Assert.NotEmpty(fourWay)
                 Assert.All(fourWay, Sub(c) Assert.StartsWith("DID-R-", c))
+                ' The first row of the new results is the one the action button adds.
+                DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                Dim added = ServiceLocator.Current.GetInstance(Of IProjectService)().GetProjectItem().Items.OfType(Of CYSADEX.Core.Model.Projects.WizardItem)().Single().Items.OfType(Of CYSADEX.Core.Model.Projects.ProductSubItem)().Single()
+                Assert.Equal(fourWay.First(), ServiceLocator.Current.GetInstance(Of IProjectService)().GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(added.Id).OrderCodePresentation)
             End Using
         End Sub
 
