@@ -77,6 +77,30 @@ Public Class LabcontrolModulFacade
         Return _data?.NewOrdercode
     End Function
 
+    Public Overrides Function CanShowAccessories() As Boolean
+        Return _data.CanShowAccessories
+    End Function
+
+    Public Overrides Function GetAccessoryData() As CYSADEX.Core.UI.IAccessoryData
+        Return _data.GetAccessoryData()
+    End Function
+
+    ''' <summary>
+    ''' The accessory button the module labels with the chosen silencer, shown while the
+    ''' controller can take one.
+    ''' </summary>
+    Public Overrides Function HasAccessoryControl() As Boolean
+        Return _data.CanHaveSilencer
+    End Function
+
+    Public Overrides Function GetAccessoryControl() As System.Windows.Forms.Control
+        Return _accessoryButton
+    End Function
+
+    Public Overrides Function GetAccessoryTitle() As String
+        Return _LabControlModule.GetAccessoriesButtonsText()
+    End Function
+
     Public Overrides Function CanShowVDIGraphic() As Boolean
         Return True
     End Function

@@ -1,4 +1,7 @@
 Imports System.IO
+Imports System.Windows.Forms
+Imports CYSADEX.Core.Model.Projects
+Imports CYSADEX.Core.Services
 Imports CommonServiceLocator
 Imports CYSADEX.Application.Controls.ProductTree
 Imports CYSADEX.Application.Forms
@@ -102,6 +105,72 @@ Namespace LabControl
                 Assert.Equal("ELNOLOR-SVR01", Descendants(window).OfType(Of CYSADEX.Core.Forms.Controls.MediaViewer.MediaViewer)().Single().Text)
             End Using
             accessoryModule.Dispose()
+        End Sub
+
+        ''' <summary>
+        ''' TVR-Lab opens from the product tree with its accessories: control panels (BE-Lab),
+        ''' transducers (SE-Lab), the room management module (TAM-Lab) in its hidden group, and the
+        ''' silencer button; a fume cupboard controller offers the panels BE-SEG-02 and CP-Touch-43
+        ''' only. The panel chosen becomes the controller's control panel and is added below it,
+        ''' where it opens in the accessories module.
+        ''' </summary>
+        <Fact>
+        Public Sub TvrLab_OffersItsAccessories_AndTheChosenPanelIsAddedBelowIt()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Lab")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim data = Assert.IsType(Of LabControlData)(panel.DataObject)
+                Assert.StartsWith("TVR/", data.OrderCodePresentation)
+                Assert.Contains("/ELAB/FH-VS", data.OrderCodePresentation)
+
+                Dim bar = Descendants(panel).OfType(Of DevExpress.XtraNavBar.NavBarControl)().Single()
+                Dim group = Function(name As String) bar.Groups.Cast(Of DevExpress.XtraNavBar.NavBarGroup)().Single(Function(g) g.Name = name)
+                Dim offered = Function(name As String) group(name).ItemLinks.Where(Function(l) l.Visible).Select(Function(l) l.Item.Name)
+                Assert.Equal({"Without", "ControllerBeSeg02", "ControllerCpTouch43"}, offered("Control panels"))
+                Assert.Equal({"Without", "TransducerTbs"}, offered("Transducer"))
+                Assert.Equal("TAM-Lab", data.GetAccessoryData().GetGroup("TAM-LAB").Accessories.Last().Ordercode.OrderCodeAsString)
+                Assert.Contains(Descendants(panel).OfType(Of DevExpress.XtraEditors.SimpleButton)(), Function(b) b.Text = "silencer: without silencer")
+
+                group("Control panels").Expanded = True
+                Dim link = Descendants(bar).OfType(Of Label)().Single(Function(l) l.Text = "ControllerBeSeg02")
+                GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(link, {EventArgs.Empty})
+                Assert.Equal("BE-SEG-02", data.ControlPanelOrdercode.CurrentPresentation)
+
+                DirectCast(panel.Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim accessory = projects.GetDataByIds(projects.GetIds()).OfType(Of CYSADEX.Productgroup.LabControl.Accessories.Data.LabControlAccessoriesData)().Single(Function(a) a.OrderCodePresentation = "BE-SEG-02")
+                Assert.IsType(Of ProductSubItem)(projects.GetItemById(accessory.Id))
+                Dim accessoryModule = ServiceLocator.Current.GetInstance(Of IDataService)().GetModulByData(accessory, accessory.PlugInName)
+                Assert.Equal("BE-SEG-02", Descendants(accessoryModule.OrderCodeControl()).OfType(Of DevExpress.XtraEditors.SimpleButton)().First().Text)
+                accessoryModule.Dispose()
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The accessories follow the choice: a fume cupboard controller takes the adapter
+        ''' BE-ADP-21 as its additional device only beside the control panel BE-SEG-02.
+        ''' </summary>
+        <Fact>
+        Public Sub TvrLab_OffersTheAdapter_OnlyBesideTheControlPanelBeSeg02()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Lab")
+                Dim data = Assert.IsType(Of LabControlData)(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject)
+                Dim accessories = data.GetAccessoryData()
+                Dim adapterOffered = Function() accessories.GetGroup("Additional devices").Accessories.Single(Function(a) a.Name = "ControllerBeAdp21").IsValidSelection
+                accessories.SelectOrdercode("Control panels", "CP-Touch-43")
+                Assert.False(adapterOffered())
+
+                accessories.SelectOrdercode("Control panels", "BE-SEG-02")
+                Assert.True(adapterOffered())
+                accessories.SelectOrdercode("Additional devices", "BE-ADP-21")
+                Assert.Equal("BE-ADP-21", data.AdditionalDeviceOrdercode.CurrentPresentation)
+
+                accessories.SelectOrdercode("Control panels", "CP-Touch-43")
+                Assert.False(adapterOffered())
+                Assert.Null(data.AdditionalDeviceOrdercode)
+            End Using
         End Sub
 
         Private Shared Function Descendants(parent As System.Windows.Forms.Control) As IEnumerable(Of System.Windows.Forms.Control)
