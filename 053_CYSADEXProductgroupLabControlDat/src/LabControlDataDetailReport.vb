@@ -225,14 +225,13 @@ Public Class LabControlDataDetailReport
             If _DataObject.ConstantVolumeFlow Then
                 row = table.NewRow()
                 row("Parameter") = translationService.Translate("Control range volume flow") & " (V)"
-                ' Series values are stored at ten times the m³/h figure. A stored 1500 is
-                ' therefore passed as 150 before clsUnits formats it for the chosen unit
-                ' system.
-                row("Value") = String.Format("{0}-{1} {2}", units.DisplayValue(Convert.ToDouble(data.VolumeFlowMinMax / 10), clsUnits.eUnit.VolumeFlow_cbmh), units.DisplayValue(Convert.ToDouble(data.VolumeFlowMaxMax / 10), clsUnits.eUnit.VolumeFlow_cbmh), units.Unit(clsUnits.eUnit.VolumeFlow_cbmh))
+                ' Series values are stored in m³/h. A stored 324 is therefore passed as 90 (l/s)
+                ' before clsUnits formats it for the chosen unit system.
+                row("Value") = String.Format("{0}-{1} {2}", units.DisplayValue(Convert.ToDouble(data.VolumeFlowMinMax / 3.6), clsUnits.eUnit.VolumeFlow_cbmh), units.DisplayValue(Convert.ToDouble(data.VolumeFlowMaxMax / 3.6), clsUnits.eUnit.VolumeFlow_cbmh), units.Unit(clsUnits.eUnit.VolumeFlow_cbmh))
                 table.Rows.Add(row)
                 ' An entered maximum takes precedence. If it is NaN, the upper end of the
                 ' control range is shown instead.
-                newValue = If(Double.IsNaN(_DataObject.VolumeFlowMax), Convert.ToDouble(data.VolumeFlowMaxMax / 10), _DataObject.VolumeFlowMax)
+                newValue = If(Double.IsNaN(_DataObject.VolumeFlowMax), Convert.ToDouble(data.VolumeFlowMaxMax / 3.6), _DataObject.VolumeFlowMax)
                 row = table.NewRow()
                 row("Parameter") = translationService.Translate("Volume flow") & " (V)"
                 row("Value") = units.valueWithUnitsToString(newValue, clsUnits.eUnit.VolumeFlow_cbmh)
@@ -241,20 +240,20 @@ Public Class LabControlDataDetailReport
             ElseIf _DataObject.ConstantVolumeFlow = False Then
                 row = table.NewRow()
                 row("Parameter") = translationService.Translate("Control range min. volume flow") & " (V{min})"
-                row("Value") = String.Format("{0}-{1} {2}", units.DisplayValue(Convert.ToDouble(data.VolumeFlowMinMin / 10), clsUnits.eUnit.VolumeFlow_cbmh), units.DisplayValue(Convert.ToDouble(data.VolumeFlowMaxMin / 10), clsUnits.eUnit.VolumeFlow_cbmh), units.Unit(clsUnits.eUnit.VolumeFlow_cbmh))
+                row("Value") = String.Format("{0}-{1} {2}", units.DisplayValue(Convert.ToDouble(data.VolumeFlowMinMin / 3.6), clsUnits.eUnit.VolumeFlow_cbmh), units.DisplayValue(Convert.ToDouble(data.VolumeFlowMaxMin / 3.6), clsUnits.eUnit.VolumeFlow_cbmh), units.Unit(clsUnits.eUnit.VolumeFlow_cbmh))
                 table.Rows.Add(row)
                 row = table.NewRow()
                 row("Parameter") = translationService.Translate("Control range max. volume flow") & " (V{max})"
-                row("Value") = String.Format("{0}-{1} {2}", units.DisplayValue(Convert.ToDouble(data.VolumeFlowMinMax / 10), clsUnits.eUnit.VolumeFlow_cbmh), units.DisplayValue(Convert.ToDouble(data.VolumeFlowMaxMax / 10), clsUnits.eUnit.VolumeFlow_cbmh), units.Unit(clsUnits.eUnit.VolumeFlow_cbmh))
+                row("Value") = String.Format("{0}-{1} {2}", units.DisplayValue(Convert.ToDouble(data.VolumeFlowMinMax / 3.6), clsUnits.eUnit.VolumeFlow_cbmh), units.DisplayValue(Convert.ToDouble(data.VolumeFlowMaxMax / 3.6), clsUnits.eUnit.VolumeFlow_cbmh), units.Unit(clsUnits.eUnit.VolumeFlow_cbmh))
                 table.Rows.Add(row)
                 ' Variable controllers get two range rows, one for V{min} and one for V{max}.
                 ' Each set point falls back to its range bound when it is NaN.
-                newValue = If(Double.IsNaN(_DataObject.VolumeFlowMin), Convert.ToDouble(data.VolumeFlowMinMin / 10), _DataObject.VolumeFlowMin)
+                newValue = If(Double.IsNaN(_DataObject.VolumeFlowMin), Convert.ToDouble(data.VolumeFlowMinMin / 3.6), _DataObject.VolumeFlowMin)
                 row = table.NewRow()
                 row("Parameter") = translationService.Translate("Minimum volume flow") & " (V{Min})"
                 row("Value") = units.valueWithUnitsToString(newValue, clsUnits.eUnit.VolumeFlow_cbmh)
                 table.Rows.Add(row)
-                newValue = If(Double.IsNaN(_DataObject.VolumeFlowMax), Convert.ToDouble(data.VolumeFlowMaxMax / 10), _DataObject.VolumeFlowMax)
+                newValue = If(Double.IsNaN(_DataObject.VolumeFlowMax), Convert.ToDouble(data.VolumeFlowMaxMax / 3.6), _DataObject.VolumeFlowMax)
                 row = table.NewRow()
                 row("Parameter") = translationService.Translate("Maximum volume flow") & " (V{Max})"
                 row("Value") = units.valueWithUnitsToString(newValue, clsUnits.eUnit.VolumeFlow_cbmh)
@@ -288,8 +287,8 @@ Public Class LabControlDataDetailReport
                 Dim VolumeFlowMinConstant As Double = 0
                 ' When option 02's range allows zero, the upper bound is printed as 0 and is
                 ' also the fallback volume flow. Otherwise it is the stored value divided by
-                ' ten, so a stored 1500 becomes 150.
-                Dim VolumeFlowMaxConstant As Double = Convert.ToDouble(If(VolumeFlowMaxMaxTagOrderCode.Range.ZeroAllowed, Decimal.Zero, data.VolumeFlowMaxMin / 10))
+                ' 3.6, so a stored 324 m³/h becomes 90 l/s.
+                Dim VolumeFlowMaxConstant As Double = Convert.ToDouble(If(VolumeFlowMaxMaxTagOrderCode.Range.ZeroAllowed, Decimal.Zero, data.VolumeFlowMaxMin / 3.6))
                 row = table.NewRow()
                 row("Parameter") = String.Format("{0} (V)", translationService.Translate("Control range volume flow"))
                 row("Value") = String.Format("{0}-{1} {2}", units.DisplayValue(VolumeFlowMinConstant, clsUnits.eUnit.VolumeFlow_cbmh), units.DisplayValue(VolumeFlowMaxConstant, clsUnits.eUnit.VolumeFlow_cbmh), VolumeFlowUnitTagOrderCode.CurrentPresentation)
@@ -304,12 +303,12 @@ Public Class LabControlDataDetailReport
             Else
                 Dim suffixTemperature As String = String.Empty
                 ' Each bound is zero when its part 08 option allows zero. Otherwise it is the
-                ' stored series value divided by ten. These four values also serve as
+                ' stored series value (m³/h) divided by 3.6. These four values also serve as
                 ' fallbacks when the controller has no set point.
-                Dim VolumeFlowMinMinCold As Double = Convert.ToDouble(If(VolumeFlowminMaxTagOrderCode.Range.ZeroAllowed, Decimal.Zero, data.VolumeFlowMinMax / 10))
-                Dim VolumeFlowMaxMinCold As Double = Convert.ToDouble(If(VolumeFlowMaxMaxTagOrderCode.Range.ZeroAllowed, Decimal.Zero, data.VolumeFlowMaxMax / 10))
-                Dim VolumeFlowMinMinWarm As Double = Convert.ToDouble(If(VolumeFlowminMinTagOrderCode.Range.ZeroAllowed, Decimal.Zero, data.VolumeFlowMinMin / 10))
-                Dim VolumeFlowMaxMinWarm As Double = Convert.ToDouble(If(VolumeFlowMaxMinTagOrderCode.Range.ZeroAllowed, Decimal.Zero, data.VolumeFlowMaxMin / 10))
+                Dim VolumeFlowMinMinCold As Double = Convert.ToDouble(If(VolumeFlowminMaxTagOrderCode.Range.ZeroAllowed, Decimal.Zero, data.VolumeFlowMinMax / 3.6))
+                Dim VolumeFlowMaxMinCold As Double = Convert.ToDouble(If(VolumeFlowMaxMaxTagOrderCode.Range.ZeroAllowed, Decimal.Zero, data.VolumeFlowMaxMax / 3.6))
+                Dim VolumeFlowMinMinWarm As Double = Convert.ToDouble(If(VolumeFlowminMinTagOrderCode.Range.ZeroAllowed, Decimal.Zero, data.VolumeFlowMinMin / 3.6))
+                Dim VolumeFlowMaxMinWarm As Double = Convert.ToDouble(If(VolumeFlowMaxMinTagOrderCode.Range.ZeroAllowed, Decimal.Zero, data.VolumeFlowMaxMin / 3.6))
                 suffixTemperature = "{" & translationService.Translate("warm") & "}"
                 row = table.NewRow()
                 row("Parameter") = String.Format("{0} (V{1})", translationService.Translate("Control range warm volume flow"), suffixTemperature)
