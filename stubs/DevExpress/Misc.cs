@@ -223,6 +223,7 @@ namespace DevExpress.XtraNavBar
         public NavBarItemLink Link { get; }
         protected override void OnPaint(PaintEventArgs e)
         {
+            if (!Link.Group.ItemLinks.Contains(Link)) return; // a link removed from its group is drawn no more
             var a = new CustomDrawNavBarElementEventArgs { Graphics = e.Graphics, RealBounds = ClientRectangle, ObjectInfo = new NavLinkInfoArgs(Link, ClientRectangle), Caption = Link.Caption };
             owner.RaiseCustomDrawLink(a);
             if (!a.Handled) base.OnPaint(e);
