@@ -151,6 +151,50 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' A room with a fume cupboard beside its supply and extract lab controllers: the fume
+        ''' cupboard's result list offers the generic fume-cupboard controllers TVLK-Lab-2014 whose
+        ''' range takes its flows, and the finished room holds the three controllers with their
+        ''' order codes and volume flows.
+        ''' </summary>
+        <Fact>
+        Public Sub ARoomWithAFumeCupboard_AddsItsController()
+            Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Using form As New MainForm(), answers = Answering(DialogResult.OK)
+                Dim data = OpenWizard(form).WizardData
+                data.Room.ShortDescription = "Lab 7"
+                data.Room.RoomSize = 40
+                Dim fumeCupboard As New FumeCupboardData(data.Room, False) With {.Name = "Lab 7 fume cupboard"}
+                data.addSupplyExtractAirDevice(fumeCupboard)
+                fumeCupboard.VolumeflowMin = 50
+                fumeCupboard.VolumeflowMax = 300
+                fumeCupboard.VolumeflowStandby = 50
+                fumeCupboard.VolumeflowEmerge = 300
+                fumeCupboard.recalculate()
+                Dim supply = Controller(data, "Lab 7 supply", SupplyExtractAirTypeData.SUPPLY, 120, 250, ControllerTypeData.LABCONTROLLER)
+                Dim extract = Controller(data, "Lab 7 extract", SupplyExtractAirTypeData.EXTRACT, 60, 200, ControllerTypeData.LABCONTROLLER)
+                ' 180 to 1080 m³/h exceed size 160-200 (up to 828 m³/h) and fall below 250-300 (from 216 m³/h).
+                Assert.Equal({"TVLK-Lab-2014 200-250"}, Offered(fumeCupboard))
+                For Each device As AbstractSupplyExtractAirData In {fumeCupboard, supply, extract}
+                    Dim row = device.ResultGrid.Rows(0)
+                    device.OrderCode = device.getOrdercode(CStr(row("Series")))
+                    device.Dimension = CStr(row("Dimension"))
+                Next
+                Assert.True(data.IsSavable())
+                AddButton(form).PerformClick()
+
+                Dim room = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single(Function(r) r.Title = "Lab 7")
+                Dim controllers = room.Items.OfType(Of ProductSubItem)().ToList()
+                Assert.Equal({"Lab 7 fume cupboard", "Lab 7 supply", "Lab 7 extract"}, controllers.Select(Function(c) c.Title))
+                Assert.Equal({"TVLK-Lab/200-250/Elab/50-300-m3/h/FH-EC-E0-FH-VS/S", "TVR-Lab/200/Elab/120-250-m3/h/IC-SC-E0/S", "TVR-Lab/160/Elab/60-200-m3/h/IC-EC-E0/S"}, controllers.Select(Function(c) c.OrderCode))
+                Dim flows = controllers.Select(Function(c) projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(c.Id).Business.TechnicalPropertiesByIdDict(Guid.Parse("ba195867-7ccc-4932-0002-000000000001")).Value)
+                Assert.Equal({1080.0, 900.0, 720.0}, flows.Select(Function(f) System.Math.Round(f, 1)))
+                ' The fume cupboard's controller takes the wizard's control panel for EASYLAB.
+                Dim panels = projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(controllers(0).Id).GetAccessoryData.Groups.Single(Function(g) g.Name = "Control panels")
+                Assert.Equal("BE-SEG-02", panels.SelectedAccessory.Name)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' With a lab-control room in the project, its menu entries open the project defaults and
         ''' the overview: the actuator chosen there for the variable devices is kept in the
         ''' project's settings, a controller picked afterwards takes it into its order code, and the
@@ -258,7 +302,7 @@ Namespace LabControl
             Return device
         End Function
 
-        Private Shared Function Offered(device As VariableSupplyExtractAirData) As IEnumerable(Of String)
+        Private Shared Function Offered(device As AbstractSupplyExtractAirData) As IEnumerable(Of String)
             Return device.ResultGrid.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Series")) & " " & CStr(r("Dimension"))).ToList()
         End Function
 
