@@ -317,7 +317,7 @@ namespace CYSADEX.Data.MakeProductDefinitions
         /// The volume-flow controllers the lab-control room wizard adds for its devices (063's
         /// LabControlWizardData): the nominal size is option 02/01.
         /// </summary>
-        private static readonly string[] LabControllerSeries = { "TVR-Lab-2014", "TVLK-Lab-2014" };
+        private static readonly string[] LabControllerSeries = { "TVR-Lab-2014", "TVLK-Lab-2014", "RN-2014" };
 
         /// <summary>
         /// A lab controller, order code such as "TVR-Lab/200/Elab/...": the wizard sets the volume

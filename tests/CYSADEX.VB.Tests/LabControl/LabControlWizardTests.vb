@@ -151,13 +151,14 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
-        ''' A room with a fume cupboard beside its supply and extract lab controllers: the fume
-        ''' cupboard's result list offers the generic fume-cupboard controllers TVLK-Lab-2014 whose
-        ''' range takes its flows, and the finished room holds the three controllers with their
-        ''' order codes and volume flows.
+        ''' A room with a fume cupboard and a constant supply device beside its supply and extract
+        ''' lab controllers: the fume cupboard's result list offers the generic fume-cupboard
+        ''' controllers TVLK-Lab-2014 whose range takes its flows, the constant device the constant
+        ''' controllers RN-2014, and the finished room holds the four controllers with their order
+        ''' codes and volume flows, the fume cupboard's with its control panel.
         ''' </summary>
         <Fact>
-        Public Sub ARoomWithAFumeCupboard_AddsItsController()
+        Public Sub ARoomWithAFumeCupboardAndAConstantDevice_AddsTheirControllers()
             Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
             Using form As New MainForm(), answers = Answering(DialogResult.OK)
                 Dim data = OpenWizard(form).WizardData
@@ -172,9 +173,17 @@ Namespace LabControl
                 fumeCupboard.recalculate()
                 Dim supply = Controller(data, "Lab 7 supply", SupplyExtractAirTypeData.SUPPLY, 120, 250, ControllerTypeData.LABCONTROLLER)
                 Dim extract = Controller(data, "Lab 7 extract", SupplyExtractAirTypeData.EXTRACT, 60, 200, ControllerTypeData.LABCONTROLLER)
+                DeviceFunctionData.AirType = SupplyExtractAirTypeData.SUPPLY
+                Dim constant As New ConstantSupplyExtractAirData(data.Room) With {.Name = "Lab 7 constant supply"}
+                data.addSupplyExtractAirDevice(constant)
+                constant.SupplyExtractAirType = SupplyExtractAirTypeData.SUPPLY
+                constant.Volumeflow = 100
+                constant.recalculate()
+                ' 100 l/s are 360 m³/h, which every size of the constant controllers RN-2014 takes.
+                Assert.Equal({"RN-2014 125", "RN-2014 160", "RN-2014 200", "RN-2014 250"}, Offered(constant))
                 ' 180 to 1080 m³/h exceed size 160-200 (up to 828 m³/h) and fall below 250-300 (from 216 m³/h).
                 Assert.Equal({"TVLK-Lab-2014 200-250"}, Offered(fumeCupboard))
-                For Each device As AbstractSupplyExtractAirData In {fumeCupboard, supply, extract}
+                For Each device As AbstractSupplyExtractAirData In {fumeCupboard, supply, extract, constant}
                     Dim row = device.ResultGrid.Rows(0)
                     device.OrderCode = device.getOrdercode(CStr(row("Series")))
                     device.Dimension = CStr(row("Dimension"))
@@ -184,10 +193,10 @@ Namespace LabControl
 
                 Dim room = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single(Function(r) r.Title = "Lab 7")
                 Dim controllers = room.Items.OfType(Of ProductSubItem)().ToList()
-                Assert.Equal({"Lab 7 fume cupboard", "Lab 7 supply", "Lab 7 extract"}, controllers.Select(Function(c) c.Title))
-                Assert.Equal({"TVLK-Lab/200-250/Elab/50-300-m3/h/FH-EC-E0-FH-VS/S", "TVR-Lab/200/Elab/120-250-m3/h/IC-SC-E0/S", "TVR-Lab/160/Elab/60-200-m3/h/IC-EC-E0/S"}, controllers.Select(Function(c) c.OrderCode))
+                Assert.Equal({"Lab 7 fume cupboard", "Lab 7 supply", "Lab 7 extract", "Lab 7 constant supply"}, controllers.Select(Function(c) c.Title))
+                Assert.Equal({"TVLK-Lab/200-250/Elab/50-300-m3/h/FH-EC-E0-FH-VS/S", "TVR-Lab/200/Elab/120-250-m3/h/IC-SC-E0/S", "TVR-Lab/160/Elab/60-200-m3/h/IC-EC-E0/S", "RN/125/Elab/100-100-m3/h/IC-EC-E0/S"}, controllers.Select(Function(c) c.OrderCode))
                 Dim flows = controllers.Select(Function(c) projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(c.Id).Business.TechnicalPropertiesByIdDict(Guid.Parse("ba195867-7ccc-4932-0002-000000000001")).Value)
-                Assert.Equal({1080.0, 900.0, 720.0}, flows.Select(Function(f) System.Math.Round(f, 1)))
+                Assert.Equal({1080.0, 900.0, 720.0, 360.0}, flows.Select(Function(f) System.Math.Round(f, 1)))
                 ' The fume cupboard's controller takes the wizard's control panel for EASYLAB.
                 Dim panels = projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(controllers(0).Id).GetAccessoryData.Groups.Single(Function(g) g.Name = "Control panels")
                 Assert.Equal("BE-SEG-02", panels.SelectedAccessory.Name)
