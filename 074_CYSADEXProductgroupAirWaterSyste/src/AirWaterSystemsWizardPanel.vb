@@ -1363,29 +1363,29 @@ Public Class AirWaterSystemsWizardPanel
         ' the raw cell values. The case indices must follow the GridHeaders column order.
         Select Case e.Column.AbsoluteIndex
             Case 2
-                e.DisplayText = _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.Weight)
+                e.DisplayText = _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.AirVolumeFlow)
             Case 3
-                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.UnitCoolingPower))
+                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.Pressure))
             Case 4
-                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.FlowVolume))
+                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.SoundPowerLevel))
             Case 17
-                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.PressureKPA))
+                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.Velocity3))
             Case 19
-                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.SoundPressureLevel, 2))
+                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.AirTempDiff2, 2))
             Case 18
-                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.PressureKPA))
+                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.Velocity3))
             Case 20
-                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.SoundPressureLevel, 2))
+                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.AirTempDiff2, 2))
             Case 15, 16
                 e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.Length))
             Case 5, 6, 10, 11
-                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.VolumeFlow))
+                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.Power))
             Case 7, 12
-                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.Temperature))
+                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.WaterVolumeFlow))
             Case 8, 13
-                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.PowerPerLength))
+                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.WaterPressure))
             Case 9, 14
-                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.TempDifference))
+                e.DisplayText = If(e.CellValue Is Nothing, String.Empty, _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.Temperature))
         End Select
     End Sub
 

@@ -125,6 +125,34 @@ Namespace AirWaterSystems
             End Using
         End Sub
 
+        ''' <summary>
+        ''' With 672 m³/h of primary air the result cells show each column in its header's unit:
+        ''' the sound power in dB(A), the cooling output in W, the primary air per beam in m³/h.
+        ''' </summary>
+        <Fact>
+        Public Sub TheResultCells_ShowTheValuesInTheirColumnsUnits()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                wizard.WizardData.RoomMeasurementsData.RoomWidth = 6
+                wizard.WizardData.RoomMeasurementsData.RoomLength = 8
+                wizard.WizardData.GridCeilingSystemData.WithGridCeilingSystem = True
+                wizard.WizardData.AirPropertyData.AirVolumeFlow = 672 / 3.6
+                Dim tabs = Descendants(wizard).OfType(Of DevExpress.XtraTab.XtraTabControl)().First()
+                tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Name = "resultTabPage")
+                Dim view = DirectCast(DirectCast(wizard.Controls.Find("resultGridControl", True).Single(), DevExpress.XtraGrid.GridControl).MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                Dim drawCell = GetType(AirWaterSystemsWizardPanel).GetMethod("gridView_CustomDrawCell", BindingFlags.Instance Or BindingFlags.NonPublic)
+                Dim shown = Function(column As Integer) As String
+                                Dim cell As New DevExpress.XtraGrid.Views.Base.RowCellCustomDrawEventArgs(Nothing, Drawing.Rectangle.Empty, Nothing, 0, view.Columns(column), view.GetRowCellValue(0, view.Columns(column)), "")
+                                drawCell.Invoke(wizard, {view, cell})
+                                Return cell.DisplayText
+                            End Function
+                Dim row = view.GetDataRow(0)
+                Assert.Equal(CDbl(row(CInt(CYSADEX.Services.Wizard.Data.AirWaterSystem.eHeaders.LWA))), CDbl(shown(CInt(CYSADEX.Services.Wizard.Data.AirWaterSystem.eHeaders.LWA))))
+                Assert.Equal(CDbl(row(CInt(CYSADEX.Services.Wizard.Data.AirWaterSystem.eHeaders.coolQges))), CDbl(shown(CInt(CYSADEX.Services.Wizard.Data.AirWaterSystem.eHeaders.coolQges))))
+                Assert.Equal(CDbl(row(CInt(CYSADEX.Services.Wizard.Data.AirWaterSystem.eHeaders.V))) * 3.6, CDbl(shown(CInt(CYSADEX.Services.Wizard.Data.AirWaterSystem.eHeaders.V))), 0)
+            End Using
+        End Sub
+
         Private Shared Function OpenWizard(form As MainForm) As AirWaterSystemsWizardPanel
             form.Show()
             Dim wizards = DirectCast(GetType(MainForm).GetProperty("mnuWizard", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), DevExpress.XtraBars.BarSubItem)
