@@ -329,7 +329,8 @@ namespace DevExpress.XtraLayout
         protected override void OnLayout(LayoutEventArgs levent)
         {
             base.OnLayout(levent);
-            if (updateCount > 0 || laying || root == null) return;
+            // A control taken out of the layout control (its page torn down) is not placed again.
+            if (updateCount > 0 || laying || root == null || levent.AffectedProperty == "Parent" && levent.AffectedControl?.Parent != this) return;
             laying = true;
             SuspendLayout();
             try

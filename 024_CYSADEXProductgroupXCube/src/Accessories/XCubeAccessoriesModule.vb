@@ -43,7 +43,7 @@ Inherits CYSADEX.Productgroup.Compatibility.ProductModuleBase
     ''' The buttons must already exist; they are created in DisplayOrderCodeButtons.
     ''' </summary>
     Public Overrides Sub RefreshOrderCodeButtonsText()
-        OCButtons.SetButtonProperties(_Data.NewOrdercode, False)
+        OCButtons?.SetButtonProperties(_Data.NewOrdercode, False)
         MyBase.UpdatePrices()
     End Sub
 

@@ -41,6 +41,7 @@ Namespace OrderCodes
         <InlineData("TFP", "TFP-P-DLQL-H", "PCD", "TFP-P-PCD-H/625x250x300")>
         <InlineData("WG", "1000x1000", "1200", "WG-0-2/1200x1000")>
         <InlineData("JZ-luftdicht", "600x540", "800", "JZ-LL/800x540/0")>
+        <InlineData("XCUBE", "F7", "M6", "XCUBE-R-R/1300/1P/M6/FI")>
         Public Sub AnOrderCodeButton_OpensItsOptionDialog_AndTheChoiceChangesTheOrderCode(node As String, button As String, choice As String, orderCode As String)
             Using form As New MainForm()
                 form.Show()

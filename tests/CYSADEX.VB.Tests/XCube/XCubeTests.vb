@@ -1,8 +1,10 @@
 Imports System.IO
+Imports System.Windows.Forms
 Imports CommonServiceLocator
 Imports CYSADEX.Application.Controls.ProductTree
 Imports CYSADEX.Application.Forms
 Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Forms
 Imports CYSADEX.Core.Forms.Controls.ContentPanels
 Imports CYSADEX.Core.Services
 Imports CYSADEX.Productgroup.XCube.Data
@@ -68,6 +70,41 @@ Namespace XCube
                 Assert.Equal(data.OrderCodePresentation, projects.GetDataByIds(projects.GetIds()).OfType(Of XCubeData)().Single().OrderCodePresentation)
             End Using
         End Sub
+
+        ''' <summary>
+        ''' The accessory XCC-EPH (electric pre-heater register) opened from the product tree: its
+        ''' order-code button opens the option dialog, and Right chosen there changes its order code.
+        ''' </summary>
+        <Fact>
+        Public Sub AnAccessorysOptionDialog_ChangesItsOrderCode()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCC-EPH")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Assert.Equal("XCC-EPH-L-P/1230", panel.DataObject.OrderCodePresentation)
+                Dim opened = False
+                Dim chooser As New Timer With {.Interval = 100}
+                AddHandler chooser.Tick, Sub()
+                                             Dim dialog = System.Windows.Forms.Application.OpenForms.OfType(Of frmOptionStandard)().FirstOrDefault()
+                                             If dialog Is Nothing Then Return
+                                             chooser.Stop()
+                                             opened = True
+                                             Dim radios = Descendants(dialog).OfType(Of DevExpress.XtraEditors.RadioGroup)().First()
+                                             radios.SelectedIndex = radios.Properties.Items.Cast(Of DevExpress.XtraEditors.Controls.RadioGroupItem)().ToList().FindIndex(Function(i) DirectCast(i.Value, CYSADEX.Core.Model.IOC.ISignature).SignaturKey = "R")
+                                             DirectCast(Descendants(dialog).Single(Function(c) c.Name = "pbtOK"), Button).PerformClick()
+                                         End Sub
+                chooser.Start()
+                Descendants(panel).OfType(Of DevExpress.XtraEditors.SimpleButton)().Single(Function(b) b.Text = "XCC-EPH-L-P/1230").PerformClick()
+                chooser.Dispose()
+
+                Assert.True(opened)
+                Assert.Equal("XCC-EPH-R-P/1230", panel.DataObject.OrderCodePresentation)
+            End Using
+        End Sub
+
+        Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
+            Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+        End Function
 
         ''' <summary>
         ''' Behind the rotor the outdoor air of the default unit takes up heat from the extract air
