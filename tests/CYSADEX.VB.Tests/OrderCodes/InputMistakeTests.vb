@@ -44,6 +44,7 @@ Namespace OrderCodes
         <InlineData("TFP", "airVolumeflowInputControl", "-5")>
         <InlineData("WG", "airVolumeflowInputControl", "-5")>
         <InlineData("JZ-luftdicht", "airVolumeflowInputControl", "-5")>
+        <InlineData("XCUBE", "supplyAirVolumeflowInputControl", "-5")>
         Public Sub AVolumeFlowOutOfRange_IsRefusedWithItsMessage(node As String, field As String, typed As String)
             Using form As New MainForm()
                 form.Show()

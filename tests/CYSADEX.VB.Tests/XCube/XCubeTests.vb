@@ -27,6 +27,8 @@ Namespace XCube
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
             Bootstrapper.Run()
+            ' The series' page data that earlier tests left in the program's cache opens anew.
+            CYSADEX.Core.Caching.CacheFactory.GetCacheManager("cacheManager")?.Flush()
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
