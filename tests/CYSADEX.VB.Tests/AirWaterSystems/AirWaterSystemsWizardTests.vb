@@ -106,6 +106,43 @@ Namespace AirWaterSystems
         End Sub
 
         ''' <summary>
+        ''' The radial outlet lists the radial beams DID312-2014 and DID642 with their values; the
+        ''' chosen one is added with its order code as shown, saved and opened again.
+        ''' </summary>
+        <Fact>
+        Public Sub ARadialOutlet_ListsTheRadialBeams_AndTheChosenOneIsAdded()
+            Dim projectFile = Path.Combine(_settingsHome, "radial.txpx")
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                wizard.WizardData.RoomMeasurementsData.RoomWidth = 6
+                wizard.WizardData.RoomMeasurementsData.RoomLength = 8
+                wizard.WizardData.GridCeilingSystemData.WithGridCeilingSystem = True
+                Dim tabs = Descendants(wizard).OfType(Of DevExpress.XtraTab.XtraTabControl)().First()
+                tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Name = "comfortDataTabPage")
+                DirectCast(wizard.Controls.Find("airOutletTypeRadioGroup", True).Single(), DevExpress.XtraEditors.RadioGroup).EditValue = CInt(CYSADEX.Productgroup.AirWaterSystems.Wizards.AirOutletType.Radial)
+                tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Name = "resultTabPage")
+
+                Dim grid = DirectCast(wizard.Controls.Find("resultGridControl", True).Single(), DevExpress.XtraGrid.GridControl)
+                Dim rows = DirectCast(grid.DataSource, DataTable).Rows.Cast(Of DataRow)().ToList()
+                Assert.NotEmpty(rows)
+                Assert.All(rows, Sub(r) Assert.True(CStr(r(1)).StartsWith("DID312-") OrElse CStr(r(1)).StartsWith("DID642-"), CStr(r(1))))
+                Assert.Contains(rows, Function(r) CStr(r(1)).StartsWith("DID642-"))
+                Assert.All(rows, Sub(r) Assert.True(CDbl(r(CInt(CYSADEX.Services.Wizard.Data.AirWaterSystem.eHeaders.coolQges))) > 0))
+
+                Dim view = DirectCast(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                ' The last row the grid shows is picked.
+                view.FocusedRowHandle = view.RowCount - 1
+                Dim chosen = CStr(view.GetDataRow(view.RowCount - 1)(1))
+                DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                projects.SaveProject(New FileInfo(projectFile))
+                projects.LoadProject(New FileInfo(projectFile))
+                Dim reopened = projects.GetProjectItem().Items.OfType(Of CYSADEX.Core.Model.Projects.WizardItem)().Single().Items.OfType(Of CYSADEX.Core.Model.Projects.ProductSubItem)().Single()
+                Assert.Equal(chosen, projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(reopened.Id).OrderCodePresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A room width below the wizard's range (1.2 m) is refused on its field with the
         ''' field's message, and the room keeps its width.
         ''' </summary>
