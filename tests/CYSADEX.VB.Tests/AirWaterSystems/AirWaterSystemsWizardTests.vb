@@ -190,6 +190,70 @@ Namespace AirWaterSystems
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The room page's raster picture is white, and a picked row is drawn as the room of 6 x 8 m
+        ''' with its rows of beams set out as the result says, on the results page and in the zoom
+        ''' dialog its button opens.
+        ''' </summary>
+        <Fact>
+        Public Sub APickedRow_IsDrawnAsTheRoomWithItsRowsOfBeams_AlsoInTheZoomDialog()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                wizard.WizardData.RoomMeasurementsData.RoomWidth = 6
+                wizard.WizardData.RoomMeasurementsData.RoomLength = 8
+                DirectCast(wizard.Controls.Find("withGridCeilingSystemCheckEdit", True).Single(), DevExpress.XtraEditors.CheckEdit).Checked = True
+                Dim raster = DirectCast(DirectCast(wizard.Controls.Find("technicalRasterControl", True).Single().Controls.Find("PictureEdit1", True).Single(), DevExpress.XtraEditors.PictureEdit).Image, Drawing.Bitmap)
+                Assert.Equal(Drawing.Color.White.ToArgb(), raster.GetPixel(raster.Width \ 2, raster.Height \ 2).ToArgb())
+
+                Dim tabs = Descendants(wizard).OfType(Of DevExpress.XtraTab.XtraTabControl)().First()
+                tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Name = "resultTabPage")
+                DirectCast(DirectCast(wizard.Controls.Find("resultGridControl", True).Single(), DevExpress.XtraGrid.GridControl).MainView, DevExpress.XtraGrid.Views.Grid.GridView).FocusedRowHandle = 1
+                Dim result = wizard.WizardData.AirWaterSystemsRoomWizardData.SelectedResult
+                Assert.Equal(3, result.DiffInLength)
+                Dim drawingControl = wizard.Controls.Find("resultTechnicalDrawingControl", True).Single()
+                AssertRowsOfBeams(DirectCast(DirectCast(drawingControl.Controls.Find("pictureEdit", True).Single(), DevExpress.XtraEditors.PictureEdit).Image, Drawing.Bitmap), result)
+
+                Dim zoomed As Drawing.Bitmap = Nothing
+                Using timer As New Timer With {.Interval = 100}
+                    AddHandler timer.Tick, Sub()
+                                               Dim zoom = System.Windows.Forms.Application.OpenForms.OfType(Of ZoomCeiling)().SingleOrDefault()
+                                               If zoom Is Nothing Then Return
+                                               timer.Stop()
+                                               zoomed = New Drawing.Bitmap(DirectCast(zoom.Controls.Find("picRoom", True).Single(), DevExpress.XtraEditors.PictureEdit).Image)
+                                               zoom.Close()
+                                           End Sub
+                    timer.Start()
+                    DirectCast(drawingControl.Controls.Find("pbtZoom", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                End Using
+                AssertRowsOfBeams(zoomed, result)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Along three lines through the drawn room (at a quarter, half and three quarters of its
+        ''' 6 m width) the beam colour is met in as many groups as the result has rows, their
+        ''' middles the result's spacing A apart; the drawing scales the room into the picture less
+        ''' a margin of 100 pixels (150 in a picture higher than 600).
+        ''' </summary>
+        Private Shared Sub AssertRowsOfBeams(picture As Drawing.Bitmap, result As CYSADEX.Services.Wizard.Data.AirWaterSystem.RoomWizardResult)
+            Dim margin = If(picture.Height > 600, 150, 100)
+            Dim scale = Math.Min((picture.Width - margin) / 6.0, (picture.Height - margin) / 8.0)
+            For Each share In {0.25, 0.5, 0.75}
+                Dim x = CInt((picture.Width - 6 * scale) / 2 + 6 * scale * share)
+                Dim rows As New List(Of List(Of Double))
+                For y = 0 To picture.Height - 1
+                    Dim c = picture.GetPixel(x, y)
+                    If c.B > 100 AndAlso c.R < 80 AndAlso c.G < 80 Then
+                        If rows.Count = 0 OrElse y / scale - rows.Last().Last() > 0.5 Then rows.Add(New List(Of Double))
+                        rows.Last().Add(y / scale)
+                    End If
+                Next
+                Assert.Equal(result.DiffInLength, rows.Count)
+                Dim middles = rows.Select(Function(r) (r.First() + r.Last()) / 2).ToList()
+                Assert.All(middles.Skip(1).Zip(middles, Function(a, b) a - b), Sub(d) Assert.InRange(d, result.A - 0.2, result.A + 0.2))
+            Next
+        End Sub
+
         Private Shared Function OpenWizard(form As MainForm) As AirWaterSystemsWizardPanel
             form.Show()
             Dim wizards = DirectCast(GetType(MainForm).GetProperty("mnuWizard", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), DevExpress.XtraBars.BarSubItem)
