@@ -99,6 +99,24 @@ Namespace AirWaterSystems
         End Sub
 
         ''' <summary>
+        ''' The radial outlet steps the square beams DID312-2014 and DID642 through their sizes with
+        ''' the width kept to the length, so each solution is 600-600 or 1200-1200, never 1200-600.
+        ''' </summary>
+        <Fact>
+        Public Sub TheRadialOutlet_GivesSquareBeamsOnly()
+            Dim data = Room(196)
+            data.ProductSelectionData.AirDischargeType = 2
+            Dim results = New AWSWizardResultsService().BuildWizardGridData(data)
+
+            Assert.Contains(results.Values, Function(r) r.Serie = "DID312-2014")
+            Assert.Contains(results.Values, Function(r) r.Serie = "DID642")
+            Assert.All(results.Values, Sub(r)
+                                           Dim size = r.Ordercode.Split("/"c)(1).Split("-"c)
+                                           Assert.Equal(size(0), size(1))
+                                       End Sub)
+        End Sub
+
+        ''' <summary>
         ''' An air volume no layout of beams takes within their primary air range (20 to 250 m³/h
         ''' a beam) gives no solution.
         ''' </summary>
