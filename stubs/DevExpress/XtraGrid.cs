@@ -155,7 +155,7 @@ namespace DevExpress.XtraGrid
         public event EventHandler DataSourceChanged;
         public string DataMember { get => dataMember; set { dataMember = value ?? ""; RefreshDataSource(); } }
         // A data member the source does not (yet) hold gives no rows, as while a designer sets DataMember first.
-        object ListSource
+        internal object ListSource
         {
             get
             {
@@ -769,7 +769,8 @@ namespace DevExpress.XtraGrid.Views.Base
 
         public override int RowCount => rows.Count;
         public int DataRowCount => rows.Count;
-        public override object DataSource => GridControl?.DataSource;
+        // The list the view shows, as DevExpress gives it: a DataTable's default view, not the table.
+        public override object DataSource => GridControl?.ListSource;
         public bool IsValidRowHandle(int rowHandle) => rowHandle >= 0 && rowHandle < rows.Count;
         public bool IsDataRow(int rowHandle) => IsValidRowHandle(rowHandle);
         public bool IsNewItemRow(int rowHandle) => rowHandle == GridControl.NewItemRowHandle;

@@ -209,6 +209,7 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.Arrangements
 
             sizeOption.SetCurrentSignatureValue(String.Join("x", split), true);
             newProduct.ActiveLength = activeLength * 1000;
+            newProduct.Count = 1;
 
             return newProduct;
         }
@@ -362,6 +363,8 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.Arrangements
             var arrangements = new ConcurrentBag<Tuple<Scheme, RoomWizardResult>>();
             var pattern = SchemePattern(product);
             var tempProduct = new ProductWrapper(ProductFactory.GetClonedProduct(product.Product), settings, false);
+            // The copy takes the sizes of its series, which the top-up unit is chosen from.
+            tempProduct.SetSerieAvailableSizes();
             var count = 0;
 
             foreach (var patternScheme in GenerateProductPlacements(pattern))

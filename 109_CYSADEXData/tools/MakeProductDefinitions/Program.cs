@@ -130,11 +130,14 @@ namespace CYSADEX.Data.MakeProductDefinitions
         private static readonly Guid DeltaTh1 = Guid.Parse("ba195867-7ccc-4932-9999-000000000002");
         private static readonly Guid VL = Guid.Parse("ba195867-7ccc-4932-9999-000000000003");
         private static readonly Guid DeltaTL = Guid.Parse("ba195867-7ccc-4932-9999-000000000004");
+        private static readonly Guid ActiveLength = Guid.Parse("4dad14c7-f8db-4ed3-aa91-9afa1e8f19a0");
+        private static readonly Guid NumberOfSlots = Guid.Parse("4fbebdac-4b53-4bc9-85ab-637d3b2c86a8");
 
         /// <summary>
         /// The series the room wizard's configurations name (105's ProductConfigurationsHelper):
         /// the part and option of the size the wizard lays out, the share of the face that is free
-        /// area, and the single-row and multi-row strategies.
+        /// area (of a slot diffuser: the free width of a slot in m), and the single-row and
+        /// multi-row strategies.
         /// </summary>
         private static readonly (string Serie, string Part, string Option, double FreeArea, string Single, string Multi)[] RoomWizardSeries =
         {
@@ -175,25 +178,40 @@ namespace CYSADEX.Data.MakeProductDefinitions
         /// occupied zone) and X (to the wall) and the supply temperature difference are the
         /// wizard's inputs; B follows A. The jet along the ceiling decays with its path to the
         /// occupied zone: half the spacing plus H1 between two diffusers, the wall distance plus
-        /// H1 at the wall.
+        /// H1 at the wall. A slot diffuser (VSD..., order code such as "VSD35-2/1050": slots 01/01,
+        /// length 02/01) blows through its slots along the active length, 50 mm less than its
+        /// length; the wizard reads both and takes the volume flow per metre of active length (20 to
+        /// 400 m³/h). Its flat jet clings to the ceiling and slows sooner.
         /// </summary>
         private static ProductDefinitionData AirDiffuser(int product, (string Serie, string Part, string Option, double FreeArea, string Single, string Multi) serie)
         {
             var d = new Definition(product, serie.Serie, "Air diffuser (generic product)", serie.Single);
-            d.Input(VolumeFlow, "q", "Volume flow rate", "m³/h", 0, 300, 30, 1200);
+            var slot = serie.Serie.StartsWith("VSD");
+            var jet = slot ? "0.8" : "1.2";
+            d.Input(VolumeFlow, "q", "Volume flow rate", "m³/h", 0, slot ? 100 : 300, slot ? 20 : 30, slot ? 400 : 1200);
             d.Input(DistanceA, "A", "Distance A", "m", 2, 3, 0.6, 12);
             d.Input(DistanceH1, "H1", "Distance H1", "m", 2, 1.2, 0.5, 6);
             d.Input(DistanceX, "X", "Distance X", "m", 2, 1, 0.3, 6);
             d.Input(DeltaT, "dT", "Temperature difference", "K", 1, -6, -12, 10);
             d.Output(DistanceB, "B", "Distance B", "m", 2, "[A]", "A:m");
-            d.Output(d.Next(), "D", "Nominal size", "mm", 0, $"GetSignatureAsInt('{serie.Part}', '{serie.Option}')");
-            d.Output(d.Next(), "Ae", "Free area", "m²", 4, $"{F(serie.FreeArea)} * Pow([D] / 1000.0, 2)", "D:mm");
+            if (slot)
+            {
+                d.Output(NumberOfSlots, "n", "Number of slots", "", 0, serie.Serie == "VSD15-2014" ? "1" : "GetSignatureAsInt('01', '01')");
+                d.Output(d.Next(), "L", "Length", "mm", 0, $"GetSignatureAsInt('{serie.Part}', '{serie.Option}')");
+                d.Output(ActiveLength, "La", "Active length", "mm", 0, "[L] - 50.0", "L:mm");
+                d.Output(d.Next(), "Ae", "Free area", "m²", 4, $"[n] * {serie.FreeArea.ToString(System.Globalization.CultureInfo.InvariantCulture)} * [La] / 1000.0", "n:", "La:mm");
+            }
+            else
+            {
+                d.Output(d.Next(), "D", "Nominal size", "mm", 0, $"GetSignatureAsInt('{serie.Part}', '{serie.Option}')");
+                d.Output(d.Next(), "Ae", "Free area", "m²", 4, $"{F(serie.FreeArea)} * Pow([D] / 1000.0, 2)", "D:mm");
+            }
             d.Output(d.Next(), "v0", "Discharge velocity", "m/s", 2, "[q] / 3600.0 / [Ae]", "q:m³/h", "Ae:m²");
             d.Output(DeltaPt0Degree, "dpt", "Total pressure drop", "Pa", 0, "1.5 * Pow([v0], 2)", "v0:m/s");
             d.Output(LwA0Degree, "LWA", "Sound power level", "dB(A)", 0, "10.0 + 50.0 * Log10([v0]) + 10.0 * Log10([Ae] * 100.0)", "v0:m/s", "Ae:m²");
             d.Output(LwNC0Degree, "NC", "Noise criterion", "", 0, "[LWA] - 5.0", "LWA:dB(A)");
-            d.Output(VH1, "vH1", "Velocity at H1", "m/s", 2, "1.2 * [v0] * Sqrt([Ae]) / ([A] / 2.0 + [H1])", "v0:m/s", "Ae:m²", "A:m", "H1:m");
-            d.Output(VL, "vL", "Velocity at L", "m/s", 2, "1.2 * [v0] * Sqrt([Ae]) / ([X] + [H1])", "v0:m/s", "Ae:m²", "X:m", "H1:m");
+            d.Output(VH1, "vH1", "Velocity at H1", "m/s", 2, $"{jet} * [v0] * Sqrt([Ae]) / ([A] / 2.0 + [H1])", "v0:m/s", "Ae:m²", "A:m", "H1:m");
+            d.Output(VL, "vL", "Velocity at L", "m/s", 2, $"{jet} * [v0] * Sqrt([Ae]) / ([X] + [H1])", "v0:m/s", "Ae:m²", "X:m", "H1:m");
             d.Output(DeltaTh1, "dtH1", "Temperature difference at H1", "K", 1, "0.9 * [dT] * Sqrt([Ae]) / ([A] / 2.0 + [H1])", "dT:K", "Ae:m²", "A:m", "H1:m");
             d.Output(DeltaTL, "dtL", "Temperature difference at L", "K", 1, "0.9 * [dT] * Sqrt([Ae]) / ([X] + [H1])", "dT:K", "Ae:m²", "X:m", "H1:m");
             if (serie.Multi != null)

@@ -62,7 +62,7 @@ Namespace AirDiffusers
                 Assert.Equal({"ADLQ/300", "ADLQ/400", "ADLQ/500", "ADLQ/600", "DLQ/300", "DLQ/400", "DLQ/500", "DLQ/600"}, rows.Select(Function(r) CStr(r(1))).Distinct().OrderBy(Function(c) c))
 
                 ' The grid shows the first rows of each series (by number and sound power); the
-                ' first of DLQ/600 is chosen.
+                ' first of DLQ/600, with the fewest diffusers (10, 2x5), is chosen.
                 Dim handle = Enumerable.Range(0, view.RowCount).First(Function(h) CStr(view.GetDataRow(h)(1)) = "DLQ/600")
                 Dim chosen = view.GetDataRow(handle)
                 view.FocusedRowHandle = handle
@@ -88,15 +88,15 @@ Namespace AirDiffusers
                 DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
                 Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
                 Dim added = projects.GetProjectItem().Items.OfType(Of CYSADEX.Core.Model.Projects.WizardItem)().Single()
-                ' The wizard's item holds the 12 diffusers as its position.
-                Assert.Equal(12, added.Items.OfType(Of CYSADEX.Core.Model.Projects.ProductSubItem)().Single().ProductQuantity)
+                ' The wizard's item holds the 10 diffusers as its position.
+                Assert.Equal(10, added.Items.OfType(Of CYSADEX.Core.Model.Projects.ProductSubItem)().Single().ProductQuantity)
                 projects.SaveProject(New FileInfo(projectFile))
                 projects.LoadProject(New FileInfo(projectFile))
                 Dim loaded = projects.GetDataById(Of AirDiffuserWizardData)(added.Id)
                 Assert.Equal({6.0, 8.0, 3.0}, {loaded.RoomMeasurementsData.Width, loaded.RoomMeasurementsData.Length, loaded.RoomMeasurementsData.Height})
                 Assert.Equal("DLQ/600", loaded.AirDiffusersRoomWizardData.SelectedResult.Ordercode)
                 Dim reopened = projects.GetProjectItem().Items.OfType(Of CYSADEX.Core.Model.Projects.WizardItem)().Single().Items.OfType(Of CYSADEX.Core.Model.Projects.ProductSubItem)().Single()
-                Assert.Equal(12, reopened.ProductQuantity)
+                Assert.Equal(10, reopened.ProductQuantity)
                 Assert.Equal("DLQ/600", projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(reopened.Id).OrderCodePresentation)
             End Using
         End Sub
@@ -120,6 +120,65 @@ Namespace AirDiffusers
                 Assert.Equal(width, wizard.WizardData.RoomMeasurementsData.Width)
             End Using
         End Sub
+
+        ''' <summary>
+        ''' Slot diffusers chosen on the room page are laid out in rows along the room: for the room of
+        ''' 6 x 8 m a row of seven VSD50-2/1050 and one shorter unit (650 mm) for the length left over,
+        ''' which a picked row takes as its second order code and quantity.
+        ''' </summary>
+        <Fact>
+        Public Sub SlotDiffusers_AreLaidOutInRows_WithAShorterUnitForTheLengthLeftOver()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Descendants(wizard).OfType(Of AirDiffuserTypeControl)().Single().DiffuserType = DiffuserType.SlotDiffusers
+                Dim view = ShowResults(wizard)
+                Dim rows = Enumerable.Range(0, view.RowCount).Select(Function(h) view.GetDataRow(h)).ToList()
+                Assert.Equal({"VSD35-2/1050|VSD35-2/650", "VSD50-2/1050|VSD50-2/650"}, rows.Select(Function(r) CStr(r(1)).Replace(Environment.NewLine, "|")).OrderBy(Function(c) c))
+                view.FocusedRowHandle = rows.FindIndex(Function(r) CStr(r(1)).StartsWith("VSD50"))
+                Dim room = wizard.WizardData.AirDiffusersRoomWizardData
+                Assert.Equal("7x1050" & Environment.NewLine & "1x650", room.SelectedResult.QTY)
+                Assert.Equal({"VSD50-2/1050", "VSD50-2/650"}, {room.OrdercodeIntern.ToString(), room.OrdercodeIntern2.ToString()})
+                Assert.Equal({7, 1}, {room.Quantity, room.Quantity2})
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The result grid sorts its first column by the number of diffusers it begins with, so with all
+        ''' rows shown 8 swirl diffusers come before 10 and 12, not after them as text would.
+        ''' </summary>
+        <Fact>
+        Public Sub ResultGrid_SortsByTheNumberOfDiffusers()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim view = ShowResults(wizard)
+                Dim count = DirectCast(wizard.Controls.Find("countComboBoxEdit", True).Single(), DevExpress.XtraEditors.ComboBoxEdit)
+                count.SelectedIndex = count.Properties.Items.Count - 1
+                Dim numbers = Enumerable.Range(0, view.RowCount).Select(Function(h) CInt(CStr(view.GetDataRow(h)(0)).Split(" "c)(0))).ToList()
+                Assert.Equal(8, numbers.First())
+                Assert.Equal(numbers.OrderBy(Function(n) n), numbers)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The room of 6 x 8 x 3 m under a 600 mm grid, 10 air changes, 22 °C / 16 °C, category II; the
+        ''' results page is opened and its grid's view returned.
+        ''' </summary>
+        Private Shared Function ShowResults(wizard As AirDiffuserWizardPanel) As DevExpress.XtraGrid.Views.Grid.GridView
+            Dim data = wizard.WizardData
+            data.RoomMeasurementsData.Width = 6
+            data.RoomMeasurementsData.Length = 8
+            data.RoomMeasurementsData.Height = 3
+            data.GridCeilingSystemData.WithGridCeilingSystem = True
+            data.GridCeilingSystemData.X = 0.6
+            data.GridCeilingSystemData.Y = 0.6
+            data.AirPropertyData.AirChangeRate = 10
+            data.AirTemperatureData.RoomAirTemperature = 22
+            data.AirTemperatureData.SupplyAirTemperature = 16
+            data.ComfortCriteriaData.ComfortNormCategoryKey = CYSADEX.Services.Wizard.Data.AirDiffuser.ComfortNormCategory.CategoryII
+            Dim tabs = Descendants(wizard).OfType(Of DevExpress.XtraTab.XtraTabControl)().First()
+            tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Name = "resultTabPage")
+            Return DirectCast(DirectCast(wizard.Controls.Find("resultGridControl", True).Single(), DevExpress.XtraGrid.GridControl).MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+        End Function
 
         Private Shared Function OpenWizard(form As MainForm) As AirDiffuserWizardPanel
             form.Show()
