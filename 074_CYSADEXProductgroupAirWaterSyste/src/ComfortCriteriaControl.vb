@@ -112,9 +112,10 @@ Public Class ComfortCriteriaControl
     End Sub
 
     Private Sub InitializeInputControls()
-        ' Only room attenuation is copied from its property. The other two inputs get their values
-        ' through the range updates.
+        ' Runs after the range updates, so the bound values show in their inputs.
         roomAttenuationInputControl.InternalValue = RoomAttenuation
+        airVelocityInputControl.InternalValue = AirVelocity
+        soundPressureLevelInputControl.InternalValue = SoundPressureLevel
     End Sub
 
     Private Sub AddEventHandler()

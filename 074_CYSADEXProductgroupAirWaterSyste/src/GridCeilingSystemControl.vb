@@ -32,8 +32,8 @@ Partial Public Class GridCeilingSystemControl
 #Region "Properties"
 
     ''' <summary>
-    ''' Setting this does not change the check box. UpdateControls reads the check box, not this
-    ''' property.
+    ''' Setting this does not change the check box at once: UpdateControls ticks the check box from
+    ''' this property, so a bound value shows once the wizard page has bound its data.
     ''' </summary>
     Public Property WithGridCeilingSystem As Boolean
 
@@ -176,6 +176,7 @@ Partial Public Class GridCeilingSystemControl
     Public Sub UpdateControls()
         ' Order matters. The first two steps still see an empty selection as not DeckenRaster,
         ' because UpdateGridType fills it last.
+        withGridCeilingSystemCheckEdit.Checked = WithGridCeilingSystem
         UpdateWithGridCeiling()
         UpdateWithManualOffset()
         UpdateGridType()

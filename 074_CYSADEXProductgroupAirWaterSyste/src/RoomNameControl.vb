@@ -47,7 +47,6 @@ Public Class RoomNameControl
         groupControl.Text = translator.Translate("RoomDescription")
         LabelControl1.Text = translator.Translate("RoomDescription")
         LabelControl2.Text = translator.Translate("Description")
-        roomDescriptionTextEdit.Text = translator.Translate("Description")
     End Sub
 
 #End Region ' Public Methods

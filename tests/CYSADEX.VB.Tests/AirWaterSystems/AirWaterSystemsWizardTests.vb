@@ -254,6 +254,84 @@ Namespace AirWaterSystems
             Next
         End Sub
 
+        ''' <summary>
+        ''' The item saved with inputs other than the defaults (name and description, a room of
+        ''' 6 x 8 x 3 m under the ceiling grid, 800 m³/h of primary air, the four-sided outlet,
+        ''' 42 dB(A) with 7 dB room attenuation and 0.2 m/s, the cooling temperatures, humidity and
+        ''' load) shows each of them in its field when File > Open has read the project again and
+        ''' the item is opened from the project tree.
+        ''' </summary>
+        <Fact>
+        Public Sub TheSavedItem_OpensAgainWithItsInputsInTheirFields()
+            Dim projectFile = Path.Combine(_settingsHome, "inputs.txpx")
+            Dim typed = New Dictionary(Of String, String) From {
+                {"roomNameTextEdit", "Room 12"}, {"roomDescriptionTextEdit", "Meeting room"},
+                {"widthInputControl", "6"}, {"lengthInputControl", "8"}, {"heightInputControl", "3"},
+                {"airVolumFlowInputControl", "800"}, {"soundPressureLevelInputControl", "42"}, {"roomAttenuationInputControl", "7"}, {"airVelocityInputControl", "0.2"},
+                {"primaryAirTemperatureInputControl", "17"}, {"waterFlowTemperatureInputControl", "16"}, {"roomAirTemperatureInputControl", "25"},
+                {"humidityInputControl", "45"}, {"totalThermalCapacityInputControl", "90"}}
+            Using form As New MainForm(), answers = Answering(DialogResult.OK)
+                Dim wizard = OpenWizard(form)
+                ShowPages(wizard, "comfortDataTabPage", "roomTabPage")
+                Field(Of DevExpress.XtraEditors.CheckEdit)(wizard, "withGridCeilingSystemCheckEdit").Checked = True
+                For Each entry In typed
+                    Dim edit = Field(Of Control)(wizard, entry.Key)
+                    If TypeOf edit Is CYSADEX.Core.Forms.InputControl Then edit = DirectCast(edit, CYSADEX.Core.Forms.InputControl).TextInput
+                    edit.Text = entry.Value
+                    For Each leaving In {"OnValidating", "OnValidated"}
+                        GetType(Control).GetMethod(leaving, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(edit, {If(leaving = "OnValidating", New System.ComponentModel.CancelEventArgs(), EventArgs.Empty)})
+                    Next
+                Next
+                Field(Of DevExpress.XtraEditors.RadioGroup)(wizard, "airOutletTypeRadioGroup").EditValue = CInt(CYSADEX.Productgroup.AirWaterSystems.Wizards.AirOutletType.FourSided)
+                ShowPages(wizard, "resultTabPage")
+                DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim added = projects.GetProjectItem().Items.OfType(Of CYSADEX.Core.Model.Projects.WizardItem)().Single()
+                projects.SaveProject(New FileInfo(projectFile))
+
+                GetType(MainForm).GetMethod("ShowProject", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(String), GetType(Boolean)}, Nothing).Invoke(form, {projectFile, False})
+                Dim explorer = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
+                explorer.FocusedNode = explorer.Nodes(0)
+                explorer.FocusedNode = explorer.FindNode(Function(n) added.Id.Equals(n.Tag))
+                Dim reopened = Descendants(form).OfType(Of AirWaterSystemsWizardPanel)().Single()
+                Assert.NotSame(wizard, reopened)
+                ShowPages(reopened, "comfortDataTabPage", "roomTabPage")
+                Assert.True(Field(Of DevExpress.XtraEditors.CheckEdit)(reopened, "withGridCeilingSystemCheckEdit").Checked)
+                Assert.Equal(CInt(CYSADEX.Productgroup.AirWaterSystems.Wizards.AirOutletType.FourSided), CInt(Field(Of DevExpress.XtraEditors.RadioGroup)(reopened, "airOutletTypeRadioGroup").EditValue))
+                Assert.All(typed, Sub(entry)
+                                      Dim edit = Field(Of Control)(reopened, entry.Key)
+                                      If TypeOf edit Is CYSADEX.Core.Forms.InputControl Then
+                                          ' The primary air is typed in m³/h and kept in l/s.
+                                          Assert.Equal(Double.Parse(entry.Value, Globalization.CultureInfo.InvariantCulture) / If(entry.Key = "airVolumFlowInputControl", 3.6, 1), DirectCast(edit, CYSADEX.Core.Forms.InputControl).InternalValue, 6)
+                                      Else
+                                          Assert.Equal(entry.Value, edit.Text)
+                                      End If
+                                  End Sub)
+            End Using
+        End Sub
+
+        Private Shared Sub ShowPages(wizard As AirWaterSystemsWizardPanel, ParamArray names As String())
+            Dim tabs = Descendants(wizard).OfType(Of DevExpress.XtraTab.XtraTabControl)().First()
+            For Each name In names
+                tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Name = name)
+            Next
+        End Sub
+
+        Private Shared Function Field(Of T As Control)(wizard As AirWaterSystemsWizardPanel, name As String) As T
+            Return DirectCast(wizard.Controls.Find(name, True).Single(), T)
+        End Function
+
+        Private Shared Function Answering(answer As DialogResult) As Timer
+            Dim closer As New Timer With {.Interval = 100}
+            AddHandler closer.Tick, Sub()
+                                        For Each box In System.Windows.Forms.Application.OpenForms.OfType(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                            box.DialogResult = answer
+                                        Next
+                                    End Sub
+            closer.Start()
+            Return closer
+        End Function
+
         Private Shared Function OpenWizard(form As MainForm) As AirWaterSystemsWizardPanel
             form.Show()
             Dim wizards = DirectCast(GetType(MainForm).GetProperty("mnuWizard", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), DevExpress.XtraBars.BarSubItem)
