@@ -94,11 +94,11 @@ Public Class AirWaterSystemsWizardPanel
 
             _ControlsInitialized = True
 
-            If AirWaterSystemsRoomWizardData IsNot Nothing Then
+            If AirWaterSystemsRoomWizardData?.SelectedResult IsNot Nothing Then
                 ' Captured after _ControlsInitialized is set. UpdateResultPage uses these two
                 ' values to refocus the previously chosen product once the grid is first filled.
                 _reloadedOrdercode = CType(AirWaterSystemsRoomWizardData.OrderCode, Tools.OrderCode.Ordercode).ToString()
-                _reloadedQuantity = _wizardData.Number.ToString()
+                _reloadedQuantity = AirWaterSystemsRoomWizardData.SelectedResult.QTYHidden.ToString()
             End If
         End If
     End Sub

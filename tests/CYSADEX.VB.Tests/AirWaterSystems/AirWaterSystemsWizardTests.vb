@@ -256,14 +256,14 @@ Namespace AirWaterSystems
 
         ''' <summary>
         ''' The item saved with inputs other than the defaults (name and description, a room of
-        ''' 6 x 8 x 3 m under the ceiling grid, 800 m³/h of primary air, the four-sided outlet,
+        ''' 6 x 8 x 3 m under the ceiling grid, 800 m³/h of primary air, the radial outlet,
         ''' 42 dB(A) with 7 dB room attenuation and 0.2 m/s, the cooling temperatures, humidity and
         ''' load) shows each of them in its field when File > Open has read the project again and
-        ''' the item is opened from the project tree.
+        ''' the item is opened from the project tree; its results select the beams chosen, the last
+        ''' of those shown.
         ''' </summary>
         <Fact>
         Public Sub TheSavedItem_OpensAgainWithItsInputsInTheirFields()
-            Dim projectFile = Path.Combine(_settingsHome, "inputs.txpx")
             Dim typed = New Dictionary(Of String, String) From {
                 {"roomNameTextEdit", "Room 12"}, {"roomDescriptionTextEdit", "Meeting room"},
                 {"widthInputControl", "6"}, {"lengthInputControl", "8"}, {"heightInputControl", "3"},
@@ -282,22 +282,17 @@ Namespace AirWaterSystems
                         GetType(Control).GetMethod(leaving, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(edit, {If(leaving = "OnValidating", New System.ComponentModel.CancelEventArgs(), EventArgs.Empty)})
                     Next
                 Next
-                Field(Of DevExpress.XtraEditors.RadioGroup)(wizard, "airOutletTypeRadioGroup").EditValue = CInt(CYSADEX.Productgroup.AirWaterSystems.Wizards.AirOutletType.FourSided)
+                Field(Of DevExpress.XtraEditors.RadioGroup)(wizard, "airOutletTypeRadioGroup").EditValue = CInt(CYSADEX.Productgroup.AirWaterSystems.Wizards.AirOutletType.Radial)
                 ShowPages(wizard, "resultTabPage")
-                DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
-                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
-                Dim added = projects.GetProjectItem().Items.OfType(Of CYSADEX.Core.Model.Projects.WizardItem)().Single()
-                projects.SaveProject(New FileInfo(projectFile))
-
-                GetType(MainForm).GetMethod("ShowProject", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(String), GetType(Boolean)}, Nothing).Invoke(form, {projectFile, False})
-                Dim explorer = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
-                explorer.FocusedNode = explorer.Nodes(0)
-                explorer.FocusedNode = explorer.FindNode(Function(n) added.Id.Equals(n.Tag))
-                Dim reopened = Descendants(form).OfType(Of AirWaterSystemsWizardPanel)().Single()
+                Dim view = DirectCast(Field(Of DevExpress.XtraGrid.GridControl)(wizard, "resultGridControl").MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                Assert.True(view.RowCount > 1)
+                view.FocusedRowHandle = view.RowCount - 1
+                Dim chosen = CStr(view.GetDataRow(view.RowCount - 1)(1))
+                Dim reopened = SavedAndOpenedAgain(form, Path.Combine(_settingsHome, "inputs.txpx"))
                 Assert.NotSame(wizard, reopened)
                 ShowPages(reopened, "comfortDataTabPage", "roomTabPage")
                 Assert.True(Field(Of DevExpress.XtraEditors.CheckEdit)(reopened, "withGridCeilingSystemCheckEdit").Checked)
-                Assert.Equal(CInt(CYSADEX.Productgroup.AirWaterSystems.Wizards.AirOutletType.FourSided), CInt(Field(Of DevExpress.XtraEditors.RadioGroup)(reopened, "airOutletTypeRadioGroup").EditValue))
+                Assert.Equal(CInt(CYSADEX.Productgroup.AirWaterSystems.Wizards.AirOutletType.Radial), CInt(Field(Of DevExpress.XtraEditors.RadioGroup)(reopened, "airOutletTypeRadioGroup").EditValue))
                 Assert.All(typed, Sub(entry)
                                       Dim edit = Field(Of Control)(reopened, entry.Key)
                                       If TypeOf edit Is CYSADEX.Core.Forms.InputControl Then
@@ -307,8 +302,47 @@ Namespace AirWaterSystems
                                           Assert.Equal(entry.Value, edit.Text)
                                       End If
                                   End Sub)
+                ' The results select the beams chosen before, and the item stays unchanged.
+                ShowPages(reopened, "resultTabPage")
+                view = DirectCast(Field(Of DevExpress.XtraGrid.GridControl)(reopened, "resultGridControl").MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                Assert.Equal(chosen, CStr(view.GetDataRow(view.FocusedRowHandle)(1)))
+                Assert.Equal(chosen, reopened.WizardData.AirWaterSystemsRoomWizardData.SelectedResult.Ordercode)
+                Assert.False(reopened.WizardData.IsDirty)
             End Using
         End Sub
+
+        ''' <summary>
+        ''' A room for which no beams fit (7200 m³/h of primary air) is added without a position;
+        ''' saved and opened again, the item opens with its primary air and an empty result list.
+        ''' </summary>
+        <Fact>
+        Public Sub AnItemWithoutSolution_OpensAgain()
+            Using form As New MainForm(), answers = Answering(DialogResult.OK)
+                Dim wizard = OpenWizard(form)
+                wizard.WizardData.AirPropertyData.AirVolumeFlow = 2000
+                ShowPages(wizard, "resultTabPage")
+                Dim reopened = SavedAndOpenedAgain(form, Path.Combine(_settingsHome, "none.txpx"))
+                ShowPages(reopened, "comfortDataTabPage", "resultTabPage")
+                Assert.Equal(2000, Field(Of CYSADEX.Core.Forms.InputControl)(reopened, "airVolumFlowInputControl").InternalValue)
+                Assert.Equal(0, DirectCast(Field(Of DevExpress.XtraGrid.GridControl)(reopened, "resultGridControl").MainView, DevExpress.XtraGrid.Views.Grid.GridView).RowCount)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The action button adds the wizard's item, the project is saved and read again as
+        ''' File > Open reads it, and the item is opened from the project tree.
+        ''' </summary>
+        Private Shared Function SavedAndOpenedAgain(form As MainForm, projectFile As String) As AirWaterSystemsWizardPanel
+            DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+            Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Dim added = projects.GetProjectItem().Items.OfType(Of CYSADEX.Core.Model.Projects.WizardItem)().Single()
+            projects.SaveProject(New FileInfo(projectFile))
+            GetType(MainForm).GetMethod("ShowProject", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(String), GetType(Boolean)}, Nothing).Invoke(form, {projectFile, False})
+            Dim explorer = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
+            explorer.FocusedNode = explorer.Nodes(0)
+            explorer.FocusedNode = explorer.FindNode(Function(n) added.Id.Equals(n.Tag))
+            Return Descendants(form).OfType(Of AirWaterSystemsWizardPanel)().Single()
+        End Function
 
         Private Shared Sub ShowPages(wizard As AirWaterSystemsWizardPanel, ParamArray names As String())
             Dim tabs = Descendants(wizard).OfType(Of DevExpress.XtraTab.XtraTabControl)().First()
