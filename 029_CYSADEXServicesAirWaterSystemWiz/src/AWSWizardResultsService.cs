@@ -54,8 +54,12 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic
                 {
                     NotifyPatternMessage(genericProduct.Product.Ordercode.CurrentPresentation + ": Loading next OC Option");
 
+                    // Each row of the variant takes the photo key of its series, which the
+                    // wizard's product picture looks up.
+                    var photo = GetMedia(genericProduct);
                     foreach (var arrangement in arrangementService.Arrangements(serieConfigurationTypes, genericProduct))
                     {
+                        arrangement.Item2.ProductPicture = photo;
                         preliminaryresults.Add(arrangement.Item2);
                     }
                 }

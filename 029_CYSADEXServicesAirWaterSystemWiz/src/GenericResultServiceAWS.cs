@@ -222,7 +222,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic
             return result;
         }
 
-        private string GetMedia(ProductWrapper wizardWrapper)
+        protected string GetMedia(ProductWrapper wizardWrapper)
         {
             IOrderCode product = wizardWrapper.Product.Ordercode;
             try

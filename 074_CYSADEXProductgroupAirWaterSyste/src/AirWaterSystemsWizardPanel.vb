@@ -1162,9 +1162,10 @@ Public Class AirWaterSystemsWizardPanel
             .OutletLength = If(Double.IsNaN(data.OrderCode.Length), Double.NaN, data.OrderCode.Length / 1000)
             .OutletWidth = If(Double.IsNaN(data.OrderCode.Width), Double.NaN, data.OrderCode.Width / 1000)
 
-            ' An automatic result gives its rows as a slot and names the direction they are set out
-            ' in, as the wizard's orientation does, where the outlet names the one they run along.
-            If .AutomaticalArrangement Then .OutletType = roomWizardResult.OutletType
+            ' A result of continuous rows gives them as a slot. An automatic one names the direction
+            ' they are set out in, as the wizard's orientation does, where the outlet names the one
+            ' they run along; a manual one is drawn as the wizard's arrangement sets them out.
+            If .AutomaticalArrangement Then .OutletType = roomWizardResult.OutletType Else WizardResults.CreateOutletArrangementData(data.ArrangementData, _wizardData, roomWizardResult.OutletType)
             .Orientation = If(Not .AutomaticalArrangement, roomWizardResult.Orientation, If(roomWizardResult.Orientation = eOrientation.Lengthwise, eOrientation.Widthwise, eOrientation.Lengthwise))
 
             If .AutomaticalArrangement Then

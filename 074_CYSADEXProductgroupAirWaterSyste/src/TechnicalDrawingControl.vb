@@ -58,8 +58,9 @@ Public Class TechnicalDrawingControl
 
         Dim airWaterSystemsData = New Core.ProductData.OutletArrangementData()
 
-        ' Fills the new empty arrangement from the wizard data before it is wrapped for drawing.
-        WizardResults.CreateOutletArrangementData(airWaterSystemsData, wizardData)
+        ' Fills the new empty arrangement from the wizard data before it is wrapped for drawing;
+        ' continuous beams are drawn as the slots of their rows.
+        WizardResults.CreateOutletArrangementData(airWaterSystemsData, wizardData, If(wizardData.ArrangementData.Spreading = Spreading.Continuous, Tools.Zalnero.eOutletType.Slot, Tools.Zalnero.eOutletType.Linear))
 
         _outletDrawingData = New OutletArrangementDrawingData(airWaterSystemsData)
 

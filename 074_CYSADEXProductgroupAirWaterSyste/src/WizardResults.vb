@@ -155,12 +155,14 @@ Public Class WizardResults
     ''' <summary>
     ''' Fills and returns the same outletData object. In every branch, the wizard orientation
     ''' Lengthwise becomes outlet orientation Widthwise, and any other orientation becomes
-    ''' Lengthwise.
+    ''' Lengthwise. The outlet type is written first, as its setter resets the counts and the
+    ''' orientation: the solution service reads the wizard's Linear, a drawing may take the type
+    ''' its rows are drawn as.
     ''' </summary>
-    Public Shared Function CreateOutletArrangementData(outletData As OutletArrangementData, ByVal wizardInput As AirWaterSystemsWizardData) As OutletArrangementData
+    Public Shared Function CreateOutletArrangementData(outletData As OutletArrangementData, ByVal wizardInput As AirWaterSystemsWizardData, Optional outletType As Tools.Zalnero.eOutletType = Tools.Zalnero.eOutletType.Linear) As OutletArrangementData
         Dim arrdata As ArrangementData = wizardInput.ArrangementData
         Dim bAutoArrangement As Boolean = arrdata.IsAutoArrangement
-        outletData.OutletType = Tools.Zalnero.eOutletType.Linear
+        outletData.OutletType = outletType
         ' A shape of 0 counts as unset and becomes Rectangle. Any other shape is kept.
         outletData.Raster.ShapeOfDevices = IIf(outletData.Raster.ShapeOfDevices = 0, Core.ProductData.RasterDataObject.DeviceShape.Rectangle, outletData.Raster.ShapeOfDevices)
 

@@ -211,7 +211,7 @@ Namespace AirWaterSystems
                 Dim result = wizard.WizardData.AirWaterSystemsRoomWizardData.SelectedResult
                 Assert.Equal(3, result.DiffInLength)
                 Dim drawingControl = wizard.Controls.Find("resultTechnicalDrawingControl", True).Single()
-                AssertRowsOfBeams(DirectCast(DirectCast(drawingControl.Controls.Find("pictureEdit", True).Single(), DevExpress.XtraEditors.PictureEdit).Image, Drawing.Bitmap), result)
+                AssertRowsOfBeams(DirectCast(DirectCast(drawingControl.Controls.Find("pictureEdit", True).Single(), DevExpress.XtraEditors.PictureEdit).Image, Drawing.Bitmap), result.DiffInLength, result.A)
 
                 Dim zoomed As Drawing.Bitmap = Nothing
                 Using timer As New Timer With {.Interval = 100}
@@ -225,7 +225,49 @@ Namespace AirWaterSystems
                     timer.Start()
                     DirectCast(drawingControl.Controls.Find("pbtZoom", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
                 End Using
-                AssertRowsOfBeams(zoomed, result)
+                AssertRowsOfBeams(zoomed, result.DiffInLength, result.A)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A picked row shows the photo of its series in the product picture.
+        ''' </summary>
+        <Fact>
+        Public Sub APickedRow_ShowsThePhotoOfItsSeries()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                wizard.WizardData.RoomMeasurementsData.RoomWidth = 6
+                wizard.WizardData.RoomMeasurementsData.RoomLength = 8
+                wizard.WizardData.GridCeilingSystemData.WithGridCeilingSystem = True
+                Dim tabs = Descendants(wizard).OfType(Of DevExpress.XtraTab.XtraTabControl)().First()
+                tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Name = "resultTabPage")
+                DirectCast(DirectCast(wizard.Controls.Find("resultGridControl", True).Single(), DevExpress.XtraGrid.GridControl).MainView, DevExpress.XtraGrid.Views.Grid.GridView).FocusedRowHandle = 1
+                Assert.Equal("DID614-2014", wizard.WizardData.AirWaterSystemsRoomWizardData.SelectedResult.ProductPicture)
+                Assert.NotNull(DirectCast(wizard.Controls.Find("ProductPictureEdit", True).Single(), DevExpress.XtraEditors.PictureEdit).Image)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Arranged by hand, the continuous beams are drawn as their rows (two rows two grids of
+        ''' 625 mm apart, along the room's length), on the arrangement page and for a picked row.
+        ''' </summary>
+        <Fact>
+        Public Sub AManualArrangement_IsDrawnAsItsRowsOfBeams()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                wizard.WizardData.RoomMeasurementsData.RoomWidth = 6
+                wizard.WizardData.RoomMeasurementsData.RoomLength = 8
+                DirectCast(wizard.Controls.Find("withGridCeilingSystemCheckEdit", True).Single(), DevExpress.XtraEditors.CheckEdit).Checked = True
+                Dim tabs = Descendants(wizard).OfType(Of DevExpress.XtraTab.XtraTabControl)().First()
+                tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Name = "arrangementTabPage")
+                ' The arrangement's second choice (False) is the manual one.
+                DirectCast(wizard.Controls.Find("arragementRadioGroup", True).Single(), DevExpress.XtraEditors.RadioGroup).EditValue = False
+                Dim drawn = Function(name As String) DirectCast(DirectCast(wizard.Controls.Find(name, True).Single().Controls.Find("pictureEdit", True).Single(), DevExpress.XtraEditors.PictureEdit).Image, Drawing.Bitmap)
+                AssertRowsOfBeams(drawn("technicalDrawingControl"), 2, 1.25, alongTheLength:=True)
+
+                tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Name = "resultTabPage")
+                DirectCast(DirectCast(wizard.Controls.Find("resultGridControl", True).Single(), DevExpress.XtraGrid.GridControl).MainView, DevExpress.XtraGrid.Views.Grid.GridView).FocusedRowHandle = 1
+                AssertRowsOfBeams(drawn("resultTechnicalDrawingControl"), 2, 1.25, alongTheLength:=True)
             End Using
         End Sub
 
@@ -235,22 +277,23 @@ Namespace AirWaterSystems
         ''' middles the result's spacing A apart; the drawing scales the room into the picture less
         ''' a margin of 100 pixels (150 in a picture higher than 600).
         ''' </summary>
-        Private Shared Sub AssertRowsOfBeams(picture As Drawing.Bitmap, result As CYSADEX.Services.Wizard.Data.AirWaterSystem.RoomWizardResult)
+        Private Shared Sub AssertRowsOfBeams(picture As Drawing.Bitmap, count As Integer, spacing As Double, Optional alongTheLength As Boolean = False)
             Dim margin = If(picture.Height > 600, 150, 100)
             Dim scale = Math.Min((picture.Width - margin) / 6.0, (picture.Height - margin) / 8.0)
             For Each share In {0.25, 0.5, 0.75}
                 Dim x = CInt((picture.Width - 6 * scale) / 2 + 6 * scale * share)
+                Dim y = CInt((picture.Height - 8 * scale) / 2 + 8 * scale * share)
                 Dim rows As New List(Of List(Of Double))
-                For y = 0 To picture.Height - 1
-                    Dim c = picture.GetPixel(x, y)
+                For i = 0 To If(alongTheLength, picture.Width, picture.Height) - 1
+                    Dim c = If(alongTheLength, picture.GetPixel(i, y), picture.GetPixel(x, i))
                     If c.B > 100 AndAlso c.R < 80 AndAlso c.G < 80 Then
-                        If rows.Count = 0 OrElse y / scale - rows.Last().Last() > 0.5 Then rows.Add(New List(Of Double))
-                        rows.Last().Add(y / scale)
+                        If rows.Count = 0 OrElse i / scale - rows.Last().Last() > 0.5 Then rows.Add(New List(Of Double))
+                        rows.Last().Add(i / scale)
                     End If
                 Next
-                Assert.Equal(result.DiffInLength, rows.Count)
+                Assert.Equal(count, rows.Count)
                 Dim middles = rows.Select(Function(r) (r.First() + r.Last()) / 2).ToList()
-                Assert.All(middles.Skip(1).Zip(middles, Function(a, b) a - b), Sub(d) Assert.InRange(d, result.A - 0.2, result.A + 0.2))
+                Assert.All(middles.Skip(1).Zip(middles, Function(a, b) a - b), Sub(d) Assert.InRange(d, spacing - 0.2, spacing + 0.2))
             Next
         End Sub
 
