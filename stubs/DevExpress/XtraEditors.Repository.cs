@@ -162,7 +162,10 @@ namespace DevExpress.XtraEditors.Controls
         public RadioGroupItem(object value, string description, bool enabled, object tag, string name) : this(value, description, enabled, tag) { Name = name; }
         public string Name { get; set; }
         public object Value { get; set; }
-        public string Description { get; set; }
+        // A description set in code (a translation) shows on the editor's button, as DevExpress repaints it.
+        string description;
+        internal RadioGroupItemCollection Owner;
+        public string Description { get => description; set { description = value; Owner?.Refresh(); } }
         public bool Enabled { get; set; } = true;
         public bool Visible { get; set; } = true;
         public object Tag { get; set; }
@@ -186,6 +189,8 @@ namespace DevExpress.XtraEditors.Controls
     }
     public class RadioGroupItemCollection : NotifyingCollection<RadioGroupItem>
     {
+        protected override void InsertItem(int index, RadioGroupItem item) { item.Owner = this; base.InsertItem(index, item); }
+        internal void Refresh() => OnChanged();
         public int GetItemIndexByValue(object value)
         {
             for (int i = 0; i < Count; i++) if (Equals(this[i].Value, value) || (this[i].Value != null && value != null && this[i].Value.ToString() == value.ToString() && this[i].Value.GetType() == value.GetType())) return i;

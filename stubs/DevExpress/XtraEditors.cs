@@ -775,9 +775,11 @@ namespace DevExpress.XtraEditors
         {
             int n = buttons.Count;
             if (n == 0) return;
-            int cols = Properties.Columns > 0 ? Math.Min(Properties.Columns, n) : n;
-            int rows = (n + cols - 1) / cols;
             var area = InnerControl.ClientRectangle;
+            // Without a column count the items stand under each other as far as the height takes them.
+            int fit = Math.Max(1, Math.Min(n, area.Height / (Font.Height + 6)));
+            int cols = Properties.Columns > 0 ? Math.Min(Properties.Columns, n) : (n + fit - 1) / fit;
+            int rows = (n + cols - 1) / cols;
             int w = Math.Max(1, area.Width / cols), h = Math.Max(1, area.Height / rows);
             for (int i = 0; i < n; i++) buttons[i].Bounds = new Rectangle(area.X + (i % cols) * w + 2, area.Y + (i / cols) * h, w - 4, h);
         }

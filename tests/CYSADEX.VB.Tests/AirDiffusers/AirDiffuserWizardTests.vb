@@ -130,7 +130,13 @@ Namespace AirDiffusers
         Public Sub SlotDiffusers_AreLaidOutInRows_WithAShorterUnitForTheLengthLeftOver()
             Using form As New MainForm()
                 Dim wizard = OpenWizard(form)
-                Descendants(wizard).OfType(Of AirDiffuserTypeControl)().Single().DiffuserType = DiffuserType.SlotDiffusers
+                Dim types = Descendants(wizard).OfType(Of AirDiffuserTypeControl)().Single()
+                ' The types show under their translated names, the last one's button in the type's box too.
+                Dim buttons = Descendants(types).OfType(Of RadioButton)().ToList()
+                Assert.Equal({"Swirl diffusers", "Ceiling diffusers", "Slot diffusers"}, buttons.Select(Function(b) b.Text))
+                Dim slot = types.RectangleToClient(buttons.Last().RectangleToScreen(buttons.Last().ClientRectangle))
+                Assert.True(types.ClientRectangle.Contains(New Drawing.Point(slot.Left + 20, slot.Bottom - 1)), slot.ToString())
+                types.DiffuserType = DiffuserType.SlotDiffusers
                 Dim view = ShowResults(wizard)
                 Dim rows = Enumerable.Range(0, view.RowCount).Select(Function(h) view.GetDataRow(h)).ToList()
                 Assert.Equal({"VSD35-2/1050|VSD35-2/650", "VSD50-2/1050|VSD50-2/650"}, rows.Select(Function(r) CStr(r(1)).Replace(Environment.NewLine, "|")).OrderBy(Function(c) c))
