@@ -335,6 +335,7 @@ Namespace AirWaterSystems
                 Assert.NotSame(wizard, reopened)
                 ShowPages(reopened, "comfortDataTabPage", "roomTabPage")
                 Assert.True(Field(Of DevExpress.XtraEditors.CheckEdit)(reopened, "withGridCeilingSystemCheckEdit").Checked)
+                Assert.Equal("Landscaped offices", CStr(Field(Of DevExpress.XtraEditors.PopupContainerEdit)(reopened, "roomTypePopupContainerEdit").EditValue))
                 Assert.Equal(CInt(CYSADEX.Productgroup.AirWaterSystems.Wizards.AirOutletType.Radial), CInt(Field(Of DevExpress.XtraEditors.RadioGroup)(reopened, "airOutletTypeRadioGroup").EditValue))
                 Assert.All(typed, Sub(entry)
                                       Dim edit = Field(Of Control)(reopened, entry.Key)
