@@ -291,10 +291,9 @@ Partial Public Class AirWaterSystemsAirPropertyControl
         ' the value to 0.
         airVolumFlowInputControl.InternalValue = System.Math.Max(minVolumeFlow, System.Math.Min(maxVolumeFlow, airVolumFlowInputControl.InternalValue))
 
-        ' Listeners are told only when the air change rate is the selected mode.
-        If Not IsAirVolumeFlow Then
-            RaiseEvent AirPropertyValuesChanged(Me, New EventArgs)
-        End If
+        ' The clamped value is handed on, and listeners are told in either mode.
+        AirVolumeFlow = airVolumFlowInputControl.InternalValue
+        RaiseEvent AirPropertyValuesChanged(Me, New EventArgs)
 
     End Sub
 

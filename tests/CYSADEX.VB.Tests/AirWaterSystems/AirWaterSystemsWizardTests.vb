@@ -317,14 +317,7 @@ Namespace AirWaterSystems
                 Dim wizard = OpenWizard(form)
                 ShowPages(wizard, "comfortDataTabPage", "roomTabPage")
                 Field(Of DevExpress.XtraEditors.CheckEdit)(wizard, "withGridCeilingSystemCheckEdit").Checked = True
-                For Each entry In typed
-                    Dim edit = Field(Of Control)(wizard, entry.Key)
-                    If TypeOf edit Is CYSADEX.Core.Forms.InputControl Then edit = DirectCast(edit, CYSADEX.Core.Forms.InputControl).TextInput
-                    edit.Text = entry.Value
-                    For Each leaving In {"OnValidating", "OnValidated"}
-                        GetType(Control).GetMethod(leaving, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(edit, {If(leaving = "OnValidating", New System.ComponentModel.CancelEventArgs(), EventArgs.Empty)})
-                    Next
-                Next
+                TypeInto(wizard, typed)
                 Field(Of DevExpress.XtraEditors.RadioGroup)(wizard, "airOutletTypeRadioGroup").EditValue = CInt(CYSADEX.Productgroup.AirWaterSystems.Wizards.AirOutletType.Radial)
                 ShowPages(wizard, "resultTabPage")
                 Dim view = DirectCast(Field(Of DevExpress.XtraGrid.GridControl)(wizard, "resultGridControl").MainView, DevExpress.XtraGrid.Views.Grid.GridView)
@@ -352,6 +345,27 @@ Namespace AirWaterSystems
                 Assert.Equal(chosen, CStr(view.GetDataRow(view.FocusedRowHandle)(1)))
                 Assert.Equal(chosen, reopened.WizardData.AirWaterSystemsRoomWizardData.SelectedResult.Ordercode)
                 Assert.False(reopened.WizardData.IsDirty)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A room of 6 x 8 m typed into its fields brings the primary air shown into the smaller
+        ''' room's range (706 down to 672 m³/h), and the results are computed with the air shown:
+        ''' each row's air per beam times its beams.
+        ''' </summary>
+        <Fact>
+        Public Sub ASmallerRoomTypedIn_ComputesItsResultsWithThePrimaryAirShown()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                ShowPages(wizard, "comfortDataTabPage", "roomTabPage")
+                Field(Of DevExpress.XtraEditors.CheckEdit)(wizard, "withGridCeilingSystemCheckEdit").Checked = True
+                TypeInto(wizard, New Dictionary(Of String, String) From {{"widthInputControl", "6"}, {"lengthInputControl", "8"}})
+                Dim shown = Field(Of CYSADEX.Core.Forms.InputControl)(wizard, "airVolumFlowInputControl").InternalValue
+                Assert.Equal(672 / 3.6, shown, 6)
+                ShowPages(wizard, "resultTabPage")
+                Dim rows = DirectCast(Field(Of DevExpress.XtraGrid.GridControl)(wizard, "resultGridControl").DataSource, DataTable).Rows.Cast(Of DataRow)().ToList()
+                Assert.NotEmpty(rows)
+                Assert.All(rows, Sub(r) Assert.Equal(shown, CInt(r(CInt(CYSADEX.Services.Wizard.Data.AirWaterSystem.eHeaders.QTYHidden))) * CDbl(r(CInt(CYSADEX.Services.Wizard.Data.AirWaterSystem.eHeaders.V))), 1))
             End Using
         End Sub
 
@@ -387,6 +401,20 @@ Namespace AirWaterSystems
             explorer.FocusedNode = explorer.FindNode(Function(n) added.Id.Equals(n.Tag))
             Return Descendants(form).OfType(Of AirWaterSystemsWizardPanel)().Single()
         End Function
+
+        ''' <summary>
+        ''' Each text is typed into its field, which is then left as the user leaves it.
+        ''' </summary>
+        Private Shared Sub TypeInto(wizard As AirWaterSystemsWizardPanel, typed As Dictionary(Of String, String))
+            For Each entry In typed
+                Dim edit = Field(Of Control)(wizard, entry.Key)
+                If TypeOf edit Is CYSADEX.Core.Forms.InputControl Then edit = DirectCast(edit, CYSADEX.Core.Forms.InputControl).TextInput
+                edit.Text = entry.Value
+                For Each leaving In {"OnValidating", "OnValidated"}
+                    GetType(Control).GetMethod(leaving, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(edit, {If(leaving = "OnValidating", New System.ComponentModel.CancelEventArgs(), EventArgs.Empty)})
+                Next
+            Next
+        End Sub
 
         Private Shared Sub ShowPages(wizard As AirWaterSystemsWizardPanel, ParamArray names As String())
             Dim tabs = Descendants(wizard).OfType(Of DevExpress.XtraTab.XtraTabControl)().First()
