@@ -883,8 +883,11 @@ Partial Public Class AirDiffuserWizardPanel
                 AirDiffusersRoomWizardData.ArrangementData.A.Value = .A
                 AirDiffusersRoomWizardData.ArrangementData.B.Value = .B
 
-                AirDiffusersRoomWizardData.ArrangementData.ElementsInLength.Value = .DiffInLength
-                AirDiffusersRoomWizardData.ArrangementData.ElementsInWidth.Value = .DiffInWidth
+                ' Rows of slots run along the result's orientation and are counted across it, as
+                ' the wizard's own rows are; the result counts them under its orientation.
+                Dim slotRows = .OutletType = Tools.Zalnero.eOutletType.Slot
+                AirDiffusersRoomWizardData.ArrangementData.ElementsInLength.Value = If(slotRows, .DiffInWidth, .DiffInLength)
+                AirDiffusersRoomWizardData.ArrangementData.ElementsInWidth.Value = If(slotRows, .DiffInLength, .DiffInWidth)
 
                 AirDiffusersRoomWizardData.ArrangementData.RealDistanceA = .A
                 AirDiffusersRoomWizardData.ArrangementData.RealDistanceB = .B
@@ -897,6 +900,13 @@ Partial Public Class AirDiffuserWizardPanel
             End If
             AirDiffusersRoomWizardData.ArrangementData.X1.Value = roomWizardResult.X1
             AirDiffusersRoomWizardData.ArrangementData.Y1.Value = roomWizardResult.Y1
+            ' An automatic row of slots is centred along the room (its offsets are the same at
+            ' both ends), so it begins half the length it leaves free from the wall.
+            If _wizardData.ArrangementData.IsAutoArrangement AndAlso .OutletType = Tools.Zalnero.eOutletType.Slot Then
+                With AirDiffusersRoomWizardData.ArrangementData
+                    If .Orientation = Tools.Zalnero.eOrientation.Lengthwise Then .Y1.Value = (.Length.Value - roomWizardResult.DiffLength) / 2 Else .X1.Value = (.Width.Value - roomWizardResult.DiffLength) / 2
+                End With
+            End If
 
             ' QTY must begin with the first quantity followed by a space or 'x'. Without either,
             ' IndexOfAny returns -1 and Substring throws. For "2 x A" plus NewLine plus "3 x B",

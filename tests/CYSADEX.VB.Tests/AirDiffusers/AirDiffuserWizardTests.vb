@@ -124,7 +124,8 @@ Namespace AirDiffusers
         ''' <summary>
         ''' Slot diffusers chosen on the room page are laid out in rows along the room: for the room of
         ''' 6 x 8 m a row of seven VSD50-2/1050 and one shorter unit (650 mm) for the length left over,
-        ''' which a picked row takes as its second order code and quantity.
+        ''' which a picked row takes as its second order code and quantity, and draws as one row along
+        ''' the room's length, where the result puts it across the width (X1).
         ''' </summary>
         <Fact>
         Public Sub SlotDiffusers_AreLaidOutInRows_WithAShorterUnitForTheLengthLeftOver()
@@ -145,6 +146,19 @@ Namespace AirDiffusers
                 Assert.Equal("7x1050" & Environment.NewLine & "1x650", room.SelectedResult.QTY)
                 Assert.Equal({"VSD50-2/1050", "VSD50-2/650"}, {room.OrdercodeIntern.ToString(), room.OrdercodeIntern2.ToString()})
                 Assert.Equal({7, 1}, {room.Quantity, room.Quantity2})
+            ' Lines across the drawn room at a quarter, half and three quarters of its 8 m length
+            ' meet the slot colour once, at X1; the room is scaled into the picture less a margin of
+            ' 100 pixels (150 in a picture higher than 600).
+            Dim picture = DirectCast(DirectCast(wizard.Controls.Find("resultTechnicalDrawingControl", True).Single().Controls.Find("pictureEdit", True).Single(), DevExpress.XtraEditors.PictureEdit).Image, Drawing.Bitmap)
+            Dim margin = If(picture.Height > 600, 150, 100)
+            Dim scale = Math.Min((picture.Width - margin) / 6.0, (picture.Height - margin) / 8.0)
+            For Each share In {0.25, 0.5, 0.75}
+                Dim y = CInt((picture.Height - 8 * scale) / 2 + 8 * scale * share)
+                Dim slots = Enumerable.Range(0, picture.Width).Where(Function(x) picture.GetPixel(x, y).B > 100 AndAlso picture.GetPixel(x, y).R < 80 AndAlso picture.GetPixel(x, y).G < 80).Select(Function(x) (x - (picture.Width - 6 * scale) / 2) / scale).ToList()
+                Assert.NotEmpty(slots)
+                Assert.InRange(slots.Max() - slots.Min(), 0, 0.3)
+                Assert.InRange(slots.Average(), room.SelectedResult.X1 - 0.2, room.SelectedResult.X1 + 0.2)
+            Next
             End Using
         End Sub
 
