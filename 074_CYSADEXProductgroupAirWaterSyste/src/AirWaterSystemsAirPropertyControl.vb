@@ -289,7 +289,7 @@ Partial Public Class AirWaterSystemsAirPropertyControl
 
         ' Clamp the current value into the new range. A zero room volume gives 0..0 and sets
         ' the value to 0.
-        airVolumFlowInputControl.InternalValue = System.Math.Max(minVolumeFlow, System.Math.Min(maxVolumeFlow, airVolumFlowInputControl.InternalValue))
+        airVolumFlowInputControl.InternalValue = System.Math.Max(minVolumeFlow, System.Math.Min(maxVolumeFlow, AirVolumeFlow))
 
         ' The clamped value is handed on, and listeners are told in either mode.
         AirVolumeFlow = airVolumFlowInputControl.InternalValue

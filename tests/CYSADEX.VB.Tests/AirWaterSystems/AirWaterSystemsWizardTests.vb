@@ -349,15 +349,15 @@ Namespace AirWaterSystems
         End Sub
 
         ''' <summary>
-        ''' A room of 6 x 8 m typed into its fields brings the primary air shown into the smaller
-        ''' room's range (706 down to 672 m³/h), and the results are computed with the air shown:
-        ''' each row's air per beam times its beams.
+        ''' A room of 6 x 8 m typed into its fields before the selection page is shown brings the
+        ''' wizard's primary air into the smaller room's range (706 down to 672 m³/h), and the
+        ''' results are computed with the air shown: each row's air per beam times its beams.
         ''' </summary>
         <Fact>
         Public Sub ASmallerRoomTypedIn_ComputesItsResultsWithThePrimaryAirShown()
             Using form As New MainForm()
                 Dim wizard = OpenWizard(form)
-                ShowPages(wizard, "comfortDataTabPage", "roomTabPage")
+                ShowPages(wizard, "roomTabPage")
                 Field(Of DevExpress.XtraEditors.CheckEdit)(wizard, "withGridCeilingSystemCheckEdit").Checked = True
                 TypeInto(wizard, New Dictionary(Of String, String) From {{"widthInputControl", "6"}, {"lengthInputControl", "8"}})
                 Dim shown = Field(Of CYSADEX.Core.Forms.InputControl)(wizard, "airVolumFlowInputControl").InternalValue
