@@ -29,6 +29,7 @@ Namespace LabControl
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
             CysadexContainer.CreateAndRequest()
+            CYSADEX.Core.Caching.CacheFactory.GetCacheManager("cacheManager")?.Flush()
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -171,6 +172,43 @@ Namespace LabControl
                 Assert.False(adapterOffered())
                 Assert.Null(data.AdditionalDeviceOrdercode)
             End Using
+        End Sub
+
+        ''' <summary>
+        ''' TVR's order-code buttons open option dialogs that offer the part's options: the control
+        ''' component's dialog offers the static controller BP0, and choosing it changes the order code.
+        ''' </summary>
+        <Fact>
+        Public Sub TheTvrControlComponentButton_OffersItsOptions_AndTheChoiceChangesTheOrderCode()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Vari")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                ChooseInOptionDialog(panel, "BC0", "BP0")
+                Assert.StartsWith("TVR/100/BP0/E0/", panel.DataObject.OrderCodePresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Clicks the order-code button and, in the option dialog it opens, the radio button of the
+        ''' choice, then OK.
+        ''' </summary>
+        Private Shared Sub ChooseInOptionDialog(panel As Control, button As String, choice As String)
+            Dim chosen = False
+            Dim chooser As New Timer With {.Interval = 100}
+            AddHandler chooser.Tick, Sub()
+                                         Dim dialog = System.Windows.Forms.Application.OpenForms.OfType(Of CYSADEX.Core.Forms.frmOptionStandard)().FirstOrDefault()
+                                         If dialog Is Nothing Then Return
+                                         chooser.Stop()
+                                         Dim keys = Function(r As DevExpress.XtraEditors.RadioGroup) r.Properties.Items.Cast(Of DevExpress.XtraEditors.Controls.RadioGroupItem)().Select(Function(i) TryCast(i.Value, CYSADEX.Core.Model.IOC.ISignature)?.SignaturKey).ToList()
+                                         Dim radios = Descendants(dialog).OfType(Of DevExpress.XtraEditors.RadioGroup)().FirstOrDefault(Function(r) keys(r).Contains(choice))
+                                         If radios IsNot Nothing Then radios.SelectedIndex = keys(radios).IndexOf(choice) : chosen = True
+                                         DirectCast(Descendants(dialog).Single(Function(c) c.Name = "pbtOK"), Button).PerformClick()
+                                     End Sub
+            chooser.Start()
+            Descendants(panel).OfType(Of DevExpress.XtraEditors.SimpleButton)().First(Function(b) b.Text = button).PerformClick()
+            chooser.Dispose()
+            Assert.True(chosen, $"the dialog of {button} offers {choice}")
         End Sub
 
         Private Shared Function Descendants(parent As System.Windows.Forms.Control) As IEnumerable(Of System.Windows.Forms.Control)
