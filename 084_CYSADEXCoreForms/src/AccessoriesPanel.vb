@@ -126,11 +126,12 @@ Public Class AccessoriesPanel
         Me.nbcAccessories.Groups.Clear()
 
         'Add new groups and add items to groups
-        For Each group As UI.IAccessoryGroup In accessoryData.Groups.Where(Function(item As UI.IAccessoryGroup) Not item.Hidden)
+        For Each group As UI.IAccessoryGroup In accessoryData.Groups
             Dim groupItem As NavBarGroup = Me.nbcAccessories.Groups.Add()
-            ' A group is shown only if its selection is valid. In a sub-position it is also hidden
-            ' when it is locked.
-            groupItem.Visible = group.IsValidSelection AndAlso (Not isSubPosition OrElse Not group.LockWhenSubposition)
+            ' A group is shown only if it is not hidden and its selection is valid. In a
+            ' sub-position it is also hidden when it is locked. Hidden groups stay in the bar,
+            ' so the data's indexes are the bar's positions.
+            groupItem.Visible = Not group.Hidden AndAlso group.IsValidSelection AndAlso (Not isSubPosition OrElse Not group.LockWhenSubposition)
             groupItem.Tag = group
             groupItem.Caption = Me.GetGroupCaption(group)
             groupItem.Name = group.Name
@@ -248,7 +249,7 @@ Public Class AccessoriesPanel
                 Me.nbcAccessories.Groups(accessory.Group.Index).ItemLinks(accessory.Index).Visible = accessory.IsValidSelection
             ElseIf TypeOf sender Is UI.IAccessoryGroup Then
                 Dim group As UI.IAccessoryGroup = CType(sender, UI.IAccessoryGroup)
-                Me.nbcAccessories.Groups(group.Index).Visible = group.IsValidSelection
+                Me.nbcAccessories.Groups(group.Index).Visible = Not group.Hidden AndAlso group.IsValidSelection
                 Me.nbcAccessories.Groups(group.Index).Caption = Me.GetGroupCaption(group)
 
                 If Not group.IsValidSelection AndAlso Me.nbcAccessories.Groups(group.Index).Expanded Then

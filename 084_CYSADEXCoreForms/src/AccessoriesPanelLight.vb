@@ -176,11 +176,12 @@ Public Class AccessoriesPanelLight
             nbcAccessories.Groups.Clear()
 
             ' NavBar ist
-            For Each ag As IAccessoryGroup In accessoryData.Groups.Where(Function(item) Not item.Hidden)
+            For Each ag As IAccessoryGroup In accessoryData.Groups
                 ' Navigation
                 Dim nbg As NavBarGroup = nbcAccessories.Groups.Add()
-                ' Invalid groups are hidden. OpenFirstVisibleGroup below opens only visible ones.
-                nbg.Visible = ag.IsValidSelection
+                ' Hidden and invalid groups are not shown, but stay in the bar so that the data's
+                ' indexes are its positions. OpenFirstVisibleGroup below opens only visible ones.
+                nbg.Visible = Not ag.Hidden AndAlso ag.IsValidSelection
                 nbg.Tag = ag
                 nbg.Caption = Me.GetGroupCaption(ag)
                 nbg.Name = ag.Name
@@ -352,7 +353,7 @@ Public Class AccessoriesPanelLight
                 Me.nbcAccessories.Groups(accessory_tag.Group.Index).ItemLinks(accessory_tag.Index).Visible = accessory_tag.IsValidSelection
             ElseIf TypeOf (sender) Is IAccessoryGroup Then
                 Dim group_tag As IAccessoryGroup = DirectCast(sender, IAccessoryGroup)
-                Me.nbcAccessories.Groups(group_tag.Index).Visible = group_tag.IsValidSelection
+                Me.nbcAccessories.Groups(group_tag.Index).Visible = Not group_tag.Hidden AndAlso group_tag.IsValidSelection
                 ' Vielleicht auch zugeklappte Gruppen um ein Ordercode ergänzen
                 Me.nbcAccessories.Groups(group_tag.Index).Caption = Me.GetGroupCaption(group_tag)
                 ' Wenn nicht validSelection, dann versuchen das nächste GroupLink zu öffnen

@@ -139,7 +139,7 @@ namespace DevExpress.XtraNavBar
         public NavBarItem Item { get; }
         public string Caption => Item.Caption;
         public NavBarGroup Group { get; internal set; }
-        public bool Visible { get => Item.Visible; set => Item.Visible = value; }
+        public bool Visible { get => Item.Visible; set { if (Item.Visible == value) return; Item.Visible = value; Group?.NavBar?.PerformLayout(); } }
     }
     public class NavBarItemLinkCollection : Collection<NavBarItemLink>
     {
@@ -169,7 +169,8 @@ namespace DevExpress.XtraNavBar
         public string Caption { get; set; }
         public string Name { get; set; }
         public object Tag { get; set; }
-        public bool Visible { get; set; } = true;
+        bool visible = true;
+        public bool Visible { get => visible; set { if (visible == value) return; visible = value; NavBar?.PerformLayout(); } }
         public bool Expanded { get => expanded; set { if (expanded == value) return; expanded = value; NavBar?.OnGroupExpandedChanged(this); } }
         public NavBarGroupStyle GroupStyle { get; set; }
         NavBarGroupControlContainer controlContainer;
@@ -290,7 +291,7 @@ namespace DevExpress.XtraNavBar
                 }
                 g.Header.Text = (g.Expanded ? "▾ " : "▸ ") + g.Caption;
                 g.Header.Visible = g.Visible;
-                if (!g.Visible) { if (g.ControlContainer != null) g.ControlContainer.Visible = false; continue; }
+                if (!g.Visible) { if (g.ControlContainer != null) g.ControlContainer.Visible = false; if (g.Links != null) g.Links.Visible = false; continue; }
                 g.Header.Bounds = new Rectangle(x, y, w, 24);
                 y += 24;
                 Control body = null;

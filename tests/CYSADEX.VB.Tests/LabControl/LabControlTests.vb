@@ -175,6 +175,28 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' TVR-Lab's device function set to room pressure control (PC) in its option dialog leaves
+        ''' the page working: the accessories panel, whose data also holds the hidden TAM groups,
+        ''' shows the transducer and silencer groups, with the room pressure transducers.
+        ''' </summary>
+        <Fact>
+        Public Sub TvrLab_SetToRoomPressureControl_ShowsTheTransducersOfThatRule()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Lab")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                ChooseInOptionDialog(panel, "FH-VS", "PC")
+
+                Assert.Contains("/ELAB/PC/", panel.DataObject.OrderCodePresentation)
+                Dim bar = Descendants(panel).OfType(Of DevExpress.XtraNavBar.NavBarControl)().Single()
+                Dim shown = bar.Groups.Cast(Of DevExpress.XtraNavBar.NavBarGroup)().Where(Function(g) g.Visible)
+                Assert.Equal({"Transducer", "Silencers"}, shown.Select(Function(g) g.Name))
+                Assert.Equal({"Without", "TransducerPt699", "TransducerPt699Lcd", "TransducerPtGb604", "TransducerPtGb604Cal"},
+                             shown.First().ItemLinks.Where(Function(l) l.Visible).Select(Function(l) l.Item.Name))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' TVR's order-code buttons open option dialogs that offer the part's options: the control
         ''' component's dialog offers the static controller BP0, and choosing it changes the order code.
         ''' </summary>
