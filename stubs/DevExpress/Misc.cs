@@ -220,7 +220,7 @@ namespace DevExpress.XtraNavBar
     internal class LinkView : Label
     {
         readonly NavBarControl owner;
-        public LinkView(NavBarControl owner, NavBarItemLink link) { this.owner = owner; Link = link; AutoSize = false; Height = 22; ForeColor = Color.Blue; Cursor = Cursors.Hand; Text = link.Caption; }
+        public LinkView(NavBarControl owner, NavBarItemLink link) { this.owner = owner; Link = link; AutoSize = false; Height = 22; ForeColor = Color.Blue; Cursor = Cursors.Hand; Text = link.Caption; SetStyle(ControlStyles.Selectable, true); TabStop = true; }
         public NavBarItemLink Link { get; }
         protected override void OnPaint(PaintEventArgs e)
         {
@@ -228,7 +228,12 @@ namespace DevExpress.XtraNavBar
             var a = new CustomDrawNavBarElementEventArgs { Graphics = e.Graphics, RealBounds = ClientRectangle, ObjectInfo = new NavLinkInfoArgs(Link, ClientRectangle), Caption = Link.Caption };
             owner.RaiseCustomDrawLink(a);
             if (!a.Handled) base.OnPaint(e);
+            if (Focused) ControlPaint.DrawFocusRectangle(e.Graphics, ClientRectangle);
         }
+        // a link reached with Tab is clicked with Space, as the bar's keyboard navigation does
+        protected override void OnKeyDown(KeyEventArgs e) { base.OnKeyDown(e); if (e.KeyCode == Keys.Space) OnClick(EventArgs.Empty); }
+        protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); Invalidate(); }
+        protected override void OnLostFocus(EventArgs e) { base.OnLostFocus(e); Invalidate(); }
     }
     public class OptionsNavPane { public int ExpandedWidth { get; set; } = 200; public bool ShowOverflowPanel { get; set; } = true; public bool ShowExpandButton { get; set; } = true; }
 
@@ -262,6 +267,13 @@ namespace DevExpress.XtraNavBar
         public event CustomDrawObjectEventHandler CustomDrawGroupCaption;
         public void BeginUpdate() => SuspendLayout();
         public void EndUpdate() { ResumeLayout(false); PerformLayout(); }
+        // the real bar draws its links itself, so invalidating a region of it (Invalidate, Refresh) repaints the links there; here they are child labels
+        protected override void OnInvalidated(InvalidateEventArgs e)
+        {
+            base.OnInvalidated(e);
+            foreach (var v in Controls.OfType<FlowLayoutPanel>().SelectMany(f => f.Controls.OfType<LinkView>()))
+                if (RectangleToClient(v.RectangleToScreen(v.ClientRectangle)).IntersectsWith(e.InvalidRect)) v.Invalidate();
+        }
         internal void Detach(NavBarGroup g) { if (g.Header != null) Controls.Remove(g.Header); if (g.Links != null) Controls.Remove(g.Links); if (g.ControlContainer != null) g.ControlContainer.Visible = false; }
         internal void OnGroupExpandedChanged(NavBarGroup g)
         {
@@ -299,8 +311,10 @@ namespace DevExpress.XtraNavBar
                 else if (g.ItemLinks.Count > 0)
                 {
                     if (g.Links == null) { g.Links = new FlowLayoutPanel { FlowDirection = FlowDirection.TopDown, WrapContents = false, AutoSize = true }; Controls.Add(g.Links); }
-                    g.Links.Controls.Clear();
-                    foreach (var l in g.ItemLinks.Where(l => l.Visible))
+                    // the links shown are made again only when they change, so that the focused link keeps its focus
+                    if (g.Links.Controls.OfType<LinkView>().Select(v => v.Link).SequenceEqual(g.ItemLinks.Where(l => l.Visible))) foreach (Control v in g.Links.Controls) v.Width = w - 8;
+                    else g.Links.Controls.Clear();
+                    if (g.Links.Controls.Count == 0) foreach (var l in g.ItemLinks.Where(l => l.Visible))
                     {
                         var link = l;
                         var ll = new LinkView(this, l) { Width = w - 8, Enabled = l.Item.Enabled };

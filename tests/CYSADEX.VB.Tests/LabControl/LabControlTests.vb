@@ -197,6 +197,33 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' On TVR-Lab's Accessories tab a control panel is chosen from the keyboard: Tab goes from
+        ''' "Without" to BE-SEG-02, Space checks it, and the info box shows its text.
+        ''' </summary>
+        <Fact>
+        Public Sub TvrLab_AControlPanelReachedWithTab_IsCheckedWithSpace_AndShowsItsInfoText()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Lab")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim data = Assert.IsType(Of LabControlData)(panel.DataObject)
+                Dim tabs = Descendants(panel).OfType(Of DevExpress.XtraTab.XtraTabControl)().First(Function(t) t.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Any(Function(p) p.Text = "Accessories"))
+                tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Text = "Accessories")
+                Dim bar = Descendants(panel).OfType(Of DevExpress.XtraNavBar.NavBarControl)().Single()
+
+                Dim without = Descendants(bar).OfType(Of Label)().First(Function(l) l.Text = "Without")
+                Assert.True(without.Focus())
+                GetType(Control).GetMethod("ProcessDialogKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(without, {Keys.Tab})
+                Dim focused = Descendants(bar).Single(Function(c) c.Focused)
+                Assert.Equal("ControllerBeSeg02", focused.Text)
+                GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(focused, {New KeyEventArgs(Keys.Space)})
+
+                Assert.Equal("BE-SEG-02", data.ControlPanelOrdercode.CurrentPresentation)
+                Assert.StartsWith("Control panel with display", Descendants(panel).OfType(Of DevExpress.XtraRichEdit.RichEditControl)().Single(Function(r) r.Name = "recInfo").Text)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' TVR's order-code buttons open option dialogs that offer the part's options: the control
         ''' component's dialog offers the static controller BP0, and choosing it changes the order code.
         ''' </summary>
