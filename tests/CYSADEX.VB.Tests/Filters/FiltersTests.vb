@@ -66,6 +66,25 @@ Namespace Filters
             Assert.Equal(944.44, data.AirVolumeflow, 6)
         End Sub
 
+        ''' <summary>
+        ''' The pocket filter's page asks for the volume flow in its unit and range, and 2000 m³/h typed
+        ''' and left with Tab gives the pressure drop at it (F7: 44 Pa).
+        ''' </summary>
+        <Fact>
+        Public Sub PocketFilter_TakesTheVolumeFlowTypedOnItsPage()
+            Dim data = Open(Of FilterMediaData)("PFC")
+            Dim input = _window.Controls.Find("airVolumeflowInputControl", True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single()
+            Assert.Equal({"m³/h", "(0…3400)"}, {"LabelUnit", "LabelRange"}.Select(Function(n) input.Controls.Find(n, True).Single().Text))
+
+            Dim box = input.Controls.Find("TextInput", True).Single().Controls.OfType(Of System.Windows.Forms.ComboBox)().Single()
+            box.Focus()
+            box.Text = "2000"
+            _window.SelectNextControl(box, True, True, True, True)
+
+            Assert.Equal(2000 / 3.6, data.AirVolumeflow, 6)
+            Assert.Equal(44.0, data.AirPressureDrop)
+        End Sub
+
         <Fact>
         Public Sub Casing_HoldsTheCellsOfItsSize_AndItsDrawingShowsThem()
             Dim data = Open(Of DuctInstallationData)("UCA")
