@@ -18,7 +18,6 @@ Public Enum AttenuatorType
     TwoChambersCasing
     CubeCasing
     VsCylindricalCasing
-    RoundProtectedWithMineralWool
     RectangularCasing
     LCasing
     RoundSupplyReturn
@@ -28,7 +27,6 @@ Public Enum AttenuatorType
     RectangularSupplyReturn
     RectangularProtectedWithSteel
     RectangularProtectedWithMineralWoolCz
-    RectangularProtectedWithMineralWool
     CommercialCylindricalCasing
     None
     Muff
@@ -66,4 +64,6 @@ Public Enum AttenuatorType
     BasicCasing = SplitterWithCasing
     RoundProtectedWithSteel = CircularFlexible
     GaCasing = CircularFlexible
+    RoundProtectedWithMineralWool = CircularFreeCrossSection
+    RectangularProtectedWithMineralWool = CircularPlastic
 End Enum

@@ -147,6 +147,38 @@ Namespace Silencers
             Assert.All(rows, Sub(r) Assert.True(r.Db250Hz.Key < 40))
         End Sub
 
+        ''' <summary>
+        ''' The type switched to Circular in its list lists the CF-2014 sizes; each material the
+        ''' casing list offers, chosen there and recalculated, lists its series' sizes (CA-2014_CZ
+        ''' galvanised, CAK-2014 of plastic), and the row chosen is added, saved and opened again.
+        ''' </summary>
+        <Fact>
+        Public Sub TheCircularType_ListsTheSizesOfEachMaterial_AndTheChosenRowIsAdded()
+            Dim projectFile = Path.Combine(_settingsHome, "circular.txpx")
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim grid = Descendants(wizard).OfType(Of ResultGridPanel)().Single()
+                Dim codes = Function() grid.ResultsTable.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Ordercode"))).ToList()
+                DirectCast(grid.Controls.Find("cbType", True).Single(), ComboBoxEdit).SelectedIndex = 1
+                Assert.Contains("CF-A/100x1000", codes())
+                Dim casing = DirectCast(grid.Controls.Find("cbCasing", True).Single(), ComboBoxEdit)
+                For Each material In {"Galvanised|CA-50/100x1000-GA", "Plastic|CAK-50/100x1500"}
+                    casing.SelectedIndex = casing.Properties.Items.IndexOf(material.Split("|"c)(0))
+                    DirectCast(wizard.Controls.Find("cmdCalculateNew", True).Single(), SimpleButton).PerformClick()
+                    Assert.Contains(material.Split("|"c)(1), codes())
+                Next
+                Dim view = DirectCast(DirectCast(grid.Controls.Find("gcSilencer", True).Single(), DevExpress.XtraGrid.GridControl).MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                view.FocusedRowHandle = codes().IndexOf("CAK-50/100x1500")
+                DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), SimpleButton).PerformClick()
+
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim added = projects.GetProjectItem().Items.OfType(Of ProductItem)().Single()
+                projects.SaveProject(New FileInfo(projectFile))
+                projects.LoadProject(New FileInfo(projectFile))
+                Assert.Equal("CAK-50/100x1500", projects.GetDataById(Of CYSADEX.Core.Model.Positions.IProductData)(added.Id).OrderCodePresentation)
+            End Using
+        End Sub
+
         ''' <summary>Wizards > Attenuators Wizard, as the user opens it.</summary>
         Private Shared Function OpenWizard(form As MainForm) As SilencerWizardPanel
             form.Show()
