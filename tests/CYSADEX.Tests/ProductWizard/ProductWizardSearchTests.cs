@@ -88,6 +88,25 @@ namespace CYSADEX.Tests.ProductWizard
             Assert.Equal(new[] { "250", "200", "160", "125" }, Column(table, "Oc_p02_o01"));
         }
 
+        /// <summary>
+        /// An alternative volume flow that differs from the main one adds the sizes a second time
+        /// for it, and these rows take their upstream options from the alternative part 09.
+        /// </summary>
+        [Fact]
+        public void CalculateEachSerie_ListsTheAlternativeVolumeFlowWithThePartsOfPart09()
+        {
+            var wizard = Wizard();
+            wizard.WizardOrderCode.GetPart("601").GetOption("17").SetCurrentSignatureValue("600");
+            wizard.WizardOrderCode.GetPart("09").GetOption("02").SetCurrentSignatureValue("600");
+            CYSADEX.ProductWizard.ProductWizard.StartCalculation(wizard);
+
+            Calculate(wizard, out var table);
+
+            var rows = table.Rows.Cast<DataRow>().ToList();
+            Assert.Equal(new[] { "600", "600", "600", "800", "800", "800" }, rows.Select(row => Convert.ToString(row["Vmax"])).OrderBy(v => v));
+            Assert.All(rows, row => Assert.Equal(Convert.ToString(row["Vmax"]), row["Oc_p08_o02"]));
+        }
+
         private static CYSADEX.ProductWizard.ProductWizard Wizard() =>
             new CYSADEX.ProductWizard.ProductWizard
             {
