@@ -130,7 +130,19 @@ namespace DevExpress.XtraGrid
             Grid.KeyUp += (s, e) => { OnKeyUp(e); mainView?.RaiseKeyUp(e); };
             Grid.KeyPress += (s, e) => { OnKeyPress(e); mainView?.RaiseKeyPress(e); };
             Grid.Scroll += (s, e) => (mainView as GridView)?.RaiseTopRowChanged();
+            // The editor a cell opens is taken over by the first character typed into it, as DevExpress's grid opens
+            // its editor with the typed text (Mono's text box put the character after the old value).
+            Grid.EditingControlShowing += (s, e) =>
+            {
+                if (!(e.Control is TextBox box)) return;
+                freshEditor = box;
+                box.KeyDown -= OnEditorKeyDown; box.KeyDown += OnEditorKeyDown;
+                box.KeyPress -= OnEditorKeyPress; box.KeyPress += OnEditorKeyPress;
+            };
         }
+        TextBox freshEditor;
+        void OnEditorKeyDown(object sender, KeyEventArgs e) { if (e.KeyCode == Keys.Left || e.KeyCode == Keys.Right || e.KeyCode == Keys.Home || e.KeyCode == Keys.End || e.KeyCode == Keys.Back || e.KeyCode == Keys.Delete) freshEditor = null; }
+        void OnEditorKeyPress(object sender, KeyPressEventArgs e) { if (sender == freshEditor && !char.IsControl(e.KeyChar)) freshEditor.SelectAll(); freshEditor = null; }
         MouseEventArgs Translate(MouseEventArgs e) => new MouseEventArgs(e.Button, e.Clicks, e.X + Grid.Left, e.Y + Grid.Top, e.Delta);
 
         public BaseView MainView
@@ -700,7 +712,8 @@ namespace DevExpress.XtraGrid.Views.Base
             int i = 0;
             foreach (PropertyDescriptor p in (GridControl != null ? GridControl.GetItemProperties() : props))
             {
-                if (!p.IsBrowsable) continue;
+                // A collection or a reference to an item of its own kind makes no column, as in DevExpress.
+                if (!p.IsBrowsable || p.PropertyType != typeof(string) && typeof(IEnumerable).IsAssignableFrom(p.PropertyType) || p.PropertyType != typeof(object) && p.PropertyType.IsAssignableFrom(p.ComponentType)) continue;
                 var c = CreateColumn(); c.FieldName = p.Name; c.Caption = p.DisplayName; c.Name = "col" + p.Name;
                 Columns.Add(c); c.VisibleIndex = i++;
             }

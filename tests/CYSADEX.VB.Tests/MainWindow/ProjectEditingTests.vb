@@ -1,0 +1,120 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports CommonServiceLocator
+Imports CYSADEX.Application.Forms
+Imports CYSADEX.Business.Product
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Model.Positions
+Imports CYSADEX.Core.Services
+Imports CYSADEX.Productgroup.GenericAdapter.Data
+Imports Xunit
+
+Namespace MainWindow
+
+    ''' <summary>
+    ''' A position's quantity typed in the main window, keys sent to the focused control as the
+    ''' keyboard sends them.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class ProjectEditingTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.MainWindow." & Guid.NewGuid().ToString("N"))
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        ''' <summary>
+        ''' View > BOM: the quantity typed into its cell is the one kept, and the list shows no
+        ''' column for the item's collection or its neighbours.
+        ''' </summary>
+        <Fact>
+        Public Sub PartsList_KeepsTheQuantityTypedAndShowsNoColumnsOfItemReferences()
+            Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Using form As New MainForm()
+                form.Show()
+                Dim factory = ServiceLocator.Current.GetInstance(Of IProductFactory)()
+                Dim item = projectService.CreateProductItem(projectService.GetProjectItem().Id, "Entrance", 1, New GenericProductData(factory.GetProduct(5)))
+                Dim columns As New List(Of String)
+                Dim typed As String = Nothing
+                WhenOpen("PartsListForm", Sub(list)
+                                              Dim grid = list.Controls.Find("grdData", True).Single().Controls.OfType(Of DataGridView)().Single()
+                                              columns.AddRange(grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.HeaderText))
+                                              grid.Focus()
+                                              grid.CurrentCell = grid.Rows(0).Cells(columns.IndexOf("Quantity"))
+                                              ' The user clicks into the cell's editor, then types.
+                                              ClickOn(grid.EditingControl)
+                                              Type(grid, Keys.D4, "4"c)
+                                              typed = grid.EditingControl?.Text
+                                              Type(grid, Keys.Enter)
+                                              list.Close()
+                                          End Sub)
+                Click(form, "mnuViewPartList")
+
+                Assert.Equal("4", typed)
+                Assert.Equal(4, projectService.GetDataById(Of IProductData)(item.Id).Quantity)
+                Assert.Contains("Quantity", columns)
+                Assert.Empty(columns.Intersect({"Items", "Parent", "PreviousSibling", "NextSibling"}))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A key pressed on the control that holds the focus, the control or the editor open in it:
+        ''' its key-down message and the character it types, each through the control's key handling
+        ''' first, as the message loop hands them on.
+        ''' </summary>
+        Private Shared Sub Type(control As Control, key As Keys, Optional character As Char = Nothing)
+            Dim focused = control
+            Do While focused.Controls.Cast(Of Control)().Any(Function(c) c.ContainsFocus)
+                focused = focused.Controls.Cast(Of Control)().First(Function(c) c.ContainsFocus)
+            Loop
+            Dim messages As New List(Of Message) From {Message.Create(focused.Handle, &H100, New IntPtr(key), IntPtr.Zero)}
+            If character <> Nothing Then messages.Add(Message.Create(focused.Handle, &H102, New IntPtr(AscW(character)), IntPtr.Zero))
+            For Each message In messages
+                If Not focused.PreProcessMessage(message) Then focused.WindowTarget.OnMessage(message)
+            Next
+        End Sub
+
+        ''' <summary>A left click at the right end of the control (or at a point of it), as the mouse sends it.</summary>
+        Private Shared Sub ClickOn(control As Control)
+            ClickOn(control, control.Width - 2, control.Height \ 2)
+        End Sub
+
+        Private Shared Sub ClickOn(control As Control, x As Integer, y As Integer)
+            Dim point As New IntPtr(y << 16 Or x)
+            control.WindowTarget.OnMessage(Message.Create(control.Handle, &H201, New IntPtr(1), point))
+            control.WindowTarget.OnMessage(Message.Create(control.Handle, &H202, IntPtr.Zero, point))
+        End Sub
+
+        ''' <summary>Runs the action on the form of that type as soon as it is open.</summary>
+        Private Shared Sub WhenOpen(formType As String, action As Action(Of Form))
+            Dim timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick, Sub()
+                                       Dim form = System.Windows.Forms.Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = formType)
+                                       If form Is Nothing Then Return
+                                       timer.Stop()
+                                       action(form)
+                                   End Sub
+            timer.Start()
+        End Sub
+
+        ''' <summary>Clicks a menu entry of the main window as the user does.</summary>
+        Private Shared Sub Click(form As MainForm, item As String)
+            Dim menuItem = DirectCast(GetType(MainForm).GetProperty(item, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), DevExpress.XtraBars.BarItem)
+            menuItem.PerformClick()
+        End Sub
+
+    End Class
+
+End Namespace
