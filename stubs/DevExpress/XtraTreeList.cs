@@ -331,7 +331,7 @@ namespace DevExpress.XtraTreeList
             Columns = new TreeListColumnCollection(this);
             Nodes = new TreeListNodes(this, null);
             Controls.Add(view);
-            view.AfterSelect += (s, e) => { if (!syncing) FocusedNode = e.Node?.Tag as TreeListNode; };
+            view.AfterSelect += (s, e) => { if (!syncing) { focusMoved = true; FocusedNode = e.Node?.Tag as TreeListNode; } };
             view.BeforeSelect += (s, e) =>
             {
                 if (syncing) return;
@@ -397,7 +397,8 @@ namespace DevExpress.XtraTreeList
         public string PreviewFieldName { get; set; }
         public int TreeLevelWidth { get => view.Indent; set => view.Indent = Math.Max(1, value); }
         public XtraEditors.Controls.BorderStyles BorderStyle { get; set; }
-        public TreeListColumn FocusedColumn { get; set; }
+        TreeListColumn focusedColumn;
+        public TreeListColumn FocusedColumn { get => focusedColumn ?? VisibleColumns.FirstOrDefault(); set => focusedColumn = value; }
         public IList<TreeListColumn> VisibleColumns => Columns.Where(c => c.Visible).OrderBy(c => c.VisibleIndex).ToList();
         public int VisibleColumnCount => VisibleColumns.Count;
         public int AllNodesCount => byId.Count;
@@ -566,14 +567,87 @@ namespace DevExpress.XtraTreeList
         public void ExpandToLevel(int level) { foreach (var n in byId.Values) n.Expanded = n.Level < level; }
         public void RefreshNode(TreeListNode node) { if (node?.View != null) node.View.Text = NodeText(node); }
         public void MakeNodeVisible(TreeListNode node) => node?.View?.EnsureVisible();
-        public void PostEditor() { }
-        public void CloseEditor() { }
+        // The in-place editor: a text edit over the focused node's cell (its column's text in the node's line). Enter
+        // or leaving it posts its text to the node, Escape closes it; a click on a cell of the focused node opens it.
+        XtraEditors.TextEdit editor;
+        int editorShownAt;
+        bool focusMoved, editOnMouseUp, leaving;
+        public void PostEditor()
+        {
+            if (editor == null || FocusedNode == null) return;
+            object value = editor.Text, old = FocusedNode.GetValue(FocusedColumn);
+            if (old != null && !(old is string)) try { value = Convert.ChangeType(editor.Text, old.GetType()); } catch (Exception) { return; }
+            FocusedNode.SetValue(FocusedColumn, value);
+            RaiseCellValueChanged(FocusedNode, FocusedColumn, value);
+        }
+        public void CloseEditor() { PostEditor(); HideEditor(); }
         public void CancelCurrentEdit() { }
-        public TreeListState State => TreeListState.Regular;
-        public XtraEditors.BaseEdit ActiveEditor => null;
+        public TreeListState State => editor != null ? TreeListState.Editing : TreeListState.Regular;
+        public XtraEditors.BaseEdit ActiveEditor => editor;
         public object MenuManager { get; set; }
-        public virtual void ShowEditor() { }
-        public void HideEditor() { }
+        public virtual void ShowEditor()
+        {
+            var node = FocusedNode; var column = FocusedColumn;
+            if (editor != null || node?.View == null || column == null || !OptionsBehavior.Editable || OptionsBehavior.ReadOnly || !column.OptionsColumn.AllowEdit || column.OptionsColumn.ReadOnly) return;
+            var a = new CancelEventArgs();
+            ShowingEditor?.Invoke(this, a);
+            if (a.Cancel) return;
+            var cell = CellBounds(node, column);
+            editor = new XtraEditors.TextEdit { Bounds = new Rectangle(view.Left + cell.Left, view.Top + cell.Top, Math.Max(cell.Width + 24, 60), cell.Height + 4), Text = node.GetDisplayText(column) };
+            editor.EditValueChanged += (s, e) => { if (editor != null) RaiseCellValueChanging(node, column, editor.Text); };
+            editor.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) CloseEditor(); else if (e.KeyCode == Keys.Escape) HideEditor(); };
+            editor.Leave += (s, e) => { if (OptionsBehavior.CloseEditorOnLostFocus) { leaving = true; CloseEditor(); } };
+            // The column's editor takes only what its regular-expression mask accepts (the quantity's digits).
+            if (column.ColumnEdit is RepositoryItemTextEdit edit && edit.Mask.MaskType == XtraEditors.Mask.MaskType.RegEx)
+                editor.KeyPress += (s, e) => { var t = editor.MaskBox; if (!char.IsControl(e.KeyChar) && !System.Text.RegularExpressions.Regex.IsMatch(t.Text.Remove(t.SelectionStart, t.SelectionLength).Insert(t.SelectionStart, e.KeyChar.ToString()), "^(" + edit.Mask.EditMask + ")$")) e.Handled = true; };
+            // A click on the editor as it has just opened is the second click of a double click on the node.
+            editor.MouseDown += (s, e) => { if (Environment.TickCount - editorShownAt < SystemInformation.DoubleClickTime) { HideEditor(); OnMouseDoubleClick(new MouseEventArgs(e.Button, 2, editor?.Left ?? cell.Left, cell.Top + 2, 0)); } };
+            Controls.Add(editor);
+            editor.BringToFront();
+            editor.Focus();
+            editor.SelectAll();
+            editorShownAt = Environment.TickCount;
+            ShownEditor?.Invoke(this, EventArgs.Empty);
+        }
+        public void HideEditor()
+        {
+            var e = editor;
+            if (e == null) return;
+            editor = null;
+            if (!leaving) view.Focus();
+            leaving = false;
+            Controls.Remove(e);
+            HiddenEditor?.Invoke(this, EventArgs.Empty);
+            e.Dispose();
+        }
+        // A column's cell in the node's line: from where its text begins to where the next column's text begins.
+        Rectangle CellBounds(TreeListNode node, TreeListColumn column)
+        {
+            var b = node.View.Bounds;
+            int left = b.Left, i = 0;
+            var cells = VisibleColumns.Select(c => (c, text: node.GetDisplayText(c))).Where(x => !string.IsNullOrEmpty(x.text)).ToList();
+            foreach (var (c, text) in cells)
+            {
+                int right = ++i < cells.Count ? left + TextRenderer.MeasureText(text + "   ", view.Font, Size.Empty, TextFormatFlags.NoPadding).Width : b.Right;
+                if (c == column) return new Rectangle(left, b.Top, right - left, b.Height);
+                left = right;
+            }
+            return new Rectangle(left, b.Top, 40, b.Height);
+        }
+        TreeListColumn ColumnAt(TreeListNode node, Point pt) => VisibleColumns.FirstOrDefault(c => { var r = CellBounds(node, c); return pt.X >= r.Left && pt.X < r.Right; });
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            // The node under the mouse was focused before this click (the tree view focuses it before it reports the press).
+            editOnMouseUp = e.Button == MouseButtons.Left && e.Clicks == 1 && !focusMoved && GetNodeAt(e.Location) is TreeListNode n && n == FocusedNode && ColumnAt(n, e.Location) != null;
+            base.OnMouseDown(e);
+        }
+        protected override void OnMouseUp(MouseEventArgs e)
+        {
+            base.OnMouseUp(e);
+            var node = GetNodeAt(e.Location);
+            if (editOnMouseUp && node == FocusedNode && OptionsBehavior.EditorShowMode != TreeListEditorShowMode.DoubleClick) { FocusedColumn = ColumnAt(node, e.Location); ShowEditor(); }
+            editOnMouseUp = focusMoved = false;
+        }
         public void BestFitColumns() { }
         public void ShowPrintPreview() { }
         public void Print() { }

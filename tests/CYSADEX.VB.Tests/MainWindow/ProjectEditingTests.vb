@@ -36,6 +36,49 @@ Namespace MainWindow
         End Sub
 
         ''' <summary>
+        ''' The project tree: F2 on a position opens the editor of its name, a click in its quantity
+        ''' opens that of the quantity, and what is typed there (Enter) is kept in the project.
+        ''' </summary>
+        <Fact>
+        Public Sub ProjectTree_EditsThePositionsNameAndQuantityInPlace()
+            Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Using form As New MainForm()
+                form.Show()
+                Dim factory = ServiceLocator.Current.GetInstance(Of IProductFactory)()
+                Dim item = projectService.CreateProductItem(projectService.GetProjectItem().Id, "Entrance", 1, New GenericProductData(factory.GetProduct(5)))
+                form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Application.Controls.ProjectTree.ProjectTree)().Single().AppendSingleNode(Nothing, item, False)
+                Dim tree = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
+                tree.ExpandAll()
+                Dim view = tree.Controls.OfType(Of TreeView)().Single()
+                Dim line = Function() Lines(view.Nodes).Single(Function(n) item.Id.Equals(DirectCast(n.Tag, DevExpress.XtraTreeList.Nodes.TreeListNode).Tag))
+                view.Focus()
+                ClickOn(view, line().Bounds.Left + 3, line().Bounds.Top + 3)
+
+                Type(tree, Keys.F2)
+                Type(tree, Keys.H, "H"c)
+                Type(tree, Keys.A, "a"c)
+                Type(tree, Keys.Enter)
+                Threading.Thread.Sleep(SystemInformation.DoubleClickTime + 100)
+                ClickOn(view, line().Bounds.Right - 2, line().Bounds.Top + 3)
+                Type(tree, Keys.D4, "4"c)
+                Type(tree, Keys.Enter)
+
+                Assert.Equal("Ha", projectService.GetItemById(item.Id).Title)
+                Assert.Equal(4, projectService.GetDataById(Of IProductData)(item.Id).Quantity)
+                Assert.StartsWith("Ha   4", line().Text)
+            End Using
+        End Sub
+
+        Private Shared Iterator Function Lines(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
+            For Each node As TreeNode In nodes
+                Yield node
+                For Each child In Lines(node.Nodes)
+                    Yield child
+                Next
+            Next
+        End Function
+
+        ''' <summary>
         ''' View > BOM: the quantity typed into its cell is the one kept, and the list shows no
         ''' column for the item's collection or its neighbours.
         ''' </summary>
