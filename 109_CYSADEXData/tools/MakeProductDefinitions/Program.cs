@@ -204,7 +204,7 @@ namespace CYSADEX.Data.MakeProductDefinitions
             else
             {
                 d.Output(d.Next(), "D", "Nominal size", "mm", 0, $"GetSignatureAsInt('{serie.Part}', '{serie.Option}')");
-                d.Output(d.Next(), "Ae", "Free area", "m²", 4, $"{F(serie.FreeArea)} * Pow([D] / 1000.0, 2)", "D:mm");
+                d.Output(d.Next(), "Ae", "Free area", "m²", 4, $"{serie.FreeArea.ToString(System.Globalization.CultureInfo.InvariantCulture)} * Pow([D] / 1000.0, 2)", "D:mm");
             }
             d.Output(d.Next(), "v0", "Discharge velocity", "m/s", 2, "[q] / 3600.0 / [Ae]", "q:m³/h", "Ae:m²");
             d.Output(DeltaPt0Degree, "dpt", "Total pressure drop", "Pa", 0, "1.5 * Pow([v0], 2)", "v0:m/s");

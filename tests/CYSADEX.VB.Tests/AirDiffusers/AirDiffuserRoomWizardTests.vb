@@ -120,5 +120,15 @@ Namespace AirDiffusers
 
             Assert.Empty(results)
         End Sub
+
+        ''' <summary>ADLQ-2014 of size 600 has the free area of its factor 0.13: 0.0468 m².</summary>
+        <Fact>
+        Public Sub ADLQ600_HasTheFreeAreaOfItsFactor()
+            Dim serieId = ServiceLocator.Current.GetInstance(Of CYSADEX.Data.DataAccess.Interfaces.ISerieRepository)().GetAll().Single(Function(s) s.SerieText = "ADLQ-2014").SerieID
+            Dim product = ServiceLocator.Current.GetInstance(Of IProductFactory)().GetProduct(serieId)
+            product.Ordercode.GetOptionByReference("02", "01").SetCurrent("600")
+
+            Assert.Equal(0.0468, product.AllTechnicalProperties.Single(Function(tp) tp.Symbol = "Ae").Value, 6)
+        End Sub
     End Class
 End Namespace
