@@ -356,7 +356,7 @@ namespace CYSADEX.Data.MakeProductDefinitions
         }
 
         /// <summary>
-        /// One definition with its two property sets (dimensions and air, acoustics) and one
+        /// One definition with its two property sets (technical data, acoustics) and one
         /// strategy under the id the wizard's configuration names, in which each output property
         /// takes its formula.
         /// </summary>
@@ -373,7 +373,7 @@ namespace CYSADEX.Data.MakeProductDefinitions
             internal Definition(int product, string name, string description, string strategyId)
             {
                 _product = product;
-                _air = Set<TechnicalPropertySetDefinitionData>("Silencer");
+                _air = Set<TechnicalPropertySetDefinitionData>("Technical data");
                 _air.TechnicalProperties = new List<TechnicalPropertyDefinitionData>();
                 _air.Type = 1;
                 _acoustics = Set<TechnicalPropertySetDefinitionData>("Acoustics");

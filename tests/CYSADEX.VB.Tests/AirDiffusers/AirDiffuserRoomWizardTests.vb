@@ -121,6 +121,30 @@ Namespace AirDiffusers
             Assert.Empty(results)
         End Sub
 
+        ''' <summary>
+        ''' The generic diffusers take their input from the room wizard alone: the product tree
+        ''' leaves them out, the wizard still lists them, and their results stand under a caption
+        ''' that names what they are.
+        ''' </summary>
+        <Fact>
+        Public Sub TheGenericDiffusers_StandInTheWizardOnly_NotInTheProductTree()
+            Dim series = {"TDF-2014", "WD-2014", "ADLQ-2014", "DLQ-2014", "VSD35-2014", "VSD50-2014"}
+            Using form As New CYSADEX.Application.Forms.MainForm()
+                form.Show()
+                Dim tree = form.Controls.Find("tvwProduct", True).OfType(Of CYSADEX.Application.Controls.ProductTree.ProductTree)().Single().TreeList
+                Dim shown = TreeNodes(tree.Nodes).Select(Function(n) Convert.ToString(n.GetValue("Serie"))).ToList()
+                Assert.Contains("AGS-2014", shown)
+                Assert.Empty(shown.Intersect(series))
+            End Using
+            Assert.Contains(New NonSlotWizardResultService(False).BuildWizardGridData(Room(6, 8), "INT").Values, Function(r) r.Serie = "ADLQ-2014")
+            Dim serieId = ServiceLocator.Current.GetInstance(Of CYSADEX.Data.DataAccess.Interfaces.ISerieRepository)().GetAll().Single(Function(s) s.SerieText = "ADLQ-2014").SerieID
+            Assert.Equal("Technical data", ServiceLocator.Current.GetInstance(Of IProductFactory)().GetProduct(serieId).TechnicalPropertySetsOutput.First().Name)
+        End Sub
+
+        Private Shared Function TreeNodes(nodes As IEnumerable(Of DevExpress.XtraTreeList.Nodes.TreeListNode)) As IEnumerable(Of DevExpress.XtraTreeList.Nodes.TreeListNode)
+            Return nodes.SelectMany(Function(n) {n}.Concat(TreeNodes(n.Nodes)))
+        End Function
+
         ''' <summary>ADLQ-2014 of size 600 has the free area of its factor 0.13: 0.0468 m².</summary>
         <Fact>
         Public Sub ADLQ600_HasTheFreeAreaOfItsFactor()
