@@ -204,7 +204,7 @@ namespace CYSADEX.Data.MakeProductDefinitions
             else
             {
                 d.Output(d.Next(), "D", "Nominal size", "mm", 0, $"GetSignatureAsInt('{serie.Part}', '{serie.Option}')");
-                d.Output(d.Next(), "Ae", "Free area", "m²", 4, $"{F(serie.FreeArea)} * Pow([D] / 1000.0, 2)", "D:mm");
+                d.Output(d.Next(), "Ae", "Free area", "m²", 4, $"{serie.FreeArea.ToString(System.Globalization.CultureInfo.InvariantCulture)} * Pow([D] / 1000.0, 2)", "D:mm");
             }
             d.Output(d.Next(), "v0", "Discharge velocity", "m/s", 2, "[q] / 3600.0 / [Ae]", "q:m³/h", "Ae:m²");
             d.Output(DeltaPt0Degree, "dpt", "Total pressure drop", "Pa", 0, "1.5 * Pow([v0], 2)", "v0:m/s");
@@ -356,7 +356,7 @@ namespace CYSADEX.Data.MakeProductDefinitions
         }
 
         /// <summary>
-        /// One definition with its two property sets (dimensions and air, acoustics) and one
+        /// One definition with its two property sets (technical data, acoustics) and one
         /// strategy under the id the wizard's configuration names, in which each output property
         /// takes its formula.
         /// </summary>
@@ -373,7 +373,7 @@ namespace CYSADEX.Data.MakeProductDefinitions
             internal Definition(int product, string name, string description, string strategyId)
             {
                 _product = product;
-                _air = Set<TechnicalPropertySetDefinitionData>("Silencer");
+                _air = Set<TechnicalPropertySetDefinitionData>("Technical data");
                 _air.TechnicalProperties = new List<TechnicalPropertyDefinitionData>();
                 _air.Type = 1;
                 _acoustics = Set<TechnicalPropertySetDefinitionData>("Acoustics");
