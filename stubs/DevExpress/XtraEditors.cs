@@ -487,6 +487,7 @@ namespace DevExpress.XtraEditors
 
     public class ComboBoxEdit : PopupBaseEdit
     {
+        public ComboBoxEdit() { PopupItem.Buttons.Add(new EditorButton(ButtonPredefines.Combo)); }
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemComboBox();
         public new RepositoryItemComboBox Properties => (RepositoryItemComboBox)PropertiesCore;
         RepositoryItemComboBox ComboItem => PropertiesCore as RepositoryItemComboBox;

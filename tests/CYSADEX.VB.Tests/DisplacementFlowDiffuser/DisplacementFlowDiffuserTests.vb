@@ -129,6 +129,34 @@ Namespace DisplacementFlowDiffuser
             Assert.Equal("QL-WF-E", orderCode.Serie)
         End Sub
 
+        ''' <summary>
+        ''' QL-WR's size button opens its option dialog, whose combo boxes have their drop-down
+        ''' button to show or hide; OK keeps the size.
+        ''' </summary>
+        <Fact>
+        Public Sub SizeButton_OpensTheSizeDialogOfTheCircularDiffuser()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("QL-WR-RO")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim heights As String() = Nothing
+                Dim chooser As New Timer With {.Interval = 100}
+                AddHandler chooser.Tick, Sub()
+                                             Dim dialog = System.Windows.Forms.Application.OpenForms.OfType(Of frmDisplacementFlowDiffuserOrderCode)().FirstOrDefault()
+                                             If dialog Is Nothing Then Return
+                                             chooser.Stop()
+                                             heights = AllControls(dialog).OfType(Of DevExpress.XtraEditors.ComboBoxEdit)().Select(Function(c) c.Text).ToArray()
+                                             DirectCast(AllControls(dialog).Single(Function(c) c.Name = "pbtOK"), Button).PerformClick()
+                                         End Sub
+                chooser.Start()
+                AllControls(panel).OfType(Of DevExpress.XtraEditors.SimpleButton)().First(Function(b) b.Text.Contains("x1200-1x")).PerformClick()
+                chooser.Dispose()
+
+                Assert.Contains("1200", heights)
+                Assert.Equal("QL-WR-RO-0/500x1200-1x250/0/0/0/RAL 9010/0/0", panel.DataObject.OrderCodePresentation)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
