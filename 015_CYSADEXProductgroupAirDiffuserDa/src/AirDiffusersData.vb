@@ -120,6 +120,17 @@ Public Class AirDiffusersData
         End Get
     End Property
 
+    ''' <summary>
+    ''' The module decides by the series whether the page has an accessory control.
+    ''' </summary>
+    Public Overrides Property CanShowAccessoryControl As Boolean
+        Get
+            Return True
+        End Get
+        Set(value As Boolean)
+        End Set
+    End Property
+
     Public Overrides Sub CreateNewOrderCode(value As String, previousOrdercode As String, volumeFlow As Double)
         _OrderCode = New AirDiffusersOrdercode(value, previousOrdercode, volumeFlow, _OrderCode?.Accessories)
         UpdateLTData(False)

@@ -30,6 +30,8 @@ Namespace AirDiffusers
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
             Bootstrapper.Run()
+            ' The series' page data that earlier tests changed in the program's cache opens anew.
+            CYSADEX.Core.Caching.CacheFactory.GetCacheManager("cacheManager")?.Flush()
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -234,6 +236,20 @@ Namespace AirDiffusers
                 Dim m = ServiceLocator.Current.GetInstance(Of IModuleProvider)("AirDiffusers").GetModulByData(data)
                 Assert.Equal("Active Length", m.GetAccessoryCaption())
                 Assert.Equal("900", CType(m.GetAccessoryControl(), Control).Text)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The DLQL's page shows its accessory button beside the order code: the page shows the
+        ''' accessory control the module has for the series.
+        ''' </summary>
+        <Fact>
+        Public Sub ProductPage_ShowsTheAccessoryButtonOfTheSeries()
+            Using form As New MainForm()
+                OpenSeries(form, "DLQL")
+                Dim accessories = form.Controls.Find("accessoryControl", True).Single()
+                Assert.True(accessories.Visible)
+                Assert.Equal("Select blanking plates", AllControls(accessories).OfType(Of Button)().Single().Text)
             End Using
         End Sub
 
