@@ -253,6 +253,50 @@ Namespace AirDiffusers
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The VSD35's series dialog opens with its version chosen (with plenum box), and 3 slots
+        ''' chosen there compute the page; its surface button opens the surface dialog on the
+        ''' anodised finish.
+        ''' </summary>
+        <Fact>
+        Public Sub Vsd35_EachChoiceOfItsOptionDialogsComputes()
+            Using form As New MainForm()
+                Dim data = OpenSeries(form, "VSD35")
+                Dim panel = form.Controls.Find("productPanel", True).Single()
+                Dim version As Object = Nothing
+                Choose(panel, "VSD35-1", Sub(dialog)
+                                             version = AllControls(dialog).OfType(Of DevExpress.XtraEditors.RadioGroup)().First().EditValue
+                                             AllControls(dialog).OfType(Of DevExpress.XtraEditors.ComboBoxEdit)().First().SelectedIndex = 2
+                                         End Sub)
+                Assert.Equal("0", version)
+                Assert.Equal("VSD35-3-0/1050x123x158/0/0/0/E6-C-0/HR/0", data.OrderCodePresentation)
+                Assert.InRange(data.VH1, 0.01, 10)
+
+                Dim surface As Object = Nothing
+                Choose(panel, "0", Sub(dialog) surface = AllControls(dialog).OfType(Of DevExpress.XtraEditors.RadioGroup)().Single().EditValue)
+                Assert.Equal("0", surface)
+                Assert.Equal("VSD35-3-0/1050x123x158/0/0/0/E6-C-0/HR/0", data.OrderCodePresentation)
+            End Using
+        End Sub
+
+        ''' <summary>Clicks the first enabled order-code button with the text and closes its dialog with OK.</summary>
+        Private Shared Sub Choose(panel As Control, buttonText As String, handle As Action(Of Form))
+            Dim opened = False
+            Dim chooser As New Timer With {.Interval = 100}
+            AddHandler chooser.Tick, Sub()
+                                         Dim dialog = System.Windows.Forms.Application.OpenForms.OfType(Of CYSADEX.Productgroup.frmOptions)().FirstOrDefault()
+                                         If dialog Is Nothing Then Return
+                                         chooser.Stop()
+                                         opened = True
+                                         handle(dialog)
+                                         DirectCast(AllControls(dialog).Single(Function(c) c.Name = "pbtOK"), Button).PerformClick()
+                                     End Sub
+            chooser.Start()
+            AllControls(panel).OfType(Of DevExpress.XtraEditors.SimpleButton)().First(Function(b) b.Text = buttonText AndAlso b.Enabled).PerformClick()
+            chooser.Dispose()
+            Assert.True(opened)
+        End Sub
+
     End Class
 
 End Namespace
