@@ -217,10 +217,10 @@ Public Class XCube
         _StandardVolumeFlow = Convert.ToDouble(entry.Nennluftvolumenstrom)
         _VolumeFlowMin = Convert.ToDouble(entry.V_min)
         _VolumeFlowMax = Convert.ToDouble(entry.V_max)
-        ' Division P2 takes the weight from the database, and P3 uses the fixed table below. Any
-        ' other division leaves Weight at 0.
+        ' A unit in one piece (P1) takes the weight from the database, and P3 uses the fixed
+        ' table below. Any other division leaves Weight at 0.
         Select Case deviceDivision
-            Case DeviceDivisionEnums.P2
+            Case DeviceDivisionEnums.P1
                 _Weight = entry.Gewicht
             Case DeviceDivisionEnums.P3
                 ' XCubeType is already set here because InitTypeData runs before InitCasing.

@@ -41,7 +41,7 @@ namespace DBMDLL
             // Outer surface: fins on both sides per pitch, over the coil's depth.
             double area = face * rows * TubePitch * 2 / (finPitch / 1000);
             double velocity = volume / 3600 / face;
-            double u = 12 * Math.Pow(velocity, 0.5) * (1 - glycol / 200);
+            double u = 25 * Math.Pow(velocity, 0.5) * (1 - glycol / 200);
             double q = cAir * (tOut - tIn);                                   // W, negative for cooling
             double cp = CpWater * (1 - glycol / 250);
             double mWater = Math.Abs(q) / (cp * Math.Abs(wIn - wOut));

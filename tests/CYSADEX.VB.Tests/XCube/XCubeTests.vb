@@ -130,6 +130,28 @@ Namespace XCube
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The default unit's results (R1300 at 1300 m³/h, one piece): the winter's total thermal
+        ''' capacity adds the rotor's 17.61 kW and the water heater's 3.49 kW (15.3 to 24 °C with
+        ''' 55/35 °C water), and the unit weighs the 506 kg of its casing row.
+        ''' </summary>
+        <Fact>
+        Public Sub Results_ShowTheTotalThermalCapacityAndTheWeightOfTheUnit()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+                Dim data = DirectCast(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject, XCubeData)
+
+                Dim result = data.XCubeResultData.CurrentResultSelection
+                Assert.Equal(XCubeType.R1300, result.XCubeType)
+                Assert.Equal(3.487, result.ReportData.HeaterData.Capacity, 3)
+                Dim grid = form.Controls.Find("airPropertiesGridControl", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single()
+                Dim total = DirectCast(grid.DataSource, System.Data.DataTable).Rows.Cast(Of System.Data.DataRow)().Single(Function(r) CStr(r("Property")) = "Total thermal capacity")
+                Assert.Equal($"{result.WrgValuesWinter.WaermeleistungQ + 3.48746666666667:0.00} W", total("Winter"))
+                Assert.Equal(506.0, result.Gewicht)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
