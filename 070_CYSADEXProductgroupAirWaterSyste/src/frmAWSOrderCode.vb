@@ -431,7 +431,9 @@ Public Class frmAWSOrderCode
 							End If
 						Next
 					Case "AKV"
-
+						For x As Integer = 0 To rbtOptionsGroup2.GetUpperBound(0)
+							rbtOptionsGroup2(x).EditValue = CStr(oJoinOptions(x))
+						Next
 					Case "DID312", "DID632"
 						For Each I As String In cmbOptions(0).Properties.Items
 							If I.Contains(String.Format("({0})", oJoinOptions(0))) Then

@@ -141,6 +141,40 @@ Namespace AirWaterSystems
             Assert.Equal({InductionUnit, "TDE-1/1200"}, project.Items.OfType(Of ProductItem)().Select(Function(i) i.OrderCode).ToArray())
         End Sub
 
+        ''' <summary>
+        ''' The active chilled beam's series dialog opens with the mounting, pipes and nozzle of its
+        ''' order code chosen; free hanging chosen there changes the order code.
+        ''' </summary>
+        <Fact>
+        Public Sub ActiveBeam_SeriesDialogOpensOnTheOptionsOfItsOrderCode()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("AKV")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim chosen As Object() = Nothing
+                Dim chooser As New Timer With {.Interval = 100}
+                AddHandler chooser.Tick, Sub()
+                                             Dim dialog = System.Windows.Forms.Application.OpenForms.OfType(Of CYSADEX.Productgroup.frmOptions)().FirstOrDefault()
+                                             If dialog Is Nothing Then Return
+                                             chooser.Stop()
+                                             Dim groups = Descendants(dialog).OfType(Of DevExpress.XtraEditors.RadioGroup)().ToList()
+                                             chosen = groups.Select(Function(g) g.EditValue).ToArray()
+                                             groups.Single(Function(g) g.Properties.Items.Cast(Of DevExpress.XtraEditors.Controls.RadioGroupItem)().Any(Function(i) "F".Equals(i.Value))).EditValue = "F"
+                                             DirectCast(Descendants(dialog).Single(Function(c) c.Name = "pbtOK"), Button).PerformClick()
+                                         End Sub
+                chooser.Start()
+                Descendants(panel).OfType(Of DevExpress.XtraEditors.SimpleButton)().First(Function(b) b.Text = "AKV-D-2-G").PerformClick()
+                chooser.Dispose()
+
+                Assert.Equal({"2", "D", "G"}, chosen.Select(Function(v) CStr(v)).OrderBy(Function(v) v))
+                Assert.Equal("AKV-F-2-G/1800x1500/0/0/RAL 9010/0/0", panel.DataObject.OrderCodePresentation)
+            End Using
+        End Sub
+
+        Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
+            Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+        End Function
+
     End Class
 
 End Namespace
