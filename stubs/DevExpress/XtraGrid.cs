@@ -80,9 +80,18 @@ namespace DevExpress.XtraGrid
         public GridGroupSummaryItem Add(SummaryItemType type, string fieldName, GridColumn showInColumn, string displayFormat) { var i = new GridGroupSummaryItem(type, fieldName, showInColumn, displayFormat); Add(i); return i; }
     }
 
+    // Mono's DataGridView moves to its first cell when its window is made; the view keeps its own
+    // focused row then, as the grid does, and shows it.
+    internal sealed class GridDataView : DataGridView
+    {
+        internal bool MakingHandle;
+        internal Action HandleMade;
+        protected override void OnHandleCreated(EventArgs e) { MakingHandle = true; try { base.OnHandleCreated(e); } finally { MakingHandle = false; } HandleMade?.Invoke(); }
+    }
+
     public class GridControl : UserControl, ISupportInitialize
     {
-        internal readonly DataGridView Grid;
+        internal readonly GridDataView Grid;
         // An equal font is no change (so a font set again while cells are drawn repaints nothing).
         public override Font Font { get => base.Font; set { if (!Equals(base.Font, value)) base.Font = value; } }
         BaseView mainView;
@@ -95,7 +104,7 @@ namespace DevExpress.XtraGrid
 
         public GridControl()
         {
-            Grid = new DataGridView
+            Grid = new GridDataView
             {
                 Dock = DockStyle.Fill, VirtualMode = true, AllowUserToAddRows = false, AllowUserToDeleteRows = false,
                 AllowUserToResizeRows = false, SelectionMode = DataGridViewSelectionMode.FullRowSelect, MultiSelect = false,
@@ -108,8 +117,9 @@ namespace DevExpress.XtraGrid
             Grid.CellValuePushed += (s, e) => (mainView as GridView)?.OnCellValuePushed(e);
             Grid.CellFormatting += (s, e) => (mainView as GridView)?.OnCellFormatting(e);
             Grid.CellPainting += (s, e) => (mainView as GridView)?.OnCellPainting(e);
-            Grid.CurrentCellChanged += (s, e) => (mainView as GridView)?.OnCurrentCellChanged();
-            Grid.SelectionChanged += (s, e) => (mainView as ColumnView)?.RaiseSelectionChanged();
+            Grid.CurrentCellChanged += (s, e) => { if (!Grid.MakingHandle) (mainView as GridView)?.OnCurrentCellChanged(); };
+            Grid.HandleMade = () => (mainView as GridView)?.OnGridHandleMade();
+            Grid.SelectionChanged += (s, e) => { if (!Grid.MakingHandle) (mainView as ColumnView)?.RaiseSelectionChanged(); };
             Grid.CellBeginEdit += (s, e) => (mainView as GridView)?.OnCellBeginEdit(e);
             Grid.CellEndEdit += (s, e) => (mainView as GridView)?.OnCellEndEdit(e);
             Grid.CellValidating += (s, e) => (mainView as GridView)?.OnCellValidating(e);
@@ -1336,7 +1346,12 @@ namespace DevExpress.XtraGrid.Views.Grid
             if (g == null) return;
             if (g.Columns.Count != DisplayColumns.Count || shown.Count == 0) { LayoutChanged(); return; }
             syncing = true;
-            try { if (g.RowCount != RowCount) { g.CancelEdit(); g.RowCount = RowCount; } g.Invalidate(); }
+            try
+            {
+                // Mono's grid fails to move its current cell off the rows it drops, so the cell leaves them first
+                if (g.RowCount != RowCount) { g.CancelEdit(); if (g.CurrentCell?.RowIndex >= RowCount) try { g.CurrentCell = null; } catch (InvalidOperationException) { } g.RowCount = RowCount; }
+                g.Invalidate();
+            }
             finally { syncing = false; }
         }
         protected override void SyncFocus()
@@ -1358,6 +1373,13 @@ namespace DevExpress.XtraGrid.Views.Grid
                 else if (h < 0) { try { g.CurrentCell = null; } catch (InvalidOperationException) { } }
             }
             finally { syncing = false; }
+        }
+        internal void OnGridHandleMade()
+        {
+            SyncFocus();
+            var g = Dgv;
+            int h = FocusedRowHandle;
+            if (g != null && !OptionsSelectionMulti && h >= 0 && h < g.RowCount) { g.ClearSelection(); g.Rows[h].Selected = true; }
         }
         internal void OnCurrentCellChanged()
         {

@@ -50,7 +50,7 @@ Namespace DataSheets
         <InlineData("WG", "ResultTable.par1 = 3944 m³/h")>
         <InlineData("JZ-luftdicht", "ResultTable.par1 = 1393 m³/h")>
         <InlineData("TFP", "DataTable.Value1 = 558 m³/h")>
-        <InlineData("TVR-Vari", "InputDataTable.Value = 72-324 m³/h")>
+        <InlineData("TVR-Vari", "InputDataTable.Value = 162-828 m³/h")>
         <InlineData("XCUBE", "DataTableXCube4.Value1 = R14G_2810KR")>
         Public Sub APosition_IsOpenedAgainFromTheSavedProject_AndItsDataSheetPrints(node As String, sheetLine As String)
             Using form As New MainForm()

@@ -50,7 +50,7 @@ Namespace LabControl
 
                 Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
                 Dim data = Assert.IsType(Of LabControlData)(panel.DataObject)
-                Assert.StartsWith("TVR/100/BC0/E0/", data.OrderCodePresentation)
+                Assert.StartsWith("TVR/160/BC0/E0/", data.OrderCodePresentation)
                 Dim grid = form.Controls.Find("gridVFCSelection", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single()
                 Assert.Equal(5, CType(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView).RowCount)
 
@@ -234,7 +234,29 @@ Namespace LabControl
                 form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Vari")
                 Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
                 ChooseInOptionDialog(panel, "BC0", "BP0")
-                Assert.StartsWith("TVR/100/BP0/E0/", panel.DataObject.OrderCodePresentation)
+                Assert.StartsWith("TVR/160/BP0/E0/", panel.DataObject.OrderCodePresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A TVR position added at size 200 opens on that size: the page shows TVR/200 with the
+        ''' row of size 200 chosen in the result list, not the first row of the list.
+        ''' </summary>
+        <Fact>
+        Public Sub ATvrPositionAddedAtSize200_OpensOnThatSize()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Vari")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                ChooseInOptionDialog(panel, "160", "200")
+                Assert.StartsWith("TVR/200/", panel.DataObject.OrderCodePresentation)
+                DirectCast(panel.Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Assert.StartsWith("TVR/200/", projects.GetDataByIds(projects.GetIds()).OfType(Of LabControlData)().Single().OrderCodePresentation)
+                Assert.StartsWith("TVR/200/", panel.DataObject.OrderCodePresentation)
+                Dim grid = form.Controls.Find("gridVFCSelection", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single()
+                Assert.Equal("200", CStr(CType(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView).GetFocusedDataRow()("Size")))
             End Using
         End Sub
 
