@@ -112,7 +112,8 @@ namespace DevExpress.XtraTab
     {
         int initCount;
         public void BeginInit() => initCount++;
-        public void EndInit() { if (initCount > 0 && --initCount == 0) lastSelected = SelectedTabPage; }
+        // The page the designer selects is reported, with no previous page, once code selects or shows a page.
+        public void EndInit() { if (initCount > 0) initCount--; }
         public new Padding Padding { get; set; }
         internal readonly List<XtraTabPage> AllPages = new List<XtraTabPage>();
         XtraTabPage lastSelected;
@@ -145,7 +146,7 @@ namespace DevExpress.XtraTab
         public XtraTabPage SelectedTabPage
         {
             get => SelectedTab as XtraTabPage;
-            set { if (value != null && value.Parent == this && base.TabPages.Contains(value)) SelectedTab = value; }
+            set { if (value != null && value.Parent == this && base.TabPages.Contains(value)) { SelectedTab = value; RaiseChanged(); } }
         }
         public int SelectedTabPageIndex { get => SelectedTabPage == null ? -1 : AllPages.IndexOf(SelectedTabPage); set { if (value >= 0 && value < AllPages.Count) SelectedTabPage = AllPages[value]; } }
         protected override void OnControlAdded(ControlEventArgs e)

@@ -42,6 +42,33 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' A new room opened from the Wizards menu opens on its room page, whose short description
+        ''' and size take what is typed; the fume cupboards' tab can then be chosen and its New button adds
+        ''' a fume cupboard to the room.
+        ''' </summary>
+        <Fact>
+        Public Sub ANewRoom_TakesWhatIsTyped_AndItsOtherTabsOpen()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim shortDescription = DirectCast(wizard.Controls.Find("txeShortDescription", True).Single(), TextEdit)
+                Assert.True(shortDescription.Enabled)
+                shortDescription.Controls(0).Text = "Lab 8"
+                shortDescription.DoValidate()
+                Dim roomSize = DirectCast(wizard.Controls.Find("inpRoomSize", True).Single(), CYSADEX.Core.Forms.InputControl)
+                roomSize.TextInput.Text = "40"
+                roomSize.TextInput.DoValidate()
+                Assert.Equal({"Lab 8", "40"}, {wizard.WizardData.Room.ShortDescription, CStr(wizard.WizardData.Room.RoomSize)})
+
+                Dim tabs = DirectCast(wizard.Controls.Find("XtraTabControl1", True).Single(), DevExpress.XtraTab.XtraTabControl)
+                Dim fumeCupboards = DirectCast(wizard.Controls.Find("tpFumeCupboard", True).Single(), DevExpress.XtraTab.XtraTabPage)
+                tabs.SelectedTabPage = fumeCupboards
+                Assert.Same(fumeCupboards, tabs.SelectedTabPage)
+                DirectCast(fumeCupboards.Controls.Find("cmdNewFumeCupboard", True).Single(), SimpleButton).PerformClick()
+                Assert.Single(wizard.WizardData.FumeCupboards)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A room with a fume cupboard and a variable supply and extract controller: a room
         ''' without its short description is refused with its message, each controller's result
         ''' list offers the sizes that take its volume flows, the room balance sets the sum of the
