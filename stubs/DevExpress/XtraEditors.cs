@@ -291,10 +291,15 @@ namespace DevExpress.XtraEditors
         protected override Control CreateInnerControl()
         {
             var t = new TextBox { BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle };
-            t.TextChanged += (s, e) => { if (!Updating) SetEditValue(ParseText(t.Text), true); OnTextChanged(e); };
+            t.TextChanged += (s, e) => { if (!Updating) { typed = typing = true; try { SetEditValue(ConvertText(t.Text), true); } finally { typing = false; } } OnTextChanged(e); };
             t.Leave += (s, e) => RefreshInner();
             return t;
         }
+        bool typed, typing;
+        /// <summary>The text typed is parsed (ParseEditValue) when the value is taken from the editor, not on each key.</summary>
+        public override object EditValue { get { TakeTyped(); return base.EditValue; } set { typed = false; base.EditValue = value; } }
+        void TakeTyped() { if (typed && TextBox != null) { typed = false; SetEditValue(ParseText(TextBox.Text), true); } }
+        protected override void OnValidating(CancelEventArgs e) { TakeTyped(); base.OnValidating(e); }
         protected TextBox TextBox => InnerControl as TextBox;
         public TextBox MaskBox => TextBox;
         /// <summary>Text set in code is taken as typed: the editor parses it into its value.</summary>
@@ -315,7 +320,7 @@ namespace DevExpress.XtraEditors
             }
             base.OnPropertiesChanged();
         }
-        protected override void UpdateInner() { if (TextBox != null) TextBox.Text = GetDisplayText(); }
+        protected override void UpdateInner() { if (TextBox != null && !typing) TextBox.Text = GetDisplayText(); }
         public int SelectionStart { get => TextBox?.SelectionStart ?? 0; set { if (TextBox != null) TextBox.SelectionStart = value; } }
         public int SelectionLength { get => TextBox?.SelectionLength ?? 0; set { if (TextBox != null) TextBox.SelectionLength = value; } }
         public string SelectedText { get => TextBox?.SelectedText ?? ""; set { if (TextBox != null) TextBox.SelectedText = value; } }

@@ -104,6 +104,25 @@ Namespace JalleDor
             End Using
         End Sub
 
+        ''' <summary>
+        ''' A postcode typed key by key stands in its field as typed; leaving the field keeps the
+        ''' postcode area of its first two digits, which gives the site's zone.
+        ''' </summary>
+        <Fact>
+        Public Sub APostcodeTyped_StandsAsTyped_AndGivesItsZone()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim zipCode = DirectCast(wizard.Controls.Find("txeZipCode", True).Single(), TextEdit)
+                For Each key In "70173"
+                    zipCode.MaskBox.SelectedText = key
+                Next
+                Assert.Equal("70173", zipCode.Text)
+                zipCode.DoValidate()
+                Assert.Equal("70", wizard.BindingData.ZipCode)
+                Assert.Equal(2, wizard.BindingData.ZipCodeZone)
+            End Using
+        End Sub
+
         ''' <summary>The classic system without the postcode of the site is refused with its message.</summary>
         <Fact>
         Public Sub TheClassicSystem_WithoutAPostcode_IsRefused()
