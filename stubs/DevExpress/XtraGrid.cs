@@ -713,7 +713,7 @@ namespace DevExpress.XtraGrid.Views.Base
             foreach (PropertyDescriptor p in (GridControl != null ? GridControl.GetItemProperties() : props))
             {
                 // A collection or a reference to an item of its own kind makes no column, as in DevExpress.
-                if (!p.IsBrowsable || p.PropertyType != typeof(string) && typeof(IEnumerable).IsAssignableFrom(p.PropertyType) || p.PropertyType != typeof(object) && p.PropertyType.IsAssignableFrom(p.ComponentType)) continue;
+                if (!p.IsBrowsable || p.PropertyType != typeof(string) && p.PropertyType != typeof(byte[]) && typeof(IEnumerable).IsAssignableFrom(p.PropertyType) || p.PropertyType != typeof(object) && p.PropertyType.IsAssignableFrom(p.ComponentType)) continue;
                 var c = CreateColumn(); c.FieldName = p.Name; c.Caption = p.DisplayName; c.Name = "col" + p.Name;
                 Columns.Add(c); c.VisibleIndex = i++;
             }
