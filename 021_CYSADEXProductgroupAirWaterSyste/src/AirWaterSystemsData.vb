@@ -183,10 +183,6 @@ Public Class AirWaterSystemsData
         Set(ByVal Value As Tools.Interchange.OrderCode.IOrdercodeBase)
             ' DirectCast throws InvalidCastException for any other order code type.
             _OrderCode = DirectCast(Value, AirWaterSystemsOrderCode)
-
-            'set default
-            _Volumeflow = New MinMaxValue(0, 0, 10)
-            _Volumeflow.Value = 0
         End Set
     End Property
 
@@ -1004,9 +1000,11 @@ Public Class AirWaterSystemsData
 
     Public Overrides Sub Update(ByVal orderCodeAsString As String)
         If orderCodeAsString IsNot Nothing Then
-            ' This goes through the OrderCode setter, so the volume flow is reset. A Nothing
-            ' string leaves the order code and all values unchanged.
+            ' The ranges follow the new code (a size's nominal length gives the air volume
+            ' range); the values typed stay. A Nothing string leaves the order code and all values
+            ' unchanged.
             OrderCode = New AirWaterSystemsOrderCode(orderCodeAsString)
+            UpdateData()
         End If
     End Sub
 

@@ -179,7 +179,8 @@ Namespace OrderCode
 
         Public Overridable ReadOnly Property PlugInName() As String Implements IOrdercodeBase.PlugInName
             Get
-                Return ProductType.ToString
+                ' The name of the group alone: Mono writes a flags value with the names of 0 before it.
+                Return [Enum].GetName(GetType(eProductGroupType), ProductType)
             End Get
         End Property
 

@@ -72,6 +72,58 @@ Namespace AirWaterSystems
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The induction unit's size dialog: total length 1800 (the nominal lengths up to 1500 fit,
+        ''' so the message on the changed list shows) gives 1800x1200, whose page offers the air
+        ''' volume range of its nominal length and keeps the air volume and the results.
+        ''' </summary>
+        <Fact>
+        Public Sub InductionUnit_ASizeChosenInItsDialog_KeepsTheAirVolumeAndGivesItsRange()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("DID300B")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim message As String = Nothing
+                Dim steps As New Queue(Of Action(Of DevExpress.XtraEditors.ComboBoxEdit, DevExpress.XtraEditors.ComboBoxEdit))({
+                    Sub(l1, ln) l1.SelectedItem = "1800", Nothing})
+                Dim chooser As New Timer With {.Interval = 100}
+                AddHandler chooser.Tick, Sub()
+                                             Dim box = System.Windows.Forms.Application.OpenForms.OfType(Of CYSADEX.Core.Forms.Controls.MessageBoxWithCheckbox)().FirstOrDefault()
+                                             If box IsNot Nothing AndAlso box.Visible Then
+                                                 message = Descendants(box).First(Function(c) c.Text.StartsWith("Because")).Text
+                                                 DirectCast(Descendants(box).Single(Function(c) c.Name = "pbtOK"), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                                 Return
+                                             End If
+                                             Dim dialog = System.Windows.Forms.Application.OpenForms.OfType(Of CYSADEX.Productgroup.frmOptions)().FirstOrDefault()
+                                             If dialog Is Nothing Then Return
+                                             Dim combos = Descendants(dialog).OfType(Of DevExpress.XtraEditors.ComboBoxEdit)().ToList()
+                                             Dim l1 = combos.Single(Function(c) c.Properties.Items.Contains("2100"))
+                                             Dim choose = steps.Dequeue()
+                                             ' The choice is made after the tick, so that the message it may show gets its own ticks.
+                                             If choose IsNot Nothing Then dialog.BeginInvoke(New Action(Sub() choose(l1, combos.Single(Function(c) c IsNot l1))))
+                                             If choose Is Nothing Then
+                                                 chooser.Stop()
+                                                 DirectCast(Descendants(dialog).Single(Function(c) c.Name = "pbtOK"), Button).PerformClick()
+                                             End If
+                                         End Sub
+                chooser.Start()
+                Descendants(panel).OfType(Of DevExpress.XtraEditors.SimpleButton)().First(Function(b) b.Text = "1500x1200").PerformClick()
+                chooser.Dispose()
+
+                Dim data = Assert.IsType(Of AirWaterSystemsData)(panel.DataObject)
+                Assert.StartsWith("Because of the selected total length", message)
+                Assert.Equal("DID300B-2-G-B-0H00/1800x1200/0/RAL 9010/0/0", data.OrderCode.ToString())
+                Assert.Equal(60, data.AirVolumeFlow.Value * 3.6, 6)
+                Assert.Equal(144, data.AirVolumeFlow.MaxValue * 3.6, 6)
+                Assert.True(data.TotalCapacity_Cool < 0)
+                Assert.Equal(data.TotalCapacity_Cool.ToString("0"), ResultLabel(panel, "TotalCapacity_Cool").Text)
+            End Using
+        End Sub
+
+        Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
+            Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+        End Function
+
         Private Shared Function ResultLabel(parent As Control, member As String) As Control
             For Each child As Control In parent.Controls
                 If child.DataBindings.Count > 0 AndAlso child.DataBindings(0).BindingMemberInfo.BindingMember = member Then Return child
