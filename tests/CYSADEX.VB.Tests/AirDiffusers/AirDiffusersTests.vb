@@ -240,8 +240,8 @@ Namespace AirDiffusers
         End Sub
 
         ''' <summary>
-        ''' The DLQL's page shows its accessory button beside the order code: the page shows the
-        ''' accessory control the module has for the series.
+        ''' The DLQL's page shows its accessory button beside the order code, and the VSD35's opens
+        ''' its front's dialog: the page shows the accessory control the module has for the series.
         ''' </summary>
         <Fact>
         Public Sub ProductPage_ShowsTheAccessoryButtonOfTheSeries()
@@ -250,6 +250,15 @@ Namespace AirDiffusers
                 Dim accessories = form.Controls.Find("accessoryControl", True).Single()
                 Assert.True(accessories.Visible)
                 Assert.Equal("Select blanking plates", AllControls(accessories).OfType(Of Button)().Single().Text)
+            End Using
+            ' The VSD35's accessory button opens its front's dialog: length, active length and the
+            ' two offsets.
+            Using form As New MainForm()
+                Dim data = OpenSeries(form, "VSD35")
+                Dim lengths As String() = Nothing
+                Choose(form.Controls.Find("productPanel", True).Single(), "decrease", Sub(dialog) lengths = AllControls(dialog).OfType(Of DevExpress.XtraEditors.ComboBoxEdit)().Select(Function(c) c.Text).ToArray())
+                Assert.Equal({"0", "0", "1050", "1050"}, lengths.OrderBy(Function(t) t.Length))
+                Assert.Equal("B/1050x1050x0x0/0", data.AirDiffusersOrdercode.FrontOrdercodeExtension)
             End Using
         End Sub
 
