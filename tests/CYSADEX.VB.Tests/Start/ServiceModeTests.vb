@@ -7,6 +7,7 @@ Imports CYSADEX.Application.Forms
 Imports CYSADEX.Application.Service.v1.DataContracts
 Imports CYSADEX.Core
 Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Forms
 Imports Xunit
 
 Namespace Start
@@ -72,6 +73,30 @@ Namespace Start
                     Threading.Thread.Sleep(50)
                 Loop
                 Assert.True(form.IsDisposed)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub TheServiceForm_GivesItsClientTheVdiGeometryOfAVolumeFlowController()
+            Using form = CreateServiceForm(), exporter As New Timer With {.Interval = 200}
+                ' The page asks whether the opened position is to be kept: the client's user discards it.
+                AddHandler exporter.Tick, Sub()
+                                              For Each request In System.Windows.Forms.Application.OpenForms.OfType(Of UserRequest)().ToList()
+                                                  request.Controls.Find("btnMiddle", True).OfType(Of DevExpress.XtraEditors.SimpleButton)().Single().PerformClick()
+                                              Next
+                                              For Each main In System.Windows.Forms.Application.OpenForms.OfType(Of MainForm)().Where(Function(f) f.Modal).ToList()
+                                                  Dim button = main.Controls.Find("ExportToClientButton", True).OfType(Of DevExpress.XtraEditors.SimpleButton)().FirstOrDefault(Function(b) b.Visible)
+                                                  If button IsNot Nothing Then main.BeginInvoke(New Action(AddressOf button.PerformClick))
+                                              Next
+                                          End Sub
+                form.Show()
+                exporter.Start()
+
+                Dim result = DirectCast(form, Service.v1.ICysadexService).SelectProduct(IntPtr.Zero, "TVR-Vari")
+
+                Assert.Equal(ServiceResultState.Success, result.State)
+                ' TVR 100: the casing of 98 mm over the spigots, 310 mm long, from the records of its VDI file.
+                Assert.Contains("970;1;ZYLI;GEHAEUSE;0;0;0;0;49;310;", result.VDIGeoData)
             End Using
         End Sub
 
