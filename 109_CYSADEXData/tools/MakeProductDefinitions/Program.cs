@@ -51,7 +51,7 @@ namespace CYSADEX.Data.MakeProductDefinitions
                 .Concat(RoomWizardSeries.Select((serie, i) => AirDiffuser(3 + i, serie)))
                 .Concat(ChilledBeamSeries.Select((serie, i) => ChilledBeam(40 + i, serie)))
                 .Concat(LabControllerSeries.Select((serie, i) => LabController(63 + i, serie)))
-                .Concat(new[] { VariableAirVolumeUnit() }).ToArray();
+                .Concat(new[] { VariableAirVolumeUnit(), VariableVolumeFlowController() }).ToArray();
             var ids = definitions.Select(d => d.Id.ToString()).ToList();
             var lines = File.ReadAllLines(args[0]).Where(l => !ids.Contains(l.Split('\t')[0])).ToList();
             lines.AddRange(definitions.Select(d => string.Join("\t", d.Id, ToMessagePack(d), ToXml(d), "2.0.0.0")));
@@ -330,6 +330,27 @@ namespace CYSADEX.Data.MakeProductDefinitions
             d.Output(AirLp, "LpA", "Air-regenerated sound pressure level", "dB(A)", 0, "[LWA] - 8.0", "LWA:dB(A)");
             d.Output(CaseLw, "LWAc", "Casing-radiated sound power level", "dB(A)", 0, "[LWA] - 12.0", "LWA:dB(A)");
             d.Output(CaseLp, "LpAc", "Casing-radiated sound pressure level", "dB(A)", 0, "[LWAc] - 10.0", "LWAc:dB(A)");
+            return d.Data;
+        }
+
+        /// <summary>
+        /// TVR-Vari-2014, order code "TVR/200/BC0/100-500-m3/h": the air terminal unit the
+        /// X-AIRCONTROL wizard lists for a zone through the lab-control list selector, which sets
+        /// the duct static pressure it selects by; nominal size 02/01.
+        /// </summary>
+        private static ProductDefinitionData VariableVolumeFlowController()
+        {
+            var d = new Definition(7900, "TVR-Vari-2014", "Variable volume flow controller (generic product)", "72dbae07-388a-4f62-8c1b-cf4817b30b6d");
+            d.Input(VolumeFlow, "q", "Volume flow rate", "m³/h", 0, 500, 20, 5000);
+            d.Input(PressureDrop, "dpst", "Duct static pressure", "Pa", 0, 200, 20, 1500);
+            d.Input(Guid.Parse("01e64cf8-2de6-41eb-9e95-1bfe0ea55ff5"), "dpsel", "Selected duct static pressure", "Pa", 0, 200, 20, 1500);
+            d.Input(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6"), "qminsel", "Selected minimum volume flow rate", "m³/h", 0, 0, 0, 20000);
+            d.Input(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6"), "qmaxsel", "Selected maximum volume flow rate", "m³/h", 0, 0, 0, 20000);
+            d.Input(Guid.Parse("b9ca0750-0f84-46bc-b097-cee3e7880f3a"), "LpAmax", "Maximum air-regenerated sound pressure level", "dB(A)", 0, 0, 0, 100);
+            d.Input(Guid.Parse("503c54ac-838f-477d-b899-0dd6d9df4959"), "LpAcmax", "Maximum casing-radiated sound pressure level", "dB(A)", 0, 0, 0, 100);
+            d.Output(d.Next(), "D", "Nominal size", "mm", 0, "GetSignatureAsInt('02', '01')");
+            d.Output(DuctVelocity, "v", "Air velocity", "m/s", 2, "[q] / 3600.0 / (3.14159265 * Pow([D] / 1000.0, 2) / 4.0)", "q:m³/h", "D:mm");
+            d.Output(AirLw, "LWA", "Air-regenerated sound power level", "dB(A)", 0, "10.0 + 50.0 * Log10(Max([v], 0.1)) + 10.0 * Log10([dpst])", "v:m/s", "dpst:Pa");
             return d.Data;
         }
 

@@ -80,6 +80,47 @@ Namespace XAirControl
         End Sub
 
         ''' <summary>
+        ''' A zone whose air terminal unit is chosen in its list (pressed, then the TVR picked)
+        ''' lists the sizes of the generic TVR-Vari-2014 and goes on to its control: the selection
+        ''' is enabled again, and finishing adds the controller beside the zone module, which the
+        ''' project keeps when saved and opened again.
+        ''' </summary>
+        <Fact>
+        Public Sub AZoneChoosingTheTvr_ListsItsSizesAndGoesOnToItsControl()
+            Using form As New MainForm(), answers = Answering(DialogResult.Yes)
+                Dim wizard = OpenWizard(form)
+                Dim edit = DirectCast(wizard.Controls.Find("txeTotalNumbersOfZones", True).Single(), TextEdit)
+                edit.EditValue = 1
+                edit.DataBindings("EditValue").WriteValue()
+                DirectCast(wizard.Controls.Find("btnBordingSupply", True).Single(), SimpleButton).PerformClick()
+                Dim tree = DirectCast(wizard.Controls.Find("trlAerasZones", True).Single(), DevExpress.XtraTreeList.TreeList)
+                tree.FocusedNode = tree.Nodes(0)
+
+                Dim criteria = wizard.Controls.Find("ControlSelectionCriteriaSupply", True).Single()
+                Dim unit = criteria.Controls.Find("cmbAirFlowController1", True).Single()
+                Dim list = unit.Controls.OfType(Of ComboBox)().Single()
+                ' The list-only combo box takes the press as the editor's click.
+                GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(list, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                list.SelectedIndex = list.FindStringExact("Variable volume flow controller TVR")
+
+                Assert.True(criteria.Controls.Find("cmbControl", True).Single().Enabled)
+                Dim zone = wizard.BindingData.Zones(0).MyDataBindingSupply
+                Assert.Equal("TVR-Vari-2014", zone.VolumeFlowControllersNew.Values.Single().GenericProductData.Business.Ordercode.Serie)
+
+                DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim added = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single()
+                Assert.Equal({"X-AIR-ZMO", "X-AIR-CP-2T", "TVR"}, Positions(added))
+
+                Dim projectFile = Path.Combine(_settingsHome, "xair-tvr.txpx")
+                projects.SaveProject(New FileInfo(projectFile))
+                projects.LoadProject(New FileInfo(projectFile))
+                Dim loaded = projects.GetDataById(Of XAirControlWizardData)(added.Id).ProjectData.Zones(0).MyDataBindingSupply
+                Assert.Equal("TVR TVR/200-400/BC0/0-20000-m3/h", String.Join("|", loaded.VolumeFlowControllersNew.Values.Select(Function(c) c.Serie & " " & c.GenericProductData.OrderCode.CurrentPresentation)))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The wizard data count one zone master an area, one zone module a zone whose supply or
         ''' exhaust side has a module, and each sensor of a zone; a project without areas counts
         ''' its zones' modules and no masters.
