@@ -223,10 +223,6 @@ Namespace AirWaterSystems
             End Using
         End Sub
 
-        Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
-            Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
-        End Function
-
     End Class
 
 End Namespace
