@@ -95,8 +95,8 @@ Namespace Start
                 Dim result = DirectCast(form, Service.v1.ICysadexService).SelectProduct(IntPtr.Zero, "TVR-Vari")
 
                 Assert.Equal(ServiceResultState.Success, result.State)
-                ' TVR 100: the casing of 98 mm over the spigots, 310 mm long, from the records of its VDI file.
-                Assert.Contains("970;1;ZYLI;GEHAEUSE;0;0;0;0;49;310;", result.VDIGeoData)
+                ' TVR 160, its default size: the casing of 158 mm over the spigots, 310 mm long, from the records of its VDI file.
+                Assert.Contains("970;1;ZYLI;GEHAEUSE;0;0;0;0;79;310;", result.VDIGeoData)
             End Using
         End Sub
 
