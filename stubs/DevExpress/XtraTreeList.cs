@@ -331,7 +331,7 @@ namespace DevExpress.XtraTreeList
             Columns = new TreeListColumnCollection(this);
             Nodes = new TreeListNodes(this, null);
             Controls.Add(view);
-            view.AfterSelect += (s, e) => { if (!syncing) { focusMoved = true; FocusedNode = e.Node?.Tag as TreeListNode; } };
+            view.AfterSelect += (s, e) => { if (!syncing) { focusMoved = e.Action == TreeViewAction.ByMouse; FocusedNode = e.Node?.Tag as TreeListNode; } };
             view.BeforeSelect += (s, e) =>
             {
                 if (syncing) return;
