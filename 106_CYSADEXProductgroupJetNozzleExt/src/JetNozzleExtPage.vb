@@ -149,9 +149,10 @@ Public Class JetNozzleExtPage
     Me.resultAcoustic.Name = Trans_Service.Translate("Acoustic result")
     Me.resultAcoustic.Location = New System.Drawing.Point(3, 3)
 
-    ' The page builds this control again on every order-code change, so the tables start empty.
-    _AcousticResultTableAxial.Reset()
-    _AcousticResultTableBranch.Reset()
+    ' The page builds this control again on every order-code change, so the tables start empty
+    ' (new tables: Mono's Reset leaves a table's default view, which the grids show, without rows).
+    _AcousticResultTableAxial = New DataTable
+    _AcousticResultTableBranch = New DataTable
     ' The first and last columns have blank headers of different length because a DataTable
     ' needs unique column names.
     _AcousticResultTableAxial.Columns.Add(" ")

@@ -88,6 +88,45 @@ Namespace JetNozzleExt
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The size chosen in the nozzle's option dialog (250 to 315) keeps the axial and branch
+        ''' acoustic tables filled with the pressure drop and sound power of the new size.
+        ''' </summary>
+        <Fact>
+        Public Sub ASizeChosenInItsDialog_KeepsTheAcousticTablesFilled()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TJN")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim chooser As New System.Windows.Forms.Timer With {.Interval = 100}
+                AddHandler chooser.Tick, Sub()
+                                             Dim dialog = System.Windows.Forms.Application.OpenForms.OfType(Of CYSADEX.Core.Forms.frmOptionStandard)().FirstOrDefault()
+                                             If dialog Is Nothing Then Return
+                                             chooser.Stop()
+                                             Dim radios = Descendants(dialog).OfType(Of DevExpress.XtraEditors.RadioGroup)().First(Function(r) Keys(r).Contains("315"))
+                                             radios.SelectedIndex = Keys(radios).IndexOf("315")
+                                             DirectCast(Descendants(dialog).Single(Function(c) c.Name = "pbtOK"), System.Windows.Forms.Button).PerformClick()
+                                         End Sub
+                chooser.Start()
+                Descendants(panel).OfType(Of DevExpress.XtraEditors.SimpleButton)().First(Function(b) b.Text = "250").PerformClick()
+                chooser.Dispose()
+
+                Assert.Equal("TJN/315/V", panel.DataObject.OrderCodePresentation)
+                For Each grid In Descendants(panel).OfType(Of DevExpress.XtraGrid.GridControl)().Where(Function(g) g.Name.StartsWith("GridAcousticResult"))
+                    Dim view = DirectCast(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                    Assert.Equal(2, view.RowCount)
+                    Assert.Equal("LWA", view.GetRowCellValue(1, view.Columns(0)))
+                Next
+            End Using
+        End Sub
+
+        Private Shared Function Keys(radios As DevExpress.XtraEditors.RadioGroup) As List(Of String)
+            Return radios.Properties.Items.Cast(Of DevExpress.XtraEditors.Controls.RadioGroupItem)().Select(Function(i) TryCast(i.Value, CYSADEX.Core.Model.IOC.ISignature)?.SignaturKey).ToList()
+        End Function
+
+        Private Shared Function Descendants(parent As System.Windows.Forms.Control) As IEnumerable(Of System.Windows.Forms.Control)
+            Return parent.Controls.Cast(Of System.Windows.Forms.Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+        End Function
     End Class
 
 End Namespace
