@@ -82,8 +82,8 @@ Namespace XAirControl
         ''' <summary>
         ''' A zone whose air terminal unit is chosen in its list (pressed, then the TVR picked)
         ''' lists the sizes of the generic TVR-Vari-2014 and goes on to its control: the selection
-        ''' is enabled again, and finishing adds the controller beside the zone module, which the
-        ''' project keeps when saved and opened again.
+        ''' is enabled again, the size picked in the list is the zone's controller, and finishing
+        ''' adds it beside the zone module, which the project keeps when saved and opened again.
         ''' </summary>
         <Fact>
         Public Sub AZoneChoosingTheTvr_ListsItsSizesAndGoesOnToItsControl()
@@ -104,6 +104,9 @@ Namespace XAirControl
                 list.SelectedIndex = list.FindStringExact("Variable volume flow controller TVR")
 
                 Assert.True(criteria.Controls.Find("cmbControl", True).Single().Enabled)
+                Dim sizes = DirectCast(DirectCast(wizard.Controls.Find("gridControlResultList", True).Single(), DevExpress.XtraGrid.GridControl).MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                Assert.Equal({"TVR/125-400/BC0/0-20000-m3/h", "TVR/160-400/BC0/0-20000-m3/h", "TVR/200-400/BC0/0-20000-m3/h", "TVR/250-400/BC0/0-20000-m3/h"}, Enumerable.Range(0, sizes.RowCount).Select(Function(r) sizes.GetRowCellDisplayText(r, sizes.VisibleColumns(0))))
+                sizes.FocusedRowHandle = 2
                 Dim zone = wizard.BindingData.Zones(0).MyDataBindingSupply
                 Assert.Equal("TVR-Vari-2014", zone.VolumeFlowControllersNew.Values.Single().GenericProductData.Business.Ordercode.Serie)
 

@@ -234,6 +234,9 @@ namespace CYSADEX.Presentation.Win.Views
             // when rows load.
             InitColumns();
 
+            // The source holds the rows themselves, not the view model the designer's "RowItems"
+            // member is read from.
+            gridControlResultList.DataMember = string.Empty;
             gridControlResultList.DataSource = _source;
             // Columns are sized after binding so widths fit the data. The designer's
             // BestFitUseErrorInfo also leaves room for error icons.
