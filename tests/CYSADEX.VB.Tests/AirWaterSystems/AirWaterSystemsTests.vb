@@ -223,6 +223,29 @@ Namespace AirWaterSystems
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The active chilled beam's air volume typed at the top of the range its page offers is air
+        ''' its nozzles take (at most 30 m/s), so the page shows its cooling capacities and water side.
+        ''' </summary>
+        <Fact>
+        Public Sub ActiveBeam_AirVolumeAtTheTopOfItsRange_ShowsTheWaterSide()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("AKV")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim data = Assert.IsType(Of AirWaterSystemsData)(panel.DataObject)
+                Dim typed = System.Math.Floor(data.AirVolumeFlow.MaxValue * 3.6)
+                Dim field = Descendants(panel).OfType(Of CYSADEX.Core.Forms.Controls.InputField)().First(Function(f) f.Titel = "V\Pr\")
+                Dim edit = Descendants(field).OfType(Of DevExpress.XtraEditors.TextEdit)().Single()
+                edit.Controls(0).Text = typed.ToString()
+                edit.DoValidate()
+
+                Assert.Equal(typed, data.AirVolumeFlow.Value * 3.6, 6)
+                Assert.True(CBool(data.ReportDataControl("showAirWaterSystemsPowerResults")))
+                Assert.True(ResultLabel(panel, "WaterCapacity_Cool").Visible)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
