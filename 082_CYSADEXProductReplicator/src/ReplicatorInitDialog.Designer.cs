@@ -49,6 +49,7 @@ namespace CYSADEX.ProductReplicator
             this.flpVolumeFlowValues.Name = "flpVolumeFlowValues";
             this.flpVolumeFlowValues.Size = new System.Drawing.Size(224, 28);
             this.flpVolumeFlowValues.TabIndex = 11;
+            this.flpVolumeFlowValues.WrapContents = false;
             // 
             // btnAddVolumeFlowItem
             // 

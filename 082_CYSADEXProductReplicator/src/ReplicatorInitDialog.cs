@@ -54,7 +54,7 @@ namespace CYSADEX.ProductReplicator
             InputValue = inputValue;
         }
 
-        public double InputValue { get; }
+        public double? InputValue { get; }
 
         public System.Collections.Generic.List<double?> InputValues { get; private set; }
 

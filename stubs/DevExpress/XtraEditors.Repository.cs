@@ -823,7 +823,8 @@ namespace DevExpress.XtraEditors.DXErrorProvider
             if (rule == null) { rules.Remove(control); return; }
             bool isNew = !rules.ContainsKey(control);
             rules[control] = rule;
-            if (isNew) control.Validating += (s, e) => { if (ValidationMode == ValidationMode.Auto && !Validate(control)) e.Cancel = true; };
+            // An editor left as it was shows its error but lets the focus go; a value typed in that fails keeps it.
+            if (isNew) control.Validating += (s, e) => { if (ValidationMode == ValidationMode.Auto && !Validate(control) && (!(control is BaseEdit edit) || edit.IsModified)) e.Cancel = true; };
         }
         public ValidationRule GetValidationRule(Control control) => rules.TryGetValue(control, out var r) ? r : null;
         public bool Validate()

@@ -297,8 +297,8 @@ namespace DevExpress.XtraEditors
         }
         protected TextBox TextBox => InnerControl as TextBox;
         public TextBox MaskBox => TextBox;
-        /// <summary>Text set in code is taken as typed: the editor parses it into its value.</summary>
-        public override string Text { get => base.Text; set { if (TextBox == null) base.Text = value; else TextBox.Text = value; } }
+        /// <summary>Text set in code is taken as typed: the editor parses it into its value, also when it shows that text already.</summary>
+        public override string Text { get => base.Text; set { if (TextBox == null) base.Text = value; else if (TextBox.Text != value) TextBox.Text = value; else SetEditValue(ParseText(value), false); } }
         protected internal override void OnPropertiesChanged()
         {
             if (TextBox != null)
@@ -973,6 +973,8 @@ namespace DevExpress.XtraEditors
         public IStyleController StyleController { get; set; }
         public BorderStyles ButtonStyle { get; set; }
         public SimpleButtonImageOptions ImageOptions { get; } = new SimpleButtonImageOptions();
+        /// <summary>Kept, not handed to the button: DevExpress draws the caption in the middle whatever the padding, where Mono's button drops a caption its padding leaves no room for.</summary>
+        public new Padding Padding { get; set; }
         public ImageLocation ImageLocation { get => ImageOptions.Location; set => ImageOptions.Location = value; }
         public bool AllowFocus { get => GetStyle(ControlStyles.Selectable); set { SetStyle(ControlStyles.Selectable, value); TabStop = value && TabStop; } }
         public bool AllowGlyphSkinning { get; set; }

@@ -72,6 +72,66 @@ Namespace ProductReplicator
         End Sub
 
         ''' <summary>
+        ''' On a splitter silencer MS-2014, as a user fills the dialog: a click in the limit's box, typed,
+        ''' then in three air volumes' rows, typed; the rows stand under each other, the
+        ''' buttons show their captions, and OK adds a position for each air volume typed.
+        ''' </summary>
+        <Fact>
+        Public Sub InsertSimilarItems_TakesTheLimitAndAirVolumesTypedInItsDialog()
+            Dim messages As New List(Of String)
+            Using form As New MainForm(), closer = Answering(messages)
+                form.Show()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim source = projects.CreateProductItem(projects.GetProjectItem().Id, Nothing, 1, New GenericProductData(ServiceLocator.Current.GetInstance(Of IProductFactory)().GetProduct(16010)))
+                Dim tree = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Application.Controls.ProjectTree.ProjectTree)().Single()
+                tree.DataSource = projects.GetProjectItem()
+                Dim explorer = tree.Controls.Find("tvwProject", True).OfType(Of ExplorerTree)().Single()
+                Dim entry = explorer.AdditionalMenuEntries(explorer.FindNode(Function(n) source.Id.Equals(n.Tag))).Single(Function(m) m.Caption = "Insert Similar Items")
+
+                Dim lefts As List(Of Integer) = Nothing, captions As List(Of Boolean) = Nothing
+                Using opener = OnDialog(Sub(dialog)
+                                            Dim rows = dialog.Controls.Find("flpVolumeFlowValues", True).Single().Controls.OfType(Of VolumeFlowInput)().Select(Function(r) DirectCast(r.Controls.Find("tePargetPropertyValue", True).Single(), TextEdit).MaskBox).ToList()
+                                            lefts = rows.Select(Function(r) r.PointToScreen(System.Drawing.Point.Empty).X).Distinct().ToList()
+                                            captions = {"btnOk", "btnCancel"}.Select(Function(b) ShowsText(dialog.Controls.Find(b, True).Single())).ToList()
+                                            ClickAndType(DirectCast(dialog.Controls.Find("txtValue", True).Single(), TextEdit).MaskBox, "35")
+                                            ClickAndType(rows(0), "1000")
+                                            ClickAndType(rows(1), "3600")
+                                            ClickAndType(rows(2), "8000")
+                                            DirectCast(dialog.Controls.Find("btnOk", True).Single(), SimpleButton).PerformClick()
+                                            If dialog.Visible Then dialog.Dispose()
+                                        End Sub)
+                    entry.GenerateClickEvent()
+                End Using
+
+                Assert.Single(lefts)
+                Assert.Equal({True, True}, captions)
+                Dim added = projects.GetProjectItem().Items.OfType(Of ProductItem)().Where(Function(i) i IsNot source).Select(Function(i) i.OrderCode)
+                Assert.Equal({"MS-F/900x600x1500/4x200/P", "MS-F/900x1500x1500/4x200/P", "MS-F/1200x900x1500/4x200/P"}, added)
+            End Using
+        End Sub
+
+        ''' <summary>A click in the box, as the mouse gives it, and the text typed into the field that then has the focus.</summary>
+        Private Shared Sub ClickAndType(box As Control, text As String)
+            Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            For Each msg In {&H201, &H202}
+                wndProc.Invoke(box, {Message.Create(box.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), New IntPtr(5 + (5 << 16)))})
+            Next
+            Focused(box.FindForm()).Text = text
+        End Sub
+
+        Private Shared Function Focused(parent As Control) As Control
+            Return parent.Controls.Cast(Of Control)().Select(Function(c) If(c.Focused, c, Focused(c))).FirstOrDefault(Function(c) c IsNot Nothing)
+        End Function
+
+        ''' <summary>Whether the control, drawn, shows dark pixels of a caption inside its border.</summary>
+        Private Shared Function ShowsText(control As Control) As Boolean
+            Using image As New System.Drawing.Bitmap(control.Width, control.Height)
+                control.DrawToBitmap(image, New System.Drawing.Rectangle(System.Drawing.Point.Empty, control.Size))
+                Return Enumerable.Range(4, control.Width - 8).Any(Function(x) Enumerable.Range(4, control.Height - 8).Any(Function(y) image.GetPixel(x, y).GetBrightness() < 0.3))
+            End Using
+        End Function
+
+        ''' <summary>
         ''' An air volume above the series' bounds: its row shows "Value is too large!", and OK answers
         ''' with the code's message and keeps the dialog open.
         ''' </summary>
