@@ -102,7 +102,7 @@ Public NotInheritable Class VdiGenerator
                         }.CreateVDIGeometrie(code)
 
                     Case Tools.Interchange.OrderCode.eProductGroupType.Axial_Wall_Fan_Flat_Wall,
-                                                                                               Tools.Interchange.OrderCode.eProductGroupType.Fan_DZQ
+                                                                                               Tools.Interchange.OrderCode.eProductGroupType.Fan_DZQ, Tools.Interchange.OrderCode.eProductGroupType.Silencers
 
                         result = New VDI_Part14(vdiSource).CreateVDIGeometrie(code, productData)
 

@@ -76,8 +76,9 @@ Namespace Start
             End Using
         End Sub
 
-        <Fact>
-        Public Sub TheServiceForm_GivesItsClientTheVdiGeometryOfAVolumeFlowController()
+        ' TVR 160, its default size: the casing of 158 mm over the spigots, 310 mm long; CS050/200x1000: the casing of 300 mm over its 50 mm lining, 1000 mm long.
+        <Theory, InlineData("TVR-Vari", "970;1;ZYLI;GEHAEUSE;0;0;0;0;79;310;"), InlineData("CS", "970;1;ZYLI;GEHAEUSE;0;0;0;0;150;1000;"), InlineData("MSA", "970;1;QUAD;GEHAEUSE;0;0;0;1500;1200;600;")>
+        Public Sub TheServiceForm_GivesItsClientTheVdiGeometryOfTheProduct(product As String, casing As String)
             Using form = CreateServiceForm(), exporter As New Timer With {.Interval = 200}
                 ' The page asks whether the opened position is to be kept: the client's user discards it.
                 AddHandler exporter.Tick, Sub()
@@ -92,11 +93,10 @@ Namespace Start
                 form.Show()
                 exporter.Start()
 
-                Dim result = DirectCast(form, Service.v1.ICysadexService).SelectProduct(IntPtr.Zero, "TVR-Vari")
+                Dim result = DirectCast(form, Service.v1.ICysadexService).SelectProduct(IntPtr.Zero, product)
 
                 Assert.Equal(ServiceResultState.Success, result.State)
-                ' TVR 160, its default size: the casing of 158 mm over the spigots, 310 mm long, from the records of its VDI file.
-                Assert.Contains("970;1;ZYLI;GEHAEUSE;0;0;0;0;79;310;", result.VDIGeoData)
+                Assert.Contains(casing, result.VDIGeoData)
             End Using
         End Sub
 
