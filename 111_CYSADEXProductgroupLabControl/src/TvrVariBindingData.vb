@@ -214,15 +214,15 @@ Public Class TvrVariBindingData
     End Sub
 
     ''' <summary>
-    ''' Writes the input, or DataValue when the input is NaN, and only if the option is Free and the
-    ''' value differs. The signature text goes through CDbl, so it must be empty or numeric; empty
-    ''' counts as NaN.
+    ''' Writes the input, or DataValue when the input is NaN, rounded to the whole numbers the
+    ''' option's range steps by, and only if the option is Free and the value differs. The signature
+    ''' text goes through CDbl, so it must be empty or numeric; empty counts as NaN.
     ''' </summary>
     Private Sub SetVolumeFlowAsCurrentSignatureValue(ByVal inpValue As Double,
                                                      ByVal DataValue As Double,
                                                      ByRef opt As Core.Model.OC.OrderCodeOption)
 
-        Dim val As Double = If(Double.IsNaN(inpValue), DataValue, inpValue)
+        Dim val As Double = Math.Round(If(Double.IsNaN(inpValue), DataValue, inpValue))
         Dim cursigval As String = opt.CurrentSignature.GetValue(Of String)()
         Dim cur As Double = If(cursigval = String.Empty, Double.NaN, CDbl(cursigval))
         ' Options in Rules state pass the part-level check above but are never overwritten here.

@@ -357,6 +357,9 @@ namespace DevExpress.XtraEditors.Repository
         public DefaultBoolean AllowNullInput { get; set; } = DefaultBoolean.Default;
         public HorzAlignment TextAlignment { get => Appearance.TextOptions.HAlignment; set => Appearance.TextOptions.HAlignment = value; }
         public override BaseEdit CreateEditor() => new TextEdit();
+        // A numeric mask marked as display format formats the value shown outside editing.
+        public override string GetDisplayText(object editValue) => Mask.UseMaskAsDisplayFormat && Mask.MaskType == MaskType.Numeric && Mask.EditMask != ""
+            ? GetDisplayText(new FormatInfo { FormatType = FormatType.Numeric, FormatString = Mask.EditMask, Format = Mask.Culture }, editValue) : base.GetDisplayText(editValue);
     }
     public class RepositoryItemMemoEdit : RepositoryItemTextEdit
     {

@@ -61,6 +61,23 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' Volume flows typed on the TVR page in m³/h reach the order code as whole l/s, the steps of
+        ''' the options' range: 300 m³/h gives 83 l/s.
+        ''' </summary>
+        <Fact>
+        Public Sub VolumeFlowsTypedOnTheTvrPage_ReachItsOrderCodeAsWholeNumbers()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Vari")
+                Dim data = Assert.IsType(Of LabControlData)(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject)
+                Dim input = form.Controls.Find("_InputVolumeFlow1", True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single()
+                input.TextInput.Text = "300"
+                input.TextInput.DoValidate()
+                Assert.StartsWith("TVR/160/BC0/E0/83/", data.OrderCodePresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A controller's volume-flow range (minimum from-to, maximum from-to, m³/h) follows its
         ''' size and its control component: the static compact controller (BP0) takes a higher
         ''' minimum than the dynamic one (BC0); a given maximum flow caps the minimum range and

@@ -61,6 +61,20 @@ Namespace MainWindow
             End Using
         End Sub
 
+        ''' <summary>A typed value is shown in its field with the field's precision: 500.4 m³/h shows as 500.</summary>
+        <Fact>
+        Public Sub ATypedValue_IsShownWithItsFieldsPrecision()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("AGS-2014")
+                Dim input = Descendants(form.Controls.Find("productPanel", True).Single()).OfType(Of GenericInput)().Single()
+                TypeValue(input, "Volume flow rate q", 500.4)
+                System.Windows.Forms.Application.DoEvents()
+                Dim view = Descendants(input).OfType(Of TechnicalPropertyView)().Single(Function(v) Descendants(v).Any(Function(c) c.Text = "Volume flow rate q"))
+                Assert.Equal("500", Descendants(view).OfType(Of TextEdit)().Single().Text)
+            End Using
+        End Sub
+
         ''' <summary>A width below the range shown beside the field is reported on the field.</summary>
         <Fact>
         Public Sub AValueBelowTheRange_IsReportedOnItsField()
