@@ -1384,7 +1384,7 @@ Public Class frmAirDiffusersOrderCode
                                 oOption(iOption) = CType(Control, ComboBoxEdit).SelectedText
                             End If
                         Else
-                            oOption(iOption) = CType(Control, ComboBoxEdit).SelectedText
+                            oOption(iOption) = CType(Control, ComboBoxEdit).Text
                         End If
                     End If
             End Select
@@ -1406,11 +1406,12 @@ Public Class frmAirDiffusersOrderCode
                         newespave = oOption(0)
                         ' A missing adjustment defaults to "B".
                         newespave &= "-" & If(oOption(1) Is Nothing, "B", oOption(1))
-                        newespave &= "/" & oOption(2)
-                        newespave &= "x" & oOption(3)
+                        ' The cover sheet's group is the second one, and its slot closes the code.
+                        newespave &= "/" & oOption(3)
                         newespave &= "x" & oOption(4)
                         newespave &= "x" & oOption(5)
-                        newespave &= "/" & oOption(6)
+                        newespave &= "x" & oOption(6)
+                        newespave &= "/" & oOption(2)
                     Case Else
                         ' Empty and Nothing slots are dropped, so unused groups add no "-".
                         newespave = String.Join("-", oOption.Where(Function(p) Not p Is Nothing AndAlso p.Length > 0))

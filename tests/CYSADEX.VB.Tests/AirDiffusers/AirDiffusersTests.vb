@@ -263,6 +263,27 @@ Namespace AirDiffusers
         End Sub
 
         ''' <summary>
+        ''' 900 mm typed as the active length in the VSD35's front dialog, then OK, gives the centred
+        ''' shorter front in the position's order code.
+        ''' </summary>
+        <Fact>
+        Public Sub Vsd35_ActiveLengthTypedInTheFrontDialogShortensTheFront()
+            Using form As New MainForm()
+                Dim data = OpenSeries(form, "VSD35")
+                Choose(form.Controls.Find("productPanel", True).Single(), "decrease",
+                       Sub(dialog)
+                           Dim active = AllControls(dialog).OfType(Of DevExpress.XtraEditors.ComboBoxEdit)().First(Function(c) c.Enabled AndAlso c.Text = "1050")
+                           active.Focus()
+                           For Each typed In {"9", "90", "900"}
+                               active.Text = typed
+                           Next
+                           DirectCast(AllControls(dialog).Single(Function(c) c.Name = "pbtOK"), Control).Focus()
+                       End Sub)
+                Assert.Equal("VSD35-1/1050x123x158/0/0/0/E6-C-0/HR/0/C/1050x900x75x75/0", data.AirDiffusersOrdercode.ToString())
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The VSD35's series dialog opens with its version chosen (with plenum box), and 3 slots
         ''' chosen there compute the page; its surface button opens the surface dialog on the
         ''' anodised finish.
