@@ -505,7 +505,7 @@ namespace DevExpress.XtraEditors
         {
             var c = new ComboBox { DropDownStyle = ComboBoxStyle.DropDown, FlatStyle = FlatStyle.Flat };
             c.SelectedIndexChanged += (s, e) => { if (!Updating) SetEditValue(c.SelectedIndex < 0 ? null : ItemValue(c.SelectedIndex), true); };
-            c.TextUpdate += (s, e) => { if (!Updating && !PopupItem.ReadOnly && c.DropDownStyle == ComboBoxStyle.DropDown) SetEditValue(ParseText(c.Text), true); };
+            c.TextUpdate += (s, e) => { if (!Updating && !PopupItem.ReadOnly && c.DropDownStyle == ComboBoxStyle.DropDown) { typed = true; try { SetEditValue(ParseText(c.Text), true); } finally { typed = false; } } };
             c.TextChanged += (s, e) => OnTextChanged(e);
             // A read-only editor shows its value, takes no typed keys and opens no list.
             c.KeyPress += (s, e) => { if (PopupItem.ReadOnly) e.Handled = true; };
@@ -517,11 +517,13 @@ namespace DevExpress.XtraEditors
         }
         // The index last reported: a new value at another index, chosen or set by code, reports
         // its index, as DevExpress does; a value set while the properties initialise does not.
+        // Text typed in the box changes the value and its index but selects no item: that is not reported.
         int reportedIndex = -1;
+        bool typed;
         protected override void OnEditValueChanged()
         {
             base.OnEditValueChanged();
-            if (IndexOf(EditValue) != reportedIndex) OnSelectedIndexChanged();
+            if (IndexOf(EditValue) != reportedIndex) { if (typed) reportedIndex = IndexOf(EditValue); else OnSelectedIndexChanged(); }
         }
         protected virtual void OnSelectedIndexChanged()
         {
