@@ -140,6 +140,7 @@ namespace CYSADEX.ProductReplicator
             // 
             this.pnlButtons.Controls.Add(this.tableLayoutPanel1);
             this.pnlButtons.Controls.Add(this.btnAddVolumeFlowItem);
+            this.pnlButtons.CausesValidation = false;
             this.pnlButtons.Dock = System.Windows.Forms.DockStyle.Bottom;
             this.pnlButtons.Location = new System.Drawing.Point(0, 145);
             this.pnlButtons.Name = "pnlButtons";
@@ -150,6 +151,7 @@ namespace CYSADEX.ProductReplicator
             // 
             // tableLayoutPanel1
             // 
+            this.tableLayoutPanel1.CausesValidation = false;
             this.tableLayoutPanel1.ColumnCount = 2;
             this.tableLayoutPanel1.ColumnStyles.Add(new System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50F));
             this.tableLayoutPanel1.ColumnStyles.Add(new System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50F));

@@ -1160,11 +1160,14 @@ namespace DevExpress.XtraEditors
         /// <summary>
         /// Mono leaves ContainerControl.Validate unimplemented (it reports success). As .NET does,
         /// the control that holds the focus, and its containers, raise Validating; a cancelled
-        /// validation fails.
+        /// validation fails. Where the focus went to a control that causes no validation (a
+        /// dialog's OK), the control left unvalidated is the one validated, kept by Mono in its
+        /// pending validation chain.
         /// </summary>
         public new bool Validate()
         {
-            Control control = this;
+            var pending = typeof(ContainerControl).GetField("pending_validation_chain", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)?.GetValue(this) as System.Collections.ArrayList;
+            Control control = pending != null && pending.Count > 0 ? (Control)pending[0] : this;
             while (control is ContainerControl container && container.ActiveControl != null) control = container.ActiveControl;
             var onValidating = typeof(Control).GetMethod("OnValidating", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
             for (; control != null && control != this; control = control.Parent)

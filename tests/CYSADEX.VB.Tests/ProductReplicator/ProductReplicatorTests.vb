@@ -112,11 +112,15 @@ Namespace ProductReplicator
 
         ''' <summary>A click in the box, as the mouse gives it, and the text typed into the field that then has the focus.</summary>
         Private Shared Sub ClickAndType(box As Control, text As String)
+            Click(box)
+            Focused(box.FindForm()).Text = text
+        End Sub
+
+        Private Shared Sub Click(box As Control)
             Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
             For Each msg In {&H201, &H202}
                 wndProc.Invoke(box, {Message.Create(box.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), New IntPtr(5 + (5 << 16)))})
             Next
-            Focused(box.FindForm()).Text = text
         End Sub
 
         Private Shared Function Focused(parent As Control) As Control
@@ -134,6 +138,7 @@ Namespace ProductReplicator
         ''' <summary>
         ''' An air volume above the series' bounds: its row shows "Value is too large!", and OK answers
         ''' with the code's message and keeps the dialog open.
+        ''' The values are typed as a user does, and OK is clicked with the mouse.
         ''' </summary>
         <Fact>
         Public Sub AnAirVolumeOutsideTheBounds_IsRefusedInTheDialog()
@@ -146,7 +151,11 @@ Namespace ProductReplicator
                 Dim messages As New List(Of String)
                 Using dialog As New ReplicatorInitDialog(replicator.TechnicalProperty, bounds.Item1, bounds.Item2, New List(Of Integer) From {2, 3}), closer = Answering(messages)
                     dialog.Show()
-                    Fill(dialog, "35", 300, 30000)
+                    Dim boxes = dialog.Controls.Find("flpVolumeFlowValues", True).Single().Controls.OfType(Of VolumeFlowInput)().Select(Function(r) DirectCast(r.Controls.Find("tePargetPropertyValue", True).Single(), TextEdit).MaskBox).ToList()
+                    ClickAndType(DirectCast(dialog.Controls.Find("txtValue", True).Single(), TextEdit).MaskBox, "35")
+                    ClickAndType(boxes(0), "300")
+                    ClickAndType(boxes(1), "30000")
+                    Click(dialog.Controls.Find("btnOk", True).Single())
 
                     Assert.Equal({"Item could not be inserted (volume flow lower or upper bound infringement)"}, messages)
                     Assert.True(dialog.Visible)
