@@ -1249,16 +1249,6 @@ Partial Public Class InputControl
     End Sub
 
     ''' <summary>
-    ''' Focus given to the field goes on to the control it remembers as active. A validation that
-    ''' failed elsewhere may leave a control outside the field there; the field's editor takes the
-    ''' focus instead.
-    ''' </summary>
-    Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
-        Const WM_SETFOCUS = &H7
-        If m.Msg = WM_SETFOCUS AndAlso ActiveControl IsNot Nothing AndAlso Not Contains(ActiveControl) Then ActiveControl = TextInput Else MyBase.WndProc(m)
-    End Sub
-
-    ''' <summary>
     ''' The control's Validated event is raised from TextInputBox_Validated through
     ''' MyBase.OnValidated instead, after the new value has been stored.
     ''' </summary>

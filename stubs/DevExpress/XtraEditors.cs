@@ -1147,6 +1147,19 @@ namespace DevExpress.XtraEditors
     {
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
+        /// <summary>
+        /// Where a field of the control was to be entered while a field outside it kept a value
+        /// that failed validation, Mono keeps that outside field as the control's active control;
+        /// focus given to the control later goes on to it and throws "Cannot activate invisible or
+        /// disabled control". As in .NET, the control keeps no active control outside itself.
+        /// </summary>
+        protected override void WndProc(ref Message m)
+        {
+            const int WM_SETFOCUS = 0x7;
+            if (m.Msg == WM_SETFOCUS && ActiveControl != null && !Contains(ActiveControl))
+                typeof(ContainerControl).GetField("active_control", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)?.SetValue(this, null);
+            base.WndProc(ref m);
+        }
     }
     public class XtraForm : Form
     {

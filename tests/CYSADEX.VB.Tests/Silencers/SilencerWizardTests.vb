@@ -179,6 +179,35 @@ Namespace Silencers
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The aerodynamic panel from the keyboard: 999999 m³/h left with Tab is refused and keeps
+        ''' the focus; 1800 typed over it and Tab go on to the width of the size panel, and nothing
+        ''' reaches the error report ("Cannot activate invisible or disabled control").
+        ''' </summary>
+        <Fact>
+        Public Sub AVolumeFlowRefusedAndTypedAgain_IsLeftWithTab()
+            Dim errors As New List(Of Exception)
+            Dim report As Threading.ThreadExceptionEventHandler = Sub(sender, e) errors.Add(e.Exception)
+            AddHandler System.Windows.Forms.Application.ThreadException, report
+            Try
+                Using form As New MainForm()
+                    Dim wizard = OpenWizard(form)
+                    Dim box = Function(name As String) wizard.Controls.Find(name, True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single().TextInput.Controls.OfType(Of ComboBox)().Single()
+                    Dim volumeFlow = box("InputVolumeflow")
+                    Assert.True(volumeFlow.Focus())
+                    For Each typed In {"999999", "1800"}
+                        volumeFlow.Text = typed
+                        GetType(Control).GetMethod("ProcessDialogKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(volumeFlow, {Keys.Tab})
+                        System.Windows.Forms.Application.DoEvents()
+                    Next
+                    Assert.True(box("InputWidth").Focused)
+                    Assert.Empty(errors)
+                End Using
+            Finally
+                RemoveHandler System.Windows.Forms.Application.ThreadException, report
+            End Try
+        End Sub
+
         ''' <summary>Wizards > Attenuators Wizard, as the user opens it.</summary>
         Private Shared Function OpenWizard(form As MainForm) As SilencerWizardPanel
             form.Show()
