@@ -152,6 +152,23 @@ Namespace XCube
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The efficiency tab of the default unit (R1300 at 1300 m³/h) classes the air velocity it
+        ''' shows: 1.7 m/s lies in EN 13053's V2 (1.6 to 1.8 m/s).
+        ''' </summary>
+        <Fact>
+        Public Sub EfficiencyTab_ClassesTheAirVelocityItShows()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+
+                Dim grid = form.Controls.Find("gridResultProperties", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single()
+                Dim rows = DirectCast(grid.DataSource, System.Data.DataTable).Rows.Cast(Of System.Data.DataRow)().ToDictionary(Function(r) CStr(r(0)), Function(r) CStr(r(1)))
+                Assert.Equal("1.7 m/s", rows("Air velocity"))
+                Assert.Equal("V2", rows("Class V"))
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
