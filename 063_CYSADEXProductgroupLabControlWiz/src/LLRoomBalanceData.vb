@@ -1065,7 +1065,7 @@ Public Class LLRoomBalanceData
                     ' codes. TempOrdercode uses the unmodified presentation for the price lookup,
                     ' while Ordercode shows the current one.
                     Dim tData = tProjectService.GetDataById(Of IData)(device.Id)
-                    If tData.PlugInName = "GENERIC_ADAPTER" Then
+                    If device.OrderCode.PlugInName = "GENERIC_ADAPTER" Then
                         Dim tProduct As Business.Product.Objects.IProduct = Nothing
                         Dim tGenData = CType(tData, GenericProductData)
                         If Not IsNothing(tGenData) Then

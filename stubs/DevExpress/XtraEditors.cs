@@ -568,7 +568,8 @@ namespace DevExpress.XtraEditors
             if (Combo.Items.Count != ItemCount) RefillItems();
             int i = IndexOf(EditValue);
             Combo.SelectedIndex = i;
-            if (i < 0 && Combo.DropDownStyle == ComboBoxStyle.DropDown) Combo.Text = GetDisplayText();
+            // The text being typed stays as typed; its display format shows once the value is set again.
+            if (i < 0 && Combo.DropDownStyle == ComboBoxStyle.DropDown && !typed) Combo.Text = GetDisplayText();
         }
         public int SelectedIndex
         {

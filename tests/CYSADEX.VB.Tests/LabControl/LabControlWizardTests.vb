@@ -69,6 +69,66 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' The room size typed key by key into its field, 2 then 5, stands as typed and is the
+        ''' room's size once the field is left.
+        ''' </summary>
+        <Fact>
+        Public Sub TheRoomSize_TypedKeyByKey_StandsAsTyped()
+            Using form As New MainForm()
+                Dim roomSize = DirectCast(OpenWizard(form).Controls.Find("inpRoomSize", True).Single(), CYSADEX.Core.Forms.InputControl)
+                roomSize.TextInput.Focus()
+                Dim combo = roomSize.TextInput.Controls.OfType(Of ComboBox)().Single()
+                For Each key In "25"
+                    For Each sent In {Message.Create(combo.Handle, &H100, New IntPtr(Keys.D0 + AscW(key) - AscW("0"c)), IntPtr.Zero), Message.Create(combo.Handle, &H102, New IntPtr(AscW(key)), IntPtr.Zero)}
+                        If Not combo.PreProcessMessage(sent) Then combo.WindowTarget.OnMessage(sent)
+                    Next
+                Next
+                Assert.Equal("25", roomSize.TextInput.Text)
+                roomSize.TextInput.DoValidate()
+                Assert.Equal(25.0, roomSize.InternalValue)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A fume cupboard typed into its tab, 100 to 400 m³/h with standby 150 and emergency 400,
+        ''' lists the controller that takes it; a standby typed below its range, 80, lists none;
+        ''' typed back, the controller is picked again, and the room balance lists the device with
+        ''' it before the room is added.
+        ''' </summary>
+        <Fact>
+        Public Sub AFumeCupboardTypedIn_ListsItsController_AndTheRoomBalanceTakesIt()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim typeInto = Sub(parent As Control, field As String, value As String)
+                                   Dim input = DirectCast(parent.Controls.Find(field, True).Single(), CYSADEX.Core.Forms.InputControl).TextInput
+                                   input.Text = value
+                                   input.DoValidate()
+                               End Sub
+                Dim shortDescription = DirectCast(wizard.Controls.Find("txeShortDescription", True).Single(), TextEdit)
+                shortDescription.Controls(0).Text = "Lab 9"
+                shortDescription.DoValidate()
+                typeInto(wizard, "inpRoomSize", "40")
+                Dim tabs = DirectCast(wizard.Controls.Find("XtraTabControl1", True).Single(), DevExpress.XtraTab.XtraTabControl)
+                Dim page = DirectCast(wizard.Controls.Find("tpFumeCupboard", True).Single(), DevExpress.XtraTab.XtraTabPage)
+                tabs.SelectedTabPage = page
+                DirectCast(page.Controls.Find("cmdNewFumeCupboard", True).Single(), SimpleButton).PerformClick()
+                For Each entry In {"inpVolumeflow1=100", "inpVolumeflow2=400", "inpVolumeflowStandby=150", "inpVolumeflowEmerge=400"}
+                    typeInto(page, entry.Split("="c)(0), entry.Split("="c)(1))
+                Next
+                Dim view = DirectCast(DirectCast(page.Controls.Find("gridVolumeflowControllers", True).Single(), DevExpress.XtraGrid.GridControl).MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                Assert.Equal(1, view.RowCount)
+                typeInto(page, "inpVolumeflowStandby", "80")
+                Assert.Equal(0, view.RowCount)
+                typeInto(page, "inpVolumeflowStandby", "150")
+                Dim device = wizard.WizardData.FumeCupboards.Single()
+                Assert.Equal("TVLK-Lab-2014", device.OrderCode.Serie)
+
+                Dim balance As New LLRoomBalanceData(wizard.WizardData)
+                Assert.Contains(device.Name, balance.ListDetailsTables.SelectMany(Function(t) t.Rows.Cast(Of DataRow)()).Select(Function(r) CStr(r("Name"))))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A room with a fume cupboard and a variable supply and extract controller: a room
         ''' without its short description is refused with its message, each controller's result
         ''' list offers the sizes that take its volume flows, the room balance sets the sum of the
