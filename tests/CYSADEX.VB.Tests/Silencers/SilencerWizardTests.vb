@@ -179,6 +179,23 @@ Namespace Silencers
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The circular type's nominal size field lists the sizes up to 400 mm; left as the user
+        ''' leaves it (Tab from the volume flow goes there), Recalculate lists the sizes again.
+        ''' </summary>
+        <Fact>
+        Public Sub TheCircularSizeField_ListsTheNominalSizes_AndRecalculatesWhenLeft()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim grid = Descendants(wizard).OfType(Of ResultGridPanel)().Single()
+                DirectCast(grid.Controls.Find("cbType", True).Single(), ComboBoxEdit).SelectedIndex = 1
+                Dim size = Descendants(Descendants(wizard).OfType(Of Dimension4CircularPanel)().Single()).OfType(Of CYSADEX.Core.Forms.Controls.InputField)().Single(Function(f) f.ValidItems.Contains(0.4))
+                Descendants(size).OfType(Of ComboBoxEdit)().Single().DoValidate()
+                DirectCast(wizard.Controls.Find("cmdCalculateNew", True).Single(), SimpleButton).PerformClick()
+                Assert.Contains("CF-A/100x1000", grid.ResultsTable.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Ordercode"))))
+            End Using
+        End Sub
+
         ''' <summary>Wizards > Attenuators Wizard, as the user opens it.</summary>
         Private Shared Function OpenWizard(form As MainForm) As SilencerWizardPanel
             form.Show()
