@@ -129,10 +129,11 @@ namespace DevExpress.Data
             try { list = System.Windows.Forms.ListBindingHelper.GetList(dataSource, dataMember ?? ""); }
             catch (ArgumentException) { return PropertyDescriptorCollection.Empty; }
             if (list is ITypedList typed) return typed.GetItemProperties(null);
-            if (list is IList l && l.Count > 0 && l[0] != null) return TypeDescriptor.GetProperties(l[0]);
             var t = list?.GetType();
             var item = t == null ? null : t.IsArray ? t.GetElementType() : t.GetInterfaces().Concat(new[] { t }).Where(i => i.IsGenericType && i.GetGenericTypeDefinition() == typeof(IEnumerable<>)).Select(i => i.GetGenericArguments()[0]).FirstOrDefault();
             if (dataSource is Type type) item = type;
+            // A typed list gives its item type's properties, an untyped one its first item's, as .NET's list binding does.
+            if ((item == null || item == typeof(object)) && list is IList l && l.Count > 0 && l[0] != null) return TypeDescriptor.GetProperties(l[0]);
             return item == null ? PropertyDescriptorCollection.Empty : TypeDescriptor.GetProperties(item);
         }
     }

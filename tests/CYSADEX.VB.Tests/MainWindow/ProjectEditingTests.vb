@@ -113,6 +113,30 @@ Namespace MainWindow
         End Sub
 
         ''' <summary>
+        ''' View > BOM of a position with an accessory below it, an item of another kind: each has
+        ''' its row.
+        ''' </summary>
+        <Fact>
+        Public Sub PartsList_ListsAPositionAndTheSubItemBelowIt()
+            Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Using form As New MainForm()
+                form.Show()
+                Dim factory = ServiceLocator.Current.GetInstance(Of IProductFactory)()
+                Dim item = projectService.CreateProductItem(projectService.GetProjectItem().Id, "Entrance", 1, New GenericProductData(factory.GetProduct(5)))
+                projectService.CreateSubItem(item.Id, "Panel", 1, New GenericProductData(factory.GetProduct(5)))
+                Dim names As New List(Of String)
+                WhenOpen("PartsListForm", Sub(list)
+                                              Dim grid = list.Controls.Find("grdData", True).Single().Controls.OfType(Of DataGridView)().Single()
+                                              names.AddRange(grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).FormattedValue)))
+                                              list.Close()
+                                          End Sub)
+                Click(form, "mnuViewPartList")
+
+                Assert.Equal({"Entrance", "Panel"}, names)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A key pressed on the control that holds the focus, the control or the editor open in it:
         ''' its key-down message and the character it types, each through the control's key handling
         ''' first, as the message loop hands them on.
