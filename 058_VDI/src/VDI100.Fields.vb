@@ -187,6 +187,13 @@ Partial Public Class VDI100
     End Class
 
     Partial Public Class VDI110
+        ''' <summary>The sheet number in that format ("00": 05), which the names of the record files beside the .110 file begin with.</summary>
+        Default Public ReadOnly Property Item(format As String) As String
+            Get
+                Return Blatt(format)
+            End Get
+        End Property
+
         ''' <summary>The 700 record of that index, which holds the 730 records.</summary>
         Public ReadOnly Property V730(index As Integer) As VDI700
             Get

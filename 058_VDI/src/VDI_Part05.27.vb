@@ -18,7 +18,7 @@ Partial Public Class VDI_Part05
         Dim result As Integer = -1
         ' Record type 160 reads vars(1), so the first order-code part needs at least two
         ' hyphen-separated segments.
-        Dim vars As String() = ordercode.Part(eOrderCodePart.First).Split("-")
+        Dim vars As String() = ordercode.Part(eOrderCodePart.Serie).Split("-")
 
         ' The loop body runs once; Exit Do is reached on every path.
         Do
@@ -45,12 +45,12 @@ Partial Public Class VDI_Part05
                     ' The size key rebuilds the second order-code part with spaces around the "x",
                     ' so "30x40" becomes "30 x 40". A part without "x" makes Split return one
                     ' item, and (1) then throws IndexOutOfRangeException.
-                    Dim DK As String = $"{ordercode.Part(eOrderCodePart.Second).Split("x")(0)} x {ordercode.Part(eOrderCodePart.Second).Split("x")(1)}"
+                    Dim DK As String = $"{ordercode.Part(eOrderCodePart.Size).Split("x")(0)} x {ordercode.Part(eOrderCodePart.Size).Split("x")(1)}"
                     Dim V700_mm As VDI100.VDI700
                     ' Any followed by First means that when several size entries share a DK, the
                     ' first one in V700 wins. With no match, the index stays -1.
-                    If V110.V700.Any(Function(x) x.DK = DK) Then
-                        V700_mm = V110.V700.First(Function(x) x.DK = DK)
+                    If V110.V700.Any(Function(x) x?.DK = DK) Then
+                        V700_mm = V110.V700.First(Function(x) x?.DK = DK)
                     Else
                         V700_mm = Nothing
                     End If

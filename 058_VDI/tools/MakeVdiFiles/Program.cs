@@ -20,7 +20,7 @@ namespace VDI.MakeVdiFiles
             {
                 var target = arg.Split('|')[0];
                 var source = arg.Split('|')[1];
-                var sheet = Path.GetFileName(source).Split('-')[0];
+                var sheet = int.Parse(Path.GetFileName(source).Split('-')[0]).ToString(); // the sheet's number: "05-..." is sheet 5
                 VDI100 product = null;
                 foreach (var line in File.ReadAllLines(source, Encoding.GetEncoding(1252)).Where(l => l.Trim().Length > 0))
                 {
