@@ -241,6 +241,31 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' On TVR-Lab's Accessories tab, after the control function's dialog closed, the control panel
+        ''' BE-SEG-02 pressed with the mouse takes the focus, so Space checks it.
+        ''' </summary>
+        <Fact>
+        Public Sub TvrLab_AControlPanelPressedAfterAnOptionDialog_TakesTheFocus_AndIsCheckedWithSpace()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Lab")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim data = Assert.IsType(Of LabControlData)(panel.DataObject)
+                Dim tabs = Descendants(panel).OfType(Of DevExpress.XtraTab.XtraTabControl)().First(Function(t) t.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Any(Function(p) p.Text = "Accessories"))
+                tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Text = "Accessories")
+                ChooseInOptionDialog(panel, "FH-VS", "FH-VS")
+
+                Dim bar = Descendants(panel).OfType(Of DevExpress.XtraNavBar.NavBarControl)().Single()
+                Dim beSeg02 = Descendants(bar).OfType(Of Label)().Single(Function(l) l.Text = "ControllerBeSeg02")
+                GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(beSeg02, {Message.Create(beSeg02.Handle, &H201, New IntPtr(1), New IntPtr(&H50005))})
+                Dim focused = Descendants(bar).Single(Function(c) c.Focused)
+                GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(focused, {New KeyEventArgs(Keys.Space)})
+
+                Assert.Equal("BE-SEG-02", data.ControlPanelOrdercode.CurrentPresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' TVR's order-code buttons open option dialogs that offer the part's options: the control
         ''' component's dialog offers the static controller BP0, and choosing it changes the order code.
         ''' </summary>
