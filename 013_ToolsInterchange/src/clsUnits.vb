@@ -479,6 +479,7 @@ Imports CYSADEX.Core.Extensions
         eDb = SoundPowerLevel
         PercentRH = Percent
         VolumenfluidExternVER = WaterVolumeflow
+        DecibelB = Decibel
     End Enum
 
 #End Region

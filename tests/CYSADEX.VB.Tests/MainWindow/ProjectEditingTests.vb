@@ -137,6 +137,28 @@ Namespace MainWindow
         End Sub
 
         ''' <summary>
+        ''' View > BOM of a circular silencer CS opened from the product tree: its octave columns
+        ''' carry the unit of their attenuation in dB.
+        ''' </summary>
+        <Fact>
+        Public Sub PartsList_ListsASilencerWithItsAttenuationColumns()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of CYSADEX.Application.Controls.ProductTree.ProductTree)().Single().ActivateNode("CS")
+                Dim silencer = DirectCast(form.Controls.Find("productPanel", True).OfType(Of CYSADEX.Core.Forms.Controls.ContentPanels.ProductPanel)().Single().DataObject, IProductData)
+                ServiceLocator.Current.GetInstance(Of IProjectService)().CreateProductItem(ServiceLocator.Current.GetInstance(Of IProjectService)().GetProjectItem().Id, "Supply duct", 1, silencer)
+                Dim columns As New List(Of String)
+                WhenOpen("PartsListForm", Sub(list)
+                                              columns.AddRange(list.Controls.Find("grdData", True).Single().Controls.OfType(Of DataGridView)().Single().Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.HeaderText))
+                                              list.Close()
+                                          End Sub)
+                Click(form, "mnuViewPartList")
+
+                Assert.Contains(columns, Function(c) c.StartsWith("De63") AndAlso c.Contains("[dB]"))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A key pressed on the control that holds the focus, the control or the editor open in it:
         ''' its key-down message and the character it types, each through the control's key handling
         ''' first, as the message loop hands them on.
