@@ -209,8 +209,9 @@ Namespace Silencers
         End Sub
 
         ''' <summary>
-        ''' The circular type's nominal size field lists the sizes up to 400 mm; left as the user
-        ''' leaves it (Tab from the volume flow goes there), Recalculate lists the sizes again.
+        ''' The circular type's nominal size field lists the sizes of each material (up to 400 mm,
+        ''' galvanised up to 800 mm) with its maximum shown; left as the user leaves it (Tab from
+        ''' the volume flow goes there), Recalculate lists the sizes again.
         ''' </summary>
         <Fact>
         Public Sub TheCircularSizeField_ListsTheNominalSizes_AndRecalculatesWhenLeft()
@@ -218,10 +219,14 @@ Namespace Silencers
                 Dim wizard = OpenWizard(form)
                 Dim grid = Descendants(wizard).OfType(Of ResultGridPanel)().Single()
                 DirectCast(grid.Controls.Find("cbType", True).Single(), ComboBoxEdit).SelectedIndex = 1
-                Dim size = Descendants(Descendants(wizard).OfType(Of Dimension4CircularPanel)().Single()).OfType(Of CYSADEX.Core.Forms.Controls.InputField)().Single(Function(f) f.ValidItems.Contains(0.4))
-                Descendants(size).OfType(Of ComboBoxEdit)().Single().DoValidate()
-                DirectCast(wizard.Controls.Find("cmdCalculateNew", True).Single(), SimpleButton).PerformClick()
-                Assert.Contains("CF-A/100x1000", grid.ResultsTable.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Ordercode"))))
+                Dim casing = DirectCast(grid.Controls.Find("cbCasing", True).Single(), ComboBoxEdit)
+                For Each material In {"Aluminium|CF-A/100x1000", "Galvanised|CA-50/100x1000-GA", "Plastic|CAK-50/100x1500"}
+                    casing.SelectedIndex = casing.Properties.Items.IndexOf(material.Split("|"c)(0))
+                    Dim size = Descendants(Descendants(wizard).OfType(Of Dimension4CircularPanel)().Single()).OfType(Of CYSADEX.Core.Forms.Controls.InputField)().Single(Function(f) f.ValidItems.Contains(0.4))
+                    Descendants(size).OfType(Of ComboBoxEdit)().Single().DoValidate()
+                    DirectCast(wizard.Controls.Find("cmdCalculateNew", True).Single(), SimpleButton).PerformClick()
+                    Assert.Contains(material.Split("|"c)(1), grid.ResultsTable.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Ordercode"))))
+                Next
             End Using
         End Sub
 
