@@ -200,7 +200,7 @@ Partial Public Class VDI_Part05
                 ' The first V700 entry with the same Sequence wins. With no match the index stays
                 ' -1.
                 Dim v700 As VDI100.VDI700 = _
-                    V110.V700.FirstOrDefault(Function(itm) itm.Sequence = Sequence)
+                    V110.V700.FirstOrDefault(Function(itm) itm?.Sequence = Sequence)
 
                 If v700.IsNothing Then Exit Select
                 _INDEX = v700.Index

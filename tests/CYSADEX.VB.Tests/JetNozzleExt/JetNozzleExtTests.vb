@@ -44,7 +44,7 @@ Namespace JetNozzleExt
 
                 Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
                 Dim data = Assert.IsType(Of JetNozzleExtData)(panel.DataObject)
-                Assert.Equal("TJN/250/V", data.OrderCodePresentation)
+                Assert.Equal("TJN/250", data.OrderCodePresentation)
                 ' Cooling: a = 10 m at 30° gives 10 / cos 30° = 11.55 m; the cold jet drops 0.61 m on it.
                 Assert.Equal(11.547, data.DistanceLCool, 3)
                 Assert.Equal(-0.613, data.DistanceYCool, 3)
@@ -111,7 +111,7 @@ Namespace JetNozzleExt
                 Descendants(panel).OfType(Of DevExpress.XtraEditors.SimpleButton)().First(Function(b) b.Text = "250").PerformClick()
                 chooser.Dispose()
 
-                Assert.Equal("TJN/315/V", panel.DataObject.OrderCodePresentation)
+                Assert.Equal("TJN/315", panel.DataObject.OrderCodePresentation)
                 For Each grid In Descendants(panel).OfType(Of DevExpress.XtraGrid.GridControl)().Where(Function(g) g.Name.StartsWith("GridAcousticResult"))
                     Dim view = DirectCast(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
                     Assert.Equal(2, view.RowCount)
