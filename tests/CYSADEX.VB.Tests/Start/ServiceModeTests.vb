@@ -29,6 +29,8 @@ Namespace Start
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
             Bootstrapper.Run()
+            ' Each series opens on its default variant, not on one another test left in the providers' cache.
+            CYSADEX.Core.Caching.CacheFactory.GetCacheManager("cacheManager")?.Flush()
             Dim service = ServiceLocator.Current.GetInstance(Of IEnvironmentService)()
             service.IsRunningAsService = True
             service.ServicePipeExtension = Guid.NewGuid().ToString("N")
