@@ -204,7 +204,7 @@ Public Enum eOrderCodePart
     Sockel = 141
     specialWidthHeight = 142
     Specification = 143
-    SteuerdatenRU = 144
+    SteuerdatenRU = Serie
     Style = 145
     SurfaceOptions = 146
     SystemVentilation = 147

@@ -239,7 +239,7 @@ Partial Public Class VDI_Part35
         Dim RAL As String = String.Empty
 
         ' The ordercode must already be an OrdercodeAdapter, otherwise CType throws
-        ' InvalidCastException. The steel variants wrap it in a new adapter instead.
+        ' InvalidCastException. The JZ-ST and HL variants wrap it in a new adapter instead.
         Dim pkg As Tools.OrderCode.OrdercodeAdapter = CType(ordercode, Tools.OrderCode.OrdercodeAdapter)
         ' RAL 
         If pkg.NewOrdercode.GetPart(5).CurrentPresentation.StartsWith("P1-RAL") Then
@@ -405,7 +405,7 @@ Partial Public Class VDI_Part35
     Private Function Vars_JZ_ST_LL(V110 As VDI110, ordercode As Interchange.OrderCode.IOrdercodeBase) As Dictionary(Of String, String)
 
         Dim RAL As String = String.Empty
-        Dim pkg As New Tools.OrderCode.OrdercodeAdapter(ordercode)
+        Dim pkg As Tools.OrderCode.OrdercodeAdapter = CType(ordercode, Tools.OrderCode.OrdercodeAdapter)
         ' RAL 
         If pkg.NewOrdercode.GetPart(5).CurrentPresentation.StartsWith("P1-RAL") Then
             RAL = pkg.NewOrdercode.GetPart(5).CurrentPresentation.Split("-"c)(1)
@@ -464,8 +464,8 @@ Partial Public Class VDI_Part35
         Dim ML As Dictionary(Of String, String) = CopyIndexToDic(VDIINDEX_AK(V110, ordercode, "350"), PositionA, Darstellung, D, AnzAnsichten, Ansicht1, Ansicht2, Ansicht3, Ansicht4, Ansicht5, Ansicht6, Ansicht7, Ansicht8, Ansicht9, 0)
 
         ' Format
-        Dim Breite As Double = CDbl(pkg.NewOrdercode.GetPart(CStr(1)).GetOption(0).CurrentPresentation)
-        Dim Hoehe As Double = CDbl(pkg.NewOrdercode.GetPart(CStr(1)).GetOption(1).CurrentPresentation)
+        Dim Breite As Double = CDbl(pkg.NewOrdercode.GetPart(1).GetOption(0).CurrentPresentation)
+        Dim Hoehe As Double = CDbl(pkg.NewOrdercode.GetPart(1).GetOption(1).CurrentPresentation)
 
         If BVariante = 2 Or BVariante = 4 Then Breite = (Breite - 150) / 2
         If BVariante = 3 Or BVariante = 4 Then Hoehe = (Hoehe - 76) / 2
