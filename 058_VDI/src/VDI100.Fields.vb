@@ -294,9 +294,10 @@ Partial Public Class VDI100
                 Return Produktname
             End Get
         End Property
+        ''' <summary>Blatt 10: the fire protection of the casing (field 6).</summary>
         Public ReadOnly Property Brand As String
             Get
-                Return Produktname
+                Return V(6)
             End Get
         End Property
         Public ReadOnly Property Mantelrohr As String
@@ -320,10 +321,10 @@ Partial Public Class VDI100
             End Get
         End Property
 
-        ''' <summary>The nominal size (Maß) of the record.</summary>
+        ''' <summary>Blatt 10: the nominal size (Maß) of the casing (field 5).</summary>
         Public ReadOnly Property Mass As String
             Get
-                Return Nenngroesse
+                Return V(5)
             End Get
         End Property
         Public ReadOnly Property LENGTH As String

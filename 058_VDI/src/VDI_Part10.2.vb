@@ -327,7 +327,7 @@ Partial Public Class VDI_Part10
 
                 Dim v700 As VDI100.VDI700 = Nothing
                 ' If no row matches both options, v700 stays Nothing and the method returns -1.
-                If V110.V700.Any(Function(x) x.Mass = _Mass AndAlso x.Brand = _Brandschutz) Then v700 = V110.V700.First(Function(x) x.Mass = _Mass AndAlso x.Brand = _Brandschutz)
+                If V110.V700.Any(Function(x) x?.Mass = _Mass AndAlso x?.Brand = _Brandschutz) Then v700 = V110.V700.First(Function(x) x?.Mass = _Mass AndAlso x?.Brand = _Brandschutz)
                 If Not v700.IsNothing Then
                     gruppe = v700.Index
                 End If

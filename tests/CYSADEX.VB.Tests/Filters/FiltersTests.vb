@@ -88,7 +88,7 @@ Namespace Filters
         <Fact>
         Public Sub Casing_HoldsTheCellsOfItsSize_AndItsDrawingShowsThem()
             Dim data = Open(Of DuctInstallationData)("UCA")
-            Assert.Equal("UCA-1SPF-0/1220x610x600/F", data.OrderCodePresentation)
+            Assert.Equal("UCA-1SPF-0/1220x610x600/R", data.OrderCodePresentation)
             Assert.Equal({2.0, 1.0, 600.0F}, {data.CellFrameHorizontal, data.CellFrameMelnolial, data.CasingDepth})
 
             Dim image = New FilterCasingSchemaPainter(data.CasingDepth, data.CasingBorder, data.EdgeLength, data.Brace, data.CellFrameHorizontal, data.CellFrameMelnolial, data.HasTopLeftOrigin).DrawLargeImage()

@@ -37,7 +37,7 @@ Namespace OrderCodes
         <Theory>
         <InlineData("FK-EU", "400x300x500", "600", "FK-EU-0/600x300x500/0/00/Z01")>
         <InlineData("PFC", "PFC-F7-K", "M5", "PFC-M5-K/592x592")>
-        <InlineData("UCA", "1220x610x600", "610x610x600", "UCA-1SPF-0/610x610x600/F")>
+        <InlineData("UCA", "1220x610x600", "610x610x600", "UCA-1SPF-0/610x610x600/R")>
         <InlineData("TFP", "TFP-P-DLQL-H", "PCD", "TFP-P-PCD-H/625x250x300")>
         <InlineData("WG", "1000x1000", "1200", "WG-0-2/1200x1000")>
         <InlineData("JZ-luftdicht", "600x540", "800", "JZ-LL/800x540/0")>
