@@ -136,13 +136,13 @@ Public Enum eOrderCodePart
     DEPTH_VARIANT = 73
     Dimension = 74
     Dimensions = 75
-    DN = 76
+    DN = Size
     Execution = 77
     F725_Depth = 78
     F750e_Decor = 79
     F760c_Decor = 80
     F760i_Decor = 81
-    FH = 82
+    FH = Serie
     FilterSealing = 83
     FilterSizeAndKind = 84
     First = 85
@@ -198,7 +198,7 @@ Public Enum eOrderCodePart
     Second = 135
     SecondPart = 136
     Seitentürhöhe = 137
-    Signatpos3 = 138
+    Signatpos3 = FaceSize
     SLEEVE_POSITION = 139
     SLEEVES = 140
     Sockel = 141

@@ -118,7 +118,7 @@ Partial Public Class VDI_Part05
         End If
 
 
-        Dim ordercodearray() = CStr(ordercode(eOrderCodePart.FH)).Split("-"c)
+        Dim ordercodearray() = CStr(ordercode.Part(eOrderCodePart.FH)).Split("-"c)
 
         ' finished never becomes True, so the body runs exactly once.
         Do
@@ -137,8 +137,8 @@ Partial Public Class VDI_Part05
                         ' Old codes search the whole FH text, and the first Case that matches
                         ' wins. A -P anywhere selects 1 before -T is checked.
                         Select Case True
-                            Case CStr(ordercode(eOrderCodePart.FH)).Contains("-P") : RetValue = 1
-                            Case CStr(ordercode(eOrderCodePart.FH)).Contains("-T") : RetValue = 2
+                            Case CStr(ordercode.Part(eOrderCodePart.FH)).Contains("-P") : RetValue = 1
+                            Case CStr(ordercode.Part(eOrderCodePart.FH)).Contains("-T") : RetValue = 2
                         End Select
                     End If
                 Case "250"
@@ -149,8 +149,8 @@ Partial Public Class VDI_Part05
                         End Select
                     Else
                         Select Case True
-                            Case CStr(ordercode(eOrderCodePart.FH)).Contains("-Z") : RetValue = 1
-                            Case CStr(ordercode(eOrderCodePart.FH)).Contains("-A") : RetValue = 2
+                            Case CStr(ordercode.Part(eOrderCodePart.FH)).Contains("-Z") : RetValue = 1
+                            Case CStr(ordercode.Part(eOrderCodePart.FH)).Contains("-A") : RetValue = 2
                         End Select
                     End If
 
@@ -163,8 +163,8 @@ Partial Public Class VDI_Part05
                         End Select
                     Else
                         Select Case True
-                            Case CStr(ordercode(eOrderCodePart.FH)).Contains("-V") : RetValue = 1
-                            Case CStr(ordercode(eOrderCodePart.FH)).Contains("-H") : RetValue = 2
+                            Case CStr(ordercode.Part(eOrderCodePart.FH)).Contains("-V") : RetValue = 1
+                            Case CStr(ordercode.Part(eOrderCodePart.FH)).Contains("-H") : RetValue = 2
                         End Select
                     End If
                 Case "350"
@@ -182,7 +182,7 @@ Partial Public Class VDI_Part05
                         Select Case True
                             ' Contains("-M") also matches -MN, so old codes give the same result
                             ' as new codes for MN.
-                            Case CStr(ordercode(eOrderCodePart.FH)).Contains("-M") : RetValue = 2
+                            Case CStr(ordercode.Part(eOrderCodePart.FH)).Contains("-M") : RetValue = 2
                             Case Else : RetValue = 1
                         End Select
                     End If
@@ -197,7 +197,7 @@ Partial Public Class VDI_Part05
                         End Select
                     Else
                         Select Case True
-                            Case CStr(ordercode(eOrderCodePart.FH)).Contains("-L") : RetValue = 2
+                            Case CStr(ordercode.Part(eOrderCodePart.FH)).Contains("-L") : RetValue = 2
                             Case Else : RetValue = 1
                         End Select
                     End If
@@ -235,22 +235,22 @@ Partial Public Class VDI_Part05
                         Dim Ind250 As Integer = VDIINDEX_DLQL(ordercode, "300")
                         Dim Ind350 As Integer = VDIINDEX_DLQL(ordercode, "350")
                         If Ind250 = 1 Then
-                            TempVDIIND = String.Format("DLQL-_-V/{0}", ordercode(eOrderCodePart.DN))
+                            TempVDIIND = String.Format("DLQL-_-V/{0}", ordercode.Part(eOrderCodePart.DN))
                         End If
                         If Ind250 = 2 Then
-                            TempVDIIND = String.Format("DLQL-_-H/{0}", ordercode(eOrderCodePart.DN))
+                            TempVDIIND = String.Format("DLQL-_-H/{0}", ordercode.Part(eOrderCodePart.DN))
                         End If
                         If Ind250 = 2 And Ind350 = 2 Then
-                            TempVDIIND = String.Format("DLQL-_-H-M/{0}", ordercode(eOrderCodePart.DN))
+                            TempVDIIND = String.Format("DLQL-_-H-M/{0}", ordercode.Part(eOrderCodePart.DN))
                         End If
                     End If
 
                     VDI700 = Nothing
 
-                    ' The first 700 record whose field 2 equals the key wins. Without a match
+                    ' The first 700 record whose name (field 3) equals the key wins. Without a match
                     ' RetValue stays -1.
-                    If V110.V700.Any(Function(x) x.sArray(2) = TempVDIIND) Then
-                        VDI700 = V110.V700.First(Function(x) x.sArray(2) = TempVDIIND)
+                    If V110.V700.Any(Function(x) x?.Bezeichnung = TempVDIIND) Then
+                        VDI700 = V110.V700.First(Function(x) x?.Bezeichnung = TempVDIIND)
                     End If
                     If Not VBLang.IsNothing(VDI700) Then
                         RetValue = VDI700.Index
@@ -278,9 +278,9 @@ Partial Public Class VDI_Part05
                             Ver = NewOrderCode.GetPart("02").GetOption("01").CurrentSignature.GetValue(Of Integer) - 2
                         End If
                     Else
-                        Ver = CDbl(ordercode(eOrderCodePart.Signatpos3))
+                        Ver = CDbl(ordercode.Part(eOrderCodePart.Signatpos3))
                         If Ver = 0 Then
-                            Ver = CDbl(ordercode(eOrderCodePart.DN)) - 2
+                            Ver = CDbl(ordercode.Part(eOrderCodePart.DN).Split("x"c)(0)) - 2
                         End If
                     End If
 
@@ -290,8 +290,8 @@ Partial Public Class VDI_Part05
                     ' records are searched only under that 700 record.
                     Dim Idx = VDIINDEX_DLQL(ordercode, "700")
 
-                    If V110(Idx).V71001.Any(Function(x) CDbl(x.sArray(3)) = Ver) Then
-                        VDI71001 = V110(Idx).V71001.First(Function(x) CDbl(x.sArray(3)) = Ver)
+                    If V110(Idx).V71001.Any(Function(x) CDbl(x?.sArray(3)) = Ver) Then
+                        VDI71001 = V110(Idx).V71001.First(Function(x) CDbl(x?.sArray(3)) = Ver)
                     End If
                     If Not VBLang.IsNothing(VDI71001) Then
                         RetValue = VDI71001.Index

@@ -321,7 +321,7 @@ Partial Public Class VDI_Part05
 
             End Select
 
-        Loop Until reloop = False
+        Loop Until reloop
 
         Return ReturnValue
 

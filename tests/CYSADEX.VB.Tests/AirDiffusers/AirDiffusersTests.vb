@@ -231,7 +231,7 @@ Namespace AirDiffusers
                 ordercode.FrontOrdercodeExtension = "C/1050x900x0x0/0"
                 ordercode.UpdateFront()
                 Assert.Equal("C/1050x900x75x75/0", ordercode.FrontOrdercodeExtension)
-                Assert.Equal("VSD35-1/1050x123x158/0/0/0/E6-C-0/HR/0/C/1050x900x75x75/0", ordercode.ToString())
+                Assert.Equal("VSD35-1-0/1050x123x0x158/0/0/0/E6-C-0/HR/0/C/1050x900x75x75/0", ordercode.ToString())
 
                 Dim m = ServiceLocator.Current.GetInstance(Of IModuleProvider)("AirDiffusers").GetModulByData(data)
                 Assert.Equal("Active Length", m.GetAccessoryCaption())
@@ -279,7 +279,7 @@ Namespace AirDiffusers
                            Next
                            DirectCast(AllControls(dialog).Single(Function(c) c.Name = "pbtOK"), Control).Focus()
                        End Sub)
-                Assert.Equal("VSD35-1/1050x123x158/0/0/0/E6-C-0/HR/0/C/1050x900x75x75/0", data.AirDiffusersOrdercode.ToString())
+                Assert.Equal("VSD35-1-0/1050x123x0x158/0/0/0/E6-C-0/HR/0/C/1050x900x75x75/0", data.AirDiffusersOrdercode.ToString())
             End Using
         End Sub
 
@@ -294,18 +294,18 @@ Namespace AirDiffusers
                 Dim data = OpenSeries(form, "VSD35")
                 Dim panel = form.Controls.Find("productPanel", True).Single()
                 Dim version As Object = Nothing
-                Choose(panel, "VSD35-1", Sub(dialog)
+                Choose(panel, "VSD35-1-0", Sub(dialog)
                                              version = AllControls(dialog).OfType(Of DevExpress.XtraEditors.RadioGroup)().First().EditValue
                                              AllControls(dialog).OfType(Of DevExpress.XtraEditors.ComboBoxEdit)().First().SelectedIndex = 2
                                          End Sub)
                 Assert.Equal("0", version)
-                Assert.Equal("VSD35-3-0/1050x123x158/0/0/0/E6-C-0/HR/0", data.OrderCodePresentation)
+                Assert.Equal("VSD35-3-0/1050x123x0x158/0/0/0/E6-C-0/HR/0", data.OrderCodePresentation)
                 Assert.InRange(data.VH1, 0.01, 10)
 
                 Dim surface As Object = Nothing
                 Choose(panel, "0", Sub(dialog) surface = AllControls(dialog).OfType(Of DevExpress.XtraEditors.RadioGroup)().Single().EditValue)
                 Assert.Equal("0", surface)
-                Assert.Equal("VSD35-3-0/1050x123x158/0/0/0/E6-C-0/HR/0", data.OrderCodePresentation)
+                Assert.Equal("VSD35-3-0/1050x123x0x158/0/0/0/E6-C-0/HR/0", data.OrderCodePresentation)
             End Using
         End Sub
 
