@@ -138,9 +138,9 @@ Partial Public Class VDI_Part05
         Dim vnfColor1 As Integer = Index0400
         Dim vnfColor2 As Integer = Index0450
 
-        ' SX takes Part03 without its leading "S" characters, converted implicitly to Double:
+        ' SX takes the accessories part without its leading "S" characters, converted implicitly to Double:
         ' "S160" gives 160 and "0" gives 0. Text that is not numeric throws InvalidCastException.
-        vnfD = ordercode.Part(eOrderCodePart.Part03_SiloMaterial).ToString.TrimStart("S"c)
+        vnfD = ordercode.Part(eOrderCodePart.Accessories).ToString.TrimStart("S"c)
 
         ' Dictionary.Add throws on an existing key, so CopyIndexToDic must not already produce any
         ' of these names. Double.ToString uses the current culture, so 98.5 is written as "98,5"
@@ -167,11 +167,11 @@ Partial Public Class VDI_Part05
         ' -1 is returned when the Satzart has no rule or no catalogue record matches the key.
         Dim Index As Integer = -1
         Dim vPartsColors = ordercode.Part(eOrderCodePart.Part01_ColorNumber).Split("-"c)
-        Dim vPartsIsoSiloCode As String() = ordercode.Part(eOrderCodePart.Part02_SiloType).Split("-"c)(0).Split("x"c)
-        ' Part02 must have the form "a x b x c - d x e". Without a hyphen, Split returns one
+        Dim vPartsIsoSiloCode As String() = ordercode.Part(eOrderCodePart.Size).Split("-"c)(0).Split("x"c)
+        ' The size part must have the form "a x b x c - d x e". Without a hyphen, Split returns one
         ' element and index 1 throws IndexOutOfRangeException for every Satzart. Fewer x-fields
         ' throw the same way in the 710.13 and 710.15 cases.
-        Dim vPartsMaterial As String() = ordercode.Part(eOrderCodePart.Part02_SiloType).Split("-"c)(1).Split("x"c)
+        Dim vPartsMaterial As String() = ordercode.Part(eOrderCodePart.Size).Split("-"c)(1).Split("x"c)
 
         Do
 #Region "Verwendung"
@@ -182,13 +182,13 @@ Partial Public Class VDI_Part05
                 Case Is = "160"
 #Region "Sockel mit Maß"
                     Dim keySvalue As String = String.Empty
-                    If ordercode.Part(eOrderCodePart.Part03_SiloMaterial) = "0" Then
+                    If ordercode.Part(eOrderCodePart.Accessories) = "0" Then
                         keySvalue = "ohne Sockel"
                     Else
-                        ' Replace removes every "S", so Part03 "S160" gives the key "Sockel mit
+                        ' Replace removes every "S", so the accessories part "S160" gives the key "Sockel mit
                         ' 160 mm", while "0" gives "ohne Sockel". The text must equal a V160
                         ' Option exactly, spacing included.
-                        keySvalue = String.Format("Sockel mit {0} mm", ordercode.Part(eOrderCodePart.Part03_SiloMaterial).Replace("S", ""))
+                        keySvalue = String.Format("Sockel mit {0} mm", ordercode.Part(eOrderCodePart.Accessories).Replace("S", ""))
                     End If
                     With V110
                         Dim vFirst As VDI100.VDI060 = Nothing

@@ -201,9 +201,9 @@ Partial Public Class VDI_Part05
         ' yields 21.
         FARBE1 = indexMiBs
         FARBE2 = indexBsTa
-        ' The plinth height comes straight from the Sockel part: "S100" gives 100 and "0"
+        ' The plinth height comes straight from the accessories part: "S100" gives 100 and "0"
         ' gives 0. Text that is not numeric after the S is trimmed throws.
-        S = CType(ordercode.Part(eOrderCodePart.Sockel).ToString.TrimStart(New Char() {"S"}), Double)
+        S = CType(ordercode.Part(eOrderCodePart.Accessories).ToString.TrimStart(New Char() {"S"}), Double)
 
         '   jetzt noch die Farben anhängen
         lDict.Add("DG", DGa.ToString)
@@ -229,10 +229,10 @@ Partial Public Class VDI_Part05
         Dim lindex As Int32 = -1
 
         lBg = ordercode.Part(eOrderCodePart.ProductTypeGroup).Split(New Char() {"-"})
-        ' Configuration needs at least one "-" here too, or index (1) throws before any
+        ' The size part needs at least one "-" here too, or index (1) throws before any
         ' Satzart is handled.
-        lTeile = ordercode.Part(eOrderCodePart.Configuration).Split(New Char() {"-"})(0).Split(New Char() {"x"})
-        llTeile = ordercode.Part(eOrderCodePart.Configuration).Split(New Char() {"-"})(1).Split(New Char() {"x"})
+        lTeile = ordercode.Part(eOrderCodePart.Size).Split(New Char() {"-"})(0).Split(New Char() {"x"})
+        llTeile = ordercode.Part(eOrderCodePart.Size).Split(New Char() {"-"})(1).Split(New Char() {"x"})
 
         Dim l As Boolean
 
@@ -243,10 +243,10 @@ Partial Public Class VDI_Part05
 
                 Case "160" : ' Verstellfusssockel
                     Dim ausf As String = String.Empty
-                    If ordercode.Part(eOrderCodePart.Sockel) = "0" Then
+                    If ordercode.Part(eOrderCodePart.Accessories) = "0" Then
                         ausf = "ohne Sockel"
                     Else
-                        ausf = String.Format("Sockel mit {0} mm", ordercode.Part(eOrderCodePart.Sockel).TrimStart(New Char() {"S"}))
+                        ausf = String.Format("Sockel mit {0} mm", ordercode.Part(eOrderCodePart.Accessories).TrimStart(New Char() {"S"}))
                     End If
                     Dim index As VDI100.VDI060 = Nothing
                     If V110.V160.Any(Function(r) r.sArray(2) = ausf) Then

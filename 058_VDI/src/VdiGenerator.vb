@@ -96,7 +96,8 @@ Public NotInheritable Class VdiGenerator
                          Tools.Interchange.OrderCode.eProductGroupType.Valves,
                          Tools.Interchange.OrderCode.eProductGroupType.WsWu,
                          Tools.Interchange.OrderCode.eProductGroupType.AirTerminals,
-                         Tools.Interchange.OrderCode.eProductGroupType.WallLouvers
+                         Tools.Interchange.OrderCode.eProductGroupType.WallLouvers,
+                         Tools.Interchange.OrderCode.eProductGroupType.DisplacementFlowDiffuser
                         result = New VDI_Part05(vdiSource) With {
                             .Serie = code.Serie,
                             .Surface = code.Part(Tools.Interchange.eOrderCodePart._04_Surface),

@@ -52,6 +52,10 @@ Public Class DisplacementFlowDiffuserModule
         Return _legacyData.GetProductSpecification("{0}", "")
     End Function
 
+    Public Overrides Function CanShowVDIGraphic() As Boolean
+        Return True
+    End Function
+
     Public Overrides Function CanShowSpecificationText() As Boolean
         Return True
     End Function

@@ -177,6 +177,12 @@ Public Class DisplacementFlowDiffuserOrderCode
         End Get
     End Property
 
+    Public Overrides ReadOnly Property PlugInName As String
+        Get
+            Return "DisplacementFlowDiffuser"
+        End Get
+    End Property
+
 #End Region
 
     ''' <summary>

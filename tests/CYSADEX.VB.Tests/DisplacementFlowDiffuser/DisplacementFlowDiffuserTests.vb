@@ -27,6 +27,8 @@ Namespace DisplacementFlowDiffuser
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
             Bootstrapper.Run()
+            ' Each series opens on its default variant, not on one another test left in the providers' cache.
+            CYSADEX.Core.Caching.CacheFactory.GetCacheManager("cacheManager")?.Flush()
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -154,6 +156,36 @@ Namespace DisplacementFlowDiffuser
 
                 Assert.Contains("1200", heights)
                 Assert.Equal("QL-WR-RO-0/500x1200-1x250/0/0/0/RAL 9010/0/0", panel.DataObject.OrderCodePresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A standard size chosen in QL-WR's size dialog reaches the page: its open Drawing tab hands
+        ''' the viewer the geometry of the new size (630x1600-2x250: the body of 630 mm, 1600 high).
+        ''' </summary>
+        <Fact>
+        Public Sub SizeDialog_RedrawsTheOpenDrawingTab()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("QL-WR-RO")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim tabs = panel.Controls.Find("tabControl", True).OfType(Of DevExpress.XtraTab.XtraTabControl)().Single()
+                tabs.SelectedTab = tabs.TabPages.Cast(Of TabPage)().Single(Function(p) p.Name = "vdiTabPage")
+                Dim chooser As New Timer With {.Interval = 100}
+                AddHandler chooser.Tick, Sub()
+                                             Dim dialog = System.Windows.Forms.Application.OpenForms.OfType(Of frmDisplacementFlowDiffuserOrderCode)().FirstOrDefault()
+                                             If dialog Is Nothing Then Return
+                                             chooser.Stop()
+                                             Dim standardSize = AllControls(dialog).OfType(Of DevExpress.XtraEditors.ComboBoxEdit)().First(Function(c) c.Properties.Items.Contains("630x1600-2x250"))
+                                             standardSize.SelectedIndex = standardSize.Properties.Items.IndexOf("630x1600-2x250")
+                                             DirectCast(AllControls(dialog).Single(Function(c) c.Name = "pbtOK"), Button).PerformClick()
+                                         End Sub
+                chooser.Start()
+                AllControls(panel).OfType(Of DevExpress.XtraEditors.SimpleButton)().First(Function(b) b.Text.Contains("x1200-1x")).PerformClick()
+                chooser.Dispose()
+
+                Assert.Equal("QL-WR-RO-0/630x1600-2x250/0/0/0/RAL 9010/0/0", panel.DataObject.OrderCodePresentation)
+                Assert.Contains("970;1;ZYLI;GEHAEUSE;0;0;0;0;315;1600;", File.ReadAllText(Global.VDI.VdiGenerator.GetVdiFileName(Nothing)))
             End Using
         End Sub
 

@@ -80,11 +80,13 @@ Namespace Start
 
         ' TVR 160, its default size: the casing of 158 mm over the spigots, 310 mm long; CS050/200x1000: the casing of 300 mm over its 50 mm lining, 1000 mm long;
         ' AT 600x300: the grille 600 wide, 60 deep, 300 high; DUK 160: the nozzle of 256 mm, 320 mm long; FK-EU 400x300x500: the casing 500 long, 400 wide, 300 high;
-        ' TJN 250: the nozzle of 125 mm, 400 mm long; WD-Q-0-0/600x500: the front plate 600 x 500 mm; WG 1000x1000: the grille 1000 wide, 1000 high.
+        ' TJN 250: the nozzle of 125 mm, 400 mm long; WD-Q-0-0/600x500: the front plate 600 x 500 mm; WG 1000x1000: the grille 1000 wide, 1000 high;
+        ' QL-WF-E 600x1000x250-200x150: the body 600 wide, 250 deep, 1000 high; QL-WR-RO 500x1200-1x250: the body of 500 mm, 1200 high.
         <Theory, InlineData("TVR-Vari", "970;1;ZYLI;GEHAEUSE;0;0;0;0;79;310;"), InlineData("CS", "970;1;ZYLI;GEHAEUSE;0;0;0;0;150;1000;"), InlineData("MSA", "970;1;QUAD;GEHAEUSE;0;0;0;1500;1200;600;"),
             InlineData("AT", "970;1;QUAD;GITTER;0;0;0;600;60;300;"), InlineData("DUK", "970;2;ZYLI;DUESE;0;0;0;0;128;320;"), InlineData("FK-EU", "970;1;QUAD;GEHAEUSE;0;0;0;500;400;300;"),
             InlineData("TJN", "970;2;ZYLI;DUESE;0;0;0;0;62.5;400;"), InlineData("WD", "970;1;QUAD;FRONTPLATTE;0;0;0;600;500;3;"),
-            InlineData("WG", "970;1;QUAD;GITTER;0;0;0;1000;100;1000;")>
+            InlineData("WG", "970;1;QUAD;GITTER;0;0;0;1000;100;1000;"),
+            InlineData("QL-WF-E", "970;1;QUAD;GEHAEUSE;0;0;0;600;250;1000;"), InlineData("QL-WR-RO", "970;1;ZYLI;GEHAEUSE;0;0;0;0;250;1200;")>
         Public Sub TheServiceForm_GivesItsClientTheVdiGeometryOfTheProduct(product As String, casing As String)
             Using form = CreateServiceForm(), exporter As New Timer With {.Interval = 200}
                 ' The page asks whether the opened position is to be kept: the client's user discards it.
