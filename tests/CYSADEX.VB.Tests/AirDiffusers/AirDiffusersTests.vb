@@ -231,7 +231,7 @@ Namespace AirDiffusers
                 ordercode.FrontOrdercodeExtension = "C/1050x900x0x0/0"
                 ordercode.UpdateFront()
                 Assert.Equal("C/1050x900x75x75/0", ordercode.FrontOrdercodeExtension)
-                Assert.Equal("VSD35-1-0/1050x123x0x158/0/0/0/E6-C-0/HR/0/C/1050x900x75x75/0", ordercode.ToString())
+                Assert.Equal("VSD35-1-0/1050x123x158/0/0/0/E6-C-0/HR/0/C/1050x900x75x75/0", ordercode.ToString())
 
                 Dim m = ServiceLocator.Current.GetInstance(Of IModuleProvider)("AirDiffusers").GetModulByData(data)
                 Assert.Equal("Active Length", m.GetAccessoryCaption())
@@ -279,7 +279,7 @@ Namespace AirDiffusers
                            Next
                            DirectCast(AllControls(dialog).Single(Function(c) c.Name = "pbtOK"), Control).Focus()
                        End Sub)
-                Assert.Equal("VSD35-1-0/1050x123x0x158/0/0/0/E6-C-0/HR/0/C/1050x900x75x75/0", data.AirDiffusersOrdercode.ToString())
+                Assert.Equal("VSD35-1-0/1050x123x158/0/0/0/E6-C-0/HR/0/C/1050x900x75x75/0", data.AirDiffusersOrdercode.ToString())
             End Using
         End Sub
 
@@ -299,13 +299,58 @@ Namespace AirDiffusers
                                              AllControls(dialog).OfType(Of DevExpress.XtraEditors.ComboBoxEdit)().First().SelectedIndex = 2
                                          End Sub)
                 Assert.Equal("0", version)
-                Assert.Equal("VSD35-3-0/1050x123x0x158/0/0/0/E6-C-0/HR/0", data.OrderCodePresentation)
+                Assert.Equal("VSD35-3-0/1050x123x158/0/0/0/E6-C-0/HR/0", data.OrderCodePresentation)
                 Assert.InRange(data.VH1, 0.01, 10)
 
                 Dim surface As Object = Nothing
                 Choose(panel, "0", Sub(dialog) surface = AllControls(dialog).OfType(Of DevExpress.XtraEditors.RadioGroup)().Single().EditValue)
                 Assert.Equal("0", surface)
-                Assert.Equal("VSD35-3-0/1050x123x0x158/0/0/0/E6-C-0/HR/0", data.OrderCodePresentation)
+                Assert.Equal("VSD35-3-0/1050x123x158/0/0/0/E6-C-0/HR/0", data.OrderCodePresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' OK in the VSD35's size dialog, without a change, keeps the size part as the dialog reads
+        ''' and writes it (length x plenum height x spigot), and with it the pressure drop and sound
+        ''' power of the page.
+        ''' </summary>
+        <Fact>
+        Public Sub Vsd35_OkInTheSizeDialogKeepsTheResults()
+            Using form As New MainForm()
+                Dim data = OpenSeries(form, "VSD35")
+                Dim ordercode = data.OrderCodePresentation
+                Dim drop = data.Dp(0)
+                Dim sound = data.LWA(0)
+                Choose(form.Controls.Find("productPanel", True).Single(), data.AirDiffusersOrdercode.Part(eOrderCodePart.Sizes_Formats), Sub(dialog) Return)
+                Assert.Equal(ordercode, data.OrderCodePresentation)
+                Assert.InRange(drop, 0.1, 1000)
+                Assert.Equal(drop, data.Dp(0))
+                Assert.Equal(sound, data.LWA(0))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A VSD35 with a shortened front, added to the project, shows its active length on the
+        ''' accessory button, as the new line did.
+        ''' </summary>
+        <Fact>
+        Public Sub Vsd35_AddedPositionShowsTheActiveLengthOnTheAccessoryButton()
+            Using form As New MainForm()
+                OpenSeries(form, "VSD35")
+                Dim panel = form.Controls.Find("productPanel", True).Single()
+                Choose(panel, "decrease",
+                       Sub(dialog)
+                           Dim active = AllControls(dialog).OfType(Of DevExpress.XtraEditors.ComboBoxEdit)().First(Function(c) c.Enabled AndAlso c.Text = "1050")
+                           active.Focus()
+                           active.Text = "900"
+                           DirectCast(AllControls(dialog).Single(Function(c) c.Name = "pbtOK"), Control).Focus()
+                       End Sub)
+                Dim accessories = form.Controls.Find("accessoryControl", True).Single()
+                Assert.Equal("900", AllControls(accessories).OfType(Of Button)().Single().Text)
+
+                DirectCast(panel.Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                Assert.NotEqual(Guid.Empty, Assert.IsAssignableFrom(Of AirDiffusersData)(DirectCast(panel, ProductPanel).DataObject).Id)
+                Assert.Equal("900", AllControls(accessories).OfType(Of Button)().Single().Text)
             End Using
         End Sub
 

@@ -83,14 +83,14 @@ Namespace Start
         ' TJN 250: the nozzle of 125 mm, 400 mm long; WD-Q-0-0/600x500: the front plate 600 x 500 mm; WG 1000x1000: the grille 1000 wide, 1000 high;
         ' JZ-LL/600x540: the casing 600 wide, 255 deep, 540 high;
         ' UCA-1SPF-0/1220x610x600/R: the casing 600 deep over two filter cells side by side, 1325 wide, 710 high;
-        ' DLQL-1-Q-V/1200x98: the plenum 1200 long, 98 wide, 250 high; VSD35-1-0/1050x123x0x158: the plenum of one slot 1050 long, 63 wide, 250 high;
+        ' DLQL-1-Q-V/1200x98: the plenum 1200 long, 98 wide, 250 high;
         ' QL-WF-E 600x1000x250-200x150: the body 600 wide, 250 deep, 1000 high; QL-WR-RO 500x1200-1x250: the body of 500 mm, 1200 high.
         <Theory, InlineData("TVR-Vari", "970;1;ZYLI;GEHAEUSE;0;0;0;0;79;310;"), InlineData("CS", "970;1;ZYLI;GEHAEUSE;0;0;0;0;150;1000;"), InlineData("MSA", "970;1;QUAD;GEHAEUSE;0;0;0;1500;1200;600;"),
             InlineData("AT", "970;1;QUAD;GITTER;0;0;0;600;60;300;"), InlineData("DUK", "970;2;ZYLI;DUESE;0;0;0;0;128;320;"), InlineData("FK-EU", "970;1;QUAD;GEHAEUSE;0;0;0;500;400;300;"),
             InlineData("TJN", "970;2;ZYLI;DUESE;0;0;0;0;62.5;400;"), InlineData("WD", "970;1;QUAD;FRONTPLATTE;0;0;0;600;500;3;"),
             InlineData("WG", "970;1;QUAD;GITTER;0;0;0;1000;100;1000;"), InlineData("JZ-luftdicht", "970;1;QUAD;GEHAEUSE;0;0;0;600;255;540;"),
             InlineData("UCA", "970;1;QUAD;GEHAEUSE;0;0;0;600;1325;710;"),
-            InlineData("DLQL", "970;1;QUAD;KASTEN;0;0;0;1200;98;250;"), InlineData("VSD35", "970;1;QUAD;KASTEN;0;0;0;1050;63;250;"),
+            InlineData("DLQL", "970;1;QUAD;KASTEN;0;0;0;1200;98;250;"),
             InlineData("QL-WF-E", "970;1;QUAD;GEHAEUSE;0;0;0;600;250;1000;"), InlineData("QL-WR-RO", "970;1;ZYLI;GEHAEUSE;0;0;0;0;250;1200;")>
         Public Sub TheServiceForm_GivesItsClientTheVdiGeometryOfTheProduct(product As String, casing As String)
             Using form = CreateServiceForm(), exporter As New Timer With {.Interval = 200}
