@@ -21,7 +21,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 		/// </summary>
 		public override void SetInitialPatternValues(eOrientation orientation)
 		{
-			_wizardData.ArrangementData.SlotType = eSlotType.Discrete;
+			_wizardData.ArrangementData.SlotType = eSlotType.Continuous;
 			_wizardData.ArrangementData.SymmetricalArrangement = true;
 			base.SetInitialPatternValues(orientation);
 		}

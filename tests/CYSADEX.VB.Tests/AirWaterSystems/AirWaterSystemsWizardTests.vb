@@ -370,6 +370,31 @@ Namespace AirWaterSystems
         End Sub
 
         ''' <summary>
+        ''' Without the ceiling grid, as the page opens, a room of 6 x 8 m lists chilled beams in
+        ''' rows; the picked one is added as many as its row shows, with its order code.
+        ''' </summary>
+        <Fact>
+        Public Sub ARoomWithoutACeilingGrid_ListsChilledBeams_AndThePickedOneIsAdded()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                ShowPages(wizard, "roomTabPage")
+                Assert.False(Field(Of DevExpress.XtraEditors.CheckEdit)(wizard, "withGridCeilingSystemCheckEdit").Checked)
+                TypeInto(wizard, New Dictionary(Of String, String) From {{"widthInputControl", "6"}, {"lengthInputControl", "8"}})
+                ShowPages(wizard, "resultTabPage")
+                Dim view = DirectCast(Field(Of DevExpress.XtraGrid.GridControl)(wizard, "resultGridControl").MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                Assert.True(view.RowCount > 0)
+                view.FocusedRowHandle = view.RowCount - 1
+                Dim selected = wizard.WizardData.AirWaterSystemsRoomWizardData.SelectedResult
+                Assert.StartsWith("DID614-", selected.Ordercode)
+                DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim added = projects.GetProjectItem().Items.OfType(Of CYSADEX.Core.Model.Projects.WizardItem)().Single().Items.OfType(Of CYSADEX.Core.Model.Projects.ProductSubItem)().Single()
+                Assert.Equal(selected.QTYHidden, added.ProductQuantity)
+                Assert.Equal(selected.Ordercode, projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(added.Id).OrderCodePresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A room for which no beams fit (7200 m³/h of primary air) is added without a position;
         ''' saved and opened again, the item opens with its primary air and an empty result list.
         ''' </summary>
