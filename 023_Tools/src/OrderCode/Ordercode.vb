@@ -179,8 +179,9 @@ Namespace OrderCode
 
         Public Overridable ReadOnly Property PlugInName() As String Implements IOrdercodeBase.PlugInName
             Get
-                ' The name of the group alone: Mono writes a flags value with the names of 0 before it.
-                Return [Enum].GetName(GetType(eProductGroupType), ProductType)
+                ' The name the group is declared with, alone: Mono writes a flags value with the names of 0
+                ' before it, and its GetName gives any of the aliases declared after it (SilencersSeries).
+                Return GetType(eProductGroupType).GetFields().FirstOrDefault(Function(f) f.IsLiteral AndAlso ProductType.Equals(f.GetValue(Nothing)))?.Name
             End Get
         End Property
 

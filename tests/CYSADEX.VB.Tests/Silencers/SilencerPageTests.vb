@@ -1,0 +1,80 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports CommonServiceLocator
+Imports CYSADEX.Application.Controls.ProductTree
+Imports CYSADEX.Application.Forms
+Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Forms.Controls.ContentPanels
+Imports CYSADEX.Core.Services
+Imports CYSADEX.Productgroup.Silencers.Data
+Imports CYSADEX.Productgroup.Silencers.Wizards
+Imports DevExpress.XtraEditors
+Imports Xunit
+
+Namespace Silencers
+
+    ''' <summary>
+    ''' The page of the splitter silencer MSA, opened from the product tree.
+    ''' </summary>
+    <Collection("ServiceLocator")>
+    Public Class SilencerPageTests
+        Implements IDisposable
+
+        Private ReadOnly _settingsHome As String = Path.Combine(Path.GetTempPath(), "CYSADEX.VB.Tests.SilencerPage." & Guid.NewGuid().ToString("N"))
+
+        Public Sub New()
+            Directory.CreateDirectory(_settingsHome)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
+            Bootstrapper.Run()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(_settingsHome, True)
+        End Sub
+
+        ''' <summary>
+        ''' 5000 m³/h typed and Recalculate: the sizes that fit are listed and the first is taken; a
+        ''' row clicked in the list becomes the page's order code with its results, and is the
+        ''' position added.
+        ''' </summary>
+        <Fact>
+        Public Sub ARowClickedInTheRecalculateList_BecomesTheOrderCode_AndThePositionAdded()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("MSA")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim data = DirectCast(panel.DataObject, SilencersData)
+                Dim volumeFlow = panel.Controls.Find("InputVolumeflow", True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single().TextInput.Controls.OfType(Of ComboBox)().Single()
+                Assert.True(volumeFlow.Focus())
+                volumeFlow.Text = "5000"
+                GetType(Control).GetMethod("ProcessDialogKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(volumeFlow, {Keys.Tab})
+                Dim grid = Descendants(panel).OfType(Of ResultGridPanel)().Single()
+                grid.cmdCalculateNew.PerformClick()
+
+                Dim rows = grid.ResultsTable.Rows.Cast(Of DataRow)().ToList()
+                Assert.Equal(5, rows.Count)
+                Assert.StartsWith("MSA200-90-2-PF/580x800x", CStr(rows(0)("Ordercode")))
+                Assert.Equal(CStr(rows(0)("Ordercode")), data.OrderCode.ToString())
+                Dim cells = grid.gcSilencer.Controls.OfType(Of DataGridView)().Single()
+                cells.CurrentCell = cells.Rows(2).Cells(0) ' where a click on the third row puts it
+                Dim picked = rows(2)
+                Assert.Equal(CStr(picked("Ordercode")), data.OrderCode.ToString())
+                Assert.Equal(CDbl(picked("PressureDrop")), data.AirPressureDrop, 0)
+
+                DirectCast(panel.Controls.Find("AddNewPositionButton", True).Single(), SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Assert.Equal(CStr(picked("Ordercode")), projects.GetDataByIds(projects.GetIds()).OfType(Of SilencersData)().Single().OrderCode.ToString())
+            End Using
+        End Sub
+
+        Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
+            Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+        End Function
+
+    End Class
+
+End Namespace
