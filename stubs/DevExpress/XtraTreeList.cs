@@ -599,7 +599,7 @@ namespace DevExpress.XtraTreeList
             editor.Leave += (s, e) => { if (OptionsBehavior.CloseEditorOnLostFocus) { leaving = true; CloseEditor(); } };
             // The column's editor takes only what its regular-expression mask accepts (the quantity's digits).
             if (column.ColumnEdit is RepositoryItemTextEdit edit && edit.Mask.MaskType == XtraEditors.Mask.MaskType.RegEx)
-                editor.KeyPress += (s, e) => { var t = editor.MaskBox; if (!char.IsControl(e.KeyChar) && !System.Text.RegularExpressions.Regex.IsMatch(t.Text.Remove(t.SelectionStart, t.SelectionLength).Insert(t.SelectionStart, e.KeyChar.ToString()), "^(" + edit.Mask.EditMask + ")$")) e.Handled = true; };
+                editor.KeyPress += (s, e) => { var t = ((XtraEditors.TextEdit)s).MaskBox; if (!char.IsControl(e.KeyChar) && !System.Text.RegularExpressions.Regex.IsMatch(t.Text.Remove(t.SelectionStart, t.SelectionLength).Insert(t.SelectionStart, e.KeyChar.ToString()), "^(" + edit.Mask.EditMask + ")$")) e.Handled = true; };
             // A click on the editor as it has just opened is the second click of a double click on the node.
             editor.MouseDown += (s, e) => { if (Environment.TickCount - editorShownAt < SystemInformation.DoubleClickTime) { HideEditor(); OnMouseDoubleClick(new MouseEventArgs(e.Button, 2, editor?.Left ?? cell.Left, cell.Top + 2, 0)); } };
             Controls.Add(editor);

@@ -69,6 +69,38 @@ Namespace MainWindow
             End Using
         End Sub
 
+        ''' <summary>
+        ''' A quantity emptied and closed with Enter: the error report opens on the empty number, as
+        ''' the code is written, and the Enter's character that reaches the closed editor while the
+        ''' report is open leaves the window going on.
+        ''' </summary>
+        <Fact>
+        Public Sub ProjectTree_AnEmptiedQuantityLeavesTheWindowGoingOn()
+            Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Using form As New MainForm()
+                form.Show()
+                Dim factory = ServiceLocator.Current.GetInstance(Of IProductFactory)()
+                Dim item = projectService.CreateProductItem(projectService.GetProjectItem().Id, "Entrance", 1, New GenericProductData(factory.GetProduct(5)))
+                form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Application.Controls.ProjectTree.ProjectTree)().Single().AppendSingleNode(Nothing, item, False)
+                Dim tree = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
+                tree.ExpandAll()
+                Dim view = tree.Controls.OfType(Of TreeView)().Single()
+                Dim line = Lines(view.Nodes).Single(Function(n) item.Id.Equals(DirectCast(n.Tag, DevExpress.XtraTreeList.Nodes.TreeListNode).Tag))
+                view.Focus()
+                ClickOn(view, line.Bounds.Left + 3, line.Bounds.Top + 3)
+                Threading.Thread.Sleep(SystemInformation.DoubleClickTime + 100)
+                ClickOn(view, line.Bounds.Right - 2, line.Bounds.Top + 3)
+                Dim box = DirectCast(tree.ActiveEditor, DevExpress.XtraEditors.TextEdit).MaskBox
+                Type(tree, Keys.Back, ChrW(8))
+
+                Assert.Throws(Of InvalidCastException)(Sub() Type(tree, Keys.Enter))
+                Dim character = Message.Create(box.Handle, &H102, New IntPtr(13), IntPtr.Zero)
+                If Not box.PreProcessMessage(character) Then box.WindowTarget.OnMessage(character)
+
+                Assert.Equal(1, projectService.GetDataById(Of IProductData)(item.Id).Quantity)
+            End Using
+        End Sub
+
         Private Shared Iterator Function Lines(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
             For Each node As TreeNode In nodes
                 Yield node
