@@ -303,6 +303,22 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' Every control component the TVR dialog offers takes each signal it offers: the spring-return
+        ''' controller BS0 with the signal 2 - 10 V (E2) gives its order code.
+        ''' </summary>
+        <Fact>
+        Public Sub TheTvrSpringReturnController_TakesTheSignal2To10V()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Vari")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                ChooseInOptionDialog(panel, "BC0", "BS0")
+                ChooseInOptionDialog(panel, "E0", "E2")
+                Assert.StartsWith("TVR/160/BS0/E2/", panel.DataObject.OrderCodePresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' Clicks the order-code button and, in the option dialog it opens, the radio button of the
         ''' choice, then OK.
         ''' </summary>
