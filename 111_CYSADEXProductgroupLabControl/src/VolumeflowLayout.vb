@@ -177,6 +177,7 @@ Partial Class VolumeflowLayout
                 ' skipped inside SetInputControlValues.
                 SetInputControlValues(_InputVolumeFlow1, .VolumeFlowMin, .V1RangeMin, .V1RangeMax)
                 SetInputControlValues(_InputVolumeFlow3, .VolumeFlowMax, .V3RangeMin, .V3RangeMax)
+                If _InputVolumeFlow2 IsNot Nothing Then _InputVolumeFlow2.InternalValue = .VolumeFlow2
                 ' For TVM device,the minimum of Vmax is Vmin instead of ZERO.
                 If _BindingData.Series = "TVM" Then
                     SetInputControlValues(_InputVolumeFlow4, .VolumeFlowMinCold, .V4RangeMin, .V4RangeMax) ' Vmin

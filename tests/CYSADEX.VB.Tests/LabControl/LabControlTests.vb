@@ -319,6 +319,31 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' A size chosen in the TVR dialog that the flows typed do not fit clears them: the page shows
+        ''' the flows of the order code, V2 with them (300 and 1500 m³/h, then size 250: 105/327/550).
+        ''' </summary>
+        <Fact>
+        Public Sub ASizeChosenInTheTvrDialog_LeavesThePageOnTheFlowsOfItsOrderCode()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Vari")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim field = Function(name As String) form.Controls.Find(name, True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single().TextInput
+                field("_InputVolumeFlow1").Text = "300"
+                field("_InputVolumeFlow1").DoValidate()
+                field("_InputVolumeFlow2").Text = "1500"
+                field("_InputVolumeFlow2").DoValidate()
+                Assert.EndsWith("/83/417/230", panel.DataObject.OrderCodePresentation)
+
+                ChooseInOptionDialog(panel, "160", "250")
+                Assert.EndsWith("/250/BC0/E0/105/327/550", panel.DataObject.OrderCodePresentation)
+                Assert.Equal({"", ""}, {field("_InputVolumeFlow1").Text.Trim(), field("_InputVolumeFlow2").Text.Trim()})
+                Dim grid = form.Controls.Find("gridVFCSelection", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single()
+                Assert.Equal("250", CStr(CType(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView).GetFocusedDataRow()("Size")))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' Clicks the order-code button and, in the option dialog it opens, the radio button of the
         ''' choice, then OK.
         ''' </summary>
