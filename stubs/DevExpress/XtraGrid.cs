@@ -385,8 +385,8 @@ namespace DevExpress.XtraGrid.Columns
         public void AddRange(GridColumn[] columns) { foreach (var c in columns) Add(c); }
         public GridColumn Add() { var c = view.CreateColumn(); Add(c); return c; }
         protected override void InsertItem(int index, GridColumn item) { item.view = view; base.InsertItem(index, item); view?.LayoutChanged(); }
-        protected override void RemoveItem(int index) { this[index].view = null; base.RemoveItem(index); view?.LayoutChanged(); }
-        protected override void ClearItems() { foreach (var c in this) c.view = null; base.ClearItems(); view?.LayoutChanged(); }
+        protected override void RemoveItem(int index) { view?.OnColumnRemoved(this[index]); this[index].view = null; base.RemoveItem(index); view?.LayoutChanged(); }
+        protected override void ClearItems() { foreach (var c in this) { view?.OnColumnRemoved(c); c.view = null; } base.ClearItems(); view?.LayoutChanged(); }
     }
 
     public class GridColumnSortInfo
@@ -893,6 +893,10 @@ namespace DevExpress.XtraGrid.Views.Base
             get => focusedColumn != null && Columns.Contains(focusedColumn) ? focusedColumn : Columns.FirstOrDefault(c => c.Visible);
             set { if (focusedColumn == value) return; var prev = focusedColumn; focusedColumn = value; SyncFocus(); FocusedColumnChanged?.Invoke(this, new FocusedColumnChangedEventArgs(prev, value)); }
         }
+        // A view whose focused column is removed focuses its first visible column once there is one, and says so.
+        bool focusedColumnRemoved;
+        internal void OnColumnRemoved(GridColumn column) { if (column == focusedColumn) { focusedColumn = null; focusedColumnRemoved = true; } }
+        public override void LayoutChanged() { base.LayoutChanged(); if (focusedColumnRemoved && FocusedColumn != null) { focusedColumnRemoved = false; FocusedColumn = FocusedColumn; } }
         internal void SetFocusedColumnFromGrid(GridColumn value)
         {
             if (focusedColumn == value) return;

@@ -106,6 +106,31 @@ Namespace FireDampers
         End Sub
 
 
+        ''' <summary>
+        ''' A volume flow typed on FKR-EU's page reaches the results of the diameter chosen in its grid
+        ''' (DN400: 8.0 m/s at 3600 m³/h, 89.3 m/s at 40000 m³/h), without another row being clicked.
+        ''' </summary>
+        <Fact>
+        Public Sub CircularDamperPage_ResultsFollowTheTypedVolumeFlow()
+            Using form As New CYSADEX.Application.Forms.MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of CYSADEX.Application.Controls.ProductTree.ProductTree)().Single().ActivateNode("FKR-EU")
+                ' The page shows its grid on the result page chosen after the window's next layout.
+                System.Windows.Forms.Application.DoEvents()
+                Dim flow = DirectCast(form.Controls.Find("iptVolumeflow", True).Single(), CYSADEX.Core.Forms.InputControl).TextInput
+                Dim velocity = form.Controls.Find("txtUpstreamVelocityResult", True).Single()
+                flow.Text = "3600"
+                flow.DoValidate()
+                Dim grid = DirectCast(form.Controls.Find("gridTechnicalData", True).Single(), DevExpress.XtraGrid.GridControl)
+                DirectCast(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView).FocusedRowHandle = 6
+                Assert.Equal("8.0", velocity.Text)
+
+                flow.Text = "40000"
+                flow.DoValidate()
+                Assert.Equal("89.3", velocity.Text)
+            End Using
+        End Sub
+
         ''' <summary>File > Options shows the fire dampers' page with the limits of its first series.</summary>
         <Fact>
         Public Sub SettingsPage_ShowsTheLimitsOfItsSeries()
