@@ -107,7 +107,7 @@ End Function
 
     Public Overrides ReadOnly Property OrderCodePresentation As String
         Get
-            Return Nothing
+            Return NewOrdercode.CurrentPresentation
         End Get
     End Property
 

@@ -56,6 +56,22 @@ Namespace NozzleTubes
             Assert.Equal(38.41, calculator.Schallleistungspegel, 2)
         End Sub
 
+        ''' <summary>
+        ''' DR's Drawing tab, opened on the page the product tree shows, says that there is no drawing
+        ''' for it: the VDI library has no builder for nozzle tubes.
+        ''' </summary>
+        <Fact>
+        Public Sub DrawingTab_SaysThatThereIsNoDrawing()
+            Using form As New CYSADEX.Application.Forms.MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of CYSADEX.Application.Controls.ProductTree.ProductTree)().Single().ActivateNode("DR")
+                Dim tabs = form.Controls.Find("tabControl", True).OfType(Of DevExpress.XtraTab.XtraTabControl)().Single()
+                tabs.SelectedTab = tabs.TabPages.Cast(Of System.Windows.Forms.TabPage)().Single(Function(p) p.Name = "vdiTabPage")
+                Dim viewer = form.Controls.Find("vdiGroupControl", True).Single()
+                Assert.Equal("No drawing available for this product", viewer.Controls.OfType(Of DevExpress.XtraEditors.LabelControl)().Single().Text)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
