@@ -226,9 +226,9 @@ Partial Public Class clsSilencers : Inherits ProductModuleBase
 
             'Set volume flow default
             With curProductData
-                ' The default flow for the series is used only when no flow is set, so a flow
-                ' the user entered is kept.
-                If .Volumeflow Is Nothing Then .Volumeflow = SilencersDataProvider.DefaultAirVolumeFlowMinMaxValue(DataObject.OrderCode.Serie)
+                ' The flow the page shows is taken only when no flow is set, so a flow the user
+                ' entered is kept.
+                If .Volumeflow Is Nothing Then .Volumeflow = .SelectionData.ProductSelectionData.AirVolumeFlow
 
                 'calculate
                 .AirVelocity = SilencersCalculation.AirVelocity(serie, .Volumeflow.Value, slotWidth, planeAmount, width, height)

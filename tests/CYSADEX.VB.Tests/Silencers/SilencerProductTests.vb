@@ -97,6 +97,43 @@ Namespace Silencers
             End Using
         End Sub
 
+        ''' <summary>
+        ''' Recalculate on the CS page lists the CS sizes for the flow the page shows, over both
+        ''' insulation thicknesses.
+        ''' </summary>
+        <Fact>
+        Public Sub RecalculateOnTheCircularPage_ListsTheCsSizes()
+            Using form As New MainForm()
+                form.Show()
+                OpenSeries(form, "CS")
+                DirectCast(form.Controls.Find("cmdCalculateNew", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+
+                Dim grid = Descendants(form).OfType(Of CYSADEX.Productgroup.Silencers.Wizards.ResultGridPanel)().Single()
+                Dim codes = grid.ResultsTable.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Ordercode"))).ToList()
+                Assert.Contains("CS050/200x1000", codes)
+                Assert.Contains("CS025/200x1500", codes)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The flow the CS page shows when it opens (720 m³/h) is the added position's volume flow,
+        ''' as the parts list and the X-BIM export read it from its technical properties.
+        ''' </summary>
+        <Fact>
+        Public Sub TheFlowTheCircularPageShows_IsTheAddedPositionsVolumeFlow()
+            Using form As New MainForm()
+                form.Show()
+                OpenSeries(form, "CS")
+                Dim input = form.Controls.Find("InputVolumeflow", True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single()
+                Assert.Equal("720", input.TextInput.Text)
+                DirectCast(form.Controls.Find("productPanel", True).Single().Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim added = projects.GetDataByIds(projects.GetIds()).OfType(Of SilencersData)().Single()
+                Assert.Equal(720.0, added.GetTechnicalProperties().Single(Function(p) p.Type = TechnicalPropertyType.Volumeflow).Val)
+            End Using
+        End Sub
+
         ''' <summary>The data sheet of a CS position, built by LLReportFactory up to the licence line.</summary>
         <Fact>
         Public Sub TheDataSheet_PrintsTheCircularSilencer()
