@@ -105,6 +105,7 @@ namespace CYSADEX.Core.Unity.Container
 #endif
 #if PRODUCTGROUP_SILENCERS
             container.RegisterType(typeof(IModuleProvider), typeof(SilencerModuleProviderCache), "Silencers");
+            container.RegisterType(typeof(IModuleProvider), typeof(SilencerModuleProviderCache), "SILENCER");
 #endif
 #if PRODUCTGROUP_NOZZLETUBE
             container.RegisterType(typeof(IModuleProvider), typeof(NozzleTubeModuleProviderCache), "NozzleTubeDiffuser");

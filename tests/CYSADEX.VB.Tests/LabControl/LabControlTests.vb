@@ -39,8 +39,9 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
-        ''' The TVR node opens the VARI controller with its default order code; the result list holds one
-        ''' row a size, and a minimum volume flow keeps only the sizes whose range takes it.
+        ''' The TVR node opens the VARI controller with its default order code; the result list holds two
+        ''' rows a size, without and with the silencer of its default filter, and a minimum volume flow
+        ''' keeps only the sizes whose range takes it.
         ''' </summary>
         <Fact>
         Public Sub ProductTree_OpensTheTvrController_AndAVolumeFlowNarrowsItsResults()
@@ -52,11 +53,11 @@ Namespace LabControl
                 Dim data = Assert.IsType(Of LabControlData)(panel.DataObject)
                 Assert.StartsWith("TVR/160/BC0/E0/", data.OrderCodePresentation)
                 Dim grid = form.Controls.Find("gridVFCSelection", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single()
-                Assert.Equal(5, CType(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView).RowCount)
+                Assert.Equal(10, CType(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView).RowCount)
 
                 Dim binding = Facade(data).LabControlModule.BindingData
                 binding.VolumeFlowMin = 100 / 3.6
-                Assert.Equal({"100"}, binding.ResultTable.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Size"))))
+                Assert.Equal({"100", "100"}, binding.ResultTable.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Size"))))
             End Using
         End Sub
 
@@ -123,6 +124,29 @@ Namespace LabControl
                 Assert.Equal("ELNOLOR-SVR01", Descendants(window).OfType(Of CYSADEX.Core.Forms.Controls.MediaViewer.MediaViewer)().Single().Text)
             End Using
             accessoryModule.Dispose()
+        End Sub
+
+        ''' <summary>
+        ''' TVR-Lab's result list holds the sizes with the silencer CS its default filter names, as
+        ''' step TF7 of Debug > Test Automat picks it: the row "TVR+CS 050/x1000" of size 400 gives
+        ''' the controller of size 400 with the silencer CS050/400x1000.
+        ''' </summary>
+        <Fact>
+        Public Sub TvrLab_ListsItsSizesWithTheSilencerCs_AndARowPickedSetsBoth()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Lab")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim data = Assert.IsType(Of LabControlData)(panel.DataObject)
+                Dim grid = form.Controls.Find("gridVFCSelection", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single()
+                Dim view = CType(grid.Views(0), DevExpress.XtraGrid.Views.Grid.GridView)
+
+                Dim index = Enumerable.Range(0, view.RowCount).Single(Function(i) CStr(view.GetRowCellValue(i, view.Columns(0))) = "TVR+CS 050/x1000" AndAlso CStr(view.GetRowCellValue(i, view.Columns(1))) = "400")
+                view.FocusedRowHandle = view.GetRowHandle(index)
+
+                Assert.StartsWith("TVR/400/", data.OrderCodePresentation)
+                Assert.Contains(Descendants(panel).OfType(Of DevExpress.XtraEditors.SimpleButton)(), Function(b) b.Text = "silencer: CS050/400x1000")
+            End Using
         End Sub
 
         ''' <summary>
@@ -349,7 +373,7 @@ Namespace LabControl
         End Sub
 
         Private Shared Function Range(binding As ILabControlBindingData, size As String) As String
-            Dim row = binding.ResultTable.Rows.Cast(Of DataRow)().Single(Function(r) CStr(r("Size")) = size)
+            Dim row = binding.ResultTable.Rows.Cast(Of DataRow)().First(Function(r) CStr(r("Size")) = size)
             Return String.Join("/", {"VMinVon", "VMinBis", "VMaxVon", "VMaxBis"}.Select(Function(c) row(c)))
         End Function
 
