@@ -225,6 +225,13 @@ namespace CYSADEX.Business.Product
                 ordercode.SetRuleSetName(ruleSetName);
             }
             var data = CreateProductData(definition, serieId, ordercode);
+            // New data names MetricOnly, the value of l/s. A product left to the settings' system
+            // of units names none instead, so that this system converts it from its definition's
+            // units also where it is l/s.
+            if (systemOfUnits == CYSADEXSystemOfUnits.Undefined)
+            {
+                data.UnitSystem = systemOfUnits.ToString();
+            }
             // New products from a series are built in internal expert mode, while products from
             // saved data are not. The country code is passed to the provider as is, even when
             // null.

@@ -4,6 +4,8 @@ Imports CYSADEX.Application.Controls.ProductTree
 Imports CYSADEX.Application.Forms
 Imports CYSADEX.Core.Boostrapper.Bootstrap
 Imports CYSADEX.Core.Forms.Controls.ContentPanels
+Imports CYSADEX.Core.Settings
+Imports CYSADEX.Core.Settings.Data
 Imports CYSADEX.Presentation.Product.ViewModels
 Imports CYSADEX.Presentation.Win.Views
 Imports CYSADEX.Productgroup.GenericAdapter.Data
@@ -58,6 +60,32 @@ Namespace MainWindow
                 TypeValue(input, "Width B", 400)
                 System.Windows.Forms.Application.DoEvents()
                 Assert.Equal("1.50", ResultText(output, "Face velocity v"))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Started again under "SI units with l/s", a new page takes the volume flow in l/s: 300 l/s
+        ''' over 600 x 500 mm give 1.00 m/s, as 1080 m³/h do.
+        ''' </summary>
+        <Fact>
+        Public Sub AfterARestartUnderLitresPerSecond_ANewPageTakesTheVolumeFlowInLitresPerSecond()
+            Dim settings = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ISettingsService)()
+            settings.GetUnsavedSettings(Of SettingsUnitsData)().SystemOfUnits = "SI units with l/s"
+            settings.Save(Of SettingsUnitsData)()
+            Bootstrapper.Run()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("AGS-2014")
+                Dim page = form.Controls.Find("productPanel", True).Single()
+                Dim input = Descendants(page).OfType(Of GenericInput)().Single()
+                Dim view = Descendants(input).OfType(Of TechnicalPropertyView)().Single(Function(v) Descendants(v).Any(Function(c) c.Text = "Volume flow rate q"))
+                Assert.Equal("l/s", Descendants(view).Single(Function(c) c.Name = "labelUnit").Text)
+
+                TypeValue(input, "Width B", 600)
+                TypeValue(input, "Height H", 500)
+                TypeValue(input, "Volume flow rate q", 300)
+                System.Windows.Forms.Application.DoEvents()
+                Assert.Equal("1.00", ResultText(Descendants(page).OfType(Of GenericOutput)().Single(), "Face velocity v"))
             End Using
         End Sub
 
