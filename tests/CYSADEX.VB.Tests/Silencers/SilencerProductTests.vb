@@ -121,6 +121,8 @@ Namespace Silencers
         ''' </summary>
         <Fact>
         Public Sub TheFlowTheCircularPageShows_IsTheAddedPositionsVolumeFlow()
+            ' CS opens on its default flow, not on one another test left in the providers' cache.
+            CYSADEX.Core.Caching.CacheFactory.GetCacheManager("cacheManager")?.Flush()
             Using form As New MainForm()
                 form.Show()
                 OpenSeries(form, "CS")
