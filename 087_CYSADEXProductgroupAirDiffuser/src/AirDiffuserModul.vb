@@ -184,10 +184,8 @@ Public Class AirDiffusersModule
                 ' the suffix when it is enabled.
                 Return String.Format("{0} x {1} / {2}", countABClassic, "DLQL-AB", oc) & title
             Case "VSD35", "VSD50"
-                ' A shortened front shows its active length, as the button's own caption does.
-                Dim vsd = CType(orderCode, AirDiffusersOrdercode)
-                If Math.Abs(vsd.Length - vsd.ActiveLength) > 0.001 Then Return $"{vsd.ActiveLength}"
-                Return "decrease" & title
+                ' The caption the button has on a new line: the active length of a shortened front, or "decrease".
+                Return DirectCast(_legacyAirDiffusers, AirDiffusers).AccessoriesText()
         End Select
 
         Return ""

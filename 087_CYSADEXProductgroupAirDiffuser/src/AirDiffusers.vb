@@ -42,7 +42,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
   ''' <summary>
   ''' Caption for the accessory button:
   ''' </summary>
-  Private Function AccessoriesText() As String
+  Friend Function AccessoriesText() As String
     Dim ordercode = ProductDataObject.OrderCode
     Dim serie = ordercode.Serie
     Dim keyboardShortCutPart As String = String.Empty
