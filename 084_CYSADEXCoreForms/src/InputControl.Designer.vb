@@ -94,7 +94,7 @@ Partial Class InputControl
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 47.0!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 58.0!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.TableLayoutPanel1.Controls.Add(Me.LabelSpezChar, 0, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.LabelSpezChar, 1, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.LabelRange, 4, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.LabelComment, 5, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.LabelUnit, 3, 0)
