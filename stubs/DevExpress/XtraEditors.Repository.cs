@@ -752,15 +752,23 @@ namespace DevExpress.XtraEditors.DXErrorProvider
             errors[control] = new ErrorInfo(errorText ?? "", errorType);
             // The icon stands inside the editor's right edge, as DevExpress draws it, so that an
             // editor in a panel of its own size still shows it; Mono's icon window is a control
-            // beside the editor, brought in front of it.
-            provider.SetIconPadding(control, -SystemInformation.SmallIconSize.Width - 2);
-            provider.SetError(control, errorText ?? "");
-            if (control.Parent != null)
-                foreach (Control icon in new ArrayList(control.Parent.Controls)) if (icon.GetType().Name == "ErrorWindow") icon.BringToFront();
+            // beside the control it marks, brought in front of it. An editor marks its inner box,
+            // so that the icon joins the editor and not the editor's parent, where a table layout
+            // would take it for a cell of its own and push the editor's neighbours out of theirs.
+            var marked = IconHost(control);
+            provider.SetIconPadding(marked, -SystemInformation.SmallIconSize.Width - 2);
+            provider.SetError(marked, errorText ?? "");
+            if (marked.Parent != null)
+                foreach (Control icon in new ArrayList(marked.Parent.Controls)) if (icon.GetType().Name == "ErrorWindow") icon.BringToFront();
+        }
+        static Control IconHost(Control control)
+        {
+            if (control is BaseEdit) foreach (Control inner in control.Controls) if (inner.Dock == DockStyle.Fill) return inner;
+            return control;
         }
         public string GetError(Control control) => control != null && errors.TryGetValue(control, out var e) ? e.ErrorText : "";
         public ErrorType GetErrorType(Control control) => control != null && errors.TryGetValue(control, out var e) ? e.ErrorType : ErrorType.None;
-        public void ClearErrors() { foreach (var c in errors.Keys) provider.SetError(c, ""); errors.Clear(); }
+        public void ClearErrors() { foreach (var c in errors.Keys) provider.SetError(IconHost(c), ""); errors.Clear(); }
         public void UpdateBinding() => UpdateErrors();
         public void RefreshControls() => UpdateErrors();
         protected override void Dispose(bool disposing) { if (disposing) { if (followed != null) followed.PropertyChanged -= OnSourceChanged; provider.Dispose(); } base.Dispose(disposing); }
