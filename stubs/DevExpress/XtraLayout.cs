@@ -324,7 +324,8 @@ namespace DevExpress.XtraLayout
             }
             if (g is TabbedGroup t) foreach (var p in t.TabPages) { yield return p; if (p is LayoutGroup sub) foreach (var s in All(sub)) yield return s; }
         }
-        internal void RequestLayout() { if (updateCount == 0 && !laying) PerformLayout(); }
+        // Laid out again, the control is also painted again: group captions are painted on it.
+        internal void RequestLayout() { if (updateCount == 0 && !laying) { PerformLayout(); Invalidate(); } }
         internal void DetachItem(BaseLayoutItem item) { foreach (var c in item.OwnedControls()) if (c.Parent == this) c.Visible = false; }
         protected override void OnLayout(LayoutEventArgs levent)
         {
