@@ -168,7 +168,10 @@ namespace DevExpress.XtraCharts
         public string Name { get; set; }
         public string LegendText { get; set; }
         public SeriesPointCollection Points { get; } = new SeriesPointCollection();
-        public object DataSource { get; set; }
+        object dataSource;
+        internal ChartControl Owner;
+        // New data is painted at once, as the chart it belongs to rebinds and redraws.
+        public object DataSource { get => dataSource; set { dataSource = value; Owner?.Invalidate(); } }
         public bool Visible { get; set; } = true;
         public bool ShowInLegend { get; set; } = true;
         public bool CheckableInLegend { get; set; }
@@ -193,6 +196,9 @@ namespace DevExpress.XtraCharts
     }
     public class SeriesCollection : Collection<Series>
     {
+        internal ChartControl Owner;
+        // A series belongs to the first chart it is added to; a clone's copy of the list takes none.
+        protected override void InsertItem(int index, Series item) { base.InsertItem(index, item); if (item.Owner == null) item.Owner = Owner; }
         public void AddRange(Series[] series) { foreach (var s in series) Add(s); }
         public Series this[string name] => this.FirstOrDefault(s => s.Name == name);
     }
@@ -382,7 +388,7 @@ namespace DevExpress.XtraCharts
         object lastHot;
         readonly List<(RectangleF rect, Series s, SeriesPoint p)> hits = new List<(RectangleF, Series, SeriesPoint)>();
         static readonly Color[] defaultPalette = { Color.FromArgb(91, 155, 213), Color.FromArgb(237, 125, 49), Color.FromArgb(165, 165, 165), Color.FromArgb(255, 192, 0), Color.FromArgb(68, 114, 196), Color.FromArgb(112, 173, 71), Color.FromArgb(38, 68, 120), Color.FromArgb(158, 72, 14) };
-        public ChartControl() { SetStyle(ControlStyles.OptimizedDoubleBuffer | ControlStyles.AllPaintingInWmPaint | ControlStyles.ResizeRedraw | ControlStyles.UserPaint | ControlStyles.SupportsTransparentBackColor, true); BackColor = Color.White; }
+        public ChartControl() { SetStyle(ControlStyles.OptimizedDoubleBuffer | ControlStyles.AllPaintingInWmPaint | ControlStyles.ResizeRedraw | ControlStyles.UserPaint | ControlStyles.SupportsTransparentBackColor, true); BackColor = Color.White; Series.Owner = this; }
         public SeriesCollection Series { get; } = new SeriesCollection();
         public Series[] SeriesSerializable { get => Series.ToArray(); set { Series.Clear(); if (value != null) Series.AddRange(value); } }
         public SeriesBase SeriesTemplate { get; } = new SeriesBase();
