@@ -25,6 +25,8 @@ Namespace Filters
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _settingsHome)
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", _settingsHome)
             Bootstrapper.Run()
+            ' The series' page data that earlier tests changed in the program's cache opens anew.
+            CYSADEX.Core.Caching.CacheFactory.GetCacheManager("cacheManager")?.Flush()
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -68,11 +70,15 @@ Namespace Filters
 
         ''' <summary>
         ''' The pocket filter's page asks for the volume flow in its unit and range, and 2000 m³/h typed
-        ''' and left with Tab gives the pressure drop at it (F7: 44 Pa).
+        ''' and left with Tab gives the pressure drop at it (F7: 44 Pa), and its chart is painted
+        ''' again with its point at it.
         ''' </summary>
         <Fact>
-        Public Sub PocketFilter_TakesTheVolumeFlowTypedOnItsPage()
+        Public Sub PocketFilter_TakesTheVolumeFlowTypedOnItsPage_AndItsChartShowsIt()
             Dim data = Open(Of FilterMediaData)("PFC")
+            Dim chart = _window.Controls.Find("chartDiagram", True).OfType(Of DevExpress.XtraCharts.ChartControl)().Single()
+            Dim painted As Object = Nothing
+            AddHandler chart.Invalidated, Sub() painted = chart.Series("VPoint").DataSource
             Dim input = _window.Controls.Find("airVolumeflowInputControl", True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single()
             Assert.Equal({"m³/h", "(0…3400)"}, {"LabelUnit", "LabelRange"}.Select(Function(n) input.Controls.Find(n, True).Single().Text))
 
@@ -83,6 +89,8 @@ Namespace Filters
 
             Assert.Equal(2000 / 3.6, data.AirVolumeflow, 6)
             Assert.Equal(44.0, data.AirPressureDrop)
+            ' The point is drawn in percent of the largest volume flow.
+            Assert.Equal(2000 / 3400 * 100, CDbl(DirectCast(painted, System.Data.DataView)(0)(0)), 2)
         End Sub
 
         <Fact>

@@ -34,15 +34,20 @@ Namespace JetNozzleExt
         ''' <summary>
         ''' The series chosen in the product tree opens its page, which computes the throws of
         ''' the default nozzle: in cooling the inclined throw to the distance a, in heating the
-        ''' throw at which the warm jet, rising less than it bends down, reaches the floor.
+        ''' throw at which the warm jet, rising less than it bends down, reaches the floor. Each
+        ''' input field shows its label whole, in the column before the field that its LabelWidth
+        ''' sets (100 px).
         ''' </summary>
         <Fact>
-        Public Sub ProductTree_OpensTheJetNozzlePage_WithTheThrowsForCoolingAndHeating()
+        Public Sub ProductTree_OpensTheJetNozzlePage_WithItsLabelsWhole_AndTheThrowsForCoolingAndHeating()
             Using form As New MainForm()
                 form.Show()
                 form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TJN")
 
                 Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim labels = Descendants(panel).OfType(Of CYSADEX.Core.Forms.InputControl)().Select(Function(i) (Width:=i.LabelWidth, Label:=i.Controls.Find("LabelForTextInput", True).Single())).Where(Function(l) l.Label.Visible).ToList()
+                Assert.Contains(labels, Function(l) l.Width = 100)
+                Assert.All(labels, Sub(l) Assert.Equal(New System.Drawing.Rectangle(0, l.Label.Top, CInt(l.Width), l.Label.Height), l.Label.Bounds))
                 Dim data = Assert.IsType(Of JetNozzleExtData)(panel.DataObject)
                 Assert.Equal("TJN/250", data.OrderCodePresentation)
                 ' Cooling: a = 10 m at 30° gives 10 / cos 30° = 11.55 m; the cold jet drops 0.61 m on it.

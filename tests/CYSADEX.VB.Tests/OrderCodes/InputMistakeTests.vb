@@ -36,7 +36,8 @@ Namespace OrderCodes
 
         ''' <summary>
         ''' A volume flow typed outside the range of the page's input field is refused on the field
-        ''' with the message the field gives.
+        ''' with the message the field gives; its error icon stands inside the field's right edge,
+        ''' and the field's unit and range labels keep their place beside it.
         ''' </summary>
         <Theory>
         <InlineData("PFC", "airVolumeflowInputControl", "-5")>
@@ -51,6 +52,8 @@ Namespace OrderCodes
                 form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode(node)
                 Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
                 Dim input = Descendants(panel).OfType(Of InputControl)().First(Function(c) c.Name = field)
+                Dim labels = {"LabelUnit", "LabelRange"}.Select(Function(n) input.Controls.Find(n, True).Single()).ToList()
+                Dim placed = labels.Select(Function(l) l.Bounds).ToList()
 
                 input.TextInput.Text = typed
                 Dim leaving As New CancelEventArgs()
@@ -60,6 +63,10 @@ Namespace OrderCodes
                 Assert.Equal("Value out of Range", errors.GetError(input.TextInput))
                 Assert.True(input.HasErrors)
                 Assert.True(leaving.Cancel)
+                Dim icon = Descendants(input).Single(Function(c) c.GetType().Name = "ErrorWindow" AndAlso c.Visible)
+                Dim edge = input.TextInput.RectangleToScreen(New System.Drawing.Rectangle(input.TextInput.Width - 24, 0, 24, input.TextInput.Height))
+                Assert.True(edge.Contains(icon.RectangleToScreen(icon.ClientRectangle)), icon.Bounds.ToString())
+                Assert.Equal(placed, labels.Select(Function(l) l.Bounds))
             End Using
         End Sub
 

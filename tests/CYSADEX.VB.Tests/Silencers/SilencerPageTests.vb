@@ -37,9 +37,9 @@ Namespace Silencers
         End Sub
 
         ''' <summary>
-        ''' 5000 m³/h typed and Recalculate: the sizes that fit are listed and the first is taken; a
-        ''' row clicked in the list becomes the page's order code with its results, and is the
-        ''' position added.
+        ''' 5000 m³/h typed and Recalculate: the sizes that fit are listed, their count painted in
+        ''' the caption of the filters, and the first is taken; a row clicked in the list becomes the
+        ''' page's order code with its results, and is the position added.
         ''' </summary>
         <Fact>
         Public Sub ARowClickedInTheRecalculateList_BecomesTheOrderCode_AndThePositionAdded()
@@ -53,7 +53,12 @@ Namespace Silencers
                 volumeFlow.Text = "5000"
                 GetType(Control).GetMethod("ProcessDialogKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(volumeFlow, {Keys.Tab})
                 Dim grid = Descendants(panel).OfType(Of ResultGridPanel)().Single()
+                Dim painted As String = Nothing
+                For Each groups In Descendants(grid).OfType(Of DevExpress.XtraLayout.LayoutControl)()
+                    AddHandler groups.Invalidated, Sub() painted = grid.lcgFilter.Text
+                Next
                 grid.cmdCalculateNew.PerformClick()
+                Assert.Equal("Filters" & vbTab & "5 of 12 results displayed.", painted)
 
                 Dim rows = grid.ResultsTable.Rows.Cast(Of DataRow)().ToList()
                 Assert.Equal(5, rows.Count)
