@@ -90,7 +90,7 @@ Namespace Filters
             Assert.Equal(2000 / 3.6, data.AirVolumeflow, 6)
             Assert.Equal(44.0, data.AirPressureDrop)
             ' The point is drawn in percent of the largest volume flow.
-            Assert.Equal(2000 / 3400 * 100, CDbl(DirectCast(painted, System.Data.DataView)(0)(0)), 2)
+            Assert.Equal(2000 / 3400 * 100, CDbl(Assert.IsType(Of System.Data.DataView)(painted)(0)(0)), 2)
         End Sub
 
         <Fact>
