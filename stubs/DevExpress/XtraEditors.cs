@@ -141,7 +141,8 @@ namespace DevExpress.XtraEditors
                 Controls.Add(InnerControl);
                 HookInner(InnerControl);
             }
-            SetStyle(ControlStyles.Selectable, true);
+            // An inner control that takes the focus is the editor's tab stop: going back from it skips its wrapper.
+            SetStyle(ControlStyles.Selectable, InnerControl == null || !InnerControl.CanSelect);
             Size = DefaultSize;
         }
         protected override Size DefaultSize => new Size(100, 20);

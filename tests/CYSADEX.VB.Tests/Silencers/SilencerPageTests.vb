@@ -71,6 +71,42 @@ Namespace Silencers
             End Using
         End Sub
 
+        ''' <summary>
+        ''' Shift+Tab on the page goes back to the field that Tab left.
+        ''' </summary>
+        <Fact>
+        Public Sub ShiftTab_GoesBackToTheFieldThatTabLeft()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("MSA")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim volumeFlow = panel.Controls.Find("InputVolumeflow", True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single()
+                Assert.True(volumeFlow.TextInput.Controls.OfType(Of ComboBox)().Single().Focus())
+                PressTab(form, False)
+                Assert.False(volumeFlow.ContainsFocus)
+
+                PressTab(form, True)
+
+                Assert.True(volumeFlow.TextInput.Controls.OfType(Of ComboBox)().Single().Focused)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Tab pressed on the control that holds the focus; Mono's forms read Shift from the state
+        ''' of the keyboard, where it stands while the key is held.
+        ''' </summary>
+        Private Shared Sub PressTab(form As Form, shift As Boolean)
+            Dim keyboard = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("Keyboard", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+            Dim keys = DirectCast(keyboard.GetType().GetField("key_state_table", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(keyboard), Byte())
+            keys(Windows.Forms.Keys.ShiftKey) = If(shift, CByte(&H80), CByte(0))
+            Try
+                Dim focused = Descendants(form).Single(Function(c) c.Focused)
+                GetType(Control).GetMethod("ProcessDialogKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(focused, {Windows.Forms.Keys.Tab Or Control.ModifierKeys})
+            Finally
+                keys(Windows.Forms.Keys.ShiftKey) = 0
+            End Try
+        End Sub
+
         Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
             Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
         End Function
