@@ -614,11 +614,14 @@ namespace DevExpress.XtraTreeList
             var e = editor;
             if (e == null) return;
             editor = null;
+            bool left = leaving && IsHandleCreated;
             if (!leaving) view.Focus();
             leaving = false;
-            Controls.Remove(e);
+            // An editor that lost the focus goes once the focus has moved on: Mono hands the focus to the
+            // control clicked only while the control left still holds it.
+            if (!left) Controls.Remove(e);
             HiddenEditor?.Invoke(this, EventArgs.Empty);
-            e.Dispose();
+            if (left) BeginInvoke(new Action(() => { Controls.Remove(e); e.Dispose(); })); else e.Dispose();
         }
         // A column's cell in the node's line: from where its text begins to where the next column's text begins.
         Rectangle CellBounds(TreeListNode node, TreeListColumn column)
@@ -639,6 +642,8 @@ namespace DevExpress.XtraTreeList
         {
             // The node under the mouse was focused before this click (the tree view focuses it before it reports the press).
             editOnMouseUp = e.Button == MouseButtons.Left && e.Clicks == 1 && !focusMoved && GetNodeAt(e.Location) is TreeListNode n && n == FocusedNode && ColumnAt(n, e.Location) != null;
+            // A click focuses the cell under the mouse: its node, and its column.
+            if (e.Button == MouseButtons.Left && GetNodeAt(e.Location) is TreeListNode at && ColumnAt(at, e.Location) is TreeListColumn column) FocusedColumn = column;
             base.OnMouseDown(e);
         }
         protected override void OnMouseUp(MouseEventArgs e)

@@ -101,6 +101,39 @@ Namespace MainWindow
             End Using
         End Sub
 
+        ''' <summary>
+        ''' F2 right after a click on a position's name opens the editor of its name, also where that
+        ''' click came after one that closed the editor open in the tree (that of the quantity).
+        ''' </summary>
+        <Fact>
+        Public Sub ProjectTree_F2RightAfterAClickOnAPositionOpensTheEditorOfItsName()
+            Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Using form As New MainForm()
+                form.Show()
+                Dim factory = ServiceLocator.Current.GetInstance(Of IProductFactory)()
+                Dim item = projectService.CreateProductItem(projectService.GetProjectItem().Id, "Entrance", 1, New GenericProductData(factory.GetProduct(5)))
+                form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Application.Controls.ProjectTree.ProjectTree)().Single().AppendSingleNode(Nothing, item, False)
+                Dim tree = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
+                tree.ExpandAll()
+                Dim view = tree.Controls.OfType(Of TreeView)().Single()
+                Dim line = Function() Lines(view.Nodes).Single(Function(n) item.Id.Equals(DirectCast(n.Tag, DevExpress.XtraTreeList.Nodes.TreeListNode).Tag))
+                view.Focus()
+                ClickOn(view, line().Bounds.Left + 3, line().Bounds.Top + 3)
+                Threading.Thread.Sleep(SystemInformation.DoubleClickTime + 100)
+                ClickOn(view, line().Bounds.Right - 2, line().Bounds.Top + 3)
+                ClickOn(view, view.Nodes(0).Bounds.Left + 3, view.Nodes(0).Bounds.Top + 3)
+                System.Windows.Forms.Application.DoEvents()
+                ClickOn(view, line().Bounds.Left + 3, line().Bounds.Top + 3)
+
+                Type(form, Keys.F2)
+                Type(form, Keys.H, "H"c)
+                Type(form, Keys.A, "a"c)
+                Type(form, Keys.Enter)
+
+                Assert.Equal("Ha", projectService.GetItemById(item.Id).Title)
+            End Using
+        End Sub
+
         Private Shared Iterator Function Lines(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
             For Each node As TreeNode In nodes
                 Yield node
