@@ -157,7 +157,7 @@ namespace DevExpress.XtraLayout
     public class LayoutControlItem : BaseLayoutItem
     {
         Control control;
-        internal Label CaptionLabel;
+        internal LayoutCaption CaptionLabel;
         public LayoutControlItem() { }
         public LayoutControlItem(LayoutControl owner, Control control) { OwnerInternal = owner; Control = control; }
         public Control Control
@@ -172,6 +172,30 @@ namespace DevExpress.XtraLayout
         public bool Selected { get; set; }
         internal override IEnumerable<Control> OwnedControls() { if (control != null) yield return control; if (CaptionLabel != null) yield return CaptionLabel; }
         public override string ToString() => Text;
+    }
+    // A layout item's caption. Where the item allows HTML in it, a tag <color=r,g,b> draws the text after it
+    // in that colour (up to </color>) and no tag is shown.
+    class LayoutCaption : Label
+    {
+        internal string Html;
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            if (Html == null) { base.OnPaint(e); return; }
+            var flags = TextFormatFlags.VerticalCenter | TextFormatFlags.SingleLine | TextFormatFlags.NoPadding;
+            var color = ForeColor;
+            int x = Padding.Left;
+            foreach (var part in System.Text.RegularExpressions.Regex.Split(Html, "(<[^>]*>)"))
+            {
+                var tag = System.Text.RegularExpressions.Regex.Match(part, @"^<color=(\d+),(\d+),(\d+)>$");
+                if (tag.Success) color = Color.FromArgb(int.Parse(tag.Groups[1].Value), int.Parse(tag.Groups[2].Value), int.Parse(tag.Groups[3].Value));
+                else if (part == "</color>") color = ForeColor;
+                else if (!part.StartsWith("<") || !part.EndsWith(">"))
+                {
+                    TextRenderer.DrawText(e.Graphics, part, Font, new Rectangle(x, 0, Math.Max(0, Width - x), Height), Enabled ? color : SystemColors.GrayText, flags);
+                    x += TextRenderer.MeasureText(e.Graphics, part, Font, Size.Empty, flags).Width;
+                }
+            }
+        }
     }
     public class LayoutItem : LayoutControlItem { }
     public class EmptySpaceItem : LayoutControlItem { public EmptySpaceItem() { TextVisible = false; } }
@@ -419,9 +443,10 @@ namespace DevExpress.XtraLayout
             bool caption = li.TextVisible && !string.IsNullOrEmpty(li.Text) && !(li is EmptySpaceItem);
             if (caption || li is SimpleLabelItem)
             {
-                if (li.CaptionLabel == null) { li.CaptionLabel = new Label { AutoEllipsis = true, TextAlign = ContentAlignment.MiddleLeft }; Controls.Add(li.CaptionLabel); }
+                if (li.CaptionLabel == null) { li.CaptionLabel = new LayoutCaption { AutoEllipsis = true, TextAlign = ContentAlignment.MiddleLeft }; Controls.Add(li.CaptionLabel); }
                 var lbl = li.CaptionLabel;
-                lbl.Text = li.Text;
+                lbl.Html = li.AllowHtmlStringInCaption ? li.Text : null;
+                lbl.Text = lbl.Html == null ? li.Text : System.Text.RegularExpressions.Regex.Replace(li.Text, "<[^>]*>", "");
                 XtraEditors.Style.Apply(lbl, li.AppearanceItemCaption);
                 if (li.AppearanceItemCaption.TextOptions.WordWrap == WordWrap.Wrap) lbl.AutoEllipsis = false;
                 lbl.Visible = visible;
@@ -435,7 +460,7 @@ namespace DevExpress.XtraLayout
                 else
                 {
                     int tw = li.TextSize.Width > 0 && (li.TextAlignMode == TextAlignModeItem.CustomSize || li.TextAlignMode == TextAlignModeItem.UseParentOptions)
-                        ? li.TextSize.Width : TextRenderer.MeasureText(li.Text, lbl.Font).Width + 2;
+                        ? li.TextSize.Width : TextRenderer.MeasureText(lbl.Text, lbl.Font).Width + 2;
                     tw = Math.Min(tw, cell.Width);
                     lbl.Bounds = new Rectangle(cell.X, cell.Y, tw, cell.Height);
                     int gap = li.TextToControlDistance;

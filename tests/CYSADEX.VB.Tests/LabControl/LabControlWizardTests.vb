@@ -435,6 +435,25 @@ Namespace LabControl
         End Function
 
         ''' <summary>Wizards > lab-control room wizard, as the user opens it.</summary>
+        ''' <summary>
+        ''' The room page's required fields are marked by a red asterisk behind their captions, which
+        ''' show no tags.
+        ''' </summary>
+        <Fact>
+        Public Sub TheRoomPagesRequiredCaptions_EndInARedAsterisk_WithoutTags()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim caption = ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate("ShortDescription") & "*"
+                Dim label = Descendants(wizard).OfType(Of Label)().Single(Function(l) l.Visible AndAlso l.Text = caption)
+                Using shown As New System.Drawing.Bitmap(label.Width, label.Height)
+                    label.DrawToBitmap(shown, New System.Drawing.Rectangle(System.Drawing.Point.Empty, label.Size))
+                    Dim red = Enumerable.Range(0, shown.Width * shown.Height).Select(Function(i) shown.GetPixel(i Mod shown.Width, i \ shown.Width)).Count(Function(p) p.R > 200 AndAlso p.G < 80 AndAlso p.B < 80)
+                    Assert.InRange(red, 3, shown.Width * shown.Height \ 20)
+                End Using
+                Assert.DoesNotContain(Descendants(wizard).OfType(Of Label)(), Function(l) l.Visible AndAlso l.Text.Contains("<color"))
+            End Using
+        End Sub
+
         Private Shared Function OpenWizard(form As MainForm) As LabControlWizardPanel
             form.Show()
             Dim wizards = DirectCast(GetType(MainForm).GetProperty("mnuWizard", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), DevExpress.XtraBars.BarSubItem)
