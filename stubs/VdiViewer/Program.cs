@@ -3,11 +3,13 @@
 // window that lists the file, view point and language it was sent, and the number of records in
 // the file. It reads the same commands, one a line on its standard input:
 // LOAD;file;detail;viewpoint;language, POSITION;x;y;width;height, LANGUAGE;language and CLOSE.
-// It cannot show itself inside the program's window, so it stays hidden until a file is loaded.
+// It sets its window into the window whose handle it is started with (under Mono an X11 window, in
+// whose client area POSITION places it) and stays hidden until a file is loaded.
 using System;
 using System.Drawing;
 using System.IO;
 using System.Linq;
+using System.Runtime.InteropServices;
 using System.Threading;
 using System.Windows.Forms;
 
@@ -21,6 +23,7 @@ namespace VdiViewer
             Application.EnableVisualStyles();
             var form = new ViewerForm();
             var handle = form.Handle; // the window exists, hidden, before the first command
+            if (args.Length > 0 && long.TryParse(args[0], out var parent) && parent != 0) X11.SetParent(handle, new IntPtr(parent));
             var reader = new Thread(() =>
             {
                 string line;
@@ -38,6 +41,31 @@ namespace VdiViewer
         }
     }
 
+    // The window set into another program's window, as SetParent does on Windows: its top-level X11 window
+    // (the one below the root) takes that window as its parent.
+    static class X11
+    {
+        [DllImport("libX11")] static extern IntPtr XOpenDisplay(IntPtr name);
+        [DllImport("libX11")] static extern int XQueryTree(IntPtr display, IntPtr w, out IntPtr root, out IntPtr parent, out IntPtr children, out int count);
+        [DllImport("libX11")] static extern int XFree(IntPtr data);
+        [DllImport("libX11")] static extern int XReparentWindow(IntPtr display, IntPtr w, IntPtr parent, int x, int y);
+        [DllImport("libX11")] static extern int XFlush(IntPtr display);
+
+        public static void SetParent(IntPtr window, IntPtr parent)
+        {
+            var display = XOpenDisplay(IntPtr.Zero);
+            if (display == IntPtr.Zero) return;
+            while (XQueryTree(display, window, out var root, out var up, out var children, out _) != 0)
+            {
+                if (children != IntPtr.Zero) XFree(children);
+                if (up == root) break;
+                window = up;
+            }
+            XReparentWindow(display, window, parent, 0, 0);
+            XFlush(display);
+        }
+    }
+
     class ViewerForm : Form
     {
         readonly Label text = new Label { Dock = DockStyle.Fill, TextAlign = ContentAlignment.MiddleCenter };
@@ -46,6 +74,9 @@ namespace VdiViewer
         public ViewerForm()
         {
             Text = "VDI viewer";
+            FormBorderStyle = FormBorderStyle.None;
+            StartPosition = FormStartPosition.Manual;
+            ShowInTaskbar = false;
             Size = new Size(400, 300);
             Controls.Add(text);
         }
