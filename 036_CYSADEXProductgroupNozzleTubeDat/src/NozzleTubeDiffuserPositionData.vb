@@ -4,6 +4,7 @@ Imports CYSADEX.Core.ProductData
 Imports CYSADEX.Core.ProductData.Services
 Imports Tools.Interchange
 Imports CYSADEX.Core.Model.IOC
+Imports CYSADEX.Core.Extensions
 
 ''' <summary>
 ''' One tube of a nozzle tube row as a sub-item of the row's position: the left tube, the middle
@@ -27,6 +28,13 @@ Public Class NozzleTubeDiffuserPositionData
             Case Else
                 _orderCode = nozzleTube.OrderCodeRightNozzleTube
         End Select
+    End Sub
+
+    ' The order code keeps only its state when written, which the walk of the settable properties
+    ' misses here: without it, the copy the project hands out and the saved file hold no parts.
+    <OnSerializing()>
+    Private Sub OnSerializing(context As StreamingContext)
+        SerializationUtils.PreSerialize(_orderCode)
     End Sub
 
     Public ReadOnly Property Side As NozzleTubeDiffuserData.CalculatorSide

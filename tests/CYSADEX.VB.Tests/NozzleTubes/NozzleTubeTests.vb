@@ -72,6 +72,41 @@ Namespace NozzleTubes
             End Using
         End Sub
 
+        ''' <summary>
+        ''' DR added to the project with the action button: each of its tubes, opened from the project
+        ''' tree as a double click opens it, shows the buttons of its order code, also once the
+        ''' project is saved and opened again.
+        ''' </summary>
+        <Fact>
+        Public Sub TheTubesOfAnAddedPosition_OpenWithTheirOrderCode()
+            Dim projectFile = Path.Combine(_settingsHome, "tubes.txpx")
+            Dim projects = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Services.IProjectService)()
+            Using form As New CYSADEX.Application.Forms.MainForm(), closer As New System.Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
+                ' The message that the project opens without prices is answered with OK.
+                AddHandler closer.Tick, Sub() System.Windows.Forms.Application.OpenForms.OfType(Of System.Windows.Forms.Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(box) box.DialogResult = System.Windows.Forms.DialogResult.OK)
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of CYSADEX.Application.Controls.ProductTree.ProductTree)().Single().ActivateNode("DR")
+                Dim panel = form.Controls.Find("productPanel", True).Single()
+                DirectCast(panel.Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+
+                For Each reopened In {False, True}
+                    If reopened Then
+                        projects.SaveProject(New FileInfo(projectFile))
+                        GetType(CYSADEX.Application.Forms.MainForm).GetMethod("ShowProject", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(String), GetType(Boolean)}, Nothing).Invoke(form, {projectFile, False})
+                    End If
+                    Dim explorer = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
+                    Dim tubes = projects.GetProjectItem().Items.Cast(Of CYSADEX.Core.Model.Projects.AbstractItem)().Single().Items.OfType(Of CYSADEX.Core.Model.Projects.ProductSubItem)().ToList()
+                    Assert.Equal(2, tubes.Count)
+                    For Each tube In tubes
+                        explorer.FocusedNode = explorer.Nodes(0)
+                        explorer.FocusedNode = explorer.FindNode(Function(n) tube.Id.Equals(n.Tag))
+                        Dim buttons = form.Controls.Find("pnlOrdercode", True).Single().Controls.OfType(Of DevExpress.XtraEditors.SimpleButton)().Where(Function(b) b.Visible).OrderBy(Function(b) b.Left)
+                        Assert.Equal({"DR-0-01-2-2", "315x3000x100", "0", "0", "0"}, buttons.Select(Function(b) b.Text))
+                    Next
+                Next
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
