@@ -230,7 +230,7 @@ namespace CYSADEX.Business.Product
             // units also where it is l/s.
             if (systemOfUnits == CYSADEXSystemOfUnits.Undefined)
             {
-                data.UnitSystem = systemOfUnits.ToString();
+                data.UnitSystem = systemOfUnits.DeclaredName();
             }
             // New products from a series are built in internal expert mode, while products from
             // saved data are not. The country code is passed to the provider as is, even when
@@ -295,7 +295,7 @@ namespace CYSADEX.Business.Product
                 TechnicalPropertySets = CreateTechnicalPropertySetsData(definition.TechnicalPropertySets),
                 AccessorySelection = new Dictionary<Guid, Data.Product.Models.AccessorySelectionData>(),
                 CYSADEXVersion = CommonServiceLocator.ServiceLocator.Current.GetInstance<IEnvironmentService>().Version,
-                UnitSystem = CYSADEXSystemOfUnits.MetricOnly.ToString()
+                UnitSystem = CYSADEXSystemOfUnits.MetricOnly.DeclaredName()
             };
         }
 

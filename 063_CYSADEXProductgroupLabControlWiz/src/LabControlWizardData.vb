@@ -1344,8 +1344,8 @@ Public Class LabControlWizardData
                     genericData = DirectCast(data, GenericProductData)
 
                     genericData.Business.SetCalculationState(Business.Product.Objects.CalculationState.NoCalculation)
-                    Dim volumeMin As String = unit.DisplayValue(sed.ContextualVolumeFlowMin, clsUnits.eUnit.Ls)
-                    Dim volumeMax As String = unit.DisplayValue(sed.ContextualVolumeFlowMax, clsUnits.eUnit.Ls)
+                    Dim volumeMin As String = unit.DisplayValue(sed.ContextualVolumeFlowMin, clsUnits.eUnit.Lsec)
+                    Dim volumeMax As String = unit.DisplayValue(sed.ContextualVolumeFlowMax, clsUnits.eUnit.Lsec)
                     Dim volumeMin_Str As String = String.Empty
                     Dim volumeMax_Str As String = String.Empty
                     ' Room control devices can carry a minimum above the maximum. The two strings

@@ -119,7 +119,8 @@ namespace DevExpress.XtraTab
         XtraTabPage lastSelected;
         DefaultBoolean showTabHeader = DefaultBoolean.Default;
         bool silent;
-        public XtraTabControl() { TabPages = new XtraTabPageCollection(this); }
+        // A page's tooltip shows over its tab, as DevExpress shows it by default.
+        public XtraTabControl() { TabPages = new XtraTabPageCollection(this); ShowToolTips = true; }
         public new XtraTabPageCollection TabPages { get; }
         public new AppearanceObject Appearance { get; } = new AppearanceObject();
         public PageAppearance AppearancePage { get; } = new PageAppearance();

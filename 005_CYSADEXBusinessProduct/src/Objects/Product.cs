@@ -585,7 +585,7 @@ namespace CYSADEX.Business.Product.Objects
         /// </summary>
         public void Convert(CYSADEXSystemOfUnits targetSystem)
         {
-            if (this._Data.UnitSystem == targetSystem.ToString())
+            if (this._Data.UnitSystem == targetSystem.DeclaredName())
             {
                 return;
             }
@@ -599,7 +599,7 @@ namespace CYSADEX.Business.Product.Objects
                     UnitsHelper.ConvertTechnicalProperty(targetSystem, tp);
                     ProductFactory.SetThresholds(tp);
                 }
-                this._Data.UnitSystem = targetSystem.ToString();
+                this._Data.UnitSystem = targetSystem.DeclaredName();
             }
             catch (Exception ex)
             {

@@ -21,7 +21,7 @@ Public Enum CYSADEXSystemOfUnits
     [Default] = SI_with_Meter3PerHour
     English = Imperial
     Undefined = INVALID
-    SystemOfUnitsMetric = SI_with_LiterPerSeconds
+    SystemOfUnitsMetric = SI_with_Meter3PerHour
     SystemOfUnitsBritish = Imperial
     UndefinedSystemOfUnits = INVALID
     universal = INVALID
@@ -41,6 +41,17 @@ Public Enum CYSADEXSystemOfUnits
     USCustom = Imperial
     UK = Imperial
 End Enum
+
+Public Module CYSADEXSystemOfUnitsNames
+    ''' <summary>
+    ''' The name the value is declared with, where it is stored or compared: ToString gives any
+    ''' alias of the value under Mono, e.g. "Default" for SI_with_Meter3PerHour.
+    ''' </summary>
+    <Runtime.CompilerServices.Extension>
+    Public Function DeclaredName(value As CYSADEXSystemOfUnits) As String
+        Return {"SI_with_LiterPerSeconds", "SI_with_Meter3PerHour", "Imperial", "INVALID"}(value)
+    End Function
+End Module
 
 ''' <summary>
 ''' English is 0 and is therefore the value of an unset field.

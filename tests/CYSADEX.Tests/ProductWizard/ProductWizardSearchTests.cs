@@ -107,6 +107,19 @@ namespace CYSADEX.Tests.ProductWizard
             Assert.All(rows, row => Assert.Equal(Convert.ToString(row["Vmax"]), row["Oc_p08_o02"]));
         }
 
+        /// <summary>
+        /// The search takes a product's volume flow from m³/h when the product names its system
+        /// "SI_with_Meter3PerHour": a VAV-2014 built in that system names it so, not by an alias
+        /// of its value.
+        /// </summary>
+        [Fact]
+        public void AProductBuiltInCubicMetresPerHour_NamesItsSystemAsTheSearchComparesIt()
+        {
+            var product = ServiceLocator.Current.GetInstance<CYSADEX.Business.Product.IProductFactory>().GetProduct(75001, null, CYSADEX.Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.SI_with_Meter3PerHour);
+
+            Assert.Equal("SI_with_Meter3PerHour", ((CYSADEX.Business.Product.Objects.Product)product).ProductUnitSystem);
+        }
+
         private static CYSADEX.ProductWizard.ProductWizard Wizard() =>
             new CYSADEX.ProductWizard.ProductWizard
             {

@@ -91,13 +91,15 @@ Namespace LabControl
 
         ''' <summary>
         ''' A fume cupboard typed into its tab, 100 to 400 m³/h with standby 150 and emergency 400,
-        ''' lists the controller that takes it; a standby typed below its range, 80, lists none;
-        ''' typed back, the controller is picked again, and the room balance lists the device with
-        ''' it before the room is added.
+        ''' lists the controller that takes it with its range in m³/h; a standby typed below its
+        ''' range, 80, lists none; typed back, the controller is picked again, the room balance lists
+        ''' the device with it, and the room is added with the controller's order code in the flows
+        ''' typed.
         ''' </summary>
         <Fact>
-        Public Sub AFumeCupboardTypedIn_ListsItsController_AndTheRoomBalanceTakesIt()
-            Using form As New MainForm()
+        Public Sub AFumeCupboardTypedIn_ListsItsController_AndTheRoomIsAddedWithIt()
+            Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Using form As New MainForm(), answers = Answering(DialogResult.OK)
                 Dim wizard = OpenWizard(form)
                 Dim typeInto = Sub(parent As Control, field As String, value As String)
                                    Dim input = DirectCast(parent.Controls.Find(field, True).Single(), CYSADEX.Core.Forms.InputControl).TextInput
@@ -117,6 +119,8 @@ Namespace LabControl
                 Next
                 Dim view = DirectCast(DirectCast(page.Controls.Find("gridVolumeflowControllers", True).Single(), DevExpress.XtraGrid.GridControl).MainView, DevExpress.XtraGrid.Views.Grid.GridView)
                 Assert.Equal(1, view.RowCount)
+                ' Size 160-200 takes 90 to 828 m³/h.
+                Assert.Equal({"160-200", "90", "828"}, {"Dimension", "Vmin", "Vmax"}.Select(Function(c) view.GetRowCellDisplayText(0, c)))
                 typeInto(page, "inpVolumeflowStandby", "80")
                 Assert.Equal(0, view.RowCount)
                 typeInto(page, "inpVolumeflowStandby", "150")
@@ -125,6 +129,9 @@ Namespace LabControl
 
                 Dim balance As New LLRoomBalanceData(wizard.WizardData)
                 Assert.Contains(device.Name, balance.ListDetailsTables.SelectMany(Function(t) t.Rows.Cast(Of DataRow)()).Select(Function(r) CStr(r("Name"))))
+                AddButton(form).PerformClick()
+                Dim room = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single(Function(r) r.Title = "Lab 9")
+                Assert.Equal("TVLK-Lab/160-200/Elab/100-400-m3/h/FH-EC-E0-FH-VS/S", room.Items.OfType(Of ProductSubItem)().Single().OrderCode)
             End Using
         End Sub
 
@@ -231,7 +238,7 @@ Namespace LabControl
                 Dim room = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single(Function(r) r.Title = "Lab 4")
                 Dim controllers = room.Items.OfType(Of ProductSubItem)().ToList()
                 Assert.Equal({"Lab 4 supply", "Lab 4 extract"}, controllers.Select(Function(c) c.Title))
-                Assert.Equal({"TVR-Lab/200/Elab/120-250-m3/h/IC-SC-E0/S", "TVR-Lab/160/Elab/60-200-m3/h/IC-EC-E0/S"}, controllers.Select(Function(c) c.OrderCode))
+                Assert.Equal({"TVR-Lab/200/Elab/432-900-m3/h/IC-SC-E0/S", "TVR-Lab/160/Elab/216-720-m3/h/IC-EC-E0/S"}, controllers.Select(Function(c) c.OrderCode))
                 Dim flows = controllers.Select(Function(c) projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(c.Id).Business.TechnicalPropertiesByIdDict(Guid.Parse("ba195867-7ccc-4932-0002-000000000001")).Value)
                 Assert.Equal({900.0, 720.0}, flows.Select(Function(f) System.Math.Round(f, 1)))
             End Using
@@ -281,7 +288,7 @@ Namespace LabControl
                 Dim room = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single(Function(r) r.Title = "Lab 7")
                 Dim controllers = room.Items.OfType(Of ProductSubItem)().ToList()
                 Assert.Equal({"Lab 7 fume cupboard", "Lab 7 supply", "Lab 7 extract", "Lab 7 constant supply"}, controllers.Select(Function(c) c.Title))
-                Assert.Equal({"TVLK-Lab/200-250/Elab/50-300-m3/h/FH-EC-E0-FH-VS/S", "TVR-Lab/200/Elab/120-250-m3/h/IC-SC-E0/S", "TVR-Lab/160/Elab/60-200-m3/h/IC-EC-E0/S", "RN/125/Elab/100-100-m3/h/IC-EC-E0/S"}, controllers.Select(Function(c) c.OrderCode))
+                Assert.Equal({"TVLK-Lab/200-250/Elab/180-1080-m3/h/FH-EC-E0-FH-VS/S", "TVR-Lab/200/Elab/432-900-m3/h/IC-SC-E0/S", "TVR-Lab/160/Elab/216-720-m3/h/IC-EC-E0/S", "RN/125/Elab/360-360-m3/h/IC-EC-E0/S"}, controllers.Select(Function(c) c.OrderCode))
                 Dim flows = controllers.Select(Function(c) projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(c.Id).Business.TechnicalPropertiesByIdDict(Guid.Parse("ba195867-7ccc-4932-0002-000000000001")).Value)
                 Assert.Equal({1080.0, 900.0, 720.0, 360.0}, flows.Select(Function(f) System.Math.Round(f, 1)))
                 ' The fume cupboard's controller takes the wizard's control panel for EASYLAB.
