@@ -277,6 +277,7 @@ Public Class AccessoriesPanel
         ElseIf "Ordercode".Equals(e.PropertyName) Then
             If TypeOf sender Is UI.IAccessory Then
                 Dim accessory As UI.IAccessory = CType(sender, UI.IAccessory)
+                Me.nbcAccessories.Groups(accessory.Group.Index).Caption = Me.GetGroupCaption(accessory.Group)
 
                 If accessory.IsValidSelection AndAlso accessory.Selected AndAlso Me.nbcAccessories.Groups(accessory.Group.Index).Expanded Then
                     Me.SetMediaAndText(accessory)

@@ -150,6 +150,28 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' The Accessories tab's silencer group names the silencer of the row picked last: after
+        ''' the rows TVR+CS 250, TVR+CS 400 and TVR 200 it reads "without" (SilencerNone), as the
+        ''' button does, not the silencer CS050/400x1000 picked before.
+        ''' </summary>
+        <Fact>
+        Public Sub TvrLab_TheSilencerGroupsCaption_FollowsTheRowPicked()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Lab")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim view = CType(form.Controls.Find("gridVFCSelection", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single().Views(0), DevExpress.XtraGrid.Views.Grid.GridView)
+                For Each row In {"TVR+CS 050/x1000 250", "TVR+CS 050/x1000 400", "TVR 200"}
+                    view.FocusedRowHandle = view.GetRowHandle(Enumerable.Range(0, view.RowCount).Single(Function(i) view.GetRowCellValue(i, view.Columns(0)) & " " & view.GetRowCellValue(i, view.Columns(1)) = row))
+                Next
+
+                Assert.Contains(Descendants(panel).OfType(Of DevExpress.XtraEditors.SimpleButton)(), Function(b) b.Text = "silencer: without silencer")
+                Dim bar = Descendants(panel).OfType(Of DevExpress.XtraNavBar.NavBarControl)().Single()
+                Assert.Equal("Silencers (SilencerNone)", bar.Groups.Cast(Of DevExpress.XtraNavBar.NavBarGroup)().Single(Function(g) g.Name = "Silencers").Caption)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' TVR-Lab opens from the product tree with its accessories: control panels (BE-Lab),
         ''' transducers (SE-Lab), the room management module (TAM-Lab) in its hidden group, and the
         ''' silencer button; a fume cupboard controller offers the panels BE-SEG-02 and CP-Touch-43
