@@ -166,7 +166,8 @@ namespace DevExpress.XtraNavBar
         internal FlowLayoutPanel Links;
         public NavBarGroup() { ItemLinks = new NavBarItemLinkCollection(this); }
         public NavBarGroup(string caption) : this() { Caption = caption; }
-        public string Caption { get; set; }
+        string caption;
+        public string Caption { get => caption; set { caption = value; NavBar?.PerformLayout(); } }
         public string Name { get; set; }
         public object Tag { get; set; }
         bool visible = true;

@@ -168,6 +168,7 @@ Namespace LabControl
                 Assert.Contains(Descendants(panel).OfType(Of DevExpress.XtraEditors.SimpleButton)(), Function(b) b.Text = "silencer: without silencer")
                 Dim bar = Descendants(panel).OfType(Of DevExpress.XtraNavBar.NavBarControl)().Single()
                 Assert.Equal("Silencers (SilencerNone)", bar.Groups.Cast(Of DevExpress.XtraNavBar.NavBarGroup)().Single(Function(g) g.Name = "Silencers").Caption)
+                Assert.Contains(Descendants(bar).OfType(Of Button)(), Function(b) b.Text.EndsWith(" Silencers (SilencerNone)"))
             End Using
         End Sub
 
