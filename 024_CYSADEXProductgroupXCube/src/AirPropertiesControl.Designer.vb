@@ -62,7 +62,7 @@ Partial Class AirPropertiesControl
         Me.supplyAirTemperatureInputControl.TabIndex = 1
         Me.supplyAirTemperatureInputControl.TextInputBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.[Default]
         Me.supplyAirTemperatureInputControl.Tooltip = ""
-        Me.supplyAirTemperatureInputControl.Unit = Tools.Interchange.clsUnits.eUnit.C
+        Me.supplyAirTemperatureInputControl.Unit = Tools.Interchange.clsUnits.eUnit.TemperatureRelativ
         Me.supplyAirTemperatureInputControl.UnitWidth = 30!
         Me.supplyAirTemperatureInputControl.ValidateWhenTextChanged = True
         '
@@ -93,7 +93,7 @@ Partial Class AirPropertiesControl
         Me.extractAirTemperatureInputControl.TabIndex = 3
         Me.extractAirTemperatureInputControl.TextInputBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.[Default]
         Me.extractAirTemperatureInputControl.Tooltip = ""
-        Me.extractAirTemperatureInputControl.Unit = Tools.Interchange.clsUnits.eUnit.C
+        Me.extractAirTemperatureInputControl.Unit = Tools.Interchange.clsUnits.eUnit.TemperatureRelativ
         Me.extractAirTemperatureInputControl.UnitWidth = 30!
         Me.extractAirTemperatureInputControl.ValidateWhenTextChanged = True
         '

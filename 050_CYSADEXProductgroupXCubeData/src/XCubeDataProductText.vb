@@ -474,8 +474,8 @@ Public Class XCubeDataProductText
 
         dr = dtWRG.NewRow
         dr(0) = String.Format("{0}{1}{2} {3}", t.Translate("Supply air"), "-", t.Translate("air temp."), t.Translate("(in)"))
-        dr(1) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_XCubeAirData.WinterAirProperties.SupplyAirTemperature, Tools.Interchange.clsUnits.eUnit.C), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.C))
-        dr(2) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_XCubeAirData.SummerAirProperties.SupplyAirTemperature, Tools.Interchange.clsUnits.eUnit.C), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.C))
+        dr(1) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_XCubeAirData.WinterAirProperties.SupplyAirTemperature, Tools.Interchange.clsUnits.eUnit.TemperatureRelativ), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.TemperatureRelativ))
+        dr(2) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_XCubeAirData.SummerAirProperties.SupplyAirTemperature, Tools.Interchange.clsUnits.eUnit.TemperatureRelativ), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.TemperatureRelativ))
         dtWRG.Rows.Add(dr)
 
         dr = dtWRG.NewRow
@@ -501,8 +501,8 @@ Public Class XCubeDataProductText
         If _CurrentResultSelection IsNot Nothing Then
             dr = dtWRG.NewRow
             dr(0) = String.Format("{0}{1}{2} {3}", t.Translate("Supply air"), "-", t.Translate("air temp."), t.Translate("(out)"))
-            dr(1) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_CurrentResultSelection.WrgValuesWinter.SupplyTemperaturHinterWRG, Tools.Interchange.clsUnits.eUnit.C), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.C))
-            dr(2) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_CurrentResultSelection.WrgValuesSummer.SupplyTemperaturHinterWRG, Tools.Interchange.clsUnits.eUnit.C), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.C))
+            dr(1) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_CurrentResultSelection.WrgValuesWinter.SupplyTemperaturHinterWRG, Tools.Interchange.clsUnits.eUnit.TemperatureRelativ), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.TemperatureRelativ))
+            dr(2) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_CurrentResultSelection.WrgValuesSummer.SupplyTemperaturHinterWRG, Tools.Interchange.clsUnits.eUnit.TemperatureRelativ), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.TemperatureRelativ))
             dtWRG.Rows.Add(dr)
 
             dr = dtWRG.NewRow
@@ -514,8 +514,8 @@ Public Class XCubeDataProductText
 
         dr = dtWRG.NewRow
         dr(0) = String.Format("{0}{1}{2} {3}", t.Translate("Extract air"), "-", t.Translate("air temp."), t.Translate("(in)"))
-        dr(1) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_XCubeAirData.WinterAirProperties.ExtractAirTemperature, Tools.Interchange.clsUnits.eUnit.C), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.C))
-        dr(2) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_XCubeAirData.SummerAirProperties.ExtractAirTemperature, Tools.Interchange.clsUnits.eUnit.C), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.C))
+        dr(1) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_XCubeAirData.WinterAirProperties.ExtractAirTemperature, Tools.Interchange.clsUnits.eUnit.TemperatureRelativ), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.TemperatureRelativ))
+        dr(2) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_XCubeAirData.SummerAirProperties.ExtractAirTemperature, Tools.Interchange.clsUnits.eUnit.TemperatureRelativ), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.TemperatureRelativ))
         dtWRG.Rows.Add(dr)
 
         dr = dtWRG.NewRow
@@ -527,8 +527,8 @@ Public Class XCubeDataProductText
         If _CurrentResultSelection IsNot Nothing Then
             dr = dtWRG.NewRow
             dr(0) = String.Format("{0}{1}{2} {3}", t.Translate("Extract air"), "-", t.Translate("air temp."), t.Translate("(out)"))
-            dr(1) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_CurrentResultSelection.WrgValuesWinter.ExtractTemperaturHinterWRG, Tools.Interchange.clsUnits.eUnit.C), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.C))
-            dr(2) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_CurrentResultSelection.WrgValuesSummer.ExtractTemperaturHinterWRG, Tools.Interchange.clsUnits.eUnit.C), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.C))
+            dr(1) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_CurrentResultSelection.WrgValuesWinter.ExtractTemperaturHinterWRG, Tools.Interchange.clsUnits.eUnit.TemperatureRelativ), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.TemperatureRelativ))
+            dr(2) = String.Format("{0} {1}", Math.Round(ConvertToUnit(_CurrentResultSelection.WrgValuesSummer.ExtractTemperaturHinterWRG, Tools.Interchange.clsUnits.eUnit.TemperatureRelativ), 1), units.Unit(Tools.Interchange.clsUnits.eUnit.TemperatureRelativ))
             dtWRG.Rows.Add(dr)
 
             dr = dtWRG.NewRow

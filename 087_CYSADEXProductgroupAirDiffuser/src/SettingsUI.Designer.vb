@@ -436,7 +436,7 @@ Partial Class SettingsUI
         Me.SupplyAirTemperatureInput.TextInputBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.[Default]
         Me.SupplyAirTemperatureInput.Tooltip = ""
         Me.SupplyAirTemperatureInput.ToolTipIcon = DevExpress.Utils.ToolTipIconType.WindLogo
-        Me.SupplyAirTemperatureInput.Unit = Tools.Interchange.clsUnits.eUnit.C
+        Me.SupplyAirTemperatureInput.Unit = Tools.Interchange.clsUnits.eUnit.TemperatureRelativ
         Me.SupplyAirTemperatureInput.UnitWidth = 40.0!
         '
         'RoomAirTemperatureInput
@@ -464,7 +464,7 @@ Partial Class SettingsUI
         Me.RoomAirTemperatureInput.TextInputBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.[Default]
         Me.RoomAirTemperatureInput.Tooltip = ""
         Me.RoomAirTemperatureInput.ToolTipIcon = DevExpress.Utils.ToolTipIconType.WindLogo
-        Me.RoomAirTemperatureInput.Unit = Tools.Interchange.clsUnits.eUnit.C
+        Me.RoomAirTemperatureInput.Unit = Tools.Interchange.clsUnits.eUnit.TemperatureRelativ
         Me.RoomAirTemperatureInput.UnitWidth = 40.0!
         '
         'AirChangeRateInput

@@ -149,14 +149,17 @@ Namespace AirDiffusers
 
         ''' <summary>
         ''' The settings page of File > Options opens with its fields; the number of results per
-        ''' series has no unit, so it shows no range.
+        ''' series has no unit, so it shows no range; the room and supply air temperatures are in °C.
         ''' </summary>
         <Fact>
-        Public Sub SettingsPage_OpensWithTheUnitlessResultCount()
+        Public Sub SettingsPage_OpensWithTheUnitlessResultCount_AndTheTemperaturesInDegreesCelsius()
             Dim controller = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsController)("SettingsAirDiffusers")
             Assert.Equal("Settings_AirDiffusers", controller.SettingsName)
             Dim count = AllControls(controller.SettingsControl).Single(Function(c) c.Name = "ResultCountInput")
             Assert.Equal("", count.Controls.Find("LabelRange", True).Single().Text)
+            For Each name In {"RoomAirTemperatureInput", "SupplyAirTemperatureInput"}
+                Assert.Equal("°C", AllControls(controller.SettingsControl).Single(Function(c) c.Name = name).Controls.Find("LabelUnit", True).Single().Text)
+            Next
         End Sub
 
         ''' <summary>
