@@ -419,9 +419,12 @@ Public Class XAirControlWizard
     Private Shared wizardPanel As XAirControlWizardPanel
 
     Public Overrides Function GetWizardPage(ByVal dataObject As IWizardData) As System.Windows.Forms.Control
-        XAirControlWizard.wizardPanel = New XAirControlWizardPanel()
-        XAirControlWizard.wizardPanel.BindingData = New XAirControlWizardDataBinding(CType(dataObject, XAirControlWizardData))
-        Return XAirControlWizard.wizardPanel
+        ' The page built here is the one handed back: binding it processes pending messages, and an
+        ' open of the item that runs in between replaces the shared panel.
+        Dim page As New XAirControlWizardPanel()
+        XAirControlWizard.wizardPanel = page
+        page.BindingData = New XAirControlWizardDataBinding(CType(dataObject, XAirControlWizardData))
+        Return page
     End Function
 
     Public Overrides Function GetDefaultDataObject(Optional ByVal productData As IProductData = Nothing) As IWizardData

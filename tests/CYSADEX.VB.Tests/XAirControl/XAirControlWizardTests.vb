@@ -124,6 +124,38 @@ Namespace XAirControl
         End Sub
 
         ''' <summary>
+        ''' A project opened again shows the item's pages when the double click on it in the project
+        ''' tree comes while its first click still opens it (the page then handles pending messages):
+        ''' the page shown is the one the first open built, not the second one, which it replaces.
+        ''' </summary>
+        <Fact>
+        Public Sub TheItemOpenedAgainWhileItOpens_ShowsItsPages()
+            Dim projectFile = Path.Combine(_settingsHome, "xair-open.txpx")
+            Using form As New MainForm(), answers = Answering(DialogResult.Yes)
+                Dim wizard = OpenWizard(form)
+                Dim edit = DirectCast(wizard.Controls.Find("txeTotalNumbersOfZones", True).Single(), TextEdit)
+                edit.EditValue = 2
+                edit.DataBindings("EditValue").WriteValue()
+                DirectCast(wizard.Controls.Find("btnBordingSupply", True).Single(), SimpleButton).PerformClick()
+                DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim added = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single()
+                projects.SaveProject(New FileInfo(projectFile))
+                GetType(MainForm).GetMethod("ShowProject", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(String), GetType(Boolean)}, Nothing).Invoke(form, {projectFile, False})
+
+                Dim explorer = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
+                Dim node = explorer.FindNode(Function(n) added.Id.Equals(n.Tag))
+                explorer.FocusedNode = explorer.Nodes(0)
+                form.BeginInvoke(New Action(Sub() explorer.FocusedNode = node))
+                explorer.FocusedNode = node
+                Dim page = Descendants(form).OfType(Of XAirControlWizardPanel)().Single()
+                Assert.False(page.IsDisposed)
+                Dim tabs = DirectCast(page.Controls.Find("XTraTabControl1", True).Single(), DevExpress.XtraTab.XtraTabControl)
+                Assert.Equal({"tbpBoarding", "tbpZones", "tbpOverview"}, tabs.TabPages.Where(Function(p) p.PageVisible).Select(Function(p) p.Name))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The wizard data count one zone master an area, one zone module a zone whose supply or
         ''' exhaust side has a module, and each sensor of a zone; a project without areas counts
         ''' its zones' modules and no masters.
