@@ -82,7 +82,8 @@ Namespace VdiControl
         End Property
 
         ''' <summary>
-        ''' Starts the viewer unless it is already running.
+        ''' Starts the viewer unless it is already running, placed in the display rectangle of the
+        ''' window it is set into, which may have taken its size before the start.
         ''' </summary>
         Public Sub Start()
             If IsRunning Then Return
@@ -97,6 +98,8 @@ Namespace VdiControl
                 _Process = Nothing
                 Throw New VdiViewerException(String.Format("The VDI viewer {0} could not be started.", _ViewerFile.FullName), ex)
             End Try
+            Dim parent = System.Windows.Forms.Control.FromHandle(_ParentHandle)
+            If parent IsNot Nothing Then UpdatePosition(parent.DisplayRectangle)
         End Sub
 
         ''' <summary>
