@@ -755,8 +755,11 @@ namespace DevExpress.XtraEditors.DXErrorProvider
             // beside the control it marks, brought in front of it. An editor marks its inner box,
             // so that the icon joins the editor and not the editor's parent, where a table layout
             // would take it for a cell of its own and push the editor's neighbours out of theirs.
+            // The inner box gives up the icon's width at its right end, where the icon stands, so
+            // that its text stays readable beside it, as DevExpress narrows an editor's text.
             var marked = IconHost(control);
-            provider.SetIconPadding(marked, -SystemInformation.SmallIconSize.Width - 2);
+            if (marked != control) MakeRoom(control, marked, !string.IsNullOrEmpty(errorText));
+            provider.SetIconPadding(marked, 1);
             provider.SetError(marked, errorText ?? "");
             if (marked.Parent != null)
                 foreach (Control icon in new ArrayList(marked.Parent.Controls)) if (icon.GetType().Name == "ErrorWindow") icon.BringToFront();
@@ -766,9 +769,20 @@ namespace DevExpress.XtraEditors.DXErrorProvider
             if (control is BaseEdit) foreach (Control inner in control.Controls) if (inner.Dock == DockStyle.Fill) return inner;
             return control;
         }
+        static void MakeRoom(Control editor, Control box, bool needed)
+        {
+            var room = editor.Controls["ErrorIconRoom"];
+            if (needed && room == null)
+            {
+                room = new Panel { Name = "ErrorIconRoom", Dock = DockStyle.Right, Width = SystemInformation.SmallIconSize.Width + 2, BackColor = box.BackColor };
+                editor.Controls.Add(room);
+                editor.Controls.SetChildIndex(room, editor.Controls.GetChildIndex(box) + 1);
+            }
+            else if (!needed && room != null) { editor.Controls.Remove(room); room.Dispose(); }
+        }
         public string GetError(Control control) => control != null && errors.TryGetValue(control, out var e) ? e.ErrorText : "";
         public ErrorType GetErrorType(Control control) => control != null && errors.TryGetValue(control, out var e) ? e.ErrorType : ErrorType.None;
-        public void ClearErrors() { foreach (var c in errors.Keys) provider.SetError(IconHost(c), ""); errors.Clear(); }
+        public void ClearErrors() { foreach (var c in new List<Control>(errors.Keys)) SetError(c, ""); errors.Clear(); }
         public void UpdateBinding() => UpdateErrors();
         public void RefreshControls() => UpdateErrors();
         protected override void Dispose(bool disposing) { if (disposing) { if (followed != null) followed.PropertyChanged -= OnSourceChanged; provider.Dispose(); } base.Dispose(disposing); }

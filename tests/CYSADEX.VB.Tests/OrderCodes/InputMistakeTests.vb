@@ -37,7 +37,8 @@ Namespace OrderCodes
         ''' <summary>
         ''' A volume flow typed outside the range of the page's input field is refused on the field
         ''' with the message the field gives; its error icon stands inside the field's right edge,
-        ''' and the field's unit and range labels keep their place beside it.
+        ''' beside the box that shows the value, and the field's unit and range labels keep their
+        ''' place beside it.
         ''' </summary>
         <Theory>
         <InlineData("PFC", "airVolumeflowInputControl", "-5")>
@@ -66,6 +67,8 @@ Namespace OrderCodes
                 Dim icon = Descendants(input).Single(Function(c) c.GetType().Name = "ErrorWindow" AndAlso c.Visible)
                 Dim edge = input.TextInput.RectangleToScreen(New System.Drawing.Rectangle(input.TextInput.Width - 24, 0, 24, input.TextInput.Height))
                 Assert.True(edge.Contains(icon.RectangleToScreen(icon.ClientRectangle)), icon.Bounds.ToString())
+                Dim box = input.TextInput.Controls.Cast(Of Control)().Single(Function(c) c.Dock = DockStyle.Fill)
+                Assert.False(box.RectangleToScreen(box.ClientRectangle).IntersectsWith(icon.RectangleToScreen(icon.ClientRectangle)))
                 Assert.Equal(placed, labels.Select(Function(l) l.Bounds))
             End Using
         End Sub
