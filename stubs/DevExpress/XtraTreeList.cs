@@ -331,6 +331,9 @@ namespace DevExpress.XtraTreeList
             Columns = new TreeListColumnCollection(this);
             Nodes = new TreeListNodes(this, null);
             Controls.Add(view);
+            // The tree view that takes the focus is the tree list's tab stop, as DevExpress's tree
+            // list is one control: Tab lands in the tree, not on a wrapper that shows no focus.
+            SetStyle(ControlStyles.Selectable, false);
             view.AfterSelect += (s, e) => { if (!syncing) { focusMoved = e.Action == TreeViewAction.ByMouse; FocusedNode = e.Node?.Tag as TreeListNode; } };
             view.BeforeSelect += (s, e) =>
             {

@@ -81,6 +81,26 @@ Namespace Start
             End Using
         End Sub
 
+        ''' <summary>
+        ''' Tab from the last field of the air grille's page goes on into the project tree, which
+        ''' then takes the keys typed.
+        ''' </summary>
+        <Fact>
+        Public Sub Tab_FromTheLastFieldOfThePage_GoesIntoTheProjectTree()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("AGS-2014")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim volumeFlow = panel.Controls.Find("textEditValue", True).Last(Function(c) c.Visible).Controls.OfType(Of System.Windows.Forms.TextBox)().Single()
+                Assert.True(volumeFlow.Focus())
+
+                GetType(System.Windows.Forms.Control).GetMethod("ProcessDialogKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(volumeFlow, {System.Windows.Forms.Keys.Tab})
+
+                Dim projectTree = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
+                Assert.True(projectTree.Controls.OfType(Of System.Windows.Forms.TreeView)().Single().Focused)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
