@@ -1595,12 +1595,13 @@ Public Class LabControlWizardData
             'Exception when device will be deleted and Add-Dev remain in data (must be handle because of add or remove CU)
         End Try
 
-        ' The stored flow is compared in m³/h with the device flow in l/s times 3.6, within 0.5.
-        ' Example: 100 l/s gives 360, so a stored 360.3 counts as equal. For the listed series
-        ' only the flow has to match. For all others the pressure must also lie within 0.5 Pa.
+        ' The stored flow is compared with the device flow in the current unit system, as SetTarget
+        ' writes it, within 0.5. Example: 100 l/s gives 360 under m³/h, so a stored 360.3 counts as
+        ' equal. For the listed series only the flow has to match. For all others the pressure must
+        ' also lie within 0.5 Pa.
         ' Anything else writes flow and pressure back and recalculates, except for VFL-2014, which
         ' this method never rewrites.
-        If (System.Math.Abs(volumeflow.Value - (flowToCalculate * 3.6)) < 0.5) AndAlso ({"VME-Vari-2014", "VMR-Vari-2014", "VMRK-Vari-2014", "VME-Lab-2014", "VMR-Lab-2014", "VMRK-Lab-2014", "VMLK-Lab-2014"}.Contains(serieAlias) OrElse (System.Math.Abs(device.PaValue - pavalue.Value) < 0.5)) Then
+        If (System.Math.Abs(volumeflow.Value - New clsUnits(GetCurrentMetric()).Value(flowToCalculate, clsUnits.eUnit.Lsec)) < 0.5) AndAlso ({"VME-Vari-2014", "VMR-Vari-2014", "VMRK-Vari-2014", "VME-Lab-2014", "VMR-Lab-2014", "VMRK-Lab-2014", "VMLK-Lab-2014"}.Contains(serieAlias) OrElse (System.Math.Abs(device.PaValue - pavalue.Value) < 0.5)) Then
             ' Actual flow in EPR is same as provided by LC, we do not change the setting in this case...
 
         Else

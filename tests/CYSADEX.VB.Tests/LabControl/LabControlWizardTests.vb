@@ -36,6 +36,8 @@ Namespace LabControl
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
+            ' The controllers' result rows are kept for the process in the units they were read in.
+            DirectCast(GetType(AbstractSupplyExtractAirData).GetField("_ResultGridAllControllers", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), IDictionary).Clear()
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
             Directory.Delete(_settingsHome, True)
@@ -132,6 +134,46 @@ Namespace LabControl
                 AddButton(form).PerformClick()
                 Dim room = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single(Function(r) r.Title = "Lab 9")
                 Assert.Equal("TVLK-Lab/160-200/Elab/100-400-m3/h/FH-EC-E0-FH-VS/S", room.Items.OfType(Of ProductSubItem)().Single().OrderCode)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Started again under "SI units with l/s", a fume cupboard typed in l/s, 30 to 110 with
+        ''' standby 40 and emergency 110, lists its controller in l/s, and the action button adds
+        ''' the room with it at once, its volume flow kept in l/s.
+        ''' </summary>
+        <Fact>
+        Public Sub UnderLitresPerSecond_AFumeCupboardTypedIn_IsAddedWithItsController()
+            Dim settings = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService)()
+            settings.GetUnsavedSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)().SystemOfUnits = "SI units with l/s"
+            settings.Save(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)()
+            Bootstrapper.Run()
+            Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Using form As New MainForm(), answers = Answering(DialogResult.OK)
+                Dim wizard = OpenWizard(form)
+                Dim typeInto = Sub(parent As Control, field As String, value As String)
+                                   Dim input = DirectCast(parent.Controls.Find(field, True).Single(), CYSADEX.Core.Forms.InputControl).TextInput
+                                   input.Text = value
+                                   input.DoValidate()
+                               End Sub
+                Dim shortDescription = DirectCast(wizard.Controls.Find("txeShortDescription", True).Single(), TextEdit)
+                shortDescription.Controls(0).Text = "Lab 102"
+                shortDescription.DoValidate()
+                typeInto(wizard, "inpRoomSize", "30")
+                Dim page = DirectCast(wizard.Controls.Find("tpFumeCupboard", True).Single(), DevExpress.XtraTab.XtraTabPage)
+                DirectCast(wizard.Controls.Find("XtraTabControl1", True).Single(), DevExpress.XtraTab.XtraTabControl).SelectedTabPage = page
+                DirectCast(page.Controls.Find("cmdNewFumeCupboard", True).Single(), SimpleButton).PerformClick()
+                For Each entry In {"inpVolumeflow1=30", "inpVolumeflow2=110", "inpVolumeflowStandby=40", "inpVolumeflowEmerge=110"}
+                    typeInto(page, entry.Split("="c)(0), entry.Split("="c)(1))
+                Next
+                Dim view = DirectCast(DirectCast(page.Controls.Find("gridVolumeflowControllers", True).Single(), DevExpress.XtraGrid.GridControl).MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                ' Size 160-200 takes 25 to 230 l/s.
+                Assert.Equal({"160-200", "25", "230"}, {"Dimension", "Vmin", "Vmax"}.Select(Function(c) view.GetRowCellDisplayText(0, c)))
+                AddButton(form).PerformClick()
+                Dim room = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single(Function(r) r.Title = "Lab 102")
+                Dim controller = room.Items.OfType(Of ProductSubItem)().Single()
+                Assert.StartsWith("TVLK-Lab/160-200/Elab/30-110-", controller.OrderCode)
+                Assert.Equal(110.0, projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(controller.Id).Business.TechnicalPropertiesByIdDict(Guid.Parse("ba195867-7ccc-4932-0002-000000000001")).Value, 1)
             End Using
         End Sub
 
