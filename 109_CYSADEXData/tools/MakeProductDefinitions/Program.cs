@@ -363,7 +363,8 @@ namespace CYSADEX.Data.MakeProductDefinitions
         /// <summary>
         /// A lab controller, order code such as "TVR-Lab/200/Elab/...": the wizard sets the volume
         /// flow and the pressure difference of its device; the velocity in the nominal size, the
-        /// pressure drop and the sound power follow.
+        /// pressure drop and the sound power follow, and the room takes 8 dB (air) and 22 dB
+        /// (casing) off the sound power to the sound pressure levels the wizard's results show.
         /// </summary>
         private static ProductDefinitionData LabController(int product, string serie)
         {
@@ -373,6 +374,8 @@ namespace CYSADEX.Data.MakeProductDefinitions
             d.Output(d.Next(), "D", "Nominal size", "mm", 0, "GetSignatureAsInt('02', '01')");
             d.Output(Velocity, "v", "Air velocity", "m/s", 2, "[q] / 3600.0 / (3.14159265 * Pow([D] / 1000.0, 2) / 4.0)", "q:m³/h", "D:mm");
             d.Output(Lwa, "LWA", "Sound power level", "dB(A)", 0, "10.0 + 50.0 * Log10(Max([v], 0.1)) + 10.0 * Log10(Pow([D] / 1000.0, 2) * 0.785) + 10.0 * Log10([dpa])", "v:m/s", "D:mm", "dpa:Pa");
+            d.Output(AirLp, "LpA", "Air-regenerated sound pressure level", "dB(A)", 0, "[LWA] - 8.0", "LWA:dB(A)");
+            d.Output(CaseLp, "LpAc", "Casing-radiated sound pressure level", "dB(A)", 0, "[LWA] - 22.0", "LWA:dB(A)");
             return d.Data;
         }
 

@@ -94,12 +94,13 @@ Namespace LabControl
         ''' <summary>
         ''' A fume cupboard typed into its tab, 100 to 400 m³/h with standby 150 and emergency 400,
         ''' lists the controller that takes it with its range in m³/h; a standby typed below its
-        ''' range, 80, lists none; typed back, the controller is picked again, the room balance lists
-        ''' the device with it, and the room is added with the controller's order code in the flows
-        ''' typed.
+        ''' range, 80, lists none; typed back, the controller is picked again, its row shows the
+        ''' sound pressure levels its product computes at 400 m³/h and 150 Pa, the room balance lists
+        ''' the device, and the room is added with the controller's order code in the flows typed,
+        ''' its balance then listing the controller's noise.
         ''' </summary>
         <Fact>
-        Public Sub AFumeCupboardTypedIn_ListsItsController_AndTheRoomIsAddedWithIt()
+        Public Sub AFumeCupboardTypedIn_ListsItsControllerWithItsNoise_AndTheRoomIsAddedWithIt()
             Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
             Using form As New MainForm(), answers = Answering(DialogResult.OK)
                 Dim wizard = OpenWizard(form)
@@ -128,12 +129,22 @@ Namespace LabControl
                 typeInto(page, "inpVolumeflowStandby", "150")
                 Dim device = wizard.WizardData.FumeCupboards.Single()
                 Assert.Equal("TVLK-Lab-2014", device.OrderCode.Serie)
-
+                ' The worker fills the noise columns: 400 m³/h in size 160 give 5.5 m/s and, at 150 Pa,
+                ' 52 dB(A) of sound power, 44 dB(A) generated and 30 dB(A) radiated into the room.
+                Dim until = DateTime.Now.AddSeconds(30)
+                While view.GetRowCellDisplayText(0, "GeneratedNoise") = "" AndAlso DateTime.Now < until
+                    System.Windows.Forms.Application.DoEvents()
+                End While
+                Assert.Equal({"44", "30"}, {"GeneratedNoise", "RadiatedNoise"}.Select(Function(c) view.GetRowCellDisplayText(0, c)))
                 Dim balance As New LLRoomBalanceData(wizard.WizardData)
                 Assert.Contains(device.Name, balance.ListDetailsTables.SelectMany(Function(t) t.Rows.Cast(Of DataRow)()).Select(Function(r) CStr(r("Name"))))
                 AddButton(form).PerformClick()
                 Dim room = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single(Function(r) r.Title = "Lab 9")
                 Assert.Equal("TVLK-Lab/160-200/Elab/100-400-m3/h/FH-EC-E0-FH-VS/S", room.Items.OfType(Of ProductSubItem)().Single().OrderCode)
+                ' The room's balance, printed from the project, lists the added controller's noise.
+                balance = New LLRoomBalanceData(DirectCast(projects.GetDataById(Of IWizardData)(room.Id), LabControlWizardData))
+                Dim listed = balance.ListDetailsTables.SelectMany(Function(t) t.Rows.Cast(Of DataRow)()).Single(Function(r) CStr(r("Name")) = device.Name)
+                Assert.Equal({"44", "30"}, {CStr(listed("PstGenerated")), CStr(listed("PstRadiated"))})
             End Using
         End Sub
 
