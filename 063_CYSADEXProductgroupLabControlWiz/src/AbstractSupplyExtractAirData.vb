@@ -1410,9 +1410,9 @@ Public MustInherit Class AbstractSupplyExtractAirData
             Log.Debug($" foreach loop: calculate serie '{seriescode}'")
             seriescode = CStr(row.Item("Series"))
             'get product
-            ' The product takes the user's system of units, in which SetTarget writes its targets.
+            ' Left to the settings' system of units, the product takes the units SetTarget writes in.
             Dim mySerie As SerieLegacy = serie.Where(New EqualCondition(SerieLegacy.Column.Serie, seriescode)).SingleOrDefault()
-            Dim myProduct As IProduct = ServiceLocator.Current.GetInstance(Of IProductFactory)().GetProduct(mySerie.SerieID, systemOfUnits:=ServiceLocator.Current.GetInstance(Of ISettingsService)().GetUnsavedSettings(Of SettingsUnitsData)(Nothing).SystemOfUnitsEnum)
+            Dim myProduct As IProduct = ServiceLocator.Current.GetInstance(Of IProductFactory)().GetProduct(mySerie.SerieID)
             myProduct.SetCalculationState(CalculationState.NoCalculation)
 
 

@@ -26,6 +26,10 @@ Partial Friend Class SplashScreen
 
     Public Shared Sub ShowSplash(infoProvider As Func(Of String))
         InfoTextProvider = infoProvider
+        ' The UI thread takes its synchronization context first: under Mono every such context
+        ' posts through the control of the thread that made the first one, and posts to the splash
+        ' thread, which ends, would never arrive (a background worker's completion, for one).
+        SynchronizationContext.SetSynchronizationContext(New System.Windows.Forms.WindowsFormsSynchronizationContext())
         ' The form is created and shown on this new thread, so its controls belong to it.
         Dim t As Thread = New Thread(AddressOf ShowInternal)
         t.Start()
