@@ -1410,9 +1410,10 @@ Public MustInherit Class AbstractSupplyExtractAirData
             Log.Debug($" foreach loop: calculate serie '{seriescode}'")
             seriescode = CStr(row.Item("Series"))
             'get product
+            ' Left to the settings' system of units, the product takes the units SetTarget writes in.
             Dim mySerie As SerieLegacy = serie.Where(New EqualCondition(SerieLegacy.Column.Serie, seriescode)).SingleOrDefault()
-            Dim myProduct As IProduct = ServiceLocator.Current.GetInstance(Of IProductFactory)().GetProduct(mySerie.SerieID, systemOfUnits:=CYSADEXSystemOfUnits.SystemOfUnitsBritish)
-            myProduct.SetCalculationState(CalculationState.Calculation)
+            Dim myProduct As IProduct = ServiceLocator.Current.GetInstance(Of IProductFactory)().GetProduct(mySerie.SerieID)
+            myProduct.SetCalculationState(CalculationState.NoCalculation)
 
 
             ' copy and attach clone of order code
