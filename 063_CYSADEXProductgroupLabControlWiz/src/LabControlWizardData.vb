@@ -1151,8 +1151,8 @@ Public Class LabControlWizardData
 
         Dim handledDevices As New List(Of AbstractSupplyExtractAirData)
 
-        'Create TOOLS unit conversion object
-        Dim unit As clsUnits = New clsUnits(GetCurrentMetric())
+        'Create TOOLS unit conversion object: the order codes' flows are "Volume flow in m³/h" in every unit setting
+        Dim unit As clsUnits = New clsUnits("DE_m3ph")
 
         'For each child of the wizards item shall check if the underlying data is still needed
         For Each item As AbstractItem In projectItem.Items

@@ -183,7 +183,7 @@ Namespace LabControl
                 AddButton(form).PerformClick()
                 Dim room = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single(Function(r) r.Title = "Lab 102")
                 Dim controller = room.Items.OfType(Of ProductSubItem)().Single()
-                Assert.StartsWith("TVLK-Lab/160-200/Elab/30-110-", controller.OrderCode)
+                Assert.StartsWith("TVLK-Lab/160-200/Elab/108-396-m3/h/", controller.OrderCode)
                 Assert.Equal(110.0, projects.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(controller.Id).Business.TechnicalPropertiesByIdDict(Guid.Parse("ba195867-7ccc-4932-0002-000000000001")).Value, 1)
             End Using
         End Sub
