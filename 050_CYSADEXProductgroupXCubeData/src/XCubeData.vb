@@ -733,9 +733,10 @@ Public Class XCubeData
         ' The handler is detached so that toggling 0 then 1 raises no change notifications.
         ' After this call every "XCC-Comm-Costs" group has entry 1 selected, whatever it held
         ' before. Each such group must be an AccessoryGroupBase, or the CType throws.
+        Dim accessoryGroups = GetAccessoryData().Groups
         RemoveAccessoriesEventHandler()
         Dim productDataDictionary As Dictionary(Of String, IProductData) = New Dictionary(Of String, IProductData)()
-        For Each singleAccessoryGroup As IAccessoryGroup In GetAccessoryData().Groups.Where(Function(g) Not g.SelectedAccessory Is Nothing AndAlso Not g.SelectedAccessory.Ordercode Is Nothing AndAlso CType(g.SelectedAccessory.Ordercode.OriginalOrderCode, IOrderCode).Serie = "XCC-Comm-Costs")
+        For Each singleAccessoryGroup As IAccessoryGroup In accessoryGroups.Where(Function(g) Not g.SelectedAccessory Is Nothing AndAlso Not g.SelectedAccessory.Ordercode Is Nothing AndAlso CType(g.SelectedAccessory.Ordercode.OriginalOrderCode, IOrderCode).Serie = "XCC-Comm-Costs")
             CType(singleAccessoryGroup, AccessoryGroupBase).SelectedIndex = 0
             ' Switching to index 0 and back to 1 makes the group reapply entry 1, which
             ' refreshes its text.

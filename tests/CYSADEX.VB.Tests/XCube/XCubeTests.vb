@@ -169,6 +169,29 @@ Namespace XCube
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The unit R3000 chosen in the result list (filter class F7) takes its replacement filter
+        ''' set from the accessory series XCC-Filters: the filter group is locked on the set matched
+        ''' from the unit's order code, and that set lists the two compact filters it holds.
+        ''' </summary>
+        <Fact>
+        Public Sub FilterGroup_LocksTheReplacementFilterSetMatchedFromTheUnit()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+                Dim data = DirectCast(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject, XCubeData)
+                Dim grid = DirectCast(form.Controls.Find("gridControl", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single(Function(g) g.Parent.Name = "xcubeResultGridControl").MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                grid.FocusedRowHandle = Enumerable.Range(0, grid.RowCount).Single(Function(i) DirectCast(grid.GetRow(i), System.Data.DataRowView).Row.ItemArray.Contains("R3000"))
+                Assert.Equal("XCUBE-R-R/3000/1P/F7/FI", data.OrderCodePresentation)
+
+                Dim filters = AccessoryFactory.Instance.GetAccesoryGroupForFilter(data.GetAccessoryData())
+                Assert.False(filters.IsEditable)
+                Assert.Equal("XCC-Filters-MFI-F7-R/3000", filters.SelectedAccessory.Ordercode.OrderCodeAsString)
+                Dim filterSet = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Services.UI.IDataService)().GetDataByOrderCode(Of CYSADEX.Productgroup.XCube.Data.Accessories.XCubeAccessoryData)(filters.SelectedAccessory.Ordercode, "XCubeAccessories")
+                Assert.Contains("Quantity         2x MFI-F7-PLA/592x490x292-6", filterSet.GetProductDataText(False))
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
