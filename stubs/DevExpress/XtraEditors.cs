@@ -249,7 +249,8 @@ namespace DevExpress.XtraEditors
             bool numericMask = properties is RepositoryItemTextEdit t && t.Mask.MaskType == Mask.MaskType.Numeric;
             if (old != null && !(old is string) && !(old is DBNull) && old is IConvertible || numericMask)
             {
-                if (string.IsNullOrWhiteSpace(text)) return numericMask ? (object)0m : null;
+                // A numeric mask's entry without a digit yet (a sign being typed) holds 0, as an empty one does.
+                if (string.IsNullOrWhiteSpace(text) || numericMask && text.IndexOfAny("0123456789".ToCharArray()) < 0) return numericMask ? (object)0m : null;
                 var type = old is IConvertible && !(old is string) && !(old is DBNull) ? old.GetType() : typeof(decimal);
                 try { return Convert.ChangeType(text.Trim(), type, CultureInfo.CurrentCulture); }
                 catch (Exception) { return old; }
@@ -569,8 +570,9 @@ namespace DevExpress.XtraEditors
             if (Combo.Items.Count != ItemCount) RefillItems();
             int i = IndexOf(EditValue);
             Combo.SelectedIndex = i;
-            // The text being typed stays as typed; its display format shows once the value is set again.
-            if (i < 0 && Combo.DropDownStyle == ComboBoxStyle.DropDown && !typed) Combo.Text = GetDisplayText();
+            // The text being typed stays as typed, caret and all, also where code sets the value it shows;
+            // its display format shows once another value is set.
+            if (i < 0 && Combo.DropDownStyle == ComboBoxStyle.DropDown && !typed && !(Combo.ContainsFocus && Equals(ConvertText(Combo.Text), ConvertText(GetDisplayText())))) Combo.Text = GetDisplayText();
         }
         public int SelectedIndex
         {

@@ -169,6 +169,51 @@ Namespace XCube
             End Using
         End Sub
 
+        ''' <summary>
+        ''' Temperatures typed key by key into the inlet temperatures' drop-down, whose fields
+        ''' validate and store at each key: the winter supply air takes -10 and the extract air 24,
+        ''' as typed, and the fields show them.
+        ''' </summary>
+        <Fact>
+        Public Sub InletTemperatures_TypedKeyByKey_AreTakenAsTyped()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+                Dim data = DirectCast(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject, XCubeData)
+                Dim dropDown = form.Controls.Find("xcubeAirPropertiesWinterSummerDropDown", True).Single()
+                DirectCast(dropDown.Controls.Find("DropDown", True).Single(), DevExpress.XtraEditors.DropDownButton).ShowDropDown()
+                Dim content = DirectCast(GetType(DropDownWithPopUp).GetProperty("PopUpControl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(dropDown), Control)
+                Dim winter = content.Controls.Find("AirPropertiesControl1", True).Single()
+
+                For Each typed In {("supplyAirTemperatureInputControl", "-10"), ("extractAirTemperatureInputControl", "24")}
+                    Dim edit = DirectCast(winter.Controls.Find(typed.Item1, True).Single(), CYSADEX.Core.Forms.InputControl).TextInput
+                    edit.Focus()
+                    edit.SelectAll()
+                    For Each character In typed.Item2
+                        Type(edit, character)
+                    Next
+                    Assert.Equal(typed.Item2, edit.Text)
+                Next
+                Assert.Equal(-10.0, data.XCubeAirData.WinterAirProperties.SupplyAirTemperature)
+                Assert.Equal(24.0, data.XCubeAirData.WinterAirProperties.ExtractAirTemperature)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A character typed into the control that holds the focus: its key-down and character
+        ''' messages, each through the control's key handling first, as the message loop hands them on.
+        ''' </summary>
+        Private Shared Sub Type(control As Control, character As Char)
+            Dim focused = control
+            Do While focused.Controls.Cast(Of Control)().Any(Function(c) c.ContainsFocus)
+                focused = focused.Controls.Cast(Of Control)().First(Function(c) c.ContainsFocus)
+            Loop
+            Dim key = If(character = "-"c, Keys.OemMinus, CType(AscW(character), Keys))
+            For Each sent In {Message.Create(focused.Handle, &H100, New IntPtr(key), IntPtr.Zero), Message.Create(focused.Handle, &H102, New IntPtr(AscW(character)), IntPtr.Zero)}
+                If Not focused.PreProcessMessage(sent) Then focused.WindowTarget.OnMessage(sent)
+            Next
+        End Sub
+
     End Class
 
 End Namespace
