@@ -1465,15 +1465,10 @@ namespace DevExpress.XtraGrid.Views.Grid
                 var args = new RowCellCustomDrawEventArgs(cache, e.CellBounds, a, e.RowIndex, c, value, e.FormattedValue as string ?? Convert.ToString(e.FormattedValue)) { Cell = cell };
                 CustomDrawCell(this, args);
                 var vi = cell.ViewInfo;
-                if (!args.Handled && vi.ShowErrorIcon && vi.ErrorIcon != null)
-                {
-                    e.PaintBackground(e.CellBounds, (e.State & DataGridViewElementStates.Selected) != 0);
-                    if (!(c.ColumnEdit is RepositoryItemCheckEdit)) e.PaintContent(e.CellBounds);
-                    e.Graphics.DrawImage(vi.ErrorIcon, e.CellBounds.Right - vi.ErrorIcon.Width - 2, e.CellBounds.Y + (e.CellBounds.Height - vi.ErrorIcon.Height) / 2);
-                    if (!string.IsNullOrEmpty(vi.ErrorIconText)) e.CellStyle.Tag = vi.ErrorIconText;
-                    e.Handled = true;
-                    return;
-                }
+                var icon = vi.ShowErrorIcon ? vi.ErrorIcon : null;
+                // The error icon's hint is the cell's error text, which the grid shows as a tooltip over the icon.
+                var g = Dgv;
+                if (g != null && e.RowIndex < g.RowCount) g.Rows[e.RowIndex].Cells[e.ColumnIndex].ErrorText = icon == null ? "" : vi.ErrorIconText ?? "";
                 if (!args.Handled)
                 {
                     var sel = (e.State & DataGridViewElementStates.Selected) != 0;
@@ -1487,9 +1482,13 @@ namespace DevExpress.XtraGrid.Views.Grid
                         if (!sel && a.BackColor != e.CellStyle.BackColor) using (var b = new SolidBrush(a.BackColor)) e.Graphics.FillRectangle(b, Rectangle.Inflate(e.CellBounds, -1, -1));
                         var h = a.TextOptions.HAlignment;
                         var flags = TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | (h == HorzAlignment.Far ? TextFormatFlags.Right : h == HorzAlignment.Center ? TextFormatFlags.HorizontalCenter : TextFormatFlags.Left);
-                        TextRenderer.DrawText(e.Graphics, args.DisplayText, a.Font, Rectangle.Inflate(e.CellBounds, -2, 0), fore, flags);
+                        var textBounds = Rectangle.Inflate(e.CellBounds, -2, 0);
+                        if (icon != null) textBounds.Width -= icon.Width + 2;
+                        TextRenderer.DrawText(e.Graphics, args.DisplayText, a.Font, textBounds, fore, flags);
                     }
                     else e.PaintContent(e.CellBounds);
+                    // The icon takes its room at the cell's right, beside the text.
+                    if (icon != null) e.Graphics.DrawImage(icon, e.CellBounds.Right - icon.Width - 2, e.CellBounds.Y + (e.CellBounds.Height - icon.Height) / 2);
                 }
                 e.Handled = true;
             }

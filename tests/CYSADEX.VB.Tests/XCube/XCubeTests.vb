@@ -169,6 +169,37 @@ Namespace XCube
             End Using
         End Sub
 
+        ''' <summary>
+        ''' An electric heater asked for 60 °C behind a 2500 m³/h unit reaches less: the result grid
+        ''' marks the chosen unit's name cell with the heater's warning as its error-icon hint, and the
+        ''' name stays readable on the focused row.
+        ''' </summary>
+        <Fact>
+        Public Sub ElectricHeaterOutletNotReached_MarksTheUnitInTheResultGrid()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+                Dim data = DirectCast(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject, XCubeData)
+                data.XCubeInputData.SupplyAirVolumeflow = 2500 / 3.6
+                data.XCubeInputData.ExtractAirVolumeflow = 2500 / 3.6
+                data.XCubeHeaterData.HeaterTypeSelection = KindOfCoil.ElectricHeater
+                data.XCubeHeaterData.DownstreamTemperatureOut = 60
+                Dim page = form.Controls.Find("xcubeResultGridControl", True).Single().Parent
+                While Not TypeOf page Is CYSADEX.Productgroup.XCube.XCubeProductPage : page = page.Parent : End While
+                DirectCast(page, CYSADEX.Productgroup.XCube.XCubeProductPage).OnCalculateButtonClick(form.Controls.Find("calculateButton", True).Single(), EventArgs.Empty)
+
+                Dim cells = form.Controls.Find("xcubeResultGridControl", True).Single().Controls.Find("gridControl", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single().Controls.OfType(Of DataGridView)().Single()
+                Using shown As New System.Drawing.Bitmap(cells.Width, cells.Height)
+                    cells.DrawToBitmap(shown, New System.Drawing.Rectangle(System.Drawing.Point.Empty, cells.Size))
+                    Dim focused = cells.CurrentCell.RowIndex
+                    Assert.StartsWith("Electric heater air outlet temperature 60.0 °C can not be reached. This heater was calculated with", cells.Rows(focused).Cells(0).ErrorText)
+                    Dim nameCell = System.Drawing.Rectangle.Inflate(cells.GetCellDisplayRectangle(0, focused, False), -3, -3)
+                    Dim colours = Enumerable.Range(nameCell.Left, nameCell.Width).SelectMany(Function(x) Enumerable.Range(nameCell.Top, nameCell.Height).Select(Function(y) shown.GetPixel(x, y))).Distinct().Count()
+                    Assert.True(colours > 1)
+                End Using
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
