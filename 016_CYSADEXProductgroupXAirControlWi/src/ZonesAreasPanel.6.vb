@@ -246,8 +246,8 @@ Partial Public Class ZonesAreasPanel
                         Dim _SelectedSilencerType As String = _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag).SilencerType
                         _LastSelectedCurrentItem = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Business.Product.IProductFactory)().GetProduct(CInt(_oc.OriginalOrderCode.SerieId), systemOfUnits:=CYSADEX.Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.Current)
                     End If
-                    Dim _currentVMin As Int32 = _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag).SelectedVMin
-                    Dim _currentVMax As Int32 = _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag).SelectedVMax
+                    icVolumeFlowMin.InternalValue = _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag).SelectedVMin
+                    icVolumeFlowMax.InternalValue = _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag).SelectedVMax
                 Else
 
                     ' The zone has no controller under the selected tag yet, so the list starts
