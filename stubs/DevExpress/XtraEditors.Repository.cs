@@ -749,20 +749,30 @@ namespace DevExpress.XtraEditors.DXErrorProvider
         public void SetError(Control control, string errorText, ErrorType errorType)
         {
             if (control == null) return;
+            bool shown = !string.IsNullOrEmpty(errorText), moved = shown != !string.IsNullOrEmpty(GetError(control));
             errors[control] = new ErrorInfo(errorText ?? "", errorType);
             // The icon stands inside the editor's right edge, as DevExpress draws it, so that an
             // editor in a panel of its own size still shows it; Mono's icon window is a control
             // beside the control it marks, brought in front of it. An editor marks its inner box,
             // so that the icon joins the editor and not the editor's parent, where a table layout
             // would take it for a cell of its own and push the editor's neighbours out of theirs.
-            // The inner box gives up the icon's width at its right end, where the icon stands, so
-            // that its text stays readable beside it, as DevExpress narrows an editor's text.
+            // An inner text box gives up the icon's width at its right end, where the icon stands,
+            // so that its text stays readable beside it, as DevExpress narrows an editor's text; an
+            // inner combo box, whose drop-down button a narrow field leaves little room beside, keeps
+            // its text's width, and the icon stands over its button while the error shows. Mono's
+            // text box keeps its scrolled position when it is widened or its text shortened: when
+            // the icon comes or goes, it is scrolled back to its start, and on to its caret where
+            // that lies beyond its end.
             var marked = IconHost(control);
-            if (marked != control) MakeRoom(control, marked, !string.IsNullOrEmpty(errorText));
-            provider.SetIconPadding(marked, 1);
+            bool overButton = marked is ComboBox;
+            if (marked != control && !overButton) MakeRoom(control, marked, shown);
+            provider.SetIconPadding(marked, overButton ? -SystemInformation.SmallIconSize.Width - 1 : 1);
             provider.SetError(marked, errorText ?? "");
             if (marked.Parent != null)
                 foreach (Control icon in new ArrayList(marked.Parent.Controls)) if (icon.GetType().Name == "ErrorWindow") icon.BringToFront();
+            if (!moved) return;
+            if (marked is TextBoxBase box) { int start = box.SelectionStart, length = box.SelectionLength; box.Select(0, 0); box.Select(start, length); }
+            else if (marked is ComboBox list) { int start = list.SelectionStart, length = list.SelectionLength; list.Select(0, 0); list.Select(start, length); }
         }
         static Control IconHost(Control control)
         {

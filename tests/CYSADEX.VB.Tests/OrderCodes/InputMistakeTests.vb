@@ -67,11 +67,50 @@ Namespace OrderCodes
                 Dim icon = Descendants(input).Single(Function(c) c.GetType().Name = "ErrorWindow" AndAlso c.Visible)
                 Dim edge = input.TextInput.RectangleToScreen(New System.Drawing.Rectangle(input.TextInput.Width - 24, 0, 24, input.TextInput.Height))
                 Assert.True(edge.Contains(icon.RectangleToScreen(icon.ClientRectangle)), icon.Bounds.ToString())
-                Dim box = input.TextInput.Controls.Cast(Of Control)().Single(Function(c) c.Dock = DockStyle.Fill)
+                Dim box = ValueBox(input)
                 Assert.False(box.RectangleToScreen(box.ClientRectangle).IntersectsWith(icon.RectangleToScreen(icon.ClientRectangle)))
                 Assert.Equal(placed, labels.Select(Function(l) l.Bounds))
             End Using
         End Sub
+
+        ''' <summary>
+        ''' EK-EU's volume flow typed from the keyboard: 200000 left with Tab is refused; 3600 typed
+        ''' over it and left with Tab reads whole once the icon is gone, shown from its first digit;
+        ''' 200 typed and refused reads whole beside its icon.
+        ''' </summary>
+        <Fact>
+        Public Sub ARefusedValue_ReadsWholeBesideItsIcon_AndOnceItIsGone()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("EK-EU")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim input = Descendants(panel).OfType(Of InputControl)().First(Function(c) c.Name = "iptVolumeflow")
+                Dim combo = input.TextInput.Controls.OfType(Of ComboBox)().Single()
+                Dim box = ValueBox(input)
+                Dim document = GetType(TextBoxBase).GetField("document", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box)
+                Dim shownFrom = Function() CInt(document.GetType().GetField("viewport_x", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(document))
+                Dim readsWhole = Function() TextRenderer.MeasureText(box.Text, box.Font, System.Drawing.Size.Empty, TextFormatFlags.NoPadding).Width <= box.ClientSize.Width AndAlso shownFrom() = 0
+                For Each typed In {"200000", "3600", "200"}
+                    Assert.True(combo.Focus())
+                    combo.SelectAll()
+                    For Each key In typed
+                        For Each sent In {Message.Create(box.Handle, &H100, New IntPtr(Keys.D0 + AscW(key) - AscW("0"c)), IntPtr.Zero), Message.Create(box.Handle, &H102, New IntPtr(AscW(key)), IntPtr.Zero)}
+                            If Not box.PreProcessMessage(sent) Then box.WindowTarget.OnMessage(sent)
+                        Next
+                    Next
+                    GetType(Control).GetMethod("ProcessDialogKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(combo, {Keys.Tab})
+                    System.Windows.Forms.Application.DoEvents()
+                    If typed = "3600" Then Assert.True(Not input.HasErrors AndAlso box.Text = "3600" AndAlso readsWhole(), box.Text & " from " & shownFrom())
+                Next
+                Assert.True(input.HasErrors AndAlso box.Text = "200" AndAlso readsWhole(), box.Text & " from " & shownFrom())
+            End Using
+        End Sub
+
+        ''' <summary>The text box inside the field's editor that shows the value (Mono's combo box keeps one).</summary>
+        Private Shared Function ValueBox(input As InputControl) As TextBoxBase
+            Dim combo = input.TextInput.Controls.OfType(Of ComboBox)().Single()
+            Return DirectCast(GetType(ComboBox).GetField("textbox_ctrl", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(combo), TextBoxBase)
+        End Function
 
         Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
             Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
