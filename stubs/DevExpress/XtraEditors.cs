@@ -809,7 +809,8 @@ namespace DevExpress.XtraEditors
         }
         public int SelectedIndex
         {
-            get => Properties.Items.GetItemIndexByValue(EditValue);
+            // Readable while the base control is made (Mono reads the Text then), before the items are.
+            get => PropertiesCore == null ? -1 : Properties.Items.GetItemIndexByValue(EditValue);
             set => EditValue = value >= 0 && value < Properties.Items.Count ? Properties.Items[value].Value : null;
         }
         public Rectangle GetItemRectangle(int index) => index >= 0 && index < buttons.Count ? buttons[index].Bounds : Rectangle.Empty;
@@ -1139,11 +1140,21 @@ namespace DevExpress.XtraEditors
         public bool AlwaysScrollActiveControlIntoView { get; set; } = true;
         public bool FireScrollEventOnMouseWheel { get; set; }
         public VScrollProperties MelnolialScroll => VerticalScroll;
-        // Mono's scrolling leaves a scroll bar's Maximum below zero when the panel shrinks under a
-        // scroll bar's width, and its next size change then throws; the range is mended first.
-        void MendScrollRange() { if (HorizontalScroll.Maximum < 0) HorizontalScroll.Maximum = 0; if (VerticalScroll.Maximum < 0) VerticalScroll.Maximum = 0; }
+        // Mono's scrolling sets a scroll bar's Maximum, and its Minimum and Value with it, below zero
+        // when the panel shrinks under a scroll bar's width (as it does while its handle is made), and
+        // its next recalculation then sets the Value 0 out of that range and throws. As DevExpress's
+        // scroll bars, they keep to 0..Maximum: the range is mended before a size change and around
+        // each layout, where Mono recalculates them.
+        void MendScrollRange()
+        {
+            foreach (var bar in new ScrollProperties[] { HorizontalScroll, VerticalScroll })
+            {
+                if (bar.Maximum < 0) bar.Maximum = 0;
+                if (bar.Minimum < 0) { bar.Value = 0; bar.Minimum = 0; }
+            }
+        }
         protected override void OnSizeChanged(EventArgs e) { MendScrollRange(); base.OnSizeChanged(e); }
-        protected override void OnLayout(LayoutEventArgs e) { MendScrollRange(); base.OnLayout(e); }
+        protected override void OnLayout(LayoutEventArgs e) { MendScrollRange(); base.OnLayout(e); MendScrollRange(); }
     }
     public class XtraUserControl : UserControl
     {

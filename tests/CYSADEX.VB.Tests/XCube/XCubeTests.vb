@@ -169,6 +169,54 @@ Namespace XCube
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The unit added from its Accessories tab with the replacement filter M6: a double click
+        ''' on its Filter sub-position in the project tree opens that position's page, its option
+        ''' groups in their scrolled panel, and nothing reaches the error report.
+        ''' </summary>
+        <Fact>
+        Public Sub TheFilterSubPosition_OpensOnItsPage()
+            Dim errors As New List(Of Exception)
+            Dim report As Threading.ThreadExceptionEventHandler = Sub(sender, e) errors.Add(e.Exception)
+            AddHandler System.Windows.Forms.Application.ThreadException, report
+            Try
+                Using form As New MainForm()
+                    form.Show()
+                    form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+                    Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                    Dim tabs = DirectCast(panel.Controls.Find("tabControl", True).Single(), DevExpress.XtraTab.XtraTabControl)
+                    tabs.SelectedTabPage = tabs.TabPages(1)
+                    Dim bar = Descendants(panel).OfType(Of DevExpress.XtraNavBar.NavBarControl)().Single()
+                    bar.Groups.Cast(Of DevExpress.XtraNavBar.NavBarGroup)().Single(Function(g) g.Name = "Filter").Expanded = True
+                    Dim link = Descendants(bar).OfType(Of Label)().Single(Function(l) $"{CType(l, Object).Link.Item.Tag.Ordercode?.OrderCodeAsString}".EndsWith("-M6"))
+                    GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(link, {EventArgs.Empty})
+                    DirectCast(panel.Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+
+                    Dim view = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single().Controls.OfType(Of TreeView)().Single()
+                    Dim line = Lines(view.Nodes).Single(Function(n) n.Text.StartsWith("Filter"))
+                    Dim point As New IntPtr((line.Bounds.Top + 3) << 16 Or (line.Bounds.Left + 3))
+                    For Each message In {&H201, &H202, &H203, &H202}
+                        view.WindowTarget.OnMessage(System.Windows.Forms.Message.Create(view.Handle, message, New IntPtr(If(message = &H202, 0, 1)), point))
+                    Next
+
+                    Assert.EndsWith("-M6", Assert.IsType(Of CYSADEX.Productgroup.XCube.Data.Accessories.XCubeAccessoryData)(panel.DataObject).OrderCodePresentation)
+                    Assert.True(panel.Controls.Find("OptionScrollContainer", True).Single().Visible)
+                    Assert.Empty(errors)
+                End Using
+            Finally
+                RemoveHandler System.Windows.Forms.Application.ThreadException, report
+            End Try
+        End Sub
+
+        Private Shared Iterator Function Lines(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
+            For Each node As TreeNode In nodes
+                Yield node
+                For Each child In Lines(node.Nodes)
+                    Yield child
+                Next
+            Next
+        End Function
+
     End Class
 
 End Namespace
