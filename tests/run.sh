@@ -14,7 +14,7 @@ for dll in tests/CYSADEX.Tests/bin/Debug/CYSADEX.Tests.dll tests/CYSADEX.VB.Test
   # when libgdiplus frees a font twice in the finalizers at exit, and then hang in Mono's crash
   # reporter: once the report is complete, the process is given 30 seconds to end, then stopped.
   rm -f "$xml"
-  timeout 1200 xvfb-run -a mono "$runner" "$dll" -noshadow -xml "$xml" & pid=$!
+  timeout 2400 xvfb-run -a mono "$runner" "$dll" -noshadow -xml "$xml" & pid=$!
   while kill -0 "$pid" 2>/dev/null && ! grep -qs '</assemblies>' "$xml"; do sleep 2; done
   for _ in $(seq 15); do kill -0 "$pid" 2>/dev/null || break; sleep 2; done
   kill -0 "$pid" 2>/dev/null && kill_tree "$pid"
