@@ -173,6 +173,26 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' TVR-Lab's Order details, with the row TVR+CS 250 picked, show the preliminary remarks of
+        ''' its EASYLAB controller (the ELAB text of ELABLONPRELIMINARYTEXT), not an exception's message.
+        ''' </summary>
+        <Fact>
+        Public Sub TvrLab_ARowPicked_ShowsThePreliminaryTextOfItsEasylabControllerInTheOrderDetails()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Lab")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim view = CType(form.Controls.Find("gridVFCSelection", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single().Views(0), DevExpress.XtraGrid.Views.Grid.GridView)
+                view.FocusedRowHandle = view.GetRowHandle(Enumerable.Range(0, view.RowCount).Single(Function(i) view.GetRowCellValue(i, view.Columns(0)) & " " & view.GetRowCellValue(i, view.Columns(1)) = "TVR+CS 050/x1000 250"))
+
+                Dim texts = Descendants(panel).OfType(Of SpecificationTextControl)().Single()
+                Dim shown = Function(name As String) Descendants(texts).OfType(Of DevExpress.XtraRichEdit.RichEditControl)().Single(Function(r) r.Name = name).Text
+                Assert.DoesNotContain("Exception", shown("specificationRichEditTextBox"))
+                Assert.StartsWith("Components of the LABCONTROL EASYLAB", shown("preliminaryTextRichEditControl"))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' TVR-Lab opens from the product tree with its accessories: control panels (BE-Lab),
         ''' transducers (SE-Lab), the room management module (TAM-Lab) in its hidden group, and the
         ''' silencer button; a fume cupboard controller offers the panels BE-SEG-02 and CP-Touch-43
