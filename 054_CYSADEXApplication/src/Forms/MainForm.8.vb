@@ -273,7 +273,7 @@ Partial Public Class MainForm
                         RemoveHandler tvwProject.ItemSelected, AddressOf tvwProject_ItemSelected
                     End If
 
-                    tvwProject.ReplaceItem(IProjectDisplay.InsertableItemType.Wizard, data)
+                    tvwProject.ReplaceItem(IProjectDisplay.InsertableItemType.WizardItem, data)
                     tvwProject.RefreshNodeAndAllSubNodes(node)
                     pnlwizard.ShowHeader(projectService.GetItemById(data.Id))
 

@@ -105,6 +105,28 @@ Namespace JalleDor
         End Sub
 
         ''' <summary>
+        ''' The item opened again from the project tree, given another number of fusible links, keeps
+        ''' it when the header's button accepts the changes.
+        ''' </summary>
+        <Fact>
+        Public Sub AReopenedItem_KeepsTheChangesAccepted()
+            Using form As New MainForm(), answers = Answering(DialogResult.Yes)
+                TypeValue(OpenWizard(form), "txeFusibleLinkOneSwitch", 10)
+                Dim header = form.Controls.Find("pnlwizard", True).Single()
+                DirectCast(header.Controls.Find("AddNewPositionButton", True).Single(), SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim added = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single()
+                Dim explorer = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
+                explorer.FocusedNode = explorer.Nodes(0)
+                explorer.FocusedNode = explorer.FindNode(Function(n) added.Id.Equals(n.Tag))
+
+                TypeValue(Descendants(form).OfType(Of WizardPanel)().Single(), "txeFusibleLinkOneSwitch", 12)
+                DirectCast(header.Controls.Find("AcceptChangesButton", True).Single(), SimpleButton).PerformClick()
+                Assert.Equal(12, projects.GetDataById(Of MainWizardData)(added.Id).FusibleLinkOneSwitch)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A postcode typed key by key stands in its field as typed; leaving the field keeps the
         ''' postcode area of its first two digits, which gives the site's zone.
         ''' </summary>
