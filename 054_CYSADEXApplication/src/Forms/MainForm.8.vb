@@ -155,7 +155,7 @@ Partial Public Class MainForm
                 End If
             Case ContentPanelCommand.Selection
                 RemoveHandler tvwProject.ItemSelecting, AddressOf tvwProject_ItemSelecting
-                tvwProject.ReplaceItem(IProjectDisplay.InsertableItemType.Product, data)
+                tvwProject.ReplaceItem(IProjectDisplay.InsertableItemType.ProductItem, data)
                 tvwProject.RefreshNodeAndAllSubNodes(node)
                 tvwProject.Focus()
                 productPanel.ShowHeader(projectService.GetItemById(data.Id))

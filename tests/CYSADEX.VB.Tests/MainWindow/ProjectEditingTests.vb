@@ -224,6 +224,27 @@ Namespace MainWindow
         End Sub
 
         ''' <summary>
+        ''' A silencer MSA opened from the product tree while a position (a CS) is selected in the
+        ''' project takes that position's place through the header's button that replaces the line.
+        ''' </summary>
+        <Fact>
+        Public Sub AProductOpenedFromTheProductTree_ReplacesTheSelectedPosition()
+            Using form As New MainForm()
+                form.Show()
+                Dim products = form.Controls.Find("tvwProduct", True).OfType(Of CYSADEX.Application.Controls.ProductTree.ProductTree)().Single()
+                Dim panel = form.Controls.Find("productPanel", True).Single()
+                products.ActivateNode("CS")
+                DirectCast(panel.Controls.Find("AddNewPositionButton", True).Single(), Button).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim position = projects.GetProjectItem().Items.OfType(Of CYSADEX.Core.Model.Projects.ProductItem)().Single()
+
+                products.ActivateNode("MSA")
+                DirectCast(panel.Controls.Find("ReplacePositionButton", True).Single(), Button).PerformClick()
+                Assert.StartsWith("MSA", projects.GetDataById(Of IProductData)(position.Id).OrderCodePresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A key pressed on the control that holds the focus, the control or the editor open in it:
         ''' its key-down message and the character it types, each through the control's key handling
         ''' first, as the message loop hands them on.
