@@ -155,7 +155,7 @@ Partial Public Class MainForm
                 End If
             Case ContentPanelCommand.Selection
                 RemoveHandler tvwProject.ItemSelecting, AddressOf tvwProject_ItemSelecting
-                tvwProject.ReplaceItem(IProjectDisplay.InsertableItemType.Product, data)
+                tvwProject.ReplaceItem(IProjectDisplay.InsertableItemType.ProductItem, data)
                 tvwProject.RefreshNodeAndAllSubNodes(node)
                 tvwProject.Focus()
                 productPanel.ShowHeader(projectService.GetItemById(data.Id))
@@ -273,7 +273,7 @@ Partial Public Class MainForm
                         RemoveHandler tvwProject.ItemSelected, AddressOf tvwProject_ItemSelected
                     End If
 
-                    tvwProject.ReplaceItem(IProjectDisplay.InsertableItemType.Wizard, data)
+                    tvwProject.ReplaceItem(IProjectDisplay.InsertableItemType.WizardItem, data)
                     tvwProject.RefreshNodeAndAllSubNodes(node)
                     pnlwizard.ShowHeader(projectService.GetItemById(data.Id))
 
