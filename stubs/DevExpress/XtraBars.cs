@@ -560,11 +560,21 @@ namespace DevExpress.XtraBars
         {
             HidePopup();
             Visible = true;
-            dropDown = new ToolStripDropDown { Padding = Padding.Empty };
+            dropDown = new FieldsDropDown { Padding = Padding.Empty };
             dropDown.Items.Add(new ToolStripControlHost(this) { AutoSize = false, Size = Size, Margin = Padding.Empty });
             dropDown.Closed += (s, e) => CloseUp?.Invoke(this, EventArgs.Empty);
             dropDown.Show(screenPoint);
+            // Shown, the content has laid out its fields: an auto-sized container takes their size,
+            // and the drop-down holds the container whole, from its top left corner.
+            if (AutoSize) Size = GetPreferredSize(Size.Empty);
+            Location = Point.Empty;
+            dropDown.Items[0].Size = Size;
             Popup?.Invoke(this, EventArgs.Empty);
+        }
+        /// <summary>Mono's drop-down takes Tab to step through its items: it is left to the focused field's containers, which move on through the popup's fields.</summary>
+        sealed class FieldsDropDown : ToolStripDropDown
+        {
+            protected override bool ProcessDialogKey(Keys keyData) => (keyData & ~Keys.Shift) != Keys.Tab && base.ProcessDialogKey(keyData);
         }
         public void ShowPopup(BarManager manager, Point screenPoint) => ShowPopup(screenPoint);
         public void HidePopup() { dropDown?.Close(); dropDown = null; }

@@ -223,17 +223,58 @@ Namespace XCube
         End Sub
 
         ''' <summary>
+        ''' The inlet temperatures' drop-down holds its humidity row within the popup: Tab from the
+        ''' winter supply temperature goes on to its humidity, 50 typed there reads on the bar, and
+        ''' Calculate takes it: the supply air behind the rotor is drier than at the default 80 %.
+        ''' </summary>
+        <Fact>
+        Public Sub InletHumidity_TypedAfterTab_ShowsOnTheBarAndIsCalculated()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+                Dim data = DirectCast(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject, XCubeData)
+                Dim before = data.XCubeResultData.CurrentResultSelection.WrgValuesWinter.SupplyRelFeuchteHinterWRG
+                Dim dropDown = form.Controls.Find("xcubeAirPropertiesWinterSummerDropDown", True).Single()
+                Dim bar = DirectCast(dropDown.Controls.Find("DropDown", True).Single(), DevExpress.XtraEditors.DropDownButton)
+                bar.ShowDropDown()
+                Dim content = DirectCast(GetType(DropDownWithPopUp).GetProperty("PopUpControl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(dropDown), Control)
+                Dim winter = content.Controls.Find("AirPropertiesControl1", True).Single()
+                Dim humidity = DirectCast(winter.Controls.Find("supplyAirHumidityInputControl", True).Single(), CYSADEX.Core.Forms.InputControl).TextInput
+                Dim popup As Control = humidity
+                Do Until TypeOf popup Is ToolStripDropDown : popup = popup.Parent : Loop
+                Assert.True(popup.RectangleToScreen(popup.ClientRectangle).Contains(humidity.RectangleToScreen(humidity.ClientRectangle)))
+
+                DirectCast(winter.Controls.Find("supplyAirTemperatureInputControl", True).Single(), CYSADEX.Core.Forms.InputControl).TextInput.Focus()
+                For Each character In ControlChars.Tab & "50" & ChrW(Keys.Escape)
+                    Type(winter, character)
+                Next
+                Assert.Equal("50", humidity.Text)
+                Assert.Contains("-12.0 °C, 50 % r.F.", bar.Text)
+                DirectCast(form.Controls.Find("calculateButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                Assert.True(data.XCubeResultData.CurrentResultSelection.WrgValuesWinter.SupplyRelFeuchteHinterWRG < before)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A character typed into the control that holds the focus: its key-down and character
-        ''' messages, each through the control's key handling first, as the message loop hands them on.
+        ''' messages, each through the control's key handling first, as the message loop hands them on
+        ''' (to an open drop-down first, which holds the keyboard); a key-down taken makes no character.
         ''' </summary>
         Private Shared Sub Type(control As Control, character As Char)
             Dim focused = control
             Do While focused.Controls.Cast(Of Control)().Any(Function(c) c.ContainsFocus)
                 focused = focused.Controls.Cast(Of Control)().First(Function(c) c.ContainsFocus)
             Loop
+            Dim popup = focused
+            Do Until popup Is Nothing OrElse TypeOf popup Is ToolStripDropDown : popup = popup.Parent : Loop
             Dim key = If(character = "-"c, Keys.OemMinus, CType(AscW(character), Keys))
             For Each sent In {Message.Create(focused.Handle, &H100, New IntPtr(key), IntPtr.Zero), Message.Create(focused.Handle, &H102, New IntPtr(AscW(character)), IntPtr.Zero)}
-                If Not focused.PreProcessMessage(sent) Then focused.WindowTarget.OnMessage(sent)
+                If popup IsNot Nothing AndAlso popup.PreProcessControlMessage(Message.Create(popup.Handle, sent.Msg, sent.WParam, sent.LParam)) = PreProcessControlState.MessageProcessed Then Return
+                If focused.PreProcessMessage(sent) Then
+                    If sent.Msg = &H100 Then Return
+                Else
+                    focused.WindowTarget.OnMessage(sent)
+                End If
             Next
         End Sub
 
