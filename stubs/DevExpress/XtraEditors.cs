@@ -215,7 +215,9 @@ namespace DevExpress.XtraEditors
         }
         protected virtual void OnEditValueChanged()
         {
-            EditValueChanged?.Invoke(this, EventArgs.Empty);
+            // A binding taken out of DataBindings no longer takes the value, as on .NET; Mono leaves it listening.
+            foreach (EventHandler handler in EditValueChanged?.GetInvocationList() ?? new Delegate[0])
+                if (!(handler.Target is Binding binding) || DataBindings[binding.PropertyName] == binding) handler(this, EventArgs.Empty);
             properties.RaiseEditValueChanged(this, EventArgs.Empty);
         }
         protected void RefreshInner()

@@ -263,51 +263,87 @@ Namespace XAirControl
         ''' </summary>
         <Fact>
         Public Sub AReopenedZone_ShowsItsStoredFlowsAndCalculatesAgain()
-            Dim projectFile = Path.Combine(_settingsHome, "xair-flows.txpx")
             Using form As New MainForm(), answers = Answering(DialogResult.Yes)
-                Dim wizard = OpenWizard(form)
-                Dim edit = DirectCast(wizard.Controls.Find("txeTotalNumbersOfZones", True).Single(), TextEdit)
-                edit.EditValue = 2
-                edit.DataBindings("EditValue").WriteValue()
-                DirectCast(wizard.Controls.Find("btnBordingSupply", True).Single(), SimpleButton).PerformClick()
-                Dim zones = Function(page As Control) DirectCast(page.Controls.Find("trlAerasZones", True).Single(), DevExpress.XtraTreeList.TreeList)
-                zones(wizard).FocusedNode = zones(wizard).Nodes(0)
-                Dim list = wizard.Controls.Find("ControlSelectionCriteriaSupply", True).Single().Controls.Find("cmbAirFlowController1", True).Single().Controls.OfType(Of ComboBox)().Single()
-                GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(list, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
-                list.SelectedIndex = list.FindStringExact("Variable volume flow controller TVR")
-                ' The zone's flow fields (the controller list below them has fields of the same names).
-                Dim flows = Function(page As Control) {"icVolumeFlowMin", "icVolumeFlowMax"}.Select(Function(n) DirectCast(GetType(ZonesAreasPanel).GetProperty(n, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Descendants(page).OfType(Of ZonesAreasPanel)().Single()), CYSADEX.Core.Forms.InputControl).TextInput).ToArray()
-                Dim typeIn = Sub(field As ComboBoxEdit, text As String)
-                                 field.Text = text
-                                 field.DoValidate()
-                             End Sub
-                typeIn(flows(wizard)(0), "200")
-                typeIn(flows(wizard)(1), "800")
-                DirectCast(wizard.Controls.Find("calcButton", True).Single(), SimpleButton).PerformClick()
-                DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), SimpleButton).PerformClick()
-                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
-                Dim added = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single()
-                projects.SaveProject(New FileInfo(projectFile))
-                GetType(MainForm).GetMethod("ShowProject", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(String), GetType(Boolean)}, Nothing).Invoke(form, {projectFile, False})
-                Dim explorer = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
-                explorer.FocusedNode = explorer.FindNode(Function(n) added.Id.Equals(n.Tag))
-
-                Dim reopened = Descendants(form).OfType(Of XAirControlWizardPanel)().Single()
-                Dim tabs = DirectCast(reopened.Controls.Find("XTraTabControl1", True).Single(), DevExpress.XtraTab.XtraTabControl)
-                tabs.SelectedTabPage = tabs.TabPages.Single(Function(p) p.Name = "tbpZones")
-                zones(reopened).FocusedNode = zones(reopened).Nodes(1)
-                zones(reopened).FocusedNode = zones(reopened).Nodes(0)
-                Assert.Equal({200.0, 800.0}, flows(reopened).Select(Function(f) CDbl(f.Text)))
+                Dim reopened = ReopenedWithATvrInZone1(form, "xair-flows.txpx")
+                Zones(reopened).FocusedNode = Zones(reopened).Nodes(1)
+                Zones(reopened).FocusedNode = Zones(reopened).Nodes(0)
+                Assert.Equal({200.0, 800.0}, Flows(reopened).Select(Function(f) CDbl(f.Text)))
                 Assert.True(reopened.Controls.Find("ControlSelectionCriteriaSupply", True).Single().Controls.Find("cmbControl", True).Single().Enabled)
                 Dim sizes = DirectCast(DirectCast(reopened.Controls.Find("gridControlResultList", True).Single(), DevExpress.XtraGrid.GridControl).MainView, DevExpress.XtraGrid.Views.Grid.GridView)
                 Assert.Equal("TVR/200-400/BC0/720-2880-m3/h", sizes.GetRowCellDisplayText(sizes.FocusedRowHandle, sizes.VisibleColumns(0)))
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim added = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single()
                 Dim stored = projects.GetDataById(Of XAirControlWizardData)(added.Id).ProjectData.Zones(0).MyDataBindingSupply.VolumeFlowControllersNew.Values.Single()
                 Assert.Equal({200.0, 800.0}, {stored.SelectedVMin, stored.SelectedVMax})
 
-                typeIn(flows(reopened)(1), "1000")
+                TypeIn(Flows(reopened)(1), "1000")
                 DirectCast(reopened.Controls.Find("calcButton", True).Single(), SimpleButton).PerformClick()
                 Assert.Equal("TVR/200-400/BC0/720-3600-m3/h", sizes.GetRowCellDisplayText(sizes.FocusedRowHandle, sizes.VisibleColumns(0)))
             End Using
+        End Sub
+
+        ''' <summary>
+        ''' On the item opened again, the zones clicked in turn show each its own air terminal unit:
+        ''' the second zone none, the first its TVR on 200 / 800, which it keeps.
+        ''' </summary>
+        <Fact>
+        Public Sub TheZonesOfAReopenedItem_ShowEachItsOwnUnit()
+            Using form As New MainForm(), answers = Answering(DialogResult.Yes)
+                Dim reopened = ReopenedWithATvrInZone1(form, "xair-zones.txpx")
+                Dim unit = reopened.Controls.Find("ControlSelectionCriteriaSupply", True).Single().Controls.Find("cmbAirFlowController1", True).Single()
+                For Each zone In {1, 0, 1, 0}
+                    Zones(reopened).FocusedNode = Zones(reopened).Nodes(zone)
+                    Assert.Equal(If(zone = 0, "Variable volume flow controller TVR", "No air terminal unit"), unit.Text)
+                Next
+                Assert.Equal({200.0, 800.0}, Flows(reopened).Select(Function(f) CDbl(f.Text)))
+                Assert.Equal({"TVR", "none"}, reopened.BindingData.Zones.Select(Function(z) z.MyDataBindingSupply.CurrentAirFlowController1Key))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Two zones, the first with the TVR chosen in its list and 200 / 800 calculated; the item is
+        ''' added, saved, opened from the file and its zones page shown.
+        ''' </summary>
+        Private Function ReopenedWithATvrInZone1(form As MainForm, file As String) As XAirControlWizardPanel
+            Dim projectFile = Path.Combine(_settingsHome, file)
+            Dim wizard = OpenWizard(form)
+            Dim edit = DirectCast(wizard.Controls.Find("txeTotalNumbersOfZones", True).Single(), TextEdit)
+            edit.EditValue = 2
+            edit.DataBindings("EditValue").WriteValue()
+            DirectCast(wizard.Controls.Find("btnBordingSupply", True).Single(), SimpleButton).PerformClick()
+            Zones(wizard).FocusedNode = Zones(wizard).Nodes(0)
+            Dim list = wizard.Controls.Find("ControlSelectionCriteriaSupply", True).Single().Controls.Find("cmbAirFlowController1", True).Single().Controls.OfType(Of ComboBox)().Single()
+            GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(list, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+            list.SelectedIndex = list.FindStringExact("Variable volume flow controller TVR")
+            TypeIn(Flows(wizard)(0), "200")
+            TypeIn(Flows(wizard)(1), "800")
+            DirectCast(wizard.Controls.Find("calcButton", True).Single(), SimpleButton).PerformClick()
+            DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), SimpleButton).PerformClick()
+            Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Dim added = projects.GetProjectItem().Items.OfType(Of WizardItem)().Single()
+            projects.SaveProject(New FileInfo(projectFile))
+            GetType(MainForm).GetMethod("ShowProject", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(String), GetType(Boolean)}, Nothing).Invoke(form, {projectFile, False})
+            Dim explorer = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
+            explorer.FocusedNode = explorer.FindNode(Function(n) added.Id.Equals(n.Tag))
+
+            Dim reopened = Descendants(form).OfType(Of XAirControlWizardPanel)().Single()
+            Dim tabs = DirectCast(reopened.Controls.Find("XTraTabControl1", True).Single(), DevExpress.XtraTab.XtraTabControl)
+            tabs.SelectedTabPage = tabs.TabPages.Single(Function(p) p.Name = "tbpZones")
+            Return reopened
+        End Function
+
+        Private Shared Function Zones(page As Control) As DevExpress.XtraTreeList.TreeList
+            Return DirectCast(page.Controls.Find("trlAerasZones", True).Single(), DevExpress.XtraTreeList.TreeList)
+        End Function
+
+        ''' <summary>The zone's flow fields (the controller list below them has fields of the same names).</summary>
+        Private Shared Function Flows(page As Control) As ComboBoxEdit()
+            Return {"icVolumeFlowMin", "icVolumeFlowMax"}.Select(Function(n) DirectCast(GetType(ZonesAreasPanel).GetProperty(n, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Descendants(page).OfType(Of ZonesAreasPanel)().Single()), CYSADEX.Core.Forms.InputControl).TextInput).ToArray()
+        End Function
+
+        Private Shared Sub TypeIn(field As ComboBoxEdit, text As String)
+            field.Text = text
+            field.DoValidate()
         End Sub
 
     End Class
