@@ -569,6 +569,9 @@ namespace DevExpress.XtraEditors
             if (Combo == null) return;
             if (Combo.Items.Count != ItemCount) RefillItems();
             int i = IndexOf(EditValue);
+            // A list-only box shows its value as text also where the value is not one of its items
+            // (the text "2" among the numbers): its list shows no other text than its items'.
+            if (i < 0 && Combo.DropDownStyle == ComboBoxStyle.DropDownList && EditValue != null && GetDisplayText() is var shown && shown != "") i = Combo.FindStringExact(shown);
             Combo.SelectedIndex = i;
             // The text being typed stays as typed, caret and all, also where code sets the value it shows;
             // its display format shows once another value is set.

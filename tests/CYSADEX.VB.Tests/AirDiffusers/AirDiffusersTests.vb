@@ -163,6 +163,39 @@ Namespace AirDiffusers
         End Sub
 
         ''' <summary>
+        ''' File > Options > Settings… shows the stored number of results per series in its list-only
+        ''' field, 2 at first, and 5 once 5 is chosen from the list and kept with OK.
+        ''' </summary>
+        <Fact>
+        Public Sub SettingsPage_ShowsTheStoredResultCount_AlsoTheOneKeptWithOk()
+            Dim shown As New List(Of String)
+            For Each keep In {True, False}
+                Dim dialog As New CYSADEX.Core.Settings.SettingsDialog()
+                Dim opened As New Timer With {.Interval = 100}
+                AddHandler opened.Tick, Sub()
+                                            opened.Stop()
+                                            Try
+                                                Dim count = DirectCast(AllControls(dialog).Single(Function(c) c.Name = "ResultCountInput"), CYSADEX.Core.Forms.InputControl).TextInput
+                                                shown.Add(count.Text)
+                                                Dim page = AllControls(dialog).OfType(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Contains(count))
+                                                DirectCast(page.Parent, DevExpress.XtraTab.XtraTabControl).SelectedTabPage = page
+                                                count.Focus()
+                                                If keep Then AllControls(count).OfType(Of ComboBox)().Single().SelectedIndex = 2
+                                                Dim ok = DirectCast(AllControls(dialog).Single(Function(c) c.Name = "btnOk"), DevExpress.XtraEditors.SimpleButton)
+                                                ok.Focus()
+                                                ok.PerformClick()
+                                            Finally
+                                                dialog.Close()
+                                            End Try
+                                        End Sub
+                opened.Start()
+                dialog.ShowDialog()
+                opened.Dispose()
+            Next
+            Assert.Equal({"2", "5"}, shown)
+        End Sub
+
+        ''' <summary>
         ''' The converter the container registers for opened projects takes out the KS items it names
         ''' and keeps the other air diffusers.
         ''' </summary>
