@@ -546,6 +546,8 @@ namespace DevExpress.XtraTreeList
                 }
             }
             finally { EndUpdate(); }
+            // Once its data source has loaded, a tree list that holds nodes has the first focused.
+            if (focused == null && Nodes.Count > 0) FocusedNode = Nodes[0];
         }
         public void PopulateColumns()
         {

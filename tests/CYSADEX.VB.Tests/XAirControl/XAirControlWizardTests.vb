@@ -301,6 +301,28 @@ Namespace XAirControl
         End Sub
 
         ''' <summary>
+        ''' The first click on Zone 2 right after the zones page of the reopened item opens shows
+        ''' Zone 2's own unit, and a click back on Zone 1 its TVR and flows.
+        ''' </summary>
+        <Fact>
+        Public Sub TheFirstClickOnAZoneOfAReopenedItem_ShowsThatZone()
+            Using form As New MainForm(), answers = Answering(DialogResult.Yes)
+                Dim reopened = ReopenedWithATvrInZone1(form, "xair-first-click.txpx")
+                Dim unit = reopened.Controls.Find("ControlSelectionCriteriaSupply", True).Single().Controls.Find("cmbAirFlowController1", True).Single()
+                Dim view = Zones(reopened).Controls.OfType(Of TreeView)().Single()
+                For Each zone In {1, 0}
+                    Dim point As New IntPtr((view.Nodes(zone).Bounds.Top + 3) << 16 Or (view.Nodes(zone).Bounds.Left + 3))
+                    ' The button is let go while the press is still handled.
+                    view.BeginInvoke(Sub() view.WindowTarget.OnMessage(Message.Create(view.Handle, &H202, IntPtr.Zero, point)))
+                    view.WindowTarget.OnMessage(Message.Create(view.Handle, &H201, New IntPtr(1), point))
+                    System.Windows.Forms.Application.DoEvents()
+                    Assert.Equal(If(zone = 0, "Variable volume flow controller TVR", "No air terminal unit"), unit.Text)
+                Next
+                Assert.Equal({200.0, 800.0}, Flows(reopened).Select(Function(f) CDbl(f.Text)))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' Two zones, the first with the TVR chosen in its list and 200 / 800 calculated; the item is
         ''' added, saved, opened from the file and its zones page shown.
         ''' </summary>
