@@ -80,13 +80,14 @@ namespace DevExpress.XtraGrid
         public GridGroupSummaryItem Add(SummaryItemType type, string fieldName, GridColumn showInColumn, string displayFormat) { var i = new GridGroupSummaryItem(type, fieldName, showInColumn, displayFormat); Add(i); return i; }
     }
 
-    // Mono's DataGridView moves to its first cell when its window is made; the view keeps its own
-    // focused row then, as the grid does, and shows it.
+    // Mono's DataGridView moves to its first cell when its window is made or it is bound anew as the
+    // grid is first shown; the view keeps its own focused row then, as the grid does, and shows it.
     internal sealed class GridDataView : DataGridView
     {
         internal bool MakingHandle;
         internal Action HandleMade;
         protected override void OnHandleCreated(EventArgs e) { MakingHandle = true; try { base.OnHandleCreated(e); } finally { MakingHandle = false; } HandleMade?.Invoke(); }
+        protected override void OnBindingContextChanged(EventArgs e) { MakingHandle = true; try { base.OnBindingContextChanged(e); } finally { MakingHandle = false; } HandleMade?.Invoke(); }
     }
 
     public class GridControl : UserControl, ISupportInitialize

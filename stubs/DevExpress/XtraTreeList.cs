@@ -546,8 +546,9 @@ namespace DevExpress.XtraTreeList
                 }
             }
             finally { EndUpdate(); }
-            // Once its data source has loaded, a tree list that holds nodes has the first focused.
-            if (focused == null && Nodes.Count > 0) FocusedNode = Nodes[0];
+            // Once its data source has loaded, a tree list that holds nodes has the first focused;
+            // one not yet shown loads, and so focuses, as it is shown.
+            if (IsHandleCreated) FocusFirstNode();
         }
         public void PopulateColumns()
         {
@@ -643,6 +644,8 @@ namespace DevExpress.XtraTreeList
             return new Rectangle(left, b.Top, 40, b.Height);
         }
         TreeListColumn ColumnAt(TreeListNode node, Point pt) => VisibleColumns.FirstOrDefault(c => { var r = CellBounds(node, c); return pt.X >= r.Left && pt.X < r.Right; });
+        void FocusFirstNode() { if (focused == null && Nodes.Count > 0) FocusedNode = Nodes[0]; }
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); FocusFirstNode(); }
         protected override void OnMouseDown(MouseEventArgs e)
         {
             // The node under the mouse was focused before this click (the tree view focuses it before it reports the press).

@@ -301,8 +301,8 @@ Namespace XAirControl
         End Sub
 
         ''' <summary>
-        ''' The first click on Zone 2 right after the zones page of the reopened item opens shows
-        ''' Zone 2's own unit, and a click back on Zone 1 its TVR and flows.
+        ''' The zones page of the reopened item opens on Zone 1's TVR; the first click on Zone 2
+        ''' then shows Zone 2's own unit, and a click back on Zone 1 its TVR and flows.
         ''' </summary>
         <Fact>
         Public Sub TheFirstClickOnAZoneOfAReopenedItem_ShowsThatZone()
@@ -310,6 +310,7 @@ Namespace XAirControl
                 Dim reopened = ReopenedWithATvrInZone1(form, "xair-first-click.txpx")
                 Dim unit = reopened.Controls.Find("ControlSelectionCriteriaSupply", True).Single().Controls.Find("cmbAirFlowController1", True).Single()
                 Dim view = Zones(reopened).Controls.OfType(Of TreeView)().Single()
+                Assert.Equal("Variable volume flow controller TVR", unit.Text)
                 For Each zone In {1, 0}
                     Dim point As New IntPtr((view.Nodes(zone).Bounds.Top + 3) << 16 Or (view.Nodes(zone).Bounds.Left + 3))
                     ' The button is let go while the press is still handled.

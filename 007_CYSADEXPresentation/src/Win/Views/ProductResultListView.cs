@@ -202,6 +202,8 @@ namespace CYSADEX.Presentation.Win.Views
                     filterView.Name = "productResultListFilterView";
                     filterView.Size = new Size(755, 117);
                     filterView.TabIndex = 1;
+                    // The filter view of the view model shown before gives way to the new one.
+                    while (splitContainerControl1.Panel1.Controls.Count > 0) splitContainerControl1.Panel1.Controls[0].Dispose();
                     splitContainerControl1.Panel1.Controls.Add(filterView);
                 }
             }
