@@ -88,6 +88,14 @@ namespace DevExpress.XtraGrid
         internal Action HandleMade;
         protected override void OnHandleCreated(EventArgs e) { MakingHandle = true; try { base.OnHandleCreated(e); } finally { MakingHandle = false; } HandleMade?.Invoke(); }
         protected override void OnBindingContextChanged(EventArgs e) { MakingHandle = true; try { base.OnBindingContextChanged(e); } finally { MakingHandle = false; } HandleMade?.Invoke(); }
+        // A grid that grows scrolls back up as far as its rows leave room, as DevExpress's does: Mono's keeps the offset its
+        // scroll bar had while it was smaller, also once all rows fit and the bar is hidden, and then shows none of them.
+        protected override void OnResize(EventArgs e)
+        {
+            var bar = Controls.OfType<VScrollBar>().FirstOrDefault();
+            if (bar != null) bar.Value = Math.Max(0, Math.Min(bar.Value, Rows.GetRowsHeight(DataGridViewElementStates.Visible) - ClientSize.Height + (ColumnHeadersVisible ? ColumnHeadersHeight : 0)));
+            base.OnResize(e);
+        }
     }
 
     public class GridControl : UserControl, ISupportInitialize

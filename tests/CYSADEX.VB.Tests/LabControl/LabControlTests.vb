@@ -370,6 +370,33 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' A TVR-Lab position added with the row TVR+CS 050/x1000 400 picked, no flows typed, opens again
+        ''' from the project tree in a window that fits the result list with all its rows shown and that
+        ''' row focused (the grid, built small, kept them scrolled above its top once it grew).
+        ''' </summary>
+        <Fact>
+        Public Sub ATvrLabPositionOpenedAgain_ShowsItsRows()
+            Using form As New MainForm() With {.Size = New Drawing.Size(1270, 1000)}
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Lab")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim view = CType(form.Controls.Find("gridVFCSelection", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single().Views(0), DevExpress.XtraGrid.Views.Grid.GridView)
+                view.FocusedRowHandle = view.GetRowHandle(Enumerable.Range(0, view.RowCount).Single(Function(i) view.GetRowCellValue(i, view.Columns(0)) & " " & view.GetRowCellValue(i, view.Columns(1)) = "TVR+CS 050/x1000 400"))
+                DirectCast(panel.Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim added = projects.GetDataByIds(projects.GetIds()).OfType(Of LabControlData)().Single()
+                Dim explorer = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
+                explorer.FocusedNode = explorer.Nodes(0)
+                explorer.FocusedNode = explorer.FindNode(Function(n) added.Id.Equals(n.Tag))
+
+                Dim grid = form.Controls.Find("gridVFCSelection", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single()
+                view = CType(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                Assert.Equal(12, grid.Controls.OfType(Of DataGridView)().Single().DisplayedRowCount(False))
+                Assert.Equal("TVR+CS 050/x1000 400", view.GetFocusedRowCellValue(view.Columns(0)) & " " & view.GetFocusedRowCellValue(view.Columns(1)))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' Every control component the TVR dialog offers takes each signal it offers: the spring-return
         ''' controller BS0 with the signal 2 - 10 V (E2) gives its order code.
         ''' </summary>
