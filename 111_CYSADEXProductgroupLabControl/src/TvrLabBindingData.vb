@@ -225,12 +225,12 @@ Public Class TvrLabBindingData
         End If
     End Sub
     ''' <summary>
-    ''' Writes a volume flow value into opt. The input value wins over DataValue unless the
-    ''' input is NaN.
+    ''' Writes a volume flow value into opt, rounded to the whole numbers the option's range steps
+    ''' by. The input value wins over DataValue unless the input is NaN.
     ''' </summary>
     Private Sub SetVolumeFlowAsCurrentSignatureValue(InpValue As Double, DataValue As Double, ByRef opt As OC.OrderCodeOption)
 
-        Dim NewValue As Double = If(Double.IsNaN(InpValue), DataValue, InpValue)
+        Dim NewValue As Double = Math.Round(If(Double.IsNaN(InpValue), DataValue, InpValue))
         Dim CurrentSignatureValue As String = opt.CurrentSignature.GetValue(Of String)()
         ' An empty signature value counts as NaN. A non-numeric value makes CDbl throw.
         Dim CurrentValue As Double = If(CurrentSignatureValue = String.Empty, Double.NaN, CDbl(CurrentSignatureValue))

@@ -150,6 +150,27 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' Volume flows typed on the TVR-Lab page in m³/h reach the order code of the row picked as
+        ''' whole l/s: Vmin 300 and Vmax 1200 give 83 and 333.
+        ''' </summary>
+        <Fact>
+        Public Sub VolumeFlowsTypedOnTheTvrLabPage_ReachItsOrderCodeAsWholeNumbers()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Lab")
+                Dim data = Assert.IsType(Of LabControlData)(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject)
+                For Each typed In {"_InputVolumeFlow1 300", "_InputVolumeFlow3 1200"}
+                    Dim input = form.Controls.Find(typed.Split(" "c)(0), True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single()
+                    input.TextInput.Text = typed.Split(" "c)(1)
+                    input.TextInput.DoValidate()
+                Next
+                Dim view = CType(form.Controls.Find("gridVFCSelection", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single().Views(0), DevExpress.XtraGrid.Views.Grid.GridView)
+                view.FocusedRowHandle = view.GetRowHandle(Enumerable.Range(0, view.RowCount).Single(Function(i) view.GetRowCellValue(i, view.Columns(0)) & " " & view.GetRowCellValue(i, view.Columns(1)) = "TVR 200"))
+                Assert.StartsWith("TVR/200/ELAB/FH-VS/83/333/", data.OrderCodePresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The Accessories tab's silencer group names the silencer of the row picked last: after
         ''' the rows TVR+CS 250, TVR+CS 400 and TVR 200 it reads "without" (SilencerNone), as the
         ''' button does, not the silencer CS050/400x1000 picked before.
