@@ -89,6 +89,11 @@ namespace DevExpress.XtraEditors
                     var bound = binding.BindableComponent;
                     if (bound == null || (bound as Control)?.IsDisposed == true) return;
                     if (!string.IsNullOrEmpty(args.PropertyName) && !members.Contains(args.PropertyName)) return;
+                    // A control that already holds its source's value is not given it again, as a DevExpress
+                    // editor given its own value shows no change: a field keeps the text typed into it.
+                    var shown = TypeDescriptor.GetProperties(bound).Find(binding.PropertyName, false);
+                    var given = TypeDescriptor.GetProperties(source).Find(binding.BindingMemberInfo.BindingMember, false);
+                    if (shown != null && given != null && Equals(shown.GetValue(bound), given.GetValue(source))) return;
                     if (bound is Control control && control.InvokeRequired) control.BeginInvoke((Action)binding.ReadValue); else binding.ReadValue();
                 };
             };
@@ -1165,6 +1170,7 @@ namespace DevExpress.XtraEditors
     }
     public class XtraUserControl : UserControl
     {
+        public XtraUserControl() { BindingRefresh.Follow(this); }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         /// <summary>

@@ -149,6 +149,51 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' Two fume cupboards typed into their tab, 100 to 400 m³/h and 150 to 500 m³/h with standby
+        ''' 200 and emergency 500: each picked in turn in the tab's list shows its own flows, and a
+        ''' flow typed then goes into the one picked and shows again when it is picked again.
+        ''' </summary>
+        <Fact>
+        Public Sub EachFumeCupboardPickedInItsList_ShowsItsOwnFlows()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim page = DirectCast(wizard.Controls.Find("tpFumeCupboard", True).Single(), DevExpress.XtraTab.XtraTabPage)
+                Dim field = Function(name As String) DirectCast(page.Controls.Find(name, True).Single(), CYSADEX.Core.Forms.InputControl).TextInput
+                Dim typeInto = Sub(name As String, value As String)
+                                   field(name).Text = value
+                                   field(name).DoValidate()
+                               End Sub
+                Dim shown = Function() String.Join("/", {"inpVolumeflow1", "inpVolumeflow2", "inpVolumeflowStandby", "inpVolumeflowEmerge"}.Select(Function(f) field(f).Text))
+                Dim pick = Sub(index As Integer) page.Controls.Find("lueFumeCupboards", True).Single().Controls.OfType(Of ComboBox)().Single().SelectedIndex = index
+                Dim shortDescription = DirectCast(wizard.Controls.Find("txeShortDescription", True).Single(), TextEdit)
+                shortDescription.Controls(0).Text = "Lab B"
+                shortDescription.DoValidate()
+                Dim roomSize = DirectCast(wizard.Controls.Find("inpRoomSize", True).Single(), CYSADEX.Core.Forms.InputControl).TextInput
+                roomSize.Text = "40"
+                roomSize.DoValidate()
+                DirectCast(wizard.Controls.Find("XtraTabControl1", True).Single(), DevExpress.XtraTab.XtraTabControl).SelectedTabPage = page
+                Dim newButton = DirectCast(page.Controls.Find("cmdNewFumeCupboard", True).Single(), SimpleButton)
+                newButton.PerformClick()
+                typeInto("inpVolumeflow1", "100")
+                typeInto("inpVolumeflow2", "400")
+                Dim first = shown()
+                newButton.PerformClick()
+                For Each entry In {"inpVolumeflow1=150", "inpVolumeflow2=500", "inpVolumeflowStandby=200", "inpVolumeflowEmerge=500"}
+                    typeInto(entry.Split("="c)(0), entry.Split("="c)(1))
+                Next
+                Assert.Equal("150/500/200/500", shown())
+                pick(0)
+                Assert.Equal(first, shown())
+                Assert.StartsWith("100/400/", first)
+                typeInto("inpVolumeflow2", "450")
+                pick(1)
+                Assert.Equal("150/500/200/500", shown())
+                pick(0)
+                Assert.StartsWith("100/450/", shown())
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' Started again under "SI units with l/s", a fume cupboard typed in l/s, 30 to 110 with
         ''' standby 40 and emergency 110, lists its controller in l/s, and the action button adds
         ''' the room with it at once, its volume flow kept in l/s.
