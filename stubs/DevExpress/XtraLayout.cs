@@ -304,6 +304,8 @@ namespace DevExpress.XtraLayout
         bool laying;
         readonly Dictionary<TabbedGroup, FlowLayoutPanel> tabHeaders = new Dictionary<TabbedGroup, FlowLayoutPanel>();
         public LayoutControl() { AutoScroll = true; Root = new LayoutControlGroup { GroupBordersVisible = false, TextVisible = false, Name = "Root" }; }
+        // A control that takes the focus is scrolled into view (Mono does so for a container control's own children only).
+        protected override void OnControlAdded(ControlEventArgs e) { base.OnControlAdded(e); e.Control.Enter += (s, a) => ScrollControlIntoView((Control)s); }
         public LayoutControlGroup Root
         {
             get => root;

@@ -194,6 +194,38 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' The extractor tab, wider than the window, scrolled right until its list's arrow is at the
+        ''' left: the list that takes the focus is scrolled into view, so that its rows drop down under
+        ''' it and not beyond the screen's left edge.
+        ''' </summary>
+        <Fact>
+        Public Sub FumeCupboardListFocusedInTheScrolledTab_IsScrolledIntoView()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim page = DirectCast(wizard.Controls.Find("tpFumeCupboard", True).Single(), DevExpress.XtraTab.XtraTabPage)
+                Dim shortDescription = DirectCast(wizard.Controls.Find("txeShortDescription", True).Single(), TextEdit)
+                shortDescription.Controls(0).Text = "Lab C"
+                shortDescription.DoValidate()
+                Dim roomSize = DirectCast(wizard.Controls.Find("inpRoomSize", True).Single(), CYSADEX.Core.Forms.InputControl).TextInput
+                roomSize.Text = "40"
+                roomSize.DoValidate()
+                DirectCast(wizard.Controls.Find("XtraTabControl1", True).Single(), DevExpress.XtraTab.XtraTabControl).SelectedTabPage = page
+                DirectCast(page.Controls.Find("cmdNewFumeCupboard", True).Single(), SimpleButton).PerformClick()
+                For Each entry In {"inpVolumeflow1=100", "inpVolumeflow2=400"}
+                    Dim input = DirectCast(page.Controls.Find(entry.Split("="c)(0), True).Single(), CYSADEX.Core.Forms.InputControl).TextInput
+                    input.Text = entry.Split("="c)(1)
+                    input.DoValidate()
+                Next
+                Dim list = page.Controls.Find("lueFumeCupboards", True).Single()
+                Dim layout = DirectCast(list.Parent, ScrollableControl)
+                layout.AutoScrollPosition = New System.Drawing.Point(list.Right - 30, 0)
+                Assert.True(list.Left < 0)
+                list.Controls.OfType(Of ComboBox)().Single().Focus()
+                Assert.InRange(list.Left, 0, layout.ClientSize.Width - list.Width)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' Started again under "SI units with l/s", a fume cupboard typed in l/s, 30 to 110 with
         ''' standby 40 and emergency 110, lists its controller in l/s, and the action button adds
         ''' the room with it at once, its volume flow kept in l/s.
