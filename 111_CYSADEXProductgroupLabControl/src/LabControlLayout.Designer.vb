@@ -15,6 +15,7 @@ Partial Class LabControlLayout
                     _BindingSource.Dispose()
                     _BindingSource = Nothing
                 End If
+                If _BindingData IsNot Nothing Then _BindingData.RemoveEventHandler()
                 _BindingData = Nothing
 
                 If _ControlComponent IsNot Nothing Then

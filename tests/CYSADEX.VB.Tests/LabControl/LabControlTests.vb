@@ -418,6 +418,32 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' With a TVR-Lab position added on the row TVR+CS 050/x1000 400, a new TVR-Lab line from the
+        ''' product tree, clicked twice, opens with its rows, its order code settling after a few notifications
+        ''' (the pages left before kept answering them: 92 notifications, more with each click).
+        ''' </summary>
+        <Fact>
+        Public Sub ANewTvrLabLine_OpensBesideAnAddedTvrLabPosition()
+            Using form As New MainForm()
+                form.Show()
+                Dim tree = form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single()
+                tree.ActivateNode("TVR-Lab")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim view = CType(form.Controls.Find("gridVFCSelection", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single().Views(0), DevExpress.XtraGrid.Views.Grid.GridView)
+                view.FocusedRowHandle = view.GetRowHandle(Enumerable.Range(0, view.RowCount).Single(Function(i) view.GetRowCellValue(i, view.Columns(0)) & " " & view.GetRowCellValue(i, view.Columns(1)) = "TVR+CS 050/x1000 400"))
+                Dim data = CType(panel.DataObject, LabControlData)
+                DirectCast(panel.Controls.Find("AddNewPositionButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+
+                Dim passes = 0
+                AddHandler data.NewOrdercode.Changed, Sub(oc, changes) passes += 1
+                tree.ActivateNode("TVR-Lab")
+                tree.ActivateNode("TVR-Lab")
+                Assert.InRange(passes, 1, 10)
+                Assert.NotEqual(0, CType(form.Controls.Find("gridVFCSelection", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single().MainView, DevExpress.XtraGrid.Views.Grid.GridView).RowCount)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' Every control component the TVR dialog offers takes each signal it offers: the spring-return
         ''' controller BS0 with the signal 2 - 10 V (E2) gives its order code.
         ''' </summary>
