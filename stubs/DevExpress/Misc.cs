@@ -413,12 +413,16 @@ namespace DevExpress.XtraSplashScreen
         public SplashFormStartPosition SplashFormStartPosition { get; set; }
         public Point SplashFormLocation { get; set; }
         // Shown on the calling thread, without a message loop of its own (a second loop is not safe
-        // under Mono's X11 driver); it is painted whenever its text changes.
+        // under Mono's X11 driver); it is painted whenever its text changes. Mono's form takes the focus
+        // as it shows and leaves it with no control as it closes: the control that held it gets it back,
+        // as a DevExpress wait form never takes it.
+        Control focusedBefore;
         public void ShowWaitForm()
         {
             if (form != null || formType == null) return;
             Default = this;
             form = (Form)Activator.CreateInstance(formType, true);
+            focusedBefore = FocusedControl();
             form.Show();
             form.Update();
         }
@@ -435,6 +439,14 @@ namespace DevExpress.XtraSplashScreen
             form = null;
             if (f != null && !f.IsDisposed) { f.Close(); f.Dispose(); }
             if (Default == this) Default = null;
+            if (focusedBefore != null && !focusedBefore.IsDisposed && focusedBefore.CanFocus && FocusedControl() == null) focusedBefore.Focus();
+            focusedBefore = null;
+        }
+        static Control FocusedControl()
+        {
+            Control c = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.ContainsFocus);
+            while (c != null && !c.Focused) c = c.Controls.Cast<Control>().FirstOrDefault(k => k.ContainsFocus);
+            return c;
         }
         public void SetWaitFormCaption(string caption) => Invoke(f => (f as XtraWaitForm.WaitForm)?.SetCaption(caption));
         public void SetWaitFormDescription(string description) => Invoke(f => (f as XtraWaitForm.WaitForm)?.SetDescription(description));

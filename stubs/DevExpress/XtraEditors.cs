@@ -518,11 +518,20 @@ namespace DevExpress.XtraEditors
             c.TextChanged += (s, e) => OnTextChanged(e);
             // A read-only editor shows its value, takes no typed keys and opens no list.
             c.KeyPress += (s, e) => { if (PopupItem.ReadOnly) e.Handled = true; };
-            c.DropDown += (s, e) => { if (PopupItem.ReadOnly || !RaiseQueryPopUp()) BeginInvoke((Action)(() => c.DroppedDown = false)); else RaisePopup(); };
+            c.DropDown += (s, e) => { if (PopupItem.ReadOnly || !RaiseQueryPopUp()) BeginInvoke((Action)(() => c.DroppedDown = false)); else { KeepListOnScreen(c); RaisePopup(); } };
             c.DropDownClosed += (s, e) => RaiseCloseUp(new CloseUpEventArgs(EditValue, false));
             // Mono's list-only combo box opens its list on the press and raises no MouseClick.
             c.MouseDown += (s, e) => { if (c.DropDownStyle == ComboBoxStyle.DropDownList) OnMouseClick(e); };
             return c;
+        }
+        // Mono drops the list down at the box's left edge also where that lies beyond the screen's edge
+        // (a box scrolled partly out of view): the list is kept on the screen, as DevExpress keeps its popup.
+        static readonly System.Reflection.FieldInfo listField = typeof(ComboBox).GetField("listbox_ctrl", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+        static void KeepListOnScreen(ComboBox c)
+        {
+            if (!(listField?.GetValue(c) is Control list)) return;
+            var area = Screen.FromControl(c).WorkingArea;
+            list.Left = Math.Max(area.Left, Math.Min(list.Left, area.Right - list.Width));
         }
         // The index last reported: a new value at another index, chosen or set by code, reports
         // its index, as DevExpress does; a value set while the properties initialise does not.

@@ -196,11 +196,14 @@ Namespace LabControl
         ''' <summary>
         ''' The extractor tab, wider than the window, scrolled right until its list's arrow is at the
         ''' left: the list that takes the focus is scrolled into view, so that its rows drop down under
-        ''' it and not beyond the screen's left edge.
+        ''' it and not beyond the screen's left edge; scrolled so again once it holds the focus, its
+        ''' rows dropped down by the arrow stay on the screen. The room added and opened again by a
+        ''' click in the project tree, a wait form shown and closed on the way, the list clicked takes
+        ''' the focus, so that its open rows follow the keys.
         ''' </summary>
         <Fact>
-        Public Sub FumeCupboardListFocusedInTheScrolledTab_IsScrolledIntoView()
-            Using form As New MainForm()
+        Public Sub FumeCupboardListInTheScrolledTab_DropsDownOnTheScreen_AndTakesTheFocusInTheRoomOpenedAgain()
+            Using form As New MainForm(), answers = Answering(DialogResult.OK)
                 Dim wizard = OpenWizard(form)
                 Dim page = DirectCast(wizard.Controls.Find("tpFumeCupboard", True).Single(), DevExpress.XtraTab.XtraTabPage)
                 Dim shortDescription = DirectCast(wizard.Controls.Find("txeShortDescription", True).Single(), TextEdit)
@@ -220,8 +223,27 @@ Namespace LabControl
                 Dim layout = DirectCast(list.Parent, ScrollableControl)
                 layout.AutoScrollPosition = New System.Drawing.Point(list.Right - 30, 0)
                 Assert.True(list.Left < 0)
-                list.Controls.OfType(Of ComboBox)().Single().Focus()
+                Dim combo = list.Controls.OfType(Of ComboBox)().Single()
+                form.Location = System.Drawing.Point.Empty
+                combo.Focus()
                 Assert.InRange(list.Left, 0, layout.ClientSize.Width - list.Width)
+                layout.AutoScrollPosition = New System.Drawing.Point(list.Right - 30 - layout.AutoScrollPosition.X, 0)
+                Assert.True(combo.PointToScreen(System.Drawing.Point.Empty).X < 0)
+                combo.DroppedDown = True
+                Dim rows = DirectCast(GetType(ComboBox).GetField("listbox_ctrl", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(combo), Control)
+                Assert.InRange(rows.Left, 0, Screen.FromControl(combo).WorkingArea.Right - rows.Width)
+                combo.DroppedDown = False
+
+                AddButton(form).PerformClick()
+                Dim explorer = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single()
+                Dim room = ServiceLocator.Current.GetInstance(Of IProjectService)().GetProjectItem().Items.OfType(Of WizardItem)().Single(Function(r) r.Title = "Lab C")
+                explorer.FocusedNode = explorer.Nodes(0)
+                explorer.Focus()
+                explorer.FocusedNode = explorer.FindNode(Function(n) room.Id.Equals(n.Tag))
+                page = Descendants(form).OfType(Of LabControlWizardPanel)().Last().Controls.Find("tpFumeCupboard", True).Cast(Of DevExpress.XtraTab.XtraTabPage)().Single()
+                combo = page.Controls.Find("lueFumeCupboards", True).Single().Controls.OfType(Of ComboBox)().Single()
+                combo.Select()
+                Assert.True(combo.Focused)
             End Using
         End Sub
 
