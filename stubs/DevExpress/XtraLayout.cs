@@ -304,8 +304,25 @@ namespace DevExpress.XtraLayout
         bool laying;
         readonly Dictionary<TabbedGroup, FlowLayoutPanel> tabHeaders = new Dictionary<TabbedGroup, FlowLayoutPanel>();
         public LayoutControl() { AutoScroll = true; Root = new LayoutControlGroup { GroupBordersVisible = false, TextVisible = false, Name = "Root" }; }
-        // A control that takes the focus is scrolled into view (Mono does so for a container control's own children only).
-        protected override void OnControlAdded(ControlEventArgs e) { base.OnControlAdded(e); e.Control.Enter += (s, a) => ScrollControlIntoView((Control)s); }
+        // A control that takes the focus out of view is scrolled into view (Mono scrolls only a container control's own children, each child
+        // that holds the focus to its own top / left edge); one in view, or larger than the view and in it, leaves the page where it is.
+        protected override void OnControlAdded(ControlEventArgs e) { base.OnControlAdded(e); FollowFocus(e.Control); }
+        void FollowFocus(Control c)
+        {
+            c.GotFocus += (s, a) => ScrollIntoView((Control)s);
+            c.ControlAdded += (s, a) => FollowFocus(a.Control);
+            foreach (Control child in c.Controls) FollowFocus(child);
+        }
+        void ScrollIntoView(Control c)
+        {
+            if (!Contains(c)) return;
+            var r = c.Bounds;
+            for (var p = c.Parent; p != this; p = p.Parent) { r.Intersect(p.ClientRectangle); r.Offset(p.Location); }
+            int width = ClientSize.Width - (VerticalScroll.Visible ? SystemInformation.VerticalScrollBarWidth : 0), height = ClientSize.Height - (HorizontalScroll.Visible ? SystemInformation.HorizontalScrollBarHeight : 0);
+            int dx = Shift(r.Left, r.Right, width), dy = Shift(r.Top, r.Bottom, height);
+            if (dx != 0 || dy != 0) AutoScrollPosition = new Point(-AutoScrollPosition.X - dx, -AutoScrollPosition.Y - dy);
+        }
+        static int Shift(int low, int high, int size) => high - low >= size ? (high <= 0 || low >= size ? -low : 0) : low < 0 ? -low : high > size ? size - high : 0;
         public LayoutControlGroup Root
         {
             get => root;

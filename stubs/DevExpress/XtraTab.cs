@@ -147,7 +147,16 @@ namespace DevExpress.XtraTab
         public XtraTabPage SelectedTabPage
         {
             get => SelectedTab as XtraTabPage;
-            set { if (value != null && value.Parent == this && base.TabPages.Contains(value)) { SelectedTab = value; RaiseChanged(); } }
+            set { if (value != null && value.Parent == this && base.TabPages.Contains(value)) { SelectByCode(value); RaiseChanged(); } }
+        }
+        // A page selected by code takes the focus from no control outside the tab control, as in DevExpress (Mono's tab control takes it
+        // whenever a page is selected; a control that is focusing itself already is not focused again).
+        static readonly FieldInfo focusing = typeof(Control).GetField("is_focusing", BindingFlags.Instance | BindingFlags.NonPublic);
+        void SelectByCode(TabPage page)
+        {
+            bool keep = !ContainsFocus && focusing != null;
+            if (keep) focusing.SetValue(this, true);
+            try { SelectedTab = page; } finally { if (keep) focusing.SetValue(this, false); }
         }
         public int SelectedTabPageIndex { get => SelectedTabPage == null ? -1 : AllPages.IndexOf(SelectedTabPage); set { if (value >= 0 && value < AllPages.Count) SelectedTabPage = AllPages[value]; } }
         protected override void OnControlAdded(ControlEventArgs e)

@@ -39,7 +39,9 @@ Namespace Silencers
         ''' <summary>
         ''' 5000 m³/h typed and Recalculate: the sizes that fit are listed, their count painted in
         ''' the caption of the filters, and the first is taken; a row clicked in the list becomes the
-        ''' page's order code with its results, and is the position added.
+        ''' page's order code with its results, and is the position added. The list keeps the focus, and
+        ''' its group stays where it stood, the filters line above the list in view: the list is in view
+        ''' there, and the results that follow the row take no focus.
         ''' </summary>
         <Fact>
         Public Sub ARowClickedInTheRecalculateList_BecomesTheOrderCode_AndThePositionAdded()
@@ -57,6 +59,9 @@ Namespace Silencers
                 For Each groups In Descendants(grid).OfType(Of DevExpress.XtraLayout.LayoutControl)()
                     AddHandler groups.Invalidated, Sub() painted = grid.lcgFilter.Text
                 Next
+                Assert.True(grid.cmdCalculateNew.Focus())
+                Dim group = DirectCast(grid.gcSilencer.Parent, DevExpress.XtraLayout.LayoutControl)
+                Dim scrolled = group.AutoScrollPosition
                 grid.cmdCalculateNew.PerformClick()
                 Assert.Equal("Filters" & vbTab & "5 of 12 results displayed.", painted)
 
@@ -65,7 +70,10 @@ Namespace Silencers
                 Assert.StartsWith("MSA200-90-2-PF/580x800x", CStr(rows(0)("Ordercode")))
                 Assert.Equal(CStr(rows(0)("Ordercode")), data.OrderCode.ToString())
                 Dim cells = grid.gcSilencer.Controls.OfType(Of DataGridView)().Single()
+                Assert.True(cells.Focus())
                 cells.CurrentCell = cells.Rows(2).Cells(0) ' where a click on the third row puts it
+                Assert.True(cells.Focused)
+                Assert.Equal(scrolled, group.AutoScrollPosition)
                 Dim picked = rows(2)
                 Assert.Equal(CStr(picked("Ordercode")), data.OrderCode.ToString())
                 Assert.Equal(CDbl(picked("PressureDrop")), data.AirPressureDrop, 0)
