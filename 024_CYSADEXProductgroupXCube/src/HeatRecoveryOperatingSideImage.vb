@@ -82,7 +82,7 @@ Public Class HeatRecoveryOperatingSideImage
     <Browsable(False)>
     <EditorBrowsable(EditorBrowsableState.Never)>
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
-    Public Overrides Property Text As String
+    Public Overrides Property Text As String = String.Empty
 
 #End Region
     <Browsable(False)>

@@ -1031,7 +1031,8 @@ namespace DevExpress.XtraEditors
                 if (!string.IsNullOrEmpty(Text) && l != ImageLocation.MiddleCenter) TextImageRelation = l == ImageLocation.MiddleRight ? TextImageRelation.TextBeforeImage : TextImageRelation.ImageBeforeText;
             }
         }
-        public Size CalcBestSize() => GetPreferredSize(Size.Empty);
+        /// <summary>The caption's size, all its lines, with the button's margins, as DevExpress measures it (Mono's button gives its own size back).</summary>
+        public Size CalcBestSize() => TextRenderer.MeasureText(Text ?? "", Appearance.Options.UseFont ? Appearance.Font : Font) + new Size(12, 8);
         protected virtual Drawing.BaseControlPainter CreatePainter() => new Drawing.BaseButtonPainter();
         protected virtual ViewInfo.BaseStyleControlViewInfo CreateViewInfo() => new ViewInfo.SimpleButtonViewInfo(this);
     }

@@ -1360,12 +1360,15 @@ namespace DevExpress.XtraGrid.Views.Grid
                     col.HeaderCell.Style.WrapMode = c.AppearanceHeader.TextOptions.WordWrap == WordWrap.Wrap ? DataGridViewTriState.True : DataGridViewTriState.NotSet;
                     g.Columns.Add(col);
                 }
+                // Mono keeps the first column scrolled to across Columns.Clear and paints from it, past fewer columns re-added.
+                if (firstColumn?.GetValue(g) is int first && first >= g.ColumnCount) firstColumn.SetValue(g, 0);
                 // Rows need a column under Mono (it adds none by itself); without columns the grid stays empty.
                 g.RowCount = g.ColumnCount > 0 ? RowCount : 0;
             }
             finally { syncing = false; }
             SyncFocus();
         }
+        static readonly System.Reflection.FieldInfo firstColumn = typeof(DataGridView).GetField("first_col_index", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
         bool CanEdit(GridColumn c) => OptionsBehavior.Editable && !OptionsBehavior.ReadOnly && c.OptionsColumn.AllowEdit && !c.OptionsColumn.ReadOnly;
         protected override void OnDataRefreshed()
         {

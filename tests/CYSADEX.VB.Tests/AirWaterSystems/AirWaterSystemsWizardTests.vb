@@ -106,8 +106,9 @@ Namespace AirWaterSystems
         End Sub
 
         ''' <summary>
-        ''' The radial outlet lists the radial beams DID312-2014 and DID642 with their values; the
-        ''' chosen one is added with its order code as shown, saved and opened again.
+        ''' The radial outlet, chosen above the performance data, lists the radial beams DID312-2014
+        ''' and DID642 with their values; the chosen one is added with its order code as shown,
+        ''' saved and opened again.
         ''' </summary>
         <Fact>
         Public Sub ARadialOutlet_ListsTheRadialBeams_AndTheChosenOneIsAdded()
@@ -119,6 +120,9 @@ Namespace AirWaterSystems
                 wizard.WizardData.GridCeilingSystemData.WithGridCeilingSystem = True
                 Dim tabs = Descendants(wizard).OfType(Of DevExpress.XtraTab.XtraTabControl)().First()
                 tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Name = "comfortDataTabPage")
+                ' The performance data below the outlet types take the height left on the page.
+                Dim performance = wizard.Controls.Find("performanceDataControl", True).Single()
+                Assert.Equal(performance.Parent.ClientSize.Height, performance.Bottom + performance.Margin.Bottom)
                 DirectCast(wizard.Controls.Find("airOutletTypeRadioGroup", True).Single(), DevExpress.XtraEditors.RadioGroup).EditValue = CInt(CYSADEX.Productgroup.AirWaterSystems.Wizards.AirOutletType.Radial)
                 tabs.SelectedTabPage = tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Single(Function(p) p.Name = "resultTabPage")
 

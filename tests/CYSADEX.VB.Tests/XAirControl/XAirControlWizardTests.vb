@@ -124,6 +124,38 @@ Namespace XAirControl
         End Sub
 
         ''' <summary>
+        ''' Under "SI units with l/s" the zone's TVR lists its sizes, the flows out of their range
+        ''' marked, and the size picked is the zone's controller.
+        ''' </summary>
+        <Fact>
+        Public Sub UnderLitresPerSecond_AZoneChoosingTheTvr_ListsItsSizes()
+            Dim settings = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService)()
+            settings.GetUnsavedSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)().SystemOfUnits = "SI units with l/s"
+            settings.Save(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)()
+            Bootstrapper.Run()
+            Using form As New MainForm(), answers = Answering(DialogResult.Yes)
+                Dim wizard = OpenWizard(form)
+                Dim edit = DirectCast(wizard.Controls.Find("txeTotalNumbersOfZones", True).Single(), TextEdit)
+                edit.EditValue = 1
+                edit.DataBindings("EditValue").WriteValue()
+                DirectCast(wizard.Controls.Find("btnBordingSupply", True).Single(), SimpleButton).PerformClick()
+                Dim tree = DirectCast(wizard.Controls.Find("trlAerasZones", True).Single(), DevExpress.XtraTreeList.TreeList)
+                tree.FocusedNode = tree.Nodes(0)
+                Dim list = wizard.Controls.Find("ControlSelectionCriteriaSupply", True).Single().Controls.Find("cmbAirFlowController1", True).Single().Controls.OfType(Of ComboBox)().Single()
+                GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(list, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                list.SelectedIndex = list.FindStringExact("Variable volume flow controller TVR")
+
+                Dim grid = DirectCast(wizard.Controls.Find("gridControlResultList", True).Single(), DevExpress.XtraGrid.GridControl)
+                Dim sizes = DirectCast(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                Assert.Equal(4, sizes.RowCount)
+                Dim cells = grid.Controls.OfType(Of DataGridView)().Single()
+                Assert.Contains(cells.Rows(0).Cells.Cast(Of DataGridViewCell)(), Function(c) c.FormattedValue?.ToString() = ">")
+                sizes.FocusedRowHandle = 1
+                Assert.Equal("TVR/160-400/BC0/0-19998-m3/h", wizard.BindingData.Zones(0).MyDataBindingSupply.VolumeFlowControllersNew.Values.Single().GenericProductData.OrderCode.CurrentPresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A project opened again shows the item's pages when the double click on it in the project
         ''' tree comes while its first click still opens it (the page then handles pending messages):
         ''' the page shown is the one the first open built, not the second one, which it replaces.

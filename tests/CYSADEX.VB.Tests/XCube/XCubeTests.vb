@@ -223,6 +223,33 @@ Namespace XCube
         End Sub
 
         ''' <summary>
+        ''' The device configuration bar opens its popup (with the unit's picture); feet "none" clicked
+        ''' there reaches the order code, the bar is high enough for both caption lines, and a
+        ''' result row picked after Calculate finds the one heater module without feet.
+        ''' </summary>
+        <Fact>
+        Public Sub DeviceConfigurationPopup_FeetNone_ReachesTheOrderCodeAndTheHeaterModule()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+                Dim data = DirectCast(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject, XCubeData)
+                Dim dropDown = form.Controls.Find("xcubeHeatRecoveryOperationgSideDropDown", True).Single()
+                Dim bar = DirectCast(dropDown.Controls.Find("DropDown", True).Single(), DevExpress.XtraEditors.DropDownButton)
+                bar.ShowDropDown()
+                Dim content = DirectCast(GetType(DropDownWithPopUp).GetProperty("PopUpControl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(dropDown), Control)
+                DirectCast(content.Controls.Find("rgFeet", True).Single(), DevExpress.XtraEditors.RadioGroup).SelectedIndex = 0
+
+                Assert.Equal("XCUBE-R-R/1300/1P/F7/none", data.OrderCodePresentation)
+                Assert.Contains(vbCrLf & "Device division: 1P", bar.Text)
+                Assert.True(bar.Height > 2 * bar.Font.Height)
+                DirectCast(form.Controls.Find("calculateButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                Dim view = DirectCast(form.Controls.Find("xcubeResultGridControl", True).Single().Controls.Find("gridControl", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single().MainView, DevExpress.XtraGrid.Views.Base.ColumnView)
+                view.FocusedRowHandle = 1
+                Assert.Equal("XCC-HM-R-R/2000-none", data.GetAccessoryData().Groups.Single(Function(g) g.Id = 39).SelectedAccessory.Ordercode.GetOriginalOrderCode(Of CYSADEX.Core.Model.IOC.IOrderCode)().CurrentPresentation)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The inlet temperatures' drop-down holds its humidity row within the popup: Tab from the
         ''' winter supply temperature goes on to its humidity, 50 typed there reads on the bar, and
         ''' Calculate takes it: the supply air behind the rotor is drier than at the default 80 %.
@@ -343,6 +370,7 @@ Namespace XCube
                 RemoveHandler System.Windows.Forms.Application.ThreadException, report
             End Try
         End Sub
+
 
         Private Shared Iterator Function Lines(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
             For Each node As TreeNode In nodes
