@@ -338,7 +338,7 @@ Public Class AirWaterSystemsWizardPanel
 
     Private Sub InitializePerformanceDataDataBinding(data As Object)
         With performanceDataControl.DataBindings
-            Dim bindingSource As New BindingSource With {.DataSource = data}
+            Dim bindingSource As New BindingSource
 
             .Clear()
             .Add("RoomAirTemperatureCooling", bindingSource, "RoomAirTemperatureCooling", False, DataSourceUpdateMode.OnPropertyChanged)
@@ -351,7 +351,8 @@ Public Class AirWaterSystemsWizardPanel
             .Add("TotalThermalCapacityHeating", bindingSource, "TotalThermalCapacityHeating", False, DataSourceUpdateMode.OnPropertyChanged)
             .Add("Humidity", bindingSource, "Humidity", False, DataSourceUpdateMode.OnPropertyChanged)
             .Add("Heating", bindingSource, "Heating", False, DataSourceUpdateMode.OnPropertyChanged)
-
+            ' The data come once the Heating binding stands, as its check box handler writes it.
+            bindingSource.DataSource = data
         End With
     End Sub
 
