@@ -90,6 +90,8 @@ Public Class AirWaterSystemsWizardPanel
             UpdateResultDrawingControl()
             UpdateGridCeilingSystemControl()
             UpdateRanges()
+            ' The air volume's range follows the room, as after each change of its measurements.
+            airPropertyControl.UpdateRanges(_wizardData.RoomMeasurementsData)
             UpdatePricesVisibility()
 
             _ControlsInitialized = True

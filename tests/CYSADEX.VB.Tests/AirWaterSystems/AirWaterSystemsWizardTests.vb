@@ -303,18 +303,19 @@ Namespace AirWaterSystems
 
         ''' <summary>
         ''' The item saved with inputs other than the defaults (name and description, a room of
-        ''' 6 x 8 x 3 m under the ceiling grid, 800 m³/h of primary air, the radial outlet,
-        ''' 42 dB(A) with 7 dB room attenuation and 0.2 m/s, the cooling temperatures, humidity and
-        ''' load, heating with 45 °C water) shows each of them in its field when File > Open has
-        ''' read the project again and the item is opened from the project tree, the heating fields
-        ''' enabled; its results select the beams chosen, the last of those shown.
+        ''' 6 x 8 x 3 m under the ceiling grid, 200 m³/h of primary air, below the default room's
+        ''' range, the radial outlet, 42 dB(A) with 7 dB room attenuation and 0.2 m/s, the cooling
+        ''' temperatures, humidity and load, heating with 45 °C water) shows each of them in its
+        ''' field when File > Open has read the project again and the item is opened from the
+        ''' project tree, the heating fields enabled; its results select the beams chosen, the last
+        ''' of those shown.
         ''' </summary>
         <Fact>
         Public Sub TheSavedItem_OpensAgainWithItsInputsInTheirFields()
             Dim typed = New Dictionary(Of String, String) From {
                 {"roomNameTextEdit", "Room 12"}, {"roomDescriptionTextEdit", "Meeting room"},
                 {"widthInputControl", "6"}, {"lengthInputControl", "8"}, {"heightInputControl", "3"},
-                {"airVolumFlowInputControl", "800"}, {"soundPressureLevelInputControl", "42"}, {"roomAttenuationInputControl", "7"}, {"airVelocityInputControl", "0.2"},
+                {"airVolumFlowInputControl", "200"}, {"soundPressureLevelInputControl", "42"}, {"roomAttenuationInputControl", "7"}, {"airVelocityInputControl", "0.2"},
                 {"primaryAirTemperatureInputControl", "17"}, {"waterFlowTemperatureInputControl", "16"}, {"roomAirTemperatureInputControl", "25"},
                 {"humidityInputControl", "45"}, {"totalThermalCapacityInputControl", "90"}, {"waterFlowHeatingInputControl", "45"}}
             Using form As New MainForm(), answers = Answering(DialogResult.OK)
@@ -335,6 +336,8 @@ Namespace AirWaterSystems
                 Assert.True(Field(Of DevExpress.XtraEditors.CheckEdit)(reopened, "withGridCeilingSystemCheckEdit").Checked)
                 Assert.True(Field(Of DevExpress.XtraEditors.CheckEdit)(reopened, "OperationHeating").Checked)
                 Assert.True(Field(Of Control)(reopened, "waterFlowHeatingInputControl").Enabled)
+                ' The primary air is shown within the room's range, not the default room's.
+                Assert.Equal("200", Field(Of CYSADEX.Core.Forms.InputControl)(reopened, "airVolumFlowInputControl").TextInput.Text)
                 Assert.Equal("Landscaped offices", CStr(Field(Of DevExpress.XtraEditors.PopupContainerEdit)(reopened, "roomTypePopupContainerEdit").EditValue))
                 Assert.Equal(CInt(CYSADEX.Productgroup.AirWaterSystems.Wizards.AirOutletType.Radial), CInt(Field(Of DevExpress.XtraEditors.RadioGroup)(reopened, "airOutletTypeRadioGroup").EditValue))
                 Assert.All(typed, Sub(entry)
