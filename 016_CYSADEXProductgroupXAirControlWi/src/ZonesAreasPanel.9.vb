@@ -184,14 +184,14 @@ Partial Public Class ZonesAreasPanel
             _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag()).SelectedVMin = icVolumeFlowMin.InternalValue
             _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag()).SelectedVMax = icVolumeFlowMax.InternalValue
             Try
-                ' The product properties hold the field value times 3.6, so an entry of 100 is
-                ' stored as 360. An empty field (NaN) is stored as 0. The write happens only
-                ' when the stored value differs.
-                If If(Double.IsNaN(icVolumeFlowMin.InternalValue), 0.0, icVolumeFlowMin.InternalValue * 3.6) <> _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).Value Then
-                    _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).Value = If(Double.IsNaN(icVolumeFlowMin.InternalValue), 0.0, icVolumeFlowMin.InternalValue * 3.6)
+                ' The fields are in l/s; the product properties hold them in the product's own
+                ' unit, so an entry of 100 is stored as 360 under m³/h. An empty field (NaN) is
+                ' stored as 0. The write happens only when the stored value differs.
+                If If(Double.IsNaN(icVolumeFlowMin.InternalValue), 0.0, UnitsHelper.Convert(icVolumeFlowMin.InternalValue, "l/s", _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).DisplayUnit)) <> _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).Value Then
+                    _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).Value = If(Double.IsNaN(icVolumeFlowMin.InternalValue), 0.0, UnitsHelper.Convert(icVolumeFlowMin.InternalValue, "l/s", _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).DisplayUnit))
                 End If
-                If If(Double.IsNaN(icVolumeFlowMax.InternalValue), 0.0, icVolumeFlowMax.InternalValue * 3.6) <> _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).Value Then
-                    _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).Value = If(Double.IsNaN(icVolumeFlowMax.InternalValue), 0.0, icVolumeFlowMax.InternalValue * 3.6)
+                If If(Double.IsNaN(icVolumeFlowMax.InternalValue), 0.0, UnitsHelper.Convert(icVolumeFlowMax.InternalValue, "l/s", _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).DisplayUnit)) <> _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).Value Then
+                    _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).Value = If(Double.IsNaN(icVolumeFlowMax.InternalValue), 0.0, UnitsHelper.Convert(icVolumeFlowMax.InternalValue, "l/s", _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).DisplayUnit))
                 End If
             Catch ex As Exception
             End Try
@@ -285,11 +285,11 @@ Partial Public Class ZonesAreasPanel
         Dim _s As Double = _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).Value
         Dim _l As Double = _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).Value
 
-        ' This reverses the 3.6 factor used on validation, so a stored 360 shows as 100. A
+        ' This reverses the conversion used on validation, so a stored 360 m³/h shows as 100. A
         ' stored 0 shows as an empty field (NaN), so 0 and NaN map onto each other in both
         ' directions.
-        icVolumeFlowMin.InternalValue = If(_s = 0, Double.NaN, _s / 3.6)
-        icVolumeFlowMax.InternalValue = If(_l = 0, Double.NaN, _l / 3.6)
+        icVolumeFlowMin.InternalValue = If(_s = 0, Double.NaN, UnitsHelper.Convert(_s, _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).DisplayUnit, "l/s"))
+        icVolumeFlowMax.InternalValue = If(_l = 0, Double.NaN, UnitsHelper.Convert(_l, _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).DisplayUnit, "l/s"))
     End Sub
 
     ''' <summary>

@@ -1542,7 +1542,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                         volumeFlowRateVMaxOption.SetCurrentSignatureValue(volumeFlowRateVMax, true);
                         entry.TechnicalPropertiesByIdDict[ID_Q_V].ValueMin = volumeFlowRateVMaxVMin;
                         entry.TechnicalPropertiesByIdDict[ID_Q_V].ValueMax = volumeFlowRateVMaxVMax;  // due to: after selection of the vfc product the displayed volumeflow max properties must be newly set ! 
-                        entry.TechnicalPropertiesByIdDict[ID_Q_V].Value = volumeFlowRateVMax;        // The linked parent's option...
+                        entry.TechnicalPropertiesByIdDict[ID_Q_V].Value = GetAdjustedValue(volumeFlowRateVMax, defUnit, entry.TechnicalPropertiesByIdDict[ID_Q_V].DisplayUnit, Adaption.None);        // The linked parent's option...
                         entry.SetCalculationState(CalculationState.Activated);
 
                         var volumeFlowRateVMinProperty = this.CurrentItem.TechnicalPropertiesByIdDict[ID_SELECT_V_MIN] as TechnicalProperty;

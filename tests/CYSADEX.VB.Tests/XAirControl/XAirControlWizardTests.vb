@@ -124,8 +124,8 @@ Namespace XAirControl
         End Sub
 
         ''' <summary>
-        ''' Under "SI units with l/s" the zone's TVR lists its sizes, the flows out of their range
-        ''' marked, and the size picked is the zone's controller.
+        ''' Under "SI units with l/s" the zone's TVR lists its sizes on the flows typed in l/s, and
+        ''' the size picked is the zone's controller.
         ''' </summary>
         <Fact>
         Public Sub UnderLitresPerSecond_AZoneChoosingTheTvr_ListsItsSizes()
@@ -148,10 +148,14 @@ Namespace XAirControl
                 Dim grid = DirectCast(wizard.Controls.Find("gridControlResultList", True).Single(), DevExpress.XtraGrid.GridControl)
                 Dim sizes = DirectCast(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
                 Assert.Equal(4, sizes.RowCount)
+                ' The fields are l/s: the order code takes them in m³/h, the list in l/s.
+                TypeIn(Flows(wizard)(0), "60")
+                TypeIn(Flows(wizard)(1), "220")
+                DirectCast(wizard.Controls.Find("calcButton", True).Single(), SimpleButton).PerformClick()
                 Dim cells = grid.Controls.OfType(Of DataGridView)().Single()
-                Assert.Contains(cells.Rows(0).Cells.Cast(Of DataGridViewCell)(), Function(c) c.FormattedValue?.ToString() = ">")
+                Assert.Equal({"TVR/125-400/BC0/216-792-m3/h", "220"}, {"Order code", "Volumeflow q v [l/s]"}.Select(Function(h) cells.Rows(0).Cells(cells.Columns.Cast(Of DataGridViewColumn)().Single(Function(c) c.HeaderText = h).Index).FormattedValue.ToString()))
                 sizes.FocusedRowHandle = 1
-                Assert.Equal("TVR/160-400/BC0/0-19998-m3/h", wizard.BindingData.Zones(0).MyDataBindingSupply.VolumeFlowControllersNew.Values.Single().GenericProductData.OrderCode.CurrentPresentation)
+                Assert.Equal("TVR/160-400/BC0/216-792-m3/h", wizard.BindingData.Zones(0).MyDataBindingSupply.VolumeFlowControllersNew.Values.Single().GenericProductData.OrderCode.CurrentPresentation)
             End Using
         End Sub
 
