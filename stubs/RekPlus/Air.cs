@@ -43,9 +43,5 @@ namespace RekPlus
             double e = Math.Exp(-ntu * (1 - cr));
             return (1 - e) / (1 - cr * e);
         }
-
-        /// <summary>Effectiveness of a cross-flow exchanger, both streams unmixed (ε-NTU).</summary>
-        internal static double CrossFlow(double ntu, double cr) =>
-            1 - Math.Exp(Math.Pow(ntu, 0.22) / cr * (Math.Exp(-cr * Math.Pow(ntu, 0.78)) - 1));
     }
 }

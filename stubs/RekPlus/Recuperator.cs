@@ -1,5 +1,5 @@
 // Stand-in for the RekPlus plate recuperator library (not to be had here): the members the
-// caller sets and reads, computed by the ε-NTU relation of a cross-flow plate package.
+// caller sets and reads, computed by the ε-NTU relation of a counterflow plate package.
 using System;
 using System.Collections.Generic;
 
@@ -33,13 +33,14 @@ namespace RekPlus
 
     public class RekCalculator
     {
-        // Plate spacing [m], heat transfer coefficient of one side [W/(m² K)], aluminium plate [kg/m²].
-        private const double Spacing = 0.003, Alpha = 28.0, PlateMass = 0.4;
+        // Plate spacing [m], heat transfer coefficient of one side [W/(m² K)], aluminium plate [kg/m²],
+        // length of the plates along the counterflow over the package width.
+        private const double Spacing = 0.003, Alpha = 28.0, PlateMass = 0.4, Length = 2.0;
 
         /// <summary>
-        /// Computes the outlet states of both streams of a square plate package of the given
-        /// width [mm] (type 7: diagonal package, 8: standard) and writes them, and any input
-        /// errors, back into the recuperator.
+        /// Computes the outlet states of both streams of a plate package of the given width [mm]
+        /// (type 7: diagonal package, 8: standard) and writes them, and any input errors, back
+        /// into the recuperator.
         /// </summary>
         public void process(Recuperator r)
         {
@@ -53,12 +54,12 @@ namespace RekPlus
             double w = r.packageWidth / 1000.0;
             double face = w * w / (r.type == 7 ? Math.Sqrt(2) : 1.0) / 2.0;      // per stream [m²]
             int plates = (int)(w / Spacing);
-            double area = plates * w * w;                                        // [m²]
+            double area = plates * w * w * Length;                               // [m²]
             double ua = area / (2 / Alpha);                                      // [W/K]
             double cs = r.stdAirVolume_supplyIn / 3600 * Air.Density * Air.Cp;
             double ce = r.stdAirVolume_exhaustIn / 3600 * Air.Density * Air.Cp;
             double cmin = Math.Min(cs, ce), cmax = Math.Max(cs, ce);
-            double eps = Air.CrossFlow(ua / cmin, cmin / cmax);
+            double eps = Air.CounterFlow(ua / cmin, cmin / cmax);
             double q = eps * cmin * (r.temperature_exhaustIn - r.temperature_supplyIn);   // [W], heat to supply air
 
             r.airVolume_supplyIn = r.airVolume_supplyOut = r.stdAirVolume_supplyIn;
@@ -91,7 +92,7 @@ namespace RekPlus
             r.st_pressureDrop_exhaustOut = 45 * r.faceAirVelocity_exhaustOut;
             r.pressureDrop_supplyOut = r.st_pressureDrop_supplyOut * Density(r.altitude) / Air.Density;
             r.pressureDrop_exhaustOut = r.st_pressureDrop_exhaustOut * Density(r.altitude) / Air.Density;
-            r.weight = plates * w * w * PlateMass + 4 * w * 2.5;
+            r.weight = area * PlateMass + 4 * w * 2.5;
 
             if (r.faceAirVelocity_supplyOut > 4.5 || r.faceAirVelocity_exhaustOut > 4.5)
                 r.errors.Add(new Message { id = 4, content = "face velocity above 4.50 m/s" });

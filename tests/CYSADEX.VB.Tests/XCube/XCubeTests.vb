@@ -133,7 +133,9 @@ Namespace XCube
         ''' <summary>
         ''' The default unit's results (R1300 at 1300 m³/h, one piece): the winter's total thermal
         ''' capacity adds the rotor's 17.61 kW and the water heater's 3.49 kW (15.3 to 24 °C with
-        ''' 55/35 °C water), and the unit weighs the 506 kg of its casing row.
+        ''' 55/35 °C water), and the unit weighs the 506 kg of its casing row. The counterflow plate
+        ''' chosen in the device configuration: each plate size listed at 1300 m³/h gets an energy
+        ''' label, and the smallest, picked, a total that is a number (its heater reaches 24 °C).
         ''' </summary>
         <Fact>
         Public Sub Results_ShowTheTotalThermalCapacityAndTheWeightOfTheUnit()
@@ -149,6 +151,24 @@ Namespace XCube
                 Dim total = DirectCast(grid.DataSource, System.Data.DataTable).Rows.Cast(Of System.Data.DataRow)().Single(Function(r) CStr(r("Property")) = "Total thermal capacity")
                 Assert.Equal($"{result.WrgValuesWinter.WaermeleistungQ + 3.48746666666667:0.00} W", total("Winter"))
                 Assert.Equal(506.0, result.Gewicht)
+
+                Dim dropDown = form.Controls.Find("xcubeHeatRecoveryOperationgSideDropDown", True).Single()
+                DirectCast(dropDown.Controls.Find("DropDown", True).Single(), DevExpress.XtraEditors.DropDownButton).ShowDropDown()
+                Dim content = DirectCast(GetType(DropDownWithPopUp).GetProperty("PopUpControl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(dropDown), Control)
+                DirectCast(content.Controls.Find("heatRecoveryRadioGroup", True).Single(), DevExpress.XtraEditors.RadioGroup).SelectedIndex = 1
+                ' The calculation's error box is closed, so that a failed calculation fails the test.
+                Using closer As New Timer With {.Interval = 500}
+                    AddHandler closer.Tick, Sub() System.Windows.Forms.Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.Modal)?.Close()
+                    closer.Start()
+                    DirectCast(form.Controls.Find("calculateButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                End Using
+                Assert.Equal({"P1230", "P1800", "P2400", "P3600"}, data.XCubeResultData.XCubeResults.Select(Function(r) r.XCubeType.ToString()))
+                Assert.DoesNotContain(EnergyLabel.None, data.XCubeResultData.XCubeResults.Select(Function(r) r.EnergyLabel))
+                DirectCast(form.Controls.Find("xcubeResultGridControl", True).Single().Controls.Find("gridControl", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single().MainView, DevExpress.XtraGrid.Views.Base.ColumnView).FocusedRowHandle = 0
+                result = data.XCubeResultData.CurrentResultSelection
+                total = DirectCast(grid.DataSource, System.Data.DataTable).Rows.Cast(Of System.Data.DataRow)().Single(Function(r) CStr(r("Property")) = "Total thermal capacity")
+                Assert.InRange(result.ReportData.HeaterData.Capacity, 1, 10)
+                Assert.Equal($"{result.WrgValuesWinter.WaermeleistungQ + result.ReportData.HeaterData.Capacity:0.00} W", total("Winter"))
             End Using
         End Sub
 
