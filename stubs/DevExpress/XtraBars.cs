@@ -547,6 +547,7 @@ namespace DevExpress.XtraBars
         public void BeginInit() { }
         public void EndInit() { }
         ToolStripDropDown dropDown;
+        readonly Frame frame = new Frame();
         public PopupControlContainer() { Visible = false; }
         public PopupControlContainer(IContainer container) : this() { container?.Add(this); }
         public BarManager Manager { get; set; }
@@ -560,9 +561,10 @@ namespace DevExpress.XtraBars
         {
             HidePopup();
             Visible = true;
+            frame.Controls.Add(this);
             dropDown = new FieldsDropDown { Padding = Padding.Empty };
-            dropDown.Items.Add(new ToolStripControlHost(this) { AutoSize = false, Size = Size, Margin = Padding.Empty });
-            dropDown.Closed += (s, e) => CloseUp?.Invoke(this, EventArgs.Empty);
+            dropDown.Items.Add(new ToolStripControlHost(frame) { AutoSize = false, Size = Size, Margin = Padding.Empty });
+            dropDown.Closed += (s, e) => { if (ContainsFocus) frame.ActiveControl = this; CloseUp?.Invoke(this, EventArgs.Empty); };
             dropDown.Show(screenPoint);
             // Shown, the content has laid out its fields: an auto-sized container takes their size,
             // and the drop-down holds the container whole, from its top left corner.
@@ -571,10 +573,15 @@ namespace DevExpress.XtraBars
             dropDown.Items[0].Size = Size;
             Popup?.Invoke(this, EventArgs.Empty);
         }
-        /// <summary>Mono's drop-down takes Tab to step through its items: it is left to the focused field's containers, which move on through the popup's fields.</summary>
+        /// <summary>The popup's frame, measured as the container it holds: when the popup closes, it takes the focus from the content, as a popup window does, so that the content's Leave runs.</summary>
+        sealed class Frame : ContainerControl
+        {
+            public override Size GetPreferredSize(Size proposedSize) => Controls[0].GetPreferredSize(proposedSize);
+        }
+        /// <summary>Mono's drop-down takes Tab and the arrow keys to step through its items: they are left to the focused field and its containers, which move on through the popup's fields and a group's options; Escape closes it.</summary>
         sealed class FieldsDropDown : ToolStripDropDown
         {
-            protected override bool ProcessDialogKey(Keys keyData) => (keyData & ~Keys.Shift) != Keys.Tab && base.ProcessDialogKey(keyData);
+            protected override bool ProcessDialogKey(Keys keyData) => (keyData & ~Keys.Shift) != Keys.Tab && (keyData < Keys.Left || keyData > Keys.Down) && base.ProcessDialogKey(keyData);
         }
         public void ShowPopup(BarManager manager, Point screenPoint) => ShowPopup(screenPoint);
         public void HidePopup() { dropDown?.Close(); dropDown = null; }

@@ -834,6 +834,15 @@ namespace DevExpress.XtraEditors
             get => PropertiesCore == null ? -1 : Properties.Items.GetItemIndexByValue(EditValue);
             set => EditValue = value >= 0 && value < Properties.Items.Count ? Properties.Items[value].Value : null;
         }
+        /// <summary>The arrow keys choose the enabled item before (Up, Left) or after (Down, Right) the chosen one, as a click on it does.</summary>
+        protected override bool ProcessDialogKey(Keys keyData)
+        {
+            int step = keyData == Keys.Up || keyData == Keys.Left ? -1 : keyData == Keys.Down || keyData == Keys.Right ? 1 : 0;
+            if (step == 0) return base.ProcessDialogKey(keyData);
+            for (int i = SelectedIndex + step; i >= 0 && i < buttons.Count; i += step)
+                if (buttons[i].Enabled) { buttons[i].Focus(); buttons[i].Checked = true; break; }
+            return true;
+        }
         public Rectangle GetItemRectangle(int index) => index >= 0 && index < buttons.Count ? buttons[index].Bounds : Rectangle.Empty;
         public override string Text { get => SelectedIndex < 0 ? "" : Properties.Items[SelectedIndex].Description; set { } }
     }

@@ -223,9 +223,10 @@ Namespace XCube
         End Sub
 
         ''' <summary>
-        ''' The device configuration bar opens its popup (with the unit's picture); feet "none" clicked
-        ''' there reaches the order code, the bar is high enough for both caption lines, and a
-        ''' result row picked after Calculate finds the one heater module without feet.
+        ''' The device configuration bar opens its popup (with the unit's picture); Up from the feet
+        ''' chosen there chooses "none", which reaches the order code and, once Escape closes the
+        ''' popup, the bar's caption; the bar is high enough for both caption lines, and a result row
+        ''' picked after Calculate finds the one heater module without feet.
         ''' </summary>
         <Fact>
         Public Sub DeviceConfigurationPopup_FeetNone_ReachesTheOrderCodeAndTheHeaterModule()
@@ -237,10 +238,12 @@ Namespace XCube
                 Dim bar = DirectCast(dropDown.Controls.Find("DropDown", True).Single(), DevExpress.XtraEditors.DropDownButton)
                 bar.ShowDropDown()
                 Dim content = DirectCast(GetType(DropDownWithPopUp).GetProperty("PopUpControl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(dropDown), Control)
-                DirectCast(content.Controls.Find("rgFeet", True).Single(), DevExpress.XtraEditors.RadioGroup).SelectedIndex = 0
-
+                content.Controls.Find("rgFeet", True).Single().Controls(0).Controls.OfType(Of RadioButton)().Single(Function(r) r.Checked).Focus()
+                Type(content, ChrW(Keys.Up))
                 Assert.Equal("XCUBE-R-R/1300/1P/F7/none", data.OrderCodePresentation)
+                Type(content, ChrW(Keys.Escape))
                 Assert.Contains(vbCrLf & "Device division: 1P", bar.Text)
+                Assert.EndsWith("Feet: Without feet", bar.Text)
                 Assert.True(bar.Height > 2 * bar.Font.Height)
                 DirectCast(form.Controls.Find("calculateButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
                 Dim view = DirectCast(form.Controls.Find("xcubeResultGridControl", True).Single().Controls.Find("gridControl", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single().MainView, DevExpress.XtraGrid.Views.Base.ColumnView)
