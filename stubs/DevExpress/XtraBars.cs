@@ -564,7 +564,7 @@ namespace DevExpress.XtraBars
             frame.Controls.Add(this);
             dropDown = new FieldsDropDown { Padding = Padding.Empty };
             dropDown.Items.Add(new ToolStripControlHost(frame) { AutoSize = false, Size = Size, Margin = Padding.Empty });
-            dropDown.Closed += (s, e) => { if (ContainsFocus) frame.ActiveControl = this; CloseUp?.Invoke(this, EventArgs.Empty); };
+            dropDown.Closed += (s, e) => { frame.ActiveControl = this; CloseUp?.Invoke(this, EventArgs.Empty); };
             dropDown.Show(screenPoint);
             // Shown, the content has laid out its fields: an auto-sized container takes their size,
             // and the drop-down holds the container whole, from its top left corner.

@@ -796,6 +796,7 @@ namespace DevExpress.XtraEditors
                 r.CheckedChanged += (s, e) => { if (!Updating && r.Checked) { SetEditValue(Properties.Items[index].Value, true); } };
                 r.Click += (s, e) => OnClick(e);
                 r.MouseUp += (s, e) => OnMouseUp(e);
+                r.MouseDown += (s, e) => r.Focus();
                 buttons.Add(r);
                 InnerControl.Controls.Add(r);
             }
