@@ -132,8 +132,8 @@ Public Class XCube
                 FilterSupply = New Filter(FilterProduct.F17)
                 FilterExtract = New Filter(FilterProduct.F17)
             Case XCubeType.P1800
-                FanSupply = New Fan(FanProduct.R14G_2810KR_ES40B_32A31_0314_4_0139, VolumeflowDirection.Supply, FilterProduct.F18, XCubeType)
-                FanExtract = New Fan(FanProduct.R14G_2810KR_ES40B_32A31_0314_4_0139, VolumeflowDirection.Extract, FilterProduct.F18, XCubeType)
+                FanSupply = New Fan(FanProduct.R14G_2810KR_ET40B_36C29_0314_4_0193, VolumeflowDirection.Supply, FilterProduct.F18, XCubeType)
+                FanExtract = New Fan(FanProduct.R14G_2810KR_ET40B_36C29_0314_4_0193, VolumeflowDirection.Extract, FilterProduct.F18, XCubeType)
                 FilterSupply = New Filter(FilterProduct.F18)
                 FilterExtract = New Filter(FilterProduct.F18)
             Case XCubeType.P2400

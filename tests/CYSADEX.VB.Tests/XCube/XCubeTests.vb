@@ -157,13 +157,21 @@ Namespace XCube
                 Dim content = DirectCast(GetType(DropDownWithPopUp).GetProperty("PopUpControl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(dropDown), Control)
                 DirectCast(content.Controls.Find("heatRecoveryRadioGroup", True).Single(), DevExpress.XtraEditors.RadioGroup).SelectedIndex = 1
                 ' The calculation's error box is closed, so that a failed calculation fails the test.
-                Using closer As New Timer With {.Interval = 500}
-                    AddHandler closer.Tick, Sub() System.Windows.Forms.Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.Modal)?.Close()
-                    closer.Start()
-                    DirectCast(form.Controls.Find("calculateButton", True).Single(), DevExpress.XtraEditors.SimpleButton).PerformClick()
-                End Using
+                ' First at 2400 m³/h, where P1800 runs with the fan of its pair R2000, then at 1300.
+                Dim page = form.Controls.Find("xcubeResultGridControl", True).Single().Parent
+                While Not TypeOf page Is CYSADEX.Productgroup.XCube.XCubeProductPage : page = page.Parent : End While
+                For Each volumeflow In {2400, 1300}
+                    data.XCubeInputData.SupplyAirVolumeflow = volumeflow / 3.6
+                    data.XCubeInputData.ExtractAirVolumeflow = volumeflow / 3.6
+                    Using closer As New Timer With {.Interval = 500}
+                        AddHandler closer.Tick, Sub() System.Windows.Forms.Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.Modal)?.Close()
+                        closer.Start()
+                        DirectCast(page, CYSADEX.Productgroup.XCube.XCubeProductPage).OnCalculateButtonClick(form.Controls.Find("calculateButton", True).Single(), EventArgs.Empty)
+                    End Using
+                    Assert.Contains(XCubeType.P1800, data.XCubeResultData.XCubeResults.Select(Function(r) r.XCubeType))
+                    Assert.DoesNotContain(EnergyLabel.None, data.XCubeResultData.XCubeResults.Select(Function(r) r.EnergyLabel))
+                Next
                 Assert.Equal({"P1230", "P1800", "P2400", "P3600"}, data.XCubeResultData.XCubeResults.Select(Function(r) r.XCubeType.ToString()))
-                Assert.DoesNotContain(EnergyLabel.None, data.XCubeResultData.XCubeResults.Select(Function(r) r.EnergyLabel))
                 DirectCast(form.Controls.Find("xcubeResultGridControl", True).Single().Controls.Find("gridControl", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single().MainView, DevExpress.XtraGrid.Views.Base.ColumnView).FocusedRowHandle = 0
                 result = data.XCubeResultData.CurrentResultSelection
                 total = DirectCast(grid.DataSource, System.Data.DataTable).Rows.Cast(Of System.Data.DataRow)().Single(Function(r) CStr(r("Property")) = "Total thermal capacity")
