@@ -134,7 +134,7 @@ Namespace XCube
         ''' The default unit's results (R1300 at 1300 m³/h, one piece): the winter's total thermal
         ''' capacity adds the rotor's 17.61 kW and the water heater's 3.49 kW (15.3 to 24 °C with
         ''' 55/35 °C water), and the unit weighs the 506 kg of its casing row. The counterflow plate
-        ''' chosen in the device configuration: each plate size listed at 1300 m³/h gets an energy
+        ''' chosen in the device configuration: each plate size listed at 2400 and at 1300 m³/h gets an energy
         ''' label, and the smallest, picked, a total that is a number (its heater reaches 24 °C).
         ''' </summary>
         <Fact>
