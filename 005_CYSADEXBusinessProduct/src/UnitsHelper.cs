@@ -170,8 +170,7 @@ namespace CYSADEX.Business.Product
             return targetUnitSystem;
         }
         /// <summary>
-        /// Identical strings return the value untouched. Only the source side treats "cfm" as
-        /// ft3/min; the target string is passed on as given.
+        /// Identical strings return the value untouched. Both sides treat "cfm" as ft3/min.
         /// </summary>
         public static double Convert(double value, string sourceUnit, string targetUnit)
         {
@@ -179,6 +178,7 @@ namespace CYSADEX.Business.Product
                 return value;
 
             sourceUnit = sourceUnit == "cfm" ? "ft3/min" : sourceUnit;
+            targetUnit = targetUnit == "cfm" ? "ft3/min" : targetUnit;
 
             // These pairs use fixed factors before any parsing. Each reverse case divides by the
             // same factor, so a round trip returns the input up to rounding. Example: 250 Pa ×

@@ -251,9 +251,11 @@ Partial Public Class ZonesAreasPanel
                 Else
 
                     ' The zone has no controller under the selected tag yet, so the list starts
-                    ' from the serie's default product.
+                    ' from the serie's default product, with empty flow fields.
                     _SetZoneData = True
                     _LastSelectedCurrentItem = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Business.Product.IProductFactory)().GetProduct(CInt(_oc.OriginalOrderCode.SerieId), systemOfUnits:=CYSADEX.Core.CYSADEXGlobalization.CYSADEXSystemOfUnits.Current)
+                    icVolumeFlowMin.InternalValue = Double.NaN
+                    icVolumeFlowMax.InternalValue = Double.NaN
 
                 End If
 

@@ -124,19 +124,22 @@ Namespace XAirControl
         End Sub
 
         ''' <summary>
-        ''' Under "SI units with l/s" the zone's TVR lists its sizes on the flows typed in l/s, and
-        ''' the size picked is the zone's controller.
+        ''' Under "SI units with l/s" and under Imperial units the zone's TVR lists its sizes on the
+        ''' flows typed in l/s, the list shows the max in its own unit, and the size picked is the
+        ''' zone's controller; the next zone, not yet given flows, shows empty fields.
         ''' </summary>
-        <Fact>
-        Public Sub UnderLitresPerSecond_AZoneChoosingTheTvr_ListsItsSizes()
+        <Theory>
+        <InlineData("SI units with l/s", "Volumeflow q v [l/s]", "220")>
+        <InlineData("Imperial/USA units", "Volumeflow q v [cfm]", "466")>
+        Public Sub UnderLitresPerSecondAndImperialUnits_AZoneChoosingTheTvr_ListsItsSizes(units As String, column As String, max As String)
             Dim settings = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService)()
-            settings.GetUnsavedSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)().SystemOfUnits = "SI units with l/s"
+            settings.GetUnsavedSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)().SystemOfUnits = units
             settings.Save(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)()
             Bootstrapper.Run()
             Using form As New MainForm(), answers = Answering(DialogResult.Yes)
                 Dim wizard = OpenWizard(form)
                 Dim edit = DirectCast(wizard.Controls.Find("txeTotalNumbersOfZones", True).Single(), TextEdit)
-                edit.EditValue = 1
+                edit.EditValue = 2
                 edit.DataBindings("EditValue").WriteValue()
                 DirectCast(wizard.Controls.Find("btnBordingSupply", True).Single(), SimpleButton).PerformClick()
                 Dim tree = DirectCast(wizard.Controls.Find("trlAerasZones", True).Single(), DevExpress.XtraTreeList.TreeList)
@@ -153,9 +156,14 @@ Namespace XAirControl
                 TypeIn(Flows(wizard)(1), "220")
                 DirectCast(wizard.Controls.Find("calcButton", True).Single(), SimpleButton).PerformClick()
                 Dim cells = grid.Controls.OfType(Of DataGridView)().Single()
-                Assert.Equal({"TVR/125-400/BC0/216-792-m3/h", "220"}, {"Order code", "Volumeflow q v [l/s]"}.Select(Function(h) cells.Rows(0).Cells(cells.Columns.Cast(Of DataGridViewColumn)().Single(Function(c) c.HeaderText = h).Index).FormattedValue.ToString()))
+                Assert.Equal({"TVR/125-400/BC0/216-792-m3/h", max}, {"Order code", column}.Select(Function(h) cells.Rows(0).Cells(cells.Columns.Cast(Of DataGridViewColumn)().Single(Function(c) c.HeaderText = h).Index).FormattedValue.ToString()))
                 sizes.FocusedRowHandle = 1
                 Assert.Equal("TVR/160-400/BC0/216-792-m3/h", wizard.BindingData.Zones(0).MyDataBindingSupply.VolumeFlowControllersNew.Values.Single().GenericProductData.OrderCode.CurrentPresentation)
+
+                tree.FocusedNode = tree.Nodes(1)
+                GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(list, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                list.SelectedIndex = list.FindStringExact("Variable volume flow controller TVR")
+                Assert.Equal({"", ""}, Flows(wizard).Select(Function(f) f.Text.Trim()))
             End Using
         End Sub
 
