@@ -133,9 +133,11 @@ Namespace XCube
         ''' <summary>
         ''' The default unit's results (R1300 at 1300 m³/h, one piece): the winter's total thermal
         ''' capacity adds the rotor's 17.61 kW and the water heater's 3.49 kW (15.3 to 24 °C with
-        ''' 55/35 °C water), and the unit weighs the 506 kg of its casing row. The counterflow plate
-        ''' chosen in the device configuration: each plate size listed at 2400 and at 1300 m³/h gets an energy
-        ''' label, and the smallest, picked, a total that is a number (its heater reaches 24 °C).
+        ''' 55/35 °C water), and the unit weighs the 506 kg of its casing row. The rotor at 5000 m³/h,
+        ''' then the counterflow plate chosen in the device configuration at 3000, 3600, 2400 and
+        ''' 1300 m³/h: each size listed gets an energy label (their fans stay within nominal speed and
+        ''' power inside the envelope of their pair), and the smallest plate unit, picked, a total that
+        ''' is a number (its heater reaches 24 °C).
         ''' </summary>
         <Fact>
         Public Sub Results_ShowTheTotalThermalCapacityAndTheWeightOfTheUnit()
@@ -152,26 +154,30 @@ Namespace XCube
                 Assert.Equal($"{result.WrgValuesWinter.WaermeleistungQ + 3.48746666666667:0.00} W", total("Winter"))
                 Assert.Equal(506.0, result.Gewicht)
 
+                ' The calculation's error box is closed, so that a failed calculation fails the test.
+                Dim page = form.Controls.Find("xcubeResultGridControl", True).Single().Parent
+                While Not TypeOf page Is CYSADEX.Productgroup.XCube.XCubeProductPage : page = page.Parent : End While
+                Dim calculate = Sub(volumeflow As Integer, sizes As String())
+                                    data.XCubeInputData.SupplyAirVolumeflow = volumeflow / 3.6
+                                    data.XCubeInputData.ExtractAirVolumeflow = volumeflow / 3.6
+                                    Using closer As New Timer With {.Interval = 500}
+                                        AddHandler closer.Tick, Sub() System.Windows.Forms.Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.Modal)?.Close()
+                                        closer.Start()
+                                        DirectCast(page, CYSADEX.Productgroup.XCube.XCubeProductPage).OnCalculateButtonClick(form.Controls.Find("calculateButton", True).Single(), EventArgs.Empty)
+                                    End Using
+                                    Assert.Equal(sizes, data.XCubeResultData.XCubeResults.Select(Function(r) r.XCubeType.ToString()))
+                                    Assert.DoesNotContain(EnergyLabel.None, data.XCubeResultData.XCubeResults.Select(Function(r) r.EnergyLabel))
+                                End Sub
+                calculate(5000, {"R5250"})
                 Dim dropDown = form.Controls.Find("xcubeHeatRecoveryOperationgSideDropDown", True).Single()
                 DirectCast(dropDown.Controls.Find("DropDown", True).Single(), DevExpress.XtraEditors.DropDownButton).ShowDropDown()
                 Dim content = DirectCast(GetType(DropDownWithPopUp).GetProperty("PopUpControl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(dropDown), Control)
                 DirectCast(content.Controls.Find("heatRecoveryRadioGroup", True).Single(), DevExpress.XtraEditors.RadioGroup).SelectedIndex = 1
-                ' The calculation's error box is closed, so that a failed calculation fails the test.
-                ' First at 2400 m³/h, where P1800 runs with the fan of its pair R2000, then at 1300.
-                Dim page = form.Controls.Find("xcubeResultGridControl", True).Single().Parent
-                While Not TypeOf page Is CYSADEX.Productgroup.XCube.XCubeProductPage : page = page.Parent : End While
-                For Each volumeflow In {2400, 1300}
-                    data.XCubeInputData.SupplyAirVolumeflow = volumeflow / 3.6
-                    data.XCubeInputData.ExtractAirVolumeflow = volumeflow / 3.6
-                    Using closer As New Timer With {.Interval = 500}
-                        AddHandler closer.Tick, Sub() System.Windows.Forms.Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.Modal)?.Close()
-                        closer.Start()
-                        DirectCast(page, CYSADEX.Productgroup.XCube.XCubeProductPage).OnCalculateButtonClick(form.Controls.Find("calculateButton", True).Single(), EventArgs.Empty)
-                    End Using
-                    Assert.Contains(XCubeType.P1800, data.XCubeResultData.XCubeResults.Select(Function(r) r.XCubeType))
-                    Assert.DoesNotContain(EnergyLabel.None, data.XCubeResultData.XCubeResults.Select(Function(r) r.EnergyLabel))
-                Next
-                Assert.Equal({"P1230", "P1800", "P2400", "P3600"}, data.XCubeResultData.XCubeResults.Select(Function(r) r.XCubeType.ToString()))
+                calculate(3000, {"P2400", "P3600"})
+                calculate(3600, {"P3600"})
+                ' At 2400 m³/h P1800 runs with the fan of its pair R2000.
+                calculate(2400, {"P1800", "P2400", "P3600"})
+                calculate(1300, {"P1230", "P1800", "P2400", "P3600"})
                 DirectCast(form.Controls.Find("xcubeResultGridControl", True).Single().Controls.Find("gridControl", True).OfType(Of DevExpress.XtraGrid.GridControl)().Single().MainView, DevExpress.XtraGrid.Views.Base.ColumnView).FocusedRowHandle = 0
                 result = data.XCubeResultData.CurrentResultSelection
                 total = DirectCast(grid.DataSource, System.Data.DataTable).Rows.Cast(Of System.Data.DataRow)().Single(Function(r) CStr(r("Property")) = "Total thermal capacity")
