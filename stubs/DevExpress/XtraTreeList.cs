@@ -494,6 +494,8 @@ namespace DevExpress.XtraTreeList
             set
             {
                 if (focused == value) return;
+                // The editor open belongs to the node it was opened on: moving the focus closes it, posting into that node.
+                CloseEditor();
                 var old = focused;
                 focused = value;
                 // Moving the focus selects the focused node alone; with MultiSelect, Ctrl or Shift adds it to the selection.

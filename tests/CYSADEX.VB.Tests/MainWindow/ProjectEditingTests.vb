@@ -134,6 +134,29 @@ Namespace MainWindow
             End Using
         End Sub
 
+        ''' <summary>
+        ''' A wizard chosen while the name of the position just added is open in its editor: the
+        ''' project keeps its name, the position its own.
+        ''' </summary>
+        <Fact>
+        Public Sub ProjectTree_AWizardChosenWhileAPositionsNameIsEditedLeavesTheProjectsName()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of CYSADEX.Application.Controls.ProductTree.ProductTree)().Single().ActivateNode("CS")
+                DirectCast(form.Controls.Find("productPanel", True).Single().Controls.Find("AddNewPositionButton", True).Single(), Button).PerformClick()
+                Dim projects = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim position = projects.GetProjectItem().Items.Single()
+                Dim title = position.Title
+                Assert.NotNull(form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Core.Forms.ExplorerTree)().Single().ActiveEditor)
+
+                Dim wizards = DirectCast(GetType(MainForm).GetProperty("mnuWizard", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), DevExpress.XtraBars.BarSubItem)
+                wizards.ItemLinks.Cast(Of DevExpress.XtraBars.BarItemLink)().Single(Function(l) l.Item.Caption = "Air Diffusers Room Wizard").Item.PerformClick()
+
+                Assert.Equal("Project 1", projects.GetProjectItem().Title)
+                Assert.Equal(title, position.Title)
+            End Using
+        End Sub
+
         Private Shared Iterator Function Lines(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
             For Each node As TreeNode In nodes
                 Yield node
