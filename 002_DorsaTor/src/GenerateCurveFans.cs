@@ -165,20 +165,24 @@ namespace DorsaTor
             // The file path is plain concatenation, so _PathPicture must end with a directory
             // separator.
             bmp.Save(_PathPicture + imgNamePw);
+            bmp.Dispose();
             ImgName.Add(imgNamePw);
 
             List<LinesGraph> linesGraph3 = new List<LinesGraph>();
             linesGraph3.AddRange(lstLikeGraphLine2);
             // linesGraph3 holds the same LinesGraph objects as lstLikeGraphLine2. Renaming and
-            // rewriting the last line therefore changes the power chart's line, so the power image
-            // must already be saved. Only that last line, which is the last power curve added, is
+            // rewriting the power lines therefore changes the power chart's lines, so the power image
+            // must already be saved. Every power line, added after the pressure lines, is
             // converted.
-            linesGraph3[(linesGraph3.Count - 1)].Name = "Input Current";
-            foreach (xy point in linesGraph3[(linesGraph3.Count - 1)].Points)
+            for (int k = lstLikeGraphLine.Count; k < linesGraph3.Count; k++)
             {
-                // Current is power over (voltage × cos φ) × ElectCoef. For example, 500 W / (230 ×
-                // 0.9) × 1 gives about 2.42 A.
-                point.y = point.y_Orig / (resultFans.CalculationData.Voltage * resultFans.CalculationData.OperatingCosPhi) * resultFans.CalculationData.ElectCoef;
+                linesGraph3[k].Name = "Input Current";
+                foreach (xy point in linesGraph3[k].Points)
+                {
+                    // Current is power over (voltage × cos φ) × ElectCoef. For example, 500 W / (230 ×
+                    // 0.9) × 1 gives about 2.42 A.
+                    point.y = point.y_Orig / (resultFans.CalculationData.Voltage * resultFans.CalculationData.OperatingCosPhi) * resultFans.CalculationData.ElectCoef;
+                }
             }
 
             GraphFans graph_ic = new GraphFans(linesGraph3, AirFlow, RequestPressure);
@@ -186,19 +190,23 @@ namespace DorsaTor
             Bitmap img_ic = graph_ic.getChartImage("Input Current", "Airflow [m³/h]", "Static Pressure [Pa]", "Input Current [A]", 900, 600);
             string imgNameIc = criteria.IdFans.ToString() + "_" + timestamp + "_04_InputCurrent.bmp";
             img_ic.Save(_PathPicture + imgNameIc);
+            img_ic.Dispose();
             ImgName.Add(imgNameIc);
 
             //SFP Graph
             List<LinesGraph> linesGraph4 = new List<LinesGraph>();
             linesGraph4.AddRange(lstLikeGraphLine2);
-            // The same object is renamed again here, so the current image must already be saved.
-            linesGraph4[(linesGraph4.Count - 1)].Name = "Specific fan power";
-            foreach (xy point in linesGraph4[(linesGraph4.Count - 1)].Points)
+            // The same objects are renamed again here, so the current image must already be saved.
+            for (int k = lstLikeGraphLine.Count; k < linesGraph4.Count; k++)
             {
-                // Flow in m³/h is divided by 3600 to get m³/s, and the result is divided by 1000.
-                // For example, 500 W at 1800 m³/h gives 500 / 0.5 / 1000 = 1.0. A point at zero
-                // airflow divides by zero and yields a non-finite value.
-                point.y = point.y_Orig / (point.x / 3600) / 1000;
+                linesGraph4[k].Name = "Specific fan power";
+                foreach (xy point in linesGraph4[k].Points)
+                {
+                    // Flow in m³/h is divided by 3600 to get m³/s, and the result is divided by 1000.
+                    // For example, 500 W at 1800 m³/h gives 500 / 0.5 / 1000 = 1.0. A point at zero
+                    // airflow divides by zero and yields a non-finite value.
+                    point.y = point.y_Orig / (point.x / 3600) / 1000;
+                }
             }
 
             GraphFans graph_sfp = new GraphFans(linesGraph4, AirFlow, RequestPressure);
@@ -206,6 +214,7 @@ namespace DorsaTor
             Bitmap img_sfp = graph_sfp.getChartImage("Specific fan power", "Airflow [m³/h]", "Static Pressure [Pa]", "SFP [W/m³/ h]", 900, 600);
             string imgNameSfp = criteria.IdFans.ToString() + "_" + timestamp + "_05_InputSpecificFanPower.bmp";
             img_sfp.Save(_PathPicture + imgNameSfp);
+            img_sfp.Dispose();
             ImgName.Add(imgNameSfp);
 
             // Overall Static Efficiency CHART
@@ -245,6 +254,7 @@ namespace DorsaTor
             Bitmap img_ose = graph_ose.getChartImage("Overall Static Efficiency", "Airflow [m³/h]", "Static Pressure [Pa]", "Overall Static Efficiency", 900, 600);
             string imgName_ose = criteria.IdFans.ToString() + "_" + timestamp + "_06_OverallStaticEfficiency.bmp";
             img_ose.Save(_PathPicture + imgName_ose);
+            img_ose.Dispose();
             ImgName.Add(imgName_ose);
 
             // Static Efficiency CHART
@@ -279,6 +289,7 @@ namespace DorsaTor
             Bitmap img_se = graph_se.getChartImage("Static Efficiency", "Airflow [m³/h]", "Static Pressure [Pa]", "Static Efficiency [%]", 900, 600);
             string imgName_se = criteria.IdFans.ToString() + "_" + timestamp + "_07_StaticEfficiency.bmp";
             img_se.Save(_PathPicture + imgName_se);
+            img_se.Dispose();
             ImgName.Add(imgName_se);
 
             //TOTAL PRESSURE CURVE
@@ -329,6 +340,7 @@ namespace DorsaTor
             Bitmap img_te = graph_te.getChartImage("Total Efficiency", "Airflow [m³/h]", "Static Pressure [Pa]", "Total Efficiency [%]", 900, 600);
             string imgName_te = criteria.IdFans.ToString() + "_" + timestamp + "_08_TotalEfficiency.bmp";
             img_te.Save(_PathPicture + imgName_te);
+            img_te.Dispose();
             ImgName.Add(imgName_te);
 
 
@@ -342,6 +354,7 @@ namespace DorsaTor
                 Bitmap Inlet = graphFans.getOctavePowerSpectrumGraph(resultFans.CalculationData.WeightedSpectrumInlet, "Weighted octave sound power spectrum Inlet");
                 string imgInlet = criteria.IdFans.ToString() + "_" + timestamp + "_09_WeightedSpectrumInlet.bmp";
                 Inlet.Save(_PathPicture + imgInlet);
+                Inlet.Dispose();
                 ImgName.Add(imgInlet);
             }
 
@@ -350,6 +363,7 @@ namespace DorsaTor
                 Bitmap Outlet = graphFans.getOctavePowerSpectrumGraph(resultFans.CalculationData.WeightedSpectrumOutlet, "Weighted octave sound power spectrum Outlet");
                 string imgOutlet = criteria.IdFans.ToString() + "_" + timestamp + "_10_WeightedSpectrumOutlet.bmp";
                 Outlet.Save(_PathPicture + imgOutlet);
+                Outlet.Dispose();
                 ImgName.Add(imgOutlet);
             }
 
@@ -450,6 +464,7 @@ namespace DorsaTor
             // its spaces removed, as in "StaticPressure".
             string imgNameSp = IdFans.ToString() + "_" + timestamp + "_01_" + Title.Replace(" ", "") + ".bmp";
             bmp.Save(_PathPicture + imgNameSp);
+            bmp.Dispose();
             result.Add(imgNameSp);
 
             return linesGraph;
