@@ -233,6 +233,8 @@ namespace DorsaTor
             string seriesName = "Sound power";
             ChartArea chartArea = new ChartArea();
             Chart performanceChart = new Chart();
+            try
+            {
             chartArea.Name = chartTitle;
             chartArea.AxisX.Title = TitleX;
             chartArea.AxisY.Title = TitleY;
@@ -257,8 +259,12 @@ namespace DorsaTor
             performanceChart = setCommonChartProperties(performanceChart, seriesName);
 
             Bitmap performanceChartBitmap = GenerateBitmapFromChart(performanceChart);
-            performanceChart.Dispose();
             return performanceChartBitmap;
+            }
+            finally
+            {
+                performanceChart.Dispose();
+            }
         }
 
         private Chart setCommonChartProperties(Chart performanceChart, string seriesName)
