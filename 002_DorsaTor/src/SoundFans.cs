@@ -113,9 +113,9 @@ namespace DorsaTor
 			//passa nivel de pot de cada frequencia e confunde com o coeficiente A de sua frequencia 
 			for (int i = 0; i < soundCurves.Count; i++)
 			{
-				// Adds the per-frequency value from getCoefDB to each third-octave level before
-				// the bands are grouped.
-				thirrdOctaveB[i] = getCoefDB(soundCurves[i].Frequency) + thirrdOctaveB[i];
+				// Subtracts the per-frequency attenuation from getCoefDB from each third-octave
+				// level before the bands are grouped.
+				thirrdOctaveB[i] = thirrdOctaveB[i] - getCoefDB(soundCurves[i].Frequency);
 			}
 
 			//criando uma lista a partir de outra lista em que a funçao thirdOctaveBandToOctaveBand soma os nivel de pot na frequencia

@@ -82,6 +82,8 @@ namespace CYSADEX.Tests.DorsaTor
             Assert.Equal(1000 / 3600.0 * 300 / 200 * 100, d.StaticEfficiency, 3);
             // Three bands of 0.04·1300 + 0.013·1000 = 65 dB, at 1 m with Q 1.
             Assert.Equal(65 + 10 * Math.Log10(3) - 11, d.SoundPressure, 3);
+            // The A-weighted total takes 4.8, 3.2 and 1.9 dB off the 400, 500 and 630 Hz bands.
+            Assert.Equal(10 * Math.Log10(Math.Pow(10, 6.02) + Math.Pow(10, 6.18) + Math.Pow(10, 6.31)), d.SoundPowerOutlet, 3);
             Assert.Equal("230", r.NominalData.NominalVoltage);
             Assert.Equal(38.5m, r.ErpData.OverallEfficiency);
         }
