@@ -101,7 +101,12 @@ internal static class StringCipher
                             // buffer is large enough. Example: 100 plaintext bytes become 128
                             // cipher bytes.
                             var plainTextBytes = new byte[cipherTextBytes.Length];
-                            var decryptedByteCount = cryptoStream.Read(plainTextBytes, 0, plainTextBytes.Length);
+                            var decryptedByteCount = 0;
+                            int bytesRead;
+                            while ((bytesRead = cryptoStream.Read(plainTextBytes, decryptedByteCount, plainTextBytes.Length - decryptedByteCount)) > 0)
+                            {
+                                decryptedByteCount += bytesRead;
+                            }
                             memoryStream.Close();
                             cryptoStream.Close();
                             // Only decryptedByteCount bytes are decoded, which drops the unused
