@@ -489,14 +489,14 @@ namespace evrilix.ListLabel23.DataProviders
                 {
                     throw new ListLabelException("Parent table schema must be neither null nor empty");
                 }
-                // The logical name is built from the passed schema argument; "dbo" and "Orders"
-                // give "dbo.Orders".
-                newRow.ParentTableName = parentTableSchema + "." + parentTableName;
+                // The logical name is built from the passed schema argument, or from the registered
+                // schema when none is passed; "dbo" and "Orders" give "dbo.Orders".
+                newRow.ParentTableName = (string.IsNullOrEmpty(parentTableSchema) ? newRow.ParentTableSchema : parentTableSchema) + "." + parentTableName;
                 if (string.IsNullOrEmpty(childTableSchema) && string.IsNullOrEmpty(newRow.ChildTableSchema))
                 {
                     throw new ListLabelException("Child table schema must be neither null nor empty");
                 }
-                newRow.ChildTableName = childTableSchema + "." + childTableName;
+                newRow.ChildTableName = (string.IsNullOrEmpty(childTableSchema) ? newRow.ChildTableSchema : childTableSchema) + "." + childTableName;
             }
 
             _relations.Add(newRow);
