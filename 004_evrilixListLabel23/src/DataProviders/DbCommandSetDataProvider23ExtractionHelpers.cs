@@ -197,12 +197,18 @@ namespace evrilix.ListLabel23.DataProviders
                     if (command.Connection is DbConnection conn)
                     {
                         DbCommandSetDataProviderHelper.SafeOpen(conn);
-                        var schema = conn.GetSchema("DataSourceInformation");
-                        DataProviderHelper.LogDataTableStructure(Logger, schema);
-
-                        // don't close in-memory databases since the database get's lost afterwards...
-                        if (!IsInMemoryDatabase(conn))
-                            conn.Close();
+                        DataTable schema;
+                        try
+                        {
+                            schema = conn.GetSchema("DataSourceInformation");
+                            DataProviderHelper.LogDataTableStructure(Logger, schema);
+                        }
+                        finally
+                        {
+                            // don't close in-memory databases since the database get's lost afterwards...
+                            if (!IsInMemoryDatabase(conn))
+                                conn.Close();
+                        }
 
                         // The format is read from the first row of the DataSourceInformation
                         // table.
