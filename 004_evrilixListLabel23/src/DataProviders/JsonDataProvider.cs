@@ -173,6 +173,7 @@ namespace evrilix.ListLabel23.DataProviders
             }
             foreach (KeyValuePair<string, JsonData> kvp in (IEnumerable)data)
             {
+                if (kvp.Value == null) continue;
                 if (kvp.Value.IsArray) return false;
                 if (kvp.Value.IsObject && !IsFlattableR(kvp.Value)) return false;
             }
@@ -218,7 +219,7 @@ namespace evrilix.ListLabel23.DataProviders
                             // a child table.
                             if (!IsFlattableR(testData[childKeyName]))
                             {
-                                JsonTableRelation jtr = new JsonTableRelation(GetUniqueRelationName(tableName, childTableName), tableName, childTableName);
+                                JsonTableRelation jtr = new JsonTableRelation(GetUniqueRelationName(tableName, childTableName), tableName, childTableName) { ChildKeyName = childKeyName };
                                 _relations.Add(jtr);
                                 BuildDom(testData[childKeyName], childTableName);
                             }
@@ -227,7 +228,7 @@ namespace evrilix.ListLabel23.DataProviders
                         {
                             // Reached only for non-empty arrays; empty ones yield neither a table
                             // nor a relation.
-                            JsonTableRelation jtr = new JsonTableRelation(GetUniqueRelationName(tableName, childTableName), tableName, childTableName);
+                            JsonTableRelation jtr = new JsonTableRelation(GetUniqueRelationName(tableName, childTableName), tableName, childTableName) { ChildKeyName = childKeyName };
                             _relations.Add(jtr);
                             BuildDom(testData[childKeyName], childTableName);
                         }
@@ -382,6 +383,8 @@ namespace evrilix.ListLabel23.DataProviders
         public string ParentTableName { get; private set; }
 
         public string ChildTableName { get; private set; }
+
+        public string ChildKeyName { get; set; }
 
         public JsonTableRelation(string relationName, string parentTableName, string childTableName)
         {
@@ -579,7 +582,7 @@ namespace evrilix.ListLabel23.DataProviders
                 if (_columns != null) return _columns.AsReadOnly();
                 _columns = new List<ITableColumn>();
                 // A scalar array element gives a single column named after ArrayValueName.
-                if (!_data.IsObject)
+                if (_data == null || !_data.IsObject)
                     _columns.Add(ColumnFromJsonData(_provider.ArrayValueName, _data));
                 else
                 {
@@ -613,8 +616,9 @@ namespace evrilix.ListLabel23.DataProviders
         {
             try
             {
-                // Looks up the property named like the child table. A missing key returns null.
-                return new JsonTable(relation.ChildTableName, _data[relation.ChildTableName], _provider);
+                // Looks up the property the child table was built from. A missing key returns null.
+                string key = (relation as JsonTableRelation)?.ChildKeyName ?? relation.ChildTableName;
+                return new JsonTable(relation.ChildTableName, _data[key], _provider);
             }
             catch (KeyNotFoundException)
             {

@@ -19,5 +19,20 @@ namespace CYSADEX.Tests.ListLabel
             Assert.Equal(new object[] { "A-1", "B-7" }, codes);
             Assert.Contains(provider.Relations, r => r.ChildTableName == items.TableName);
         }
+
+        [Fact]
+        public void NullValuesAndAKeyRepeatedBelowKeepTheirColumnsAndRows()
+        {
+            // The second "Items", below "Order", becomes the table "Items1".
+            IDataProvider provider = new JsonDataProvider(
+                "{\"Address\":{\"City\":null},\"Items\":[{\"Code\":\"A-1\"}],\"Order\":{\"Items\":[{\"Code\":\"B-7\"},null]}}");
+
+            var root = provider.GetTable("Table").Rows.Single();
+            Assert.Equal("(NULL)", root.Columns.Single(c => c.ColumnName == "Address.City").Content);
+            var order = root.GetChildTable(provider.GetRelation("Table2Order")).Rows.Single();
+            var items = order.GetChildTable(provider.GetRelation("Order2Items1")).Rows.ToList();
+            Assert.Equal("B-7", items[0].Columns.Single(c => c.ColumnName == "Code").Content);
+            Assert.Equal("(NULL)", items[1].Columns.Single().Content);
+        }
     }
 }
