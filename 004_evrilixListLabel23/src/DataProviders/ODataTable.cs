@@ -342,6 +342,7 @@ namespace evrilix.ListLabel23.DataProviders
             {
                 this._toExpand = this._selectIdentifiers = null;
                 this._usedIdentifiers = null;
+                this._rawUsedIdentifiers = null;
                 return;
             }
 
@@ -633,12 +634,11 @@ namespace evrilix.ListLabel23.DataProviders
                     catch (Exception e)
                     {
                         // Can we deal with the exception?
-                        if (e is WebException)
+                        if (e is WebException && ((WebException)e).Response != null)
                         {
                             string response = string.Empty;
-                            // Response can be null for WebExceptions without an HTTP reply, such
-                            // as timeouts. In that case GetResponseStream would throw a
-                            // NullReferenceException.
+                            // Response is null for WebExceptions without an HTTP reply, such as
+                            // timeouts; those are only logged and rethrown below.
                             using (Stream esponseStream = ((WebException)e).Response.GetResponseStream())
                             {
                                 using (StreamReader streamReader = new StreamReader(esponseStream))
@@ -796,7 +796,7 @@ namespace evrilix.ListLabel23.DataProviders
                         keyvalues[i] = parent[parentKeys[i]].ToString();
                     }
 
-                    cleanedParentColumnName = string.Join(",", keyvalues);
+                    cleanedParentColumnName = string.Join("\t", keyvalues);
                 }
 
                 List<ITableRow> relationRows = new List<ITableRow>();
@@ -1156,6 +1156,7 @@ namespace evrilix.ListLabel23.DataProviders
                     string streamColumnName = streamColumns[i];
                     string[] parts = streamColumnName.Split('.');
                     string complexName = null;
+                    subData = jsData;
                     if (parts.Length > 1)
                     {
                         bool found = true;
@@ -1185,9 +1186,8 @@ namespace evrilix.ListLabel23.DataProviders
                     }
                     else
                     {
-                        // subData is reset for every top-level column. For nested columns it is
-                        // not reset, so a later nested column starts from where the previous one
-                        // stopped.
+                        // subData is reset for every column, so each column starts from the row
+                        // object.
                         subData = jsData;
                     }
 
