@@ -66,8 +66,8 @@ namespace evrilix.ListLabel23.DataProviders
             if (_initialized)
                 return;
 
-            // Set before the download, so the body below runs at most once per instance, whether
-            // or not the load succeeds.
+            // Set before the download, so the body below runs at most once per instance, unless
+            // the load fails, in which case a later call tries again.
             _initialized = true;  // prevent recursion if it fails again inside this block
 
             TimeoutWebClient wc = new TimeoutWebClient(ConnectionTimeout) { Encoding = Encoding.UTF8 };
@@ -97,6 +97,7 @@ namespace evrilix.ListLabel23.DataProviders
             catch (Exception e)
             {
                 Logger.Error(LogCategory.DataProvider, "RESTDataProvider: Exception while loading document ('{0}'): {1}", Url, e);
+                _initialized = false;
                 // Rethrows after logging, keeping the original stack trace for the caller.
                 throw;
             }
