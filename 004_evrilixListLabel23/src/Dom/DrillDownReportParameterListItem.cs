@@ -14,14 +14,14 @@ namespace evrilix.ListLabel23.Dom
 
         /// <summary>
         /// The DOM object is created at position 0 with the parameter name as its type argument,
-        /// while the managed wrapper is appended at the end, so both lists keep their own order.
+        /// and the managed wrapper is inserted at position 0 as well, so both lists keep the same order.
         /// </summary>
         protected void Initialize(CollectionDrillDownReportParameter drillDownReportParameters, string name, string value, ReportParameterValueType type)
         {
             DomItem domitem = drillDownReportParameters.NewItem(0, name);
             domHandle = domitem.Handle;
             internalParentComponent = domitem.Parent;
-            drillDownReportParameters.Insert(drillDownReportParameters.Count, this);
+            drillDownReportParameters.Insert(0, this);
             // Value and type are written only after the handle is bound, because the setters act
             // on that handle.
             this.Value = value;
