@@ -639,7 +639,7 @@ namespace evrilix.ListLabel23 {
                                 Bitmap convertedBitmap = new Bitmap(img);
                                 // The copied Bitmap is given the resolution of the decoded image,
                                 // so the report sizes it from the source's DPI.
-                                convertedBitmap.SetResolution(img.HorizontalResolution, img.MelnolialResolution);
+                                convertedBitmap.SetResolution(img.HorizontalResolution, img.VerticalResolution);
 
                                 Add(name, convertedBitmap);
                                 return;
@@ -793,7 +793,7 @@ namespace evrilix.ListLabel23 {
                 AddElement(name, value.Value.ToString(), LlFieldType.Numeric_Integer);
             }
             else {
-                AddElement(name, "(NULL)", LlFieldType.Numeric);
+                AddElement(name, "(NULL)", LlFieldType.Numeric_Integer);
             }
         }
 
