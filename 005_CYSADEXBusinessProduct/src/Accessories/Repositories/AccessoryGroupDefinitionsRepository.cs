@@ -264,7 +264,7 @@ namespace CYSADEX.Business.Product.Accessories.Repositories
 										"ZB01", "ZB01B")
 								},
 								new AccessoryDefinition(Guid.Parse("21d44477-23da-4100-8c8f-d9920cb73d03"),
-									"ELNOLOR-LINKBOX (ZL11)", serieId, 873, "ELNOLOR-EC")
+									"ELNOLOR-LINKBOX (ZA14)", serieId, 873, "ELNOLOR-EC")
 								{
 									Conditon = parentProduct => CheckParentOptionKeySelected(parentProduct.Ordercode,
 										new OrderCodeOptionReference("06", "01"),
