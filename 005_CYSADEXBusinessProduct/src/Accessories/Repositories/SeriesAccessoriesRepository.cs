@@ -338,7 +338,7 @@ namespace CYSADEX.Business.Product.Accessories.Repositories
                         // -32768..32767 throws.
                         var newDefinition = new AccessoryDefinition(joined.dbDefinition.Id, joined.dbDefinition.Title, parentSeriesId, joined.dbDefinition.ChildSeriesId, joined.dbDefinition.ChildSeriesAlias)
                         {
-                            AdaptOrdercode = !string.IsNullOrEmpty(joined.dbDefinition.AdaptOrdercode) ? (childOc, selectedOc) =>
+                            AdaptOrdercode = !string.IsNullOrWhiteSpace(joined.dbDefinition.AdaptOrdercode) ? (childOc, selectedOc) =>
                             {
                                 // This callback receives order codes but no product. The
                                 // translating service is therefore resolved from the global
