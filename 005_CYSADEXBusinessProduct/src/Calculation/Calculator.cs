@@ -102,14 +102,14 @@ namespace CYSADEX.Business.Product.Calculation
 
 		private void ProcessDependencies(Guid targetPropertyId, bool omitSolvers)
 		{
-			// Runs the first sorted item for the property, which is only one of its targets; First
-			// throws if the property has none.
-			var calculatorItem = _sortedItems.First(si => si.Key.TechnicalPropertyId == targetPropertyId);
-			ExecuteCalculation(calculatorItem, omitSolvers);
+			// Runs every sorted item for the property, covering all of its targets in dependency
+			// order.
+			foreach (var calculatorItem in _sortedItems.Where(si => si.Key.TechnicalPropertyId == targetPropertyId))
+				ExecuteCalculation(calculatorItem, omitSolvers);
 
 			// Dependencies are matched by property id alone, so a dependency on any target of the
 			// changed property counts.
-			var dependentItems = _sortedItems.Where(i => i.GetDependencies().Any(k => k.TechnicalPropertyId == targetPropertyId));
+			var dependentItems = _sortedItems.Where(i => i.Key.TechnicalPropertyId != targetPropertyId && i.GetDependencies().Any(k => k.TechnicalPropertyId == targetPropertyId));
 			// Recurses depth first with no visited set, so a property reached by several paths is
 			// recalculated each time.
 			dependentItems.ForEach(dependentItem => ProcessDependencies(dependentItem.Key.TechnicalPropertyId, omitSolvers));
