@@ -960,6 +960,7 @@ namespace CYSADEX.Business.Product.NCalc
                 // Escape conditions
                 if (targetValueC == targetGoal || ((variableMaximum - variableMinimum) / 2.0f) < precision)
                 {
+                    product.Dispose();
                     Log.Debug("{0}.{1}: EXIT with result {2} : {3}", LogTypeName, logMethodName, variableValue, elapsed.Elapsed);
                     return variableValue;
                 }
