@@ -1479,7 +1479,6 @@ namespace CYSADEX.Business.Product.NCalc
 
             var target = workBusiness.TechnicalPropertiesByIdDict[targetId];
             var variable = workBusiness.TechnicalPropertiesByIdDict[variableId];
-            targetGoal = 0;
             var a = variableMin;
             var b = variableMax;
             double fa = double.NaN, fb = double.NaN;
@@ -1520,6 +1519,8 @@ namespace CYSADEX.Business.Product.NCalc
                 // 10 or NaN comes back. The goal test is an exact double comparison.
                 if (f == targetGoal || (b - a) / 2 < precision)
                 {
+                    workBusiness.Dispose();
+                    workBusiness2.Dispose();
                     Log.Debug("{0}.{1}: EXIT with result {2} : {3}", LogTypeName, methodName, c, stopwatch.Elapsed);
                     return c;
                 }
@@ -2094,7 +2095,7 @@ namespace CYSADEX.Business.Product.NCalc
 
                     var waterOut = waterTempIn - capacity / volume / cWater / rhoWater * 3600;
                     var tdl1 = (waterTempIn - airOut - (waterOut - airIn)) / Math.Log(((waterTempIn - airOut) / (waterOut - airIn)));
-                    var reVolume = ReW(volume / numCircuits, tubeDiameter / 1000, (waterTempIn + waterOut1) / 2, 0);
+                    var reVolume = ReW(volume / numCircuits, tubeDiameter / 1000, (waterTempIn + waterOut) / 2, 0);
                     var fw2 = CalculateFw(airFlow, reVolume, k2, k3, k4, k5, k6, k7);
 
                     var vdifneu = Math.Abs(capacity - qFactor * Math.Pow(airFlow, qExponent) * tdl1 * fw2);
