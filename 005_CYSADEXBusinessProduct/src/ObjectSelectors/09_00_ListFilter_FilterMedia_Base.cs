@@ -166,14 +166,20 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         {
             if (CanHavePreFilter)
             {
-                _allowedPreFilterSeries = new ReadOnlyCollection<string>(new List<string>());
-                _allowedPreFilterFilterClasses = new ReadOnlyCollection<string>(new List<string>());
-                _allowedPreFilterConstructions = new ReadOnlyCollection<string>(new List<string>());
+                _allowedPreFilterSeries = new ReadOnlyCollection<string>(preFilterSeries);
+                _allowedPreFilterFilterClasses = new ReadOnlyCollection<string>(preFilterFilterClasses);
+                _allowedPreFilterConstructions = new ReadOnlyCollection<string>(preFilterConstructions);
+            }
 
-                _allowedMainFilterSeries = new ReadOnlyCollection<string>(new List<string>());
-                _allowedMainFilterFilterClasses = new ReadOnlyCollection<string>(new List<string>());
-                _allowedMainFilterConstructions = new ReadOnlyCollection<string>(new List<string>());
+            if (CanHaveMainFilter)
+            {
+                _allowedMainFilterSeries = new ReadOnlyCollection<string>(mainFilterSeries);
+                _allowedMainFilterFilterClasses = new ReadOnlyCollection<string>(mainFilterFilterClasses);
+                _allowedMainFilterConstructions = new ReadOnlyCollection<string>(mainFilterConstructions);
+            }
 
+            if (CanHavePreFilter || CanHaveMainFilter)
+            {
                 NotifyPropertyChanged("AllowedValues");
             }
         }
