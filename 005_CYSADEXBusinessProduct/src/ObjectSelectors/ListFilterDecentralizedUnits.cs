@@ -199,6 +199,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         {
             if (!string.IsNullOrWhiteSpace(filterData))
             {
+                SetFilterData(filterData);
+            }
+            else
+            {
                 SetDefaults();
             }
         }
