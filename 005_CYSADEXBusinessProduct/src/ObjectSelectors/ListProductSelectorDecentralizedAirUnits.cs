@@ -1232,7 +1232,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 				}
 
 				Objects.ITechnicalProperty qVWATERHEATBefore = CurrentItem.AllTechnicalProperties.Where(x => x.Id == ID_QV_WATER_HEAT).First();
-				if (!Double.NaN.Equals(vNomBefore.Value))
+				if (!Double.NaN.Equals(qVWATERHEATBefore.Value))
 				{
 					CurrentItem.TechnicalPropertiesByIdDict[ID_QV_WATER_HEAT].Value = listAdapter.TechnicalPropertiesByIdDict[ID_QV_WATER_HEAT].Value;
 				}
@@ -1415,13 +1415,17 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 					if (this._allProductList == null)
 					{
 						this.UpdateList();
+						if (this._allProductList == null)
+						{
+							return;
+						}
 					}
 
 					foreach (Objects.IProduct product in _allProductList)
 					{
 						product.SetCalculationState(Objects.CalculationState.Deactivated);
 
-						foreach (var change in e.Changes)
+						foreach (var change in changes)
 						{
 							Core.Model.IOC.IOrderCodeOption optionInTest = change.ChangedOption;
 							string partKeyOptionInTest = optionInTest.Parent.Key;
@@ -1617,10 +1621,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 			var methodName = System.Reflection.MethodBase.GetCurrentMethod().Name;
 			Log.Debug("  {0}.{1}: START", LogTypeName, methodName);
 
-			// As written, the cached list is reused only when forceCreation is true and
-			// _recreateList is false; in every other case it is discarded and rebuilt. A cached
+			// The cached list is reused only when forceCreation and _recreateList are both
+			// false; in every other case it is discarded and rebuilt. A cached
 			// list with zero entries turns forceCreation on above.
-			if (forceCreation == false || _recreateList == true)
+			if (forceCreation == true || _recreateList == true)
 			{
 				_productList = null;
 				_recreateList = false;
@@ -1891,7 +1895,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 			// Heat exchangers Filter
 			if (!heatExchangersFilterSet.Contains(variantOrdercode.GetPart("01").GetOption("02").CurrentSignature.SignaturKey))
 			{
-				Log.Debug("  {0}.{1}: REJECTED due to OC Filter: {2}  = {3}", LogTypeName, "IsDeniedByFilter()", "heatExchangersFilter", heatExchangersFilterSet[0]);
+				Log.Debug("  {0}.{1}: REJECTED due to OC Filter: {2}  = {3}", LogTypeName, "IsDeniedByFilter()", "heatExchangersFilter", heatExchangersFilterSet.FirstOrDefault());
 				denieS = true;
 			}
 
