@@ -237,7 +237,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 					{
 						CurrentItem.ListFilterData = originalListFilterData;
 						_currentFilter.LoadData(CurrentItem.ListFilterData);
-						UpdateList();
+						UpdateList(true);
 					}
 				}
 			}
@@ -385,7 +385,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
 			if (filteredList.Count() > 0)
 			{
-				_list = filteredList;
+				_list = filteredList.ToList();
 				_listIndexPrevious = _listIndex;
 				// FindIndex returns 0 when the current item matches no row, so selection falls
 				// back to the first row.
@@ -572,6 +572,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 						{
 							Log.Error(ex);
 						}
+						_productList = null;
 						throw;
 					}
 
@@ -631,8 +632,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 				// input at all.
 				if (filteredListProperies.Count == 0)
 				{
-					IProduct nextItem = unfilteredList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsGreaterOrEqual(inputProperty.Value, 3)).OrderBy(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value).First();
-					filteredListProperies = unfilteredList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsEqual(nextItem.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value, 3)).ToList();
+					IProduct nextItem = unfilteredList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsGreaterOrEqual(inputProperty.Value, 3)).OrderBy(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value).FirstOrDefault();
+					if (nextItem != null)
+						filteredListProperies = unfilteredList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsEqual(nextItem.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value, 3)).ToList();
 				}
 			}
 			// Only the last column set's result survives the loop; an empty result falls back to
