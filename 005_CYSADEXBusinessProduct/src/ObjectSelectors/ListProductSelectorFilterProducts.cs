@@ -181,7 +181,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             // rebuilds at once.
             if (!_settingCurrentItem)
             {
-                UpdateList();
+                UpdateList(forceUpdate: true);
             }
             OnChanged();
         }
@@ -261,7 +261,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                         {
                             CurrentItem.ListFilterData = clonedOptionCode;
                             _currentFilter.LoadData(CurrentItem.ListFilterData);
-                            UpdateList();
+                            UpdateList(forceUpdate: true);
                         }
                     }
                 }
@@ -603,6 +603,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                                 {
                                     result.Add(variantProduct);
                                 }
+                                else if (mainFilterGroup == null)
+                                {
+                                    CreateList(preFilterGroup, preFilterGroup.Definition as CYSADEX.Business.Product.Accessories.AccessoryGroupDefinition, _currentFilter, variantProduct, ref result);
+                                }
                                 else
                                 {
                                     CreateList(mainFilterGroup, preFilterGroup, _currentFilter, variantProduct, ref result);
@@ -737,7 +741,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                     {
                         // A NaN or zero input on any paired set ends filtering at once and returns
                         // the whole list, even if other pairs carry a value.
-                        return unfilteredList;
+                        return unfilteredList.ToList();
                     }
                     // no exactmatch found - so search for nearest value
                     if (filteredList.Count == 0)
@@ -759,7 +763,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             // An empty result falls back to the whole list, so a non-empty input never yields an
             // empty list. Each paired set filters the full list again, so with several pairs the
             // last one with a value decides the result.
-            filteredList = filteredList.Count == 0 ? unfilteredList : filteredList;
+            filteredList = filteredList.Count == 0 ? unfilteredList.ToList() : filteredList;
             return filteredList;
         }
 
