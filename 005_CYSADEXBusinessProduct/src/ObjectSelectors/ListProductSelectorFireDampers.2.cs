@@ -278,6 +278,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                         {
                             CurrentItem.ListFilterData = oldFilterData;
                             _currentFilter.LoadData(CurrentItem.ListFilterData);
+                            _recreateList = true;
                             UpdateList(false);
                         }
                     }
@@ -544,6 +545,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             // variants built earlier are reused.
             if (forceCreation || _recreateList)
             {
+                _productList?.Where(p => _list == null || !_list.Contains(p)).ToList().ForEach(p => p.Dispose());
                 _productList = null;
                 _recreateList = false;
             }
@@ -703,6 +705,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             List<TechnicalPropertyColumnSet> melnolial_Values = _columnlistProperies.Where(p => p.TechnicalProperties.Count > 1).ToList();
 
             var filteredList = new List<IProduct>();
+            var sourceList = unfilteredList;
             foreach (var melnolial in melnolial_Values)
             {
                 var techProperty = melnolial.TechnicalProperties.FirstOrDefault(x => x.GetType() == typeof(CYSADEX.Core.Model.Dimensions.TechnicalPropertyKey));
@@ -718,10 +721,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
                 var inputValue = deltaValue.Value;
 
-                // An unset or zero input turns off all filtering, and the full list is returned at
-                // once, even if earlier column sets had already filtered it.
+                // An unset or zero input skips this column set; filtering by earlier column sets is
+                // kept.
                 if (inputValue.Equals(Double.NaN) || deltaValue.Value == 0 || inputValue.ToString() == String.Empty) {
-                    return unfilteredList;
+                    continue;
                 }
 
                 var value = deltaValue.Value;
@@ -729,21 +732,23 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 // Example: input 500 keeps variants with values from 500 to 600.
                 var deltaInputValue = value * 1.2;
 
-                filteredList = unfilteredList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsGreaterOrEqual(deltaValue.Value,3) && 
+                filteredList = sourceList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsGreaterOrEqual(deltaValue.Value,3) && 
                 x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsLowerOrEqual(deltaInputValue,3)).ToList();
 
                 // If nothing lies in the range, the variants with the smallest value at or above
                 // the input are kept. Example: input 500 with values 450, 650 and 700 keeps the
-                // 650 variants. First throws if no variant reaches the input.
+                // 650 variants. If no variant reaches the input, none is kept.
                 if (filteredList.Count == 0)
                 {
-                    var nextItem = unfilteredList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsGreaterOrEqual(deltaValue.Value,3)).OrderBy(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value).First();
-                    filteredList = unfilteredList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsEqual(nextItem.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value,3)).ToList();
+                    var nextItem = sourceList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsGreaterOrEqual(deltaValue.Value,3)).OrderBy(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value).FirstOrDefault();
+                    if (nextItem != null)
+                    filteredList = sourceList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsEqual(nextItem.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value,3)).ToList();
                 }
+                sourceList = filteredList;
 
             }
-            // Each column set filters the full list anew, so only the last set's result is kept;
-            // an empty result falls back to the unfiltered list.
+            // Each column set filters the result of the previous ones; an empty result falls
+            // back to the unfiltered list.
             filteredList = filteredList.Count == 0 ? unfilteredList : filteredList;
             return filteredList;
         }
@@ -945,8 +950,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                     _currentFilter.PropertyChanged -= _currentFilter_PropertyChanged;
                     _currentFilter = null;
                 }
-                // The product list is disposed of here; the cached variant list used by CreateList
-                // is not.
+                // The product list and the cached variants used by CreateList that are not in it
+                // are disposed of here.
+                _productList?.Where(p => _list == null || !_list.Contains(p)).ToList().ForEach(p => p.Dispose());
+                _productList = null;
                 _list?.ForEach(i => i.Dispose());
                 _list?.Clear();
                 _list = null;
