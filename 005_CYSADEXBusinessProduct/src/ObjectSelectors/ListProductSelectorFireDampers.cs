@@ -225,7 +225,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             {
               this.CurrentItem.ListFilterData = listFilterData;
               this._currentFilter.LoadData(this.CurrentItem.ListFilterData);
-              this.UpdateList();
+              this.UpdateList(true);
             }
           }
         }
