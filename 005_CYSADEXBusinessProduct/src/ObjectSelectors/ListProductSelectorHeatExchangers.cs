@@ -275,10 +275,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
         private void CalculateAndSetWaterFlowRateRange(double valueMin, double valueMax)
         {
-            // double.NaN.Equals returns true for NaN, unlike ==. A zero or NaN minimum is treated
-            // as "nothing collected yet" and reset to the MaxValue/0 pair, so the first Min/Max
-            // takes the new range as it is.
-            if (double.NaN.Equals(inputValueVMinWaterHeatDef) || inputValueVMinWaterHeatDef == 0)
+            // double.NaN.Equals returns true for NaN, unlike ==. A NaN minimum, or a zero minimum
+            // and maximum, is treated as "nothing collected yet" and reset to the MaxValue/0 pair,
+            // so the first Min/Max takes the new range as it is.
+            if (double.NaN.Equals(inputValueVMinWaterHeatDef) || (inputValueVMinWaterHeatDef == 0 && inputValueVMaxWaterHeatDef == 0))
             {
                 inputValueVMinWaterHeatDef = double.MaxValue;
                 inputValueVMaxWaterHeatDef = 0;
@@ -517,7 +517,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                     List.ForEach(l => l.TechnicalPropertiesByIdDict[e.TechnicalPropertyId].Value = CurrentItem.TechnicalPropertiesByIdDict[e.TechnicalPropertyId].Value);
                 }
 
-                if (!resultOutOfRange)
+                if (resultOutOfRange)
                     OnChanged();
 
                 Log.Debug("  {0}.{1}: END", LogTypeName, methodName);
@@ -982,7 +982,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             foreach (var property in CurrentItem.TechnicalPropertySetsInput.SelectMany(tps => tps.Properties))
             {
                 if (_currentPropertiesInput == null)
+                {
+                    CurrentItem.SetCalculationState(Objects.CalculationState.Activated);
                     return true;
+                }
                 if (_currentPropertiesInput.TryGetValue(property.Id, out double propertyVal))
                     if (property.Value != propertyVal)
                     {
