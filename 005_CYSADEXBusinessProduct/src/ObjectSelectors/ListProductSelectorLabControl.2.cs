@@ -271,7 +271,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                         {
                             CurrentItem.ListFilterData = oldData;
                             _currentFilter.LoadData(CurrentItem.ListFilterData);
-                            UpdateList(false);
+                            UpdateList(true);
                         }
                     }
                 }
@@ -944,7 +944,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                     if (inputPropertyValue.ToString() != string.Empty)
                     {
                         //break so the list will not be filtered if the input is empty
-                        return unfilteredList;
+                        return unfilteredList.ToList();
                     }
                 }
 
@@ -956,12 +956,13 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                                 x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsLowerOrEqual(deltaInputValue, 3)).ToList();
 
                 // When no entry falls in the band, all entries equal to the next larger key value
-                // are kept. First throws if no value is at least the input.
+                // are kept, if any value is at least the input.
                 if (filteredList.Count == 0)
                 {
                     var nextItem = unfilteredList
                         .Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsGreaterOrEqual(inputProperty.Value, 3))
-                        .OrderBy(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value).First();
+                        .OrderBy(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value).FirstOrDefault();
+                    if (nextItem != null)
                     filteredList = unfilteredList
                         .Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsEqual(nextItem.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value, 3))
                         .ToList();
@@ -969,7 +970,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             }
 
             // If nothing is left, the unfiltered list is shown rather than an empty one.
-            filteredList = filteredList.Count == 0 ? unfilteredList : filteredList;
+            filteredList = filteredList.Count == 0 ? unfilteredList.ToList() : filteredList;
 
             return filteredList;
         }
@@ -995,10 +996,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 var icOptionValue = entry.Ordercode.GetOptionByReference(REF_V_MIN);
                 var min = GetAdjustedValue(icOptionValue.Range.Min, displayUnit, inputProperty.DisplayUnit, Adaption.Ceiling);
                 var icOptionValue2 = entry.Ordercode.GetOptionByReference(REF_V_MAX);
-                // The max bound is read from the REF_V_MIN option's range, while the result is
-                // written into the REF_V_MAX option below; both limits here come from the same
-                // option.
-                var max = GetAdjustedValue(icOptionValue.Range.Max, displayUnit, inputProperty.DisplayUnit, Adaption.Floor);
+                // The max bound is read from the REF_V_MAX option's range, and the result is
+                // written into the REF_V_MAX option below.
+                var max = GetAdjustedValue(icOptionValue2.Range.Max, displayUnit, inputProperty.DisplayUnit, Adaption.Floor);
                 visValue = double.IsNaN(visValue) ? max : visValue;
                 if (!(min <= visValue && visValue <= max)) return false;
 
