@@ -561,7 +561,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             // BuildListFilterData to its default silencer data.
             IOrderCode selectedAccessoryOrdercode = !hasSelectedSilencer
                 ? null
-                : OCService.GetInstance().GetOrdercode(business.AccessorySelection?.Values.FirstOrDefault().OrdercodeState);
+                : OCService.GetInstance().GetOrdercode(business.AccessorySelection.First(s => s.Key == silencerGroup.Key).Value.OrdercodeState);
 
             if (this._accessoryDefinitions.ContainsKey(ID_COMPLEX_FILTER))
             {
@@ -782,7 +782,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             {
                 ((TechnicalProperty)this.CurrentItem.TechnicalPropertiesByIdDict[ID_SELECT_DP_ST]).DoNotCalculate = true;
 
-                this._list = result;
+                this._list = result.ToList();
                 this._listIndexPrevious = this._listIndex;
                 this._listIndex = this.FindIndex(CurrentItem, result);
                 var tempvar = this._list[this._listIndex];
@@ -1289,6 +1289,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             // get list of properties from config file 
             var propertyFilters = _columnlistProperies.Where((p) => p.TechnicalProperties.Count > 1).ToList();
             var filterList = new List<IProduct>();
+            var sourceList = unfilteredList;
             foreach (var propertyFilter in propertyFilters)
             {
                 var key = propertyFilter.TechnicalProperties.OfType<Core.Model.Dimensions.TechnicalPropertyKey>().FirstOrDefault();
@@ -1306,17 +1307,18 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 // For example, an input of 500 keeps values from 500 to 600. Comparisons use the
                 // precision argument 3.
                 var deltaInputValue = inputProperty.Value * 1.2;
-                filterList = unfilteredList.Where(x => x.TechnicalPropertiesByIdDict[propertyId].Value.IsGreaterOrEqual(inputProperty.Value, 3) &&
+                filterList = sourceList.Where(x => x.TechnicalPropertiesByIdDict[propertyId].Value.IsGreaterOrEqual(inputProperty.Value, 3) &&
                                 x.TechnicalPropertiesByIdDict[propertyId].Value.IsLowerOrEqual(deltaInputValue, 3)).ToList();
                 if (filterList.Count == 0)
                 {
                     // If nothing lies in that band, all rows equal to the smallest value at or
                     // above the input are kept. For example, an input of 500 with values 450, 700,
                     // 700 and 900 keeps both 700 rows.
-                    var nextItem = unfilteredList.Where(x => x.TechnicalPropertiesByIdDict[propertyId].Value.IsGreaterOrEqual(inputProperty.Value, 3)).OrderBy(x => x.TechnicalPropertiesByIdDict[propertyId].Value).FirstOrDefault();
+                    var nextItem = sourceList.Where(x => x.TechnicalPropertiesByIdDict[propertyId].Value.IsGreaterOrEqual(inputProperty.Value, 3)).OrderBy(x => x.TechnicalPropertiesByIdDict[propertyId].Value).FirstOrDefault();
                     if (nextItem != null)
-                        filterList = unfilteredList.Where(x => x.TechnicalPropertiesByIdDict[propertyId].Value.IsEqual(nextItem.TechnicalPropertiesByIdDict[propertyId].Value, 3)).ToList();
+                        filterList = sourceList.Where(x => x.TechnicalPropertiesByIdDict[propertyId].Value.IsEqual(nextItem.TechnicalPropertiesByIdDict[propertyId].Value, 3)).ToList();
                 }
+                sourceList = filterList;
             }
             // When no filter leaves any row, the unfiltered list is used rather than an empty one.
             filterList = filterList.Count == 0 ? unfilteredList : filterList;
@@ -1351,7 +1353,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 var volumeFlowRateMinOption = entry.Ordercode.GetOptionByReference(REF_V_MIN);
                 var volumeFlowRateVMin = GetAdjustedValue(volumeFlowRateMinOption.Range.Min, defUnit, volumeFlowRateProperty.DisplayUnit, Adaption.Ceiling);
                 var volumeFlowRateOption = entry.Ordercode.GetOptionByReference(REF_V_MAX);
-                var volumeFlowRateVMax = GetAdjustedValue(volumeFlowRateMinOption.Range.Max, defUnit, volumeFlowRateProperty.DisplayUnit, Adaption.Floor);
+                var volumeFlowRateVMax = GetAdjustedValue(volumeFlowRateOption.Range.Max, defUnit, volumeFlowRateProperty.DisplayUnit, Adaption.Floor);
                 volumeFlowRateInputValue = double.IsNaN(volumeFlowRateInputValue) ? volumeFlowRateVMax : volumeFlowRateInputValue;
 
                 if (!(volumeFlowRateVMin <= volumeFlowRateInputValue && volumeFlowRateInputValue <= volumeFlowRateVMax))
@@ -1383,7 +1385,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                     var volumeFlowMax = GetAdjustedValue(volumeFlowMaxOption.Range.Min, defUnit, volumeInputProperty.DisplayUnit, Adaption.Ceiling);
 
                     var volumeFlowMinOption = entry.Ordercode.GetOptionByReference(REF_V_MAX);
-                    var volumeFlowMin = GetAdjustedValue(volumeFlowMaxOption.Range.Max, defUnit, volumeInputProperty.DisplayUnit, Adaption.Floor);
+                    var volumeFlowMin = GetAdjustedValue(volumeFlowMinOption.Range.Max, defUnit, volumeInputProperty.DisplayUnit, Adaption.Floor);
 
                     volumeInputValue = double.IsNaN(volumeInputValue) ? volumeFlowMin : volumeInputValue;
                     var volumeInput = GetAdjustedValue(volumeInputValue, volumeInputProperty.DisplayUnit, defUnit, Adaption.Floor);
