@@ -356,6 +356,17 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 return true;
             }
 
+            if (_Matrix != null)
+            {
+                foreach (var oldRow in _Matrix.Values)
+                {
+                    foreach (var oldCell in oldRow.Values)
+                    {
+                        oldCell.Dispose();
+                    }
+                }
+            }
+
             _Matrix = new SortedDictionary<int, SortedDictionary<int, MatrixEntry>>();
 
             _DimensionsMelnolialStandard = GetDimensionsAsInt(business, _MelnolialDimension, ReduceView);
@@ -645,7 +656,13 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             ISignature currentSignature = option.CurrentSignature;
 
             //Set new dimension
-            ISignature nextValue = Matrix.Values.ToList()[row].Values.ToList()[CurrentItemColumn].Product.Ordercode.GetPart(_MelnolialDimension.PartKey).GetOption(_MelnolialDimension.OptionKey).CurrentSignature;
+            var nextProduct = Matrix.Values.ToList()[row].Values.ToList()[CurrentItemColumn].Product;
+            if (nextProduct == null)
+            {
+                _rowNavigation = false;
+                return;
+            }
+            ISignature nextValue = nextProduct.Ordercode.GetPart(_MelnolialDimension.PartKey).GetOption(_MelnolialDimension.OptionKey).CurrentSignature;
 
             // Only changes the ordercode when signature key or presentation differ, so choosing
             // the current row raises no change.
@@ -679,7 +696,13 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             var currentSignature = option.CurrentSignature;
 
             // Set new dimension
-            var nextValue = Matrix.Values.ToList()[CurrentItemRow].Values.ToList()[column].Product.Ordercode.GetPart(_HorizontalDimension.PartKey).GetOption(_HorizontalDimension.OptionKey).CurrentSignature;
+            var nextProduct = Matrix.Values.ToList()[CurrentItemRow].Values.ToList()[column].Product;
+            if (nextProduct == null)
+            {
+                _colNavgation = false;
+                return;
+            }
+            var nextValue = nextProduct.Ordercode.GetPart(_HorizontalDimension.PartKey).GetOption(_HorizontalDimension.OptionKey).CurrentSignature;
 
             if (currentSignature.SignaturKey != nextValue.SignaturKey || currentSignature.Presentation != nextValue.Presentation)
             {
