@@ -136,10 +136,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 		{
 			foreach (TechnicalProperty technicalProperty in ((Objects.Product)business).AllTechnicalProperties)
 			{
-				// A property keeps calculating if a calculator key targets it or its Id is in the
-				// list CreateList filled. This only ever sets DoNotCalculate and never clears it.
+				// A property keeps calculating if a calculator key targets it or it belongs to a set
+				// in the list CreateList filled. This only ever sets DoNotCalculate and never clears it.
 				if (calculatorItemKeys.Where(x => x.TechnicalPropertyId == technicalProperty.Id).FirstOrDefault() == null && 
-						!coolingHeatingNominalTechnicalPropertySetsToCalculate.Contains(technicalProperty.Id))
+						!(business.TechnicalPropertySetsOutput ?? Enumerable.Empty<ITechnicalPropertySet>()).Any(s => coolingHeatingNominalTechnicalPropertySetsToCalculate.Contains(s.Id) && s.Properties.Any(p => p.Id == technicalProperty.Id)))
 				{
 					technicalProperty.DoNotCalculate = true;
 				}
