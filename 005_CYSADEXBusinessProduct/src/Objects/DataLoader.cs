@@ -165,7 +165,7 @@ namespace CYSADEX.Business.Product.Objects
     /// </summary>
     internal void Reset()
     {
-      _LoadedQueryString = string.Empty;
+      _BuildedQueryString = string.Empty;
       _LoadedQueryString = string.Empty;
       _LoadedData = null;
       _Loaded = null;
