@@ -286,7 +286,7 @@ namespace CYSADEX.Business.Product.Objects
 
         // Shows the raw value in the display unit next to the converted value that the formula
         // receives.
-        builder.AppendFormat("{0}.{1}: {2} {3} -> {4} {5}", tp.Symbol.PadRight(15), target, tp.Value, tp.DisplayUnit, inUnit, parameter.Unit).AppendLine();
+        builder.AppendFormat("{0}.{1}: {2} {3} -> {4} {5}", tp.Symbol.PadRight(15), target, inSelectedUnit, tp.DisplayUnit, inUnit, parameter.Unit).AppendLine();
       }
       return builder.ToString();
     }
