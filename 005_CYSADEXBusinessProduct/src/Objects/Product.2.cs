@@ -250,7 +250,7 @@ namespace CYSADEX.Business.Product.Objects
                         // condition together. If none match, AccessoryId stays unchanged. If
                         // several match, SingleOrDefault throws and the entry is logged and not
                         // stamped.
-                        var accessory = accGroupDefs[entry.Key].Accessories.SingleOrDefault(d => entry.Value.SerieId == d.ChildSeriesId && entry.Value.QuantityFactor == d.GetQuantityFactor(this) && d.Conditon(this));
+                        var accessory = accGroupDefs[entry.Key].Accessories.SingleOrDefault(d => entry.Value.SerieId == d.ChildSeriesId && entry.Value.QuantityFactor == d.GetQuantityFactor(this) && (d.Conditon == null || d.Conditon(this)));
                         if (accessory != null)
                         {
                             entry.Value.AccessoryId = accessory.Id;
@@ -741,10 +741,11 @@ namespace CYSADEX.Business.Product.Objects
             else
             {
                 // A null product clears the live accessory for the group but keeps the selection,
-                // so it can be rebuilt from its stored order code state. The removed product stays
-                // subscribed to Accessory_Calculated.
+                // so it can be rebuilt from its stored order code state. The removed product is
+                // unsubscribed from Accessory_Calculated.
                 if (_Accessories.ContainsKey(accessoryData.AccessoryGroupId))
                 {
+                    _Accessories[accessoryData.AccessoryGroupId].Calculated -= Accessory_Calculated;
                     _Accessories.Remove(accessoryData.AccessoryGroupId);
                 }
             }
@@ -778,6 +779,7 @@ namespace CYSADEX.Business.Product.Objects
             {
                 if (_Accessories.ContainsKey(accessoryGroupId))
                 {
+                    _Accessories[accessoryGroupId].Calculated -= Accessory_Calculated;
                     _Accessories.Remove(accessoryGroupId);
                 }
             }
@@ -964,10 +966,16 @@ namespace CYSADEX.Business.Product.Objects
             {
                 // The flag suppresses input handling while the strategy is first calculated, so
                 // the values it writes do not fire accessory synchronisation or InputChanged. It
-                // is cleared only after Calculate returns normally; an exception leaves it set.
+                // is cleared after Calculate, even when it throws.
                 _IgnoreTPChnages = true;
-                Calculate();
-                _IgnoreTPChnages = false;
+                try
+                {
+                    Calculate();
+                }
+                finally
+                {
+                    _IgnoreTPChnages = false;
+                }
             }
         }
 
