@@ -825,6 +825,7 @@ namespace CYSADEX.Business.Product.Objects
             }
             else if (this._Accessories.ContainsKey(accessoryData.AccessoryGroupId))
             {
+                this._Accessories[accessoryData.AccessoryGroupId].Calculated -= this.Accessory_Calculated;
                 this._Accessories.Remove(accessoryData.AccessoryGroupId);
             }
 
@@ -855,6 +856,7 @@ namespace CYSADEX.Business.Product.Objects
             }
             else if (this._Accessories.ContainsKey(accessoryGroupId))
             {
+                this._Accessories[accessoryGroupId].Calculated -= this.Accessory_Calculated;
                 this._Accessories.Remove(accessoryGroupId);
             }
 
@@ -1064,8 +1066,14 @@ namespace CYSADEX.Business.Product.Objects
                 // Property change handling is suppressed while this calculation runs, so computed
                 // values are not treated as user input.
                 this._IgnoreTPChnages = true;
-                this.Calculate();
-                this._IgnoreTPChnages = false;
+                try
+                {
+                    this.Calculate();
+                }
+                finally
+                {
+                    this._IgnoreTPChnages = false;
+                }
             }
         }
 
