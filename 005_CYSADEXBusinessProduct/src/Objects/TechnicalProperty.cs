@@ -442,9 +442,9 @@ namespace CYSADEX.Business.Product.Objects
                 {
                     // Everything is compared after rounding to Precision, so a value only just
                     // outside a threshold still counts as inside when it rounds onto it.
-                    double roundedValue = Math.Round(this.Value, this.Precision);
-                    double roundedValueThresholdLower = Math.Round(this.ValueThresholdLower, this.Precision);
-                    double roundedValueThresholdUpper = Math.Round(this.ValueThresholdUpper, this.Precision);
+                    double roundedValue = Math.Round(this.Value, Math.Max(0, this.Precision));
+                    double roundedValueThresholdLower = Math.Round(this.ValueThresholdLower, Math.Max(0, this.Precision));
+                    double roundedValueThresholdUpper = Math.Round(this.ValueThresholdUpper, Math.Max(0, this.Precision));
 
                     // In RANGE mode a value outside the thresholds shows as a bound. For example,
                     // with a lower threshold of 10 and precision 0, the value 3 shows as "< 10".
@@ -667,9 +667,9 @@ namespace CYSADEX.Business.Product.Objects
             bool checkMax = this.Value == 0 || double.IsNaN(this.Value) || double.IsNaN(this.ValueMax) || (this.ValueMaxInclusive ? this.ValueMax.IsGreaterOrEqual(this.Value) : this.ValueMax.IsGreater(this.Value));
             bool checkMaxWarn = this.Value == 0 || double.IsNaN(this.Value) || double.IsNaN(this.ValueMaxWarn) || (this.ValueMaxInclusive ? this.ValueMaxWarn.IsGreaterOrEqual(this.Value) : this.ValueMaxWarn.IsGreater(this.Value));
 
-            // Valid stays true whenever the zero check passes, even when a hard limit is broken;
-            // only Validity and the result report that case.
-            this.Valid = checkZero || (checkMin && checkMax);
+            // Valid is false when the zero check or a hard limit fails; warnings leave it true
+            // and are reported only through Validity and the result.
+            this.Valid = checkZero && checkMin && checkMax;
 
             // Only the first failing check is reported. The order is zero, min, min warn, max, max
             // warn, and then the external result.
