@@ -122,6 +122,7 @@ namespace Controls
             this._Clipbounds.Width = (int)Math.Max(this._ClipboundsF.Width, graphics.ClipBounds.Width);
             this._Clipbounds.Height = (int)Math.Max(this._ClipboundsF.Height, graphics.ClipBounds.Height);
             fontArray = new Font[] { new Font(_Label.Font.Name, _Label.Font.Size), new Font(_Label.Font.Name, _Label.Font.Size - 2f) };
+            SolidBrush textBrush = new SolidBrush(white);
 
             switch (this._Alignment)
             {
@@ -169,12 +170,13 @@ namespace Controls
                         }
                         num8 += widths[j];
                     }
-                    // The small-font height is measured from the second segment, so every line of
-                    // such a text must contain at least one backslash.
+                    // The small-font height is measured from the second segment, when the line
+                    // has one.
                     if (height[0] == 0 && height[1] == 0)
                     {
                         height[0] = graphics.MeasureString(texts[0], fontArray[0]).Height;
-                        height[1] = graphics.MeasureString(texts[1], fontArray[1]).Height;
+                        if (texts.Length > 1)
+                            height[1] = graphics.MeasureString(texts[1], fontArray[1]).Height;
                     }
                     // Example for the second line (i = 1) with height[0] = 15: the first segment
                     // is drawn at y 4, normal segments at (4 + 15) / 2 + 1 = 10.5, and small ones
@@ -195,7 +197,7 @@ namespace Controls
                         num = 0f;
                     }
 
-                    graphics.DrawString(texts[0], fontArray[0], new SolidBrush(white), num, num10);
+                    graphics.DrawString(texts[0], fontArray[0], textBrush, num, num10);
                     
                     // num11 is the running x. A small segment is drawn 3 pixels left of it and the
                     // next one continues 3 pixels earlier. A normal segment is drawn 6 pixels left
@@ -205,13 +207,13 @@ namespace Controls
                     {
                         if ((j % 2) == 0)
                         {
-                            graphics.DrawString(texts[j], fontArray[0], new SolidBrush(white), (num + num11) - 6f, y);
-                            num11 = ((num + num11) - 10f) + widths[j];
+                            graphics.DrawString(texts[j], fontArray[0], textBrush, num11 - 6f, y);
+                            num11 = (num11 - 10f) + widths[j];
                         }
                         else
                         {
-                            graphics.DrawString(texts[j], fontArray[1], new SolidBrush(white), (num + num11) - 3f, y + cSub);
-                            num11 = ((num + num11) - 3f) + widths[j];
+                            graphics.DrawString(texts[j], fontArray[1], textBrush, num11 - 3f, y + cSub);
+                            num11 = (num11 - 3f) + widths[j];
                         }
                     }
                     this.AutoSize = true;
@@ -219,7 +221,7 @@ namespace Controls
             }
             else
             {
-                graphics.DrawString(_Label.Text, _Label.Font, new SolidBrush(white), this._ClipboundsF, format);
+                graphics.DrawString(_Label.Text, _Label.Font, textBrush, this._ClipboundsF, format);
             }
 
             int charactersFitted = _Label.Text.Length + 1;
@@ -234,6 +236,11 @@ namespace Controls
             {
                 Width = (int)size.Width;
             }
+            textBrush.Dispose();
+            brush.Dispose();
+            format.Dispose();
+            fontArray[0].Dispose();
+            fontArray[1].Dispose();
         }
     }
 }
