@@ -91,9 +91,9 @@ namespace CYSADEX.Presentation.Product.ViewModels
         private string Clean(string input)
         {
             return input.Replace("Octave", "").
-                Replace("0Grad", "").Replace("45Grad", "").Replace("90Grad", "").
-                Replace("0 Grad", "").Replace("45 Grad", "").Replace("90 Grad", "").
-                Replace("0deg", "").Replace("45deg", "").Replace("90deg", "").
+                Replace("90Grad", "").Replace("45Grad", "").Replace("0Grad", "").
+                Replace("90 Grad", "").Replace("45 Grad", "").Replace("0 Grad", "").
+                Replace("90deg", "").Replace("45deg", "").Replace("0deg", "").
                 Replace("open", "").
                 Replace("  ", " ").
                 Trim();
