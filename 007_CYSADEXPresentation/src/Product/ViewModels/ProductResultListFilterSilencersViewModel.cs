@@ -141,8 +141,8 @@ namespace CYSADEX.Presentation.Product.ViewModels
                 else if (this.CanHaveSilencer)
                 {
                     // Single() throws unless exactly one silencer series exists; this branch
-                    // applies only the "-2014" removal, not the alias.
-                    return this._business.AllSeries.Single().Replace("-2014", "");
+                    // applies the same removals and alias as above.
+                    return this._business.AllSeries.Single().Replace("-2014", "").Replace("_CZ", "").Replace("CA", caAlias);
                 }
                 else
                 {
