@@ -419,10 +419,15 @@ namespace CYSADEX.Presentation.Product.ViewModels
 
                 foreach (ListColumnInfo info in additionalListColumnInfos)
                 {
-                    // A cell is only added when this entry has the property.
+                    // A property cell is added when this entry has the property. An empty cell
+                    // fills the column when the header exists but this entry lacks the property.
                     if (entry.TechnicalPropertiesByIdDict.TryGetValue(info.PropertyId, out ITechnicalProperty tp))
                     {
                         entryRowItems.Add(new ResultCellTechnicalProperty(entry, tp, info.Source));
+                    }
+                    else if (Business.CurrentItem.TechnicalPropertiesByIdDict.TryGetValue(info.PropertyId, out _))
+                    {
+                        entryRowItems.Add(new ResultListCellText(entry, string.Empty));
                     }
                 }
 
