@@ -16,7 +16,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
   public class TechnicalPropertyListViewModel : ViewModelBase<IProduct>
   {
     /// <summary>
-    /// Count stays 0 in both constructors, so Visible stays false whatever the list holds.
+    /// Count is set from the list in both constructors, so Visible is true when the list holds any item.
     /// </summary>
     private int _count;
     private string _caption;
@@ -39,6 +39,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
       {
         _technicalPropertyViewModels.Add(new TechnicalPropertyViewModel(prop));
       }
+      this._count = _technicalPropertyViewModels.Count;
     }
 
     /// <summary>
@@ -57,6 +58,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
       {
         _technicalPropertyViewModels.Add(new TechnicalPropertyViewModel(prop));
       }
+      this._count = _technicalPropertyViewModels.Count;
     }
 
     public string Caption => Translate(this._caption);
