@@ -269,6 +269,7 @@ namespace CYSADEX.Presentation.Product.Views {
                 UncheckRest(sender, currentCheckboxGroup);
                 HandleHeatRecoveryButton(sender);
                 groupCheckboxCount = CheckGroupBoxesDependencies(groupCheckboxCount, currentCheckboxGroup);
+                ControlFanAirVolumeFlowEvents(true);
             }
             else if(group.Equals("fanAirVolumeFlow"))
             {
@@ -285,6 +286,8 @@ namespace CYSADEX.Presentation.Product.Views {
 
                 CheckEdit[] currentCheckboxGroup = { chkFanAirVolumeFlow1, chkFanAirVolumeFlow2, chkFanAirVolumeFlow3, chkFanAirVolumeFlow4 };
                 groupCheckboxCount = CheckGroupBoxesDependencies(groupCheckboxCount, currentCheckboxGroup);
+                ControlFanAirVolumeFlowEvents(false);
+                ControlFanAirVolumeFlowEvents(true);
             }
         }
 
