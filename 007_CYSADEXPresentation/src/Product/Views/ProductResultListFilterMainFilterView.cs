@@ -219,6 +219,11 @@ namespace CYSADEX.Presentation.Product.Views
             checkEditFilterClassH13.Checked = checkEditFilterClassH13.Enabled && checkEditFilterClassH13.Checked;
             checkEditFilterClassH14.Enabled = enable;
             checkEditFilterClassH14.Checked = checkEditFilterClassH14.Enabled && checkEditFilterClassH14.Checked;
+            // Once the classes are enabled again, at least one of them must be checked.
+            if (enable && !_checkEditsFilterClass.Any(c => c.Checked))
+            {
+                _checkEditsFilterClass.ForEach(c => c.Checked = true);
+            }
 
             checkEditConstructionMDF.Enabled = true;
             // Reads as (Enabled && Checked) || enableAcf. While ACF is checked, MDF is always
