@@ -74,6 +74,8 @@ namespace CYSADEX.Presentation.Product.Views
 
             layoutControlItemCladding.Text = _viewModel.CladdingTitle;
 
+            if (disableCladdingForce) { DisableCladdingForce = true; }
+
             // DisableCladdingForce hides cladding even when the view model allows it.
             if (_viewModel.CanHaveCladding && !DisableCladdingForce)
             {
