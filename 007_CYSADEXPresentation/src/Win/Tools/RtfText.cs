@@ -9,10 +9,10 @@ namespace CYSADEX.Presentation.Win.Tools
     public static class RtfText
     {
         private static readonly string RTF_TEMPLATE =
-            "{\\rtf1\\ansi\\ansicpg1252\\deff0\\deflang1031\\deflangfe1031\\deftab708{\\fonttbl{\\f0\\froman\\fprq2\\fcharset0 Microsoft Sans Serif;}{\\f1\\froman\\fprq2\\fcharset2 Symbol;}}" +
-                "{\\colortbl;\\red0\\green0\\blue0;\\red0\\green0\\blue255;\\red0\\green255\\blue255;\\red0\\green255\\blue0;\\red255\\green0\\blue255;\\red255\\green0\\blue0;\\red255\\green255\\blue0;\\red255\\green255\\blue255;\\red0\\green0\\blue128;\\red0\\green128\\blue128;" +
-                "\\red0\\green128\\blue0;\\red128\\green0\\blue128;\\red128\\green0\\blue0;\\red128\\green128\\blue0;\\red128\\green128\\blue128;\\red192\\green192\\blue192;}" +
-                "\\margt0\\viewkind4\\uc1\\pard\\lang1024\\f0\\fs{0}\\sbauto0\\sb{1}\\ql{2}\\lang1031\\par}";
+            "{{\\rtf1\\ansi\\ansicpg1252\\deff0\\deflang1031\\deflangfe1031\\deftab708{{\\fonttbl{{\\f0\\froman\\fprq2\\fcharset0 Microsoft Sans Serif;}}{{\\f1\\froman\\fprq2\\fcharset2 Symbol;}}}}" +
+                "{{\\colortbl;\\red0\\green0\\blue0;\\red0\\green0\\blue255;\\red0\\green255\\blue255;\\red0\\green255\\blue0;\\red255\\green0\\blue255;\\red255\\green0\\blue0;\\red255\\green255\\blue0;\\red255\\green255\\blue255;\\red0\\green0\\blue128;\\red0\\green128\\blue128;" +
+                "\\red0\\green128\\blue0;\\red128\\green0\\blue128;\\red128\\green0\\blue0;\\red128\\green128\\blue0;\\red128\\green128\\blue128;\\red192\\green192\\blue192;}}" +
+                "\\margt0\\viewkind4\\uc1\\pard\\lang1024\\f0\\fs{0}\\sbauto0\\sb{1}\\ql{2}\\lang1031\\par}}";
 
         public static string ConvertToRtf(string text, int fontSize, int height)
         {
@@ -31,6 +31,10 @@ namespace CYSADEX.Presentation.Win.Tools
                 if (utf32 > 255)
                 {
                     chars += "\\u" + utf32 + " \\plain ";
+                    if (Char.IsSurrogatePair(s, i))
+                    {
+                        i++;
+                    }
                 }
                 else
                 {
