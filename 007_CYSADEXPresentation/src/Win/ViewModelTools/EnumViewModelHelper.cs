@@ -8,7 +8,7 @@ namespace CYSADEX.Presentation.Win.ViewModelTools
     public class EnumViewModelHelper
     {
         /// <summary>
-        /// Flags enums list every integer from 0 to the sum of all defined values, so combined
+        /// Flags enums list every integer from 0 to the bitwise OR of all defined values, so combined
         /// values get an entry too; e.g. values 1, 2 and 4 give ids 0 to 7.
         /// </summary>
         public static IList<EnumItemViewModel> ToList(Type source)
@@ -24,7 +24,7 @@ namespace CYSADEX.Presentation.Win.ViewModelTools
             {
                 // Casting to int means the enum must have an int underlying type; other underlying
                 // types make the cast throw.
-                int max = new List<int>(Enum.GetValues(source).Cast<int>()).Sum();
+                int max = new List<int>(Enum.GetValues(source).Cast<int>()).Aggregate(0, (acc, v) => acc | v);
                 foreach (var id in Enumerable.Range(0, max + 1))
                 {
                     returnList.Add(new EnumItemViewModel(id, Enum.Parse(source, id.ToString()).ToString()));
