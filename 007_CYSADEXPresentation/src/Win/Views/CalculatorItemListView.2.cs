@@ -139,6 +139,7 @@ namespace CYSADEX.Presentation.Win.Views
                     _product = null;
                 }
 
+                _viewModel?.ToList().ForEach(v => { v.Dispose(); });
                 _viewModel?.Clear();
                 _viewModel = null;
                 _source?.Dispose();
