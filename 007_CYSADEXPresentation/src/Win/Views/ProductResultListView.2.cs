@@ -153,6 +153,8 @@ namespace CYSADEX.Presentation.Win.Views
         {
             Cursor.Current = Cursors.WaitCursor;
             _isInitialising = true;
+            try
+            {
             // The old binding source is disposed before a new one is created for the new row list.
             _source?.Dispose();
             if (_viewModel != null)
@@ -189,6 +191,8 @@ namespace CYSADEX.Presentation.Win.Views
             FilterView.Name = "productResultListFilterView";
             FilterView.Size = new Size(755, 117);
             FilterView.TabIndex = 1;
+            foreach (Control oldFilterView in splitContainerControl1.Panel1.Controls.Find("productResultListFilterView", false))
+                oldFilterView.Dispose();
             splitContainerControl1.Panel1.Controls.Add(FilterView);
 
             // Columns must exist before the data source is set, since unbound values are read per
@@ -240,9 +244,12 @@ namespace CYSADEX.Presentation.Win.Views
             {
                 throw new InvalidOperationException();
             }
-            _isInitialising = false;
-
-            Cursor.Current = Cursors.Default;
+            }
+            finally
+            {
+                _isInitialising = false;
+                Cursor.Current = Cursors.Default;
+            }
         }
 
         private void SetFocusedRow()
