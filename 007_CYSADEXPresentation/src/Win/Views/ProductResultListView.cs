@@ -245,7 +245,7 @@ namespace CYSADEX.Presentation.Win.Views
             gridView1.BestFitColumns(true);
 
             // The filter panel is opened only when the filter offers a choice, or for
-            // decentralised systems. Otherwise it stays collapsed, as set on load.
+            // decentralised systems. Otherwise it is collapsed, as on load.
             if (_viewModel.Filter != null &&
                 (((_viewModel.Filter as ProductResultListFilterSilencersViewModel)?.CanHaveSilencer == true
                    || (_viewModel.Filter as ProductResultListFilterSilencersViewModel)?.CanHaveCladding == true)
@@ -259,6 +259,8 @@ namespace CYSADEX.Presentation.Win.Views
             }
             else
             {
+                splitContainerControl1.CollapsePanel = SplitCollapsePanel.Panel1;
+                splitContainerControl1.Collapsed = true;
                 splitContainerControl1.AutoSize = true;
             }
 
