@@ -154,7 +154,8 @@ namespace CYSADEX.Presentation.Win.Views
                 }
 
                 // Update the current column to the cell properties if selectable otherwise reset 
-                if (!(_viewModel.MatrixItems[_viewModel.CurrentItemRow] as List<ResultCellBase>)[e.FocusedColumn.AbsoluteIndex].IsSelectable)
+                var cells = _viewModel.MatrixItems[_viewModel.CurrentItemRow] as List<ResultCellBase>;
+                if (cells.Count - 1 < e.FocusedColumn.AbsoluteIndex || !cells[e.FocusedColumn.AbsoluteIndex].IsSelectable)
                 {
                     gridViewResultMatrix.FocusedColumn = gridViewResultMatrix.Columns[_viewModel.CurrentItemColumn];
                     return;
