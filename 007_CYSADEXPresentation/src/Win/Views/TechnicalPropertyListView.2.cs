@@ -82,6 +82,10 @@ namespace CYSADEX.Presentation.Win.Views
             this.DataBindings.Add("Text", this._source, nameof(TechnicalPropertyListViewModel.Caption), false, DefaultDataSourceUpdateMode.Default);
             // calcul la taille min du label pour pouvoir les aligner entre eux
             CalculateLabelMinSize();
+            foreach (var oldControl in this.flowLayoutPanelTechnicalPropertyList.Controls.Cast<Control>().ToList())
+            {
+                oldControl.Dispose();
+            }
             this.flowLayoutPanelTechnicalPropertyList.Controls.Clear();
             foreach (var vm in _viewModel.TechnicalPropertyViewModels)
             {
@@ -122,15 +126,21 @@ namespace CYSADEX.Presentation.Win.Views
         {
 
 
+            _txtLabelSizeMin = new SizeF(30, 0);
             //pour la taille seulement on utilise un txTitle
-            var txTitle = new Controls.txLabel();
-            foreach (var item in _viewModel.TechnicalPropertyViewModels)
+            using (var txTitle = new Controls.txLabel())
             {
-                txTitle.Text = item.DisplayLabelText;
-                // Each CreateGraphics call returns a new Graphics object for the measuring label.
-                SizeF sizeText = txTitle.CreateGraphics().MeasureString(txTitle.Text, txTitle.Font);
+                foreach (var item in _viewModel.TechnicalPropertyViewModels)
+                {
+                    txTitle.Text = item.DisplayLabelText;
+                    // Each CreateGraphics call returns a new Graphics object for the measuring label.
+                    using (Graphics graphics = txTitle.CreateGraphics())
+                    {
+                        SizeF sizeText = graphics.MeasureString(txTitle.Text, txTitle.Font);
 
-                _txtLabelSizeMin = (sizeText.Width > _txtLabelSizeMin.Width) ? sizeText : _txtLabelSizeMin;
+                        _txtLabelSizeMin = (sizeText.Width > _txtLabelSizeMin.Width) ? sizeText : _txtLabelSizeMin;
+                    }
+                }
             }
         }
 
@@ -170,9 +180,11 @@ namespace CYSADEX.Presentation.Win.Views
         {
             Log.Debug("{0}", Enum.GetName(typeof(NotifyCollectionChangedAction), e.Action));
 
+            CalculateLabelMinSize();
             this.flowLayoutPanelTechnicalPropertyList.Controls.Clear();
             foreach (var vm in _viewModel.TechnicalPropertyViewModels)
             {
+                vm.LabelSizeMin = _txtLabelSizeMin;
                 Control control;
                 if (vm.ValueChoices.Count > 0)
                 {
