@@ -3,6 +3,7 @@ namespace CYSADEX.Presentation.Win.Views
     using System;
     using System.Collections.Specialized;
     using System.Drawing;
+    using System.Linq;
     using System.Windows.Forms;
 
     using DevExpress.XtraEditors;
@@ -72,6 +73,7 @@ namespace CYSADEX.Presentation.Win.Views
             // Measure the labels before building the rows, so every row is created with the same
             // label width and the values line up.
             CalculateLabelMinSize();
+            DisposeRows();
             flowLayoutPanelTechnicalPropertyList.Controls.Clear();
             foreach (TechnicalPropertyViewModel tp in _viewModel.TechnicalPropertyViewModels)
             {
@@ -97,11 +99,12 @@ namespace CYSADEX.Presentation.Win.Views
 
         private void CalculateLabelMinSize()
         {
-            txLabel lbl = new txLabel();
+            using (txLabel lbl = new txLabel())
+            using (Graphics g = lbl.CreateGraphics())
             foreach (TechnicalPropertyViewModel tp in _viewModel.TechnicalPropertyViewModels)
             {
                 lbl.Text = tp.DisplayLabelText;
-                var temp = lbl.CreateGraphics().MeasureString(lbl.Text, lbl.Font);
+                var temp = g.MeasureString(lbl.Text, lbl.Font);
 
                 // The whole measured size is kept, so the height also comes from the widest label.
                 // For example, widths 25, 48 and 40 give 48 with that label's height.
@@ -112,9 +115,9 @@ namespace CYSADEX.Presentation.Win.Views
         public Size GetControlSizeMin()
         {
             Size result = default(Size);
-            // Returns the size of the widest row; on equal widths the first row is kept. An empty
-            // panel gives a 0×0 size.
-            foreach (TechnicalPropertyChoiceView tpView in flowLayoutPanelTechnicalPropertyList.Controls)
+            // Returns the size of the widest choice row; on equal widths the first row is kept. A
+            // panel without choice rows gives a 0×0 size.
+            foreach (TechnicalPropertyChoiceView tpView in flowLayoutPanelTechnicalPropertyList.Controls.OfType<TechnicalPropertyChoiceView>())
             {
                 Size rect = tpView.SizeTechPropGroup;
                 result = (rect.Width > result.Width) ? rect : result;
@@ -124,20 +127,29 @@ namespace CYSADEX.Presentation.Win.Views
 
         public void SetControlSizeMin(System.Drawing.Size sizeMin)
         {
-            foreach (TechnicalPropertyChoiceView tpView in this.flowLayoutPanelTechnicalPropertyList.Controls)
+            foreach (TechnicalPropertyChoiceView tpView in this.flowLayoutPanelTechnicalPropertyList.Controls.OfType<TechnicalPropertyChoiceView>())
             {
                 // One shared minimum size lines the rows up across lists.
                 tpView.MinimumSize = sizeMin;
             }
         }
+
+        private void DisposeRows()
+        {
+            for (int i = flowLayoutPanelTechnicalPropertyList.Controls.Count - 1; i >= 0; i--)
+                flowLayoutPanelTechnicalPropertyList.Controls[i].Dispose();
+        }
+
         private void TechnicalPropertyViewModels_CollectionChanged(object sender, NotifyCollectionChangedEventArgs e)
         {
             Log.Debug(Enum.GetName(typeof(NotifyCollectionChangedAction), e.Action));
 
             // Any collection change rebuilds every row instead of applying only the change.
+            CalculateLabelMinSize();
             flowLayoutPanelTechnicalPropertyList.Controls.Clear();
             foreach (TechnicalPropertyViewModel tp in _viewModel.TechnicalPropertyViewModels)
             {
+                tp.LabelSizeMin = _txtLabelSizeMin;
                 Control view;
                 if (tp.ValueChoices.Count > 0)
                 {
