@@ -65,7 +65,7 @@ namespace CYSADEX.Presentation.Win.Views
             this.DataBindings.Clear();
             this.DataBindings.Add("Text", _source, "Caption", false, DefaultDataSourceUpdateMode.Default);
             CalculateLabelMinSize();
-            flowLayoutPanelTechnicalPropertySetList.Controls.Clear();
+            ClearTechnicalPropertySetList();
             // The strategy selector is added first so it sits above the sets in the top-down flow.
             // It appears only when switching is possible.
             if (_strategyChoiceViewModel != null && _strategyChoiceViewModel.CanSwitchStrategy)
@@ -85,13 +85,16 @@ namespace CYSADEX.Presentation.Win.Views
         {
             // The labels of every property in every set are measured, so all sets share one label
             // column width.
+            _txtLabelSizeMin = new System.Drawing.SizeF(30, 0);
             foreach (TechnicalPropertySetViewModel tps in _viewModel.TechnicalPropertySetViewModels)
             {
-                txLabel lbl = new txLabel();
+                using (txLabel lbl = new txLabel())
                 foreach (TechnicalPropertyViewModel tp in tps.TechnicalPropertyViewModels)
                 {
                     lbl.Text = tp.DisplayLabelText;
-                    var temp = lbl.CreateGraphics().MeasureString(lbl.Text, lbl.Font);
+                    SizeF temp;
+                    using (Graphics g = lbl.CreateGraphics())
+                        temp = g.MeasureString(lbl.Text, lbl.Font);
 
                     _txtLabelSizeMin = (temp.Width > _txtLabelSizeMin.Width) ? temp : _txtLabelSizeMin; ;
                 }
@@ -125,10 +128,8 @@ namespace CYSADEX.Presentation.Win.Views
         {
             Log.Debug(Enum.GetName(typeof(NotifyCollectionChangedAction), e.Action));
 
-            // Reset notifications are ignored. The panel keeps its current controls until an add,
-            // remove, replace or move arrives.
-            if (e.Action == NotifyCollectionChangedAction.Reset)
-                return;
+            // Every notification, a reset included, rebuilds the panel from the current collection.
+            CalculateLabelMinSize();
 
             // Clear and re-add, in the same order as InitDataBinding, so the selector stays on
             // top.
@@ -139,8 +140,17 @@ namespace CYSADEX.Presentation.Win.Views
             }
             foreach (TechnicalPropertySetViewModel tps in _viewModel.TechnicalPropertySetViewModels)
             {
+                tps.LabelSizeMin = _txtLabelSizeMin;
                 flowLayoutPanelTechnicalPropertySetList.Controls.Add(new TechnicalPropertySetView(tps));
             }
+        }
+
+        private void ClearTechnicalPropertySetList()
+        {
+            var oldControls = flowLayoutPanelTechnicalPropertySetList.Controls.Cast<Control>().ToList();
+            flowLayoutPanelTechnicalPropertySetList.Controls.Clear();
+            foreach (Control c in oldControls)
+                c.Dispose();
         }
 
         private void OnDisposing(bool disposing)
