@@ -88,6 +88,8 @@ namespace CYSADEX.Presentation.Win.Views
                 DefaultDataSourceUpdateMode.Default);
 
             // Esborrem les views de propietats ja existents en el control
+            while (flowLayoutPanelTechnicalPropertySet.Controls.Count > 0)
+                flowLayoutPanelTechnicalPropertySet.Controls[0].Dispose();
             flowLayoutPanelTechnicalPropertySet.Controls.Clear();
             // Recorrem les ViewModels de les Views de propietats i generem una view depenent de si és un propietat readonly o no. <see cref="TechnicalPropertyViewModel"/>
             foreach (var vm in _viewModel.TechnicalPropertyViewModels)
@@ -137,6 +139,11 @@ namespace CYSADEX.Presentation.Win.Views
         private void TechnicalPropertyViewModels_CollectionChanged(object sender, NotifyCollectionChangedEventArgs e)
         { 
             Log.Debug("{0}", Enum.GetName(typeof(NotifyCollectionChangedAction), e.Action));
+            // Each property view disposes its view model, so only a reset, which leaves none of
+            // them in the set, disposes the old views; other changes hand them to the new views.
+            if (e.Action == NotifyCollectionChangedAction.Reset)
+                while (flowLayoutPanelTechnicalPropertySet.Controls.Count > 0)
+                    flowLayoutPanelTechnicalPropertySet.Controls[0].Dispose();
             flowLayoutPanelTechnicalPropertySet.Controls.Clear();
             foreach (var item in _viewModel.TechnicalPropertyViewModels)
             {
