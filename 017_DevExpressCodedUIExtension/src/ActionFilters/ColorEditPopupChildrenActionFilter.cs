@@ -30,7 +30,7 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
                 return;
             }
             if(lastAction.UIElement is ColorCellsControlTechnologyElement) {
-                if(lastAction is MouseAction && (lastAction as MouseAction).MouseButton == MouseButtons.Right
+                if(lastAction is MouseAction && (lastAction as MouseAction).MouseButton == MouseButtons.Left
                     && (lastAction as MouseAction).ActionType == MouseActionType.LeftClick) {
                     // A remote call decides from the click position whether this click opens the
                     // color dialog.
