@@ -75,7 +75,7 @@ namespace DevExpress.CodedUIExtension.ActionFilters
             if (actionStack.Peek().UIElement.ClassName == "#32768" ||
                 actionStack.Peek().UIElement is CustomPopupBarControlTechnologyElement ||
                 actionStack.Peek().UIElement is BarItemLinkTechnologyElement ||
-                actionStack.Peek().UIElement.TopLevelElement.ClassName == "#32769")
+                actionStack.Peek().UIElement.TopLevelElement.ClassName == "#32768")
             {
                 if (actionStack.Peek() is MouseAction &&
                   (actionStack.Peek() as MouseAction).ActionType != MouseActionType.LeftDrag &&
