@@ -81,6 +81,7 @@ namespace DevExpress.CodedUIExtension.ActionFilters
                     {
                         newEditValue = EditValueChangedEventObserver.Observer.NewValues[targetElement.WindowHandle].ValueAsString;
                         valueTypeName = EditValueChangedEventObserver.Observer.NewValues[targetElement.WindowHandle].ValueTypeName;
+                        DXActionFilter.editorsValues.Remove(targetElement);
                     }
                     else
                     {
