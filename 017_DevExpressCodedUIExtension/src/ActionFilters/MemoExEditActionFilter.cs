@@ -32,7 +32,7 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
                 }
             }
             else if (action is MouseAction && (action as MouseAction).ActionType == MouseActionType.Click &&
-                      action.UIElement is SimpleButtonTechnologyElement && actionStack.Count > 0 && 
+                      action.UIElement is SimpleButtonTechnologyElement && actionStack.Count > 1 && 
                      actionStack.Peek(1).UIElement is MemoExEditTechnologyElement && actionStack.Peek(1).UIElement.Name == targetElement.Name) {
                 string selectionStr = string.Empty;
                 IntPtr popupMemoHandle = IntPtr.Zero;
