@@ -57,6 +57,8 @@ namespace DevExpress.CodedUIExtension {
             get {
                 int[] indices = CheckedIndices;
                 string result = string.Empty;
+                if (indices == null)
+                    return result;
                 for (int i = 0; i < indices.Length; i++) {
                     result += this.GetItemText(indices[i]);
                     if (i < (indices.Length - 1))
@@ -70,6 +72,8 @@ namespace DevExpress.CodedUIExtension {
             get {
                 // Texts come back in the same order as CheckedIndices.
                 int[] indices = CheckedIndices;
+                if (indices == null)
+                    return new string[0];
                 string[] result = new string[indices.Length];
                 for (int i = 0; i < indices.Length; i++) {
                     result[i] = this.GetItemText(indices[i]);
