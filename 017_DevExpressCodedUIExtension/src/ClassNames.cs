@@ -260,13 +260,14 @@ namespace DevExpress.CodedUIExtension
         /// Duplicate keys would make Add throw, which means every key here has to stay unique.
         /// </summary>
         protected static void InitBaseClassNames() {
-            baseClassNames = new Dictionary<string, string>();
-            baseClassNames.Add(MenuBaseButtonItem, MenuItem);
-            baseClassNames.Add(BarBaseButtonItem, BarItem);
-            baseClassNames.Add(RibbonBaseButtonItem, RibbonItem);
-            baseClassNames.Add(MenuItem, MenuBaseButtonItem);
-            baseClassNames.Add(BarItem, BarBaseButtonItem);
-            baseClassNames.Add(RibbonItem, RibbonBaseButtonItem);
+            Dictionary<string, string> names = new Dictionary<string, string>();
+            names.Add(MenuBaseButtonItem, MenuItem);
+            names.Add(BarBaseButtonItem, BarItem);
+            names.Add(RibbonBaseButtonItem, RibbonItem);
+            names.Add(MenuItem, MenuBaseButtonItem);
+            names.Add(BarItem, BarBaseButtonItem);
+            names.Add(RibbonItem, RibbonBaseButtonItem);
+            System.Threading.Volatile.Write(ref baseClassNames, names);
         }
     }
 }
