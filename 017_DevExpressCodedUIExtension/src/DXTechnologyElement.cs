@@ -92,9 +92,9 @@ namespace DevExpress.CodedUIExtension
         }
         public override int ChildIndex
         {
-            // This reads the cached instance without computing it, so it throws unless Instance,
-            // Name or GetNameFromParent has already filled the field.
-            get { return instanceInternal.Value; }
+            // This reads the instance through Instance, which computes it when Instance, Name or
+            // GetNameFromParent has not already filled the field.
+            get { return Instance; }
         }
         public override string ClassName
         {
