@@ -63,9 +63,9 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
             get {
                 TreeListTechnologyElement element = GetProperty(PropertyNames.UITechnologyElement) as TreeListTechnologyElement;
                 if(element != null) {
-                    // The editor is wrapped as a cell control, whatever kind of editor is actually
-                    // active.
-                    return FromDXTechnologyElement<DXTreeListCell>(element.ActiveEditor);
+                    // The editor is wrapped as a general test control, so it can act as the
+                    // editor that is actually active.
+                    return FromDXTechnologyElement<DXTestControl>(element.ActiveEditor);
                 }
                 return null;
             }
