@@ -112,7 +112,7 @@ namespace DevExpress.CodedUIExtension {
 		/// <summary>
 		/// Latest edit value per window handle. Writers lock the dictionary itself.
 		/// </summary>
-		Dictionary<IntPtr, Utils.CodedUISupport.ValueStruct> newValues;
+		Dictionary<IntPtr, Utils.CodedUISupport.ValueStruct> newValues = new Dictionary<IntPtr, Utils.CodedUISupport.ValueStruct>();
 		const int stackSearchDepth = 3;
 		public Dictionary<IntPtr, Utils.CodedUISupport.ValueStruct> NewValues {
 			get {
