@@ -28,7 +28,7 @@ namespace DevExpress.CodedUIExtension {
 					int parentHierarchyLevel;
 					var realParent = IpcConnectionHelper.GetRemoteObject(parentWindow).GetParentHandle(parentWindow, out parentHierarchyLevel);
 					if(realParent != IntPtr.Zero) {
-						this.parentInternal = UIElementFactory.GetUIElement(parentWindow);
+						this.parentInternal = UIElementFactory.GetUIElement(realParent);
 						// Otherwise the parent's depth is added to this one, e.g. a parent at
 						// level 2 puts the scroll bar at level 3.
 						this.hierarchyLevelInternal = parentHierarchyLevel + this.hierarchyLevelInternal;
