@@ -18,7 +18,7 @@ namespace DevExpress.CodedUIExtension {
                 string text = this.Text;
                 if (text == null)
                     return errorMessage;
-                if (!text.Contains("&"))
+                if (!text.Contains("&") || text.IndexOf("&") + 1 >= text.Length)
                     return "None";
                 string result = "Alt+" + text[text.IndexOf("&") + 1];
                 return result;

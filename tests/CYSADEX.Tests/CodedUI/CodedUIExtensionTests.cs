@@ -55,6 +55,17 @@ namespace CYSADEX.Tests.CodedUI
         }
 
         [Fact]
+        public void LabelAccessKey_IsTheLetterAfterTheAmpersand_AndNoneForATrailingOne()
+        {
+            var label = new LabelControl { Name = "cityLabel", Text = "&City" };
+            form.Controls.Add(label);
+            var element = Assert.IsType<LabelControlTechnologyElement>(Manager.GetElementFromWindowHandle(label.Handle));
+            Assert.Equal("Alt+C", element.GetPropertyValue("AccessKey"));
+            label.Text = "City&";
+            Assert.Equal("None", element.GetPropertyValue("AccessKey"));
+        }
+
+        [Fact]
         public void Element_OfTwoEditorsOfOneName_IsNamedWithItsIndex()
         {
             var panel = new PanelControl { Name = "addressPanel" };
