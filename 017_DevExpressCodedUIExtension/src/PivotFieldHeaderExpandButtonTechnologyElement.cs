@@ -15,7 +15,7 @@ namespace DevExpress.CodedUIExtension {
 			: base(pivot, elementInfo) {
 			var parentInfo = elementInfo;
 			parentInfo.ElementType = PivotGridElements.HeaderField;
-			parentInternal = new PivotFieldValueTechnologyElement(pivot, parentInfo);
+			parentInternal = new PivotFieldHeaderTechnologyElement(pivot, parentInfo);
 		}
 		/// <summary>
 		/// The header's info is taken over and then retyped, so the info points at the button while
