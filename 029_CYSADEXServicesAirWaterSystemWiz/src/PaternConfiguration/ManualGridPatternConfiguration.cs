@@ -176,10 +176,10 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 
         protected override double GenerateDistanceA(eOrientation orientation)
         {
-            // Both distances are scaled by SizeX, including when the length cell count is used.
-            return (orientation == eOrientation.Horizontal
-                       ? cellNumberInWidth
-                       : cellNumberInLength) * _wizardData.ArrangementData.Raster.SizeX.Value;
+            // Width cell counts are scaled by SizeX and length cell counts by SizeY.
+            return orientation == eOrientation.Horizontal
+                       ? cellNumberInWidth * _wizardData.ArrangementData.Raster.SizeX.Value
+                       : cellNumberInLength * _wizardData.ArrangementData.Raster.SizeY.Value;
         }
 
         protected override double GenerateDistanceB(eOrientation orientation)

@@ -117,6 +117,30 @@ Namespace AirWaterSystems
         End Sub
 
         ''' <summary>
+        ''' A manual layout on a free raster of 0.6 x 1.2 m cells with its rows along the room
+        ''' spaces them by the cells typed for the length times the cell length: 2 cells give
+        ''' A = 2.4 m, not the 1.2 m of the cell width.
+        ''' </summary>
+        <Fact>
+        Public Sub AManualLayoutAlongTheRoom_SpacesTheRowsByTheCellLength()
+            Dim data = Room(196)
+            With data.ArrangementData
+                .AutomaticalArrangement = False
+                .Raster.Type = eRaster.FreeRaster
+                .Raster.SizeX = New MinMaxValue(0.6)
+                .Raster.SizeY = New MinMaxValue(1.2)
+                .ElementsInWidth = New MinMaxValue(2)
+                .ElementsInLength = New MinMaxValue(1)
+                .SpacingInX = New MinMaxValue(3)
+                .SpacingInY = New MinMaxValue(2)
+            End With
+            Dim results = New AWSWizardResultsService().BuildWizardGridData(data)
+
+            Assert.NotEmpty(results)
+            Assert.All(results.Values, Sub(r) Assert.Equal(2.4, r.A, 6))
+        End Sub
+
+        ''' <summary>
         ''' An air volume no layout of beams takes within their primary air range (20 to 250 m³/h
         ''' a beam) gives no solution.
         ''' </summary>
