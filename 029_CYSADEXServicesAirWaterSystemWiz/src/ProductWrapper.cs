@@ -430,10 +430,10 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic
         public string Serie { get { return Product.Ordercode.Serie; } }
 
         /// <summary>
-        /// Reads the raw property with no NaN or missing-property fallback, unlike ActiveLength;
-        /// e.g. 2400 gives 2.4.
+        /// Reads the raw property with no NaN fallback, unlike ActiveLength; a missing property
+        /// falls back to the grid size; e.g. 2400 gives 2.4.
         /// </summary>
-        public double GridRelevantActiveSize { get { return _activeLength.Value / 1000; } }
+        public double GridRelevantActiveSize { get { return _activeLength != null ? _activeLength.Value / 1000 : GridRelevantSize; } }
 
         /// <summary>
         /// Binds each field to the product's technical property by pool ID. Required properties
