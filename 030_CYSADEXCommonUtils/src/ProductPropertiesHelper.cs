@@ -218,9 +218,9 @@ namespace CYSADEX.Common.Utils
 
                 case CYSADEXSystemOfUnits.Imperial_US:
                     {
-                        // The Imperial branch divides cubic feet by the unit symbol "m", unlike
-                        // the per-time units of the other systems.
-                        unitVolume = Physics.UnitSystems.UnitFromSymbol("ft³") / Physics.UnitSystems.UnitFromSymbol("m");
+                        // The Imperial branch divides cubic feet by the unit symbol "min", a
+                        // per-time unit like those of the other systems.
+                        unitVolume = Physics.UnitSystems.UnitFromSymbol("ft³") / Physics.UnitSystems.UnitFromSymbol("min");
                         break;
                     }
 
