@@ -28,6 +28,7 @@ namespace CYSADEX.Productgroup.Product.Wizards.Controls
 
             // EndUpdate sits in finally so the layout is released even if building the group
             // throws.
+            locMain.BeginUpdate();
             try
             {
                 // Group without borders
@@ -95,7 +96,8 @@ namespace CYSADEX.Productgroup.Product.Wizards.Controls
 
             // The border takes its size from Margin. For example, with Margin 3 on a 124x17
             // control, the rectangle runs from (3,3) and is 118x11.
-            e.Graphics.DrawRectangle(new Pen(BorderColor), new Rectangle(Margin.Left, Margin.Top, Width - (Margin.Right + 3), Height - (Margin.Bottom + 3)));
+            using (Pen borderPen = new Pen(BorderColor))
+                e.Graphics.DrawRectangle(borderPen, new Rectangle(Margin.Left, Margin.Top, Width - (Margin.Right + 3), Height - (Margin.Bottom + 3)));
         }
 
         protected override void Dispose(bool disposing)
