@@ -289,6 +289,8 @@ namespace CYSADEX.Productgroup.Product.Wizards.Controls
             {
                 components.Dispose();
             }
+            if (disposing)
+                toolTip.Dispose();
             base.Dispose(disposing);
         }
         private System.ComponentModel.IContainer components;
