@@ -53,16 +53,21 @@ namespace CYSADEX.Productgroup.Product.Wizards.Controls
                 // horizontally.
                 var textWidth = e.Graphics.MeasureString(this.Text, this.Font, 0, StringFormat.GenericTypographic).Width;
 
-                var img = ScaleImage(Image, this.Width, this.Height);
+                using (var img = ScaleImage(Image, this.Width, this.Height))
+                using (var brush = new SolidBrush(this.ForeColor))
+                {
+                    // The caption sits near the bottom edge. For example, with Height 134, Font.Height
+                    // 13 and Margin.Bottom 3, y = 134 - 16 = 118.
+                    e.Graphics.DrawString(this.Text, this.Font, brush, new PointF((this.Width - textWidth) / 2, (float)this.Height - (float)(this.Font.Height-this.Margin.Bottom + 6)));
+                    e.Graphics.DrawImage(img, ((this.Width - img.Width) / 2), 0);
+                }
 
-                // The caption sits near the bottom edge. For example, with Height 134, Font.Height
-                // 13 and Margin.Bottom 3, y = 134 - 16 = 118.
-                e.Graphics.DrawString(this.Text, this.Font, new SolidBrush(this.ForeColor), new PointF((this.Width - textWidth) / 2, (float)this.Height - (float)(this.Font.Height-this.Margin.Bottom + 6)));
-                e.Graphics.DrawImage(ScaleImage(Image, this.Width, this.Height), ((this.Width - img.Width) / 2), 0);
 
 
-
-                e.Graphics.DrawRectangle(new Pen(BorerColor), new Rectangle(Margin.Left, Margin.Top, Width - (Margin.Right + 3), Height - (Margin.Bottom + 3)));
+                using (var pen = new Pen(BorerColor))
+                {
+                    e.Graphics.DrawRectangle(pen, new Rectangle(Margin.Left, Margin.Top, Width - (Margin.Right + 3), Height - (Margin.Bottom + 3)));
+                }
             }
         }
 
@@ -77,10 +82,10 @@ namespace CYSADEX.Productgroup.Product.Wizards.Controls
             var ratioY = (double)(maxHeight) / image.Height;
             var ratio = Math.Min(ratioX, ratioY);
 
-            // Math.Max(...,1) runs before the -10, so images whose scaled side is 18 pixels or
-            // less get a zero or negative size. new Bitmap throws on such a size.
-            var newWidth = Math.Max((int)(image.Width *  ratio)-8,1)-10;
-            var newHeight = Math.Max((int)(image.Height * ratio)-8,1)-10;
+            // Math.Max(...,1) runs after the full subtraction, so images whose scaled side is 18
+            // pixels or less still get a size of at least 1.
+            var newWidth = Math.Max((int)(image.Width *  ratio)-18,1);
+            var newHeight = Math.Max((int)(image.Height * ratio)-18,1);
 
             var newImage = new Bitmap(newWidth, newHeight);
 
