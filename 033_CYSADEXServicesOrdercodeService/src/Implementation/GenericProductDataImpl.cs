@@ -166,12 +166,15 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
         {
             #region - multiplier
 
-            foreach (var group in _accessoryData.Groups)
+            if (_accessoryData != null)
             {
-                // try to set the multiplier for blanking plates
-                if (IfBlankingPlatesGroupSetQuantityMultiplierByIndex(group))
+                foreach (var group in _accessoryData.Groups)
                 {
-                    break;
+                    // try to set the multiplier for blanking plates
+                    if (IfBlankingPlatesGroupSetQuantityMultiplierByIndex(group))
+                    {
+                        break;
+                    }
                 }
             }
 
@@ -518,7 +521,7 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
                 {
                     orderCodePartsToCompare = BuildOrderCodePartsToCompare(selection.Value.Ordercode);
 
-                    accessory = group.Accessories.SingleOrDefault(a => a.Id == selection.Value.AccessoryId && (a.Ordercode?.OrderCodeAsString).Contains(orderCodePartsToCompare));
+                    accessory = group.Accessories.FirstOrDefault(a => a.Id == selection.Value.AccessoryId && (a.Ordercode?.OrderCodeAsString).Contains(orderCodePartsToCompare));
                 }
                 else
                 {
@@ -599,7 +602,7 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
                         SignatureKey = x.KeySignature
                     }).ToList();
 
-            if (!_applyStateFunc(variantOrdercode, stateToApply))
+            if (_applyStateFunc == null || !_applyStateFunc(variantOrdercode, stateToApply))
             {
                 //no match
                 return null;
@@ -738,7 +741,7 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
                             {
                                 orderCodePartsToCompare = BuildOrderCodePartsToCompare(orderCode.CurrentPresentation);                                
 
-                                selectedAccessory = accessories.SingleOrDefault(a => (a.Ordercode?.OrderCodeAsString).Contains(orderCodePartsToCompare));
+                                selectedAccessory = accessories.FirstOrDefault(a => (a.Ordercode?.OrderCodeAsString).Contains(orderCodePartsToCompare));
                             }
                             else
                             {
