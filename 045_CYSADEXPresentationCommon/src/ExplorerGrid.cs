@@ -207,6 +207,7 @@ namespace CYSADEX.Presentation.Common
                     {
                         case ProductItem productItem:
                         {
+                            currentUiValue = productItem.Quantity;
                             productItem.Quantity = valueToSet;
                             // Each child re-publishes its own existing quantity. It is not scaled
                             // by the parent's new quantity, so listeners can recompute.
@@ -215,8 +216,8 @@ namespace CYSADEX.Presentation.Common
                                 UpdateQuantityForSubItems(child, child.Quantity);
                             }
 
-                            // For a product item, currentUiValue is still 0 here, so the total and
-                            // the stored data are updated for every non-zero quantity.
+                            // The total and the stored data are updated only when the quantity
+                            // changes.
                             if (currentUiValue != valueToSet)
                             {
                                 Price = valueToSet * ItemPrice;

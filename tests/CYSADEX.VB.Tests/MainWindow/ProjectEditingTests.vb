@@ -167,6 +167,27 @@ Namespace MainWindow
         End Function
 
         ''' <summary>
+        ''' The project's grid view: a position's quantity cleared in its row is kept as 0.
+        ''' </summary>
+        <Fact>
+        Public Sub ProjectGrid_AClearedQuantityIsKeptAsZero()
+            Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of CYSADEX.Application.Controls.ProductTree.ProductTree)().Single().ActivateNode("CS")
+                DirectCast(form.Controls.Find("productPanel", True).Single().Controls.Find("AddNewPositionButton", True).Single(), Button).PerformClick()
+                Dim item = projectService.GetProjectItem().Items.OfType(Of CYSADEX.Core.Model.Projects.ProductItem)().Single()
+                form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Application.Controls.ProjectTree.ProjectTree)().Single().SwitchView(CYSADEX.Core.Forms.SharedObjects.IProjectDisplay.ViewMode.GridView)
+                Dim grid = form.Controls.Find("egProject", True).OfType(Of CYSADEX.Presentation.Common.ExplorerGrid)().Single()
+                Dim row = DirectCast(grid.DataSource, IEnumerable).OfType(Of CYSADEX.Presentation.Common.ExplorerGrid.ExplorerGridItem)().Single(Function(r) r.Id = item.Id)
+
+                row.Quantity = Nothing
+
+                Assert.Equal(0, projectService.GetDataById(Of IProductData)(item.Id).Quantity)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' View > BOM: the quantity typed into its cell is the one kept, and the list shows no
         ''' column for the item's collection or its neighbours.
         ''' </summary>
