@@ -53,10 +53,10 @@ namespace CYSADEX.Presentation.Common.IteratorSetup
             var ordercode = _orderCodeRepository.GetOrdercodeBySerie(serieId);
             var iterator = _iteratorDefinitionRepository.GetProductIterator(kind.Id, serieId);
 
-            // With no order code for the series the method returns before Nodes.Clear, so the tree
-            // keeps whatever it showed before.
+            // With no order code for the series the tree is emptied and the method returns.
             if (ordercode == null)
             {
+                tlOrdercodeParts.Nodes.Clear();
                 return;
             }
 
