@@ -31,6 +31,9 @@ namespace CYSADEX.Services.DataContracts.JsonConverters
 		/// </summary>
 		private T Convert<T>(object value)
 		{
+			if(value == null)
+				return default(T);
+
 			if(value.GetType() == typeof(T))
 				return (T)value;
 
@@ -89,6 +92,12 @@ namespace CYSADEX.Services.DataContracts.JsonConverters
 						}
 
 						// Steps past EndObject to the next element or to EndArray.
+						reader.Read();
+					}
+					else
+					{
+						// Elements that are not objects are passed over.
+						reader.Skip();
 						reader.Read();
 					}
 				}
