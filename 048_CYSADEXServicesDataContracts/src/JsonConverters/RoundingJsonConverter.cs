@@ -41,9 +41,10 @@ namespace CYSADEX.Services.DataContracts.JsonConverters
             if (value is double || value is float)
             {
                 var doubleValue = Convert.ToDouble(value);
-                // NaN is excluded because it never equals itself. Infinity passes this test, so
-                // Convert.ToInt64 would throw on it.
-                return !double.IsNaN(doubleValue) && doubleValue == Math.Truncate(doubleValue);
+                // NaN is excluded because it never equals itself. Infinity and values outside the
+                // 64-bit integer range are excluded so Convert.ToInt64 does not throw on them.
+                return !double.IsNaN(doubleValue) && doubleValue == Math.Truncate(doubleValue)
+                    && doubleValue >= long.MinValue && doubleValue < long.MaxValue;
             }
 
             return false;
