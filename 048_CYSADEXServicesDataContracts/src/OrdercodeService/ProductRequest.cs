@@ -93,12 +93,12 @@ namespace CYSADEX.Services.DataContracts.OrdercodeService
             if (other.SeriesId == SeriesId
                 && other.CountryIso2L.Equals(CountryIso2L, StringComparison.InvariantCultureIgnoreCase)
                 && other.LanguageIso2L.Equals(LanguageIso2L, StringComparison.InvariantCultureIgnoreCase)
-                && (other.State?.Ordercodestate?.OptionStates.All(s => State.Ordercodestate.OptionStates.Exists(sr => sr.PartKey.Equals(s.PartKey, StringComparison.InvariantCultureIgnoreCase) &&
-                sr.OptionKey.Equals(s.OptionKey, StringComparison.InvariantCultureIgnoreCase) && sr.SignatureKey.Equals(s.SignatureKey, StringComparison.InvariantCultureIgnoreCase))) ?? State?.Ordercodestate == null))
+                && (other.State?.Ordercodestate?.OptionStates.All(s => State?.Ordercodestate?.OptionStates?.Exists(sr => sr.PartKey.Equals(s.PartKey, StringComparison.InvariantCultureIgnoreCase) &&
+                sr.OptionKey.Equals(s.OptionKey, StringComparison.InvariantCultureIgnoreCase) && sr.SignatureKey.Equals(s.SignatureKey, StringComparison.InvariantCultureIgnoreCase)) == true) ?? State?.Ordercodestate == null))
             {
                 // Property states match on Id and Value. A null list on other matches only a null
                 // list here.
-                return other.State?.PropertyStates?.All(p => State.PropertyStates?.Exists(sp => sp.Id == p.Id && sp.Value == p.Value) == true) ?? State?.PropertyStates == null;
+                return other.State?.PropertyStates?.All(p => State?.PropertyStates?.Exists(sp => sp.Id == p.Id && sp.Value == p.Value) == true) ?? State?.PropertyStates == null;
             }
 
             return false;
