@@ -45,8 +45,13 @@ namespace CYSADEX.Services.DataContracts.XbimExport
         /// <summary>
         /// Only a null CYSADEXVersion is replaced; a version that was supplied is kept.
         /// </summary>
+        [OnDeserialized]
         private void OnDeserialized(StreamingContext context)
         {
+            if(SystemOfUnits == null)
+            {
+                SystemOfUnits = "de_m3ph";
+            }
             if(CYSADEXVersion == null)
             {
                 CYSADEXVersion = new CYSADEXVersion() { Build = 12, Major = 2, Minor = 3, Revision = 19 };
