@@ -207,6 +207,7 @@ namespace evrilix.ListLabel.Export.Word
         public static void JobClose([MarshalAs(UnmanagedType.I4)]
                                         [In] int job)
         {
+            lock (_lockForConfigs)
             try
             {
                 if (_configs.ContainsKey(job) && (_configs[job] != null))
@@ -501,6 +502,7 @@ namespace evrilix.ListLabel.Export.Word
                     // end is part of the saved file.
                     _configs[job].Document.FinishDocument();
                     _configs[job].Document.SaveDocument();
+                    bRetrunStatus = true;
 
                     if (_configs[job].ProgressManager != null)
                     {
@@ -586,6 +588,7 @@ namespace evrilix.ListLabel.Export.Word
                                        IntPtr props)
         {
             bool bRetrunStatus = false;
+            lock (_lockForConfigs)
             try
             {
                 if (_configs.ContainsKey(job))
@@ -940,12 +943,14 @@ namespace evrilix.ListLabel.Export.Word
                                 if (Content == String.Empty || Content == " ")
                                 {
                                     // The Font object is created only to measure leading and is
-                                    // not disposed here.
-                                    var myFontInformation = new FontInformation(new System.Drawing.Font(ParagraphProperties.fontName, (float)ParagraphProperties.fontSize));
+                                    // disposed once that is done.
+                                    var myFont = new System.Drawing.Font(ParagraphProperties.fontName, (float)ParagraphProperties.fontSize);
+                                    var myFontInformation = new FontInformation(myFont);
                                     double fontSize = ParagraphProperties.fontSize - myFontInformation.ExternalLeadingPoint;
 
                                     _configs[job].ExportTraceListener.WriteLine("FontSize -> " + ParagraphProperties.fontSize);
                                     _configs[job].ExportTraceListener.WriteLine("ExternalLeading -> " + myFontInformation.ExternalLeadingPoint);
+                                    myFont.Dispose();
 
                                     if (fontSize < 0)
                                         wordParagraph.SpacingBetweenLines = ParagraphProperties.fontSize;
@@ -1376,19 +1381,6 @@ namespace evrilix.ListLabel.Export.Word
 
                         _configs[job].ExportTraceListener.WriteLine("Cell width (mm): " + (dCellWidth / 1000.0));
 
-                        //make sure that the cell width is smaller than the cell itself
-                        if (_configs[job].LastTableCell.CellBorders.AnyXBorderSet())
-                        {
-                            if (_configs[job].LastTableCell.CellBorders.BorderLeft.Size > 0)
-                            {
-                                _configs[job].LastTableCell.CellWidth.CellWidth = _configs[job].LastTableCell.CellWidth.CellWidth - UnitConverter.PointToMM(_configs[job].LastTableCell.CellBorders.BorderLeft.Size / 8.0);
-                            }
-                            if (_configs[job].LastTableCell.CellBorders.BorderRight.Size > 0)
-                            {
-                                _configs[job].LastTableCell.CellWidth.CellWidth = _configs[job].LastTableCell.CellWidth.CellWidth - UnitConverter.PointToMM(_configs[job].LastTableCell.CellBorders.BorderRight.Size / 8.0);
-                            }
-                        }
-
                         _configs[job].ExportTraceListener.WriteLine("GridSpan: " + rectProperties.gridSpan);
                         _configs[job].ExportTraceListener.WriteLine("RowSpan: " + rectProperties.rowSpan);
 
@@ -1408,6 +1400,19 @@ namespace evrilix.ListLabel.Export.Word
                         _configs[job].LastTableCell.CellBorders.BorderTop.Color = new HexColor(System.Drawing.ColorTranslator.FromWin32((int)rectProperties.borderColorTop));
                         _configs[job].LastTableCell.CellBorders.BorderTop.Type = (BorderValues)rectProperties.borderTypeTop;
                         _configs[job].LastTableCell.CellBorders.BorderTop.Size = (UInt32)rectProperties.borderWeightTop;
+
+                        //make sure that the cell width is smaller than the cell itself
+                        if (_configs[job].LastTableCell.CellBorders.AnyXBorderSet())
+                        {
+                            if (_configs[job].LastTableCell.CellBorders.BorderLeft.Size > 0)
+                            {
+                                _configs[job].LastTableCell.CellWidth.CellWidth = _configs[job].LastTableCell.CellWidth.CellWidth - UnitConverter.PointToMM(_configs[job].LastTableCell.CellBorders.BorderLeft.Size / 8.0);
+                            }
+                            if (_configs[job].LastTableCell.CellBorders.BorderRight.Size > 0)
+                            {
+                                _configs[job].LastTableCell.CellWidth.CellWidth = _configs[job].LastTableCell.CellWidth.CellWidth - UnitConverter.PointToMM(_configs[job].LastTableCell.CellBorders.BorderRight.Size / 8.0);
+                            }
+                        }
 
                         _configs[job].LastTableCell.CellMargin.MarginLeft = rectProperties.marginLeft;
                         _configs[job].LastTableCell.CellMargin.MarginRight = rectProperties.marginRight;
@@ -1707,12 +1712,13 @@ namespace evrilix.ListLabel.Export.Word
                                 }
                             }
                             // Only 90 is handled. It appends a bottom-to-top text direction, once
-                            // per paragraph written.
+                            // per cell.
                             switch (ParagraphProperties.rotation)
                             {
                                 case 90:
                                     _configs[job].ExportTraceListener.WriteLine("Rotation -> 90");
-                                    _configs[job].LastTableCell.TableCellProperties.Append(new TextDirection { Val = TextDirectionValues.BottomToTopLeftToRight });
+                                    if (_configs[job].LastTableCell.TableCellProperties.GetFirstChild<TextDirection>() == null)
+                                        _configs[job].LastTableCell.TableCellProperties.Append(new TextDirection { Val = TextDirectionValues.BottomToTopLeftToRight });
                                     break;
                             }
 
@@ -1834,7 +1840,8 @@ namespace evrilix.ListLabel.Export.Word
                             {
                                 case 90:
                                     _configs[job].ExportTraceListener.WriteLine("Rotation -> 90");
-                                    _configs[job].LastTableCell.TableCellProperties.Append(new TextDirection { Val = TextDirectionValues.BottomToTopLeftToRight });
+                                    if (_configs[job].LastTableCell.TableCellProperties.GetFirstChild<TextDirection>() == null)
+                                        _configs[job].LastTableCell.TableCellProperties.Append(new TextDirection { Val = TextDirectionValues.BottomToTopLeftToRight });
                                     break;
                             }
 

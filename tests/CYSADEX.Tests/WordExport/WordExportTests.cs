@@ -67,6 +67,35 @@ namespace CYSADEX.Tests.WordExport
             }
         }
 
+        [Fact]
+        public void RotatedCellWithSideBorders_GetsOneTextDirectionAndLosesTheBordersFromItsWidth()
+        {
+            string path = NewPath();
+            int job = Export.JobOpen(false);
+            Export.CreateDocument(job, path);
+            int table = (int)Export.AddTable(job, 0, 0, "rotated", Pass(Box(20000, 50000, 140000, 58000)), Marshal.AllocHGlobal(4));
+            Export.AddRow(job, table, false, Pass(Box(20000, 50000, 140000, 58000)));
+            var cell = Box(20000, 0, 140000, 0);
+            cell.borderTypeLeft = cell.borderTypeRight = 2;
+            cell.borderWeightLeft = cell.borderWeightRight = 8;
+            Export.AddCell(job, table, Pass(cell));
+            var text = Text("Up\nDown");
+            text.rotation = 90;
+            Export.AddTextToCell(job, Pass(text));
+            Export.SaveTable(job, table);
+            Export.SavePage(job, 2);
+            Assert.True(Export.SaveDocument(job));
+            Export.JobClose(job);
+
+            using (var document = WordprocessingDocument.Open(path, false))
+            {
+                var properties = document.MainDocumentPart.Document.Body.Descendants<TableCellProperties>().Single();
+                Assert.Single(properties.Elements<TextDirection>());
+                // 120 mm less a 1-point border on each side
+                Assert.Equal("6763", properties.GetFirstChild<TableCellWidth>().Width.Value);
+            }
+        }
+
         [StructLayout(LayoutKind.Sequential)]
         private struct ColumnPair { public double first; public double second; }
 
