@@ -395,7 +395,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 				// This list holds the same countries as both VSD50 lists in
 				// TryGetSerieNameBySerie, so the two methods agree on which countries still get a
 				// series.
-				if ("Spain, UK, Portugal, APO, Australia, China, India, United States".Contains(AirDiffusersConverterHelper.GetProjectCountry()))
+				if ("Spain, UK, Portugal, APO, Australia, Brazil, China, India, United States".Contains(AirDiffusersConverterHelper.GetProjectCountry()))
 				{
 					origSerie = this.GetOrigSerieDueToMarketArea("VSD50");
 				}
