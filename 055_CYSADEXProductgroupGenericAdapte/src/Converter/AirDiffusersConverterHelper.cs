@@ -393,7 +393,7 @@ internal class AirDiffusersConverterHelper : IConverterHelper
         {
             // This list joins both VSD50 lists used by the target mapping. The split into the _ES
             // series happens in GetOrigSerieDueToMarketArea.
-            if ("Spain, UK, Portugal, APO, Australia, China, India, United States".Contains(GetProjectCountry()))
+            if ("Spain, UK, Portugal, APO, Australia, Brazil, China, India, United States".Contains(GetProjectCountry()))
             {
                 origSerie = GetOrigSerieDueToMarketArea("VSD50");
             }
