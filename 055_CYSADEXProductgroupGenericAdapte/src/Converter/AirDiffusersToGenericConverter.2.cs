@@ -260,7 +260,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     SetTarget(vL, clsUnits.eUnit.MPS, targetProperties[Guid.Parse("ba195867-7ccc-4932-9999-000000000003")]);
 
                     var dTL = GetDoubleValue(sourceXmlDocument, "_dTL");
-                    SetTarget(dTL, clsUnits.eUnit.MPS, targetProperties[Guid.Parse("ba195867-7ccc-4932-9999-000000000004")]);
+                    SetTarget(dTL, clsUnits.eUnit.K, targetProperties[Guid.Parse("ba195867-7ccc-4932-9999-000000000004")]);
 
                     var Aeff = GetDoubleValue(sourceXmlDocument, "_Aeff");
                     SetTarget(Aeff, clsUnits.eUnit.M2, targetProperties[Guid.Parse("ba195867-7ccc-4932-7777-000000000001")]);
@@ -398,7 +398,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 }
                 catch (Exception e) 
                 {
-                    throw new Exception(String.Format("Duplicated Version of a serie alias {0}", serieAlias, e));
+                    throw new Exception(String.Format("Error while reading the version of serie alias {0}", serieAlias), e);
                 }
             }
             
