@@ -329,7 +329,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         SetTarget(vL, clsUnits.eUnit.V, targetProperties[Guid.Parse("ba195867-7ccc-4932-9999-000000000003")]);
 
                         double dTL = GetDoubleValue(sourceXmlDocument, "_dTL");
-                        SetTarget(dTL, clsUnits.eUnit.V, targetProperties[Guid.Parse("ba195867-7ccc-4932-9999-000000000004")]);
+                        SetTarget(dTL, clsUnits.eUnit.T, targetProperties[Guid.Parse("ba195867-7ccc-4932-9999-000000000004")]);
 
                         double aEff = GetDoubleValue(sourceXmlDocument, "_Aeff");
                         SetTarget(aEff, clsUnits.eUnit.A, targetProperties[Guid.Parse("ba195867-7ccc-4932-7777-000000000001")]);
