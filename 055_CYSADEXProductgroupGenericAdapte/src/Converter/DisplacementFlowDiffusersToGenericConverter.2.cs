@@ -195,7 +195,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     Log.Debug("         Signature: {0}", signatur.Presentation);
 
                     // If the source has fewer parts than the target expects, partParts stays empty
-                    // and partParts[0] below throws.
+                    // and no signature matches below.
                     if (partIndex < parts.Count)
                     {
                         if (!string.IsNullOrEmpty(postCharacter))
@@ -221,7 +221,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
                     // Only the first segment of the current part is compared, so a signature
                     // matches only when it sits at the very start of what remains of that part.
-                    if (partParts[0].Equals(signatur.SignaturKey))
+                    if (partParts.Count > 0 && partParts[0].Equals(signatur.SignaturKey))
                     {
                         var evaluatedSignaturKey = parser.EvaluatePresentation(signatur.Presentation, targetOrderCode);
                         targetOrderCode.GetPart(targetPart).GetOption(targetOptionKey).SetCurrent(evaluatedSignaturKey);
@@ -241,7 +241,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         Log.Debug("     Signature: {0} was set in Part{1}, Option{2}", signatur.Presentation, targetPart, targetOptionKey);
                         Log.Debug("     TargetOC is now: {0}", targetOrderCode.CurrentPresentation);
                     }
-                    else if (signatur.SignaturKey.StartsWith("Regex:"))
+                    else if (partParts.Count > 0 && signatur.SignaturKey.StartsWith("Regex:"))
                     {
                         var regex = new Regex(signatur.SignaturKey.Replace("Regex:", string.Empty), RegexOptions.None);
                         var matches = regex.Matches(partParts[0]);
