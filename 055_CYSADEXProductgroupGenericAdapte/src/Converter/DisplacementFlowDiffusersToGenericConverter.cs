@@ -238,6 +238,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                      ocParts.Add(originalOCParts[sourceOCPartIdx]);
                   }
                }
+               if (ocParts.Count == 0)
+               {
+                  break;
+               }
                // On an exact key match, the evaluated presentation becomes the option value, and
                // the key plus its post character are cut from the front of the source piece. For
                // example, with key "K1", post character "." and piece "K1.20", the piece becomes
