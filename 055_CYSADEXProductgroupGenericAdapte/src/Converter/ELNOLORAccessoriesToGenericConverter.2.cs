@@ -105,7 +105,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter {
             convEvent = new ConversionEvent() {
                eventType = ConversionEventType.PositionNotConverted,
                id = item.Id,
-               title = ((ProductItem)item).Title,
+               title = item is ProductSubItem ? ((ProductSubItem)item).Title : ((ProductItem)item).Title,
                originalOrdercode = OrigOrderCode
             };
             if (!String.IsNullOrEmpty(proposedReplacement)) {
@@ -124,7 +124,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter {
                convEvent = new ConversionEvent() {
                   eventType = ConversionEventType.PositionOutdated,
                   id = item.Id,
-                  title = ((ProductItem)item).Title,
+                  title = item is ProductSubItem ? ((ProductSubItem)item).Title : ((ProductItem)item).Title,
                   originalOrdercode = OrigOrderCode,
                   convertedOrdercode = translatingService.Translate(proposedReplacement),
                   message = "confirm"
@@ -200,11 +200,11 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter {
 
                currentConverterHelper = converter;
 
-               break;
+               return result;
             }
          }
 
-         return GetTargetSerieId(sourceOrdercode);
+         throw new Exception("get target serie failed");
       }
 
       protected override Dictionary<SerieLegacy, string> TryGetSerieByAlias(string serieAlias) {
@@ -298,8 +298,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter {
                parentData.SynchronizeWithProject(null);
 
                service.DeleteItem(item.Id);
+            } else {
+               service.DeleteItem(item.Id);
             }
-            service.DeleteItem(item.Id);
          }
       }
    }
