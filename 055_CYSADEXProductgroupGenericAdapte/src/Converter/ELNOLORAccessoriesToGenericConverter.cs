@@ -119,7 +119,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             {
                 conversion.eventType = ConversionEventType.Confirm;
                 conversion.id = item.Id;
-                conversion.title = (item as ProductItem).Title;
+                conversion.title = (item as ProductItem)?.Title ?? (item as ProductSubItem)?.Title;
                 conversion.originalOrdercode = OrigOrderCode;
                 if (!string.IsNullOrEmpty(newOrderCodeString))
                 {
@@ -136,7 +136,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             {
                 conversion.eventType = ConversionEventType.ConfirmwarningElnolor;
                 conversion.id = item.Id;
-                conversion.title = (item as ProductItem).Title;
+                conversion.title = (item as ProductItem)?.Title ?? (item as ProductSubItem)?.Title;
                 conversion.originalOrdercode = OrigOrderCode;
                 conversion.convertedOrdercode = ts.Translate(newOrderCodeString);
                 conversion.message = "confirm";
@@ -220,13 +220,12 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             {
                 if (helper.TryGetSerieNameBySerie(sourceOrdercode, out targetSerie))
                 {
-                    this.GetSerieIdBySerie(targetSerie);
                     currentConverterHelper = helper;
-                    break;
+                    return this.GetSerieIdBySerie(targetSerie);
                 }
 
             }
-            return this.GetTargetSerieId(sourceOrdercode);
+            throw new Exception("get target serie failed");
         }
 
 
@@ -259,7 +258,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         // duplicated version.
                         var ocEntity = ocRepository.Where(ocCondition).SingleOrDefault();
 
-                        serieDict.Add(s, ocEntity.Version);
+                        if (ocEntity is not null)
+                        {
+                            serieDict.Add(s, ocEntity.Version);
+                        }
                     }
                     else
                     {
@@ -268,9 +270,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         CreaterelevantSerieDictionary(serieDict, s, ocRepository, ocCondition, marketarea);
                     }
                 }
-                catch (Exception)
+                catch (Exception ex)
                 {
-                    throw new Exception($"Duplicated Version of a serie alias {serieAlias}");
+                    throw new Exception($"Duplicated Version of a serie alias {serieAlias}", ex);
                 }
             }
 
@@ -336,7 +338,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             IProjectService projectService = IOCService.Current.GetInstance<IProjectService>();
 
             // Only items whose Id is in souvenirBag are removed. For a sub-item, the parent's data
-            // is first synchronised with null.
+            // is first synchronised with null, which clears its control panel, and stored again.
             if (souvenirBag.Contains(item.Id))
             {
                 if (item.GetType() == typeof(ProductSubItem))
@@ -344,10 +346,13 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     ProductSubItem productSubItem = (ProductSubItem)item;
                     IProductData dataById3 = projectService.GetDataById<IProductData>(productSubItem.Parent.Id);
                     dataById3.SynchronizeWithProject(null);
+                    projectService.AddOrUpdateProductdata(dataById3.Id, dataById3);
                     projectService.DeleteItem(item.Id);
                 }
-
-                projectService.DeleteItem(item.Id);
+                else
+                {
+                    projectService.DeleteItem(item.Id);
+                }
             }
         }
     }
