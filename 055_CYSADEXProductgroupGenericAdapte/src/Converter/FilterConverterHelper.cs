@@ -187,7 +187,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             {
                 targetSerie = "SIF-2014";
             }
-            else if (orderCode.Contains("TFC"))
+            else if (orderCode.StartsWith("TFC"))
             {
                 targetSerie = "TFC-2014";
             }
