@@ -486,20 +486,19 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
             CYSADEX.Core.SyntaxParser parser = new CYSADEX.Core.SyntaxParser();
 
-            // Without a target order code there is nothing to copy.
-            if (targetOC == null)
+            // Without a target or an old order code there is nothing to copy.
+            if (targetOC == null || oldOC == null)
             {
                 return;
             }
 
             foreach (IOrderCodePart part in oldOC.GetParts())
             {
-                // Both keys are reset for every option because the parser may overwrite them by
-                // ref.
-                partKey = part.Key;
-
                 foreach (IOrderCodeOption option in part.GetOptions())
                 {
+                    // Both keys are reset for every option because the parser may overwrite them by
+                    // ref.
+                    partKey = part.Key;
                     optionKey = option.Key;
 
                     var signKey = oldOC.GetPart(part.Key).GetOption(option.Key).CurrentSignature.SignaturKey;
