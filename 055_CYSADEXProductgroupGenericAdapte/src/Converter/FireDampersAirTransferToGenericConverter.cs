@@ -32,7 +32,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
         /// <summary>
         /// Strips the serie alias followed by the pre-character of part 01, option 01 from the
-        /// code. Replace removes every occurrence, not only the leading one. The code is returned
+        /// code. Only the leading occurrence is removed. The code is returned
         /// unchanged when no helper's alias matches.
         /// </summary>
         protected override string RemoveSerieNameFromOC(string sourceOrdercode, IOrderCode origOC)
@@ -45,7 +45,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 serieName = cH.GetSerieName(origOC);
                 if (sourceOrdercode.StartsWith(serieName + characterClass))
                 {
-                    sourceOrdercode = sourceOrdercode.Replace(serieName + characterClass, string.Empty);
+                    sourceOrdercode = sourceOrdercode.Substring((serieName + characterClass).Length);
                     break;
                 }
             }
