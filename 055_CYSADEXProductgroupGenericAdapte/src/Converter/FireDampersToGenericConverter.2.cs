@@ -138,6 +138,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             if (origOCObj != null)
             {
                 sb.Append(string.Format("{0}x", origOCObj.OrderCode.DisplaySerie));
+                orderCode = origOCObj.NewOrdercode as OrderCode;
 
                 if (!serieAlias.Equals("TAKE_ORIGINAL"))
                 {
@@ -230,13 +231,12 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
             // When the market area maps to another series, the last series found for the original
             // alias is also included.
-            if (localSerieAlias != serieAlias)
+            if (localSerieAlias != serieAlias && enumera1.Any())
             {
                 try
                 {
                     IOrderCodeRepository orderCodeRepository = ServiceLocator.Current.GetInstance<IOrderCodeRepository>();
-                    // Last() throws if nothing matched; that exception, like a duplicate from
-                    // SingleOrDefault, is reported as a duplicated version.
+                    // A duplicate from SingleOrDefault is reported as a duplicated version.
                     var secondAndCondition = new AndCondition(new EqualCondition(OrderCodeLegacy.Column.SerieID, enumera1.Last().SerieID),
                                                       new EqualCondition(OrderCodeLegacy.Column.Valid, true));
 
@@ -250,7 +250,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 }
                 catch (Exception ex)
                 {
-                    throw new Exception($"Duplicated Version of a serie alias {serieAlias}");
+                    throw new Exception($"Duplicated Version of a serie alias {serieAlias}", ex);
                 }
             }
 
