@@ -514,7 +514,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             }
             else if (orderCode.StartsWith("PL50"))
             {
-                if (orderCode.StartsWith("PL50-CS-1-CS") || orderCode.StartsWith("PL50-CS-2-CS") || orderCode.StartsWith("PL50-CS-3-CS") || orderCode.StartsWith("PL50-CS-4-CS"))
+                if (orderCode.StartsWith("PL50-1-CS") || orderCode.StartsWith("PL50-2-CS") || orderCode.StartsWith("PL50-3-CS") || orderCode.StartsWith("PL50-4-CS"))
                 {
                     targetSerie = "PL50-CS-2014";
                 }
@@ -1303,7 +1303,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 origSerie = "<2.12.0TDFGen";
             }
 
-            else if (sourceOrdercode.StartsWith("RFD-2014"))
+            else if (sourceOrdercode.StartsWith("RFD") && !sourceOrdercode.StartsWith("RFD-V"))
             {
                 origSerie = "<2.12.0RFDGen";
             }
@@ -1559,7 +1559,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 }
                 else if (sourceOrdercode.StartsWith("ZLW"))
                 {
-                    sourceOrdercode =  "ZLW-2014";
+                    origSerie =  "ZLW-2014";
                 }
                 else
                 {
