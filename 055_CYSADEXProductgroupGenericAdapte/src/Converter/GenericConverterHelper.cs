@@ -206,7 +206,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 targetSerie = "DD-2014";
 
             }
-            else if (orderCode.StartsWith("DG"))
+            else if (orderCode.StartsWith("DG") && !orderCode.StartsWith("DGW"))
             {
                 if (orderCode.StartsWith("DGL"))
                 {
