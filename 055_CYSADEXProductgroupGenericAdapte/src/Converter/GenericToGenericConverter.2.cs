@@ -90,13 +90,13 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         new CYSADEX.Data.DataConditions.Implementations.EqualCondition(OrderCodeLegacy.Column.Compatible, true));
                     
                     // Generic series (text starting with "<" and ending with "Gen") are taken
-                    // without a market-area check. If no compatible order code exists, version is
-                    // null and the next line throws; the catch rewraps that as a duplicate-version
-                    // error as well.
+                    // without a market-area check. If no compatible order code exists, the series
+                    // is skipped.
                     if (serieLegacy.SerieText.StartsWith("<") && serieLegacy.SerieText.EndsWith("Gen"))
                     {
                         var version = orderCodeRepo.Where(orderCodeWhereCondition).SingleOrDefault();
-                        result.Add(serieLegacy, version.Version);
+                        if (version != null)
+                            result.Add(serieLegacy, version.Version);
                     } else
                     {
                         // Any other series counts only if a non-test node description for the
@@ -136,8 +136,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             // The whole conversion runs only when the version stored in the saved position is
             // older than the running application version. Otherwise only the subposition
             // accessories are reapplied, in the else branch. If the saved document has no readable
-            // version, TryParse leaves currentVersion null.
-            if (currentVersion.CompareTo(version) < 0)
+            // version, TryParse leaves currentVersion null and the position is treated as older.
+            if (currentVersion == null || currentVersion.CompareTo(version) < 0)
             {
                 string origSerie = string.Empty;
                 int serieId = 0;
@@ -156,8 +156,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         // The Airtransfer aliases go through OCPresentation so the helper can find
                         // the series under its full name rather than the shortened one. TSD-RA
                         // also pins the series id, so GetTargetSerieId is skipped further down.
-                        // Any other alias leaves alias empty, and GetOrigSerie is then called with
-                        // an empty string.
+                        // Any other alias falls back to the item's order code.
                         switch (data.OrderCode.SerieAlias)
                         {
                             // Wenn eines dieser Serien-Alias mit dem aus der XML übereinstimmt => GenericConverterHelper.
@@ -171,6 +170,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             case "TSD-RA":
                                 alias = data.OrderCode.Serie;
                                 serieId = data.OrderCode.SerieId;
+                                break;
+                            default:
+                                alias = itemProdcut.OrderCode;
                                 break;
                         }
 
@@ -308,9 +310,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             }
                             else if (origSerie.StartsWith("<"))
                             {
-                                // The legacy order code is dereferenced inside this branch even
-                                // when only the second condition held.
-                                if (((AbstractProductData)legacyData)?.OrderCode != null || GetCompleteSourceOrderCode(itemProdcut.OrderCode, sourceXmlDocument) != null)
+                                // Without a legacy order code, the complete source order code is
+                                // used instead.
+                                var sourceOrderCodePresentation = ((AbstractProductData)legacyData)?.OrderCode?.CurrentPresentation ?? GetCompleteSourceOrderCode(itemProdcut.OrderCode, sourceXmlDocument);
+                                if (sourceOrderCodePresentation != null)
                                 {
                                     // Order of steps: rules are forced on the source first, the
                                     // target is then set to its converter presentations, and only
@@ -319,7 +322,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                     // rebuilt from scratch.
                                     ForceRules(_origOrderCode);
                                     AdaptOrderCode(targetBusiness, itemsToUpdate);
-                                    bool conversionIsSuccessfull = UpdateTargetOrdercode(((AbstractProductData)legacyData).OrderCode.CurrentPresentation, sourceXmlDocument, (Core.Model.OC.OrderCode)targetBusiness.Ordercode, out infoText);
+                                    bool conversionIsSuccessfull = UpdateTargetOrdercode(sourceOrderCodePresentation, sourceXmlDocument, (Core.Model.OC.OrderCode)targetBusiness.Ordercode, out infoText);
                                     SetOperatingValuesELAB(targetBusiness.Ordercode, _origOrderCode, true);
                                     // When the replay fails, the position is reported as removed
                                     // and the method returns before any data is written back.
@@ -375,7 +378,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             // The strategy-change note is raised only when the data actually
                             // changed and the series alias stayed the same. When the alias
                             // changed, the order-code change event below already tells the user.
-                            if (hasChanged && ((AbstractProductData)legacyData).OrderCode.SerieAlias == targetBusiness.Ordercode.SerieAlias)
+                            if (hasChanged && ((AbstractProductData)legacyData).OrderCode?.SerieAlias == targetBusiness.Ordercode.SerieAlias)
                             {
                                 souvenirBag.Add(new AbstractProjectItemConverter.ConversionEvent
                                 {
@@ -635,9 +638,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     var signatureOld = oldOC.GetPart(orderCodePart.Key).GetOption(orderCodeOption.Key).CurrentSignature;
                     var signatureOldKey = signatureOld?.SignaturKey;
 
-                    // signatureOldKey is null when the old option has no current signature, and
-                    // Equals on it would then throw.
-                    if (targetOption.GetSignature(signatureOldKey)?.State == AccessStateSignature.normal || signatureOldKey.Equals("DYNAMIC"))
+                    // signatureOldKey is null when the old option has no current signature; such
+                    // an option is not copied.
+                    if (signatureOld != null && (targetOption.GetSignature(signatureOldKey)?.State == AccessStateSignature.normal || signatureOldKey == "DYNAMIC"))
                     {
                         if (signatureOld.SignaturKey == "DYNAMIC")
                         {
@@ -890,7 +893,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
                             // Throws unless exactly one accessory in the group starts with the
                             // built code, which aborts the treatment.
-                            silencerGroup.Accessories.Single(a => a.Ordercode != null && a.Ordercode.OrderCodeAsString.StartsWith(accessoryOrderCode.CurrentPresentation));
+                            var matchedAccessory = silencerGroup.Accessories.Single(a => a.Ordercode != null && a.Ordercode.OrderCodeAsString.StartsWith(accessoryOrderCode.CurrentPresentation));
+                            silencerPart1 = matchedAccessory.Name;
+                            selectedAccessory.Ordercode = matchedAccessory.Ordercode.OrderCodeAsString;
                         }
                         else
                         {
@@ -939,7 +944,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             .Where(x => x.Value.Contains("Depth"))
                             .Elements()
                             .Where(y => y.Name.LocalName == "_Presentation")
-                            .FirstOrDefault().Value;
+                            .FirstOrDefault()?.Value;
 
                         var signatureFilterLength = target.Business.Ordercode.GetPart("01").GetOption("06");
 
