@@ -109,7 +109,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     {
                         // SingleOrDefault throws when a serie has more than one valid order code.
                         var serAlias = (OrderCodeLegacy)ocRepo.Where(whereOCCondition).SingleOrDefault();
-                        dictSerieSerieVersion.Add(serieItem, serAlias.Version);
+                        if (serAlias is not null)
+                        {
+                            dictSerieSerieVersion.Add(serieItem, serAlias.Version);
+                        }
                     }
                     else
                     {
@@ -160,7 +163,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             // This comparison picks the whole path. Files older than the running program are
             // converted; others only get the subposition treatment in the else branch.
             Version.TryParse(GetOcVersion(sourceXmlDocument), out var origVersion);
-            if (origVersion.CompareTo(result) < 0)
+            if (origVersion is null || origVersion.CompareTo(result) < 0)
             {
                 var origSerie = string.Empty;
                 var updatedSerieId = 0;
@@ -1073,10 +1076,11 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     }
                     else if (accessoryGroupFilter.Key != Guid.Empty && accessoryGroupIdForConversion.Contains(accessoryGroupFilter.Key))
                     {
-                        // The out flag is overwritten for each group, so the last group decides.
+                        // The flag is set when any group reports a change.
                         foreach (var accessoryGroup in definitions)
                         {
-                            CreateAndSetConvertedSubposition(target, sourceData, accessoryGroup, selectedAccessory, accessorySelectionDataElement, origVersion, out accessoryHasBeenChanged);
+                            CreateAndSetConvertedSubposition(target, sourceData, accessoryGroup, selectedAccessory, accessorySelectionDataElement, origVersion, out var groupHasBeenChanged);
+                            accessoryHasBeenChanged |= groupHasBeenChanged;
                         }
                     }
 
@@ -1249,7 +1253,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             }
             else
             {
-                if (origOC != accessorySelectionData?.Ordercode)
+                if (origOC != (accessorySelectionData?.Ordercode ?? string.Empty))
                 {
                     accessoryHasBeenChanged = true;
                 }
