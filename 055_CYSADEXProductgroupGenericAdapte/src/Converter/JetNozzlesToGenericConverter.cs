@@ -54,7 +54,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 string strDeltaTheat = string.Empty;
 
                 // Check for product version
-                string strProductVersion = ((XElement)sourceXmlDocument.FirstNode).Name.LocalName;
+                string strProductVersion = sourceXmlDocument.Root.Name.LocalName;
                 // The root element name identifies the source format, and the two formats use
                 // different element names. For any other root name the names stay empty and no
                 // strategy is set.
