@@ -624,7 +624,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 if (ocSubElement != null)
                 {
                     XElement serieSubElement = GetSubElementByName(ocSubElement, "_Serie");
-                    if (serieSubElement.Value == string.Empty)
+                    if (serieSubElement != null && serieSubElement.Value == string.Empty)
                     {
                         // An empty _Serie holds only a reference. The referenced element is found
                         // by an "Id" first attribute with the same value and receives the serie.
@@ -635,7 +635,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             .FirstOrDefault();
                         ((XElement)referencedNode).SetValue(origSerie);
                     }
-                    else if (!origSerie.Equals("TAKE_ORIGINAL"))
+                    else if (serieSubElement != null && !origSerie.Equals("TAKE_ORIGINAL"))
                     {
                         serieSubElement.SetValue(origSerie);
                     }
@@ -871,7 +871,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
                             }
                         }
-                        else if (!miuwm.Contains(_origOrderCode.SerieAlias) && target.OrderCode.GetPart("05")?.GetOption("01").CurrentSignature.SignaturKey == "F")
+                        else if (!miuwm.Contains(_origOrderCode.SerieAlias, StringComparer.OrdinalIgnoreCase) && target.OrderCode.GetPart("05")?.GetOption("01").CurrentSignature.SignaturKey == "F")
                         {
                             divertedMapping = true;
                             double volumeFlowMapping = Math.Round((GetVolumeFlowFactor((Double.Parse(target.OrderCode.GetPart("08").GetOption("09").CurrentPresentation)), displayUnitVolumeFlow)).Value, 0);
@@ -1176,7 +1176,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             }
 
                             var optionTarget = targetOrdercode.GetPart(partKey2Convert).GetOption(optionKey2Convert);
-                            if (optionTarget.CurrentSignature.SignaturKey == "DYNAMIC" || oCPresentation.Contains("DYNAMIC"))
+                            if (optionTarget != null && (optionTarget.CurrentSignature.SignaturKey == "DYNAMIC" || oCPresentation.Contains("DYNAMIC")))
                             {
                                 oCPresentation = oCPresentation.Replace("DYNAMIC", "");
                                 optionTarget.SetCurrentSignatureValue(oCPresentation, true);
