@@ -378,7 +378,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             mainSilencerOption = ((OrderCode)oldData.Code.OriginalOrderCode).GetPart("05").GetOptions().Where(x => x.Index > 0 && x.CurrentSignature.Presentation == setDeviceFunction[1]).SingleOrDefault();
                             break;
                     }
-                    mainDevValueSign = mainSilencerOption.CurrentSignature.SignaturKey;
+                    mainDevValueSign = mainSilencerOption?.CurrentSignature.SignaturKey ?? string.Empty;
                     // When the value is NaN, the fallbacks are 1 for the minimum and 9999999 for
                     // the maximum. Otherwise the value is scaled by 3.6, so 100 becomes 360.
                     minVolume = oldData.VolumeFlowMin.Equals(double.NaN) ? 1 : oldData.VolumeFlowMin * 3.6;
@@ -400,12 +400,12 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             {
                                 var rangeV1 = part.GetOption("01").Range;
                                 var rangeV2 = part.GetOption("02").Range;
-                                // This evaluates to max(Range.Min, minVolume) and never lowers the
-                                // value. With a range of 50..500, 20 gives 50 and 600 stays 600.
-                                var val1 = Math.Max(Math.Max(rangeV1.Min, minVolume), Math.Min(rangeV1.Max, minVolume));
-                                // This evaluates to min(Range.Max, maxVolume) and never raises the
-                                // value. With a range of 50..500, 900 gives 500 and 20 stays 20.
-                                var val2 = Math.Min(Math.Max(rangeV2.Min, maxVolume), Math.Min(rangeV2.Max, maxVolume));
+                                // This holds minVolume within the range. With a range of 50..500,
+                                // 20 gives 50 and 600 gives 500.
+                                var val1 = Math.Min(Math.Max(rangeV1.Min, minVolume), rangeV1.Max);
+                                // This holds maxVolume within the range. With a range of 50..500,
+                                // 900 gives 500 and 20 gives 50.
+                                var val2 = Math.Min(Math.Max(rangeV2.Min, maxVolume), rangeV2.Max);
                                 part.GetOption("01").SetCurrentSignatureValue(val1, true);
                                 part.GetOption("02").SetCurrentSignatureValue(val2, true);
                                 opValDic.Add("Vmin", val1);
@@ -417,8 +417,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             {
                                 var rangeV1D2P = part.GetOption("19").Range;
                                 var rangeV2D2P = part.GetOption("20").Range;
-                                var val1D2P = Math.Max(Math.Max(rangeV1D2P.Min, minVolume), Math.Min(rangeV1D2P.Max, minVolume));
-                                var val2D2P = Math.Min(Math.Max(rangeV2D2P.Min, maxVolume), Math.Min(rangeV2D2P.Max, maxVolume));
+                                var val1D2P = Math.Min(Math.Max(rangeV1D2P.Min, minVolume), rangeV1D2P.Max);
+                                var val2D2P = Math.Min(Math.Max(rangeV2D2P.Min, maxVolume), rangeV2D2P.Max);
                                 part.GetOption("19").SetCurrentSignatureValue(val1D2P, true);
                                 part.GetOption("20").SetCurrentSignatureValue(val2D2P, true);
                                 opValDic.Add("V1", val1D2P);
@@ -430,13 +430,13 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             {
                                 var rangeV1D3P = part.GetOption("19").Range;
                                 var rangeV2D3P = part.GetOption("21").Range;
-                                var val1D3P = Math.Max(Math.Max(rangeV1D3P.Min, minVolume), Math.Min(rangeV1D3P.Max, minVolume));
-                                var val2D3P = Math.Min(Math.Max(rangeV2D3P.Min, maxVolume), Math.Min(rangeV2D3P.Max, maxVolume));
+                                var val1D3P = Math.Min(Math.Max(rangeV1D3P.Min, minVolume), rangeV1D3P.Max);
+                                var val2D3P = Math.Min(Math.Max(rangeV2D3P.Min, maxVolume), rangeV2D3P.Max);
                                 // The dictionary values are computed separately from what is
                                 // written into options 19 to 21. Those options take their own
                                 // current presentation, limited by minVolume, maxMapping or
                                 // maxVolume. double.Parse uses the current culture.
-                                maxMapping = oldData.VolumeFlow2.Equals(double.NaN) ? 1 : oldData.VolumeFlow2 * 3.6;
+                                maxMapping = oldData.VolumeFlow2.Equals(double.NaN) ? double.Parse(part.GetOption("20").CurrentPresentation) : oldData.VolumeFlow2 * 3.6;
                                 part.GetOption("19").SetCurrentSignatureValue(Math.Max(minVolume, double.Parse(part.GetOption("19").CurrentPresentation)), true);
                                 part.GetOption("20").SetCurrentSignatureValue(Math.Min(maxMapping, double.Parse(part.GetOption("20").CurrentPresentation)), true);
                                 part.GetOption("21").SetCurrentSignatureValue(Math.Min(maxVolume, double.Parse(part.GetOption("21").CurrentPresentation)), true);
@@ -449,9 +449,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         case "FH-F":
                             {
                                 var rangeV = part.GetOption("09").Range;
-                                // For constant flow, only option 09 is set, to max(Range.Min,
-                                // maxVolume).
-                                var valF = Math.Max(Math.Max(rangeV.Min, maxVolume), Math.Min(rangeV.Max, maxVolume));
+                                // For constant flow, only option 09 is set, to maxVolume held
+                                // within its range.
+                                var valF = Math.Min(Math.Max(rangeV.Min, maxVolume), rangeV.Max);
                                 part.GetOption("09").SetCurrentSignatureValue(valF, true);
                                 opValDic.Add("Vconst", valF);
                             }
@@ -724,7 +724,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                 if (string.IsNullOrEmpty(p))
                                 {
                                     //Hack for enhanced Default the vendor has testet
-                                    p = alienOrderCode.GetPart(targetPartKey)?.GetOption(targetOptionKey)?.GetSignatures().Where(x => x.Presentation.Equals(string.Empty)).FirstOrDefault().SignaturKey;
+                                    p = alienOrderCode.GetPart(targetPartKey)?.GetOption(targetOptionKey)?.GetSignatures().Where(x => x.Presentation.Equals(string.Empty)).FirstOrDefault()?.SignaturKey;
                                     if (string.IsNullOrEmpty(p))
                                     {
                                         p = "DONOTHING";
@@ -883,7 +883,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     {
                         string unit = targetProperties[Guid.Parse("BA195867-7CCC-4932-0002-000000000001")].DisplayUnit;
                         string[] convSeriesEN = { "EN", "RN", "RN-Ex" };
-                        string[] convSeriesTVMToVMR = { "TVM", "TVR-Ex", "En-Ex", "VFC", "VMR" };
+                        string[] convSeriesTVMToVMR = { "TVM", "TVR-Ex", "EN-Ex", "VFC", "VMR" };
                         bool handOverMappingValue = false;
                         // EN/RN/RN-Ex without part 04, or with "None"/"00H", take the volume flow
                         // from option 03 of freshly loaded old data. A failure here is ignored
@@ -1257,7 +1257,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 catch (Exception exc)
                 {
                     res = false;
-                    base.UpdateTargetOrdercode(sourceOrdercode, sourceXmlDocument, targetOrdercode, out infoText);
+                    res = base.UpdateTargetOrdercode(sourceOrdercode, sourceXmlDocument, targetOrdercode, out infoText);
                 }
             }
             else
