@@ -150,12 +150,12 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 							{
 								parser.ParseTargetPartAndOption(gConvPar, targetOrdercode, ref part, ref option);
 							}
-							IOrderCodeOption targetOption = targetOrdercode.GetPart(part).GetOption(option);
+							IOrderCodeOption targetOption = targetOrdercode.GetPart(part)?.GetOption(option);
 							// A dynamic value is applied directly when the target option has a
 							// range and either side is marked DYNAMIC; a "DYNAMICRAL" signature
 							// qualifies even without a range, because RAL values skip the range
 							// check below.
-							if (targetOption.Range != null && ((targetOption?.CurrentSignature.SignaturKey == "DYNAMIC") || signature.Contains("DYNAMIC")) || signature.Contains("DYNAMICRAL"))
+							if (targetOption != null && (targetOption.Range != null && ((targetOption?.CurrentSignature.SignaturKey == "DYNAMIC") || signature.Contains("DYNAMIC")) || signature.Contains("DYNAMICRAL")))
 							{
 								signature = signature.Replace("DYNAMIC", "");
 								double? targMin = targetOption.Range?.Min;
@@ -495,7 +495,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 					{
 						// if it is an old converter defined ok
 						OrderCodeLegacy oc = ordercodeRep.Where(cond2).SingleOrDefault();
-						serieDict.Add(s, oc.Version);
+						if (oc != null)
+						{
+							serieDict.Add(s, oc.Version);
+						}
 					}
 					else
 					{
