@@ -434,7 +434,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
             // Removes the serie prefix from the order code. For example, "QL-WF-100/A" becomes
             // "100/A".
-            sourceOrdercode = sourceOrdercode.Replace(serieAdd, string.Empty);
+            if (!string.IsNullOrEmpty(serieAdd))
+                sourceOrdercode = sourceOrdercode.Replace(serieAdd, string.Empty);
 
             return sourceOrdercode;
 
