@@ -190,7 +190,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data.ERP
             {
                 string[] parts = Symbol.Split('\\');
                 Symbol = parts[0] + parts[1];
-                if (parts.GetUpperBound(0) == 2)
+                if (parts.GetUpperBound(0) >= 2)
                 {
                     Symbol += parts[2];
                 }
