@@ -47,7 +47,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data.ERP
                     break;
                 case "SM":
                 case "SX":
-                    result = $"KO{serieName.Substring(1, 2)}A200";
+                    result = $"KO{serieName.Substring(1)}A200";
                     break;
                 case "RSA":
                 case "RKA":
@@ -55,7 +55,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data.ERP
                     result = $"KOM{serieName.Substring(1, 1)}A200";
                     break;
                 case "SR":
-                    result = $"KOM{serieName.Substring(2, 1)}A200";
+                    result = $"KOM{serieName.Substring(2)}A200";
                     break;
                 case "CA":
                 case "CB":
