@@ -109,8 +109,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             // Selections are captured before the accessory data is rebuilt, keyed by group Index.
             // Groups at index 0 and accessories from the GENERIC_ADAPTER plug-in are not carried
             // over.
-            var selectedIdnAndOrdercode = _accessoryData.Groups.Where(acd => acd.SelectedIndex > 0 && acd.SelectedAccessory.Ordercode.PlugInName != "GENERIC_ADAPTER");
-            foreach (var acsGroup in selectedIdnAndOrdercode)
+            var selectedIdnAndOrdercode = _accessoryData?.Groups.Where(acd => acd.SelectedIndex > 0 && acd.SelectedAccessory.Ordercode.PlugInName != "GENERIC_ADAPTER");
+            foreach (var acsGroup in selectedIdnAndOrdercode ?? [])
             {
                 selectedIdnAndOrdercodeDict.Add(acsGroup.Index, new Tuple<int, string>(acsGroup.SelectedIndex, acsGroup.SelectedAccessory.Ordercode.OrderCodeAsString));
             }
@@ -125,6 +125,11 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                 var messageService = CommonServiceLocator.ServiceLocator.Current.GetInstance<CYSADEX.Core.INotificationService>();
                 messageService.Publish(new CYSADEX.Core.DataChangedMessage(this));
                 IsDirty = true;
+            }
+
+            if (_accessoryData == null)
+            {
+                return;
             }
 
             if (_accessoryData != null)
@@ -161,7 +166,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
         private void _Business_StrategyChanged(object sender, ProductStrategyChangedEventArgs e)
         {
             Guid syncGroupId = Guid.Parse("afe1195f-d19e-4c19-baba-3d2e57ff9e60");
-            var syncGroup = _accessoryData.Groups.SingleOrDefault(g => g.GroupId == syncGroupId);
+            var syncGroup = _accessoryData?.Groups.SingleOrDefault(g => g.GroupId == syncGroupId);
             if (syncGroup != null)
             {
                 Guid idTorqueModifier = Guid.Parse("ab9169ee-2b44-44d9-81aa-82d6a750456b");
@@ -176,6 +181,11 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             var messageService = CommonServiceLocator.ServiceLocator.Current.GetInstance<CYSADEX.Core.INotificationService>();
             messageService.Publish(new CYSADEX.Core.DataChangedMessage(this));
             IsDirty = true;
+
+            if (_accessoryData == null)
+            {
+                return;
+            }
 
             if (_accessoryData != null)
             {
@@ -203,7 +213,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             UpdateQuantity();
 
             Guid syncGroupId = Guid.Parse("afe1195f-d19e-4c19-baba-3d2e57ff9e60");
-            var syncGroup = _accessoryData.Groups.SingleOrDefault(g => g.GroupId == syncGroupId);
+            var syncGroup = _accessoryData?.Groups.SingleOrDefault(g => g.GroupId == syncGroupId);
             if (syncGroup != null)
             {
                 Guid idTorqueModifier = Guid.Parse("ab9169ee-2b44-44d9-81aa-82d6a750456b");
@@ -214,7 +224,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             }
 
             //Befeuern bestimmter Ordercodeänderungen die Accessory ändern (z.B., LAB-Control-Ausführung)
-            foreach (var entry in _accessories.Values)
+            foreach (var entry in _accessories?.Values ?? [])
             {
                 // First throws if a sub-product's definition is gone from _accessoryGroups.
                 var accessoryDefinition = _accessoryGroups[entry.AccessoryGroupId].Accessories.First(a => a.Id == entry.AccessoryId);
@@ -248,6 +258,11 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
 
         private void _Business_AccessoryChanged(object sender, EventArgs e)
         {
+            if (_accessoryData == null)
+            {
+                return;
+            }
+
             // The flag stops the SelectedIndex writes below from being sent back to Business as
             // new selections.
             _ignoreAccessoryChanges = true;
