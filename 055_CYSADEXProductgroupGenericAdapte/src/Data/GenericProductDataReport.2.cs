@@ -309,13 +309,15 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
         /// </summary>
         public string ConvertToRTF(string text)
         {
-            System.Windows.Forms.RichTextBox rtb = new System.Windows.Forms.RichTextBox
+            using (var rtbFont = new System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular))
+            using (System.Windows.Forms.RichTextBox rtb = new System.Windows.Forms.RichTextBox
             {
                 Text = text,
-                Font = new System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular)
-            };
-
-            return rtb.Rtf.Replace("\\\\", "\\");
+                Font = rtbFont
+            })
+            {
+                return rtb.Rtf.Replace("\\\\", "\\");
+            }
         }
 
         protected override DataTable CreateDataTableFirst(ListLabel LL, bool WizardDataAvailable)
@@ -414,6 +416,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             }
             // Includes the header row. The layout multiplies this by 5.2 to get the table height.
             _RowNumber = dt.Rows.Count;
+            font.Dispose();
             return dt;
         }
 
@@ -446,7 +449,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
         }
         private double EvaluateStringWidth(string inpString, System.Drawing.Font font)
         {
-            var width = System.Windows.Forms.TextRenderer.MeasureText(inpString, new System.Drawing.Font(font.Name, font.Size)).Width;
+            var width = System.Windows.Forms.TextRenderer.MeasureText(inpString, font).Width;
             return width;
         }
         /// <summary>
@@ -711,7 +714,11 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             // A result counts twice when its value text is longer than 20 characters or its name
             // text is longer than 40, because it is expected to wrap.
             var extraLongResultNameItemNo = outputResultTech.Count(p => (string.Format("{0} {1}", p.DisplayValue, p.DisplayUnit).Length > 20) || string.Format("{0} {1}", _TranslationService.Translate(p.Name), p.Symbol).Length > 40);
-            var resultsHeadCount = ((double)outputResultTech.Count + extraLongResultNameItemNo) * 0.95;
+            var setHeadingRows = (_Data.OrderCode.SerieId == 1427 || _Data.OrderCode.SerieId == 1428 ||
+                    _Data.OrderCode.SerieId == 1429 || _Data.OrderCode.SerieId == 1430 ||
+                    _Data.OrderCode.SerieId == 1431 || _Data.OrderCode.SerieId == 1432)
+                ? 2 * _Data.Business.TechnicalPropertySetsOutput.Count() : 0;
+            var resultsHeadCount = ((double)outputResultTech.Count + extraLongResultNameItemNo + setHeadingRows) * 0.95;
 
             LL.Variables.Add("ResultFirstTable.Show", true);
             LL.Variables.Add("ResultFirstTable.ShowGrid", false);
@@ -797,6 +804,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             LL.Variables.Add("DataTableGeneric.Header", genericTableAvailable ? acousticHeaderStr : string.Empty);
             var font = new System.Drawing.Font("Arial", 8);
             double currentDataHeadWidth = EvaluateStringWidth(acousticHeaderStr, font);
+            font.Dispose();
             LL.Variables.Add("DataTableGeneric.HeaderWidth", currentDataHeadWidth / 3.5);
 
             LL.Variables.Add("DataTableGeneric.NameWidth", 10);
