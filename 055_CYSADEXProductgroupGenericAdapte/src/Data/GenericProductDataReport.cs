@@ -384,7 +384,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
 
                     dataRow["Parameter"] = ConvertToRTF(parameterValue);
                     
-                    var requiredKey = property.Values?.FirstOrDefault(x => x.Key == double.Parse(property.DisplayValue)).Value;
+                    var requiredKey = double.TryParse(property.DisplayValue, out double displayValueKey) ? property.Values?.FirstOrDefault(x => x.Key == displayValueKey).Value : null;
                     var displayValue = string.IsNullOrEmpty(requiredKey) ? property.DisplayValue : this._TranslationService.Translate(requiredKey);
                     // Values longer than 15 characters go into the parameter column as "name:
                     // value". This merged text is not passed through ConvertToRTF, and the value
@@ -416,12 +416,15 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
         }
         public string ConvertToRTF(string text)
         {
-            RichTextBox t = new RichTextBox
+            using (System.Drawing.Font rtfFont = new System.Drawing.Font("Arial", 8f))
+            using (RichTextBox t = new RichTextBox
             {
                 Text = text,
-                Font = new System.Drawing.Font("Arial", 8f)
-            };
-            return t.Rtf.Replace("\\\\", "\\");
+                Font = rtfFont
+            })
+            {
+                return t.Rtf.Replace("\\\\", "\\");
+            }
         }
 
         protected override DataTable CreateDataTableFirst(ListLabel LL, bool WizardDataAvailable)
@@ -571,7 +574,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
         {
             // TextRenderer measures in pixels; callers divide by 3.5 or 3.65 to convert to report
             // units.
-            return TextRenderer.MeasureText(inpString, new System.Drawing.Font(font.Name, (float)font.Size)).Width;
+            using (System.Drawing.Font measureFont = new System.Drawing.Font(font.Name, (float)font.Size))
+            {
+                return TextRenderer.MeasureText(inpString, measureFont).Width;
+            }
         }
 
         /// <summary>
