@@ -461,10 +461,13 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
                         var data1 = ((GenericProductData) productData).Business.Data;
 
                         var tech1 = data1?.TechnicalPropertySets.SingleOrDefault(p => p.TechnicalPropertySetId == GeneralPropertySet_ID);
-                        tech1.Properties.SingleOrDefault(p => p.TechnicalPropertyId == LwA_0degID).ValueMax = double.NaN;
+                        if (tech1 != null)
+                        {
+                            tech1.Properties.SingleOrDefault(p => p.TechnicalPropertyId == LwA_0degID).ValueMax = double.NaN;
 
-                        var deltaPtID = Guid.Parse("2d99b5ea-09b1-4a6c-9086-50426ffee6cf");
-                        tech1.Properties.SingleOrDefault(p => p.TechnicalPropertyId == deltaPtID).ValueMax = double.NaN;
+                            var deltaPtID = Guid.Parse("2d99b5ea-09b1-4a6c-9086-50426ffee6cf");
+                            tech1.Properties.SingleOrDefault(p => p.TechnicalPropertyId == deltaPtID).ValueMax = double.NaN;
+                        }
                     }
 
                     // These series spread the cleared properties over three different property
