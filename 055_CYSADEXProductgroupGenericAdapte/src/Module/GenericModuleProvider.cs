@@ -208,9 +208,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
                 product.Ordercode.ApplyInitRules();
             }
 
-            // Extra infos are copied only when the product order code has no info titled Unit, so
-            // existing unit infos are not added twice.
-            if (product.Ordercode.GetAdditionalInfos().Where(ai => ai.Title == "Unit").ToList().Count == 0)
+            // Extra infos are copied only when the product order code is not the original order code
+            // and has no info titled Unit, so existing infos are not added twice.
+            if (!ReferenceEquals(product.Ordercode, orderCode) && product.Ordercode.GetAdditionalInfos().Where(ai => ai.Title == "Unit").ToList().Count == 0)
             {
                 // The cast throws InvalidCastException if the original order code is not the
                 // concrete OrderCode type.
