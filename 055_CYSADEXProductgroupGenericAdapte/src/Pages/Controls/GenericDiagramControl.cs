@@ -199,16 +199,21 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages.Controls
             {
                 // A clone is exported at a fixed 480 x 330 size, so the visible chart keeps its
                 // size and layout.
-                var diagramForPdfChartTemp = diagramChart.Clone() as ChartControl;
-                diagramForPdfChartTemp.Name = "Clone";
-                diagramForPdfChartTemp.Size = new Size((int) Math.Round(480d), (int) Math.Round(330d));
-                diagramForPdfChartTemp.Refresh();
-
-                using (var temp = new MemoryStream())
+                using (var diagramForPdfChartTemp = diagramChart.Clone() as ChartControl)
                 {
-                    diagramForPdfChartTemp.ExportToImage(temp, format);
-                    // The image is read from the stream before the stream is disposed.
-                    diagramForPdf = Image.FromStream(temp);
+                    diagramForPdfChartTemp.Name = "Clone";
+                    diagramForPdfChartTemp.Size = new Size((int) Math.Round(480d), (int) Math.Round(330d));
+                    diagramForPdfChartTemp.Refresh();
+
+                    using (var temp = new MemoryStream())
+                    {
+                        diagramForPdfChartTemp.ExportToImage(temp, format);
+                        // The image is copied out of the stream so it stays usable after the stream is disposed.
+                        using (var streamImage = Image.FromStream(temp))
+                        {
+                            diagramForPdf = new Bitmap(streamImage);
+                        }
+                    }
                 }
             }
             catch (Exception)
