@@ -65,6 +65,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages.Controls
         /// </summary>
         private void SetViewModel()
         {
+            var oldViewModel = _viewModel;
             if (_viewModel != null)
             {
                 _viewModel.Calculated -= _viewModel_Calculated;
@@ -72,6 +73,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages.Controls
             _viewModel = new AcousticResultListViewModel(_business, CAPTION);
             _viewModel.Calculated += _viewModel_Calculated;
             GenericOutputAcousticAcousticResultListView.SetViewModel(_viewModel);
+            oldViewModel?.Dispose();
         }
         private void _viewModel_Calculated(object sender, EventArgs e)
         {
