@@ -165,7 +165,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages.Controls
             // panel is laid out once.
             this.SuspendLayout();
             ClearLayoutControl();
-            // Last is assigned only on the first pass, so from the second group on the Move branch
+            // Last holds the previous group, so from the second group on the Move branch
             // runs.
             DevExpress.XtraLayout.LayoutControlGroup last = null;
             foreach (var vm in _viewModels)
@@ -213,9 +213,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages.Controls
                 item2.Move(item2, InsertType.Top);
                 this.layoutControl1.Root.Add(itemControlMaster);
                 if (last != null)
-                    itemControlMaster.Move(itemControlMaster, InsertType.Bottom);
-                else
-                    last = itemControlMaster;
+                    itemControlMaster.Move(last, InsertType.Bottom);
+                last = itemControlMaster;
             }
             this.ResumeLayout();
         }
