@@ -296,8 +296,11 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
                 //------------------------------------------------------------------------------------------
                 // Event unregistrieren
                 //------------------------------------------------------------------------------------------
-                ProductDataGeneric.Business.PropertyChanged -= Business_PropertyChanged;
-                ProductDataGeneric.Business.InputChanged -= Business_InputChanged;
+                if (base.ProductData != null)
+                {
+                    ProductDataGeneric.Business.PropertyChanged -= Business_PropertyChanged;
+                    ProductDataGeneric.Business.InputChanged -= Business_InputChanged;
+                }
 
                 if (ControlInput != null)
                 {
