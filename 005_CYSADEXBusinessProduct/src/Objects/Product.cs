@@ -204,7 +204,7 @@ namespace CYSADEX.Business.Product.Objects
                     var accDef = accDefs[entry.Key].Accessories
                     .SingleOrDefault(d => entry.Value.SerieId == d.ChildSeriesId &&
                     entry.Value.QuantityFactor == d.GetQuantityFactor((IProduct)this) &&
-                    d.Conditon((IProduct)this));
+                    (d.Conditon == null || d.Conditon((IProduct)this)));
 
                     if (accDef != null)
                     {
