@@ -392,7 +392,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                         {
                             CurrentItem.ListFilterData = oldFilter;
                             this._currentFilter.LoadData(CurrentItem.ListFilterData);
-                            UpdateList();
+                            UpdateList(true);
                         }
                     }
                 }
