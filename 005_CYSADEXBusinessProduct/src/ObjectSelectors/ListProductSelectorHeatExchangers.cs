@@ -302,7 +302,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         {
             // Same reset-and-widen rule as the water flow rate range. Example: (3, 9) then (4, 12)
             // gives 3–12.
-            if (double.NaN.Equals(inputValueMinThermalOutputHeating) || inputValueMinThermalOutputHeating == 0)
+            if (double.NaN.Equals(inputValueMinThermalOutputHeating) || (inputValueMinThermalOutputHeating == 0 && inputValueMaxThermalOutputHeating == 0))
             {
                 inputValueMinThermalOutputHeating = double.MaxValue;
                 inputValueMaxThermalOutputHeating = 0;
