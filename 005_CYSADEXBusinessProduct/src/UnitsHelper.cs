@@ -263,6 +263,11 @@ namespace CYSADEX.Business.Product
                         case "l/h":
                             ConvertTechnicalPropertyByString(property, "l/h", "gpm");
                             return;
+                        case "in wg":
+                        case "ft wg":
+                        case "BTU/h":
+                        case "gpm":
+                            return;
                     }
                 }
                 else
