@@ -665,6 +665,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                                 Log.Error(ex);
                             }
                             // In this path a failing variant aborts the whole build after logging.
+                            _productList = null;
                             throw;
                         }
                     }

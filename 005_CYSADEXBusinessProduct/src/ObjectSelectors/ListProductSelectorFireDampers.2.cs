@@ -669,6 +669,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                         if (Log.IsErrorEnabled) Log.Error(e);
                         // Unlike the branch above, one failing combination is logged and then ends
                         // the whole build.
+                        _productList = null;
                         throw;
                     }
                 }

@@ -541,6 +541,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
           catch (Exception ex)
           {
             CYSADEX.Business.Product.ObjectSelectors.ListProductSelectorFireDampers.Log.Error(ex);
+            this._productList = (List<IProduct>) null;
             throw;
           }
         }

@@ -881,6 +881,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                             if (Log.IsErrorEnabled) Log.Error(e);
                             // In the column-set path the exception is rethrown, so one failing
                             // variant aborts the whole list.
+                            _productList = null;
                             throw;
                         }
                     }

@@ -1208,6 +1208,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                         {
                             Log.Error(ex);
                         }
+                        this._productList = null;
                         throw;
                     }
                 }
