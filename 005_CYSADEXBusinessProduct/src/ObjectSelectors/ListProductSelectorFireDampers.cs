@@ -575,15 +575,15 @@ namespace CYSADEX.Business.Product.ObjectSelectors
     /// <summary>
     /// Only column sets with more than one entry take part. Each uses its first
     /// TechnicalPropertyKey as the calculated value and its first InputFilterPropertyKey as the
-    /// input. When the input is NaN or 0, the unfiltered list is returned at once. Otherwise a
-    /// product is kept when its value lies in [input, input × 1.2], compared at 3 digits; for
-    /// example, an input of 1000 gives 1000 to 1200. Each matching set overwrites the result of the
-    /// previous one.
+    /// input. When the input is NaN or 0, the set is skipped. Otherwise a product is kept when its
+    /// value lies in [input, input × 1.2], compared at 3 digits; for example, an input of 1000
+    /// gives 1000 to 1200. Each set filters the result of the previous ones.
     /// </summary>
     private List<IProduct> GenericFilter(List<IProduct> unfilteredList)
     {
       List<TechnicalPropertyColumnSet> list = this._columnlistProperies.Where<TechnicalPropertyColumnSet>((Func<TechnicalPropertyColumnSet, bool>) (p => p.TechnicalProperties.Count > 1)).ToList<TechnicalPropertyColumnSet>();
       List<IProduct> products = new List<IProduct>();
+      List<IProduct> source = unfilteredList;
       foreach (TechnicalPropertyColumnSet propertyColumnSet in list)
       {
         DiscriminatorBase discriminatorBase1 = propertyColumnSet.TechnicalProperties.FirstOrDefault<DiscriminatorBase>((Func<DiscriminatorBase, bool>) (x => x.GetType() == typeof (TechnicalPropertyKey)));
@@ -595,23 +595,25 @@ namespace CYSADEX.Business.Product.ObjectSelectors
           if (!inputProperty.Value.Equals(double.NaN) && inputProperty.Value != 0.0 && inputProperty.Value.ToString() != string.Empty)
           {
             double deltaInputValue = inputProperty.Value * 1.2;
-            products = unfilteredList.Where<IProduct>((Func<IProduct, bool>) (x => x.TechnicalPropertiesByIdDict[Guid.Parse(claculationFromValue)].Value.IsGreaterOrEqual(inputProperty.Value, 3) && x.TechnicalPropertiesByIdDict[Guid.Parse(claculationFromValue)].Value.IsLowerOrEqual(deltaInputValue, 3))).ToList<IProduct>();
+            products = source.Where<IProduct>((Func<IProduct, bool>) (x => x.TechnicalPropertiesByIdDict[Guid.Parse(claculationFromValue)].Value.IsGreaterOrEqual(inputProperty.Value, 3) && x.TechnicalPropertiesByIdDict[Guid.Parse(claculationFromValue)].Value.IsLowerOrEqual(deltaInputValue, 3))).ToList<IProduct>();
             // When the window is empty, all products with the smallest value at or above the input
             // are kept. For example, with values 800, 1300, 1300, 1500 and input 1000, both
-            // products at 1300 are kept. If no product reaches the input, First throws
-            // InvalidOperationException.
+            // products at 1300 are kept. If no product reaches the input, none is kept.
             if (products.Count == 0)
             {
-              IProduct nextItem = unfilteredList.Where<IProduct>((Func<IProduct, bool>) (x => x.TechnicalPropertiesByIdDict[Guid.Parse(claculationFromValue)].Value.IsGreaterOrEqual(inputProperty.Value, 3))).OrderBy<IProduct, double>((Func<IProduct, double>) (x => x.TechnicalPropertiesByIdDict[Guid.Parse(claculationFromValue)].Value)).First<IProduct>();
-              products = unfilteredList.Where<IProduct>((Func<IProduct, bool>) (x => x.TechnicalPropertiesByIdDict[Guid.Parse(claculationFromValue)].Value.IsEqual(nextItem.TechnicalPropertiesByIdDict[Guid.Parse(claculationFromValue)].Value, 3))).ToList<IProduct>();
+              IProduct nextItem = source.Where<IProduct>((Func<IProduct, bool>) (x => x.TechnicalPropertiesByIdDict[Guid.Parse(claculationFromValue)].Value.IsGreaterOrEqual(inputProperty.Value, 3))).OrderBy<IProduct, double>((Func<IProduct, double>) (x => x.TechnicalPropertiesByIdDict[Guid.Parse(claculationFromValue)].Value)).FirstOrDefault<IProduct>();
+              if (nextItem != null)
+                products = source.Where<IProduct>((Func<IProduct, bool>) (x => x.TechnicalPropertiesByIdDict[Guid.Parse(claculationFromValue)].Value.IsEqual(nextItem.TechnicalPropertiesByIdDict[Guid.Parse(claculationFromValue)].Value, 3))).ToList<IProduct>();
             }
           }
           else
-            return unfilteredList;
+            continue;
+          source = products;
         }
       }
-      // An empty result falls back to the full list, so the filter never empties a non-empty list.
-      products = products.Count != 0 ? products : unfilteredList;
+      // An empty result falls back to a copy of the full list, so the filter never empties a
+      // non-empty list, and clearing the shown list leaves the cached variants alone.
+      products = products.Count != 0 ? products : unfilteredList.ToList<IProduct>();
       return products;
     }
 
