@@ -714,6 +714,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         {
             var filterDict = _columnlistProperies.Where(p => p.TechnicalProperties.Count > 1);
             var filteredList = new List<IProduct>();
+            var sourceList = unfilteredList;
             foreach (TechnicalPropertyColumnSet cs in filterDict)
             {
 
@@ -735,14 +736,13 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                         // from 500 to 600, with the comparisons made at the precision argument 3.
                         double deltaInputValue = inputProperty.Value * 1.2;
                         // find exact
-                        filteredList = unfilteredList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsGreaterOrEqual(inputProperty.Value, 3) && x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsLowerOrEqual(deltaInputValue, 3)).ToList();
+                        filteredList = sourceList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsGreaterOrEqual(inputProperty.Value, 3) && x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsLowerOrEqual(deltaInputValue, 3)).ToList();
 
                     }
                     else
                     {
-                        // A NaN or zero input on any paired set ends filtering at once and returns
-                        // the whole list, even if other pairs carry a value.
-                        return unfilteredList.ToList();
+                        // A NaN or zero input skips this paired set; the earlier sets still apply.
+                        continue;
                     }
                     // no exactmatch found - so search for nearest value
                     if (filteredList.Count == 0)
@@ -750,20 +750,20 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                         // When nothing falls in the band, the smallest value at or above the input
                         // is picked and every product with that value is kept. Values below the
                         // input are never chosen.
-                        var nextItem = unfilteredList
+                        var nextItem = sourceList
                             .Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsGreaterOrEqual(inputProperty.Value, 3))
                             .OrderBy(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value).FirstOrDefault();
 
                         if (nextItem != null)
                         {
-                            filteredList = unfilteredList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsEqual(nextItem.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value, 3)).ToList();
+                            filteredList = sourceList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsEqual(nextItem.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value, 3)).ToList();
                         }
                     }
+                    sourceList = filteredList;
                 }
             }
             // An empty result falls back to the whole list, so a non-empty input never yields an
-            // empty list. Each paired set filters the full list again, so with several pairs the
-            // last one with a value decides the result.
+            // empty list. Each paired set filters the result of the previous ones.
             filteredList = filteredList.Count == 0 ? unfilteredList.ToList() : filteredList;
             return filteredList;
         }

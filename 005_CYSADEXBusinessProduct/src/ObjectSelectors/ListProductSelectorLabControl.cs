@@ -1300,10 +1300,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 var inputProperty = this.CurrentItem.TechnicalPropertiesByIdDict[Guid.Parse(strInputFilterGuid)];
                 Guid propertyId = Guid.Parse(strKeyGuid);
                 var inputValue = inputProperty.Value;
-                // An input of NaN or zero returns the whole unfiltered list at once, without
-                // checking any further filter sets.
+                // An input of NaN or zero skips this filter set; the earlier sets still apply.
                 if (inputValue.Equals(Double.NaN) || inputProperty.Value == 0 || (inputProperty.Value.ToString() == string.Empty))
-                    return unfilteredList;
+                    continue;
                 // Rows are kept when their value lies between the input and 1.2 times the input.
                 // For example, an input of 500 keeps values from 500 to 600. Comparisons use the
                 // precision argument 3.
