@@ -750,7 +750,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             }
             // Each column set filters the result of the previous ones; an empty result falls
             // back to the unfiltered list.
-            filteredList = filteredList.Count == 0 ? unfilteredList : filteredList;
+            filteredList = filteredList.Count == 0 ? unfilteredList.ToList() : filteredList;
             return filteredList;
         }
 
