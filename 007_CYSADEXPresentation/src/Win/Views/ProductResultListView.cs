@@ -152,7 +152,8 @@ namespace CYSADEX.Presentation.Win.Views
             Cursor.Current = Cursors.WaitCursor;
 
             _isInitialising = true;
-
+            try
+            {
 
             // The previous binding source is dropped before a new one wraps the new RowItems.
             _source?.Dispose();
@@ -299,10 +300,12 @@ namespace CYSADEX.Presentation.Win.Views
                 // throws here.
                 throw new InvalidOperationException();
             }
-
-            _isInitialising = false;
-
-            Cursor.Current = Cursors.Default;
+            }
+            finally
+            {
+                _isInitialising = false;
+                Cursor.Current = Cursors.Default;
+            }
         }
 
         private void SetFocusedRow()
