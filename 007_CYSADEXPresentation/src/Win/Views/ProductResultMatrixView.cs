@@ -175,9 +175,10 @@ namespace CYSADEX.Presentation.Win.Views
                 }
 
                 // The row is tested against the currently selected column, so a row whose cell in
-                // that column is unselectable cannot be entered and focus returns to the previous
-                // row.
-                if (!(_viewModel.MatrixItems[e.FocusedRowHandle] as List<ResultCellBase>)[_viewModel.CurrentItemColumn].IsSelectable)
+                // that column is missing or unselectable cannot be entered and focus returns to the
+                // previous row.
+                var rowCells = _viewModel.MatrixItems[e.FocusedRowHandle] as List<ResultCellBase>;
+                if (rowCells.Count - 1 < _viewModel.CurrentItemColumn || !rowCells[_viewModel.CurrentItemColumn].IsSelectable)
                 {
                     gridViewResultMatrix.FocusedRowHandle = e.PrevFocusedRowHandle;
                     return;
