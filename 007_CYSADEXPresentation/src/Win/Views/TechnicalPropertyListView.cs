@@ -24,8 +24,7 @@ namespace CYSADEX.Presentation.Win.Views
         /// </summary>
         bool _readOnly;
         /// <summary>
-        /// The label width starts at 30 and only grows. Because the field persists, a later
-        /// SetViewModel never narrows it.
+        /// The label width starts at 30 on each measurement and grows to the widest label.
         /// </summary>
         private System.Drawing.SizeF _txtLabelSizeMin = new System.Drawing.SizeF(30, 0);
 
@@ -99,6 +98,7 @@ namespace CYSADEX.Presentation.Win.Views
 
         private void CalculateLabelMinSize()
         {
+            _txtLabelSizeMin = new System.Drawing.SizeF(30, 0);
             using (txLabel lbl = new txLabel())
             using (Graphics g = lbl.CreateGraphics())
             foreach (TechnicalPropertyViewModel tp in _viewModel.TechnicalPropertyViewModels)
