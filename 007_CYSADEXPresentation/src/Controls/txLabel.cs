@@ -94,6 +94,7 @@ namespace Controls
 			_Clipbounds.Width = (int)Math.Max(_ClipboundsF.Width, g.ClipBounds.Width);
 			_Clipbounds.Height = (int)Math.Max(_ClipboundsF.Height, g.ClipBounds.Height);
 			Font[] fonts = new Font[2]{new Font(l.Font.Name, l.Font.Size), new Font(l.Font.Name, l.Font.Size - 2)};
+			SolidBrush tb = new SolidBrush(tc);
 			switch (_Alignment)
 			{
 				case ContentAlignment.TopLeft:
@@ -174,7 +175,7 @@ namespace Controls
 					{
 						roznicaMiedzyCentralizacja = 0;
 					}
-					g.DrawString(sCzesci[0], fonts[0], new SolidBrush(tc), roznicaMiedzyCentralizacja, (float)(SumaOdleglosciGornegoDolnegoNapisu));
+					g.DrawString(sCzesci[0], fonts[0], tb, roznicaMiedzyCentralizacja, (float)(SumaOdleglosciGornegoDolnegoNapisu));
 					float xx = roznicaMiedzyCentralizacja + cWidthsSzerokosci[0];
 					for (int iCzesci = 1; iCzesci < CzesciDolnyGornyNapis.Count - 1; iCzesci++)
 					{
@@ -182,13 +183,13 @@ namespace Controls
 						{
 							// The fixed negative offsets pull each part left against the previous
 							// one.
-							g.DrawString(sCzesci[iCzesci], fonts[0], new SolidBrush(tc), roznicaMiedzyCentralizacja + xx - 6, roznicaMiedzyY);
-							xx = roznicaMiedzyCentralizacja + xx - 10 + cWidthsSzerokosci[iCzesci];
+							g.DrawString(sCzesci[iCzesci], fonts[0], tb, xx - 6, roznicaMiedzyY);
+							xx = xx - 10 + cWidthsSzerokosci[iCzesci];
 						}
 						else
 						{
-							g.DrawString(sCzesci[iCzesci], fonts[1], new SolidBrush(tc), roznicaMiedzyCentralizacja + xx - 3, roznicaMiedzyY + cSub);
-							xx = roznicaMiedzyCentralizacja + xx - 3 + cWidthsSzerokosci[iCzesci];
+							g.DrawString(sCzesci[iCzesci], fonts[1], tb, xx - 3, roznicaMiedzyY + cSub);
+							xx = xx - 3 + cWidthsSzerokosci[iCzesci];
 						}
 					}
 					this.AutoSize = true;
@@ -196,7 +197,7 @@ namespace Controls
 			}
 			else
 			{
-				g.DrawString(l.Text, l.Font, new SolidBrush(tc), _ClipboundsF, sf);
+				g.DrawString(l.Text, l.Font, tb, _ClipboundsF, sf);
 			}
 
 			int noCharacters = l.Text.Length + 1;
@@ -209,6 +210,11 @@ namespace Controls
 			{
 				Width = (int)sz.Width;
 			}
+			tb.Dispose();
+			sb.Dispose();
+			sf.Dispose();
+			fonts[0].Dispose();
+			fonts[1].Dispose();
 		}
 	}
 }
