@@ -77,6 +77,10 @@ namespace CYSADEX.Presentation.Win.Views
             // calcul la taille min du label pour pouvoir les aligner entre eux
             CalculateLabelMinSize();
 
+            foreach (var oldControl in this.flowLayoutPanelTechnicalPropertySetList.Controls.Cast<Control>().ToList())
+            {
+                oldControl.Dispose();
+            }
             this.flowLayoutPanelTechnicalPropertySetList.Controls.Clear();
 
             // la strategie de calcul (si la zone est affichée avant les groupes de PT)
@@ -104,14 +108,17 @@ namespace CYSADEX.Presentation.Win.Views
         /// </summary>
         private void CalculateLabelMinSize()
         {
+            _txtLabelSizeMin = new SizeF(30, 0);
             //pour la taille seulement on utilise un txTitle
             foreach (var tp in _viewModel.TechnicalPropertySetViewModels)
             {
-                var txTitle = new Controls.txLabel();
+                using (var txTitle = new Controls.txLabel())
                 foreach (var item in tp.TechnicalPropertyViewModels)
                 {
                     txTitle.Text = item.DisplayLabelText;
-                    SizeF sizeText = txTitle.CreateGraphics().MeasureString(txTitle.Text, txTitle.Font);
+                    SizeF sizeText;
+                    using (Graphics graphics = txTitle.CreateGraphics())
+                        sizeText = graphics.MeasureString(txTitle.Text, txTitle.Font);
 
                     _txtLabelSizeMin = (sizeText.Width > _txtLabelSizeMin.Width) ? sizeText : _txtLabelSizeMin;
 
