@@ -277,7 +277,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 }
                 catch (Exception ex)
                 {
-                    throw new Exception($"Duplicated Version of a serie alias {localSerieAlias}");
+                    throw new Exception($"Duplicated Version of a serie alias {localSerieAlias}", ex);
                 }
             }
 
