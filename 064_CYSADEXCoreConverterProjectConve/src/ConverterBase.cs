@@ -1076,8 +1076,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                 }
                 catch (Exception ex)
                 {
-                    // Only the alias goes into the text; the inner exception is not attached.
-                    throw new Exception(string.Format("Duplicated Version of a serie alias {0}", serieAlias, ex));
+                    throw new Exception(string.Format("Duplicated Version of a serie alias {0}", serieAlias), ex);
                 }
             }
             return series;
