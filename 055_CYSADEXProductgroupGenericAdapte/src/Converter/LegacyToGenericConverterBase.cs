@@ -732,6 +732,12 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
         /// </summary>
         protected virtual void TakeOnOldOrdercode(IOrderCode targetOC, IOrderCode oldOC)
         {
+            // Without an old order code there is nothing to copy.
+            if (oldOC == null)
+            {
+                return;
+            }
+
             foreach (var part in oldOC.GetParts())
             {
                 foreach (var option in part.GetOptions())
