@@ -430,8 +430,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 serie = h.GetSerieName(origOC);
                 if (sourceOrdercode.StartsWith(serie))
                 {
-                    // Replace removes every occurrence of the name, not only the leading one.
-                    sourceOrdercode = sourceOrdercode.Replace(serie, String.Empty);
+                    sourceOrdercode = sourceOrdercode.Substring(serie.Length);
                     break;
                 }
             }
