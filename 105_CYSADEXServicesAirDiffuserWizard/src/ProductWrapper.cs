@@ -290,9 +290,9 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic
         }
 
         /// <summary>
-        /// Converts mm to metres; throws if the product has no active length property.
+        /// Converts mm to metres; a missing active length property falls back to the grid size.
         /// </summary>
-        public double GridRelevantActiveSize => _activeLength.Value / 1000;
+        public double GridRelevantActiveSize => _activeLength != null ? _activeLength.Value / 1000 : GridRelevantSize;
 
         /// <summary>
         /// The form the wizard's services call; they pass false, and the flag changes nothing.
