@@ -126,10 +126,9 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
 
         protected double GenerateDistanceA()
         {
-            // In the grouped case the cell count is multiplied by SizeX for both orientations,
-            // including length.
+            // Width cell counts are scaled by SizeX and length cell counts by SizeY.
             return _wizardData.ArrangementData.SlotType == eSlotType.g ? 
-                (_wizardData.ArrangementData.Orientation == eOrientation.w ? cellNumberInWidth : cellNumberInLength) * _wizardData.ArrangementData.Raster.SizeX.Value
+                (_wizardData.ArrangementData.Orientation == eOrientation.w ? cellNumberInWidth * _wizardData.ArrangementData.Raster.SizeX.Value : cellNumberInLength * _wizardData.ArrangementData.Raster.SizeY.Value)
                 : cellNumberInLength * _wizardData.ArrangementData.Raster.SizeY.Value;
         }
 
