@@ -717,7 +717,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     var signatureOld = oldOC.GetPart(partOld.Key).GetOption(optionOld.Key).CurrentSignature;//if option with signatureOld exist on the new OC, set it as current option
                     var signatureKeyOld = signatureOld?.SignaturKey;
 
-                    if ((option.GetSignature(signatureKeyOld) != null && option.GetSignature(signatureKeyOld).State.Equals(AccessStateSignature.Opened)) || signatureKeyOld.Equals("DYNAMIC"))
+                    if (signatureOld != null && ((option.GetSignature(signatureKeyOld) != null && option.GetSignature(signatureKeyOld).State.Equals(AccessStateSignature.Opened)) || signatureKeyOld.Equals("DYNAMIC")))
                     {
                         if (signatureOld.SignaturKey == "DYNAMIC")
                         {
