@@ -46,7 +46,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 string deltatheatstring = string.Empty;
 
                 //get the data objects to set the correct xdocument elements
-                string xName = ((XElement)sourceXmlDocument.FirstNode).Name.LocalName;
+                string xName = sourceXmlDocument.Root.Name.LocalName;
                 switch (xName)
                 {
                     case "JetNozzleExtData":
