@@ -211,11 +211,11 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
                                 }
 
-                                IOrderCodeOption targetOption = targetOrdercode.GetPart(targetpart).GetOption(targetoption);
+                                IOrderCodeOption targetOption = targetOrdercode.GetPart(targetpart)?.GetOption(targetoption);
                                 // Range branch, taken when the target option has a Range and
                                 // either the target or the signature is dynamic. "DYNAMICRAL" also
                                 // contains "DYNAMIC".
-                                if ((targetOption.Range != null) && ((targetOption?.CurrentSignature.SignaturKey == "DYNAMIC") ||
+                                if ((targetOption?.Range != null) && ((targetOption?.CurrentSignature.SignaturKey == "DYNAMIC") ||
                                     signature.Contains("DYNAMIC") || signature.Contains("DYNAMICRAL")))
                                 {
                                     // Strips the marker, so "DYNAMIC450" becomes "450" and
@@ -645,7 +645,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         // the market-area filter.
                         OrderCodeLegacy orderCode = ocRepository.Where(ocCondition).SingleOrDefault();
 
-                        serieDict.Add(s, orderCode.Version);
+                        if (orderCode != null)
+                        {
+                            serieDict.Add(s, orderCode.Version);
+                        }
                     }
                     else
                     {
