@@ -380,7 +380,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
             aliasName = CompleteAliasName(sourceOrdercode, origOC, false);
 
-            sourceOrdercode = sourceOrdercode.Replace(aliasName, string.Empty);
+            if (!string.IsNullOrEmpty(aliasName))
+                sourceOrdercode = sourceOrdercode.Replace(aliasName, string.Empty);
             return sourceOrdercode;
         }
 
