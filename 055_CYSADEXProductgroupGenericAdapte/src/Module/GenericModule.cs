@@ -475,18 +475,21 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
             {
                 case SelectorTypes.SingleSelection:
                     // For these series the maximum of two general properties is cleared to NaN.
-                    // The property set and both properties must exist exactly once, or
-                    // SingleOrDefault and the member access throw.
+                    // Without the property set nothing is cleared; both properties must exist
+                    // exactly once, or SingleOrDefault and the member access throw.
                     if (new[] { "FV-EU-2014", "FVZ-K30-2014" }.Contains(productData.Code.Serie))
                     {
                         var GeneralPropertySet_ID = Guid.Parse("690cd248-bd91-4291-8993-d43a79f42fad");
                         var LwA_0degID = Guid.Parse("ba195867-7ccc-4932-2002-000000015938");
 
                         var GeneralPropertySet = genericProductData.Business.Data?.TechnicalPropertySets.SingleOrDefault(p => p.TechnicalPropertySetId == GeneralPropertySet_ID);
-                        GeneralPropertySet.Properties.SingleOrDefault(p => p.TechnicalPropertyId == LwA_0degID).ValueMax = double.NaN;
+                        if (GeneralPropertySet != null)
+                        {
+                            GeneralPropertySet.Properties.SingleOrDefault(p => p.TechnicalPropertyId == LwA_0degID).ValueMax = double.NaN;
 
-                        var deltaPtID = Guid.Parse("2d99b5ea-09b1-4a6c-9086-50426ffee6cf");
-                        GeneralPropertySet.Properties.SingleOrDefault(p => p.TechnicalPropertyId == deltaPtID).ValueMax = double.NaN;
+                            var deltaPtID = Guid.Parse("2d99b5ea-09b1-4a6c-9086-50426ffee6cf");
+                            GeneralPropertySet.Properties.SingleOrDefault(p => p.TechnicalPropertyId == deltaPtID).ValueMax = double.NaN;
+                        }
                     }
 
                     // For these series three property sets each have one maximum cleared to NaN,
