@@ -331,11 +331,13 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
 
             if (disposing)
             {
-                // ProductData must still be set here, because the unsubscription dereferences it.
-                this.ProductDataGeneric.Business.PropertyChanged -= this.Business_PropertyChanged;
+                if (this.ProductData != null)
+                {
+                    this.ProductDataGeneric.Business.PropertyChanged -= this.Business_PropertyChanged;
 
-                //unsubscribe the Inputchanged event
-                this.ProductDataGeneric.Business.InputChanged -= this.Business_InputChanged;
+                    //unsubscribe the Inputchanged event
+                    this.ProductDataGeneric.Business.InputChanged -= this.Business_InputChanged;
+                }
 
                 if (this.ControlInput != null)
                 {
