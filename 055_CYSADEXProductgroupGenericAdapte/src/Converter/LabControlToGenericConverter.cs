@@ -661,7 +661,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     // An empty _Serie holds a reference in its first attribute. The element whose
                     // first attribute is named "Id" with that value receives the new serie
                     // instead.
-                    if (sourceXOrderCodeElement.Value == string.Empty)
+                    if (sourceXOrderCodeElement != null && sourceXOrderCodeElement.Value == string.Empty)
                     {
                         string zRef = sourceXOrderCodeElement.FirstAttribute.Value;
                         sourceXmlDocument.Elements().DescendantNodes()
@@ -672,7 +672,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             .Cast<XElement>()
                             .FirstOrDefault().SetValue(newSerie);
                     }
-                    else if (!newSerie.Equals("TAKE_ORIGINAL"))
+                    else if (sourceXOrderCodeElement != null && !newSerie.Equals("TAKE_ORIGINAL"))
                     {
                         sourceXOrderCodeElement.SetValue(newSerie);
                     }
@@ -1223,7 +1223,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                 sp.ParseTargetPartAndOption(tgtRef, targetOrdercode, out tgtPart, out tgtOption);
                             }
                             IOrderCodeOption target = targetOrdercode.GetPart(tgtPart).GetOption(tgtOption);
-                            if (target.CurrentSignature.SignaturKey == "DYNAMIC" || tgtVal.Contains("DYNAMIC"))
+                            if (target != null && (target.CurrentSignature.SignaturKey == "DYNAMIC" || tgtVal.Contains("DYNAMIC")))
                             {
                                 tgtVal = tgtVal.Replace("DYNAMIC", "");
                                 target.SetCurrentSignatureValue(tgtVal, true);
