@@ -334,7 +334,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     IOrderCodeOption sourceControl = null;
                     string division = string.Empty;
                     // For signature keys other than RC, IC and FH, sourceControl stays null and
-                    // the next line throws.
+                    // no division applies.
                     switch (originControl.SignaturKey)
                     {
                         case "RC":
@@ -355,7 +355,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                 .SingleOrDefault();
                             break;
                     }
-                    division = sourceControl.CurrentSignature.SignaturKey;
+                    division = sourceControl?.CurrentSignature.SignaturKey ?? string.Empty;
 
                     // A missing minimum falls back to 1 and a missing maximum to 9999999. A
                     // present value is multiplied by 3.6, the l/s to m³/h ratio, so 100 becomes
@@ -377,14 +377,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         case "E2":
                             var v01 = part08.GetOption("01").Range;
                             var v02 = part08.GetOption("02").Range;
-                            // The lower bound is raised to the option range minimum. Example with
-                            // range 50..500: a value of 30 gives Max(Max(50,30), Min(500,30)) =
-                            // Max(50,30) = 50.
-                            double valMinFlow = Math.Max(Math.Max(v01.Min, volumeFlowMin), Math.Min(v01.Max, volumeFlowMin));
-                            // The upper bound is capped at the option range maximum. Example with
-                            // range 50..500: a value of 700 gives Min(Max(50,700), Min(500,700)) =
-                            // Min(700,500) = 500, and a value of 30 gives Min(50,30) = 30.
-                            double valMaxFlow = Math.Min(Math.Max(v02.Min, volumeFlowMax), Math.Min(v02.Max, volumeFlowMax));
+                            // Both bounds are held within the option range. Example with range
+                            // 50..500: 30 gives 50 and 700 gives 500.
+                            double valMinFlow = Math.Min(Math.Max(v01.Min, volumeFlowMin), v01.Max);
+                            double valMaxFlow = Math.Min(Math.Max(v02.Min, volumeFlowMax), v02.Max);
                             part08.GetOption("01").SetCurrentSignatureValue(valMinFlow, true);
                             part08.GetOption("02").SetCurrentSignatureValue(valMaxFlow, true);
                             operatingValues.Add("Vmin", valMinFlow);
@@ -394,12 +390,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         case "FH-2P":
                             var v19 = part08.GetOption("19").Range;
                             var v20 = part08.GetOption("20").Range;
-                            // This uses the same formula as Vmin, applied to option 19. A value
-                            // below the range minimum is lifted to that minimum.
-                            double valFlow1 = Math.Max(Math.Max(v19.Min, volumeFlowMin), Math.Min(v19.Max, volumeFlowMin));
-                            // This uses the same formula as Vmax, applied to option 20. A value
-                            // above the range maximum is cut to that maximum.
-                            double valFlow2 = Math.Min(Math.Max(v20.Min, volumeFlowMax), Math.Min(v20.Max, volumeFlowMax));
+                            // The same formula as for Vmin and Vmax, applied to options 19 and 20.
+                            double valFlow1 = Math.Min(Math.Max(v19.Min, volumeFlowMin), v19.Max);
+                            double valFlow2 = Math.Min(Math.Max(v20.Min, volumeFlowMax), v20.Max);
                             part08.GetOption("19").SetCurrentSignatureValue(valFlow1, true);
                             part08.GetOption("20").SetCurrentSignatureValue(valFlow2, true);
                             operatingValues.Add("V1", valFlow1);
@@ -409,12 +402,12 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         case "FH-3P":
                             var v19_ = part08.GetOption("19").Range;
                             var v21 = part08.GetOption("21").Range;
-                            double valFlow1_ = Math.Max(Math.Max(v19_.Min, volumeFlowMin), Math.Min(v19_.Max, volumeFlowMin));
-                            double valFlow3 = Math.Min(Math.Max(v21.Min, volumeFlowMax), Math.Min(v21.Max, volumeFlowMax));
+                            double valFlow1_ = Math.Min(Math.Max(v19_.Min, volumeFlowMin), v19_.Max);
+                            double valFlow3 = Math.Min(Math.Max(v21.Min, volumeFlowMax), v21.Max);
                             // The constant middle flow comes from VolumeFlow2, with the same 3.6
-                            // factor and a fallback of 1 when it is missing. The value stored for
-                            // V2 is this raw number, not the range-checked one.
-                            volumeFlowConst = double.IsNaN(oldData.VolumeFlow2) ? 1 : oldData.VolumeFlow2 * 3.6;
+                            // factor; when it is missing, option 20 keeps its value. The value
+                            // stored for V2 is this raw number, not the range-checked one.
+                            volumeFlowConst = double.IsNaN(oldData.VolumeFlow2) ? Double.Parse(part08.GetOption("20").CurrentPresentation) : oldData.VolumeFlow2 * 3.6;
                             // Options 19, 20 and 21 are compared against their current
                             // presentations, not against the ranges read above. The V1 and V3
                             // values stored below still come from the range formula.
@@ -428,10 +421,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         case "F":
                         case "FH-F":
                             var v09 = part08.GetOption("09").Range;
-                            // For a constant flow the old maximum is used, not the minimum. The
-                            // same Max/Min combination as for Vmin is applied to option 09's
-                            // range.
-                            double valFlowConst = Math.Max(Math.Max(v09.Min, volumeFlowMax), Math.Min(v09.Max, volumeFlowMax));
+                            // For a constant flow the old maximum is used, not the minimum, held
+                            // within option 09's range.
+                            double valFlowConst = Math.Min(Math.Max(v09.Min, volumeFlowMax), v09.Max);
                             part08.GetOption("09").SetCurrentSignatureValue(valFlowConst, true);
                             operatingValues.Add("Vconst", valFlowConst);
                             break;
@@ -677,9 +669,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                 {
                                     // When the signature has no conversion text, the key of the
                                     // signature with an empty presentation is used. If none
-                                    // exists, FirstOrDefault returns null and the resulting
-                                    // exception drops this part.
-                                    source = sourceOrderCode.GetPart(sourcePartKey)?.GetOption(sourceOptionKey)?.GetSignatures().Where(x => x.Presentation.Equals(string.Empty)).FirstOrDefault().SignaturKey;
+                                    // exists, the option is left as it is.
+                                    source = sourceOrderCode.GetPart(sourcePartKey)?.GetOption(sourceOptionKey)?.GetSignatures().Where(x => x.Presentation.Equals(string.Empty)).FirstOrDefault()?.SignaturKey;
                                     if (string.IsNullOrEmpty(source))
                                     {
 
@@ -1209,10 +1200,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 }
                 catch (Exception)
                 {
-                    // On any exception the base conversion is still applied to the target, but the
-                    // result stays false, so the position is reported as not convertible.
+                    // On any exception the base conversion is applied to the target, and its
+                    // result decides whether the position is convertible.
                     ret = false;
-                    base.UpdateTargetOrdercode(sourceOrdercode, sourceXmlDocument, targetOrdercode, out infoText);
+                    ret = base.UpdateTargetOrdercode(sourceOrdercode, sourceXmlDocument, targetOrdercode, out infoText);
                 }
             }
             else
