@@ -903,7 +903,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             // Each output whose value and unit exceed 20 characters, or whose name and symbol
             // exceed 40, adds a second row's height.
             int num10 = pa_relevantoutputtechnicalProperties.Count((ITechnicalProperty p) => $"{p.DisplayValue} {p.DisplayUnit}".Length > 20 || $"{_TranslationService.Translate(p.Name)} {p.Symbol}".Length > 40);
-            double val6 = (double)(pa_relevantoutputtechnicalProperties.Count + num10) * 0.95;
+            // Decentralized ventilation series add a spacer and a heading row for each printed set.
+            int setHeadingRows = DecentralizedVentilationSeries.Contains(_Data.OrderCode.SerieId) ? 2 * _Data.Business.TechnicalPropertySetsOutput.Count(ps => ps.Properties.Any(x => TechnicalPropertyRelevanceHelper.IsRelevant(x.Relevance, TechnicalPropertyRelevance.Report))) : 0;
+            double val6 = (double)(pa_relevantoutputtechnicalProperties.Count + num10 + setHeadingRows) * 0.95;
             LL.Variables.Add("ResultFirstTable.Show", true);
             LL.Variables.Add("ResultFirstTable.ShowGrid", false);
             LL.Variables.Add("ResultFirstTable.Left", 17);
