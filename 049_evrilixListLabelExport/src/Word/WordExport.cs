@@ -551,6 +551,7 @@ namespace evrilix.ListLabel.Export.Word
                                             [In] int job, uint nextPageNumber)
         {
             bool bRetrunStatus = false;
+            lock (_lockForConfigs)
             try
             {
                 if (_configs.ContainsKey(job))
@@ -564,6 +565,7 @@ namespace evrilix.ListLabel.Export.Word
                     }
                     _configs[job].CurrentWordPage = new WordPage();
                     _lastPageNo = nextPageNumber;
+                    bRetrunStatus = true;
 
                     _configs[job].ExportTraceListener.WriteLine("<<< SavePage", false);
                 }
