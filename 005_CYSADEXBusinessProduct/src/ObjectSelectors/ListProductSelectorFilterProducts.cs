@@ -181,7 +181,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             // rebuilds at once.
             if (!_settingCurrentItem)
             {
-                UpdateList();
+                UpdateList(forceUpdate: true);
             }
             OnChanged();
         }
@@ -261,7 +261,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                         {
                             CurrentItem.ListFilterData = clonedOptionCode;
                             _currentFilter.LoadData(CurrentItem.ListFilterData);
-                            UpdateList();
+                            UpdateList(forceUpdate: true);
                         }
                     }
                 }
@@ -603,6 +603,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                                 {
                                     result.Add(variantProduct);
                                 }
+                                else if (mainFilterGroup == null)
+                                {
+                                    CreateList(preFilterGroup, preFilterGroup.Definition as CYSADEX.Business.Product.Accessories.AccessoryGroupDefinition, _currentFilter, variantProduct, ref result);
+                                }
                                 else
                                 {
                                     CreateList(mainFilterGroup, preFilterGroup, _currentFilter, variantProduct, ref result);
@@ -661,6 +665,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                                 Log.Error(ex);
                             }
                             // In this path a failing variant aborts the whole build after logging.
+                            _productList = null;
                             throw;
                         }
                     }
@@ -709,6 +714,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         {
             var filterDict = _columnlistProperies.Where(p => p.TechnicalProperties.Count > 1);
             var filteredList = new List<IProduct>();
+            var sourceList = unfilteredList;
             foreach (TechnicalPropertyColumnSet cs in filterDict)
             {
 
@@ -730,14 +736,13 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                         // from 500 to 600, with the comparisons made at the precision argument 3.
                         double deltaInputValue = inputProperty.Value * 1.2;
                         // find exact
-                        filteredList = unfilteredList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsGreaterOrEqual(inputProperty.Value, 3) && x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsLowerOrEqual(deltaInputValue, 3)).ToList();
+                        filteredList = sourceList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsGreaterOrEqual(inputProperty.Value, 3) && x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsLowerOrEqual(deltaInputValue, 3)).ToList();
 
                     }
                     else
                     {
-                        // A NaN or zero input on any paired set ends filtering at once and returns
-                        // the whole list, even if other pairs carry a value.
-                        return unfilteredList;
+                        // A NaN or zero input skips this paired set; the earlier sets still apply.
+                        continue;
                     }
                     // no exactmatch found - so search for nearest value
                     if (filteredList.Count == 0)
@@ -745,21 +750,21 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                         // When nothing falls in the band, the smallest value at or above the input
                         // is picked and every product with that value is kept. Values below the
                         // input are never chosen.
-                        var nextItem = unfilteredList
+                        var nextItem = sourceList
                             .Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsGreaterOrEqual(inputProperty.Value, 3))
                             .OrderBy(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value).FirstOrDefault();
 
                         if (nextItem != null)
                         {
-                            filteredList = unfilteredList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsEqual(nextItem.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value, 3)).ToList();
+                            filteredList = sourceList.Where(x => x.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value.IsEqual(nextItem.TechnicalPropertiesByIdDict[Guid.Parse(techPropertyGuid)].Value, 3)).ToList();
                         }
                     }
+                    sourceList = filteredList;
                 }
             }
             // An empty result falls back to the whole list, so a non-empty input never yields an
-            // empty list. Each paired set filters the full list again, so with several pairs the
-            // last one with a value decides the result.
-            filteredList = filteredList.Count == 0 ? unfilteredList : filteredList;
+            // empty list. Each paired set filters the result of the previous ones.
+            filteredList = filteredList.Count == 0 ? unfilteredList.ToList() : filteredList;
             return filteredList;
         }
 

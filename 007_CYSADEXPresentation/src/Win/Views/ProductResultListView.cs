@@ -152,7 +152,8 @@ namespace CYSADEX.Presentation.Win.Views
             Cursor.Current = Cursors.WaitCursor;
 
             _isInitialising = true;
-
+            try
+            {
 
             // The previous binding source is dropped before a new one wraps the new RowItems.
             _source?.Dispose();
@@ -245,7 +246,7 @@ namespace CYSADEX.Presentation.Win.Views
             gridView1.BestFitColumns(true);
 
             // The filter panel is opened only when the filter offers a choice, or for
-            // decentralised systems. Otherwise it stays collapsed, as set on load.
+            // decentralised systems. Otherwise it is collapsed, as on load.
             if (_viewModel.Filter != null &&
                 (((_viewModel.Filter as ProductResultListFilterSilencersViewModel)?.CanHaveSilencer == true
                    || (_viewModel.Filter as ProductResultListFilterSilencersViewModel)?.CanHaveCladding == true)
@@ -259,6 +260,8 @@ namespace CYSADEX.Presentation.Win.Views
             }
             else
             {
+                splitContainerControl1.CollapsePanel = SplitCollapsePanel.Panel1;
+                splitContainerControl1.Collapsed = true;
                 splitContainerControl1.AutoSize = true;
             }
 
@@ -297,10 +300,12 @@ namespace CYSADEX.Presentation.Win.Views
                 // throws here.
                 throw new InvalidOperationException();
             }
-
-            _isInitialising = false;
-
-            Cursor.Current = Cursors.Default;
+            }
+            finally
+            {
+                _isInitialising = false;
+                Cursor.Current = Cursors.Default;
+            }
         }
 
         private void SetFocusedRow()

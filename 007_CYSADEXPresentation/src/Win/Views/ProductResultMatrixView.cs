@@ -154,7 +154,8 @@ namespace CYSADEX.Presentation.Win.Views
                 }
 
                 // Update the current column to the cell properties if selectable otherwise reset 
-                if (!(_viewModel.MatrixItems[_viewModel.CurrentItemRow] as List<ResultCellBase>)[e.FocusedColumn.AbsoluteIndex].IsSelectable)
+                var cells = _viewModel.MatrixItems[_viewModel.CurrentItemRow] as List<ResultCellBase>;
+                if (cells.Count - 1 < e.FocusedColumn.AbsoluteIndex || !cells[e.FocusedColumn.AbsoluteIndex].IsSelectable)
                 {
                     gridViewResultMatrix.FocusedColumn = gridViewResultMatrix.Columns[_viewModel.CurrentItemColumn];
                     return;
@@ -174,9 +175,10 @@ namespace CYSADEX.Presentation.Win.Views
                 }
 
                 // The row is tested against the currently selected column, so a row whose cell in
-                // that column is unselectable cannot be entered and focus returns to the previous
-                // row.
-                if (!(_viewModel.MatrixItems[e.FocusedRowHandle] as List<ResultCellBase>)[_viewModel.CurrentItemColumn].IsSelectable)
+                // that column is missing or unselectable cannot be entered and focus returns to the
+                // previous row.
+                var rowCells = _viewModel.MatrixItems[e.FocusedRowHandle] as List<ResultCellBase>;
+                if (rowCells.Count - 1 < _viewModel.CurrentItemColumn || !rowCells[_viewModel.CurrentItemColumn].IsSelectable)
                 {
                     gridViewResultMatrix.FocusedRowHandle = e.PrevFocusedRowHandle;
                     return;
