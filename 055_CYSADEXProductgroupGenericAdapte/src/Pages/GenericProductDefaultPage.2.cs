@@ -417,6 +417,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             {
                 // Visibility and the diffusion diagram are re-evaluated after every acoustic
                 // calculation, not just once here.
+                acoustic.Calculated -= GenericProductDefaultPage_Calculated;
                 acoustic.Calculated += GenericProductDefaultPage_Calculated;
                 SetAcousticControlVisibility(acoustic);
 
@@ -590,10 +591,13 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             // in both cases.
             if (disposing)
             {
-                ProductDataGeneric.Business.StrategyChanged -= new EventHandler<ProductStrategyChangedEventArgs>(Business_StrategyChanged);
-                ((INotifyPropertyChanged)ProductDataGeneric.Business).PropertyChanged -= new PropertyChangedEventHandler(Business_PropertyChanged);
-                ProductDataGeneric.Business.InputChanged -= new EventHandler<ProductInputChangedEventArgs>(Business_InputChanged);
-                ProductDataGeneric.Business.AccessoryChanged -= new EventHandler<EventArgs>(Business_AccessoryChanged);
+                if (ProductData != null)
+                {
+                    ProductDataGeneric.Business.StrategyChanged -= new EventHandler<ProductStrategyChangedEventArgs>(Business_StrategyChanged);
+                    ((INotifyPropertyChanged)ProductDataGeneric.Business).PropertyChanged -= new PropertyChangedEventHandler(Business_PropertyChanged);
+                    ProductDataGeneric.Business.InputChanged -= new EventHandler<ProductInputChangedEventArgs>(Business_InputChanged);
+                    ProductDataGeneric.Business.AccessoryChanged -= new EventHandler<EventArgs>(Business_AccessoryChanged);
+                }
 
                 if (ControlInput != null)
                 {
@@ -631,6 +635,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
         {
             // The page's own controls are released before the base class disposes the rest.
             DisposeControls(disposing);
+            if (disposing && components != null)
+            {
+                components.Dispose();
+            }
             base.Dispose(disposing);
         }
 
