@@ -452,6 +452,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             {
                 // Each recalculation of the acoustics panel re-runs visibility and diagram
                 // selection through GenericProductDefaultPage_Calculated.
+                genericOutputAcoustic.Calculated -= GenericProductDefaultPage_Calculated;
                 genericOutputAcoustic.Calculated += GenericProductDefaultPage_Calculated;
 
                 this.SetAcousticControlVisibility(genericOutputAcoustic);
