@@ -93,6 +93,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             // nesting does not open a second dialog.
             this.OnBeforeSetProduct();
 
+            try
+            {
             // The selector is created once, from the order code of the first product data. Later
             // calls reuse it and only reset dimensions, columns and Init.
             if (this.ProductSelector == null)
@@ -169,12 +171,14 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
                 this.Enabled = false;
             }
 
-            // Closes the busy dialog on the normal path. If any step above throws, neither this
-            // line nor the cursor reset runs, and the dialog stays open until AfterUpdateList or
-            // disposal.
-            this.OnAfterSetProduct();
+            }
+            finally
+            {
+                // Closes the busy dialog and resets the cursor, also when a step above throws.
+                this.OnAfterSetProduct();
 
-            Cursor.Current = Cursors.Default;
+                Cursor.Current = Cursors.Default;
+            }
         }
 
         public override void OnOrderCodeChanged(OrderCodeChangedMessage message)
@@ -321,11 +325,14 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             // base.Dispose is still called on every pass.
             if (!this._disposed && disposing)
             {
-                this.ProductDataGeneric.Business.StrategyChanged -= this.Business_StrategyChanged;
-                this.ProductDataGeneric.Business.PropertyChanged -= this.Business_PropertyChanged;
-                this.ProductDataGeneric.Business.InputChanged -= this.Business_InputChanged;
-                this.ProductDataGeneric.Business.OrdercodeChanged -= this.Business_OrdercodeChanged;
-                this.ProductDataGeneric.Business.AccessoryChanged -= this.Business_AccessoryChanged;
+                if (this.ProductData != null)
+                {
+                    this.ProductDataGeneric.Business.StrategyChanged -= this.Business_StrategyChanged;
+                    this.ProductDataGeneric.Business.PropertyChanged -= this.Business_PropertyChanged;
+                    this.ProductDataGeneric.Business.InputChanged -= this.Business_InputChanged;
+                    this.ProductDataGeneric.Business.OrdercodeChanged -= this.Business_OrdercodeChanged;
+                    this.ProductDataGeneric.Business.AccessoryChanged -= this.Business_AccessoryChanged;
+                }
 
                 if (this.ControlInput != null)
                 {
