@@ -104,6 +104,13 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
       SendOrderCodeChangedMessage(GenericModule.MESSAGE_CHANNEL_KEY);
     }
 
+    private System.Exception EndSetProduct(System.Exception exception)
+    {
+      OnAfterSetProduct();
+      System.Windows.Forms.Cursor.Current = Cursors.Default;
+      return exception;
+    }
+
     private void ProductSelector_NextProductHandler(object sender, string e)
     {
       // Progress text is ignored while no progress display is open.
@@ -148,7 +155,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
       // The selector needs a DimensionSetList; any other dimensions type, or none, stops the
       // set-up.
       if (dimensionsDefinition == null || dimensionsDefinition.Dimensions == null || !(dimensionsDefinition.Dimensions is DimensionSetList))
-        throw new System.InvalidOperationException();
+        throw EndSetProduct(new System.InvalidOperationException());
       ProductSelector.SetDimensions(dimensionsDefinition.Dimensions as DimensionSetList);
       ProductSelector.SetColumns(dimensionsDefinition.ColumnSetList);
       // For these two selectors the result of Init is not checked, so an empty list raises no
@@ -173,10 +180,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
         {
           ProductSelector.CurrentItem.ListFilterData = ProductSelector.CurrentItem.ListFilterData.Replace("SILENCER=Without", "SILENCER=Both");
           if (!ProductSelector.Init(ProductDataGeneric.Business, null, false, false))
-            throw new System.InvalidOperationException("No results!");
+            throw EndSetProduct(new System.InvalidOperationException("No results!"));
         }
         else if (XtraMessageBox.Show(translatingService.Translate("No results! Please try to adapt the operating values (OK) or reset to previous settings (Cancel)"), "Warning", MessageBoxButtons.OKCancel) == DialogResult.Cancel)
-          throw new System.InvalidOperationException("No results!");
+          throw EndSetProduct(new System.InvalidOperationException("No results!"));
       }
       // Case-insensitive invariant comparison, so "labcontrol" also selects HardwareTypeAbs.
       TechnicalPropertyMode technicalPropertyMode = ProductDataGeneric.OrderCode.ProductType.Equals("LabControl", System.StringComparison.InvariantCultureIgnoreCase) ? TechnicalPropertyMode.HardwareTypeAbs : TechnicalPropertyMode.InAndOut;
