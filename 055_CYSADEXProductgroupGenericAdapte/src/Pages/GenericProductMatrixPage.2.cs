@@ -158,9 +158,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
         private void SetProductData(IProductData value, bool rebuildMatrix)
         {
             Cursor.Current = Cursors.WaitCursor;
-            // The notice is opened before any work starts. If a later step throws,
-            // OnAfterSetProduct is not reached and the notice stays open until the next successful
-            // call or disposal.
+            try
+            {
+            // The notice is opened before any work starts. If a later step throws, the finally
+            // block still closes the notice and resets the cursor.
             OnBeforeSetProduct();
 
             // Unhook all four business events from the old object first, so handlers never stay
@@ -211,8 +212,12 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
                 this.Enabled = false;
             }
 
-            OnAfterSetProduct();
-            Cursor.Current = Cursors.Default;
+            }
+            finally
+            {
+                OnAfterSetProduct();
+                Cursor.Current = Cursors.Default;
+            }
         }
 
         public override void OnOrderCodeChanged(OrderCodeChangedMessage message)
@@ -413,10 +418,13 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
                 //------------------------------------------------------------------------------------------
                 // Event unregistrieren
                 //------------------------------------------------------------------------------------------
-                ProductDataGeneric.Business.StrategyChanged -= Business_StrategyChanged;
-                ProductDataGeneric.Business.PropertyChanged -= Business_PropertyChanged;
-                ProductDataGeneric.Business.InputChanged -= Business_InputChanged;
-                ProductDataGeneric.Business.Calculated -= Business_Calculated;
+                if (base.ProductData != null)
+                {
+                    ProductDataGeneric.Business.StrategyChanged -= Business_StrategyChanged;
+                    ProductDataGeneric.Business.PropertyChanged -= Business_PropertyChanged;
+                    ProductDataGeneric.Business.InputChanged -= Business_InputChanged;
+                    ProductDataGeneric.Business.Calculated -= Business_Calculated;
+                }
 
                 if (ControlInput != null)
                 {
