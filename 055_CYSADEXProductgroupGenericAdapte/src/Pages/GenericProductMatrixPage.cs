@@ -208,6 +208,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             //set productdata to ProductSelector
             if (dimensionsDefinition == null || dimensionsDefinition.Dimensions == null || !(dimensionsDefinition.Dimensions is DimensionSetMatrix))
             {
+                this.OnAfterSetProduct();
+                Cursor.Current = Cursors.Default;
                 throw new InvalidOperationException();
             }
 
@@ -426,12 +428,15 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             // _disposed unset.
             if (this._disposed == false && disposing)
             {
-                // ProductData must still be set here, because every unsubscription dereferences
-                // it.
-                this.ProductDataGeneric.Business.StrategyChanged -= this.Business_StrategyChanged;
-                this.ProductDataGeneric.Business.PropertyChanged -= this.Business_PropertyChanged;
-                this.ProductDataGeneric.Business.InputChanged -= this.Business_InputChanged;
-                this.ProductDataGeneric.Business.Calculated -= this.Business_Calculated;
+                // Every unsubscription dereferences ProductData, so they run only when it is
+                // set.
+                if (this.ProductData != null)
+                {
+                    this.ProductDataGeneric.Business.StrategyChanged -= this.Business_StrategyChanged;
+                    this.ProductDataGeneric.Business.PropertyChanged -= this.Business_PropertyChanged;
+                    this.ProductDataGeneric.Business.InputChanged -= this.Business_InputChanged;
+                    this.ProductDataGeneric.Business.Calculated -= this.Business_Calculated;
+                }
 
                 if (this.ControlInput != null)
                 {
