@@ -47,7 +47,10 @@ namespace CYSADEX.Core.Unity.Container
         {
             // Union drops duplicates and appends the instance's own type only if it is not already
             // listed. A null instance throws here.
-            return _typesList.Union(new[] { instance.GetType() }).ToArray();
+            lock (_typesList)
+            {
+                return _typesList.Union(new[] { instance.GetType() }).ToArray();
+            }
         }
 
         /// <summary> Обработчик события AssemblyLoad </summary>
@@ -60,7 +63,10 @@ namespace CYSADEX.Core.Unity.Container
             if (types != null)
             {
                 // Runs on whatever thread loads the assembly.
-                _typesList.AddRange(types);
+                lock (_typesList)
+                {
+                    _typesList.AddRange(types);
+                }
             }
         }
 
@@ -76,7 +82,7 @@ namespace CYSADEX.Core.Unity.Container
                 // GetTypes runs here, so its load failures are caught below. The Where filters run
                 // later, when the caller enumerates the result.
                 return a.GetTypes()
-                    .Where(t => t.IsClass && !t.IsAbstract && !t.IsAssignableFrom(typeof(System.Exception)) &&
+                    .Where(t => t.IsClass && !t.IsAbstract && !typeof(System.Exception).IsAssignableFrom(t) &&
                                 !t.IsGenericTypeDefinition)
                     .Where(t => _cysadexCommonNamespaces.IsMatch(t.Namespace ?? string.Empty))
                     .Where(t => t.GetCustomAttributes(typeof(DataContractAttribute), false).Any());
