@@ -153,7 +153,7 @@ namespace CYSADEX.Services.SilencersWizards.Generic
             // The condition reads AirPressureDrop.Value but writes AirPressureDropValue, and the
             // relaxation stops changing it once the value reaches 200. Below 10 the integer-like
             // tenth may be tiny, so the loop can repeat many times before settling.
-            if (wizardData.AirPressureDrop.Value < 200)
+            if (wizardData.AirPressureDrop.Value > 0 && wizardData.AirPressureDrop.Value < 200)
             {
                 wizardData.AirPressureDropValue += wizardData.AirPressureDrop.Value / 10;
                 reduced = true;
