@@ -230,9 +230,10 @@ namespace CYSADEX.Services.SilencersWizards.Generic
             {
                 // Zero means not loaded yet. Max throws when the provider returns no widths, and
                 // int.Parse throws on text that is not a number.
+                var thickness = Thickness.ToString();
                 if (_maxWidth == 0)
                 {
-                    _maxWidth = SilencersDataProvider.GetValidWidths(Product.Ordercode.SerieAlias, Thickness.ToString())
+                    _maxWidth = SilencersDataProvider.GetValidWidths(Product.Ordercode.SerieAlias, thickness)
                         .Max(s => int.Parse(s));
                 }
                 return _maxWidth;
@@ -559,7 +560,7 @@ namespace CYSADEX.Services.SilencersWizards.Generic
         {
             // The strategy is assigned only when it differs, which avoids extra work when the
             // value has not changed.
-            if (!Product.StrategyId.Equals(_splittersWidthStrategy))
+            if (_splittersWidthStrategy != Guid.Empty && !Product.StrategyId.Equals(_splittersWidthStrategy))
             {
                 Product.StrategyId = _splittersWidthStrategy;
             }
@@ -643,9 +644,8 @@ namespace CYSADEX.Services.SilencersWizards.Generic
             {
                 if (NextVariant(index - 1))
                 {
-                    // This reset passes no deny filter, unlike the reset done on the first call,
-                    // so a denied signature can become current here.
-                    ResetOption(_relevantOptions[index]);
+                    // This reset passes the same deny filter as the reset done on the first call.
+                    ResetOption(_relevantOptions[index], _relevantOptionReferences[index].SignatureDenyFilter);
                     return true;
                 }
                 return false;
