@@ -911,8 +911,8 @@ namespace CYSADEX.Core.Converter.ProjectConverter
 
             // Split the ordercode
             var ocPartsList = new List<string>(sourceProductItemOrderCode.Split(OrigOCSeparator));
-            // Tracks whether the current option matched a signature; it also decides below whether
-            // the part index advances.
+            // Tracks whether the current option matched a signature; a match of any option of a
+            // part decides below whether the part index advances.
             var partFount = false;
             int ccc = 0;
             var parser = new SyntaxParser();
@@ -927,6 +927,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                 }
                 var targetOCPart = origOCPart.Key;
                 var targetOcOption = string.Empty;
+                var optionFound = false;
 
                 foreach (OrderCodeOption origOCOption in origOCPart.GetOptions().Where(opt => opt.GenConvRelevant))
                 {
@@ -1013,6 +1014,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                         }
                     }
 
+                    optionFound |= partFount;
                     // default case no match found, set option to default
                     if (!partFount)
                     {
@@ -1026,13 +1028,13 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                     }
                 }
                 // force part incrementation
-                if (partFount || ccc == 0)
+                if (optionFound || ccc == 0)
                 {
                     ccc++;
                 }
             }
                 
-            Log.Debug<string, string, string>(string.Format("     {0}.{1} successfull:  {2} ", 0, 1, 2), LogTypeName, methodName, targetOc.CurrentPresentationUnmodified);
+            Log.Debug<string, string, string>("     {0}.{1} successfull:  {2} ", LogTypeName, methodName, targetOc.CurrentPresentationUnmodified);
             // Kept for derived converters; the returned presentation becomes the new source order
             // code.
             _origOrderCode = targetOc;
@@ -1114,7 +1116,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
         protected static void UnitTestDetector()
         {
             // Detection relies solely on the name of the entry assembly.
-            if (Assembly.GetEntryAssembly().GetName().Name.ToLowerInvariant().Equals("genericmodule.unittest"))
+            if (Assembly.GetEntryAssembly()?.GetName().Name.ToLowerInvariant().Equals("genericmodule.unittest") == true)
             {
                 _IsRunningUnitTest = true;
             }
