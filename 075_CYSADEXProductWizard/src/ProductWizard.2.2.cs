@@ -835,6 +835,7 @@ namespace CYSADEX.ProductWizard
                                  IsRelevant(values0101, result.Oc_p01_o01) &&
                                  IsRelevant(values0102, result.Oc_p01_o02) &&
                                  IsRelevant(values0103, result.Oc_p01_o03) &&
+                                 IsRelevant(values0104, result.Oc_p01_o04) &&
                                  IsRelevant(values0201, result.Oc_p02_o01) &&
                                  IsRelevant(values0202, result.Oc_p02_o02) &&
                                  IsRelevant(values0203, result.Oc_p02_o03) &&
