@@ -259,7 +259,7 @@ namespace CYSADEX.ProductWizard
         #region Calculation Method
 
         /// <summary>
-        /// Each call attaches the three handlers again and reuses an existing _worker.
+        /// Each call detaches and re-attaches the three handlers and reuses an existing _worker.
         /// RunWorkerAsync throws if that worker is still busy.
         /// </summary>
         public void DoAsynchronousAcousticCalculation(ProductWizard currentWizardObject)
@@ -275,6 +275,9 @@ namespace CYSADEX.ProductWizard
                 _worker = new BackgroundWorker();
             }
             _worker.WorkerReportsProgress = false;
+            _worker.DoWork -= DoWork;
+            _worker.ProgressChanged -= worker_ProgressChanged;
+            _worker.RunWorkerCompleted -= worker_RunWorkerCompleted;
             _worker.DoWork += DoWork;
             _worker.ProgressChanged += worker_ProgressChanged;
             _worker.RunWorkerCompleted += worker_RunWorkerCompleted;
@@ -286,9 +289,11 @@ namespace CYSADEX.ProductWizard
 
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
-            // BackgroundWorker rethrows a DoWork exception when Result is read, so a failed
-            // calculation surfaces here instead of reaching the events below.
-            var temp = (List<SearchData>)e.Result;
+            // BackgroundWorker rethrows a DoWork exception when Result is read, so Result is only
+            // read when the calculation did not fail. A failed run continues with no calculated rows.
+            if (e.Error != null)
+                Log.Error(e.Error, "acoustic calculation failed");
+            var temp = e.Error != null ? new List<SearchData>() : (List<SearchData>)e.Result;
            
             Log.Debug(" ---------- calculation in WorkerCompleted  ----------");
             Log.Debug("        number of calculatedResult rows => '" + temp.Count + "'");
@@ -454,8 +459,8 @@ namespace CYSADEX.ProductWizard
 
             // Cancellation is read from Helper.Cts rather than from e.Cancelled. Either way the
             // joined table is built and handed to the listener, so a cancelled run still delivers
-            // whatever rows were calculated.
-            if (Helper.Cts.IsCancellationRequested)
+            // whatever rows were calculated. A failed calculation is reported as cancelled.
+            if (Helper.Cts.IsCancellationRequested || e.Error != null)
                 CalculationCancelled?.Invoke(this, endResultTable);
             else
                 CalculationCompleted?.Invoke(this, endResultTable);
