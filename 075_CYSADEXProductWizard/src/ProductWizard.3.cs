@@ -469,6 +469,7 @@ namespace CYSADEX.ProductWizard
                 this.Oc2_p02_o03 = input.Oc2_p02_o03;
                 this.Oc2_p02_o04 = input.Oc2_p02_o04;
                 this.Oc2_p04_o01 = input.Oc2_p04_o01;
+                this.Oc_p04_o01 = input.Oc_p04_o01;
                 this.V_alternative = input.V_alternative;
                 this.VVS = input.VVS;
                 this.Vmin = input.Vmin;
