@@ -250,6 +250,7 @@ namespace CYSADEX.ProductWizard
                 Oc2_p02_o03 = input.Oc2_p02_o03;
                 Oc2_p02_o04 = input.Oc2_p02_o04;
                 Oc2_p04_o01 = input.Oc2_p04_o01;
+                Oc_p04_o01 = input.Oc_p04_o01;
                 // Strings are immutable and Guid and double are value types, so the copy shares no
                 // mutable state with the input.
                 V_alternative = input.V_alternative;
