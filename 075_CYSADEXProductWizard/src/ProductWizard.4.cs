@@ -59,13 +59,12 @@ namespace CYSADEX.ProductWizard
             {
                 if (tacFilter.Sac.HasValue && tacFilter.Sac > 0)
                 {
-                    // 3.6f is a float literal widened to double (3.5999999046...), so Sac = 100
-                    // gives 359.99999046, not exactly 360. Later steps compare this value exactly
-                    // against catalogue limits.
-                    Vmin = (double)tacFilter.Sac * 3.6f;
+                    // 3.6 is a double literal, so Sac = 100 gives 360. Later steps compare this
+                    // value exactly against catalogue limits.
+                    Vmin = (double)tacFilter.Sac * 3.6;
                     Vmin_list = Vmin;
 
-                    Vmax = (double)tacFilter.Sac * 3.6f;
+                    Vmax = (double)tacFilter.Sac * 3.6;
                     Vmax_list = Vmax;
                 }
                 else if (tacFilter.Eh.HasValue && tacFilter.Bh.HasValue && tacFilter.Qh.HasValue && tacFilter.Study.HasValue && tacFilter.Eh > 0 && tacFilter.Bh > 0 && tacFilter.Qh > 0 && tacFilter.Study > 0)
@@ -733,12 +732,12 @@ namespace CYSADEX.ProductWizard
                     ahuSearchCatalog.Add(item);
                 }
 
-                if ((resultData.TypeObject != null && !string.IsNullOrEmpty(resultData.TypeObject.ValuesHydronic.Listing_View_Line1List.FirstOrDefault())
+                if (resultData.TypeObject != null && ((resultData.TypeObject != null && !string.IsNullOrEmpty(resultData.TypeObject.ValuesHydronic.Listing_View_Line1List.FirstOrDefault())
                     && !ahuSearchHydronic.Contains(itemHydronic)) || (!string.IsNullOrEmpty(resultData.DetailListSerie)
-                    && !ahuSearchHydronic.Any(x => x.DetailDescription1.Equals(resultData.DetailListName))))
+                    && !ahuSearchHydronic.Any(x => x.DetailDescription1.Equals(resultData.DetailListName)))))
                 {
                     itemHydronic.DistinctId = Guid.NewGuid();
-                    itemHydronic.Listing_View_Line1List = resultData.TypeObject.ValuesHydronic.Listing_View_Line1List;
+                    itemHydronic.Listing_View_Line1List = resultData.TypeObject.ValuesHydronic.Listing_View_Line1List.ToList();
                     itemHydronic.Listing_View_Line1List.Add(resultData.TypeObject.ValuesHydronic.GetVmin_Vmax);
                     itemHydronic.Listing_View_Line2List = resultData.TypeObject.ValuesHydronic.Listing_View_Line2List;
 
