@@ -337,7 +337,7 @@ namespace CYSADEX.ProductWizard
                  vmax = double.TryParse(filter.Vmax, out vmax) ? vmax : double.TryParse(filter.Vmax.Replace(".", ""), out vmax) ? vmax : Value.Max;
                  // Same two-step parse for Vmin. If both attempts fail, vmin falls back to
                  // Value.Min (-10).
-                 vmin = double.TryParse(filter.Vmin, out vmin) ? vmin : double.TryParse(filter.Vmin.Replace(".", ""), out vmin) ? vmin : Value.Min;
+                 vmin = double.TryParse(filter.Vmin, out vmin) ? vmin : double.TryParse(filter.Vmin?.Replace(".", ""), out vmin) ? vmin : Value.Min;
                 // Tokens are split on space, comma, semicolon or tab. Each is parsed the same two
                 // ways, and a token that fails both becomes 0 because a failed TryParse leaves
                 // sortValue at 0. Empty tokens from adjacent separators therefore also count as 0.
