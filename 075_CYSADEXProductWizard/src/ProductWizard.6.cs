@@ -92,11 +92,9 @@ namespace CYSADEX.ProductWizard
 					}
 				}
 
-				// Every dictionary entry goes into this grouping, including keys that matched no
-				// backend row; for those, UnitVariants[0] throws ArgumentOutOfRangeException,
-				// which the catch below logs and rethrows. So today the call only succeeds when
-				// each of the predefined keys received at least one row.
-				var x = dict.GroupBy(o => new { o.Key.Item1, o.Key.Item2, o.Value.UnitVariants[0].Oc_p02_o01, o.Value.UnitVariants[0].Oc_p02_o02, o.Value.UnitVariants[0].Oc_p02_o03, ControlComponents = string.Join<string>(", ", o.Value.ControlComponentVariants.Select(o2 => o2.Oc_p04_o01)), o.Value.UnitVariants[0].Vmin, o.Value.UnitVariants[0].Vmax }).Select(grouping => grouping.First().Value.UnitVariants[0].ToProduct_1_Types_with_silencersAndControlUnit()).ToList();
+				// Every unit variant of every dictionary entry goes into this grouping; keys that
+				// matched no backend row contribute nothing.
+				var x = dict.SelectMany(o => o.Value.UnitVariants.Select(v => new { o.Key, o.Value, Variant = v })).GroupBy(o => new { o.Key.Item1, o.Key.Item2, o.Variant.Type, o.Variant.Oc_p02_o01, o.Variant.Oc_p02_o02, o.Variant.Oc_p02_o03, ControlComponents = string.Join<string>(", ", o.Value.ControlComponentVariants.Select(o2 => o2.Oc_p04_o01)), o.Variant.Vmin, o.Variant.Vmax }).Select(grouping => grouping.First().Variant.ToProduct_1_Types_with_silencersAndControlUnit()).ToList();
 
 				// group for different orientations
 				var groups2 = x.GroupBy(result =>
