@@ -52,11 +52,11 @@ namespace CYSADEX.ProductWizard
         }
    
         /// <summary>
-        /// The constructor argument is not stored. CurrentWizardOrderCode has to be set before any
-        /// method that reads it is called.
+        /// The constructor argument is stored as CurrentWizardOrderCode.
         /// </summary>
         public ProductWizardHelper(IOrderCode currentWizardOrderCode)
         {
+            _currentWizardOrderCode = currentWizardOrderCode;
             _currentMetric = new clsUnits(GetCurrentMetric());
         }
 
@@ -326,8 +326,8 @@ namespace CYSADEX.ProductWizard
                     // null, and the calculation loop uses that null to skip the silencer.
                     if (value.Silencer_serie_id != 0)
                     {
-                        // Any failure while setting up the silencer is swallowed. A partly
-                        // configured silencer order code is still queued for calculation.
+                        // Any failure while setting up the silencer is logged, and the item is
+                        // calculated without the silencer.
                         try
                         {
                             silencerOrderCode = OCService.GetInstance()
@@ -367,6 +367,8 @@ namespace CYSADEX.ProductWizard
                         }
                         catch (Exception e)
                         {
+                            Log.Error(e, $" silencer order code could not be configured for '{serieOrderCode.CurrentPresentation}'");
+                            silencerOrderCode = null;
                         }
                     }
 
@@ -822,9 +824,15 @@ namespace CYSADEX.ProductWizard
         /// </summary>
         public void StopCalculation()
         {
-            Log.Debug($" StopCalculation requested _cts.IsCalculationRequested = '{_cts?.IsCancellationRequested}' /_cts.Token.CanBeCanceled = '{_cts?.Token.CanBeCanceled}'");
-            _cts?.Cancel();
-            Log.Debug($" StopCalculation was introduced _cts.IsCalculationRequested = '{_cts?.IsCancellationRequested}' /_cts.Token.CanBeCanceled = '{_cts?.Token.CanBeCanceled}'");
+            try
+            {
+                Log.Debug($" StopCalculation requested _cts.IsCalculationRequested = '{_cts?.IsCancellationRequested}' /_cts.Token.CanBeCanceled = '{_cts?.Token.CanBeCanceled}'");
+                _cts?.Cancel();
+                Log.Debug($" StopCalculation was introduced _cts.IsCalculationRequested = '{_cts?.IsCancellationRequested}' /_cts.Token.CanBeCanceled = '{_cts?.Token.CanBeCanceled}'");
+            }
+            catch (ObjectDisposedException)
+            {
+            }
             _cts?.Dispose();
         }
     }
