@@ -67,10 +67,11 @@ namespace CYSADEX.ProductWizard
 
         /// <summary>
         /// The unit system is read once here, so later settings changes do not reach this instance.
-        /// CurrentWizardOrderCode must be assigned through its property before any method reads it.
+        /// CurrentWizardOrderCode is taken from the argument and may still be replaced through its property.
         /// </summary>
         public ProductWizardHelper(IOrderCode currentWizardOrderCode)
         {
+            _currentWizardOrderCode = currentWizardOrderCode;
             _productFactory = ServiceLocator.Current.GetInstance<IProductFactory>();
             _currentMetric = new clsUnits(GetCurrentMetric());
         }
@@ -308,8 +309,8 @@ namespace CYSADEX.ProductWizard
                     {
 
                         // Any failure here is swallowed. If it fails in GetOrdercode, ss stays
-                        // null and the silencer is not calculated. A later failure leaves ss
-                        // partly configured.
+                        // null and the silencer is not calculated. A later failure also resets ss
+                        // to null.
                         try
                         {
                             ss = OCService.GetInstance().GetOrdercode(item.Silencer_serie_id).CloneDataContract<IOrderCode>();
@@ -343,6 +344,7 @@ namespace CYSADEX.ProductWizard
                         }
                         catch (Exception)
                         {
+                            ss = null;
                         }
                     }
 
@@ -638,7 +640,7 @@ namespace CYSADEX.ProductWizard
                 {
                     var app = business;
 
-                    double metricConvertionAcceleration = (app as BusinessObjects.Product).ProductUnitSystem == "SI_with_Meter3PerHour" ? 3.6 : 1;
+                    double metricConvertionAcceleration = (app as BusinessObjects.Product).ProductUnitSystem == "SI_with_Meter3PerHour" ? 3.6 : (app as BusinessObjects.Product).ProductUnitSystem == "Imperial" ? 2.1188800032893 : 1;
                     double velocity = double.Parse(p08.GetOption("02").CurrentPresentation);
                     double lpAz = double.Parse(p08.GetOption("41").CurrentPresentation);
 
@@ -734,10 +736,21 @@ namespace CYSADEX.ProductWizard
         /// </summary>
         public void StopCalculation()
         {
-            Log.Debug($" StopCalculation requested _cts.IsCalculationRequested = '{_cts.IsCancellationRequested}' /_cts.Token.CanBeCanceled = '{_cts.Token.CanBeCanceled}'");
-            _cts?.Cancel();
-            Log.Debug($" StopCalculation was introduced _cts.IsCalculationRequested = '{_cts.IsCancellationRequested}' /_cts.Token.CanBeCanceled = '{_cts.Token.CanBeCanceled}'");
-            _cts?.Dispose();
+            CancellationTokenSource cts = _cts;
+            if (cts == null)
+            {
+                return;
+            }
+            try
+            {
+                Log.Debug($" StopCalculation requested _cts.IsCalculationRequested = '{cts.IsCancellationRequested}' /_cts.Token.CanBeCanceled = '{cts.Token.CanBeCanceled}'");
+                cts.Cancel();
+                Log.Debug($" StopCalculation was introduced _cts.IsCalculationRequested = '{cts.IsCancellationRequested}' /_cts.Token.CanBeCanceled = '{cts.Token.CanBeCanceled}'");
+            }
+            catch (ObjectDisposedException)
+            {
+            }
+            cts.Dispose();
         }
     }
 }
