@@ -1329,6 +1329,7 @@ namespace CYSADEX.ProductWizard
                 this._Oc_p05_o01 = ((SearchData)(data)).Oc_p05_o01;
                 this._Oc_p05_o02 = ((SearchData)(data)).Oc_p05_o02;
                 this._Oc_p07_o01 = ((SearchData)(data)).Oc_p07_o01;
+                this._Oc_p12_o00 = ((SearchData)(data)).Oc_p12_o00;
                 this._Oc_p12_o01 = ((SearchData)(data)).Oc_p12_o01;
                 this._Oc_p12_o02 = ((SearchData)(data)).Oc_p12_o02;
                 this._Oc_p12_o03 = ((SearchData)(data)).Oc_p12_o03;
@@ -1350,6 +1351,7 @@ namespace CYSADEX.ProductWizard
                 // override of GroupIndex in a subclass is not consulted here.
                 this._groupIndex = ((SearchData)(data))._groupIndex;
                 this._V_alternative = ((SearchData)(data)).V_alternative;
+                this._VVS = ((SearchData)(data)).VVS;
                 this._Vmin_min = ((SearchData)(data)).Vmin_min;
                 this._Vmax_max = ((SearchData)(data)).Vmax_max;
                 this._Vmin_list = ((SearchData)(data)).Vmin_list;
