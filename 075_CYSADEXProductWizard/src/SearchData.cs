@@ -893,6 +893,8 @@ namespace CYSADEX.ProductWizard
                 // read directly, which is allowed because it is the same class. Property overrides
                 // in a subclass of the source are skipped for these members.
                 _Oc2_p01_o01 = ((SearchData)data)._Oc2_p01_o01;
+                _Oc2_p01_o02 = ((SearchData)data)._Oc2_p01_o02;
+                _Oc2_p01_o03 = ((SearchData)data)._Oc2_p01_o03;
                 _Oc2_p02_o01 = ((SearchData)data)._Oc2_p02_o01;
                 _Oc2_p02_o02 = ((SearchData)data)._Oc2_p02_o02;
                 _Oc2_p02_o03 = ((SearchData)data)._Oc2_p02_o03;
