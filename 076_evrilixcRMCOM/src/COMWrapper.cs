@@ -157,8 +157,8 @@ namespace evrilix.cRM.COM
       get
       {
         var result = this.dialogForm.GetType().InvokeMember("Sizable", BindingFlags.GetProperty, null, this.dialogForm, null);
-        // Any value whose text is not "0" counts as true, so both "1" and "True" give true.
-        return !result.ToString().Equals("0");
+        // Any value whose text is neither "0" nor "False" counts as true, so both "1" and "True" give true.
+        return !result.ToString().Equals("0") && !result.ToString().Equals("False", StringComparison.OrdinalIgnoreCase);
       }
       set
       {
@@ -172,7 +172,7 @@ namespace evrilix.cRM.COM
       get
       {
         var result = this.dialogForm.GetType().InvokeMember("SizeToContent", BindingFlags.GetProperty, null, this.dialogForm, null);
-        return !result.ToString().Equals("0");
+        return !result.ToString().Equals("0") && !result.ToString().Equals("False", StringComparison.OrdinalIgnoreCase);
       }
       set
       {
