@@ -79,7 +79,12 @@ namespace evrilix.cRM.COM {
             object cRMApp = null;
             if(processID > 0) {
                 // get some cRM-Application
-                cRMApp = System.Runtime.InteropServices.Marshal.GetActiveObject(progID);
+                try {
+                    cRMApp = System.Runtime.InteropServices.Marshal.GetActiveObject(progID);
+                }
+                catch(System.Runtime.InteropServices.COMException) {
+                    cRMApp = null;
+                }
 
                 if(cRMApp != null) {
                     Object[] parameter = new object[] { processID };
@@ -92,7 +97,7 @@ namespace evrilix.cRM.COM {
                             application = cRMApp;
                             finalizer = new Finalizer(application);
                         } else {
-                            finalizer = new Finalizer(application);
+                            finalizer = new Finalizer(cRMApp);
                             application = null;
                             throw new System.ArgumentNullException(string.Format("Unable to find COM-Instance for evrilix Relationship Manager with process id '{0}'", processID));
                         }
