@@ -183,7 +183,11 @@ namespace evrilix.CSharpScript.Utilities
         ManualResetEvent ev = new ManualResetEvent(false);
         // Waits at most 5000 ms; on timeout the lookup below may find nothing and return null.
         CreateAppDomainContext(domainID, ev, assemblyBaseDirectory);
-        ev.WaitOne(5000);
+        // Released only once signalled; after a timeout the worker may still set it.
+        if (ev.WaitOne(5000))
+        {
+          ev.Dispose();
+        }
       }
         
       AppDomainContext context = null;
