@@ -439,8 +439,8 @@ namespace CYSADEX.Services.SilencersWizard {
                     break;
 
                 case AttenuatorType.Silencer:
-                    // For Silencer the passed value is not used; the width property is set to NaN.
-                    SetProductTechnicalProperty(product, PropertiesPool.Width, double.NaN);
+                    // For Silencer the passed value is written to the width property.
+                    SetProductTechnicalProperty(product, PropertiesPool.Width, value);
                     break;
 
                 case AttenuatorType.StandardFlow:
