@@ -18,7 +18,7 @@ namespace CYSADEX.Data.Product
             var xmlr = System.Xml.XmlReader.Create(new System.IO.StringReader(utf8XML), xRSettings);
             try
             {
-                var NDCS = new System.Runtime.Serialization.NetDataContractSerializer() { AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple };
+                var NDCS = new System.Runtime.Serialization.DataContractSerializer(typeof(T));
                 functionReturnValue = (T)NDCS.ReadObject(xmlr);
             }
             finally
