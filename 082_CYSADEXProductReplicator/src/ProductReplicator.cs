@@ -146,15 +146,12 @@ namespace CYSADEX.ProductReplicator
                     return false;
                 }
 
-                // This assigns SourceItem without the once-only check in SetSourceItem. After this
-                // call, SetSourceItem accepts only the same item.
-                SourceItem = item;
-                ProductData = _projectService.GetDataById<IProductData>(SourceItem.Id) as GenericProductData;
-                Product = ProductData?.Business;
+                // This reads the item's data without changing the source item of this instance.
+                var productData = _projectService.GetDataById<IProductData>(item.Id) as GenericProductData;
                 
                 // An item is allowed only if it is generic and the repository has an iterator for
                 // its series and strategy. Any exception counts as not allowed.
-                return ProductData != null && _replicatorRepository.HasIterator(serieId: ProductData.SerieId, strategyId: Product.StrategyId);
+                return productData != null && _replicatorRepository.HasIterator(serieId: productData.SerieId, strategyId: productData.Business.StrategyId);
             }
             catch (Exception)
             {
@@ -601,7 +598,7 @@ namespace CYSADEX.ProductReplicator
                                         catch (Exception)
                                         {
                                             Console.Write(
-                                                $"breakage in Part:{currentPart.Key}  Option{currentOption.Key}");
+                                                $"breakage in Part:{currentPart.Key}  Option{currentOption?.Key}");
                                             // After a failure, the remaining options of this part
                                             // are skipped.
                                             break;
@@ -685,7 +682,7 @@ namespace CYSADEX.ProductReplicator
                                     }
                                     catch (Exception)
                                     {
-                                        Console.Write($"breakage in Part:{currentPart.Key}  Option{currentOption.Key}");
+                                        Console.Write($"breakage in Part:{currentPart.Key}  Option{currentOption?.Key}");
                                         break;
                                     }
 
