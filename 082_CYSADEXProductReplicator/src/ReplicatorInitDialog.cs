@@ -184,7 +184,7 @@ namespace CYSADEX.ProductReplicator
                     return;
 
                 // do validation ...
-                if (!Validate())
+                if (!Validate() || flpVolumeFlowValues.Controls.OfType<VolumeFlowInput>().Select(vfi => vfi.dxvpTargetPropertyValidation.Validate()).ToList().Contains(false))
                 {
                     ShowErrorMessage();
                     return;
