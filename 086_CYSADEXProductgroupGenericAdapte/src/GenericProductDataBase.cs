@@ -1222,11 +1222,16 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                 OrderCode = _business.Ordercode;
                 OrderCode.SetSplitInfo(_business.GetSplitInfo(OrderCode));
 
-                // Only the strategy, input and calculation handlers are attached here, the same
-                // three that Dispose removes.
+                // Only the strategy, input and calculation handlers are attached here.
                 _business.StrategyChanged += _Business_StrategyChanged;
                 _business.InputChanged += _Business_InputChanged;
                 _business.Calculated += _Business_Calculated;
+
+                _accessoryGroups = ServiceLocator.Current.GetInstance<IProductFactory>().GetAccessoryDefinitions(OrderCode.SerieId);
+                _accessoryData = GetAccessoryData();
+                _accessoryData.PropertyChanged += _accessoryData_PropertyChanged;
+
+                RestoreAccessories();
 
                 _businessCreationFailed = false;
             }
@@ -1509,7 +1514,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
                 IEnumerable<Guid> groupIds = data.Groups.Select(g => g.GroupId);
 
                 // Clear selected accessories if group no longer exists
-                foreach (Guid groupId in Business.AccessorySelection.Keys.Except(groupIds))
+                foreach (Guid groupId in Business.AccessorySelection.Keys.Except(groupIds).ToList())
                 {
                     Business.RemoveAccessory(groupId, true);
                 }
@@ -1629,7 +1634,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
         private bool _disposed = false;
 
         /// <summary>
-        /// Detaches the handlers attached in OnDeserialized, then releases the product and
+        /// Detaches the attached product and accessory handlers, then releases the product and
         /// translation service. A second call only reaches base.Dispose.
         /// </summary>
         protected virtual void Dispose(bool disposing)
@@ -1638,9 +1643,15 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
             {
                 if (disposing)
                 {
+                    _business.OrdercodeChanged -= _Business_OrdercodeChanged;
                     _business.StrategyChanged -= _Business_StrategyChanged;
                     _business.InputChanged -= _Business_InputChanged;
                     _business.Calculated -= _Business_Calculated;
+                    _business.AccessoryChanged -= _Business_AccessoryChanged;
+                    if (_accessoryData != null)
+                    {
+                        _accessoryData.PropertyChanged -= _accessoryData_PropertyChanged;
+                    }
 
                     _business = null;
                     _translationService = null;
