@@ -128,7 +128,7 @@ namespace CYSADEX.Core.CrossPlatform.Extensions
                     BindingFlags.Instance |
                     BindingFlags.Public
                 )
-                .Where(p => p.CanRead && p.CanWrite);
+                .Where(p => p.CanRead && p.CanWrite && p.GetIndexParameters().Length == 0);
         }
 
         private static IEnumerable<FieldInfo> GetRelevantFields(IReflect sourceType)
@@ -268,7 +268,7 @@ namespace CYSADEX.Core.CrossPlatform.Extensions
                     return CallEnumerableCloneExpression(sourceType, sourceExpression);
 
                 default:
-                    return CallMethodWithConversion(_cloneMethodGenericType, sourceType, sourceExpression);
+                    return CallMethodWithConversion(_cloneMethodForRef, sourceType, sourceExpression, internedObjectsParameter);
             }
         }
 
@@ -379,6 +379,14 @@ namespace CYSADEX.Core.CrossPlatform.Extensions
                     );
             }
 
+            Type dictionaryType = typeof(Dictionary<,>).MakeGenericType(genericArguments);
+            if (!propertyType.IsAssignableFrom(dictionaryType))
+            {
+                ConstructorInfo constructor = propertyType.GetConstructors()
+                    .FirstOrDefault(c => c.GetParameters().Length == 1 && c.GetParameters()[0].ParameterType.IsAssignableFrom(dictionaryType));
+                return Expression.New(constructor, cloneResultValue);
+            }
+
             return cloneResultValue;
         }
 
@@ -405,9 +413,9 @@ namespace CYSADEX.Core.CrossPlatform.Extensions
 
         private static bool ImplementsInterface(Type propertyType, Type @interface, out IEnumerable<Type> found)
         {
-            // Matches are found among the implemented interfaces only, not the type itself. The
+            // Matches are found among the type itself and its implemented interfaces. The
             // result is a lazy query and is re-evaluated on each enumeration.
-            found = propertyType.GetInterfaces().Where(i => i == @interface || (i.IsGenericType && i.GetGenericTypeDefinition() == @interface));
+            found = new[] { propertyType }.Concat(propertyType.GetInterfaces()).Where(i => i == @interface || (i.IsGenericType && i.GetGenericTypeDefinition() == @interface));
             return found.Any();
         }
 
