@@ -287,6 +287,8 @@ namespace CYSADEX.Core.CrossPlatform.Transporters
 
             resetHandler.WaitOne(10);
 
+            PricesProvided -= handler;
+
             return result;
         }
 
