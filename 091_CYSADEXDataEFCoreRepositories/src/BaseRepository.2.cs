@@ -301,10 +301,16 @@ namespace CYSADEX.Data.EFCore.Repositories
             // its own WHERE clause.
             var sql = $"SELECT * FROM {tableName} " + condition.ToQuery();
             var validProperty = ValidProperty();
-            if (validProperty != null)
+            if (validProperty != null && !condition.HasValidCondition())
             {
+                var validColumn = validProperty.GetCustomAttribute<ColumnAttribute>()?.Name;
+                if (string.IsNullOrWhiteSpace(validColumn))
+                {
+                    validColumn = validProperty.Name;
+                }
+
                 // Appended with AND, which assumes the condition already opened a WHERE clause.
-                sql += $" AND ({validProperty.Name}=1)";
+                sql += $" AND ({validColumn}=1)";
             }
 
             lock (dbContext)
