@@ -327,7 +327,8 @@ namespace CYSADEX.Data.EFCore.Repositories
             {
                 // This is appended whether or not the condition already mentions validity, and the
                 // result is not cached.
-                sql += " AND (" + property.Name + "=1)";
+                var column = (property.GetCustomAttribute(typeof(ColumnAttribute)) as ColumnAttribute)?.Name;
+                sql += " AND (" + (string.IsNullOrWhiteSpace(column) ? property.Name : column) + "=1)";
             }
 
             lock (dbContext)
