@@ -34,7 +34,7 @@ namespace CYSADEX.Data.EFCore.Repositories
         {
             // The field name must match a member of the Column enum parsed here, case included; a
             // numeric string such as "5" parses as well.
-            if (!System.Enum.TryParse(fieldName, out Models.Filter_Units_DataLegacy.Column enumValue))
+            if (!System.Enum.TryParse(fieldName, out Models.FilterOrderCodeDependenciesLegacy.Column enumValue))
             {
                 // Null and unknown names throw ArgumentException without a message.
                 throw new System.ArgumentException();
