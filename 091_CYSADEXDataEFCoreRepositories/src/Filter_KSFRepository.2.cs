@@ -33,11 +33,11 @@ namespace CYSADEX.Data.EFCore.Repositories
         }
 
         /// <summary>
-        /// Returns the first row matching breite and hoehe, or the default when none matches.
+        /// Returns the first row matching breite, hoehe and tiefe, or the default when none matches.
         /// </summary>
         public Filter_KSFLegacy GetFilterData(int breite, int hoehe, int tiefe)
         {
-            return FirstOrDefault(x => x.Breite == breite && x.Hoehe == hoehe);
+            return FirstOrDefault(x => x.Breite == breite && x.Hoehe == hoehe && x.Tiefe == tiefe);
         }
 
         #endregion Methods
