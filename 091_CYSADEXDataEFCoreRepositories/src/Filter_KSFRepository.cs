@@ -26,7 +26,7 @@ namespace CYSADEX.Data.EFCore.Repositories
 
         public Models.Filter_KSFLegacy GetFilterData(int breite, int hoehe, int tiefe)
         {
-            return FirstOrDefault(x => x.Breite == breite && x.Hoehe == hoehe);
+            return FirstOrDefault(x => x.Breite == breite && x.Hoehe == hoehe && x.Tiefe == tiefe);
         }
     }
 }
