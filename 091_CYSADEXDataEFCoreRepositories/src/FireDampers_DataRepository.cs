@@ -55,7 +55,8 @@ namespace CYSADEX.Data.EFCore.Repositories
                 }
                 // "FKS-EU" is kept as is. Every other rectangular series maps to "FK-EU-LD" for
                 // lip seal regions and "FK-EU-AD" otherwise.
-                serieIdent = (serie == "FKS-EU") ? "FKS-EU" : string.Format("FK-EU-{0}", isLipSealRegion ? "LD" : "AD");
+                else
+                    serieIdent = (serie == "FKS-EU") ? "FKS-EU" : string.Format("FK-EU-{0}", isLipSealRegion ? "LD" : "AD");
             }
             else
             {
