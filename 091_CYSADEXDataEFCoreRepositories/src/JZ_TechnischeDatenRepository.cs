@@ -43,9 +43,8 @@ namespace CYSADEX.Data.EFCore.Repositories
 
 		public IEnumerable<JZ_TechnischeDatenLegacy> GetJZTechnischeDaten(string variante, int width, int height)
 		{
-			// Height must equal Hmin exactly and width must equal B; a height inside a row's band
-			// but above its Hmin matches nothing.
-			return Where(x => x.Variante == variante && x.Hmin == height && x.B == width);
+			// Height must lie within the row's band (Hmin to Hmax) and width must equal B.
+			return Where(x => x.Variante == variante && x.Hmin <= height && x.Hmax >= height && x.B == width);
 		}
 	}
 }
