@@ -76,11 +76,14 @@ namespace CYSADEX.Data.EFCore.Repositories
         }
 
         /// <summary>
-        /// This call does not lock the context, unlike the reads above.
+        /// This call locks the context, like the reads above.
         /// </summary>
         public void AttachEntity(ProductIteratorDefinition entity)
         {
-            dbContext.Repository<ProductIteratorDefinition>().Attach(entity);
+            lock(dbContext)
+            {
+                dbContext.Repository<ProductIteratorDefinition>().Attach(entity);
+            }
         }
     }
 }
