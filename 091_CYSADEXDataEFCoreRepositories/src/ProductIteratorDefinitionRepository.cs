@@ -74,7 +74,10 @@ namespace CYSADEX.Data.EFCore.Repositories
 		/// </summary>
 		public void AttachEntity(ProductIteratorDefinition entity)
 		{
-			dbContext.Repository<ProductIteratorDefinition>().Attach(entity);
+			lock (dbContext)
+			{
+				dbContext.Repository<ProductIteratorDefinition>().Attach(entity);
+			}
 		}
 	}
 }
