@@ -89,10 +89,7 @@ namespace CYSADEX.Data.EFCore.Repositories
                     .Include(agd => agd.AccessoryDefinitions)
                         .ThenInclude(agdad => agdad.AccessoryDefinition);
             var accessoryGroupDefinitionsBySeries = query.AsNoTracking().ToList();
-            Task.Run(() =>
-            {
-                accessoryGroupDefinitionsBySeries.ForEach(agd => agd.AccessoryDefinitions.Sort(Comparison));
-            });
+            accessoryGroupDefinitionsBySeries.ForEach(agd => agd.AccessoryDefinitions.Sort(Comparison));
 
             // An empty list is cached too, so a series without groups is not queried again and
             // still counts as existing.
