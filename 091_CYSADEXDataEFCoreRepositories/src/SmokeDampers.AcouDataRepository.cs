@@ -26,7 +26,7 @@ namespace CYSADEX.Data.EFCore.Repositories
 
         public IEnumerable<SmokeExtractDampers_Acoustic_DataLegacy> Where(IWhereCondition conditions)
         {
-            return this.GetAll();
+            return base.Where(conditions);
         }
 
         public SmokeExtractDampers_Acoustic_DataLegacy GetByKey(int id)
