@@ -52,9 +52,9 @@ namespace CYSADEX.Data.EFCore.Repositories
         /// </summary>
         private async Task<ICollection<WebNodeHierarchy>> CleanByMarketArea(ICollection<WebNodeHierarchy> children, int marketAreaId)
         {
-            // The children are handled concurrently through Task.WhenAll, and the order is
+            // The children are handled one after another through InSequence, and the order is
             // restored afterwards by SortOrder.
-            return (await Task.WhenAll(children
+            return (await InSequence(children
                 .Where(c => c.MarketAreaId == marketAreaId && c.Child.DefaultFolder == false)
                 .Select(async c =>
                 {
@@ -63,7 +63,7 @@ namespace CYSADEX.Data.EFCore.Repositories
                     {
                         // Series links from other market areas are dropped. Each kept series gets
                         // a preview id set on it.
-                        c.Child.Series = await Task.WhenAll(
+                        c.Child.Series = await InSequence(
                             c.Child.Series
                                 .Where(s => s.MarketAreaId == marketAreaId)
                                 .Select(async s =>
@@ -82,15 +82,23 @@ namespace CYSADEX.Data.EFCore.Repositories
 
                                     return s;
                                 })
-                                .ToList()
                         );
                     }
 
                     return c;
-                })
-                .ToList()))
+                })))
                 .OrderBy(wnh => wnh.Child.SortOrder)
                 .ToList();
+        }
+
+        private static async Task<T[]> InSequence<T>(IEnumerable<Task<T>> tasks)
+        {
+            var results = new List<T>();
+            foreach (var task in tasks)
+            {
+                results.Add(await task);
+            }
+            return results.ToArray();
         }
     }
 }
