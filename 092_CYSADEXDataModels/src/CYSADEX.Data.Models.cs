@@ -296,7 +296,7 @@ namespace CYSADEX.Data.Models {
         public IList<Signature> Signatures { get; set; }
 		
         [NotMapped]
-        public TypeCode OptionType => (TypeCode)OptionTypeID.Value;
+        public TypeCode OptionType => (TypeCode)OptionTypeResolved;
 
 		[NotMapped]
         public override string StateResolved => State != null && !string.IsNullOrWhiteSpace(State) ? State : "RelevantChangeable";
