@@ -549,7 +549,7 @@ namespace CYSADEX.Data.Models
 		///<summary>
 		/// There are no comments for Property K3_LwA in the schema.
 		///</summary>
-		[DisplayName("Active")]
+		[DisplayName("K3_LwA")]
 		public override double K3_LwA
 		{
 			get;
