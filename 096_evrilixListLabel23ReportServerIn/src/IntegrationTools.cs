@@ -134,7 +134,12 @@ namespace evrilix.ListLabel23.ReportServerIntegration
                 // This needs a seekable stream, because its Length is read; the buffer is sized
                 // from the full length whatever the current position is.
                 content = new byte[sourceStream.Length];
-                sourceStream.Read(content, 0, content.Length);
+                sourceStream.Position = 0;
+                int offset = 0, read;
+                while (offset < content.Length && (read = sourceStream.Read(content, offset, content.Length - offset)) > 0)
+                {
+                    offset += read;
+                }
             }
 
             // A null content is passed through when no source stream is given.
@@ -186,7 +191,10 @@ namespace evrilix.ListLabel23.ReportServerIntegration
             TemplateRepositoryItem item;
             if (_items.TryGetValue(id, out item))
             {
-                Task.Run(() => item.GetContentStreamAsync()).GetAwaiter().GetResult().CopyTo(destinationStream);
+                using (System.IO.Stream contentStream = Task.Run(() => item.GetContentStreamAsync()).GetAwaiter().GetResult())
+                {
+                    contentStream.CopyTo(destinationStream);
+                }
                 return;
             }
             throw new ArgumentException("The specified repository item ID does not exist.");
