@@ -493,10 +493,13 @@ namespace CYSADEX.Services.FeatureList.Parser
                 }
             }
 
-            // These mappings run after the faceplate block and unconditionally, so they write
-            // ES1.40.1 and ES1.40.2 from 08.01 and 08.02 whatever faceplate branch ran above.
-            Map("08.01", request.Parts, "ES1.40.1", ref features, false); //Add designed_volumeflow_min,if unit=l/s Fill in max designed volume flow,if unit=m³/h
-            Map("08.02", request.Parts, "ES1.40.2", ref features, false); //Add designed_volumeflow_max
+            // These mappings run only when no faceplate is configured, so they write ES1.40.1 and
+            // ES1.40.2 from 08.01 and 08.02 when the faceplate block above did not.
+            if (string.IsNullOrWhiteSpace(airDirectionType))
+            {
+                Map("08.01", request.Parts, "ES1.40.1", ref features, false); //Add designed_volumeflow_min,if unit=l/s Fill in max designed volume flow,if unit=m³/h
+                Map("08.02", request.Parts, "ES1.40.2", ref features, false); //Add designed_volumeflow_max
+            }
 
             return features;
         }
@@ -876,7 +879,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             }
             if (number < low || number > high)
             {
-                throw new ArgumentOutOfRangeException(string.Format("Value of {0} mustbe in range of {1}..{2}", index, low, high));
+                throw new ArgumentOutOfRangeException(index, string.Format("Value of {0} mustbe in range of {1}..{2}", index, low, high));
             }
         }
 
