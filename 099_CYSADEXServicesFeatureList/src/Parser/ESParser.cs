@@ -396,8 +396,11 @@ namespace CYSADEX.Services.FeatureList.Parser
                 }
             }
 
-            Map("08.01", request.Parts, "ES1.40.1", ref erpValues, false);
-            Map("08.02", request.Parts, "ES1.40.2", ref erpValues, false);
+            if (string.IsNullOrWhiteSpace(operation))
+            {
+                Map("08.01", request.Parts, "ES1.40.1", ref erpValues, false);
+                Map("08.02", request.Parts, "ES1.40.2", ref erpValues, false);
+            }
 
             return erpValues;
         }
