@@ -249,7 +249,7 @@ namespace CYSADEX.Services.FeatureList.Parser.Legacy.OldOrdercode
                 {
                     if ((option3 == "RO" | option3 == "RU"))
                     {
-                        AddOptionToResult("8 - ANZAH2", sizeArray2[0], attributeMapping);
+                        AddOptionToResult("8-ANZAH2", sizeArray2[0], attributeMapping);
                     }
                 }
                 if ((option3 == "RO" | option3 == "RU"))
