@@ -245,7 +245,7 @@ namespace CYSADEX.Services.FeatureList.Parser.Legacy.OldOrdercode
                     {
                         if (option3 == "RO" || option3 == "RU")
                         {
-                            AddOptionToResult("8 - ANZAH2", optionSize2Parts[0], result);
+                            AddOptionToResult("8-ANZAH2", optionSize2Parts[0], result);
                         }
                     }
 
