@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using NLog;
 
@@ -215,10 +216,11 @@ namespace CYSADEX.Services.FeatureList.Parser
             // Both dimensions are required. A missing, blank or non-numeric segment 02.01 or 02.02
             // throws "MAPPING", which Parse wraps, so SIF never yields a partial result.
             decimal dummy = 0;
-            if (request.Parts.ContainsKey("02.01") && (!string.IsNullOrWhiteSpace(request.Parts["02.01"])) && (decimal.TryParse(request.Parts["02.01"], out dummy)))
+            if (request.Parts.ContainsKey("02.01") && (!string.IsNullOrWhiteSpace(request.Parts["02.01"])) && (decimal.TryParse(request.Parts["02.01"], NumberStyles.Number & ~NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out dummy)))
             {
-                // TryParse and ToString both follow the current culture, and replacing ',' with
-                // '.' makes the stored value always use a dot. For example, 12.5 printed as "12,5"
+                // TryParse reads a dot as the decimal point in every culture. ToString follows the
+                // current culture, and replacing ',' with '.' makes the stored value always use a
+                // dot. For example, 12.5 printed as "12,5"
                 // under a comma culture is stored as "12.5". Decimal keeps the scale of the input,
                 // so "12.50" stays "12.50".
                 retDict.Add("DE15", dummy.ToString().Replace(',', '.'));
@@ -231,7 +233,7 @@ namespace CYSADEX.Services.FeatureList.Parser
 
             // Same checks as for 02.01. DE15 is already added at this point, but the throw
             // discards the whole dictionary.
-            if (request.Parts.ContainsKey("02.02") && (!string.IsNullOrWhiteSpace(request.Parts["02.02"])) && (decimal.TryParse(request.Parts["02.02"], out dummy_02)))
+            if (request.Parts.ContainsKey("02.02") && (!string.IsNullOrWhiteSpace(request.Parts["02.02"])) && (decimal.TryParse(request.Parts["02.02"], NumberStyles.Number & ~NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out dummy_02)))
             {
                 retDict.Add("DE16", dummy_02.ToString().Replace(',', '.'));
             }
