@@ -129,13 +129,13 @@ namespace CYSADEX.Services.FeatureList.Parser
         {
             var article = string.Empty;
 
-            // The membership test trims the series, but the article is built from the untrimmed
-            // one. A series with surrounding spaces keeps them, for example "DE FK-EU".
+            // The membership test and the article both use the trimmed series, so surrounding
+            // spaces are dropped.
             if (new[] { "FK-EU", "FKS-EU", "FKRS-EU", "FKR-EU", "FK-EU-AIRTRANSFER", "EK-EU" }.Contains(request.Serie.Trim().ToUpperInvariant()))
             {
                 // The air transfer variant shares the FK-EU article: "FK-EU-AIRTRANSFER" becomes
                 // "DEFK-EU".
-                article = "DE" + request.Serie.ToUpperInvariant().Replace("-AIRTRANSFER", "");
+                article = "DE" + request.Serie.Trim().ToUpperInvariant().Replace("-AIRTRANSFER", "");
             }
 
             return article;
