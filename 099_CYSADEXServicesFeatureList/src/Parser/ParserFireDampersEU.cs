@@ -120,7 +120,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             // article. Any other series returns an empty string.
             if (new[] { "FK-EU", "FKS-EU", "FKRS-EU", "FKR-EU", "FK-EU-AIRTRANSFER", "EK-EU" }.Contains(request.Serie.Trim().ToUpperInvariant()))
             {
-                returnValue = "DE" + request.Serie.ToUpperInvariant().Replace("-AIRTRANSFER", "");
+                returnValue = "DE" + request.Serie.Trim().ToUpperInvariant().Replace("-AIRTRANSFER", "");
             }
 
             return returnValue;
