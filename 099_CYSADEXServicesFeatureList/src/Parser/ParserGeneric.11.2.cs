@@ -29,7 +29,6 @@ namespace CYSADEX.Services.FeatureList.Parser
             {
                 Map("LOEV-S", "NO01", ref d);
             }
-            Map("LOEV", "NO01", ref d);
             Map("01.06", request.Parts, "NO02", ref d, "0");
             Map("02.01", request.Parts, "NO1.14", ref d, true);
             Map("03.04", request.Parts, "NO2", ref d, "0");
