@@ -867,14 +867,14 @@ namespace CYSADEX.Services.FeatureList.Parser
             // DE4 receives the surface selection directly, with "0" when 09.01 is unset.
             Map("09.01", request.Parts, "DE4", ref result, "0"); // Oberflächeselekt.
 
-            // This reads the raw 09.01 entry, not the defaulted value above, so the "0" fallback
-            // does not apply here. Only an exact "PS" or "P1" adds DE5 entries.
-            if (request.Parts["09.01"] == "PS")
+            // This reads 09.01 with the same "0" fallback as above. Only an exact "PS" or "P1"
+            // adds DE5 entries.
+            if (GetErpAttributeValue("09.01", request.Parts, "0") == "PS")
             {
                 Map("DB", "DE5.0", ref result);
                 Map("09.03", request.Parts, "DE5.1", ref result, true); // Bestellnummer der RAL / Poren-Farben
             }
-            else if (request.Parts["09.01"] == "P1")
+            else if (GetErpAttributeValue("09.01", request.Parts, "0") == "P1")
             {
                 // DE4 is already set above. This call is used only for RalCode and GlossLevel.
                 var surface = GetSurfaceOptions(request, "09.01", "09.02", 0);
