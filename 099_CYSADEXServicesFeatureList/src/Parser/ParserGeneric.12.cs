@@ -92,7 +92,6 @@ namespace CYSADEX.Services.FeatureList.Parser
                 Map("LOEV-S", "NO01", ref Parsed);
             }
 
-            Map("LOEV", "NO01", ref Parsed);
             Map("01.06", request.Parts, "NO02", ref Parsed, DefaultValue: "0");
             Map("02.01", request.Parts, "NO1.14", ref Parsed, ThrowExceptionOnUnsuccessfulMap: true);
 
