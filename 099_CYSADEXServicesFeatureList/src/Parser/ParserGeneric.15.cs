@@ -337,7 +337,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             }
 				
 			Map("09.01", request.Parts, "8-RICHT1", ref result);
-            Map("V", " 8-TYP--1", ref result);
+            Map("V", "8-TYP--1", ref result);
 
 			return result;
 		}
