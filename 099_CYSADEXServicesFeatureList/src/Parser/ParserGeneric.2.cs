@@ -84,9 +84,8 @@ namespace CYSADEX.Services.FeatureList.Parser
                     return "CHDR";
 
                 case "CA-2014_CZ":
-                    // This comparison is case-sensitive and not upper-cased, unlike the others.
-                    // Only the exact text "Germany" gives "CZCA".
-                    return request.MarketArea == "Germany" ? "CZCA" : "CZCAH";
+                    // Germany in any letter case gives "CZCA". A null market area gives "CZCAH".
+                    return request.MarketArea?.ToUpperInvariant() == "GERMANY" ? "CZCA" : "CZCAH";
 
                 case "CK-2014_CZ":
                     return "CZCK";
