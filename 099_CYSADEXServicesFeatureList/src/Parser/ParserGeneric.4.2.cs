@@ -118,7 +118,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             switch (surfaceOptions.Surface)
             {
                 case "P1":
-                    Map(surfaceOptions.RalCode, "O8-OB---1", ref features);
+                    Map(surfaceOptions.RalCode, "8-OB---1", ref features);
                     Map(surfaceOptions.GlossLevel, "8-OBGLGR", ref features);
                     break;
                 case "PS":
@@ -385,7 +385,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             Map("01.02", request.Parts, "DE02", ref features, true);
             Map("01.03", request.Parts, "DE04", ref features, true);
             // Only "VM", in any casing, maps DE05 to "V". Every other value maps to "S".
-            if (GetErpAttributeValue("01.05", request.Parts).Equals("VM", 
+            if (string.Equals(GetErpAttributeValue("01.05", request.Parts), "VM",
                 StringComparison.InvariantCultureIgnoreCase))
             {
                 Map("V", "DE05", ref features);
@@ -509,7 +509,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             switch (surfaceOptions.Surface)
             {
                 case "P1":
-                    Map(surfaceOptions.RalCode, "O8-OB---1", ref features);
+                    Map(surfaceOptions.RalCode, "8-OB---1", ref features);
                     Map(surfaceOptions.GlossLevel, "8-OBGLGR", ref features);
                     break;
                 case "PS":
