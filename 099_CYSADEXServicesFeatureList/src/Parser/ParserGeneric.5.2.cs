@@ -352,7 +352,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             Map(t1, "8-TYP--1", ref result);
             Map("02.01", request.Parts, "8-ABMES2", ref result, true);
             Map("02.02", request.Parts, "8-DURCH2", ref result, false);
-            Map("0", "8 - AUS--1", ref result);
+            Map("0", "8-AUS--1", ref result);
             Map("03.01", request.Parts, "8-STELL1", ref result, "6");
             var surface = GetSurfaceOptions(request, "05.01", "05.02", 9010);
             Map(surface.Surface, "8-OBERBH", ref result);
