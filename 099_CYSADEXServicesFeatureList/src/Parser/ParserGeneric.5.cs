@@ -834,7 +834,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             Map("02.01", request.Parts, "8-ABMES2", ref preResults);
             Map("02.02", request.Parts, "8-DURCH2", ref preResults, false);
 
-            Map("0", "8 - AUS--1", ref preResults);
+            Map("0", "8-AUS--1", ref preResults);
 
             Map("03.01", request.Parts, "8-STELL1", ref preResults, "6");
 
