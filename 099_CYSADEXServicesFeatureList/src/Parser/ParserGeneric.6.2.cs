@@ -48,9 +48,9 @@ namespace CYSADEX.Services.FeatureList.Parser
             Map("01.04", request.Parts, "DE04", ref dictionary, "0");
             Map("01.05", request.Parts, "DE05", ref dictionary, "0");
 
-            // Splits the attribute on a lowercase 'x' only. An input without an 'x' leaves a
+            // Splits the attribute on 'x' or 'X'. An input without either leaves a
             // one-element list, so argument05[1] below throws ArgumentOutOfRangeException.
-            var argument05 = GetErpAttributeValue("02.01", request.Parts).Split('x').Select(s => s.Trim()).ToList();
+            var argument05 = GetErpAttributeValue("02.01", request.Parts).Split('x', 'X').Select(s => s.Trim()).ToList();
             // The ",2" alignment right-pads the second part to at least two characters. For
             // example "12x3" becomes "12 X  3" and "12x34" becomes "12 X 34". The separator is
             // always an uppercase " X ".
