@@ -842,9 +842,9 @@ namespace CYSADEX.Services.FeatureList.Parser
                 resultPassed = false;
             }
 
-            // This lower bound of 255 applies to every R/RA request, ahead of the 225 bound used
-            // for AG, AS and LB below. A width of 240 with R therefore rejects here.
-            if (bNumProcess && (attValue4 == "R" || attValue4 == "RA") && (nNumProcess < 255 || nNumProcess > 1225))
+            // This lower bound of 225 applies to every R/RA request, matching the 225 bound used
+            // for AG, AS and LB below. A width of 240 with R therefore passes here.
+            if (bNumProcess && (attValue4 == "R" || attValue4 == "RA") && (nNumProcess < 225 || nNumProcess > 1225))
             {
                 resultPassed = false;
             }
