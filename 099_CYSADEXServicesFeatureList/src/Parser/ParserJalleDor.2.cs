@@ -59,7 +59,8 @@ namespace CYSADEX.Services.FeatureList.Parser
 			// remove some stuff and bring to upper case for camparing reasons
 			parentSeries = parentSeries.ToUpperInvariant()
 				.Replace("-2014", "")
-				.Replace("-TRANSFER", "-AIRTRANSFER")
+				.Replace("-AIRTRANSFER", "-AIRTRAN")
+				.Replace("-TRANSFER", "-AIRTRAN")
 				.Replace("-AIRTRAN", "-AIRTRANSFER");
 
 			if (new[] { "FK-EU", "FK-EU-AIRTRANSFER", "FKS-EU", "FKS-EU-AIRTRANSFER", "FKR-EU", "FKRS-EU", "FK2-EU", "FKA2-EU", "FK2-EU-AIRTRANSFER", "FKRS-EU-AIRTRANSFER", "KU-K30" }.Contains(parentSeries) == true)
