@@ -66,7 +66,8 @@ namespace CYSADEX.Services.FeatureList.Parser
             // becomes "FK-EU-AIRTRANSFER".
             parentSeries = parentSeries.ToUpperInvariant()
                 .Replace("-2014", "")
-                .Replace("-TRANSFER", "-AIRTRANSFER")
+                .Replace("-AIRTRANSFER", "-AIRTRAN")
+                .Replace("-TRANSFER", "-AIRTRAN")
                 .Replace("-AIRTRAN", "-AIRTRANSFER");
 
 
