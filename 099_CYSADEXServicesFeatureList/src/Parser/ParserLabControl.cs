@@ -1139,7 +1139,7 @@ namespace CYSADEX.Services.FeatureList.Parser
 
 			// Setpoints go to DEC.06A and DEC.06D here, not to DEC.06 and DEC.07 as in the other
 			// VARI mappers.
-			if (new[] { "M", "E", "S" }.Contains(flowUnit))
+			if (new[] { "M", "E" }.Contains(flowUnit))
 			{
 				//DEC.06A
 				Map("08.01", request.Parts, "DEC.06A", ref result, true);
@@ -2999,13 +2999,12 @@ namespace CYSADEX.Services.FeatureList.Parser
                 }
                 catch (Exception ex)
                 {
-                    // The failure is logged before being rethrown, so it is reported here and
-                    // again by whoever catches the rethrown exception.
+                    // The failure is logged and the next key is tried.
                     if (Log.IsErrorEnabled)
                     {
                         Log.Error(ex);
                     }
-                    throw;
+                    continue;
                 }
             }
 
