@@ -49,7 +49,7 @@ namespace CYSADEX.Services.FeatureList.Parser
         {
             string result = string.Empty;
             // Keys are compared after upper-casing, so mapping entries holding lower-case letters
-            // such as "PT-699-Duct" can never match; a null order code throws.
+            // can never match; a null order code throws.
             string ocKey = request.Ordercode.ToUpperInvariant();
             if (MappingDic.ContainsKey(ocKey))
             {
@@ -153,7 +153,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             mapping.Add("DS-TRD-02", "A00000026007");
             mapping.Add("PT-699", "A00000018730");
             mapping.Add("PT-699 LCD", "A00000018729");
-            mapping.Add("PT-699-Duct", "A00000072624");
+            mapping.Add("PT-699-DUCT", "A00000072624");
             mapping.Add("PT-GB604", "M546GA5");
             mapping.Add("PT-GB604-CAL", "A00000018737");
             mapping.Add("TBS", "A00000018743");
