@@ -35,8 +35,8 @@ namespace CYSADEX.Services.FeatureList.Parser
                 return false;
             }
 
-            // Serie is upper-cased but not trimmed here, while GenerateArticle and Parse trim it.
-            switch (request.Serie.ToUpperInvariant())
+            // Serie is trimmed and upper-cased here, as in GenerateArticle.
+            switch (request.Serie.Trim().ToUpperInvariant())
             {
                 case "JZ-LUFTDICHT":
                     // Accepted only when attribute 06.01 is blank.
