@@ -202,10 +202,9 @@ namespace CYSADEX.Services.FeatureList.Parser
             string modulplatinenversionImRauchMelder;
             string schnittstelle;
 
-            // Matches Serie exactly as given. Parse normalises before dispatching, so a Serie that
-            // differs only in case or surrounding spaces lands in default here and throws
-            // InvalidOperationException, which Parse wraps.
-            switch (request.Serie)
+            // Matches Serie after trim and upper-case, as Parse does. Any other series lands in
+            // default here and throws InvalidOperationException, which Parse wraps.
+            switch (request.Serie.Trim().ToUpperInvariant())
             {
                 case "RM-O-VS-D":
                     modulplatinenversionImRauchMelder = "VSD";
