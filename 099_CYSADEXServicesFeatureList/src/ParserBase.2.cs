@@ -573,8 +573,9 @@ namespace CYSADEX.Services.FeatureList
         }
 
         /// <summary>
-        /// Splits the part value on '-' and returns the first entry of options found among the
-        /// pieces. Matches are exact and case-sensitive, and the order of options decides ties. For
+        /// Splits the part value on '-', except LIGHTFITTING, which is compared whole, and returns
+        /// the first entry of options found among the pieces. Matches are exact and
+        /// case-sensitive, and the order of options decides ties. For
         /// example, the value "A-B" with options {"B","A"} yields "B". A part missing from
         /// ordercodeParts yields false.
         /// </summary>
@@ -594,10 +595,6 @@ namespace CYSADEX.Services.FeatureList
                     {
                         dashSeparatedOrdercoceParts = new List<string>(ordercodeParts[part].Split(new[] { '-' }, StringSplitOptions.RemoveEmptyEntries));
                     }
-
-                    // This line always re-splits on '-', so the LIGHTFITTING branch above has no
-                    // effect on the result.
-                    dashSeparatedOrdercoceParts = new List<string>(ordercodeParts[part].Split(new[] { '-' }, StringSplitOptions.RemoveEmptyEntries));
 
                     // First look for exact match.
                     foreach (string option in options)
