@@ -53,7 +53,7 @@ namespace CYSADEX.Services.FeatureList
         /// </summary>
         /// <param name="series">series that could not be parsed</param>
         public ParserException(string series, Exception innerException)
-            : this(series, innerException.Message)
+            : base(string.Format("Parsing of {0} failed: {1}.", series, innerException.Message), innerException)
         {
             this.Series = series;
         }
