@@ -24,7 +24,7 @@ namespace evrilix.ReportServer.ClientApi.Objects
             else if (value is DateTime)
                 this.Value = ((DateTime)value).ToString("s", CultureInfo.InvariantCulture);
             else
-                this.Value = value.ToString();
+                this.Value = Convert.ToString(value, CultureInfo.InvariantCulture);
         }
 
     }
