@@ -100,7 +100,7 @@ namespace evrilix.ReportServer.ClientApi.Objects
 
 		/// <summary>
 		/// Marks the session disposed before the server call, so a second call returns at once even
-		/// if the first one failed; the keep-alive timer is not stopped here.
+		/// if the first one failed; the keep-alive timer is stopped here too.
 		/// </summary>
 		public async Task CloseRepositorySession()
 		{
@@ -108,6 +108,7 @@ namespace evrilix.ReportServer.ClientApi.Objects
 				return;
 
 			disposedValue = true;
+			_keepAliveTimer.Dispose();
 			await _client.Repository.CloseRepositorySession(_repositorySessionId).ConfigureAwait(false);
 		}
 
@@ -145,7 +146,7 @@ namespace evrilix.ReportServer.ClientApi.Objects
 					// since the client API is not the owner of the connection handling,
 					// we expect the host application to close the client too.
 					// as this is asynchronous, we should dispatch any calls to close the session asynchronously.
-					Task.Run(() => CloseRepositorySession());
+					Task.Run(() => _client.Repository.CloseRepositorySession(_repositorySessionId));
 				}
 				disposedValue = true;
 			}
