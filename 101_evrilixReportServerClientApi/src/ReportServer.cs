@@ -25,6 +25,7 @@ namespace evrilix.ReportServer.ClientApi
 				baseUrl += "/";
 
 			httpClient.BaseAddress = new Uri(baseUrl);
+			var connected = false;
 
 			try
 			{
@@ -44,7 +45,9 @@ namespace evrilix.ReportServer.ClientApi
 				if (!serverInfo.IsCompatibleWithClientApiLevel)
 					throw new NotSupportedException("The version of this ClientApi assembly is not compatible with the (newer) server API level. Please update to a newer version of the ClientApi.");
 
-				return new ReportServerClient(httpClient, options, serverInfo);
+				var client = new ReportServerClient(httpClient, options, serverInfo);
+				connected = true;
+				return client;
 			}
 			catch (InvalidCredentialsException)
 			{
@@ -57,7 +60,13 @@ namespace evrilix.ReportServer.ClientApi
 			catch(GenericHttpRequestException)
 			{
 				throw;
-			}		
+			}
+			finally
+			{
+				// HttpClient also disposes the handler it wraps.
+				if (!connected)
+					httpClient.Dispose();
+			}
 		}
 	}
 }
