@@ -82,10 +82,14 @@ namespace evrilix.ReportServer.ClientApi.Services
 
             string urlParams = string.Empty;
 
-            // Parameters are appended with no separator between them, so every pair after the
-            // first runs straight on from the previous value.
+            // Parameters are appended with "&" between pairs.
             foreach(KeyValuePair<string,object> param in export.ReportParameters)
             {                
+                if (urlParams.Length > 0)
+                {
+                    urlParams += "&";
+                }
+
                 // Each report parameter is written as "$name=value"; the dollar sign prefix is
                 // part of the parameter name the server receives, and the name is escaped
                 // separately from the value.
