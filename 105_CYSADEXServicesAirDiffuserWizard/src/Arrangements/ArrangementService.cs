@@ -346,10 +346,11 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.Arrangements
 
 			void SetDiffuserForm() 
 			{
-				// No return here, so the order code checks below may still replace this form.
+				// The XARTO series always takes the Q form, ahead of the order code checks below.
 				if (oResult.Serie.Contains("XARTO"))
 				{
 					oResult.DiffForm = "Q";
+					return;
 				}
 				
 				if (ordercodeSerie.Contains("Q"))
@@ -396,7 +397,7 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.Arrangements
 			oResult.LWA = patternScheme.Product.LwA0DegProperty.Value;
 			oResult.NC = patternScheme.Product.LwNC0DegProperty.Value;
 			
-			oResult.Index = IncreaseIndex(_index);
+			oResult.Index = _index = IncreaseIndex(_index);
 			oResult.Price = 0.ToString("##0.00");
 			oResult.PriceTotal = 0.ToString("##0.00");
 
