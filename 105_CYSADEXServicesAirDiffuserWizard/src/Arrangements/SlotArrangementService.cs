@@ -229,14 +229,14 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.Arrangements
 
             // Count is written to the shared product before the flow is spread and before the
             // check, so the product state follows the last scheme checked.
-            product.Count = (int)Math.Floor(config.EffectiveLength / product.GridRelevantSize);
+            product.Count = (int)Math.Floor(Convert.ToDecimal(config.EffectiveLength) / Convert.ToDecimal(product.GridRelevantSize));
             SetSchemeProductProperties(scheme);
             activeLength = activeLength * product.Count;
 
             // A run that fills the length exactly is accepted only if it also validates; if it
             // fails, the top-up route runs with a remainder of 0, which AdditionalSlotDiffusers
             // turns down unless the smallest size is 0.
-            if ((product.Count * product.GridRelevantSize) == config.EffectiveLength
+            if (Convert.ToDecimal(product.Count * product.GridRelevantSize) == Convert.ToDecimal(config.EffectiveLength)
                 && ValidateProduct(activeLength * scheme.Slots, product, scheme))
                 return true;
 
