@@ -206,9 +206,9 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
 
         protected bool IsValidSchemeByB(Scheme scheme)
         {
-            // Because both maxima are required to be non-NaN, the ternary inside always picks
-            // DistanceB's maximum.
-            if (!double.IsNaN(_genericProduct.DistanceBProperty.ValueMax) && !double.IsNaN(_genericProduct.DistanceAProperty.ValueMax))
+            // When DistanceB's maximum is not defined, the ternary inside falls back to
+            // DistanceA's maximum.
+            if (!double.IsNaN(_genericProduct.DistanceBProperty.ValueMax) || !double.IsNaN(_genericProduct.DistanceAProperty.ValueMax))
             {
                 if (scheme.DistanceB > (double.IsNaN(_genericProduct.DistanceBProperty.ValueMax) 
                     ? _genericProduct.DistanceAProperty.ValueMax 
