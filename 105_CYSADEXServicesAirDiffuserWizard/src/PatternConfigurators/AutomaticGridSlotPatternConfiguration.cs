@@ -79,6 +79,8 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
                 double actualADistance;
                 do
                 {
+                    // One slot lies alike at every spacing, so a wider spacing starts at two slots.
+                    _totalSlots = cellNumber == 1 ? GetInitialSlotsNumber() : GetNextSlotsNumber(GetInitialSlotsNumber());
                     SetCellsCount();
                     actualADistance = GenerateDistanceA();
 
@@ -101,8 +103,7 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
                         _totalSlots = GetNextSlotsNumber(_totalSlots);
                         actualADistance = GenerateDistanceA();
                     }
-                } while (actualADistance >= minimalADistance &&
-                         actualADistance * _totalSlots + totalOffset < EffectiveLength);
+                } while (_totalSlots > GetNextSlotsNumber(GetInitialSlotsNumber()));
             }
         }
 

@@ -140,7 +140,8 @@ Namespace AirDiffusers
                 types.DiffuserType = DiffuserType.SlotDiffusers
                 Dim view = ShowResults(wizard)
                 Dim rows = Enumerable.Range(0, view.RowCount).Select(Function(h) view.GetDataRow(h)).ToList()
-                Assert.Equal({"VSD35-2/1050|VSD35-2/650", "VSD50-2/1050|VSD50-2/650"}, rows.Select(Function(r) CStr(r(1)).Replace(Environment.NewLine, "|")).OrderBy(Function(c) c))
+                ' Each series in one row, and in two rows at a wider spacing.
+                Assert.Equal({"VSD35-2/1050|VSD35-2/650", "VSD35-2/1050|VSD35-2/650", "VSD50-2/1050|VSD50-2/650", "VSD50-2/1050|VSD50-2/650"}, rows.Select(Function(r) CStr(r(1)).Replace(Environment.NewLine, "|")).OrderBy(Function(c) c))
                 view.FocusedRowHandle = rows.FindIndex(Function(r) CStr(r(1)).StartsWith("VSD50"))
                 Dim room = wizard.WizardData.AirDiffusersRoomWizardData
                 Assert.Equal("7x1050" & Environment.NewLine & "1x650", room.SelectedResult.QTY)
