@@ -7,7 +7,7 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
 {
     /// <summary>
     /// Free placement, not tied to a grid. Counts rise across the width and then along the length,
-    /// and the first layout that breaks a wall distance stops everything.
+    /// and the first layout that breaks a wall distance ends its row.
     /// </summary>
     public class AutomaticPatternConfiguration : PatternConfiguration
     {
@@ -52,9 +52,9 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
                     }
                     if (!ValidateScheme(nextScheme))
                     {
-                        // Offsets only shrink as counts grow, so the first invalid layout ends the
-                        // whole sequence, not just this row.
-                        yield break;
+                        // Offsets only shrink as counts grow, so the first invalid layout ends this
+                        // row; the next column count starts again.
+                        break;
                     }
                     yield return nextScheme;
 
