@@ -78,8 +78,8 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
 			AreaLength = wizardData.ArrangementData.Length.Value;
 
 			// Effective = What should be used
-			EffectiveAreaWidth = Math.Ceiling(AreaWidth - (2 * _minDistanceToWall));
-			EffectiveAreaLength = Math.Ceiling(AreaLength - (2 * _minDistanceToWall));
+			EffectiveAreaWidth = AreaWidth - (2 * _minDistanceToWall);
+			EffectiveAreaLength = AreaLength - (2 * _minDistanceToWall);
 
 			_initialDistanceA = genericProduct.DistanceAProperty.Value;
 			// Without a product B, B falls back to A.
