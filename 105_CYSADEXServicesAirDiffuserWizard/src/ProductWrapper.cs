@@ -136,7 +136,7 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic
 
             if (_genericProduct.TechnicalPropertiesByIdDict.TryGetValue(PropertiesPool.DistanceA, out _distanceAProperty))
             {
-                double.IsNaN(_volumeflowProperty.Value);
+                double.IsNaN(_distanceAProperty.Value);
             }
 
             _genericProduct.TechnicalPropertiesByIdDict.TryGetValue(PropertiesPool.DistanceH1,
@@ -449,7 +449,7 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic
         public double GetActiveLength(double sizeToFit)
         {
             // Not a valid size for this serie
-            if (Sizes[0] > sizeToFit)
+            if (Sizes.Length == 0 || Sizes[0] > sizeToFit)
                 return 0;
 
             for (var i = 0; i < Sizes.Length - 1; i++)
