@@ -359,7 +359,7 @@ namespace CYSADEX.NormeNex
             stepSize = System.Math.Max(stepSize, 1);
 
             for (var i = minInclusive; i <= maxInclusive + 0.5; i += stepSize)
-                yield return System.Math.Round(i, 3);
+                yield return System.Math.Round(System.Math.Min(i, maxInclusive), 3);
         }
 
         /// <summary>
