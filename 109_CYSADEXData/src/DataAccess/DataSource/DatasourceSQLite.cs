@@ -82,7 +82,7 @@ namespace CYSADEX.Data.DataAccess.DataSource
 
             if (string.IsNullOrEmpty(_connectionString))
             {
-                _connectionString = configuredConnection.ConnectionString;
+                _connectionString = connectionBuilder.ConnectionString;
             }
 
             _providerName = configuredConnection.ProviderName;
