@@ -128,12 +128,16 @@ namespace CYSADEX.Data.DataConditions.Implementations
             // null.
             var propertyExp = string.IsNullOrWhiteSpace(Field.ToString()) ? null : GetPropertyExpression(parameter, Field); ;
             Expression right;
+            Expression left = propertyExp;
 
-            // Null, DBNull and the "%" wildcard all turn into a null object constant instead of a
-            // typed value.
+            // Null, DBNull and the "%" wildcard all turn into a null constant of the property's
+            // (nullable) type instead of a typed value.
             if (Value == null || Value is DBNull || Value.ToString().Equals("%"))
             {
-                right = Expression.Constant(null, typeof(object));
+                var nullType = propertyExp == null ? typeof(object) : propertyExp.Type.IsValueType && Nullable.GetUnderlyingType(propertyExp.Type) == null ? typeof(Nullable<>).MakeGenericType(propertyExp.Type) : propertyExp.Type;
+                if (propertyExp != null && nullType != propertyExp.Type)
+                    left = Expression.Convert(propertyExp, nullType);
+                right = Expression.Constant(null, nullType);
             }
             else
             {
@@ -154,7 +158,7 @@ namespace CYSADEX.Data.DataConditions.Implementations
                 }
             }
 
-            return GetConditionExpression(propertyExp, right);
+            return GetConditionExpression(left, right);
         }
     }
 }
