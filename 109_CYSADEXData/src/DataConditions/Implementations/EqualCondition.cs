@@ -44,6 +44,10 @@ namespace CYSADEX.Data.DataConditions.Implementations
                 // 'O''Brien'.
                 result = $"[{Field}] = '{Value.ToString(CultureInfo.InvariantCulture).Replace("'", "''")}'";
             }
+            else if (Value.GetTypeCode() == TypeCode.DateTime)
+            {
+                result = $"[{Field}] = '{Convert.ToDateTime(Value, CultureInfo.InvariantCulture).ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture)}'";
+            }
             else
             {
                 // Invariant culture keeps a decimal point rather than a comma regardless of
