@@ -44,7 +44,7 @@ namespace CYSADEX.Data.DataConditions.Implementations
             {
                 // Non-text values go through ToDecimal, so a value with no decimal conversion
                 // throws here; e.g. 5 renders as [Field] > 5.
-                result = string.Format("[{0}] {1} {2}", Field.ToString(), compareCondition, Value.ToDecimal(CultureInfo.InvariantCulture));
+                result = string.Format(CultureInfo.InvariantCulture, "[{0}] {1} {2}", Field.ToString(), compareCondition, Value.ToDecimal(CultureInfo.InvariantCulture));
             }
             return result;
         }
