@@ -13,7 +13,7 @@ namespace CYSADEX.Data.DataConditions.Implementations
         /// <summary>
         /// Guids are stored as strings, so they render quoted in SQL.
         /// </summary>
-        public InCondition(Enum field, IEnumerable<Guid> values) : base(field, values.Select(v => v.ToString()))
+        public InCondition(Enum field, IEnumerable<Guid> values) : this(field, values.Select(v => v.ToString()))
         {
         }
 
