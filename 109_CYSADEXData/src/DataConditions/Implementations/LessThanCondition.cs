@@ -44,6 +44,11 @@ namespace CYSADEX.Data.DataConditions.Implementations
                 // 'a''b'.
                 result = $"[{Field.ToString()}] {compareCondition} '{Value.ToString(CultureInfo.InvariantCulture).Replace("'", "''")}'";
             }
+            else if (Value.GetTypeCode() == TypeCode.DateTime)
+            {
+                // Dates are quoted in an unambiguous ISO 8601 form independent of locale.
+                result = $"[{Field.ToString()}] {compareCondition} '{Value.ToDateTime(CultureInfo.InvariantCulture).ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture)}'";
+            }
             else
             {
                 // Numbers render through ToDecimal with invariant culture, so 2.5 stays "2.5" in
