@@ -42,6 +42,10 @@ namespace CYSADEX.Data.DataConditions.Implementations
             {
                 result = $"[{Field.ToString()}] <> '{Value.ToString(CultureInfo.InvariantCulture).Replace("'", "''")}'";
             }
+            else if (Value.GetTypeCode() == TypeCode.DateTime)
+            {
+                result = $"[{Field.ToString()}] <> '{Value.ToDateTime(CultureInfo.InvariantCulture).ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture)}'";
+            }
             else
             {
                 // Numeric values go through ToDecimal with invariant culture.
