@@ -75,7 +75,7 @@ namespace CYSADEX.Data.Models
 
         private static string sqlByDiameterAndConfig
         {
-            get { return sql + " where serie = '{0}' and durchmesser = {1} and OCOption = '{2}'"; }
+            get { return sql + " where serie = '{0}' and durchmesser {1} and OCOption = '{2}'"; }
         }
 
         private static string sqlBySizeAndConfig
@@ -116,7 +116,8 @@ namespace CYSADEX.Data.Models
         public static FireDamper_GewichtLegacy GetWeightBySizeAndConfiguration(string serie, int? durchmesser, string config, DbConnection cn)
         {
             // Only the diameter is used here. Rows are matched on series, diameter and option.
-            var result = new DataCollection<FireDamper_GewichtLegacy>(string.Format(sqlByDiameterAndConfig, EscapeLiteral(serie), durchmesser, EscapeLiteral(config)), cn);
+            var durchmesserString = durchmesser.HasValue ? $"= {durchmesser}" : "is Null";
+            var result = new DataCollection<FireDamper_GewichtLegacy>(string.Format(sqlByDiameterAndConfig, EscapeLiteral(serie), durchmesserString, EscapeLiteral(config)), cn);
             if (result.Count > 1)
                 throw new DataException($"No Gewicht for {serie} with durchmesser {GetValue(durchmesser)} and config {config} exists.");
             if (result.Count == 0)
@@ -144,10 +145,10 @@ namespace CYSADEX.Data.Models
             var data = new object[]
             {
                 EscapeLiteral(serie),
-                hoehe - rangeMinHeight,
-                hoehe + rangeMaxHeight,
-                breite - rangeMinWidht,
-                breite + rangeMaxWidth
+                SqlNumber(hoehe - rangeMinHeight),
+                SqlNumber(hoehe + rangeMaxHeight),
+                SqlNumber(breite - rangeMinWidht),
+                SqlNumber(breite + rangeMaxWidth)
             };
 
             return new DataCollection<FireDamper_GewichtLegacy>(string.Format(sqlQuery, data), cn);
@@ -159,10 +160,10 @@ namespace CYSADEX.Data.Models
             var data = new object[]
             {
                 EscapeLiteral(serie),
-                hoehe - rangeMinHeight,
-                hoehe + rangeMaxHeight,
-                breite - rangeMinWidht,
-                breite + rangeMaxWidth,
+                SqlNumber(hoehe - rangeMinHeight),
+                SqlNumber(hoehe + rangeMaxHeight),
+                SqlNumber(breite - rangeMinWidht),
+                SqlNumber(breite + rangeMaxWidth),
                 EscapeLiteral(config)
             };
 
@@ -175,6 +176,11 @@ namespace CYSADEX.Data.Models
         private static string GetValue(int? wert)
         {
             return wert.HasValue ? "= " + wert.Value : "is Null";
+        }
+
+        private static string SqlNumber(int? value)
+        {
+            return value.HasValue ? value.Value.ToString() : "Null";
         }
 
         /// <summary>
