@@ -109,10 +109,10 @@ namespace CYSADEX.Data.Models
 
         #region static methods
         /// <summary>
-        /// Yields "select Id, ProductSubsegment, Part, Option, OmitSignature, SearchOrder from
+        /// Yields "select [Id], [ProductSubsegment], [Part], [Option], [OmitSignature], [SearchOrder] from
         /// [ProductWizardSelectionCriteria]", with no schema prefix.
         /// </summary>
-        private static string sql = string.Format("select {0} from [ProductWizardSelectionCriteria]", string.Join(", ", Enum.GetNames(typeof(Column))));
+        private static string sql = string.Format("select {0} from [ProductWizardSelectionCriteria]", string.Join(", ", Enum.GetNames(typeof(Column)).Select(n => "[" + n + "]")));
 
         internal static DataCollection<ProductWizardSelectionCriteriaLegacy> GetList(DbConnection cn)
         {
