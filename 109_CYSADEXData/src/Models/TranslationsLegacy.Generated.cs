@@ -65,7 +65,7 @@ namespace CYSADEX.Data.Models
 		{
 			var safeLanguage = language == null ? null : language.Replace("'", "''");
 			var sql = string.Format("select e.[UI_ID],  t.[Language],  t.[Text]  from ( select distinct [UI_ID] from [Translations] where len([UI_ID]) < 50 and charindex('_', [UI_ID]) = 0 ) e  left join\t[Translations] t on  t.[UI_ID] = e.[UI_ID] and t.[Language] = '{0}' order by e.[UI_ID]", safeLanguage);
-			return new DataCollection<TranslationsLegacy>(string.Format(sql, safeLanguage), cn);
+			return new DataCollection<TranslationsLegacy>(sql, cn);
 		}
 
 		#endregion
