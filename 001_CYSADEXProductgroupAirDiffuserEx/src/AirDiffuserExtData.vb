@@ -403,11 +403,13 @@ Public Class AirDiffuserExtData
     End Function
 
     ''' <summary>
-    ''' previousOrdercode and VolumeFlow are not read. SetInitialValues fills only fields that are
-    ''' Nothing, so values from the previous series stay until Update resets their bounds.
+    ''' previousOrdercode and VolumeFlow are not read. The stored volume flow is rebuilt from the new
+    ''' series. SetInitialValues fills only fields that are Nothing, so other values from the
+    ''' previous series stay until Update resets their bounds.
     ''' </summary>
     Public Overrides Sub CreateNewOrderCode(ByVal serie As String, ByVal previousOrdercode As String, ByVal VolumeFlow As Double)
         _Ordercode = OCService.GetInstance().GetOrdercode(serie, True)
+        _Volumeflow = Nothing
         SetInitialValues()
     End Sub
 
@@ -1071,7 +1073,8 @@ Public Class AirDiffuserExtData
     End Function
 
     ''' <summary>
-    ''' Pressure drop and sound power are always added, even when the volume flow entry is skipped.
+    ''' Pressure drop and sound power are added whenever a volume flow exists, even when the volume
+    ''' flow entry is skipped.
     ''' </summary>
     Public Overrides Function GetTechnicalProperties() As System.Collections.Generic.IList(Of ITechnicalProperty)
         Dim ret As New List(Of ITechnicalProperty)
@@ -1092,12 +1095,14 @@ Public Class AirDiffuserExtData
                                            "Volumeflow", VolumeFlow.Value, clsUnits.eUnit.VolumeFlow))
             End If
         End If
-        ret.Add(CreateTechnicalProperty(TechnicalPropertyType.DifferentialPressure,
+        If Not VolumeFlow Is Nothing Then
+            ret.Add(CreateTechnicalProperty(TechnicalPropertyType.DifferentialPressure,
                                            TechnicalPropertyTypeDiscriminator.None,
                                            "Pressure drop", CalcDP, clsUnits.eUnit.AiPressureDrop))
-        ret.Add(CreateTechnicalProperty(TechnicalPropertyType.SoundPowerLevel,
+            ret.Add(CreateTechnicalProperty(TechnicalPropertyType.SoundPowerLevel,
                                             TechnicalPropertyTypeDiscriminator.None,
                                             "Sound power level", CalcLWA, clsUnits.eUnit.SoundPower))
+        End If
 
         Return ret
     End Function
