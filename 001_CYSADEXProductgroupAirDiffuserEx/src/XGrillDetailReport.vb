@@ -30,6 +30,8 @@ Public Class XGrillDetailReport
 	''' </summary>
 	Private bIsOneResultTable As Boolean
 
+	Private _DiffuserBitmap As Bitmap
+
 #Region " Public methods "
 
 	Public Sub New(ByVal value As XGrilleData)
@@ -78,8 +80,9 @@ Public Class XGrillDetailReport
 			uTop1 = nTableAddHeight + If(WizardDataAvailable, 33 + 49, 33 + 57)
 			uTop2 = uTop1 + If(WizardDataAvailable, 30 + dValue, 65) + 0
 			uTop3 = uTop2 + 36
-			' In this branch fontsize is never assigned and stays 0, so uTop4 is 28, uTop5 is 51
-			' and UPart4_Top is 0.
+			' In this branch fontsize follows uTop3 as in the other branch and is exported as
+			' UPart4_Top.
+			fontsize = uTop3 + If(WizardDataAvailable, 25, 40)
 			uTop4 = fontsize + 28
 			uTop5 = uTop4 + 23
 		Else
@@ -135,7 +138,7 @@ Public Class XGrillDetailReport
 		LL.Variables.Add("Acoustics_Titel.Height", 7)
 
 		LL.Variables.Add("Picture_1.Left", 17)
-		LL.Variables.Add("Picture_1.Top", 88)
+		LL.Variables.Add("Picture_1.Top", If(WizardDataAvailable, If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserEndduct, uTop3, uTop2), 88))
 		LL.Variables.Add("Picture_1.Width", 80 - If(WizardDataAvailable, dValue * 4 / 3, 0))
 		LL.Variables.Add("Picture_1.Height", 60 - If(WizardDataAvailable, dValue, 0))
 		LL.Variables.Add("Picture_1.DrawBitmap", True)
@@ -498,7 +501,9 @@ Public Class XGrillDetailReport
 
 		' Bitmap(String) throws when the file is missing or is not a readable image, and GDI+
 		' keeps the file open while the bitmap lives.
-		LL.Variables.Add("Picture_1.Bitmap", New Bitmap(sDiffuserPicture))
+		If Me._DiffuserBitmap IsNot Nothing Then Me._DiffuserBitmap.Dispose()
+		Me._DiffuserBitmap = New Bitmap(sDiffuserPicture)
+		LL.Variables.Add("Picture_1.Bitmap", Me._DiffuserBitmap)
 		' DefineLayout registered Picture_1.DrawBitmap as True; it is registered again here as
 		' False.
 		LL.Variables.Add("Picture_1.DrawBitmap", False)
@@ -812,6 +817,10 @@ Public Class XGrillDetailReport
 		' After this, DataObject returns Nothing, so any later Define or Create call throws
 		' NullReferenceException.
 		Me._DataObject = Nothing
+		If Me._DiffuserBitmap IsNot Nothing Then
+			Me._DiffuserBitmap.Dispose()
+			Me._DiffuserBitmap = Nothing
+		End If
 		MyBase.Dispose()
 	End Sub
 
