@@ -779,6 +779,9 @@ Public Class AirDiffuserExtLayout
 
                 Case "InputDistanceA"
                     lDirty = .PutValueInto(Me._dataObject.DistanceA)
+                    If Me._CheckEinreihig IsNot Nothing AndAlso Me._CheckEinreihig.Checked Then
+                        Me._dataObject.DistanceB.Value = Me._dataObject.DistanceA.Value
+                    End If
 
                 Case "InputDistanceB"
                     lDirty = .PutValueInto(Me._dataObject.DistanceB)
@@ -820,8 +823,8 @@ Public Class AirDiffuserExtLayout
             Me._InputDistanceB.Enabled = False
             Me._InputDistanceB.Visible = False
 
-            ' b mirrors a only at the moment of checking. A later change of a does not update b
-            ' here.
+            ' b mirrors a from the moment of checking. A later change of a updates b in
+            ' _Input_Validated.
             _dataObject.DistanceB.Value = _dataObject.DistanceA.Value
 
             Me._dataObject.SingleRowArrangement = True
