@@ -137,6 +137,11 @@ Public Class AirDiffuserExtLayoutPCD
             Next
         Next
 
+        ' The volume-flow field may sit inside a nested layout panel, so it is set directly.
+        If _InputVolumeflow IsNot Nothing Then
+            _InputVolumeflow.Enabled = Not isWizardMode
+        End If
+
         For Each c As Control In Me._Module.OrderCodeControl.Controls
             ' This can only switch controls off. Leaving wizard mode keeps whatever state the
             ' order-code controls already have, so controls disabled here stay disabled.
@@ -364,7 +369,7 @@ Public Class AirDiffuserExtLayoutPCD
             .Title(0) = If(_dataObject.NewOrdercode.Serie.Equals("PCD"), "v\max", "v\h1")
             .Unit(0) = Tools.Interchange.clsUnits.eUnit.eGeschwindigkeit
             .Sign(0) = "="
-            .Title(1) = String.Format("L\0,20",
+            .Title(1) = String.Format("L\0{0}20",
                 Globalization.CultureInfo.CurrentUICulture.NumberFormat.CurrencyDecimalSeparator)
             .Unit(1) = Tools.Interchange.clsUnits.eUnit.eLaenge
             .Sign(1) = "="
