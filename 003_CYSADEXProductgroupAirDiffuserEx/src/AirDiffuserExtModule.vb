@@ -207,6 +207,7 @@ Public Class AirDiffuserExtModule
             Dim canvas As New Bitmap(imgSize, 45)
             Dim arrowImage = TryCast(imgArrow, Image)
             Dim img = arrowImage.DrawOnCanvas(canvas, 0)
+            If arrowImage IsNot Nothing Then arrowImage.Dispose()
             result.Add(item.SignaturKey, String.Format("Pos. {0}", item.Presentation), img)
 
         Next
