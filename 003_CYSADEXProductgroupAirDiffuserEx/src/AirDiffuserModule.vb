@@ -35,6 +35,7 @@ Public Class AirDiffuserModule
 
     Public Overrides Sub Initialize(orderCode As CYSADEX.Core.Model.Positions.ICode)
         Dim ordercodeValue = orderCode.GetOriginalOrderCode(Of CYSADEX.Core.Model.IOC.IOrderCode)()
+        If _legacyAirDiffuserData Is Nothing Then _legacyAirDiffuserData = New AirDiffuserExtData(ordercodeValue.Serie)
         _legacyAirDiffuserData.NewOrdercode = ordercodeValue
     End Sub
 
@@ -50,6 +51,7 @@ Public Class AirDiffuserModule
 
         _legacyAirDiffuserModule = New AirDiffuserExtModule()
         _legacyAirDiffuserModule.ProductDataObject = data
+        _legacyAirDiffuserData = TryCast(dataObject, AirDiffuserExtData)
         ' Init must run before SetData, because SetData fills the layout that Init creates.
         _legacyAirDiffuserModule.Init(Nothing)
         _legacyAirDiffuserModule.SetData()
