@@ -90,6 +90,8 @@ Public Class XGrilleAcousticResultControl
         End If
 
         If writeToControl Then
+            Me.Enabled = True
+
             ' The handler is detached while the grid is rebuilt and attached again afterwards.
             ' RemoveHandler does nothing if the handler was not attached.
             RemoveEventHandler()
