@@ -96,8 +96,8 @@ Public Class XGrilleInputControl
             arrangementCheckBox.Checked = XGrilleData.HasArrangement
             withCeilingEffectCheckBox.Checked = XGrilleData.WithCeilingEffect
 
-            ' A single grille arrangement makes the width entry read-only.
-            widhtInputControl.IsReadOnly = XGrilleData.HasArrangement
+            ' A single grille arrangement or the ceiling effect makes the width entry read-only.
+            widhtInputControl.IsReadOnly = XGrilleData.HasArrangement OrElse XGrilleData.WithCeilingEffect
             AddEventHandler()
         End If
     End Sub
@@ -106,7 +106,7 @@ Public Class XGrilleInputControl
     Private Sub ArrangementCheckBoxCheckedChanged(sender As Object, e As EventArgs) Handles arrangementCheckBox.CheckedChanged
         Dim hasArrangement = arrangementCheckBox.Checked
         XGrilleData.HasArrangement = hasArrangement
-        widhtInputControl.IsReadOnly = hasArrangement
+        widhtInputControl.IsReadOnly = hasArrangement OrElse withCeilingEffectCheckBox.Checked
 
         RaiseEvent XGrilleInputDataChanged(Me, EventArgs.Empty)
     End Sub
