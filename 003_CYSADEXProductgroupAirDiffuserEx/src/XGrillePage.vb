@@ -77,8 +77,8 @@ Partial Public Class XGrillePage
         resultsGroup.ShowCaption = True
         resultsGroup.Text = translatingService.Translate("Acoustic results (100% = 'fully open')")
         resultsGroup.Controls.Add(acousticResultControl)
-        resultControl.Padding = New Padding(0, 0, 3, 0)
-        resultControl.Dock = DockStyle.Fill
+        acousticResultControl.Padding = New Padding(0, 0, 3, 0)
+        acousticResultControl.Dock = DockStyle.Fill
         Return resultsGroup
     End Function
 
