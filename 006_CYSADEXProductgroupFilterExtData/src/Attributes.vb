@@ -142,9 +142,9 @@ Public Class SpecialDimensionFilterData
         ' The text that Construction.ToString() returns is used as the translation key.
         result.Rows.Add(translator.Translate("Construction"), translator.Translate(Construction.ToString()), "", 0)
 
-        result.Rows.Add(translator.Translate("Width") & " [" & settingsUnits.Unit(Tools.Interchange.clsUnits.eUnit.Length) & "]", settingsUnits.DisplayValue(Width.Value, Tools.Interchange.clsUnits.eUnit.Dimension), String.Format("{0}...{1}", settingsUnits.DisplayValue(Width.MinValue, Tools.Interchange.clsUnits.eUnit.Length), settingsUnits.DisplayValue(Width.MaxValue, Tools.Interchange.clsUnits.eUnit.Length)))
+        result.Rows.Add(translator.Translate("Width") & " [" & settingsUnits.Unit(Tools.Interchange.clsUnits.eUnit.Length) & "]", settingsUnits.DisplayValue(Width.Value, Tools.Interchange.clsUnits.eUnit.Length), String.Format("{0}...{1}", settingsUnits.DisplayValue(Width.MinValue, Tools.Interchange.clsUnits.eUnit.Length), settingsUnits.DisplayValue(Width.MaxValue, Tools.Interchange.clsUnits.eUnit.Length)))
 
-        result.Rows.Add(translator.Translate("Height") & " [" & settingsUnits.Unit(Tools.Interchange.clsUnits.eUnit.Length) & "]", settingsUnits.DisplayValue(Height.Value, Tools.Interchange.clsUnits.eUnit.Dimension), String.Format("{0}...{1}", settingsUnits.DisplayValue(Height.MinValue, Tools.Interchange.clsUnits.eUnit.Length), settingsUnits.DisplayValue(Height.MaxValue, Tools.Interchange.clsUnits.eUnit.Length)))
+        result.Rows.Add(translator.Translate("Height") & " [" & settingsUnits.Unit(Tools.Interchange.clsUnits.eUnit.Length) & "]", settingsUnits.DisplayValue(Height.Value, Tools.Interchange.clsUnits.eUnit.Length), String.Format("{0}...{1}", settingsUnits.DisplayValue(Height.MinValue, Tools.Interchange.clsUnits.eUnit.Length), settingsUnits.DisplayValue(Height.MaxValue, Tools.Interchange.clsUnits.eUnit.Length)))
 
         ' The third value is empty, so no range is shown for plait height or volume flow.
         result.Rows.Add(translator.Translate("Plait height") & " [" & settingsUnits.Unit(Tools.Interchange.clsUnits.eUnit.Dimension) & "]", settingsUnits.DisplayValue(PlaitHeight, Tools.Interchange.clsUnits.eUnit.Dimension), "")
@@ -239,7 +239,7 @@ Public Class SpecialDimensionFilterData
     ''' Each value is converted to the chosen unit system with the same unit as its row header.
     ''' </summary>
     Private Function FormatToUnit(values As Double(), settingsUnits As Tools.Interchange.clsUnits, unit As Tools.Interchange.clsUnits.eUnit) As String()
-        Dim convertedValues As String() = New String(values.Count) {}
+        Dim convertedValues As String() = New String(values.Count - 1) {}
 
         For i As Integer = 0 To values.Count - 1
             convertedValues(i) = settingsUnits.DisplayValue(values(i), unit)
@@ -252,7 +252,7 @@ Public Class SpecialDimensionFilterData
     ''' Format double array to string
     ''' </summary>
     Private Function FormatToString(values As Double(), format As String) As String()
-        Dim convertedValues As String() = New String(values.Count) {}
+        Dim convertedValues As String() = New String(values.Count - 1) {}
 
         For i As Integer = 0 To values.Count - 1
             convertedValues(i) = values(i).ToString(format)
