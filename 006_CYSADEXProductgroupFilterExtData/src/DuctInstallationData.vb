@@ -114,9 +114,9 @@ Public Class DuctInstallationData
     <NumericData(False)>
     Public Overridable ReadOnly Property AirVolumeflowDisplay As String
         Get
-            ' Builds on Volumeflow, so the same input-over-stored rule applies. The 0 decimals
+            ' Uses the same input-over-stored rule as Volumeflow, but on the base value. The 0 decimals
             ' here match Precision:=0 in the attribute, and the two should be kept in step.
-            Dim valBase As Double = Volumeflow
+            Dim valBase As Double = If(_inputAirVolumeflow.HasValue AndAlso Not Double.IsNaN(_inputAirVolumeflow.Value), _inputAirVolumeflow.Value, _airVolumeflow)
             Dim settings As ISettingsService = ServiceLocator.Current.GetInstance(Of ISettingsService)()
             Dim settingsUnits As SettingsUnitsData = settings.GetSettings(Of SettingsUnitsData)(Nothing)
 
