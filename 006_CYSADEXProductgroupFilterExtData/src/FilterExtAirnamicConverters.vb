@@ -96,6 +96,7 @@ Public Class FilterExtTFCRemover
     Public Property ShowDialog As Boolean = True
 
     Public Overrides Sub ConvertProjectItems(projectItem As ProjectItem, convertibleItems As IDictionary(Of Guid, XDocument))
+        If Marketareas IsNot Nothing AndAlso Not Marketareas.Contains(projectItem.MarketArea) Then Return
         Dim souvenirBag = New List(Of ConversionError)
         VisitConvertibleProjectItems(projectItem, convertibleItems, AddressOf ConvertProjectItem, souvenirBag)
 
@@ -104,7 +105,7 @@ Public Class FilterExtTFCRemover
             'Create Dialog
             Using dialog = New ProjectItemConverterDialog(Title, Message, souvenirBag.Select(Function(e) $"{e.title}: {e.originalOrdercode} -> {e.convertedOrdercode}"), Action, ProjectItemConverterDialog.DialogType.OKOnly, projectItem)
                 'Show Dialog
-                dialog.ShowDialog()
+                If ShowDialog Then dialog.ShowDialog()
 
                 ' This runs only after the dialog is closed. Every item listed there, meaning
                 ' every item that failed to convert, is deleted.
