@@ -429,9 +429,9 @@ Imports CommonServiceLocator
 
         Dim settingsService = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService)
         Dim unit = New clsUnits(settingsService.GetSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData).SystemOfUnitsShortCut)
-        ' Unit labels come from the unsaved unit settings, while values are converted with the
-        ' saved settings above. The two agree only when no unsaved change is pending.
-        Dim metricUnit As clsUnits = GetMetricShortCut()
+        ' Unit labels and values both come from the saved unit settings above, so they always
+        ' agree.
+        Dim metricUnit As clsUnits = unit
 
         Me.AddDataTableRow(result, "Filter class", GetFilterClassText(), "", ":")
 
@@ -514,7 +514,7 @@ Imports CommonServiceLocator
 
             ' Unlike the outer ElseIf chain, these checks are independent Ifs. Every candidate
             ' key is tried and any match sets the result; none resets it to False.
-            If (photoKey = strOrderCode & OrderCode.GetPart(0).GetOption(1).CurrentPresentation & "x" & maxvel(2)) Then
+            If (OrderCode.GetPart(0).GetOption(1) IsNot Nothing) AndAlso (photoKey = strOrderCode & OrderCode.GetPart(0).GetOption(1).CurrentPresentation & "x" & maxvel(2)) Then
                 isValid = True
             End If
 
@@ -526,7 +526,7 @@ Imports CommonServiceLocator
 
                 If (photoKey = strOrderCode & OrderCode.GetPart(1).GetOption(1).CurrentPresentation) Then
                     isValid = True
-                ElseIf (photoKey = strOrderCode & OrderCode.GetPart(0).GetOption(1).CurrentPresentation & "x" & OrderCode.GetPart(1).GetOption(1).CurrentPresentation) Then
+                ElseIf (OrderCode.GetPart(0).GetOption(1) IsNot Nothing) AndAlso (photoKey = strOrderCode & OrderCode.GetPart(0).GetOption(1).CurrentPresentation & "x" & OrderCode.GetPart(1).GetOption(1).CurrentPresentation) Then
                     isValid = True
                 End If
             End If
