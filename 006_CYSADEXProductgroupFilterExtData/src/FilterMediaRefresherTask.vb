@@ -175,6 +175,8 @@ Public Class FilterMediaRefresherTask
                         .WidthB = splitSizes(0).ToDouble()
                         .DepthT = splitSizes(1).ToDouble()
                     ElseIf splitSizes.Count = 3 Then
+                        .WidthB = splitSizes(0).ToDouble()
+                        .DepthT = splitSizes(1).ToDouble()
                         .HeightH = splitSizes(2).ToDouble()
                     End If
                 End If
