@@ -71,12 +71,15 @@ Public Class ACFFilterRefresherTask
 
 							If Not String.IsNullOrEmpty(filterData.Abmessung) Then
 								' Two parts give width and depth, so "592x292" gives 592 and
-								' 292. With three parts, only the third is read, as height.
+								' 292. With three parts, the first two are read the same way
+								' and the third is read as height.
 								Dim parts = filterData.Abmessung.Split("x"c)
 								If parts.Count = 2 Then
 									mediaData.WidthB = parts(0).ToDouble()
 									mediaData.DepthT = parts(1).ToDouble()
 								ElseIf parts.Count = 3 Then
+									mediaData.WidthB = parts(0).ToDouble()
+									mediaData.DepthT = parts(1).ToDouble()
 									mediaData.HeightH = parts(2).ToDouble()
 								End If
 							End If
