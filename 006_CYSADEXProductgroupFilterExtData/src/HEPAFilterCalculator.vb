@@ -22,7 +22,8 @@ Public Class HEPAFilterCalculator
     End If
     ' Maps alias outlets onto the series that holds their data, for example ADLQ to DLQ and DLQLF
     ' to DLQL.
-    [Enum].TryParse(faceOutletString, faceOutlet)
+    Dim mappedOutlet As faceOutletType
+    If [Enum].TryParse(faceOutletString, mappedOutlet) Then faceOutlet = mappedOutlet
 
     Dim result As HEPAFilterResultData = AttributeFilterAirDiffuser(filterdata, filterVariant, faceOutlet, nominalSize, nominalSizeFilterElement, vMin, vMax)
 
@@ -194,7 +195,7 @@ Public Class HEPAFilterCalculator
 
     ' Without keys or data, nothing is calculated. The flow is clamped and the distances copied.
     ' Example: vMin 100, vMax 800 and input 950 give 800; a NaN input stays NaN through Math.Max
-    ' and Math.Min. nominalFilterSize needs three "x" parts here.
+    ' and Math.Min. nominalFilterSize, when given, needs three "x" parts here.
     If String.IsNullOrEmpty(ltKey) OrElse IsNothing(temp) Then
       With data
         .Volumeflow.Value = filterdata.AirVolumeflow.Value
@@ -206,9 +207,11 @@ Public Class HEPAFilterCalculator
         .DistanceH1 = filterdata.DistanceH1
         .DistanceX = filterdata.DistanceX
         .SingleRowArrangement = filterdata.SingleRowArrangement
-        .FilterDepth = nominalFilterSize.Split("x")(2)
-        .FilterHeight = CInt(nominalFilterSize.Split("x")(1))
-        .FilterWidth = CInt(nominalFilterSize.Split("x")(0))
+        If nominalFilterSize IsNot Nothing Then
+          .FilterDepth = nominalFilterSize.Split("x")(2)
+          .FilterHeight = CInt(nominalFilterSize.Split("x")(1))
+          .FilterWidth = CInt(nominalFilterSize.Split("x")(0))
+        End If
       End With
       Return data
     End If
@@ -228,7 +231,7 @@ Public Class HEPAFilterCalculator
         ' A zero flow is replaced by the input's own minimum.
         If filterdata.AirVolumeflow.Value = 0 Then
           .Value = filterdata.AirVolumeflow.MinValue
-        Else
+        ElseIf Not Double.IsNaN(filterdata.AirVolumeflow.Value) Then
           .Value = filterdata.AirVolumeflow.Value
         End If
       End With
