@@ -128,10 +128,10 @@ Public Class HEPAFilterData
 
     Public Property NominalsizeFilterelement() As String
         Get
-            Return Me._nominalsizeVDW
+            Return Me._nominalsizeFilterelement
         End Get
         Set(ByVal value As String)
-            Me._nominalsizeVDW = value
+            Me._nominalsizeFilterelement = value
         End Set
     End Property
 
