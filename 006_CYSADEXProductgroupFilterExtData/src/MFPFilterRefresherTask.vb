@@ -135,7 +135,7 @@ Public Class MFPFilterRefresherTask
                     .FilterClassDisplay = filterClassData.FilterklasseDarstellung
                     .PolynomTyp = filterMediaData.PolynomTyp
                     .ModificatorHeight = GenericExtensions.ToDouble(Of Double)(filterMediaData.ModifikatorHoehe)
-                    .ModificatorWidth = GenericExtensions.ToDouble(Of Double)(filterMediaData.ModifikatorHoehe)
+                    .ModificatorWidth = GenericExtensions.ToDouble(Of Double)(filterMediaData.ModifikatorBreite)
                     .Faktor = GenericExtensions.ToDouble(Of Double)(filterMediaData.Faktor)
                     .Weight = Convert.ToDouble(filterMediaData.Gewicht)
                     .UpstreamVelocity = GenericExtensions.ToDouble(Of Double)(filterMediaData.Anstroemgeschwindigkeit)
