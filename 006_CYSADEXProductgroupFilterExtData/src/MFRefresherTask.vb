@@ -30,7 +30,7 @@ Public Class MFRefresherTask
             Dim partSerie = ordercode.GetPart(SeriePartKey)
             If Not partSerie Is Nothing Then
                 Dim partSize = ordercode.GetPart(SizePartKey)
-                If Not partSerie Is Nothing Then
+                If Not partSize Is Nothing Then
                     Dim size As String = partSize.GetOption(NominalSizeOptionKey).CurrentSignature.SignaturKey
 
                     ' Field order is height x width x depth, e.g. "592x287x600" gives h=592,
