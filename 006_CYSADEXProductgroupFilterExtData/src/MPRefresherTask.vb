@@ -31,7 +31,7 @@ Public Class MPRefresherTask
             Dim partSerie = ordercode.GetPart(SeriePartKey)
             If Not partSerie Is Nothing Then
                 Dim partSize = ordercode.GetPart(SizePartKey)
-                If Not partSerie Is Nothing Then
+                If Not partSize Is Nothing Then
                     Dim size As String = partSize.GetOption(NominalSizeOptionKey).CurrentSignature.SignaturKey
 
                     ' The size key is ordered height x width x depth, so field 1 is the width
