@@ -40,8 +40,8 @@ Public Class SIFRefresherTask
                     ' current culture's separator so that the repository and CDbl below parse
                     ' them under that culture. E.g. "2.5" becomes "2,5" where the separator is
                     ' a comma.
-                    Dim serieHorizontal = partNumberCellframes.GetOption(HorizontalOptionKey).CurrentSignature.SignaturKey.Replace(".", System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.CurrencyDecimalSeparator)
-                    Dim serieMelnolial = partNumberCellframes.GetOption(MelnolialOptionKey).CurrentSignature.SignaturKey.Replace(".", System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.CurrencyDecimalSeparator)
+                    Dim serieHorizontal = partNumberCellframes.GetOption(HorizontalOptionKey).CurrentSignature.SignaturKey.Replace(".", System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator)
+                    Dim serieMelnolial = partNumberCellframes.GetOption(MelnolialOptionKey).CurrentSignature.SignaturKey.Replace(".", System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator)
 
                     Dim serieVariante = partSerie.GetOption(VarianteOptionKey).CurrentSignature.SignaturKey
 
