@@ -29,7 +29,7 @@ Public Class SpecialDimensionFilterCalculator
         ' Wide filters lose three profile widths from the width, all others two. Height always
         ' loses two. Example: aluminium, 1.3 x 0.6 gives (1.3 - 0.036) x (0.6 - 0.024) =
         ' 0.728064.
-        If data.Width.Value > 1.22 Or (data.Width.Value > 0.916 And data.Width.Value <= 1220 And data.Height.Value > 0.916 And data.Height.Value <= 1200) Then
+        If data.Width.Value > 1.22 Or (data.Width.Value > 0.916 And data.Width.Value <= 1.22 And data.Height.Value > 0.916 And data.Height.Value <= 1.2) Then
             breite = data.Width.Value - (3 * intProfileScale)
             daute4 = data.Height.Value - (2 * intProfileScale)
         Else
@@ -132,7 +132,7 @@ Public Class SpecialDimensionFilterCalculator
                     .KoeffC = 0.0051
                 Case 70
                     .KoeffA = 19.127D
-                    .KoeffB = 173.89
+                    .KoeffB = 173.98
                     .KoeffC = 0.0218
                 Case 80
                     .KoeffA = 18.589D
@@ -145,7 +145,7 @@ Public Class SpecialDimensionFilterCalculator
                 Case 120
                     .KoeffA = 7.1101D
                     .KoeffB = 124.98
-                    .KoeffC = 0.1452
+                    .KoeffC = -0.1452
             End Select
         End With
     End Sub
