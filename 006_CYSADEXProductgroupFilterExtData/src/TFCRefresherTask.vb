@@ -56,23 +56,22 @@ Public Class TFCRefresherTask
                         Throw (New InvalidOperationException(String.Format("Filter data missing: Serie: '{0}', Variante: '{1}', Size: '{2}', Diameter: '{3}', Caseheight: '{4}'", SupportedSerie, serieVariante, nominalSize, diameter, caseheight)))
                     End If
 
-                    ' This runs before the stored sizes are assigned below, so the calculator
-                    ' sees the Vmin, Vmax and NominalsizeFilterelement the data held before
-                    ' this refresh.
-                    Dim result = Calculate(dataTFC)
-
                     dataTFC.NominalsizeVDW = dataFilter.Nenngroesse_VDW
                     dataTFC.NominalsizeFilterelement = dataFilter.Nenngroesse_Filterelement
                     ' When no diameter is stored, the previous diameter is kept rather than
                     ' cleared.
                     If dataFilter.Durchmesser.HasValue Then dataTFC.Diameter = dataFilter.Durchmesser.Value
                     dataTFC.Caseheight = dataFilter.Gehausehoehe
+
+                    ' This runs after the stored sizes are assigned above, so the calculator
+                    ' sees the NominalsizeFilterelement loaded by this refresh.
+                    Dim result = Calculate(dataTFC)
                     ' Vmin comes from the calculated volume flow here, not from the database.
                     dataTFC.Vmin = result.Volumeflow.MinValue
                     dataTFC.DistanceA.MinValue = result.DistanceA.MinValue
                     dataTFC.DistanceA.MaxValue = result.DistanceA.MaxValue
                     dataTFC.DistanceB.MinValue = result.DistanceB.MinValue
-                    dataTFC.DistanceB.MaxValue = result.DistanceA.MaxValue
+                    dataTFC.DistanceB.MaxValue = result.DistanceB.MaxValue
                     dataTFC.DistanceX.MinValue = result.DistanceX.MinValue
                     dataTFC.DistanceX.MaxValue = result.DistanceX.MaxValue
                     dataTFC.DistanceH1.MinValue = result.DistanceH1.MinValue
