@@ -411,6 +411,11 @@ Namespace Data
 
 			Dim tempString As String = copyLine.Substring(0, 80)
 			Dim lastSpace As Integer = tempString.LastIndexOf(" "c)
+			If lastSpace < 0 Then
+				result.Add(tempString)
+				copyLine = copyLine.Remove(0, 80)
+				Exit Sub
+			End If
 
 			copyLine = copyLine.Remove(0, lastSpace + 1)
 			tempString = tempString.Substring(0, lastSpace)
