@@ -53,8 +53,8 @@ Public Class LabControlAccessoriesLayout: Inherits XtraUserControl
         If Not _refreshing Then
             _refreshing = True
             Me._currentAccessory = GetCurrentSignatureFromOption(_accessoryOption, _accessorySignatures)
-            ' IndexOf gives -1 when the current accessory is Nothing or not in the list, which
-            ' clears the selection.
+            ' The index is -1 when the current accessory is Nothing or not among the radio
+            ' items, which clears the selection.
             Me._accessoriesRadioGroup.SelectedIndex = GetIndexOfAccessory(_currentAccessory, _accessorySignatures)
             _refreshing = False
         End If
@@ -145,7 +145,7 @@ Public Class LabControlAccessoriesLayout: Inherits XtraUserControl
                 ' e.g. "Title  (P1)".
                 curRadioGroupItemRef.Description = ts.Translate(curSig.Title).Replace("/n", ControlChars.CrLf) & "  (" & Presentation & ")"
             Else
-                curRadioGroupItemRef.Description = ts.Translate(curSig.Title.Replace("/n", ControlChars.CrLf))
+                curRadioGroupItemRef.Description = ts.Translate(curSig.Title).Replace("/n", ControlChars.CrLf)
             End If
 
             ' Items are matched by SignaturKey only. The matching raw signature becomes
@@ -215,8 +215,7 @@ Public Class LabControlAccessoriesLayout: Inherits XtraUserControl
         ' GetThePartTitle reads the same part "01".
         Me._accessoryOption = _DataObject.NewOrdercode.GetPart("01").GetOption("01")
         Me._accessorySignatures.AddRange(GetRelevantSignatures(Me._accessoryOption))
-        ' Takes the matching instance out of _accessorySignatures, so the later IndexOf finds
-        ' it by reference.
+        ' Takes the matching instance out of _accessorySignatures.
         Me._currentAccessory = GetCurrentSignatureFromOption(_accessoryOption, Me._accessorySignatures)
         If _DataObject.IsControlBox() Then
             InitControlBoxInput(_accessoryOption)
@@ -255,6 +254,7 @@ Public Class LabControlAccessoriesLayout: Inherits XtraUserControl
         AddHandler _BindingData.PropertyChanged, OnPropertyChangedDelegate
 
         If _DataObject.IsControlBox() Then
+            RemoveHandler ControlBoxInput.ControlBoxInputDataChanged, AddressOf OnCBInputDataChanged
             AddHandler ControlBoxInput.ControlBoxInputDataChanged, AddressOf OnCBInputDataChanged
         Else
             RemoveHandler _accessoriesRadioGroup.EditValueChanged, AddressOf Me.RadioGroup_SelectedIndexChanged
@@ -269,7 +269,15 @@ Public Class LabControlAccessoriesLayout: Inherits XtraUserControl
     End Sub
 
     Private Function GetIndexOfAccessory(anySignature As ISignature, listOfSignatures As List(Of ISignature)) As Integer
-        Return listOfSignatures.IndexOf(anySignature)
+        ' The radio group also holds Default items, so the index is taken from its items.
+        If anySignature IsNot Nothing Then
+            For i As Integer = 0 To Me._accessoriesRadioGroup.Properties.Items.Count - 1
+                If AreSignaturesEqual(CType(Me._accessoriesRadioGroup.Properties.Items(i).Value, ISignature), anySignature) Then
+                    Return i
+                End If
+            Next
+        End If
+        Return -1
     End Function
 
     Private Function GetRelevantSignatures(ByVal aOption As IOrderCodeOption) As List(Of ISignature)
