@@ -156,7 +156,7 @@ Public Class LabControlAccessoriesModule
     ''' published, and the parent is synchronized last.
     ''' </summary>
     Private Sub OrderCodeChanged()
-        Me.DisplayOrderCodeButtons(pnlOrdercode)
+        If OCButtons Is Nothing Then Me.DisplayOrderCodeButtons(pnlOrdercode) Else Me.RefreshOrderCodeButtonsText()
 
         Me.SetDirtyFlag("Ordercode")
         Me.SendOrderCodeChangedEvent()
