@@ -98,6 +98,11 @@ Partial Public Class ControlSelectionCriteriaBindingData
 
     Private _SelectedRowIndex As Integer = 0
 
+    ''' <summary>
+    ''' Signatures whose description has already been translated and stored.
+    ''' </summary>
+    Private _TranslatedSignatures As HashSet(Of ISignature)
+
 	#Region "Properties"
 
     Public Sub New(ByVal orderCode As IOrderCode)
@@ -656,20 +661,25 @@ Partial Public Class ControlSelectionCriteriaBindingData
     End Sub
 
     ''' <summary>
-    ''' The signature objects are changed in place. Each read of a list property runs Translate on
-    ''' the description stored now, which already holds the result of any earlier read.
+    ''' The signature objects are changed in place. Each signature's description is translated
+    ''' only once; later reads of a list property keep the stored translation.
     ''' </summary>
     Protected Function GetRelevantSignaturesTranslated(ByVal relevantSignatures As IEnumerable(Of ISignature)) As IEnumerable(Of ISignature)
 
         Dim translatingService As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 
+        If _TranslatedSignatures Is Nothing Then
+            _TranslatedSignatures = New HashSet(Of ISignature)
+        End If
+
         For Each sig As ISignature In relevantSignatures
             ' The cast requires every signature to be a Signature. Any other ISignature
             ' implementation causes an InvalidCastException here.
             Dim ocSignature As CYSADEX.Core.Model.OC.Signature = DirectCast(sig, CYSADEX.Core.Model.OC.Signature)
-            If Not String.IsNullOrEmpty(sig.Description) Then
+            If Not String.IsNullOrEmpty(sig.Description) AndAlso Not _TranslatedSignatures.Contains(sig) Then
                 Dim translatedDescription As String = translatingService.Translate(sig.Description)
                 sig.SetDescription(translatedDescription)
+                _TranslatedSignatures.Add(sig)
             End If
         Next
 
