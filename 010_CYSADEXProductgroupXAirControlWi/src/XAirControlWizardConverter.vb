@@ -132,12 +132,13 @@ Public Class XAirControlWizardConverter
 
     Protected Overrides Function GetTargetSerieId(ByVal sourceOrdercode As String) As Integer
         Dim val As String = String.Empty
+        Dim serieId As Integer
 
         For Each helper In ConverterHelpers
 
             If helper.TryGetSerieNameBySerie(sourceOrdercode, val) Then
 
-                GetSerieIdBySerie(val)
+                serieId = GetSerieIdBySerie(val)
 
                 Exit For
 
@@ -146,7 +147,7 @@ Public Class XAirControlWizardConverter
         Next
 
 
-        Return GetTargetSerieId(sourceOrdercode)
+        Return serieId
     End Function
 
     Protected Overrides Function GetOrigSerie(ByVal sourceOrdercode As String) As String
