@@ -554,11 +554,11 @@ Public Class XAirControlWizardData
            Else
 
                ' In flat projects the zone group is created only when the zone has controllers,
-               ' operating units or sensors. The module and case items below hang under whatever
-               ' zoneClassificationItem holds at that point.
+               ' operating units, sensors, a zone module or a 230V case. The module and case items
+               ' below hang under that zone group.
                If ProjectData.HasProjectDatas Then
                    For Each zone In ProjectData.Zones
-                       If zone.MyDataBindingSupply.VolumeFlowControllersNew.Count > 0 OrElse zone.MyDataBindingExhaust.VolumeFlowControllersNew.Count > 0 OrElse zone.XAirOperationUnits.Count > 0 OrElse zone.XAirSensors.Count > 0 Then
+                       If zone.MyDataBindingSupply.VolumeFlowControllersNew.Count > 0 OrElse zone.MyDataBindingExhaust.VolumeFlowControllersNew.Count > 0 OrElse zone.XAirOperationUnits.Count > 0 OrElse zone.XAirSensors.Count > 0 OrElse zone.MyDataBindingSupply.CurentZoneModuleKey <> "none" OrElse zone.MyDataBindingExhaust.CurentZoneModuleKey <> "none" OrElse zone.InstallationCaseXAIRPCASE230V = True Then
                            zoneClassificationItem = projectService.CreateClassificationItem(Me.Id, String.Format(_Translator.Translate("XAir_{0} (Zone {1})"), zone.ZoneName, zone.ZoneNumber))
                        End If
 
@@ -856,9 +856,9 @@ Public Class XAirControlWizardData
 		Dim wizardData As XAirControlWizardData = projectService.GetDataById(Of XAirControlWizardData)(Me.Id)
            For Each zone In wizardData.ProjectData.Zones
                For Each controlsupply In zone.MyDataBindingSupply.VolumeFlowControllersNew
-                   ' Each controller is replaced by the project's current data for its Id. This
-                   ' requires every controller entry to hold GenericProductData, because there is
-                   ' no Nothing check here.
+                   ' Each controller is replaced by the project's current data for its Id.
+                   ' Entries without GenericProductData are skipped.
+                   If controlsupply.Value.GenericProductData Is Nothing Then Continue For
                    controlsupply.Value.GenericProductData = projectService.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(controlsupply.Value.GenericProductData.Id)
                    ' The attachment key is re-read only when the series alias changed. When the
                    ' series is unchanged the key keeps its value.
@@ -870,6 +870,7 @@ Public Class XAirControlWizardData
                    End If
                Next
                For Each controlexhaust In zone.MyDataBindingExhaust.VolumeFlowControllersNew
+                   If controlexhaust.Value.GenericProductData Is Nothing Then Continue For
                    controlexhaust.Value.GenericProductData = projectService.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(controlexhaust.Value.GenericProductData.Id)
                    If Not controlexhaust.Value.Serie = controlexhaust.Value.GenericProductData.OrderCode.SerieAlias Then
                        controlexhaust.Value.Serie = controlexhaust.Value.GenericProductData.OrderCode.SerieAlias
@@ -882,6 +883,7 @@ Public Class XAirControlWizardData
            For Each area In wizardData.ProjectData.Areas
                For Each zone In area.Zones
                    For Each controlsupply In zone.MyDataBindingSupply.VolumeFlowControllersNew
+                       If controlsupply.Value.GenericProductData Is Nothing Then Continue For
                        controlsupply.Value.GenericProductData = projectService.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(controlsupply.Value.GenericProductData.Id)
                        If Not controlsupply.Value.Serie = controlsupply.Value.GenericProductData.OrderCode.SerieAlias Then
                            controlsupply.Value.Serie = controlsupply.Value.GenericProductData.OrderCode.SerieAlias
@@ -889,6 +891,7 @@ Public Class XAirControlWizardData
                        End If
                    Next
                    For Each controlexhaust In zone.MyDataBindingExhaust.VolumeFlowControllersNew
+                       If controlexhaust.Value.GenericProductData Is Nothing Then Continue For
                        controlexhaust.Value.GenericProductData = projectService.GetDataById(Of CYSADEX.Productgroup.GenericAdapter.Data.GenericProductData)(controlexhaust.Value.GenericProductData.Id)
                        If Not controlexhaust.Value.Serie = controlexhaust.Value.GenericProductData.OrderCode.SerieAlias Then
                            controlexhaust.Value.Serie = controlexhaust.Value.GenericProductData.OrderCode.SerieAlias
@@ -923,6 +926,7 @@ Public Class XAirControlWizardData
                            'Supply
                            'AAC
                            For Each _Controller In zone.MyDataBindingSupply.VolumeFlowControllersNew
+                               If _Controller.Value.GenericProductData Is Nothing Then Continue For
 
                                If _Controller.Value.GenericProductData.Id = wizardItem.Id Then
                                    ' DirectCast throws InvalidCastException if an item with a
@@ -936,6 +940,7 @@ Public Class XAirControlWizardData
 
                            'Exhaust
                            For Each _Controller In zone.MyDataBindingExhaust.VolumeFlowControllersNew
+                               If _Controller.Value.GenericProductData Is Nothing Then Continue For
 
                                If _Controller.Value.GenericProductData.Id = wizardItem.Id Then
                                    _Controller.Value.GenericProductData = DirectCast(wizardItem, GenericAdapter.Data.GenericProductData)
@@ -957,6 +962,7 @@ Public Class XAirControlWizardData
                        'Supply
                        'AAC
                        For Each _Controller In zone.MyDataBindingSupply.VolumeFlowControllersNew
+                           If _Controller.Value.GenericProductData Is Nothing Then Continue For
 
                            If _Controller.Value.GenericProductData.Id = wizardItem.Id Then
                                _Controller.Value.GenericProductData = DirectCast(wizardItem, GenericAdapter.Data.GenericProductData)
@@ -969,6 +975,7 @@ Public Class XAirControlWizardData
 
                        'Exhaust
                        For Each _Controller In zone.MyDataBindingExhaust.VolumeFlowControllersNew
+                           If _Controller.Value.GenericProductData Is Nothing Then Continue For
 
                            If _Controller.Value.GenericProductData.Id = wizardItem.Id Then
                                _Controller.Value.GenericProductData = DirectCast(wizardItem, GenericAdapter.Data.GenericProductData)
