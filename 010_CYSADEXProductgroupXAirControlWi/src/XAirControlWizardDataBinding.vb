@@ -359,24 +359,28 @@ Public Class XAirControlWizardDataBinding
 					restOfZones -= 25
 				Else
 					Me.Area1Zones = restOfZones
+					restOfZones = 0
 				End If
 				If restOfZones > 25 Then
 					Me.Area2Zones = 25
 					restOfZones -= 25
 				Else
 					Me.Area2Zones = restOfZones
+					restOfZones = 0
 				End If
 				If restOfZones > 25 Then
 					Me.Area3Zones = 25
 					restOfZones -= 25
 				Else
 					Me.Area3Zones = restOfZones
+					restOfZones = 0
 				End If
 				If restOfZones > 25 Then
 					Me.Area4Zones = 25
 					restOfZones -= 25
 				Else
 					Me.Area4Zones = restOfZones
+					restOfZones = 0
 				End If
 				' With the total capped at 125, the remainder here is at most 25.
 				If restOfZones > 25 Then
