@@ -253,7 +253,9 @@ Public Class AcousticDataCtrl
         Dim vAlign As Integer				' Melnolial alignment
         Dim rDPI As Single = 0
 
-        rDPI = Me.CreateGraphics().DpiX
+        Using g = Me.CreateGraphics()
+            rDPI = g.DpiX
+        End Using
         ' RowHeight is set before it is used to build the \sb spacing value.
         OctaveBandDataView.RowHeight = 23
         Select Case rDPI
@@ -463,16 +465,23 @@ Public Class AcousticDataCtrl
 
         ' At 96 DPI the grid font is left as it is. At 120 DPI it becomes 6 pt, and at any other
         ' DPI 5 pt.
-        Dim rDPI = Me.OctaveBandData.CreateGraphics().DpiX
+        Dim rDPI As Single
+        Using g = Me.OctaveBandData.CreateGraphics()
+            rDPI = g.DpiX
+        End Using
         Select Case rDPI
             Case 96
                 ' Default, Small fonts
             Case 120
                 ' Large Fonts
-                Me.OctaveBandData.Font = New Font(Me.OctaveBandData.Font.Name, 6, FontStyle.Regular, GraphicsUnit.Point)
+                If Me.OctaveBandData.Font.SizeInPoints <> 6 OrElse Me.OctaveBandData.Font.Style <> FontStyle.Regular Then
+                    Me.OctaveBandData.Font = New Font(Me.OctaveBandData.Font.Name, 6, FontStyle.Regular, GraphicsUnit.Point)
+                End If
             Case Else
                 ' Very large fonts
-                Me.OctaveBandData.Font = New Font(Me.OctaveBandData.Font.Name, 5, FontStyle.Regular, GraphicsUnit.Point)
+                If Me.OctaveBandData.Font.SizeInPoints <> 5 OrElse Me.OctaveBandData.Font.Style <> FontStyle.Regular Then
+                    Me.OctaveBandData.Font = New Font(Me.OctaveBandData.Font.Name, 5, FontStyle.Regular, GraphicsUnit.Point)
+                End If
         End Select
 
 
@@ -499,16 +508,23 @@ Public Class AcousticDataCtrl
         ' ****************************************************
         If EnvironmentHelper.InDevelopmentEnvironment Then Exit Sub
 
-        Dim rDPI As Single = Me.OctaveBandData.CreateGraphics().DpiX
+        Dim rDPI As Single
+        Using g = Me.OctaveBandData.CreateGraphics()
+            rDPI = g.DpiX
+        End Using
         Select Case rDPI
             Case 96
                 ' Default, Small fonts
             Case 120
                 ' Large Fonts
-                Me.OctaveBandData.Font = New Font(Me.OctaveBandData.Font.Name, 6, FontStyle.Regular, GraphicsUnit.Point)
+                If Me.OctaveBandData.Font.SizeInPoints <> 6 OrElse Me.OctaveBandData.Font.Style <> FontStyle.Regular Then
+                    Me.OctaveBandData.Font = New Font(Me.OctaveBandData.Font.Name, 6, FontStyle.Regular, GraphicsUnit.Point)
+                End If
             Case Else
                 ' Very large fonts
-                Me.OctaveBandData.Font = New Font(Me.OctaveBandData.Font.Name, 5, FontStyle.Regular, GraphicsUnit.Point)
+                If Me.OctaveBandData.Font.SizeInPoints <> 5 OrElse Me.OctaveBandData.Font.Style <> FontStyle.Regular Then
+                    Me.OctaveBandData.Font = New Font(Me.OctaveBandData.Font.Name, 5, FontStyle.Regular, GraphicsUnit.Point)
+                End If
         End Select
 
 
