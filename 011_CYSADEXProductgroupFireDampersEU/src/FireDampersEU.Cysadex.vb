@@ -65,13 +65,14 @@ Public Class FireDampersEUCysadexModule
             Throw New ArgumentException("Wrong datatype for this operation.")
         End If
 
+        CleanupLegacyModule()
         _legacyModule = New FireDampersEUModule()
 
         ' create toolbar button for accessory window
         If Me._accessoryButton Is Nothing Then
             Me._accessoryButton = New DevExpress.XtraEditors.SimpleButton()
-            _legacyModule.AccessoryButton = Me._accessoryButton
         End If
+        _legacyModule.AccessoryButton = Me._accessoryButton
 
         _legacyModule.ProductDataObject = legacyData
         _legacyModule.Init(Nothing)
