@@ -218,9 +218,9 @@ Public Class FireDampersEULayout
     Private Sub RaiseDelayedEvent(o As Object)
         Dim data As FireDampersEUBindingData = o
         System.Threading.Thread.Sleep(500)
-        ' This raises PropertyChanged on the worker thread, so ShowInfo is reached off the UI
-        ' thread.
-        data.RaisePropertyChangedEvent("SendInfoDialog")
+        ' PropertyChanged is raised on the UI thread, so ShowInfo runs there. A page closed in the
+        ' meantime has no handle and gets no dialog.
+        If IsHandleCreated Then BeginInvoke(New Action(Sub() data.RaisePropertyChangedEvent("SendInfoDialog")))
     End Sub
 
     Private Sub OnBindingDataPropertyChanged(sender As Object, e As System.ComponentModel.PropertyChangedEventArgs) Handles _BindingData.PropertyChanged
@@ -249,6 +249,7 @@ Public Class FireDampersEULayout
                 _BindingData.Recalculate()
                 gridTechnicalData.RefreshDataSource()
             Case "SendInfoDialog"
+                _refreshing = False
                 ShowInfo()
         End Select
         _refreshing = False
@@ -259,7 +260,7 @@ Public Class FireDampersEULayout
         Dim infoText As String = ts.Translate(_BindingData.InfoText)
         ' An empty translation means there is nothing to report, so no dialog appears.
         If infoText <> String.Empty Then
-            ' Invoke marshals to the UI thread and blocks the worker until the box closes.
+            ' Invoke runs the call on the UI thread and returns when the box closes.
             ' Application.OpenForms(0) requires at least one open form.
             Invoke(New Action(Sub() XtraMessageBox.Show(Application.OpenForms(0), infoText, String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Warning)))
             Invoke(New Action(Sub() Cursor = Cursors.Default))
