@@ -77,11 +77,22 @@ Public Class XmlCData
 		' Nothing. Examples: a single line of 101 characters is written as CDATA, and "abc" is
 		' written as plain text.
 		_IsCData = (Me._Value Is Nothing OrElse
-				XmlConvert.VerifyXmlChars(Me._Value) Is Nothing OrElse
+				HasInvalidXmlChars(Me._Value) OrElse
 				Me._Value.Contains(NewLine) OrElse
 				Me._Value.Length > 100)
 
 	End Sub
+
+	Private Shared Function HasInvalidXmlChars(value As String) As Boolean
+
+		Try
+			XmlConvert.VerifyXmlChars(value)
+			Return False
+		Catch ex As XmlException
+			Return True
+		End Try
+
+	End Function
 #End Region
 
 #Region "Public methods"
