@@ -1602,7 +1602,7 @@ Imports CYSADEX.Core.Extensions
                 With Me
 
                     ._Titel(v) = ""
-                    ._Factor(v) = 0.039369999999999995
+                    ._Factor(v) = 39.37007874015748
                     ._Offset(v) = 0
                     ._Unit(v) = "in"
                     ._Precision(v) = 2
@@ -1630,7 +1630,7 @@ Imports CYSADEX.Core.Extensions
                 With Me
 
                     ._Titel(v) = ""
-                    ._Factor(v) = 3412
+                    ._Factor(v) = 3.412
                     ._Offset(v) = 0
                     ._Unit(v) = "Btu/h"
                     ._Precision(v) = 0
