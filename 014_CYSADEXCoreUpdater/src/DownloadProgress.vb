@@ -71,6 +71,11 @@ Public Class DownloadProgress
       Me.Close()
       Return
     End If
+    If e.Error IsNot Nothing Then
+      XtraMessageBox.Show(Me, e.Error.Message)
+      Me.Close()
+      Return
+    End If
     If CYSADEXUpdateController.Instance.ValidateUpdate() Then
       ' Cancel is disabled before applying, and DoEvents repaints the link before ApplyUpdate
       ' runs.
