@@ -958,7 +958,7 @@ Public Class AirDiffusersDetailReport
 				")")
 			Else
 				dr.Item("Value") = .valueWithUnitsToString(_DataObject.Volumeflow.Value,
-				clsUnits.eUnit.eVolumetricFlowPerM, " ")
+				clsUnits.eUnit.eVolumetricFlow, " ")
 
 			End If
 

@@ -59,7 +59,7 @@ Namespace AirDiffusers
                 Assert.Contains("PositionName =  Open-plan office", text)
                 Assert.Contains("  Project.Text = DLQL-1-Q-V/1200x98/0/0/RAL 9010", text)
                 ' The inputs, the throw results and the sound power the page calculated.
-                Assert.Contains("InputDataTable.Parameter = Volume flow V:" & vbLf & "  InputDataTable.Value = 432 m³/h*m", text)
+                Assert.Contains("InputDataTable.Parameter = Volume flow V:" & vbLf & "  InputDataTable.Value = 432 m³/h" & vbLf, text)
                 Assert.Contains("InputDataTable.Parameter = Air velocity v{H1}:" & vbLf & "  InputDataTable.Value = 0.28 m/s", text)
                 Assert.Contains("InputDataTable.Parameter = Temperature difference Δt{L}:" & vbLf & "  InputDataTable.Value = -2.0 K", text)
                 Assert.Contains("layoutValues.Text = a = 3000 mm, x = 1000 mm, L = 2000 mm", text)
