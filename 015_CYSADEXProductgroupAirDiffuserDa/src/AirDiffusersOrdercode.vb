@@ -38,11 +38,15 @@ Public Class AirDiffusersOrdercode
         Try
             sCurrentOrdercode = Zalnero.GetLegacy_DefaultOrdercode(aValue(0)).DefaultOrdercode
         Catch ex As Exception
-            ' Hmm ... ist irgendwie faul, weil ich nur die Exception abfange, um '' zurückliefern zu können, um im Ergebnis dann Blödsinn zu haben;
-            '      Obwohl das Problem wahrscheinlich bei der Value aValue(0) liegt ...
+            ' Die Exception wird weitergereicht, statt '' zurückzuliefern und im Ergebnis dann Blödsinn zu haben;
+            '      Das Problem liegt wahrscheinlich bei der Value aValue(0) ...
+            Throw New ArgumentException("No default order code found for the first option.", NameOf(aValue), ex)
         End Try
+        If String.IsNullOrEmpty(sCurrentOrdercode) Then
+            Throw New ArgumentException("No default order code found for the first option.", NameOf(aValue))
+        End If
 
-        ' If the default lookup throws, sCurrentOrdercode stays empty and is still split.
+        ' If the default lookup throws or returns no code, the constructor throws instead of splitting.
         SplitOrdercode(sCurrentOrdercode)
 
         ' Me.Serie comes from the split default code, not from aValue(0), and is normalised (ADLQ
