@@ -246,7 +246,7 @@ Public Class BordingPanel
     ''' becomes "XAir_lcgAreas_Text". Renaming a layout item therefore changes its translation key.
     ''' </summary>
     Public Sub OnLanguageChanged(ByVal message As LanguageChangedMessage, ByVal service As ITranslatingService)
-        _sNullText = service.Translate("ELNOLORLueNullText")
+        _sNullText = service.Translate("XAir_Lue_NullText")
         lueProjectType.Properties.NullText = _sNullText
         lueWaterTemperatureSensor.Properties.NullText = _sNullText
         lueOutdoorTemperatureSensor.Properties.NullText = _sNullText
