@@ -348,7 +348,7 @@ Public Class ControlSelectionCriteria
 
                 If (From signature As IOC.ISignature In _dataSource.ControlComponents _
                     Where signature.State = Enumeration.AccessStateSignature.Available _
-                    Select signature).FirstOrDefault.SignaturKey IsNot Nothing Then
+                    Select signature).FirstOrDefault IsNot Nothing Then
 
                     Dim signatures As IOC.ISignatureSet
                     signatures = _dataSource.CurrentOrderCode.GetPart("03").GetOption("01").GetSignatures()
@@ -371,7 +371,7 @@ Public Class ControlSelectionCriteria
 
                 If (From signature As IOC.ISignature In _dataSource.ZoneModules _
                     Where signature.State = Enumeration.AccessStateSignature.Available _
-                    Select signature).FirstOrDefault.SignaturKey IsNot Nothing Then
+                    Select signature).FirstOrDefault IsNot Nothing Then
 
                     Dim signatures As IOC.ISignatureSet
                     signatures = _dataSource.CurrentOrderCode.GetPart("04").GetOption("01").GetSignatures()
@@ -380,7 +380,7 @@ Public Class ControlSelectionCriteria
                         _dataSource.CurentZoneModuleKey = selectables(1).SignaturKey
                         If (SupressEvent = False) Then
                             SupressEvent = True
-                            RaiseEvent ZoneDataChanged(cmbSegmentAirFlowController, Nothing)
+                            RaiseEvent ZoneDataChanged(cmbZoneModules, Nothing)
                         End If
                     Else
                         _dataSource.CurentZoneModuleKey = (From sig1 As IOC.ISignature In _dataSource.ZoneModules Where sig1.State = Enumeration.AccessStateSignature.Available Select sig1).FirstOrDefault.SignaturKey
