@@ -334,8 +334,10 @@ Public Class OverviewPanel
         Me.Cursor = Cursors.Default
 
         Dim service = ServiceLocator.Current.GetInstance(Of IPriceService)()
-        ' The handlers are added on each call to GetPrices. The task id check and
-        ' _OverviewPriceUpdate decide whether a given event changes the table.
+        ' The handlers are detached and added again on each call to GetPrices, so each is attached
+        ' once. The task id check and _OverviewPriceUpdate decide whether a given event changes the table.
+        RemoveHandler service.PricesChanged, AddressOf PriceService_PricesChanged
+        RemoveHandler service.StateChanged, AddressOf PriceService_StateChanged
         AddHandler service.PricesChanged, AddressOf PriceService_PricesChanged
         AddHandler service.StateChanged, AddressOf PriceService_StateChanged
         ' If the price service throws, the request counts as not running. The grid is still shown,
@@ -469,6 +471,7 @@ Public Class OverviewPanel
                 For Each Area In Me._BindingData.Areas
 
                     TypeNumeringZoneindArea = 1
+                    IsInstalationprogramSelected = String.Empty
 
                     TypeNumberingZone = 0
                     TypeNumberingArea = TypeNumberingArea + 1
@@ -503,7 +506,7 @@ Public Class OverviewPanel
                     If Area.XAIRPCASE230V Then
                         ' AddOverviewPosition does not store _Caption. Only the fifth argument,
                         ' the X-AIR-PCASE230V code, lands in the OrderCode column.
-                        Me.AddOverviewPosition(String.Format("{0}. {1} (" & Me.Translate("XAir_colArea") & " {2})", TypeNumberingArea.ToString().PadLeft(3, LEFT_PAD), Area.AreaName, Area.AreaNumber), String.Format("{0}. {1}", TypeNumeringZoneindArea.ToString().PadLeft(3, LEFT_PAD), Me.Translate("XAir_Zonemaster")), String.Format("{0}. {1}", TypeNumberingZone.ToString(), Me.Translate("X-AIR-ZMAS")), Me._BindingData.GetLabControlAccessorie("X-AIR-ZMO", "X-AIR-ZMO-COVER").OrderCodePresentation, Me._BindingData.GetLabControlAccessorie("X-AIR-PCASE", "X-AIR-PCASE230V").OrderCodePresentation, Me._BindingData.GetLabControlAccessorie("X-AIR-PCASE", "X-AIR-PCASE230V").OrderCodePresentation, 1, 0, Area.ZoneMaster.ZoneMaster)
+                        Me.AddOverviewPosition(String.Format("{0}. {1} (" & Me.Translate("XAir_colArea") & " {2})", TypeNumberingArea.ToString().PadLeft(3, LEFT_PAD), Area.AreaName, Area.AreaNumber), String.Format("{0}. {1}", TypeNumeringZoneindArea.ToString().PadLeft(3, LEFT_PAD), Me.Translate("XAir_Zonemaster")), String.Format("{0}. {1}", TypeNumberingZone.ToString(), Me.Translate("X-AIR-ZMAS")), Me._BindingData.GetLabControlAccessorie("X-AIR-ZMO", "X-AIR-ZMO-COVER").OrderCodePresentation, Me._BindingData.GetLabControlAccessorie("X-AIR-PCASE", "X-AIR-PCASE230V").OrderCodePresentation, Me._BindingData.GetLabControlAccessorie("X-AIR-PCASE", "X-AIR-PCASE230V").OrderCodePresentation, 1, 0, Me._BindingData.GetLabControlAccessorie("X-AIR-PCASE", "X-AIR-PCASE230V"))
                     End If
 
                     ' Each zone gets the next number in its area. The first zone is "003", after
@@ -937,7 +940,7 @@ Public Class OverviewPanel
                         Dim col_Type As DevExpress.XtraGrid.Columns.GridColumn = Me._gv.Columns("Type")
                         If col_Type IsNot Nothing Then
                             col_Type.SortMode = ColumnSortMode.Value
-                            col_Zone.GroupIndex = 2
+                            col_Type.GroupIndex = 2
 
                         End If
                     End If
@@ -958,7 +961,7 @@ Public Class OverviewPanel
                         Dim col_Type As DevExpress.XtraGrid.Columns.GridColumn = Me._gv.Columns("Type")
                         If col_Type IsNot Nothing Then
                             col_Type.SortMode = ColumnSortMode.Value
-                            col_Zone.GroupIndex = -1
+                            col_Type.GroupIndex = -1
 
                         End If
 
@@ -982,7 +985,7 @@ Public Class OverviewPanel
                         Dim col_Type As DevExpress.XtraGrid.Columns.GridColumn = Me._gv.Columns("Type")
                         If col_Type IsNot Nothing Then
                             col_Type.SortMode = ColumnSortMode.Value
-                            col_Zone.GroupIndex = -1
+                            col_Type.GroupIndex = -1
 
                         End If
 
@@ -1066,7 +1069,7 @@ Public Class OverviewPanel
             Catch
             End Try
 
-            If Not sourceFolder.Exists Then
+            If sourceFolder IsNot Nothing AndAlso Not sourceFolder.Exists Then
                 sourceFolder = Nothing
             End If
         End If
