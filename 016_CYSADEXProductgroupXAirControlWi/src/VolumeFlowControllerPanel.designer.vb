@@ -6,14 +6,16 @@ Partial Class VolumeFlowControllerPanel
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
-            If disposing AndAlso components IsNot Nothing Then
+            If disposing Then
                 Dim notifyService As CYSADEX.Core.INotificationService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.INotificationService)
 
                 If notifyService IsNot Nothing Then
                     notifyService.RemoveSubscriber(Me)
                 End If
 
-                components.Dispose()
+                If components IsNot Nothing Then
+                    components.Dispose()
+                End If
             End If
         Finally
             MyBase.Dispose(disposing)
