@@ -216,8 +216,8 @@ Public Class VolumeFlowControllerPanel
             e.Appearance.Font = emptyTextFont
             Dim textSize As Size = e.Appearance.CalcTextSize(e.Cache, noMatchesFoundText, e.Bounds.Width).ToSize()
             ' Integer division centres the text horizontally. For example, a width of 900 and a
-            ' text width of 200 give x = 350.
-            Dim x As Integer = (e.Bounds.Width - textSize.Width) \ 2
+            ' text width of 200 give x = 350 from the left edge of the bounds.
+            Dim x As Integer = e.Bounds.X + (e.Bounds.Width - textSize.Width) \ 2
             Dim y As Integer = e.Bounds.Y + indent
             lastBounds = New Rectangle(New Point(x, y), textSize)
             e.Appearance.DrawString(e.Cache, noMatchesFoundText, lastBounds, foreBrush)
