@@ -171,6 +171,9 @@ Partial Public Class ZonesAreasPanel
                         SetCurrentAttachement(newConponent, "exhaust")
                     End If
                 Catch ex As Exception
+                    ControlSelectionCriteriaExhaust.SupressEvent = False
+                    Cursor = Cursors.Default
+                    Throw
                 End Try
                 Me.AllocateZoneDataSource()
                 ControlSelectionCriteriaExhaust.SupressEvent = False
@@ -221,9 +224,13 @@ Partial Public Class ZonesAreasPanel
                                 End If
 
                                 ControlSelectionCriteriaSupply.cmbControl.EditValue = GetEditValue(ControlSelectionCriteriaExhaust.cmbControl)
-                                ControlSelectionCriteriaSupply.MyDataSource.CurrentOrderCode.GetPart("02").GetOption("01").SetCurrent(component)
+                                If controllerList.Contains(component) Then ControlSelectionCriteriaSupply.MyDataSource.CurrentOrderCode.GetPart("02").GetOption("01").SetCurrent(component)
                                 ControlSelectionCriteriaSupply.cmbAttachement.EditValue = GetEditValue(ControlSelectionCriteriaExhaust.cmbAttachement)
                             Catch ex As Exception
+                                ControlSelectionCriteriaExhaust.SupressEvent = False
+                                ControlSelectionCriteriaSupply.SupressEvent = False
+                                Cursor = Cursors.Default
+                                Throw
                             End Try
 
                         End If
