@@ -292,10 +292,10 @@ Mark:
     Private Sub SetCurrentAttachement(ByVal currentAttachement As String, _where As String)
         If _where = "supply" Then
             If ControlSelectionCriteriaSupply.MyDataSource.VolumeFlowControllersNew.Count > 0 Then
-                ' Walks down from Count - 1 to 0 and removes every entry whose product throws when
-                ' given the attachment. Going downwards keeps the indices still to be visited
+                ' Walks a snapshot of the keys and removes every entry whose product throws when
+                ' given the attachment. The snapshot keeps the keys still to be visited
                 ' unchanged after a removal.
-                For ix = ControlSelectionCriteriaSupply.MyDataSource.VolumeFlowControllersNew.Count - 1 To 0 Step -1
+                For Each ix In ControlSelectionCriteriaSupply.MyDataSource.VolumeFlowControllersNew.Keys.ToList()
                     Dim product As Business.Product.Objects.IProduct = ControlSelectionCriteriaSupply.MyDataSource.VolumeFlowControllersNew.Item(ix).IProduct
                     Try
                         'Def-PLG-X-073
