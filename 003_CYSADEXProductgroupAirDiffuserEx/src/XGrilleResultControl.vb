@@ -58,6 +58,7 @@ Public Class XGrilleResultControl
         If XGrilleData Is Nothing Then Exit Sub
 
         If writeToControl Then
+            Enabled = True
             RemoveEventHandler()
             'input controls
             resultVelocityInputControl.InternalValue = XGrilleData.ResultVelocityGeometrisch.Value
