@@ -76,6 +76,7 @@ Public Class XGrilleInputControl
         ' UpdateData(False) does nothing. Model values flow to the controls only through this
         ' branch. Edits flow back through the event handlers.
         If writeToControl Then
+            Me.Enabled = True
             ' The handlers attached by AddEventHandler stay detached while the model is copied
             ' into the controls, and are attached again after the copy.
             RemoveEventHandler()
