@@ -146,7 +146,7 @@ Public Class FilterMediaRefresherTask
                 .FilterClassDisplay = filterclassData.FilterklasseDarstellung
                 .PolynomTyp = mediaData.PolynomTyp
                 .ModificatorHeight = mediaData.ModifikatorHoehe.ToDouble()
-                .ModificatorWidth = mediaData.ModifikatorHoehe.ToDouble()
+                .ModificatorWidth = mediaData.ModifikatorBreite.ToDouble()
                 .Faktor = mediaData.Faktor.ToDouble()
                 .Weight = Convert.ToDouble(mediaData.Gewicht)
                 .UpstreamVelocity = mediaData.Anstroemgeschwindigkeit.ToDouble
