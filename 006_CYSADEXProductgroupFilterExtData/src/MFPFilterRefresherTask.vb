@@ -160,14 +160,16 @@ Public Class MFPFilterRefresherTask
                     .InitialPressureDrop = filterClassData.AnfangsDruckdifferenz
 
                     ' Abmessung is split on lowercase "x" only. Two parts give width and
-                    ' depth, so "592x600" gives 592 and 600. Three parts set only the height,
-                    ' from the third part. Any other count leaves the dimensions as they were.
+                    ' depth, so "592x600" gives 592 and 600. Three parts give width, depth and
+                    ' height. Any other count leaves the dimensions as they were.
                     If Not String.IsNullOrEmpty(filterMediaData.Abmessung) Then
                         Dim sizeParts = filterMediaData.Abmessung.Split({"x"c})
                         If sizeParts.Count = 2 Then
                             .WidthB = sizeParts(0).ToDouble()
                             .DepthT = sizeParts(1).ToDouble()
                         ElseIf sizeParts.Count = 3 Then
+                            .WidthB = sizeParts(0).ToDouble()
+                            .DepthT = sizeParts(1).ToDouble()
                             .HeightH = sizeParts(2).ToDouble()
                         End If
                     End If
