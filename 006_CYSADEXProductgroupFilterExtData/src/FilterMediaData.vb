@@ -49,12 +49,11 @@ Public Class PFCFilterMediaData
 		Dim _SettingsService As ISettingsService = ServiceLocator.Current.GetInstance(Of ISettingsService)()
 		Dim unitsSettings As SettingsUnitsData = _SettingsService.GetSettings(Of SettingsUnitsData)()
 		Dim displayUnits = New clsUnits(unitsSettings.SystemOfUnitsShortCut)
-		Dim metricUnits = GetMetricShortCut()
+		Dim metricUnits = displayUnits
 
 		' NaN marks a value that was not set, so the row is left out instead of showing NaN.
 		If Not Double.IsNaN(Me.Arrestance) Then
-			' The number is converted to the user's units, but the unit label always comes
-			' from the metric shortcut.
+			' The number and its unit label both come from the saved unit settings.
 			AddDataTableRow(result, "Arrestance", $"{displayUnits.DisplayValue(Me.Arrestance, clsUnits.eUnit.utPercent, 0)}{vbTab} {metricUnits.Unit(clsUnits.eUnit.utPercent)}", "", ":")
 		End If
 
@@ -97,7 +96,7 @@ Public Class MFPCRFilterMediaData
 		Dim _SettingsService As ISettingsService = ServiceLocator.Current.GetInstance(Of ISettingsService)()
 		Dim unitsSettings As SettingsUnitsData = _SettingsService.GetSettings(Of SettingsUnitsData)()
 		Dim displayUnits = New clsUnits(unitsSettings.SystemOfUnitsShortCut)
-		Dim metricUnits = GetMetricShortCut()
+		Dim metricUnits = displayUnits
 
 		' The filter class row always comes first, even when arrestance and efficiency are
 		' left out.
