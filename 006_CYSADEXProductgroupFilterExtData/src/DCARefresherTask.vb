@@ -34,7 +34,7 @@ Public Class DCARefresherTask
             Dim partSerie = ordercode.GetPart(SeriePartKey)
             If Not partSerie Is Nothing Then
                 Dim partSize = ordercode.GetPart(SizePartKey)
-                If Not partSerie Is Nothing Then
+                If Not partSize Is Nothing Then
                     Dim size As String = partSize.GetOption(NominalSizeOptionKey).CurrentSignature.SignaturKey
 
                     Dim dataFilter = ServiceLocator.Current.GetInstance(Of IFilter_UCARepository)().GetFilterData(SupportedSerie, size)
