@@ -37,7 +37,7 @@ Public Class SCFRefresherTask
             Dim partSerie = ordercode.GetPart(SeriePartKey)
             If Not partSerie Is Nothing Then
                 Dim partSize = ordercode.GetPart(SizePartKey)
-                If Not partSerie Is Nothing Then
+                If Not partSize Is Nothing Then
                     Dim serieVariante = partSerie.GetOption(VarianteOptionKey).CurrentSignature.SignaturKey
                     ' The clamping depth comes from the serie part, not from the size part.
                     Dim serieClaimingdeph = partSerie.GetOption(ClaimingDepthKey).CurrentSignature.SignaturKey
