@@ -35,7 +35,7 @@ Public Class TFPRefresherTask
             Dim partSerie = ordercode.GetPart(SeriePartKey)
             If Not partSerie Is Nothing Then
                 Dim partSize = ordercode.GetPart(SizePartKey)
-                If Not partSerie Is Nothing Then
+                If Not partSize Is Nothing Then
                     Dim serieVariante = partSerie.GetOption(VarianteOptionKey).CurrentSignature.SignaturKey
                     Dim nominalSize = partSize.GetOption(NominalSizeOptionKey).CurrentSignature.SignaturKey
                     Dim diameter = partSize.GetOption(DiameterOptionKey).CurrentSignature.SignaturKey
