@@ -39,7 +39,7 @@ Public Class TFWRefresherTask
             If Not partSerie Is Nothing Then
 
                 Dim partSize = ordercode.GetPart(SizePartKey)
-                If Not partSerie Is Nothing Then
+                If Not partSize Is Nothing Then
                     ' The front diffuser choice is part of the lookup key, so the same size
                     ' can give different data per diffuser.
                     Dim frontdurchlass = partSerie.GetOption(FrontDiffuserOptionKey).CurrentSignature.SignaturKey
