@@ -32,7 +32,7 @@ Public Class UCARefresherTask
             Dim partSerie = ordercode.GetPart(SeriePartKey)
             If Not partSerie Is Nothing Then
                 Dim partSize = ordercode.GetPart(SizePartKey)
-                If Not partSerie Is Nothing Then
+                If Not partSize Is Nothing Then
                     Dim serieVariante = partSerie.GetOption(VarianteOptionKey).CurrentSignature.SignaturKey
                     Dim size As String = partSize.GetOption(NominalSizeOptionKey).CurrentSignature.SignaturKey
 
