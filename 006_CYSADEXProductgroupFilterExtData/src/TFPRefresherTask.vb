@@ -62,7 +62,7 @@ Public Class TFPRefresherTask
                     dataTFP.DistanceA.MinValue = result.DistanceA.MinValue
                     dataTFP.DistanceA.MaxValue = result.DistanceA.MaxValue
                     dataTFP.DistanceB.MinValue = result.DistanceB.MinValue
-                    dataTFP.DistanceB.MaxValue = result.DistanceA.MaxValue
+                    dataTFP.DistanceB.MaxValue = result.DistanceB.MaxValue
                     dataTFP.DistanceX.MinValue = result.DistanceX.MinValue
                     dataTFP.DistanceX.MaxValue = result.DistanceX.MaxValue
                     dataTFP.DistanceH1.MinValue = result.DistanceH1.MinValue
