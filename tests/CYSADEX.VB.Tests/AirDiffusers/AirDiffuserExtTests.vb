@@ -65,6 +65,22 @@ Namespace AirDiffusers
         End Sub
 
         ''' <summary>
+        ''' With the ceiling effect checked, the X-GRILLE's grille spacing B stays read-only when
+        ''' the single grille arrangement is unchecked.
+        ''' </summary>
+        <Fact>
+        Public Sub XGrille_CeilingEffectKeepsTheSpacingReadOnly()
+            Using form As New MainForm()
+                OpenSeries(form, "X-GRILLE")
+                Dim arrangement = form.Controls.Find("arrangementCheckBox", True).OfType(Of DevExpress.XtraEditors.CheckEdit)().Single()
+                arrangement.Checked = True
+                form.Controls.Find("withCeilingEffectCheckBox", True).OfType(Of DevExpress.XtraEditors.CheckEdit)().Single().Checked = True
+                arrangement.Checked = False
+                Assert.True(form.Controls.Find("widhtInputControl", True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single().IsReadOnly)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The WD's calculator, built from its aerodynamic data row, gives pressure drop and sound
         ''' power that rise with the volume flow.
         ''' </summary>
