@@ -36,6 +36,7 @@ Public Class LabControlAccessoriesCysadexModule
 		If data Is Nothing Then
 			Throw New System.ArgumentException("Wrong datatype for this operation.")
 		Else
+			CleanupLegacyModule()
 			' Data is assigned before Init and SetData, because SetData reads the data object
 			' set here.
 			_legacyModule = New LabControlAccessoriesModule()
