@@ -306,7 +306,7 @@ Mark:
                 Next
             End If
         ElseIf ControlSelectionCriteriaExhaust.MyDataSource.VolumeFlowControllersNew.Count > 0 Then
-            For ix = ControlSelectionCriteriaExhaust.MyDataSource.VolumeFlowControllersNew.Count - 1 To 0 Step -1
+            For Each ix In ControlSelectionCriteriaExhaust.MyDataSource.VolumeFlowControllersNew.Keys.ToList()
                 Dim product As Business.Product.Objects.IProduct = ControlSelectionCriteriaExhaust.MyDataSource.VolumeFlowControllersNew.Item(ix).IProduct
                 Try
                     'Def-PLG-X-073
