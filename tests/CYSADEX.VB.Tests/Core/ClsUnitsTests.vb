@@ -34,6 +34,8 @@ Namespace Core
             Assert.Equal("m³/h", cubicMetres.Unit(clsUnits.eUnit.AirVolumeflowRoom))
             Assert.Equal("212", imperial.DisplayValue(100, clsUnits.eUnit.AirVolumeflowRoom))
             Assert.Equal("cfm", imperial.Unit(clsUnits.eUnit.AirVolumeflowRoom))
+            Assert.Equal("9.84", imperial.DisplayValue(0.25, clsUnits.eUnit.DistanceMilliMeter))
+            Assert.Equal("3412", imperial.DisplayValue(1000, clsUnits.eUnit.Power))
         End Sub
 
         <Fact>
