@@ -216,6 +216,18 @@ Namespace XAirControl
         End Sub
 
         ''' <summary>
+        ''' The total of zones fills the areas in turn with at most 25 each; the rest goes to the
+        ''' next area and those after it stay empty.
+        ''' </summary>
+        <Fact>
+        Public Sub TheTotalOfZones_FillsTheAreasInTurn()
+            Dim binding As New XAirControlWizardDataBinding(New XAirControlWizardData())
+            binding.ProjectType = XAirControlWizardProjectData.ProjectTypeEnum.X2_AIRCONTROL
+            binding.TotalNumberOfZones = 60
+            Assert.Equal({25, 25, 10, 0, 0}, {binding.Area1Zones, binding.Area2Zones, binding.Area3Zones, binding.Area4Zones, binding.Area5Zones})
+        End Sub
+
+        ''' <summary>
         ''' Commissioning takes an hour a zone master and half an hour a zone module, plus a tenth:
         ''' under eight hours it costs the flat rate, from eight hours the arrival, one overnight
         ''' stay for each full eight hours and the hours at 100; without commissioning there is
