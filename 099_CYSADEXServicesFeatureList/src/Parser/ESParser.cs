@@ -720,7 +720,7 @@ namespace CYSADEX.Services.FeatureList.Parser
 
             if (currentValue < low || currentValue > high)
             {
-                throw new ArgumentOutOfRangeException($"Value of {index} mustbe in range of {low}..{high}");
+                throw new ArgumentOutOfRangeException(index, $"Value of {index} mustbe in range of {low}..{high}");
             }
         }
 
