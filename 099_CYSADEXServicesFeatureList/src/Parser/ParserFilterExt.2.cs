@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using NLog;
 
 namespace CYSADEX.Services.FeatureList.Parser
@@ -213,11 +214,11 @@ namespace CYSADEX.Services.FeatureList.Parser
             // value throws, and the exception surfaces from Parse as a ParserException.
             if (request.Parts.ContainsKey("02.01")
             && !string.IsNullOrWhiteSpace(request.Parts["02.01"])
-            && decimal.TryParse(request.Parts["02.01"], out tempDecimal))
+            && decimal.TryParse(request.Parts["02.01"], NumberStyles.Number & ~NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out tempDecimal))
             {
                 // ToString uses the current culture, so a comma decimal separator is turned into a
-                // point. For example, 12,5 becomes "12.5". The parse on the line above is
-                // culture-dependent too, so how the input is read depends on the thread culture.
+                // point. For example, 12,5 becomes "12.5". The parse on the line above reads a
+                // dot as the decimal point in every culture.
                 response.Add("DE15", tempDecimal.ToString().Replace(',', '.'));
             }
             else
@@ -231,7 +232,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             tempDecimal2 = 0;
             if (request.Parts.ContainsKey("02.02")
             && !string.IsNullOrWhiteSpace(request.Parts["02.02"])
-            && decimal.TryParse(request.Parts["02.02"], out tempDecimal2))
+            && decimal.TryParse(request.Parts["02.02"], NumberStyles.Number & ~NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out tempDecimal2))
             {
                 response.Add("DE16", tempDecimal2.ToString().Replace(',', '.'));
             }
