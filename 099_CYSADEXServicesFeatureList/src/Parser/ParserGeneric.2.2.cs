@@ -66,10 +66,8 @@ namespace CYSADEX.Services.FeatureList.Parser
                 case "ARK2-2014": articleNumber = "DEXFARK"; break;
                 case "DLQ-AK-2014": articleNumber = "DEDLQ-1-4-AK"; break;
                 case "DR30-2014": articleNumber = "CHDR"; break;
-                // Unlike the other market checks, this one compares MarketArea exactly and
-                // case-sensitively with "Germany". For example, "GERMANY" or a null market yields
-                // CZCAH.
-                case "CA-2014_CZ": articleNumber = request.MarketArea == "Germany" ? "CZCA" : "CZCAH"; break;
+                // Germany in any letter case gives CZCA. A null market yields CZCAH.
+                case "CA-2014_CZ": articleNumber = request.MarketArea?.ToUpperInvariant() == "GERMANY" ? "CZCA" : "CZCAH"; break;
                 case "CAH-2014": articleNumber = "CZCAH"; break;
                 case "CK-2014_CZ": articleNumber = "CZCK"; break;
                 case "CFE-2014": articleNumber = "DECFE"; break;
