@@ -395,7 +395,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             switch (surfaceOptions.Surface)
             {
                 case "P1":
-                    Map(surfaceOptions.RalCode, "O8-OB---1", ref result);
+                    Map(surfaceOptions.RalCode, "8-OB---1", ref result);
 					Map(surfaceOptions.GlossLevel, "8-OBGLGR", ref result);
                     break;
                 case "PS":
@@ -814,7 +814,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             switch (surfaceOptions.Surface)
             {
                 case "P1":
-                    Map(surfaceOptions.RalCode, "O8-OB---1", ref result);
+                    Map(surfaceOptions.RalCode, "8-OB---1", ref result);
                     Map(surfaceOptions.GlossLevel, "8-OBGLGR", ref result);
                     break;
                 case "PS":
@@ -842,7 +842,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             switch (surfaceOptions.Surface)
             {
                 case "P1":
-                    Map(surfaceOptions.RalCode, "O8-OB---1", ref result);
+                    Map(surfaceOptions.RalCode, "8-OB---1", ref result);
                     // "GE" is removed wherever it occurs: "GE20" becomes "20".
                     Map(surfaceOptions.GlossLevel.Replace("GE", string.Empty), "8-OBGLGR", ref result);
                     break;
