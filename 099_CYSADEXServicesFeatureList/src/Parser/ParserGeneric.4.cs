@@ -663,8 +663,8 @@ namespace CYSADEX.Services.FeatureList.Parser
             Map("01.03", request.Parts, "DE04", ref result);
 
             // The comparison ignores case, so vm also gives V; every other value gives S.
-            if (GetErpAttributeValue("01.05", request.Parts, false)
-                .Equals("VM", StringComparison.InvariantCultureIgnoreCase))
+            if (string.Equals(GetErpAttributeValue("01.05", request.Parts, false), "VM",
+                StringComparison.InvariantCultureIgnoreCase))
             {
                 Map("V", "DE05", ref result);
             }
