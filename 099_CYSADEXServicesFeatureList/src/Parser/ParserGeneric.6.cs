@@ -489,11 +489,11 @@ namespace CYSADEX.Services.FeatureList.Parser
             Map("01.05", request.Parts, "DE05", ref result, "0");
             // Dimensions
             var dimensions = GetErpAttributeValue("02.01", request.Parts, mapValueIfValueIsEmpty: true)
-                .Split('x')
+                .Split('x', 'X')
                 .Select(s => s.Trim())
                 .ToList();
-            // 02.01 is split on lowercase 'x' only, and each part is trimmed. The value must
-            // contain at least one lowercase 'x', or dimensions[1] throws
+            // 02.01 is split on 'x' or 'X', and each part is trimmed. The value must
+            // contain at least one of them, or dimensions[1] throws
             // ArgumentOutOfRangeException. Anything after a second 'x' is dropped. The second part
             // is right-aligned to width 2, so "600 x 5" becomes "600 X  5" and "600x45" becomes
             // "600 X 45".
