@@ -31,9 +31,8 @@ namespace CYSADEX.Services.FeatureList.Parser
             }
             else
             {
-                // Series is not trimmed here although GenerateArticle and Parse trim it, so a
-                // padded series is never accepted.
-                switch (request.Serie.ToUpperInvariant())
+                // Series is trimmed here, as in GenerateArticle and Parse.
+                switch (request.Serie.Trim().ToUpperInvariant())
                 {
                     case "JZ-LUFTDICHT":
                         // Plain airtight and steel variants are only handled when attribute 06.01
