@@ -50,7 +50,7 @@ namespace CYSADEX.Services.FeatureList
         /// <param name="series">Contains the series which caused the error.</param>
         /// <param name="innerException">Contains the exception which caused the error.</param>
         public ParserException(String series, Exception innerException)
-            : this(series, innerException.Message)
+            : base(String.Format("Parsing of {0} failed: {1}.", series, innerException.Message), innerException)
         {
             this.Series = series;
         }
