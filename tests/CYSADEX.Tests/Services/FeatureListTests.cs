@@ -86,6 +86,26 @@ namespace CYSADEX.Tests.Services
         }
 
         [Fact]
+        public void SpanishVariableControllerWithAnOperationMapsItsVolumeFlowLimitsOnce()
+        {
+            var request = new Request
+            {
+                Serie = "TVA-VARI-2014",
+                Ordercode = "TVA-VARI-2014/200/EASY/M",
+                IsGeneric = true,
+                MarketArea = "Spain",
+                Parts = new Dictionary<string, string> { { "02.01", "200" }, { "04.01", "Easy" }, { "05.01", "M" }, { "08.01", "100" }, { "08.02", "500" } }
+            };
+
+            var features = ParserBase.CreateFeatureList(request, "ES");
+
+            Assert.Equal("EASY", features["ES01"]);
+            Assert.Equal("M", features["ES32"]);
+            Assert.Equal("100", features["ES1.40.1"]);
+            Assert.Equal("500", features["ES1.40.2"]);
+        }
+
+        [Fact]
         public void XbimSoundPowerDataSetsHoldTheGridOfTheSeries()
         {
             var soundPowerLevel = new SoundPowerLevel
