@@ -106,6 +106,23 @@ namespace CYSADEX.Tests.Services
         }
 
         [Fact]
+        public void LabControllerWithoutAFirstFlowUnitTakesTheSecond()
+        {
+            var request = new Request
+            {
+                Serie = "TVR-LAB",
+                Ordercode = "TVR-LAB/ST/00/200/00/LON/V/500",
+                ProductType = "LabControl",
+                Parts = new Dictionary<string, string> { { "01.02", "ST" }, { "01.03", "00" }, { "02.01", "200" }, { "03.01", "00" }, { "04.02", "LON" }, { "05.02", "V" }, { "08.07", "500" } }
+            };
+
+            var features = ParserBase.CreateFeatureList(request, "DE");
+
+            Assert.Equal("V", features["DEC.02"]);
+            Assert.Equal("500", features["DEC.06A"]);
+        }
+
+        [Fact]
         public void XbimSoundPowerDataSetsHoldTheGridOfTheSeries()
         {
             var soundPowerLevel = new SoundPowerLevel
