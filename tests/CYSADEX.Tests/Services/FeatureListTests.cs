@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using CYSADEX.NormeNex;
 using CYSADEX.Services.FeatureList;
@@ -120,6 +121,31 @@ namespace CYSADEX.Tests.Services
 
             Assert.Equal("V", features["DEC.02"]);
             Assert.Equal("500", features["DEC.06A"]);
+        }
+
+        [Fact]
+        public void FilterDimensionWithADecimalPointKeepsItsSizeUnderAGermanCulture()
+        {
+            var request = new Request
+            {
+                Serie = "SIF",
+                Ordercode = "SIF/F7/G/X/287.5/592",
+                ProductType = "FilterExt",
+                Parts = new Dictionary<string, string> { { "01.01", "F7" }, { "01.02", "G" }, { "01.03", "X" }, { "02.01", "287.5" }, { "02.02", "592" } }
+            };
+            var culture = CultureInfo.CurrentCulture;
+            CultureInfo.CurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                var features = ParserBase.CreateFeatureList(request, "DE");
+
+                Assert.Equal("287.5", features["DE15"]);
+                Assert.Equal("592", features["DE16"]);
+            }
+            finally
+            {
+                CultureInfo.CurrentCulture = culture;
+            }
         }
 
         [Fact]
