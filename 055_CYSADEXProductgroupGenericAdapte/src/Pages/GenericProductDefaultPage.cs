@@ -714,6 +714,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
         {
             // The page's own cleanup runs before the base tears the page down.
             this.DisposeControls(disposing);
+            if (disposing && this.components != null)
+            {
+                this.components.Dispose();
+            }
 
             base.Dispose(disposing);
         }
