@@ -432,7 +432,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
             var preferSingleSelection = true;
             // When the entry assembly is the unit test host, the settings service is not asked and
             // single selection stays preferred.
-            if (!Assembly.GetEntryAssembly().GetName().Name.ToLowerInvariant().Equals("genericmodule.unittest"))
+            if (Assembly.GetEntryAssembly()?.GetName().Name.ToLowerInvariant().Equals("genericmodule.unittest") != true)
             {
                 preferSingleSelection = ServiceLocator.Current.GetInstance<ISettingsService>()
                                                       .GetUnsavedSettings<SettingsApplicationData>().PreferSingleSelection;
