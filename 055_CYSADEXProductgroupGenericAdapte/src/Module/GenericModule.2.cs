@@ -407,7 +407,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
             var preferSingleSelection = true;
             // Under the unit-test entry assembly, the settings service is not consulted and single
             // selection stays preferred.
-            if (!Assembly.GetEntryAssembly().GetName().Name.ToLowerInvariant().Equals("genericmodule.unittest"))
+            if (Assembly.GetEntryAssembly()?.GetName().Name.ToLowerInvariant().Equals("genericmodule.unittest") != true)
             {
                 preferSingleSelection = ServiceLocator.Current.GetInstance<ISettingsService>().GetUnsavedSettings<SettingsApplicationData>().PreferSingleSelection;
             }
