@@ -285,6 +285,9 @@ namespace CYSADEX.ProductWizard
             }
 
             _worker.WorkerReportsProgress = false;
+            _worker.DoWork -= new DoWorkEventHandler(DoWork);
+            _worker.ProgressChanged -= new ProgressChangedEventHandler(worker_ProgressChanged);
+            _worker.RunWorkerCompleted -= new RunWorkerCompletedEventHandler(worker_RunWorkerCompleted);
             _worker.DoWork += new DoWorkEventHandler(DoWork);
             _worker.ProgressChanged += new ProgressChangedEventHandler(worker_ProgressChanged);
             _worker.RunWorkerCompleted += new RunWorkerCompletedEventHandler(worker_RunWorkerCompleted);
@@ -301,9 +304,12 @@ namespace CYSADEX.ProductWizard
         /// </summary>
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
-            // Reading e.Result rethrows if DoWork ended with an exception. A successful DoWork
-            // must set Result to a List<SearchData>, otherwise the cast fails.
-            var calculatedResults = (List<SearchData>)e.Result;
+            // Reading e.Result rethrows if DoWork ended with an exception, so a failed run goes on
+            // with no calculated rows. A successful DoWork must set Result to a List<SearchData>,
+            // otherwise the cast fails.
+            if (e.Error != null)
+                Log.Error(e.Error, "acoustic calculation failed");
+            var calculatedResults = e.Error != null ? new List<SearchData>() : (List<SearchData>)e.Result;
 
             Log.Debug(" ---------- calculation in WorkerCompleted  ----------");
             Log.Debug("        number of calculatedResult rows => '" + calculatedResults.Count.ToString() + "'");
@@ -498,8 +504,9 @@ namespace CYSADEX.ProductWizard
             var tttbl = ttt.ToTable();
 
             // The table is handed out in both cases. On cancellation subscribers get whatever rows
-            // were joined, and the results are logged either way.
-            if (Helper.Cts.IsCancellationRequested)
+            // were joined, and the results are logged either way. A failed calculation is reported
+            // as cancelled.
+            if (Helper.Cts.IsCancellationRequested || e.Error != null)
             {
                 CalculationCancelled?.Invoke(this, tttbl);
             }
