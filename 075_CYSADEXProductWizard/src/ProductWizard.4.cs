@@ -73,8 +73,8 @@ namespace CYSADEX.ProductWizard
                     // Vmax ≈ 0.65 * 592 * 2 * 3.6 ≈ 2770.6. Both are also written back into the
                     // caller's tacFilter.
                     GetHElementLength(tacFilter, out var length);
-                    Vmin = tacFilter.Vmin = length * (double)tacFilter.Study * 3.6f;
-                    Vmax = tacFilter.Vmax = length * (double)tacFilter.Bh * (double)tacFilter.Qh * 3.6f;
+                    Vmin = tacFilter.Vmin = length * (double)tacFilter.Study * 3.6;
+                    Vmax = tacFilter.Vmax = length * (double)tacFilter.Bh * (double)tacFilter.Qh * 3.6;
 
                     Vmin_list = Vmin;
                     Vmax_list = Vmax;
