@@ -6,8 +6,10 @@ using CYSADEX.Business.Product;
 using CYSADEX.Business.Product.Accessories.Repositories;
 using CYSADEX.Business.Product.NCalc;
 using CYSADEX.Core;
+using CYSADEX.Core.Extensions;
 using CYSADEX.Core.Service;
 using CYSADEX.Core.Unity.Container;
+using CYSADEX.Productgroup.GenericAdapter.Data;
 using CYSADEX.Data.DataAccess.DataSource;
 using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.EFCore;
@@ -73,6 +75,23 @@ namespace CYSADEX.Tests.Product
             // 0.3 m³/s through 0.4 m x 0.5 m.
             Assert.Equal(1.5, velocity.Value, 6);
             Assert.Equal("m/s", velocity.DisplayUnit);
+        }
+
+        /// <summary>
+        /// A copy of a product's generic data, made through its data contract as a copied position
+        /// is, takes the inputs of its rebuilt product.
+        /// </summary>
+        [Fact]
+        public void ACopiedGenericProductData_TakesTheInputsOfItsProduct()
+        {
+            var product = ServiceLocator.Current.GetInstance<IProductFactory>().GetProduct(AirGrilleSerieId);
+            var copy = new GenericProductDataBase(product).CloneDataContract().Business;
+
+            copy.AllTechnicalProperties.Single(tp => tp.Symbol == "B").Value = 600;
+            copy.AllTechnicalProperties.Single(tp => tp.Symbol == "H").Value = 500;
+            copy.AllTechnicalProperties.Single(tp => tp.Symbol == "q").Value = 1080;
+
+            Assert.Equal(1.0, copy.AllTechnicalProperties.Single(tp => tp.Symbol == "v").Value, 6);
         }
 
         [Fact]
