@@ -89,6 +89,28 @@ namespace CYSADEX.Tests.ProductWizard
         }
 
         /// <summary>
+        /// A search run again on the same wizard, as for another filter, calculates once and
+        /// reports its end once.
+        /// </summary>
+        [Fact]
+        public void CalculateEachSerie_RunAgain_CompletesOnce()
+        {
+            var wizard = Wizard();
+            CYSADEX.ProductWizard.ProductWizard.StartCalculation(wizard);
+            using (var completed = new SemaphoreSlim(0))
+            {
+                wizard.CalculationCompleted += (sender, result) => completed.Release();
+
+                wizard.CalculateEachSerie();
+                Assert.True(completed.Wait(TimeSpan.FromMinutes(2)));
+                wizard.CalculateEachSerie();
+                Assert.True(completed.Wait(TimeSpan.FromMinutes(2)));
+
+                Assert.False(completed.Wait(TimeSpan.FromSeconds(1)));
+            }
+        }
+
+        /// <summary>
         /// An alternative volume flow that differs from the main one adds the sizes a second time
         /// for it, and these rows take their upstream options from the alternative part 09.
         /// </summary>
