@@ -179,6 +179,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 {
                     string origPartKey = origPart.Key;
                     string origOptKey = string.Empty;
+                    bool partAdded = false;
 
                     foreach (IOrderCodeOption origOpt in origPart.GetOptions()                        
                         .Where(opt => opt.GenConvRelevant == true)
@@ -258,11 +259,12 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             string evaluiert = sp.EvaluatePresentation(origOpt.GetSignatures().DefaultSignature.GenConvPresentation, origOrderCodeDerived);
                             origOrderCodeDerived.GetPart(origPartKey).GetOption(origOptKey).SetCurrent(evaluiert);
                         }
+                        partAdded |= newPropAdded;
                     }
-                    // newPropAdded reflects only the last relevant option of the part. The segment
-                    // is consumed when that option matched or when this is the first segment.
-                    // Otherwise the same segment is offered to the next part.
-                    if (newPropAdded || i == 0)
+                    // The segment is consumed when any relevant option of the part matched or
+                    // when this is the first segment. Otherwise the same segment is offered to the
+                    // next part.
+                    if (partAdded || i == 0)
                     {
                         i++;
                     }
