@@ -167,6 +167,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 				{
 					string key = part.Key;
 					string optKey = string.Empty;
+					bool optionFound = false;
 					foreach (IOrderCodeOption option in part.GetOptions().Where(opt => opt.GenConvRelevant))
 					{
 						optKey = option.Key;
@@ -234,12 +235,13 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 							string presentation = parser.EvaluatePresentation(option.GetSignatures().DefaultSignature.GenConvPresentation, targetOrderCode);
 							targetOrderCode.GetPart(key).GetOption(optKey).SetCurrent(presentation);
 						}
+						optionFound |= partFound;
 					}
 
-					// The source index advances only when a match was found or on the very first
-					// part, so an unmatched relevant part leaves the same source piece for the
-					// next target part.
-					if (partFound || curPartCount == 0)
+					// The source index advances only when an option of the part matched or on the
+					// very first part, so an unmatched relevant part leaves the same source piece
+					// for the next target part.
+					if (optionFound || curPartCount == 0)
 						curPartCount += 1;
 				}
 				else
