@@ -259,14 +259,15 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             SyntaxParser parser = new SyntaxParser();
 
             // countProcessedParts is the cursor into names. It always advances past parts that are
-            // not GenConvRelevant. For a relevant part it advances only when the last relevant
-            // option was found, or when this is the first part.
+            // not GenConvRelevant. For a relevant part it advances only when a relevant option was
+            // found, or when this is the first part.
             foreach (IOrderCodePart part in origOrderCode.GetParts())
             {
                 if (part.GenConvRelevant)
                 {
                     string partKey = part.Key;
                     string optionKey = string.Empty;
+                    bool partFound = false;
                     foreach (IOrderCodeOption option in part.GetOptions().Where(opt => opt.GenConvRelevant))
                     {
                         optionKey = option.Key;
@@ -379,11 +380,12 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                 foundOption = true;
                             }
                         }
+                        partFound |= foundOption;
                     }
 
                     // The first relevant part always consumes a segment, even when nothing
                     // matched.
-                    if (foundOption || countProcessedParts == 0)
+                    if (partFound || countProcessedParts == 0)
                     {
                         countProcessedParts++;
                     }
