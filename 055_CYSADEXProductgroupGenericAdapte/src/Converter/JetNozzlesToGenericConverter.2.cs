@@ -252,6 +252,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 {
                     string partKey = curTargetKeyCodePart.Key;
                     string optionKey = string.Empty;
+                    bool partReplaced = false;
 
                     foreach (IOrderCodeOption curTargetKeyCodeOption in curTargetKeyCodePart.GetOptions().Where(opt => opt.GenConvRelevant))
                     {
@@ -347,11 +348,12 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                 replaceOC = true;
                             }
                         }
+                        partReplaced |= replaceOC;
                     }
 
                     // The first relevant part always advances the index, even when nothing
                     // matched.
-                    if (replaceOC || targetPartCount == 0)
+                    if (partReplaced || targetPartCount == 0)
                         targetPartCount++;
 
                 }
