@@ -1792,6 +1792,11 @@ Public Class LabControlData
 
         Dim shortLine = copyLine.Substring(0, 80)
         Dim lastWhitespace = shortLine.LastIndexOf(" "c)
+        If lastWhitespace < 0 Then
+            copyLine = copyLine.Remove(0, 80)
+            result.Add(shortLine)
+            Return
+        End If
         ' copyLine is ByRef: the emitted part and the space after it are removed from the
         ' caller's string.
         copyLine = copyLine.Remove(0, lastWhitespace + 1)
