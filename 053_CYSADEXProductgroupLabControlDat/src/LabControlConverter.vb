@@ -228,16 +228,17 @@ Public Class LabControlConverter
 
     Protected Overrides Function GetTargetSerieId(ByVal sourceOrdercode As String) As Integer
         Dim serieName As String = String.Empty
+        Dim serieId As Integer
 
         For Each helper As IConverterHelper In ConverterHelpers
             If helper.TryGetSerieNameBySerie(sourceOrdercode, serieName) Then
-                GetSerieIdBySerie(serieName)
+                serieId = GetSerieIdBySerie(serieName)
                 CurrentConverterHelper = helper
                 Exit For
             End If
         Next
 
-        Return GetTargetSerieId(sourceOrdercode)
+        Return serieId
     End Function
 
 

@@ -99,15 +99,16 @@ Public Class FireDampersConverterNew
 
     Protected Overrides Function GetTargetSerieId(sourceOrdercode As String) As Integer
         Dim targetSerieName = String.Empty
+        Dim serieId As Integer
         For Each helper In ConverterHelpers
             If helper.TryGetSerieNameBySerie(sourceOrdercode, targetSerieName) Then
-                GetSerieIdBySerie(targetSerieName)
+                serieId = GetSerieIdBySerie(targetSerieName)
                 CurrentConverterHelper = helper
                 Exit For
             End If
         Next
 
-        Return GetTargetSerieId(sourceOrdercode)
+        Return serieId
     End Function
 
     Protected Overrides Function GetOcVersion(sourceXmlDocument As XDocument) As String
