@@ -950,7 +950,7 @@ WriteLog:
         End If
 
         ' increase demands
-        If wizardData.ProductSelectionData.AirPressureDrop.Value < 200 Then
+        If wizardData.ProductSelectionData.AirPressureDrop.Value > 0 AndAlso wizardData.ProductSelectionData.AirPressureDrop.Value < 200 Then
             ' For example, 80 Pa becomes 88 Pa, then 96.8 Pa, and stops growing once it
             ' reaches 200 Pa or more.
             wizardData.ProductSelectionData.AirPressureDropValue += (wizardData.ProductSelectionData.AirPressureDrop.Value / 10)
