@@ -82,14 +82,14 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
         #region Private
 
         /// <summary>
-        /// Span between first and last slot centres: spacing times (cells - 1), e.g. DistanceB 1200
-        /// with 3 cells gives 2400.
+        /// Span between first and last slot centres: spacing times the gaps between positions,
+        /// e.g. DistanceB 1200 with 3 positions gives 2400.
         /// </summary>
         private double CalculateSlotsExtremeDistance(Scheme nextScheme, bool forXValue)
         {
             return forXValue
-                ? nextScheme.DistanceB * (cellNumberInWidth - 1)
-                : nextScheme.DistanceA * (cellNumberInLength - 1);
+                ? nextScheme.DistanceB * (nextScheme.WidthPositions - 1)
+                : nextScheme.DistanceA * (nextScheme.LengthPositions - 1);
         }
 
         private void GenerateOffsetX(Scheme nextScheme)
