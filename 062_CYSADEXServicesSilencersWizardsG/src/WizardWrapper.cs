@@ -244,12 +244,11 @@ namespace CYSADEX.Services.SilencersWizards.Generic
         {
             get
             {
-                // Thickness is read inside this getter and can clear the caches, but the zero
-                // check has already run.
+                var thickness = Thickness.ToString();
                 if (_minSlotWidth == 0)
                 {
                     _minSlotWidth = SilencersDataProvider
-                        .GetValidSlotWidths(Product.Ordercode.SerieAlias, Thickness.ToString())
+                        .GetValidSlotWidths(Product.Ordercode.SerieAlias, thickness)
                         .Min(s => int.Parse(s));
                 }
                 return _minSlotWidth;
@@ -260,10 +259,11 @@ namespace CYSADEX.Services.SilencersWizards.Generic
         {
             get
             {
+                var thickness = Thickness.ToString();
                 if (_maxSlotWidth == 0)
                 {
                     _maxSlotWidth = SilencersDataProvider
-                        .GetValidSlotWidths(Product.Ordercode.SerieAlias, Thickness.ToString())
+                        .GetValidSlotWidths(Product.Ordercode.SerieAlias, thickness)
                         .Max(s => int.Parse(s));
                 }
                 return _maxSlotWidth;
