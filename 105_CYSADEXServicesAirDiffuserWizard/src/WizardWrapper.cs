@@ -85,9 +85,7 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic
             {
                 if (NextVariant(index - 1))
                 {
-                    // The deny filter is not passed here, so a wrapped option can land on a
-                    // signature the first reset skipped.
-                    ResetOption(RelevantOptions[index]);
+                    ResetOption(RelevantOptions[index], RelevantOptionReferences[index].SignatureDenyFilter);
                     return true;
                 }
 
