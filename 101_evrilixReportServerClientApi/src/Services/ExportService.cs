@@ -111,9 +111,9 @@ namespace evrilix.ReportServer.ClientApi.Services
                 }
                 else
                 {
-                    // Any other type is sent through ToString(), which uses the current culture
-                    // for numbers; a null value throws here.
-                    urlParams += Uri.EscapeDataString(param.Value.ToString());
+                    // Any other type is sent in the invariant culture, so numbers do not change
+                    // with the client's culture; a null value is sent empty.
+                    urlParams += Uri.EscapeDataString(Convert.ToString(param.Value, CultureInfo.InvariantCulture));
                 }
 
             }
