@@ -54,13 +54,13 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
         private double CalculateSlotsExtremeDistance(Scheme nextScheme, bool forXValue)
         {
             // Grouped slots span the slot spacing times the gaps between slots; other slots use
-            // the cell counts for their axis.
+            // the gaps between positions on their axis.
             if (_wizardData.ArrangementData.SlotType == eSlotType.g)
             {
                 return nextScheme.DistanceA * (_totalSlots - 1);
             }
 
-            return forXValue ?  nextScheme.DistanceB * (cellNumberInWidth - 1) : nextScheme.DistanceA * (cellNumberInLength - 1);
+            return forXValue ?  nextScheme.DistanceB * (nextScheme.WidthPositions - 1) : nextScheme.DistanceA * (nextScheme.LengthPositions - 1);
         }
 
         private void GenerateOffsetX(Scheme nextScheme)
