@@ -70,12 +70,12 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
 				{
 					// Keep in mind total area to be used plus a min distance A on top and bottom.
 					EffectiveAreaWidth = AreaWidth;
-					// Example: length 10.3 and smallest gap 1.2 give Ceiling(10.3 - 2.4) = 8.
-					EffectiveAreaLength = Math.Ceiling(AreaLength - 2 * _minDistanceToWall);
+					// Example: length 10.3 and smallest gap 1.2 give 10.3 - 2.4 = 7.9.
+					EffectiveAreaLength = AreaLength - 2 * _minDistanceToWall;
 				}
 				else
 				{
-					EffectiveAreaWidth = Math.Ceiling(AreaWidth - 2 * _minDistanceToWall);
+					EffectiveAreaWidth = AreaWidth - 2 * _minDistanceToWall;
 					EffectiveAreaLength = AreaLength;
 				}
 			}
