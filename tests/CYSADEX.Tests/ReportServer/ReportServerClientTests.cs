@@ -174,6 +174,26 @@ namespace CYSADEX.Tests.ReportServer
         }
 
         [Fact]
+        public async Task PrintOnServer_SendsEachReportParameter_SeparatedAndInTheInvariantCulture()
+        {
+            using (var server = new LocalServer((method, path, body) => path.StartsWith("/api/v1/apilevel") ? Handshake(true) : new LocalServer.Reply { Body = "{}" }))
+            {
+                var client = await Connect(server);
+                var report = client.Exporter.PrepareExport("T1");
+                report.ReportParameters.Add("Project", "P1");
+                report.ReportParameters.Add("Width", 2.5);
+                var culture = System.Globalization.CultureInfo.CurrentCulture;
+                System.Globalization.CultureInfo.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+                Task printed;
+                try { printed = report.PrintOnServerAsync(); }
+                finally { System.Globalization.CultureInfo.CurrentCulture = culture; }
+                await printed;
+
+                Assert.StartsWith("GET /api/v1/report/T1/print?$Project=P1&$Width=2.5 ", server.Requests[1]);
+            }
+        }
+
+        [Fact]
         public async Task UnknownDataSource_ThrowsNotFound_OtherErrorsKeepStatusAndBody()
         {
             using (var server = new LocalServer((method, path, body) =>
