@@ -108,7 +108,8 @@ Namespace Silencers
         ''' 30 dB at 63 Hz, which no splitter silencer reaches (29.2 dB at most): the service lowers
         ''' the requirement step by step ("Reduce requirements...") until rows come, leaving the
         ''' caller's data as it was; a circular request is not lowered, and its rows are those that
-        ''' miss the requirement, as they are.
+        ''' miss the requirement, as they are; a pressure drop of 0 Pa is not raised, so the lowering
+        ''' ends once nothing else is left to lower.
         ''' </summary>
         <Fact>
         Public Sub ARequirementNoSilencerMeets_IsReducedForSplitters_ButNotForCircularSilencers()
@@ -145,6 +146,11 @@ Namespace Silencers
             Assert.DoesNotContain("Reduce requirements...", messages)
             Assert.Equal(21, rows.Count)
             Assert.All(rows, Sub(r) Assert.True(r.Db250Hz.Key < 40))
+
+            Dim noDrop As New SilencersSelectionData(True, "")
+            noDrop.ProductSelectionData.AirPressureDropValue = 0
+            Dim lowered = noDrop.CloneBinary().GetProductSelectionData()
+            Assert.InRange(Enumerable.Range(0, 1000).TakeWhile(Function(i) service.ReduceRequirements(lowered)).Count(), 0, 999)
         End Sub
 
         ''' <summary>
