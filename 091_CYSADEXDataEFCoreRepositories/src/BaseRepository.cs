@@ -323,10 +323,10 @@ namespace CYSADEX.Data.EFCore.Repositories
             // an AND is appended to it next.
             var sql = "SELECT * FROM " + tableName + " " + condition.ToQuery();
             var property = ValidProperty();
-            if (property != null)
+            if (property != null && !condition.HasValidCondition())
             {
-                // This is appended whether or not the condition already mentions validity, and the
-                // result is not cached.
+                // As on the expression path, this is appended only when the condition does not
+                // already constrain validity. The result is not cached.
                 var column = (property.GetCustomAttribute(typeof(ColumnAttribute)) as ColumnAttribute)?.Name;
                 sql += " AND (" + (string.IsNullOrWhiteSpace(column) ? property.Name : column) + "=1)";
             }
