@@ -47,9 +47,8 @@ namespace CYSADEX.Data.EFCore.Repositories
 
         public IEnumerable<JZ_TechnischeDatenLegacy> GetJZTechnischeDaten(string variante, int width, int height)
         {
-            // The height is compared with Hmin only, so it matches just rows whose band starts at
-            // that height.
-            return Where(x => x.Variante == variante && x.Hmin == height && x.B == width);
+            // The height must lie within the row's band (Hmin to Hmax).
+            return Where(x => x.Variante == variante && x.Hmin <= height && x.Hmax >= height && x.B == width);
         }
     }
 }
