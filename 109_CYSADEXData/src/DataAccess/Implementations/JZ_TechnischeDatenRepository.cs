@@ -21,13 +21,13 @@ namespace CYSADEX.Data.DataAccess.Implementations
 			return JZ_TechnischeDatenLegacy.GetList(new EqualCondition(JZ_TechnischeDatenLegacy.Column.Variante, variante), CreateConnection());
 		}
 		/// <summary>
-		/// All three conditions must hold. Height is compared for equality with Hmin, and width
-		/// with B.
+		/// All conditions must hold. Height must lie within the row's band (Hmin to Hmax), and width
+		/// must equal B.
 		/// </summary>
 		public IEnumerable<JZ_TechnischeDatenLegacy> GetJZTechnischeDaten(string variante, int width, int height)
 		{
 			return JZ_TechnischeDatenLegacy.GetList(
-				new AndCondition(new EqualCondition(JZ_TechnischeDatenLegacy.Column.Variante, variante),  new EqualCondition(JZ_TechnischeDatenLegacy.Column.Hmin, height), new EqualCondition(JZ_TechnischeDatenLegacy.Column.B, width)),
+				new AndCondition(new EqualCondition(JZ_TechnischeDatenLegacy.Column.Variante, variante),  new LessThanCondition(JZ_TechnischeDatenLegacy.Column.Hmin, height, true), new GreaterThanCondition(JZ_TechnischeDatenLegacy.Column.Hmax, height, true), new EqualCondition(JZ_TechnischeDatenLegacy.Column.B, width)),
 				CreateConnection());
 				}
 		public override IEnumerable<JZ_TechnischeDatenLegacy> GetAll()
