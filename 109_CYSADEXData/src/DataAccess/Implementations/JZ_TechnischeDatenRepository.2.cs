@@ -21,14 +21,13 @@ namespace CYSADEX.Data.DataAccess.Implementations
         }
 
         /// <summary>
-        /// Width must equal B and height must equal Hmin exactly; unlike the torque lookup, a
-        /// height inside a range does not match. For example height 250 finds only rows whose Hmin
-        /// is 250, even if another row spans 200 to 400.
+        /// Width must equal B and height must lie within the row's band, as in the torque lookup.
+        /// For example height 250 finds a row that spans 200 to 400.
         /// </summary>
         public IEnumerable<JZ_TechnischeDatenLegacy> GetJZTechnischeDaten(string variante, int width, int height)
         {
-            // The three equality conditions are combined with AND, so every one must hold.
-            IWhereCondition whereCondition = new AndCondition(new EqualCondition(JZ_TechnischeDatenLegacy.Column.Variante, variante), new EqualCondition(JZ_TechnischeDatenLegacy.Column.Hmin, height), new EqualCondition(JZ_TechnischeDatenLegacy.Column.B, width));
+            // The conditions are combined with AND, so every one must hold.
+            IWhereCondition whereCondition = new AndCondition(new EqualCondition(JZ_TechnischeDatenLegacy.Column.Variante, variante), new LessThanCondition(JZ_TechnischeDatenLegacy.Column.Hmin, height, true), new GreaterThanCondition(JZ_TechnischeDatenLegacy.Column.Hmax, height, true), new EqualCondition(JZ_TechnischeDatenLegacy.Column.B, width));
             return JZ_TechnischeDatenLegacy.GetList(whereCondition, CreateConnection());
         }
 
