@@ -87,11 +87,10 @@ namespace CYSADEX.Data.DataAccess.DataSource
                 }
             }
 
-            // When no database file was found, the connection string stays as the raw Base64 value
-            // from the configuration.
+            // When no database file was found, the decrypted connection string is used as it is.
             if (string.IsNullOrEmpty(_connectionString))
             {
-                _connectionString = connectionstring.ConnectionString;
+                _connectionString = builder.ConnectionString;
             }
 
             _providerName = connectionstring.ProviderName;
