@@ -53,7 +53,7 @@ namespace CYSADEX.Data.DataConditions.Implementations
             {
                 // Numbers render through ToDecimal with invariant culture, so 2.5 stays "2.5" in
                 // every locale.
-                result = $"[{Field.ToString()}] {compareCondition} {Value.ToDecimal(CultureInfo.InvariantCulture)}";
+                result = $"[{Field.ToString()}] {compareCondition} {Value.ToDecimal(CultureInfo.InvariantCulture).ToString(CultureInfo.InvariantCulture)}";
             }
             return result;
         }
