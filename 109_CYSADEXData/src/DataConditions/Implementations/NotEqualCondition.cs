@@ -49,7 +49,7 @@ namespace CYSADEX.Data.DataConditions.Implementations
             else
             {
                 // Numeric values go through ToDecimal with invariant culture.
-                result = $"[{Field.ToString()}] <> {Value.ToDecimal(CultureInfo.InvariantCulture)}";
+                result = $"[{Field.ToString()}] <> {Value.ToDecimal(CultureInfo.InvariantCulture).ToString(CultureInfo.InvariantCulture)}";
             }
             return result;
         }
