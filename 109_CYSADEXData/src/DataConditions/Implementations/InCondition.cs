@@ -48,7 +48,7 @@ namespace CYSADEX.Data.DataConditions.Implementations
                 }
                 else
                 {
-                    list.Add(string.Format("{0}", value.ToDecimal(CultureInfo.InvariantCulture)));
+                    list.Add(string.Format(CultureInfo.InvariantCulture, "{0}", value.ToDecimal(CultureInfo.InvariantCulture)));
                 }
             }
             return string.Format("[{0}] in ({1})", Field.ToString(), string.Join(",", list));
