@@ -40,6 +40,10 @@ namespace CYSADEX.Data.DataConditions.Implementations
             {
                 result = string.Format("[{0}] {1} '{2}'", Field.ToString(), compareCondition, Value.ToString(CultureInfo.InvariantCulture).Replace("'", "''"));
             }
+            else if (Value.GetTypeCode() == TypeCode.DateTime)
+            {
+                result = string.Format("[{0}] {1} '{2}'", Field.ToString(), compareCondition, Value.ToDateTime(CultureInfo.InvariantCulture).ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture));
+            }
             else
             {
                 // Non-text values go through ToDecimal, so a value with no decimal conversion
