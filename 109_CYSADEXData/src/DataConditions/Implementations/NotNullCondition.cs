@@ -4,7 +4,7 @@ using System.Linq.Expressions;
 namespace CYSADEX.Data.DataConditions.Implementations
 {
     /// <summary>
-    /// Stores a null value; the right operand is ignored and always compared against null.
+    /// Stores a null value; the right operand is the null constant of the property's type.
     /// </summary>
     public class NotNullCondition : ConditionBase
     {
@@ -12,9 +12,7 @@ namespace CYSADEX.Data.DataConditions.Implementations
 
         internal override Expression GetConditionExpression(Expression left, Expression right)
         {
-            // Compares with an object-typed null, so the property type must be comparable with
-            // object.
-            return Expression.NotEqual(left, Expression.Constant(null, typeof (object)));
+            return Expression.NotEqual(left, right);
         }
 
         internal override string ToQueryInternal()
