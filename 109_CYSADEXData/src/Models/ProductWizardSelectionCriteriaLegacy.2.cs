@@ -78,10 +78,10 @@ namespace CYSADEX.Data.Models
         }
 
         /// <summary>
-        /// The select list is made from Column's names in declaration order. The enum names Option
-        /// and Part go into the query unchanged.
+        /// The select list is made from Column's names in declaration order. The enum names go into
+        /// the query in brackets, so Option is read as a column.
         /// </summary>
-        private static string sql = string.Format("select {0} from [ProductWizardSelectionCriteria]", string.Join(", ", Enum.GetNames(typeof(Column))));
+        private static string sql = string.Format("select {0} from [ProductWizardSelectionCriteria]", string.Join(", ", Enum.GetNames(typeof(Column)).Select(n => "[" + n + "]")));
 
         internal static DataCollection<ProductWizardSelectionCriteriaLegacy> GetList(DbConnection cn)
         {
