@@ -75,7 +75,7 @@ set {}}
 		/// The select list comes from the enum in declaration order, which keeps the getters and
 		/// the reader columns aligned.
 		/// </summary>
-		private static string sql = $"select {string.Join(", ", Enum.GetNames(typeof(Column)))} from [ProductWizardSearchOCstructure]";
+		private static string sql = $"select {string.Join(", ", Enum.GetNames(typeof(Column)).Select(n => "[" + n + "]"))} from [ProductWizardSearchOCstructure]";
 		public enum Column
 		{
     		#region Column
