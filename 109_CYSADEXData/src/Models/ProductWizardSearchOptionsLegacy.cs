@@ -88,7 +88,7 @@ set {}}
 		/// Enum member names become the selected column names in declaration order, so a rename or
 		/// reorder changes both the query and the indexes.
 		/// </summary>
-		private static string sql = $"select {string.Join(", ", Enum.GetNames(typeof(Column)))} from [ProductWizardSearchOptions]";
+		private static string sql = $"select {string.Join(", ", Enum.GetNames(typeof(Column)).Select(n => "[" + n + "]"))} from [ProductWizardSearchOptions]";
 		public enum Column
 		{
     		#region Column
