@@ -542,11 +542,11 @@ namespace CYSADEX.Data.Models
 
         #region Collection Access
         /// <summary>
-        /// This string is built once, when the class is initialised. It reads "select Id,
-        /// OrderCode, Type, ... Res_4, Active from [Throttling_Acoustic_Data]". The table name
+        /// This string is built once, when the class is initialised. It reads "select [Id],
+        /// [OrderCode], [Type], ... [Res_4], [Active] from [Throttling_Acoustic_Data]". The table name
         /// carries no schema, so it resolves in the connection's default schema.
         /// </summary>
-        private static string sql = string.Format("select {0} from [Throttling_Acoustic_Data]", string.Join(", ", Enum.GetNames(typeof(Column))));
+        private static string sql = string.Format("select {0} from [Throttling_Acoustic_Data]", string.Join(", ", Enum.GetNames(typeof(Column)).Select(n => "[" + n + "]")));
         
         internal static DataCollection<Throttling_Acoustic_DataLegacy> GetList(DbConnection cn)
         {
