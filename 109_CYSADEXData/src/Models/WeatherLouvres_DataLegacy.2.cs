@@ -110,11 +110,11 @@ namespace CYSADEX.Data.Models
         }
 
         /// <summary>
-        /// The query is built once per type from the enum. For example, the start is "select Id,
-        /// Type, Variant, ... K5_LwA from [WeatherLouvres_Data]". Column names are inserted without
-        /// brackets, so each enum name must be usable as written in the SQL.
+        /// The query is built once per type from the enum. For example, the start is "select [Id],
+        /// [Type], [Variant], ... [K5_LwA] from [WeatherLouvres_Data]". Column names are inserted in
+        /// brackets, so an enum name such as Option is read as a column.
         /// </summary>
-        private static string sql = string.Format("select {0} from [WeatherLouvres_Data]", string.Join(", ", Enum.GetNames(typeof(Column))));
+        private static string sql = string.Format("select {0} from [WeatherLouvres_Data]", string.Join(", ", Enum.GetNames(typeof(Column)).Select(n => "[" + n + "]")));
 
         /// <summary>
         /// This constructor creates an instance without a reader row behind it, and it is hidden
