@@ -83,6 +83,19 @@ namespace CYSADEX.Tests.Data
         }
 
         [Fact]
+        public void GetJZTechnischeDaten_HeightInsideTheBand_FindsTheRow()
+        {
+            var legacy = new LegacyRepositories.JZ_TechnischeDatenRepository().GetJZTechnischeDaten("JZ-LL", 200, 400).Select(d => d.Hmin).ToList();
+            using (var context = NewContext())
+            {
+                var efCore = new EFCoreRepositories.JZ_TechnischeDatenRepository(context).GetJZTechnischeDaten("JZ-LL", 200, 400).Select(d => d.Hmin).ToList();
+
+                Assert.Equal(new[] { 375 }, legacy);
+                Assert.Equal(legacy, efCore);
+            }
+        }
+
+        [Fact]
         public void SerieRepository_ExistsInMarketArea_FollowsTheMapping()
         {
             using (var context = NewContext())
