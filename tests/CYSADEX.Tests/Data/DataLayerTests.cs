@@ -96,6 +96,27 @@ namespace CYSADEX.Tests.Data
         }
 
         [Fact]
+        public void Where_FractionalValueUnderACommaCulture_FiltersAsSql()
+        {
+            var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+            System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+            try
+            {
+                var condition = new AndCondition(
+                    new EqualCondition(JZ_TechnischeDatenLegacy.Column.B, 200),
+                    new GreaterThanCondition(JZ_TechnischeDatenLegacy.Column.Gewicht, 12.5));
+
+                var rows = new LegacyRepositories.JZ_TechnischeDatenRepository().Where(condition).Select(d => d.Hmin).ToList();
+
+                Assert.Equal(new[] { 2025 }, rows);
+            }
+            finally
+            {
+                System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+            }
+        }
+
+        [Fact]
         public void SerieRepository_ExistsInMarketArea_FollowsTheMapping()
         {
             using (var context = NewContext())
