@@ -5,6 +5,7 @@ using System.Linq;
 using CommonServiceLocator;
 using CYSADEX.Core.Extensions;
 using CYSADEX.Services.AirDiffuser.Wizards.Generic.Arrangements;
+using CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators.Models;
 using CYSADEX.Services.Wizard.Data.AirDiffuser;
 
 namespace CYSADEX.Services.AirDiffuser.Wizards.Generic
@@ -88,7 +89,8 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic
                     else
                         productsConfigurationsData = ProductConfigurations.SingleBySerie(genericProduct.Serie);
 
-                    // One arrangement service per product keeps its state off the other threads.
+                    // One arrangement service per product keeps its own state off the other
+                    // threads; the wizardData they all share is guarded below.
                     var arrangementService = new SlotArrangementService(wizardData);
                     arrangementService.OnNextPatternMessage += Arrangements_OnNextPatternMessage;
 
@@ -104,9 +106,16 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic
 
                         NotifyPatternMessage($"{genericProduct.Product.Ordercode.CurrentPresentation}: Loading next OC Option");
 
-                        var preResult = arrangementService.Arrangements(
+                        // The pattern configurators write the shared wizardData's arrangement
+                        // settings (the orientation of each pass, the slot type) and the later
+                        // steps read them back, so only one arrangement runs at a time.
+                        ConcurrentBag<Tuple<Scheme, RoomWizardResult>> preResult;
+                        lock (lockObject)
+                        {
+                            preResult = arrangementService.Arrangements(
                                                     productsConfigurationsData,
                                                     genericProduct);
+                        }
 
                         foreach (var pre in preResult)
                         {
