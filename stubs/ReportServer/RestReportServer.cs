@@ -61,7 +61,13 @@ namespace ReportServer
                 HttpListenerContext context;
                 try { context = _listener.GetContext(); }
                 catch (Exception) { return; }
-                ThreadPool.QueueUserWorkItem(_ => Answer(context));
+                // A request still open when the server is closed, or whose client has gone, gets no
+                // answer.
+                ThreadPool.QueueUserWorkItem(_ =>
+                {
+                    try { Answer(context); }
+                    catch (Exception ex) when (ex is ObjectDisposedException || ex is HttpListenerException || ex is IOException) { }
+                });
             }
         }
 
