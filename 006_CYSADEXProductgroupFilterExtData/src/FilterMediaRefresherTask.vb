@@ -146,7 +146,7 @@ Public Class FilterMediaRefresherTask
                 .FilterClassDisplay = filterclassData.FilterklasseDarstellung
                 .PolynomTyp = mediaData.PolynomTyp
                 .ModificatorHeight = mediaData.ModifikatorHoehe.ToDouble()
-                .ModificatorWidth = mediaData.ModifikatorHoehe.ToDouble()
+                .ModificatorWidth = mediaData.ModifikatorBreite.ToDouble()
                 .Faktor = mediaData.Faktor.ToDouble()
                 .Weight = Convert.ToDouble(mediaData.Gewicht)
                 .UpstreamVelocity = mediaData.Anstroemgeschwindigkeit.ToDouble
@@ -175,6 +175,8 @@ Public Class FilterMediaRefresherTask
                         .WidthB = splitSizes(0).ToDouble()
                         .DepthT = splitSizes(1).ToDouble()
                     ElseIf splitSizes.Count = 3 Then
+                        .WidthB = splitSizes(0).ToDouble()
+                        .DepthT = splitSizes(1).ToDouble()
                         .HeightH = splitSizes(2).ToDouble()
                     End If
                 End If

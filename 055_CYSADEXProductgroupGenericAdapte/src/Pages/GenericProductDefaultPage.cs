@@ -452,6 +452,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             {
                 // Each recalculation of the acoustics panel re-runs visibility and diagram
                 // selection through GenericProductDefaultPage_Calculated.
+                genericOutputAcoustic.Calculated -= GenericProductDefaultPage_Calculated;
                 genericOutputAcoustic.Calculated += GenericProductDefaultPage_Calculated;
 
                 this.SetAcousticControlVisibility(genericOutputAcoustic);
@@ -713,6 +714,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
         {
             // The page's own cleanup runs before the base tears the page down.
             this.DisposeControls(disposing);
+            if (disposing && this.components != null)
+            {
+                this.components.Dispose();
+            }
 
             base.Dispose(disposing);
         }

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using CYSADEX.NormeNex;
 using CYSADEX.Services.FeatureList;
@@ -83,6 +84,68 @@ namespace CYSADEX.Tests.Services
             Assert.Equal("B", features["ES02"]);
             Assert.Equal("0", features["ES4"]);
             Assert.False(features.ContainsKey("ES5.1"));
+        }
+
+        [Fact]
+        public void SpanishVariableControllerWithAnOperationMapsItsVolumeFlowLimitsOnce()
+        {
+            var request = new Request
+            {
+                Serie = "TVA-VARI-2014",
+                Ordercode = "TVA-VARI-2014/200/EASY/M",
+                IsGeneric = true,
+                MarketArea = "Spain",
+                Parts = new Dictionary<string, string> { { "02.01", "200" }, { "04.01", "Easy" }, { "05.01", "M" }, { "08.01", "100" }, { "08.02", "500" } }
+            };
+
+            var features = ParserBase.CreateFeatureList(request, "ES");
+
+            Assert.Equal("EASY", features["ES01"]);
+            Assert.Equal("M", features["ES32"]);
+            Assert.Equal("100", features["ES1.40.1"]);
+            Assert.Equal("500", features["ES1.40.2"]);
+        }
+
+        [Fact]
+        public void LabControllerWithoutAFirstFlowUnitTakesTheSecond()
+        {
+            var request = new Request
+            {
+                Serie = "TVR-LAB",
+                Ordercode = "TVR-LAB/ST/00/200/00/LON/V/500",
+                ProductType = "LabControl",
+                Parts = new Dictionary<string, string> { { "01.02", "ST" }, { "01.03", "00" }, { "02.01", "200" }, { "03.01", "00" }, { "04.02", "LON" }, { "05.02", "V" }, { "08.07", "500" } }
+            };
+
+            var features = ParserBase.CreateFeatureList(request, "DE");
+
+            Assert.Equal("V", features["DEC.02"]);
+            Assert.Equal("500", features["DEC.06A"]);
+        }
+
+        [Fact]
+        public void FilterDimensionWithADecimalPointKeepsItsSizeUnderAGermanCulture()
+        {
+            var request = new Request
+            {
+                Serie = "SIF",
+                Ordercode = "SIF/F7/G/X/287.5/592",
+                ProductType = "FilterExt",
+                Parts = new Dictionary<string, string> { { "01.01", "F7" }, { "01.02", "G" }, { "01.03", "X" }, { "02.01", "287.5" }, { "02.02", "592" } }
+            };
+            var culture = CultureInfo.CurrentCulture;
+            CultureInfo.CurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                var features = ParserBase.CreateFeatureList(request, "DE");
+
+                Assert.Equal("287.5", features["DE15"]);
+                Assert.Equal("592", features["DE16"]);
+            }
+            finally
+            {
+                CultureInfo.CurrentCulture = culture;
+            }
         }
 
         [Fact]

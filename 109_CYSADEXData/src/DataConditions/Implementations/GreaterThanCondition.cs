@@ -40,11 +40,15 @@ namespace CYSADEX.Data.DataConditions.Implementations
             {
                 result = string.Format("[{0}] {1} '{2}'", Field.ToString(), compareCondition, Value.ToString(CultureInfo.InvariantCulture).Replace("'", "''"));
             }
+            else if (Value.GetTypeCode() == TypeCode.DateTime)
+            {
+                result = string.Format("[{0}] {1} '{2}'", Field.ToString(), compareCondition, Value.ToDateTime(CultureInfo.InvariantCulture).ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture));
+            }
             else
             {
                 // Non-text values go through ToDecimal, so a value with no decimal conversion
                 // throws here; e.g. 5 renders as [Field] > 5.
-                result = string.Format("[{0}] {1} {2}", Field.ToString(), compareCondition, Value.ToDecimal(CultureInfo.InvariantCulture));
+                result = string.Format(CultureInfo.InvariantCulture, "[{0}] {1} {2}", Field.ToString(), compareCondition, Value.ToDecimal(CultureInfo.InvariantCulture));
             }
             return result;
         }

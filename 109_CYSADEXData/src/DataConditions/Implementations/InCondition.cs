@@ -13,7 +13,7 @@ namespace CYSADEX.Data.DataConditions.Implementations
         /// <summary>
         /// Guids are stored as strings, so they render quoted in SQL.
         /// </summary>
-        public InCondition(Enum field, IEnumerable<Guid> values) : base(field, values.Select(v => v.ToString()))
+        public InCondition(Enum field, IEnumerable<Guid> values) : this(field, values.Select(v => v.ToString()))
         {
         }
 
@@ -48,7 +48,7 @@ namespace CYSADEX.Data.DataConditions.Implementations
                 }
                 else
                 {
-                    list.Add(string.Format("{0}", value.ToDecimal(CultureInfo.InvariantCulture)));
+                    list.Add(string.Format(CultureInfo.InvariantCulture, "{0}", value.ToDecimal(CultureInfo.InvariantCulture)));
                 }
             }
             return string.Format("[{0}] in ({1})", Field.ToString(), string.Join(",", list));

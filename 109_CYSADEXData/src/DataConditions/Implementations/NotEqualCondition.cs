@@ -42,10 +42,14 @@ namespace CYSADEX.Data.DataConditions.Implementations
             {
                 result = $"[{Field.ToString()}] <> '{Value.ToString(CultureInfo.InvariantCulture).Replace("'", "''")}'";
             }
+            else if (Value.GetTypeCode() == TypeCode.DateTime)
+            {
+                result = $"[{Field.ToString()}] <> '{Value.ToDateTime(CultureInfo.InvariantCulture).ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture)}'";
+            }
             else
             {
                 // Numeric values go through ToDecimal with invariant culture.
-                result = $"[{Field.ToString()}] <> {Value.ToDecimal(CultureInfo.InvariantCulture)}";
+                result = $"[{Field.ToString()}] <> {Value.ToDecimal(CultureInfo.InvariantCulture).ToString(CultureInfo.InvariantCulture)}";
             }
             return result;
         }
