@@ -239,7 +239,7 @@ Partial Public Class ZonesAreasPanel
 
             CreateAccessories()
 
-            chkCentralOutdoorAirTemperatureSensor.Text = String.Format(service.Translate("XAir_chkCentralWaterTemperatureSensor_Text"), "")
+            chkCentralOutdoorAirTemperatureSensor.Text = String.Format(service.Translate("XAir_chkCentralOutdoorAirTemperatureSensor_Text"), "")
             chkCentralWaterTemperatureSensor.Text = String.Format(service.Translate("XAir_chkCentralWaterTemperatureSensor_Text"), "")
             chkPrecursorBranchControlling.Text = String.Format(service.Translate("XAir_chkPrecursorBranchControlling_Text"), "")
 
