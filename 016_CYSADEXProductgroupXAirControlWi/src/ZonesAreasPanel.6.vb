@@ -173,6 +173,7 @@ Partial Public Class ZonesAreasPanel
                     _pastime = New CYSADEX.Core.Forms.Pastime("Please wait ...", False)
                 End If
 
+                Try
                 If _SelectedArea Is Nothing Then
                     _pastime.UpdateDescription(String.Format(Translate("XAir_wsp_Text_Zone"), _SelectedZone.ZoneName))
                 Else
@@ -199,11 +200,11 @@ Partial Public Class ZonesAreasPanel
 
                 _PRE = _PRE & "-2014"
 
-                ' Assigned before the check at 206, so that check tests whether the zone's stored
+                ' Assigned before the check below, so that check tests whether the zone's stored
                 ' controller is the serie now being shown.
                 _CurrentVolumeFlowController = _Serie
 
-                ' Selection criteria stay disabled during the search and are enabled again at 273.
+                ' Selection criteria stay disabled during the search and are enabled again in Finally.
                 ControlSelectionCriteria_Enabled(False)
 
                 Dim _SetZoneData As Boolean = False
@@ -313,9 +314,11 @@ Partial Public Class ZonesAreasPanel
                 Me.ProductResultListView.ResumeLayout()
                 ' Reselects the tree node the search was started for.
                 _SelectedNode.Selected = True
+                Finally
                 Me.ControlSelectionCriteria_Enabled(True)
 
                 _pastime.Dispose()
+                End Try
 
             End If
 
