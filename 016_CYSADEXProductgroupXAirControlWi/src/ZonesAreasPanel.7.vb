@@ -118,6 +118,7 @@ Partial Public Class ZonesAreasPanel
             ' Before any zone has been focused this is Nothing, so selecting an area first
             ' stops here with the default cursor.
             If _SelectedZoneData Is Nothing Then
+                SupplyAir.ResumeLayout()
                 Cursor = Cursors.Default
                 Return
             End If
@@ -125,6 +126,7 @@ Partial Public Class ZonesAreasPanel
             ' A controller entry for the current tag that has no product data ends the handler
             ' before the data source is rebound and the saved choices are restored.
             If _SelectedZoneData.VolumeFlowControllersNew.ContainsKey(GetSelectedControllerTag()) AndAlso _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag()).GenericProductData Is Nothing Then
+                SupplyAir.ResumeLayout()
                 Cursor = Cursors.Default
                 Return
             End If
@@ -143,6 +145,8 @@ Partial Public Class ZonesAreasPanel
             RestoreSelectedXAirSensors()
 
             SetLastSelectedVolumeFlowController()
+
+            SupplyAir.ResumeLayout()
 
             ControlSelectionCriteriaSupply.SupressEvent = False
             ControlSelectionCriteriaExhaust.SupressEvent = False
@@ -219,11 +223,13 @@ Partial Public Class ZonesAreasPanel
 
         ' Example: one X-SENS-VOC sensor plus one X-AIR-CP-2T unit gives 2, which is above 1.
         ' The splitter box is then disabled only if the splitter is already ticked, so it
-        ' cannot be unticked. When the sum is above 1 and no splitter is ticked, the box keeps
-        ' its current Enabled state.
+        ' cannot be unticked. When the sum is above 1 and no splitter is ticked, the box is
+        ' enabled.
         If countXAirSensorsWithoutXsensSplitter + countXAirOu > 1 Then
             If _SelectedZone.XAirSensors.ContainsKey("X-SENS-SPLITTER") Then
                 Me._chbXSensSplitter.Enabled = False
+            Else
+                Me._chbXSensSplitter.Enabled = True
             End If
         Else
             Me._chbXSensSplitter.Enabled = True
@@ -295,7 +301,7 @@ Partial Public Class ZonesAreasPanel
 
         Next
 
-        Return strResult.Trim(", ")
+        Return strResult.Trim(","c, " "c)
 
     End Function
 
