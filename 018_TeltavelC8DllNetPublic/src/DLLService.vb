@@ -52,7 +52,7 @@ Friend NotInheritable Class DLLService
 
         'eseguiamo una lettura della chiave della macchina, che è memorizzata in un file criptato, e lo decriptiamo per leggerlo
         Dim simple3Des As New Simple3Des("<encryption-key>")
-        Dim sIdentityFile As String = Replace(sPath + "\Identity.ini", "\\", "\")
+        Dim sIdentityFile As String = System.IO.Path.Combine(sPath, "Identity.ini")
         Dim sPwd As String = ""
         If System.IO.File.Exists(sIdentityFile) Then
             Dim sTextData As String = System.IO.File.ReadAllText(sIdentityFile)
@@ -89,7 +89,7 @@ Friend NotInheritable Class DLLService
             _initializationDone = True
             Dim geoList As List(Of String) = GeometriesList(1)
             If geoList IsNot Nothing AndAlso geoList.Count > 0 Then
-                _instanceId = Nothing
+                _instanceId = Guid.NewGuid()
                 _instanceCreated = Now()
                 _initializationDone = True
                 Return 0
@@ -114,7 +114,7 @@ Friend NotInheritable Class DLLService
 
     Friend Function DllRelease() As Integer
         InitService.RealDllRelease()
-        _container.Dispose()
+        If _container IsNot Nothing Then _container.Dispose()
         _initializationDone = False
         _instanceId = Nothing
         _instanceCreated = Nothing
@@ -197,7 +197,7 @@ Friend NotInheritable Class DLLService
             Dim geoDtoList = _container.Resolve(Of GeometryService).GetGeometryListByModality(iModality)
             Return geoDtoList.Select(Function(t) t.Descrizione).ToList()
         Catch ex As Exception
-            MsgBox(ex.ToString())
+            System.Diagnostics.Trace.TraceError(ex.ToString())
         End Try
 
         Return Nothing
@@ -238,7 +238,7 @@ Friend NotInheritable Class DLLService
     Friend Function CalculateFromArray(inputArray As String(), ByRef sOutputArray As String()) As Integer
         If Not InitializationDone Then Return 0
         Dim bScriviLog As Boolean = (ControllaOpzioniIni("WriteLog") = 1)
-        Dim sLogFile As String = My.Computer.FileSystem.CurrentDirectory & "\InputArray_" & Format(Now(), "ddMMyyyy-hhmmss") & ".log"
+        Dim sLogFile As String = My.Computer.FileSystem.CurrentDirectory & "\InputArray_" & Format(Now(), "ddMMyyyy-HHmmss") & ".log"
         If bScriviLog Then
             System.IO.File.WriteAllLines(sLogFile, inputArray)
         End If
