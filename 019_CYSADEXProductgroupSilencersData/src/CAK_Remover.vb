@@ -34,11 +34,12 @@ Public Class CAK_Remover
             If souvenirBag.Count > 0 Then
                 If ShowDialog Then
                     Dim ipcd As New ProjectItemConverterDialog(Title, Message, souvenirBag, Action, ProjectItemConverterDialog.DialogType.RemoveCancel, projectItem)
-                    ipcd.ShowDialog()
+                    Dim result = ipcd.ShowDialog()
                     ipcd.Dispose()
+                    If result = System.Windows.Forms.DialogResult.Cancel Then Return
                 End If
 
-                ' This runs after the dialog has been closed. When ShowDialog is False, it
+                ' This runs after the dialog has been closed, unless it was cancelled. When ShowDialog is False, it
                 ' runs without any dialog.
                 VisitConvertibleProjectItems(projectItem, convertibleItems, AddressOf RemoveProjectItem)
             End If
