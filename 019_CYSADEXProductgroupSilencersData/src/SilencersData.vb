@@ -102,6 +102,7 @@ Public Class SilencersData
         Set(value As Double)
             If Not _AirPressureDrop.Equals(value) Then
                 _AirPressureDrop = value
+                Me.IsDirty = True
             End If
         End Set
     End Property
