@@ -488,8 +488,10 @@ Public Class SilencersDetailReport
         If isDuct AndAlso _DataObject.IsNotSplitterOnly Then
             Dim CSG As New SilencersSchemaDrawing
             ' The bitmap is 480x360, the same 4:3 ratio as the 80x60 Picture_3 frame.
-            Dim bmp = CSG.GetSchemaPicture(New SilencersSchemaDrawingData(_DataObject.SilencersOrdercode), 480, 360, New System.Drawing.Font("Arial", 8.5!), True, True)
-            LL.Variables.Add("Picture_3.Bitmap", bmp)
+            Using schemaFont As New System.Drawing.Font("Arial", 8.5!)
+                Dim bmp = CSG.GetSchemaPicture(New SilencersSchemaDrawingData(_DataObject.SilencersOrdercode), 480, 360, schemaFont, True, True)
+                LL.Variables.Add("Picture_3.Bitmap", bmp)
+            End Using
         Else
             LL.Variables.Add("Picture_3.Bitmap", New System.Drawing.Bitmap(1, 1))
         End If
