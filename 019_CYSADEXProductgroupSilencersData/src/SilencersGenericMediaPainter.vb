@@ -21,11 +21,13 @@ Public Class SilencersGenericMediaPainter
         Try
             Dim drawingData As New SilencersSchemaDrawingData(product)
 
-            If smallImage Then
-                Return drawing.GetSchemaPicture(drawingData, 303, 230, New Font("Arial", 9), False, False)
-            Else
-                Return drawing.GetSchemaPicture(drawingData, 1024, 1024, New Font("Arial", 9), True, False)
-            End If
+            Using schemaFont As New Font("Arial", 9)
+                If smallImage Then
+                    Return drawing.GetSchemaPicture(drawingData, 303, 230, schemaFont, False, False)
+                Else
+                    Return drawing.GetSchemaPicture(drawingData, 1024, 1024, schemaFont, True, False)
+                End If
+            End Using
         Catch ex As Exception
             ' Possible exception because of busdatabase -> ApplicationData / Default missing
             Return Nothing
@@ -34,10 +36,14 @@ Public Class SilencersGenericMediaPainter
 
     Public Function SmallImage(product As IProduct) As SKBitmap Implements IMediaPainter.SmallImage
         ' DrawImage may hand Nothing to the converter here.
-        Return ServiceLocator.Current.GetInstance(Of SkiaSharpHelperVb).ConvertToSKBitmap(DrawImage(True, product))
+        Using image As Bitmap = DrawImage(True, product)
+            Return ServiceLocator.Current.GetInstance(Of SkiaSharpHelperVb).ConvertToSKBitmap(image)
+        End Using
     End Function
 
     Public Function LargeImage(product As IProduct) As SKBitmap Implements IMediaPainter.LargeImage
-        Return ServiceLocator.Current.GetInstance(Of SkiaSharpHelperVb).ConvertToSKBitmap(DrawImage(False, product))
+        Using image As Bitmap = DrawImage(False, product)
+            Return ServiceLocator.Current.GetInstance(Of SkiaSharpHelperVb).ConvertToSKBitmap(image)
+        End Using
     End Function
 End Class
