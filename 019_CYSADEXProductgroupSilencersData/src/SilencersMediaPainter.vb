@@ -16,10 +16,11 @@ Public Class SilencersMediaPainter
         Dim drawingData As New SilencersSchemaDrawingData(_silOrderCode)
         ' Draw the schema
         Dim schemaDrawing As New SilencersSchemaDrawing()
-        Dim lucidaFont As New Font("Arial", 9)
-        ' Sizes and flags match the generic painter's small and large pictures; change both
-        ' files together.
-        Return schemaDrawing.GetSchemaPicture(drawingData, 303, 230, lucidaFont, False, False)
+        Using lucidaFont As New Font("Arial", 9)
+            ' Sizes and flags match the generic painter's small and large pictures; change both
+            ' files together.
+            Return schemaDrawing.GetSchemaPicture(drawingData, 303, 230, lucidaFont, False, False)
+        End Using
     End Function
 
     Public Function DrawLargeImage() As Bitmap
@@ -27,8 +28,9 @@ Public Class SilencersMediaPainter
         Dim drawingData As New SilencersSchemaDrawingData(_silOrderCode)
         ' Draw the schema
         Dim schemaDrawing As New SilencersSchemaDrawing()
-        Dim lucidaFont As New Font("Arial", 9)
-        Return schemaDrawing.GetSchemaPicture(drawingData, 1024, 1024, lucidaFont, True, False)
+        Using lucidaFont As New Font("Arial", 9)
+            Return schemaDrawing.GetSchemaPicture(drawingData, 1024, 1024, lucidaFont, True, False)
+        End Using
     End Function
 
 End Class
