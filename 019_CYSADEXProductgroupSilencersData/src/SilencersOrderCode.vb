@@ -172,7 +172,7 @@ Public Class SilencersOrderCode
                 End If
                 ' A value that is not in the option list, such as a free size, replaces the first
                 ' entry so it still gets a row. That row uses the first option text.
-                If Not Split.Contains(OCPOS(iPart)) Then Split(0) = OCPOS(iPart)
+                If iPart <= OCPOS.GetUpperBound(0) AndAlso Not Split.Contains(OCPOS(iPart)) Then Split(0) = OCPOS(iPart)
 
                 For iit = 0 To Split.GetUpperBound(0)
                     Dim s1 As Integer = iPart
