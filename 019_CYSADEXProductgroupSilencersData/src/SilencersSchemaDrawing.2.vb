@@ -62,11 +62,11 @@ Public Class SilencersSchemaDrawing
       pos += attenuatorTemp.Height
     Next
 
-    ' A second column starts at x = att.Width. A candidate fits when the remaining width minus
-    ' its own width is at most 1, which allows a one-unit rounding difference.
+    ' A second column starts at x = att.Width. A candidate fits when its own width differs from
+    ' the remaining width by at most 1, which allows a one-unit rounding difference.
     If silencer.Width > att.Width Then
       For Each pt1 As Point3D In attenuatorParts.Keys
-        attenuatorTemp = attenuators.Find(Function(att1 As AttenuatorPartDrawingData) silencer.Width - att.Width - att1.Width <= 1 AndAlso att1.Height = attenuatorParts(pt1).Height AndAlso att1.Length = attenuatorParts(pt1).Length)
+        attenuatorTemp = attenuators.Find(Function(att1 As AttenuatorPartDrawingData) Math.Abs(silencer.Width - att.Width - att1.Width) <= 1 AndAlso att1.Height = attenuatorParts(pt1).Height AndAlso att1.Length = attenuatorParts(pt1).Length)
         ' New entries go into tempParts first, because adding to attenuatorParts while
         ' enumerating its Keys throws InvalidOperationException.
         tempParts.Add(New Point3D(att.Width, 0, 0) + pt1, attenuatorTemp)
@@ -106,7 +106,7 @@ Public Class SilencersSchemaDrawing
         bodyG3D.AddRange(CreateAttenuator(model, attenuatorParts(pt1), pt1))
       End If
 
-      If silencer.WithCasing Then
+      If silencer.WithCasing AndAlso attenuatorParts(pt1) IsNot Nothing Then
         bodyG3D.AddRange(CreateSilencerCasing(model, attenuatorParts(pt1), pt1))
       End If
 
