@@ -16,10 +16,12 @@ Public Class SilencersSchemaDrawing
             g.DrawImageUnscaledAndClipped(bitmap, New Rectangle(0, 0, width, height))
         End Using
 
-        ' Bitmap zu SKBitmap konvertieren (ohne Kopieren)
+        ' Bitmap zu SKBitmap konvertieren (Pixel werden kopiert)
         Dim skBitmap As New SKBitmap(width, height, False)
         Dim data As Imaging.BitmapData = bitmap.LockBits(New Rectangle(0, 0, bitmap.Width, bitmap.Height), Imaging.ImageLockMode.[ReadOnly], Imaging.PixelFormat.Format32bppArgb)
-        skBitmap.InstallPixels(New SKImageInfo(bitmap.Width, bitmap.Height), data.Scan0, data.Stride)
+        Using srcPixmap As New SKPixmap(New SKImageInfo(bitmap.Width, bitmap.Height), data.Scan0, data.Stride)
+            srcPixmap.ReadPixels(skBitmap.Info, skBitmap.GetPixels(), skBitmap.RowBytes)
+        End Using
         bitmap.UnlockBits(data)
 
         ' SKCanvas aus dem SKBitmap erstellen
@@ -47,7 +49,7 @@ Public Class SilencersSchemaDrawing
 
     Public Function GetSchemaPicture(silencer As SilencersSchemaDrawingData, picWidth As Integer, picHeight As Integer, picFont As Font, bForceDetail As Boolean, bWithoutNumbers As Boolean) As Bitmap
         Dim model3D As New Model3D
-        Dim skBitmap As New SKBitmap(picWidth, picHeight, False)
+        Using skBitmap As New SKBitmap(picWidth, picHeight, False)
         Using skCanvas = New SKCanvas(skBitmap)
             skCanvas.Clear(SKColors.White)
 
@@ -63,6 +65,7 @@ Public Class SilencersSchemaDrawing
             model3D.Draw(skCanvas)
         End Using
         Return ConvertSKBitmapToBitmap(skBitmap)
+        End Using
     End Function
 
 
@@ -151,7 +154,7 @@ Public Class SilencersSchemaDrawing
                 ref.AddRange(CreateAttenuator(model, positions(position), position))
             End If
 
-            If silencer.WithCasing Then
+            If silencer.WithCasing AndAlso positions(position) IsNot Nothing Then
                 ref.AddRange(CreateSilencerCasing(model, positions(position), position))
             End If
             silencers.Add(ref)
