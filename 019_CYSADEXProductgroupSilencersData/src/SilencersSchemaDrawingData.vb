@@ -54,7 +54,7 @@ Public Class SilencersSchemaDrawingData
         If _newThicknessLocation Then
             _splitterThickness = Integer.Parse(height.GetOption("05").CurrentPresentation)
             If height.GetOption("04") IsNot Nothing Then
-                _width = Integer.Parse(height.GetOption("01").CurrentPresentation)
+                _width = Integer.Parse(height.GetOption("04").CurrentPresentation)
             Else
                 _width = _splitterThickness
             End If
@@ -66,7 +66,7 @@ Public Class SilencersSchemaDrawingData
         Else
             _splitterThickness = Integer.Parse(genericProduct.Ordercode.GetPart("01").GetOption("01").CurrentPresentation)
             _width = CInt(genericProduct.TechnicalPropertiesByIdDict(PropertiesPool.Width).Value)
-            _slotWidth = CInt(SlotWidth.Value)
+            _slotWidth = CInt(If(Double.IsNaN(SlotWidth.Value), 0, SlotWidth.Value))
         End If
         ' Runs after both branches, so this is the slot width that is kept. NaN maps to 0 first,
         ' because CInt of NaN throws an OverflowException.
@@ -125,7 +125,7 @@ Public Class SilencersSchemaDrawingData
     ''' 1200), and an equal half for an even count.
     ''' </summary>
     Private Function GetWidth2(prevWidth As Integer) As Integer
-        If _width <= 2400 Then
+        If _width <= 2400 OrElse prevWidth >= CInt(_width) Then
             Return 0
         End If
         If (CInt(_splitters) And 1) = 1 Then
@@ -221,7 +221,7 @@ Public Class SilencersSchemaDrawingData
         For se As Integer = 0 To widths.Length - 1
             ' Splitters are shared out by each part's share of the width and rounded on
             ' assignment. Example: 1800 / 3000 * 5 = 3 and 1200 / 3000 * 5 = 2.
-            splitters(se) = widths(se) / _width * _splitters
+            splitters(se) = If(_width = 0, _splitters, widths(se) / _width * _splitters)
         Next
 
         Dim attenuatorParts As New List(Of AttenuatorPartDrawingData)
@@ -336,8 +336,10 @@ Public Class AttenuatorPartDrawingData
 
         _splitterAmount = 1
         _splitterThickness = 100
-        Integer.TryParse(ordercode.SplitterAmount(), _splitterAmount)
-        Single.TryParse(ordercode.SplitterThickness(), _splitterThickness)
+        Dim amount As Integer
+        Dim thickness As Single
+        If Integer.TryParse(ordercode.SplitterAmount(), amount) Then _splitterAmount = amount
+        If Single.TryParse(ordercode.SplitterThickness(), thickness) Then _splitterThickness = thickness
         _slotWidth = ordercode.SlotWidth()
     End Sub
 
