@@ -438,9 +438,9 @@ Public Class SilencersSelectionData
 		Public ReadOnly Property AllowedProducts As List(Of String)
 			Get
 				Dim result As New List(Of String)
-				' Returns a new list on each call holding every entry of Products. Products
-				' must be set, since AddRange throws on Nothing.
-				result.AddRange(Me._Products)
+				' Returns a new list on each call holding every entry of Products that is not
+				' excluded. Products must be set, since the enumeration throws on Nothing.
+				result.AddRange(Me._Products.Where(Function(p) Not _NotSelectedProducts.Contains(p)))
 
 				Return result
 			End Get
@@ -1653,13 +1653,14 @@ Public Class SilencersSelectionData
 							result = SelectionStrategy.LengthFixed
 						End If
 					Case AttenuatorCategory.Circular
-						' DiameterIsFixed is the raw flag; only the length can be forced, by
+						' DiameterIsFixed is the raw flag; the circular length is also forced by
 						' missing attenuation.
-						If DiameterIsFixed AndAlso LengthIsFixed Then
+						Dim circularLengthFixed As Boolean = CircularLengthIsFixed OrElse (Not AttenuationIsGiven)
+						If DiameterIsFixed AndAlso circularLengthFixed Then
 							result = SelectionStrategy.AllFixed
 						ElseIf DiameterIsFixed Then
 							result = SelectionStrategy.DiameterFixed
-						ElseIf LengthIsFixed Then
+						ElseIf circularLengthFixed Then
 							result = SelectionStrategy.LengthFixed
 						End If
 				End Select
@@ -1814,8 +1815,8 @@ Public Class SilencersSelectionData
 			Select Case nodeName
 				Case "SplitterAttenuators", "AttenuatorsAbsorbers", "AttenuatorsWithLambdaPlate"
 					Category = AttenuatorCategory.Splitter
-					Type = SilencersDataProvider.GetTypeBySerie(_Products.First(Function(p) SilencersDataProvider.GetCategoryBySerie(p) = Category))
-					UseResonanceAttenuatorsOnly = Not _Products.Any(Function(p) SilencersDataProvider.GetCategoryBySerie(p) = Category AndAlso p <> "RKA")
+					Type = SilencersDataProvider.GetTypeBySerie(_Products)
+					UseResonanceAttenuatorsOnly = _Products = "RKA"
 					SetSkipProductSelection(True)
 
 				Case "MS", "XS", "MS-2014", "XS-2014", "MSA", "XSA", "MSA-2014", "XSA-2014", "AttenuatorsWithCasing"
@@ -1896,9 +1897,9 @@ Public Class SilencersSelectionData
 					SetSkipProductSelection(True)
 
 				Case Else
-					Category = SilencersDataProvider.GetCategoryBySerie(_Products.First)
-					Type = SilencersDataProvider.GetTypeBySerie(_Products.First)
-					UseResonanceAttenuatorsOnly = _Products.First = "RKA"
+					Category = SilencersDataProvider.GetCategoryBySerie(_Products)
+					Type = SilencersDataProvider.GetTypeBySerie(_Products)
+					UseResonanceAttenuatorsOnly = _Products = "RKA"
 					SetSkipProductSelection(False)
 
 			End Select
