@@ -276,14 +276,13 @@ Public Class AirWaterSystemsSettingsData
             _ArrangementDistanceB = New MinMaxValue(3.6, 2, Math.Floor(_Width.Value - (2 * _ArrangementDistanceX1.MinValue)), 3.6)
             _ArrangementDistanceA = New MinMaxValue(1.8, 0.7, Math.Floor(_Length.Value - (2 * _ArrangementDistanceY1.MinValue)), 1.8)
 
-            ' Math.Floor covers only the subtraction, and CInt then rounds the quotient to the
-            ' nearest whole number instead of truncating it. With the defaults, Floor(7 - 2 *
-            ' 1) = 5, 5 / 3.6 = 1.39, CInt gives 1, and adding 1 gives 2 elements across the
+            ' Math.Floor truncates the quotient to a whole number. With the defaults, (7 - 2 *
+            ' 1) / 3.6 = 1.39, Floor gives 1, and adding 1 gives 2 elements across the
             ' width.
-            Dim nA As Integer = CInt(Math.Floor(_Width.Value - (2 * _ArrangementDistanceX1.Value)) / _ArrangementDistanceB.Value) + 1
-            ' The same rule applies along the length: Floor(12 - 2) = 10, 10 / 1.8 = 5.56,
-            ' CInt gives 6, and adding 1 gives 7.
-            Dim nL As Integer = CInt(Math.Floor(_Length.Value - (2 * _ArrangementDistanceY1.Value)) / _ArrangementDistanceA.Value) + 1
+            Dim nA As Integer = CInt(Math.Floor((_Width.Value - (2 * _ArrangementDistanceX1.Value)) / _ArrangementDistanceB.Value)) + 1
+            ' The same rule applies along the length: (12 - 2) / 1.8 = 5.56,
+            ' Floor gives 5, and adding 1 gives 6.
+            Dim nL As Integer = CInt(Math.Floor((_Length.Value - (2 * _ArrangementDistanceY1.Value)) / _ArrangementDistanceA.Value)) + 1
 
             Dim nAmin As Integer
             Dim nLmin As Integer
@@ -292,20 +291,20 @@ Public Class AirWaterSystemsSettingsData
             ' branch runs.
             If _ArrangementSymmetrical Then
                 ' This uses the smallest edge distance, X1.MinValue, instead of X1.Value. With
-                ' the defaults, Floor(7 - 0.8) = 6, 6 / 3.6 = 1.67, CInt gives 2, and adding 1
-                ' gives 3. Along the length, Floor(11.2) = 11, 11 / 1.8 = 6.11, CInt gives 6,
+                ' the defaults, (7 - 0.8) / 3.6 = 1.72, Floor gives 1, and adding 1
+                ' gives 2. Along the length, 11.2 / 1.8 = 6.22, Floor gives 6,
                 ' and adding 1 gives 7.
-                nAmin = CInt(Math.Floor(_Width.Value - (2 * _ArrangementDistanceX1.MinValue)) / _ArrangementDistanceB.Value) + 1
-                nLmin = CInt(Math.Floor(_Length.Value - (2 * _ArrangementDistanceY1.MinValue)) / _ArrangementDistanceA.Value) + 1
+                nAmin = CInt(Math.Floor((_Width.Value - (2 * _ArrangementDistanceX1.MinValue)) / _ArrangementDistanceB.Value)) + 1
+                nLmin = CInt(Math.Floor((_Length.Value - (2 * _ArrangementDistanceY1.MinValue)) / _ArrangementDistanceA.Value)) + 1
             Else
                 ' This branch repeats the nA and nL formulas, so the count and the third
                 ' argument passed below are equal.
-                nAmin = CInt(Math.Floor(_Width.Value - (2 * _ArrangementDistanceX1.Value)) / _ArrangementDistanceB.Value) + 1
-                nLmin = CInt(Math.Floor(_Length.Value - (2 * _ArrangementDistanceY1.Value)) / _ArrangementDistanceA.Value) + 1
+                nAmin = CInt(Math.Floor((_Width.Value - (2 * _ArrangementDistanceX1.Value)) / _ArrangementDistanceB.Value)) + 1
+                nLmin = CInt(Math.Floor((_Length.Value - (2 * _ArrangementDistanceY1.Value)) / _ArrangementDistanceA.Value)) + 1
             End If
 
-            ' With the defaults this builds 2 with 3 as the third argument for the width, and
-            ' 7 with 7 for the length.
+            ' With the defaults this builds 2 with 2 as the third argument for the width, and
+            ' 6 with 7 for the length.
             _ArrangementElementsInWidth = New MinMaxValue(nA, 1, nAmin, nA)
             _ArrangementElementsInLength = New MinMaxValue(nL, 1, nLmin, nL)
 
@@ -427,7 +426,7 @@ Public Class AirWaterSystemsSettingsData
         ''' </summary>
         Default Public Property ColumnDisplayIndex(ByVal index As Integer) As Integer
             Get
-                If _ColumnsDisplayIndex Is Nothing OrElse Array.IndexOf(_ColumnsDisplayIndex, index) < 0 Then
+                If _ColumnsDisplayIndex Is Nothing OrElse index < 0 OrElse index >= _ColumnsDisplayIndex.Length Then
                     Return -1
                 End If
                 Return _ColumnsDisplayIndex(index)
