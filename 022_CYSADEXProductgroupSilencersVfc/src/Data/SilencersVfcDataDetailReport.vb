@@ -93,7 +93,7 @@ Namespace Data
                 .Add("Picture_1Titel.Left", 17)
                 .Add("Picture_1Titel.Top", yPart3_Top - 5)
                 .Add("Picture_1Titel.Width", 80)
-                .Add("Picture_1Titel.Width", 60)
+                .Add("Picture_1Titel.Height", 60)
                 .Add("Picture_1.Left", 17)
                 .Add("Picture_1.Top", yPart3_Top)
                 ' With wizard data the picture shrinks by 15 * 4 / 3 = 20 in width and by 15 in
