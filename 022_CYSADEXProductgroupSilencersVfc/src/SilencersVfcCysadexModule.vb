@@ -51,6 +51,7 @@ Public Class SilencersVfcCysadexModule
         If legacyData Is Nothing Then
             Throw New ArgumentException("Wrong datatype for this operation.")
         End If
+        CleanupLegacyModule()
         _legacyModule = New SilencersVfcModule()
         ' The button is created on the first call only and handed to the module created in
         ' that call.
