@@ -209,7 +209,11 @@ End Property
     ''' messages go out, and the parent sync runs last.
     ''' </summary>
     Private Sub OrderCodeChanged()
-        DisplayOrderCodeButtons(Me.pnlOrdercode)
+        If OCButtons Is Nothing Then
+            DisplayOrderCodeButtons(Me.pnlOrdercode)
+        Else
+            RefreshOrderCodeButtonsText()
+        End If
         SetDirtyFlag("Ordercode")
 
         SendOrderCodeChangedEvent()
