@@ -583,7 +583,7 @@ Namespace OrderCode
                                 Return String.Empty
 
                             Else
-                                If Part(eOrderCodePart.Serie).Split("-"c)(0).EndsWith("D") Then
+                                If Part(eOrderCodePart.Serie).Split("-"c)(0).EndsWith("D") AndAlso Not n.EndsWith("D") Then
                                     n = n & "D"
 
                                 End If
