@@ -110,7 +110,7 @@ Namespace OrderCode
             'add addition infos
             For Each _additionalInfo In _ordercode.GetAdditionalInfos
                 ' Additional infos are added untranslated, after all option rows.
-                oTable.Rows.Add(_additionalInfo.Value, _additionalInfo.Title, _additionalInfo.Unit, 0)
+                oTable.Rows.Add(_additionalInfo.Title, _additionalInfo.Value, _additionalInfo.Unit, 0)
             Next
 
             Return oTable
