@@ -211,7 +211,7 @@ Public Class OrdercodeHelper
         ' replacement.
         Do While result.IndexOf("{") > -1
             iL = result.IndexOf("{")
-            oL = result.IndexOf("}")
+            oL = result.IndexOf("}", iL)
 
             ' The slice includes both braces so that the Replace below removes them along with the
             ' expression.
