@@ -666,7 +666,7 @@ Public Module Zalnero
 		' given, with no air direction stripping. The part is compared by equality.
 		Dim sPart As String = Tools.OrderCode.OrdercodeHelper.OrderCodePart2String(nPart)
 
-		Dim programVersion As Version = System.Reflection.Assembly.GetEntryAssembly().GetName().Version
+		Dim programVersion As Version = If(System.Reflection.Assembly.GetEntryAssembly(), System.Reflection.Assembly.GetExecutingAssembly()).GetName().Version
 		Dim programVersionStr As String = CDec(programVersion.Major + programVersion.Minor / 10).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
 		Dim repository = ServiceLocator.Current.GetInstance(Of IOrdercodeOptionsRepository)()
