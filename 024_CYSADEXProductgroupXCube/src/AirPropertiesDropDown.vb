@@ -173,6 +173,7 @@ Public Class AirPropertiesDropDown
         ' Placeholder text. UpdateCaption replaces it as soon as both season records exist.
         DropDownText = Translate("Inlet temperatures")
         _ContentControl.UpdateLanguage()
+        UpdateCaption()
     End Sub
 
     Public Sub UpdateSystemOfUnits()
@@ -204,7 +205,7 @@ Public Class AirPropertiesDropDown
             ByVal fulltext As Boolean) As String
         ' preText still carries the AddTabs padding, so the padded string is what goes to
         ' translation.
-        Dim text As String = ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate(preText)
+        Dim text As String = Translate(preText)
         If Not fulltext OrElse airProperties Is Nothing Then
             Return text
         End If
@@ -219,7 +220,6 @@ Public Class AirPropertiesDropDown
     Private Function GetCaptionText(ByVal airProperties As XCubeAirPropertiesData) As String
         Dim settingsService As Settings.ISettingsService = ServiceLocator.Current.GetInstance(Of Settings.ISettingsService)()
         Dim slServiceUnits As New clsUnits(settingsService.GetSettings(Of Settings.Data.SettingsUnitsData)(Nothing).SystemOfUnitsShortCut)
-        Dim ts As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 
         ' A non-negative supply temperature gets a leading space that a minus sign takes the place
         ' of, so 5 and -5 take the same width. Only the supply value is padded this way.
@@ -229,8 +229,8 @@ Public Class AirPropertiesDropDown
         End If
 
         Return String.Format(AddTabs(4) & "    {0}: " & preTemp & "{1}, {2} % r.F." & AddTabs(1) & "  {3}:" & vbTab & "{4}, {5} % r.F.", _
-            ts.Translate("Supply air"), slServiceUnits.valueWithUnitsToString(airProperties.SupplyAirTemperature, clsUnits.eUnit.Temp, " "), airProperties.SupplyAirHumidity, _
-            ts.Translate("Extract air"), slServiceUnits.valueWithUnitsToString(airProperties.ExtractAirTemperature, clsUnits.eUnit.Temp, " "), airProperties.ExtractAirHumidity)
+            Translate("Supply air"), slServiceUnits.valueWithUnitsToString(airProperties.SupplyAirTemperature, clsUnits.eUnit.Temp, " "), airProperties.SupplyAirHumidity, _
+            Translate("Extract air"), slServiceUnits.valueWithUnitsToString(airProperties.ExtractAirTemperature, clsUnits.eUnit.Temp, " "), airProperties.ExtractAirHumidity)
     End Function
 
     Private Sub SetAppearance()
