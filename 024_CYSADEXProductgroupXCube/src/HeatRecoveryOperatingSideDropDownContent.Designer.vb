@@ -182,7 +182,7 @@ Partial Class HeatRecoveryOperatingSideDropDownContent
         Me.rgFeet.Name = "rgFeet"
         Me.rgFeet.Properties.Appearance.BackColor = System.Drawing.Color.Transparent
         Me.rgFeet.Properties.Appearance.Options.UseBackColor = True
-        Me.rgFeet.Properties.Items.AddRange(New DevExpress.XtraEditors.Controls.RadioGroupItem() {New DevExpress.XtraEditors.Controls.RadioGroupItem(CType(0, Short), "Without feets"), New DevExpress.XtraEditors.Controls.RadioGroupItem("1", "Feets for indoor installation"), New DevExpress.XtraEditors.Controls.RadioGroupItem(CType(2, Short), "Feets for outdoor installation")})
+        Me.rgFeet.Properties.Items.AddRange(New DevExpress.XtraEditors.Controls.RadioGroupItem() {New DevExpress.XtraEditors.Controls.RadioGroupItem(CType(0, Short), "Without feets"), New DevExpress.XtraEditors.Controls.RadioGroupItem(CType(1, Short), "Feets for indoor installation"), New DevExpress.XtraEditors.Controls.RadioGroupItem(CType(2, Short), "Feets for outdoor installation")})
         Me.rgFeet.Size = New System.Drawing.Size(270, 76)
         Me.rgFeet.TabIndex = 5
         '
