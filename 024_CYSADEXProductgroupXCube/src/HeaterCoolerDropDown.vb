@@ -160,18 +160,18 @@ Partial Public Class HeaterCoolerDropDown
 
     Protected Overrides Sub ExtToolTip(text As String, Optional delay As Integer = 5000)
         ' The text argument is ignored; the tooltip is rebuilt from the three cached lines.
-        ' DropDownTextChiller is changed in place here, so its padding is only right if
-        ' UpdateCaption has rebuilt it since the last call.
-        If DropDownTextChiller.Contains("No selection") Then
+        ' The chiller line is padded in a copy, so the cached line keeps its padding.
+        Dim chillerText As String = DropDownTextChiller
+        If chillerText.Contains(Translate("No selection")) Then
             'delete 7 tabs
-            DropDownTextChiller = RemoveTabs(DropDownTextChiller, 7)
+            chillerText = RemoveTabs(chillerText, 7)
         Else
-            DropDownTextChiller = AddTabs(6) & " " & DropDownTextChiller
+            chillerText = AddTabs(6) & " " & chillerText
         End If
 
         ' Placeholder {3} is the line break, which gives one line each for pre-conditioning,
         ' heater and chiller. The tooltip stays up for 40000 ms.
-        ToolTipText = String.Format("{0} {3} {1} {3}  {2}", DropDownTextPreheater, DropDownTextHeater, DropDownTextChiller, Environment.NewLine)
+        ToolTipText = String.Format("{0} {3} {1} {3}  {2}", DropDownTextPreheater, DropDownTextHeater, chillerText, Environment.NewLine)
         MyBase.ExtToolTip(ToolTipText, 40000)
     End Sub
 
