@@ -114,7 +114,7 @@ Public Class HeaterCoolerDropDownContent
         RemoveHandler PanelPreHeaterRegister.PreHeaterDataChanged, AddressOf OnPreHeaterPropertiesDataChanged
         RemoveHandler PanelHeaterCooler.HeaterDataChanged, AddressOf OnHeaterPropertiesDataChanged
 
-        RemoveHandler AirPropDDContentHeaterCooler.AirPropertiesWinterControl.XCubeAirPropertiesDataChanged, AddressOf OnAirPropertiesDataChanged
+        RemoveHandler AirPropDDContentHeaterCooler.AirPropertiesWinterControl.supplyAirTemperatureInputControl.Validated, AddressOf OnAirPropertiesDataChanged
 
     End Sub
 
