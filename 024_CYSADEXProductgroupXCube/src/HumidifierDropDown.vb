@@ -142,6 +142,7 @@ Public Class HumidifierDropDown
     Public Sub UpdateLanguage()
         DropDownText = Translate("Steam humidifier")
         _ContentControl.UpdateLanguage()
+        UpdateCaption()
     End Sub
 
     Public Sub UpdateSystemOfUnits()
