@@ -558,7 +558,7 @@ Partial Class PanelHeaterCooler
         Me.TableLayoutPanel3.ColumnCount = 2
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
-        Me.TableLayoutPanel3.Controls.Add(Me.grpPKWMedium, 0, 1)
+        Me.TableLayoutPanel3.Controls.Add(Me.grpPKWMedium, 1, 1)
         Me.TableLayoutPanel3.Controls.Add(Me.chkPKWTakeWRGData, 0, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.grpPKWAir, 0, 1)
         Me.TableLayoutPanel3.Dock = System.Windows.Forms.DockStyle.Fill
