@@ -133,10 +133,20 @@ Public Class PanelHumidifier
         If writeToControl Then
             RemoveEventHandler()
 
-            ' chkTakeWRGData is bound with Handles, not through AddEventHandler, so this
-            ' assignment can still run OnWRGDataCheckEdit_CheckedChanged, which writes the intake
-            ' values in the model before they are read below.
+            ' chkTakeWRGData is bound with Handles, not through AddEventHandler, so its handler is
+            ' detached here around the assignment to keep the intake values in the model intact.
+            RemoveHandler chkTakeWRGData.CheckedChanged, AddressOf OnWRGDataCheckEdit_CheckedChanged
             chkTakeWRGData.EditValue = XCubeData.XCubeHumidifierData.CalculatedWRGSelection
+            AddHandler chkTakeWRGData.CheckedChanged, AddressOf OnWRGDataCheckEdit_CheckedChanged
+            ' The intake fields are locked while the heat-recovery data are taken, as the handler
+            ' locks them, and editable with the stored values otherwise.
+            If XCubeData.XCubeHumidifierData.CalculatedWRGSelection Then
+                ResetWRGValues()
+            Else
+                icIntakeTemperature.Enabled = True
+                icIntakeRelativeHumidity.Enabled = True
+                icIntakeAbsoluteHumidity.Enabled = True
+            End If
 
             ' The radio item index doubles as the HumidifierSelection value: item 0 is no
             ' humidifier and item 1 is the humidifier. The enum order and the designer item order
