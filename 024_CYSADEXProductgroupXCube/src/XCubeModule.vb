@@ -122,7 +122,7 @@ Public Class XCubeModule
         ' Does nothing if the page was never created. Clearing the field makes a later
         ' GetProductPage build a new page.
         If _productPage IsNot Nothing Then
-            CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.INotificationService)().RemoveSubscriber(Of OrderCodeChangedMessage)(New MsgChannel(ChannelKey), AddressOf _productPage.OnOrderCodeChanged)
+            CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.INotificationService)().RemoveSubscriber(Of OrderCodeChangedMessage)(New MsgChannel(ChannelKey), AddressOf OnOrderCodeChanged)
             _productPage = Nothing
         End If
     End Sub
