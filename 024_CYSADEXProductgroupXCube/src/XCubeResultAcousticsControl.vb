@@ -131,6 +131,8 @@ Public Class XCubeResultAcousticsControl
                 Me.m_dtOctaveChart.Rows.Add(dr)
                 dr = Nothing
             Next
+
+            SetMinMaxValuesForLwAxisY(15, FrequencyAULValues.Max)
         End If
 
         'fill all data values and awaiting correct sorting
@@ -139,26 +141,33 @@ Public Class XCubeResultAcousticsControl
             'make sure NaN values are not shown in chart
             For i As Integer = 0 To FrequencyZULValues.Length - 1
                 ' NaN marks a band without a value, and DBNull keeps such a band from being drawn.
-                If Double.IsNaN(FrequencyZULValues(i)) Then
+                If Double.IsNaN(FrequencyZULValues(i)) AndAlso i < m_dtOctaveChart.Rows.Count Then
                     m_dtOctaveChart.Rows(i).Item("ZUL") = DBNull.Value
                 End If
             Next
 
             'use the extent of the Cutoff 1 values for the range of the ASE values
-            SetMinMaxValuesForLwAxisY(15, FrequencyZULValues.Max)
+            With CType(ChartControl2.Diagram, XYDiagram).AxisY.WholeRange
+                .SetMinMaxValues(15, Math.Max(15 + 10, FrequencyZULValues.Max + 0.1 * FrequencyZULValues.Max))
+            End With
 
             If FrequencyZULValues Is Nothing = False Then
 
                 For i As Integer = 0 To FrequencyZULValues.Length - 1
-                    ' The chart rows exist only if FrequencyAULValues was set first, since rows
-                    ' are created only from those values; a ZUL array longer than the AUL array
-                    ' makes Rows(i) throw.
-                    dr = m_dtOctaveChart.Rows(i)
+                    ' Rows missing because FrequencyAULValues is unset or shorter are added here.
+                    If i < m_dtOctaveChart.Rows.Count Then
+                        dr = m_dtOctaveChart.Rows(i)
+                    Else
+                        dr = m_dtOctaveChart.NewRow()
+                        m_dtOctaveChart.Rows.Add(dr)
+                    End If
 
                     'set frequency
                     dr("Frequency") = i + 1
 
-                    If FrequencyZULValues(i) < 0 Then
+                    If Double.IsNaN(FrequencyZULValues(i)) Then
+                        dr("ZUL") = DBNull.Value
+                    ElseIf FrequencyZULValues(i) < 0 Then
                         dr("ZUL") = 0
                     Else
                         dr.Item("ZUL") = FrequencyZULValues(i)
@@ -318,7 +327,8 @@ Public Class XCubeResultAcousticsControl
                 MyLocalClone.Size = New Size(320, 240)
                 MyLocalClone.Refresh()
                 ' create memory stream
-                Using ImageStream As New System.IO.MemoryStream
+                ' the stream stays open for the lifetime of the returned image
+                Dim ImageStream As New System.IO.MemoryStream
 
                     ' save to stream
                     MyLocalClone.ExportToImage(ImageStream, Format)
@@ -328,7 +338,6 @@ Public Class XCubeResultAcousticsControl
 
                     'instantiate return value
                     MyImage = System.Drawing.Image.FromStream(ImageStream)
-                End Using
             End Using
 
         Catch ex As Exception
@@ -368,8 +377,7 @@ Public Class XCubeResultAcousticsControl
             Return
         End If
 
-        ' This sets the range on ChartControl1, the AUL chart, although the values come from the
-        ' ZUL set.
+        ' This sets the range on ChartControl1, the AUL chart, from the AUL values.
         With CType(ChartControl1.Diagram, XYDiagram).AxisY.WholeRange
             ' The upper bound is 10 % above the peak but always at least 10 above the minimum.
             ' With min 15 and a peak of 80 the range is 15..88; with a peak of 20 it is 15..25,
@@ -483,9 +491,9 @@ Public Class XCubeResultAcousticsControl
             .AxisX.Label.NumericOptions.Format = DevExpress.XtraCharts.NumericFormat.Number
             .AxisX.Label.NumericOptions.Precision = 0
 
-            'this allows to change x-axis to 8, otherwise GUI does not allow to go lower than 30
+            'this allows to change x-axis to 9, otherwise GUI does not allow to go lower than 30
             .AxisX.WholeRange.Auto = False
-            .AxisX.WholeRange.MaxValueSerializable = "8"
+            .AxisX.WholeRange.MaxValueSerializable = "9"
             .AxisX.WholeRange.MinValueSerializable = "0"
 
             .AxisX.VisualRange.AutoSideMargins = True
@@ -538,7 +546,7 @@ Public Class XCubeResultAcousticsControl
             .ShowInLegend = False
             .LabelsVisibility = DevExpress.Utils.DefaultBoolean.False
         End With
-        CType(myPie1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(myPie1, System.ComponentModel.ISupportInitialize).EndInit()
 
         '''''''''''------------------------------------------ Wellenkanal Title overrides
         Dim chartTitle2 As New DevExpress.XtraCharts.ChartTitle()
