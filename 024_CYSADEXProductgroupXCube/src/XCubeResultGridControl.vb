@@ -97,7 +97,9 @@ Public Class XCubeResultGridControl
         For Each band As GridBand In gridView.Bands
             ' The minimum width is the measured caption width plus 4 px of padding. For example, a
             ' caption of 80.3 px gives 84.
-            band.MinWidth = CInt(gridControl.CreateGraphics().MeasureString(band.Caption, gridControl.Font).Width) + 4
+            Using captionGraphics = gridControl.CreateGraphics()
+                band.MinWidth = CInt(captionGraphics.MeasureString(band.Caption, gridControl.Font).Width) + 4
+            End Using
             band.AppearanceHeader.TextOptions.HAlignment = HorzAlignment.Center
         Next
 
@@ -108,7 +110,9 @@ Public Class XCubeResultGridControl
 
         If CanShowPries() Then
             bandPrice = gridView.Bands.AddBand(translationService.Translate("Price (without Accessories)"))
-            bandPrice.MinWidth = CInt(gridControl.CreateGraphics().MeasureString(bandPrice.Caption, gridControl.Font).Width) + 4
+            Using captionGraphics = gridControl.CreateGraphics()
+                bandPrice.MinWidth = CInt(captionGraphics.MeasureString(bandPrice.Caption, gridControl.Font).Width) + 4
+            End Using
             bandPrice.AppearanceHeader.TextOptions.HAlignment = HorzAlignment.Center
         End If
 
@@ -344,11 +348,12 @@ Public Class XCubeResultGridControl
     End Sub
 
     Private Sub BindDataSource(table As DataTable)
+        ' The earlier selection is read before binding, because binding focuses the first row.
+        Dim result As XCubeResult = XCubeData.XCubeResultData.CurrentResultSelection
         gridControl.DataSource = table
         ' Column widths are fitted to the new data before the selection is restored.
         gridView.BestFitColumns()
         ' After rebinding, the earlier selection is focused again.
-        Dim result As XCubeResult = XCubeData.XCubeResultData.CurrentResultSelection
 
         If result IsNot Nothing Then
             SetSelection(result)
@@ -470,6 +475,9 @@ Public Class XCubeResultGridControl
         ' rebuilt, without asking the service again.
         _prices = prices
         Dim table As DataTable = CType(gridControl.DataSource, DataTable)
+        If table Is Nothing OrElse XCubeData Is Nothing Then
+            Return
+        End If
         For Each result In XCubeData.XCubeResultData.XCubeResults
             ' The key must be built exactly as in GetPriceByXCubeType, from the type's integer
             ' value and the current options, or lookups miss.
@@ -518,6 +526,12 @@ Public Class XCubeResultGridControl
         Dim message As String = String.Empty
         Dim resultMessageType As String = "warning"
 
+        ' Warnings already appended to the message are not appended again.
+        If result.Warnings.Count > 0 AndAlso result.Message IsNot Nothing AndAlso
+            result.Message.EndsWith(String.Concat(result.Warnings.Select(Function(w) String.Format("{0} {1}", w, Environment.NewLine))), StringComparison.Ordinal) Then
+            Return
+        End If
+
         If result.Message IsNot String.Empty Then
             message = String.Format("{0} {1}", result.Message, Environment.NewLine)
         End If
@@ -558,7 +572,11 @@ Public Class XCubeResultGridControl
                 ' empty or "warning". If every result is an error it returns Nothing, and
                 ' OnGridViewFocusedRowChanged then neither stores a selection nor raises the
                 ' event.
-                Return XCubeData.XCubeResultData.XCubeResults.FirstOrDefault(Function(r) r.MessageType.Equals("") Or r.MessageType.Equals("warning"))
+                Dim firstValidResult = XCubeData.XCubeResultData.XCubeResults.FirstOrDefault(Function(r) r.MessageType.Equals("") Or r.MessageType.Equals("warning"))
+                If firstValidResult IsNot Nothing Then
+                    SetSelection(firstValidResult)
+                End If
+                Return firstValidResult
             End If
 
         End If
