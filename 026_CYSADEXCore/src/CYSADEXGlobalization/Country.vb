@@ -97,7 +97,7 @@ Namespace CYSADEXGlobalization
                         SalesContactUri = "http://www.sales-se.example/"
                     Case "AE"
                         SalesContactUri = "http://www.sales-ae.example/"
-                    Case "UK"
+                    Case "GB"
                         SalesContactUri = "http://www.sales-uk.example/"
                     Case "US"
                         SalesContactUri = "http://www.sales-us.example/"
