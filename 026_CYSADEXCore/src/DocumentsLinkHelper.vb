@@ -85,9 +85,8 @@ Public NotInheritable Class DocumentsLinkHelper
             If iso2LetterLanguage = "de" Then
                 documentsUrl = $"{p2homeurl}#downloads"
             Else
-                ' Still returns True, so for a language other than "de" callers get True together
-                ' with a Nothing URL and must check the URL itself.
-                documentsUrl = Nothing
+                ' For a language other than "de" the product page url is returned without the anchor.
+                documentsUrl = p2homeurl
             End If
 
             Return True
