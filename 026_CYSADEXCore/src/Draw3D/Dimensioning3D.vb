@@ -85,6 +85,8 @@ Namespace Draw3D
 			' Fixed sizes are divided by Scaling2D; with Scaling2D 2, the 5 gap becomes 2.5 and
 			' the 10 overlap becomes 5.
 			Dim _fontsize As Single = _font.Size / Parent.Scaling2D
+			_textFont?.Dispose()
+			_typeface?.Dispose()
 			_typeface = SKTypeface.FromFamilyName(_font.Typeface.FamilyName, SKFontStyle.Normal)
 			_textFont = New SKFont(_typeface, _fontsize, 1, 0)
 			_geometryToDimensionGap = 5 / Parent.Scaling2D
@@ -103,8 +105,9 @@ Namespace Draw3D
 			Dim length = _vector.Length
 			' The label is the 3D length rounded to a whole number, so 1234.6 shows as 1235.
 			Dim stringToPrint As String = String.Format("{0:0}", length)
-			Dim paint As SkiaSharp.SKPaint = New SkiaSharp.SKPaint() With {.TextSize = _textFont.Size, .Typeface = SkiaSharp.SKTypeface.FromFamilyName(_textFont.Typeface.FamilyName)}
-			Me._textWidth = paint.MeasureText(stringToPrint)
+			Using paint As SkiaSharp.SKPaint = New SkiaSharp.SKPaint() With {.TextSize = _textFont.Size, .Typeface = _typeface}
+				Me._textWidth = paint.MeasureText(stringToPrint)
+			End Using
 
 			_drawTextOutside = False
 			_drawArrowOutside = False
@@ -139,6 +142,7 @@ Namespace Draw3D
 			Dim linePen As New SkiaSharp.SKPaint() With {.Color = SkiaSharp.SKColors.Gray, .StrokeWidth = 1, .IsAntialias = True}
 			g.DrawLine(startP, baseP, linePen)
 			g.DrawLine(stopP, endP, linePen)
+			linePen.Dispose()
 		End Sub
 
 		Private Sub DrawDimensionText(ByVal g As SKCanvas)
@@ -187,8 +191,8 @@ Namespace Draw3D
 
 			Dim startAngleStart, startAngleEnd As Single
 			' The two ends point half a turn apart; which end takes the extra half turn depends on
-			' the sign of the slope.
-			If (endAngleStart >= 0) Then
+			' the direction from start to end.
+			If (endPoint.X > startPoint.X) OrElse (endPoint.X = startPoint.X AndAlso endPoint.Y >= startPoint.Y) Then
 				startAngleStart = endAngleStart - arrowAngle
 				startAngleEnd = startAngleStart + CSng(Math.PI)
 			Else
@@ -271,16 +275,21 @@ Namespace Draw3D
 				DrawFilledPolygon(brushArrowFilling, g, endPointLine, endA3, endA4)
 			End If
 
+			penSolid.Dispose()
+			brushArrowOutline.Dispose()
+			brushArrowFilling.Dispose()
+
 		End Sub
 
 		Private Sub DrawFilledPolygon(ByVal color As SKPaint, g As SKCanvas, point1 As SKPoint, point2 As SKPoint, point3 As SKPoint)
-			Dim path As New SKPath
-			path.MoveTo(point1)
-			path.LineTo(point2)
-			path.LineTo(point3)
-			path.Close()
+			Using path As New SKPath
+				path.MoveTo(point1)
+				path.LineTo(point2)
+				path.LineTo(point3)
+				path.Close()
 
-			g.DrawPath(path, color)
+				g.DrawPath(path, color)
+			End Using
 
 		End Sub
 
