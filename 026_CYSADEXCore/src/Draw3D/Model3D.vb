@@ -172,8 +172,9 @@ Public Class Model3D : Inherits List(Of IGeometry3D) : Implements IModel3D
         EvaluateZIndexes()
         Dim sortByZIndex As New ShapeSorterByZIndex
         MyBase.Sort(sortByZIndex)
-        For Each modelGroup3D As ModelGroup3D In Me
-            modelGroup3D.Sort()
+        For Each shape As IGeometry3D In Me
+            Dim modelGroup3D = TryCast(shape, ModelGroup3D)
+            If modelGroup3D IsNot Nothing Then modelGroup3D.Sort()
         Next
         _sortedAfterLastTransformation = True
     End Sub
