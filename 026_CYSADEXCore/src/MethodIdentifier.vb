@@ -34,7 +34,7 @@ Public Class MethodIdentifierEqualityComparer : Implements IEqualityComparer(Of 
             Dim yobject = y.ObjectPointer.Target
             Dim ymethod = y.MethodName
 
-            Dim equals = xobject.Equals(yobject)
+            Dim equals = xobject IsNot Nothing AndAlso yobject IsNot Nothing AndAlso xobject.Equals(yobject)
             equals = equals AndAlso String.Compare(ymethod, xmethod, True) = 0
             Return equals
         Else
