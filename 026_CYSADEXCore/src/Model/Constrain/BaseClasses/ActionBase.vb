@@ -81,7 +81,7 @@ Namespace Model.Constrain.BaseClasses
                 If _Opt Is Nothing Then
                     Dim attrList As List(Of XAttribute) = _Element.Attributes().Where(Function(e) e.Name.ToString().Equals(OPT_PARAM_PREFIX, StringComparison.InvariantCultureIgnoreCase)).ToList
                     If attrList.Count = 1 Then
-                        _Opt = _Element.Attributes("opt").First.Value
+                        _Opt = attrList.First.Value
                         Return _Opt
                     Else
                         ' A missing "opt" attribute gives an empty string, not Nothing, so the
@@ -102,7 +102,7 @@ Namespace Model.Constrain.BaseClasses
                 If _Part Is Nothing Then
                     Dim attrList As List(Of XAttribute) = _Element.Attributes().Where(Function(e) e.Name.ToString().Equals(PART_PARAM_PREFIX, StringComparison.InvariantCultureIgnoreCase)).ToList
                     If attrList.Count = 1 Then
-                        _Part = _Element.Attributes("part").First.Value
+                        _Part = attrList.First.Value
                         Return _Part
                     Else
                         _Part = String.Empty
@@ -270,11 +270,11 @@ Namespace Model.Constrain.BaseClasses
         Protected Function GetTypeOfFirstParameter(paramList As List(Of String)) As ParameterType
 
             Dim firstParameter As String = paramList(0).Split(";"c)(0)
-            If firstParameter.ToUpper.Substring(0, 3) = SIGNATURE_PARAM_PREFIX Then
+            If firstParameter.ToUpper.StartsWith(SIGNATURE_PARAM_PREFIX, StringComparison.Ordinal) Then
                 Return ParameterType.SignatureParam
-            ElseIf firstParameter.ToUpper.Substring(0, 4) = PART_PARAM_PREFIX Then
+            ElseIf firstParameter.ToUpper.StartsWith(PART_PARAM_PREFIX, StringComparison.Ordinal) Then
                 Return ParameterType.PartParam
-            ElseIf firstParameter.ToUpper.Substring(0, 3) = OPT_PARAM_PREFIX Then
+            ElseIf firstParameter.ToUpper.StartsWith(OPT_PARAM_PREFIX, StringComparison.Ordinal) Then
                 Return ParameterType.OptParam
             Else
                 'Default
