@@ -77,14 +77,14 @@ Namespace Model.Constrain.BasesClasses
                 ' descendants. Otherwise the part is left empty.
                 Dim ocParts As List(Of XAttribute) = (From a In _Element.Descendants("text").Attributes Where a.Name.ToString.ToUpper = "PART" Select a).ToList
                 If ocParts.Count = 1 Then
-                    _OCPart = _Element.Descendants("text").Attributes("part").First.Value
+                    _OCPart = ocParts.First.Value
                 Else
                     _OCPart = String.Empty
                 End If
 
                 Dim ocOptions As List(Of XAttribute) = (From a In _Element.Descendants("text").Attributes Where a.Name.ToString.ToUpper = "OPT" Select a).ToList
                 If ocOptions.Count = 1 Then
-                    _OCOpt = _Element.Descendants("text").Attributes("opt").First.Value
+                    _OCOpt = ocOptions.First.Value
                 Else
                     _OCOpt = String.Empty
                 End If
