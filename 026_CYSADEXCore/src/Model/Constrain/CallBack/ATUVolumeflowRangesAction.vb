@@ -71,7 +71,8 @@ Public Class ATUVolumeflowRangesAction
 
 		''' <summary>
 		''' Runs Calculate on its own thread and blocks on Join until it finishes. Returns Nothing
-		''' when Calculate returns False, because parameter.result is then never set.
+		''' when Calculate returns False, because parameter.result is then never set. An exception
+		''' raised in Calculate is thrown again here.
 		''' </summary>
 		Public Function ExecuteThreadSave(ByVal oc As IOrderCode, ByVal OCChangeInfo As OrdercodeChangeInfo, ByVal getActionParameterFirst As String, ByVal getActionParametersSingle As String) As List(Of OrdercodeChangeInfo)
 
@@ -87,6 +88,9 @@ Public Class ATUVolumeflowRangesAction
 			myThread = New Threading.Thread(AddressOf Calculate)
 			myThread.Start(obj)
 			myThread.Join()
+			If obj.calculationError IsNot Nothing Then
+				Throw New InvalidOperationException("Volume flow range calculation failed.", obj.calculationError)
+			End If
 			Return obj.result
 		End Function
 		''' <summary>
@@ -195,6 +199,7 @@ Public Class ATUVolumeflowRangesAction
 				End Select
 
 			Catch ex As Exception
+				parameter.calculationError = ex
 				Return False
 			End Try
 
@@ -236,6 +241,7 @@ Public Class ATUVolumeflowRangesAction
 		Public getActionParameterFirst As String
 		Public getActionParametersSingle As String
 		Public result As List(Of OrdercodeChangeInfo)
+		Public calculationError As Exception
 
 	End Class
 
