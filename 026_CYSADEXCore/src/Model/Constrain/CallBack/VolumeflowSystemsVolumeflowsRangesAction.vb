@@ -101,7 +101,7 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
             If (Not (oc.GetPart("02").GetOption("02").CurrentSignature.State.Equals(AccessStateSignature.Selectable))) Then
                 Dim firstSignature As ISignature = oc.GetPart("02").GetOption("02").GetSignatures.Where(
                             Function(x) x.State.Equals(AccessStateSignature.Selectable)).FirstOrDefault
-                oc.GetPart("02").GetOption("02").SetCurrent(firstSignature.SignaturKey)
+                If firstSignature IsNot Nothing Then oc.GetPart("02").GetOption("02").SetCurrent(firstSignature.SignaturKey)
                 Return New List(Of OrdercodeChangeInfo)
             End If
         End If
@@ -762,26 +762,28 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
 
             Case "F", "FH-F"
 
-                Dim currentVConst As IOrderCodeOption = oc.GetPart("08").GetOption("19")
+                Dim currentVConst As IOrderCodeOption = oc.GetPart("08").GetOption("09")
 
-                If V1 < currentVConst.Range.Min Then
+                Dim vConstValue As Double = Convert.ToDouble(If(String.IsNullOrEmpty(currentVConst.CurrentPresentation), "0", currentVConst.CurrentPresentation))
+
+                If vConstValue < currentVConst.Range.Min Then
 
                     currentVConst.SetCurrentSignatureValue(currentVConst.Range.Min) 'false removed
 
-                    makeMessage(oc, OCChangeInfo, "08", "19")
+                    makeMessage(oc, OCChangeInfo, "08", "09")
 
-                    V1 = currentVConst.Range.Min
+                    vConstValue = currentVConst.Range.Min
 
                 End If
 
 
-                If V1 > currentVConst.Range.Max Then
+                If vConstValue > currentVConst.Range.Max Then
 
                     currentVConst.SetCurrentSignatureValue(currentVConst.Range.Max) 'false removed
 
-                    makeMessage(oc, OCChangeInfo, "08", "19")
+                    makeMessage(oc, OCChangeInfo, "08", "09")
 
-                    V1 = currentVConst.Range.Max
+                    vConstValue = currentVConst.Range.Max
 
 
                 End If
