@@ -275,9 +275,10 @@ Public Class RuleParser
                 matches = regOrdercodeaddinfo.Matches(variables(idx).Name)
                 For Each match As System.Text.RegularExpressions.Match In matches
                     Dim key = match.Groups("key").Value
-                    Dim addInfo = oc.GetAdditionalInfos.Where(Function(x) x.Title = "Property2OC").FirstOrDefault
-                    ' Without an additional info titled Property2OC, the reference becomes 0 so
-                    ' the expression still evaluates.
+                    Dim title = If(String.IsNullOrEmpty(key), "Property2OC", key)
+                    Dim addInfo = oc.GetAdditionalInfos.Where(Function(x) x.Title = title).FirstOrDefault
+                    ' Without an additional info of that title (Property2OC for an empty key), the
+                    ' reference becomes 0 so the expression still evaluates.
                     If Not String.IsNullOrEmpty(addInfo?.Title) Then
                         newExpression = newExpression.Replace(variables(idx).Name, addInfo.Value)
                     Else
