@@ -57,7 +57,7 @@ Public Class ControlInfoColumnDefinition
         End Set
     End Property
 
-    Function ShouldSerialzeValueIndex() As Boolean
+    Function ShouldSerializeValueIndex() As Boolean
         Return _valueIndex.HasValue
     End Function
 
