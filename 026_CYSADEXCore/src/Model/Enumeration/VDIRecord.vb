@@ -11,7 +11,7 @@ Public Enum VDIRecord
     _VDI300 = 300
     _VDI350 = 350
     _VDI360 = 360
-    _VDI400 = 450
+    _VDI400 = 400
     _VDI450 = 450
     _VDI460 = 460
     _VDI500 = 500
