@@ -704,7 +704,9 @@ Namespace Model.Media
             ' Schematic views and assemblies get the empty_weiss background; every other type gets
             ' empty_blue.
             orientationImageEnum = If(Me.Type = MediaType.SchematicView Or Me.Type = MediaType.Assembly, ResourceImages.empty_weiss, ResourceImages.empty_blue)
-            Dim templateImageLarge As SKImage = ResizeImage(Me.GetResourceImage(orientationImageEnum), largeWidth, largeHeight, True, SKFilterQuality.High)
+            Dim resourceImageLarge As SKImage = Me.GetResourceImage(orientationImageEnum)
+            Dim templateImageLarge As SKImage = ResizeImage(resourceImageLarge, largeWidth, largeHeight, True, SKFilterQuality.High)
+            resourceImageLarge.Dispose()
 
             If Not SplittedImage() Then
                 If Not Me.Type = MediaType.SchematicView And Not Me.Type = MediaType.Assembly Then
@@ -712,15 +714,13 @@ Namespace Model.Media
                     ' forced to 1000 x 740. The large image is preferred and the small one is
                     ' passed second.
                     Me._ImageLargeResult = CoalesceImage(Me.ImageLarge, Me.ImageSmall)
+                    templateImageLarge.Dispose()
                 Else
                     Me._ImageLargeResult =
                         CoalesceImage(Me.ImageLarge, Me.ImageSmall).DrawOnCanvas(templateImageLarge, 0)
                 End If
 
             Else
-                Dim scaledPictureDestinationLarge As SKBitmap = New SKBitmap(500, largeHeight, False)
-                Dim scaledPictureDestination2Large As SKBitmap = New SKBitmap(500, largeHeight, False)
-
                 Dim coalescedImageLarge As SKImage = CoalesceImage(Me.ImageLarge, Me.ImageSmall)
                 Dim coalescedImage2Large As SKImage = CoalesceImage(Me.Image2Large, Me.Image2Small)
 
@@ -778,7 +778,9 @@ Namespace Model.Media
         Private Sub CreateSmallImage()
             Dim orientationImageEnum As ResourceImages
             orientationImageEnum = If(Me.Type = MediaType.SchematicView Or Me.Type = MediaType.Assembly, ResourceImages.empty_weiss, ResourceImages.empty_blue)
-            Dim templateImageSmall As SKImage = ResizeImage(Me.GetResourceImage(orientationImageEnum), smallWidth, smallHeight, True, SKFilterQuality.High)
+            Dim resourceImageSmall As SKImage = Me.GetResourceImage(orientationImageEnum)
+            Dim templateImageSmall As SKImage = ResizeImage(resourceImageSmall, smallWidth, smallHeight, True, SKFilterQuality.High)
+            resourceImageSmall.Dispose()
 
             Dim overlayPosition As Integer
 
@@ -792,9 +794,6 @@ Namespace Model.Media
                                                                                                 overlayPosition)
 
             Else
-
-                Dim scaledPictureDestinationSmall As SKBitmap = New SKBitmap(160, smallHeight, False)
-                Dim scaledPictureDestination2Small As SKBitmap = New SKBitmap(160, smallHeight, False)
 
                 ' In the split case the large part is preferred, unlike the single-image case
                 ' above.
@@ -819,7 +818,9 @@ Namespace Model.Media
         Public Overridable Function GetCustomImage(size As SKSize, Optional margin As Integer = Integer.MinValue) As SKImage
             Dim orientationImageEnum As ResourceImages
             orientationImageEnum = If(Me.Type = MediaType.SchematicView Or Me.Type = MediaType.Assembly, ResourceImages.empty_weiss, ResourceImages.empty_blue)
-            Dim templateImageSmall As SKImage = ResizeImage(Me.GetResourceImage(orientationImageEnum), smallWidth, smallHeight, True, SKFilterQuality.High)
+            Dim resourceImage As SKImage = Me.GetResourceImage(orientationImageEnum)
+            Dim templateImageSmall As SKImage = ResizeImage(resourceImage, CInt(size.Width), CInt(size.Height), True, SKFilterQuality.High)
+            resourceImage.Dispose()
 
             Dim overlayPosition As Integer
 
