@@ -663,7 +663,7 @@ Namespace Model.OC
             Dim separator As String = String.Empty
             Dim start As Boolean = True
             For Each p As IOrderCodePart In _OrderCodeParts
-                part = part & separator & "?"
+                If separator <> String.Empty Then part = part & separator & "?"
                 part = part & p.CreateGenericRegex(omitReferences)
                 Dim index = _OrderCodeParts.FindIndex(Function(x) x.Key = p.Key)
                 If index < _OrderCodeParts.Count - 1 Then
