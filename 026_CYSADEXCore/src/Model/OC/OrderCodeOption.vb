@@ -453,7 +453,7 @@ Namespace Model.OC
         Public Overloads Function SetCurrentwithoutRulesOnlyForTools(key As String) As Boolean _
         Implements IOrderCodeOption.SetCurrentwithoutRulesOnlyForTools
 
-            SetCurrentSignature(key, True)
+            SetCurrentSignatureWithoutRulesForTools(key)
 
             Return True
 
