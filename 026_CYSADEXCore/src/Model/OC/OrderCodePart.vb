@@ -25,18 +25,20 @@ Namespace Model.OC
 		Private Sub InitData()
 			' An existing option list is kept; only a missing one is replaced by an empty list.
 			If _OrderCodeOptions Is Nothing Then _OrderCodeOptions = New List(Of IOC.IOrderCodeOption)()
-			' This also runs after deserialization, so a deserialized part always ends up
-			' RelevantChangeable.
+			' This also runs after deserialization, where the caller restores the saved access
+			' state afterwards.
 			_AccessState = AccessState.RelevantChangeable
 		End Sub
 
 		Private Sub OnDeserializing()
+			Dim savedState As AccessState = _AccessState
 			InitData()
+			_AccessState = savedState
 		End Sub
 
 		Public Overrides Sub OnDeserialization(ByVal sender As Object)
-			' The base type is restored first, then this part's option list and access state are
-			' initialised.
+			' The base type is restored first, then this part's option list is initialised and its
+			' access state kept.
 			MyBase.OnDeserialization(sender)
 			OnDeserializing()
 		End Sub
