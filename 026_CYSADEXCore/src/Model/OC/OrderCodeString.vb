@@ -15,6 +15,7 @@ Namespace Model.OC
     ''' </summary>
     <Serializable>
     <DataContract>
+    <KnownType("GetKnownTypes")>
     Public Class OrderCodeString
         Implements El.IOrderCodeString
 
@@ -105,6 +106,12 @@ Namespace Model.OC
             Return _OrderCodeString
         End Function
 
+        Private Shared Function GetKnownTypes() As IEnumerable(Of Type)
+            Return {GetType(Modification)}
+        End Function
+
+        <Serializable>
+        <DataContract>
         Private Class Modification
             Implements El.IOrderCodeString.IModification
 
