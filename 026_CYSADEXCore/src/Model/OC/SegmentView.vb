@@ -327,10 +327,10 @@ Namespace Model.OC
                 ' with an unchanged presentation. In that case no rules or events run, although
                 ' True is still returned. A dynamic signature always reruns the rules. When
                 ' nothing is current the first operand is already True, so the presentation
-                ' comparison is not evaluated. Reading CurrentSignature can pick the lazy default
-                ' first, so selecting that same signature runs no rules.
-                If Not (CurrentSignature IsNot Nothing AndAlso CurrentSignature.SignaturKey = foundSignature.SignaturKey AndAlso signatureKey <> Signature.DYNAMIC_SIGNATURE) OrElse
-                    Not CurrentSignature.Presentation = foundSignature.Presentation Then
+                ' comparison is not evaluated. The stored selection is compared, not the lazy
+                ' default of CurrentSignature, so selecting that default signature runs the rules.
+                If Not (_CurrentSignature IsNot Nothing AndAlso _CurrentSignature.SignaturKey = foundSignature.SignaturKey AndAlso signatureKey <> Signature.DYNAMIC_SIGNATURE) OrElse
+                    Not _CurrentSignature.Presentation = foundSignature.Presentation Then
                     _CurrentSignature = foundSignature
                     ' Without a root the selection still changes, but no rules run and no changes
                     ' are recorded.
