@@ -28,7 +28,9 @@ Namespace Model.OC.Strategy
         End Sub
 
         Private Sub OnDeserializing()
-            initData()
+            If parameters Is Nothing Then
+                initData()
+            End If
         End Sub
 
         Public Sub OnDeserialization(ByVal sender As Object) Implements IDeserializationCallback.OnDeserialization
