@@ -285,7 +285,7 @@ Namespace Model.Projects
             ret.Parent = Nothing
             ret.Items = New ProjectItems(ret)
 
-            Return Clone()
+            Return ret
 
         End Function
 
