@@ -67,6 +67,7 @@ Public Class MsgBroker
 		Try
 
 			Dim msgType As Type = GetType(T)
+			SyncLock _lockObject
 			' The per-type and per-channel lists are created on the first subscription.
 			If (Not _subscribers.ContainsKey(msgType)) Then
 				_subscribers.Add(msgType, New ConcurrentDictionary(Of MsgChannel, IList(Of MethodIdentifier))(New MsgChannelEqualityComparer()))
@@ -76,7 +77,6 @@ Public Class MsgBroker
 				_subscribers(msgType).Add(msgChannel, New List(Of MethodIdentifier)())
 			End If
 
-			SyncLock _lockObject
 				Dim identifier As MethodIdentifier = New MethodIdentifier(methodToBeCalled)
 				If (Not _subscribers(msgType)(msgChannel).Contains(identifier, New MethodIdentifierEqualityComparer())) Then
 					_subscribers(msgType)(msgChannel).Add(identifier)
@@ -160,9 +160,10 @@ Public Class MsgBroker
 						Dim toRemove As List(Of MethodIdentifier) = New List(Of MethodIdentifier)()
 
 						For Each current As MethodIdentifier In channelEntry.Value
-							If (Not current.ObjectPointer.IsAlive) Then
+							Dim target As Object = current.ObjectPointer.Target
+							If (target Is Nothing) Then
 								toRemove.Add(current)
-							ElseIf (current.ObjectPointer.Target.Equals(subscriber)) Then
+							ElseIf (target.Equals(subscriber)) Then
 								toRemove.Add(current)
 							End If
 						Next
@@ -272,6 +273,7 @@ Public Class MsgBroker
 			' Handlers are copied into a snapshot so that they may subscribe or unsubscribe
 			' while being called.
 			Dim methodList As List(Of MethodIdentifier) = New List(Of MethodIdentifier)()
+			SyncLock _lockObject
 			If (_subscribers(msg.GetType())).ContainsKey(channel) Then
 				methodList.AddRange(_subscribers(msg.GetType())(channel))
 			End If
@@ -280,6 +282,7 @@ Public Class MsgBroker
 					methodList.AddRange(_subscribers(msg.GetType())(_standardChannel))
 				End If
 			End If
+			End SyncLock
 
 			For Each current As MethodIdentifier In methodList
 				Try
@@ -372,13 +375,13 @@ Public Class MsgBroker
 
 			For Each typeEntry As KeyValuePair(Of Type, IDictionary(Of MsgChannel, IList(Of MethodIdentifier))) In _subscribers
 				For Each channelEntry As KeyValuePair(Of MsgChannel, IList(Of MethodIdentifier)) In typeEntry.Value
+					SyncLock _lockObject
 					Dim toRemove As List(Of MethodIdentifier) = New List(Of MethodIdentifier)()
 					For Each current As MethodIdentifier In channelEntry.Value
 						If (Not current.ObjectPointer.IsAlive) Then
 							toRemove.Add(current)
 						End If
 					Next
-					SyncLock _lockObject
 						For Each current2 As MethodIdentifier In toRemove
 							channelEntry.Value.Remove(current2)
 						Next
