@@ -169,10 +169,17 @@ Public Module ProjectSettingsHelper
                                 Exit Sub
                             End If
                             ' Candidate signatures are tried in order and the first accepted one
-                            ' ends the call; if none is accepted, OptionDoesNotExist is thrown.
+                            ' ends the call; if none is accepted, the first UnSelectable error is
+                            ' rethrown, or else OptionDoesNotExist is thrown.
+                            Dim unselectable As ProjectSettingsException = Nothing
                             For Each item As KeyValuePair(Of String, String) In options
-                                If SetValue(orderCodeOption, item.Key, item.Value) Then Exit Sub
+                                Try
+                                    If SetValue(orderCodeOption, item.Key, item.Value) Then Exit Sub
+                                Catch ex As ProjectSettingsException
+                                    If unselectable Is Nothing Then unselectable = ex
+                                End Try
                             Next
+                            If unselectable IsNot Nothing Then Throw unselectable
                             Throw New ProjectSettingsException(ProjectSettingsExceptionReason.OptionDoesNotExist, oc.CurrentPresentation, orderCodeOption.Title)
                         End If
                     Next
