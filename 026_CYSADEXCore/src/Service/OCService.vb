@@ -1147,7 +1147,7 @@ Namespace Service
 
             Dim changes As New List(Of OrdercodeChangeInfo)()
 
-            If DirectCast(opt, SegmentView).Root.Serie.StartsWith("<") AndAlso
+            If DirectCast(opt, SegmentView).Root.Serie.StartsWith("<") OrElse
                opt.Range Is Nothing Then
                 Return changes
             End If
@@ -1247,11 +1247,11 @@ Namespace Service
                     signatureToEvaluate = optionDefault?.GetSignature(leaf.KeySignature)
 
                     Dim ncalcSignature As ISignature =
-                            DirectCast(optionDefault.GetSignatures(), IEnumerable(Of ISignature)).Where(
+                            DirectCast(optionDefault?.GetSignatures(), IEnumerable(Of ISignature))?.Where(
                                 Function(x) x.SignaturKey = leaf.KeySignature).FirstOrDefault()
 
                     Dim _ncalc As Boolean = If(ncalcSignature IsNot Nothing,
-                        ncalcSignature.Presentation?.StartsWith("NCALC"), New Boolean?(False))
+                        ncalcSignature.Presentation?.StartsWith("NCALC"), New Boolean?(False)).GetValueOrDefault()
                     ' Only an NCALC presentation in the cached default is re-evaluated. It is
                     ' evaluated against workOC when given, otherwise against oc.
                     If signatureToEvaluate IsNot Nothing AndAlso _ncalc Then
