@@ -36,7 +36,7 @@ Namespace Service
             Dim doc As XDocument
             ' FileMode.Open needs an existing file. Parse errors are not caught and reach the
             ' caller.
-            Using fileStream = New System.IO.FileStream(xmlFile.FullName, System.IO.FileMode.Open)
+            Using fileStream = New System.IO.FileStream(xmlFile.FullName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
                 doc = XDocument.Load(fileStream)
             End Using
             ' If the key is already cached, the loaded document is not used.
@@ -48,9 +48,11 @@ Namespace Service
             Try
                 ' Only the rules cache is tested. The sub-rule and init-rule caches are filled
                 ' together with it by CreateAllRules.
-                If _dictRules.ContainsKey(GetKey(ocId, ruleSetName)) Then
-                    Return True
-                End If
+                SyncLock _dictRules
+                    If _dictRules.ContainsKey(GetKey(ocId, ruleSetName)) Then
+                        Return True
+                    End If
+                End SyncLock
                 ' read all rules from document 
                 Dim ruleTextRecord As RulesLegacy = GetRule(ocId, ruleSetName)
                 If ruleTextRecord Is Nothing Then
@@ -131,18 +133,14 @@ Namespace Service
         End Sub
 
         Private Sub CreateListOfRules(ByVal doc As XDocument, ByVal ocId As Integer, ByVal ruleSetName As String, ByVal nodeName As String, ByVal dic As Dictionary(Of String, List(Of IRule)))
-            If Not dic.ContainsKey(GetKey(ocId, ruleSetName)) Then
-                SyncLock dic
-                    If Not dic.ContainsKey(GetKey(ocId, ruleSetName)) Then
-                        ' Both checks are needed: the outer one skips the lock on cache hits, and
-                        ' the inner one stops two threads that passed the outer check together
-                        ' from both calling Add, which throws on a duplicate key. Once a key is
-                        ' stored it is never rebuilt, so a later document for the same key is
-                        ' ignored.
-                        dic.Add(GetKey(ocId, ruleSetName), CreateRulesSubRulesWithActions(doc, ocId, ruleSetName, nodeName))
-                    End If
-                End SyncLock
-            End If
+            SyncLock dic
+                ' The check runs under the lock, so no read overlaps an Add, and only one thread
+                ' can call Add, which throws on a duplicate key. Once a key is stored it is never
+                ' rebuilt, so a later document for the same key is ignored.
+                If Not dic.ContainsKey(GetKey(ocId, ruleSetName)) Then
+                    dic.Add(GetKey(ocId, ruleSetName), CreateRulesSubRulesWithActions(doc, ocId, ruleSetName, nodeName))
+                End If
+            End SyncLock
         End Sub
 
         ''' <summary>
@@ -494,7 +492,7 @@ Namespace Service
             Dim Three As String = "True Action Part == RegelPart, aber True Action Option < aktuelle Regeloption -> RulePart: " + _current_rule_part.ToString
             Dim Four As String = "False Action Part == RegelPart, aber False Action Option < aktuelle Regeloption ->RulePart: " + _current_rule_part.ToString
 
-            Dim SubOne As String = "True Action Part < aktueller SubRegelpart -> SubRulePart: "
+            Dim SubOne As String = "True Action Part < aktueller SubRegelpart -> SubRulePart: " + _current_rule_part.ToString
             Dim SubTwo As String = "False Action Part < aktueller SubRegelpart -> SubRulePart: " + _current_rule_part.ToString
             Dim SubThree As String = "True Action Part == SubRegelPart, aber True Action Option < aktuelle SubRegeloption -> SubRulePart: " + _current_rule_part.ToString
             Dim SubFour As String = "False Action Part == SubRegelPart, aber False Action Option < aktuelle SubRegeloption -> SubRulePart: " + _current_rule_part.ToString
@@ -579,7 +577,9 @@ Namespace Service
             If CreateRulesAndSubRulesWithActions(ocID, ruleSetName) Then
                 ' The cached list instance is returned, so changes made by callers affect later
                 ' lookups.
-                Return _dictRules(GetKey(ocID, ruleSetName))
+                SyncLock _dictRules
+                    Return _dictRules(GetKey(ocID, ruleSetName))
+                End SyncLock
             End If
             ' An empty list is returned when loading fails.
             Return New List(Of IRule)
@@ -587,7 +587,9 @@ Namespace Service
 
         Public Function GetInitRules(ByVal ocID As Integer, ByVal ruleSetName As String) As List(Of IRule)
             If CreateRulesAndSubRulesWithActions(ocID, ruleSetName) Then
-                Return _dictInitRules(GetKey(ocID, ruleSetName))
+                SyncLock _dictInitRules
+                    Return _dictInitRules(GetKey(ocID, ruleSetName))
+                End SyncLock
             End If
             Return New List(Of IRule)
         End Function
@@ -595,7 +597,9 @@ Namespace Service
         Public Function GetSubRules(ByVal ocID As Integer, ByVal ruleSetName As String) As List(Of IRule)
             ' Does not load on demand. Throws if this key has not been loaded through another call
             ' first.
-            Return _dictSubRules(GetKey(ocID, ruleSetName))
+            SyncLock _dictSubRules
+                Return _dictSubRules(GetKey(ocID, ruleSetName))
+            End SyncLock
         End Function
 
         Public Function GetSubRuleByName(ruleName As String, ByVal ocId As Integer, ByVal ruleSetName As String) As IRule
