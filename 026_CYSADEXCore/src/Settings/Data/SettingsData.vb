@@ -422,13 +422,13 @@ Namespace Settings.Data
         End Property
         <DataMember()> Private _DisplayName As String = String.Empty
         ''' <summary>
-        ''' Any failure, including an unregistered translating service, yields an empty string
-        ''' rather than the untranslated name. With a translation "X" and _DisplayName "B", the
+        ''' Any failure, including an unregistered translating service, yields the untranslated
+        ''' name. With a translation "X" and _DisplayName "B", the
         ''' result is "X B".
         ''' </summary>
         Private ReadOnly Property DisplayName As String Implements IPriceGroup.DisplayName
             Get
-                Dim translatedDisplayname As String = String.Empty
+                Dim translatedDisplayname As String = Me._DisplayName
                 Try
                     ' Resolved anew on every read; nothing is cached.
                     Dim tls As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)
