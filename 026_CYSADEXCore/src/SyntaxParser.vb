@@ -215,9 +215,8 @@ Public Class SyntaxParser
                                                    ' order of GetSignatures.
                                                    Dim possibleSelectable As List(Of CYSADEX.Core.Model.IOC.ISignature) = currentOrdercode.GetPart(partName).GetOption(optionName).GetSignatures().Where(Function(s) s.State = CYSADEX.Core.Model.Enumeration.AccessStateSignature.Selectable AndAlso Not s.Presentation = possiblySelectableSig.Presentation).ToList()
                                                    ' If no other selectable signature exists, the
-                                                   ' result is the current ISignature object itself,
-                                                   ' not its key.
-                                                   args.Result = possiblySelectableSig
+                                                   ' result is the key of the current signature.
+                                                   args.Result = possiblySelectableSig.SignaturKey
                                                    If (Not possibleSelectable Is Nothing) AndAlso possibleSelectable.Count > 0 Then
                                                        args.Result = possibleSelectable.FirstOrDefault().SignaturKey
                                                    End If
