@@ -64,13 +64,8 @@ Partial Public Class TextSectionOCMapper
         ' Keys are tried in dictionary order and the first match wins. A key is split on
         ' spaces, so "k1 OR k2" matches either k1 or k2, ignoring case.
         For Each mKey As String In Mapping.Keys
-            ' For an " OR " key the whole key is used for the lookup below. Otherwise the
-            ' computed signature string is used.
-            If mKey.Contains(" OR ") Then
-                sMatchFound = mKey
-            Else
-                sMatchFound = relevantSigString
-            End If
+            ' The whole matching key, as stored in Mapping, is used for the lookup below.
+            sMatchFound = mKey
 
             For Each partmKey In mKey.Split(" ")
                 If partmKey.Equals(relevantSigString, StringComparison.InvariantCultureIgnoreCase) Then bMatchFound = True : Exit For
