@@ -103,7 +103,7 @@ Public Class TextSectionOCReplacer
                     ' A match without both names is replaced by the key itself. Under OC this
                     ' is every PART[...] other than PART[OC].
                     If mMatch.Groups("PartName").Length = 0 OrElse mMatch.Groups("OptionName").Length = 0 Then
-                        sectionText = sectionText.Replace(mMatch.Value, mKey)
+                        sectionText = sRegex.Replace(sectionText, Function(m As Match) If(m.Value = mMatch.Value, mKey, m.Value))
                         Continue For
                     End If
 
