@@ -137,7 +137,7 @@ Namespace UI
             Set(value As Integer)
                 If _QuantityFactor <> value Then
                     _QuantityFactor = value
-                    AGB.NotifyPropertyChanged(Me, "QuantityFactor ")
+                    AGB.NotifyPropertyChanged(Me, "QuantityFactor")
                 End If
             End Set
         End Property
