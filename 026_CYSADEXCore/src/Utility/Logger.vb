@@ -72,6 +72,7 @@ Namespace Utility
             Dim stream As FileStream = DirectCast(writer.BaseStream, FileStream)
             Dim traceFileInfo As New FileInfo(stream.Name)
             Dim fileName As String = IO.Path.Combine(LogPath.FullName, traceFileInfo.Name)
+            writer.Dispose()
             listener.Writer = New StreamWriter(fileName)
           End If
         End If
@@ -251,7 +252,7 @@ Namespace Utility
         For Each handler As [Delegate] In e.GetInvocationList()
           sb.Clear()
           sb.Append(evText) _
-         .Append(handler.Target.[GetType]().Name) _
+         .Append(If(handler.Target?.[GetType](), handler.Method.DeclaringType).Name) _
          .Append("(").Append(GetId(handler.Target)) _
          .Append(").").Append(handler.Method.Name)
 
@@ -296,7 +297,7 @@ Namespace Utility
 
       activity.Invoke(parm)
 
-      WriteInfo("{0}.{1}({3}) took {2} milliseconds.", activity.Method.DeclaringType.FullName, activity.Method.Name, sw.ElapsedMilliseconds, parm.ToString())
+      WriteInfo("{0}.{1}({3}) took {2} milliseconds.", activity.Method.DeclaringType.FullName, activity.Method.Name, sw.ElapsedMilliseconds, parm)
       sw.Stop()
     End Sub
 
@@ -310,7 +311,7 @@ Namespace Utility
 
       activity.Invoke(parm1, parm2)
 
-      WriteInfo("{0}.{1}({3}, {4}) took {2} milliseconds.", activity.Method.DeclaringType.FullName, activity.Method.Name, sw.ElapsedMilliseconds, parm1.ToString(), parm2.ToString())
+      WriteInfo("{0}.{1}({3}, {4}) took {2} milliseconds.", activity.Method.DeclaringType.FullName, activity.Method.Name, sw.ElapsedMilliseconds, parm1, parm2)
       sw.Stop()
     End Sub
 
@@ -324,7 +325,7 @@ Namespace Utility
 
       activity.Invoke(parm1, parm2, parm3)
 
-      WriteInfo("{0}.{1}({3}, {4}, {5}) took {2} milliseconds.", activity.Method.DeclaringType.FullName, activity.Method.Name, sw.ElapsedMilliseconds, parm1.ToString(), parm2.ToString(), parm3.ToString())
+      WriteInfo("{0}.{1}({3}, {4}, {5}) took {2} milliseconds.", activity.Method.DeclaringType.FullName, activity.Method.Name, sw.ElapsedMilliseconds, parm1, parm2, parm3)
       sw.Stop()
     End Sub
 
@@ -364,7 +365,15 @@ Namespace Utility
       ' This line is written before the deletion runs.
       Logger.WriteInfo("{0} log file(s) older than {1} or more than {2} has been deleted.", obsoletedLogEntries.Count(), info.BaseDate.ToShortDateString(), info.MaxLogCount)
 
-      obsoletedLogEntries.ForEach(Sub(f) f.Delete())
+      obsoletedLogEntries.ForEach(Sub(f)
+                                    Try
+                                      f.Delete()
+                                    Catch ex As IOException
+                                      Logger.WriteWarning("Log file {0} could not be deleted: {1}", f.FullName, ex.Message)
+                                    Catch ex As UnauthorizedAccessException
+                                      Logger.WriteWarning("Log file {0} could not be deleted: {1}", f.FullName, ex.Message)
+                                    End Try
+                                  End Sub)
 
       ' Empty folders are removed after the files are gone; the base folder itself is kept.
       CleanupFolder(Logger.BaseLogPath)
