@@ -227,7 +227,7 @@ Public Class SettingsService
         ' storage data instead.
         If ret Is Nothing Then
             ret = control.ConvertSettings(_StorageController.GetRawData(control.SettingsName))
-            _StorageController.Save(control.SettingsName, control.Data)
+            _StorageController.Save(control.SettingsName, ret)
         End If
 
         Log.Trace("{0}.{1}: EXIT {2}", LogTypeName, methodName, watch.Elapsed)
