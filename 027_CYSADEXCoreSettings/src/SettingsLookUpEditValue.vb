@@ -19,6 +19,7 @@ Public Class SettingsLookUpEditValue
   '''  compares equality of two SettingsLookupEditvalue - only values is compared
   ''' </summary>
   Public Overrides Function Equals(obj As Object) As Boolean
+    If obj Is Nothing Then Return False
     Return Me.Value = If(TypeOf (obj) Is SettingsLookUpEditValue, DirectCast(obj, SettingsLookUpEditValue).Value, obj.ToString)
   End Function
 
