@@ -32,10 +32,10 @@ Public Class SettingsProxyUI
 
             Me.txeAddress.Text = _Data.Address
             Me.sePort.Value = _Data.Port
-            ' With UserDefinedProxy False these boxes end up unchecked, and their handlers then
-            ' store False back into _Data.
-            Me.cheDNSResolve.Checked = _Data.UserDefinedProxy AndAlso _Data.DNSResolve
-            Me.cheAuthenticate.Checked = _Data.UserDefinedProxy AndAlso _Data.AuthenticateToProxy
+            ' These boxes show the stored flags whatever the mode, so their handlers write back
+            ' the same values.
+            Me.cheDNSResolve.Checked = _Data.DNSResolve
+            Me.cheAuthenticate.Checked = _Data.AuthenticateToProxy
 
             Dim cryptoService As ICryptoService = ServiceLocator.Current.GetInstance(Of ICryptoService)()
             ' Credentials are held encrypted in _Data and decrypted only for display. Setting
@@ -148,9 +148,10 @@ Public Class SettingsProxyUI
         ' settings.
         Me.tlpProxysettings.Enabled = Not CBool(Me.rgAutoDetect.EditValue)
         Me.cheAuthenticate.Enabled = Not CBool(Me.rgAutoDetect.EditValue)
-        ' This overrides the IP rule applied in txeAddress_EditValueChanged. Whichever handler
-        ' runs last decides the state.
-        Me.cheDNSResolve.Enabled = Me.cheAuthenticate.Enabled
+        ' This keeps the IP rule applied in txeAddress_EditValueChanged, so a literal IP
+        ' address leaves DNS resolve disabled.
+        Dim ipAddress As IPAddress = Nothing
+        Me.cheDNSResolve.Enabled = Me.cheAuthenticate.Enabled AndAlso Not (IPAddress.TryParse(Me.GetStringOrStringEmpty(Me.txeAddress.EditValue), ipAddress))
         ' Credentials are editable only for manual settings with authentication checked.
         Me.tlpAuthentication.Enabled = Not CBool(Me.rgAutoDetect.EditValue) AndAlso Me.cheAuthenticate.Checked
     End Sub
