@@ -24,13 +24,15 @@ Public Class SettingsUserDataValues
         Try
             ' The 64-bit view is opened explicitly so a 32-bit process reads the same key
             ' instead of the redirected WOW6432Node copy.
-            Dim regKey As RegistryKey = RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, RegistryView.Registry64)
-            ' A missing subkey gives Nothing here, which leaves the empty result.
-            regKey = regKey.OpenSubKey(subKey)
-            If regKey IsNot Nothing Then
-                ' A missing value falls back to an empty string rather than Nothing.
-                returnValue = regKey.GetValue(valueKey, String.Empty).ToString
-            End If
+            Using baseKey As RegistryKey = RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, RegistryView.Registry64)
+                ' A missing subkey gives Nothing here, which leaves the empty result.
+                Using regKey As RegistryKey = baseKey.OpenSubKey(subKey)
+                    If regKey IsNot Nothing Then
+                        ' A missing value falls back to an empty string rather than Nothing.
+                        returnValue = regKey.GetValue(valueKey, String.Empty).ToString
+                    End If
+                End Using
+            End Using
         Catch ex As Exception
             Log.Error(ex)
         End Try
