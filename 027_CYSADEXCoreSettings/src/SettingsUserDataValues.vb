@@ -20,13 +20,15 @@ Public Class SettingsUserDataValues
         Try
             ' The 64-bit view is opened explicitly, so a 32-bit process reads the real key and
             ' not its redirected copy.
-            Dim registry As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
-            registry = registry.OpenSubKey(subKey)
-            If registry IsNot Nothing Then
-                ' The fallback of String.Empty keeps ToString from failing when the value is
-                ' absent.
-                value = registry.GetValue(valueKey, String.Empty).ToString
-            End If
+            Using baseKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
+                Using registry As Microsoft.Win32.RegistryKey = baseKey.OpenSubKey(subKey)
+                    If registry IsNot Nothing Then
+                        ' The fallback of String.Empty keeps ToString from failing when the value is
+                        ' absent.
+                        value = registry.GetValue(valueKey, String.Empty).ToString
+                    End If
+                End Using
+            End Using
         Catch ex As Exception
             Log.Error(ex)
         End Try
