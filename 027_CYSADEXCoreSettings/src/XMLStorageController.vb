@@ -83,6 +83,9 @@ Public Class XmlStorageController
       End Using
 
       ' Обновляем кеш вместе с данными
+      If _data Is Nothing Then
+        _data = New Dictionary(Of String, Object)
+      End If
       _data(storageName) = storageItem
 
       Log.Trace("{0}.{1}: EXIT {2}", LogTypeName, Method, SW.Elapsed)
@@ -119,7 +122,10 @@ Public Class XmlStorageController
       End Try
     Next
 
-    env.LegacySettingsRootPath.Delete(True)
+    If env.LegacySettingsRootPath.Exists Then
+      env.LegacySettingsRootPath.Delete(True)
+    End If
+    _data = Nothing
     env = Nothing
     Log.Trace("{0}.{1}: EXIT {2}", LogTypeName, Method, SW.Elapsed)
   End Sub
