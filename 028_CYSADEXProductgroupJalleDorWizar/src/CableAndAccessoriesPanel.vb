@@ -32,8 +32,12 @@ Public Class CableAndAccessoriesPanel
         lciSumLightSwitches.Text = service.Translate("ELNOLOR" & Me.lciSumLightSwitches.Name.ToString)
 
         ' Each info icon has exactly one ToolTipItem from the designer. picLightSwitchesInfo
-        ' shares SuperToolTip1 with this icon, so the LightSwitch text set further down ends up on
-        ' both.
+        ' shares SuperToolTip1 with this icon in the designer, so this icon gets its own tooltip
+        ' here.
+        If picAdditionalASEMCModulesInfo.SuperTip Is picLightSwitchesInfo.SuperTip Then
+            picAdditionalASEMCModulesInfo.SuperTip = New DevExpress.Utils.SuperToolTip()
+            picAdditionalASEMCModulesInfo.SuperTip.Items.Add(New DevExpress.Utils.ToolTipItem())
+        End If
         DirectCast(picAdditionalASEMCModulesInfo.SuperTip.Items(0), DevExpress.Utils.ToolTipItem).Text = service.Translate("TNCpicAdditionalASEMCModulesInfo")
 
         DirectCast(picRepeaterCount.SuperTip.Items(0), DevExpress.Utils.ToolTipItem).Text = service.Translate("ELNOLORWizard_CableAndAccessories_RepeaterCount")
@@ -67,7 +71,7 @@ Public Class CableAndAccessoriesPanel
     ''' so whichever runs later decides the binding.
     ''' </summary>
     Public Sub InitControls()
-        ' Only classic and xcube change row visibility. easycontrol and none keep whatever
+        ' Classic, xcube and easycontrol change row visibility. none keeps whatever
         ' visibility was set before.
         Select Case _BindingData.SelectedELNOLORSystem
             Case MainWizardData.eSelectedELNOLORSystem.classic
@@ -102,6 +106,16 @@ Public Class CableAndAccessoriesPanel
                 txeCountASEMCModulesFD.DataBindings.Clear()
                 txeCountASEMCModulesFD.DataBindings.Add("EditValue", _BindingData, "CountXCubeASEMCModulesFD")
             Case MainWizardData.eSelectedELNOLORSystem.easycontrol
+                lciLightSwitches.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
+                lciLightSwitchesInfo.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
+
+                lciAdditionalASEPModules.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
+                lciAdditionalASEMCModulesInfo.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
+
+                lciSumASEPModulesFD.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
+                lciSumLightSwitches.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
+                lciSumRelay.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
+
                 txeCountASEPModulesFD.DataBindings.Clear()
                 txeCountASEPModulesFD.DataBindings.Add("EditValue", _BindingData, "CountASEPModulesFD")
 
