@@ -196,7 +196,10 @@ Partial Public Class FieldModulesPanel
         txeLeafDampers.DataBindings.Add("EditValue", _BindingData, "LeafDampers")
         txeZipCode.DataBindings.Add("EditValue", _BindingData, "ZipCode")
         txeZipCodeZone.DataBindings.Add("EditValue", _BindingData, "ZipCodeZone")
+        lcgELNOLORSystem.DataBindings.Clear()
         lcgELNOLORSystem.DataBindings.Add("Visibility", _BindingData, "ShowELNOLORSystem")
+        RemoveHandler rbtnASIType2.CheckedChanged, AddressOf rbtnASI_CheckedChanged
+        RemoveHandler rbtnASIType8.CheckedChanged, AddressOf rbtnASI_CheckedChanged
 
         Select _BindingData.SelectedASiPower
             Case "ELNOLOR-A1256"
@@ -215,6 +218,7 @@ Partial Public Class FieldModulesPanel
         For Each ctrl As Control In AllSubControls(Me).ToList
             If TypeOf ctrl Is TextEdit Then
                 DirectCast(ctrl, TextEdit).Tag = 0
+                RemoveHandler DirectCast(ctrl, TextEdit).Validated, AddressOf Prepare_System_Options
                 AddHandler DirectCast(ctrl, TextEdit).Validated, AddressOf Prepare_System_Options
             End If
         Next
