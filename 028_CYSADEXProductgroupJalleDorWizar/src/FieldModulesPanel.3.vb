@@ -310,14 +310,14 @@ Partial Public Class FieldModulesPanel
                         ' ToList copies the collection before deleting, so the deletions do
                         ' not change the sequence being indexed.
                         Dim _boxes As IEnumerable(Of ELNOLOREasyControlBox) = _BindingData.ELNOLOREasyControlBoxes.ToList.[Select](Function(x) x)
-                        For _imax = 0 To _boxes.Count
+                        For _imax = 0 To _boxes.Count - 1
                             _BindingData.DeleteELNOLOREasyControlBoxData(_boxes.ElementAtOrDefault(_imax))
                         Next
                     End If
 
                     If _BindingData.FentarioNetMainCount > 0 Then
                         Dim _data As IEnumerable(Of IFentarioNetData) = _BindingData.ControlBoxDataSource.ToList.[Select](Function(x) x)
-                        For _imax = 0 To _data.Count
+                        For _imax = 0 To _data.Count - 1
                             _BindingData.DeleteFentarioNetData(_data.ElementAtOrDefault(_imax))
                         Next
                     End If
