@@ -240,7 +240,7 @@ Partial Public Class FieldModulesPanel
             If TypeOf item Is LayoutControlGroup Then
                 ' A caption counts as translated only when Translate returns something other than
                 ' its key "ELNOLOR" + name. An unchanged key leaves the designer text in place.
-                If "ELNOLOR" + group.Name.ToString = Translate("ELNOLOR" + group.Name.ToString) Then
+                If "ELNOLOR" + item.Name.ToString = Translate("ELNOLOR" + item.Name.ToString) Then
                     _bCanTranslate = False
                 Else
                     _bCanTranslate = True
@@ -248,12 +248,12 @@ Partial Public Class FieldModulesPanel
 
                 ' One line is logged per entry: type|name|Text|translation with CR and LF
                 ' removed|flag, ending with LF.
-                _sTranstlateAbleControls = _sTranstlateAbleControls & String.Format("{0}|{1}|{2}|{3}|{4}" & vbLf, group.GetType.ToString, group.Name.ToString, "Text", Translate("ELNOLOR" + group.Name.ToString).Replace(vbCr, "").Replace(vbLf, ""), _bCanTranslate.ToString)
+                _sTranstlateAbleControls = _sTranstlateAbleControls & String.Format("{0}|{1}|{2}|{3}|{4}" & vbLf, item.GetType.ToString, item.Name.ToString, "Text", Translate("ELNOLOR" + item.Name.ToString).Replace(vbCr, "").Replace(vbLf, ""), _bCanTranslate.ToString)
 
                 If _bCanTranslate Then
-                    ' The caption set here belongs to the enclosing group, keyed by that group's
+                    ' The caption set here belongs to the nested group, keyed by that group's
                     ' name; the nested group's own items are handled by the recursive call.
-                    group.Text = Translate("ELNOLOR" + group.Name.ToString)
+                    item.Text = Translate("ELNOLOR" + item.Name.ToString)
 
                 End If
                 ProcessLayoutControlGroup(CType(item, LayoutControlGroup))
@@ -273,18 +273,18 @@ Partial Public Class FieldModulesPanel
         For Each page As LayoutControlGroup In group.TabPages
             ' Again, deal with the item in the loop
 
-            If "ELNOLOR" + group.Name.ToString = Translate("ELNOLOR" + group.Name.ToString) Then
+            If "ELNOLOR" + page.Name.ToString = Translate("ELNOLOR" + page.Name.ToString) Then
                 _bCanTranslate = False
             Else
                 _bCanTranslate = True
             End If
 
-            _sTranstlateAbleControls = _sTranstlateAbleControls & String.Format("{0}|{1}|{2}|{3}|{4}" & vbLf, group.GetType.ToString, group.Name.ToString, "Text", Translate("ELNOLOR" + group.Name.ToString).Replace(vbCr, "").Replace(vbLf, ""), _bCanTranslate.ToString)
+            _sTranstlateAbleControls = _sTranstlateAbleControls & String.Format("{0}|{1}|{2}|{3}|{4}" & vbLf, page.GetType.ToString, page.Name.ToString, "Text", Translate("ELNOLOR" + page.Name.ToString).Replace(vbCr, "").Replace(vbLf, ""), _bCanTranslate.ToString)
 
             If _bCanTranslate Then
-                ' The tabbed group's caption is set once per page, always from the tabbed group's
+                ' Each page's caption is set from that page's
                 ' name; each page's items are handled by the recursive call.
-                group.Text = Translate("ELNOLOR" + group.Name.ToString)
+                page.Text = Translate("ELNOLOR" + page.Name.ToString)
 
             End If
 
