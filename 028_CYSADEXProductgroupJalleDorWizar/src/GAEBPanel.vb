@@ -142,9 +142,9 @@ Friend Class GAEBPanel
             If excelFile IsNot Nothing Then
                 Me._gv.OptionsPrint.AutoWidth = False
 
-                ' The extension is compared exactly. Only ".xlsx" and ".xls" cause a file to be
+                ' The extension is compared ignoring case. Only ".xlsx" and ".xls" cause a file to be
                 ' written.
-                Select Case excelFile.Extension
+                Select Case excelFile.Extension.ToLowerInvariant()
                     Case ".xlsx"
                         Me._exdg.ExportToXlsx(excelFile.FullName)
                     Case ".xls"
@@ -229,7 +229,7 @@ Friend Class GAEBPanel
                             End If
                         End If
                     Case 3
-                        If intSpcTab > 0 Then listSpec.Item(isList) = list.Item(0) & Space(maxlength2 - list.Item(0).Length) & list.Item(1) & Space(intSpcTab) & list.Item(2)
+                        If intSpcTab > 0 Then listSpec.Item(isList) = list.Item(0) & Space(Math.Max(0, maxlength2 - list.Item(0).Length)) & list.Item(1) & Space(intSpcTab) & list.Item(2)
                     ' This case splits the raw line again, keeping empty inner segments. The first
                     ' value is right-aligned to 7 characters and every other value to 6. Longer
                     ' values are appended without padding.
@@ -381,7 +381,7 @@ Friend Class GAEBPanel
                                 If Not IsInGAEBItems(orderCode) Then
                                     GAEBItems.Add(New GAEBItem With {.OrderCode = (_pd.OrderCodePresentation & $"-{_pd.OrderCode.ParentOrdercode}"),
                                           .Description = (_s & Chr(10) & item.ManufacturerInfoText).Replace("""", ""),
-                                          .DescriptionGAEB = ConvertToGAEB(_s & vbCrLf & ConvertToGAEB(item.ManufacturerInfoText)).Replace("""", "")})
+                                          .DescriptionGAEB = (ConvertToGAEB(_s) & vbCrLf & ConvertToGAEB(item.ManufacturerInfoText)).Replace("""", "")})
 
                                 End If
                             Else
