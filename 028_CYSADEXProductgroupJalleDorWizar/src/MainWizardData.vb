@@ -339,6 +339,7 @@ Public Class MainWizardData
             Return _SelectedASIPower
         End Get
         Set(ByVal value As String)
+            SetDirty(_SelectedASIPower, value)
             _SelectedASIPower = value
             ' This reapplies the selected supply to every component and overwrites the order code
             ' of every powersupply item in the special boxes.
@@ -1759,6 +1760,7 @@ Public Class MainWizardData
 
         For Each scb As SpecialControlBox(Of SpecialControlBoxItem) In SpecialControlBoxes
 
+            specialcabinetdescription = ""
             'Es erscheint entweder die Bezeichnung oder ein Platzhalter mit Nummer
             If (scb.SpecialControlBoxName = "") Then
                 BoxName = String.Format("{0}. Sonderschaltschrank {1}", icount.ToString, icount.ToString)
@@ -1934,7 +1936,7 @@ Public Class MainWizardData
             ocMOD = ordercodeService.GetOrdercode("ELNOLOR-AS-MOD", True)
 
             'Add AS-EM
-            If (CountASEMModules > 0) Then
+            If (CountASEMModulesFD > 0) Then
                 ' Only the fire-damper AS-EM count goes here; smoke detectors are added to their
                 ' own group below.
                 AddFentarioNetSubItem(projectService, dataService, ocMOD, "AS-EM", clBSK.Id, CountASEMModulesFD)
