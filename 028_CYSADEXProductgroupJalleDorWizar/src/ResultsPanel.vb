@@ -21,8 +21,13 @@ Public Class ResultsPanel
 	Public Sub OnLanguageChanged(ByVal message As LanguageChangedMessage, ByVal service As ITranslatingService)
 		lcgResults.Text = service.Translate("TNClgResults")
 		lblWarningText.Text = service.Translate("TNClgResults")
-		lblWarningText.Text = String.Format(Translate("ELNOLORResultWarningtext"), _warningTable.Rows.Count)
-		mmeInfoText.Text = Translate("ELNOLORResultInfoText")
+		If _warningTable.Rows.Count > 0 Then
+			lblWarningText.Text = String.Format(Translate("ELNOLORResultWarningtext"), _warningTable.Rows.Count)
+			mmeInfoText.Text = Translate("ELNOLORResultInfoText")
+		Else
+			lblWarningText.Text = Translate("ELNOLORResultNoWarningtext")
+			mmeInfoText.Text = Translate("ELNOLORResultNoInfoText")
+		End If
 		' Without binding data only the texts are translated; otherwise the warnings are checked
 		' again and the list is rebuilt in the new language.
 		If Not _BindingData Is Nothing Then
@@ -67,6 +72,11 @@ Public Class ResultsPanel
 			For i = _warningTable.Rows.Count - 1 To 0 Step -1
 				If _warningTable.Rows(i)("ErrorID").ToString = _eid.ToString Then _warningTable.Rows(i).Delete()
 			Next
+			If _warningTable.Rows.Count > 0 Then
+				picWarningIcon.Image = My.Resources.Warning24
+				lblWarningText.Text = String.Format(Translate("ELNOLORResultWarningtext"), _warningTable.Rows.Count)
+				mmeInfoText.Text = Translate("ELNOLORResultInfoText")
+			End If
 		End If
 	End Sub
 
@@ -212,6 +222,7 @@ Public Class ResultsPanel
 
 		#End Region
 		PView.ShowDialog()
+		PView.Dispose()
 		PView = Nothing
 	End Sub
 
@@ -321,6 +332,7 @@ Public Class ResultsPanel
 			_myViewer.Dock = DockStyle.Fill
 			_frmPic.Controls.Add(_myViewer)
 			_frmPic.ShowDialog()
+			_frmPic.Dispose()
 		End If
 	End Sub
 	Private Sub _gv_MouseLeave(sender As Object, e As System.EventArgs)
@@ -383,7 +395,7 @@ Public Class ResultsPanel
 				folder = New DirectoryInfo(DefaultFolder)
 			Catch
 			End Try
-			If Not folder.Exists Then
+			If folder IsNot Nothing AndAlso Not folder.Exists Then
 				folder = Nothing
 			End If
 		End If
