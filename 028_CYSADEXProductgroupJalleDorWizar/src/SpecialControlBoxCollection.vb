@@ -119,9 +119,13 @@ Public Class SpecialControlBoxCollection(Of T As SpecialControlBox(Of SpecialCon
 
     Public Function Remove(item As T) As Boolean Implements ICollection(Of T).Remove
 
-        RaiseEvent ValuesChanged()
+        Dim removed As Boolean = SpecialControlBox.Remove(item)
 
-        Return SpecialControlBox.Remove(item)
+        If removed Then
+            RaiseEvent ValuesChanged()
+        End If
+
+        Return removed
 
     End Function
 
