@@ -72,6 +72,8 @@ Partial Public Class SpecialControlBoxesPanel
         lueDisplays.Properties.Columns("space_consuming_in_controlbox").Visible = False
         ' The dropdown opens only on double-click.
         lueDisplays.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.DoubleClick
+        RemoveHandler lueDisplays.KeyDown, AddressOf LookUpEdit_KeyDown
+        RemoveHandler lueDisplays.MouseMove, AddressOf LookUpEdit_MouseMove_And_Change_Cursor
         AddHandler lueDisplays.KeyDown, AddressOf LookUpEdit_KeyDown
         AddHandler lueDisplays.MouseMove, AddressOf LookUpEdit_MouseMove_And_Change_Cursor
 
@@ -94,6 +96,8 @@ Partial Public Class SpecialControlBoxesPanel
         lueController.Properties.Columns.Add(New LookUpColumnInfo("space_consuming_in_controlbox"))
         lueController.Properties.Columns("space_consuming_in_controlbox").Visible = False
         lueController.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.DoubleClick
+        RemoveHandler lueController.KeyDown, AddressOf LookUpEdit_KeyDown
+        RemoveHandler lueController.MouseMove, AddressOf LookUpEdit_MouseMove_And_Change_Cursor
         AddHandler lueController.KeyDown, AddressOf LookUpEdit_KeyDown
         AddHandler lueController.MouseMove, AddressOf LookUpEdit_MouseMove_And_Change_Cursor
 
@@ -115,6 +119,8 @@ Partial Public Class SpecialControlBoxesPanel
         lueRepeater.Properties.Columns.Add(New LookUpColumnInfo("space_consuming_in_controlbox"))
         lueRepeater.Properties.Columns("space_consuming_in_controlbox").Visible = False
         lueRepeater.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.DoubleClick
+        RemoveHandler lueRepeater.KeyDown, AddressOf LookUpEdit_KeyDown
+        RemoveHandler lueRepeater.MouseMove, AddressOf LookUpEdit_MouseMove_And_Change_Cursor
         AddHandler lueRepeater.KeyDown, AddressOf LookUpEdit_KeyDown
         AddHandler lueRepeater.MouseMove, AddressOf LookUpEdit_MouseMove_And_Change_Cursor
 
@@ -134,6 +140,8 @@ Partial Public Class SpecialControlBoxesPanel
         lueRelay.Properties.Columns.Add(New LookUpColumnInfo("space_consuming_in_controlbox"))
         lueRelay.Properties.Columns("space_consuming_in_controlbox").Visible = False
         lueRelay.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.DoubleClick
+        RemoveHandler lueRelay.KeyDown, AddressOf LookUpEdit_KeyDown
+        RemoveHandler lueRelay.MouseMove, AddressOf LookUpEdit_MouseMove_And_Change_Cursor
         AddHandler lueRelay.KeyDown, AddressOf LookUpEdit_KeyDown
         AddHandler lueRelay.MouseMove, AddressOf LookUpEdit_MouseMove_And_Change_Cursor
 
@@ -156,6 +164,8 @@ Partial Public Class SpecialControlBoxesPanel
         ' The user cannot type or open a list for this supply.
         lueSwitchingPowerSupply.Properties.AllowDropDownWhenReadOnly = DefaultBoolean.False
         lueSwitchingPowerSupply.Properties.ReadOnly = True
+        RemoveHandler lueSwitchingPowerSupply.KeyDown, AddressOf LookUpEdit_KeyDown
+        RemoveHandler lueSwitchingPowerSupply.MouseMove, AddressOf LookUpEdit_MouseMove_And_Change_Cursor
         AddHandler lueSwitchingPowerSupply.KeyDown, AddressOf LookUpEdit_KeyDown
         AddHandler lueSwitchingPowerSupply.MouseMove, AddressOf LookUpEdit_MouseMove_And_Change_Cursor
 
@@ -176,6 +186,8 @@ Partial Public Class SpecialControlBoxesPanel
         lueASiPowerSupply.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.DoubleClick
         lueASiPowerSupply.Properties.AllowDropDownWhenReadOnly = DefaultBoolean.False
         lueASiPowerSupply.Properties.ReadOnly = True
+        RemoveHandler lueASiPowerSupply.KeyDown, AddressOf LookUpEdit_KeyDown
+        RemoveHandler lueASiPowerSupply.MouseMove, AddressOf LookUpEdit_MouseMove_And_Change_Cursor
         AddHandler lueASiPowerSupply.KeyDown, AddressOf LookUpEdit_KeyDown
         AddHandler lueASiPowerSupply.MouseMove, AddressOf LookUpEdit_MouseMove_And_Change_Cursor
 
@@ -195,6 +207,8 @@ Partial Public Class SpecialControlBoxesPanel
         lueCable.Properties.Columns.Add(New LookUpColumnInfo("space_consuming_in_controlbox"))
         lueCable.Properties.Columns("space_consuming_in_controlbox").Visible = False
         lueCable.Properties.ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.DoubleClick
+        RemoveHandler lueCable.KeyDown, AddressOf LookUpEdit_KeyDown
+        RemoveHandler lueCable.MouseMove, AddressOf LookUpEdit_MouseMove_And_Change_Cursor
         AddHandler lueCable.KeyDown, AddressOf LookUpEdit_KeyDown
         AddHandler lueCable.MouseMove, AddressOf LookUpEdit_MouseMove_And_Change_Cursor
 
@@ -244,6 +258,7 @@ Partial Public Class SpecialControlBoxesPanel
 
 
     Private Sub Create_GridControl()
+        If _exdg IsNot Nothing Then _exdg.Dispose()
         _exdg = New GridControl()
         _exdg.MainView = _gv
         ' Dock Fill sizes the grid to its page; the fixed size only applies before it is placed.
@@ -336,21 +351,25 @@ Partial Public Class SpecialControlBoxesPanel
         Create_GridControl()
 
         ' Pages are cleared first so that calling Init again does not duplicate tabs.
+        Dim oldPages As List(Of DevExpress.XtraTab.XtraTabPage) = tcControlBoxes.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().ToList()
         tcControlBoxes.TabPages.Clear()
+        For Each oldPage As DevExpress.XtraTab.XtraTabPage In oldPages
+            oldPage.Dispose()
+        Next
         ' The tab area stays hidden unless at least one box exists.
         lciControlBoxes.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
         For Each controlbox As SpecialControlBox(Of SpecialControlBoxItem) In _BindingData.SpecialControlBoxes
             Dim xtcp As New DevExpress.XtraTab.XtraTabPage()
             xtcp.BackColor = tcControlBoxes.BackColor
             xtcp.Padding = New Padding(16)
-            ' The tab name and the default caption both use TabIndex + 1.
-            xtcp.Name = String.Format("tcp{0}", xtcp.TabIndex + 1)
+            ' The tab name and the default caption both use the page's position, counted from 1.
+            xtcp.Name = String.Format("tcp{0}", tcControlBoxes.TabPages.Count + 1)
             tcControlBoxes.TabPages.Add(xtcp)
             ' In VB a Nothing name also equals "", so unnamed boxes get the default caption. The
             ' caption is written back so the data carries the same name as the tab.
             If controlbox.SpecialControlBoxName = "" Then
-                xtcp.Text = String.Format(Translate("TNCtpTabPageCaption"), xtcp.TabIndex + 1)
-                controlbox.SpecialControlBoxName = String.Format(Translate("TNCtpTabPageCaption"), xtcp.TabIndex + 1) ' Fill value into data
+                xtcp.Text = String.Format(Translate("TNCtpTabPageCaption"), tcControlBoxes.TabPages.Count)
+                controlbox.SpecialControlBoxName = String.Format(Translate("TNCtpTabPageCaption"), tcControlBoxes.TabPages.Count) ' Fill value into data
             Else
                 xtcp.Text = controlbox.SpecialControlBoxName
             End If
