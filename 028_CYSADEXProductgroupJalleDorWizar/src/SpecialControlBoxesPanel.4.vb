@@ -17,17 +17,17 @@ Partial Public Class SpecialControlBoxesPanel
         ' Recalculates the R and K space of the selected tab's box, chooses a cabinet and sets the
         ' reserve warning. The selected tab's Tag must hold a SpecialControlBox, and an empty box
         ' leaves everything unchanged.
+        ' With no tab pages, the box list is hidden and the delete caption is formatted with
+        ' an empty argument, with a leftover "[]" stripped.
+        If tcControlBoxes.TabPages.Count = 0 Then
+            lciControlBoxes.Visibility = LayoutVisibility.Never
+            btnDeleteControlBox.Text = String.Format(Translate(_sPrefixForTranslation & btnDeleteControlBox.Name.ToString), "").Replace("[]", "")
+            Return
+        End If
+
         Dim controlBox As SpecialControlBox(Of SpecialControlBoxItem) = CType(tcControlBoxes.SelectedTabPage.Tag, SpecialControlBox(Of SpecialControlBoxItem))
 
         If controlBox.Count <> 0 Then
-
-            ' With no tab pages, the box list is hidden and the delete caption is formatted with
-            ' an empty argument, with a leftover "[]" stripped.
-            If tcControlBoxes.TabPages.Count = 0 Then
-                lciControlBoxes.Visibility = LayoutVisibility.Never
-                btnDeleteControlBox.Text = String.Format(Translate(_sPrefixForTranslation & btnDeleteControlBox.Name.ToString), "").Replace("[]", "")
-                Return
-            End If
 
             lblControlK.Text = ""
             lblRelayK.Text = ""
@@ -256,6 +256,11 @@ Partial Public Class SpecialControlBoxesPanel
                 lblSpecialControlBox.Text = String.Format("Intern:  {0}" & vbLf & "Schaltschranktyp:  {1}" & vbLf & "Abmessung:  {2}", listSearchRepoResult.FirstOrDefault.sort.ToString(), listSearchRepoResult.FirstOrDefault.Comment.ToString(), listSearchRepoResult.FirstOrDefault.display_name.ToString())
                 tcControlBoxes.SelectedTabPage.Image = Nothing
                 Dim sale_option_text As String = String.Format("R: {0} / K: {1}", listSearchRepoResult.FirstOrDefault.net_space_in_r.ToString(), listSearchRepoResult.FirstOrDefault.net_space_in_k.ToString())
+                For Each item In controlBox.Items.OrderBy(Function(i) i.ItemType)
+                    If item.ItemType = SpecialControlBoxItem.eItemType.emptyspecialcontrolbox Then
+                        controlBox.Remove(item)
+                    End If
+                Next
                 ApplySpecialControlBoxItems(SpecialControlBoxItem.eItemType.specialcontrolbox, "specialcontrolbox", listSearchRepoResult.FirstOrDefault.identifier, 1, sale_option_text, False)
             Else
                 ' No sale cabinet fits, so the search moves to non-sale cabinets with the same
