@@ -54,6 +54,7 @@ Partial Public Class SpecialControlBoxesPanel
             Dim i As Int32 = 0
             For Each tp As DevExpress.XtraTab.XtraTabPage In Me.tcControlBoxes.TabPages
                 tp.Name = String.Format("tcp{0}", i + 1)
+                i += 1
                 ' The tab caption always follows the name stored in the box, not any text set on
                 ' the page.
                 tp.Text = CType(tp.Tag, SpecialControlBox(Of SpecialControlBoxItem)).SpecialControlBoxName
@@ -251,8 +252,8 @@ Partial Public Class SpecialControlBoxesPanel
                                 ' the other direction.
                                 addButton.Enabled = False
                                 ' Removing the last item offers to remove the whole box as well.
-                                ' If the user answers No, the method returns here with the box
-                                ' left empty and no refresh.
+                                ' If the user answers No, the box is left empty and the panel
+                                ' is refreshed below.
                                 If CType(Me.tcControlBoxes.SelectedTabPage.Tag, SpecialControlBox(Of SpecialControlBoxItem)).Count = 0 Then
                                     ' Kontrollschrank ist leer und kann entfernt werden
                                     ' Hier diesen SPcSchrank aus der Liste entfernen
@@ -263,8 +264,6 @@ Partial Public Class SpecialControlBoxesPanel
                                         ResetSpecialControlBoxItems()
                                         ' alle ControlBoxe entfernt, also nichts weiter tun
                                         If Me.tcControlBoxes.TabPages.Count = 0 Then Return
-                                    Else
-                                        Return
                                     End If
                                 End If
                             End If
