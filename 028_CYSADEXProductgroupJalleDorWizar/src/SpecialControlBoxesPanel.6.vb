@@ -83,6 +83,12 @@ Partial Public Class SpecialControlBoxesPanel
             Dim sSpaceConsumingInControlbox() As String = Nothing
             Dim sCountText As String = Nothing
 
+            _tpResultPanel.clearErrors("SwitchWarnings")
+            _tpResultPanelTabPage.Image = Nothing
+            If _tpResultPanel.CountErrors > 0 Then
+                _tpResultPanelTabPage.Image = My.Resources.Warning
+            End If
+
             ' Maps the total to a switching supply, e.g. 4 gives ELNOLOR-D4012. A total of 0 matches
             ' no case, so EditValue is left as it was, and the check at 110 keeps any switch from
             ' being added.
@@ -277,8 +283,8 @@ Partial Public Class SpecialControlBoxesPanel
 
             Return
         End If
-        ' Selects the tab that was left of the deleted one.
-        tcControlBoxes.SelectedTabPageIndex = selectedpage - 1
+        ' Selects the tab that was left of the deleted one, or the first tab.
+        tcControlBoxes.SelectedTabPageIndex = Max(selectedpage - 1, 0)
 
         SetValues(tcControlBoxes.SelectedTabPage)
         GetSpecialControlBoxSize()
