@@ -132,7 +132,8 @@ Partial Public Class SpecialControlBoxesPanel
 
    Private Sub txeReserveModulesSpace_LostFocus(sender As Object, e As EventArgs) Handles txeReserveModulesSpace.LostFocus
 
-      If tcControlBoxes.TabPages.Count = 0 OrElse (Not IsNumeric(txeReserveModulesSpace.Text) Or txeReserveModulesSpace.Text = "") Then Exit Sub
+      Dim _iReserveModulesSpace As Integer
+      If tcControlBoxes.TabPages.Count = 0 OrElse (Not Integer.TryParse(txeReserveModulesSpace.Text, _iReserveModulesSpace) Or txeReserveModulesSpace.Text = "") Then Exit Sub
 
       ' The Tag of each tab page must hold its SpecialControlBox. Recalculating with e =
       ' Nothing updates prices without opening the calculation dialog.
@@ -370,9 +371,9 @@ Partial Public Class SpecialControlBoxesPanel
 
                   If _specialControlBoxPrices.Count <> 0 Then
                      ' Box items count toward the box content total and every other type toward
-                     ' assembling. Once a price list is non-empty, each order code needs a
-                     ' matching ServiceName, otherwise First throws.
-                     _dSpecialControlBoxPrice = _specialControlBoxPrices.Where(Function(c) c.ServiceName = _scbi.OrderCode.ToString.Trim).First.ServicePrice
+                     ' assembling. An order code without a matching ServiceName is priced
+                     ' at 0.
+                     _dSpecialControlBoxPrice = _specialControlBoxPrices.Where(Function(c) c.ServiceName = _scbi.OrderCode.ToString.Trim).Select(Function(c) c.ServicePrice).FirstOrDefault
                   End If
 
                   dSpecialControlBoxBoxContent += _scbi.Quantity * _dSpecialControlBoxPrice
@@ -386,7 +387,7 @@ Partial Public Class SpecialControlBoxesPanel
                Case SpecialControlBoxItem.eItemType.sgcontroller, SpecialControlBoxItem.eItemType.dbcontroller
 
                   If _assemblingPrices.Count <> 0 Then
-                     _dSpecialControlBoxPrice = _assemblingPrices.Where(Function(c) c.ServiceName = _scbi.OrderCode.ToString.Trim).First.ServicePrice
+                     _dSpecialControlBoxPrice = _assemblingPrices.Where(Function(c) c.ServiceName = _scbi.OrderCode.ToString.Trim).Select(Function(c) c.ServicePrice).FirstOrDefault
                   End If
 
                   _dAssemblingPrice += _scbi.Quantity * _dSpecialControlBoxPrice
@@ -400,7 +401,7 @@ Partial Public Class SpecialControlBoxesPanel
                Case SpecialControlBoxItem.eItemType.relay
 
                   If _assemblingPrices.Count <> 0 Then
-                     _dSpecialControlBoxPrice = _assemblingPrices.Where(Function(c) c.ServiceName = _scbi.OrderCode.ToString.Trim).First.ServicePrice
+                     _dSpecialControlBoxPrice = _assemblingPrices.Where(Function(c) c.ServiceName = _scbi.OrderCode.ToString.Trim).Select(Function(c) c.ServicePrice).FirstOrDefault
                   End If
 
                   _dAssemblingPrice += _scbi.Quantity * _dSpecialControlBoxPrice
@@ -414,7 +415,7 @@ Partial Public Class SpecialControlBoxesPanel
                Case SpecialControlBoxItem.eItemType.repeater
 
                   If _assemblingPrices.Count <> 0 Then
-                     _dSpecialControlBoxPrice = _assemblingPrices.Where(Function(c) c.ServiceName = _scbi.OrderCode.ToString.Trim).First.ServicePrice
+                     _dSpecialControlBoxPrice = _assemblingPrices.Where(Function(c) c.ServiceName = _scbi.OrderCode.ToString.Trim).Select(Function(c) c.ServicePrice).FirstOrDefault
                   End If
 
                   _dAssemblingPrice += _scbi.Quantity * _dSpecialControlBoxPrice
@@ -428,7 +429,7 @@ Partial Public Class SpecialControlBoxesPanel
                Case SpecialControlBoxItem.eItemType.display
 
                   If _assemblingPrices.Count <> 0 Then
-                     _dSpecialControlBoxPrice = _assemblingPrices.Where(Function(c) c.ServiceName = _scbi.OrderCode.ToString.Trim).First.ServicePrice
+                     _dSpecialControlBoxPrice = _assemblingPrices.Where(Function(c) c.ServiceName = _scbi.OrderCode.ToString.Trim).Select(Function(c) c.ServicePrice).FirstOrDefault
                   End If
 
                   _dAssemblingPrice += _scbi.Quantity * _dSpecialControlBoxPrice
@@ -443,7 +444,7 @@ Partial Public Class SpecialControlBoxesPanel
 
 
                   If _assemblingPrices.Count <> 0 Then
-                     _dSpecialControlBoxPrice = _assemblingPrices.Where(Function(c) c.ServiceName = _scbi.OrderCode.ToString.Trim).First.ServicePrice
+                     _dSpecialControlBoxPrice = _assemblingPrices.Where(Function(c) c.ServiceName = _scbi.OrderCode.ToString.Trim).Select(Function(c) c.ServicePrice).FirstOrDefault
                   End If
 
                   _dAssemblingPrice += _scbi.Quantity * _dSpecialControlBoxPrice
@@ -560,7 +561,8 @@ Partial Public Class SpecialControlBoxesPanel
 
    Private Sub txeReserveModulesSpace_KeyDown(sender As Object, e As KeyEventArgs) Handles txeReserveModulesSpace.KeyDown
 
-      If Not e.KeyCode = Keys.Enter OrElse tcControlBoxes.TabPages.Count = 0 OrElse (Not IsNumeric(txeReserveModulesSpace.Text) Or txeReserveModulesSpace.Text = "") Then Exit Sub
+      Dim _iReserveModulesSpace As Integer
+      If Not e.KeyCode = Keys.Enter OrElse tcControlBoxes.TabPages.Count = 0 OrElse (Not Integer.TryParse(txeReserveModulesSpace.Text, _iReserveModulesSpace) Or txeReserveModulesSpace.Text = "") Then Exit Sub
 
       ' Enter does the same as leaving the field: it stores the reserve space, recalculates
       ' silently and updates the box size.
