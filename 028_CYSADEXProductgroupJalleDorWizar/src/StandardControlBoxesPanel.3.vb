@@ -337,7 +337,7 @@ Partial Public Class StandardControlBoxesPanel
   End Sub
 
 
-  Private Sub TextEdit_Click(sender As System.Object, e As System.EventArgs) Handles txeSCBCount.ParseEditValue, txeLooseComponentCount.ParseEditValue
+  Private Sub TextEdit_Click(sender As System.Object, e As System.EventArgs) Handles txeSCBCount.Click, txeLooseComponentCount.Click
     DirectCast(sender, TextEdit).SelectAll()
   End Sub
 
