@@ -421,13 +421,13 @@ Partial Public Class StandardControlBoxesPanel
     End Sub
 
     Private Sub DeleteAllInsertedRows()
-        Dim gridView = TryCast(gridBoxesAndComponents.MainView.GetViewInfo(), GridViewInfo)
+        Dim lastRowHandle As Integer = gridViewBoxesAndComponents.DataRowCount - 1
 
-        ' Only rows in the view's current layout info are visited. Each is focused before it
+        ' Every data row of the view is visited, last first. Each is focused before it
         ' is deleted and SetFentarioNetData is called.
-        For Each row As GridRowInfo In gridView.RowsInfo
-            gridViewBoxesAndComponents.FocusedRowHandle = row.RowHandle
-            Dim deleteMe As IFentarioNetData = CType(row.RowKey, IFentarioNetData)
+        For rowHandle As Integer = lastRowHandle To 0 Step -1
+            gridViewBoxesAndComponents.FocusedRowHandle = rowHandle
+            Dim deleteMe As IFentarioNetData = CType(gridViewBoxesAndComponents.GetRow(rowHandle), IFentarioNetData)
             _BindingData.DeleteFentarioNetData(deleteMe)
 
             SetFentarioNetData()
