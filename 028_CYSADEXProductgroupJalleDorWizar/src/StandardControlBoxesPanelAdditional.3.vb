@@ -201,7 +201,7 @@ Partial Friend Class StandardControlBoxesPanelAdditional
     ''' <remarks></remarks>
     Private Sub UpdateMedia_LueEditValueChanged(sender As Object, e As EventArgs)
         ' An empty selection does not change the media.
-        If CType(sender, LookUpEdit).EditValue.ToString <> "" Then
+        If CType(sender, LookUpEdit).EditValue IsNot Nothing AndAlso CType(sender, LookUpEdit).EditValue.ToString <> "" Then
             Dim _code As String = Nothing
             _code = CType(sender, LookUpEdit).EditValue.ToString
             ' When the display is installed in a control box, the photo key carries the
@@ -246,6 +246,10 @@ Partial Friend Class StandardControlBoxesPanelAdditional
     End Sub
 
     Private Sub btnSCBApply_Click(sender As Object, e As EventArgs) Handles btnSCBApply.Click
+        If gridViewBoxesAndComponents.GetFocusedDataSourceRowIndex() < 0 Then
+            XtraMessageBox.Show(Translate(String.Format("ELNOLORMsgTNCEASYCONTROLSelectRecordBefore")), "Easy Product Finder", MessageBoxButtons.OK)
+            Return
+        End If
         If XtraMessageBox.Show(Translate(String.Format("ELNOLORMsgTNCEASYCONTROLOverwriteSelectedItem")), "Easy Product Finder", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
             Return
         End If
@@ -270,9 +274,9 @@ Partial Friend Class StandardControlBoxesPanelAdditional
     Private Sub btnDACApply_Click(sender As Object, e As EventArgs) Handles btnDACApply.Click
         Dim _sOrdercode As String = String.Empty
 
-        ' GetRowIndex returns 0 both when no row is focused and when the first row is focused;
-        ' in both cases the user is asked to select a record and nothing is overwritten.
-        If GetRowIndex() = 0 Then
+        ' When no row is focused, the user is asked to select a record and nothing is
+        ' overwritten.
+        If gridViewBoxesAndComponents.GetFocusedDataSourceRowIndex() < 0 Then
             XtraMessageBox.Show(Translate(String.Format("ELNOLORMsgTNCEASYCONTROLSelectRecordBefore")), "Easy Product Finder", MessageBoxButtons.OK)
             Return
         End If
@@ -301,6 +305,10 @@ Partial Friend Class StandardControlBoxesPanelAdditional
     End Sub
 
     Private Sub btnLCApply_Click(sender As Object, e As EventArgs) Handles btnLCApply.Click
+        If gridViewBoxesAndComponents.GetFocusedDataSourceRowIndex() < 0 Then
+            XtraMessageBox.Show(Translate(String.Format("ELNOLORMsgTNCEASYCONTROLSelectRecordBefore")), "Easy Product Finder", MessageBoxButtons.OK)
+            Return
+        End If
         If XtraMessageBox.Show(Translate(String.Format("ELNOLORMsgTNCEASYCONTROLOverwriteSelectedItem")), "Easy Product Finder", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
             Return
         End If
@@ -473,7 +481,8 @@ Partial Friend Class StandardControlBoxesPanelAdditional
 
         Dim _iFocusedRow As Integer = GetRowIndex()
         data.InsertedManually = _IsInsertedManually
-        ' Overwrites the item at the focused index, which is 0 when no row is focused.
+        ' Overwrites the item at the focused index; the Apply buttons call this only while a row
+        ' is focused.
         _BindingData.UpdateELNOLOREasyControlBoxData(data, _iFocusedRow)
         gridBoxesAndComponents.RefreshDataSource()
     End Sub
@@ -570,18 +579,21 @@ Partial Friend Class StandardControlBoxesPanelAdditional
 
             If _cELNOLOREasyControlBox.Type = ELNOLOREasyControlBox.eType.box Then
                 txeControlboxName.Text = _cELNOLOREasyControlBox.Name
+                tcProductTypes.SelectedTabPage = tpStandardControlBoxes
                 lueSCBRelayModule.EditValue = _cELNOLOREasyControlBox.OrderCode
                 txeSCBCount.EditValue = _cELNOLOREasyControlBox.Quantity
                 tnctabpage = tpStandardControlBoxes
             End If
             If _cELNOLOREasyControlBox.Type = ELNOLOREasyControlBox.eType.loose Then
                 txeLooseComponetsName.Text = _cELNOLOREasyControlBox.Name
+                tcProductTypes.SelectedTabPage = tpLooseComponents
                 lueLooseComponentsDP.EditValue = _cELNOLOREasyControlBox.OrderCode
                 txeLooseComponentCount.EditValue = _cELNOLOREasyControlBox.Quantity
                 tnctabpage = tpLooseComponents
             End If
             If _cELNOLOREasyControlBox.Type = ELNOLOREasyControlBox.eType.display Then
                 txeDisplayName.Text = _cELNOLOREasyControlBox.Name
+                tcProductTypes.SelectedTabPage = tpDisplaysAndControllers
                 ' The "ELNOLOR-SVD-" prefix marks a display installed in a control box. It is
                 ' stripped for the lookup and restores the checkbox, reversing what
                 ' GetConfiguredDacData builds.
