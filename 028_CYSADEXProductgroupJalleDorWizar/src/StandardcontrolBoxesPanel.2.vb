@@ -17,7 +17,7 @@ Partial Public Class StandardControlBoxesPanel
     ''' </summary>
     Public Property CountASEMModulesFD As Integer
         Get
-            Return _BindingData.CountASEPModulesFD
+            Return _BindingData.CountASEMModulesFD
         End Get
         Set(value As Integer)
             ' The assigned value is not used. The refresh makes the grid read its data source
@@ -34,7 +34,7 @@ Partial Public Class StandardControlBoxesPanel
     ''' </summary>
     Public Property CountASEMModulesSD As Integer
         Get
-            Return _BindingData.CountASEPModulesFD
+            Return _BindingData.CountASEMModulesSD
         End Get
         Set(value As Integer)
             ' Refreshing costs the same whatever the value, and a repeated or zero value still
