@@ -1217,6 +1217,8 @@ CountSelectedRelayModules + LightSwitches
     Public Property LightSwitches() As Integer
         Set(ByVal value As Integer)
             _WizardData.LightSwitches = value
+            RaisePropertyChangedEvent("TotalModuleCount")
+            RaisePropertyChangedEvent("ShowELNOLORSystem")
 
         End Set
         Get
@@ -1984,7 +1986,7 @@ CountSelectedRelayModules + LightSwitches
         RefreshContolBoxName(_WizardData)
         _WizardData.IsDirty = True
         ' These notifications refresh the pages that depend on the component list after an insert.
-        RaisePropertyChangedEvent("NotHasControlPanel")
+        RaisePropertyChangedEvent("HasNoControlPanel")
         RaisePropertyChangedEvent("HasNoFentarioNetMainComponents")
         RaisePropertyChangedEvent("CountSelectedController")
     End Sub
@@ -2038,7 +2040,7 @@ CountSelectedRelayModules + LightSwitches
         ' Deleting does not re-run the naming pass, so the remaining entries keep their numbers.
         _WizardData.FentarioNetMainComponents.Remove(data)
         _WizardData.IsDirty = True
-        RaisePropertyChangedEvent("NotHasControlPanel")
+        RaisePropertyChangedEvent("HasNoControlPanel")
         RaisePropertyChangedEvent("HasNoFentarioNetMainComponents")
         RaisePropertyChangedEvent("CountSelectedController")
     End Sub
