@@ -147,6 +147,7 @@ Partial Public Class AirDiffuserWizardPanel
         airTemperaturesControl.UpdateSystemOfUnits(message.SystemOfUnits)
         comfortCriteriaControl.UpdateSystemOfUnits(message.SystemOfUnits)
         arrangementControl.UpdateSystemOfUnits(message.SystemOfUnits)
+        _units = New clsUnits(GetCurrentMetric())
         ' The headers include unit names, so the columns are rebuilt.
         UpdateGridViewColumns()
         UpdateArrangementControl()
@@ -497,7 +498,6 @@ Partial Public Class AirDiffuserWizardPanel
     Private Sub InitializeLayoutControl()
         Me.LoopControls(Of LayoutControl)(
          Sub(ctl)
-             MsgBox(ctl.Name)
              ctl.AllowCustomizationMenu = False
          End Sub)
     End Sub
