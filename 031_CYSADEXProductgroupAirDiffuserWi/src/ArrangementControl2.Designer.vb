@@ -92,8 +92,8 @@ Partial Class ArrangementControl2
         TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100F))
         TableLayoutPanel3.Controls.Add(spreadingRadioGroup, 1, 1)
         TableLayoutPanel3.Controls.Add(orientationRadioGroup, 0, 1)
-        TableLayoutPanel3.Controls.Add(lcOrientation, 1, 0)
-        TableLayoutPanel3.Controls.Add(lcSpreading, 0, 0)
+        TableLayoutPanel3.Controls.Add(lcOrientation, 0, 0)
+        TableLayoutPanel3.Controls.Add(lcSpreading, 1, 0)
         TableLayoutPanel3.Dock = System.Windows.Forms.DockStyle.Fill
         TableLayoutPanel3.Location = New System.Drawing.Point(2, 23)
         TableLayoutPanel3.Name = "TableLayoutPanel3"
