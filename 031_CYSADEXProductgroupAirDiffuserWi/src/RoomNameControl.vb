@@ -99,7 +99,9 @@ Public Class RoomNameControl
 
             LabelControl1.Text = .Translate("RoomDescription")
             LabelControl2.Text = .Translate("Description")
-            roomDescriptionTextEdit.Text = .Translate("Description")
+            If _Buisness Is Nothing Then
+                roomDescriptionTextEdit.Text = .Translate("Description")
+            End If
 
         End With
 
