@@ -18,6 +18,10 @@ Public Class TechnicalDrawingControl
     ''' Nothing means no arrangement is shown; resizing and the zoom button then do nothing.
     ''' </summary>
     Private _outletDrawingData As Core.ProductData.OutletArrangementDrawingData
+
+    Private _forceDetails As Boolean
+    Private _withoutNumbers As Boolean
+    Private _showRasterInfo As Boolean
 #End Region
 
     Private Sub Me_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -46,6 +50,9 @@ Public Class TechnicalDrawingControl
             If y = 0 OrElse x = 0 Then Exit Sub
 
             _outletDrawingData = New OutletArrangementDrawingData(airDiffuserRoomWizardData.ArrangementData)
+            _forceDetails = forceDetails
+            _withoutNumbers = withoutNumbers
+            _showRasterInfo = showRasterInfo
 
             pictureEdit.Image = GetDiffusersArrangementPicture(_outletDrawingData, y, x, Font, forceDetails, withoutNumbers, showRasterInfo)
         Else
@@ -66,10 +73,13 @@ Public Class TechnicalDrawingControl
         Dim arrangementData As New OutletArrangementData
         AirDiffusersRoomWizardData.CreateOutletArrangementData(arrangementData, wizardData)
         _outletDrawingData = New OutletArrangementDrawingData(arrangementData)
+        _forceDetails = forceDetails
+        _withoutNumbers = withoutNumbers
+        _showRasterInfo = showRasterInfo
         pictureEdit.Image = GetDiffusersArrangementPicture(_outletDrawingData, y, x, Font, forceDetails, withoutNumbers, showRasterInfo)
 
         ' Changing the width raises SizeChanged, so the resize handler draws the picture again
-        ' with all three options False.
+        ' with the same three options.
         pictureEdit.Width = pictureEdit.Width + 1
     End Sub
 
@@ -91,7 +101,7 @@ Public Class TechnicalDrawingControl
                 pictureEdit.Image.Dispose()
                 pictureEdit.Image = Nothing
             End If
-            pictureEdit.Image = GetDiffusersArrangementPicture(_outletDrawingData, pictureEdit.Width, pictureEdit.Height, Font, False, False, False)
+            pictureEdit.Image = GetDiffusersArrangementPicture(_outletDrawingData, pictureEdit.Width, pictureEdit.Height, Font, _forceDetails, _withoutNumbers, _showRasterInfo)
         End If
     End Sub
 
@@ -100,6 +110,8 @@ Public Class TechnicalDrawingControl
         If Not IsNothing(_outletDrawingData) Then
             _zoomCeiling = New TechnicalDrawingControlZoomCeiling(_outletDrawingData)
             _zoomCeiling.ShowDialog()
+            _zoomCeiling.Dispose()
+            _zoomCeiling = Nothing
         End If
     End Sub
 #End Region
