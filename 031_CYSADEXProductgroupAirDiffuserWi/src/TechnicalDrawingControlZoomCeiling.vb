@@ -75,7 +75,9 @@ Public Class TechnicalDrawingControlZoomCeiling
     Private Sub me_resize(ByVal sender As Object, ByVal e As EventArgs)
 
         ' Redrawn at picRoom's current pixel size, so every size change produces a new image.
+        Dim oldImage As System.Drawing.Image = picRoom.Image
         picRoom.Image = DrawingTools.GetDiffusersArrangementPicture(Me._outletData, picRoom.Width, picRoom.Height, Font, False, False, False)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
     End Sub
 
