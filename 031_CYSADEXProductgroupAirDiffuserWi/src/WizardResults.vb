@@ -151,15 +151,18 @@ Public Class WizardResults
                                                                                                         End Function).Cast(Of Tools.Interchange.OrderCode.IOrdercodeBase)().ToList()
 
         Dim pricingService As ServicesPrice.IPriceService = ServiceLocator.Current.GetInstance(Of ServicesPrice.IPriceService)()
-        ' The handlers are attached on every call and removed only once in Dispose.
+        ' Any handlers from an earlier call are detached first, so each is attached once; Dispose removes them.
+        RemoveHandler pricingService.PricesChanged, AddressOf PriceService_PricesChanged
+        RemoveHandler pricingService.StateChanged, AddressOf PriceService_StateChanged
         AddHandler pricingService.PricesChanged, AddressOf PriceService_PricesChanged
         AddHandler pricingService.StateChanged, AddressOf PriceService_StateChanged
 
         Try
-            ' If GetPrices throws, no event is raised and the table gets no prices.
+            ' If GetPrices throws, listeners receive Nothing instead of prices.
             _IsGettingPrices = pricingService.GetPrices(ocList, _PriceTaskId)
         Catch ex As Exception
             _IsGettingPrices = False
+            UpdateTableWithPrices(Nothing)
         End Try
 
     End Sub
