@@ -167,7 +167,8 @@ Public Class VFCSilencerCalculation
 												result(nominalSize).Add(currentOrderCodeTemplates("Length"))
 											End If
 										Catch ex As Exception
-											Stop
+											' This runs on its own thread, so the error is logged and the length left out.
+											NLog.LogManager.GetLogger(GetType(VFCSilencerCalculation).FullName).Error(ex)
 										End Try
 									Next
 								End If
