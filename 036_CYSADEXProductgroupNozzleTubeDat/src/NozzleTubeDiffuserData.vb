@@ -212,7 +212,7 @@ Get
 Dim service As ISettingsService = ServiceLocator.Current.GetInstance(Of ISettingsService)
 Dim value As Double = Me._VRoom.Value
 Dim units As New clsUnits(service.GetSettings(Of SettingsUnitsData)().SystemOfUnitsShortCut)
-Return units.DisplayValue(value, clsUnits.eUnit.Sound, 0)
+Return units.DisplayValue(value, clsUnits.eUnit.airflow, 0)
 End Get
 End Property
 
@@ -549,15 +549,15 @@ Call InitData()
 End Sub
 
 ''' <summary>
-''' _Ordercode1 and _Ordercode2 are rebuilt from the left code's series, so their serialized
-''' option selections are replaced by the series defaults. _Ordercode must be set by
+''' _Ordercode1 and _Ordercode2 are rebuilt from the left code's series only when
+''' deserialization left them unset. _Ordercode must be set by
 ''' deserialization before this runs.
 ''' </summary>
 <OnDeserialized()>
 Private Sub OnDeserialized(context As StreamingContext)
 'reinitialize the further ordercodes after deserialisation
-Me._Ordercode1 = OCService.GetInstance.GetOrdercode(Me._Ordercode.Serie, True)
-Me._Ordercode2 = OCService.GetInstance.GetOrdercode(Me._Ordercode.Serie, True)
+If Me._Ordercode1 Is Nothing Then Me._Ordercode1 = OCService.GetInstance.GetOrdercode(Me._Ordercode.Serie, True)
+If Me._Ordercode2 Is Nothing Then Me._Ordercode2 = OCService.GetInstance.GetOrdercode(Me._Ordercode.Serie, True)
 
 End Sub
 #End Region
@@ -628,7 +628,7 @@ Select Case side
 	Case CalculatorSide.Middle
 		.Wandstrahl = False
 		.TubePosition = 1
-		.Volumenstrom = GetVolumeflow(resultCalculator, Me.RowsInner.Value, Me.RowsInner.Value, CalculatorSide.Middle)
+		.Volumenstrom = GetVolumeflow(resultCalculator, Me.RowsInner.Value, Me.RowsOuter.Value, CalculatorSide.Middle)
 		.AnzahlReihenLinks = Me.RowsInner.Value
 		.AnzahlReihenRechts = Me.RowsInner.Value
 	' The right tube mirrors the left one, with its outer rows on the right. Its
@@ -697,10 +697,12 @@ Throw New NotImplementedException("This method is obsolete for this object. Use 
 End Function
 
 ''' <summary>
-''' Only the left-tube order code is replaced; the other two keep their series and options.
+''' All three tube order codes are replaced with new ones of the given series.
 ''' </summary>
 Public Overrides Sub CreateNewOrderCode(serie As String, previousOrdercode As String, VolumeFlow As Double)
 Me._Ordercode = OCService.GetInstance.GetOrdercode(serie, True)
+Me._Ordercode1 = OCService.GetInstance.GetOrdercode(serie, True)
+Me._Ordercode2 = OCService.GetInstance.GetOrdercode(serie, True)
 
 End Sub
 
@@ -873,8 +875,8 @@ ResidenceHeight.Value = AeroDynData.ResidenceHeight_DEF
             Dim highestVRoomLimitDiameter = VroomMaxAll.OrderByDescending(Function(data) data.Diameter).FirstOrDefault().Diameter / 1000
 
             Diameter = New CYSADEX.Core.MinMaxValue(0.16, 0.16, 0.5)
-            Diameter.MinValue = highestVRoomLimitDiameter
-            Diameter.MaxValue = lowestVRoomLimitDiameter
+            Diameter.MinValue = lowestVRoomLimitDiameter
+            Diameter.MaxValue = highestVRoomLimitDiameter
             ' The order code signature is in millimetres, e.g. "160" becomes 0.16 m.
             Diameter.Value = CStr(Me._Ordercode.GetPart("02").GetOption("01").CurrentSignature.GetValue(Of String)) / 1000
 
@@ -1190,14 +1192,15 @@ Call Me.AdaptMaxValues()
 End Sub
 
 Private Sub AdaptMaxValues()
-' A zero spacing is replaced before the divisions below, which divide by TubeDistance.
-If TubeDistance.Value = 0 Then
-TubeDistance.Value = 2
+' A zero spacing is replaced by 2 for the divisions below; the stored value is kept.
+Dim spacing As Double = TubeDistance.Value
+If spacing = 0 Then
+spacing = 2
 End If
 
 Select Case OrientationInRoom
 Case 0
-	NumberOfOutlets.MaxValue = Int((Me.RoomSide1.Value - DistanceX.Value - Diameter.Value / 2) / TubeDistance.Value) + 1
+	NumberOfOutlets.MaxValue = Int((Me.RoomSide1.Value - DistanceX.Value - Diameter.Value / 2) / spacing) + 1
 	_tubeLength.MaxValue = _roomSide2.Value
 	If NumberOfOutlets.Value > 1 Then
                     TubeDistance.MaxValue = (RoomSide1.Value - DistanceX.Value - Diameter.Value / 2) / (NumberOfOutlets.Value - 1)
@@ -1220,7 +1223,7 @@ Case 0
                     DistanceX.MaxValue = 5
                 End If
 Case 1
-	NumberOfOutlets.MaxValue = Int((Me.RoomSide2.Value - 2 * DistanceX.Value) / TubeDistance.Value) + 1
+	NumberOfOutlets.MaxValue = Int((Me.RoomSide2.Value - DistanceX.Value - Diameter.Value / 2) / spacing) + 1
 	_tubeLength.MaxValue = _roomSide1.Value
 	If NumberOfOutlets.Value > 1 Then
                     TubeDistance.MaxValue = (RoomSide2.Value - DistanceX.Value - Diameter.Value / 2) / (NumberOfOutlets.Value - 1)
