@@ -131,8 +131,8 @@ Friend Class NozzleTubeDiffuserDetailReport
         dt.Rows.Add(" L{W}[dB]", System.Math.Max(_Calculator.SchallleistungspegelOktaven.Hz0063, 0.0).ToString("n0"), System.Math.Max(_Calculator.SchallleistungspegelOktaven.Hz0125, 0.0).ToString("n0"), System.Math.Max(_Calculator.SchallleistungspegelOktaven.Hz0250, 0.0).ToString("n0"), System.Math.Max(_Calculator.SchallleistungspegelOktaven.Hz0500, 0.0).ToString("n0"), System.Math.Max(_Calculator.SchallleistungspegelOktaven.Hz1000, 0.0).ToString("n0"), System.Math.Max(_Calculator.SchallleistungspegelOktaven.Hz2000, 0.0).ToString("n0"), System.Math.Max(_Calculator.SchallleistungspegelOktaven.Hz4000, 0.0).ToString("n0"), System.Math.Max(_Calculator.SchallleistungspegelOktaven.Hz8000, 0.0).ToString("n0"))
 
         ' This relies on the band row added above sitting at index 1, so the base table must
-        ' already hold exactly one row. Columns from index 2 on are rewritten.
-        For lauf = 2 To dt.Rows(1).ItemArray.Length - 1
+        ' already hold exactly one row. Columns from index 1 on are rewritten.
+        For lauf = 1 To dt.Rows(1).ItemArray.Length - 1
             If Not IsDBNull(dt.Rows(1)(lauf)) Then
                 ' Levels of 15 or below, and "n. def.", print as "<15". For example 12 and 15 both
                 ' become "<15", while 16 stays "16".
