@@ -13,19 +13,19 @@ Public Class ELNOLORService
 
     Implements ITNCService
 
-    Public Property AdditionalDescription As String Implements ITNCService.AdditionalDescription
-    Public Property Description As String Implements ITNCService.Description
+    <DataMember> Public Property AdditionalDescription As String Implements ITNCService.AdditionalDescription
+    <DataMember> Public Property Description As String Implements ITNCService.Description
     ''' <summary>
     ''' Factor is a Double, while Offset and Quantity are whole numbers.
     ''' </summary>
-    Public Property Factor As Double Implements ITNCService.Factor
+    <DataMember> Public Property Factor As Double Implements ITNCService.Factor
 
-    Public Property Name As String Implements ITNCService.Name
-    Public Property Offset As Integer Implements ITNCService.Offset
-    Public Property Price As Double Implements ITNCService.Price
-    Public Property Quantity As Integer Implements ITNCService.Quantity
-    Public Property Signature As String Implements ITNCService.Signature
+    <DataMember> Public Property Name As String Implements ITNCService.Name
+    <DataMember> Public Property Offset As Integer Implements ITNCService.Offset
+    <DataMember> Public Property Price As Double Implements ITNCService.Price
+    <DataMember> Public Property Quantity As Integer Implements ITNCService.Quantity
+    <DataMember> Public Property Signature As String Implements ITNCService.Signature
 
-    Public Property Type As String Implements ITNCService.Type
+    <DataMember> Public Property Type As String Implements ITNCService.Type
 End Class
 #Enable Warning BC60000 ' Type is not CLS-compliant.
