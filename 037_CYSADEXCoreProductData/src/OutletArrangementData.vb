@@ -294,17 +294,17 @@ Public Class OutletArrangementData
             Me.MinDistanceToWallInWidth = minDistToWallInWidth
         End Sub
 
+        <System.Runtime.Serialization.OnDeserializingAttribute>
         Private Sub OnDeserializing(ByVal context As StreamingContext)
             InitData()
         End Sub
 
         ''' <summary>
         ''' Called by formatters that honour IDeserializationCallback once the graph is
-        ''' restored. InitData then sets all six limits back to these defaults, so limits stored
-        ''' with the object are not kept on that path.
+        ''' restored. The defaults are set in OnDeserializing before the stored values are read,
+        ''' so limits stored with the object are kept.
         ''' </summary>
         Public Sub OnDeserialization(ByVal sender As Object) Implements IDeserializationCallback.OnDeserialization
-            OnDeserializing(Nothing)
         End Sub
 
         Private Sub InitData()
@@ -415,6 +415,7 @@ Public Class OutletArrangementData
                    ByVal X1 As MinMaxValue, ByVal Y1 As MinMaxValue,
                    ByVal restrictions As OutletRestictions)
 
+        Me._syncLock = New Object()
         Me._restrictions = restrictions
 
         Me._outlet = New Outlet
@@ -504,13 +505,13 @@ Public Class OutletArrangementData
     End Sub
 
     ''' <summary>
-    ''' Runs once the object graph is restored. InitData keeps restrictions, outlet and raster
-    ''' when present. However, InitConstructorData is then called with no raster, so it replaces
-    ''' _Raster with a new RasterDataObject and sets the room to 10 by 6. It also switches on
-    ''' automatic and symmetrical arrangement and recomputes every layout value.
+    ''' Runs once the object graph is restored. Only the lock object, which is not a data
+    ''' member, is created; the stored raster, room, modes and layout values are kept.
     ''' </summary>
     Private Overloads Sub OnDeserialization(sender As Object) Implements IDeserializationCallback.OnDeserialization
-        InitData()
+        If _syncLock Is Nothing Then
+            _syncLock = New Object()
+        End If
     End Sub
 
 #End Region
@@ -821,12 +822,12 @@ Public Class OutletArrangementData
 
             Dim MinDistToNextOutlet As Double = Me._restrictions.MinDistanceToNextOutlet(Direction.X, Me._Orientation)
 
-            ' On any grid in X the minimum spacing is the larger of the restriction and the
-            ' cutout, rounded up to whole plates. Plates 0.625, limit 0.6 and cutout 0.625
-            ' give 0.625.
-            If InvolveRasterInX Or InvolveChannelAndRasterInX Then
+            ' On a grid in X the minimum spacing is the larger of the restriction and the
+            ' cutout, rounded up to whole plates (plus one outlet size on a channel
+            ' arrangement). Plates 0.625, limit 0.6 and cutout 0.625 give 0.625.
+            If InvolveRasterInX Then
                 Return Me.JustifyByRaster(Math.Max(MinDistToNextOutlet, Me.OutletCutoutSizeInX), RasterJustification.inPlatesX, JustificationMode.GreaterOrEqual)
-            ElseIf InvolveRasterInX Or InvolveChannelAndRasterInX Then
+            ElseIf InvolveChannelAndRasterInX Then
                 Return Me.JustifyByRaster(Math.Max(MinDistToNextOutlet, Me.OutletCutoutSizeInX), RasterJustification.inBetweenX, JustificationMode.GreaterOrEqual)
             Else
                 ' Without a grid the spacing is at least one outlet size, so neighbouring
