@@ -155,8 +155,8 @@ Public Class OutletArrangementDrawingData
         _SlotType = Zalnero.eSlotType.eContinuousSlot
         _Orientation = pOrientation
         If _Orientation = Zalnero.eOrientation.eLongitudinal Then
-            _A = If(Double.IsNaN(pA), 0.0, pB)
-            _B = If(Double.IsNaN(pB), 0.0, pA)
+            _A = If(Double.IsNaN(pB), 0.0, pB)
+            _B = If(Double.IsNaN(pA), 0.0, pA)
         Else
             _A = If(Double.IsNaN(pA), 0.0, pA)
             _B = If(Double.IsNaN(pB), 0.0, pB)
