@@ -280,12 +280,16 @@ Public Class Price
     _ParentOrdercode = IsNotSuccess.ParentOrdercode
     _ParentSeries = IsNotSuccess.ParentSeries
 
+    Dim baseHoldsComplete As Boolean = False
     If Attachments.Count > 0 Then
       _PriceBaseProduct = (From pwa In Attachments Select pwa.Key._PriceBaseProduct * pwa.Value).Sum
       ' One NaN base price makes the whole sum NaN, so every attachment is then summed by
       ' complete price instead. Example: bases 100 and NaN give NaN, so complete prices 120 x 2
       ' and 50 x 1 give 290.
-      If Double.IsNaN(_PriceBaseProduct) Then _PriceBaseProduct = (From pwa In Attachments Select pwa.Key._PriceComplete * pwa.Value).Sum
+      If Double.IsNaN(_PriceBaseProduct) Then
+        _PriceBaseProduct = (From pwa In Attachments Select pwa.Key._PriceComplete * pwa.Value).Sum
+        baseHoldsComplete = True
+      End If
     End If
     If Accessories.Count > 0 Then
       _PriceAccessoriesOnly = (From pwa In Accessories Select pwa.Key._PriceComplete * pwa.Value).Sum
@@ -300,6 +304,11 @@ Public Class Price
       _PriceAttachementsOnly = (From pwa In Attachments Select pwa.Key._PriceAttachementsOnly * pwa.Value).Sum
       _PriceAttachements1Only = (From pwa In Attachments Select pwa.Key._PriceAttachements1Only * pwa.Value).Sum
       _PriceAttachements2Only = (From pwa In Attachments Select pwa.Key._PriceAttachements2Only * pwa.Value).Sum
+      ' A base built from complete prices already contains every component, so the components
+      ' are cleared to keep them from being added again.
+      If baseHoldsComplete Then
+        _PriceAccessoriesOnly = Double.NaN : _PriceAttachementsOnly = Double.NaN : _PriceAttachements1Only = Double.NaN : _PriceAttachements2Only = Double.NaN
+      End If
       ' Only the base is stored here because GetPriceValue adds the summed component prices when
       ' the complete price is read.
       _PriceComplete = _PriceBaseProduct
