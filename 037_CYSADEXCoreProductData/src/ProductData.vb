@@ -575,7 +575,7 @@ Partial Public MustInherit Class ProductData
 
     Public Overridable Function GetProductValues() As Generic.Dictionary(Of String, Generic.KeyValuePair(Of Tools.InterChange.clsUnits.eUnit, Double)) Implements Model.Positions.IData.GetProductValues
         Dim d As New Dictionary(Of String, KeyValuePair(Of InterChange.clsUnits.eUnit, Double))
-        AddValues(d, "V", InterChange.clsUnits.eUnit.cmm_M3phAir, Volumeflow.Value)
+        AddValues(d, "V", InterChange.clsUnits.eUnit.cmm_M3phAir, If(Volumeflow Is Nothing, Double.NaN, Volumeflow.Value))
         Return d
     End Function
 
