@@ -72,15 +72,17 @@ Public Class ProductDataDetailReportPicture
 		Dim modPath As String = BitmapPath.FullName
 		Try
 			loadTarget = SkiaSharp.SKBitmap.Decode(modPath)
+			If loadTarget Is Nothing Then Throw New FileLoadException(modPath)
 			success = True
 		Catch ex As Exception
 			Dim publicValuePath As DirectoryInfo = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IEnvironmentService).ApplicationStartupPath
 			Dim startFolder As Integer = modPath.ToLowerInvariant.LastIndexOf("\data\")
-			modPath = publicValuePath.FullName &
-								  modPath.Substring(startFolder, modPath.Length - startFolder)
 
 			Try
+				modPath = publicValuePath.FullName &
+								  modPath.Substring(startFolder, modPath.Length - startFolder)
 				loadTarget = SkiaSharp.SKBitmap.Decode(modPath)
+				If loadTarget Is Nothing Then Throw New FileLoadException(modPath)
 				success = True
 			Catch innerEx As Exception
 				Dim message As String = String.Format("ProductDataDetailReportPicture failed loading {0}.", If(BitmapPath Is Nothing, "because Path is nothing", modPath))
@@ -98,8 +100,9 @@ Public Class ProductDataDetailReportPicture
 	''' The bitmap is disposed only on an explicit Dispose, not from a finalizer.
 	''' </summary>
 	Protected Overrides Sub Dispose(disposing As Boolean)
+		Dim wasDisposed As Boolean = Me.disposedValue
 		MyBase.Dispose(disposing)
-		If Not Me.disposedValue Then
+		If Not wasDisposed Then
 			If disposing Then
 				If _Bitmap IsNot Nothing Then
 					_Bitmap.Dispose()
