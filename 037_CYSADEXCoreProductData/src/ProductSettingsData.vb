@@ -67,7 +67,7 @@ Public Class ProductSettingsData
       ' the object the field currently holds.
       If ds IsNot Nothing Then
         If ds.GetType.Name = GetType(ProductSettingsData).Name Then
-          FromProductSettingsData(Of Object)(c, ds)
+          If c IsNot Nothing Then FromProductSettingsData(Of Object)(c, ds)
         Else
           c = mySettingsContainer(settingsFields(i).Name)
         End If
