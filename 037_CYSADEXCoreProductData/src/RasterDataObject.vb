@@ -78,8 +78,8 @@ Public Class RasterDataObject
 	End Sub
 
 	''' <summary>
-	''' Also runs on deserialization. MinMaxValue objects are created only when they are missing,
-	''' but the flags and channel values are always reset to these defaults.
+	''' Also runs before deserialization, so members missing from the stored data get these
+	''' defaults; MinMaxValue objects are created only when they are missing.
 	''' </summary>
 	Private Sub InitData()
 		If _Height Is Nothing Then _Height = New MinMaxValue
@@ -105,12 +105,12 @@ Public Class RasterDataObject
 		_ChannelSpacingInY = _SizeY.Value
 	End Sub
 
+	<OnDeserializing()>
 	Private Sub OnDeserializing(context As StreamingContext)
 		InitData()
 	End Sub
 
 	Public Sub OnDeserialization(sender As Object) Implements IDeserializationCallback.OnDeserialization
-		OnDeserializing(Nothing)
 	End Sub
 
 	''' <summary>
@@ -320,8 +320,8 @@ Public Class RasterDataObject
 			Return _IsArrangementRaster
 		End Get
 		Set(value As Boolean)
-			' Turning the grid on disables manual offset and replaces type None with Square. _Type
-			' is set directly, so the 0.6 Square size from the Type setter is not applied. The
+			' Turning the grid on disables manual offset and replaces type None with Square. The
+			' Type setter is used, so the 0.6 Square size is applied. The
 			' recalculation below runs even when the value has not changed.
 			If _IsArrangementRaster = value Then
 				'No change, so do nothing
@@ -330,7 +330,7 @@ Public Class RasterDataObject
 				If _IsArrangementRaster Then
 					AllowManualOffset = False
 					If _Type = eRaster.None Then
-						_Type = eRaster.Square
+						Type = eRaster.Square
 					End If
 				Else
 					AllowManualOffset = True
