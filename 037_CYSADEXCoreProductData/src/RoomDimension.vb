@@ -36,11 +36,11 @@ Public Class RoomDimension
 	End Sub
 
 	''' <summary>
-	''' Because this runs InitData again, deserialized limits and values are overwritten by the
-	''' defaults above.
+	''' InitData runs again only when a dimension is missing, so deserialized limits and values
+	''' are otherwise kept.
 	''' </summary>
 	Private Sub OnDeserializing(context As StreamingContext)
-		InitData()
+		If _Height Is Nothing OrElse _Length Is Nothing OrElse _Width Is Nothing Then InitData()
 	End Sub
 
 	Public Sub OnDeserialization(sender As Object) Implements System.Runtime.Serialization.IDeserializationCallback.OnDeserialization
