@@ -104,10 +104,12 @@ Public Module AbstractItemExtensions
 			End Select
 		Else
 			Dim proItem = CType(refItem, ProjectItem)
-			' Self is excluded because it may already be in Items. At least one other item is
-			' required, otherwise the next line dereferences Nothing.
+			' Self is excluded because it may already be in Items. When there is no other item,
+			' self has no previous sibling.
 			self.PreviousSibling = proItem.Items.LastOrDefault(Function(i) Not ReferenceEquals(i, self))
-			self.PreviousSibling.NextSibling = self
+			If self.PreviousSibling IsNot Nothing Then
+				self.PreviousSibling.NextSibling = self
+			End If
 			self.NextSibling = Nothing
 		End If
 
