@@ -34,8 +34,10 @@ Friend NotInheritable Class DatabaseTranslationProvider
             ' the one last loaded. An empty dictionary also triggers a load, so a language with no
             ' rows queries the repository on every access.
             If currentDic.Count = 0 OrElse Not currentCulture = Threading.Thread.CurrentThread.CurrentUICulture.TwoLetterISOLanguageName.ToLower Then
-                currentCulture = Threading.Thread.CurrentThread.CurrentUICulture.TwoLetterISOLanguageName.ToLower
-                LoadDictionary(Translator.GetDictionary(currentCulture), currentDic)
+                Dim requestedCulture As String = Threading.Thread.CurrentThread.CurrentUICulture.TwoLetterISOLanguageName.ToLower
+                currentCulture = String.Empty
+                LoadDictionary(Translator.GetDictionary(requestedCulture), currentDic)
+                currentCulture = requestedCulture
             End If
             Return currentDic
         End Get
