@@ -59,15 +59,18 @@ Namespace SpecificationText
         Public Function GetPreliminaryText(ByVal config As String, ByVal prelimTextID As String) As String Implements ISpecificationTextService.GetPreliminaryText
             Dim xmlDoc As XmlDocument
 
-            If config Is "" Then
+            If String.IsNullOrEmpty(config) Then
                 Return ""
             End If
 
-            ' config is an XPath expression that must select an existing node of the document
-            ' loaded for prelimTextID.
+            ' config is an XPath expression evaluated against the document loaded for
+            ' prelimTextID; when it selects no node the result is empty.
             xmlDoc = LoadXmlFile(prelimTextID)
             If xmlDoc IsNot Nothing Then
-                Return xmlDoc.SelectSingleNode(config).InnerXml
+                Dim node As XmlNode = xmlDoc.SelectSingleNode(config)
+                If node IsNot Nothing Then
+                    Return node.InnerXml
+                End If
             End If
 
             Return ""
