@@ -60,11 +60,12 @@ Namespace SpecificationText
             ' over the repository. On this path there is no custom-text check and no tag
             ' stripping, and the html flag reaches the rule unchanged.
             If File.Exists(fileName) Then
-                Dim myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
-                Dim mySerializer As New XmlSerializer(GetType(TextRule))
-                Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
+                Using myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+                    Dim mySerializer As New XmlSerializer(GetType(TextRule))
+                    Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
 
-                Return myTextRule.GetText(productData, html, TranslationService)
+                    Return myTextRule.GetText(productData, html, TranslationService)
+                End Using
             Else
                 Dim objTextReader = LoadTextRuleObject(productData.Code.Serie)
 
@@ -106,10 +107,10 @@ Namespace SpecificationText
                 Return ""
             End If
 
-            ' prelimTextID is used as the series key. config is an XPath expression that must
-            ' select an existing node of that document.
+            ' prelimTextID is used as the series key. config is an XPath expression evaluated
+            ' against that document; when it selects no node the result is empty.
             xmlDoc = LoadXmlFile(prelimTextID)
-            If xmlDoc IsNot Nothing Then
+            If xmlDoc IsNot Nothing AndAlso xmlDoc.SelectSingleNode(config) IsNot Nothing Then
                 Return xmlDoc.SelectSingleNode(config).InnerXml
             End If
 
@@ -144,11 +145,12 @@ Namespace SpecificationText
             Dim fileName As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pathName)
 
             If File.Exists(fileName) Then
-                Dim myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
-                Dim mySerializer As New XmlSerializer(GetType(TextRule))
-                Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
+                Using myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+                    Dim mySerializer As New XmlSerializer(GetType(TextRule))
+                    Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
 
-                Return myTextRule.GetInfoText(False, TranslationService)
+                    Return myTextRule.GetInfoText(False, TranslationService)
+                End Using
             Else
 
                 Dim objTextReader = LoadTextRuleObject(serie)
@@ -172,11 +174,12 @@ Namespace SpecificationText
             Dim fileName As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pathName)
 
             If File.Exists(fileName) Then
-                Dim myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
-                Dim mySerializer As New XmlSerializer(GetType(TextRule))
-                Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
+                Using myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+                    Dim mySerializer As New XmlSerializer(GetType(TextRule))
+                    Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
 
-                Return myTextRule.GetInfoText(False, TranslationService)
+                    Return myTextRule.GetInfoText(False, TranslationService)
+                End Using
             Else
                 Dim objTextReader = LoadTextRuleObject(serie)
 
@@ -292,10 +295,11 @@ Namespace SpecificationText
             Dim fileName As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pathName)
 
             If File.Exists(fileName) Then
-                Dim myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
-                Dim mySerializer As New XmlSerializer(GetType(TextRule))
-                Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
-                Return myTextRule.GetDescriptionText(positionData, False, TranslationService)
+                Using myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+                    Dim mySerializer As New XmlSerializer(GetType(TextRule))
+                    Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
+                    Return myTextRule.GetDescriptionText(positionData, False, TranslationService)
+                End Using
             Else
                 Dim objTextReader = LoadTextRuleObject(positionData.Code.Serie)
 
@@ -318,10 +322,11 @@ Namespace SpecificationText
             Dim fileName As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pathName)
 
             If File.Exists(fileName) Then
-                Dim myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
-                Dim mySerializer As New XmlSerializer(GetType(TextRule))
-                Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
-                Return myTextRule.GetTabInfoText(positionData, False, TranslationService)
+                Using myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+                    Dim mySerializer As New XmlSerializer(GetType(TextRule))
+                    Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
+                    Return myTextRule.GetTabInfoText(positionData, False, TranslationService)
+                End Using
             Else
                 Dim objTextReader = LoadTextRuleObject(positionData.Code.Serie)
 
@@ -344,10 +349,11 @@ Namespace SpecificationText
             Dim fileName As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pathName)
 
             If File.Exists(fileName) Then
-                Dim myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
-                Dim mySerializer As New XmlSerializer(GetType(TextRule))
-                Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
-                Return myTextRule.GetMaterialText(positionData, False, TranslationService)
+                Using myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+                    Dim mySerializer As New XmlSerializer(GetType(TextRule))
+                    Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
+                    Return myTextRule.GetMaterialText(positionData, False, TranslationService)
+                End Using
             Else
                 Dim objTextReader = LoadTextRuleObject(positionData.Code.Serie)
 
@@ -370,10 +376,11 @@ Namespace SpecificationText
             Dim fileName As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pathName)
 
             If File.Exists(fileName) Then
-                Dim myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
-                Dim mySerializer As New XmlSerializer(GetType(TextRule))
-                Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
-                Return myTextRule.GetVariantsText(positionData, False, TranslationService)
+                Using myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+                    Dim mySerializer As New XmlSerializer(GetType(TextRule))
+                    Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
+                    Return myTextRule.GetVariantsText(positionData, False, TranslationService)
+                End Using
             Else
                 Dim objTextReader = LoadTextRuleObject(positionData.Code.Serie)
 
@@ -396,10 +403,11 @@ Namespace SpecificationText
             Dim fileName As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pathName)
 
             If File.Exists(fileName) Then
-                Dim myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
-                Dim mySerializer As New XmlSerializer(GetType(TextRule))
-                Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
-                Return myTextRule.GetMaterialText(positionData, False, TranslationService)
+                Using myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+                    Dim mySerializer As New XmlSerializer(GetType(TextRule))
+                    Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
+                    Return myTextRule.GetMaterialText(positionData, False, TranslationService)
+                End Using
             Else
                 Dim objTextReader = LoadTextRuleObject(positionData.Code.Serie)
 
