@@ -70,7 +70,7 @@ Public Class SpecificationTextToGAEBConverter
                             End If
                         Case 3
                             If addspaces > 0 Then
-                                entries(iEntry) = newrow(0) & CType(" ", Char).Repeat(maxLength1 - newrow(0).Length) & newrow(1) & CType(" ", Char).Repeat(addspaces) & newrow(2)
+                                entries(iEntry) = newrow(0) & CType(" ", Char).Repeat(System.Math.Max(1, maxLength1 - newrow(0).Length)) & newrow(1) & CType(" ", Char).Repeat(addspaces) & newrow(2)
                             End If
                         Case 8
                             'enhanced index row
@@ -83,7 +83,7 @@ Public Class SpecificationTextToGAEBConverter
 
                             entries(iEntry) = builder.ToString()
                         Case Else
-                            Log.Debug("Specificationtext ""{0}"" contains 1 Tab with {1} cols.", entries, newrow.Count)
+                            Log.Debug("Specificationtext ""{0}"" contains 1 Tab with {1} cols.", entries(iEntry), newrow.Count)
                     End Select
 
                     ' Rows not rebuilt above, because of another field count or no room left, keep
