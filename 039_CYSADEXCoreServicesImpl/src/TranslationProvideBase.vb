@@ -61,7 +61,7 @@ Public MustInherit Class TranslationProvideBase
             w = IO.File.AppendText(_MissingTranslationsFile)
             w.AutoFlush = True
             ' Each call writes one line: a timestamp, the ║ separator, then the text.
-            w.WriteLine(String.Format("{0:yyyyMMdd HH.ss}║{1}",
+            w.WriteLine(String.Format("{0:yyyyMMdd HH.mm.ss}║{1}",
                                       Now,
                                       text))
         Catch ex As Exception
