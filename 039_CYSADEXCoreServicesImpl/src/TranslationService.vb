@@ -64,7 +64,7 @@ Public Class TranslationService
             result = False
         ElseIf System.Text.RegularExpressions.Regex.IsMatch(num, "^\d+\s?x\s?\d+$") Then
             result = False
-        ElseIf num.StartsWith("%") AndAlso text.EndsWith("%") Then
+        ElseIf num.StartsWith("%") AndAlso num.EndsWith("%") Then
             result = False
         End If
 
