@@ -373,7 +373,7 @@ Public MustInherit Class ProductDataDetailReportBase
         LL.Core.LlPrintEnableObject(":DataTableXCube4", table Is m_dtDataTableXCube4)
         LL.Core.LlPrintEnableObject(":DataTableXCube5", table Is m_dtDataTableXCube5)
 
-        If IsNotTitleSite Then
+        If IsNotTitleSite AndAlso table IsNot Nothing Then
             Dim i = 1
             For k = 0 To table.Rows.Count - 1
                 ' A table with exactly one row prints nothing here. That row was already sent
@@ -980,7 +980,7 @@ Public MustInherit Class ProductDataDetailReportBase
         ' Run this only after LLDefineDataForPrint, since the tables cleared here are created
         ' there.
         m_dtResultTable.Clear()
-        m_dtOCOptionsTable.Clear()
+        m_dtOCOptionsTable?.Clear()
         m_dtDataTable.Clear()
         m_dtAerodynamicsTable.Clear()
 
