@@ -7,8 +7,8 @@ Public Module ProductDataLLExtension
             Return TryCast(prdData.GetLLPrintObject_inner(), ProductDataDetailReportBase)
         End If
         'backwards compatibility
-        CallByName(data, "GetLLPrintObject", CallType.Get)
-        ' Every type other than ProductData ends here unless the late-bound call throws first.
+        Return TryCast(CallByName(data, "GetLLPrintObject", CallType.Get), ProductDataDetailReportBase)
+        ' Not reached: the late-bound call above either returns or throws.
         Throw New NotImplementedException($"Data type {data.GetType().Name} is not supported")
     End Function
 
