@@ -536,7 +536,11 @@ Namespace Compatibility
             Try
                 ' Reading Me.Handle creates the window handle if it does not exist yet. Any
                 ' failure here leaves the button at its previous width.
-                If Graphics.FromHwnd(Me.Handle).DpiY < 120 Then
+                Dim dpiY As Single
+                Using g As Graphics = Graphics.FromHwnd(Me.Handle)
+                    dpiY = g.DpiY
+                End Using
+                If dpiY < 120 Then
                     ' AutoSize is turned off so the width set here is not recalculated. The width
                     ' is the measured text plus cOrdercodeWidth pixels.
                     oButton.AutoSize = False
@@ -609,7 +613,7 @@ Namespace Compatibility
                 Case Tools.Interchange.clsUnits.eUnit.Meter
                     ' The comparison uses the already converted value. The text shows the 0.1
                     ' limit converted with the same factor.
-                    If value < 0.1 Then
+                    If value < 0.1 * UnitsInstance.Factor(unit) Then
                         cevent.Value = "< " & (0.1 * UnitsInstance.Factor(unit)).ToString(format)
                     Else
                         cevent.Value = value.ToString(format)
@@ -625,7 +629,7 @@ Namespace Compatibility
 
                     ' Cases are tested in order: 0 to 3 shows blank, and any other value below 10,
                     ' including negatives, shows "<10".
-                    Select Case value
+                    Select Case If(Double.IsNaN(value), 0.0, value)
                         Case 0 To 3
                             cevent.Value = ""
                         Case Double.NaN
@@ -705,10 +709,11 @@ Namespace Compatibility
 
                 _PriceTaskCancellationTokenSource = New CancellationTokenSource
                 _PriceTaskCancellationToken = _PriceTaskCancellationTokenSource.Token
+                Dim token As CancellationToken = _PriceTaskCancellationToken
 
                 ' With the token passed to StartNew, a task cancelled before it is scheduled never
                 ' runs.
-                _PriceTask = Task.Factory.StartNew(AddressOf GetPricesFromPriceService, _PriceTaskCancellationToken)
+                _PriceTask = Task.Factory.StartNew(Sub() GetPricesFromPriceService(token), token)
             Catch ex As Exception
                 Log.Error(ex)
             End Try
@@ -718,7 +723,7 @@ Namespace Compatibility
         ''' Tries to receive prices from the PriceService for the given items from the current data object.
         ''' Has to be executed in a separate background task.
         ''' </summary>
-        Private Sub GetPricesFromPriceService()
+        Private Sub GetPricesFromPriceService(token As CancellationToken)
 
             Try
                 ' Collect all distinct ordercodes from all subproducts and own product.
@@ -747,7 +752,7 @@ Namespace Compatibility
                     For Each ordercode As Tools.Interchange.OrderCode.IOrdercodeBase In subOrdercodes
                         ' Cancellation is checked between subproducts and again before the
                         ' request, so a cancelled task sends nothing.
-                        If Not _PriceTaskCancellationToken.IsCancellationRequested Then
+                        If Not token.IsCancellationRequested Then
                             CheckedOrderCodeAdd(ordercode, ordercodesToRequest)
                         Else
                             Return
@@ -756,9 +761,10 @@ Namespace Compatibility
                 End If
 
                 If ordercodesToRequest.Count > 0 AndAlso
-                   Not _PriceTaskCancellationToken.IsCancellationRequested Then
+                   Not token.IsCancellationRequested Then
 
-                    ' Results arrive through PricesChanged, tagged with the task id passed here.
+                    ' The service writes its new task id into _PriceTaskId (ByRef); results arrive
+                    ' through PricesChanged, tagged with that id.
                     ServiceLocator.Current.GetInstance(Of IPriceService).GetPrices(ordercodesToRequest.Values.ToList, _PriceTaskId)
                 End If
             Catch ex As Exception
