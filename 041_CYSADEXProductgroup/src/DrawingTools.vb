@@ -62,6 +62,8 @@ Public Module DrawingTools
             End If
         End If
 
+        graphic.Dispose()
+
         Return bmp
 
     End Function
@@ -241,6 +243,7 @@ Public Module DrawingTools
 
                     g.FillRectangle(rangeOutletBrush, rangeOutlet)
                     g.DrawRectangle(rangeOutletPen, rangeOutlet)
+                    rangeOutletPen.Dispose()
 
                 End If
 
@@ -306,6 +309,7 @@ Public Module DrawingTools
                 rangePen.DashPattern = New Single() {20, 2, 5, 2, 5, 2}
 
                 g.DrawRectangle(rangePen, rcMaxOutlet)
+                rangePen.Dispose()
 
                 rcOutlet = New Rectangle(CInt(fPosX - fOutletSizeNewX / 2), CInt(fPosY - fOutletSizeNewY / 2), CInt(fOutletSizeNewX), CInt(fOutletSizeNewY))
 
