@@ -26,7 +26,7 @@ Namespace ErpConnect
             ' The project field uses Far alignment with '0' fill in 6 characters; the text line
             ' builds the same field, so both record types share this prefix.
             Dim f1 As String = projectName.Fit(CONST_ProjectNameLength, StringAlignment.Far, "0"c)
-            Dim f2 As String = projectName.Fit(CONST_PositionNameLength, StringAlignment.Far)
+            Dim f2 As String = positionName.Fit(CONST_PositionNameLength, StringAlignment.Far)
             Dim f3 As String
             Dim f4 As String = koName.Fit(CONST_KoNameLength)
             ' InvariantCulture keeps '.' as the decimal point whatever the UI culture is. For
