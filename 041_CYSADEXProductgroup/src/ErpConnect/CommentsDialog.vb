@@ -29,7 +29,7 @@ Friend Class CommentsDialog
             Return _ExportFilePath
         End Get
         Private Set(value As String)
-            If Directory.Exists(Path.GetDirectoryName(_ExportFilePath)) Then
+            If Directory.Exists(Path.GetDirectoryName(value)) Then
                 _ExportFilePath = value
                 Me.ErpExportHeaderControl1.ExportFile = ExportFilePath
             End If
