@@ -61,8 +61,8 @@ Public Class ErpExportHeaderControl
                 ' A value that fails the pattern is dropped with no change and no event, so
                 ' ProjectName keeps the last value that matched.
                 If Regex.IsMatch(value, _ErpParam.PatternOfProposalNo) Then
-                    Me.txtProjectName.Text = ProjectName
                     _ProjectName = value
+                    Me.txtProjectName.Text = ProjectName
                     Init()
                     RaiseEvent ProjectNameChanged()
                 End If
