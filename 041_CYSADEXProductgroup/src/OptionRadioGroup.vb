@@ -85,7 +85,8 @@ Partial Public Class OptionRadioGroup
 
     Private Sub RadioGroup_SelectedIndexChanged(sender As Object, e As EventArgs) Handles RadioGroup.SelectedIndexChanged
         ' EditValue is Nothing when no item is selected, so SetCurrent can receive Nothing.
-        _OrderCodeOption.SetCurrent(TryCast(Me.RadioGroup.EditValue, Core.Model.IOC.ISignature))
+        Me._SelectedSignature = TryCast(Me.RadioGroup.EditValue, Core.Model.IOC.ISignature)
+        _OrderCodeOption.SetCurrent(Me._SelectedSignature)
         RaiseEvent SelectedSignatureChanged(Me, EventArgs.Empty)
     End Sub
 
