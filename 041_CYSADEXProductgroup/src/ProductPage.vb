@@ -60,6 +60,7 @@ Public Class ProductPage
             ' do not leave the product marked as changed.
             SetDirtyFlag(False)
         End If
+        MyBase.OnLoad(e)
     End Sub
 
 #End Region
@@ -146,9 +147,20 @@ Public Class ProductPage
 
     End Sub
 
+    Private _resultRightControl As Control
+
     Protected Overridable Sub InitializeResultRightControl()
 
         Dim resultRightControl As Control = CreateResultRightControl()
+
+        If _resultRightControl IsNot Nothing AndAlso _resultRightControl IsNot resultRightControl Then
+            TableLayoutPanel.Controls.Remove(_resultRightControl)
+            ' Its children may be controls that the page keeps and shows again, so only the old
+            ' container itself is disposed.
+            _resultRightControl.Controls.Clear()
+            _resultRightControl.Dispose()
+        End If
+        _resultRightControl = resultRightControl
 
         ' Column 1 is the fixed 338 pixel column under the media viewer.
         If resultRightControl IsNot Nothing Then TableLayoutPanel.Controls.Add(resultRightControl, 1, 1)
