@@ -57,9 +57,11 @@ Namespace Services
 		Public Overrides Sub Initialize(ByVal dataObject As IProductData)
 			_ProductDataObject = dataObject
 
-			' Creates a new panel on every call. The buttons themselves are created only once per
+			' Creates the panel on the first call only. The buttons themselves are created only once per
 			' module (see InitOrderCodeButtons).
-			_OrderCodeControl = New XtraPanel With {.BorderStyle = BorderStyle.None}
+			If _OrderCodeControl Is Nothing Then
+				_OrderCodeControl = New XtraPanel With {.BorderStyle = BorderStyle.None}
+			End If
 			InitOrderCodeButtons(_OrderCodeControl)
 		End Sub
 
