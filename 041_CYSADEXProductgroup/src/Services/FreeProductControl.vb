@@ -48,6 +48,7 @@ Public Class FreeProductControl
     Private Sub RemoveEventHandlers()
         Dim notificationService As INotificationService = ServiceLocator.Current.GetInstance(Of INotificationService)()
         Call notificationService.RemoveSubscriber(Of DataChangedMessage)(Me)
+        Call notificationService.RemoveSubscriber(Of LanguageChangedMessage)(Me)
     End Sub
 
     Private Sub OnDataChanged(message As DataChangedMessage)
