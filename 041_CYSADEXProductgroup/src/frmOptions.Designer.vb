@@ -8,6 +8,9 @@ Partial Class frmOptions
     ' bei dispose!
     If disposing Then
       If Not Me.Controls Is Nothing Then
+        For i As Integer = Me.Controls.Count - 1 To 0 Step -1
+          Me.Controls(i).Dispose()
+        Next
         Me.Controls.Clear()
       End If
     End If
