@@ -238,12 +238,12 @@ Public MustInherit Class frmOptions
       Case Source.Length = 1
         Character = Source.Chars(0)
       Case Source.Length = Mask.Length
-        For i = 0 To Mask.Length
+        For i = 0 To Mask.Length - 1
           If Mask.Chars(i) = "?"c Then
             Exit For
           End If
         Next
-        Character = Source.Chars(i)
+        If i < Source.Length Then Character = Source.Chars(i)
     End Select
 
     Return Character
@@ -361,7 +361,7 @@ Public MustInherit Class frmOptions
         Dim MaxVal As Int32 = RangeList.Max()
         NumberChars = MaxVal.ToString().Length
       Else
-        If Not sArray Is Nothing Then
+        If Not sArray Is Nothing AndAlso sArray.Length > 0 Then
           NumberChars = sArray(sArray.GetUpperBound(0)).Length
         End If
       End If
@@ -407,7 +407,7 @@ Protected Overridable Sub SetRadioButtonData(aOptions As String(), aOptionText A
     With chkOptions(ncb)
       .Parent = grbParent
       If j = 0 Then .Top = .Parent.DisplayRectangle.Top
-      If j > 0 Then .Top = Me.GetNextControl(.Parent, False).Bottom
+      If j > 0 Then .Top = chkOptions(ncb - 1).Bottom
       .Left = .Parent.DisplayRectangle.Left + CompatibilityConstants.cLeft
       ' The group grows with each check box, so its height always fits the last one added.
       .Parent.Height = chkOptions(ncb).Bottom + CompatibilityConstants.cTop
@@ -742,6 +742,7 @@ Protected Overridable Sub SetRadioButtonData(aOptions As String(), aOptionText A
   If System.IO.File.Exists(filename) Then
     Dim img As System.Drawing.Image = New System.Drawing.Bitmap(filename)
     picOptions(npic).Image = img
+    AddHandler picOptions(npic).Disposed, Sub(s, ev) img.Dispose()
   End If
   End Sub
 
@@ -879,9 +880,9 @@ Protected Overridable Sub SetRadioButtonData(aOptions As String(), aOptionText A
     ReDim pnlOptions(iOptionsIndexIsGroup)
     iGrbOptions = 0
     For iOptions = 0 To iOptionsIndexIsGroup
-      If _ocOptions(iOptions).Control.ToString().Trim() = "-" Then
+      While _ocOptions(iGrbOptions).Control.ToString().Trim() = "-"
         iGrbOptions += 1
-      End If
+      End While
 
       pnlOptions(iOptions) = New PanelControl()
       With pnlOptions(iOptions)
@@ -1029,10 +1030,10 @@ Protected Overridable Sub SetRadioButtonData(aOptions As String(), aOptionText A
       ' Controls, die immer enabled sind
       Dim switchOn As Boolean = True
       Select Case switchOn
-        ' Of the controls in ControlList, only RadioGroup is among these types. For matching
+        ' Of the controls in ControlList, only RadioGroup and CheckEdit are among these types. For matching
         ' controls, the second ";" field of the control's Tag is evaluated against the parent's
         ' Tag. An empty field enables the control.
-        Case TypeOf ctrl Is RadioButton, TypeOf ctrl Is CheckBox, TypeOf ctrl Is RadioGroup
+        Case TypeOf ctrl Is RadioButton, TypeOf ctrl Is CheckBox, TypeOf ctrl Is RadioGroup, TypeOf ctrl Is CheckEdit
           sRestrictionsPart = If(ctrl.Parent.Tag Is Nothing, String.Empty, ctrl.Parent.Tag.ToString())
           If sRestrictionsPart.Length <> 0 Then
             Dim parts = ctrl.Tag.ToString().Split(";"c)
