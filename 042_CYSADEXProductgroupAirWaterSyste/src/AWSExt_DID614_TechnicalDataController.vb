@@ -15,6 +15,7 @@ Public Class AWSExt_DID614_TechnicalDataController
 
     Private Shared OC_Back As String = String.Empty
     Private Shared Nozzle_Back As String = String.Empty
+    Private Shared ReadOnly ReloadLock As New Object()
 
     Public Function InitTechnicalDataRepository(ByVal AWSData As AirWaterSystemsExtActiveData) As Boolean
 
@@ -63,17 +64,21 @@ Public Class AWSExt_DID614_TechnicalDataController
             End If
 
             ' On a change all three tables are reloaded, and only then is True returned.
+            SyncLock ReloadLock
             If Not String.Equals(ordercode, OC_Back) Or Not String.Equals(NozzlePic, Nozzle_Back) Then
                 dataChanged = True
 
-                OC_Back = ordercode
-                Nozzle_Back = NozzlePic
+                OC_Back = String.Empty
+                Nozzle_Back = String.Empty
 
                 Did614AcousticDataLegacy = ServiceLocator.Current.GetInstance(Of IAWSExt_DID614_AcousticDataRepository).GetByKey(ordercode)
 
                 Did614AeroDynamicDataLegacy = ServiceLocator.Current.GetInstance(Of IAWSExt_DID614_AerodynamicDataRepository).GetByKey(Serie, NumberOfBeams, NozzlePic)
 
                 DID614_CapacityData = ServiceLocator.Current.GetInstance(Of IAWSExt_DID614_CapacityDataRepository).GetByKey(Serie, NumberOfBeams, NozzlePic)
+
+                OC_Back = ordercode
+                Nozzle_Back = NozzlePic
             Else
                 ' Unchanged key: only tables still Nothing are fetched again, and the result stays
                 ' False.
@@ -87,6 +92,7 @@ Public Class AWSExt_DID614_TechnicalDataController
                     DID614_CapacityData = ServiceLocator.Current.GetInstance(Of IAWSExt_DID614_CapacityDataRepository).GetByKey(Serie, NumberOfBeams, NozzlePic)
                 End If
             End If
+            End SyncLock
 
         End With
 
