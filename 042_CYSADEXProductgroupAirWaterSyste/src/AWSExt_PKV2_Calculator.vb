@@ -289,7 +289,7 @@ Public Class AWSExt_PKV2_Calculator
                 VolumeFlow += VolumeFlowDx
                 VolumeFlowDx /= 2
             End If
-        Loop Until Math.Abs(tmpPw - tmpQL) < Math.Abs(tmpPw / 10000)
+        Loop Until Math.Abs(tmpPw - tmpQL) < Math.Abs(tmpPw / 10000) OrElse VolumeFlowDx = 0
 
         GoalSeekWaterVolumeFlow = VolumeFlow
     End Function
