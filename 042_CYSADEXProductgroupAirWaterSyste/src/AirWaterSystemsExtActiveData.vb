@@ -327,7 +327,7 @@ Public Class AirWaterSystemsExtActiveData
 
             Dim Units As New clsUnits(settingsDataUnits.SystemOfUnitsShortCut)
 
-            Return Units.DisplayValue(Value, clsUnits.eUnit.Decibel, 0)
+            Return Units.DisplayValue(Value, clsUnits.eUnit.Decibel, 2)
         End Get
     End Property
     Public Property ARatedSoundPowerLevel As Double
@@ -751,7 +751,7 @@ Public Class AirWaterSystemsExtActiveData
                     t.Rows.Add(translatingService.Translate("Total thermal capacity") & " (Qges.)", .valueWithUnitsToString(PowerTotalCooling, clsUnits.eUnit.Power, " "), .valueWithUnitsToString(PowerTotalHeating, clsUnits.eUnit.Power, " "))
                     t.Rows.Add(translatingService.Translate("Water capacity") & " (Qsec.)", .valueWithUnitsToString(PowerWaterCooling, clsUnits.eUnit.Power, " "), .valueWithUnitsToString(PowerWaterHeating, clsUnits.eUnit.Power, " "))
                     t.Rows.Add(translatingService.Translate("Water pressure drop") & " (ΔpW)", .valueWithUnitsToString(DeltaPWaterCooling, clsUnits.eUnit.WaterPressure, " "), .valueWithUnitsToString(DeltaPWaterHeating, clsUnits.eUnit.WaterPressure, " "))
-                    t.Rows.Add(translatingService.Translate("Water return temperature") & " (tWR)", .valueWithUnitsToString(DeltaTWaterCooling.Value, clsUnits.eUnit.Temperatur, " "), .valueWithUnitsToString(DeltaTWaterHeating.Value, clsUnits.eUnit.Temperatur, " "))
+                    t.Rows.Add(translatingService.Translate("Water return temperature") & " (tWR)", .valueWithUnitsToString(DeltaTWaterCooling.Value, clsUnits.eUnit.TemperaturDifference, " "), .valueWithUnitsToString(DeltaTWaterHeating.Value, clsUnits.eUnit.TemperaturDifference, " "))
                     t.Rows.Add(translatingService.Translate("Dew point") & " (tTau.)", .valueWithUnitsToString(TDewRoint, clsUnits.eUnit.Temperatur, " "), String.Empty)
 
             End Select
