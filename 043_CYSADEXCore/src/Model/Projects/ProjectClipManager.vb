@@ -31,7 +31,7 @@ Namespace Model.Projects
 
         <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)>
         Public Overloads Shared Function [ReferenceEquals](ByVal obj1 As Object, ByVal obj2 As Object) As Boolean
-            Return Object.Equals(obj1, obj2)
+            Return Object.ReferenceEquals(obj1, obj2)
         End Function
 
         ''' <summary>
