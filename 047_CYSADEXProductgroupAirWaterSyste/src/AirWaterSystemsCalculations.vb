@@ -399,7 +399,7 @@ Friend Module AirWaterSystemsCalculations
 
                     Vna = dAeffNozzles(cOptions)
 
-                    AirTemperatureDiffH1 = -0.4 * Math.Sqrt(Math.Sqrt(Vna) / (deltaTMitte / 2 + dDistA)) * 0.5 *
+                    AirTemperatureDiffH1 = -0.4 * Math.Sqrt(Math.Sqrt(Vna) / (dDistA / 2 + dDistH1)) * 0.5 *
                                            deltaTMittelKoerper
 
                 Case "DID612"
@@ -545,7 +545,7 @@ Friend Module AirWaterSystemsCalculations
 
                 Case "AKV"
                     Dim deltaTMittelKoerper As Double
-                    Dim dNozzleDiameter As Double
+                    Dim dNozzleDiameter As Double = dNozzleDi(cOptions)
                     Dim dist As Double = dDistH1 + dDistX
 
                     deltaTMittelKoerper = (((8.2 - 0.5 * dNozzleDiameter - 1) * -dDTRoomWaterAverage) - dDT) /
