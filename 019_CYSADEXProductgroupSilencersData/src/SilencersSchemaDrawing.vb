@@ -123,7 +123,7 @@ Public Class SilencersSchemaDrawing
             ' while they are being enumerated. Only one extra column is added, at X = base width.
             For Each position In positions.Keys
                 ' vom Rand zum Rand ein Dämpfer, daher glaub ich ist es kein Loop
-                searchItem = sortParts.Find(Function(att) silencer.Width - baseAttenuatorPart.Width - att.Width <= 1 AndAlso att.Height = positions(position).Height AndAlso att.Length = positions(position).Length) ' search part
+                searchItem = sortParts.Find(Function(att) Math.Abs(silencer.Width - baseAttenuatorPart.Width - att.Width) <= 1 AndAlso att.Height = positions(position).Height AndAlso att.Length = positions(position).Length) ' search part
                 addPositions.Add(New Point3D(baseAttenuatorPart.Width, 0, 0) + position, searchItem)
                 sortParts.Remove(searchItem)
             Next
