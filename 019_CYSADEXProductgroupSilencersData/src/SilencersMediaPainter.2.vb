@@ -16,12 +16,16 @@ Public Class SilencersMediaPainter
         ' Drawing data is rebuilt from the stored order code on each call.
         Dim schemaDrawingData As New SilencersSchemaDrawingData(_silOrderCode)
         Dim schemaDraw As New SilencersSchemaDrawing
-        Return schemaDraw.GetSchemaPicture(schemaDrawingData, 303, 230, New Font("Arial", 9), False, False)
+        Using schemaFont As New Font("Arial", 9)
+            Return schemaDraw.GetSchemaPicture(schemaDrawingData, 303, 230, schemaFont, False, False)
+        End Using
     End Function
 
     Public Function DrawLargeImage() As Bitmap
         Dim schemaDrawingData As New SilencersSchemaDrawingData(_silOrderCode)
         Dim schemaDraw As New SilencersSchemaDrawing
-        Return schemaDraw.GetSchemaPicture(schemaDrawingData, 1024, 1024, New Font("Arial", 9), True, False)
+        Using schemaFont As New Font("Arial", 9)
+            Return schemaDraw.GetSchemaPicture(schemaDrawingData, 1024, 1024, schemaFont, True, False)
+        End Using
     End Function
 End Class
