@@ -16,11 +16,13 @@ Public Class SilencersGenericMediaPainter
             schemaDrawingData = New SilencersSchemaDrawingData(product)
 
             ' The small preview is 303 by 230 pixels; the large view is 1024 by 1024.
-            If smallImage Then
-                Return schemaDraw.GetSchemaPicture(schemaDrawingData, 303, 230, New Font("Arial", 9),
-                                                     False, False)
-            End If
-            Return schemaDraw.GetSchemaPicture(schemaDrawingData, 1024, 1024, New Font("Arial", 9), True, False)
+            Using schemaFont As New Font("Arial", 9)
+                If smallImage Then
+                    Return schemaDraw.GetSchemaPicture(schemaDrawingData, 303, 230, schemaFont,
+                                                         False, False)
+                End If
+                Return schemaDraw.GetSchemaPicture(schemaDrawingData, 1024, 1024, schemaFont, True, False)
+            End Using
         Catch ex As Exception
             Return Nothing
         End Try
