@@ -867,6 +867,7 @@ WriteLog:
                     ' When no row fits, the near-miss rows are moved into the result list.
                     ' This also ends the loop below, so requirements are relaxed only when no
                     ' near-miss row exists either.
+                    FillList = dWrongResults.Count > 0
                     Dim nCurrCount As Integer = stlResults.Count
                     For Each sKey As String In dWrongResults.Keys
                         Dim sValues() As String = dWrongResults(sKey)
@@ -1302,7 +1303,7 @@ WriteLog:
                         Dim sProductType As String = BuildProductType(wizardData.ProductSelectionData, sSerie, nThickness, sSpecification)
 
                         AddSolutionToList(stlResults, wizardData, sSerie, nThickness, sSpecification, nSplitters, nSplThickness, nMinSlotWidth, nHeight, nLength)
-                        WriteLog(Log, wizardData.ProductSelectionData, sProductType, nSplitters, nLength, Nothing)
+                        WriteLog(Log, wizardData.ProductSelectionData, sProductType, nSplitters, nLength, New Double(7) {})
                     Next  ' specifications
                 Next ' thickness
             End If
