@@ -1,6 +1,7 @@
 Imports System.IO
 Imports CYSADEX.Application.API.Silencers
 Imports CYSADEX.Productgroup.Silencers.Data
+Imports CYSADEX.Productgroup.Silencers.Lib
 Imports Tools.OrderCode
 Imports Xunit
 
@@ -109,6 +110,18 @@ Namespace Silencers
             Assert.True(refused.Query(rule.BadValue, OrdercodeHelper.StringToOrderCodePart(rule.LookPart)))
             Assert.Equal("PF", rule.GoodValue)
             Assert.False(accepted.EvaluateOrdercode(rule.RuleOption, rule.RulePart))
+        End Sub
+
+        ''' <summary>
+        ''' The selection data of a series that no node of the list names, such as CAH-2014 (circular
+        ''' silencers), takes its category and type from the whole series name.
+        ''' </summary>
+        <Fact>
+        Public Sub SelectionDataOfASeriesNoNodeNames_TakesTheCategoryAndTypeOfThatSeries()
+            Dim data As New SilencersSelectionData(New String() {"CAH-2014"})
+
+            Assert.Equal(AttenuatorCategory.Circular, data.ProductSelectionData.Category)
+            Assert.Equal(AttenuatorType.CircularFreeCrossSection, data.ProductSelectionData.Type)
         End Sub
 
     End Class
