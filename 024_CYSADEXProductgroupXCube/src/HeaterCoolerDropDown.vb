@@ -134,6 +134,7 @@ Partial Public Class HeaterCoolerDropDown
     Public Sub UpdateLanguage()
         DropDownText = Translate("Cooler/Heater")
         _ContentControl.UpdateLanguage()
+        UpdateCaption()
     End Sub
 #End Region
 
