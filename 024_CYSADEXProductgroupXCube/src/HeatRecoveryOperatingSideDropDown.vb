@@ -210,11 +210,12 @@ Public Class HeatRecoveryOperatingSideDropDown
 
     Public Sub UpdateLanguage()
 
-        ' This fixed text stays only until the next caption rebuild with data present, which
+        ' This fixed text stays only without data; with data present the caption rebuild below
         ' replaces it with the option summary.
         Me.DropDownText = Translate("Geräte Konfiguration")
 
         Me._ContentControl.UpdateLanguage()
+        Me.UpdateCaption()
 
     End Sub
 
