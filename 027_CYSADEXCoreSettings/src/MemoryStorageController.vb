@@ -153,11 +153,13 @@ Public Class MemoryStorageController
         Dim sw As Stopwatch = Stopwatch.StartNew
 
         ' Memory is cleared first. If the legacy path delete then throws, the exception propagates
-        ' with the in-memory entries already gone.
+        ' with the in-memory entries already gone. A missing legacy folder is skipped.
         _DataStorage.Clear()
 
         With ServiceLocator.Current.GetInstance(Of IEnvironmentService)()
-            .LegacySettingsRootPath.Delete(True)
+            If .LegacySettingsRootPath.Exists Then
+                .LegacySettingsRootPath.Delete(True)
+            End If
         End With
 
         Log.Trace("{0}.{1}: EXIT {2}", LogTypeName, functionName, sw.Elapsed)
