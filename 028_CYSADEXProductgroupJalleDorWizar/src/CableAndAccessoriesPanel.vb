@@ -206,7 +206,9 @@ Public Class CableAndAccessoriesPanel
 
         ' Both the checkbox row and its info icon follow ShowTPRemote, so they show and hide
         ' together.
+        lciTPRemoteSoftware.DataBindings.Clear()
         lciTPRemoteSoftware.DataBindings.Add("Visibility", _BindingData, "ShowTPRemote")
+        lciTPRemoteSoftwareInfo.DataBindings.Clear()
         lciTPRemoteSoftwareInfo.DataBindings.Add("Visibility", _BindingData, "ShowTPRemote")
 
         txeCountASEMModulesSD.DataBindings.Clear()
