@@ -64,6 +64,7 @@ Partial Friend Class StandardControlBoxesPanelAdditional
         ' during setup.
         lueSCBController.EditValue = Nothing
 
+        RemoveHandler lueSCBController.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
         AddHandler lueSCBController.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
 
         'bind lue in Standard Control Boxes and relay module-tab to all standard Control Boxes
@@ -75,6 +76,7 @@ Partial Friend Class StandardControlBoxesPanelAdditional
         lueSCBRelayModule.Properties.Columns.Add(New LookUpColumnInfo("display_name"))
         ' Shows every entry without a scrollbar.
         lueSCBRelayModule.Properties.DropDownRows = ELNOLOREasyControl.GetJalleDorTNCEC.Count
+        RemoveHandler lueSCBRelayModule.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
         AddHandler lueSCBRelayModule.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
 
         'bind "Loose Components"-lue
@@ -86,6 +88,7 @@ Partial Friend Class StandardControlBoxesPanelAdditional
         lueLooseComponentsDP.Properties.Columns.Add(New LookUpColumnInfo("display_name"))
         lueLooseComponentsDP.Properties.DropDownRows = ELNOLOREasyControl.GetJalleDorELNOLOREasyControlLooseComponents.Count
 
+        RemoveHandler lueLooseComponentsDP.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
         AddHandler lueLooseComponentsDP.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
 
         'bind lue in Displays & Controls -tab
@@ -97,6 +100,7 @@ Partial Friend Class StandardControlBoxesPanelAdditional
         lueDACControllerDP.Properties.Columns.Add(New LookUpColumnInfo("display_name"))
         lueDACControllerDP.Properties.DropDownRows = ELNOLOREasyControl.GetJalleDorELNOLOREasyControlLooseDisplay.Count
 
+        RemoveHandler lueDACControllerDP.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
         AddHandler lueDACControllerDP.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
 
         lgControllerNet.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
