@@ -225,10 +225,9 @@ Partial Friend Class StandardControlBoxesPanelAdditional
     End Sub
 
     ''' <summary>
-    ''' Bound to ParseEditValue, not Click, so the text is selected each time the value is
-    ''' parsed.
+    ''' A click into either count selects its text, so a new value replaces it.
     ''' </summary>
-    Private Sub TextEdit_Click(sender As Object, e As EventArgs) Handles txeSCBCount.ParseEditValue, txeLooseComponentCount.ParseEditValue
+    Private Sub TextEdit_Click(sender As Object, e As EventArgs) Handles txeSCBCount.Click, txeLooseComponentCount.Click
         CType(sender, TextEdit).SelectAll()
     End Sub
 
