@@ -287,7 +287,7 @@ Public Class ResultsPanel
 				' Keeps the on-screen column widths in the export instead of fitting them to the
 				' page width.
 				_gv.OptionsPrint.AutoWidth = False
-				Select Case fileInfo.Extension
+				Select Case fileInfo.Extension.ToLowerInvariant()
 					Case ".xlsx"
 						_exdg.ExportToXlsx(fileInfo.FullName)
 					Case ".xls"
