@@ -581,9 +581,9 @@ Partial Public Class CommissioningPanel
                         ' to page width.
                         _gv.OptionsPrint.AutoWidth = False
 
-                        ' Select Case compares the exact string, so any other extension or letter
-                        ' case exports nothing.
-                        Select Case ExcelExportFile.Extension
+                        ' The extension is compared ignoring case; any other extension exports
+                        ' nothing.
+                        Select Case ExcelExportFile.Extension.ToLowerInvariant()
                             Case ".xlsx" : _exdg.ExportToXlsx(ExcelExportFile.FullName)
 
                             Case ".xls" : _exdg.ExportToXls(ExcelExportFile.FullName)
