@@ -161,6 +161,25 @@ Namespace JalleDor
         End Sub
 
         ''' <summary>
+        ''' Light switches typed on the classic system's cables and accessories page count among
+        ''' the modules on the bus at once.
+        ''' </summary>
+        <Fact>
+        Public Sub LightSwitchesTyped_CountAmongTheModulesOnTheBus()
+            Using form As New MainForm(), answers = Answering(DialogResult.Yes)
+                Dim wizard = OpenWizard(form)
+                TypeValue(wizard, "txeFusibleLinkOneSwitch", 10)
+                TypeValue(wizard, "txeZipCode", "70")
+                ApplySystem(wizard, "rbtnELNOLORSystemClassic")
+                Dim page = SelectPage(wizard, "Cables and accessories")
+                Dim slaves = DirectCast(page.Controls.Find("txeSlavesCount", True).Single(), TextEdit)
+                Dim modules = CInt(slaves.EditValue)
+                TypeValue(page, "txeLightSwitches", 3)
+                Assert.Equal(modules + 3, CInt(slaves.EditValue))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A control box's order code follows its cross-linking, controller and I/O modules; the
         ''' power supplies follow the drive supply, two for a double controller.
         ''' </summary>
