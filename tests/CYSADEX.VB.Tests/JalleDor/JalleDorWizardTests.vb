@@ -180,6 +180,23 @@ Namespace JalleDor
         End Sub
 
         ''' <summary>
+        ''' Four smoke detectors alone at postcode 70 on the X-CUBE system: the field modules added
+        ''' to the project are the smoke detectors' AS-EM modules, with no empty fire-damper line.
+        ''' </summary>
+        <Fact>
+        Public Sub TheXCubeSystem_WithSmokeDetectorsOnly_AddsTheirModulesAlone()
+            Using form As New MainForm(), answers = Answering(DialogResult.Yes)
+                Dim wizard = OpenWizard(form)
+                TypeValue(wizard, "txeSmokeDetectors", 4)
+                TypeValue(wizard, "txeZipCode", "70")
+                ApplySystem(wizard, "rbtnELNOLORSystemXCube")
+                DirectCast(form.Controls.Find("pnlwizard", True).Single().Controls.Find("AddNewPositionButton", True).Single(), SimpleButton).PerformClick()
+                Dim added = ServiceLocator.Current.GetInstance(Of IProjectService)().GetProjectItem().Items.OfType(Of WizardItem)().Single()
+                Assert.Equal({"AS-EM x4"}, Positions(added).Where(Function(p) p.StartsWith("AS-")))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A control box's order code follows its cross-linking, controller and I/O modules; the
         ''' power supplies follow the drive supply, two for a double controller.
         ''' </summary>
