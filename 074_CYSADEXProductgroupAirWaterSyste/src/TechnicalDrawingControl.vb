@@ -87,6 +87,8 @@ Public Class TechnicalDrawingControl
             ' ShowDialog blocks until the zoom window closes.
             _zoomCeiling = New ZoomCeiling(_outletDrawingData)
             _zoomCeiling.ShowDialog()
+            _zoomCeiling.Dispose()
+            _zoomCeiling = Nothing
         End If
     End Sub
 
