@@ -75,7 +75,9 @@ Public Class ZoomCeiling
     End Property
 
     Private Sub me_resize(ByVal SEnder As Object, ByVal e As EventArgs)
+        Dim oldImage As System.Drawing.Image = picRoom.Image
         picRoom.Image = DrawingTools.GetDiffusersArrangementPicture(_outletData, picRoom.Width, picRoom.Height, Font, False, False, False)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
     Private Sub pbtClose_Click(ByVal Sender As Object, ByVal e As EventArgs)
