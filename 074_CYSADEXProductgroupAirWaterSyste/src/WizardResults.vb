@@ -478,11 +478,12 @@ Public Class WizardResults
         AddHandler priceService.StateChanged, AddressOf PriceService_StateChanged
 
         Try
-            ' A failed request is swallowed, so PricesAvailable is not raised for it.
+            ' If GetPrices throws, listeners receive Nothing instead of prices.
             _IsGettingPrices = priceService.GetPrices(orderCodes, _PriceTaskId)
         Catch ex As Exception
 
             _IsGettingPrices = False
+            UpdateTableWithPrices(Nothing)
         End Try
 
         priceService = Nothing
