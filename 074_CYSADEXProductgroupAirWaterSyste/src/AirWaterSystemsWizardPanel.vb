@@ -1297,6 +1297,7 @@ Public Class AirWaterSystemsWizardPanel
         roomMeasurementsControl.UpdateSystemOfUnits()
         gridCeilingSystemControl.UpdateSystemOfUnits()
         airPropertyControl.UpdateSystemOfUnits()
+        _units = New clsUnits(_settings.GetSettings(Of Core.Settings.Data.SettingsUnitsData)().SystemOfUnitsShortCut)
         RearangeResultGrid()
     End Sub
 
@@ -1331,8 +1332,8 @@ Public Class AirWaterSystemsWizardPanel
     ''' </summary>
     Private _settings As Core.Settings.ISettingsService = ServiceLocator.Current.GetInstance(Of Core.Settings.ISettingsService)()
     ''' <summary>
-    ''' Built once when the instance is created. UpdateArrangementControl reads the unit setting
-    ''' anew on every call instead.
+    ''' Built when the instance is created and again when the system of units changes.
+    ''' UpdateArrangementControl reads the unit setting anew on every call.
     ''' </summary>
     Private _units As New clsUnits(_settings.GetSettings(Of Core.Settings.Data.SettingsUnitsData)().SystemOfUnitsShortCut)
 
