@@ -897,9 +897,9 @@ Public MustInherit Class ProductData
     ''' </summary>
     Public Overridable Function GetProductValues() As System.Collections.Generic.Dictionary(Of String, KeyValuePair(Of Tools.Interchange.clsUnits.eUnit, Double)) Implements IProductDataBase.GetProductValues
         Dim dic As New Dictionary(Of String, KeyValuePair(Of Tools.Interchange.clsUnits.eUnit, Double))
-        ' Volumeflow must be set before calling this, since its Value is read directly.
+        ' An unset Volumeflow, the default state, gives NaN.
         ' Subclasses adding more values must use distinct names.
-        AddValues(dic, "V", clsUnits.eUnit.m3ph, Me.Volumeflow.Value)
+        AddValues(dic, "V", clsUnits.eUnit.m3ph, If(Me.Volumeflow Is Nothing, Double.NaN, Me.Volumeflow.Value))
         Return dic
     End Function
 
