@@ -57,6 +57,26 @@ Namespace NozzleTubes
         End Sub
 
         ''' <summary>
+        ''' Three tubes with one outer row beside two inner rows share the room's air flow in
+        ''' proportion to their nozzles, so the flows of the tubes add up to the room's; the
+        ''' diameter ranges from the smallest tube of the table (250) to the largest (500).
+        ''' </summary>
+        <Fact>
+        Public Sub ThreeTubes_ShareTheRoomAirFlow_AndTheDiameterRangesOverTheTable()
+            Dim provider = ServiceLocator.Current.GetInstance(Of IModuleProvider)("NozzleTubeDiffuser")
+            Dim data = DirectCast(provider.GetDataBySerie(provider.GetDefaultOrderCodeBySerie("DR")), NozzleTubeDiffuserData)
+
+            Assert.Equal({0.25, 0.5}, {data.Diameter.MinValue, data.Diameter.MaxValue})
+
+            data.NumberOfOutlets.Value = 3
+            data.RowsOuter.Value = 1
+            Dim flows = {NozzleTubeDiffuserData.CalculatorSide.Left, NozzleTubeDiffuserData.CalculatorSide.Middle, NozzleTubeDiffuserData.CalculatorSide.Right}.Select(Function(side) data.GetCalculator(side).Volumenstrom).ToList()
+            Assert.Equal({3.0, 2.0, 1.0}, {data.NumberOfOutlets.Value, data.RowsInner.Value, data.RowsOuter.Value})
+            Assert.Equal(data.VRoom.Value, flows.Sum(), 6)
+            Assert.True(flows(1) > flows(0), String.Join(" ", flows))
+        End Sub
+
+        ''' <summary>
         ''' DR's Drawing tab, opened on the page the product tree shows, says that there is no drawing
         ''' for it: the VDI library has no builder for nozzle tubes.
         ''' </summary>
