@@ -112,6 +112,23 @@ Namespace AirDiffusers
         End Sub
 
         ''' <summary>
+        ''' The arrangement of a room of 5 x 8 m on its grid, saved and read again as a project
+        ''' is, keeps its room, its grid and its distance limits.
+        ''' </summary>
+        <Fact>
+        Public Sub TheArrangementReadAgain_KeepsItsRoomGridAndLimits()
+            Dim arrangement = Room(5, 8).ArrangementData
+            arrangement.Raster.IsArrangementRaster = True
+
+            Dim copy = CYSADEX.Core.Extensions.CloneExtensions.CloneDataContract(arrangement)
+
+            Assert.Equal({5.0, 8.0}, {copy.Width.Value, copy.Length.Value})
+            Assert.Equal(eRaster.GridCeilingSystemUser600, copy.Raster.Type)
+            Assert.True(copy.Raster.IsArrangementRaster)
+            Assert.Equal(0.0, copy.Restrictions.MinDistanceToWallInWidth)
+        End Sub
+
+        ''' <summary>
         ''' A room narrower than twice a diffuser's distance to the wall (1 m) takes no diffuser.
         ''' </summary>
         <Fact>
