@@ -101,6 +101,18 @@ Namespace Services
             Assert.Equal("Price group 2", price.PriceGroupName)
         End Sub
 
+        ''' <summary>
+        ''' Two parts joined into one price, one of them without a base price: the total is the
+        ''' sum of their complete prices, 120 x 2 + 50 = 290, with no attachment counted twice.
+        ''' </summary>
+        <Fact>
+        Public Sub AJoinedPrice_CountsEachPartOnce()
+            Dim part = Function(base As Double, attachments As Double, complete As Double) New CYSADEX.Core.ProductData.Price("SUCCESS", "", "DE", "DE", "EUR", DateTime.Now, "DR", base, Double.NaN, attachments, Double.NaN, Double.NaN, complete, False, "", "", "", "", "")
+            Dim joined As New CYSADEX.Core.ProductData.Price(New Dictionary(Of IPrice, Integer) From {{part(100, 20, 120), 2}, {part(Double.NaN, 10, 50), 1}}, "DR")
+
+            Assert.Equal(290.0, joined.GetPriceValue(PriceType.Complete, PriceModification.None))
+        End Sub
+
         <Fact>
         Public Sub WithoutCredentials_NoPricesAreAskedFor()
             _settings.GetUnsavedSettings(Of SettingsPricesData)().FentarioNetPassword = Nothing
