@@ -103,7 +103,7 @@ Namespace SpecificationText
         Public Function GetPreliminaryText(ByVal config As String, ByVal prelimTextID As String) As String Implements ISpecificationTextServiceTextRule.GetPreliminaryText
             Dim xmlDoc As XmlDocument
 
-            If config Is "" Then
+            If String.IsNullOrEmpty(config) Then
                 Return ""
             End If
 
