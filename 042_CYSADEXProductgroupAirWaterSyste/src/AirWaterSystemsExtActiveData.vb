@@ -720,7 +720,7 @@ Public Class AirWaterSystemsExtActiveData
                     t.Rows.Add(translatingService.Translate("Total thermal capacity") & " (Qges.)", .valueWithUnitsToString(PowerTotalCooling, clsUnits.eUnit.Power, " "), String.Empty)
                     t.Rows.Add(translatingService.Translate("Water capacity") & " (Qsec.)", .valueWithUnitsToString(PowerWaterCooling, clsUnits.eUnit.Power, " "), String.Empty)
                     t.Rows.Add(translatingService.Translate("Water pressure drop") & " (ΔpW)", .valueWithUnitsToString(DeltaPWaterCooling, clsUnits.eUnit.WaterPressure, " "), String.Empty)
-                    t.Rows.Add(translatingService.Translate("Water return temperature") & " (tWR)", .valueWithUnitsToString(DeltaTWaterCooling.Value, clsUnits.eUnit.Temperatur, " "), String.Empty)
+                    t.Rows.Add(translatingService.Translate("Water return temperature") & " (tWR)", .valueWithUnitsToString(DeltaTWaterCooling.Value, clsUnits.eUnit.TemperaturDifference, " "), String.Empty)
                     t.Rows.Add(translatingService.Translate("Dew point") & " (tTau.)", .valueWithUnitsToString(TDewRoint, clsUnits.eUnit.Temperatur, " "), String.Empty)
 
                 ' Heating-only output leaves the cooling column empty and writes no dew point
