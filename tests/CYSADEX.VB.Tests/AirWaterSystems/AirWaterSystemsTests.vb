@@ -165,6 +165,23 @@ Namespace AirWaterSystems
         End Sub
 
         ''' <summary>
+        ''' The air temperature difference falls off along the jet: for the induction unit at head
+        ''' height over the distance A / 2 + H1, and for the active chilled beam at L = H1 + X as at
+        ''' H1 with A / 2 = X.
+        ''' </summary>
+        <Fact>
+        Public Sub TemperatureDifference_FallsWithTheDistanceTheJetTravels()
+            Dim unit = New AirWaterSystemsOrderCode(InductionUnit).Options
+            Dim belowLow = AirWaterSystemsDataManager.AirTemperatureDiffH1(2, 0.5, -8, -2, 50, -500, unit)
+            Dim belowHigh = AirWaterSystemsDataManager.AirTemperatureDiffH1(2, 1.5, -8, -2, 50, -500, unit)
+            Assert.True(System.Math.Abs(belowHigh) < System.Math.Abs(belowLow))
+
+            Dim beam = New AirWaterSystemsOrderCode("AKV-D-2-G/1800x1500/0/0/RAL 9010/0/0").Options
+            Assert.Equal(AirWaterSystemsDataManager.AirTemperatureDiffH1(2, 0.5, -8, -2, 50, -500, beam),
+                         AirWaterSystemsDataManager.AirTemperatureDiffL(50, 0.5, 1, 0, 0, -8, -2, 26, beam), 6)
+        End Sub
+
+        ''' <summary>
         ''' The checks pass a sound operating point and fail water colder than the room's dew point,
         ''' and an air flow too small for the nozzles.
         ''' </summary>
