@@ -107,6 +107,14 @@ Namespace MainWindow
             Assert.Contains("TDelivery in two parts", text)
         End Sub
 
+        ''' <summary>A Baan position line carries the position's name behind the project number.</summary>
+        <Fact>
+        Public Sub ABaanPositionLine_CarriesThePositionName()
+            Dim line = New BaanLineBuilder().PositionLine("4711", "Supply duct", "CF-A/200x1000", "KOCF", 2, 86, "NETTO")
+            Assert.Equal("004711", line.Substring(0, 6))
+            Assert.Equal("Supply duct", line.Substring(6, 16).Trim())
+        End Sub
+
     End Class
 
 End Namespace
