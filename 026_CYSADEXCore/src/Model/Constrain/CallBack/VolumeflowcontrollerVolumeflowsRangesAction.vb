@@ -91,8 +91,8 @@ Namespace Model.Constrain.CallBack
 
             ''' <summary>
             ''' The calculation runs on its own thread, and Join blocks until it ends, so the caller
-            ''' sees a synchronous call. The result comes back through the ParameterObject. If
-            ''' Calculate fails, result is never set and Nothing is returned.
+            ''' sees a synchronous call. The result comes back through the ParameterObject. An
+            ''' exception raised in Calculate is thrown again here.
             ''' </summary>
             Public Function ExecuteThreadSave(oc As IOrderCode, OCChangeInfo As OrdercodeChangeInfo, getActionParameterFirst As String, getActionParametersSingle As String) As List(Of OrdercodeChangeInfo)
                 Dim obj As New ParameterObject()
@@ -107,6 +107,9 @@ Namespace Model.Constrain.CallBack
                 Dim calculationThread As New Thread(AddressOf Calculate)
                 calculationThread.Start(obj)
                 calculationThread.Join()
+                If obj.calculationError IsNot Nothing Then
+                    Throw New InvalidOperationException("Volume flow range calculation failed.", obj.calculationError)
+                End If
 
                 Return obj.result
             End Function
@@ -702,6 +705,7 @@ Namespace Model.Constrain.CallBack
                         parameterobject.result = result
 
                     Catch ex As Exception
+                        CType(obj, ParameterObject).calculationError = ex
                     End Try
                 End SyncLock
                 Return result
@@ -1043,6 +1047,7 @@ Namespace Model.Constrain.CallBack
             Public getActionParameterFirst As String
             Public getActionParametersSingle As String
             Public result As List(Of OrdercodeChangeInfo)
+            Public calculationError As Exception
         End Class
     End Class
 End Namespace
