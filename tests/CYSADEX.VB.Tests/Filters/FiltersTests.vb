@@ -105,6 +105,24 @@ Namespace Filters
             Assert.Contains(Enumerable.Range(0, image.Width).SelectMany(Function(x) {image.GetPixel(x, image.Height \ 2)}), Function(p) p <> background)
         End Sub
 
+        ''' <summary>
+        ''' A dimension of the casing's drawing that runs right and up on the screen, as its depth
+        ''' does: the arrow at each end points outward with its wings along the line, so nothing is
+        ''' drawn past either end (15 pixels beyond each end, on the line, stays white).
+        ''' </summary>
+        <Fact>
+        Public Sub Casing_DimensionRunningRightAndUp_DrawsItsArrowsWithinTheLine()
+            Dim model As New CYSADEX.Core.Draw3D.Model3D()
+            Dim dimensions As New CYSADEX.Core.Draw3D.ModelGroup3D(model, "Dimensioning", Single.PositiveInfinity)
+            dimensions.Add(New CYSADEX.Core.Draw3D.Dimensioning3D(model, New CYSADEX.Core.Draw3D.CoordinateSystem.Point3D(100, 300, 0), New CYSADEX.Core.Draw3D.CoordinateSystem.Point3D(500, 100, 0), New CYSADEX.Core.Draw3D.CoordinateSystem.Point3D(0, 0, 1), New SkiaSharp.SKFont(SkiaSharp.SKTypeface.Default, 12)))
+            model.Add(dimensions)
+
+            Using bitmap = model.CreateBitmap(600, 400)
+                Assert.Equal(SkiaSharp.SKColors.White, bitmap.GetPixel(86, 306))
+                Assert.Equal(SkiaSharp.SKColors.White, bitmap.GetPixel(513, 93))
+            End Using
+        End Sub
+
         <Fact>
         Public Sub HepaTerminal_TakesItsLimitsAndItsFilterElementFromItsSize()
             Dim data = Open(Of HEPAFilterData)("TFP")
