@@ -97,6 +97,7 @@ Public Class MsgBroker
 
 		Try
 			Dim msgType As Type = GetType(T)
+			SyncLock _lockObject
 			If (Not _subscribers.ContainsKey(msgType)) Then
 				_subscribers.Add(msgType, New ConcurrentDictionary(Of MsgChannel, IList(Of MethodIdentifier))(New MsgChannelEqualityComparer()))
 			End If
@@ -105,7 +106,6 @@ Public Class MsgBroker
 				_subscribers(msgType).Add(_standardChannel, New List(Of MethodIdentifier)())
 			End If
 
-			SyncLock _lockObject
 				Dim identifier As MethodIdentifier = New MethodIdentifier(methodToBeCalled)
 				If (Not _subscribers(msgType)(_standardChannel).Contains(identifier, New MethodIdentifierEqualityComparer())) Then
 					_subscribers(msgType)(_standardChannel).Add(identifier)
@@ -193,18 +193,19 @@ Public Class MsgBroker
 
 				If (typeEntry.Key.Equals(msgType)) Then
 					For Each channelEntry As KeyValuePair(Of MsgChannel, IList(Of MethodIdentifier)) In typeEntry.Value
+						SyncLock _lockObject
 						Dim toRemove As List(Of MethodIdentifier) = New List(Of MethodIdentifier)()
 						For Each current As MethodIdentifier In channelEntry.Value
 
-							If (Not current.ObjectPointer.IsAlive) Then
+							Dim target As Object = current.ObjectPointer.Target
+							If (target Is Nothing) Then
 								toRemove.Add(current)
-							ElseIf (current.ObjectPointer.Target.Equals(subscriber)) Then
+							ElseIf (target.Equals(subscriber)) Then
 								toRemove.Add(current)
 							End If
 
 						Next
 
-						SyncLock _lockObject
 							For Each current2 As MethodIdentifier In toRemove
 								channelEntry.Value.Remove(current2)
 							Next
@@ -232,17 +233,17 @@ Public Class MsgBroker
 				If (Not typeEntry.Value.ContainsKey(msgChannel)) Then Continue For
 
 				Dim methodIds As IList(Of MethodIdentifier) = typeEntry.Value(msgChannel)
+				SyncLock _lockObject
 				Dim toRemove As List(Of MethodIdentifier) = New List(Of MethodIdentifier)()
 
 				For Each current As MethodIdentifier In methodIds
-					If (Not current.ObjectPointer.IsAlive) Then
+					Dim target As Object = current.ObjectPointer.Target
+					If (target Is Nothing) Then
 						toRemove.Add(current)
-					ElseIf (current.ObjectPointer.Target.Equals(subscriber)) Then
+					ElseIf (target.Equals(subscriber)) Then
 						toRemove.Add(current)
 					End If
 				Next
-
-				SyncLock _lockObject
 
 					For Each current2 As MethodIdentifier In toRemove
 						methodIds.Remove(current2)
@@ -337,7 +338,9 @@ Public Class MsgBroker
 			If Not _subscribers(msg.GetType).ContainsKey(_standardChannel) Then Return
 
 			Dim methodList As List(Of MethodIdentifier) = New List(Of MethodIdentifier)()
+			SyncLock _lockObject
 			methodList.AddRange(_subscribers(msg.GetType())(_standardChannel))
+			End SyncLock
 
 			For Each current As MethodIdentifier In methodList
 				Try
