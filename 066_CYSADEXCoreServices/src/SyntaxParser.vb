@@ -177,11 +177,11 @@ Public Class SyntaxParser
                                                    ' Collects selectable signatures whose presentation
                                                    ' differs from the current one.
                                                    Dim sigsFiltered = (From s In currentOrdercode.GetPart(partKey).GetOption(optionKey).GetSignatures Where s.State = AccessStateSignature.Selectable AndAlso Not s.Presentation = thisSig.Presentation).ToList()
-                                                   args.Result = thisSig
+                                                   args.Result = thisSig.SignaturKey
                                                    If sigsFiltered?.Count > 0 Then
                                                        ' Yields the key of the first alternative. With no
-                                                       ' alternative, the current signature stays as the
-                                                       ' result.
+                                                       ' alternative, the current signature's key stays as
+                                                       ' the result.
                                                        args.Result = sigsFiltered.FirstOrDefault().SignaturKey
                                                    End If
                                            End Select
