@@ -43,6 +43,19 @@ Namespace Core
         End Sub
 
         <Fact>
+        Public Sub SetState_AfterTheCacheIsCleared_RestoresTheDynamicValue()
+            Dim oc = _service.GetOrdercode(New OrderCodeString("TVR#02$01$200#04$01$~150"))
+            Dim state = _service.GetState(oc)
+            oc.GetPart("04").GetOption("01").SetCurrentSignatureValue("300", True)
+
+            ' A change of the market area empties the cache of default order codes.
+            _service.ClearCache()
+            _service.SetState(oc, state)
+
+            Assert.Equal("150", oc.GetPart("04").CurrentPresentation)
+        End Sub
+
+        <Fact>
         Public Sub GetOrdercode_UnknownSignatureInTheString_Throws()
             Assert.Throws(Of ArgumentException)(Function() _service.GetOrdercode(New OrderCodeString("TVR#03$01$X")))
         End Sub
