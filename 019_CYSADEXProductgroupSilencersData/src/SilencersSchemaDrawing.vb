@@ -16,10 +16,12 @@ Public Class SilencersSchemaDrawing
             g.DrawImageUnscaledAndClipped(bitmap, New Rectangle(0, 0, width, height))
         End Using
 
-        ' Bitmap zu SKBitmap konvertieren (ohne Kopieren)
+        ' Bitmap zu SKBitmap konvertieren (Pixel werden kopiert)
         Dim skBitmap As New SKBitmap(width, height, False)
         Dim data As Imaging.BitmapData = bitmap.LockBits(New Rectangle(0, 0, bitmap.Width, bitmap.Height), Imaging.ImageLockMode.[ReadOnly], Imaging.PixelFormat.Format32bppArgb)
-        skBitmap.InstallPixels(New SKImageInfo(bitmap.Width, bitmap.Height), data.Scan0, data.Stride)
+        Using srcPixmap As New SKPixmap(New SKImageInfo(bitmap.Width, bitmap.Height), data.Scan0, data.Stride)
+            srcPixmap.ReadPixels(skBitmap.Info, skBitmap.GetPixels(), skBitmap.RowBytes)
+        End Using
         bitmap.UnlockBits(data)
 
         ' SKCanvas aus dem SKBitmap erstellen
@@ -47,7 +49,7 @@ Public Class SilencersSchemaDrawing
 
     Public Function GetSchemaPicture(silencer As SilencersSchemaDrawingData, picWidth As Integer, picHeight As Integer, picFont As Font, bForceDetail As Boolean, bWithoutNumbers As Boolean) As Bitmap
         Dim model3D As New Model3D
-        Dim skBitmap As New SKBitmap(picWidth, picHeight, False)
+        Using skBitmap As New SKBitmap(picWidth, picHeight, False)
         Using skCanvas = New SKCanvas(skBitmap)
             skCanvas.Clear(SKColors.White)
 
@@ -63,6 +65,7 @@ Public Class SilencersSchemaDrawing
             model3D.Draw(skCanvas)
         End Using
         Return ConvertSKBitmapToBitmap(skBitmap)
+        End Using
     End Function
 
 
@@ -120,7 +123,7 @@ Public Class SilencersSchemaDrawing
             ' while they are being enumerated. Only one extra column is added, at X = base width.
             For Each position In positions.Keys
                 ' vom Rand zum Rand ein Dämpfer, daher glaub ich ist es kein Loop
-                searchItem = sortParts.Find(Function(att) silencer.Width - baseAttenuatorPart.Width - att.Width <= 1 AndAlso att.Height = positions(position).Height AndAlso att.Length = positions(position).Length) ' search part
+                searchItem = sortParts.Find(Function(att) Math.Abs(silencer.Width - baseAttenuatorPart.Width - att.Width) <= 1 AndAlso att.Height = positions(position).Height AndAlso att.Length = positions(position).Length) ' search part
                 addPositions.Add(New Point3D(baseAttenuatorPart.Width, 0, 0) + position, searchItem)
                 sortParts.Remove(searchItem)
             Next
@@ -151,7 +154,7 @@ Public Class SilencersSchemaDrawing
                 ref.AddRange(CreateAttenuator(model, positions(position), position))
             End If
 
-            If silencer.WithCasing Then
+            If silencer.WithCasing AndAlso positions(position) IsNot Nothing Then
                 ref.AddRange(CreateSilencerCasing(model, positions(position), position))
             End If
             silencers.Add(ref)

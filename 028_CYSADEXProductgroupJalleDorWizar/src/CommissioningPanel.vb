@@ -136,23 +136,41 @@ Partial Public Class CommissioningPanel
         ' OnPropertyChanged writes to _BindingData on every toggle instead of waiting for the
         ' control to lose focus.
         chbStarting.DataBindings.Add("EditValue", _BindingData, "CheckedStarting", False, DataSourceUpdateMode.OnPropertyChanged)
+        lciAddressing.DataBindings.Clear()
         lciAddressing.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciAddressingInfo.DataBindings.Clear()
         lciAddressingInfo.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciConfiguration.DataBindings.Clear()
         lciConfiguration.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciConfigurationInfo.DataBindings.Clear()
         lciConfigurationInfo.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciGLT.DataBindings.Clear()
         lciGLT.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciGLTInfo.DataBindings.Clear()
         lciGLTInfo.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciInOperation.DataBindings.Clear()
         lciInOperation.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciInOperationInfo.DataBindings.Clear()
         lciInOperationInfo.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciCheck.DataBindings.Clear()
         lciCheck.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciCheckInfo.DataBindings.Clear()
         lciCheckInfo.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lci1to1.DataBindings.Clear()
         lci1to1.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lci1to1Info.DataBindings.Clear()
         lci1to1Info.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciAdditionalCommissioning.DataBindings.Clear()
         lciAdditionalCommissioning.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciAdditionalCommissioningInfo.DataBindings.Clear()
         lciAdditionalCommissioningInfo.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciTechnicalInspection.DataBindings.Clear()
         lciTechnicalInspection.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciTechnicalInspectionInfo.DataBindings.Clear()
         lciTechnicalInspectionInfo.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciBuildingDiscussion.DataBindings.Clear()
         lciBuildingDiscussion.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
+        lciBuildingDiscussionInfo.DataBindings.Clear()
         lciBuildingDiscussionInfo.DataBindings.Add("Visibility", _BindingData, "ShowStarting")
 
         ' The grid and the Excel button are hidden here no matter what the data says.
@@ -160,11 +178,17 @@ Partial Public Class CommissioningPanel
         lciGrid.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
         LayoutControlItem1.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
 
+        lciTrainingPrice.DataBindings.Clear()
         lciTrainingPrice.DataBindings.Add("Visibility", _BindingData, "ShowAdditionalCommissioning")
+        lciTrainingPriceInfo.DataBindings.Clear()
         lciTrainingPriceInfo.DataBindings.Add("Visibility", _BindingData, "ShowAdditionalCommissioning")
+        lciTechnicalInspectionInput.DataBindings.Clear()
         lciTechnicalInspectionInput.DataBindings.Add("Visibility", _BindingData, "ShowTechnicalInspection")
+        lciTechnicalInspectionInputInfo.DataBindings.Clear()
         lciTechnicalInspectionInputInfo.DataBindings.Add("Visibility", _BindingData, "ShowTechnicalInspection")
+        lciBuildingDiscussionInput.DataBindings.Clear()
         lciBuildingDiscussionInput.DataBindings.Add("Visibility", _BindingData, "ShowBuildingDiscussion")
+        lciBuildingDiscussionInputInfo.DataBindings.Clear()
         lciBuildingDiscussionInputInfo.DataBindings.Add("Visibility", _BindingData, "ShowBuildingDiscussion")
 
         ' This reads the check box before its EditValue binding is set up further down, so it sees
@@ -557,9 +581,9 @@ Partial Public Class CommissioningPanel
                         ' to page width.
                         _gv.OptionsPrint.AutoWidth = False
 
-                        ' Select Case compares the exact string, so any other extension or letter
-                        ' case exports nothing.
-                        Select Case ExcelExportFile.Extension
+                        ' The extension is compared ignoring case; any other extension exports
+                        ' nothing.
+                        Select Case ExcelExportFile.Extension.ToLowerInvariant()
                             Case ".xlsx" : _exdg.ExportToXlsx(ExcelExportFile.FullName)
 
                             Case ".xls" : _exdg.ExportToXls(ExcelExportFile.FullName)

@@ -64,6 +64,7 @@ Partial Friend Class StandardControlBoxesPanelAdditional
         ' during setup.
         lueSCBController.EditValue = Nothing
 
+        RemoveHandler lueSCBController.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
         AddHandler lueSCBController.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
 
         'bind lue in Standard Control Boxes and relay module-tab to all standard Control Boxes
@@ -75,6 +76,7 @@ Partial Friend Class StandardControlBoxesPanelAdditional
         lueSCBRelayModule.Properties.Columns.Add(New LookUpColumnInfo("display_name"))
         ' Shows every entry without a scrollbar.
         lueSCBRelayModule.Properties.DropDownRows = ELNOLOREasyControl.GetJalleDorTNCEC.Count
+        RemoveHandler lueSCBRelayModule.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
         AddHandler lueSCBRelayModule.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
 
         'bind "Loose Components"-lue
@@ -86,6 +88,7 @@ Partial Friend Class StandardControlBoxesPanelAdditional
         lueLooseComponentsDP.Properties.Columns.Add(New LookUpColumnInfo("display_name"))
         lueLooseComponentsDP.Properties.DropDownRows = ELNOLOREasyControl.GetJalleDorELNOLOREasyControlLooseComponents.Count
 
+        RemoveHandler lueLooseComponentsDP.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
         AddHandler lueLooseComponentsDP.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
 
         'bind lue in Displays & Controls -tab
@@ -97,6 +100,7 @@ Partial Friend Class StandardControlBoxesPanelAdditional
         lueDACControllerDP.Properties.Columns.Add(New LookUpColumnInfo("display_name"))
         lueDACControllerDP.Properties.DropDownRows = ELNOLOREasyControl.GetJalleDorELNOLOREasyControlLooseDisplay.Count
 
+        RemoveHandler lueDACControllerDP.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
         AddHandler lueDACControllerDP.EditValueChanged, AddressOf UpdateMedia_LueEditValueChanged
 
         lgControllerNet.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
@@ -201,7 +205,7 @@ Partial Friend Class StandardControlBoxesPanelAdditional
     ''' <remarks></remarks>
     Private Sub UpdateMedia_LueEditValueChanged(sender As Object, e As EventArgs)
         ' An empty selection does not change the media.
-        If CType(sender, LookUpEdit).EditValue.ToString <> "" Then
+        If CType(sender, LookUpEdit).EditValue IsNot Nothing AndAlso CType(sender, LookUpEdit).EditValue.ToString <> "" Then
             Dim _code As String = Nothing
             _code = CType(sender, LookUpEdit).EditValue.ToString
             ' When the display is installed in a control box, the photo key carries the
@@ -221,10 +225,9 @@ Partial Friend Class StandardControlBoxesPanelAdditional
     End Sub
 
     ''' <summary>
-    ''' Bound to ParseEditValue, not Click, so the text is selected each time the value is
-    ''' parsed.
+    ''' A click into either count selects its text, so a new value replaces it.
     ''' </summary>
-    Private Sub TextEdit_Click(sender As Object, e As EventArgs) Handles txeSCBCount.ParseEditValue, txeLooseComponentCount.ParseEditValue
+    Private Sub TextEdit_Click(sender As Object, e As EventArgs) Handles txeSCBCount.Click, txeLooseComponentCount.Click
         CType(sender, TextEdit).SelectAll()
     End Sub
 
@@ -246,6 +249,10 @@ Partial Friend Class StandardControlBoxesPanelAdditional
     End Sub
 
     Private Sub btnSCBApply_Click(sender As Object, e As EventArgs) Handles btnSCBApply.Click
+        If gridViewBoxesAndComponents.GetFocusedDataSourceRowIndex() < 0 Then
+            XtraMessageBox.Show(Translate(String.Format("ELNOLORMsgTNCEASYCONTROLSelectRecordBefore")), "Easy Product Finder", MessageBoxButtons.OK)
+            Return
+        End If
         If XtraMessageBox.Show(Translate(String.Format("ELNOLORMsgTNCEASYCONTROLOverwriteSelectedItem")), "Easy Product Finder", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
             Return
         End If
@@ -270,9 +277,9 @@ Partial Friend Class StandardControlBoxesPanelAdditional
     Private Sub btnDACApply_Click(sender As Object, e As EventArgs) Handles btnDACApply.Click
         Dim _sOrdercode As String = String.Empty
 
-        ' GetRowIndex returns 0 both when no row is focused and when the first row is focused;
-        ' in both cases the user is asked to select a record and nothing is overwritten.
-        If GetRowIndex() = 0 Then
+        ' When no row is focused, the user is asked to select a record and nothing is
+        ' overwritten.
+        If gridViewBoxesAndComponents.GetFocusedDataSourceRowIndex() < 0 Then
             XtraMessageBox.Show(Translate(String.Format("ELNOLORMsgTNCEASYCONTROLSelectRecordBefore")), "Easy Product Finder", MessageBoxButtons.OK)
             Return
         End If
@@ -301,6 +308,10 @@ Partial Friend Class StandardControlBoxesPanelAdditional
     End Sub
 
     Private Sub btnLCApply_Click(sender As Object, e As EventArgs) Handles btnLCApply.Click
+        If gridViewBoxesAndComponents.GetFocusedDataSourceRowIndex() < 0 Then
+            XtraMessageBox.Show(Translate(String.Format("ELNOLORMsgTNCEASYCONTROLSelectRecordBefore")), "Easy Product Finder", MessageBoxButtons.OK)
+            Return
+        End If
         If XtraMessageBox.Show(Translate(String.Format("ELNOLORMsgTNCEASYCONTROLOverwriteSelectedItem")), "Easy Product Finder", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
             Return
         End If
@@ -473,7 +484,8 @@ Partial Friend Class StandardControlBoxesPanelAdditional
 
         Dim _iFocusedRow As Integer = GetRowIndex()
         data.InsertedManually = _IsInsertedManually
-        ' Overwrites the item at the focused index, which is 0 when no row is focused.
+        ' Overwrites the item at the focused index; the Apply buttons call this only while a row
+        ' is focused.
         _BindingData.UpdateELNOLOREasyControlBoxData(data, _iFocusedRow)
         gridBoxesAndComponents.RefreshDataSource()
     End Sub
@@ -570,18 +582,21 @@ Partial Friend Class StandardControlBoxesPanelAdditional
 
             If _cELNOLOREasyControlBox.Type = ELNOLOREasyControlBox.eType.box Then
                 txeControlboxName.Text = _cELNOLOREasyControlBox.Name
+                tcProductTypes.SelectedTabPage = tpStandardControlBoxes
                 lueSCBRelayModule.EditValue = _cELNOLOREasyControlBox.OrderCode
                 txeSCBCount.EditValue = _cELNOLOREasyControlBox.Quantity
                 tnctabpage = tpStandardControlBoxes
             End If
             If _cELNOLOREasyControlBox.Type = ELNOLOREasyControlBox.eType.loose Then
                 txeLooseComponetsName.Text = _cELNOLOREasyControlBox.Name
+                tcProductTypes.SelectedTabPage = tpLooseComponents
                 lueLooseComponentsDP.EditValue = _cELNOLOREasyControlBox.OrderCode
                 txeLooseComponentCount.EditValue = _cELNOLOREasyControlBox.Quantity
                 tnctabpage = tpLooseComponents
             End If
             If _cELNOLOREasyControlBox.Type = ELNOLOREasyControlBox.eType.display Then
                 txeDisplayName.Text = _cELNOLOREasyControlBox.Name
+                tcProductTypes.SelectedTabPage = tpDisplaysAndControllers
                 ' The "ELNOLOR-SVD-" prefix marks a display installed in a control box. It is
                 ' stripped for the lookup and restores the checkbox, reversing what
                 ' GetConfiguredDacData builds.
