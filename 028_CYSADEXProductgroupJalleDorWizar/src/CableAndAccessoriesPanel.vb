@@ -74,7 +74,7 @@ Public Class CableAndAccessoriesPanel
         ' Classic, xcube and easycontrol change row visibility. none keeps whatever
         ' visibility was set before.
         Select Case _BindingData.SelectedELNOLORSystem
-            Case MainWizardData.eSelectedELNOLORSystem.classic
+            Case MainWizardData.eSelectedELNOLORSystem.classic, MainWizardData.eSelectedELNOLORSystem.easycontrol
                 lciLightSwitches.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
                 lciLightSwitchesInfo.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
 
@@ -105,22 +105,6 @@ Public Class CableAndAccessoriesPanel
                 ' earlier binding, but its row is hidden.
                 txeCountASEMCModulesFD.DataBindings.Clear()
                 txeCountASEMCModulesFD.DataBindings.Add("EditValue", _BindingData, "CountXCubeASEMCModulesFD")
-            Case MainWizardData.eSelectedELNOLORSystem.easycontrol
-                lciLightSwitches.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
-                lciLightSwitchesInfo.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
-
-                lciAdditionalASEPModules.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
-                lciAdditionalASEMCModulesInfo.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
-
-                lciSumASEPModulesFD.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
-                lciSumLightSwitches.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
-                lciSumRelay.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
-
-                txeCountASEPModulesFD.DataBindings.Clear()
-                txeCountASEPModulesFD.DataBindings.Add("EditValue", _BindingData, "CountASEPModulesFD")
-
-                txeCountASEMCModulesFD.DataBindings.Clear()
-                txeCountASEMCModulesFD.DataBindings.Add("EditValue", _BindingData, "CountASEMCModulesFD")
             Case MainWizardData.eSelectedELNOLORSystem.none
         End Select
 
