@@ -34,7 +34,8 @@ Friend Module AirWaterSystemsDataProvider
         mmResult.Value = CDbl(oDID.GetType.GetProperty(String.Format("VAirRecommend{0}", sState)).GetValue(oDID, Nothing)) / 3.6
       End If
 
-      ' Every series except PKV replaces the minimum set above, even when no DID row was found.
+      ' Every series except PKV replaces the minimum set above when its nozzle row is found, even
+      ' when no DID row was found.
       ' PKV keeps the table-based minimum.
       Select Case cOptions.Serie
         Case Is = "PKV"
@@ -48,8 +49,11 @@ Friend Module AirWaterSystemsDataProvider
           End If
           ' 3600 / 3.6 equals 1000. So aeff 0.0001 with 10 nominal nozzles gives a minimum of 1
           ' + 0.0001 * 10 * 7 * 1000 = 8.
-          mmResult.MinValue = 1 + NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType, sState).aeff *
-            NozzlesNominal(sSerieNominal, cOptions.LengthN, cOptions.CoilType, cOptions.NozzleType) * 7 * 3600 / 3.6
+          Dim oNozzle = NozzleParameters(cOptions.Serie, cOptions.CoilType, cOptions.NozzleType, sState)
+          If oNozzle IsNot Nothing Then
+            mmResult.MinValue = 1 + oNozzle.aeff *
+              NozzlesNominal(sSerieNominal, cOptions.LengthN, cOptions.CoilType, cOptions.NozzleType) * 7 * 3600 / 3.6
+          End If
       End Select
 
       Return mmResult
@@ -68,6 +72,7 @@ Friend Module AirWaterSystemsDataProvider
         sZalneroCA = sSerie
         sZalneroCAT = sCoilType
         nOZalneroCA = nOPs
+        nCA = 0
 
         Dim oHEx = GetDataFromHeatExchangerTable(sSerie, sCoilType)
         If Not IsNothing(oHEx) Then
@@ -660,6 +665,10 @@ Friend Module AirWaterSystemsDataProvider
   Public ReadOnly Property PipeCount(sSerie As String, sCoilType As String, nOPs As enums.eOperationPipes) As Double
     Get
       If sSerie <> sZalneroPC OrElse sCoilType <> sZalneroPCT OrElse nOPs <> nPC2 Then
+        sZalneroPC = sSerie
+        sZalneroPCT = sCoilType
+        nPC2 = nOPs
+        nOPc2 = 0
         Dim oHEx = GetDataFromHeatExchangerTable(sSerie, sCoilType)
         If oHEx IsNot Nothing Then
           Select Case nOPs
@@ -723,6 +732,10 @@ Friend Module AirWaterSystemsDataProvider
   Public ReadOnly Property PipeZeta(sSerie As String, sCoilType As String, nOPs As enums.eOperationPipes) As Double
     Get
       If sSerie <> sZalneroPZ OrElse sCoilType <> sZalneroPZT OrElse nOPs <> nOPz Then
+        sZalneroPZ = sSerie
+        sZalneroPZT = sCoilType
+        nOPz = nOPs
+        nZalneroPZ = 0
         Dim oHEx = GetDataFromHeatExchangerTable(sSerie, sCoilType)
         If Not IsNothing(oHEx) Then
           Select Case nOPs
@@ -749,6 +762,7 @@ Friend Module AirWaterSystemsDataProvider
       Select Case sSerie
         Case "TDE"
           nZalneroAD = 125
+          sZalneroAD = sSerie
 
         Case Else
           If sSerie <> sZalneroAD OrElse sLengthN <> sZalneroADLN OrElse sCoilType <> sZalneroADCt Then
@@ -775,6 +789,7 @@ Friend Module AirWaterSystemsDataProvider
         ' TDE always has one spigot and no table lookup.
         Case "TDE"
           nZalneroAN = 1
+          sZalneroAN = sSerie
         Case Else
           If sSerie <> sZalneroAN OrElse sLengthN <> sZalneroANLN OrElse sCoilType <> sZalneroANCt Then
             sZalneroAN = sSerie
