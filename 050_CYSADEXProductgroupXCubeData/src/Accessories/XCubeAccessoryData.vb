@@ -801,7 +801,7 @@ Public Class XCubeAccessoryData
         Dim result As DataTable = CreateEmptyOptionsTable()
         Dim translator As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 
-        If Not accessoryData Is Nothing Then
+        If Not accessoryData Is Nothing AndAlso accessoryData.Any() Then
             ' Only the first matching dimensions record is used.
             Dim acccessoryRow = accessoryData(0)
             '  Dimensions (mm)
