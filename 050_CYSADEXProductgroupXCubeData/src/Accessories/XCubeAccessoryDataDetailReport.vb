@@ -106,7 +106,7 @@ Namespace Accessories
         End Sub
 
         Protected Overrides Function CreateOptionsTable(Optional target As EOptionTableTarget = EOptionTableTarget.Report) As DataTable
-            Return _DataObject.CreateOptionsTable(EOptionTableTarget.Report)
+            Return _DataObject.CreateOptionsTable(target)
         End Function
 
         Protected Overrides Function CreateOptionsTableInternal() As DataTable
@@ -308,9 +308,9 @@ Namespace Accessories
             End If
 
             ' The Filter table replaces the whole result, including any rows and placeholder built
-            ' above. The header variables set above still stay on LL. This check does not go
-            ' through HasExtendedReportData, so ReportDataTables must not be Nothing when it runs.
-            If _DataObject.ReportDataTables.ContainsKey("Filter") Then
+            ' above. The header variables set above still stay on LL. This check goes through
+            ' HasExtendedReportData, so a missing ReportDataTables skips it.
+            If HasExtendedReportData AndAlso _DataObject.ReportDataTables.ContainsKey("Filter") Then
                 Dim dataTable As DataTable = _DataObject.ReportDataTables("Filter")
 
                 ' This renames and widens the table object stored in the data object, not a copy.
@@ -601,7 +601,7 @@ Namespace Accessories
                 .Add("Acoustics_Titel.Height", 60)
 
                 'DATA-Table(s) ---------------------------------------------------------------------
-                If _DataObject.ReportDataTables.ContainsKey("Filter") AndAlso
+                If HasExtendedReportData AndAlso _DataObject.ReportDataTables.ContainsKey("Filter") AndAlso
                    _DataObject.ReportDataTables("Filter").Rows.Count > 1 Then
                     .Add("DataTableFirst.Show", True)
                     .Add("DataTableFirst.Left", 17)
