@@ -167,7 +167,7 @@ Public Class CybetecFanImporter
                 criteriaFilter.Tolerance = 0
                 criteriaFilter.TypeConnection = 0
                 criteriaFilter.TypeFans = "All"
-                searchfans = New DorsaTor.SearchFans("D:\3TeamProjects\AzureDevOps\Build\DEBUG\cybetec\")
+                searchfans = New DorsaTor.SearchFans(String.Format("{0}{1}", Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "\cybetec\"))
                 criteriaListSearch = searchfans.SearchFansByFilter(criteriaFilter)
                 If criteriaListSearch.Count > 0 Then
                     ' Only fans with one of these five names are collected.
