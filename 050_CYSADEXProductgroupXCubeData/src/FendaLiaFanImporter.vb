@@ -216,13 +216,18 @@ Public Class FendaLiaFanImporter
 
     Public Function CalculateFan(ByVal faninput As FendaLiaIn) As FendaLiaOut
         Dim retval As FendaLiaOut = Nothing
-        ' This scales the caller's object in place, so afterwards faninput.Volumeflow, the
-        ' trace below and any later call on the same instance all see the multiplied value.
+        ' This scales a copy, so faninput.Volumeflow, the trace below and any later call on
+        ' the same instance keep the caller's value.
         ' GetRequestString then divides by 3600, so the request carries the original value
         ' divided by 1000. For example, 10411.1 becomes 37479.96 here and about 10.4111 in the
         ' request.
-        faninput.Volumeflow = faninput.Volumeflow * 3.6
-        Dim sCalcData As String = faninput.GetRequestString()
+        Dim scaledInput As New FendaLiaIn With {
+            .Volumeflow = faninput.Volumeflow * 3.6,
+            .TotalPressureDrop = faninput.TotalPressureDrop,
+            .Temperature = faninput.Temperature,
+            .AirDensity = faninput.AirDensity,
+            .ArticleNumber = faninput.ArticleNumber}
+        Dim sCalcData As String = scaledInput.GetRequestString()
         Dim nReturnCode As Integer
         Trace.WriteLine($"   FendaLia-DLL mit Eingabe: {Environment.NewLine}{faninput}")
         ' The reply is parsed from the same sCalcData variable that carried the request, and
