@@ -136,7 +136,7 @@ Public Class HeatRecoveryRotation
         ' value.
         heatRecoveryResult.Summer.BackRadiatedHeat = resultfromklingenburgimportsummerdry.RueckwaermzahlZuluft
         heatRecoveryResult.Summer.BackRadiatedHeatSupply = resultfromklingenburgimportsummerdry.RueckwaermzahlZuluft
-        heatRecoveryResult.Summer.BackRadiatedHeatExtract = resultfromklingenburgimportsummer.RueckwaermzahlAbluft
+        heatRecoveryResult.Summer.BackRadiatedHeatExtract = resultfromklingenburgimportsummerdry.RueckwaermzahlAbluft
         ' No TypeKey is set for rotor results, unlike the plate, so it keeps whatever
         ' HeatRecoveryOutSeason holds.
         heatRecoveryResult.Normed = heatrecoveryseasonnormed
