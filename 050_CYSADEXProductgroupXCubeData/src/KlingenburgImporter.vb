@@ -375,7 +375,7 @@ Public Class KlingenburgImporter
             End Select
 
             If mustThrowException Then
-                Throw New XCubeCalculatorException(XCubeExceptionType.KlingenburgPlateException, String.Format(errorFormat, exceptionMessage))
+                Throw New XCubeCalculatorException(XCubeExceptionType.KlingenburgPlateException, String.Format(errorFormat, errorMessageFromDll))
 
             ElseIf Not String.IsNullOrEmpty(errorMessageFromDll) Then
                 Trace.WriteLine($"    Fehler aus DLL: {Environment.NewLine}     {errorMessageFromDll}")
