@@ -29,11 +29,13 @@ Public Class OldXCube_RemoveItemConverter
             ' The dialog appears only when at least one item matches.
             If (OrderCodes.Count > 0) Then
                 Dim dlg As CYSADEX.Core.Services.UI.ProjectItemConverterDialog = New CYSADEX.Core.Services.UI.ProjectItemConverterDialog(Title, Message, OrderCodes, Action, ProjectItemConverterDialog.DialogType.UserInput_YesNo, projectItem)
-                dlg.ShowDialog()
+                Dim answer As System.Windows.Forms.DialogResult = dlg.ShowDialog()
                 dlg.Dispose()
                 ' The deletion pass uses the same NeedsToBeRemoved test as the collection
                 ' pass, so exactly the listed items are deleted.
-                VisitConvertibleProjectItems(projectItem, convertibleItems, AddressOf RemoveProjectItem)
+                If (answer = System.Windows.Forms.DialogResult.Yes) Then
+                    VisitConvertibleProjectItems(projectItem, convertibleItems, AddressOf RemoveProjectItem)
+                End If
             End If
         End If
     End Sub
