@@ -317,7 +317,7 @@ Public Class XCube
             ' ×3.6 converts the volume flow from l/s to m³/h.
             xcubeinputHeater.PwwInHeater.AirInletVolume = xcubeinputHeater.SupplyAirData.Volumeflow * 3.6
             xcubeout.PWWOutPreHeater = Me.ElectroCoil.CalculateCoil(xcubeinputHeater.PwwInHeater, xcubeinput.XcubeType)
-            Dim pressureDrop As Double = PreHeaterPressureDrop(xcubeinput, xcubeoutBeforePreHeaterCalculation)
+            Dim pressureDrop As Double = PreHeaterPressureDrop(xcubeinputHeater, xcubeoutBeforePreHeaterCalculation)
             xcubeinput.PreHeaterData.PressureDrop = pressureDrop
         End If
 
@@ -794,8 +794,9 @@ Public Class XCube
                     Trace.WriteLine($"   Erhitzer Ausgabe:  keine Ergebnisse vorhanden")
                 Else
                     Trace.WriteLine($"   Erhitzer Ausgabe:  {Environment.NewLine}{xcubeout.PWWOutHeater}")
-                    If xcubeout.PWWOutHeater.HeatingTemperatureMax > 0 Then
+                    If xcubeout.PWWOutHeater.HeatingTemperatureMax > 0 AndAlso xcubeout.PWWOutHeater.HeatingTemperatureMax < xcubeinputHeater.PwwInHeater.AirOutletTemperature Then
                         warningMessageText = String.Format(translate.Translate("Heater air outlet temperature {0} {1} can not be reached"), xcubeinputHeater.PwwInHeater.AirOutletTemperature, metricShortCut.Unit(clsUnits.eUnit.eTemperature))
+                        xcubeout.PWWOutHeater.WarningMessage.Add(ProductDataWarning.Create(warningMessageText, "AirOutletTemperature"))
                     End If
                 End If
             Else
@@ -836,8 +837,9 @@ Public Class XCube
                 Else
                     Dim warningMessageText As String = String.Empty
                     Trace.WriteLine($"  Kühler Ausgabe:  {Environment.NewLine}{xcubeout.PWWOutCooler}")
-                    If xcubeout.PWWOutCooler.CoolingTemperatureMin > 0 Then
+                    If xcubeout.PWWOutCooler.CoolingTemperatureMin > 0 AndAlso xcubeout.PWWOutCooler.CoolingTemperatureMin > xcubeinput.PwwInCooler.AirOutletTemperature Then
                         warningMessageText = String.Format(translate.Translate("Cooler air outlet temperature {0} {1} can not be reached"), xcubeinput.PwwInCooler.AirOutletTemperature, metricShortCut.Unit(clsUnits.eUnit.eTemperature))
+                        xcubeout.PWWOutCooler.WarningMessage.Add(ProductDataWarning.Create(warningMessageText, "AirOutletTemperature"))
                     End If
                 End If
 
