@@ -205,11 +205,14 @@ Public Class XCubeConverter
     End Sub
 
     Protected Overrides Function RemoveSerieNameFromOC(sourceOrdercode As String, origOC As IOrderCode) As String
-        ' Uses the pre-character of part "01", option "01". A missing pre-character is
-        ' compared as an empty string.
+        ' Uses the pre-character of part "01", option "01". Nothing is removed when the
+        ' option has no pre-character.
         Dim pc As String = origOC.GetPart("01").GetOption("01").PreCharacter
-        If sourceOrdercode.StartsWith(If(pc, "")) Then
-            sourceOrdercode = sourceOrdercode.Replace("C" & pc, "")
+        If Not String.IsNullOrEmpty(pc) AndAlso sourceOrdercode.StartsWith(pc) Then
+            Dim idx As Integer = sourceOrdercode.IndexOf("C" & pc, StringComparison.Ordinal)
+            If idx >= 0 Then
+                sourceOrdercode = sourceOrdercode.Remove(idx, ("C" & pc).Length)
+            End If
         End If
 
         Return sourceOrdercode
