@@ -933,9 +933,8 @@ Public Class XCubeData
                 power = .Power
                 sVoltage = .Voltage
                 sCurrent = .Current
-                ' ElectricHeaterAirVelocity is divided by 3.6 and shown with 2 decimals.
-                ' Example: 7.2 becomes "2.00" before unit conversion.
-                sVelocity = metrisch.DisplayValue(.ElectricHeaterAirVelocity / 3.6, eUnit.VolumeFlow, 2)
+                ' ElectricHeaterAirVelocity is in m/s and shown with 2 decimals in the speed unit.
+                sVelocity = metrisch.DisplayValue(.ElectricHeaterAirVelocity, eUnit.Speed, 2)
 
             End With
 
@@ -952,7 +951,7 @@ Public Class XCubeData
                 sVoltage = .Voltage
                 sCurrent = .Current
                 Dim pressureDrop1 As Double = Math.Round(.AirPressureDrop, 0)
-                sVelocity = metrisch.DisplayValue(.ElectricHeaterAirVelocity / 3.6, eUnit.VolumeFlow, 2)
+                sVelocity = metrisch.DisplayValue(.ElectricHeaterAirVelocity, eUnit.Speed, 2)
 
             End With
         End If
