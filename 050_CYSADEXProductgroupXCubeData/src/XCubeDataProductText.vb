@@ -159,7 +159,6 @@ Public Class XCubeDataProductText
         'Second group: Damper
         PDText = String.Format("{0}{1}{2}", PDText, Environment.NewLine, _TranslateService.Translate("XCubeDamper"))
         PDText = String.Format("{0}{1}{2}", PDText, Environment.NewLine, GetProductDataTextForDamper(False, False))
-        PDText = String.Format("{0}{1}{2}", PDText, Environment.NewLine, _TranslateService.Translate("XCubeDamper"))
 
         'Acoustic part 1
         parttext = _TranslateService.Translate("Acoustic results")
@@ -349,8 +348,8 @@ Public Class XCubeDataProductText
             dr(1) = String.Format("{0} {1}", surface, units.Unit(Tools.Interchange.clsUnits.eUnit.m2))
             dtFilter.Rows.Add(dr)
 
-            Dim filtermaterial As FilterProduct = Filter.GetFilterProduct(defaultFilter.Ordercode.OriginalOrderCode)
-            Dim filtertype As String = Filter.GetFilterType(defaultFilter.Ordercode.OriginalOrderCode, filtermaterial)
+            Dim filtermaterial As FilterProduct = If(defaultFilter IsNot Nothing, Filter.GetFilterProduct(defaultFilter.Ordercode.OriginalOrderCode), Nothing)
+            Dim filtertype As String = If(defaultFilter IsNot Nothing, Filter.GetFilterType(defaultFilter.Ordercode.OriginalOrderCode, filtermaterial), String.Empty)
 
             dr = dtFilter.NewRow
             dr(0) = t.Translate("Quantity")
