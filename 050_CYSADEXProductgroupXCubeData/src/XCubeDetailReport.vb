@@ -693,11 +693,12 @@ Public Class XCubeDetailReport
             LL.Variables.Add("Picture_1.Show", IsAdditionalSite() = False)
             ' The fixed 800 × 686 canvas, with the image drawn at 10, 10, shows at most 790 ×
             ' 676 pixels of it. A larger image is cut at the right and bottom edges.
-            Dim bitmap As SKBitmap = New SKBitmap(800, 686)
-            Using canvas As SKCanvas = New SKCanvas(bitmap)
-                canvas.DrawImage(ApplicationMedium.ImageSmall, New SKPoint(10, 10))
+            Using bitmap As SKBitmap = New SKBitmap(800, 686)
+                Using canvas As SKCanvas = New SKCanvas(bitmap)
+                    canvas.DrawImage(ApplicationMedium.ImageSmall, New SKPoint(10, 10))
+                End Using
+                LL.Variables.Add("Picture_1.Bitmap", sh.ConvertToBitmap(bitmap))
             End Using
-            LL.Variables.Add("Picture_1.Bitmap", sh.ConvertToBitmap(bitmap))
         Else
             LL.Variables.Add("Picture_1.Show", False)
             LL.Variables.Add("Picture_1.DrawBitmap", False)
@@ -720,11 +721,12 @@ Public Class XCubeDetailReport
             ' room for 490 × 555 pixels.
             Dim bitmap_Width As Integer = 500
             Dim bitmap_Height As Integer = 565
-            Dim bitmap As SKBitmap = New SKBitmap(bitmap_Width, bitmap_Height)
-            Using canvas As SKCanvas = New SKCanvas(bitmap)
-                canvas.DrawBitmap(File_1.Bitmap, New SKPoint(10, 10))
+            Using bitmap As SKBitmap = New SKBitmap(bitmap_Width, bitmap_Height)
+                Using canvas As SKCanvas = New SKCanvas(bitmap)
+                    canvas.DrawBitmap(File_1.Bitmap, New SKPoint(10, 10))
+                End Using
+                LL.Variables.Add("Picture_2.Bitmap", sh.ConvertToBitmap(bitmap))
             End Using
-            LL.Variables.Add("Picture_2.Bitmap", sh.ConvertToBitmap(bitmap))
 
             LL.Variables.Add("Picture_2.Path", String.Empty)
             LL.Variables.Add("Picture_2.Path", String.Empty)
@@ -743,11 +745,12 @@ Public Class XCubeDetailReport
             LL.Variables.Add("Picture_3.DrawBitmap", True)
             Dim bitmap_Width As Integer = 500
             Dim bitmap_Height As Integer = 565
-            Dim bitmap As SKBitmap = New SKBitmap(bitmap_Width, bitmap_Height)
-            Using canvas As SKCanvas = New SKCanvas(bitmap)
-                canvas.DrawBitmap(File_1.Bitmap, New SKPoint(10, 10))
+            Using bitmap As SKBitmap = New SKBitmap(bitmap_Width, bitmap_Height)
+                Using canvas As SKCanvas = New SKCanvas(bitmap)
+                    canvas.DrawBitmap(File_1.Bitmap, New SKPoint(10, 10))
+                End Using
+                LL.Variables.Add("Picture_3.Bitmap", sh.ConvertToBitmap(bitmap))
             End Using
-            LL.Variables.Add("Picture_3.Bitmap", sh.ConvertToBitmap(bitmap))
             LL.Variables.Add("Picture_3.Path", String.Empty)
         Else
             Dim pathFull = Path.Combine(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IEnvironmentService)().MediaSmallDirectory.FullName, "missing.png")
@@ -759,11 +762,12 @@ Public Class XCubeDetailReport
             LL.Variables.Add("Picture_3.DrawBitmap", True)
             Dim bitmap_Width As Integer = 500
             Dim bitmap_Height As Integer = 565
-            Dim bitmap As SKBitmap = New SKBitmap(bitmap_Width, bitmap_Height)
-            Using canvas As SKCanvas = New SKCanvas(bitmap)
-                canvas.DrawBitmap(File_1.Bitmap, New SKPoint(10, 10))
+            Using bitmap As SKBitmap = New SKBitmap(bitmap_Width, bitmap_Height)
+                Using canvas As SKCanvas = New SKCanvas(bitmap)
+                    canvas.DrawBitmap(File_1.Bitmap, New SKPoint(10, 10))
+                End Using
+                LL.Variables.Add("Picture_3.Bitmap", sh.ConvertToBitmap(bitmap))
             End Using
-            LL.Variables.Add("Picture_3.Bitmap", sh.ConvertToBitmap(bitmap))
             LL.Variables.Add("Picture_3.Path", String.Empty)
         End If
         ' 1 << 24 is 16777216.
