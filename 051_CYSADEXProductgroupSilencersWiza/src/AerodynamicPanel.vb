@@ -33,6 +33,9 @@ Public Class AerodynamicPanel
     ''' addDatabindings.
     ''' </summary>
     Public Sub RefreshBindings(ByVal dataBinding As AerodynamicPanelBindingData)
+        If (Not Me._bindingData Is Nothing) Then
+            RemoveHandler Me._bindingData.PropertyChanged, AddressOf OnBindingDataChanged
+        End If
         Me._bindingData = dataBinding
 
         initDatabinding()
