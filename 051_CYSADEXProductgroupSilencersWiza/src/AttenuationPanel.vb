@@ -48,6 +48,9 @@ Public Class AttenuationPanel
     ''' PropertyChanged event.
     ''' </summary>
     Public Sub RefreshBindings(ByVal dataBinding As AttenuationPanelBindingData)
+        If _bindingData IsNot Nothing Then
+            RemoveHandler _bindingData.PropertyChanged, AddressOf Me.OnBindingDataChanged
+        End If
         _bindingData = dataBinding
         initDatabinding()
         initEventhandlers()
