@@ -260,6 +260,19 @@ Public Class Dimension4CircularPanel
 
     Private Sub OnLanguageChanged(ByVal message As CYSADEX.Core.LanguageChangedMessage)
         SetTranslatedTexts()
+        Dim ts As CYSADEX.Core.ITranslatingService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ITranslatingService)()
+        ' Same order and length as AllowedTextsH in CreateInputFields.
+        Dim AllowedTextsH() As String = New String() {"N. size ≤",
+                                                      "Length ≤"}
+        For i = 0 To txtInputFields.Length - 1
+            With txtInputFields(i)
+                ' The title is bound to the Max./Exact label, so a bound field reads it again.
+                If .DataBindings("Titel") IsNot Nothing Then .DataBindings("Titel").ReadValue() Else .Titel = ts.Translate(CStr(.Tag))
+                .AllowedTexts(InputField.eTextMode.LCLanguage) = ts.Translate(AllowedTextsH(i))
+                .AllowedTexts(InputField.eTextMode.Title) = ts.Translate(CStr(.Tag))
+                .CheckBoxText = ts.Translate("Fix")
+            End With
+        Next
     End Sub
 
     Private Sub OnSystemOfUnitsChanged(ByVal message As CYSADEX.Core.SystemOfUnitsChangedMessage)
