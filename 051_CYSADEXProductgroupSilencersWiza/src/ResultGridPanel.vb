@@ -509,7 +509,7 @@ Public Class ResultGridPanel
 
         grpSilencer.Text = translatingService.Translate("Silencers")
         lcgFilter.Text = translatingService.Translate("Filters")
-        lciCasing.Text = translatingService.Translate("Casing")
+        lciCasing.Text = translatingService.Translate(If(_bindingData IsNot Nothing AndAlso _bindingData.IsCircularType, "Material", "Casing"))
         lciNumberOfResults.Text = translatingService.Translate("Products displayed per Series")
         cmdCalculateNew.Text = translatingService.Translate("Recalculate")
         bndOC.Caption = translatingService.Translate("Order code")
