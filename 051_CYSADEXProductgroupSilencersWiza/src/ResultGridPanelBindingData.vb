@@ -33,6 +33,11 @@ Public Class ResultGridPanelBindingData
 
     Private Sub OnSelectionDataPropertyChanged(sender As Object, e As PropertyChangedEventArgs)
         RaiseEvent PropertyChanged(Me, e)
+        If e.PropertyName = "Category" OrElse e.PropertyName = "Type" OrElse e.PropertyName = "UseResonanceAttenuatorsOnly" Then
+            RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs("TypeIndex"))
+            RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs("CasingTypes"))
+            RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs("CasingIndex"))
+        End If
     End Sub
 
 #End Region
