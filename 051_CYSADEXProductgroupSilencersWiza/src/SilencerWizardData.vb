@@ -213,9 +213,9 @@ Public Class SilencerWizardData
     Private Sub SetDirty(nameOfChangedProperty As String)
         _isDirty = True
 
-        ' Only a SelectedProduct change publishes a savability message; other properties just
-        ' raise PropertyChanged.
-        If "SelectedProduct".Equals(nameOfChangedProperty) Then
+        ' Only a SelectedProduct or SelectedGenericProduct change publishes a savability message;
+        ' other properties just raise PropertyChanged.
+        If "SelectedProduct".Equals(nameOfChangedProperty) OrElse "SelectedGenericProduct".Equals(nameOfChangedProperty) Then
             ServiceLocator.Current.GetInstance(Of INotificationService).Publish(New SavabilityChangedMessage(IsSavable, Me))
         End If
 
