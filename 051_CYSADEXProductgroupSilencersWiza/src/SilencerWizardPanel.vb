@@ -383,6 +383,10 @@ Partial Public Class SilencerWizardPanel
                 RemoveHandler priceService.StateChanged, AddressOf PriceService_StateChanged
             End If
             If Not _MediaViewer Is Nothing Then RemoveHandler _MediaViewer.DynamicPaintingRequired, AddressOf _MediaViewer_DynamicPaintingRequired
+            If _WizardData IsNot Nothing Then
+                RemoveHandler _WizardData.SelectionData.ProductSelectionData.PropertyChanged, AddressOf OnCalculationDataChanged
+                RemoveHandler _WizardData.SelectionData.FilterData.PropertyChanged, AddressOf OnFilterDataChanged
+            End If
         Catch ex As Exception
             Log.Error(ex)
         End Try
@@ -607,10 +611,11 @@ Partial Public Class SilencerWizardPanel
 
             Dim priceService As IPriceService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IPriceService)()
             Try
-                ' If the request throws, the error is swallowed and the grid simply shows no
+                ' If the request throws, the error is logged and the grid simply shows no
                 ' prices.
                 _IsGettingPrices = priceService.GetPrices(_prodList, _priceTaskId)
             Catch ex As Exception
+                Log.Error(ex)
                 _IsGettingPrices = False
             End Try
             priceService = Nothing
