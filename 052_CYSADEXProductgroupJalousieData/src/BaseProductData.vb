@@ -108,9 +108,9 @@ Public Class BaseProductData
             Dim _convService As ISystemOfUnitsConversionService = ServiceLocator.Current.GetInstance(Of ISystemOfUnitsConversionService)()
             Dim _settingsService As ISettingsService = ServiceLocator.Current.GetInstance(Of ISettingsService)()
             Dim _units As New clsUnits(_settingsService.GetSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)().SystemOfUnitsShortCut)
-            ' Converted as ft/min. The decimals come from the current unit settings rather than
+            ' Converted as m/s. The decimals come from the current unit settings rather than
             ' from the attribute, which passes -1.
-            Return Math.Round(_convService.ConvertFromSItoUI(AirVelocity.Value, clsUnits.eUnit.VelocityFtMin), _units.Precision(clsUnits.eUnit.VelocityFtMin))
+            Return Math.Round(_convService.ConvertFromSItoUI(AirVelocity.Value, clsUnits.eUnit.VelocityMs), _units.Precision(clsUnits.eUnit.VelocityMs))
         End Get
     End Property
 
