@@ -160,7 +160,10 @@ Public Class JalousieData
                 ' values in parentheses. Otherwise it shows bare numbers, e.g. split value 600
                 ' and height 800 give "600 x 800".
                 If (units.Location = "US") Then
-                    dimensions = String.Format("{0} x {1} {2}", splitValue, Me.GetHeight(), metricUnits.Unit(Tools.Interchange.clsUnits.eUnit.INCH))
+                    Dim widthSplitImperial As String = units.DisplayValue(splitValue, Tools.Interchange.clsUnits.eUnit.INCH)
+                    Dim actualHeightImperial As String = units.DisplayValue(Me.GetHeight(), Tools.Interchange.clsUnits.eUnit.INCH)
+
+                    dimensions = String.Format("{0} x {1} {2}", widthSplitImperial, actualHeightImperial, metricUnits.Unit(Tools.Interchange.clsUnits.eUnit.INCH))
                     dimensions = String.Format("{0} {1} ", dimensions, String.Format("({0} x {1} mm)", splitValue, Me.GetHeight()))
                 Else
                     dimensions = String.Format("{0} x {1}", splitValue, Me.GetHeight())
@@ -307,7 +310,7 @@ Public Class JalousieData
             .SoundPowerLevel.Value = xmlDocument.GetDoubleValue("_soundPowerLevel", "_Value")
             .AirPressureDrop.Value = xmlDocument.GetDoubleValue("_airPressureDrop", "_Value")
             ' This goes through the setter, so the field receives the number unconverted.
-            .Drehmoment = xmlDocument.GetIntegerValue("_drehmoment")
+            .Drehmoment = xmlDocument.GetDoubleValue("_drehmoment")
 
             .Weight.Value = xmlDocument.GetDoubleValue("_weight", "_Value")
             .Weight.MinValue = xmlDocument.GetDoubleValue("_weight", "_MinValue")
