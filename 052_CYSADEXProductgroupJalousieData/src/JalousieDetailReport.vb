@@ -204,7 +204,7 @@ Public Class JalousieDetailReport
 					If u.Location = "US" Then
 						Dim unitselectHeight As String = u.DisplayValue(_DataObject.GetHeight(), clsUnits.eUnit.length)
 						Dim unitselectSplitValue As String = u.DisplayValue(splitvalue, clsUnits.eUnit.length)
-						strDimDisplay = String.Format("{0} x {1} {2}", unitselectSplitValue, unitselectHeight, unitsMetric.Unit(clsUnits.eUnit.length))
+						strDimDisplay = String.Format("{0} x {1} {2}", unitselectSplitValue, unitselectHeight, u.Unit(clsUnits.eUnit.length))
 						strDimInfo = String.Format("({0} x {1} mm)", splitvalue, _DataObject.GetHeight())
 					Else
 						strDimDisplay = String.Format("{0} x {1}", splitvalue, _DataObject.GetHeight())
@@ -444,7 +444,7 @@ Public Class JalousieDetailReport
 			textforlayout.AppendFormat("*1) {0}{1}", _TranslationService.Translate("The value is outside the defined limits."), Environment.NewLine)
 		End If
 		If velocityTooHigh Then
-			Dim meterperSekond As String = If(u.Location = "US", "2575 fpm", "8 m/s")
+			Dim meterperSekond As String = If(u.Location = "US", "1575 fpm", "8 m/s")
 			textforlayout.AppendFormat("*2) {0}{1}", String.Format(_TranslationService.Translate("JalousieDuctVelocityMax8Warning"), meterperSekond), Environment.NewLine)
 		End If
 
