@@ -107,6 +107,8 @@ Public Class JalousieTechnicalData
         _K11 = CalculateK11()
         _K10WithoutA = CalculateK10WithoutA()
         _K11WithoutA = CalculateK11WithoutA()
+        _DuctVelocity = CalculateDuctVelocity(_Volumeflow)
+        _DuctVelocityBase = CalculateDuctVelocity(_VolumeflowBase)
         _PressureDrop = CalculatePressureDrop()
         ' The minimum torque comes straight from the torque record. It is refreshed only here
         ' and in the constructor, not when the angle changes.
@@ -133,6 +135,7 @@ Public Class JalousieTechnicalData
         Me._ConstructionType = constructionType
         Me._Coefficients = coefficients
         Me._TechnicalData = technicalData
+        Me._Splitting = CalculateSplitting()
         Me._DuctVelocity = CalculateDuctVelocity(_Volumeflow)
         Me._DuctVelocityBase = CalculateDuctVelocity(_VolumeflowBase)
         Me._Torque = torque
@@ -143,10 +146,9 @@ Public Class JalousieTechnicalData
         Me._K11 = CalculateK11()
         Me._K11WithoutA = CalculateK11WithoutA()
         Me._JalousieCount = CalculateJalousieCount()
-        Me._SoundPowerLevelZero = CalculateSoundPowerLevelZero()
         Me._PressureDrop = CalculatePressureDrop()
+        Me._SoundPowerLevelZero = CalculateSoundPowerLevelZero()
         Me._SoundPowerLevel = CalculateSoundPowerLevel()
-        Me._Splitting = CalculateSplitting()
         Me._Weight = CalculateWeight()
         Me._MinTorque = _Torque.Drehmoment
         Me._NumberOfBlades = _TechnicalData.Lamellenanzahl
@@ -163,12 +165,12 @@ Public Class JalousieTechnicalData
     End Function
 
     Private Function CalculatePressureDrop() As Double
-        ' For construction type A the factor is 1 * x^0 = 1, so only the K1..K3 term applies.
-        ' Alpha is never 0, so 1 / _Alpha stays finite.
+        ' For construction type A the factor is 1 * x^0 = 1, so only the K1..K3 term applies,
+        ' scaled by 0.7 at an angle of 0. Alpha is never 0, so 1 / _Alpha stays finite.
         Dim ActualCoefficient As Double = _K10WithoutA * (1 / _Alpha) ^ _K11WithoutA
         ' The 1.2 / 2 * v^2 term is dynamic pressure with an air density of 1.2. Example: v =
         ' 2 gives 2.4, which is then multiplied by the coefficient terms.
-        Return (_Coefficients.K1 + _Coefficients.K2 * Math.E ^ (_Coefficients.K3 * _Alpha)) * ActualCoefficient * 1.2 / 2 * _DuctVelocity ^ 2
+        Return (_Coefficients.K1 + _Coefficients.K2 * Math.E ^ (_Coefficients.K3 * _Alpha)) * ActualCoefficient * _PressureDropModificator * 1.2 / 2 * _DuctVelocity ^ 2
     End Function
 
     Private Function CalculateSoundPowerLevel() As Double
