@@ -49,10 +49,10 @@ Public Class JalousieTechnicalDataGridPresentation
 
         Dim limit As Double
 
-        ' The limit is 2575 for US units and 8 otherwise. Each must match the unit text set
+        ' The limit is 1575 for US units and 8 otherwise. Each must match the unit text set
         ' below.
         If _Units.Location = "US" Then
-            limit = 2575
+            limit = 1575
         Else
             limit = 8
         End If
@@ -62,7 +62,7 @@ Public Class JalousieTechnicalDataGridPresentation
             Dim unit As String
 
             If _Units.Location = "US" Then
-                unit = "2575 fpm"
+                unit = "1575 fpm"
             Else
                 unit = "8 m/s"
             End If
