@@ -132,7 +132,7 @@ Public Class WeatherGridData
                 ' the millimetre values in parentheses. Otherwise it shows bare numbers, e.g.
                 ' split value 600 and height 800 give "600 x 800".
                 If (units.Location = "US") Then
-                    dimensions = String.Format("{0} x {1} {2}", splitValue, GetHeight(), metricUnits.Unit(Tools.Interchange.clsUnits.eUnit.INCH))
+                    dimensions = String.Format("{0} x {1} {2}", units.DisplayValue(splitValue, Tools.Interchange.clsUnits.eUnit.INCH), units.DisplayValue(GetHeight(), Tools.Interchange.clsUnits.eUnit.INCH), metricUnits.Unit(Tools.Interchange.clsUnits.eUnit.INCH))
                     dimensions = String.Format("{0} {1} ", dimensions, String.Format("({0} x {1} mm)", splitValue, GetHeight()))
                 Else
                     dimensions = String.Format("{0} x {1}", splitValue, GetHeight())
