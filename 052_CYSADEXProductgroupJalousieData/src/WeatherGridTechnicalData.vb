@@ -98,12 +98,12 @@ Public Class WeatherGridTechnicalData
         _Coefficients = coefficients
         _TechnicalData = technicalData
 
+        'Splitting
+        _Splitting = CalculateSplitting()
+
         'Ductvelocity
         _DuctVelocity = CalculateDuctVelocity(_Volumeflow)
         _DuctVelocityBase = CalculateDuctVelocity(_VolumeflowBase)
-
-        'Splitting
-        _Splitting = CalculateSplitting()
 
         ' These need the duct velocities. Weight needs the splitting set above.
         _PressureDrop = CalculatePressureDrop()
