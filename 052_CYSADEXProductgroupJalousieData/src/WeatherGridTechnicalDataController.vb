@@ -69,9 +69,11 @@ Public Class WeatherGridTechnicalDataController
         If (isWgK) Then
             Dim allWidths As List(Of Integer) = techData.Keys.ToList()
             newWidth = WeatherGridTechnicalData.CalculateBestFitWidth(width, height, allWidths, _StandardMelnolialDimensions, isWgK)
-            Dim keys As ICollection(Of FuzzyKey) = techData.Item(newWidth).Keys
-            Dim allHeights As List(Of Integer) = keys.Select(Function(key) CInt(key.Min)).ToList()
-            newHeight = WeatherGridTechnicalData.CalculateBestFitHeight(width, height, allWidths, allHeights, isWgK)
+            If techData.ContainsKey(newWidth) Then
+                Dim keys As ICollection(Of FuzzyKey) = techData.Item(newWidth).Keys
+                Dim allHeights As List(Of Integer) = keys.Select(Function(key) CInt(key.Min)).ToList()
+                newHeight = WeatherGridTechnicalData.CalculateBestFitHeight(width, height, allWidths, allHeights, isWgK)
+            End If
         Else
             newWidth = WeatherGridTechnicalData.CalculateBestFitWidth(width, height, _StandardHorizontalDimensions, _StandardMelnolialDimensions, isWgK)
             newHeight = WeatherGridTechnicalData.CalculateBestFitHeight(width, height, _StandardHorizontalDimensions, _StandardMelnolialDimensions, isWgK)
