@@ -474,7 +474,7 @@ Public Class LabControlDataDetailReport
         txtVariables.Add("Picture_1Titel.Left", 17)
         txtVariables.Add("Picture_1Titel.Top", part3Top - 5)
         txtVariables.Add("Picture_1Titel.Width", 80)
-        txtVariables.Add("Picture_1Titel.Width", 60)
+        txtVariables.Add("Picture_1Titel.Height", 60)
         txtVariables.Add("Picture_1.Left", 17)
         txtVariables.Add("Picture_1.Top", part3Top)
         ' With wizard data the picture shrinks from 80×60 to 60×45. That subtracts 20 (15 ×
