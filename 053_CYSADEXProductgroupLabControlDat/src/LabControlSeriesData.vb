@@ -28,7 +28,7 @@ Public Class LabControlSeriesData
         ' The ATEX flag is read before "-Ex" is removed, because the table lookup uses the
         ' name without it. For example, "TVR-Ex" looks up "TVR" with the flag set.
         Dim isAtexSeries As Boolean = Series.EndsWith("-Ex", StringComparison.InvariantCultureIgnoreCase)
-        Series = Series.Replace("-Ex", "")
+        Series = If(isAtexSeries, Series.Substring(0, Series.Length - 3), Series).Replace("-Ex", "")
         Dim seriesso = Tools.Zalnero.GetLegacy_VFC_Series(New AndCondition(New EqualCondition(VFC_SeriesLegacy.Column.Series, Series), New EqualCondition(VFC_SeriesLegacy.Column.Size, Size)))
         ' With no matching row, Nothing is passed on, and LoadSeriesData then throws
         ' ArgumentNullException unless the name is one of its placeholder series.
