@@ -80,7 +80,8 @@ Public Class LabControlSilencerData
             ' Example: 100 becomes 360.0. The rounding to five decimals trims floating-point
             ' tails from the multiplication.
             _VolumeFlow = Math.Round(silencer.Volumeflow.Value * 3.6, 5)
-            ' If any band lookup or octave construction throws, both octaves stay Nothing.
+            ' If any band lookup or octave construction throws, the error is logged and both
+            ' octaves stay Nothing.
             ' Width, length and volume flow keep the values already set.
             Try
                 Dim silencerValues = silencer.GetProductValues
@@ -100,6 +101,7 @@ Public Class LabControlSilencerData
                 _InsertionLoss = New Octave(tempSilencerInsertionLoss)
 
             Catch ex As Exception
+                NLog.LogManager.GetLogger(GetType(LabControlSilencerData).FullName).Error(ex)
             End Try
         End If
     End Sub
