@@ -61,7 +61,7 @@ Public MustInherit Class SpezificVariControlDataBase
                     Exit For
                 End If
 
-                If comp.ControlComponent = _newOrdercode.GetPart("04").GetOption("01").CurrentPresentation And comp.SignalOption.Contains(_newOrdercode.GetPart("05").GetOption("01").CurrentPresentation) Then
+                If comp.ControlComponent = _newOrdercode.GetPart("04").GetOption("01").CurrentPresentation AndAlso comp.SignalOption.Contains(_newOrdercode.GetPart("05").GetOption("01").CurrentPresentation) Then
                     controllerName = ts.Translate(comp.Controller)
                     Exit For
                 End If
@@ -88,7 +88,7 @@ Public MustInherit Class SpezificVariControlDataBase
                     Exit For
                 End If
 
-                If comp.ControlComponent = _newOrdercode.GetPart("04").GetOption("01").CurrentPresentation And comp.SignalOption.Contains(_newOrdercode.GetPart("05").GetOption("01").CurrentPresentation) Then
+                If comp.ControlComponent = _newOrdercode.GetPart("04").GetOption("01").CurrentPresentation AndAlso comp.SignalOption.Contains(_newOrdercode.GetPart("05").GetOption("01").CurrentPresentation) Then
                     actuatorName = ts.Translate(comp.Actuator)
                     Exit For
                 End If
