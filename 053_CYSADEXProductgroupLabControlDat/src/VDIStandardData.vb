@@ -99,7 +99,6 @@ Public Class TASilenzio
     End Property
 
     Protected Overrides Function GetSeries() As String
-        Stop
         Return _Ordercode.GetPart("01").CurrentPresentation.Replace("-BK", String.Empty).Replace("-A2", String.Empty).Replace("-D", "D").Replace("-Ex", String.Empty)
     End Function
 
@@ -528,7 +527,6 @@ Public Class TZSilenzio
     End Property
 
     Protected Overrides Function GetSeries() As String
-        Stop
         Return _Ordercode.GetPart("01").CurrentPresentation.Replace("-BK", String.Empty).Replace("-A2", String.Empty).Replace("-D", "D").Replace("-Ex", String.Empty)
     End Function
 End Class
