@@ -148,7 +148,7 @@ Public Class TvtVariLabData
 
                         For Each OCOption As IOrderCodeOption In ioOrdercodePart.GetOptions
                             If OCOption.AccessState <> AccessState.Invalid Then
-                                If Not String.IsNullOrEmpty(OCOption.CurrentSignature.Presentation) Then
+                                If Not OCOption.CurrentSignature Is Nothing AndAlso Not String.IsNullOrEmpty(OCOption.CurrentSignature.Presentation) Then
                                     ' This repeats the empty check on the line above; the
                                     ' extra condition here is the signature state.
                                     If OCOption.CurrentSignature.State <> AccessStateSignature.Invalid AndAlso Not String.IsNullOrEmpty(OCOption.CurrentSignature.Presentation) Then
@@ -305,7 +305,7 @@ Public Class TvjVariLabData
 
                         For Each OCOption As IOrderCodeOption In ioOrdercodePart.GetOptions
                             If OCOption.AccessState <> AccessState.Invalid Then
-                                If Not String.IsNullOrEmpty(OCOption.CurrentSignature.Presentation) Then
+                                If Not OCOption.CurrentSignature Is Nothing AndAlso Not String.IsNullOrEmpty(OCOption.CurrentSignature.Presentation) Then
                                     If OCOption.CurrentSignature.State <> AccessStateSignature.Invalid AndAlso Not String.IsNullOrEmpty(OCOption.CurrentSignature.Presentation) Then
                                         tableOrdercodeOptions.Rows.Add(translateServive.Translate(OCOption.Title), "", translateServive.Translate(OCOption.CurrentSignature.Title), 0)
                                     End If
