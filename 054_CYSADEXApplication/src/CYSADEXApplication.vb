@@ -69,7 +69,7 @@ Public Class CYSADEXApplication
                 "HKEY_CURRENT_USER\SOFTWARE\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers",
                 AppPath, "~ DPIUNAWARE")
 
-            Dim AppArguments As String = String.Join(" ", Environment.GetCommandLineArgs().Skip(1))
+            Dim AppArguments As String = String.Join(" ", Environment.GetCommandLineArgs().Skip(1).Select(AddressOf QuoteArgument))
             ' The flag only applies to new processes, so a second instance is started with the
             ' same arguments and this one exits.
             System.Diagnostics.Process.Start(AppPath, AppArguments)
@@ -77,6 +77,25 @@ Public Class CYSADEXApplication
         End If
 
         Return False
+    End Function
+
+    Private Shared Function QuoteArgument(arg As String) As String
+        If arg.Length > 0 AndAlso arg.IndexOfAny(New Char() {" "c, ControlChars.Tab, """"c}) < 0 Then Return arg
+        Dim sb As New System.Text.StringBuilder("""")
+        Dim slashes As Integer = 0
+        For Each c As Char In arg
+            If c = "\"c Then
+                slashes += 1
+            ElseIf c = """"c Then
+                sb.Append("\"c, slashes * 2 + 1).Append(c)
+                slashes = 0
+            Else
+                sb.Append("\"c, slashes).Append(c)
+                slashes = 0
+            End If
+        Next
+        sb.Append("\"c, slashes * 2).Append(""""c)
+        Return sb.ToString()
     End Function
 
     Private Shared Sub Domain_FirstChanceException(sender As Object, e As FirstChanceExceptionEventArgs) Handles _Domain.FirstChanceException
