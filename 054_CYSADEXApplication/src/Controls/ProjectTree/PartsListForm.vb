@@ -111,6 +111,7 @@ Friend Class PartsListForm
             partsList.ShowDialog(parent)
         Finally
             projectService.DoNotCloneData = doNotCloneData
+            partsList.Dispose()
         End Try
         partsList = Nothing
     End Sub
@@ -182,7 +183,7 @@ Friend Class PartsListForm
         ' or reading fails.
         Dim defaultValue As New KeyValuePair(Of Object, String)("", "")
         Dim gridAttribute As GridBrowsableAttributeBase = TryCast(column.Tag, GridBrowsableAttributeBase)
-        Dim productData As Model.Positions.IProductData = service.GetDataById(Of Model.Positions.IProductData)(productItem.Id)
+        Dim productData As Model.Positions.IProductData = If(productItem Is Nothing, Nothing, service.GetDataById(Of Model.Positions.IProductData)(productItem.Id))
         If gridAttribute IsNot Nothing AndAlso productItem IsNot Nothing AndAlso productData IsNot Nothing Then
 #If PRODUCTGROUP_GENERICADAPTER Then
             If TypeOf productData Is GenericProductData AndAlso TypeOf gridAttribute Is GridBrowsableGenericAttribute Then
@@ -211,10 +212,10 @@ Friend Class PartsListForm
                         If column.ColumnType = GetType(String) Then
                             Return New KeyValuePair(Of Object, String)(value, displayValue)
                         End If
-                        ' Precision is read from the property's own declaration. Any exception in
-                        ' this block, such as a value that is not numeric, is swallowed and the
-                        ' empty default pair is returned.
-                        Dim precision As Integer = propertyInfo.GetCustomAttributes(False).OfType(Of GridBrowsableAttribute)().SingleOrDefault().Precision
+                        ' Precision is read from the column's attribute, as resolved by AddColumn. Any
+                        ' exception in this block, such as a value that is not numeric, is logged and
+                        ' the empty default pair is returned.
+                        Dim precision As Integer = DirectCast(gridAttribute, GridBrowsableAttribute).Precision
                         ' precision is an Integer, so IsNothing is always False and rounding
                         ' always happens. For example, 12.3456 with precision 2 becomes 12.35 in
                         ' both the value and the display text.
@@ -226,6 +227,7 @@ Friend Class PartsListForm
                         End If
                         Return New KeyValuePair(Of Object, String)(value, displayValue)
                     Catch ex As Exception
+                        Log.Error(ex)
                     End Try
                 End If
             End If
@@ -302,7 +304,9 @@ Friend Class PartsListForm
             Dim dataList As New List(Of Model.Positions.IData)()
             For Each item As IProductItem In items
                 Dim data As Model.Positions.IData = projectService.GetDataById(Of Model.Positions.IData)(item.Id)
-                dataList.Add(data)
+                If data IsNot Nothing Then
+                    dataList.Add(data)
+                End If
             Next
             AddAdditionalColumns(dataList)
             ConfigurePriceColumns()
@@ -326,8 +330,8 @@ Friend Class PartsListForm
         Dim doNotCloneData As Boolean = projectService.DoNotCloneData
         projectService.DoNotCloneData = True
         Try
-            ' Order follows ColumnRank from GetAdditionalFields. AddColumn reuses or skips columns
-            ' that already exist.
+            ' Order follows ColumnRank from GetAdditionalFields. AddColumn reuses columns that
+            ' already exist.
             For Each gridAttribute As GridBrowsableAttributeBase In fields.Distinct()
                 Dim columnIndex As Integer = AddColumn(gridAttribute)
                 If columnIndex >= 0 Then
@@ -388,7 +392,9 @@ Friend Class PartsListForm
                     column.DisplayFormat.Format = numberFormat
                     column.DisplayFormat.FormatType = DevExpress.Utils.FormatType.Numeric
                     column.DisplayFormat.FormatString = "c2"
-                    DirectCast(column.View, GridView).GroupSummary.Add(New GridGroupSummaryItem(DevExpress.Data.SummaryItemType.Sum, column.FieldName, column, "{0:c2}"))
+                    If Not DirectCast(column.View, GridView).GroupSummary.OfType(Of GridGroupSummaryItem)().Any(Function(s) s.ShowInGroupColumnFooter Is column AndAlso s.DisplayFormat = "{0:c2}") Then
+                        DirectCast(column.View, GridView).GroupSummary.Add(New GridGroupSummaryItem(DevExpress.Data.SummaryItemType.Sum, column.FieldName, column, "{0:c2}"))
+                    End If
                 Case "PRICE GROUP"
                     column.Visible = showPrices
                     column.DisplayFormat.Format = numberFormat
@@ -496,11 +502,10 @@ Friend Class PartsListForm
             End If
             column.DisplayFormat.FormatString = "{0:" & browsableAttribute.GetFormatString() & "}"
         ElseIf attributeType = GetType(GridBrowsableGenericAttribute) Then
-            ' An existing generic column returns -1, so on a rebind its cached values are not
-            ' recomputed. GridBrowsableAttribute columns instead return their existing index and
-            ' are refilled.
+            ' An existing generic column returns its existing index, so on a rebind its cached
+            ' values are refilled, as for GridBrowsableAttribute columns.
             If ContainsGridGenericAttributeId(DirectCast(gridAttribute, GridBrowsableGenericAttribute)) Then
-                Return -1
+                Return gridViewMain.Columns.FirstOrDefault(Function(c) c.Tag IsNot Nothing AndAlso c.Tag.GetType().Equals(GetType(GridBrowsableGenericAttribute)) AndAlso DirectCast(c.Tag, GridBrowsableGenericAttribute).Id = id).AbsoluteIndex
             End If
             Dim genericAttribute As GridBrowsableGenericAttribute = DirectCast(gridAttribute, GridBrowsableGenericAttribute)
             column = gridViewMain.Columns.AddField(gridAttribute.Id)
@@ -805,7 +810,7 @@ Friend Class PartsListForm
             For Each item As IProductItem In DirectCast(gridViewMain.DataSource, List(Of IProductItem))
 
                 Dim productData = proj.GetDataById(Of Model.Positions.IProductData)(item.Id)
-                If Not String.IsNullOrWhiteSpace(productData.OrderCodePresentation) Then
+                If productData IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(productData.OrderCodePresentation) Then
                     Dim ordercodeString As String = PriceRefresher.GetOrdercodeAsString(productData)
                     If Not String.IsNullOrWhiteSpace(ordercodeString) Then
                         ' Prices are matched on order code, parent series and parent order code.
@@ -838,10 +843,9 @@ Friend Class PartsListForm
         ' Reassigning DataSource runs DataSourceChanged again, which rebuilds columns and cache
         ' and reapplies the culture.
         Me.grdData.ForceInitialize()
-        ' Rebinding uses all visible product items of the project, not the subset passed to
-        ' ShowList. After a price change the grid may therefore list more rows than it opened
-        ' with.
-        Me.grdData.DataSource = GetVisibleItems(proj.GetProjectItem().Items.ProductItems, proj)
+        ' Rebinding uses a new list of the rows currently shown, in their current order, so the
+        ' grid keeps the items passed to ShowList.
+        Me.grdData.DataSource = GetVisibleItems(DirectCast(Me.gridViewMain.DataSource, List(Of IProductItem)), proj)
         Me.gridViewMain.RefreshData()
     End Sub
 
