@@ -390,7 +390,7 @@ Namespace Controls.ProjectTree
 
                 node.Nodes.Clear()
 
-                AppendNodes(clickedNode, prodItem.Items, True)
+                AppendNodes(node, prodItem.Items, True)
 
                 Dim oldProductQuantity = newData.Quantity
                 Dim oldOrderCode = prodItem.OrderCode
