@@ -82,6 +82,9 @@ Namespace Controls.ProjectTree
                     ecViewContainer = tvwProject
                 Case IProjectDisplay.ViewMode.GridView
                     tvwProject.Visible = False
+#If PRESENTATION_COMMON Then
+                    ecViewContainer = egProject
+#End If
             End Select
 
 
@@ -189,6 +192,9 @@ Namespace Controls.ProjectTree
         End Sub
 
         Private Sub TreeDragDrop(sender As Object, e As DragDropEventArgs)
+            If Not TypeOf e.Data Is List(Of DevExpress.XtraTreeList.Nodes.TreeListNode) Then
+                Exit Sub
+            End If
             Dim destinationNode As DevExpress.XtraTreeList.Nodes.TreeListNode = tvwProject.CalcHitInfo(tvwProject.PointToClient(e.Location)).Node
             ' The nodes that get moved are the tree's current Selection, not e.Data.
             If tvwProject.Selection Is Nothing OrElse tvwProject.Selection.Count = 0 OrElse destinationNode Is Nothing Then
