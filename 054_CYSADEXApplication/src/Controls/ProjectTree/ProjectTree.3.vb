@@ -167,7 +167,7 @@ Partial Public Class ProjectTree
         ProjectService.InsertProjectSubItemsToDictionary(item)
         newNode = AppendSingleNode(parentNode, item)
 
-        treeNode = tvwProject.FindNode(Function(x) x Is newNode)
+        treeNode = tvwProject.FindNode(Function(x) x.GetItem Is item)
 #If PRESENTATION_COMMON Then
         Dim egNode = egProject.FindNode(Function(x) x Is newNode)
 #End If
