@@ -381,6 +381,7 @@ Namespace Controls.ProjectTree
             If (node IsNot Nothing) AndAlso (eViewMode = IProjectDisplay.ViewMode.ProductGroupSelection) Then
                 clickedNode = FindNodeByIdFromViewMode(node.GetItem().Id, IProjectDisplay.ViewMode.FullProject)
             End If
+            If node Is Nothing Then Exit Sub
             Dim item = node.GetItem
             If type.Equals(IProjectDisplay.InsertableItemType.ProductItem) AndAlso
                  TypeOf item Is ProductItem Then
@@ -398,7 +399,7 @@ Namespace Controls.ProjectTree
 
                 node.Nodes.Clear()
 
-                AppendNodes(clickedNode, prodItem.Items, True)
+                AppendNodes(node, prodItem.Items, True)
 
                 Dim oldProductQuantity = newData.Quantity
                 Dim oldOrderCode = prodItem.OrderCode
