@@ -141,7 +141,7 @@ Partial Public Class ProjectTree
         End If
 
         If node.TypeCode = 2 And node.Parent.TypeCode = 2 Then
-            AddToXElement = ProjectElement.Descendants("ClassificationItem").Select(Function(xml2) xml2).FirstOrDefault(Function(a As XElement) CType(a.Attribute("Guid"), Guid) = node.Id)
+            AddToXElement = ProjectElement.Descendants("ClassificationItem").Select(Function(xml2) xml2).FirstOrDefault(Function(a As XElement) CType(a.Attribute("Guid"), Guid) = node.Parent.Id)
         End If
 
         If node.TypeCode = 3 And node.Parent.TypeCode = 2 Then
@@ -158,7 +158,7 @@ Partial Public Class ProjectTree
         End If
 
         If node.TypeCode = 4 And node.Parent.TypeCode = 4 Then
-            AddToXElement = ProjectElement.Descendants("SubProductElement").Select(Function(xml2) xml2).FirstOrDefault(Function(a As XElement) CType(a.Attribute("Guid"), Guid) = node.Parent.Id)
+            AddToXElement = ProjectElement.Descendants("WizardItem").Select(Function(xml2) xml2).FirstOrDefault(Function(a As XElement) CType(a.Attribute("Guid"), Guid) = node.Parent.Id)
         End If
 
         ' The target assignments for type 5 also run in sequence, and the last matching one wins,
@@ -167,12 +167,14 @@ Partial Public Class ProjectTree
             AddToXElement = ProjectElement.Descendants("ProductElement").Select(Function(xml2) xml2).FirstOrDefault(Function(a As XElement) CType(a.Attribute("Guid"), Guid) = node.Parent.Id)
         End If
 
+        ' A sub product's parent may be a wizard, a group or a product: its element is found by its
+        ' Guid attribute, whatever its kind.
         If node.TypeCode = 5 And IsWizard = True Then
-            AddToXElement = ProjectElement.Descendants("ClassificationItem").Select(Function(xml2) xml2).FirstOrDefault(Function(a As XElement) CType(a.Attribute("Guid"), Guid) = node.Id)
+            AddToXElement = ProjectElement.Descendants().FirstOrDefault(Function(a As XElement) a.Attribute("Guid") IsNot Nothing AndAlso CType(a.Attribute("Guid"), Guid) = node.Parent.Id)
         End If
 
         If node.TypeCode = 5 And IsWizard = False Then
-            AddToXElement = ProjectElement.Descendants("WizardItem").Select(Function(xml2) xml2).FirstOrDefault(Function(a As XElement) CType(a.Attribute("Guid"), Guid) = node.Id)
+            AddToXElement = ProjectElement.Descendants().FirstOrDefault(Function(a As XElement) a.Attribute("Guid") IsNot Nothing AndAlso CType(a.Attribute("Guid"), Guid) = node.Parent.Id)
         End If
 
         If node.TypeCode = 5 And node.Parent.TypeCode = 3 And IsWizard = False Then
