@@ -333,6 +333,7 @@ Namespace Controls.ProjectTree
 
                     For Each subItem In item.Items.ItemBaseItems
                         Dim subItemData = GetDataObjectFromItemBase(subItem)
+                        If subItemData Is Nothing Then Continue For
 
                         Dim existingProductInCollection = printableObjects.FirstOrDefault(Function(i) CType(i, IProductData).OrderCodePresentation = CType(subItemData, IProductData).OrderCodePresentation)
                         If existingProductInCollection Is Nothing Then
@@ -345,6 +346,7 @@ Namespace Controls.ProjectTree
 
                 Else
                     Dim itemData = GetDataObjectFromItemBase(item)
+                    If itemData Is Nothing Then Continue For
                     Dim existingProductInCollection = printableObjects.FirstOrDefault(Function(i) CType(i, IProductData).OrderCodePresentation = CType(itemData, IProductData).OrderCodePresentation)
                     If existingProductInCollection Is Nothing Then
                         printableObjects.Add(itemData)
