@@ -68,6 +68,7 @@ Public Class CysadexServiceHelper
             Try
                 GetErpPricingInfo(product, serviceResult)
             Catch ex As Exception
+                Log.[Error](ex)
                 erpPricingInfoFailed = True
             End Try
             ' This call sits outside the try. An exception from it, for example several series
