@@ -266,6 +266,7 @@ Namespace Forms
                 End Select
 
             Catch ex As Exception
+                Log.Error(ex)
                 ' Any failure during selection becomes the UnknownEnumeration state rather than a
                 ' fault, so callers see it only in the result.
                 result = New T With {.State = ServiceResultState.UnknownEnumeration}
