@@ -163,6 +163,10 @@ Namespace Forms
                 mainForm = _MainFormCreator.Invoke
                 mainForm.ExportToClientWithReport = withReport
                 mainForm.Show()
+                ' Puts this service's own country and language back into the settings, in case
+                ' they were changed in the meantime, before the window takes its language from
+                ' them. It saves only when something differs.
+                UpdateSettings(settingService)
                 Dim currentCountryAndLanguage As SettingsUnitsData = settingService.GetUnsavedSettings(Of SettingsUnitsData)
 
                 ' SingleOrDefault gives Nothing when no language matches and throws on duplicates.
@@ -170,10 +174,6 @@ Namespace Forms
                 Dim serviceLanguageWithResultPictures As Language = SettingsUnitsValues.Languages.SingleOrDefault(Function(l) l.Presentation = currentCountryAndLanguage.Language)
                 Threading.Thread.CurrentThread.CurrentUICulture = Culture.GetLanguageCultureInfo(serviceLanguageWithResultPictures)
                 Call mainForm.OnLanguageChanged(New LanguageChangedMessage(currentCountryAndLanguage.LanguageObject))
-
-                ' Puts this service's own country and language back into the settings, in case
-                ' they were changed in the meantime. It saves only when something differs.
-                UpdateSettings(settingService)
 
                 If Not String.IsNullOrWhiteSpace(series) Then
                     mainForm.tvwProduct.ActivateNode(CysadexServiceHelper.GetInternalName(series))
@@ -205,6 +205,7 @@ Namespace Forms
                         Return result
                 End Select
             Catch ex As Exception
+                Log.Error(ex)
                 Dim result As T = New T
                 result.State = ServiceResultState.Unknown
                 Return result
