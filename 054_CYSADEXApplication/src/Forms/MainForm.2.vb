@@ -247,10 +247,12 @@ Partial Public Class MainForm
                 RemoveHandler tvwProject.ItemSelecting, AddressOf tvwProject_ItemSelecting
                 RemoveHandler tvwProduct.NodeSelecting, AddressOf tvwProduct_NodeSelecting
 
-                ShowProject(FileManager.OpenFile(), False)
-
-                AddHandler tvwProject.ItemSelecting, AddressOf tvwProject_ItemSelecting
-                AddHandler tvwProduct.NodeSelecting, AddressOf tvwProduct_NodeSelecting
+                Try
+                    ShowProject(FileManager.OpenFile(), False)
+                Finally
+                    AddHandler tvwProject.ItemSelecting, AddressOf tvwProject_ItemSelecting
+                    AddHandler tvwProduct.NodeSelecting, AddressOf tvwProduct_NodeSelecting
+                End Try
             End If
         Catch ex As Exception
             Log.Error(ex)
@@ -338,6 +340,8 @@ Partial Public Class MainForm
 
     Private Sub mnuFileSettings_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuFileSettings.ItemClick
         Try
+            ' The dialog is left undisposed: the settings pages it shows belong to their
+            ' controllers, which show the same pages again the next time.
             Dim dialog = New SettingsDialog
             Dim userInput As DialogResult = dialog.ShowDialog(Me)
 
@@ -478,6 +482,7 @@ Partial Public Class MainForm
 
     Private Sub mnuFilePrintPreviewSpecification_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuFilePrintPreviewSpecification.ItemClick
         If CanSwitchContent() = False Then Exit Sub
+        SynchronizeDataWithProject()
         If tvwProject.Selection.Count > 1 Then
             Dim items As List(Of AbstractItem) = tvwProject.Selection.Select(Function(item) item.GetItem()).ToList()
             tvwProject.Print(items, PrintOptions.SpecificationPreview)
