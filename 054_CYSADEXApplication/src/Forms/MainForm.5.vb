@@ -200,8 +200,8 @@ Partial Public Class MainForm
 
     If _PriceService.DoGetPrices(False) Then
       Try
-        ' When no list is marked last-known, or none is current or default, the Id comparisons
-        ' below throw. The Catch logs it, and the visibility settings after the Try still run.
+        ' Either list may be Nothing when none is marked last-known, current or default. The Catch
+        ' logs any error, and the visibility settings after the Try still run.
         Dim _LastKnownPricelist As IPriceList = _SettingsPriceData.PriceLists.FirstOrDefault(Function(pl) pl.Id = _SettingsPriceData.RecentPriceListId)
         Dim _CurrentPricelist As IPriceList = If(_PriceService.CurrentPriceList, _SettingsPriceData.PriceLists.FirstOrDefault(Function(pl) pl.IsDefault))
         Dim _PriceListText As String = ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate("Price List")
@@ -209,7 +209,7 @@ Partial Public Class MainForm
         ' Cleared first so that calling this again does not add duplicate entries.
         mnuPricelist.ItemLinks.Clear()
         For Each _Pricelist As IPriceList In _SettingsPriceData.PriceLists
-          Dim _BarItem As New DevExpress.XtraBars.BarCheckItem(bmBars, _Pricelist.Id = _CurrentPricelist.Id)
+          Dim _BarItem As New DevExpress.XtraBars.BarCheckItem(bmBars, _CurrentPricelist IsNot Nothing AndAlso _Pricelist.Id = _CurrentPricelist.Id)
           _BarItem.Caption = String.Format("{0} {1} {2}", _PriceListText, _Pricelist.CompanyCountryIso2Letter, _Pricelist.DisplayName)
           _BarItem.Tag = _Pricelist
           ' All price list items share one nonzero group index, so checking one unchecks the
@@ -222,13 +222,13 @@ Partial Public Class MainForm
 
         Next
         ' The change handling runs only when the service has no list or a different one.
-        If _PriceService.CurrentPriceList Is Nothing OrElse _PriceService.CurrentPriceList.Id <> _CurrentPricelist.Id Then
+        If _CurrentPricelist IsNot Nothing AndAlso (_PriceService.CurrentPriceList Is Nothing OrElse _PriceService.CurrentPriceList.Id <> _CurrentPricelist.Id) Then
           HandleChangedPricelist(_CurrentPricelist)
         End If
 
         ' The last-known list overrides the current or default one. The service, both
         ' notifications, the menu check mark and the change handling all switch to it.
-        If _CurrentPricelist.Id <> _LastKnownPricelist.Id Then
+        If _LastKnownPricelist IsNot Nothing AndAlso (_CurrentPricelist Is Nothing OrElse _CurrentPricelist.Id <> _LastKnownPricelist.Id) Then
 
           _PriceService.CurrentPriceList = _LastKnownPricelist
           ServiceLocator.Current.GetInstance(Of INotificationService)().Publish(New PriceListChangedMessage(_LastKnownPricelist))
