@@ -175,9 +175,9 @@ Namespace Forms
 #If VDI Then
       Me.productPanel.DataObject = dataObject
 #End If
-      ' Each call grows the form by one pixel in width and height, with a floor of 1024x768. For
-      ' example, 1200x900 becomes 1201x901 and 800x600 becomes 1024x768.
-      Me.Size = New Size(If(Me.Size.Width + 1 > 1024, Me.Size.Width + 1, 1024), If(Me.Size.Height + 1 > 768, Me.Size.Height + 1, 768))
+      ' Each call keeps the form at a floor of 1024x768. For example, 1200x900 stays 1200x900
+      ' and 800x600 becomes 1024x768.
+      Me.Size = New Size(If(Me.Size.Width > 1024, Me.Size.Width, 1024), If(Me.Size.Height > 768, Me.Size.Height, 768))
     End Sub
 
     ''' <summary>
