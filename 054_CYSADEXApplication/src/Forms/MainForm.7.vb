@@ -96,6 +96,8 @@ Partial Public Class MainForm
                         ' other plug-ins disable it.
                         If (productData.ErpCategory = "Silencers") Then
                             mnuViewSingleSelection.Enabled = True
+                        Else
+                            mnuViewSingleSelection.Enabled = False
                         End If
                     Else
                         mnuViewSingleSelection.Enabled = False
