@@ -32,6 +32,8 @@ Partial Friend Class SplashScreen
         SynchronizationContext.SetSynchronizationContext(New System.Windows.Forms.WindowsFormsSynchronizationContext())
         ' The form is created and shown on this new thread, so its controls belong to it.
         Dim t As Thread = New Thread(AddressOf ShowInternal)
+        t.IsBackground = True
+        t.SetApartmentState(ApartmentState.STA)
         t.Start()
     End Sub
 
