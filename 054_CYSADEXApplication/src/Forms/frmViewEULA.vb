@@ -28,9 +28,9 @@ Namespace Forms
             'seit DevExpress kann die Form auf Parent zugreifen
             If Not Parent Is Nothing Then
                 rectWorkingArea = Parent.ClientRectangle
-                ' Offset by the parent's position so the form lands over the parent.
-                iLeft = rectWorkingArea.Width - Width + Parent.Left
-                iTop = rectWorkingArea.Height - Height + Parent.Top
+                ' The parent's position is added after the offsets are scaled, so the form lands over the parent.
+                iLeft = rectWorkingArea.Width - Width
+                iTop = rectWorkingArea.Height - Height
             Else
                 rectWorkingArea = Screen.PrimaryScreen.WorkingArea
                 iLeft = rectWorkingArea.Width - Width
@@ -38,8 +38,8 @@ Namespace Forms
             End If
 
             'Form auf Bildschirm verteilen
-            iLeft = CInt(iLeft / 10)
-            iTop = CInt(iTop / 10)
+            iLeft = CInt(iLeft / 10) + If(Parent Is Nothing, 0, Parent.Left)
+            iTop = CInt(iTop / 10) + If(Parent Is Nothing, 0, Parent.Top)
 
             'Form auf Bildschirm verteilen
             StartPosition = FormStartPosition.Manual
