@@ -124,6 +124,7 @@ Friend Class MainTestAutomat
                     For i = testfallFrom To testfallTo
                         Dim serieTitel As String
                         serieTitel = serienList(i)
+                        serie = serieTitel
                         ' For a range, id is empty, so every non-empty entry runs. For a search
                         ' term, only entries that contain it as a substring run, e.g. "-Lab"
                         ' matches "TVR-Lab" and "ZL-Lab".
@@ -191,7 +192,7 @@ Friend Class MainTestAutomat
             System.Windows.Forms.Application.DoEvents()
             ActivateWizzardAddButton()
             System.Windows.Forms.Application.DoEvents()
-            SendKeys.Send("{END} TF" & CType(testfallNr, String) & " Test_RaumAssistent_LWS")
+            SendKeys.Send("{END} TF" & CType(testfallNr, String) & " Test_RaumAssistent_LWS{ENTER}")
             System.Windows.Forms.Application.DoEvents()
         End If
 
@@ -310,7 +311,7 @@ Friend Class MainTestAutomat
                     InputControlSetField("_InputVolumeFlow1", 300)
                     serie += " V1=300"
                 ElseIf serie = "TVJ-Lab" Then
-                    LabControlOcButton(0, "SPACE down")
+                    LabControlOcButton(0, " ;{DOWN}")
                     serie += " mit Dämmschale"
                 ElseIf serie = "TVT-Lab" Then
                     ActivateLabControlTabelle("TVT+TX", "400x200")
@@ -348,7 +349,7 @@ Friend Class MainTestAutomat
             ActivateLayoutAddButton()
             ' The keys go to the control that has focus after the add. {END} puts the caret at the
             ' end of its text so " TFn serie" is appended, and {ENTER} confirms.
-            SendKeys.Send("{END} TF" & CType(testfallNr, String) & " " + serie + "{ENTER}")
+            SendKeys.Send("{END} TF" & CType(testfallNr, String) & " " + Replace(Replace(serie, "(", "{(}"), ")", "{)}") + "{ENTER}")
             System.Windows.Forms.Application.DoEvents()
         End If
         tvwProduct = Nothing
