@@ -34,7 +34,9 @@ Friend NotInheritable Class PanelNavigator
 		' When no panel holds focus, IndexOf returns -1, so the search starts at the first
 		' control.
 		Dim nextContainer = GetNextContainer(Array.IndexOf(_NavigableControls, currentContainer))
-		nextContainer.Focus()
+		If nextContainer IsNot Nothing Then
+			nextContainer.Focus()
+		End If
 	End Sub
 
 	Private Function GetCurrentContainer() As Control
@@ -50,7 +52,7 @@ Friend NotInheritable Class PanelNavigator
 
 	Private Function GetNextContainer(offset As Integer) As Control
 		Dim i As Integer = offset + 1
-		While True
+		For attempt As Integer = 1 To _NavigableControls.Length
 			' Wraps around: with three controls and focus in the last, i becomes 3 and is reset to
 			' 0.
 			If i > _NavigableControls.GetUpperBound(0) Then
@@ -62,7 +64,9 @@ Friend NotInheritable Class PanelNavigator
 			End If
 
 			i += 1
-		End While
+		Next attempt
+
+		Return Nothing
 	End Function
 End Class
 End Namespace
