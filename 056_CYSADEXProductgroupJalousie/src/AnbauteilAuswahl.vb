@@ -57,8 +57,12 @@ Public Class AnbauteilAuswahl
         Friend Sub New(ByVal source As JZ_AnbauteileLegacy, ByVal pressure As Double)
             Dim Translator As ITranslatingService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)()
             Me.Anbauteil = source.Anbauteil
-            ' The torque is computed for the pressure passed in, not read from the record.
-            Me.Drehmoment = GetTorque(source, pressure)
+            ' For "PD" the torque is computed for the pressure passed in; otherwise it is read from the record.
+            If "PD".Equals(source.Art) Then
+                Me.Drehmoment = GetTorque(source, pressure)
+            Else
+                Me.Drehmoment = source.Drehmoment
+            End If
             Me.Beschreibung = Translator.Translate(source.Beschreibung)
         End Sub
     End Class
@@ -424,7 +428,7 @@ Public Class AnbauteilAuswahl
 
     ' Anbauteil entfernen, wenn nicht mehr vorhanden
     Private Sub ResetAnbauteilIfNeeded()
-        If cboAnbauteil.EditValue IsNot Nothing Then
+        If cboAnbauteil.EditValue IsNot Nothing AndAlso Not Initializing Then
             Dim parts As List(Of JZ_AnbauteileLegacy) = GetSelectionData(If(cboAusführung.Visible, cboAusführung.EditValue, Nothing),
                                                                          If(cboArt.Visible, cboArt.EditValue, Nothing),
                                                                          If(cboSpannung.Visible, cboSpannung.EditValue, Nothing),
