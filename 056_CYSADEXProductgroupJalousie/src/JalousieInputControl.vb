@@ -35,6 +35,7 @@ Public Class JalousieInputControl
 
     Public Sub Initialize()
         InitializeControls()
+        RemoveEventHandler()
         AddEventHandler()
     End Sub
     Protected Overridable Sub InitializeControls()
