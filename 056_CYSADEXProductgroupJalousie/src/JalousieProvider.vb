@@ -69,7 +69,7 @@ Public Class JalousieProvider
         data.RangeAirPressureDrop.MaxValue = settings.PressureDropMax
 
         data.RangeSoundPowerLevel.MinValue = settings.SoundPowerLevelMin
-        data.RangeSoundPowerLevel.MaxValue = settings.PressureDropMax
+        data.RangeSoundPowerLevel.MaxValue = settings.SoundPowerLevelMax
 
         ' First throws InvalidOperationException if the angle list holds no entry with this key.
         data.Angle = AngleFactory.Create().First(Function(x) x.Key = "0° Auf").Value
