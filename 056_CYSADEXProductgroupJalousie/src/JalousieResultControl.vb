@@ -67,7 +67,7 @@ Public Class JalousieResultControl
 
         ' This text is inserted into the warning that UpdateData shows when AirVelocity exceeds 8,
         ' so it has to describe that same limit.
-        Dim Geschwindigkeitint As String = If(units.Location = "US", "2575 fpm", "8 m/s")
+        Dim Geschwindigkeitint As String = If(units.Location = "US", "1575 fpm", "8 m/s")
         velocityUnitLabel.Text = Tools.UnitsHelper.ActualUnit(eUnit.Velocity)
         pressureDropUnitLabel.Text = Tools.UnitsHelper.ActualUnit(eUnit.Pressure)
         weightUnitLabel.Text = Tools.UnitsHelper.ActualUnit(eUnit.Weight)
@@ -142,8 +142,8 @@ Public Class JalousieResultControl
                 velocityResultText.Visible = airVolumeFlowControlVisible
                 velocityUnitLabel.Visible = airVolumeFlowControlVisible
                 velocityUnitLabel.Text = Tools.UnitsHelper.ActualUnit(eUnit.Velocity)
-                LayoutCtrlItemVelocity.Visibility = If(airVolumeFlowControlVisible, Utils.LayoutVisibility.Never, Utils.LayoutVisibility.Always)
-                LayoutControlItem6.Visibility = If(airVolumeFlowControlVisible, Utils.LayoutVisibility.Never, Utils.LayoutVisibility.Always)
+                LayoutCtrlItemVelocity.Visibility = If(airVolumeFlowControlVisible, Utils.LayoutVisibility.Always, Utils.LayoutVisibility.Never)
+                LayoutControlItem6.Visibility = If(airVolumeFlowControlVisible, Utils.LayoutVisibility.Always, Utils.LayoutVisibility.Never)
 
                 'Die Geschwindigkeitswarnung wird bei Kanalgeschwindigkeiten > 8m/s angezeigt. Jedoch für WD nicht, da es sich hier um eindeutige Zulässigkeiten handelt
                 LayoutCtrlItemDuctVelocityWarning.Visibility = If(ProductData.AirVelocity.Value > 8 AndAlso TypeOf ProductData IsNot WeatherGridData, Utils.LayoutVisibility.Always, Utils.LayoutVisibility.Never)
@@ -226,7 +226,7 @@ Public Class JalousieResultControl
             If units.Location = "US" Then
                 Dim tmpHeight As String = units.DisplayValue(ProductData.GetHeight, Tools.Interchange.clsUnits.eUnit.length)
                 Dim tmpSplittValue As String = units.DisplayValue(splittValue, Tools.Interchange.clsUnits.eUnit.length)
-                splittArtDescription = String.Format("{0} x {1} {2}", tmpSplittValue, tmpHeight, localUnit.Unit(Tools.Interchange.clsUnits.eUnit.length))
+                splittArtDescription = String.Format("{0} x {1} {2}", tmpSplittValue, tmpHeight, units.Unit(Tools.Interchange.clsUnits.eUnit.length))
                 ' In US units the unconverted values follow in parentheses, labelled as
                 ' millimetres.
                 splittArtDescription = splittArtDescription & " " & String.Format("({0} x {1} mm)", splittValue, ProductData.GetHeight)
@@ -239,7 +239,7 @@ Public Class JalousieResultControl
             If units.Location = "US" Then
                 Dim tmpSplittValue As String = units.DisplayValue(splittValue, Tools.Interchange.clsUnits.eUnit.length)
                 Dim tmpWidth As String = units.DisplayValue(ProductData.GetWidth, Tools.Interchange.clsUnits.eUnit.length)
-                splittArtDescription = String.Format("{0} x {1} {2}", tmpWidth, tmpSplittValue, localUnit.Unit(Tools.Interchange.clsUnits.eUnit.length))
+                splittArtDescription = String.Format("{0} x {1} {2}", tmpWidth, tmpSplittValue, units.Unit(Tools.Interchange.clsUnits.eUnit.length))
                 splittArtDescription = splittArtDescription & " " & String.Format("({0} x {1} mm)", ProductData.GetWidth, splittValue)
             Else
                 splittArtDescription = String.Format("{0} x {1} {2}", ProductData.GetWidth, splittValue, localUnit.Unit(Tools.Interchange.clsUnits.eUnit.length))
