@@ -153,7 +153,7 @@ Public Class RangeInputControl
         ' with the previous data value. Only a difference that IsEqual with 2 does not accept
         ' counts as a change, so leaving a box without editing it changes nothing.
         If Not minAirVelocityInputControl.InternalValue.IsEqual(actValue, 2) Then
-            GridController.SetDuctVelocityMin(actValue)
+            GridController.SetDuctVelocityMin(minAirVelocityInputControl.InternalValue)
             ' Cell mit Textwert nach Änderung inkl. Unit einfärben
             UpdateData(False) ' tricky! Real value (unrounded) must be set to BMA
             ' Raised last, after UpdateData(False) has copied all six box values into JalousieData
@@ -165,7 +165,7 @@ Public Class RangeInputControl
     Private Sub MaxAirVelocityInputControlValidated(sender As System.Object, e As System.EventArgs)
         Dim actValue As Double = JalousieData.RangeAirVelocity.MaxValue
         If Not maxAirVelocityInputControl.InternalValue.IsEqual(actValue, 2) Then
-            GridController.SetDuctVelocityMax(actValue)
+            GridController.SetDuctVelocityMax(maxAirVelocityInputControl.InternalValue)
             ' Cell mit Textwert nach Änderung inkl. Unit einfärben
             UpdateData(False) ' tricky! Real value (unrounded) must be set to BMA
             RaiseEvent RangeInputDataChanged(Me, EventArgs.Empty)
@@ -175,7 +175,7 @@ Public Class RangeInputControl
     Private Sub MinAirPressureDropInputControlValidated(sender As System.Object, e As System.EventArgs)
         Dim actValue As Double = JalousieData.RangeAirPressureDrop.MinValue
         If Not minAirPressureDropInputControl.InternalValue.IsEqual(actValue, 2) Then
-            GridController.SetPressureDropMin(actValue)
+            GridController.SetPressureDropMin(minAirPressureDropInputControl.InternalValue)
             ' Cell mit Textwert nach Änderung inkl. Unit einfärben
             UpdateData(False) ' tricky! Real value (unrounded) must be set to BMA
             RaiseEvent RangeInputDataChanged(Me, EventArgs.Empty)
@@ -185,7 +185,7 @@ Public Class RangeInputControl
     Private Sub MaxAirPressureDropInputControlValidated(sender As System.Object, e As System.EventArgs)
         Dim actValue As Double = JalousieData.RangeAirPressureDrop.MaxValue
         If Not maxAirPressureDropInputControl.InternalValue.IsEqual(actValue, 2) Then
-            GridController.SetPressureDropMax(actValue)
+            GridController.SetPressureDropMax(maxAirPressureDropInputControl.InternalValue)
             ' Cell mit Textwert nach Änderung inkl. Unit einfärben
             UpdateData(False) ' tricky! Real value (unrounded) must be set to BMA
             RaiseEvent RangeInputDataChanged(Me, EventArgs.Empty)
@@ -195,7 +195,7 @@ Public Class RangeInputControl
     Private Sub MinSoundPowerLevelInputControlValidated(sender As System.Object, e As System.EventArgs)
         Dim actValue As Double = JalousieData.RangeSoundPowerLevel.MinValue
         If Not minSoundPowerLevelInputControl.InternalValue.IsEqual(actValue, 2) Then
-            GridController.SetSoundPowerLevelMin(actValue)
+            GridController.SetSoundPowerLevelMin(minSoundPowerLevelInputControl.InternalValue)
             ' Cell mit Textwert nach Änderung inkl. Unit einfärben
             UpdateData(False) ' tricky! Real value (unrounded) must be set to BMA
             RaiseEvent RangeInputDataChanged(Me, EventArgs.Empty)
@@ -205,7 +205,7 @@ Public Class RangeInputControl
     Private Sub MaxSoundPowerLevelInputControlValidated(sender As System.Object, e As System.EventArgs)
         Dim actValue As Double = JalousieData.RangeSoundPowerLevel.MaxValue
         If Not maxSoundPowerLevelInputControl.InternalValue.IsEqual(actValue, 2) Then
-            GridController.SetSoundPowerLevelMax(actValue)
+            GridController.SetSoundPowerLevelMax(maxSoundPowerLevelInputControl.InternalValue)
             ' Cell mit Textwert nach Änderung inkl. Unit einfärben
             UpdateData(False) ' tricky! Real value (unrounded) must be set to BMA
             RaiseEvent RangeInputDataChanged(Me, EventArgs.Empty)
