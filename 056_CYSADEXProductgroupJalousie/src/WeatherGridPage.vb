@@ -184,7 +184,7 @@ Partial Public Class WeatherGridPage
     ''' <param name="message">The orderCodeChit which was changed</param>
     ''' <remarks>In this event JalousiePage checks which orderCode part was changed in defines the next UI state.</remarks>
     Public Overrides Sub OnOrderCodeChanged(message As Core.OrderCodeChangedMessage)
-        If WeatherGridData.SplitDirection <> Data.SplitDirection.NoSplit Then
+        If WeatherGridData IsNot Nothing AndAlso WeatherGridData.SplitDirection <> Data.SplitDirection.NoSplit Then
             MediaViewer.SelectionIndex = 3
         End If
 
@@ -344,6 +344,7 @@ Partial Public Class WeatherGridPage
             UpdateMediaViewer()
 
             MyBase.OnDataChangedMessage(Me.ProductData)
+            CType(Me.ProductData, Core.Model.Positions.IData).IsDirty = True
             Me.SendOrderCodeChangedMessage(WeatherGridModule.WeatherGridMessageChannelKey)
         End If
     End Sub
