@@ -147,9 +147,9 @@ Partial Class NozzleTubeDiffuserLayout
         Me.TableLayoutPanel4.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
         Me.TableLayoutPanel4.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
         Me.TableLayoutPanel4.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
-        Me.TableLayoutPanel4.Controls.Add(Me.IndicatorF2, 0, 0)
+        Me.TableLayoutPanel4.Controls.Add(Me.IndicatorF2, 1, 0)
         Me.TableLayoutPanel4.Controls.Add(Me.IndicatorF1, 0, 0)
-        Me.TableLayoutPanel4.Controls.Add(Me.IndicatorF3, 1, 0)
+        Me.TableLayoutPanel4.Controls.Add(Me.IndicatorF3, 2, 0)
         Me.TableLayoutPanel4.Controls.Add(Me.IndicatorF4, 3, 0)
         Me.TableLayoutPanel4.Controls.Add(Me.IndicatorF5, 4, 0)
         Me.TableLayoutPanel4.Dock = System.Windows.Forms.DockStyle.Bottom
