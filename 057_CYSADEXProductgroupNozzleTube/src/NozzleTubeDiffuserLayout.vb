@@ -903,6 +903,13 @@ Partial Public Class NozzleTubeDiffuserLayout
     Dim AcoustChart() As AcousticDataControl = {ctlAcousticLeft, ctlAcousticRight, ctlAcousticMiddle}
     Dim ResultFields() As ResultFields = {_ResultfieldAeroDynamicLeft, _ResultfieldAeroDynamicRight, _ResultfieldAeroDynamicMiddle}
 
+    ' Initialize with white
+    Dim color1 As Color = Color.White
+    Dim color2 As Color = Color.White
+    Dim color3 As Color = Color.White
+    Dim color4 As Color = Color.White
+    Dim color5 As Color = Color.White
+
     'Updating the tables and controls for the all paths
     For pathNumber As Integer = 0 To 2
 
@@ -959,19 +966,12 @@ Partial Public Class NozzleTubeDiffuserLayout
           End If
         End With
 
-        ' The five indicators are shared by all paths. Each path may overwrite what an earlier
-        ' path set.
+        ' The five indicators are shared by all paths. A path replaces what an earlier path set
+        ' only when its rating is as bad or worse, so each indicator shows the worst path.
         Dim Indicator As Komfortindikator = _dataObject.GetCalculator(pathNumber).GetIndicator
 
-        ' Initialize with white
-        Dim color1 As Color = Color.White
-        Dim color2 As Color = Color.White
-        Dim color3 As Color = Color.White
-        Dim color4 As Color = Color.White
-        Dim color5 As Color = Color.White
-
         ' F1 Kanaleintrittsgeschwindigkeit
-        If color1 <> Color.White OrElse IsSecondIndicatorWorse(color1, Indicator.Kanaleintrittsgeschwindigkeit_Color) Then
+        If color1 = Color.White OrElse IsSecondIndicatorWorse(color1, Indicator.Kanaleintrittsgeschwindigkeit_Color) Then
           IndicatorF1.Color = Indicator.Kanaleintrittsgeschwindigkeit_Color
 
           ' DarkGreen shows a full bar (100). Other colors show the calculated value. F4 always
@@ -989,7 +989,7 @@ Partial Public Class NozzleTubeDiffuserLayout
         End If
 
         ' F2 Duesengeschwindigkeit
-        If color2 <> Color.White OrElse IsSecondIndicatorWorse(color2, Indicator.Duesengeschwindigkeit_V2_Color) Then
+        If color2 = Color.White OrElse IsSecondIndicatorWorse(color2, Indicator.Duesengeschwindigkeit_V2_Color) Then
           IndicatorF2.Color = Indicator.Duesengeschwindigkeit_V2_Color
 
           If IndicatorF2.Color = Color.DarkGreen Then
@@ -1004,7 +1004,7 @@ Partial Public Class NozzleTubeDiffuserLayout
         End If
 
         ' F3 Geschwindigkeitsverhaeltnis_
-        If color3 <> Color.White OrElse IsSecondIndicatorWorse(color3, Indicator.Geschwindigkeitsverhaeltnis_Color) Then
+        If color3 = Color.White OrElse IsSecondIndicatorWorse(color3, Indicator.Geschwindigkeitsverhaeltnis_Color) Then
           IndicatorF3.Color = Indicator.Geschwindigkeitsverhaeltnis_Color
 
           If IndicatorF3.Color = Color.DarkGreen Then
@@ -1019,7 +1019,7 @@ Partial Public Class NozzleTubeDiffuserLayout
         End If
 
         ' F4 AnzahlDuesenReihen_
-        If color4 <> Color.White OrElse IsSecondIndicatorWorse(color4, Indicator.AnzahlDuesenReihen_Color) Then
+        If color4 = Color.White OrElse IsSecondIndicatorWorse(color4, Indicator.AnzahlDuesenReihen_Color) Then
           IndicatorF4.Color = Indicator.AnzahlDuesenReihen_Color
           IndicatorF4.Value = Indicator.AnzahlDuesenReihen_Value
 
@@ -1030,7 +1030,7 @@ Partial Public Class NozzleTubeDiffuserLayout
         End If
 
         ' F5 Schallleistungspegel_Lw_
-        If color5 <> Color.White OrElse IsSecondIndicatorWorse(color5, Indicator.Schallleistungspegel_Lw_Color) Then
+        If color5 = Color.White OrElse IsSecondIndicatorWorse(color5, Indicator.Schallleistungspegel_Lw_Color) Then
           IndicatorF5.Color = Indicator.Schallleistungspegel_Lw_Color
 
           If IndicatorF5.Color = Color.DarkGreen Then
@@ -1049,10 +1049,10 @@ Partial Public Class NozzleTubeDiffuserLayout
 
     ' Set Outputvalues to the dataObject
     Double.TryParse(AcoustChart(0).OutputValues(2), _dataObject.AirPressureDrop)
-    ' Only the left path feeds AirPressureDrop and AirVelocity. "< 0.1" becomes "0,1" before
-    ' parsing, so the result depends on the current culture's decimal separator. A failed TryParse
+    ' Only the left path feeds AirPressureDrop and AirVelocity. "< 0.1" becomes 0.1 written with
+    ' the current culture's decimal separator before parsing. A failed TryParse
     ' writes 0 into the property.
-    Double.TryParse(ResultFields(0).ValueLabel(3).Text.Replace("<", "").Replace(".", ",").Trim(), _dataObject.AirVelocity)
+    Double.TryParse(ResultFields(0).ValueLabel(3).Text.Replace("<", "").Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator).Trim(), _dataObject.AirVelocity)
 
     ' Send data changed message
     SendProductDataChangedEvent()
