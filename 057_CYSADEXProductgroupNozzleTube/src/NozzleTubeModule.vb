@@ -26,11 +26,8 @@ Public Class NozzleTubeModule
             Return _legacyNozzleTubeData
         End Get
         Set(value As IProductData)
-            ' The setter expects the inner module itself, not product data. Any other type
-            ' makes the cast throw.
-            _legacyNozzleTubeModule = CType(value, NozzleTubeDiffuserModule)
-            _legacyNozzleTubeModule.Init(Nothing)
-            _legacyNozzleTubeModule.SetData()
+            ' The setter builds a new inner module from the given product data.
+            Initialize(value)
         End Set
     End Property
 
@@ -111,6 +108,7 @@ Public Class NozzleTubeModule
             Throw New ArgumentException("Wrong datatype for this operation.")
         End If
 
+        _legacyNozzleTubeData = TryCast(dataObject, NozzleTubeDiffuserData)
         _legacyNozzleTubeModule = New NozzleTubeDiffuserModule()
         _legacyNozzleTubeModule.ProductDataObject = productData
         _legacyNozzleTubeModule.Init(Nothing)
@@ -119,12 +117,12 @@ Public Class NozzleTubeModule
     End Sub
 
     Private Sub CleanupLegacyModule()
-        _legacyNozzleTubeModule.Dispose()
+        If _legacyNozzleTubeModule IsNot Nothing Then _legacyNozzleTubeModule.Dispose()
         _legacyNozzleTubeModule = Nothing
     End Sub
 
     Private Sub CleanupLegacyData()
-        _legacyNozzleTubeModule = Nothing
+        _legacyNozzleTubeData = Nothing
     End Sub
 
 #End Region
