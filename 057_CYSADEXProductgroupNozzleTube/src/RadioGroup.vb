@@ -54,11 +54,11 @@ Public Class RadioGroup
     End Property
 
     ''' <summary>
-    ''' Switching choices always changes RadioButton1, so this one handler sees both directions.
+    ''' Handles both choices and reports only the one that becomes checked, so each selection is reported once.
     ''' </summary>
-    Private Sub RadioButton1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
+    Private Sub RadioButton1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged, RadioButton2.CheckedChanged
 
-        If Not _Initializing Then
+        If Not _Initializing AndAlso DirectCast(sender, RadioButton).Checked Then
             OnValidated(e)
         End If
     End Sub
