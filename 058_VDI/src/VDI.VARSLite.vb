@@ -293,7 +293,7 @@ Partial Public Class VDILite_Vars
         'Höhe
         DV8250_H1 = ordercode.GetPart("02").GetOption("02").CurrentSignature.GetValue(Of Double) + 2
         'Tiefe
-        DV8250_T1 = ordercode.GetPart("02").GetOption("03").CurrentSignature.GetValue(Of Double)
+        DV8250_T1 = ordercode.GetPart("02").GetOption("03").CurrentSignature.GetValue(Of Double) + 2
         'Durchstoß
         'Breite
         DV8250_H2 = ordercode.GetPart("02").GetOption("04").CurrentSignature.GetValue(Of Double) - 2
@@ -947,9 +947,9 @@ Partial Public Class VDILite_Vars
         End If
 
         If ordercode.GetPart("06").GetOption("01").CurrentSignature.Presentation = "" Then
-            DV4056_FARBE1 = "ZINKMATT"
+            DV4056_FARBE2 = "ZINKMATT"
         Else
-            DV4056_FARBE1 = "RAL 9005"
+            DV4056_FARBE2 = "RAL 9005"
         End If
 
         data.AddVariable("L1", DV4056_L1)
@@ -962,7 +962,7 @@ Partial Public Class VDILite_Vars
         data.AddVariable("DL", DV4056_DL)
 
         data.AddColor("FARBE1", DV4056_FARBE1.ToString)
-        data.AddColor("FARBE2", DV4056_FARBE1.ToString)
+        data.AddColor("FARBE2", DV4056_FARBE2.ToString)
 
         Return data
     End Function
