@@ -164,9 +164,9 @@ Public MustInherit Class VDI
                         fields = getral("RAL 9010", fields)
                 End Select
 
-                ' Unlike the other colour slots, this prefix has no trailing semicolon. A FARBE3
-                ' value of "5" therefore also matches a record named "51".
-                tmp = "970.04;" & VDI_Vars("FARBE3")
+                ' Like the other colour slots, this prefix ends with a semicolon, so a FARBE3
+                ' value of "5" does not match a record named "51".
+                tmp = "970.04;" & VDI_Vars("FARBE3") & ";"
 
                 If Lines.Where(Function(p) p.StartsWith(tmp)).Count = 1 Then
                     Lines.Remove(Lines.Where(Function(p) p.StartsWith(tmp)).FirstOrDefault)
@@ -453,11 +453,11 @@ Public MustInherit Class VDI
 
             With Zalnero.GetLegacy_RAL(sral.Substring(0, 8))
                 ' Components in the range 0-255 are scaled to 0..1 with three decimals; for
-                ' example, 255 gives "1.000" and 128 gives "0.502". The decimal separator follows
-                ' the current culture.
-                sFields970(2) = (.sRGB_R / 255.0).ToString("0.000")
-                sFields970(3) = (.sRGB_G / 255.0).ToString("0.000")
-                sFields970(4) = (.sRGB_B / 255.0).ToString("0.000")
+                ' example, 255 gives "1.000" and 128 gives "0.502". The decimal separator is
+                ' always a dot.
+                sFields970(2) = (.sRGB_R / 255.0).ToString("0.000", System.Globalization.CultureInfo.InvariantCulture)
+                sFields970(3) = (.sRGB_G / 255.0).ToString("0.000", System.Globalization.CultureInfo.InvariantCulture)
+                sFields970(4) = (.sRGB_B / 255.0).ToString("0.000", System.Globalization.CultureInfo.InvariantCulture)
                 sFields970(5) = .Alpha.ToString
                 ' The same colour and alpha fill all three groups.
                 sFields970(6) = sFields970(2)
