@@ -478,12 +478,12 @@ Public Class VDI100
                     _V700(V700Index).V730(_V700(V700Index).V730Index) = New VDI730(sLine, Blatt)
                 Case "760"
                     _V700(V700Index).V760Index = sNummer
-                    ReDim Preserve _V700(V700Index).v760(V760Index)
-                    _V700(V700Index).v760(V760Index) = New VDI760(sLine, Blatt)
+                    ReDim Preserve _V700(V700Index).v760(_V700(V700Index).V760Index)
+                    _V700(V700Index).v760(_V700(V700Index).V760Index) = New VDI760(sLine, Blatt)
                 Case "760.01"
-                    _V700(V700Index).v760(V760Index).V76001Index = sNummer
-                    ReDim Preserve _V700(V700Index).v760(V760Index).V76001(sNummer)
-                    _V700(V700Index).v760(V760Index).V76001(sNummer) = New VDI76001(sLine, Blatt)
+                    _V700(V700Index).v760(_V700(V700Index).V760Index).V76001Index = sNummer
+                    ReDim Preserve _V700(V700Index).v760(_V700(V700Index).V760Index).V76001(sNummer)
+                    _V700(V700Index).v760(_V700(V700Index).V760Index).V76001(sNummer) = New VDI76001(sLine, Blatt)
 
                 Case "800"
                     V800Index = sNummer
@@ -925,7 +925,7 @@ Public Class VDI100
                         Case Not String.IsNullOrEmpty(Nennlaenge)
                             _Nenngroesse = Nennlaenge
                         Case Else
-                            Stop
+                            If System.Diagnostics.Debugger.IsAttached Then Stop
                     End Select
 
                 Case Else
@@ -1717,8 +1717,8 @@ Public Class VDI100
             For i2 As Integer = 2 To Math.Min(sArray.GetUpperBound(0), Verweis.GetUpperBound(0) + 2)
                 Verweis(i2 - 2) = CInt(VBLang.IIf(sArray(i2).Length = 0, "0", sArray(i2)))
             Next
-            If sArray.GetUpperBound(0) >= 17 Then Verweis71001 = CInt(sArray(17))
-            If sArray.GetUpperBound(0) >= 18 Then Verweis71002 = CInt(sArray(18))
+            If sArray.GetUpperBound(0) >= 17 Then Verweis71001 = CInt(VBLang.IIf(sArray(17).Length = 0, "0", sArray(17)))
+            If sArray.GetUpperBound(0) >= 18 Then Verweis71002 = CInt(VBLang.IIf(sArray(18).Length = 0, "0", sArray(18)))
 
 
         End Sub
@@ -1743,7 +1743,7 @@ Public Class VDI100
 
         Default Public ReadOnly Property IndexZeiger(ByVal e As VDI100.eSatzart) As String
             Get
-                Return If(sArray.Length > e, sArray(e + 1), "-1")
+                Return If(sArray.Length > e + 1, sArray(e + 1), "-1")
             End Get
         End Property
 
