@@ -184,7 +184,7 @@ Partial Public Class VDILite_Vars
             PB2 = -(D / 2) - 75 - 3 'Cage7/cage8
 
         ElseIf Laufprofil = "L" Then
-            PB2 = -D / 2 + 3 'Kombigleis
+            PB2 = -(D / 2) - 3 'Kombigleis
 
         Else
             PB1 = D / 2 + 3  'Kombigleis
