@@ -421,7 +421,7 @@ Partial Public Class VDILite_Vars
             AY = 0
         End If
 
-        ' The first match wins: VS, then finishes F02 to F05, then the part 07 check, and
+        ' The first match wins: VS, then finishes F02 to F05, then finish F11, and
         ' otherwise Je + 15 and Su + 10.
         If ordercode.GetPart("08").GetOption("01").CurrentSignature.Presentation = "VS" Then
 
@@ -434,7 +434,7 @@ Partial Public Class VDILite_Vars
 
             AU = Je + 10.0
             AT = Su + 5.0
-        ElseIf ordercode.GetPart("07").GetOption("01").CurrentSignature.Presentation = "F11" Then
+        ElseIf ordercode.GetPart("01").GetOption("13").CurrentSignature.Presentation = "F11" Then
 
             AU = Je + 8.0
             AT = Su + 8.0
