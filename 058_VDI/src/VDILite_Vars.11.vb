@@ -595,11 +595,11 @@ Partial Public Class VDILite_Vars
             Z1 = 1
         End If
         '*********************************************************************
-        If f4_1 = "Z04" And f4_1 = "Z05" And f4_1 = "Z06" And f4_1 = "Z07" _
-            And f4_1 = "Z13" And f4_1 = "Z15" And f4_1 = "Z17" And f4_1 = "Z19" And f4_1 = "Z21" And f4_1 = "ZS21" And f4_1 = "ZS22" _
-            And f4_1 = "ZF01" And f4_1 = "ZF02" And f4_1 = "ZF03" And f4_1 = "ZF04" And f4_1 = "ZF05" And f4_1 = "ZF06" And f4_1 = "ZF07" _
-            And f4_1 = "ZF08" And f4_1 = "ZF09" And f4_1 = "ZF10" And f4_1 = "ZF11" And f4_1 = "ZF12" And f4_1 = "ZF13" And f4_1 = "ZF14" _
-            And f4_1 = "ZF15" Then
+        If f4_1 = "Z04" Or f4_1 = "Z05" Or f4_1 = "Z06" Or f4_1 = "Z07" _
+            Or f4_1 = "Z13" Or f4_1 = "Z15" Or f4_1 = "Z17" Or f4_1 = "Z19" Or f4_1 = "Z21" Or f4_1 = "ZS21" Or f4_1 = "ZS22" _
+            Or f4_1 = "ZF01" Or f4_1 = "ZF02" Or f4_1 = "ZF03" Or f4_1 = "ZF04" Or f4_1 = "ZF05" Or f4_1 = "ZF06" Or f4_1 = "ZF07" _
+            Or f4_1 = "ZF08" Or f4_1 = "ZF09" Or f4_1 = "ZF10" Or f4_1 = "ZF11" Or f4_1 = "ZF12" Or f4_1 = "ZF13" Or f4_1 = "ZF14" _
+            Or f4_1 = "ZF15" Then
             If H >= 180 And H <= 344 Then
                 BR = 0
             End If
