@@ -920,7 +920,7 @@ Partial Public Class VDILite_Vars
 			A = 331
 		ElseIf NW = 315 Then
 			D2 = 416
-			D3 = 132
+			D3 = 352
 			D4 = 378
 			L1 = 400
 			L2 = 312
@@ -931,7 +931,7 @@ Partial Public Class VDILite_Vars
 			A = 396
 		ElseIf NW = 400 Then
 			D2 = 498
-			D3 = 132
+			D3 = 438
 			D4 = 464
 			L1 = 502
 			L2 = 417
