@@ -667,7 +667,7 @@ Partial Public Class VDILite_Vars
             If D = 150 Then
                 T1 = 24
             ElseIf D = 200 Then
-                T1 = 26
+                T1 = 36
             ElseIf D = 250 Then
                 T1 = 48
             ElseIf D = 300 Then
