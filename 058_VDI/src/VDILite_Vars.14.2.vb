@@ -229,10 +229,10 @@ Partial Public Class VDILite_Vars
         ' + 37.5 = 195.
         If DN < 160 Then
             RD1 = RD + 27.5
-        ElseIf DN > 250 Then
-            RD1 = RD + 37.5
         ElseIf DN > 315 Then
             RD1 = RD + 35
+        ElseIf DN > 250 Then
+            RD1 = RD + 37.5
         Else
             RD1 = RD + 32.5
         End If
