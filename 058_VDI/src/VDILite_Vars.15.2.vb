@@ -896,11 +896,13 @@ Partial Public Class VDILite_Vars
             AH = 1
         End If
         Dim falgel As String
-        ' An empty colour code gives RAL 9010, and P1 takes the presentation of option 02.
+        ' P1 takes the presentation of option 02, and any other colour code gives RAL 9010.
         If ordercode.GetPart("09").GetOption("01").CurrentSignature.Presentation = "" Then
             falgel = "RAL 9010"
         ElseIf ordercode.GetPart("09").GetOption("01").CurrentSignature.Presentation = "P1" Then
             falgel = ordercode.GetPart("09").GetOption("02").CurrentSignature.Presentation
+        Else
+            falgel = "RAL 9010"
         End If
 
         Dim falgel_shaded As String
