@@ -89,7 +89,7 @@ Partial Public Class VDILite_Vars
             ElseIf AusfuehrungO = "AS" Then
                 L5 = 1 : LBS = 175
                 L6 = 1 : LES = 175
-                If Nennweite > 500 Then LBS = 370
+                If Nennweite > 500 Then LES = 370
 
             End If
         Else
