@@ -415,11 +415,11 @@ Partial Public Class VDILite_Vars
                     Case Else
                         If SVFarbe = "" Or SVFarbe = "A" Then
                             If VPTY = "G" Then
-                                G1 = 317
+                                G1 = 312
                             ElseIf VPTY = "CF" Or VPTY = "FT" Then
-                                G1 = 299
+                                G1 = 294
                             Else
-                                G1 = 371
+                                G1 = 366
                             End If
                         ElseIf DIXMT = "313" Then
                             If VPTY = "G" Then
@@ -529,7 +529,7 @@ Partial Public Class VDILite_Vars
                                 Else
                                     G1 = 428
                                 End If
-                                G3 = G1 - 140
+                                G3 = G1 - 115
                             Case "V"
                                 If VPTY = "G" Then
                                     G1 = 496
@@ -667,7 +667,7 @@ Partial Public Class VDILite_Vars
                                         E = 82
                                     ElseIf VPTY = "CF" Or VPTY = "FT" Then
                                         G1 = 409
-                                        E = 164
+                                        E = 64
                                     Else
                                         G1 = 481
                                         E = 136
@@ -798,7 +798,7 @@ Partial Public Class VDILite_Vars
                                         G1 = 362
                                         E = 82
                                     ElseIf VPTY = "CF" Or VPTY = "FT" Then
-                                        G1 = 355
+                                        G1 = 344
                                         E = 64
                                     Else
                                         G1 = 416
