@@ -15,7 +15,7 @@ Partial Public Class VDILite_Vars
 
         'LocalVariables
         Dim getFarbeDeck1 As String
-        Dim getFarbeDeck2 As String
+        Dim getFarbeDeck2 As String = "RAL 9005"
 
         '________________________________________________________________________
         'Get Variables
@@ -100,7 +100,7 @@ Partial Public Class VDILite_Vars
             getFarbeDeck1 = ordercode.GetPart("12").GetOption("02").CurrentSignature.Presentation
         End If
 
-        ' Only the surface codes empty, W and G assign a colour to Farbe2.
+        ' W and G give their own colour for Farbe2; empty and any other surface code give RAL 9005.
         If getOberflaeche = "" Then
             getFarbeDeck2 = "RAL 9005"
         ElseIf getOberflaeche = "W" Then
