@@ -256,7 +256,7 @@ Partial Public Class VDILite_Vars
                     K = DN + 40
                 End If
             Else
-                K = 41
+                K = DN + 41
             End If
         End If
 
@@ -973,7 +973,7 @@ Partial Public Class VDILite_Vars
 
         ' For RR and LR the offset is measured from the other side. For example, H = 618 gives
         ' (618 - 224) - 205 = 189.
-        If Position = "RR" Or Position = "LR" Then
+        If Position = "RR" Or LR = 1 Then
             E0 = (H - 224) - E0
         End If
 
