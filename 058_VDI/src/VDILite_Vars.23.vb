@@ -943,8 +943,8 @@ Partial Public Class VDILite_Vars
         B = ordercode.GetPart("02").GetOption("01").CurrentSignature.GetValue(Of Double)
         H = ordercode.GetPart("02").GetOption("02").CurrentSignature.GetValue(Of Double)
 
-        ' Reads option 07 again, the same value as D1, so S depends on D1.
-        Dim dblBaubreiteA As Double = ordercode.GetPart("02").GetOption("07").CurrentSignature.GetValue(Of Double)
+        ' Reads the built width from option 05, so S depends on the width, not on D1.
+        Dim dblBaubreiteA As Double = ordercode.GetPart("02").GetOption("05").CurrentSignature.GetValue(Of Double)
 
         A = 0
         D = D1 - 2
@@ -955,7 +955,7 @@ Partial Public Class VDILite_Vars
             A = 1
         End If
 
-        ' S is 0 only for a D1 of exactly 630 or 800.
+        ' S is 0 only for a built width of exactly 630 or 800.
         If dblBaubreiteA = 630 Or dblBaubreiteA = 800 Then
             S = 0
         End If
