@@ -850,7 +850,7 @@ Partial Public Class VDILite_Vars
 
         ' These two release codes return the empty variable set before any dimension or colour is
         ' added. The strings are compared exactly as written.
-        If ausloesung = "XFM1O" Or ausloesung = "XFM20" Then
+        If ausloesung = "XFM10" Or ausloesung = "XFM20" Then
             Return vars
         End If
 
