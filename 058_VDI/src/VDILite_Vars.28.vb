@@ -581,7 +581,7 @@ Partial Public Class VDILite_Vars
                     d = (tmpH - 100) / 2 : bht = 1
                 End If
             Else
-                d = (tmpH - 100) / 2 : bht = 0
+                d = (tmpH - 100) / 2 : bht = 1
                 If tmpB > 2400 Then
                     p = (tmpB - 100) / 2 : bbt = 1
                 End If
