@@ -323,7 +323,7 @@ Partial Public Class VDILite_Vars
             ' With V set, H3 from the table is replaced: 300 for the size strings named here and
             ' 200 for all others.
             If _V = 1 Then
-                If sGroesse = "600x48" Or sGroesse = "625x54" Or sGroesse = "625x72" Then
+                If sGroesse = "600x48" Or sGroesse = "625x54" Or sGroesse = "825x72" Then
                     _H3 = 300
                 Else
                     _H3 = 200
