@@ -649,12 +649,21 @@ Partial Public Class VDILite_Vars
                                         H = 82
                                     ElseIf LB = "CF" Or LB = "FT" Then
                                         U = 409
-                                        H = 164
+                                        H = 64
                                     Else
                                         U = 481
                                         H = 136
                                     End If
                                     iDx = U - 167
+                                Else
+                                    If LB = "G" Then
+                                        U = 312
+                                    ElseIf LB = "CF" Or LB = "FT" Then
+                                        U = 294
+                                    Else
+                                        U = 366
+                                    End If
+                                    iDx = U - 110
                                 End If
                             ElseIf LA = "H" Then
                                 H = 37
@@ -694,6 +703,11 @@ Partial Public Class VDILite_Vars
                                     End If
                                     iDx = U - 177
                                 Else
+                                    If LB = "G" Then
+                                        U = 458
+                                    Else
+                                        U = 441
+                                    End If
                                     iDx = U - 119
                                 End If
                             End If
@@ -796,6 +810,15 @@ Partial Public Class VDILite_Vars
                                             H = 136
                                         End If
                                         iDx = U - 167
+                                    Else
+                                        If LB = "G" Then
+                                            U = 312
+                                        ElseIf LB = "CF" Or LB = "FT" Then
+                                            U = 294
+                                        Else
+                                            U = 366
+                                        End If
+                                        iDx = U - 110
                                     End If
                                 ElseIf LA = "H" Then
                                     H = 37
@@ -835,6 +858,11 @@ Partial Public Class VDILite_Vars
                                         End If
                                         iDx = U - 177
                                     Else
+                                        If LB = "G" Then
+                                            U = 458
+                                        Else
+                                            U = 441
+                                        End If
                                         iDx = U - 119
                                     End If
                                 End If
