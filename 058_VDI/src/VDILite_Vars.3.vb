@@ -495,7 +495,7 @@ Partial Public Class VDILite_Vars
                     Else
                         G1 = 428
                     End If
-                    G = G1 - 140
+                    G = G1 - 115
                 ElseIf BESCHD = "V" Then
                     If BESCHF = "G" Then
                         G1 = 496
@@ -628,12 +628,24 @@ Partial Public Class VDILite_Vars
                             S = 82
                         ElseIf BESCHF = "CF" Or BESCHF = "FT" Then
                             G1 = 409
-                            S = 164
+                            S = 64
                         Else
                             G1 = 481
                             S = 136
                         End If
                         G = G1 - 167
+                    Else
+                        If BESCHF = "G" Then
+                            G1 = 312
+                            S = 82
+                        ElseIf BESCHF = "CF" Or BESCHF = "FT" Then
+                            G1 = 294
+                            S = 64
+                        Else
+                            G1 = 366
+                            S = 136
+                        End If
+                        G = G1 - 110
                     End If
 
                 ElseIf BESCHD = "H" Then
@@ -679,6 +691,13 @@ Partial Public Class VDILite_Vars
                         End If
                         G = G1 - 177
                     Else
+                        If BESCHF = "G" Then
+                            G1 = 458
+                            G2 = 211
+                        Else
+                            G1 = 441
+                            G2 = 193
+                        End If
                         G = G1 - 119
 
                     End If
@@ -755,7 +774,7 @@ Partial Public Class VDILite_Vars
                             G1 = 362
                             S = 82
                         ElseIf BESCHF = "CF" Or BESCHF = "FT" Then
-                            G1 = 355
+                            G1 = 344
                             S = 64
                         Else
                             G1 = 416
@@ -819,6 +838,13 @@ Partial Public Class VDILite_Vars
                         End If
                         G = G1 - 177
                     Else
+                        If BESCHF = "G" Then
+                            G1 = 458
+                            G2 = 211
+                        Else
+                            G1 = 441
+                            G2 = 193
+                        End If
                         G = G1 - 119
 
                     End If
