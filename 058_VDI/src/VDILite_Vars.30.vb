@@ -962,6 +962,8 @@ Partial Public Class VDILite_Vars
             FARBE1 = "RAL 9010"
         ElseIf ordercode.GetPart("09").GetOption("01").CurrentSignature.Presentation = "P1" Then
             FARBE1 = ordercode.GetPart("09").GetOption("02").CurrentSignature.Presentation
+        Else
+            FARBE1 = "RAL 9010"
         End If
 
         ' FARBE2 copies FARBE1 and is added in its shaded form.
