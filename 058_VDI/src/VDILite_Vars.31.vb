@@ -112,7 +112,7 @@ Partial Public Class VDILite_Vars
                 lf = 1
                 ts = 175
                 If (dn > 500) Then
-                    ds = 370
+                    ts = 370
                 End If
             End If
         Else
@@ -129,7 +129,7 @@ Partial Public Class VDILite_Vars
                 lf = 1
                 ts = 175
                 If (dn > 450) Then
-                    ds = 370
+                    ts = 370
                 End If
             ElseIf (part05option01 = "SS") Then
                 dal = 180
