@@ -435,6 +435,8 @@ Partial Public Class VDILite_Vars
             color = "RAL 9010"
         ElseIf ordercode.GetPart("05").GetOption("01").CurrentSignature.Presentation = "P1" Then
             color = ordercode.GetPart("05").GetOption("02").CurrentSignature.Presentation
+        Else
+            color = "RAL 9010"
         End If
 
         Result.AddVariable("Dummy", 0)
