@@ -18,7 +18,7 @@ Partial Public Class VDILite_Vars
         Dim DM, LGBOX As Double
 
         Dim BLECH As String
-        Dim FARBE2 As String
+        Dim FARBE2 As String = "RAL 9005"
 
         BS = 0
         TF = 0
