@@ -146,8 +146,8 @@ Partial Public Class VDILite_Vars
                 BQRA = QRA
                 BRA = 70
                 HRA = 16
-                DLX = 0.978148
-                DLZ = 0.207912
+                DLX = 0.981627
+                DLZ = 0.190809
                 WK = 11
             ElseIf TR2MOVEH = 325 Then
                 QRA = 0
