@@ -717,9 +717,9 @@ Partial Public Class VDILite_Vars
             VI = 1.0#
         End If
 
-        ' L is only ever 0 or 1 here, so with Fahne "Q" or "A" the result comes back with no
+        ' For a box size under 500, with Fahne "Q" or "A" the result comes back with no
         ' variables and no colour.
-        If L < 500.0# Then
+        If Briefkasten < 500.0# Then
 
             If Fahne = "Q" Then
                 Return result
