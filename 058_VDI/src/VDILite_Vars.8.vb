@@ -167,7 +167,7 @@ Partial Public Class VDILite_Vars
     End If
 
     ' REHA Dachfenster nur 300 tief bei 50 x 100
-    If ordercode.GetPart("01").GetOption("01").CurrentSignature.Presentation = "R" Or ordercode.GetPart("01").GetOption("01").CurrentSignature.Presentation = "RA" And H = 50 Then
+    If (ordercode.GetPart("01").GetOption("01").CurrentSignature.Presentation = "R" Or ordercode.GetPart("01").GetOption("01").CurrentSignature.Presentation = "RA") And H = 50 Then
       HRA = 1
       If ordercode.GetPart("01").GetOption("01").CurrentSignature.Presentation = "R" Then
         BRA = 21.4
