@@ -377,7 +377,7 @@ Partial Public Class VDILite_Vars
             ordercode.GetPart("01").GetOption("13").CurrentSignature.Presentation = "F05" Then
             EB = Br - 15
             EH = H - 20
-        ElseIf ordercode.GetPart("07").GetOption("01").CurrentSignature.Presentation = "F11" Then
+        ElseIf ordercode.GetPart("01").GetOption("13").CurrentSignature.Presentation = "F11" Then
             EB = Br - 17
             EH = H - 17
         Else
