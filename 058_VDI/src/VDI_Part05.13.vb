@@ -123,7 +123,7 @@ Partial Public Class VDI_Part05
             L = CType(V110(vdi700).V730(1).sArray(3), Double)
             LN = CType(V110(vdi700).V730(1).sArray(7), Double)
             E = CType(V110(vdi700).V730(1).sArray(9), Double)
-            Binding = CType(V110(vdi700).V71001(1).sArray(4), Double)
+            Binding = CType(V110(vdi700).V71001(vdi70001).sArray(4), Double)
         End If
 
 
