@@ -57,8 +57,8 @@ Partial Public Class VDI_Part05
 
         VA = "3239"
         AF = "GLAT"
-        If index360 > 2 Then VA = "2999"
-        If index360 > 2 Then AF = "NIPP"
+        If index360 = 2 Then VA = "2999"
+        If index360 = 2 Then AF = "NIPP"
 
         ' Below 13 these six values stay 0 but are still written to the dictionary.
         If index160 >= 13 Then
