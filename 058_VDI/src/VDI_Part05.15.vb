@@ -401,15 +401,16 @@ Partial Public Class VDI_Part05
             farbe2 = 222
         Else
             ' s and dict were built above, so resetting l450 and l460 here changes only the colour
-            ' lookup, not VDIIND or the copied indices.
+            ' lookup, not VDIIND or the copied indices. An index outside its table, such as 460 index
+            ' 3 or -1, leaves the colour at 0.
             If l450 = 0 Then
                 l450 = 1
-                farbe1 = aryIndex1(l450)
             End If
+            If l450 < aryIndex1.Length Then farbe1 = aryIndex1(l450)
             If l460 = 0 Then
                 l460 = 1
-                farbe2 = aryIndex2(l460)
             End If
+            If l460 >= 0 AndAlso l460 < aryIndex2.Length Then farbe2 = aryIndex2(l460)
         End If
         dict.Add("E", e.ToString)
         dict.Add("F", f.ToString)
