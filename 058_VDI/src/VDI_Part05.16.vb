@@ -345,16 +345,17 @@ Partial Public Class VDI_Part05
                             Select Case True
                                 Case VDIDatensatz.StartsWith("05-970")
                                     DatatextPath = DataPath
+                                    Dim FirstLine_970 As Integer = FileLines.Count
                                     FileLines.AddRange(File.ReadAllLines(DataPath, System.Text.Encoding.GetEncoding("windows-1252")).ToList)
                                     ' FileLines accumulates across all 05-970 records, so this
-                                    ' substitution and the ;RFER; scan below cover every line
-                                    ' gathered so far, not only this file's.
+                                    ' substitution covers every line gathered so far; the ;RFER;
+                                    ' scan below covers only this file's lines.
                                     FileLines = ApplySurfaceAndColour(FileLines, GeometrieDic, _RalFarbe)
 
                                     ' geometrische konstanten Besonderheiten
                                     Dim geometriedata_NEx As New List(Of String)
                                     ' geometrische konstanten Besonderheiten erweiterung
-                                    For Each FileLines_line In FileLines
+                                    For Each FileLines_line In FileLines.Skip(FirstLine_970).ToList
                                         If FileLines_line.Contains(";RFER;") Then
                                             ' Field 16 (zero-based) of the ';'-separated line
                                             ' names the referenced record, so an ;RFER; line needs
