@@ -336,19 +336,19 @@ Partial Public Class VDI_Part05
         Dim ReturnDic As Dictionary(Of String, String) = CopyIndexToDic(p0_160, p1_200, p2_250, p3_260, p4_300, p5_350, p6_360, p7_400, p8_450, p9_460, p10_500, p11_550, p12_560, p13_700)
 
 
-        ' The dimensions always come from V700 item 1, columns 3 to 12. p13_700 only feeds the
-        ' index string and the dictionary. CInt throws on text that is not numeric and rounds
+        ' The dimensions come from the selected V700 item p13_700, columns 3 to 12. CInt throws
+        ' on text that is not numeric and rounds
         ' fractions to even, so "12.5" gives 12 and "13.5" gives 14.
-        Dim B = CInt(V110.V700.Item(1).sArray(3))
-        Dim d = CInt(V110.V700.Item(1).sArray(4))
-        Dim H1 = CInt(V110.V700.Item(1).sArray(5))
-        Dim H2 = CInt(V110.V700.Item(1).sArray(6))
-        Dim K = CInt(V110.V700.Item(1).sArray(7))
-        Dim P = CInt(V110.V700.Item(1).sArray(8))
-        Dim R1 = CInt(V110.V700.Item(1).sArray(9))
-        Dim R2 = CInt(V110.V700.Item(1).sArray(10))
-        Dim R3 = CInt(V110.V700.Item(1).sArray(11))
-        Dim Q = CInt(V110.V700.Item(1).sArray(12))
+        Dim B = CInt(V110.V700.Item(p13_700).sArray(3))
+        Dim d = CInt(V110.V700.Item(p13_700).sArray(4))
+        Dim H1 = CInt(V110.V700.Item(p13_700).sArray(5))
+        Dim H2 = CInt(V110.V700.Item(p13_700).sArray(6))
+        Dim K = CInt(V110.V700.Item(p13_700).sArray(7))
+        Dim P = CInt(V110.V700.Item(p13_700).sArray(8))
+        Dim R1 = CInt(V110.V700.Item(p13_700).sArray(9))
+        Dim R2 = CInt(V110.V700.Item(p13_700).sArray(10))
+        Dim R3 = CInt(V110.V700.Item(p13_700).sArray(11))
+        Dim Q = CInt(V110.V700.Item(p13_700).sArray(12))
 
         ' The two colour variables are the record indices selected for levels 360 and 400.
         FARBE1 = p6_360
