@@ -76,10 +76,10 @@ Partial Public Class VDI_Part05
                     End If
                     Dim t As VDI100.VDI700 = Nothing
                     ' With no "x" in the dimensions, sMass2 stays empty and EndsWith("") is true,
-                    ' so only the prefix is matched. For "120x80" the first entry starting with
-                    ' "120" and ending with "80" is taken, in V700 order.
-                    If V110.V700.Any(Function(v700) v700.Identifier.StartsWith(sMass1) AndAlso v700.Identifier.EndsWith(sMass2)) Then
-                        t = V110.V700.First(Function(v700) v700.Identifier.StartsWith(sMass1) AndAlso v700.Identifier.EndsWith(sMass2))
+                    ' so only the width is matched. For "120x80" the first entry whose width
+                    ' before the "x" is "120" and that ends with "80" is taken, in V700 order.
+                    If V110.V700.Any(Function(v700) v700.Identifier.Split("x"c)(0) = sMass1 AndAlso v700.Identifier.EndsWith(sMass2)) Then
+                        t = V110.V700.First(Function(v700) v700.Identifier.Split("x"c)(0) = sMass1 AndAlso v700.Identifier.EndsWith(sMass2))
                     End If
                     If Not VBLang.IsNothing(t) Then
                         iVDI = t.Index
@@ -393,9 +393,9 @@ Partial Public Class VDI_Part05
                                 sBezeichnung = sBezeichnung.Replace("{3}", "")
                         End Select
                     End If
-                    ' Single pass: "RFD-Q--K-M" becomes "RFD-Q-K-M", and "RFD-R-D--" becomes
-                    ' "RFD-R-D-", which TrimEnd turns into "RFD-R-D".
-                    sBezeichnung = sBezeichnung.Replace("--", "-").TrimEnd("-"c)
+                    ' "RFD-R---M" becomes "RFD-R-M", "RFD-Q--K-M" becomes "RFD-Q-K-M", and
+                    ' "RFD-R-D--" becomes "RFD-R-D-", which TrimEnd turns into "RFD-R-D".
+                    sBezeichnung = sBezeichnung.Replace("---", "-").Replace("--", "-").TrimEnd("-"c)
 
                     Dim sIdentifier As String = String.Format("{0}", ordercode.Part(eOrderCodePart.dimensions))
                     ' SingleOrDefault gives Nothing when no V700 entry has this Bezeichnung, so
