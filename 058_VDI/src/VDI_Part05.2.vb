@@ -182,6 +182,8 @@ Partial Public Class VDI_Part05
         _550 = VDIINDEX_ADLQ(ordercode, "550")
         _560 = VDIINDEX_ADLQ(ordercode, "560")
         _700 = VDIINDEX_ADLQ(ordercode, "700")
+        ' A size that no 700 record matches gives no variables.
+        If _700 = -1 Then Return Nothing
         D = CInt(V110(_700).V730(1).sArray(3))     'VERTIELUNG Halbfeld
         H = CInt(V110(_700).V730(1).sArray(4))     'VERTIELUNG Feld
         K = CInt(V110(_700).V730(1).sArray(5))     'VERTIELUNG Kreis
