@@ -490,12 +490,12 @@ Partial Public Class VDI_Part05
         Dim S590 As Integer = V110(se700_ind).V730(1).sArray(7)
         Dim S600 As Integer = V110(se700_ind).V730(1).sArray(8)
 
+        farbe1 = se400_ind
+        farbe2 = se450_ind
+
         If se450_ind = 1 Then
             farbe2 = 10
         End If
-
-        farbe1 = se400_ind
-        farbe2 = se450_ind
 
         Dim vdiIndexString = CopyIndexToString(se160_ind, se200_ind, se250_ind, se260_ind, se300_ind, se350_ind, se360_ind, se400_ind, se450_ind, se460_ind, se500_ind, se550_ind, se560_ind, se700_ind)
         Dim VarDict = CopyIndexToDic(se160_ind, se200_ind, se250_ind, se260_ind, se300_ind, se350_ind, se360_ind, se400_ind, se450_ind, se460_ind, se500_ind, se550_ind, se560_ind, se700_ind)
