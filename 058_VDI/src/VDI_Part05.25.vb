@@ -265,8 +265,9 @@ Partial Public Class VDI_Part05
 
                     If Not VBLang.IsNothing(_v71002) Then
                         ReturnValue = _v71002.Index
+                    ElseIf gewinkel > 0 Then
+                        ReturnValue = V110(V700XIND).V71002(gewinkel).Index
                     End If
-                    ReturnValue = V110(V700XIND).V71002(gewinkel).Index
 
                 Case "710.11"
 
