@@ -98,7 +98,8 @@ Partial Public Class VDI_Part05
         Dim walz1 As Integer
         Dim walz2 As Integer
         ' Dimensions come from the first V730 entry of the size record chosen for type 700. sArray
-        ' items 3, 4 and 5 go to L, H and B.
+        ' items 3, 4 and 5 go to L, H and B. A size without a 700 record gives no variables.
+        If pos700 = -1 Then Return Nothing
         mL = V110(pos700).V730(1).sArray(3)
         mH = V110(pos700).V730(1).sArray(4)
         mB = V110(pos700).V730(1).sArray(5)
@@ -193,6 +194,7 @@ Partial Public Class VDI_Part05
         Dim mL As Double
         Dim walz1 As Integer
         Dim walz2 As Integer
+        If pos700 = -1 Then Return Nothing
         mL = V110(pos700).V730(1).sArray(3)
         mH = V110(pos700).V730(1).sArray(4)
         mB = V110(pos700).V730(1).sArray(5)
@@ -301,6 +303,7 @@ Partial Public Class VDI_Part05
         Dim walz1 As Integer
         Dim walz2 As Integer
         ' AF writes only L and H, with no B entry.
+        If pos700 = -1 Then Return Nothing
         mL = V110(pos700).V730(1).sArray(3)
         mH = V110(pos700).V730(1).sArray(4)
         walz1 = pos400
