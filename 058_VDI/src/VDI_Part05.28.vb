@@ -93,8 +93,9 @@ Partial Public Class VDI_Part05
         ' CopyIndexToString and CopyIndexToDic.
         Dim vvstr As String = CopyIndexToString(vv160, vv200, vv250, vv260, vv300, vv350, vv360, vv400, vv450, vv460, vv500, vv550, vv560, vv700)
         Dim dic As Dictionary(Of String, String) = CopyIndexToDic(vv160, vv200, vv250, vv260, vv300, vv350, vv360, vv400, vv450, vv460, vv500, vv550, vv560, vv700)
-        ' L and H are items 3 and 4 of the second V730 entry of the row chosen by vv700. A -1 from
-        ' the 700 lookup is used here as an index too.
+        ' L and H are items 3 and 4 of the first V730 entry of the row chosen by vv700. A -1 from
+        ' the 700 lookup gives no variables.
+        If vv700 = -1 Then Return Nothing
         Dim vvL As Double = V110(vv700).V730(1).sArray(3)
         Dim vvH As Double = V110(vv700).V730(1).sArray(4)
         ' The colour values are not looked up separately. They repeat the 400 and 450 indices.
