@@ -107,12 +107,14 @@ Partial Public Class VDI_Part05
 
         Dim ModVariables = CopyIndexToDic(Idx160, Idx200, Idx250, Idx260, Idx300, Idx350, Idx360, Idx400, Idx450, Idx460, Idx500, Idx550, Idx560, Idx700, 0)
 
-        ' R takes the branch size picked by Idx360, so Idx360 must be 0 to 6. Index 0 gives 0,
-        ' which is returned when the drive direction is not 4. Index 3 gives 315.
+        ' R takes the branch size picked by Idx360, which is 0 to 6. Index 0 gives 0, which is
+        ' returned when the drive direction is not 4. Index 3 gives 315. A branch size that is not
+        ' listed (-1) gives no variables.
         Dim R = 0
         Dim DN, D3, D4, D5, E, F, K, L1, L, L2, H As Double
 
         'darzustellende Werte:
+        If Idx360 = -1 Then Return Nothing
         R = New Integer() {0, 200, 250, 315, 500, 630, 800}(Idx360)
         ' Item(Idx700) treats the Index found by VDIINDEX_DUKV as a list position, so Idx700 must
         ' not be -1. DN comes from the size record itself, and the other values come from its
