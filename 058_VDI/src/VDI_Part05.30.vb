@@ -181,7 +181,7 @@ Partial Public Class VDI_Part05
                     If ordercode.Part(4) = "" Then
                         _INDEX = 2
                     Else
-                        _INDEX = 31
+                        _INDEX = 3
                     End If
                 End If
 
