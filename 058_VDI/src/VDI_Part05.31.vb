@@ -121,7 +121,9 @@ Partial Public Class VDI_Part05
 
         ' Each index is read back from the list it was found in (710.11 in V71011, and so on),
         ' under V110(Index0700). Index0700 is always 1, the same entry the lookup used. CType
-        ' parses the stored text with the current culture.
+        ' parses the stored text with the current culture. When any lookup found no row, no
+        ' variables are returned.
+        If IndexBL < 0 OrElse IndexBH < 0 OrElse IndexBT < 0 OrElse IndexDN < 0 OrElse IndexOhneSockel < 0 Then Return Nothing
         Dim vnfBL As Double = CType(V110(Index0700).V71011(IndexBL).sArray(2), Double)
         Dim vnfBH As Double = CType(V110(Index0700).V71012(IndexBH).sArray(2), Double)
         Dim vnfBT As Double = CType(V110(Index0700).V71013(IndexBT).sArray(2), Double)
