@@ -30,6 +30,7 @@ Partial Public Class VDI_Part05
         ' V110 is indexed by the "700" record, which is always 1, so this matches the V110(1)
         ' tables searched in VDIINDEX_QL_WV_RO. The third sArray field must be numeric text,
         ' because CDbl throws otherwise and parses it with the current culture.
+        If VDIInd711A < 0 OrElse VDIInd711B < 0 OrElse VDIInd711C < 0 Then Return Nothing
         Dim BL As Double = CDbl(V110(VDIInd700).V71011(VDIInd711A).sArray(2))
         Dim BH As Double = CDbl(V110(VDIInd700).V71012(VDIInd711B).sArray(2))
         Dim BT As Double = CDbl(V110(VDIInd700).V71013(VDIInd711C).sArray(2))
