@@ -145,8 +145,9 @@ Partial Public Class VDI_Part05
                                     Index_BREMSEN, Index_HECK, Index_MESSLAMELLE,
                                     Index_NOTSTOP, Index_STEUERGERAET, 0)
 
-        ' A lookup that found no match leaves its index at -1, so this indexing fails unless
+        ' A lookup that found no match leaves its index at -1, so no variables are returned unless
         ' record types 710.11 to 710.13 each matched a row of table 1.
+        If Index_VERSORGUNGSSPANNUNG < 0 OrElse Index_Motor_Nr < 0 OrElse Index_DN < 0 Then Return Nothing
         Dim V As Double = V110(Index_STEUERGERAET).V71011(Index_VERSORGUNGSSPANNUNG).sArray(2)
         Dim N As Double = V110(Index_STEUERGERAET).V71012(Index_Motor_Nr).sArray(2)
         Dim DN As Double = V110(Index_STEUERGERAET).V71013(Index_DN).sArray(2)
