@@ -101,10 +101,10 @@ Inherits VDI
         sVA = "3239"
         sAF = "GLAT"
 
-        If iIndex7 > 2 Then
+        If iIndex7 = 2 Then
             sVA = "2999"
         End If
-        If iIndex7 > 2 Then
+        If iIndex7 = 2 Then
             sAF = "NIPP"
         End If
         '*******************************
