@@ -6,8 +6,8 @@ Partial Public Class VDI_Part05
     Inherits VDI
 
     ''' <summary>
-    ''' Builds the geometry variable table for the SR family. Returns Nothing when the type record
-    ''' (200) cannot be resolved.
+    ''' Builds the geometry variable table for the SR family. Returns Nothing when the size record
+    ''' (700) or the type record (200) cannot be resolved.
     ''' </summary>
     Private Function Vars_TFC_SR(ordercode As IOrdercodeBase) As Dictionary(Of String, String)
 
@@ -20,6 +20,7 @@ Partial Public Class VDI_Part05
             P As Integer, VDIIND As Integer
 
         VDIIND = VDIINDEX_TFC_SR(ordercode, "700")
+        If VDIIND = -1 Then Return Nothing
         R = VDIINDEX_TFC_SR(ordercode, "200")
 
         Dim M As Double, J As Double, L As Double, _
