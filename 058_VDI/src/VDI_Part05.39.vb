@@ -114,7 +114,7 @@ Partial Public Class VDI_Part05
                                             ' match.
                                             Select Case CInt(BREITE)
                                                 Case 384, 449, 456, 521 : ReifenTyp = String.Format(ReifenTyp, "D")
-                                                Case 141, 349, 421, 486 : ReifenTyp = String.Format(ReifenTyp, "L")
+                                                Case 349, 414, 421, 486 : ReifenTyp = String.Format(ReifenTyp, "L")
                                             End Select
 
                                         Case "680x24", "680x54"
@@ -152,7 +152,7 @@ Partial Public Class VDI_Part05
                                 Case "625", "625x48"
                                     Select Case CInt(BREITE)
                                         Case 384, 449, 456, 521 : ReifenTyp = String.Format(ReifenTyp, "D")
-                                        Case 141, 349, 421, 486 : ReifenTyp = String.Format(ReifenTyp, "L")
+                                        Case 349, 414, 421, 486 : ReifenTyp = String.Format(ReifenTyp, "L")
                                     End Select
 
                                 Case "680"
