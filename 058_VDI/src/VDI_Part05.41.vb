@@ -219,9 +219,8 @@ Partial Public Class VDI_Part05
 		Dim I700 As Integer = VDIINDEX_TFW(ordercode, "700")
 		Dim I71001 As Integer = VDIINDEX_TFW(ordercode, "710.01")
 
-		' Durchlass and Wanne are still 0 here, and I700 is not yet folded. The dictionary
-		' below gets the later values.
-		Dim VDIIND As String = CopyIndexToString(LfdvarianteTFC, LfdvarianteTFW, Ausfuehrung, Rahmenprofil, Korpusprofil, Farbe, ZargenbauformE, Durchlass, Wanne, ZargenbauformH, Tiefe, Hoehe, Dichtung, I700, 0)
+		' The string is built once the index values below are final.
+		Dim VDIIND As String
 
 		' CDbl reads sArray text using the current culture.
 		Dim V700 As Double = CDbl(V110(I700).V71001(I71001).sArray(2))
@@ -254,6 +253,8 @@ Partial Public Class VDI_Part05
 			Farbe1 = 10
 			Farbe2 = 10
 		End If
+
+		VDIIND = CopyIndexToString(LfdvarianteTFC, LfdvarianteTFW, Ausfuehrung, Rahmenprofil, Korpusprofil, Farbe, ZargenbauformE, Durchlass, Wanne, ZargenbauformH, Tiefe, Hoehe, Dichtung, I700, 0)
 
 		DicVari = CopyIndexToDic(LfdvarianteTFC, LfdvarianteTFW, Ausfuehrung, Rahmenprofil, Korpusprofil, Farbe, ZargenbauformE, Durchlass, Wanne, ZargenbauformH, Tiefe, Hoehe, Dichtung, I700, 0)
 
@@ -467,9 +468,7 @@ Partial Public Class VDI_Part05
 		Dim Hoehe As Integer
 		Dim VDIIND As String
 
-		' The string is built before the checks below. Durchlassform and Vorhangmotor are
-		' still 0 at this point.
-		VDIIND = CopyIndexToString(LfdvarianteTFC, V200, LfdvarianteTFW, Ausfuehrung, Rahmenprofil, Korpusprofil, Farbe, Durchlassform, Vorhangmotor, ZargenbauformE, ZargenbauformH, Tiefe, Hoehe, I700, 0)
+		' The string is built after Durchlassform and Vorhangmotor are assigned below.
 
 		Dim V730_M_L As Double
 		Dim V730_N As Double
@@ -531,6 +530,8 @@ Partial Public Class VDI_Part05
 
 		Dim FARBE2 As Integer
 		FARBE2 = Vorhangmotor
+
+		VDIIND = CopyIndexToString(LfdvarianteTFC, V200, LfdvarianteTFW, Ausfuehrung, Rahmenprofil, Korpusprofil, Farbe, Durchlassform, Vorhangmotor, ZargenbauformE, ZargenbauformH, Tiefe, Hoehe, I700, 0)
 
 		DicVari = CopyIndexToDic(LfdvarianteTFC, V200, LfdvarianteTFW, Ausfuehrung, Rahmenprofil, Korpusprofil, Farbe, Durchlassform, Vorhangmotor, ZargenbauformE, ZargenbauformH, Tiefe, Hoehe, I700, 0)
 
