@@ -90,7 +90,7 @@ Partial Public Class VDI_Part05
                 image71001 = DirectCast(ordercode, Tools.OrderCode.OrdercodeAdapter).NewOrdercode.GetPart(1).GetOption(1).CurrentPresentation
 
                 Dim V71001 As VDI71001 = Nothing
-                If V110.Item(I_700).V71001.Any(Function(V) V.IMAGE = image71001) Then
+                If I_700 <> -1 AndAlso V110.Item(I_700).V71001.Any(Function(V) V.IMAGE = image71001) Then
                     V71001 = V110.Item(I_700).V71001.First(Function(V) V.IMAGE = image71001)
                 End If
 
@@ -101,7 +101,10 @@ Partial Public Class VDI_Part05
             Case "720"
                 ' Always takes entry 1 of V720 for the resolved 700 record; the order code only
                 ' picks the 700 record.
-                Ret = V110.Item(VDIINDEX_TFP_SC(ordercode, "700")).V720(1).Index
+                Dim I_700 = VDIINDEX_TFP_SC(ordercode, "700")
+                If I_700 <> -1 Then
+                    Ret = V110.Item(I_700).V720(1).Index
+                End If
             Case "760"
                 Ret = 0
             Case "760.01"
