@@ -728,7 +728,7 @@ Private Function VDIINDEX_F660(ByVal V110 As Vdi100.VDI110, _
                 If V110.V700.Any(Function(r1) r1.s3 Is Nothing AndAlso r1.s3Ubench = sSuchtext) Then
                     ' First returns the earliest record in V700 order, so when entries repeat,
                     ' the data order decides.
-                    V700 = V110.V700.First(Function(r2) r2.s2 = sSuchtext AndAlso (r2.s3 Is Nothing OrElse r2.s3Ubench = sSuchtext))
+                    V700 = V110.V700.FirstOrDefault(Function(r2) r2.s3 Is Nothing AndAlso r2.s3Ubench = sSuchtext)
                 End If
 
                 ' If nothing was found, tn stays -1.
@@ -756,7 +756,7 @@ Private Function VDIINDEX_F660(ByVal V110 As Vdi100.VDI110, _
                 ' Suche nach Index des V71001 
                 If V110(n70).V71001.Any(Function(r4) r4.sArray(0) = sAusschnitt AndAlso r4.sArray(1) = sAusschnitt) Then
                     ' The earliest matching row in V71001 order wins.
-                    V71001 = V110(n70).V71001.First(Function(r4) r4.sArray(0) = sAusschnitt AndAlso r4.sArray(1) = sAusschnitt AndAlso r4.sArray(2) = "")
+                    V71001 = V110(n70).V71001.FirstOrDefault(Function(r4) r4.sArray(0) = sAusschnitt AndAlso r4.sArray(1) = sAusschnitt AndAlso r4.sArray(2) <> "")
                 End If
 
                 If Not V71001 Is Nothing Then
@@ -939,7 +939,7 @@ Private Function VDIINDEX_F654(ByVal V110 As Vdi100.VDI110, _
                 If V110.V700.Any(Function(r1) r1.s3 = sSuchtext) Then
                     ' The earliest record in V700 order wins. s4 must be empty or equal to the
                     ' search text.
-                    V700 = V110.V700.First(Function(r2) r2.s3 = sSuchtext AndAlso (r2.s4 = String.Empty OrElse r2.s4 = sSuchtext))
+                    V700 = V110.V700.FirstOrDefault(Function(r2) r2.s3 = sSuchtext AndAlso (r2.s4 = String.Empty OrElse r2.s4 = sSuchtext))
                 End If
 
                 If Not V700 Is Nothing Then
