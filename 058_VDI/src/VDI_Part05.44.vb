@@ -70,6 +70,7 @@ Partial Public Class VDI_Part05
                     ' Record 710.01 is looked up under the record-700 entry that the material
                     ' selects, so that lookup runs first.
                     Dim Runner As Integer = VDIINDEX_F650(V110, ordercode, "700")
+                    If Runner < 0 Then Exit Do
                     Dim V71001 As VDI100.VDI71001 = Nothing
                     ' This list must stay in step with the code list in record 300. Each outlet
                     ' code maps by position to the text matched against S4 of record 710.01.
