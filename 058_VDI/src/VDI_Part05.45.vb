@@ -58,7 +58,7 @@ Partial Public Class VDI_Part05
               Dim Nenngroesse As String = String.Format("{0}-{1}", ordercode.Serie, ordercode.Part(eOrderCodePart.PART89_BauhoeheGewichtGroessenabweichungNiederquerschnittNennstromSonderbauformenKundenspezifisch))
               ' Matches the catalogue size key built as series and size part joined by "-". If
               ' nothing matches, the result is -1.
-              Dim V700 = If(V110.V700.Any(Function(p) p IsNot Nothing AndAlso p.Nenngroesse = Nenngroesse), V110.V700.First(Function(p) Nenngroesse = p.Nenngroesse), Nothing)
+              Dim V700 = If(V110.V700.Any(Function(p) p IsNot Nothing AndAlso p.Nenngroesse = Nenngroesse), V110.V700.First(Function(p) p IsNot Nothing AndAlso Nenngroesse = p.Nenngroesse), Nothing)
 
               If IsNothing(V700) Then
                 Continue Do
@@ -250,7 +250,7 @@ Partial Public Class VDI_Part05
           Case "700"
 
             Dim Nenngroesse As String = String.Format("{0}-{1}", ordercode.Serie, ordercode.Part(eOrderCodePart.PART89_BauhoeheGewichtGroessenabweichungNiederquerschnittNennstromSonderbauformenKundenspezifisch))
-            Dim V700 = If(V110.V700.Any(Function(p) p IsNot Nothing AndAlso p.Nenngroesse = Nenngroesse), V110.V700.First(Function(p) Nenngroesse = p.Nenngroesse), Nothing)
+            Dim V700 = If(V110.V700.Any(Function(p) p IsNot Nothing AndAlso p.Nenngroesse = Nenngroesse), V110.V700.First(Function(p) p IsNot Nothing AndAlso Nenngroesse = p.Nenngroesse), Nothing)
 
             If IsNothing(V700) Then
               Continue Do
