@@ -646,7 +646,7 @@ Partial Public Class VDI_Part05
 
         Dim B, B1, B4, H, H1 As Double
         B = VdiIWert("700", VDIIndex700, 6)
-        B1 = VdiRWert("710.01", VDIIndex71, VDIIndex71, 5)
+        B1 = VdiRWert("710.01", VDIIndex700, VDIIndex71, 5)
         H = VdiRWert("700", VDIIndex700, 7)
         H1 = VdiRWert("710.01", VDIIndex700, VDIIndex71, 4)
         'O U
