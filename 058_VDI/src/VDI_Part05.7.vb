@@ -35,9 +35,9 @@ Partial Public Class VDI_Part05
         TF_173 = VdiRWert("700", QLV_700_index_tmp, 7) 'Innenraumhöhe
         If QLV_200_index = 1 Then
             ' Six blocks of 26 values. Each block starts at 0, 26, 52, 78, 104 and 130, and the
-            ' 700 index is added to each start. Index 2 reads elements 2, 28, 54, 80, 106 and 132,
-            ' giving 350, 248, 160, 165, 120 and 235. The array holds 156 entries, so the index
-            ' must stay within 0 to 25, or the read at offset 130 throws IndexOutOfRangeException.
+            ' 700 index less one is added to each start. Index 3 reads elements 2, 28, 54, 80, 106
+            ' and 132, giving 350, 248, 160, 165, 120 and 235. The array holds 156 entries, so the
+            ' index must stay within 0 to 26, or a read throws IndexOutOfRangeException.
             Dim VDI_LLInt As Double() = {
                 250, 295, 350, 250, 295, 350, 420, 250, 295, 350, 420, 510, 250,
                 295, 350, 420, 510, 615, 420, 510, 615, 750, 510, 615, 750, 750,
@@ -56,12 +56,12 @@ Partial Public Class VDI_Part05
             If QLV_700_index_tmp = 0 Then
                 QLV_700_index_tmp = 1
             End If
-            QLV_171_dummy = VDI_LLInt(QLV_700_index_tmp)
-            TF_174 = VDI_LLInt(QLV_700_index_tmp + 26)
-            QLV_173 = VDI_LLInt(QLV_700_index_tmp + 52)
-            QLV_171_78 = VDI_LLInt(QLV_700_index_tmp + 78)
-            QLV_171_104 = VDI_LLInt(QLV_700_index_tmp + 104)
-            QLV_171_130 = VDI_LLInt(QLV_700_index_tmp + 130)
+            QLV_171_dummy = VDI_LLInt(QLV_700_index_tmp - 1)
+            TF_174 = VDI_LLInt(QLV_700_index_tmp - 1 + 26)
+            QLV_173 = VDI_LLInt(QLV_700_index_tmp - 1 + 52)
+            QLV_171_78 = VDI_LLInt(QLV_700_index_tmp - 1 + 78)
+            QLV_171_104 = VDI_LLInt(QLV_700_index_tmp - 1 + 104)
+            QLV_171_130 = VDI_LLInt(QLV_700_index_tmp - 1 + 130)
         End If
         ' This table differs from the one above only in its first block. The 200 index decides
         ' whether that block fills B or BT. For a 200 index other than 1 or 2, B, BT, D, A, N2, W
@@ -84,12 +84,12 @@ Partial Public Class VDI_Part05
             If QLV_700_index_tmp = 0 Then
                 QLV_700_index_tmp = 1
             End If
-            QLV_171_B = VDI_LLInt(QLV_700_index_tmp)
-            TF_174 = VDI_LLInt(QLV_700_index_tmp + 26)
-            QLV_173 = VDI_LLInt(QLV_700_index_tmp + 52)
-            QLV_171_78 = VDI_LLInt(QLV_700_index_tmp + 78)
-            QLV_171_104 = VDI_LLInt(QLV_700_index_tmp + 104)
-            QLV_171_130 = VDI_LLInt(QLV_700_index_tmp + 130)
+            QLV_171_B = VDI_LLInt(QLV_700_index_tmp - 1)
+            TF_174 = VDI_LLInt(QLV_700_index_tmp - 1 + 26)
+            QLV_173 = VDI_LLInt(QLV_700_index_tmp - 1 + 52)
+            QLV_171_78 = VDI_LLInt(QLV_700_index_tmp - 1 + 78)
+            QLV_171_104 = VDI_LLInt(QLV_700_index_tmp - 1 + 104)
+            QLV_171_130 = VDI_LLInt(QLV_700_index_tmp - 1 + 130)
         End If
 
         'Einstiegsart
