@@ -265,7 +265,7 @@ Partial Public Class VDI_Part05 : Inherits VDI
         BL = CDbl(Me.V110(idx700).V71011(idx710_11).sArray(2))
         BH = CDbl(Me.V110(idx700).V71012(idx710_12).sArray(2))
         BT = CDbl(Me.V110(idx700).V71013(idx710_13).sArray(2))
-        DN = CDbl(Me.V110(idx700).V71013(idx710_14).sArray(2))
+        DN = CDbl(Me.V110(idx700).V71014(idx710_14).sArray(2))
         ' D is DN minus 2, and the height steps up above 160. DN 163 gives D 161 and H 60, while
         ' DN 162 gives D 160 and H 50.
         D = DN - 2
