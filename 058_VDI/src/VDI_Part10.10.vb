@@ -137,10 +137,10 @@ Partial Public Class VDI_Part10
         Dim I55 As Integer
         Dim I56 As Integer
         ' R5 is the record index found for the order size, and columns 2 and 3 of that record give
-        ' BG (width) and HG (height).
+        ' BG (width) and HG (height). With no matching record, the ordered sizes are used.
         Dim R5 As Integer = VDIINDEX_F383(V110, ordercode, "700")
-        Dim F160 As Double = CDbl(V110(R5).sArray(2))
-        Dim F170 As Double = CDbl(V110(R5).sArray(3))
+        Dim F160 As Double = If(R5 < 0, CInt(ordercode.Width * 1000), CDbl(V110(R5).sArray(2)))
+        Dim F170 As Double = If(R5 < 0, CInt(ordercode.Height * 1000), CDbl(V110(R5).sArray(3)))
         Dim TUER As Double = 1.0
         ' Only I16 = 2 (code "D") reverses the door direction. 1 and -1 both leave TUER at 1.
         If I16 = 2 Then TUER = -1.0
@@ -287,8 +287,8 @@ Partial Public Class VDI_Part10
         Dim I55 As Integer
         Dim I56 As Integer
         Dim R5 As Integer = VDIINDEX_F341(V110, ordercode, "700")
-        Dim F160 As Double = CDbl(V110(R5).sArray(2))
-        Dim F170 As Double = CDbl(V110(R5).sArray(3))
+        Dim F160 As Double = If(R5 < 0, CInt(ordercode.Width * 1000), CDbl(V110(R5).sArray(2)))
+        Dim F170 As Double = If(R5 < 0, CInt(ordercode.Height * 1000), CDbl(V110(R5).sArray(3)))
         Dim F180 As Double = 4.0
         Dim TUER As Double = 1.0
         If I16 = 2 Then TUER = -1.0
@@ -440,9 +440,9 @@ Partial Public Class VDI_Part10
         Dim R5 As Integer = VDIINDEX_F344(V110, ordercode, "700")
         ' Column text is rounded to a whole number before it is stored, and CInt rounds halves to
         ' even, so "697.5" gives 698.
-        Dim F160 As Double = CInt(V110(R5).sArray(2))
-        Dim F170 As Double = CInt(V110(R5).sArray(3))
-        Dim F180 As Double = CInt(V110(R5).sArray(4))
+        Dim F160 As Double = If(R5 < 0, CInt(ordercode.Width * 1000), CInt(V110(R5).sArray(2)))
+        Dim F170 As Double = If(R5 < 0, CInt(ordercode.Height * 1000), CInt(V110(R5).sArray(3)))
+        Dim F180 As Double = If(R5 < 0, CInt(ordercode.Depth * 1000), CInt(V110(R5).sArray(4)))
 
         Dim TUER As Double = 1.0
 
@@ -504,7 +504,8 @@ Partial Public Class VDI_Part10
                 {"ANZN3", ANZN3.ToString},
                 {"ANZN4", ANZN4.ToString},
                 {"ANZN5", ANZN5.ToString},
-                {"TR", TR.ToString},
+                {"TR15", TR(15)},
+                {"TR16", TR(16)},
                 {"I16", I16.ToString},
                 {"I20", I20.ToString},
                 {"I25", I25.ToString},
