@@ -84,12 +84,16 @@ Partial Public Class VDI_Part10
 
         Dim index70 = VDIINDEX_F756i(V110, ordercode, "700")
 
-        ' The 700 row is read back by the index the lookup returned. The ordercode's width and
-        ' height must therefore fall inside some 700 row's ranges, because with no match
-        ' index70 is -1.
-        Dim BF = CType(V110.V700(index70).sArray(2), Integer)
-        Dim HF = CType(V110.V700(index70).sArray(3), Integer)
-        Dim T = CType(V110.V700(index70).sArray(4), Integer)
+        ' The 700 row is read back by the index the lookup returned. With no match index70
+        ' is -1, BF, HF and T stay 0, and I70 carries the -1.
+        Dim BF As Integer
+        Dim HF As Integer
+        Dim T As Integer
+        If index70 >= 0 Then
+            BF = CType(V110.V700(index70).sArray(2), Integer)
+            HF = CType(V110.V700(index70).sArray(3), Integer)
+            T = CType(V110.V700(index70).sArray(4), Integer)
+        End If
 
         Dim index300 = VDIINDEX_F756i(V110, ordercode, "300")
         Dim AT As Double = 2
