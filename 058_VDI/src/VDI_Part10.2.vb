@@ -118,7 +118,8 @@ Partial Public Class VDI_Part10
         ' ANZN5 is never raised in this method and is always emitted as 0.
         res.Add("ANZN5", NanzN5.ToString)
 
-        res.Add("TR", uebStreifen.ToString)
+        res.Add("TR15", uebStreifen(15))
+        res.Add("TR16", uebStreifen(16))
 
         res.Add("VDIIND", VDIIND)
 
@@ -461,7 +462,7 @@ Partial Public Class VDI_Part10
         Dim S2 As Integer
 
         ' S1 and S2 take signs that repeat every four values of myanzN. Values in none of these
-        ' lists, such as 1 and 5, leave both at 0.
+        ' lists, such as 1, leave both at 0.
         If myanzN = 2 Or myanzN = 6 Or myanzN = 10 Or myanzN = 14 Or myanzN = 18 Or myanzN = 22 Then
             S1 = -1
             S2 = 1
@@ -470,11 +471,11 @@ Partial Public Class VDI_Part10
             S1 = 1
             S2 = -1
         End If
-        If myanzN = 3 Or myanzN = 8 Or myanzN = 12 Or myanzN = 16 Or myanzN = 20 Or myanzN = 24 Then
+        If myanzN = 4 Or myanzN = 8 Or myanzN = 12 Or myanzN = 16 Or myanzN = 20 Or myanzN = 24 Then
             S1 = 1
             S2 = 1
         End If
-        If myanzN = 4 Or myanzN = 9 Or myanzN = 13 Or myanzN = 17 Or myanzN = 21 Or myanzN = 25 Then
+        If myanzN = 5 Or myanzN = 9 Or myanzN = 13 Or myanzN = 17 Or myanzN = 21 Or myanzN = 25 Then
             S1 = -1
             S2 = -1
         End If
