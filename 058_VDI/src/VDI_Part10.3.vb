@@ -41,7 +41,7 @@ Partial Public Class VDI_Part10
                     ' The Any test checks only column 13. The full match also requires columns 14
                     ' and 18.
                     If V110.V700.Any(Function(p) p.V(13) = V13x) Then
-                        V700 = V110.V700.First(Function(p) p.V(13) = V13x AndAlso p.V(14) = V14x AndAlso p.V(18) = V18x)
+                        V700 = V110.V700.FirstOrDefault(Function(p) p.V(13) = V13x AndAlso p.V(14) = V14x AndAlso p.V(18) = V18x)
                     End If
                     If Not V700.IsNothing Then
                         l_VDIINDEX = V700.Index
@@ -112,7 +112,7 @@ Partial Public Class VDI_Part10
                     If V110.V700.Any(Function(p) p.V(13) = V130) Then
                         ' The record must match the order code's options 02/01, 02/02 and 02/03 in
                         ' columns 13, 14 and 15.
-                        V700 = V110.V700.First(Function(p) p.V(13) = V130 AndAlso p.V(14) = V140 AndAlso p.V(15) = V150)
+                        V700 = V110.V700.FirstOrDefault(Function(p) p.V(13) = V130 AndAlso p.V(14) = V140 AndAlso p.V(15) = V150)
                     End If
                     If Not V700.IsNothing Then
                         l_VDIINDEX = V700.Index
@@ -166,7 +166,7 @@ Partial Public Class VDI_Part10
 
                     Dim V700 As VDI100.VDI700 = Nothing
                     If V110.V700.Any(Function(p) p.V(13) = V130) Then
-                        V700 = V110.V700.First(Function(p) p.V(13) = V130 AndAlso p.V(14) = V140 AndAlso p.V(15) = V150)
+                        V700 = V110.V700.FirstOrDefault(Function(p) p.V(13) = V130 AndAlso p.V(14) = V140 AndAlso p.V(15) = V150)
                     End If
                     If Not V700.IsNothing Then
                         l_VDIINDEX = V700.Index
