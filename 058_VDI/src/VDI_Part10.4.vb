@@ -262,10 +262,10 @@ Partial Public Class VDI_Part10
                     Dim row As VDI100.VDI700 = Nothing
                     'Eindeutige Identifikation in der Dimension 800+0: Breite - 800+1: Tiefe - 800+2: Höhe - 800+3: Staubklasse - 800+4: Filterfeldtiefe
                     If V110.V700.Any(Function(x) x.s8 = width) Then
-                        row = V110.V700.First(Function(x) x.s9 = height)
+                        row = V110.V700.FirstOrDefault(Function(x) x.s8 = width AndAlso x.s9 = height)
                     End If
-                    ' row stays Nothing when no V700 row has s8 equal to the width. In that
-                    ' case -1 is returned.
+                    ' row stays Nothing when no V700 row has s8 equal to the width and s9 equal
+                    ' to the height. In that case -1 is returned.
                     If Not IsNothing(row) Then
                         returnValue = row.Index
                     End If
@@ -346,8 +346,8 @@ Partial Public Class VDI_Part10
                     height = DirectCast(ordercode, Tools.OrderCode.OrdercodeAdapter).NewOrdercode.GetPart(1).CurrentPresentation.Split("x"c)(1)
                     Dim row As VDI100.VDI700 = Nothing
                     'Eindeutige Identifikation in der Dimension 800+0: Breite - 800+1: Tiefe - 800+2: Höhe - 800+3: Staubklasse - 800+4: Filterfeldtiefe
-                    If V110.V700.Any(Function(x) x.s8 = height) Then
-                        row = V110.V700.First(Function(x) x.s9 = width)
+                    If V110.V700.Any(Function(x) x.s8 = width) Then
+                        row = V110.V700.FirstOrDefault(Function(x) x.s8 = width AndAlso x.s9 = height)
                     End If
                     If Not IsNothing(row) Then
                         returnValue = row.Index
