@@ -21,7 +21,7 @@ Partial Public Class VDI_Part10
 
         Dim S16, S20, s25, S26, S30, S35, S36, S40, S45, S46, s50, s55, S56 As Integer
         ' s70 is the matching size record for this order code, or -1 when none matches; it is used
-        ' directly as the V110 index below.
+        ' as the V110 index below only when it is 0 or more.
         Dim s70 As Integer = VDIINDEX_KSFS_M(V110, ordercode, "700")
 
         '=== evaluate values
@@ -29,9 +29,9 @@ Partial Public Class VDI_Part10
         Dim BG As Double = 710 'Flange Breite
         ' CType from the record field to Integer rounds any fractional part before the value is
         ' widened to Double, and it throws if the field is not numeric.
-        Dim HG As Double = CType(V110(s70).sArray(3), Integer) 'Flange Hoehe
-        Dim TG As Double = CType(V110(s70).sArray(4), Integer) 'Tiefe
-        Dim L As Double = CType(V110(s70).sArray(2), Integer) 'Länge
+        Dim HG As Double = If(s70 >= 0, CType(V110(s70).sArray(3), Integer), 0) 'Flange Hoehe
+        Dim TG As Double = If(s70 >= 0, CType(V110(s70).sArray(4), Integer), 0) 'Tiefe
+        Dim L As Double = If(s70 >= 0, CType(V110(s70).sArray(2), Integer), 0) 'Länge
         Dim BS As Double = 625 'Flansch
         ' BS is 625 unless the depth from the size record is exactly 862, in which case it is 785.
         If (TG = 862) Then BS = 785
@@ -163,7 +163,7 @@ Partial Public Class VDI_Part10
                                      End Function) Then
                         ' When several records share all matched fields, First takes the earliest
                         ' one in V700 order, and its Index is the value returned.
-                        VDIINDEXFIND = V110.V700.First(Function(arg As VDI100.VDI700)
+                        VDIINDEXFIND = V110.V700.FirstOrDefault(Function(arg As VDI100.VDI700)
                                                            Return arg.i1 = VDI_Length And
                                                            arg.i15 = VDI.Hflansch And
                                                            arg.i19 = VDI_Height And
@@ -253,7 +253,7 @@ Partial Public Class VDI_Part10
                                          Return arg1.i1 = VDI_Length And
                                                       arg1.i15 = VDI.Hflansch
                                      End Function) Then
-                        VDIINDEXFIND = V110.V700.First(Function(arg As VDI100.VDI700)
+                        VDIINDEXFIND = V110.V700.FirstOrDefault(Function(arg As VDI100.VDI700)
                                                            Return arg.i1 = VDI_Length And
                                                            arg.i15 = VDI.Hflansch And
                                                            arg.i19 = VDI_Height
@@ -294,9 +294,11 @@ Partial Public Class VDI_Part10
         Dim VDIIND As String = CopyIndexToString(S16, S20, s25, S26, S30, S35, S36, S40, S45, S46, s50, s55, S56, S70)
         Dim dic As Dictionary(Of String, String) = CopyIndexToDic(S16, S20, s25, S26, S30, S35, S36, S40, S45, S46, s50, s55, S56, S70)
 
-        BF = CType(V110(S70).sArray(2), Integer)
-        HF = CType(V110(S70).sArray(3), Integer)
-        T = CType(V110(S70).sArray(4), Integer)
+        If (S70 >= 0) Then
+            BF = CType(V110(S70).sArray(2), Integer)
+            HF = CType(V110(S70).sArray(3), Integer)
+            T = CType(V110(S70).sArray(4), Integer)
+        End If
 
         ' S30 below 3 gives AT 2.0 and 3 or more gives 3.0; the "300" lookup in VDIINDEX_ACFI has
         ' no body, so S30 is -1 and AT comes out as 2.0.
@@ -344,7 +346,7 @@ Partial Public Class VDI_Part10
                                          Return arg1.i1 = VDI_Length And
                                                            arg1.i15 = VDI.Hflansch
                                      End Function) Then
-                        VDIINDEXFIND = V110.V700.First(Function(arg As VDI100.VDI700)
+                        VDIINDEXFIND = V110.V700.FirstOrDefault(Function(arg As VDI100.VDI700)
                                                            Return arg.i1 = VDI_Length And
                                                            arg.i15 = VDI.Hflansch And
                                                            arg.i19 = VDI_Height And
@@ -525,7 +527,7 @@ Partial Public Class VDI_Part10
                                          Return arg1.i1 = VDI_Length And
                                                            arg1.i15 = VDI.Hflansch
                                      End Function) Then
-                        VDIINDEXFIND = V110.V700.First(Function(arg As VDI100.VDI700)
+                        VDIINDEXFIND = V110.V700.FirstOrDefault(Function(arg As VDI100.VDI700)
                                                            Return arg.i1 = VDI_Length And
                                                            arg.i15 = VDI.Hflansch And
                                                            arg.i19 = VDI_Height And
