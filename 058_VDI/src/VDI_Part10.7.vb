@@ -266,10 +266,10 @@ Partial Public Class VDI_Part10
                         ordercode.Part(eOrderCodePart.DIMENSIONS).Split(New Char() {"x"c})(2)
 
                     Dim TS As VDI700 = Nothing
-                    ' Any tests the first predicate, but First selects with the second. First
-                    ' throws InvalidOperationException if no record passes the second test.
+                    ' Any tests the first predicate, but FirstOrDefault selects with the second.
+                    ' TS stays Nothing if no record passes the second test.
                     If V110.V700.Any(AddressOf _KSFS_PM.ClearFrame_1D) Then
-                        TS = V110.V700.First(AddressOf _KSFS_PM.ClearFrame_2D)
+                        TS = V110.V700.FirstOrDefault(AddressOf _KSFS_PM.ClearFrame_2D)
                     End If
 
                     If Not TS.IsNothing() Then
@@ -614,11 +614,10 @@ Partial Public Class VDI_Part10
                             _F360.Depth = "862"
                     End Select
                     Dim TS As VDI700 = Nothing
-                    ' Any tests the first predicate, but First selects with the second. First
-                    ' still throws InvalidOperationException if no record passes the second
-                    ' test, so both tests must accept at least one common record.
+                    ' Any tests the first predicate, but FirstOrDefault selects with the second.
+                    ' TS stays Nothing if no record passes the second test.
                     If (V110.V700.Any(AddressOf _F360.TS_1D)) Then
-                        TS = V110.V700.First(AddressOf _F360.TS_2D)
+                        TS = V110.V700.FirstOrDefault(AddressOf _F360.TS_2D)
                     End If
 
                     If Not TS.IsNothing() Then
