@@ -84,7 +84,8 @@ Partial Public Class VDI_Part10
 
                 ' Uses F631's length-based 700 match, so this result agrees with F631's own
                 ' 720 case.
-                VDIINDEX = V110(VDIINDEX_F631(V110, ordercode, "700")).V720(1).Index
+                Dim idx700 As Integer = VDIINDEX_F631(V110, ordercode, "700")
+                If idx700 <> -1 Then VDIINDEX = V110(idx700).V720(1).Index
 
 
             Case "760"
@@ -172,7 +173,8 @@ Partial Public Class VDI_Part10
 
                 ' The 720 record is read under the 700 entry that F631 matches by
                 ' centre-to-centre length, not the width/depth match this method uses for 700.
-                VDIINDEX = V110(VDIINDEX_F631(V110, ordercode, "700")).V720(1).Index
+                Dim idx700 As Integer = VDIINDEX_F631(V110, ordercode, "700")
+                If idx700 <> -1 Then VDIINDEX = V110(idx700).V720(1).Index
 
 
             Case "760"
