@@ -100,7 +100,8 @@ Partial Public Class VDI_Part10
 
                 ' A record must have AX set and match options 02/01 to 02/04 against IDF1 to
                 ' IDF4. The first such record in V700 order wins.
-                Return V110.V700.FirstOrDefault(Function(x) x.AX AndAlso x.IDF1 = opt1 AndAlso x.IDF2 = opt2 AndAlso x.IDF3 = opt3 AndAlso x.IDF4 = opt4).Index
+                Dim f As VDI700 = V110.V700.FirstOrDefault(Function(x) x.AX AndAlso x.IDF1 = opt1 AndAlso x.IDF2 = opt2 AndAlso x.IDF3 = opt3 AndAlso x.IDF4 = opt4)
+                If f IsNot Nothing Then res = f.Index
             Case "710.01"
         End Select
 
@@ -156,7 +157,8 @@ Partial Public Class VDI_Part10
                 Dim opt3 As String = ordercode.GetOptionByReference("02", "03").CurrentPresentation
                 Dim opt4 As String = ordercode.GetOptionByReference("02", "04").CurrentPresentation
 
-                Return V110.V700.FirstOrDefault(Function(x) x.AX AndAlso x.IDF1 = opt1 AndAlso x.IDF2 = opt2 AndAlso x.IDF3 = opt3 AndAlso x.IDF4 = opt4).Index
+                Dim f As VDI700 = V110.V700.FirstOrDefault(Function(x) x.AX AndAlso x.IDF1 = opt1 AndAlso x.IDF2 = opt2 AndAlso x.IDF3 = opt3 AndAlso x.IDF4 = opt4)
+                If f IsNot Nothing Then res = f.Index
             Case "710.01"
         End Select
 
@@ -210,7 +212,7 @@ Partial Public Class VDI_Part10
                     Dim f As VDI700 = Nothing
                     ' res stays -1 when no V700 record has IDF1 and IDF2 equal to options
                     ' 02/01 and 02/02.
-                    If V110.V700.Any(Function(x) x.IDF1 = opt1 AndAlso x.IDF2 = opt2) Then
+                    If V110.V700.Any(Function(x) x.AX AndAlso x.IDF1 = opt1 AndAlso x.IDF2 = opt2) Then
                         f = V110.V700.First(Function(x) x.AX AndAlso x.IDF1 = opt1 AndAlso x.IDF2 = opt2)
                     End If
                     If VBLang.IsNothing(f) = Not True Then
@@ -257,7 +259,7 @@ Partial Public Class VDI_Part10
                     Dim opt1 As String = ordercode.GetOptionByReference("02", "01").CurrentPresentation
                     Dim opt2 As String = ordercode.GetOptionByReference("02", "02").CurrentPresentation
                     Dim f As VDI700 = Nothing
-                    If V110.V700.Any(Function(x) x.IDF1 = opt1 AndAlso x.IDF2 = opt2) Then
+                    If V110.V700.Any(Function(x) x.AX AndAlso x.IDF1 = opt1 AndAlso x.IDF2 = opt2) Then
                         f = V110.V700.First(Function(x) x.AX AndAlso x.IDF1 = opt1 AndAlso x.IDF2 = opt2)
                     End If
                     If VBLang.IsNothing(f) = Not True Then
@@ -302,7 +304,7 @@ Partial Public Class VDI_Part10
                     Dim I As String = ordercode.GetOptionByReference("02", "01").CurrentPresentation
                     Dim B As String = ordercode.GetOptionByReference("02", "02").CurrentPresentation
                     Dim f As VDI700 = Nothing
-                    If V110.V700.Any(Function(x) x.IDF1 = I AndAlso x.IDF2 = B) Then
+                    If V110.V700.Any(Function(x) x.AX AndAlso x.IDF1 = I AndAlso x.IDF2 = B) Then
                         f = V110.V700.First(Function(x) x.AX AndAlso x.IDF1 = I AndAlso x.IDF2 = B)
                     End If
                     If VBLang.IsNothing(f) = Not True Then
@@ -350,7 +352,7 @@ Partial Public Class VDI_Part10
                     Dim f As VDI700 = Nothing
                     ' Matches on option 02/01 alone. The first record with AX set and that
                     ' IDF1 is used.
-                    If V110.V700.Any(Function(x) x.IDF1 = I) Then
+                    If V110.V700.Any(Function(x) x.AX AndAlso x.IDF1 = I) Then
                         f = V110.V700.First(Function(x) x.AX AndAlso x.IDF1 = I)
                     End If
                     If VBLang.IsNothing(f) = Not True Then
@@ -420,7 +422,7 @@ Partial Public Class VDI_Part10
                     Dim U As String = ordercode.GetOptionByReference("02", "03").CurrentPresentation
                     ' Option 02/03 is compared against IDF5, not IDF3 as in the PFS lookup.
                     ' The record must match all three options.
-                    If V110.V700.Any(Function(x) x.IDF1 = I AndAlso x.IDF2 = B AndAlso x.IDF5 = U) Then
+                    If V110.V700.Any(Function(x) x.AX AndAlso x.IDF1 = I AndAlso x.IDF2 = B AndAlso x.IDF5 = U) Then
                         f = V110.V700.First(Function(x) x.AX AndAlso x.IDF1 = I AndAlso x.IDF2 = B AndAlso x.IDF5 = U)
                     End If
                     If VBLang.IsNothing(f) = Not True Then
