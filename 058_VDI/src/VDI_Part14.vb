@@ -133,12 +133,21 @@ Public Class VDI_Part14
                 Case "360"
 
                 Case "400" ' rahmen
-                    Select Case ordercode.GetOptionByReference("01", "01").CurrentPresentation
-                        Case "200" ' xsa xxx-200
-                            vdiIndex = 1
-                        Case "300" ' xsa 150 / xsa 200-300 / xsa xxx-300
-                            vdiIndex = 2
-                    End Select
+                    If ordercode.Serie.ToUpperInvariant = "MSA-2014" Then
+                        Select Case ordercode.GetOptionByReference("01", "01").CurrentPresentation
+                            Case "100"
+                                vdiIndex = 1
+                            Case "200"
+                                vdiIndex = 2
+                        End Select
+                    Else
+                        Select Case ordercode.GetOptionByReference("01", "01").CurrentPresentation
+                            Case "200" ' xsa xxx-200
+                                vdiIndex = 1
+                            Case "300" ' xsa 150 / xsa 200-300 / xsa xxx-300
+                                vdiIndex = 2
+                        End Select
+                    End If
 
                 Case "450" ' filtermatte
                     Select Case ordercode.GetOptionByReference("01", "05").CurrentPresentation
@@ -213,8 +222,8 @@ Public Class VDI_Part14
         Return vdiIndex
     End Function
     ''' <summary>
-    ''' Same steps and values as Vars_XSA, because both go through VDIINDEX_ATTENUATORS. This
-    ''' includes its frame mapping of option values "200" and "300" to indices 1 and 2.
+    ''' Same steps and values as Vars_XSA, because both go through VDIINDEX_ATTENUATORS. Only the
+    ''' frame differs: for MSA, option values "100" and "200" map to indices 1 and 2.
     ''' </summary>
     Private Function Vars_MSA(ordercode As CYSADEX.Core.Model.IOC.IOrderCode) As Dictionary(Of String, String)
 
@@ -946,7 +955,7 @@ Public Class VDI_Part14
                 If _Files.Count > 0 Then
                     For Each FileName As String In _Files
                         tempPath = IO.Path.Combine(PathVDI14, FileName)
-                        If IO.File.Exists(tempPath) = False Then Stop
+                        If IO.File.Exists(tempPath) = False AndAlso System.Diagnostics.Debugger.IsAttached Then Stop
                         If IO.File.Exists(tempPath) Then
                             Select Case (FileName.StartsWith($"{Me.V110.Blatt}-970"))
                                 Case True
@@ -1074,12 +1083,11 @@ Public Class VDI_Part14
             If Index(eVDIIndex.I400) > 0 Then
                 If results.Where(Function(p) p.Verweis(8) > 0).Count > 1 Then results = results.Where(Function(p) p.Verweis(8) = Index(eVDIIndex.I400))
             End If
-            If results.IsNothing Then
+            If results.IsNothing OrElse Not results.Any Then
                 v720 = -1
 
             Else
-                ' At least one row must survive the filters. ElementAtOrDefault(0) yields Nothing
-                ' on an empty sequence, and reading Index then throws NullReferenceException.
+                ' At least one row survived the filters here, since an empty set gives -1 above.
                 v720 = results.ElementAtOrDefault(0).Index
             End If
         End If
