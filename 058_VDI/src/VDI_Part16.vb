@@ -844,7 +844,7 @@ Public Class VDI_Part16
                 If Lines.Count > 0 Then
                     For Each sLine As String In Lines
                         sDatei = IO.Path.Combine(sVDIPath, sLine)
-                        If Not IO.File.Exists(sDatei) Then
+                        If Not IO.File.Exists(sDatei) AndAlso System.Diagnostics.Debugger.IsAttached Then
                             System.Diagnostics.Debugger.Break()
                         End If
 
@@ -886,10 +886,9 @@ Public Class VDI_Part16
                                     Next
                                 ' Getfiles entries reach this branch only when V110("00") gives
                                 ' the same text as V110.Blatt. The 970 file must already have been
-                                ' read. With no 970 entry, sBladFilePath stays empty and taking
-                                ' the third dash segment of its name raises
-                                ' IndexOutOfRangeException.
-                                Case sLine.StartsWith(String.Concat(V110.Blatt, "-90")) 'file Satzart name starts 9
+                                ' read. With no 970 entry, sBladFilePath stays empty and the file
+                                ' is not read.
+                                Case sLine.StartsWith(String.Concat(V110.Blatt, "-90")) AndAlso sBladFilePath <> String.Empty 'file Satzart name starts 9
 
 
                                     Dim FileSatzart90Lines() As String = {}
