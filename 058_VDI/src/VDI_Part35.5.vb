@@ -17,9 +17,9 @@ Partial Public Class VDI_Part35
 
         ' An index of zero or less means that level is not selected, so it adds no file.
         If Not DicIndex(eVDIIndex.I160) <= 0 AndAlso Not V110.V160(DicIndex(eVDIIndex.I160)) Is Nothing Then
-            ' Element 1 is read, not 0, so an array holding only element 0 passes the Length check
-            ' but is then stopped by the Nothing test on element 1.
-            If Not V110.V160(DicIndex(eVDIIndex.I160)).V16001 Is Nothing AndAlso V110.V160(DicIndex(eVDIIndex.I160)).V16001.Length > 0 AndAlso Not V110.V160(DicIndex(eVDIIndex.I160)).V16001(1) Is Nothing Then
+            ' Element 1 is read, not 0, so the Length check requires at least two elements before
+            ' the Nothing test on element 1.
+            If Not V110.V160(DicIndex(eVDIIndex.I160)).V16001 Is Nothing AndAlso V110.V160(DicIndex(eVDIIndex.I160)).V16001.Length > 1 AndAlso Not V110.V160(DicIndex(eVDIIndex.I160)).V16001(1) Is Nothing Then
                 ' The name is the product key, a fixed "-900-" part and the variant of the
                 ' record's first entry.
                 Dim s As String = String.Format("{0}-900-{1}", V110("00"), V110.V160(DicIndex(eVDIIndex.I160)).V16001(1).GetVariante)
@@ -31,7 +31,7 @@ Partial Public Class VDI_Part35
         ' only reached when a 200 index is set.
         If Not DicIndex(eVDIIndex.I200) <= 0 Then
             If Not V110.V200(DicIndex(eVDIIndex.I200)) Is Nothing Then
-                If Not V110.V200(DicIndex(eVDIIndex.I200)).V20001 Is Nothing AndAlso V110.V200(DicIndex(eVDIIndex.I200)).V20001.Length > 0 AndAlso Not V110.V200(DicIndex(eVDIIndex.I200)).V20001(1) Is Nothing Then
+                If Not V110.V200(DicIndex(eVDIIndex.I200)).V20001 Is Nothing AndAlso V110.V200(DicIndex(eVDIIndex.I200)).V20001.Length > 1 AndAlso Not V110.V200(DicIndex(eVDIIndex.I200)).V20001(1) Is Nothing Then
                     Dim s As String = String.Format("{0}-900-{1}", V110("00"), V110.V200(DicIndex(eVDIIndex.I200)).V20001(1).GetVariante)
                     If Not l_Files.Contains(s) Then l_Files.Add(s)
                 End If
@@ -39,7 +39,7 @@ Partial Public Class VDI_Part35
             ' Reads V250 through the 200 record without repeating the Nothing test on it.
             If Not DicIndex(eVDIIndex.I250) <= 0 Then
                 If Not V110.V200(DicIndex(eVDIIndex.I200)).V250(DicIndex(eVDIIndex.I250)) Is Nothing Then
-                    If Not V110.V200(DicIndex(eVDIIndex.I200)).V250(DicIndex(eVDIIndex.I250)).V25001 Is Nothing AndAlso V110.V200(DicIndex(eVDIIndex.I200)).V250(DicIndex(eVDIIndex.I250)).V25001.Length > 0 AndAlso Not V110.V200(DicIndex(eVDIIndex.I200)).V250(DicIndex(eVDIIndex.I250)).V25001(1) Is Nothing Then
+                    If Not V110.V200(DicIndex(eVDIIndex.I200)).V250(DicIndex(eVDIIndex.I250)).V25001 Is Nothing AndAlso V110.V200(DicIndex(eVDIIndex.I200)).V250(DicIndex(eVDIIndex.I250)).V25001.Length > 1 AndAlso Not V110.V200(DicIndex(eVDIIndex.I200)).V250(DicIndex(eVDIIndex.I250)).V25001(1) Is Nothing Then
                         Dim s As String = String.Format("{0}-900-{1}", V110("00"), V110.V200(DicIndex(eVDIIndex.I200)).V250(DicIndex(eVDIIndex.I250)).V25001(1).GetVariante)
                         If Not l_Files.Contains(s) Then l_Files.Add(s)
                     End If
@@ -47,7 +47,7 @@ Partial Public Class VDI_Part35
             End If
             If Not DicIndex(eVDIIndex.I260) <= 0 Then
                 If Not V110.V200(DicIndex(eVDIIndex.I200)).V260(DicIndex(eVDIIndex.I260)) Is Nothing Then
-                    If Not V110.V200(DicIndex(eVDIIndex.I200)).V260(DicIndex(eVDIIndex.I260)).V26001 Is Nothing AndAlso V110.V200(DicIndex(eVDIIndex.I200)).V260(DicIndex(eVDIIndex.I260)).V26001.Length > 0 AndAlso Not V110.V200(DicIndex(eVDIIndex.I200)).V260(DicIndex(eVDIIndex.I260)).V26001(1) Is Nothing Then
+                    If Not V110.V200(DicIndex(eVDIIndex.I200)).V260(DicIndex(eVDIIndex.I260)).V26001 Is Nothing AndAlso V110.V200(DicIndex(eVDIIndex.I200)).V260(DicIndex(eVDIIndex.I260)).V26001.Length > 1 AndAlso Not V110.V200(DicIndex(eVDIIndex.I200)).V260(DicIndex(eVDIIndex.I260)).V26001(1) Is Nothing Then
                         Dim s As String = String.Format("{0}-900-{1}", V110("00"), V110.V200(DicIndex(eVDIIndex.I200)).V260(DicIndex(eVDIIndex.I260)).V26001(1).GetVariante)
                         If Not l_Files.Contains(s) Then l_Files.Add(s)
                     End If
@@ -56,14 +56,14 @@ Partial Public Class VDI_Part35
         End If
         If Not DicIndex(eVDIIndex.I300) <= 0 Then
             If Not V110.V300(DicIndex(eVDIIndex.I300)) Is Nothing Then
-                If Not V110.V300(DicIndex(eVDIIndex.I300)).V30001 Is Nothing AndAlso V110.V300(DicIndex(eVDIIndex.I300)).V30001.Length > 0 AndAlso Not V110.V300(DicIndex(eVDIIndex.I300)).V30001(1) Is Nothing Then
+                If Not V110.V300(DicIndex(eVDIIndex.I300)).V30001 Is Nothing AndAlso V110.V300(DicIndex(eVDIIndex.I300)).V30001.Length > 1 AndAlso Not V110.V300(DicIndex(eVDIIndex.I300)).V30001(1) Is Nothing Then
                     Dim s As String = String.Format("{0}-900-{1}", V110("00"), V110.V300(DicIndex(eVDIIndex.I300)).V30001(1).GetVariante)
                     If Not l_Files.Contains(s) Then l_Files.Add(s)
                 End If
             End If
             If Not DicIndex(eVDIIndex.I350) <= 0 Then
                 If Not V110.V300(DicIndex(eVDIIndex.I300)).V350(DicIndex(eVDIIndex.I350)) Is Nothing Then
-                    If Not V110.V300(DicIndex(eVDIIndex.I300)).V350(DicIndex(eVDIIndex.I350)).V35001 Is Nothing AndAlso V110.V300(DicIndex(eVDIIndex.I300)).V350(DicIndex(eVDIIndex.I350)).V35001.Length > 0 AndAlso Not V110.V300(DicIndex(eVDIIndex.I300)).V350(DicIndex(eVDIIndex.I350)).V35001(1) Is Nothing Then
+                    If Not V110.V300(DicIndex(eVDIIndex.I300)).V350(DicIndex(eVDIIndex.I350)).V35001 Is Nothing AndAlso V110.V300(DicIndex(eVDIIndex.I300)).V350(DicIndex(eVDIIndex.I350)).V35001.Length > 1 AndAlso Not V110.V300(DicIndex(eVDIIndex.I300)).V350(DicIndex(eVDIIndex.I350)).V35001(1) Is Nothing Then
                         Dim s As String = String.Format("{0}-900-{1}", V110("00"), V110.V300(DicIndex(eVDIIndex.I300)).V350(DicIndex(eVDIIndex.I350)).V35001(1).GetVariante)
                         If Not l_Files.Contains(s) Then l_Files.Add(s)
                     End If
@@ -72,7 +72,7 @@ Partial Public Class VDI_Part35
         End If
         If Not DicIndex(eVDIIndex.I400) <= 0 Then
             If Not V110.V400(DicIndex(eVDIIndex.I400)) Is Nothing Then
-                If Not V110.V400(DicIndex(eVDIIndex.I400)).V40001 Is Nothing AndAlso V110.V400(DicIndex(eVDIIndex.I400)).V40001.Length > 0 AndAlso Not V110.V400(DicIndex(eVDIIndex.I400)).V40001(1) Is Nothing Then
+                If Not V110.V400(DicIndex(eVDIIndex.I400)).V40001 Is Nothing AndAlso V110.V400(DicIndex(eVDIIndex.I400)).V40001.Length > 1 AndAlso Not V110.V400(DicIndex(eVDIIndex.I400)).V40001(1) Is Nothing Then
                     Dim s As String = String.Format("{0}-900-{1}", V110("00"), V110.V400(DicIndex(eVDIIndex.I400)).V40001(1).GetVariante)
                     If Not l_Files.Contains(s) Then l_Files.Add(s)
                 End If
@@ -83,14 +83,14 @@ Partial Public Class VDI_Part35
         ' no 500 level at all.
         If Not V110.V500 Is Nothing AndAlso Not DicIndex(eVDIIndex.I500) <= 0 Then
             If Not V110.V500(DicIndex(eVDIIndex.I500)) Is Nothing Then
-                If Not V110.V500(DicIndex(eVDIIndex.I500)).V50001 Is Nothing AndAlso V110.V500(DicIndex(eVDIIndex.I500)).V50001.Length > 0 AndAlso Not V110.V500(DicIndex(eVDIIndex.I500)).V50001(1) Is Nothing Then
+                If Not V110.V500(DicIndex(eVDIIndex.I500)).V50001 Is Nothing AndAlso V110.V500(DicIndex(eVDIIndex.I500)).V50001.Length > 1 AndAlso Not V110.V500(DicIndex(eVDIIndex.I500)).V50001(1) Is Nothing Then
                     Dim s As String = String.Format("{0}-900-{1}", V110("00"), V110.V500(DicIndex(eVDIIndex.I500)).V50001(1).GetVariante)
                     If Not l_Files.Contains(s) Then l_Files.Add(s)
                 End If
             End If
             If Not DicIndex(eVDIIndex.I550) <= 0 Then
                 If Not V110.V500(DicIndex(eVDIIndex.I500)).V550(DicIndex(eVDIIndex.I550)) Is Nothing Then
-                    If Not V110.V500(DicIndex(eVDIIndex.I500)).V550(DicIndex(eVDIIndex.I550)).V55001 Is Nothing AndAlso V110.V500(DicIndex(eVDIIndex.I500)).V550(DicIndex(eVDIIndex.I550)).V55001.Length > 0 AndAlso Not V110.V500(DicIndex(eVDIIndex.I500)).V550(DicIndex(eVDIIndex.I550)).V55001(1) Is Nothing Then
+                    If Not V110.V500(DicIndex(eVDIIndex.I500)).V550(DicIndex(eVDIIndex.I550)).V55001 Is Nothing AndAlso V110.V500(DicIndex(eVDIIndex.I500)).V550(DicIndex(eVDIIndex.I550)).V55001.Length > 1 AndAlso Not V110.V500(DicIndex(eVDIIndex.I500)).V550(DicIndex(eVDIIndex.I550)).V55001(1) Is Nothing Then
                         Dim s As String = String.Format("{0}-900-{1}", V110("00"), V110.V500(DicIndex(eVDIIndex.I500)).V550(DicIndex(eVDIIndex.I550)).V55001(1).GetVariante)
                         If Not l_Files.Contains(s) Then l_Files.Add(s)
                     End If
@@ -98,7 +98,7 @@ Partial Public Class VDI_Part35
             End If
             If Not DicIndex(eVDIIndex.I560) <= 0 Then
                 If Not V110.V500(DicIndex(eVDIIndex.I500)).V560(DicIndex(eVDIIndex.I560)) Is Nothing Then
-                    If Not V110.V500(DicIndex(eVDIIndex.I500)).V560(DicIndex(eVDIIndex.I560)).V56001 Is Nothing AndAlso V110.V500(DicIndex(eVDIIndex.I500)).V560(DicIndex(eVDIIndex.I560)).V56001.Length > 0 AndAlso Not V110.V500(DicIndex(eVDIIndex.I500)).V560(DicIndex(eVDIIndex.I560)).V56001(1) Is Nothing Then
+                    If Not V110.V500(DicIndex(eVDIIndex.I500)).V560(DicIndex(eVDIIndex.I560)).V56001 Is Nothing AndAlso V110.V500(DicIndex(eVDIIndex.I500)).V560(DicIndex(eVDIIndex.I560)).V56001.Length > 1 AndAlso Not V110.V500(DicIndex(eVDIIndex.I500)).V560(DicIndex(eVDIIndex.I560)).V56001(1) Is Nothing Then
                         Dim s As String = String.Format("{0}-900-{1}", V110("00"), V110.V500(DicIndex(eVDIIndex.I500)).V560(DicIndex(eVDIIndex.I560)).V56001(1).GetVariante)
                         If Not l_Files.Contains(s) Then l_Files.Add(s)
                     End If
@@ -120,7 +120,7 @@ Partial Public Class VDI_Part35
 
             ' A single record with exactly two fields is taken as is, with no check against the
             ' selection.
-            If l_Buerste.Count = 1 And l_Buerste(0).Felder.Length = 2 Then
+            If l_Buerste.Count = 1 AndAlso l_Buerste(0).Felder.Length = 2 Then
                 i720 = l_Buerste(0).Index
             Else
                 ' Each level narrows the candidates only while more than one remains, so once one
@@ -216,7 +216,7 @@ Partial Public Class VDI_Part35
                     End If
                 End If
 
-                If l_Buerste Is Nothing Then
+                If l_Buerste Is Nothing OrElse l_Buerste.Count = 0 Then
                     i720 = -1
                 Else
                     ' If several candidates are still left after all levels, the first in V720
@@ -294,7 +294,7 @@ Partial Public Class VDI_Part35
             Case ordercode.Serie = "JZ-AL"
                 GeoM = Vars_JZAL(V110, ordercode)
             ' The variant comes from the signature key of option "01" in part "01".
-            Case OC.Serie = "JZ-luftdicht"
+            Case OC IsNot Nothing AndAlso OC.Serie = "JZ-luftdicht"
                 Dim signature = OC.GetPart("01").GetOption("01").CurrentSignature
                 ' Only the keys HL and LL are supported. Any other key throws
                 ' InvalidOperationException instead of returning Nothing.
@@ -306,7 +306,7 @@ Partial Public Class VDI_Part35
                     Case Else
                         Throw New InvalidOperationException
                 End Select
-            Case OC.Serie = "JZ-luftdicht-alu"
+            Case OC IsNot Nothing AndAlso OC.Serie = "JZ-luftdicht-alu"
                 Dim signature = OC.GetPart("01").GetOption("01").CurrentSignature
                 Select Case signature.SignaturKey
                     Case "HL"
