@@ -276,13 +276,13 @@ Partial Public Class VDI_Part35
 			Next
 
 
-			If EL And Not (CF Or CA Or CF) Then
+			If EL And Not (CF Or CA Or CS) Then
 				AddReinigung = 2
 			End If
 
 			' WL is tested after EL, so an order carrying both ends with 3. Any CA, CS or CF code
 			' below replaces either.
-			If WL And Not (CF Or CA Or CF) Then
+			If WL And Not (CF Or CA Or CS) Then
 				AddReinigung = 3
 			End If
 
@@ -438,7 +438,7 @@ Partial Public Class VDI_Part35
 				' Extender kennziffer reinigung raus
 				Dim k As Integer = 0
 				' AddReinigung packs the code as digits: hundreds give k, tens give z, units the
-				' position inside the group. For example, 36 gives k = 0, z = 2, i = 6, and 12
+				' position inside the group. For example, 36 gives k = 0, z = 3, i = 6, and 12
 				' gives k = 0, z = 1, i = 2.
 				If i > 100 Then k = 1 ' 1 ist G500 pro agregate
 				If i > 200 Then k = 2 ' 2 ist G1000 pro agregate
@@ -446,6 +446,7 @@ Partial Public Class VDI_Part35
 				Dim z As Integer = 0
 				If i > 10 Then z = 1
 				If i > 20 Then z = 2
+				If i > 30 Then z = 3
 				i = i - (z * 10)
 
 				' Aufschlag für T
@@ -454,7 +455,7 @@ Partial Public Class VDI_Part35
 				If z = 1 Then LL12 = LL12 * 2 ' Reinigung und Dämpfer
 
 
-				' Worked example for code 36 with DN = 200: i = 6 sets LL12 to 50, z = 2 leaves it
+				' Worked example for code 36 with DN = 200: i = 6 sets LL12 to 50, z = 3 leaves it
 				' undoubled, so DG = 200 + 100 + 11 = 311 and LC = 1000.
 				DG = DN + LL12 * 2
 
