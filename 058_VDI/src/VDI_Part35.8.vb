@@ -77,10 +77,12 @@ Partial Public Class VDI_Part35
                 Select Case CType(ordercode, Tools.Interchange.OrderCode.IOrdercodeBase).VDI800
                     Case Else
                         Dim V115_02 = GetProductLine(ordercode.GetPart("02").GetOption("01").CurrentPresentation)
-                        ' First throws InvalidOperationException when no V400 record has the Text
-                        ' returned by GetProductLine. An unknown product line therefore never
-                        ' yields -1 here.
-                        index = (From k In V110.V400 Where k.Text = V115_02.V400_TxtOne).First.Index
+                        ' When no V400 record has the Text returned by GetProductLine, the index
+                        ' stays -1.
+                        Dim z400 = (From k In V110.V400 Where k.Text = V115_02.V400_TxtOne).FirstOrDefault
+                        If z400 IsNot Nothing Then
+                            index = z400.Index
+                        End If
 
                 End Select
 
@@ -151,11 +153,10 @@ Partial Public Class VDI_Part35
                 Dim merkmal As String = $"{stat}/{merkmal1}/{regler.Replace("regler", "").Replace("-Regler", "")}"
 
                 ' The key must match a V800 V000 exactly, case included. With no match v800 is
-                ' Nothing, and reading V700Index on the next line throws NullReferenceException
-                ' instead of leaving -1.
+                ' Nothing, and the index stays -1.
                 Dim v800 = V110.V800.FirstOrDefault(Function(k) k.V000 = merkmal)
 
-                Dim z700 = V110(v800.V700Index)
+                Dim z700 = If(v800 IsNot Nothing, V110(v800.V700Index), Nothing)
                 ' If the VDI110 indexer gives Nothing, the index stays -1.
                 If z700 IsNot Nothing Then
                     index = z700.Index
@@ -240,7 +241,10 @@ Partial Public Class VDI_Part35
                 Select Case CType(ordercode, Tools.Interchange.OrderCode.IOrdercodeBase).VDI800
                     Case Else
                         Dim V115_02 = GetProductLine(ordercode.GetPart("02").GetOption("01").CurrentPresentation)
-                        index = (From k In V110.V400 Where k.Text = V115_02.V400_TxtOne).First.Index
+                        Dim z400 = (From k In V110.V400 Where k.Text = V115_02.V400_TxtOne).FirstOrDefault
+                        If z400 IsNot Nothing Then
+                            index = z400.Index
+                        End If
 
                 End Select
 
@@ -299,7 +303,7 @@ Partial Public Class VDI_Part35
 
                 Dim v800 = V110.V800.FirstOrDefault(Function(k) k.V000 = merkmal)
 
-                Dim z700 = V110(v800.V700Index)
+                Dim z700 = If(v800 IsNot Nothing, V110(v800.V700Index), Nothing)
                 If z700 IsNot Nothing Then
                     index = z700.Index
                 End If
