@@ -20,8 +20,8 @@ Public NotInheritable Class VdiGenerator
     End Function
 
     Public Shared Function GetVdiFileName(productName As String) As String
-        Static pathVdiFile As String = String.Format("{0}_{1}.geo", productName, Process.GetCurrentProcess().Id)
-        Static vdiFilePath As String = Path.Combine(_EnvironmentService.TempPath.FullName, pathVdiFile)
+        Dim pathVdiFile As String = String.Format("{0}_{1}.geo", productName, Process.GetCurrentProcess().Id)
+        Dim vdiFilePath As String = Path.Combine(_EnvironmentService.TempPath.FullName, pathVdiFile)
         Return vdiFilePath
     End Function
 
@@ -298,13 +298,14 @@ Public NotInheritable Class VdiGenerator
         Dim result As VDI110
         Dim formatter As New BinaryFormatter() With {.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple}
         Try
-            Dim fileContent As String = File.ReadAllText(filename)
+            Dim byteEncoding As Encoding = Encoding.GetEncoding("iso-8859-1")
+            Dim fileContent As String = byteEncoding.GetString(File.ReadAllBytes(filename))
             AlterVersion(fileContent)
-            Using ms As New MemoryStream(Encoding.UTF8.GetBytes(fileContent))
+            Using ms As New MemoryStream(byteEncoding.GetBytes(fileContent))
                 result = DirectCast(formatter.Deserialize(ms), VDI110)
             End Using
         Catch ex As Exception
-            result = Nothing
+            Throw
         End Try
         Return result
     End Function
