@@ -27,6 +27,8 @@ Partial Public Class VDI_Part05
         _550 = VDIINDEX_DLQ(ordercode, "550")
         _560 = VDIINDEX_DLQ(ordercode, "560")
         _700 = VDIINDEX_DLQ(ordercode, "700")
+        ' A size that no 700 record matches gives no variables.
+        If _700 = -1 Then Return Nothing
         ' D, H, K, Q1, Q2 and B come from fields 3 to 8 of the first V730 entry of the record
         ' chosen by _700. CInt throws when a field is not numeric text.
         D = CInt(V110(_700).V730(1).sArray(3))     'VERTIELUNG Halbfeld
