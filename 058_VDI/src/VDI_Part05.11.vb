@@ -320,6 +320,8 @@ Partial Public Class VDI_Part05
         Dim VDIIND = CopyIndexToString(i160, i200, i250, i260, i300, i350, i360, i400, i450, i460, i500, i550, i560, i700)
         Dim VDIDiccionary = CopyIndexToDic(i160, i200, i250, i260, i300, i350, i360, i400, i450, i460, i500, i550, i560, i700)
 
+        ' When any 710.x lookup found no row, no variables can be built and Nothing is returned.
+        If i710_11 < 0 OrElse i710_12 < 0 OrElse i710_13 < 0 OrElse i710_14 < 0 Then Return Nothing
         Dim BL As Double = V110(i700).V71011(i710_11).sArray(2)
         Dim BH As Double = V110(i700).V71012(i710_12).sArray(2)
         Dim BT As Double = V110(i700).V71013(i710_13).sArray(2)
