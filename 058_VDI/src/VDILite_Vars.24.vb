@@ -539,11 +539,11 @@ Partial Public Class VDILite_Vars
         ' Ermittlung der Bestell-Parameter, sw = 0
         ' + 2 siehe Etage 2 Nr. 1
         B1 = ordercode.GetPart("02").GetOption("01").CurrentSignature.GetValue(Of Double) + 2
-        ' B1 and H1 carry +2 and B4, T4 and D carry -2, all before A, SB and ST are derived.
-        ' Example: an entered B1 of 500 and T1 of 300 give B1 = 502, SB = 462, A = 150 and ST =
-        ' 280.
+        ' B1, H1 and T1 carry +2 and B4, T4 and D carry -2, all before A, SB and ST are derived.
+        ' Example: an entered B1 of 500 and T1 of 300 give B1 = 502, SB = 462, A = 151 and ST =
+        ' 282.
         H1 = ordercode.GetPart("02").GetOption("02").CurrentSignature.GetValue(Of Double) + 2
-        T1 = ordercode.GetPart("02").GetOption("03").CurrentSignature.GetValue(Of Double)
+        T1 = ordercode.GetPart("02").GetOption("03").CurrentSignature.GetValue(Of Double) + 2
         ' - 2 siehe Etage 2 Nr. 1
         B4 = ordercode.GetPart("02").GetOption("04").CurrentSignature.GetValue(Of Double) - 2
         T4 = ordercode.GetPart("02").GetOption("05").CurrentSignature.GetValue(Of Double) - 2
