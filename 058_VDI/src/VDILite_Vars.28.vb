@@ -463,7 +463,7 @@ Partial Public Class VDILite_Vars
             If tmpD = 150 Then
                 t1 = 24
             ElseIf tmpD = 200 Then
-                t1 = 26
+                t1 = 36
             ElseIf tmpD = 250 Then
                 t1 = 48
             ElseIf tmpD = 300 Then
