@@ -175,14 +175,14 @@ Partial Public Class VDILite_Vars
             _RD2 = _RD + 17.5
         End If
 
-        ' The branches are tested in order. Below 160 adds 27.5, above 250 adds 37.5, and 160 to
-        ' 250 adds 32.5, so DN 200 gives 132.5.
+        ' The branches are tested in order. Below 160 adds 27.5, above 315 adds 35, above 250 adds
+        ' 37.5, and 160 to 250 adds 32.5, so DN 200 gives 132.5.
         If _DN < 160 Then
             _RD1 = _RD + 27.5
-        ElseIf _DN > 250 Then
-            _RD1 = _RD + 37.5
         ElseIf _DN > 315 Then
             _RD1 = _RD + 35
+        ElseIf _DN > 250 Then
+            _RD1 = _RD + 37.5
         Else
             _RD1 = _RD + 32.5
         End If
