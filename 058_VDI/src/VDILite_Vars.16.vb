@@ -673,6 +673,18 @@ Partial Public Class VDILite_Vars
                                         E = 136
                                     End If
                                     G3 = G1 - 167
+                                Else
+                                    If VPTY = "G" Then
+                                        G1 = 312
+                                        E = 82
+                                    ElseIf VPTY = "CF" Or VPTY = "FT" Then
+                                        G1 = 294
+                                        E = 64
+                                    Else
+                                        G1 = 366
+                                        E = 136
+                                    End If
+                                    G3 = G1 - 110
                                 End If
                             Case "H"
                                 E = 37
@@ -716,6 +728,13 @@ Partial Public Class VDILite_Vars
                                     End If
                                     G3 = G1 - 177
                                 Else
+                                    If VPTY = "G" Then
+                                        G1 = 458
+                                        G2 = 211
+                                    Else
+                                        G1 = 441
+                                        G2 = 193
+                                    End If
                                     G3 = G1 - 119
                                 End If
                         End Select
@@ -817,6 +836,18 @@ Partial Public Class VDILite_Vars
                                         E = 136
                                     End If
                                     G3 = G1 - 167
+                                Else
+                                    If VPTY = "G" Then
+                                        G1 = 312
+                                        E = 82
+                                    ElseIf VPTY = "CF" Or VPTY = "FT" Then
+                                        G1 = 294
+                                        E = 64
+                                    Else
+                                        G1 = 366
+                                        E = 136
+                                    End If
+                                    G3 = G1 - 110
                                 End If
                             Case "H"
                                 E = 37
@@ -860,6 +891,13 @@ Partial Public Class VDILite_Vars
                                     End If
                                     G3 = G1 - 177
                                 Else
+                                    If VPTY = "G" Then
+                                        G1 = 458
+                                        G2 = 211
+                                    Else
+                                        G1 = 441
+                                        G2 = 193
+                                    End If
                                     G3 = G1 - 119
                                 End If
                         End Select
