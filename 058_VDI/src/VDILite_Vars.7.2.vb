@@ -686,8 +686,7 @@ Partial Public Class VDILite_Vars
                 End If
 
             Else
-                ' From DN 1000 up, K is the fixed 41 and does not follow DN.
-                K = 41
+                K = DN + 41
             End If
         End If
 
