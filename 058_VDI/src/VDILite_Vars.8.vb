@@ -321,7 +321,7 @@ Partial Public Class VDILite_Vars
     Dim GSK As String = ordercode.GetPart("06").GetOption("01").CurrentSignature.Presentation
 
     ' For these two codes the result is empty, with no variables and no colours at all.
-    If GSK = "XFM1O" Or GSK = "XFM20" Then
+    If GSK = "XFM10" Or GSK = "XFM20" Then
       Return varData
     End If
 
@@ -406,7 +406,7 @@ Partial Public Class VDILite_Vars
     Dim FO As String = ordercode.GetPart("01").GetOption("01").CurrentSignature.Presentation
     Dim GSK As String = ordercode.GetPart("06").GetOption("01").CurrentSignature.Presentation
 
-    If GSK = "XFM1O" Or GSK = "XFM20" Then
+    If GSK = "XFM10" Or GSK = "XFM20" Then
       Return varData
     End If
 
