@@ -398,11 +398,11 @@ Partial Public Class VDILite_Vars
                 Else
                     If LA = "" Or LA = "A" Then
                         If LB = "G" Then
-                            U = 317
+                            U = 312
                         ElseIf LB = "CF" Or LB = "FT" Then
-                            U = 299
+                            U = 294
                         Else
-                            U = 371
+                            U = 366
                         End If
                     Else
                         ' Outside SC and SR, when LA is neither empty nor "A", a VD of "313" lifts
@@ -791,7 +791,7 @@ Partial Public Class VDILite_Vars
                                             U = 362
                                             H = 82
                                         ElseIf LB = "CF" Or LB = "FT" Then
-                                            U = 355
+                                            U = 344
                                             H = 64
                                         Else
                                             U = 416
