@@ -385,11 +385,11 @@ Partial Public Class VDILite_Vars
             Else
                 If BESCHD = "" Or BESCHD = "A" Then
                     If BESCHF = "G" Then
-                        G1 = 317
+                        G1 = 312
                     ElseIf BESCHF = "CF" Or BESCHF = "FT" Then
-                        G1 = 299
+                        G1 = 294
                     Else
-                        G1 = 371
+                        G1 = 366
                     End If
                 Else
                     ' For mountings other than SC and SR with a non-A drive, diameter 313 uses G1
