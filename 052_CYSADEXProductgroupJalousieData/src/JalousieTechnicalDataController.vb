@@ -70,6 +70,10 @@ Public Class JalousieTechnicalDataController
         If d.Width > 0 AndAlso d.Height > 0 Then
             d.SetVariant(_Coefficients(_CoefficientVariant), _TechnicalData(_TechnicalDataVariant)(width)(New FuzzyKey(height)),
                          _MinTorques(_TechnicalDataVariant)(width)(New FuzzyKey(height)))
+            ' SetVariant keeps the volume flow; in BY_DUCTVELOCITY mode the given velocity is kept.
+            If _CalculationType = CalculationType.BY_DUCTVELOCITY Then
+                d.SetDuctVelocity(_DuctVelocity, _VolumeflowBase)
+            End If
         End If
 
         ' Weight uses its own best-fit height, so its row can differ from the technical and
