@@ -199,7 +199,7 @@ Public Class JalousieData
         ' The footnote follows a blank spacer row and states the limit in the user's unit
         ' system.
         If Not String.IsNullOrEmpty(remark) Then
-            Dim limitAirVelocity As String = If(units.Location = "US", "2575 fpm", "8 m/s")
+            Dim limitAirVelocity As String = If(units.Location = "US", "1575 fpm", "8 m/s")
 
             dataTable.Rows.Add(String.Empty, String.Empty)
             dataTable.Rows.Add("*1)", String.Format(service.Translate("JalousieDuctVelocityMax8Warning"), limitAirVelocity))
