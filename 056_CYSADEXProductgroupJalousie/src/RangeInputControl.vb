@@ -50,6 +50,7 @@ Public Class RangeInputControl
     ''' </summary>
     Public Sub Initialize()
         InitializeControls()
+        RemoveEventHandler()
         AddEventHandler()
     End Sub
 
