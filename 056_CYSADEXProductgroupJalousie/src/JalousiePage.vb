@@ -253,7 +253,7 @@ Public Class JalousiePage
     Public Overrides Sub OnOrderCodeChanged(ByVal message As OrderCodeChangedMessage)
 
         'Wenn Luftstromteilung = ja, dann natürlich auf den 2ten tab gehen
-        If (JalousieData.SplitDirection <> SplitDirection.No) Then
+        If JalousieData IsNot Nothing AndAlso JalousieData.SplitDirection <> SplitDirection.No Then
             mediaViewer.SelectionIndex = 1
         End If
 
@@ -466,6 +466,7 @@ Public Class JalousiePage
             UpdateMediaViewer()
 
             OnDataChangedMessage(ProductData)
+            ProductData.IsDirty = True
 
             ' Sent last, after results, accessory choice, inputs and media viewer show the new
             ' size.
