@@ -50,8 +50,8 @@ Namespace Jalousies
             Assert.Equal(1.1940298507462688 * 0.6 * 0.54 * 1000, data.AirVolumeflow.Value, 6)
             Dim velocity = data.AirVolumeflow.Value / (0.6 * 3 * 0.165 * 1000)
             Assert.Equal(velocity, data.AirVelocity.Value, 6)
-            ' Open blades count as 10°: ζ = K1 + K2 · e^(K3 · 10) of the JZ-LL coefficients.
-            Assert.Equal((0.3 + 0.5 * Math.Exp(1.8)) * 1.2 / 2 * velocity ^ 2, data.AirPressureDrop.Value, 6)
+            ' Open blades count as 10° at 0.7 of the drop: ζ = 0.7 · (K1 + K2 · e^(K3 · 10)) of the JZ-LL coefficients.
+            Assert.Equal(0.7 * (0.3 + 0.5 * Math.Exp(1.8)) * 1.2 / 2 * velocity ^ 2, data.AirPressureDrop.Value, 6)
             Assert.Equal({3, 12, 5}, {data.Lamellar, CInt(data.Weight.Value), CInt(data.Drehmoment)})
         End Sub
 
