@@ -66,6 +66,24 @@ Namespace Jalousies
             Assert.Equal(SplitDirection.Width, JalousieTechnicalData.CalculateSplitting(2100, 2000, 2200, 2500, True))
         End Sub
 
+        ''' <summary>
+        ''' A special size wider than the widest damper is split beside a mullion, and its velocity is
+        ''' taken over the blades of both halves. Built with closed blades, a cell takes its sound power
+        ''' from its pressure drop, as a cell turned to 90° does.
+        ''' </summary>
+        <Fact>
+        Public Sub SpecialSize_SplitAndClosed_GivesTheVelocityOfItsFreeArea_AndTheSoundOfItsPressureDrop()
+            Dim controller = New JalousieTechnicalDataController(1000, 90, JZConstructionType.A, "JZ-LL")
+            controller.AddSpecialSize(2200, 540)
+            Dim cell = controller.GetTechnicalData(2200, 540)
+
+            Assert.Equal(SplitDirection.Width, cell.Splitting)
+            Assert.Equal(1000 / (2.05 * cell.NumberOfBlades * 0.165 * 1000), cell.DuctVelocity, 6)
+            Dim soundBuiltClosed = cell.SoundPowerLevel
+            controller.SetAngle(90)
+            Assert.Equal(cell.SoundPowerLevel, soundBuiltClosed, 6)
+        End Sub
+
 
         ''' <summary>
         ''' File > Options shows the page of the multi-leaf dampers and weather louvres: the limits and
