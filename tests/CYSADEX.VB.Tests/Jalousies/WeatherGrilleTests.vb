@@ -63,6 +63,20 @@ Namespace Jalousies
             Assert.Equal(0.083 * 9 * 2.1, WeatherGridTechnicalData.CalculateFaceArea(2100, 1000, 82.5, SplitDirection.Height), 6)
         End Sub
 
+        ''' <summary>
+        ''' A special size wider than the widest grille is split in two, and its velocity is taken over
+        ''' the free area of both halves.
+        ''' </summary>
+        <Fact>
+        Public Sub SpecialSize_SplitInWidth_GivesTheVelocityOfBothHalves()
+            Dim controller = New WeatherGridTechnicalDataController(1000, "WG A", "WG")
+            controller.AddSpecialSize(2100, 1000)
+            Dim cell = controller.GetTechnicalData(2100, 1000)
+
+            Assert.Equal(SplitDirection.Width, cell.Splitting)
+            Assert.Equal(1000 / (0.913 * 2.0 * 1000), cell.DuctVelocity, 6)
+        End Sub
+
     End Class
 
 End Namespace
