@@ -89,10 +89,10 @@ Partial Public Class VDI_Part35
                 Next
             End With
             '--------------------------------------------------------------------------
-            If iBin5 And Not (iBin2 Or iBin3 Or iBin2) Then iBin = 2
-            ' WL wins over EL when both are present because it is applied second. Any CA or CF key
-            ' blocks both.
-            If iBin4 And Not (iBin2 Or iBin3 Or iBin2) Then iBin = 3
+            If iBin5 And Not (iBin2 Or iBin3 Or iBin1) Then iBin = 2
+            ' WL wins over EL when both are present because it is applied second. Any CA, CF or CS
+            ' key blocks both.
+            If iBin4 And Not (iBin2 Or iBin3 Or iBin1) Then iBin = 3
 
             ' Later lines overwrite earlier ones, so when several keys set flags the last matching
             ' line wins. For example, CS and CF keys both with 050 and x500 give 35. The tens
@@ -346,8 +346,8 @@ Partial Public Class VDI_Part35
                 Next
             End With
             '--------------------------------------------------------------------------
-            If iBin5 And Not (iBin2 Or iBin3 Or iBin2) Then iBin = 2
-            If iBin4 And Not (iBin2 Or iBin3 Or iBin2) Then iBin = 3
+            If iBin5 And Not (iBin2 Or iBin3 Or iBin1) Then iBin = 2
+            If iBin4 And Not (iBin2 Or iBin3 Or iBin1) Then iBin = 3
 
             If iBin3 And ix050 And ix500 Then iBin = 11
             If iBin3 And ix050 And ix1000 Then iBin = 12
