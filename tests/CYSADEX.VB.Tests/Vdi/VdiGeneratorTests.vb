@@ -46,6 +46,20 @@ Namespace Vdi
             Assert.Contains("970;2;QUAD;STELLANTRIEB;0;100;0;150;80;100;", lines)
         End Sub
 
+        <Fact>
+        Public Sub VdiGeometry_SavedForTwoProducts_GoesToAFileNamedForEach()
+            Dim oc = ServiceLocator.Current.GetInstance(Of IOCService)().GetOrdercode(New OrderCodeString("TVR#02$01$200#04$01$~150"))
+            Dim data As New AbstractProductData(oc.PlugInName) With {.OrderCode = oc}
+            Dim geo = VdiLiteGenerator.CreateVdiLiteGeo(data, False)
+
+            Dim first = VdiGenerator.SaveVdiGeo(geo, data, "TVR")
+            Dim second = VdiGenerator.SaveVdiGeo(geo, data, "TVJ")
+
+            Assert.StartsWith("TVR_", first.Name)
+            Assert.StartsWith("TVJ_", second.Name)
+            Assert.True(IO.File.Exists(first.FullName))
+        End Sub
+
     End Class
 
 End Namespace
