@@ -185,7 +185,7 @@ Namespace DisplacementFlowDiffuser
                 chooser.Dispose()
 
                 Assert.Equal("QL-WR-RO-0/630x1600-2x250/0/0/0/RAL 9010/0/0", panel.DataObject.OrderCodePresentation)
-                Assert.Contains("970;1;ZYLI;GEHAEUSE;0;0;0;0;315;1600;", File.ReadAllText(Global.VDI.VdiGenerator.GetVdiFileName(Nothing)))
+                Assert.Contains("970;1;ZYLI;GEHAEUSE;0;0;0;0;315;1600;", File.ReadAllText(Global.VDI.VdiGenerator.GetVdiFileName(panel.vdiControl.ProductName)))
             End Using
         End Sub
 
