@@ -23,7 +23,7 @@ Public Class LabControlSeriesData
         ' A trailing "-Ex" (any case) marks the ATEX variant; it is stripped so the catalogue
         ' is looked up by the base series name.
         Dim isExSeries = Series.EndsWith("-Ex", StringComparison.InvariantCultureIgnoreCase)
-        Series = Series.Replace("-Ex", String.Empty)
+        Series = If(isExSeries, Series.Substring(0, Series.Length - 3), Series).Replace("-Ex", String.Empty)
 
         Dim ss = Tools.Zalnero.GetLegacy_VFC_Series(New AndCondition(New IWhereCondition() {New EqualCondition(VFC_SeriesLegacy.Column.Series, Series), New EqualCondition(VFC_SeriesLegacy.Column.Size, Size)}))
         LoadSeriesData(ss.FirstOrDefault(), Series)
