@@ -156,6 +156,9 @@ Public Class Dimension4CircularPanel
     ''' Validated and Click handlers have no data object to write to.
     ''' </summary>
     Public Sub RefreshBindings(dataBinding As IDimensionPanelBindingData) Implements IDimensionPanel.RefreshBindings
+        If _bindingData IsNot Nothing Then
+            RemoveHandler _bindingData.PropertyChanged, New System.ComponentModel.PropertyChangedEventHandler(AddressOf OnBindingDataChanged)
+        End If
         _bindingData = CType(dataBinding, Dimension4CircularPanelBindingData)
         initDatabinding()
         initEventhandlers()
