@@ -45,6 +45,7 @@ Partial Public Class Dimension4SplitterPanel
 
         ' dataBinding must be a Dimension4SplitterPanelBindingData; any other type throws
         ' InvalidCastException, and Nothing makes initEventhandlers fail.
+        If _bindingData IsNot Nothing Then RemoveHandler _bindingData.PropertyChanged, AddressOf OnBindingDataChanged
         _bindingData = CType(dataBinding, Dimension4SplitterPanelBindingData)
 
         ' Order matters: the binding source must exist before addDatabindings uses it, and
