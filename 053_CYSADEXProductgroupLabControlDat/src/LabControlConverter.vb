@@ -96,7 +96,9 @@ Public Class LabControlConverter
 
         End Try
 
-        projectservice.AddOrUpdateProductdata(iLabControlData.Id, iLabControlData)
+        If iLabControlData IsNot Nothing Then
+            projectservice.AddOrUpdateProductdata(iLabControlData.Id, iLabControlData)
+        End If
 
         'Step 2: Retrieve data object
         infoText = String.Empty
@@ -372,7 +374,7 @@ Public Class LabControlConverter
         End If
 
         If sourceOrdercode.StartsWith(presentationOfTVA) Then
-            sourceOrdercode = sourceOrdercode.TrimStart(presentationOfTVA)
+            sourceOrdercode = sourceOrdercode.Substring(presentationOfTVA.Length)
         End If
 
         Return sourceOrdercode
@@ -657,13 +659,13 @@ Public Class LabControlConverter
 
         'Volumenstromwerte unterschlagen in OC
         If volumeflowMin IsNot Nothing AndAlso volumeflowMin <> "NaN" Then
-            targetOC.GetPart("08").GetOption("01").SetCurrentSignatureValue(Double.Parse(volumeflowMin.Replace(".", ",").ToString), True)
+            targetOC.GetPart("08").GetOption("01").SetCurrentSignatureValue(Double.Parse(volumeflowMin.Replace(",", ".").ToString, System.Globalization.CultureInfo.InvariantCulture), True)
         End If
         If volumeFlow2 IsNot Nothing AndAlso volumeFlow2 <> "NaN" Then
-            targetOC.GetPart("08").GetOption("02").SetCurrentSignatureValue(Double.Parse(volumeFlow2.Replace(".", ",").ToString), True)
+            targetOC.GetPart("08").GetOption("02").SetCurrentSignatureValue(Double.Parse(volumeFlow2.Replace(",", ".").ToString, System.Globalization.CultureInfo.InvariantCulture), True)
         End If
         If volumeFlowMax IsNot Nothing AndAlso volumeFlowMax <> "NaN" Then
-            targetOC.GetPart("08").GetOption("03").SetCurrentSignatureValue(Double.Parse(volumeFlowMax.Replace(".", ",").ToString), True)
+            targetOC.GetPart("08").GetOption("03").SetCurrentSignatureValue(Double.Parse(volumeFlowMax.Replace(",", ".").ToString, System.Globalization.CultureInfo.InvariantCulture), True)
         End If
 
 
