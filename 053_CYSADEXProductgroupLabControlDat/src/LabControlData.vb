@@ -1327,49 +1327,49 @@ Public Class LabControlData
 
     Public ReadOnly Property GeneratedOctave0 As Double
         Get
-            Return RadiatedOctave(0)
+            Return GeneratedOctave(0)
         End Get
     End Property
 
     Public ReadOnly Property GeneratedOctave1 As Double
         Get
-            Return RadiatedOctave(1)
+            Return GeneratedOctave(1)
         End Get
     End Property
 
     Public ReadOnly Property GeneratedOctave2 As Double
         Get
-            Return RadiatedOctave(2)
+            Return GeneratedOctave(2)
         End Get
     End Property
 
     Public ReadOnly Property GeneratedOctave3 As Double
         Get
-            Return RadiatedOctave(3)
+            Return GeneratedOctave(3)
         End Get
     End Property
 
     Public ReadOnly Property GeneratedOctave4 As Double
         Get
-            Return RadiatedOctave(4)
+            Return GeneratedOctave(4)
         End Get
     End Property
 
     Public ReadOnly Property GeneratedOctave5 As Double
         Get
-            Return RadiatedOctave(5)
+            Return GeneratedOctave(5)
         End Get
     End Property
 
     Public ReadOnly Property GeneratedOctave6 As Double
         Get
-            Return RadiatedOctave(6)
+            Return GeneratedOctave(6)
         End Get
     End Property
 
     Public ReadOnly Property GeneratedOctave7 As Double
         Get
-            Return RadiatedOctave(7)
+            Return GeneratedOctave(7)
         End Get
     End Property
 
@@ -1721,7 +1721,7 @@ Public Class LabControlData
                 Dim ls As String = String.Format("(Lp bei {0})", units.valueWithUnitsToString(volumeFlowMaxValueWarm, clsUnits.eUnit.CubicMeterPerHour, " ")).PadRight(33)
                 manufacturerPart = ls.Substring(0, 9)
                 controllerPart = ls.Substring(9, 12)
-                actuatorPart = ls.Substring(22, 9)
+                actuatorPart = ls.Substring(21, 12)
             Else
                 ' Truncated to 8, 11 and 12 characters so each part fits its padded column.
                 manufacturerPart = New String(translatingService.Translate(_ComponentData.Manufacturer).Trim().Take(8).ToArray())
@@ -2180,7 +2180,7 @@ Public Class LabControlData
             added = UpdateSubData(Nothing, Id, ControlPanelData, ControlPanelData.NewOrdercode)
         End If
         If AdditionalDeviceData IsNot Nothing Then
-            added = UpdateSubData(Nothing, Id, AdditionalDeviceData, AdditionalDeviceData.NewOrdercode)
+            added = UpdateSubData(Nothing, Id, AdditionalDeviceData, AdditionalDeviceData.NewOrdercode) OrElse added
         End If
         If TransducerData IsNot Nothing Then
             added = UpdateSubData(Nothing, Id, TransducerData, TransducerData.NewOrdercode) OrElse added
@@ -2334,7 +2334,7 @@ Public Class LabControlData
                 controlPanelId = _ControlPanelData.Id
             End If
             _ControlPanelData = GetLabControlAccessoryDataByOrderCode(ControlPanelOrdercode, dataService)
-            _ControlPanelData.Id = controlPanelId
+            If _ControlPanelData IsNot Nothing Then _ControlPanelData.Id = controlPanelId
             If _ControlPanelData IsNot Nothing AndAlso _ControlPanelPrice IsNot Nothing AndAlso String.Compare(_ControlPanelData.OrderCodePresentation, _ControlPanelPrice.OrdercodeText) = 0 Then
                 _ControlPanelData.Price = _ControlPanelPrice
             End If
@@ -2369,7 +2369,7 @@ Public Class LabControlData
 
             Dim accessoryPrices = ServiceLocator.Current.GetInstance(Of IPriceService).GetPricesFromCache(ordercodes)
 
-            _TransducerPrice = accessoryPrices.SingleOrDefault(Function(p) p.OrdercodeText = TransducerOrdercode.CurrentPresentation)
+            _TransducerPrice = accessoryPrices.SingleOrDefault(Function(p) TransducerOrdercode IsNot Nothing AndAlso p.OrdercodeText = TransducerOrdercode.CurrentPresentation)
             _ControlPanelPrice = accessoryPrices.SingleOrDefault(Function(p) p.OrdercodeText = ControlPanelOrdercode.CurrentPresentation)
         Catch ex As Exception
 
