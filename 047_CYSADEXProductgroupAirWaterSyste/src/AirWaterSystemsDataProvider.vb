@@ -243,6 +243,7 @@ Friend Module AirWaterSystemsDataProvider
       If sSerie <> sZalneroCDI OrElse sCoilType <> sZalneroCDIT Then
         sZalneroCDI = sSerie
         sZalneroCDIT = sCoilType
+        nZalneroCDI = 0
 
         Dim oHEx = GetDataFromHeatExchangerTable(sSerie, sCoilType)
         If Not IsNothing(oHEx) Then nZalneroCDI = CDbl(oHEx.ConnectionDiameterInside) * 1000
@@ -257,6 +258,7 @@ Friend Module AirWaterSystemsDataProvider
       If sSerie <> sZalneroCLen OrElse sCoilType <> sZalneroCLenT Then
         sZalneroCLen = sSerie
         sZalneroCLenT = sCoilType
+        nZalneroCLen = 0
 
         Dim oHEx = GetDataFromHeatExchangerTable(sSerie, sCoilType)
         If Not IsNothing(oHEx) Then
@@ -275,6 +277,7 @@ Friend Module AirWaterSystemsDataProvider
         sZalneroC2 = sSerie
         sZalneroC2T = sCoilType
         nC2 = nOPs
+        nZalneroC2 = 0
 
         Dim oHEx = GetDataFromHeatExchangerTable(sSerie, sCoilType)
         If Not IsNothing(oHEx) Then
@@ -303,6 +306,7 @@ Friend Module AirWaterSystemsDataProvider
         sZalneroCZ = sSerie
         sZalneroCZT = sCoilType
         nCZ = nOPs
+        nZalneroCZ = 0
 
         Dim oHEx = GetDataFromHeatExchangerTable(sSerie, sCoilType)
         If Not IsNothing(oHEx) Then
@@ -334,6 +338,7 @@ Friend Module AirWaterSystemsDataProvider
         sZalneroKF = sSerie
         sKT = sCoilType
         nKF = nOPs
+        nZalneroKF = 0
 
         Dim oHEx = GetDataFromHeatExchangerTable(sSerie, sCoilType)
         If Not IsNothing(oHEx) Then
