@@ -374,6 +374,27 @@ Namespace XCube
         End Sub
 
         ''' <summary>
+        ''' The default unit's water heater reaches its 24 °C with 55 °C water, and no result carries a
+        ''' warning; asked for 60 °C it falls short, and each unit's result carries the heater's warning.
+        ''' </summary>
+        <Fact>
+        Public Sub WaterHeaterOutletNotReached_WarnsOnlyThen()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+                Dim data = DirectCast(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject, XCubeData)
+                Assert.All(data.XCubeResultData.XCubeResults, Sub(r) Assert.Empty(r.Warnings))
+
+                data.XCubeHeaterData.DownstreamTemperatureOut = 60
+                Dim page = form.Controls.Find("xcubeResultGridControl", True).Single().Parent
+                While Not TypeOf page Is CYSADEX.Productgroup.XCube.XCubeProductPage : page = page.Parent : End While
+                DirectCast(page, CYSADEX.Productgroup.XCube.XCubeProductPage).OnCalculateButtonClick(form.Controls.Find("calculateButton", True).Single(), EventArgs.Empty)
+                Assert.NotEmpty(data.XCubeResultData.XCubeResults)
+                Assert.All(data.XCubeResultData.XCubeResults, Sub(r) Assert.Contains(r.Warnings, Function(w) w.Message.StartsWith("Heater air outlet temperature 60")))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The unit added from its Accessories tab with its replacement filter set: a double click
         ''' on its Filter sub-position in the project tree opens that position's page, its option
         ''' groups in their scrolled panel, and nothing reaches the error report.
