@@ -30,7 +30,8 @@ Public Class FireDampersRemover
             If ordercodes.Count > 0 Then
 
 
-                ' Deletion below runs whether or not the dialog is shown.
+                ' Deletion below runs when the dialog is not shown or is answered Yes.
+                Dim answer As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Yes
                 If ShowDialog Then
                     Dim p As New ProjectItemConverterDialog(Title,
                                                             Message,
@@ -38,11 +39,11 @@ Public Class FireDampersRemover
                                                             Action,
                                                             ProjectItemConverterDialog.DialogType.YesNo,
                                                             projectItem)
-                    p.ShowDialog()
+                    answer = p.ShowDialog()
                     p.Dispose()
                 End If
 
-                MyBase.VisitConvertibleProjectItems(projectItem, convertibleItems, AddressOf RemoveProjectItem)
+                If answer = System.Windows.Forms.DialogResult.Yes Then MyBase.VisitConvertibleProjectItems(projectItem, convertibleItems, AddressOf RemoveProjectItem)
             End If
         End If
     End Sub
