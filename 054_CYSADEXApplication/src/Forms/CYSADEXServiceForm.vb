@@ -206,6 +206,7 @@ Namespace Forms
                 mainForm.ExportToClientWithReport = withReport
                 mainForm.Show()
 
+                UpdateSettings(settingService)
                 Dim settingsUnits = settingService.GetUnsavedSettings(Of Settings.Data.SettingsUnitsData)(Nothing)
                 ' SingleOrDefault yields Nothing when no language matches the saved presentation,
                 ' and throws if more than one matches.
@@ -213,7 +214,6 @@ Namespace Forms
 
                 System.Threading.Thread.CurrentThread.CurrentUICulture = CYSADEXGlobalization.Culture.GetLanguageCultureInfo(language)
                 mainForm.OnLanguageChanged(New LanguageChangedMessage(settingsUnits.LanguageObject))
-                UpdateSettings(settingService)
 
                 ' A blank or whitespace series opens the root node instead of a specific product.
                 If Not String.IsNullOrWhiteSpace(series) Then
