@@ -129,6 +129,28 @@ Namespace MainWindow
             End Using
         End Sub
 
+        ''' <summary>
+        ''' A position in a group inside a group: the inner group's element sits in the outer one's
+        ''' and holds the position's product element.
+        ''' </summary>
+        <Fact>
+        Public Sub SystemXmlExport_PutsAGroupInsideItsGroup()
+            Using form As New MainForm()
+                form.Show()
+                Dim tree = form.Controls.Find("tvwProject", True).OfType(Of CYSADEX.Application.Controls.ProjectTree.ProjectTree)().Single()
+                Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+                Dim building = projectService.CreateClassificationItem(tree.DataSource.Id, "Building A")
+                Dim floor = projectService.CreateClassificationItem(building.Id, "First floor")
+                projectService.CreateProductItem(floor.Id, "Entrance", 4, New GenericProductData(ServiceLocator.Current.GetInstance(Of IProductFactory)().GetProduct(5)))
+                Dim file = New FileInfo(Path.Combine(_settingsHome, "system.xml"))
+                tree.ExportSystemFile(file)
+
+                Dim inner = XDocument.Load(file.FullName).Root.Element("ClassificationItem").Element("ClassificationItem")
+                Assert.Equal("First floor", inner.Element("Title").Value)
+                Assert.Equal("Entrance", inner.Element("ProductElement").Element("Title").Value)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
