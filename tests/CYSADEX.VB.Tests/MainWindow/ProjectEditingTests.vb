@@ -268,6 +268,23 @@ Namespace MainWindow
         End Sub
 
         ''' <summary>
+        ''' File > Options, closed: the settings pages it showed, which their controllers show again
+        ''' the next time, stay usable.
+        ''' </summary>
+        <Fact>
+        Public Sub FileOptions_LeavesItsPagesUsableForTheNextTime()
+            Using form As New MainForm()
+                form.Show()
+                WhenOpen("SettingsDialog", Sub(dialog) dialog.Close())
+                Click(form, "mnuFileSettings")
+
+                Dim pages = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService)().SettingsControllers.Select(Function(c) c.SettingsControl).Where(Function(c) c IsNot Nothing).ToList()
+                Assert.NotEmpty(pages)
+                Assert.DoesNotContain(pages, Function(page) page.IsDisposed)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A silencer MSA opened from the product tree while a position (a CS) is selected in the
         ''' project takes that position's place through the header's button that replaces the line.
         ''' </summary>
