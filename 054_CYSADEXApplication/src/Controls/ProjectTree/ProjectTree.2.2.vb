@@ -373,6 +373,7 @@ Namespace Controls.ProjectTree
             If (node IsNot Nothing) AndAlso (eViewMode = IProjectDisplay.ViewMode.ProductGroupSelection) Then
                 clickedNode = FindNodeByIdFromViewMode(node.GetItem().Id, IProjectDisplay.ViewMode.FullProject)
             End If
+            If node Is Nothing Then Exit Sub
             Dim item = node.GetItem
             If type.Equals(IProjectDisplay.InsertableItemType.ProductItem) AndAlso
                  TypeOf item Is ProductItem Then
