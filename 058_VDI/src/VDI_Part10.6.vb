@@ -69,8 +69,8 @@ Partial Public Class VDI_Part10
         ' e und c 
         If (s50 = 2 Or s50 = 6 Or s50 = 10 Or s50 = 14 Or s50 = 18 Or s50 = 22) Then S1 = -1 : S2 = 1
         If (s50 = 3 Or s50 = 7 Or s50 = 11 Or s50 = 15 Or s50 = 19 Or s50 = 23) Then S1 = 1 : S2 = -1
-        If (s50 = 3 Or s50 = 8 Or s50 = 12 Or s50 = 16 Or s50 = 20 Or s50 = 24) Then S1 = 1 : S2 = 1
-        If (s50 = 4 Or s50 = 9 Or s50 = 13 Or s50 = 17 Or s50 = 21 Or s50 = 25) Then S1 = -1 : S2 = -1
+        If (s50 = 4 Or s50 = 8 Or s50 = 12 Or s50 = 16 Or s50 = 20 Or s50 = 24) Then S1 = 1 : S2 = 1
+        If (s50 = 5 Or s50 = 9 Or s50 = 13 Or s50 = 17 Or s50 = 21 Or s50 = 25) Then S1 = -1 : S2 = -1
 
         ' Each index is padded to three digits, so 7 becomes "007", and a value of zero or less is
         ' written as "???".
