@@ -57,6 +57,28 @@ Namespace NozzleTubes
         End Sub
 
         ''' <summary>
+        ''' The page stores the air velocity its left tube shows (two decimals, "&lt; 0.1" as 0.1) as
+        ''' that number, whatever the decimal separator of the culture it runs under.
+        ''' </summary>
+        <Fact>
+        Public Sub Page_StoresTheAirVelocityItsLeftTubeShows()
+            Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+            Try
+                Dim provider = ServiceLocator.Current.GetInstance(Of IModuleProvider)("NozzleTubeDiffuser")
+                Dim data = DirectCast(provider.GetDataBySerie(provider.GetDefaultOrderCodeBySerie("DR")), NozzleTubeDiffuserData)
+                _module = provider.GetModulByData(data)
+                _window.Controls.Add(_module.GetProductPage())
+                _window.Show()
+
+                Dim shown = Math.Max(Math.Round(data.GetCalculator(0).VH1, 2), 0.1)
+                Assert.Equal(shown, data.AirVelocity, 6)
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
+        End Sub
+
+        ''' <summary>
         ''' Three tubes with one outer row beside two inner rows share the room's air flow in
         ''' proportion to their nozzles, so the flows of the tubes add up to the room's; the
         ''' diameter ranges from the smallest tube of the table (250) to the largest (500).
