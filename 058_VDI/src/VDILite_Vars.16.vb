@@ -415,11 +415,11 @@ Partial Public Class VDILite_Vars
                     Case Else
                         If SVFarbe = "" Or SVFarbe = "A" Then
                             If VPTY = "G" Then
-                                G1 = 317
+                                G1 = 312
                             ElseIf VPTY = "CF" Or VPTY = "FT" Then
-                                G1 = 299
+                                G1 = 294
                             Else
-                                G1 = 371
+                                G1 = 366
                             End If
                         ElseIf DIXMT = "313" Then
                             If VPTY = "G" Then
@@ -529,7 +529,7 @@ Partial Public Class VDILite_Vars
                                 Else
                                     G1 = 428
                                 End If
-                                G3 = G1 - 140
+                                G3 = G1 - 115
                             Case "V"
                                 If VPTY = "G" Then
                                     G1 = 496
@@ -667,12 +667,24 @@ Partial Public Class VDILite_Vars
                                         E = 82
                                     ElseIf VPTY = "CF" Or VPTY = "FT" Then
                                         G1 = 409
-                                        E = 164
+                                        E = 64
                                     Else
                                         G1 = 481
                                         E = 136
                                     End If
                                     G3 = G1 - 167
+                                Else
+                                    If VPTY = "G" Then
+                                        G1 = 312
+                                        E = 82
+                                    ElseIf VPTY = "CF" Or VPTY = "FT" Then
+                                        G1 = 294
+                                        E = 64
+                                    Else
+                                        G1 = 366
+                                        E = 136
+                                    End If
+                                    G3 = G1 - 110
                                 End If
                             Case "H"
                                 E = 37
@@ -716,6 +728,13 @@ Partial Public Class VDILite_Vars
                                     End If
                                     G3 = G1 - 177
                                 Else
+                                    If VPTY = "G" Then
+                                        G1 = 458
+                                        G2 = 211
+                                    Else
+                                        G1 = 441
+                                        G2 = 193
+                                    End If
                                     G3 = G1 - 119
                                 End If
                         End Select
@@ -798,7 +817,7 @@ Partial Public Class VDILite_Vars
                                         G1 = 362
                                         E = 82
                                     ElseIf VPTY = "CF" Or VPTY = "FT" Then
-                                        G1 = 355
+                                        G1 = 344
                                         E = 64
                                     Else
                                         G1 = 416
@@ -817,6 +836,18 @@ Partial Public Class VDILite_Vars
                                         E = 136
                                     End If
                                     G3 = G1 - 167
+                                Else
+                                    If VPTY = "G" Then
+                                        G1 = 312
+                                        E = 82
+                                    ElseIf VPTY = "CF" Or VPTY = "FT" Then
+                                        G1 = 294
+                                        E = 64
+                                    Else
+                                        G1 = 366
+                                        E = 136
+                                    End If
+                                    G3 = G1 - 110
                                 End If
                             Case "H"
                                 E = 37
@@ -860,6 +891,13 @@ Partial Public Class VDILite_Vars
                                     End If
                                     G3 = G1 - 177
                                 Else
+                                    If VPTY = "G" Then
+                                        G1 = 458
+                                        G2 = 211
+                                    Else
+                                        G1 = 441
+                                        G2 = 193
+                                    End If
                                     G3 = G1 - 119
                                 End If
                         End Select

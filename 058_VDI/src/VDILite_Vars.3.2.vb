@@ -398,11 +398,11 @@ Partial Public Class VDILite_Vars
                 Else
                     If LA = "" Or LA = "A" Then
                         If LB = "G" Then
-                            U = 317
+                            U = 312
                         ElseIf LB = "CF" Or LB = "FT" Then
-                            U = 299
+                            U = 294
                         Else
-                            U = 371
+                            U = 366
                         End If
                     Else
                         ' Outside SC and SR, when LA is neither empty nor "A", a VD of "313" lifts
@@ -649,12 +649,21 @@ Partial Public Class VDILite_Vars
                                         H = 82
                                     ElseIf LB = "CF" Or LB = "FT" Then
                                         U = 409
-                                        H = 164
+                                        H = 64
                                     Else
                                         U = 481
                                         H = 136
                                     End If
                                     iDx = U - 167
+                                Else
+                                    If LB = "G" Then
+                                        U = 312
+                                    ElseIf LB = "CF" Or LB = "FT" Then
+                                        U = 294
+                                    Else
+                                        U = 366
+                                    End If
+                                    iDx = U - 110
                                 End If
                             ElseIf LA = "H" Then
                                 H = 37
@@ -694,6 +703,11 @@ Partial Public Class VDILite_Vars
                                     End If
                                     iDx = U - 177
                                 Else
+                                    If LB = "G" Then
+                                        U = 458
+                                    Else
+                                        U = 441
+                                    End If
                                     iDx = U - 119
                                 End If
                             End If
@@ -777,7 +791,7 @@ Partial Public Class VDILite_Vars
                                             U = 362
                                             H = 82
                                         ElseIf LB = "CF" Or LB = "FT" Then
-                                            U = 355
+                                            U = 344
                                             H = 64
                                         Else
                                             U = 416
@@ -796,6 +810,15 @@ Partial Public Class VDILite_Vars
                                             H = 136
                                         End If
                                         iDx = U - 167
+                                    Else
+                                        If LB = "G" Then
+                                            U = 312
+                                        ElseIf LB = "CF" Or LB = "FT" Then
+                                            U = 294
+                                        Else
+                                            U = 366
+                                        End If
+                                        iDx = U - 110
                                     End If
                                 ElseIf LA = "H" Then
                                     H = 37
@@ -835,6 +858,11 @@ Partial Public Class VDILite_Vars
                                         End If
                                         iDx = U - 177
                                     Else
+                                        If LB = "G" Then
+                                            U = 458
+                                        Else
+                                            U = 441
+                                        End If
                                         iDx = U - 119
                                     End If
                                 End If

@@ -50,8 +50,8 @@ Namespace Jalousies
             Assert.Equal(1.1940298507462688 * 0.6 * 0.54 * 1000, data.AirVolumeflow.Value, 6)
             Dim velocity = data.AirVolumeflow.Value / (0.6 * 3 * 0.165 * 1000)
             Assert.Equal(velocity, data.AirVelocity.Value, 6)
-            ' Open blades count as 10°: ζ = K1 + K2 · e^(K3 · 10) of the JZ-LL coefficients.
-            Assert.Equal((0.3 + 0.5 * Math.Exp(1.8)) * 1.2 / 2 * velocity ^ 2, data.AirPressureDrop.Value, 6)
+            ' Open blades count as 10° at 0.7 of the drop: ζ = 0.7 · (K1 + K2 · e^(K3 · 10)) of the JZ-LL coefficients.
+            Assert.Equal(0.7 * (0.3 + 0.5 * Math.Exp(1.8)) * 1.2 / 2 * velocity ^ 2, data.AirPressureDrop.Value, 6)
             Assert.Equal({3, 12, 5}, {data.Lamellar, CInt(data.Weight.Value), CInt(data.Drehmoment)})
         End Sub
 
@@ -64,6 +64,24 @@ Namespace Jalousies
             ' Above 4 m² the damper is split along its longer side.
             Assert.Equal(SplitDirection.Height, JalousieTechnicalData.CalculateSplitting(1800, 2400, 2000, 2500, True))
             Assert.Equal(SplitDirection.Width, JalousieTechnicalData.CalculateSplitting(2100, 2000, 2200, 2500, True))
+        End Sub
+
+        ''' <summary>
+        ''' A special size wider than the widest damper is split beside a mullion, and its velocity is
+        ''' taken over the blades of both halves. Built with closed blades, a cell takes its sound power
+        ''' from its pressure drop, as a cell turned to 90° does.
+        ''' </summary>
+        <Fact>
+        Public Sub SpecialSize_SplitAndClosed_GivesTheVelocityOfItsFreeArea_AndTheSoundOfItsPressureDrop()
+            Dim controller = New JalousieTechnicalDataController(1000, 90, JZConstructionType.A, "JZ-LL")
+            controller.AddSpecialSize(2200, 540)
+            Dim cell = controller.GetTechnicalData(2200, 540)
+
+            Assert.Equal(SplitDirection.Width, cell.Splitting)
+            Assert.Equal(1000 / (2.05 * cell.NumberOfBlades * 0.165 * 1000), cell.DuctVelocity, 6)
+            Dim soundBuiltClosed = cell.SoundPowerLevel
+            controller.SetAngle(90)
+            Assert.Equal(cell.SoundPowerLevel, soundBuiltClosed, 6)
         End Sub
 
 
