@@ -222,9 +222,9 @@ Public Class VdiLiteGenerator
             newLine(0) = "970.04"
 
             If _970_04_lines.Count <> 0 Then 'vorhande 970er Definitionen sind zu erweiteren
-                ' The number follows the last 970.04 line after a string sort, e.g. a last line
+                ' The number follows the highest 970.04 number, e.g. a highest line
                 ' "970.04;3;..." gives 4.
-                Dim newNumber = Integer.Parse(_970_04_lines.Item(_970_04_lines.Count - 1).Split(";"c)(1)) + 1
+                Dim newNumber = _970_04_lines.Max(Function(l) Integer.Parse(l.Split(";"c)(1))) + 1
                 newLine(1) = newNumber.ToString
 
                 ' Geo grows while it is walked; the extra step after an insert skips the line that
@@ -270,7 +270,7 @@ Public Class VdiLiteGenerator
                     a += 1 ' counter erhöhen
                 Loop
                 Geo.Insert(a, String.Join(";", newLine))
-                variableData.AddVariable(kvp.Key, i_newLine)
+                variableData.AddVariable(kvp.Key, Integer.Parse(newLine(1)))
             End If
         Next
 
