@@ -93,11 +93,13 @@ Public Class AirWaterSystemsExtActiveAcousticControl
         Dim lResult = True
 
         ' Technical data is reloaded only when the nozzle differs from the last one seen, always
-        ' for the CooledDown operation. The nozzle is recorded before the reload, so after a
-        ' failed reload the next call with the same nozzle skips the reload and calculates.
+        ' for the CooledDown operation. The nozzle is recorded only after a successful reload, so
+        ' after a failed reload the next call with the same nozzle tries the reload again.
         If _strRememberNozzle <> AirWaterSystemsExtData.Nozzle Then
-            _strRememberNozzle = AirWaterSystemsExtData.Nozzle
             lResult = calc.UpdateTechnicalDataFromRepository(AirWaterSystemsExtActiveData.eOperation.CooledDown)
+            If lResult Then
+                _strRememberNozzle = AirWaterSystemsExtData.Nozzle
+            End If
         End If
 
         If lResult Then
