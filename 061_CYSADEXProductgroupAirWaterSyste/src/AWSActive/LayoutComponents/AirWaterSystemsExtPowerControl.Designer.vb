@@ -47,7 +47,7 @@ Partial Class AirWaterSystemsExtPowerControl
         Me.tlpPowerControl.ColumnCount = 2
         Me.tlpPowerControl.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 60.0!))
         Me.tlpPowerControl.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 40.0!))
-        Me.tlpPowerControl.Controls.Add(Me.gbcResultPowerData, 0, 0)
+        Me.tlpPowerControl.Controls.Add(Me.gbcResultPowerData, 1, 0)
         Me.tlpPowerControl.Controls.Add(Me.gbcPowerData, 0, 0)
         Me.tlpPowerControl.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpPowerControl.Location = New System.Drawing.Point(0, 0)
