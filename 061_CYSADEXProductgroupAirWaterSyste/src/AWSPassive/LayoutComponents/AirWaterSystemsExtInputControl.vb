@@ -278,7 +278,7 @@ Public Class AirWaterSystemsExtInputControl
         Dim referenceTemp As MinMaxValue = Me.AirWaterSystemsExtData.TemperatureReference
         ' The water temperature cap follows the room temperature, e.g. 26 gives min(21, 22) = 21
         ' and 30 gives 22.
-        Me.inpTw.MaxValue = Math.Min(referenceTemp.Value - 5, 22)
+        Me.inpTw.MaxValue = Math.Min(Me.inpTr.InternalValue - 5, 22)
         ' The water value is not clamped here; focus moves to the field so the user re-enters it.
         If Me.inpTw.InternalValue > Me.inpTw.MaxValue Then
             Me.inpTw.Focus()
