@@ -378,7 +378,7 @@ Partial Class AirWaterSystemsExtResultControl
         Me.resVWater.TextInputBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
         Me.resVWater.Tooltip = ""
         Me.resVWater.ToolTipIcon = DevExpress.Utils.ToolTipIconType.Information
-        Me.resVWater.Unit = Tools.Interchange.clsUnits.eUnit.m3_kg
+        Me.resVWater.Unit = Tools.Interchange.clsUnits.eUnit.WaterVolumeflow
         Me.resVWater.UnitWidth = 22.0!
         '
         'LayoutControl1
