@@ -12,7 +12,7 @@ Public MustInherit Class AbstractFringeFlowPanelDatabinding(Of T As AbstractFrin
             Return If(_CurrentSupplyExtractAirItem Is Nothing, Double.NaN, _CurrentSupplyExtractAirItem.VolumeflowStandby)
         End Get
         Set(ByVal value As Double)
-            _CurrentSupplyExtractAirItem.VolumeflowStandby = value
+            If _CurrentSupplyExtractAirItem IsNot Nothing Then _CurrentSupplyExtractAirItem.VolumeflowStandby = value
         End Set
     End Property
 
@@ -21,7 +21,7 @@ Public MustInherit Class AbstractFringeFlowPanelDatabinding(Of T As AbstractFrin
             Return If(_CurrentSupplyExtractAirItem Is Nothing, Double.NaN, _CurrentSupplyExtractAirItem.VolumeflowEmerge)
         End Get
         Set(ByVal value As Double)
-            _CurrentSupplyExtractAirItem.VolumeflowEmerge = value
+            If _CurrentSupplyExtractAirItem IsNot Nothing Then _CurrentSupplyExtractAirItem.VolumeflowEmerge = value
         End Set
     End Property
 
