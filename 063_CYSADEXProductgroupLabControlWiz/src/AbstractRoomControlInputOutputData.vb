@@ -401,10 +401,12 @@ Public MustInherit Class AbstractRoomControlInputOutputData
             End If
         End If
 
-        ' This runs on every sync, whichever property triggered it.
-        Dim EAV_raum As IOrderCodeOption = localOrderCode.GetPart("02").GetOption("02")
-        If EAV_raum IsNot Nothing Then
-            DirectCast(EAV_raum, ISegmentView).ForceRules(True)
+        ' This runs on every sync with an order code, whichever property triggered it.
+        If localOrderCode IsNot Nothing Then
+            Dim EAV_raum As IOrderCodeOption = localOrderCode.GetPart("02").GetOption("02")
+            If EAV_raum IsNot Nothing Then
+                DirectCast(EAV_raum, ISegmentView).ForceRules(True)
+            End If
         End If
 
 
