@@ -784,7 +784,7 @@ Public MustInherit Class AbstractSupplyExtractAirData
             ' LK series use "-" and options 01 and 03. Every other series gets the whole text on
             ' its single dimension option.
             If New String() {"TVJ-Lab-2014", "TVJ-Vari-2014", "TVT-Lab-2014", "TVT-Vari-2014",
-                            "VME-Lab-2014", "VME-Vari", "EN-2014", "EN-Ex-2014"}.
+                            "VME-Lab-2014", "VME-Vari-2014", "EN-2014", "EN-Ex-2014"}.
             Contains(OrderCode.Serie) Then
                 SetDimension("01", "02", "x"c)
 
@@ -1059,6 +1059,7 @@ Public MustInherit Class AbstractSupplyExtractAirData
             resultDataTable = gridFound.Clone
             Log.Debug($" GetResultFiltered Type= '{myType}' Vmin = '{minFilter}', Vmax= '{maxFilter}' ")
             If gridFound.Rows.Count > 0 Then
+                ResultGridStatus = ResultGridStatusType.NOISEISVALID
                 For Each row As DataRow In gridFound.Rows
                     Dim seriescode As String = row.Field(Of String)("Series")
                     Dim ncvvar3 As UnitValue = row.Field(Of UnitValue)("Vminmin")
@@ -1086,20 +1087,14 @@ Public MustInherit Class AbstractSupplyExtractAirData
                         Else
                             prodmaxfilter = CInt(maxVolumeflowRange.Value())
                         End If
-                        ' Clearing the noise writes into the row of the shared cache table before
-                        ' its ItemArray is copied below. Other instances of the same type
-                        ' therefore also see the cleared noise.
+                        ' Clearing the noise writes only into the copied row of the result
+                        ' table, so the shared cache table keeps its stored noise.
+                        Dim noiseIsValid As Boolean = True
                         If Not (volumeFlowDataTable = prodmaxfilter AndAlso
                                 presureDropDataTable = PaValue) OrElse
                            String.IsNullOrEmpty(GeneratedNoisePrice) OrElse
                            String.IsNullOrEmpty(radiatedNoisePrice) Then
-                            ' The status is overwritten for every row, so after the loop it
-                            ' reflects only the last row examined.
-                            ResultGridStatus = ResultGridStatusType.NOTVALIDNOISE
-                            row("RadiatedNoise") = String.Empty
-                            row("GeneratedNoise") = String.Empty
-                        Else
-                            ResultGridStatus = ResultGridStatusType.NOISEISVALID
+                            noiseIsValid = False
                         End If
 
                         Dim filtervar7 As Boolean = False
@@ -1129,7 +1124,13 @@ Public MustInherit Class AbstractSupplyExtractAirData
                         ' A row must also belong to one of the requested series. Rows are copied
                         ' by value into the result table.
                         If (serieses.Contains(seriescode) AndAlso filtervar7 = True) AndAlso filtervar8 = True Then
-                            resultDataTable.Rows.Add(row.ItemArray)
+                            Dim addedRow As DataRow = resultDataTable.Rows.Add(row.ItemArray)
+                            If Not noiseIsValid Then
+                                ' Any added row with invalid noise marks the whole result as not valid.
+                                ResultGridStatus = ResultGridStatusType.NOTVALIDNOISE
+                                addedRow("RadiatedNoise") = String.Empty
+                                addedRow("GeneratedNoise") = String.Empty
+                            End If
                             Log.Debug($" resultDataTable add row:  '{row.ItemArray}'")
                         End If
                     Catch ex As Exception
@@ -1296,14 +1297,14 @@ Public MustInherit Class AbstractSupplyExtractAirData
 #Region "Noise calculation"
     ''' <summary>
     ''' Hands the current grid to a worker that fills in the noise columns. The ThreadInterface
-    ''' carries the same DataTable object, not a copy, together with the broker, the price task id,
+    ''' carries a copy of the DataTable, together with the broker, the price task id,
     ''' the adapter and this instance. A worker that is still running is asked to cancel, and a
     ''' fresh worker is started.
     ''' </summary>
     Private Sub CalculateNoisesInBackground()
         Dim myMemoryStream As ThreadInterface = New ThreadInterface
 
-        myMemoryStream.resultGrid = ResultGrid
+        myMemoryStream.resultGrid = ResultGrid?.Copy
         myMemoryStream.PriceBroker = _PriceBroker
         myMemoryStream.PriceTaskId = _priceTaskId
         myMemoryStream.PriceTableAdapter = _priceTableAdapter
@@ -1448,7 +1449,7 @@ Public MustInherit Class AbstractSupplyExtractAirData
             'dimension
             Dim dimensionValue As Object = row.Item("Dimension")
             ' These series lists are not identical to the ones in SyncExternalOrdercode
-            ' ("VME-Vari-2014" and "TVLK-Vari-2014" appear only here). A series must be added to
+            ' ("TVLK-Vari-2014" appears only here). A series must be added to
             ' both places for products and external order codes to split the dimension the same
             ' way.
             If {"TVJ-Lab-2014", "TVJ-Vari-2014", "TVT-Lab-2014", "TVT-Vari-2014", "VME-Lab-2014",
@@ -1482,7 +1483,7 @@ Public MustInherit Class AbstractSupplyExtractAirData
 
         stopTreatment = False
         ' stopTreatment is cleared before the check, so a cancelled run leaves it False as well.
-        If _backgroundWorker.CancellationPending Then
+        If CType(sender, BackgroundWorker).CancellationPending Then
             Log.Debug(" foreach loop exit, result set to nothing due to _backgroundWorker.CancellationPending")
             e.Result = Nothing
         Else
@@ -1500,8 +1501,8 @@ Public MustInherit Class AbstractSupplyExtractAirData
         Dim statusService As IStatusService = ServiceLocator.Current.GetInstance(Of IStatusService)()
         Dim translatingService As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
         Try
-            ' A cancelled or empty result changes nothing, but the worker held in the field is
-            ' still disposed at the end.
+            ' A cancelled or empty result changes nothing, but the worker that raised this event
+            ' is still disposed at the end.
             If Not e.Cancelled AndAlso e.Result IsNot Nothing Then
                 ResultGridStatus = ResultGridStatusType.NOISEISVALID
                 Dim myMemoryStream As ThreadInterface = CType(e.Result, ThreadInterface)
@@ -1538,7 +1539,7 @@ Public MustInherit Class AbstractSupplyExtractAirData
         Catch ex As Exception
             Log.Warn($" BackgroundWorker_RunWorkerCompleted failed with the message: '{ex.Message}'")
         End Try
-        _backgroundWorker.Dispose()
+        CType(sender, BackgroundWorker).Dispose()
     End Sub
 
     ''' <summary>
@@ -1631,7 +1632,7 @@ Public MustInherit Class AbstractSupplyExtractAirData
                 AndAlso Me.HasConstantVolumeFlow Then
 
                 ' Volumeflow
-                If DeviceVolumeflowMin <> Double.NaN Then
+                If Not Double.IsNaN(DeviceVolumeflowMin) Then
                     If localOrderCode.PlugInName <> "GENERIC_ADAPTER" Then
                         getVolumeflow1Option(localOrderCode).SetCurrentSignatureValue(DeviceVolumeflowMin, True)
                     End If
