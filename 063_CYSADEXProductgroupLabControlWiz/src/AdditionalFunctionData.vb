@@ -36,7 +36,7 @@ Public Class AdditionalFunctionData
         = New AdditionalFunctionData("AdditionalFunctionLabTAMLAB", "AdditionalFunctionLabTAMLAB", "Extract air led system with activated room management function (laboratories)", "TAMLAB")
 
     Private Shared WithEvents _TAM_CLR As AdditionalFunctionData _
-        = New AdditionalFunctionData("AdditionalFunctionLabTAMCLR", "AdditionalFunctionLabTAMCLR", "Extract air led system with activated room management function (laboratories)", "TAMCLR")
+        = New AdditionalFunctionData("AdditionalFunctionLabTAMCLR", "AdditionalFunctionLabTAMCLR", "Supply air led system with activated room management function (clean room)", "TAMCLR")
 
     Private Shared WithEvents _CLR As AdditionalFunctionData _
         = New AdditionalFunctionData("AdditionalFunctionClr", "AdditionalFunctionClr", "Supply air led system (clean room)", "Clr")
