@@ -383,7 +383,7 @@ Public Class AdditionalSupplyExtractAirData
             ventilationTypeFentario_Easy = "TVA-Easy"
             ventilationTypeFentario_Vari = "TVA-Vari-2014"
         End If
-        If (_ExtItemSelectionType.Equals(ExtItemSelectionData.TROXITEM)) Then
+        If (_ExtItemSelectionType IsNot Nothing AndAlso _ExtItemSelectionType.Equals(ExtItemSelectionData.TROXITEM)) Then
 
             ' Variable volume flow adds four more series to the result grid.
             If HasVariableVolumeFlow Then
@@ -393,7 +393,7 @@ Public Class AdditionalSupplyExtractAirData
                 recalculateResultgrid("TVR-Vari-2014", "TVE-Vari-2014", "TVRK-Vari-2014", "TVJ-Vari-2014", "TVT-Vari-2014",
                         ventilationTypeFentario_Vari, ventilationTypeFentario)
             End If
-        ElseIf (_ExtItemSelectionType.Equals(ExtItemSelectionData.THIRDPARTYITEM)) Then
+        ElseIf (_ExtItemSelectionType IsNot Nothing AndAlso _ExtItemSelectionType.Equals(ExtItemSelectionData.THIRDPARTYITEM)) Then
             If ThirdPartyItem IsNot Nothing Then
                 ' Third-party items are calculated against the placeholder series. The entered
                 ' name is then written into option 01 of part 01.
@@ -419,7 +419,7 @@ Public Class AdditionalSupplyExtractAirData
     End Sub
     Public Overrides ReadOnly Property AreVolumeFlowsValid As Boolean
         Get
-            Return MyBase.AreVolumeFlowsValid AndAlso (Me._ExtItemSelectionType.Equals(ExtItemSelectionData.TROXITEM) OrElse Me._ExtItemSelectionType.Equals(ExtItemSelectionData.THIRDPARTYITEM))
+            Return MyBase.AreVolumeFlowsValid AndAlso Me._ExtItemSelectionType IsNot Nothing AndAlso (Me._ExtItemSelectionType.Equals(ExtItemSelectionData.TROXITEM) OrElse Me._ExtItemSelectionType.Equals(ExtItemSelectionData.THIRDPARTYITEM))
         End Get
     End Property
     Public ReadOnly Property IsThirdPartyItemValid As Boolean
