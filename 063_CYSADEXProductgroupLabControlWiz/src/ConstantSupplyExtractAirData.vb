@@ -183,6 +183,9 @@ Public Class ConstantSupplyExtractAirData
 
                     If localOrderCode.PlugInName = "GENERIC_ADAPTER" Then
                         Dim volumeFlowConstant = Math.Round(Me.GetVolumeFlowFactor(localOrderCode, Me.Volumeflow, presentation).Value, 0)
+                        ' The constant flow is both the minimum and the maximum of the code.
+                        getVolumeflow1Option(localOrderCode).SetCurrentSignatureValue(volumeFlowConstant, True)
+                        getVolumeflow2Option(localOrderCode).SetCurrentSignatureValue(volumeFlowConstant, True)
                     Else
                         ' Option 02 is cleared and the constant flow goes into option 03.
                         getVolumeflow2Option(localOrderCode).SetCurrent("None")
