@@ -118,6 +118,8 @@ Public Class ControlPanelAdapterData
                         Dim t_Bitmap_New_Graphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(t_Bitmap_New)
 
                         t_Bitmap_New_Graphics.DrawImage(t_Bitmap, (48 - width) \ 2, (48 - height) \ 2, width, height)
+                        t_Bitmap_New_Graphics.Dispose()
+                        t_Bitmap.Dispose()
 
                         _Image = t_Bitmap_New
                         Exit For
