@@ -124,6 +124,8 @@ Public Class ControlPanelData
                         Dim cloned As Bitmap = New Bitmap(48, 48)
                         Dim g As Graphics = Graphics.FromImage(cloned)
                         g.DrawImage(toClone, CInt((48 - targetWidth) / 2), CInt((48 - targetHeight) / 2), targetWidth, targetHeight)
+                        g.Dispose()
+                        toClone.Dispose()
                         _Image = cloned
                         Exit For
                     End If
