@@ -54,7 +54,7 @@ Public Class FumeCupboardPanelDatabinding
             ' Diversity control is offered only when the room uses simultaneousness control and
             ' its control type is OUTPUT.
             Dim result As Boolean = _RoomData.SimultaneousnessControl AndAlso ControlTypeData.OUTPUT.Equals(_RoomData.ControlType)
-            If _CurrentSupplyExtractAirItem IsNot Nothing AndAlso result.Equals(DevExpress.XtraLayout.Utils.LayoutVisibility.Never) Then _CurrentSupplyExtractAirItem.DiversityControl = False
+            If _CurrentSupplyExtractAirItem IsNot Nothing AndAlso Not result Then _CurrentSupplyExtractAirItem.DiversityControl = False
             Return result
         End Get
     End Property
