@@ -311,7 +311,7 @@ Public Class LLRoomBalanceData
         ' give 0 there.
         _llRoomDataHeaderTable = CreateRoomDataHeaderTable()
         ' This wait ends only once the price completion source has a result. That happens when
-        ' GetPrices gets False back from the price service, when PricesChanged arrives for
+        ' GetPrices fails or gets False back from the price service, when PricesChanged arrives for
         ' _PriceTaskId, or when StateChanged reports Error or Cancelled for it. DoEvents keeps
         ' Windows messages flowing meanwhile. SetResult always leaves the task in RanToCompletion,
         ' even with Nothing, so a failed or cancelled request also ends the wait and arrives below
@@ -878,7 +878,7 @@ Public Class LLRoomBalanceData
                 row("Name") = device.Name
                 row("CustomerName") = device.CustomerName
                 row("Quantity") = device.Quantity
-                row("Shutoff") = If(device.CompleteShutOff, "Shut off" & vbCr, "") & If(tShutoff, "inc." & vbCr, "") & If(tVmaxCheck, "red.", "")
+                row("Shutoff") = If(device.CompleteShutOff, "Shut off" & vbCr, "") & If(tShutoff, "red." & vbCr, "") & If(tVmaxCheck, "inc.", "")
                 row("DiversityControl") = If(TypeOf device Is FumeCupboardData, CType(device, FumeCupboardData).DiversityControl, False)
                 Dim tVminChange As Double = If(device.Volumeflow >= 0.0R, GetValue(Me.Unit, device.Volumeflow), 0.0R)
                 Dim tVmaxChange As Double = If(device.Volumeflow1 >= 0.0R, GetValue(Me.Unit, device.Volumeflow1), 0.0R)
@@ -1297,6 +1297,7 @@ Public Class LLRoomBalanceData
             End If
         Catch ex As Exception
             Dim tEx = ex
+            _PriceTaskCompletionSource.TrySetResult(Nothing)
         End Try
     End Sub
 
@@ -1330,10 +1331,11 @@ Public Class LLRoomBalanceData
             For Each tDataTable In _listDetailTables
                 For Each tRow As DataRow In tDataTable.Rows
                     tPriceStringBuilder.Clear()
-                    ' Each line of TempOrdercode is priced separately, so the price cell gets one
+                    ' Each line of TempOrdercode, or of Ordercode when TempOrdercode is empty, is
+                    ' priced separately, so the price cell gets one
                     ' line per order code line. Splitting on vbCr relies on GetFormatedOrdercode
                     ' having removed the trailing separator.
-                    tOrdercodes = CStr(tRow("TempOrdercode")).Split(New Char() {vbCr})
+                    tOrdercodes = CStr(If(IsDBNull(tRow("TempOrdercode")), tRow("Ordercode"), tRow("TempOrdercode"))).Split(New Char() {vbCr})
                     For Each tOCstring In tOrdercodes
                         ' Only unwrapped codes and the first lines of wrapped codes are keys in
                         ' ocRowMapping. A continuation line maps to an empty string, which differs
