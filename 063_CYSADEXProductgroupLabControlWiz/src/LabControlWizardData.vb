@@ -343,10 +343,10 @@ Public Class LabControlWizardData
         Get
             If _LabTamValidation Is Nothing Then
                 ' Fails only when all three hold: an FH fume cupboard exists, the control type is
-                ' not INPUT, and RmfExists is False.
+                ' not INPUT, and TamExists is False.
                 _LabTamValidation = New Validation(Validation.ValidationType.CrossValidation,
                                                     {"TamRequired", "LAB"},
-                                                    Function() Not (FumeCupboardWithFHExists AndAlso Not ControlTypeData.INPUT.Equals(Room.ControlType)) OrElse RmfExists,
+                                                    Function() Not (FumeCupboardWithFHExists AndAlso Not ControlTypeData.INPUT.Equals(Room.ControlType)) OrElse TamExists,
                                                     False)
             End If
             Return _LabTamValidation
@@ -359,7 +359,7 @@ Public Class LabControlWizardData
                 ' Same rule as LabTamValidation, with OUTPUT in place of INPUT.
                 _ClrTamValidation = New Validation(Validation.ValidationType.CrossValidation,
                                                     {"TamRequired", "CLR"},
-                                                    Function() Not (FumeCupboardWithFHExists AndAlso Not ControlTypeData.OUTPUT.Equals(Room.ControlType)) OrElse RmfExists,
+                                                    Function() Not (FumeCupboardWithFHExists AndAlso Not ControlTypeData.OUTPUT.Equals(Room.ControlType)) OrElse TamExists,
                                                     False)
             End If
             Return _ClrTamValidation
@@ -2089,7 +2089,7 @@ Public Class LabControlWizardData
             End If
             If TypeOf device Is RoomControlInputData Then
                 Dim rci As RoomControlInputData = TryCast(device, RoomControlInputData)
-                If rci IsNot Nothing Then
+                If rci IsNot Nothing AndAlso rci.AdditionalFunction IsNot Nothing Then
                     If rci.AdditionalFunction.IsTAMSelected Then
                         data.SpezificData.GetAccessoryData.SelectOrdercode("TAM-CLR", OCService.GetInstance.GetOrdercode("TAM-Lab", True).CurrentPresentation)
                     Else
@@ -2385,22 +2385,21 @@ Public Class LabControlWizardData
             If isItemRemoved Then
                 'Update the current active definitions
                 For Each item As AbstractSupplyExtractAirData In removedDevices
-                    ' The whole collection of the removed device's type is replaced by an empty
-                    ' one, not only that device. The rebuild below then deletes the sub items of
-                    ' every device that was in it.
+                    ' Only the removed device is taken out of its collection. The rebuild below
+                    ' then deletes its sub item.
                     If TypeOf item Is FumeCupboardData Then
-                        _fumeCupboards = New SupplyExtractAirDataCollection(Of FumeCupboardData)
+                        _fumeCupboards.Remove(CType(item, FumeCupboardData))
 
                     ElseIf TypeOf item Is VariableSupplyExtractAirData Then
-                        _variableDevices = New SupplyExtractAirDataCollection(Of VariableSupplyExtractAirData)
+                        _variableDevices.Remove(CType(item, VariableSupplyExtractAirData))
                     ElseIf TypeOf item Is ConstantSupplyExtractAirData Then
-                        _constantDevices = New SupplyExtractAirDataCollection(Of ConstantSupplyExtractAirData)
+                        _constantDevices.Remove(CType(item, ConstantSupplyExtractAirData))
                     ElseIf TypeOf item Is AdditionalSupplyExtractAirData Then
-                        _additionalDevices = New SupplyExtractAirDataCollection(Of AdditionalSupplyExtractAirData)
+                        _additionalDevices.Remove(CType(item, AdditionalSupplyExtractAirData))
                     ElseIf TypeOf item Is RoomControlOutputData Then
-                        _outputDevices = New RoomControlOutputDataCollection(Of RoomControlOutputData)(Me)
+                        _outputDevices.Remove(CType(item, RoomControlOutputData))
                     ElseIf TypeOf item Is RoomControlInputData Then
-                        _inputDevices = New RoomControlInputDataCollection(Of RoomControlInputData)(Me)
+                        _inputDevices.Remove(CType(item, RoomControlInputData))
                     Else
                         'This code area should have never been reached.
                         'Instead of throwing an exception, try to do nothing, please.
@@ -2553,7 +2552,7 @@ Public Class LabControlWizardData
             End If
 
             Select Case dataOrdercode.Serie
-                Case "EN-2014", "EN-Ex-2014", "TVLK-Lab-2014", "TVLK-Vari-2014", "VMLK-Lab-2014", "VMLK-Vari-2014", "RN-2014", "TVT-Lab-2014", "TVT-Vari-2014", "VME-Lab-2014", "VME-Vari", "TVJ-Lab-2014", "TVJ-Vari-2014", "VES-2016"
+                Case "EN-2014", "EN-Ex-2014", "TVLK-Lab-2014", "TVLK-Vari-2014", "VMLK-Lab-2014", "VMLK-Vari-2014", "RN-2014", "TVT-Lab-2014", "TVT-Vari-2014", "VME-Lab-2014", "VME-Vari-2014", "TVJ-Lab-2014", "TVJ-Vari-2014", "VES-2016"
                     If (Not dataPart2.GetOption("02")?.CurrentSignature?.SignaturKey.Equals(devPart2.GetOption("02").CurrentSignature.SignaturKey)) Then
                         Return False
                     End If
