@@ -268,7 +268,7 @@ Partial Public Class LabControlWizardPanel
         If (switchPages) Then
             ' Removing the page at index 6 shifts the page at index 7 down to 6, so the other room
             ' control page ends up at index 6.
-            XtraTabControl1.TabPages.Move(8, tabPage6)
+            XtraTabControl1.TabPages.Move(7, tabPage6)
             ' The stored indices are swapped as well, so IsPanelEnabled keeps enabling each room
             ' control tab by its current position.
             Dim pageIndexTmp As Integer = _outputPageIndex
