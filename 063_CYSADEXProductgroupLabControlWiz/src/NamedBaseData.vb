@@ -167,7 +167,7 @@ Public MustInherit Class NamedBaseData
     End Sub
 
     Protected Sub New(name As String, descriptionKey As String, longDescriptionKey As String, signatureKeys As String())
-        Me.New(name, descriptionKey, longDescriptionKey, longDescriptionKey)
+        Me.New(name, descriptionKey, longDescriptionKey, CType(Nothing, String))
         ' These keys are set after the chained constructor has translated. They are read only
         ' by SignatureKey(signatures), never by OnLanguageChanged.
         _SignatureKeys = signatureKeys
