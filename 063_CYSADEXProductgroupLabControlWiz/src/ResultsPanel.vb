@@ -115,7 +115,7 @@ Public Class ResultsPanel
             l_printing.PrintReport(l_data.LLRoomDataHeaderTable, l_data.ListDetailsTables, l_printOptions, Me.FindForm().Handle)
 
         Catch ex As Exception
-
+            MessageBox.Show(Me.FindForm(), ex.Message, cmdRoomBalance.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' The report data is disposed and the cursor is restored even when printing throws.
             If l_data IsNot Nothing Then
@@ -226,7 +226,7 @@ Public Class ResultsPanel
         If isUVRoom OrElse isFUMALon Then
             lblHint.Visible = True
             mmHintText.Visible = True
-            AddAdditionalHintsInput(isEasy)
+            AddAdditionalHintsInput(isTCULon)
         Else
             lblHint.Visible = False
             mmHintText.Visible = False
@@ -268,7 +268,9 @@ Public Class ResultsPanel
     End Function
     Private Function GetRowHeight(ByVal view As DevExpress.XtraGrid.Views.Grid.GridView, ByVal rowHandle As Integer) As Integer
         Dim viewInfo As GridViewInfo = GetViewInfo(view)
-        Return viewInfo.CalcRowHeight(CreateGraphics(), rowHandle, 0, 0)
+        Using g As Graphics = CreateGraphics()
+            Return viewInfo.CalcRowHeight(g, rowHandle, 0, 0)
+        End Using
     End Function
     Private Function GetInvisibleRowsHeight(ByVal view As DevExpress.XtraGrid.Views.Grid.GridView) As Integer
         Dim res As Integer = 0
