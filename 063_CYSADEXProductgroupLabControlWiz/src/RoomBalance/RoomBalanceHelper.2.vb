@@ -116,10 +116,9 @@ Namespace RoomBalance
         ''' </summary>
         Public ReadOnly Property DiffPlannedExhaustMinExhaust() As Double
             Get
-                ' Uses the raw planned exhaust, not PlannedRoomExhaust, so a NaN planned exhaust
-                ' gives NaN here instead of falling back to DinExhaust. Example: planned 300 and
-                ' minimum 350 give -50.
-                Return _RoomData.PlannedExhaust - _RoomData.MinimumRoomExhaust
+                ' Uses PlannedRoomExhaust, so a NaN planned exhaust falls back to DinExhaust.
+                ' Example: planned 300 and minimum 350 give -50.
+                Return PlannedRoomExhaust - _RoomData.MinimumRoomExhaust
             End Get
         End Property
 
@@ -300,11 +299,11 @@ Namespace RoomBalance
         ''' (= Sum($Output devices$Supplier and exhaust air part = 0)) * Min(Max(Device volumeflow(min), volumeflow(min)), Device volumeflow (max))) * Quantity).
         ''' </summary>
         Public Function VminSwitchedOutputDevices() As Double
-            ' Unlike the other output sums, every device counts regardless of
-            ' AirSupplyExtractPart, and there is no cap at DeviceVolumeflowMax. The smaller of
-            ' VolumeflowMin and VolumeflowMax is only raised to DeviceVolumeflowMin. Example:
-            ' device min 100, min 80 and max 300 give 100 per unit.
-            Return _OutputDevices.Sum(Function(ByVal out) ((New Double() {out.DeviceVolumeflowMin, (New Double() {out.VolumeflowMin, out.VolumeflowMax}).Min()}).Max() * out.Quantity))
+            ' Unlike the other output sums, only devices with an AirSupplyExtractPart of 0 count.
+            ' The smaller of VolumeflowMin and VolumeflowMax is raised to DeviceVolumeflowMin and
+            ' capped at DeviceVolumeflowMax. Example: device min 100, min 80 and max 300 give 100
+            ' per unit.
+            Return _OutputDevices.Sum(Function(ByVal out) ((New Double() {(New Double() {out.DeviceVolumeflowMin, (New Double() {out.VolumeflowMin, out.VolumeflowMax}).Min()}).Max(), out.DeviceVolumeflowMax}).Min() * out.Quantity * (If(out.AirSupplyExtractPart = 0, 1, 0))))
         End Function
 
         ''' <summary>
