@@ -302,7 +302,7 @@ Public Class RoomData
             ' Note and DinDeviationComment hold the same text. They use the same
             ' store-then-mirror order as the planned flows, and each change raises SetDirty
             ' for both names.
-            If Not value.Equals(_UserNote) Then
+            If Not String.Equals(value, _UserNote) Then
                 _UserNote = value
                 DinDeviationComment = value
                 SetDirty("Note")
@@ -314,7 +314,7 @@ Public Class RoomData
             Return _DinDeviationComment
         End Get
         Set(value As String)
-            If Not value.Equals(_DinDeviationComment) Then
+            If Not String.Equals(value, _DinDeviationComment) Then
                 _DinDeviationComment = value
                 ' The stored value makes the nested Note call find no change and return.
                 Note = value
