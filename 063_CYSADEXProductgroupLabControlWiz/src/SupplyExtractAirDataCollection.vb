@@ -264,9 +264,11 @@ Public Class SupplyExtractAirDataCollection(Of T As AbstractWizardData)
     If TypeOf (item) Is INotifyPropertyChanged Then RemoveHandler DirectCast(item, INotifyPropertyChanged).PropertyChanged, AddressOf OnDataChanged
     Dim result As Boolean = _SupplyExtractAirDataList.Remove(item)
 
-    'dispose the ressources
-    item.Dispose()
-    SetDirty(New CollectionChangedEventArgs(Of T)(TypeName, item, CollectionChangedEventArgs(Of T).OperationType.REMOVE))
+    If result Then
+      'dispose the ressources
+      item.Dispose()
+      SetDirty(New CollectionChangedEventArgs(Of T)(TypeName, item, CollectionChangedEventArgs(Of T).OperationType.REMOVE))
+    End If
     Return result
   End Function
 
@@ -458,6 +460,7 @@ Public Class SupplyExtractAirDataCollection(Of T As AbstractWizardData)
   ''' <remarks>This method calls the dispose of removed element</remarks>
   Public Sub Remove1(ByVal value As Object) Implements System.Collections.IList.Remove
 
+    If Not DirectCast(_SupplyExtractAirDataList, System.Collections.IList).Contains(value) Then Return
     If TypeOf (value) Is INotifyPropertyChanged Then RemoveHandler DirectCast(value, INotifyPropertyChanged).PropertyChanged, AddressOf OnDataChanged
     'dispose the ressources
     If TypeOf (value) Is IDisposable Then DirectCast(value, IDisposable).Dispose()
@@ -518,6 +521,9 @@ Public Class SupplyExtractAirDataCollection(Of T As AbstractWizardData)
     Clear()
     ' New items bypass Add, so no ADD event is raised for them. The Clear above still disposes the
     ' previous entries and reports their removal.
+    For Each entry In items
+      If TypeOf (entry) Is INotifyPropertyChanged Then AddHandler DirectCast(entry, INotifyPropertyChanged).PropertyChanged, AddressOf OnDataChanged
+    Next
     _SupplyExtractAirDataList.AddRange(items)
   End Sub
 
