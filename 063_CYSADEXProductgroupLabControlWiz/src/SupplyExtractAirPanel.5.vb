@@ -267,7 +267,7 @@ Partial Public Class SupplyExtractAirPanel
         Case "IsVolumeflowEmergeVisible"
           SetLayoutControlVisibility( _
                               lciVolumeflowEmerge, _bindingData.IsVolumeflowEmergeVisible, _bindingData.VolumeflowEmergeVisibility)
-          SetLayoutControlVisibility(lciAirSupplyExtractPartVInc, _bindingData.IsVolumeflowEmergeVisible, _bindingData.VolumeflowStandbyVisibility)
+          SetLayoutControlVisibility(lciAirSupplyExtractPartVInc, _bindingData.IsVolumeflowEmergeVisible, _bindingData.VolumeflowEmergeVisibility)
 
         Case "IsVolumeflowStandbyVisible"
           SetLayoutControlVisibility( _
@@ -308,8 +308,8 @@ Partial Public Class SupplyExtractAirPanel
                               lciCompleteShutOffInfo, Not _bindingData.IsExtItemTextVisible, _bindingData.CompleteShutOffVisibility)
 
           ' Complete shut-off is always false while the external item text is shown. Otherwise it
-          ' takes the selected state of its layout item.
-          _bindingData.CompleteShutOff = Not _bindingData.IsExtItemTextVisible AndAlso lciCompleteShutOff.Selected
+          ' keeps its current value.
+          _bindingData.CompleteShutOff = Not _bindingData.IsExtItemTextVisible AndAlso _bindingData.CompleteShutOff
           lciVolumeflowControllersGrid.TextVisible = False
 
 
