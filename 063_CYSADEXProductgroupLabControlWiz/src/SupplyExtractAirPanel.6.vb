@@ -282,10 +282,11 @@ Partial Class SupplyExtractAirPanel
     'checks for same ordercodes in both tables
     Private Function TablesAreMatchingPartially() As Boolean
 
-        Dim sameOrderCodes As Boolean = True
+        Dim sameOrderCodes As Boolean = False
         If gridViewVolumeflowControllers.DataSource IsNot Nothing Then
             'check if same ordercodes are contained
             If _bindingData.ResultGrid IsNot Nothing AndAlso _bindingData.ResultGrid.Rows.Count = _resultTable.Rows.Count Then
+                sameOrderCodes = True
                 For rowIndex As Integer = 0 To _resultTable.Rows.Count - 1
                     ' Boxed cell values are compared with Equals, so the value and its type
                     ' must both match.
