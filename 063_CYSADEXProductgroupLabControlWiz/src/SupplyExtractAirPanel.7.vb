@@ -322,20 +322,22 @@ Partial Public Class SupplyExtractAirPanel
     Private Sub OnPriceSettingsChanged(message As PriceSettingsChangedMessage)
 
         Try
-            ' Any exception from UpdateVisibleColumns is discarded. The columns stay as they
-            ' were, and nothing reaches the message sender.
+            ' Any exception from UpdateVisibleColumns is logged. The columns stay as they were,
+            ' and nothing reaches the message sender.
             UpdateVisibleColumns()
         Catch ex As Exception
+            Log.Error(ex)
         End Try
     End Sub
 
     Private Sub OnMarketAreaChanged(message As MarketAreaChangedMessage)
 
         Try
-            ' Same handling as for price settings: a failure is discarded and the columns stay
+            ' Same handling as for price settings: a failure is logged and the columns stay
             ' unchanged.
             UpdateVisibleColumns()
         Catch ex As Exception
+            Log.Error(ex)
         End Try
     End Sub
 
