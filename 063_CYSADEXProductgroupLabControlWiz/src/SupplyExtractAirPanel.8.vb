@@ -208,7 +208,7 @@ Partial Public Class SupplyExtractAirPanel
             printingService.PrintReport(theLLRoomBalanceData.LLRoomDataHeaderTable, theLLRoomBalanceData.ListDetailsTables, CYSADEX.Core.PrintOptions.ReportWithLogo, Me.FindForm().Handle)
 
         Catch ex As Exception
-
+            DevExpress.XtraEditors.XtraMessageBox.Show(Me.FindForm(), ex.Message, cmdRoomBalance.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' Whether or not printing succeeds, the report data is disposed and the wait cursor is
             ' reset.
