@@ -279,10 +279,10 @@ Partial Class SupplyExtractAirPanel
         Dim lines As String() = GetEmptyText().Split(Environment.NewLine.ToCharArray(), StringSplitOptions.RemoveEmptyEntries)
         For i As Integer = 0 To lines.Length - 1
             Dim textSize As System.Drawing.Size = e.Appearance.CalcTextSize(e.Cache, lines(i), e.Bounds.Width).ToSize()
-            Dim x As Integer = (e.Bounds.Width - textSize.Width) \ 2
+            Dim x As Integer = e.Bounds.X + (e.Bounds.Width - textSize.Width) \ 2
             ' The first line's top sits at the melnolial centre, and each further line goes one
             ' line height lower. Every line is centred horizontally on its own.
-            Dim y As Integer = (e.Bounds.Height - textSize.Height) \ 2 + textSize.Height * i
+            Dim y As Integer = e.Bounds.Y + (e.Bounds.Height - textSize.Height) \ 2 + textSize.Height * i
             e.Appearance.DrawString(e.Cache, lines(i), New System.Drawing.Rectangle(New System.Drawing.Point(x, y), textSize))
         Next
     End Sub
