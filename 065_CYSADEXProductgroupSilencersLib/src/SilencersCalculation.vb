@@ -459,6 +459,12 @@ Public Module SilencersCalculation
                         '*****Anfang bestimmende Schlitzweite zur gewünschte Schlitzweite =/= Nachbarschalldämpfer*****'
                         If aMsrVal(nSlot).Length > nLength Then
 
+                            ' A length below the shortest measured one has no shorter row in
+                            ' this group to bracket it, so all bands stay zero.
+                            If aMsrVal(nSlot - 1).SlotWidth <> aMsrVal(nSlot).SlotWidth Then
+                                Exit While
+                            End If
+
 
                             '********************************************
                             '*****Anfang 1. Interpolation der Stützstellen Dämpfungswerte 63 Hz bis 2 kHz*****'
