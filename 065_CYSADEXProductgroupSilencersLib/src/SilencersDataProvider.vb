@@ -458,7 +458,8 @@ Public Class SilencersDataProvider
         ' The "-2014" and "_CZ" suffixes are stripped before matching, so "CA-2014_CZ" is
         ' classified as "CA".
         Select Case serie.Replace("-2014", "").Replace("_CZ", "")
-            Case "MSA", "XSA", "MKA", "XKA", "RKA", "MS", "XS", "MK", "XK", "RK", category = AttenuatorCategory.SplitterAttenuator
+            Case "MSA", "XSA", "MKA", "XKA", "RKA", "MS", "XS", "MK", "XK", "RK"
+                category = AttenuatorCategory.SplitterAttenuator
             Case "CF", "CS", "CA", "CB", "CAK", "CAH", "CK"
                 category = AttenuatorCategory.CircularAttenuator
             Case Else
