@@ -247,8 +247,15 @@ Public MustInherit Class AbstractProjectItemConverter
         Dim root As XElement = DirectCast(doc.Root, XElement)
         For Each nodeName As String In nodeNames
             root = root.Descendants().FirstOrDefault(Function(x) x.Name.LocalName = nodeName AndAlso x.Value IsNot String.Empty)
+
+            If root Is Nothing Then
+                ' value with specified node path not found
+                Exit For
+            End If
         Next
-        Return root.Value
+
+        ' Returns Nothing when any name along the path has no match.
+        Return CStr(root?.Value)
     End Function
 
     ''' <summary>
