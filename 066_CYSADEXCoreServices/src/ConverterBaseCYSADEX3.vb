@@ -265,7 +265,7 @@ Public MustInherit Class ConverterBaseCYSADEX3
         ' "X/12/3" becomes "12/3". A code without that prefix is returned unchanged.
         Dim seperator As String = origOC.GetPart("01").GetOption("01").PreCharacter
         If sourceOrdercode.StartsWith(origOC.SerieAlias + seperator) Then
-            sourceOrdercode = sourceOrdercode.Replace(origOC.SerieAlias + seperator, "")
+            sourceOrdercode = sourceOrdercode.Substring((origOC.SerieAlias + seperator).Length)
         End If
         Return sourceOrdercode
     End Function
