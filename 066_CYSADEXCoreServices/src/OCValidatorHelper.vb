@@ -179,7 +179,7 @@ Public Class OCValidatorHelper
 
                 Dim o30102 = ordercodeRequest.State.OptionStates.SingleOrDefault(Function(s) s.PartKey = "03" AndAlso s.OptionKey = "01")
                 Dim o30202 = ordercodeRequest.State.OptionStates.SingleOrDefault(Function(s) s.PartKey = "03" AndAlso s.OptionKey = "02")
-                Dim o0106 = ordercodeRequest.State.OptionStates.SingleOrDefault(Function(s) s.PartKey = "01" AndAlso s.OptionKey = "01")
+                Dim o0106 = ordercodeRequest.State.OptionStates.SingleOrDefault(Function(s) s.PartKey = "01" AndAlso s.OptionKey = "06")
                 Dim o0115 = ordercodeRequest.State.OptionStates.SingleOrDefault(Function(s) s.PartKey = "01" AndAlso s.OptionKey = "15")
                 ' A missing 01/15 state counts as "none". That selects the full size table
                 ' below rather than the 125/225-only branch.
