@@ -751,7 +751,7 @@ Public Module CalculateAcoustics
                                 End With
                             Case "D", "V"
                                 With muni
-                                    .PressureDrop(nSupplyExtractAir) = (dVol / 1000 / CType(dpData(n).D, Double) ^ 2.0# * (Math.PI / 4)) ^ 2.0# / 2.0# * 1.2 * CType(dpData(n).ZETA, Double)
+                                    .PressureDrop(nSupplyExtractAir) = (dVol / 1000 / (CType(dpData(n).D, Double) ^ 2.0# * (Math.PI / 4))) ^ 2.0# / 2.0# * 1.2 * CType(dpData(n).ZETA, Double)
                                 End With
                             Case "W"
                                 Select Case formelTemp
@@ -1422,6 +1422,7 @@ Public Module CalculateAcoustics
         m = CInt(a.GetValue(L1 - 1))
         t = a.GetValue(0).ToString
         Dim e As String = a.GetValue(L1 - 2).ToString
+        If e = "EF" AndAlso L1 > 2 Then e = a.GetValue(L1 - 3).ToString & "-EF"
 
         ' Parsing has already run, so this replacement leaves t, e, m and h unchanged.
         If sDPKey.IndexOf("-M-") > -1 Then sDPKey = sDPKey.Replace("M-", "")
