@@ -1278,7 +1278,7 @@ Public Module CalculateAeroDynamics
                         UserDefined = 6
                     Case dB >= uVh1T(0).BMAX And dB <= uVh1T(1).BMIN
                         UserDefined = 7
-                    Case dA >= uVh1T(0).BMIN And dA >= 2
+                    Case dA < uVh1T(0).BMIN And dA >= 2
                         UserDefined = 8
                     Case dB < uVh1T(0).BMIN And dB >= 2
                         UserDefined = 9
@@ -1595,7 +1595,7 @@ Public Module CalculateAeroDynamics
                 calc_c2Result = vh1.s(1)
 
             Case da > vh1.ENDE
-                calc_c2Result = vh1.s(vh1.Anzahl - 1)
+                calc_c2Result = vh1.s(vh1.Anzahl)
 
             Case Double.IsNaN(FeldAbstand)
                 calc_c2Result = FeldAbstand
