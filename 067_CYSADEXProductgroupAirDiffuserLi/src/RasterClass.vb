@@ -53,7 +53,9 @@ Public Class RasterClass
             ' This centres the grid along the length by splitting the leftover after whole pitches
             ' evenly between both ends. For example, a length of 2.0 with a pitch of 0.6 holds 3
             ' pitches (1.8), leaving a margin of 0.1 at each end.
-            _OffsetY = (_length - Int(_length / _Y) * _Y) / 2.0
+            If _Y > 0.0 Then
+                _OffsetY = (_length - Int(_length / _Y) * _Y) / 2.0
+            End If
         End Set
     End Property
 
@@ -140,9 +142,11 @@ Public Class RasterClass
         End Get
         Set(value As Double)
             _width = value
-            ' The offset is recomputed on every change and overwrites a manually set offset,
-            ' whatever OffsetManuell holds.
-            _OffSetX = (_width - Int(_width / _X) * _X) / 2.0
+            ' While a pitch is set, the offset is recomputed on every change and overwrites a
+            ' manually set offset, whatever OffsetManuell holds.
+            If _X > 0.0 Then
+                _OffSetX = (_width - Int(_width / _X) * _X) / 2.0
+            End If
         End Set
     End Property
 
@@ -152,7 +156,9 @@ Public Class RasterClass
         End Get
         Set(value As Double)
             _X = value
-            _OffSetX = (_width - Int(_width / _X) * _X) / 2.0
+            If _X > 0.0 Then
+                _OffSetX = (_width - Int(_width / _X) * _X) / 2.0
+            End If
         End Set
     End Property
 
@@ -162,7 +168,9 @@ Public Class RasterClass
         End Get
         Set(value As Double)
             _Y = value
-            _OffsetY = (_length - Int(_length / _Y) * _Y) / 2.0
+            If _Y > 0.0 Then
+                _OffsetY = (_length - Int(_length / _Y) * _Y) / 2.0
+            End If
         End Set
     End Property
 #End Region
