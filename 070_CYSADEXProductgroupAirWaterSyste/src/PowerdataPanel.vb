@@ -33,7 +33,7 @@ Partial Friend Class PowerdataPanel
             Select Case value
                 Case eStrategy.m3_h
                     _iPower(eIPower.V_wT_wr).Application = clsUnits.eUnit.WaterVolumeflow
-                    _iPower(eIPower.V_wT_wr).Titel = "V\W"
+                    _iPower(eIPower.V_wT_wr).Titel = "V\W\"
                     _rPower.Title(eRPower.dt_wV_w) = "Δt\W\"
                     _rPower.Unit(eRPower.dt_wV_w) = clsUnits.eUnit.K
 
@@ -279,7 +279,8 @@ Partial Friend Class PowerdataPanel
                 .RowStyles(i).SizeType = SizeType.Absolute
                 .RowStyles(i).Height = InputFieldHeight
             Next
-            ' The height is one row short of the full table, e.g. 5 rows at 25 px give 100 px.
+            ' RowCount holds the five result rows and the spare last row that ResultFields adds,
+            ' so the height covers the result rows, e.g. 5 rows at 25 px give 125 px.
             .Height = (.RowCount - 1) * InputFieldHeight
 
             .Title(eRPower.Q_ges) = "Q\ges\"
