@@ -437,7 +437,7 @@ Partial Public Class clsAirWaterSystems
             End With
             With tlpComfortDiffuser(1)
                 .Controls.Add(grbInput(3), 0, 0)
-                .Controls.Add(grbResults(0), 1, 0)
+                .Controls.Add(grbResults(0), 0, 1)
             End With
 
         End If
@@ -1423,6 +1423,7 @@ Partial Public Class clsAirWaterSystems
                     dTWaterPrim = .WaterTemperaturePrim_Heat.Value
                     dTWaterDiffOriginal = .WaterTemperatureDiff_Heat.Value
                     dVWaterMax = .WaterVolumeFlow_Heat.MaxValue
+                    dTotalVolumeFlow = .WaterVolumeFlow_Heat.MinValue - 0.05
                     dTWaterDiff = .WaterTemperatureDiff_Heat.Value
             End Select
 
@@ -1467,14 +1468,14 @@ Partial Public Class clsAirWaterSystems
                                                                                                                                             translate.Translate("The selection can not be reached with the given parameter."),
                                                                                                                                             translate.Translate("Input value was propably adapted."))
                                                                                                                                        type = DevExpress.XtraEditors.DXErrorProvider.ErrorType.Information
-                                                                                                                                       Return (dTotalVolumeFlow > ProductDataObject.WaterVolumeFlow_Cool.MaxValue Or dTotalVolumeFlow <= ProductDataObject.WaterVolumeFlow_Cool.MinValue) And b4dt
+                                                                                                                                       Return (dTotalVolumeFlow > ProductDataObject.WaterVolumeFlow_Heat.MaxValue Or dTotalVolumeFlow <= ProductDataObject.WaterVolumeFlow_Heat.MinValue) And b4dt
                                                                                                                                    End Function)
             End Select
 
-            ' The result never exceeds the cooling MaxValue, even after the loop has stepped past
-            ' it.
-            If dTotalVolumeFlow > .WaterVolumeFlow_Cool.MaxValue Then
-                Return .WaterVolumeFlow_Cool.MaxValue
+            ' The result never exceeds the MaxValue of the selected mode, even after the loop has
+            ' stepped past it.
+            If dTotalVolumeFlow > dVWaterMax Then
+                Return dVWaterMax
             Else
                 Return dTotalVolumeFlow
             End If
