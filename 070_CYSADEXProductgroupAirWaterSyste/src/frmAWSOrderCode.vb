@@ -472,7 +472,7 @@ Public Class frmAWSOrderCode
 						'Bei der Konvertierung eines Ordercodes , muss also bei DID 312 Pruefungen dies berücksichtigt werden.
 
 						Dim cmbposition As Integer
-						If ((CStr(oJoinOptions(4)) = "0") Or (CStr(oJoinOptions(4)) = "A1")) And (AWSOrderCode.Serie = "DID312") Then
+						If ((CStr(oJoinOptions(4)) = "0") Or (CStr(oJoinOptions(4)) = String.Empty)) And (AWSOrderCode.Serie = "DID312") Then
 							'Wenn eine 0 oder leer  übergeben ist , dann ist A1 nicht ausgewählt worden. Elso ist die Dämmung entweder auf 0 , also (Mineralwolle) oder frei.
 							'Die Dämmung ist dann das Letze Element
 							cmbposition = 4
@@ -856,7 +856,7 @@ Public Class frmAWSOrderCode
 		End If
 		If TypeOf Sender Is ComboBoxEdit Then
 
-			Dim cIndex As Integer = Array.IndexOf(Me.grbOptions, CType(Sender, ComboBoxEdit))
+			Dim cIndex As Integer = Array.IndexOf(Me.grbOptions, CType(Sender, ComboBoxEdit).Parent)
 			If cIndex < Me.grbOptions.GetUpperBound(0) Then
 				Dim rButtons = From rbChild In Me.grbOptions(cIndex + 1).Controls.OfType(Of RadioButton)()
 
