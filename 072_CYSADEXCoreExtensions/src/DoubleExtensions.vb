@@ -49,8 +49,8 @@ Public Module DoubleExtensions
         Dim dy As Double = x
         Dim zeroDecimal As Integer = 0
         If x < 1 Then
-            While (dy > 1)
-                dy = dy / 10
+            While (dy > 0 AndAlso dy < 1)
+                dy = dy * 10
                 zeroDecimal += 1
             End While
         End If
