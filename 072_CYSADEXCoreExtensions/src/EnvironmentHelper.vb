@@ -51,13 +51,19 @@ Public Module EnvironmentHelper
 
         analyzedTypes.Add(instanceType, propName)
 
-        ' Only members marked NonSerialized are followed, and recursion is passed the member's
-        ' ReflectedType.
+        ' Only members not marked NonSerialized are followed, and recursion is passed the member's
+        ' field or property type.
         For Each att In (From m In currentType.GetMembers(BindingFlags.GetField Or BindingFlags.GetProperty Or BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
-                         Where m.GetCustomAttribute(GetType(NonSerializedAttribute)) IsNot Nothing)
-            DumpHierarchyTypes(att.ReflectedType, att.Name, target, analyzedTypes)
+                         Where m.GetCustomAttribute(GetType(NonSerializedAttribute)) Is Nothing)
+            DumpHierarchyTypes(MemberValueType(att), att.Name, target, analyzedTypes)
         Next
 
         Return analyzedTypes
+    End Function
+
+    Private Function MemberValueType(m As MemberInfo) As Type
+        If TypeOf m Is FieldInfo Then Return DirectCast(m, FieldInfo).FieldType
+        If TypeOf m Is PropertyInfo Then Return DirectCast(m, PropertyInfo).PropertyType
+        Return Nothing
     End Function
 End Module
