@@ -75,7 +75,9 @@ Partial Public Module ImageExtensions
 
             g.CompositingQuality = CompositingQuality.HighQuality
             g.SmoothingMode = SmoothingMode.AntiAlias
-            g.DrawString(text, font, New SolidBrush(color), New RectangleF(origin, sizeF), StringFormat.GenericDefault)
+            Using brush As New SolidBrush(color)
+                g.DrawString(text, font, brush, New RectangleF(origin, sizeF), format)
+            End Using
             g.Save()
 
         End Using
