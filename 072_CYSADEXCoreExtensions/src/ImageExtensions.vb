@@ -33,6 +33,7 @@ Partial Public Module ImageExtensions
             canvas.DrawBitmap(background, New SKPoint(0, 0))
             canvas.DrawBitmap(newImage, offset, offset)
         End Using
+        newImage.Dispose()
         Return outputImage
     End Function
 
@@ -50,8 +51,11 @@ Partial Public Module ImageExtensions
         If image Is Nothing Then image = background
         ' Both images are converted to bitmaps for the drawing and the result is wrapped back
         ' as an SKImage.
-        Dim result = SKBitmap.FromImage(image).DrawOnCanvas(SKBitmap.FromImage(background), offset)
-        Return SKImage.FromBitmap(result)
+        Using imageBitmap = SKBitmap.FromImage(image), backgroundBitmap = SKBitmap.FromImage(background)
+            Using result = imageBitmap.DrawOnCanvas(backgroundBitmap, offset)
+                Return SKImage.FromBitmap(result)
+            End Using
+        End Using
 
     End Function
 
@@ -92,8 +96,11 @@ Partial Public Module ImageExtensions
     ''' <returns>A new SKImage with the overlaid images.</returns>
     <Extension()>
     Public Function OverlayImages(background As SKImage, overlay As SKImage, position As SKPoint) As SKImage
-        Dim result = SKBitmap.FromImage(background).OverlayImages(SKBitmap.FromImage(overlay), position)
-        Return SKImage.FromBitmap(result)
+        Using backgroundBitmap = SKBitmap.FromImage(background), overlayBitmap = SKBitmap.FromImage(overlay)
+            Using result = backgroundBitmap.OverlayImages(overlayBitmap, position)
+                Return SKImage.FromBitmap(result)
+            End Using
+        End Using
     End Function
 
 #End Region
@@ -129,8 +136,11 @@ Partial Public Module ImageExtensions
     ''' <returns>A new SKImage with the combined images.</returns>
     <Extension()>
     Public Function CombineImages(leftImage As SKImage, rightImage As SKImage) As SKImage
-        Dim combinedBitmap = SKBitmap.FromImage(leftImage).CombineImages(SKBitmap.FromImage(rightImage))
-        Return SKImage.FromBitmap(combinedBitmap)
+        Using leftBitmap = SKBitmap.FromImage(leftImage), rightBitmap = SKBitmap.FromImage(rightImage)
+            Using combinedBitmap = leftBitmap.CombineImages(rightBitmap)
+                Return SKImage.FromBitmap(combinedBitmap)
+            End Using
+        End Using
     End Function
 
 #End Region
@@ -197,8 +207,8 @@ Partial Public Module ImageExtensions
                         pos.Y = margins.Top + textBounds.Height  ' Y position base on top anc capital letters
                     Case TextAlignments.MiddleLeft, TextAlignments.MiddleCenter, TextAlignments.MiddleRight
                         ' Example: bitmap height 100, margins 4 and 4, text height 20 gives
-                        ' (100 - 8 + 20) / 2 = 56.
-                        pos.Y = (self.Height - margins.Top - margins.Bottom + textBounds.Height) / 2  ' Y position center on canvas
+                        ' 4 + (100 - 8 + 20) / 2 = 60.
+                        pos.Y = margins.Top + (self.Height - margins.Top - margins.Bottom + textBounds.Height) / 2  ' Y position center on canvas
                     Case TextAlignments.BottomLeft, TextAlignments.BottomCenter, TextAlignments.BottomRight
                         ' The baseline sits on the bottom margin, so descenders reach into the
                         ' margin.
@@ -209,9 +219,9 @@ Partial Public Module ImageExtensions
                     Case TextAlignments.TopLeft, TextAlignments.MiddleLeft, TextAlignments.BottomLeft
                         pos.X = margins.Left         ' X left alignment position
                     Case TextAlignments.TopCenter, TextAlignments.MiddleCenter, TextAlignments.BottomCenter
-                        ' Example: width 200, margins 4 and 4, text width 50 gives (200 - 8 -
-                        ' 50) / 2 = 71.
-                        pos.X = (self.Width - margins.Left - margins.Right - textBounds.Width) / 2 ' X center alignment position
+                        ' Example: width 200, margins 4 and 4, text width 50 gives 4 + (200 - 8 -
+                        ' 50) / 2 = 75.
+                        pos.X = margins.Left + (self.Width - margins.Left - margins.Right - textBounds.Width) / 2 ' X center alignment position
                     Case TextAlignments.TopRight, TextAlignments.MiddleRight, TextAlignments.BottomRight
                         pos.X = self.Width - margins.Right - textBounds.Width  ' X right alignment position
                 End Select
@@ -224,6 +234,7 @@ Partial Public Module ImageExtensions
 
             ' flush changes
             surface.Canvas.Flush()
+            surface.ReadPixels(self.Info, self.GetPixels(), self.RowBytes, 0, 0)
 
         End Using
     End Sub
@@ -310,9 +321,11 @@ Partial Public Module ImageExtensions
 
         ' Converts to a bitmap, uses the bitmap overload, then wraps the result back as an
         ' SKImage.
-        Dim potatoes = SKBitmap.FromImage(image)
-        Dim coco = potatoes.ResizeImage(width, height, preserveAspectRatio, quality)
-        Return SKImage.FromBitmap(coco)
+        Using potatoes = SKBitmap.FromImage(image)
+            Using coco = potatoes.ResizeImage(width, height, preserveAspectRatio, quality)
+                Return SKImage.FromBitmap(coco)
+            End Using
+        End Using
 
     End Function
 
