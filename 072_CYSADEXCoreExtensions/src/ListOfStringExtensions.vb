@@ -60,7 +60,7 @@ Public Module ListOfStringExtensions
         Next
 
         'Append a final UL to the string builder and return the html code
-        Return $"<ul> {sbHtml.ToString()} </ul>"
+        Return $"<ul style=""list-style-type: lower-alpha""> {sbHtml.ToString()} </ul>"
 
     End Function
 
@@ -112,7 +112,7 @@ Public Module ListOfStringExtensions
         Next
 
         'Append a final UL containing a single LI to the string builder and return the html code
-        Return $"<ul> <li> {sbHtml.ToString()} </li> </ul>"
+        Return $"<ul style=""list-style-type: lower-alpha""> <li> {sbHtml.ToString()} </li> </ul>"
 
     End Function
 
