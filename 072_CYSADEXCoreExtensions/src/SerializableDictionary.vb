@@ -105,9 +105,9 @@ Public Class SerializableDictionary(Of TKey, TValue)
                                  ByVal obj As T,
                                  ByVal writer As XmlWriter)
 
-        ' A Nothing value throws here, since the runtime type is needed to pick the
+        ' A Nothing value is written as T, since it has no runtime type to pick the
         ' serializer.
-        Dim itemType = obj.GetType()
+        Dim itemType = If(obj Is Nothing, GetType(T), obj.GetType())
 
         Dim serializer = New XmlSerializer(itemType)
         writer.WriteStartElement(tag)
