@@ -10,17 +10,16 @@ Public Module SerializationUtils
                         Or BindingFlags.Instance
 
     Public Sub PreSerialize(self As Object)
-        ' Objects are tracked by GetHashCode, which stops cycles. Two distinct objects with
-        ' equal hash codes count as one, so the second is skipped.
-        Dim visitedObjectsGraph As New HashSet(Of Integer)
+        ' Objects are tracked by reference, which stops cycles.
+        Dim visitedObjectsGraph As New HashSet(Of Object)(New ReferenceComparer())
         PreSerialize(self, visitedObjectsGraph)
     End Sub
 
-    Private Sub PreSerialize(self As Object, visitedObjectsGraph As HashSet(Of Integer))
+    Private Sub PreSerialize(self As Object, visitedObjectsGraph As HashSet(Of Object))
         If self Is Nothing Then Return
-        If visitedObjectsGraph.Contains(self.GetHashCode) Then Return
+        If visitedObjectsGraph.Contains(self) Then Return
 
-        visitedObjectsGraph.Add(self.GetHashCode)
+        visitedObjectsGraph.Add(self)
         ' The callback runs on a parent before any of its children.
         Serialization(self)
 
@@ -76,5 +75,17 @@ Public Module SerializationUtils
             Return False
         End If
     End Function
+
+    Private Class ReferenceComparer
+        Implements IEqualityComparer(Of Object)
+
+        Public Overloads Function Equals(x As Object, y As Object) As Boolean Implements IEqualityComparer(Of Object).Equals
+            Return x Is y
+        End Function
+
+        Public Overloads Function GetHashCode(obj As Object) As Integer Implements IEqualityComparer(Of Object).GetHashCode
+            Return System.Runtime.CompilerServices.RuntimeHelpers.GetHashCode(obj)
+        End Function
+    End Class
 
 End Module
