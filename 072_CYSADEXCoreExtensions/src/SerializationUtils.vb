@@ -22,7 +22,7 @@ Public Module SerializationUtils
     Public Sub PreSerialize(ByVal self As Object)
 
         ' A fresh set for each top-level call, so each call walks the graph once.
-        PreSerialize(self, New HashSet(Of Integer))
+        PreSerialize(self, New HashSet(Of Object)(New ReferenceComparer()))
 
     End Sub
 
@@ -31,14 +31,14 @@ Public Module SerializationUtils
     ''' </summary>
     ''' <param name="self">The object to serialize.</param>
     ''' <param name="visitedObjectsGraph">The set of objects that have already been serialized.</param>
-    Private Sub PreSerialize(ByVal self As Object, ByVal visitedObjectsGraph As HashSet(Of Integer))
+    Private Sub PreSerialize(ByVal self As Object, ByVal visitedObjectsGraph As HashSet(Of Object))
 
         If self Is Nothing Then Exit Sub
-        ' The set holds hash codes, not references. An object is skipped when any earlier
-        ' object returned the same hash code, and this is also what stops cycles.
-        If visitedObjectsGraph.Contains(self.GetHashCode()) Then Exit Sub
+        ' The set holds references, so an object already visited is skipped, and this is also
+        ' what stops cycles.
+        If visitedObjectsGraph.Contains(self) Then Exit Sub
 
-        visitedObjectsGraph.Add(self.GetHashCode())
+        visitedObjectsGraph.Add(self)
 
         ' Callbacks run parent-first, before any child is visited.
         Serialization(self)
@@ -54,6 +54,7 @@ Public Module SerializationUtils
             ' Read-only properties are skipped, except Key and Value of a KeyValuePair. Those
             ' are reached when walking dictionary entries.
             If pi.SetMethod Is Nothing And Not IsKeyValuePair(pi) Then Continue For
+            If pi.GetIndexParameters().Length > 0 Then Continue For
             ' Sequences that are not an ICollection are skipped, so lazy queries are never
             ' enumerated here. HashSet(Of T) also lands here, since it does not implement the
             ' non-generic ICollection.
@@ -144,5 +145,17 @@ Public Module SerializationUtils
                prop.DeclaringType.GetGenericTypeDefinition() = GetType(KeyValuePair(Of ,))
 
     End Function
+
+    Private Class ReferenceComparer
+        Implements IEqualityComparer(Of Object)
+
+        Public Overloads Function Equals(x As Object, y As Object) As Boolean Implements IEqualityComparer(Of Object).Equals
+            Return x Is y
+        End Function
+
+        Public Overloads Function GetHashCode(obj As Object) As Integer Implements IEqualityComparer(Of Object).GetHashCode
+            Return System.Runtime.CompilerServices.RuntimeHelpers.GetHashCode(obj)
+        End Function
+    End Class
 
 End Module
