@@ -33,7 +33,7 @@ Public Module StringArrayExtensions
         ' element becomes ''.
         If self.Count = 1 Then Return String.Format("{0} = '{1}'", fieldName, If(self(0), "").Replace("'", "''"))
 
-        Dim converter As Converter(Of String, String) = Function(i) (String.Format("'{0}'", i.ToString.Replace("'", "''")))
+        Dim converter As Converter(Of String, String) = Function(i) (String.Format("'{0}'", If(i, "").Replace("'", "''")))
 
         ' {"a","b"} on Name gives Name in ('a', 'b').
         Return String.Format("{0} in ({1})", fieldName, String.Join(", ", Array.ConvertAll(self, converter)))
