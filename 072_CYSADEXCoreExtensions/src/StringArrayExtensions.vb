@@ -65,8 +65,8 @@ Public Module StringArrayExtensions
 
 
             ' Example: {"a", "b'c"} with Name gives Name in ('a', 'b''c'). In this branch a
-            ' Nothing item throws on ToString.
-            Dim items = String.Join(", ", Array.ConvertAll(self, Function(i) $"'{i.ToString().Replace("'", "''")}'"))
+            ' Nothing item gives ''.
+            Dim items = String.Join(", ", Array.ConvertAll(self, Function(i) $"'{i?.Replace("'", "''")}'"))
             Return $"{fieldName} in ({items})"
         End If
     End Function
