@@ -10,7 +10,7 @@ Public Module TypeExtensions
     Public Function GetNamespaceHierarchy(self As Type) As String()
         ' Each dot-separated part becomes an element; System.Collections.Generic gives three
         ' entries.
-        Return self.Namespace.Split("."c)
+        Return If(self.Namespace?.Split("."c), New String() {})
     End Function
 
     <Extension>
