@@ -213,9 +213,9 @@ Public Module VBLang
             End Get
         End Property
         ''' <summary>
-        ''' CrLf is Environment.NewLine, so on some platforms it is a single line feed.
+        ''' CrLf is always a carriage return followed by a line feed, on every platform.
         ''' </summary>
-        Private Shared _CrLf As String = Environment.NewLine
+        Private Shared _CrLf As String = System.Convert.ToChar(13) & System.Convert.ToChar(10)
         Public Shared ReadOnly Property FormFeed() As Char
             Get
                 Return _FormFeed
@@ -300,7 +300,7 @@ Public Module VBLang
         If IsNothing(string2) OrElse string2.Length = 0 Then
             Return 1
         End If
-        Return string1.IndexOf(string2) + 1
+        Return string1.IndexOf(string2, StringComparison.Ordinal) + 1
     End Function
 
     Public Function Int(number As Double) As Double
