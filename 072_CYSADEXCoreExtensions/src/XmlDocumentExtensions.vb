@@ -127,15 +127,17 @@ Public Module XmlDocumentExtensions
         ' The name must be exactly "KeyValuePairs" with no namespace, and the element must
         ' have children.
         For Each xelement As XElement In (From e As XElement In xelements Where e.HasElements And e.Name = "KeyValuePairs")
-            ' This collects the children of every descendant.
+            ' This collects the children of each item.
             ' <KeyValuePairs><Item><Key>a</Key><Value>b</Value></Item></KeyValuePairs> yields
             ' Key and Value, giving the pair "a" → "b".
-            Dim elements = (From e As XElement In xelement.Descendants() Select e).Elements
-            ' Groups without exactly two elements are skipped silently.
-            If elements.Count = 2 Then
-                ' The value is stored as a String. A repeated key makes Add throw.
-                result.Add(elements.ElementAtOrDefault(0).Value, elements.ElementAtOrDefault(1).Value)
-            End If
+            For Each item As XElement In xelement.Elements()
+                Dim elements = item.Elements()
+                ' Groups without exactly two elements are skipped silently.
+                If elements.Count = 2 Then
+                    ' The value is stored as a String. A repeated key makes Add throw.
+                    result.Add(elements.ElementAtOrDefault(0).Value, elements.ElementAtOrDefault(1).Value)
+                End If
+            Next
         Next
 
         Return result
