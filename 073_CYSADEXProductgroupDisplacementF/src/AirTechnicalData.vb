@@ -107,6 +107,7 @@ Public Class AirTechnicalData
 
         ' Clearing removes the designer's group boxes as well as any panel from an earlier call,
         ' so only the new resultPanel remains on the page.
+        If resultPanel IsNot Nothing Then resultPanel.Dispose()
         tpData.Controls.Clear()
         Dim labelWidths As Integer() = New Integer() {0, 0, 62, 60}
         Dim offset As Integer = 23
@@ -200,6 +201,7 @@ Public Class AirTechnicalData
 
                     .ValueLabel(0).Text = "0.0"
                     .Title(0) = "V\" & TranslateService.Translate("Room") & "\"
+                    .Unit(0) = clsUnits.eUnit.VolumeflowRoom
 
                     .ValueLabel(1).Text = "0.0"
                     .Title(1) = "V"
@@ -379,7 +381,7 @@ Public Class AirTechnicalData
                     ms.Seek(0, System.IO.SeekOrigin.Begin)
 
                     'save the image
-                    retImage = Image.FromStream(ms)
+                    retImage = Image.FromStream(New IO.MemoryStream(ms.ToArray()))
                 End Using
             End Using
         Catch ex As Exception
@@ -393,6 +395,8 @@ Public Class AirTechnicalData
 
     Private Sub FillTemperatureProfileChartDatatable()
         Dim aRow As DataRow
+        Dim SettingsService As ISettingsService = ServiceLocator.Current.GetInstance(Of ISettingsService)()
+        Dim units As New clsUnits(SettingsService.GetSettings(Of SettingsUnitsData).SystemOfUnitsShortCut)
 
         ' Rows are written in a fixed order: supply (height 0), floor (0.1), occupied height, an
         ' optional row at 4, then ceiling. CustomDrawSeriesPoint labels points by this order, so
@@ -420,12 +424,12 @@ Public Class AirTechnicalData
         m_dtTemperatureProfile.Rows.Add(aRow)
 
         'Abluft - Temp
-        If m_TemperatureProfileData.RHTal > 4 Then
+        If m_TemperatureProfileData.RHTal > units.DisplayValue(4, clsUnits.eUnit.Length) Then
             'this is to save the chart points in case of higher celling heights than 4m
             aRow = Nothing
             aRow = m_dtTemperatureProfile.NewRow()
             aRow.Item("Temperature") = m_TemperatureProfileData.Tal
-            aRow.Item("RoomHeight") = 4
+            aRow.Item("RoomHeight") = units.DisplayValue(4, clsUnits.eUnit.Length)
             m_dtTemperatureProfile.Rows.Add(aRow)
         End If
         aRow = Nothing
@@ -604,11 +608,11 @@ Public Class AirTechnicalData
             ' Points are classified by exact Double equality on the height column (Item(1)): first
             ' the occupied height, then 0.1, then 0. Any other point, including the extra row at
             ' 4, gets the A/R titles.
-            If CDbl(row.Item(1)) = m_AirTechnicalResults.ResidentialHeight.Value Then
+            If CDbl(row.Item(1)) = units.DisplayValue(m_AirTechnicalResults.ResidentialHeight.Value, clsUnits.eUnit.Length) Then
                 ' The <size> tags render because ToolTipController1 has AllowHtmlText enabled.
                 TitleTemperature = "t<size=-2>h2</size> = "
                 TitleHeight = "h<size=-2>2</size> = "
-            ElseIf CDbl(row.Item(1)) = 0.1 Then
+            ElseIf CDbl(row.Item(1)) = units.DisplayValue(0.1, clsUnits.eUnit.Length) Then
                 TitleTemperature = "t<size=-2>h1</size> = "
                 TitleHeight = "h<size=-2>1</size> = "
             ElseIf CDbl(row.Item(1)) = 0 Then
