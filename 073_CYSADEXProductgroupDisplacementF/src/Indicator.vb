@@ -237,7 +237,7 @@ Public Class Indicator
         m_TooltipText4Label = New List(Of String)
         m_TooltipText4Label.Add(translationService.Translate("Height of unit"))
         m_TooltipText4Label.Add(translationService.Translate("Air temperature in the air diffuser"))
-        m_TooltipText4Label.Add(String.Format(translationService.Translate("Difference of air temperature {0} {1} and {2} {3} above the floor"), units.DisplayValue(DeltatC, clsUnits.eUnit.DeltaTemperature), units.Unit(clsUnits.eUnit.DeltaTemperature), units.DisplayValue(Height, clsUnits.eUnit.DeltaTemperature), units.Unit(clsUnits.eUnit.DeltaTemperature)))
+        m_TooltipText4Label.Add(String.Format(translationService.Translate("Difference of air temperature {0} {1} and {2} {3} above the floor"), units.DisplayValue(DeltatC, clsUnits.eUnit.Length), units.Unit(clsUnits.eUnit.Length), units.DisplayValue(Height, clsUnits.eUnit.Length), units.Unit(clsUnits.eUnit.Length)))
         m_TooltipText4Label.Add(translationService.Translate("Discharge velocity"))
         m_TooltipText4Label.Add(translationService.Translate("Sound power level"))
     End Sub
