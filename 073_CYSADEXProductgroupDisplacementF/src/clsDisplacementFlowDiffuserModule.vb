@@ -400,7 +400,12 @@ Partial Public Class clsDisplacementFlowDiffuserModule
 
 		' Existing child controls are cleared so that rebuilding the page does not stack a
 		' second layout.
+		Dim oldControls(parent.Controls.Count - 1) As Control
+		parent.Controls.CopyTo(oldControls, 0)
 		parent.Controls.Clear()
+		For Each oldControl As Control In oldControls
+			oldControl.Dispose()
+		Next
 		Me.Cursor = Cursors.WaitCursor
 		Me.imlButton = New ImageList()
 		Me.imlButton.TransparentColor = System.Drawing.Color.Magenta
@@ -555,7 +560,7 @@ Partial Public Class clsDisplacementFlowDiffuserModule
 			.Parent = grbAirTechnicalData
 			.Dock = DockStyle.Fill
 			' The room-data tab stays hidden until SetData decides from RoomDataAvailable.
-			.tbcAirTechnicalData.TabPages(1).Visible = False
+			.tbcAirTechnicalData.TabPages(1).PageVisible = False
 		End With
 
 		grbAcousticData = New DevExpress.XtraEditors.GroupControl
