@@ -140,7 +140,7 @@ Public Class frmDisplacementFlowDiffuserOrderCode
         ' Slots used: 2 width, 3 height, 4 depth, 5 diameter, 6 spigot count, 7 spigot width, 8
         ' spigot depth, 9 spigot diameter. Slots that a series does not fill stay Nothing.
         Dim Dim_Parts(9) As String
-        Dim OrdercodeOptions() As OrdercodeOptionsLegacy = Nothing
+        Dim OrdercodeOptions() As OrdercodeOptionsLegacy = {}
 
         'determine SI range(s)
         If _Ordercode.Part(eOrderCodePart.Serie).EndsWith("-0") Then
