@@ -60,7 +60,7 @@ Partial Class AirWaterSystemsAirPropertyControl
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 120.0!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.TableLayoutPanel1.Controls.Add(Me.airChangeRateInputControl, 2, 0)
-        Me.TableLayoutPanel1.Controls.Add(Me.airVolumFlowLabel, 0, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.airVolumFlowLabel, 1, 1)
         Me.TableLayoutPanel1.Controls.Add(Me.airChangeRateLabel, 1, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.airRateCheckEdit, 0, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.airVolumeFlowCheckEdit, 0, 1)
