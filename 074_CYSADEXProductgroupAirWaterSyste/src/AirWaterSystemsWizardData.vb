@@ -161,7 +161,7 @@ Public Class AirWaterSystemsWizardData
             Return "Title"
         End Get
         Set(value As String)
-            RoomNameData.RoomName = value
+            If RoomNameData IsNot Nothing Then RoomNameData.RoomName = value
         End Set
     End Property
 
