@@ -70,6 +70,7 @@ Public Class ArrangementControl2
     ''' lookups are touched.
     ''' </summary>
     Protected Overrides Sub OnLoad(e As EventArgs)
+        MyBase.OnLoad(e)
         If EnvironmentHelper.InDevelopmentEnvironment Then
             Return
         End If
