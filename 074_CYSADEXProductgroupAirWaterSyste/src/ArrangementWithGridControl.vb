@@ -173,6 +173,8 @@ Public Class ArrangementWithGridControl
 
             Me.AddEventHandler()
         End If
+
+        MyBase.OnLoad(e)
     End Sub
 
 #End Region
