@@ -13,7 +13,7 @@ Public Class ArrangementWithGridControl2
 
     ''' <summary>
     ''' Raised after a value has been written to its binding source. It is also raised when the
-    ''' symmetric check box changes, except for the first change.
+    ''' symmetric check box changes, except for the change made at load.
     ''' </summary>
     Public Event WithGridArrangementValuesChanged As EventHandler
 
@@ -22,8 +22,8 @@ Public Class ArrangementWithGridControl2
 #Region "Fields"
 
     ''' <summary>
-    ''' The first CheckStateChanged to arrive is not reported through
-    ''' WithGridArrangementValuesChanged. The symmetric handler clears this flag at that point, and
+    ''' A CheckStateChanged raised while the check box is initialized at load is not reported through
+    ''' WithGridArrangementValuesChanged. InitializeControls clears this flag after that, and
     ''' it is never set again.
     ''' </summary>
     Private IsInitArrangement As Boolean = True
@@ -214,6 +214,8 @@ Public Class ArrangementWithGridControl2
     Private Sub InitializeControls()
 
         Me.InitializeIsSymmetricCheckEdit()
+
+        Me.IsInitArrangement = False
 
         Me.InitializeInputControls()
 
