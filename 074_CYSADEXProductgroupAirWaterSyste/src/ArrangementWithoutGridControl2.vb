@@ -149,6 +149,7 @@ Public Class ArrangementWithoutGridControl2
 
 #Region "Initialization"
     Protected Overrides Sub OnLoad(e As EventArgs)
+        MyBase.OnLoad(e)
 
         ' At design time, return before touching bindings or wizard data.
         If EnvironmentHelper.InDevelopmentEnvironment Then
