@@ -104,6 +104,7 @@ Partial Public Class GridCeilingSystemControl
             withManuelOffsetCheckEdit.Enabled = inDeckenRaster
             gridOffsetXInputControl.Enabled = (inManualOffset And inDeckenRaster)
             gridOffsetYInputControl.Enabled = (inManualOffset And inDeckenRaster)
+            WithManualOffset = inManualOffset
             DataBindings("WithManualOffset").WriteValue()
             RaiseEvent GridValuesChanged(Me, e)
         End If
