@@ -33,8 +33,11 @@ Public Class ProductPictureControl
         End If
     End Sub
 
+    Private _subscribed As Boolean
+
     Private Sub AddEventHandler()
         ServiceLocator.Current.GetInstance(Of INotificationService)().AddSubscriber(Of LanguageChangedMessage)(AddressOf OnLanguageChanged)
+        _subscribed = True
     End Sub
 
     Private Sub OnLanguageChanged(message As LanguageChangedMessage)
@@ -42,7 +45,10 @@ Public Class ProductPictureControl
     End Sub
 
     Private Sub OnDisposing(ByVal disposing As Boolean)
-        ServiceLocator.Current.GetInstance(Of INotificationService)().RemoveSubscriber(Me)
+        If _subscribed Then
+            ServiceLocator.Current.GetInstance(Of INotificationService)().RemoveSubscriber(Me)
+            _subscribed = False
+        End If
     End Sub
 
 End Class
