@@ -34,7 +34,9 @@ Public Class TechnicalRasterControl
         'Grid Ceiling is used .
         If airDiffuserWizardData.GridCeilingSystemData.WithGridCeilingSystem = True Then
             bitmap = DrawingTools.GetDiffusersArrangementPicture(commonOutletArrangementData, width, height, Me.Font, False, False, False)
+            Dim previousImage As Image = Me.PictureEdit1.Image
             Me.PictureEdit1.Image = bitmap
+            If previousImage IsNot Nothing AndAlso previousImage IsNot bitmap Then previousImage.Dispose()
             Me.PictureEdit1.Properties.SizeMode = DevExpress.XtraEditors.Controls.PictureSizeMode.Zoom
 
         Else
