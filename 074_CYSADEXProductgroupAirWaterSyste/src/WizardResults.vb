@@ -248,8 +248,8 @@ Public Class WizardResults
                     outletData.ElementsInLength = New MinMaxValue(aswg.NumberOfInWidth)
                 Else
                     outletData.Orientation = Tools.Zalnero.eOrientation.Lengthwise
-                    outletData.ElementsInWidth = New MinMaxValue(aswg.NumberOfInLength)
-                    outletData.ElementsInLength = New MinMaxValue(aswg.NumberOfInWidth)
+                    outletData.ElementsInWidth = New MinMaxValue(aswg.NumberOfInWidth)
+                    outletData.ElementsInLength = New MinMaxValue(aswg.NumberOfInLength)
                 End If
 
                 ' If either spacing unit is Rows, spacing is given as grid counts. Otherwise
