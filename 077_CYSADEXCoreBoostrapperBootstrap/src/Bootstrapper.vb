@@ -41,15 +41,19 @@ Public NotInheritable Class Bootstrapper
 
         Dim tasks As IEnumerable(Of IBootstrapperTask) = ServiceLocator.Current.GetAllInstances(Of IBootstrapperTask)()
         ' The data-layer task runs before services are registered. First throws if no task's
-        ' Info contains "data layer". The task remains in tasks, so the loop below executes it
-        ' again.
+        ' Info contains "data layer". The task remains in tasks, so the loop below skips it.
         RunTask(tasks.First(Function(t) t.Info.Contains("data layer")))
 
 
         ConfigureUnityServices(container)
 
+        Dim dataLayerSkipped As Boolean = False
         For Each task In tasks
-            RunTask(task)
+            If Not dataLayerSkipped AndAlso task.Info.Contains("data layer") Then
+                dataLayerSkipped = True
+            Else
+                RunTask(task)
+            End If
         Next
 
         Log.Info("Bootstrappers finished")
@@ -106,8 +110,8 @@ Public NotInheritable Class Bootstrapper
         Dim assemblyName As String = New AssemblyName(args.Name).Name
 
         If (assemblyName.StartsWith("System.Data.SqlClient")) Then
-            ' Any failure while locating or loading the file is swallowed, and the name then
-            ' goes through the checks below.
+            ' Any failure while locating or loading the file detaches the handler and is
+            ' reported with the original error as the inner exception.
             Try
                 Dim assemblyDirectoryName As String = CType(sender, AppDomain).BaseDirectory
                 Const assemblyExtension As String = "DLL"
@@ -121,7 +125,9 @@ Public NotInheritable Class Bootstrapper
                     Dim loadedAssembly As Assembly = Assembly.LoadFile(assemblyPath)
                     Return loadedAssembly
                 End If
-            Catch
+            Catch ex As Exception
+                RemoveHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf AssemblyResolve
+                Throw New ActivationException(String.Format("Assembly {0} cannot be loaded.", assemblyName), ex)
             End Try
         End If
 
