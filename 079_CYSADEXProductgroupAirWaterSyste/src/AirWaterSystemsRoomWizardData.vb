@@ -309,7 +309,9 @@ Imports Tools.Zalnero
         Dim units As New clsUnits(settingsService.GetSettings(Of SettingsUnitsData)(Nothing).SystemOfUnitsShortCut)
 
         ll.Variables.Add("WizardDataAvailable", True)
-        ll.Variables.Add("Picture_2.Bitmap", DrawingTools.GetDiffusersArrangementPicture(ArrangementData, 300, 450, New Font("Arial", 10), True, True, False))
+        Using arrangementFont As New Font("Arial", 10)
+            ll.Variables.Add("Picture_2.Bitmap", DrawingTools.GetDiffusersArrangementPicture(ArrangementData, 300, 450, arrangementFont, True, True, False))
+        End Using
 
         With units
 
@@ -747,11 +749,10 @@ Imports Tools.Zalnero
                         lwa = lwa.TrimStart("<"c)
                     End If
 
-                    ' Double.Parse uses the current culture, so the decimal separator in the
-                    ' value must match it. A mismatch either throws, and the product is shown,
-                    ' or reads the number differently: "29.5" under a culture with comma
-                    ' decimals becomes 295.
-                    If Double.Parse(lwa) >= LWA_BOUNDERY Then
+                    ' Double.Parse uses the invariant culture, so the value is read with a dot
+                    ' as decimal separator, whatever the system culture. Text that does not
+                    ' parse throws, and the product is shown.
+                    If Double.Parse(lwa, System.Globalization.CultureInfo.InvariantCulture) >= LWA_BOUNDERY Then
                         isWanted = True
                     Else
                         isWanted = False
