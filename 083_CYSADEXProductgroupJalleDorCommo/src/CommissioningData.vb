@@ -103,15 +103,16 @@ Public Module CommissioningData
            Dim ControlboxesAsm = From i As ITNCService In _AllServices
                Where i.Type = "Assembling"
            For Each Assembling As ITNCService In ControlboxesAsm
-               ' The zero is assigned to the cached service object itself before it is copied
-               ' into the list item.
+               ' The zero is assigned to a local copy of the price, so the cached service object
+               ' keeps its price.
+               Dim assemblingPrice = Assembling.Price
                If (serviceSettings = False) Then
-                   Assembling.Price = 0
+                   assemblingPrice = 0
                End If
                lst.Add(New ELNOLORServicePrice() With {
                    .Type = Assembling.Type,
                    .ServiceName = Assembling.Signature,
-                   .ServicePrice = Assembling.Price,
+                   .ServicePrice = assemblingPrice,
                    .ServiceFactor = Assembling.Factor,
                    .Quantity = Assembling.Quantity
                    })
@@ -122,8 +123,9 @@ Public Module CommissioningData
            Dim ControlboxesSpecial = From i As ITNCService In _AllServices
                Where i.Type = "SpecialControlBox" 'alle special controlboxes
            For Each cbControlbox As ITNCService In ControlboxesSpecial
+               Dim cbControlboxPrice = cbControlbox.Price
                If (serviceSettings = False) Then
-                   cbControlbox.Price = 0
+                   cbControlboxPrice = 0
                End If
                ' Unlike assembling entries, these use Description as the name and carry the
                ' additional description. OffSet is not set, so it stays 0.
@@ -131,7 +133,7 @@ Public Module CommissioningData
                    .Type = cbControlbox.Type,
                    .ServiceName = cbControlbox.Description,
                    .ServiceDescription = cbControlbox.AdditionalDescription,
-                   .ServicePrice = cbControlbox.Price,
+                   .ServicePrice = cbControlboxPrice,
                    .ServiceFactor = cbControlbox.Factor,
                    .Quantity = cbControlbox.Quantity
                    })
