@@ -87,7 +87,10 @@ Public Class AccessoriesPanelLight
 
         Dim f As Font = nbcAccessories.Appearance.Button.Font
         ' Hovered group headers use a bold copy of the button font.
-        nbcAccessories.Appearance.GroupHeaderHotTracked.Font = New Font(f, FontStyle.Bold)
+        Dim boldFont As New Font(f, FontStyle.Bold)
+        nbcAccessories.Appearance.GroupHeaderHotTracked.Font = boldFont
+        ' The bold font is released together with the control.
+        components.Add(New DisposerComponent(Sub(disposing As Boolean) boldFont.Dispose()))
     End Sub
 
 #Region " Language change "
