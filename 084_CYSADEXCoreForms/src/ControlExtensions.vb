@@ -78,7 +78,7 @@ Public Module ControlExtensions
             ' A Nothing control does nothing, and a read-only Controls collection is left
             ' untouched.
             If self IsNot Nothing AndAlso Not self.Controls.IsReadOnly Then
-                For Each child In self.Controls.OfType(Of Control)()
+                For Each child In self.Controls.OfType(Of Control)().ToList()
                     Try
                         ' Each child is emptied depth-first before the child itself is disposed.
                         DestroyContent(child)
@@ -194,7 +194,9 @@ Public Module ControlExtensions
     ''' <returns></returns>
     <Runtime.CompilerServices.Extension> Public Function MeasureString(self As Control, text As String) As SizeF
         ' A new Graphics is created on every call, and the control's Font is used.
-        Return self.CreateGraphics().MeasureString(text, self.Font)
+        Using g As Graphics = self.CreateGraphics()
+            Return g.MeasureString(text, self.Font)
+        End Using
     End Function
 
     ''' <summary>
@@ -203,17 +205,23 @@ Public Module ControlExtensions
     ''' <param name="self"></param>
     ''' <returns></returns>
     <Runtime.CompilerServices.Extension> Public Function MeasureString(self As Control) As SizeF
-        Return self.CreateGraphics().MeasureString(self.Text, self.Font)
+        Using g As Graphics = self.CreateGraphics()
+            Return g.MeasureString(self.Text, self.Font)
+        End Using
     End Function
 
     <Runtime.CompilerServices.Extension> Public Function MeasureString(self As Control, text As String, maxWidth As Integer) As SizeF
         ' maxWidth is in pixels. Text wraps at that width, so the returned height covers every
         ' wrapped line.
-        Return self.CreateGraphics().MeasureString(text, self.Font, maxWidth)
+        Using g As Graphics = self.CreateGraphics()
+            Return g.MeasureString(text, self.Font, maxWidth)
+        End Using
     End Function
 
     <Runtime.CompilerServices.Extension> Public Function MeasureString(self As Control, maxWidth As Integer) As SizeF
-        Return self.CreateGraphics().MeasureString(self.Text, self.Font, maxWidth)
+        Using g As Graphics = self.CreateGraphics()
+            Return g.MeasureString(self.Text, self.Font, maxWidth)
+        End Using
     End Function
 
 #End Region
