@@ -138,7 +138,7 @@ Partial Public Class AcousticDataControl
                     If Not m_OutputFields(i).Columns Is Nothing Then
                         For j As Integer = 0 To 3
                             If m_OutputFields(i).Columns(j).HasValue Then
-                                .ColumnStyles(i).Width = m_OutputFields(i).Columns(i).Value
+                                .ColumnStyles(j).Width = m_OutputFields(i).Columns(j).Value
                             End If
                         Next
                     End If
@@ -216,7 +216,10 @@ Partial Public Class AcousticDataControl
         Dim myStartCorrectionFactor As Integer = 0
         Dim myMultiplicationFactor As Integer = 0
 
-        Dim myDPI As Single = Me.CreateGraphics().DpiX
+        Dim myDPI As Single
+        Using g As Graphics = Me.CreateGraphics()
+            myDPI = g.DpiX
+        End Using
 
         ' Converting text also sets the grid row height, to the same 23 as the result labels.
         OctaveBandDataView.RowHeight = 23
@@ -402,7 +405,10 @@ Partial Public Class AcousticDataControl
         If EnvironmentHelper.InDevelopmentEnvironment Then
             Return
         End If
-        Dim dpi_value As Single = OctaveBandData.CreateGraphics().DpiX
+        Dim dpi_value As Single
+        Using g As Graphics = OctaveBandData.CreateGraphics()
+            dpi_value = g.DpiX
+        End Using
         ' The font is set on every cell draw. It is left as it is at 96 DPI, set to 6 pt at 120
         ' DPI, and set to 5 pt at any other DPI.
         Select Case dpi_value
@@ -423,14 +429,19 @@ Partial Public Class AcousticDataControl
         e.Appearance.BackColor = Color.White
         e.Appearance.ForeColor = Color.Black
 
-        e.Column.BestFit()
+        If Not e.Column.AbsoluteIndex = 0 Then
+            e.Column.BestFit()
+        End If
     End Sub
 
     Private Sub GridView1_CustomDrawColumnHeader(sender As Object, e As ColumnHeaderCustomDrawEventArgs) Handles OctaveBandDataView.CustomDrawColumnHeader
         If EnvironmentHelper.InDevelopmentEnvironment Then
             Return
         End If
-        Dim dpi_value As Single = OctaveBandData.CreateGraphics().DpiX
+        Dim dpi_value As Single
+        Using g As Graphics = OctaveBandData.CreateGraphics()
+            dpi_value = g.DpiX
+        End Using
         Select Case dpi_value
             Case 96 ' = 100%
                 'Do nothing
