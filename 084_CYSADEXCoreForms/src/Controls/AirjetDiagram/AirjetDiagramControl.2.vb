@@ -259,7 +259,7 @@ Public Class AirjetDiagramControl
         Using stream As New MemoryStream()
             ' The image is exported to memory and then read back as an Image in the given format.
             Me.chartControl.ExportToImage(stream, format)
-            Return Image.FromStream(stream)
+            Return Image.FromStream(New MemoryStream(stream.ToArray()))
         End Using
     End Function
 
