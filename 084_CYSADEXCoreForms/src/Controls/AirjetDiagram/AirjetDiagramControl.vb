@@ -182,8 +182,8 @@ Public Class AirjetDiagramControl
         symSerie.ShowInLegend = Me.ShowInLegend
 
         ' Punkte hinzufügen
-        p = IIf(isGeneric, p, Calculator.SymmetrieAxisPoint1)
-        q = IIf(isGeneric, q, Calculator.SymmetrieAxisPoint2)
+        p = If(isGeneric, p, Calculator.SymmetrieAxisPoint1)
+        q = If(isGeneric, q, Calculator.SymmetrieAxisPoint2)
 
         symSerie.Points.Add(New SeriesPoint(p.X, p.Y))
         symSerie.Points.Add(New SeriesPoint(q.X, q.Y))
@@ -203,8 +203,8 @@ Public Class AirjetDiagramControl
     Private Function CreateNahzoneSerie(Optional p5a As Point = Nothing, Optional p5b As Point = Nothing, Optional isGeneric As Boolean = False) As Series
 
         ' Punkte hinzufügen
-        p5a = IIf(isGeneric, p5a, Calculator.NahzonePunk5a)
-        p5b = IIf(isGeneric, p5b, Calculator.NahzonePunk5b)
+        p5a = If(isGeneric, p5a, Calculator.NahzonePunk5a)
+        p5b = If(isGeneric, p5b, Calculator.NahzonePunk5b)
 
         Dim ti = ServiceLocator.Current.GetInstance(Of ITranslatingService)
         Dim stxt = ti.Translate("Nahzone")
@@ -244,11 +244,11 @@ Public Class AirjetDiagramControl
         leftSerie.ShowInLegend = False
 
         ' Punkte hinzufügen
-        p1a = IIf(isGeneric, p1a, Calculator.StartPoint1a)
-        p2a = IIf(isGeneric, p2a, Calculator.HilfsPoint2a)
-        p3a = IIf(isGeneric, p3a, Calculator.IsovelenPunkt3a)
-        p4a = IIf(isGeneric, p4a, Calculator.HilfsPoint4a)
-        p5a = IIf(isGeneric, p5a, Calculator.NahzonePunk5a)
+        p1a = If(isGeneric, p1a, Calculator.StartPoint1a)
+        p2a = If(isGeneric, p2a, Calculator.HilfsPoint2a)
+        p3a = If(isGeneric, p3a, Calculator.IsovelenPunkt3a)
+        p4a = If(isGeneric, p4a, Calculator.HilfsPoint4a)
+        p5a = If(isGeneric, p5a, Calculator.NahzonePunk5a)
 
         leftSerie.Points.Add(New SeriesPoint(p1a.X, p1a.Y))
         leftSerie.Points.Add(New SeriesPoint(p2a.X, p2a.Y))
@@ -276,11 +276,11 @@ Public Class AirjetDiagramControl
         rightSerie.ShowInLegend = False
 
         ' Punkte hinzufügen
-        p1b = IIf(isGeneric, p1b, Calculator.StartPoint1b)
-        p2b = IIf(isGeneric, p2b, Calculator.HilfsPoint2b)
-        p3b = IIf(isGeneric, p3b, Calculator.IsovelenPunkt3b)
-        p4b = IIf(isGeneric, p4b, Calculator.HilfsPoint4b)
-        p5b = IIf(isGeneric, p5b, Calculator.NahzonePunk5b)
+        p1b = If(isGeneric, p1b, Calculator.StartPoint1b)
+        p2b = If(isGeneric, p2b, Calculator.HilfsPoint2b)
+        p3b = If(isGeneric, p3b, Calculator.IsovelenPunkt3b)
+        p4b = If(isGeneric, p4b, Calculator.HilfsPoint4b)
+        p5b = If(isGeneric, p5b, Calculator.NahzonePunk5b)
 
         rightSerie.Points.Add(New SeriesPoint(p1b.X, p1b.Y))
         rightSerie.Points.Add(New SeriesPoint(p2b.X, p2b.Y))
@@ -323,8 +323,8 @@ Public Class AirjetDiagramControl
         pcdrSerie.ShowInLegend = Me.ShowInLegend
 
         ' Punkte hinzufügen
-        p1a = IIf(isGeneric, p1a, Calculator.StartPoint1a)
-        p1b = IIf(isGeneric, p1b, Calculator.StartPoint1b)
+        p1a = If(isGeneric, p1a, Calculator.StartPoint1a)
+        p1b = If(isGeneric, p1b, Calculator.StartPoint1b)
 
         pcdrSerie.Points.Add(New SeriesPoint(p1a.X, p1a.Y))
         pcdrSerie.Points.Add(New SeriesPoint(p1b.X, p1b.Y))
@@ -355,8 +355,8 @@ Public Class AirjetDiagramControl
         maxCircleSerie.ShowInLegend = Me.ShowInLegend
 
         ' Punkte hinzufügen
-        p_l = IIf(isGeneric, p_l, Calculator.SymmetrieAxisPoint1)
-        p_r = IIf(isGeneric, p_r, Calculator.SymmetrieAxisPoint1)
+        p_l = If(isGeneric, p_l, Calculator.SymmetrieAxisPoint1)
+        p_r = If(isGeneric, p_r, Calculator.SymmetrieAxisPoint1)
 
         If isGeneric Then
             maxCircleSerie.Points.Add(New SeriesPoint(p_l.X, p_l.Y))
@@ -424,7 +424,9 @@ Public Class AirjetDiagramControl
     Public Function GetChartImage(ByVal format As Imaging.ImageFormat) As Image
         Using imageStream As New MemoryStream()
             Me.chartControl.ExportToImage(imageStream, format)
-            Return Image.FromStream(imageStream)
+            Using streamImage As Image = Image.FromStream(imageStream)
+                Return New Bitmap(streamImage)
+            End Using
         End Using
     End Function
 
