@@ -74,7 +74,7 @@ Namespace Controls.AirjetDiagram
         ''' </summary>
         Public Sub Save()
             ' Image is set only by the click handler, so it stays Nothing until Save has run.
-            Me.saveButton.PerformClick()
+            OnSaveImage(Me.saveButton, EventArgs.Empty)
         End Sub
 
         Protected Sub OnSaveImage(sender As Object, e As EventArgs)
