@@ -161,10 +161,15 @@ Namespace Controls.ContentPanels
                         ' Cleared before raising, so handlers see IsDirty False. It is cleared
                         ' again afterwards, so it is always False when this returns True.
                         DataObject.IsDirty = False
+                        Dim saved As Boolean
                         If item Is Nothing Then
-                            RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.AddToProject, True))
+                            saved = RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.AddToProject, True))
                         Else
-                            RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.UpdatePosition, True))
+                            saved = RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.UpdatePosition, True))
+                        End If
+                        If Not saved Then
+                            DataObject.IsDirty = True
+                            Return False
                         End If
                         DataObject.IsDirty = False
                         Return True
