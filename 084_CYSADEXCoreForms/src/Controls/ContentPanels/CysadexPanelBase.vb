@@ -21,9 +21,9 @@ Namespace Controls.ContentPanels
         ''' </summary>
         Public Shadows Sub BringToFront()
             'Deaktivieren der sichtbaren CysadexPanelBases unter einem gemeinsamen Parent
-            For Each UserControl As UserControl In Parent.Controls
-                ' Parent must be set. Each child is cast to UserControl, so a sibling of another
-                ' control type makes the loop throw. Only CysadexPanelBase siblings are hidden.
+            For Each UserControl As Control In Parent.Controls
+                ' Parent must be set. Each child is read as a Control, so siblings of any
+                ' control type are skipped. Only CysadexPanelBase siblings are hidden.
                 If TypeOf UserControl Is CysadexPanelBase AndAlso Not (UserControl.Equals(Me)) Then
                     UserControl.Visible = False
                 End If
