@@ -81,7 +81,7 @@ Public Class PriceTableControl
 
     ''' <summary>
     ''' Runs only when called through a PriceTableControl reference. Calls through Control or
-    ''' IDisposable run the base Dispose instead and do not unsubscribe.
+    ''' IDisposable run the base Dispose instead, which unsubscribes through OnDisposing.
     ''' </summary>
     Public Overloads Sub Dispose()
         RemoveEventHandlers()
@@ -91,9 +91,13 @@ Public Class PriceTableControl
 
 
     Private Sub InitializePriceBroker()
+        Dim oldBroker As IBroker = Me._PriceBroker
         Me._PriceBroker = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of Services.Prices.IPriceService).GetBroker()
         Me._priceTaskId = String.Empty
         Me._priceListAdapter = New PriceTableControlPriceListAdapter
+        If oldBroker IsNot Nothing Then
+            CType(oldBroker, IDisposable).Dispose()
+        End If
     End Sub
 
 
@@ -112,7 +116,7 @@ Public Class PriceTableControl
                               End Sub)
                 End If
             Catch ex As Exception
-                'NOP
+                Log.Error(ex)
             End Try
         End If
     End Sub
@@ -462,12 +466,13 @@ Public Class PriceTableControl
 
     Private Sub GridPrices_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles gridPrices.Paint
         If (Me._PreferredSize <> New Size) AndAlso Me.isDataAvailable() Then
-            Dim LinePen As New Pen(Color.FromArgb(255, 132, 157, 189))
-            For Each myrect As Rectangle In Me.getCellRectangles()
-                e.Graphics.DrawLine(LinePen, myrect.Left - 1, myrect.Top - 1, myrect.Right, myrect.Top - 1)
-                e.Graphics.DrawLine(LinePen, myrect.Left - 1, myrect.Top, myrect.Left - 1, myrect.Bottom)
-                e.Graphics.DrawLine(LinePen, myrect.Left - 1, myrect.Bottom, myrect.Right, myrect.Bottom)
-            Next
+            Using LinePen As New Pen(Color.FromArgb(255, 132, 157, 189))
+                For Each myrect As Rectangle In Me.getCellRectangles()
+                    e.Graphics.DrawLine(LinePen, myrect.Left - 1, myrect.Top - 1, myrect.Right, myrect.Top - 1)
+                    e.Graphics.DrawLine(LinePen, myrect.Left - 1, myrect.Top, myrect.Left - 1, myrect.Bottom)
+                    e.Graphics.DrawLine(LinePen, myrect.Left - 1, myrect.Bottom, myrect.Right, myrect.Bottom)
+                Next
+            End Using
         End If
     End Sub
 
@@ -803,10 +808,9 @@ Public Class PriceTableControl
                                         Me._GridData.Rows(i).Item("colPriceIncrease") = Me.GetPriceAsString(di.Price.PriceGroupSurchargePercent, FMT_PERCENT, TS)
                                         Me._GridData.Rows(i).Item("colUnitPrice") = Me.GetPriceAsString(di.Price.GetPriceValue(PriceType.AccessoriesOnly, pmNoModifications, 1), FMT_PRICE, TS)
                                         Me._GridData.Rows(i).Item("colTotalPrice") = Me.GetPriceAsString(Preis1, FMT_PRICE, TS)
-                                        ' Unlike SumsummeTop, this is assigned rather than
-                                        ' accumulated. The grand total is SumsummeTop +
-                                        ' SumsummeBottom.
-                                        SumsummeBottom = Preis1
+                                        ' Like SumsummeTop, this is accumulated. The grand
+                                        ' total is SumsummeTop + SumsummeBottom.
+                                        SumsummeBottom += Preis1
                                     End If
 
                                 Else ' Preis kann nicht ermittelt werden (die SAP-Preise ermitteln !!!)
@@ -1049,6 +1053,7 @@ Public Class PriceTableControl
 
     Protected Sub OnDisposing(disposing As Boolean)
         If disposing Then
+            RemoveEventHandlers()
             ' Setting WithEvents fields to Nothing detaches their event handlers.
             Me._ParentTabControl = Nothing
 
