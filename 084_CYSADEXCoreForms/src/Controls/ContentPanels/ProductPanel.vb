@@ -176,7 +176,15 @@ Partial Public Class ProductPanel
         Catch ex As Exception
             Log.Error(ex)
         Finally
-            MyBase.Dispose(Me.Disposing)
+            MyBase.Dispose()
+        End Try
+    End Sub
+
+    Private Sub ProductPanel_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        Try
+            Me.RemoveEventHandlers()
+        Catch ex As Exception
+            Log.Error(ex)
         End Try
     End Sub
 
@@ -422,7 +430,9 @@ Partial Public Class ProductPanel
     End Sub
 
     Private Sub SelectedPageChanged(sender As Object, e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles tabControl.SelectedPageChanged
-        ShowVDIGraphic(Me.DataObject)
+        If Me.CysadexModule IsNot Nothing Then
+            ShowVDIGraphic(Me.DataObject)
+        End If
     End Sub
 
     Private Sub ReleaseCysadexModule()
@@ -491,27 +501,28 @@ Partial Public Class ProductPanel
     End Sub
 
     Private Sub ActionButtons_ActionSelected(sender As Object, e As ActionButtons.ActionSelectedEventArgs) Handles actionButtons.ActionSelected
+        Dim accepted As Boolean = True
         Select Case e.SelectedAction
             Case ActionButtons.ButtonAction.AcceptChanges
-                Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.UpdatePosition, False))
+                accepted = Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.UpdatePosition, False))
             Case ActionButtons.ButtonAction.RevertChanges
-                Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.RevertPosition, False))
+                accepted = Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.RevertPosition, False))
             Case ActionButtons.ButtonAction.AddNewPosition
-                Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.AddToProject, False))
+                accepted = Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.AddToProject, False))
             Case ActionButtons.ButtonAction.ReplacePosition
-                Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.ReplacePosition, False))
+                accepted = Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.ReplacePosition, False))
             Case ActionButtons.ButtonAction.ResetDefaults
                 Me.OnResetButtonClick()
             Case ActionButtons.ButtonAction.ExportToClient
-                Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.ExportToClient, False))
+                accepted = Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.ExportToClient, False))
             Case ActionButtons.ButtonAction.Undo
-                Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.Undo, False))
+                accepted = Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.Undo, False))
             Case ActionButtons.ButtonAction.Redo
-                Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.Redo, False))
+                accepted = Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.Redo, False))
         End Select
 
-        ' The dirty flag is cleared after every action, even when a handler cancelled the command.
-        If Not CYSADEX.Core.Extensions.VBLang.IsNothing(DataObject) Then
+        ' The dirty flag is cleared after every action, unless a handler cancelled the command.
+        If accepted AndAlso Not CYSADEX.Core.Extensions.VBLang.IsNothing(DataObject) Then
             DataObject.IsDirty = False
 
         End If
@@ -610,7 +621,7 @@ Partial Public Class ProductPanel
         If Me.CysadexModule IsNot Nothing Then
             ' Messages for another plug-in are ignored, comparing without case. Matching messages
             ' refresh only the dependent tabs, not the module.
-            If (Me.DataObject Is Nothing OrElse String.Compare(Me.DataObject.PlugInName, message.OrderCode.PlugInName, StringComparison.InvariantCultureIgnoreCase) = 0) Then
+            If (Me.DataObject IsNot Nothing AndAlso String.Compare(Me.DataObject.PlugInName, message.OrderCode.PlugInName, StringComparison.InvariantCultureIgnoreCase) = 0) Then
                 Me.UpdateDataObject(message.OrderCode)
                 Me.ShowAccessories()
                 Me.ShowVDIGraphic(Me.DataObject)
@@ -629,7 +640,9 @@ Partial Public Class ProductPanel
 
     Private Sub OnQuantityChanged(message As QuantityChangedMessage)
         ' The current DataObject must implement IErpData, otherwise the cast throws.
-        DirectCast(Me.DataObject, IErpData).Quantity = message.Quantity
+        If Me.DataObject IsNot Nothing Then
+            DirectCast(Me.DataObject, IErpData).Quantity = message.Quantity
+        End If
     End Sub
 
     Private Sub dataObject_AccessoriesChanged(e As PropertyChangedEventArgs) Handles _DataObject.AccessoriesChanged
