@@ -140,7 +140,6 @@ Namespace Controls.ContentPanels
 
         Private Sub peExpander_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles peExpander.Click
             Expanded = Not Expanded
-            RaiseEvent ExpansionChanged(Me, Expanded)
         End Sub
 #End Region
 
