@@ -251,8 +251,8 @@ Namespace Controls.ContentPanels
                 Dim settsrv = ServiceLocator.Current.GetInstance(Of ISettingsService)()
                 ' HTML is used only when the plugin's service implements
                 ' ISpecificationTextServiceTextRule and the application setting is on. This branch
-                ' hides the preliminary tab, appends no standard variant and does not rebuild the
-                ' accessory tab.
+                ' hides and clears the preliminary and accessory tabs and appends no standard
+                ' variant.
                 If TypeOf (service) Is ISpecificationTextServiceTextRule AndAlso
                    settsrv.GetSettings(Of SettingsApplicationData)(Nothing).UseHtmlForSpecificationTexts Then
                     'DieSpecificationtext ist im Html - Format zu uebertragen
@@ -263,6 +263,8 @@ Namespace Controls.ContentPanels
                     preliminaryTextRichEditControl.Invoke(Sub()
                                                               preliminaryTextRichEditControl.Text = ""
                                                           End Sub)
+                    tpAccessoriesOrderDetails.Invoke(Sub() tpAccessoriesOrderDetails.PageVisible = False)
+                    AccODTextRichEditControl.Invoke(Sub() AccODTextRichEditControl.Text = "")
                 Else
                     'Preliminary remarks
                     'If the ProductData object has preliminary Text, then the TabPage is shown.
@@ -383,6 +385,10 @@ Namespace Controls.ContentPanels
                 .RemoveSubscriber(Me)
             End With
 
+            If _pricingService IsNot Nothing Then
+                RemoveHandler _pricingService.StandardVariantsChanged, AddressOf PricingService_StandardVariantChanged
+            End If
+
         End Sub
 
 #End Region
@@ -393,6 +399,14 @@ Namespace Controls.ContentPanels
         ''' Removes the notification subscriptions made in InitializeEventHandlers.
         ''' </summary>
         Public Overloads Sub Dispose()
+            RemoveEventHandlers()
+            MyBase.Dispose()
+        End Sub
+
+        ''' <summary>
+        ''' A parent disposes the panel through the base type, which skips the method above.
+        ''' </summary>
+        Private Sub SpecificationTextControl_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
             RemoveEventHandlers()
         End Sub
 
