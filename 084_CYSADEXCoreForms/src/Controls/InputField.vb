@@ -445,7 +445,7 @@ Namespace Controls
                 Result(pos + 1) = 0
             Next
 
-            Result(0) = 100 - If(nSizeTypes(0) = SizeType.Percent, Result(1), 0) - If(nSizeTypes(1) = SizeType.Percent, Result(2), 0) - If(nSizeTypes(2) = SizeType.Percent, Result(3), 0) - If(nSizeTypes(3) = SizeType.Percent, Result(4), 0)
+            Result(0) = 100 - If(nSizeTypes(1) = SizeType.Percent, Result(1), 0) - If(nSizeTypes(2) = SizeType.Percent, Result(2), 0) - If(nSizeTypes(3) = SizeType.Percent, Result(3), 0) - If(nSizeTypes(4) = SizeType.Percent, Result(4), 0)
             Return Result
         End Function
 
@@ -1259,7 +1259,7 @@ Namespace Controls
                 ' falls through to 30 as the last item.
                 If cmb.SelectedIndex = -1 Then
                     'Wert nicht gefunden, daher den nächstgrößeren nehmen
-                    If Not (previousItem.GetType().GetInterface("System.IComparable") Is Nothing) Then
+                    If previousItem IsNot Nothing AndAlso Not (previousItem.GetType().GetInterface("System.IComparable") Is Nothing) Then
                         'Wenn IComparable implementiert wird, kann sortiert werden
                         For i = 0 To cmb.ItemsCount - 1
                             ' The first item in list order that is larger is picked, so this finds
