@@ -370,7 +370,9 @@ Namespace Controls
               End If
               .TextAlign = System.Drawing.ContentAlignment.TopLeft
               ' The script font is 30% smaller, so a 10 pt base gives 7 pt.
+              Dim oldSupFont As System.Drawing.Font = .Font
               .Font = New System.Drawing.Font(Me._lblText(0).Font.FontFamily, Me._lblText(0).Font.Size - Me._lblText(0).Font.Size * 0.3F)
+              If oldSupFont IsNot Me._lblText(0).Font Then oldSupFont.Dispose()
               .Margin = New Padding(0, 0, 0, 6)
               .Padding = New Padding(0, 0, 0, 6)
               .Visible = True
@@ -381,7 +383,9 @@ Namespace Controls
             With Me._lblText(3)
               .Text = cSet.Split("|"c)(0)
               .TextAlign = System.Drawing.ContentAlignment.TopLeft
+              Dim oldSubFont As System.Drawing.Font = .Font
               .Font = New System.Drawing.Font(Me._lblText(0).Font.FontFamily, Me._lblText(0).Font.Size - Me._lblText(0).Font.Size * 0.3F)
+              If oldSubFont IsNot Me._lblText(0).Font Then oldSubFont.Dispose()
               ' Places the subscript so its bottom edge sits one pixel below the body label's
               ' bottom edge.
               .Top = Me._lblText(1).Bottom - System.Windows.Forms.TextRenderer.MeasureText(.Text, .Font).Height + 1
