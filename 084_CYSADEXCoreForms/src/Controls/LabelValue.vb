@@ -214,6 +214,8 @@ Namespace Controls
       Dim mUnits As New clsUnits(data.SystemOfUnitsShortCut)
       If Unit = -1 Then
         txt = TheValue.ToString
+      ElseIf Unit = clsUnits.eUnit.Temperature Then
+        txt = mUnits.C2F(TheValue).ToString(mUnits.Format(Me.Unit)) & " " & mUnits.Unit(Me.Unit)
       Else
         txt = (TheValue * mUnits.Factor(Me.Unit)).ToString(mUnits.Format(Me.Unit)) & " " & mUnits.Unit(Me.Unit)
       End If
