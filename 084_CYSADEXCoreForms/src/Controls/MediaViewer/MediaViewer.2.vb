@@ -138,7 +138,7 @@ Namespace Controls.MediaViewer
             ' This is a deferred query: every Count, Where and First below runs it again,
             ' including the translations, while the list keeps the ToList snapshot.
             Dim datasource = From m In Me.mediaCollection
-                             Where m.IsValid AndAlso
+                             Where (m.IsValid OrElse Me.ShowAll) AndAlso
                              (m.Type <> MediaType.Bildschirmvideoaufnahme OrElse m.Language = GetBestLanguage(m))
                              Select New With {.Text = GetDisplayText(m, translationService), .Index = m.Index}
 
@@ -193,7 +193,7 @@ Namespace Controls.MediaViewer
             End If
             InitializeMedia(Me.SelectionIndex, selGr)
         Else
-            InitializeMedia(Nothing)
+            InitializeMedia(CObj(Nothing))
         End If
     End Sub
 
@@ -288,7 +288,11 @@ Namespace Controls.MediaViewer
                         'Me.picMedia.Width > Me.Width wenn picMedia größer ist als die User Control das Maximum nehmen
                         Dim width As Integer = If(Me.picMedia.Width < Me.Width, Me.picMedia.Width, Me.Width)
                         Dim height As Integer = If(Me.picMedia.Height < Me.Height, Me.picMedia.Height, Me.Height)
+                        Dim previousImage As Drawing.Image = Me.picMedia.Image
                         Me.picMedia.Image = .GetCustomImage(New Size(width, height))
+                        If previousImage IsNot Nothing AndAlso previousImage IsNot Me.picMedia.Image Then
+                            previousImage.Dispose()
+                        End If
                         If (.Type = MediaType.Image Or .Type = MediaType.AlternativeText) Then
                             Me.picMedia.Image.WriteText(translationService.Translate(.ImageCaption).Coalesce(Me.Text), MediaViewer.TitleFont, System.Drawing.ContentAlignment.BottomLeft, New Printing.Margins(8, 8, 8, 8), CysadexSkinManager.ControlTextColor)
 
@@ -299,7 +303,9 @@ Namespace Controls.MediaViewer
                             End If
                         End If
                         If Not .IsValid Then
-                            Me.picMedia.Image.WriteText(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate(MediaViewer.InvalidPhotoHint), New Drawing.Font(Me.Font.Name, 16.0!, FontStyle.Bold), System.Drawing.ContentAlignment.MiddleCenter, New Printing.Margins(12, 12, 12, 12), CysadexSkinManager.ControlTextColor)
+                            Using hintFont As New Drawing.Font(Me.Font.Name, 16.0!, FontStyle.Bold)
+                                Me.picMedia.Image.WriteText(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate(MediaViewer.InvalidPhotoHint), hintFont, System.Drawing.ContentAlignment.MiddleCenter, New Printing.Margins(12, 12, 12, 12), CysadexSkinManager.ControlTextColor)
+                            End Using
                         End If
                     End If
 
