@@ -193,7 +193,10 @@ Namespace Controls
 
 
             ' we have to assume 96dpi, all normal screens (<21") have this
-            Dim bSmallScreenRes As Boolean = Me.CreateGraphics.DpiX = 96.0!
+            Dim bSmallScreenRes As Boolean
+            Using g = Me.CreateGraphics
+                bSmallScreenRes = g.DpiX = 96.0!
+            End Using
 
             ' the form width is adapted to fit the system DPI :(
             Me.Width = CInt(IIf(bSmallScreenRes, 416, 530))
@@ -252,8 +255,11 @@ Namespace Controls
 
 
             With ServiceLocator.Current.GetInstance(Of ITranslatingService)()
-                ' Only these three button sets get captions here.
+                ' Only these four button sets get captions here.
                 Select Case _MessageBoxButtons
+                    Case MessageBoxButtons.RetryCancel
+                        pbtOK.Text = .Translate("Retry")
+                        pbtCancel.Text = .Translate("Abbrechen")
                     Case MessageBoxButtons.OKCancel
                         pbtOK.Text = .Translate("OK")
                         pbtCancel.Text = .Translate("Abbrechen")
@@ -299,6 +305,7 @@ Namespace Controls
         Private Sub pbtOK_Click(sender As Object, e As EventArgs) Handles pbtOK.Click
             Select Case _MessageBoxButtons
                 Case MessageBoxButtons.RetryCancel
+                    Me.DialogResult = DialogResult.Retry
                 Case MessageBoxButtons.OKCancel
                     Me.DialogResult = DialogResult.OK
                 Case MessageBoxButtons.OK
