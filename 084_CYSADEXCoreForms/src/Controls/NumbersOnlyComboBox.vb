@@ -120,7 +120,7 @@ Namespace Controls
 
         Public ReadOnly Property DisplayItems() As Double()
             Get
-                Return MyBase.Properties.Items.Cast(Of Double).ToArray()
+                Return _normalizedValues.Select(Function(v) v * _Factor + _Offset).ToArray()
             End Get
         End Property
 
