@@ -242,12 +242,12 @@ Namespace Controls
 				End Select
 				Select Case (Double.IsNaN(_Value))
 					Case True
-						Cancel = False
+						ErrorProvider.ClearErrors()
 						Return
 					Case False
 
 				End Select
-				Cancel = False
+				ErrorProvider.ClearErrors()
 				OnValidating(New CancelEventArgs)
 			End Set
 		End Property
@@ -378,6 +378,9 @@ Namespace Controls
 			RemoveHandler MyBase.Leave, AddressOf _NumbersOnlyTextBox_Leave
 			RemoveHandler MyBase.Validating, AddressOf _NumbersOnlyTextBox_Validating
 			RemoveHandler MyBase.Validated, AddressOf _NumbersOnlyTextBox_Validated
+			If disposing AndAlso _errorProvider IsNot Nothing Then
+				_errorProvider.Dispose()
+			End If
 			MyBase.Dispose(disposing)
 		End Sub
 
@@ -438,7 +441,7 @@ Namespace Controls
 
 			' Tag holds a format string with {0} for the minimum and {1} for the maximum; without
 			' a Tag the label stays empty.
-			Select Case (lblInputRange.Tag Is Nothing Or Double.IsNaN(_MinValue) And Double.IsNaN(_MaxValue))
+			Select Case (lblInputRange.Tag Is Nothing Or Double.IsNaN(_MinValue) And Double.IsNaN(_MaxValue) Or Double.MinValue = _MinValue And Double.MaxValue = _MaxValue)
 				Case True
 					_lblInputRange.Text = ""
 					Exit Sub
@@ -459,7 +462,7 @@ Namespace Controls
 				Case True ' just lower is given
 					' Only the first placeholder is kept, e.g. "[{0}; {1}]" becomes "(≥{0})".
 					format = "(≥%1)".Replace("%1", format.Substring(format.IndexOf("{"c), (format.IndexOf("}"c) - format.IndexOf("{"c)) + 1))
-					_lblInputRange.Text = String.Format(format, _MinValue)
+					_lblInputRange.Text = String.Format(format, GetRoundedMinValue())
 
 					Exit Sub
 				Case False
