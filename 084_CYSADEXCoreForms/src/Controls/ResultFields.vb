@@ -238,10 +238,11 @@ Namespace Controls
       If Double.IsNegativeInfinity(Me.ThresholdValue(i)) Then
         control.ForeColor = Color.Black
       Else
-        ' The text must convert to Double with the current culture. The comparison is strictly
-        ' greater, so with threshold 5 the text "5" stays black and "5.1" takes the threshold
-        ' colour.
-        If CType(Me._lblValue(i).Text, Double) > Me.ThresholdValue(i) Then
+        ' Text that does not convert to Double with the current culture is drawn black. The
+        ' comparison is strictly greater, so with threshold 5 the text "5" stays black and "5.1"
+        ' takes the threshold colour.
+        Dim dValue As Double
+        If Double.TryParse(Me._lblValue(i).Text, dValue) AndAlso dValue > Me.ThresholdValue(i) Then
           Me._lblValue(i).ForeColor = ThresholdColor(i)
         Else
           Me._lblValue(i).ForeColor = Color.Black
