@@ -33,6 +33,7 @@ Namespace Controls.Vdi
       Private _NotificationService As INotificationService
 
       Private _Viewer As VdiViewerProxy
+      Private _ViewerRestartPending As Boolean = False
 #End Region
 
 
@@ -145,6 +146,7 @@ Namespace Controls.Vdi
             If productData Is Nothing OrElse productData.Code Is Nothing Then
                ShowErrorLabel(noImageMessage)
                msg_send = True
+               _ViewerRestartPending = True
             Else
                ' A different plug-in needs a fresh viewer. The first product never triggers this,
                ' because _ProductData is still Nothing then.
@@ -188,9 +190,10 @@ Namespace Controls.Vdi
                End If
                ' Runs after a no-drawing label, because that label cleared the group control's
                ' children.
-               If msg_send Then
+               If msg_send OrElse _ViewerRestartPending Then
                   StartViewer()
                   msg_send = False
+                  _ViewerRestartPending = False
                End If
 
 
@@ -199,6 +202,7 @@ Namespace Controls.Vdi
                Else
                   ShowErrorLabel(noImageMessage)
                   msg_send = True
+                  _ViewerRestartPending = True
                End If
 
             End If
@@ -207,6 +211,7 @@ Namespace Controls.Vdi
             CloseViewer()
             ShowErrorLabel(noImageMessage)
             msg_send = True
+            _ViewerRestartPending = True
          End Try
          Cursor = Cursors.Default
       End Sub
@@ -234,7 +239,7 @@ Namespace Controls.Vdi
                CreateViewer()
             End If
             ' Only VdiViewerException is handled here. Other exceptions reach the caller.
-            _Viewer.Start()
+            If _Viewer IsNot Nothing Then _Viewer.Start()
 
          Catch Ex As VdiViewerException
             Log.Error(Ex)
@@ -457,10 +462,17 @@ Namespace Controls.Vdi
       Private Sub ShowErrorLabel(ByVal text As String)
          Try
             ' Removes every child of the group control before the label is added.
+            Dim oldControls As Control() = vdiGroupControl.Controls.Cast(Of Control)().ToArray()
             vdiGroupControl.Controls.Clear()
+            For Each oldControl As Control In oldControls
+               Dim oldFont As Drawing.Font = TryCast(oldControl.Tag, Drawing.Font)
+               oldControl.Dispose()
+               If oldFont IsNot Nothing Then oldFont.Dispose()
+            Next
             Dim lcError As New LabelControl
             lcError.Parent = vdiGroupControl
             lcError.Font = New Drawing.Font(lcError.Font.Name, 24)
+            lcError.Tag = lcError.Font
             lcError.Dock = DockStyle.Fill
             lcError.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.None
             lcError.Appearance.TextOptions.HAlignment = HorzAlignment.Center
