@@ -61,6 +61,7 @@ Namespace Controls
       Else
         textColor = System.Drawing.Color.Gray
       End If
+      Dim textBrush As New SolidBrush(textColor)
 
       ' The clip size only grows, so the background fill covers the largest area painted so far.
       Me._ClipboundsF.Width = Math.Max(Me._ClipboundsF.Width, g.ClipBounds.Width)
@@ -82,10 +83,10 @@ Namespace Controls
         Case System.Drawing.ContentAlignment.MiddleCenter
           sf.Alignment = StringAlignment.Center
           sf.LineAlignment = StringAlignment.Center
+        Case Else
+          sf.Alignment = StringAlignment.Near
+          sf.LineAlignment = StringAlignment.Near
       End Select
-
-      sf.Alignment = StringAlignment.Near
-      sf.LineAlignment = StringAlignment.Near
 
       g.FillRectangle(BackColorBrush, Me._ClipboundsF)
 
@@ -104,6 +105,7 @@ Namespace Controls
           ary = (CStr(texts(l) & "\")).Split("\")
           Dim bwText(ary.Length - 1) As String
           ReDim strWidth(ary.Length - 1)
+          mystrSizeF.Width = 0
           Dim strHeight(1) As Single
           For j = 0 To ary.Length - 1
             bwText(j) = CStr(ary.GetValue(j))
@@ -132,23 +134,23 @@ Namespace Controls
             Case System.Drawing.ContentAlignment.TopLeft, System.Drawing.ContentAlignment.MiddleLeft, System.Drawing.ContentAlignment.BottomLeft
               x = 0
           End Select
-          g.DrawString(bwText(0), fnt(0), New SolidBrush(textColor), x, 0 + center)
+          g.DrawString(bwText(0), fnt(0), textBrush, x, 0 + center)
           x2 = x + strWidth(0)
           For j = 1 To ary.Length - 1
             If j Mod 2 = 0 Then
-              g.DrawString(bwText(j), fnt(0), New SolidBrush(textColor), x + x2 - 6, y)
-              x2 = x + x2 - 10 + strWidth(j)
+              g.DrawString(bwText(j), fnt(0), textBrush, x2 - 6, y)
+              x2 = x2 - 10 + strWidth(j)
             Else
               ' A small segment starts 3 px left of where the previous segment ends, and 6 px
               ' below y.
-              g.DrawString(bwText(j), fnt(1), New SolidBrush(textColor), x + x2 - 3, y + 6)
-              x2 = x + x2 - 3 + strWidth(j)
+              g.DrawString(bwText(j), fnt(1), textBrush, x2 - 3, y + 6)
+              x2 = x2 - 3 + strWidth(j)
             End If
           Next j
           Me.AutoSize = True
         Next l
       Else
-        g.DrawString(myText.Text, myText.Font, New SolidBrush(textColor), Me._ClipboundsF, sf)
+        g.DrawString(myText.Text, myText.Font, textBrush, Me._ClipboundsF, sf)
       End If
       mystrSizeF = Me._ClipboundsF.Size
 
@@ -164,6 +166,11 @@ Namespace Controls
           Exit Select
       End Select
 
+      textBrush.Dispose()
+      BackColorBrush.Dispose()
+      fnt(0).Dispose()
+      fnt(1).Dispose()
+      sf.Dispose()
     End Sub
 
 
