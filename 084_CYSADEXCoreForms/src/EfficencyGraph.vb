@@ -75,6 +75,7 @@ Public Class EfficencyGraph
         Me.Size = size
         Dim s As New MemoryStream
         Me.ChartControl1.ExportToImage(s, Drawing.Imaging.ImageFormat.Png)
+        s.Position = 0
 
         Return Drawing.Image.FromStream(s)
     End Function
