@@ -89,7 +89,7 @@ Public Class EuroventLogo
     ''' Nothing when the lookup does not find exactly one medium.
     ''' </summary>
     Public Shared Function GetLogo(ByVal desiredClass As EuroventClass) As Bitmap
-        Dim pic As New Bitmap(100, 100)
+        Dim pic As Bitmap = Nothing
 
         Select Case desiredClass
             Case EuroventClass.APlus
@@ -146,9 +146,14 @@ Public Class EuroventLogo
         Return Nothing
     End Function
 
+    Private _Logo As Image
+
     Private Sub DrawLogo()
-        MyBase.BackgroundImage = GetLogo(_EuroventClass)
+        Dim oldLogo As Image = _Logo
+        _Logo = GetLogo(_EuroventClass)
+        MyBase.BackgroundImage = _Logo
         MyBase.BackgroundImageLayout = ImageLayout.Zoom
+        If oldLogo IsNot Nothing Then oldLogo.Dispose()
     End Sub
 
 End Class
