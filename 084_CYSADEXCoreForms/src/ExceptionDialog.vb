@@ -70,9 +70,9 @@ Partial Public Class ExceptionDialog
         If _isMainForm Then
             _dialog.btnQuit.Visible = showExitButton
             ' The dialog is inset 100 px on each side. A 1920x1040 working area gives 1720x840 at
-            ' (100,100).
-            _dialog.SetBounds(100,
-                              100,
+            ' 100 px from its top-left corner.
+            _dialog.SetBounds(_screen.X + 100,
+                              _screen.Y + 100,
                               _screen.Width - 200,
                               _screen.Height - 200)
             _dialog.ShowDialog(System.Windows.Forms.Application.OpenForms(0))
@@ -90,6 +90,7 @@ Partial Public Class ExceptionDialog
             _dialog.ShowDialog()
         End If
 
+        _dialog.Dispose()
         _dialog = Nothing
     End Sub
 
