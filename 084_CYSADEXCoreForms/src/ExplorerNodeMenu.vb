@@ -138,7 +138,7 @@ Public Class ExplorerNodeMenu
 
         ' Checked while the menu is built, so the keys must be held when it is created, not when
         ' it opens.
-        If My.Computer.Keyboard.CtrlKeyDown AndAlso My.Computer.Keyboard.AltKeyDown AndAlso My.Computer.Keyboard.AltKeyDown Then
+        If My.Computer.Keyboard.CtrlKeyDown AndAlso My.Computer.Keyboard.AltKeyDown AndAlso My.Computer.Keyboard.ShiftKeyDown Then
             ctxCreateTestProject.Image = My.Resources.CopyHS
             Items.Add(ctxCreateTestProject)
             ctxCreateTestProject.BeginGroup = True
