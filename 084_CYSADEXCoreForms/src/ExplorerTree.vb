@@ -126,7 +126,7 @@ Imports CYSADEX.Core.UI.UserControls
         CreateSimilar = 32
         Properties = 64
         CreateTestProject = 128
-        CreateProject = 999
+        CreateProject = 1024
         Rename = 256
         InsertFreePosition = 512
         CutNode = Cut
@@ -286,11 +286,21 @@ Imports CYSADEX.Core.UI.UserControls
         _InMouseAction = False
     End Sub
     Private _nodeInEditor As TreeListNode
+    Private _boldFont As Font
     Private Sub ExplorerTree_NodeCellStyle(ByVal sender As Object, ByVal e As GetCustomNodeCellStyleEventArgs) Handles Me.NodeCellStyle
         ' The node last set through FocusedNode or SelectAndEditNode is drawn bold.
         If e.Node.Equals(_nodeInEditor) Then
-            e.Appearance.Font = New Font(e.Appearance.Font, FontStyle.Bold)
+            Dim baseFont As Font = e.Appearance.Font
+            If _boldFont Is Nothing OrElse _boldFont.Name <> baseFont.Name OrElse _boldFont.Size <> baseFont.Size OrElse _boldFont.Unit <> baseFont.Unit Then
+                _boldFont?.Dispose()
+                _boldFont = New Font(baseFont, FontStyle.Bold)
+            End If
+            e.Appearance.Font = _boldFont
         End If
+    End Sub
+    Private Sub ExplorerTree_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
+        _boldFont?.Dispose()
+        _boldFont = Nothing
     End Sub
     Private Sub ExplorerTree_PopupMenuShowing(ByVal sender As Object, ByVal e As PopupMenuShowingEventArgs) Handles Me.PopupMenuShowing
         ' Controls whose type name contains "ExplorerGrid" keep the menu already in e.Menu.
