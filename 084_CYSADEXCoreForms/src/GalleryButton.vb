@@ -111,6 +111,9 @@ Public Class GalleryButton
     End Sub
 
     Public Sub Init()
+        For Each oldBtn As SimpleButton In flpGallery.Controls.OfType(Of SimpleButton)().ToList()
+            oldBtn.Dispose()
+        Next
         flpGallery.Controls.Clear()
         InitButton(btnGallery, SelectedItem)
 
@@ -143,7 +146,9 @@ Public Class GalleryButton
     End Sub
 
     Private Sub btnGallery_Paint(sender As Object, e As PaintEventArgs) Handles btnGallery.Paint
-        e.Graphics.DrawImage(My.Resources.Triangel, e.ClipRectangle.Width - 18, e.ClipRectangle.Height - 24)
+        Using img As Image = My.Resources.Triangel
+            e.Graphics.DrawImage(img, btnGallery.Width - 18, btnGallery.Height - 24)
+        End Using
     End Sub
 
     Private Sub btnItem_Click(sender As Object, e As EventArgs)
