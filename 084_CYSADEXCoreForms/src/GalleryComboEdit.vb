@@ -38,6 +38,8 @@ Public Class GalleryComboEdit
 
     Private _RecentSize As Size = Size.Empty
 
+    Private ReadOnly _OwnedImages As New Collections.Generic.List(Of Image)
+
 #End Region
 
 #Region " Public Props "
@@ -149,6 +151,10 @@ Public Class GalleryComboEdit
         ' Items are rebuilt from scratch, so ticks are lost until QueryPopUp restores them from
         ' EditValue.
         GalleryItems.Clear()
+        For Each OwnedImage As Image In _OwnedImages
+            OwnedImage.Dispose()
+        Next
+        _OwnedImages.Clear()
         If Not ImageList Is Nothing Then
             For Each Key As String In GetSortedKeys()
                 Dim Item As GalleryItem
@@ -163,6 +169,7 @@ Public Class GalleryComboEdit
                     ' image.
                     Dim Shrunk As New Bitmap(FixedImageSize.Width, FixedImageSize.Height)
                     ImageList.Images(Key).DrawOnCanvas(Shrunk, 0)
+                    _OwnedImages.Add(Shrunk)
                     Item = New GalleryItem(Shrunk, Key, String.Empty)
                 End If
                 GalleryItems.Add(Item)
