@@ -103,6 +103,9 @@ Partial Public Class GalleryPanel
     ''' </summary>
     Public Sub Init()
 
+        For Each oldCtl As Control In flpGallery.Controls.Cast(Of Control)().ToList()
+            oldCtl.Dispose()
+        Next
         flpGallery.Controls.Clear()
         For Each itm As GalleryButton.GalleryItem In Items
             Dim btn As New DevExpress.XtraEditors.SimpleButton
