@@ -1395,7 +1395,7 @@ Partial Public Class InputControl
                         NumberStyles.AllowDecimalPoint Or
                         NumberStyles.AllowThousands Or
                         NumberStyles.AllowLeadingWhite
-            Double.TryParse(text, flags, NumberFormatInfo.CurrentInfo, result)
+            If Not Double.TryParse(text, flags, NumberFormatInfo.CurrentInfo, result) Then result = Double.NaN
         End If
         Return result
     End Function
