@@ -106,6 +106,7 @@ Public Class MatrixGridControl
     Private Function OldSelectionIsOk(newDataSource As IList(Of IList)) As Boolean
         Dim ret As Boolean = True
         If _View Is Nothing Then Return ret
+        If newDataSource.Count = 0 OrElse _View.FocusedColumn Is Nothing Then Return ret
 
         If _View.FocusedRowHandle > newDataSource.Count - 1 Then
             _View.FocusedRowHandle = newDataSource.Count - 1
@@ -145,9 +146,10 @@ Public Class MatrixGridControl
             If IsSelectable(value) Then
                 ' Focus checks are off so the focus handlers neither redirect nor raise.
                 ' SelectCellByHeaders raises SelectedValueChanged itself when the cell moved.
+                Dim checksBefore = _FocusChecksEnabled
                 _FocusChecksEnabled = False
                 SelectCellByHeaders(GetColumnHeader(value), GetRowHeader(value))
-                _FocusChecksEnabled = True
+                _FocusChecksEnabled = checksBefore
             End If
         End Set
     End Property
@@ -271,6 +273,8 @@ Public Class MatrixGridControl
         ' other cells.
         Dim isFocused = _View.FocusedRowHandle = e.RowHandle AndAlso _View.FocusedColumn.VisibleIndex = e.Column.VisibleIndex
 
+        If e.Column.VisibleIndex > _DataSource(e.RowHandle).Count - 1 Then Return
+
         If Not String.IsNullOrEmpty(CellSpecialBackgroundBinding) AndAlso Not isFocused Then
             Dim col = GetSpecialBackground(_DataSource(e.RowHandle)(e.Column.VisibleIndex))
             ' A Nothing property value yields an empty Color, which leaves the appearance
@@ -322,7 +326,13 @@ Public Class MatrixGridControl
                 SelectedValue = _DataSource(prevRowHandle)(prevCol.VisibleIndex)
                 Return False
             ElseIf _LastUnselectableRowHandle > -1 Then
+                Dim rowBefore = _View.FocusedRowHandle
+                Dim colBefore = _View.FocusedColumn.VisibleIndex
                 SelectedValue = _DataSource(_LastUnselectableRowHandle)(_View.FocusedColumn.VisibleIndex)
+                If rowBefore <> _View.FocusedRowHandle OrElse colBefore <> _View.FocusedColumn.VisibleIndex Then
+                    _LastUnselectableRowHandle = -1
+                    Return True
+                End If
             End If
         End If
 
@@ -373,11 +383,12 @@ Public Class MatrixGridControl
     ''' </summary>
     Public Sub SetParentAndKeepFocusedRow(newParent As Control)
         If _View Is Nothing Then Return
+        Dim checksBefore = _FocusChecksEnabled
         _FocusChecksEnabled = False
         Dim row = _View.FocusedRowHandle
         Parent = newParent
         _View.FocusedRowHandle = row
-        _FocusChecksEnabled = True
+        _FocusChecksEnabled = checksBefore
     End Sub
 
 #End Region
