@@ -183,7 +183,7 @@ Friend Class NCSColorPicker
         If cbxColor2.SelectedItem IsNot Nothing Then
             _color2 = cbxColor2.SelectedItem.ToString()
         End If
-        wsNCSColor = $"{cbxBlackness.SelectedItem.ToString()}{cbxChromatic.SelectedItem.ToString()}-{cbxColor1.SelectedItem.ToString()}{_color1Num}{_color2}"
+        wsNCSColor = $"{cbxBlackness.SelectedItem.ToString().PadLeft(2, "0"c)}{cbxChromatic.SelectedItem.ToString().PadLeft(2, "0"c)}-{cbxColor1.SelectedItem.ToString()}{_color1Num}{_color2}"
 
         ' ColorChanged is raised only when the composed code differs from the stored one and a
         ' stored code exists. Reloading an unchanged colour raises nothing.
@@ -235,12 +235,12 @@ Friend Class NCSColorPicker
     ''' <param name="sender">The source of the event.</param>
     ''' <param name="e">The <see cref="DevExpress.XtraEditors.Controls.ChangingEventArgs" /> instance containing the event data.</param>
     Private Sub cbxBlackness_EditValueChanging(sender As Object, e As DevExpress.XtraEditors.Controls.ChangingEventArgs) Handles cbxBlackness.EditValueChanging
-        ' Text that does not parse as a number is rejected, so the code keeps digits there. The
-        ' accepted value is stored trimmed.
+        ' Text that is not made of digits is rejected, and SetColor pads a single digit with a
+        ' leading zero, so the code keeps two digits there. The accepted value is stored trimmed.
         Dim value As String = Convert.ToString(e.NewValue)
         e.NewValue = value.Trim()
-        Dim number As Double
-        e.Cancel = Not Double.TryParse(value, number)
+        Dim number As Integer
+        e.Cancel = Not Integer.TryParse(value.Trim(), System.Globalization.NumberStyles.None, System.Globalization.CultureInfo.InvariantCulture, number)
     End Sub
 
     ''' <summary>
@@ -251,8 +251,8 @@ Friend Class NCSColorPicker
     Private Sub cbxChromatic_EditValueChanging(sender As Object, e As DevExpress.XtraEditors.Controls.ChangingEventArgs) Handles cbxChromatic.EditValueChanging
         Dim value As String = Convert.ToString(e.NewValue)
         e.NewValue = value.Trim()
-        Dim number As Double
-        e.Cancel = Not Double.TryParse(value, number)
+        Dim number As Integer
+        e.Cancel = Not Integer.TryParse(value.Trim(), System.Globalization.NumberStyles.None, System.Globalization.CultureInfo.InvariantCulture, number)
     End Sub
 
     ''' <summary>
