@@ -707,8 +707,10 @@ Public Class ButtonDescriptions
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
-                RemoveHandler _pricingService.StandardVariantsChanged, AddressOf PricingService_StandardVariantChanged
-                RemoveHandler _pricingService.StateChanged, AddressOf PricingService_StateChanged
+                If _pricingService IsNot Nothing Then
+                    RemoveHandler _pricingService.StandardVariantsChanged, AddressOf PricingService_StandardVariantChanged
+                    RemoveHandler _pricingService.StateChanged, AddressOf PricingService_StateChanged
+                End If
                 RemoveHandler _fullOrderCodeButton.GetButton.Click, AddressOf FullOrderCodeButton_Click
 
                 _fullOrderCodeButton.GetButton.Dispose()
@@ -721,13 +723,17 @@ Public Class ButtonDescriptions
                 ' The links are Shared, so disposing any instance disposes them for all instances.
                 ' The next GetDocumentsHyperlink or GetProductPageHyperLink call creates them
                 ' again.
-                RemoveHandler _documentsLink.HyperlinkClick, AddressOf HyperlinkClick
-                _documentsLink.Dispose()
-                _documentsLink = Nothing
+                If _documentsLink IsNot Nothing Then
+                    RemoveHandler _documentsLink.HyperlinkClick, AddressOf HyperlinkClick
+                    _documentsLink.Dispose()
+                    _documentsLink = Nothing
+                End If
 
-                RemoveHandler _productPageLink.HyperlinkClick, AddressOf HyperlinkClick
-                _productPageLink.Dispose()
-                _productPageLink = Nothing
+                If _productPageLink IsNot Nothing Then
+                    RemoveHandler _productPageLink.HyperlinkClick, AddressOf HyperlinkClick
+                    _productPageLink.Dispose()
+                    _productPageLink = Nothing
+                End If
 
                 For Each Btn In Me
                     RemoveHandler Btn.GetButton.Click, AddressOf Me.Button_Click
