@@ -50,6 +50,7 @@ Public Class OrderCodeButtons
     Private Sub InitializeButtons()
         ' Removes the segments of any previous build, because every call rebuilds all of them.
         Controls.Clear()
+        DisposeOldSegments()
         ' With no order code there are no segments, only the prompt text.
         If (_OrderCode Is Nothing) Then
             Text = "Bitte wählen Sie ein Produkt aus…"
@@ -90,7 +91,7 @@ Public Class OrderCodeButtons
                     .Cursor = Cursors.Hand
                 End If
 
-                If Not .Text Is "" Then
+                If .Text <> "" Then
                     .Width = TextRenderer.MeasureText(.Text, .Font).Width + cOrdercodeWidth
                 Else
                     .Width = 30
@@ -129,6 +130,22 @@ Public Class OrderCodeButtons
             If intcnt > 0 AndAlso Not lblOrdercode(intcnt - 1) Is Nothing Then lblOrdercode(intcnt - 1).Visible = False
         Next
 
+    End Sub
+
+    Private Sub DisposeOldSegments()
+        If pbtOrdercode IsNot Nothing Then
+            For Each lc As DevExpress.XtraEditors.LabelControl In pbtOrdercode
+                If lc Is Nothing Then Continue For
+                Dim createdFont As Font = If(lc.Cursor Is Cursors.Hand, lc.Appearance.Font, Nothing)
+                lc.Dispose()
+                If createdFont IsNot Nothing Then createdFont.Dispose()
+            Next
+        End If
+        If lblOrdercode IsNot Nothing Then
+            For Each lbl As Label In lblOrdercode
+                If lbl IsNot Nothing Then lbl.Dispose()
+            Next
+        End If
     End Sub
 
     ''' <summary>
