@@ -14,7 +14,12 @@ Public Class ProjectPanel
         ' Stored so PerformUpdate knows which of the two views currently exists.
         Me.DefaultSettingsMode = defaulSettingsMode
         ' Drops both designer-created views so only the view for the chosen mode stays hosted.
+        Dim oldControls(Controls.Count - 1) As Control
+        Controls.CopyTo(oldControls, 0)
         Controls.Clear()
+        For Each oldControl As Control In oldControls
+            oldControl.Dispose()
+        Next
 
         If defaulSettingsMode Then
             ' Clearing the other WithEvents field detaches its Validating handler, and the
