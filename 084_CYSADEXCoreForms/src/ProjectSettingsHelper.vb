@@ -837,12 +837,13 @@ Public Module ProjectSettingsHelper
 
     ''' <summary>
     ''' Rebuilds display order by following the sibling chain from the one item that has no
-    ''' PreviousSibling. First() throws on an empty list or when no item lacks a PreviousSibling.
-    ''' Items that the chain does not reach from that head are left out. If there are several heads,
-    ''' only the first one found is followed.
+    ''' PreviousSibling. An empty list gives an empty result. First() throws when no item lacks a
+    ''' PreviousSibling. Items that the chain does not reach from that head are left out. If there
+    ''' are several heads, only the first one found is followed.
     ''' </summary>
     Private Function GetSortedItems(ByVal productlist As ProjectItems) As List(Of AbstractItem)
         Dim sortedList = New List(Of AbstractItem)
+        If productlist.Count = 0 Then Return sortedList
         Dim curItem = productlist.Where(Function(item) item.PreviousSibling Is Nothing).First()
         sortedList.Add(curItem)
         While curItem.NextSibling IsNot Nothing
