@@ -242,6 +242,7 @@ Public Class ProjectSettingsOverview
             ignoreEvents = False
             Modified = False
             GridControl1.RefreshDataSource()
+            Resizing()
         End If
     End Sub
 
@@ -554,6 +555,7 @@ Public Class ProjectSettingsOverview
             End If
         Next
 
+        Modified = True
 
         GridControl1.RefreshDataSource()
     End Sub
@@ -569,7 +571,7 @@ Public Class ProjectSettingsOverview
                         ' value must be Nothing or hold this column's option type. Any other type
                         ' makes CType throw InvalidCastException.
                         Dim v = CType(value, AccessoiresOptions?)
-                        If (v) Then
+                        If (v IsNot Nothing) Then
                             Item.Accessoires = v
                             Item.Modified = True
                         End If
@@ -593,7 +595,7 @@ Public Class ProjectSettingsOverview
                 Case GlobalSettingsColumns.CommunicationInterface
                     If (Item.CommunicationInterface IsNot Nothing) Then
                         Dim v = CType(value, CommunicationInterfaceOptions?)
-                        If (v) Then
+                        If (v IsNot Nothing) Then
                             Item.CommunicationInterface = v
                             Item.Modified = True
                         End If
@@ -617,7 +619,7 @@ Public Class ProjectSettingsOverview
                 Case GlobalSettingsColumns.Material
                     If (Item.Material IsNot Nothing) Then
                         Dim v = CType(value, MaterialOptions?)
-                        If (v) Then
+                        If (v IsNot Nothing) Then
                             Item.Material = v
                             Item.Modified = True
                         End If
@@ -625,7 +627,7 @@ Public Class ProjectSettingsOverview
                 Case GlobalSettingsColumns.Powersupply
                     If (Item.Powersupply IsNot Nothing) Then
                         Dim v = CType(value, PowerSupplyOptions?)
-                        If (v) Then
+                        If (v IsNot Nothing) Then
                             Item.Powersupply = v
                             Item.Modified = True
                         End If
@@ -633,7 +635,7 @@ Public Class ProjectSettingsOverview
                 Case GlobalSettingsColumns.Actuator
                     If (Item.Actuator IsNot Nothing) Then
                         Dim v = CType(value, Actuator?)
-                        If (v) Then
+                        If (v IsNot Nothing) Then
                             Item.Actuator = v
                             Item.Modified = True
                         End If
