@@ -111,6 +111,7 @@ Public Class ProjectSettingsOverviewUserControl
         Finally
             Me.Cursor = Cursors.Default
             splashScreenManagerNew.CloseWaitForm()
+            splashScreenManagerNew.Dispose()
         End Try
 
     End Sub
@@ -140,7 +141,11 @@ Public Class ProjectSettingsOverviewUserControl
 
         RoomViews = New Dictionary(Of Guid, ProjectSettingsOverview)
 
+        Dim oldRoomViews As List(Of Control) = flowLayoutPanelRooms.Controls.Cast(Of Control)().ToList()
         flowLayoutPanelRooms.Controls.Clear()
+        For Each oldRoomView As Control In oldRoomViews
+            oldRoomView.Dispose()
+        Next
 
         ' The project view outlives repeated ShowGlobalSettings calls, so its binding is cleared
         ' before it is bound again.
@@ -268,6 +273,7 @@ Public Class ProjectSettingsOverviewUserControl
         Finally
             Me.Cursor = Cursors.Default
             splashScreenManagerNew.CloseWaitForm()
+            splashScreenManagerNew.Dispose()
         End Try
     End Sub
 
