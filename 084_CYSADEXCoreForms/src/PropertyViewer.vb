@@ -94,7 +94,7 @@ Public Partial Class PropertyViewer
         ' form, so BringToFront decides which one shows.
         If TypeOf obj Is Collections.ICollection Then
             grdCollection.BringToFront()
-            grdCollection.DataSource = obj
+            grdCollection.DataSource = If(TypeOf obj Is Collections.IList, obj, DirectCast(obj, Collections.ICollection).Cast(Of Object).ToList())
             ' Sort modes are set after DataSource because binding regenerates the columns.
             For Each col As DataGridViewColumn In grdCollection.Columns
                 col.SortMode = DataGridViewColumnSortMode.Automatic
