@@ -181,7 +181,7 @@ Partial Class QuotationExportForm
 		Me.MemoEditTechnicalDataText.Enabled = False
 		Me.MemoEditTechnicalDataText.Location = New System.Drawing.Point(6, 6)
 		Me.MemoEditTechnicalDataText.Name = "MemoEditTechnicalDataText"
-		Me.MemoEditTechnicalDataText.Properties.Appearance.Font = New System.Drawing.Font("Symbol", 8.25!)
+		Me.MemoEditTechnicalDataText.Properties.Appearance.Font = New System.Drawing.Font("Courier New", 8.25!)
 		Me.MemoEditTechnicalDataText.Properties.Appearance.Options.UseFont = True
 		Me.MemoEditTechnicalDataText.Size = New System.Drawing.Size(0, 0)
 		Me.MemoEditTechnicalDataText.TabIndex = 0
