@@ -27,8 +27,8 @@ Public Class QuotationExportForm
 		Try
 			Dim priceService = ServiceLocator.Current.GetInstance(Of IPriceService)()
 
-			' Failure comes back as False and only then is the user told. Exceptions are
-			' logged instead of shown.
+			' Failure comes back as False and the user is told. Exceptions are logged and
+			' the user is told as well.
 			If Not priceService.TryGenerateQuote(Me.Quote) Then
 				MessageBox.Show(TranslationService.Translate("Export to LN failed!"))
 			End If
@@ -36,12 +36,14 @@ Public Class QuotationExportForm
 			' The grid re-reads its rows so it shows the lines as they are after the export
 			' attempt.
 			Me.GridControlQuoteLines.RefreshDataSource()
+		Catch ex As Exception
+			Log.Error(ex)
+			MessageBox.Show(TranslationService.Translate("Export to LN failed!"))
+		Finally
 			' Export is disabled after one attempt, whether it worked or not, so this dialog
 			' sends the quote at most once.
 			Me.SimpleButtonExport.Enabled = False
 			Me.Cursor = Cursors.Default
-		Catch ex As Exception
-			Log.Error(ex)
 		End Try
 	End Sub
 
