@@ -74,6 +74,11 @@ Friend Class RALColorPicker
         For Each cbo As DevExpress.XtraEditors.ComboBoxEdit In {Me.cboPart1, Me.cboPart2, Me.cboPart3}
             ' An empty selection falls back to the first entry of its list.
             If cbo.SelectedIndex = -1 Then cbo.SelectedIndex = 0
+            If cbo.SelectedIndex = -1 Then
+                Me.lblName.Text = String.Empty
+                Me.pnlPreview.BackColor = Color.Transparent
+                Exit Sub
+            End If
         Next
         Me.wsRALColor = $"{DirectCast(Me.cboPart1.SelectedItem, Object).ToString}{DirectCast(Me.cboPart2.SelectedItem, Object).ToString}{DirectCast(Me.cboPart3.SelectedItem, Object).ToString}"
         ' First throws if the combined number matches no known colour.
