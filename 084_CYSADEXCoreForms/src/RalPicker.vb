@@ -303,6 +303,7 @@ Public Class RalPicker
                         If cmbRal(1).SelectedIndex = 0 AndAlso cmbRal(0).SelectedIndex > 0 Then
                             cmbRal(0).SelectedIndex -= 1
                             cmbRal(1).SelectedIndex = cmbRal(1).Properties.Items.Count - 1
+                            e.Handled = True
                         End If
                     Case 2
                         If cmbRal(2).SelectedIndex = 0 Then
@@ -330,6 +331,7 @@ Public Class RalPicker
                             ' Moving level 0 forward refills level 1 and resets it to its first
                             ' entry.
                             cmbRal(0).SelectedIndex += 1
+                            e.Handled = True
                         End If
                     Case 2
                         If cmbRal(2).SelectedIndex = cmbRal(2).Properties.Items.Count - 1 Then
