@@ -74,9 +74,9 @@ Public Class TabbedPanelDatabinding
 	''' </summary>
 	Public ReadOnly Property PanelEnablement As Boolean()
 		Get
-			' VB array bounds are upper bounds, so DataCount 3 gives four elements and the last
-			' one stays False.
-			Dim enablement(Me._TabbedData.DataCount) As Boolean
+			' VB array bounds are upper bounds, so the bound is DataCount - 1 to give one element
+			' per panel.
+			Dim enablement(Me._TabbedData.DataCount - 1) As Boolean
 			For index = 0 To (Me._TabbedData.DataCount - 1)
 				enablement(index) = IsPanelEnabled(index)
 			Next
