@@ -22,10 +22,10 @@ Public Class ValidationTextBuilder
     End Sub
 
     Public Function GetTooltipTitle(validations As CYSADEX.Core.Validation.ValidationCollection, Optional isExplicitControllerContext As Boolean = False) As String
-        Dim messageKey As String = If(validations.Count = 1, "LCWWarningsTooltipTitleSingular", "LCWWarningsTooltipTitlePlural")
         ' ControlException entries count only when isExplicitControllerContext is True. All other
         ' types always count.
         Dim filteredValidation = From v In validations Where v.VType <> CYSADEX.Core.Validation.Validation.ValidationType.ControlException Or isExplicitControllerContext
+        Dim messageKey As String = If(filteredValidation.Count = 1, "LCWWarningsTooltipTitleSingular", "LCWWarningsTooltipTitlePlural")
 
         ' The filtered count is the only format argument of the translated title.
         Return String.Format(service.Translate(messageKey), filteredValidation.Count)
