@@ -5,6 +5,7 @@ Imports CYSADEX.Core.Services.UI
 Public Class VolumeFlowSlots
 
     Protected Overrides Sub OnLoad(e As EventArgs)
+        MyBase.OnLoad(e)
 
         ' Design-time hosting stops here, so the service lookup and caption translation only run
         ' in a live application.
