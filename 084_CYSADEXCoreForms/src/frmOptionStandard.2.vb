@@ -194,7 +194,7 @@ Public Class frmOptionStandard
 				Dim conInfo = currentGroup.Group.First.GetUIControlInfo()
 				' Groups with more than one option are only rendered as check boxes. Any other
 				' control type drops the whole group.
-				If conInfo.ControlType <> "CHK" Then Continue For
+				If conInfo Is Nothing OrElse conInfo.ControlType <> "CHK" Then Continue For
 				newControl = CreateNewControl(currentGroup.Group, anzahl, top, parent)
 			End If
 
@@ -210,7 +210,7 @@ Public Class frmOptionStandard
 			' Controls(0) is the option's group box, and its bottom defines the panel height.
 			' A panel whose group received no input control is disposed without advancing top
 			' or anzahl.
-			If newControl.Controls.Count > 0 Then
+			If newControl.Controls(0).Controls.Count > 0 Then
 				If TypeOf parent Is GroupControl Then
 					newControl.Height = newControl.Controls(0).Bottom
 					top = newControl.Bottom + 4
@@ -507,6 +507,12 @@ Public Class frmOptionStandard
 				.Width = (.Parent.DisplayRectangle.Width - 2 * CompatibilityConstants.cLeft)
 			End With
 		End If
+
+		While pnlButtons.Controls.Count > 0
+			Dim oldButton = pnlButtons.Controls(0)
+			pnlButtons.Controls.RemoveAt(0)
+			_nextTimeDispose.Add(oldButton)
+		End While
 
 		pbtCancel = New SimpleButton
 		With pbtCancel
