@@ -1166,9 +1166,9 @@ Public Class frmOptionStandardATU
             If titelarray.Length > e.Column.VisibleIndex Then
                 If signatureDefintion IsNot Nothing AndAlso signatureDefintion.ValueIndex < titelarray.Length Then
                     e.Value = titelarray(signatureDefintion.ValueIndex)
+                Else
+                    e.Value = titelarray(e.Column.VisibleIndex)
                 End If
-
-                e.Value = titelarray(e.Column.VisibleIndex)
             End If
         End If
 
