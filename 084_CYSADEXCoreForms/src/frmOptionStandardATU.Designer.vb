@@ -27,6 +27,10 @@ Partial Class frmOptionStandardATU
                 _nextTimeDispose.Clear()
                 _nextTimeDispose = Nothing
             End If
+
+            If components IsNot Nothing Then
+                components.Dispose()
+            End If
         End If
 
         If pbtOK IsNot Nothing Then
