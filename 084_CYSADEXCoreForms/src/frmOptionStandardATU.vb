@@ -495,6 +495,14 @@ Public Class frmOptionStandardATU
             End With
         End If
 
+        ' Buttons of the previous Init are detached and disposed at the next rebuild, like the
+        ' option controls, since a click handler may still be running.
+        While pnlButtons.Controls.Count > 0
+            Dim c = pnlButtons.Controls.Item(0)
+            pnlButtons.Controls.RemoveAt(0)
+            _nextTimeDispose.Add(c)
+        End While
+
         pbtCancel = New DevExpress.XtraEditors.SimpleButton
         With pbtCancel
             ' CausesValidation off so clicking does not validate the focused editor first; OK
@@ -1412,6 +1420,15 @@ Public Class frmOptionStandardATU
         ServiceLocator.Current.GetInstance(Of IOCService).SetState(_Ordercode, _OrdercodeStateInit, Nothing)
     End Sub
 
+    Private Sub frmOptionStandard_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        ' Closing through the window's close box or system menu restores the initial order code
+        ' state as the Cancel button does. Under Mono a modal form's DialogResult is still None
+        ' here, and becomes Cancel only after the form has closed.
+        If Not e.Cancel AndAlso e.CloseReason = CloseReason.UserClosing AndAlso DialogResult <> Windows.Forms.DialogResult.OK Then
+            ServiceLocator.Current.GetInstance(Of IOCService).SetState(_Ordercode, _OrdercodeStateInit, Nothing)
+        End If
+    End Sub
+
 
     Protected Sub cmbOptions_SelectedIndexChanged(sender As Object, e As EventArgs)
         Dim lControl As LookUpEdit = CType(sender, LookUpEdit)
@@ -1572,8 +1589,12 @@ Public Class frmOptionStandardATU
     End Sub
 
     Private Sub ToolTipController2_GetActiveObjectInfo(sender As Object, e As DevExpress.Utils.ToolTipControllerGetActiveObjectInfoEventArgs) Handles ToolTipController2.GetActiveObjectInfo
-        ' Requires the hovered control's Tag to be an OrderCodeOption.
-        Dim toolTipTitle As String = CType(CType(e.SelectedControl.Tag, OrderCodeOption).CurrentSignature, Signature).Title
+        ' Requires the hovered control's Tag, or the Tag of the info box held in it, to be an
+        ' OrderCodeOption.
+        Dim tagOption As Object = e.SelectedControl.Tag
+        Dim infoBox As DevExpress.XtraRichEdit.RichEditControl = TryCast(tagOption, DevExpress.XtraRichEdit.RichEditControl)
+        If infoBox IsNot Nothing Then tagOption = infoBox.Tag
+        Dim toolTipTitle As String = CType(CType(tagOption, OrderCodeOption).CurrentSignature, Signature).Title
         Dim toolTipUI_ID As String = Nothing
         Dim toolTipText As String = Nothing
         CreateToolTipUI_ID(toolTipTitle, toolTipUI_ID, toolTipText)
