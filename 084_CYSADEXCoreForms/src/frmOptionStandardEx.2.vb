@@ -149,7 +149,7 @@ Partial Public Class frmOptionStandardEx
                 Dim con As IControlInfo = infos.Group.First.GetUIControlInfo
                 ' Only "CHK" groups become one combined control; other multi-option groups are
                 ' skipped.
-                If con.ControlType <> "CHK" Then
+                If con Is Nothing OrElse con.ControlType <> "CHK" Then
                     Continue For
                 Else
                     ctrl = CreateNewControl(infos.Group, anzahl, top, parent)
