@@ -28,6 +28,7 @@ Public Class AirDiffusersModule
             ' The module must already be initialized, because the setter reuses the existing
             ' AirDiffusers instance. Any value that is not AirDiffusersData fails the cast.
             _legacyAirDiffusersData = CType(value, AirDiffusersData)
+            _legacyAirDiffusers.ProductDataObject = _legacyAirDiffusersData
             _legacyAirDiffusers.Init(Nothing)
             _legacyAirDiffusers.SetData()
         End Set
@@ -99,6 +100,8 @@ Public Class AirDiffusersModule
         If p Is Nothing Then
             Throw New ArgumentException("Wrong datatype for this operation.")
         End If
+
+        _legacyAirDiffusersData = TryCast(dataObject, AirDiffusersData)
 
 
         ' Any order code containing "FLEXTRO" is rewritten with "X" in its place and rebuilt with
