@@ -22,6 +22,8 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
   ''' </summary>
   Const KeyDLQLAccessories = "DLQL-AB"
 
+  Private _acousticRequestLabel As Label
+
   ''' <summary>
   ''' Operation of a jet nozzle (cooling, heating, isothermal); its items follow CoolHeatOperation.
   ''' </summary>
@@ -423,7 +425,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
         .Parent = grbResults(1)
         .Dock = DockStyle.Fill
         .BringToFront()
-        .Font = New Font(.Font.Name, 24)
+        If .Font.Size <> 24 Then .Font = New Font(.Font.Name, 24)
         .TextAlign = ContentAlignment.TopCenter
         .Text = L.Translate(p)
       End With
@@ -480,7 +482,9 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
       End If
       ' A new label is made on every call. Only the case without any acoustic values gives it a
       ' parent, so in every other case it is never shown.
+      If _acousticRequestLabel IsNot Nothing Then _acousticRequestLabel.Dispose()
       Dim label = New Label
+      _acousticRequestLabel = label
       If tabPages.Length > 0 Then ' Es gibt Schalldaten
         label.Parent = Nothing
         TabAcoustic.BringToFront()
@@ -1668,7 +1672,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
     End With
     TabExtractAir = New DevExpress.XtraTab.XtraTabPage
     With TabExtractAir
-      .Text = String.Format("{0})", L.Translate("Extract air", True))
+      .Text = String.Format("{0}", L.Translate("Extract air", True))
       .Name = "TabExtractAir"
     End With
 
@@ -1739,7 +1743,9 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
 
     ' Value columns are sized to the text "<15" plus 16 px, and columns 2 and 3 are 4 px narrower.
     ' Example: a measured width of 17.3 px gives 34, 30 and 30 px.
-    sF = Me.CreateGraphics.MeasureString("<15", Me.Font)
+    Using g = Me.CreateGraphics()
+      sF = g.MeasureString("<15", Me.Font)
+    End Using
 
     Dim w As Integer = CInt(Math.Ceiling(sF.Width)) + 16
 
@@ -1801,7 +1807,9 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
     lsvAcousticExtractAir.Invalidate()
     lsvAcousticExtractAir.Height = 79
 
-    sF = Me.CreateGraphics.MeasureString("<15", Me.Font)
+    Using g = Me.CreateGraphics()
+      sF = g.MeasureString("<15", Me.Font)
+    End Using
 
     w = CInt(Math.Ceiling(sF.Width)) + 16
 
@@ -2626,9 +2634,9 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
                                                            ByVal e As System.EventArgs)
     Dim chk As DevExpress.XtraEditors.CheckEdit = CType(Sender, DevExpress.XtraEditors.CheckEdit)
     txtInputField(3).Enabled = Not chk.Checked
+    ProductDataObject.SingleGrilleArrangement = chk.Checked
     CalculateGrill()
     UpdateControls()
-    ProductDataObject.SingleGrilleArrangement = chk.Checked
   End Sub
 
   Private Sub chkFloorInstallation_CheckStateChanged(ByVal Sender As Object,
