@@ -23,6 +23,7 @@ Public Class JetNozzlesModule
             ' Initialize must have run first, because this setter re-runs Init and SetData on the
             ' existing legacy object.
             _legacyJetNozzlesData = value
+            _legacyJetNozzles.ProductDataObject = DirectCast(value, Core.ProductData.IProductDataBase)
             _legacyJetNozzles.Init(Nothing)
             _legacyJetNozzles.SetData()
         End Set
@@ -100,7 +101,7 @@ Public Class JetNozzlesModule
 
 
     Private Sub CleanupLegacyModule()
-        _legacyJetNozzles.Dispose()
+        If _legacyJetNozzles IsNot Nothing Then _legacyJetNozzles.Dispose()
         _legacyJetNozzles = Nothing
     End Sub
 
