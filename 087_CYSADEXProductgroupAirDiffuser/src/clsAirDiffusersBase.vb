@@ -263,7 +263,7 @@ Public MustInherit Class clsAirDiffusersBase
         ' A flagged value only raises a warning. e.Cancel is reset to False so focus can leave the
         ' field and the value is kept.
         If t.Cancel Then
-            t.ErrorProvider.SetError(Me, String.Format(tService.Translate("Warning for value : {0}"), t.Value.ToString), DXErrorProvider.ErrorType.Warning) '#17468
+            t.ErrorProvider.SetError(t, String.Format(tService.Translate("Warning for value : {0}"), t.Value.ToString), DXErrorProvider.ErrorType.Warning) '#17468
             e.Cancel = False
         Else
             ' A value that is not flagged gets a white background again.
