@@ -340,7 +340,7 @@ Public Class frmAirDiffusersOrderCode
         Select Case True
             Case TypeOf (Sender) Is CheckEdit
             Case TypeOf (Sender) Is ComboBoxEdit
-                Dim idx As Integer = Array.IndexOf(grbOptions, CType(Sender, ComboBoxEdit))
+                Dim idx As Integer = Array.IndexOf(grbOptions, CType(Sender, ComboBoxEdit).Parent)
                 If idx < grbOptions.GetUpperBound(0) Then
                     Dim controlsOfNextGroup = grbOptions(idx + 1).Controls.OfType(Of RadioButton)()
                     If controlsOfNextGroup.Any(Function(rb) rb.Checked AndAlso Not rb.Enabled) Then
@@ -537,6 +537,7 @@ Public Class frmAirDiffusersOrderCode
                             ' Only combos that accept typed text get the handler, because
                             ' fixed-list combos report through SelectedIndexChanged.
                             If CType(cmb.Properties, RepositoryItemButtonEdit).TextEditStyle = TextEditStyles.Standard Then
+                                RemoveHandler cmb.EditValueChanged, AddressOf cmbOptions_EditValueChanged
                                 AddHandler cmb.EditValueChanged, AddressOf cmbOptions_EditValueChanged
                             End If
                         Next
@@ -641,7 +642,7 @@ Public Class frmAirDiffusersOrderCode
                         ' The combo index is the stored number minus one, so "3" selects index
                         ' 2.
                         cmbOptions(0).SelectedIndex = CType(CurrentOptions(1), Integer) - 1
-                        rbtOptionsGroup2(0).EditValue = CurrentOptions(2)
+                        rbtOptionsGroup2(1).EditValue = CurrentOptions(2)
 
                     Case "FD", "VDW"
                         rbtOptionsGroup2(0).EditValue = CurrentOptions(1)
