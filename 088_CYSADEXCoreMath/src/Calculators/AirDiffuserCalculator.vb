@@ -563,7 +563,7 @@ Partial Public Class AirDiffuserCalculator
         End Get
         Set(value As Double)
             _Deckenabstand = value
-            OnPropertyChanged(New PropertyChangedEventArgs("Aufenthaltshöhe"))
+            OnPropertyChanged(New PropertyChangedEventArgs("Deckenabstand"))
         End Set
     End Property
 
@@ -577,7 +577,7 @@ Partial Public Class AirDiffuserCalculator
         End Get
         Set(value As Double)
             _Raumhoehe = value
-            OnPropertyChanged(New PropertyChangedEventArgs("Deckenhöhe"))
+            OnPropertyChanged(New PropertyChangedEventArgs("Raumhoehe"))
         End Set
     End Property
 
@@ -591,7 +591,7 @@ Partial Public Class AirDiffuserCalculator
         End Get
         Set(value As Double)
             _Ausblashoehe = value
-            OnPropertyChanged(New PropertyChangedEventArgs("Ausblashöhe"))
+            OnPropertyChanged(New PropertyChangedEventArgs("Ausblashoehe"))
         End Set
     End Property
 
