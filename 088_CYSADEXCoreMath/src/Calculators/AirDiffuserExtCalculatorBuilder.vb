@@ -169,7 +169,7 @@ Namespace Calculators
                                 Case "180x159"
                                     Return 0.159
                                 Case "250", "250x199"
-                                    Return 0.2
+                                    Return 0.199
                             End Select
                         Case "ZKR1"
                             Select Case size
