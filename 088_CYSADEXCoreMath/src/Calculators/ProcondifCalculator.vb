@@ -601,7 +601,7 @@ Description("Volumenstrom [m^3/s]")> _
       End Get
       Set(ByVal value As Double)
         _Deckenabstand = value
-        OnPropertyChanged(New PropertyChangedEventArgs("Aufenthaltshoehe"))
+        OnPropertyChanged(New PropertyChangedEventArgs("Deckenabstand"))
       End Set
     End Property
 
@@ -666,7 +666,7 @@ Description("Anzahl Stutzen")> _
       End Get
       Set(value As Double)
         _AnzahlDurchlaesse = value
-        OnPropertyChanged(New PropertyChangedEventArgs("AnzahlDurchlaesse"))
+        OnPropertyChanged(New PropertyChangedEventArgs("AnzahlStutzen"))
       End Set
     End Property
 
