@@ -61,7 +61,7 @@ Public Class SlotDiffuserCalculator
         Set(value As Double)
 
             _Deckenabstand = value
-            OnPropertyChanged(New ComponentModel.PropertyChangedEventArgs("Aufenthaltshöhe"))
+            OnPropertyChanged(New ComponentModel.PropertyChangedEventArgs("Deckenabstand"))
 
         End Set
     End Property
@@ -77,7 +77,7 @@ Public Class SlotDiffuserCalculator
         Set(value As Double)
 
             _Raumhoehe = value
-            OnPropertyChanged(New ComponentModel.PropertyChangedEventArgs("Deckenhöhe"))
+            OnPropertyChanged(New ComponentModel.PropertyChangedEventArgs("Raumhoehe"))
 
         End Set
     End Property
