@@ -113,9 +113,9 @@ Namespace Common.Airdiffusers
             Get
                 Dim tmp As Double = GetKanalEintrittsgeschw()
 
-                If tmp / 1000 >= 2 Then
+                If tmp <= 0.1 Then
                     Return 10
-                ElseIf tmp <= 2.6 Then
+                ElseIf tmp >= 1 Then
                     Return 100
                 Else
                     Return CInt(tmp * 100)
@@ -137,7 +137,7 @@ Namespace Common.Airdiffusers
                         c = MapIndicatorToColour(2)
                     Case > 2.3
                         c = MapIndicatorToColour(3)
-                    Case > 2.2
+                    Case > 2.1
                         c = MapIndicatorToColour(4)
                     Case <= 2.1
                         c = MapIndicatorToColour(5)
@@ -152,12 +152,12 @@ Namespace Common.Airdiffusers
             Get
                 Dim tmp As Double = GetGeschwVerhaeltnis()
 
-                If tmp < 10 Then
+                If tmp * 100 < 10 Then
                     Return 10
-                ElseIf tmp * 10 > 100 Then
+                ElseIf tmp * 100 > 100 Then
                     Return 100
                 Else
-                    Return CInt(tmp * 10)
+                    Return CInt(tmp * 100)
                 End If
 
             End Get
