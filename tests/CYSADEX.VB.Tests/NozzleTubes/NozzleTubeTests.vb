@@ -47,13 +47,13 @@ Namespace NozzleTubes
             Assert.Equal({20.0, 30.0, 7.0, 2.0}, {data.RoomSide1.Value, data.RoomSide2.Value, data.RoomHeight.Value, data.NumberOfOutlets.Value})
             ' The page shows the results of its left tube for the room's default air flow (500 m³/h).
             Assert.Equal(6.36, data.AirPressureDrop, 2)
-            Assert.Equal(26.48, data.LWA, 2)
+            Assert.Equal(25.79, data.LWA, 2)
 
             ' Twice the air flow through the same nozzles: four times the pressure drop.
             data.VRoom.Value = 2 * data.VRoom.Value
             Dim calculator = data.GetCalculator(0)
             Assert.Equal(4 * 6.36052, calculator.Druckabfall, 3)
-            Assert.Equal(38.41, calculator.Schallleistungspegel, 2)
+            Assert.Equal(37.52, calculator.Schallleistungspegel, 2)
         End Sub
 
         ''' <summary>

@@ -172,7 +172,7 @@ Namespace Formulars.AirdiffusersFormulars
 
             For x = 1 To k
                 i = CInt(VBLang.InStr(CT, CStr(_Hz(x))) / 5 + 1)
-                If i > 1 And i < 151 Then sum = sum + (10 ^ ((a(x) + _Korrektur(i)) / 10))
+                If i > 1 And i < 151 Then sum = sum + (10 ^ ((a(x) + _Korrektur(i - 1)) / 10))
                 'note: sum must be <> 0 to avoid logarithm ERROR
             Next
 
