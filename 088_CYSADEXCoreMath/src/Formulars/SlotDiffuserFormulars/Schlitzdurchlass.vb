@@ -227,7 +227,7 @@ Namespace Formulars.SlotDiffuserFormulars
                 ' Delta_H is room height minus theoretical jet height. The bounds 0.08 and 0.2
                 ' themselves fall into the linear branch.
                 If Delta_H < 0.08 Then
-                    k = 2
+                    k = 1.75
                 ElseIf Delta_H > 0.2 Then
                     k = 1.5
                 Else
@@ -320,7 +320,7 @@ Namespace Formulars.SlotDiffuserFormulars
 
             Dim Ar As Double = Archimedeszahl(Ablufttemperatur, Zulufttemperatur, VolumenstromRohr, Rohrdurchmesser, DuesenrohrlaengeGesamt, AbstandDuesen, DuesenreihenLinks, DuesenreihenRechts, DuesenreihenMax)
 
-            vx = DeltaT_H1 + StrahlNachProzess1 * System.Math.Sqrt(Ar * ((2.83 * System.Math.Sqrt(Delta_H1 * Mischzahl / h1)) - 1) / Mischzahl)
+            vx = DeltaT_H1 + StrahlNachProzess1 * System.Math.Sqrt(System.Math.Abs(Ar) * ((2.83 * System.Math.Sqrt(Delta_H1 * Mischzahl / h1)) - 1) / Mischzahl)
 
             Return vx
         End Function
