@@ -201,7 +201,7 @@ Namespace Formulars.VolumeFlowFormulas
             Dim listLws(7) As Double
             Dim index As Integer = 0
             For Each param In listKoeffRadiation
-                listLws(index) = Lw_Ab_Of_F(volumeFlow, statDruckDiff, R, G, S, param.C_ValueOrNaN, param.K_vol.Value, param.K_dp_ValueOrNaN, param.K_a_s_ValueOrNaN)
+                listLws(index) = Lw_Ab_Of_F(volumeFlow, statDruckDiff, R, G, S, param.C_ValueOrNaN, param.K_vol_ValueOrNaN, param.K_dp_ValueOrNaN, param.K_a_s_ValueOrNaN)
                 index += 1
             Next
 
