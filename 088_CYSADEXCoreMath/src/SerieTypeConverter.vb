@@ -15,15 +15,10 @@ Friend Class SerieTypeConverter
     End Function
 
     Public Overrides Function GetStandardValues(context As ITypeDescriptorContext) As StandardValuesCollection
-        ' Cached once per process: the series of the first calculator asked apply to every
-        ' later instance.
-        Static SerieTypeConverterValueCollection As StandardValuesCollection
-        If SerieTypeConverterValueCollection Is Nothing Then
-            ' Throws if the edited object is not a Calculator.
-            Dim calc = DirectCast(context.Instance, Calculator)
-            SerieTypeConverterValueCollection = New StandardValuesCollection(calc.GetAvailableSeries.ToList)
-        End If
-        Return SerieTypeConverterValueCollection
+        ' Built on each call from the series of the calculator being edited. Throws if the
+        ' edited object is not a Calculator.
+        Dim calc = DirectCast(context.Instance, Calculator)
+        Return New StandardValuesCollection(calc.GetAvailableSeries.ToList)
     End Function
 
 End Class
