@@ -332,6 +332,7 @@ Public Class SilenzioAcousticCalculator
         Dim Zeta As Double
         If IsNothing(Alle_Koeffizenten) Then
             Alle_Koeffizenten = New Dictionary(Of String, List(Of Double)) 'Koeffizienten Alle
+            Try
 
             Dim Koeff_list() As String = {"Silenzio_Freq",
                                           "Silenzio_Umlenkung",
@@ -411,6 +412,10 @@ Public Class SilenzioAcousticCalculator
                 Next
 
             Next
+            Catch
+                Alle_Koeffizenten = Nothing
+                Throw
+            End Try
 
         End If
     End Sub
