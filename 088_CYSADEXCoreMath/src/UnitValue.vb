@@ -238,7 +238,7 @@ Public Class UnitValue
 #Region " OPERATORS "
 
     Public Function CompareTo(other As UnitValue) As Integer Implements IComparable(Of UnitValue).CompareTo
-        Return Me._Value.CompareTo(other._Value)
+        Return Me._Value.CompareTo(ValueIn(other, Me._SystemOfUnits))
     End Function
 
     Public Function NotGenericCompareTo(obj As Object) As Integer Implements IComparable.CompareTo
@@ -250,34 +250,43 @@ Public Class UnitValue
     End Function
 
 
+    Private Shared Function ValueIn(other As UnitValue, systemOfUnits As CYSADEXGlobalization.SystemOfUnits) As Double
+        ' The same system, or one not known, keeps the stored number as it is.
+        If other._SystemOfUnits Is Nothing OrElse systemOfUnits Is Nothing OrElse other._SystemOfUnits.ShortCut = systemOfUnits.ShortCut Then Return other._Value
+        Return other.ValueAs(systemOfUnits)
+    End Function
+
+
     Public Shared Operator =(value1 As UnitValue, value2 As UnitValue) As Boolean
-        Return value1._Value = value2._Value
+        If value1 Is Nothing OrElse value2 Is Nothing Then Return value1 Is value2
+        Return value1._Value = ValueIn(value2, value1._SystemOfUnits)
     End Operator
 
 
     Public Shared Operator <>(value1 As UnitValue, value2 As UnitValue) As Boolean
-        Return Not (value1._Value = value2._Value)
+        If value1 Is Nothing OrElse value2 Is Nothing Then Return value1 IsNot value2
+        Return Not (value1._Value = ValueIn(value2, value1._SystemOfUnits))
     End Operator
 
 
     Public Shared Operator <(value1 As UnitValue, value2 As UnitValue) As Boolean
-        Return value1._Value < value2._Value
+        Return value1._Value < ValueIn(value2, value1._SystemOfUnits)
     End Operator
 
 
     Public Shared Operator >(value1 As UnitValue, value2 As UnitValue) As Boolean
-        Return value1._Value > value2._Value
+        Return value1._Value > ValueIn(value2, value1._SystemOfUnits)
     End Operator
 
 
     Public Shared Operator +(value1 As UnitValue, value2 As UnitValue) As UnitValue
-        Return New UnitValue(value1._Value + value2._Value, value1._Unit,
+        Return New UnitValue(value1._Value + ValueIn(value2, value1._SystemOfUnits), value1._Unit,
                                  value1._SystemOfUnits, value1._DisplaySystemOfUnits, value1._DisplayCulture, value1._ShowUnit)
     End Operator
 
 
     Public Shared Operator -(value1 As UnitValue, value2 As UnitValue) As UnitValue
-        Return New UnitValue(value1._Value - value2._Value, value1._Unit,
+        Return New UnitValue(value1._Value - ValueIn(value2, value1._SystemOfUnits), value1._Unit,
                                  value1._SystemOfUnits, value1._DisplaySystemOfUnits, value1._DisplayCulture, value1._ShowUnit)
     End Operator
 
