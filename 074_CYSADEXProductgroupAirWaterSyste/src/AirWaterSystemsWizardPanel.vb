@@ -577,6 +577,8 @@ Public Class AirWaterSystemsWizardPanel
 		_wizardData.IsDirty = False
 		_isResultPageDirty = True
 
+		MyBase.OnLoad(e)
+
 	End Sub
 
     Private Sub OnLanguageChanged(message As Core.LanguageChangedMessage)
@@ -799,9 +801,9 @@ Public Class AirWaterSystemsWizardPanel
                     For i As Integer = 0 To gridView.RowCount - 1
                         selectedRow = CType(gridView.GetRow(i), DataRowView)
                         ' Restores the product saved with the room: column 1 must equal the saved
-                        ' order code, and the leading token of column 0 must start with the saved
+                        ' order code, and the leading token of column 0 must equal the saved
                         ' quantity. The first such row in the current grid order wins.
-                        If selectedRow.Row.ItemArray(1).Equals(_reloadedOrdercode) AndAlso selectedRow.Row.ItemArray(0).ToString().Split(" "c)(0).StartsWith((_reloadedQuantity)) Then
+                        If selectedRow.Row.ItemArray(1).Equals(_reloadedOrdercode) AndAlso selectedRow.Row.ItemArray(0).ToString().Split(" "c)(0).Equals(_reloadedQuantity) Then
                             gridView.FocusedRowHandle = i
                             SetSelectedProduct(i)
                             _wizardData.IsDirty = False
