@@ -34,7 +34,9 @@ Public Class TechnicalDrawingControl
             If Not airWaterSystemsWizardData.Results.Count.Equals(0) Then
                 _outletDrawingData = New OutletArrangementDrawingData(airWaterSystemsWizardData.ArrangementData)
                 Dim airWaterSystemsBitmap As Bitmap = DrawingTools.GetDiffusersArrangementPicture(_outletDrawingData, width, height, Font, forceDetails, False, showRasterInfo)
+                Dim previousImage As Image = pictureEdit.Image
                 pictureEdit.Image = airWaterSystemsBitmap
+                If previousImage IsNot Nothing Then previousImage.Dispose()
             Else
                 _outletDrawingData = Nothing
                 _pictureEdit.Image = Nothing
@@ -65,7 +67,9 @@ Public Class TechnicalDrawingControl
         _outletDrawingData = New OutletArrangementDrawingData(airWaterSystemsData)
 
         Dim airWaterSystemsBitmap As Bitmap = DrawingTools.GetDiffusersArrangementPicture(_outletDrawingData, width, height, Font, forceDetails, withoutNumbers, showRasterInfo)
+        Dim previousImage As Image = pictureEdit.Image
         pictureEdit.Image = airWaterSystemsBitmap
+        If previousImage IsNot Nothing Then previousImage.Dispose()
 
         'If you don't set this, then PictureSizeMode.Zoom would always zoom in to fill, causing problems in this case.
         'https://supportcenter.devexpress.com/ticket/details/t352476/pictureedit-doesnt-show-the-whole-image-when-the-control-size-is
