@@ -239,10 +239,10 @@ Partial Class AirWaterSystemsExtAerodynamicDataControl
         Me.tlpComboBoxes.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 25.0!))
         Me.tlpComboBoxes.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 25.0!))
         Me.tlpComboBoxes.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 25.0!))
-        Me.tlpComboBoxes.Controls.Add(Me.gbxNozzleConfiguation, 0, 0)
-        Me.tlpComboBoxes.Controls.Add(Me.gbxACBPosition, 0, 0)
+        Me.tlpComboBoxes.Controls.Add(Me.gbxNozzleConfiguation, 2, 0)
+        Me.tlpComboBoxes.Controls.Add(Me.gbxACBPosition, 3, 0)
         Me.tlpComboBoxes.Controls.Add(Me.gbxStrategie, 0, 0)
-        Me.tlpComboBoxes.Controls.Add(Me.gbxOperation, 0, 0)
+        Me.tlpComboBoxes.Controls.Add(Me.gbxOperation, 1, 0)
         Me.tlpComboBoxes.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpComboBoxes.Location = New System.Drawing.Point(2, 2)
         Me.tlpComboBoxes.Name = "tlpComboBoxes"
