@@ -122,7 +122,7 @@ Partial Class AirWaterSystemsExtResultControl
         Me.resQLeft.TextInputBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
         Me.resQLeft.Tooltip = ""
         Me.resQLeft.ToolTipIcon = DevExpress.Utils.ToolTipIconType.Information
-        Me.resQLeft.Unit = Tools.Interchange.clsUnits.eUnit.m3_h
+        Me.resQLeft.Unit = Tools.Interchange.clsUnits.eUnit.Power
         Me.resQLeft.UnitWidth = 22.0!
         '
         'resAverageAirWaterTDiffLeft
@@ -287,7 +287,7 @@ Partial Class AirWaterSystemsExtResultControl
         Me.resQRight.TextInputBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
         Me.resQRight.Tooltip = ""
         Me.resQRight.ToolTipIcon = DevExpress.Utils.ToolTipIconType.Information
-        Me.resQRight.Unit = Tools.Interchange.clsUnits.eUnit.m3_h
+        Me.resQRight.Unit = Tools.Interchange.clsUnits.eUnit.Power
         Me.resQRight.UnitWidth = 22.0!
         '
         'resAverageAirWaterTDiffRight
