@@ -270,7 +270,7 @@ Partial Class AirWaterSystemsExtInputControl
         Me.inpVelocity.TextInputBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.Default
         Me.inpVelocity.Tooltip = ""
         Me.inpVelocity.ToolTipIcon = DevExpress.Utils.ToolTipIconType.None
-        Me.inpVelocity.Unit = Tools.Interchange.clsUnits.eUnit.Geschwindigkeit
+        Me.inpVelocity.Unit = Tools.Interchange.clsUnits.eUnit.WaterVolumeflow
         Me.inpVelocity.UnitIsVisible = False
         Me.inpVelocity.UnitWidth = 30.0!
         '
