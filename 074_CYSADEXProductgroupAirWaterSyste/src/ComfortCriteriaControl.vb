@@ -58,6 +58,7 @@ Public Class ComfortCriteriaControl
 
     'Added handling if loaded in development environment
     Protected Overrides Sub OnLoad(e As EventArgs)
+        MyBase.OnLoad(e)
         ' This is skipped at design time, so the factories and the data bindings are only used at
         ' runtime.
         If Not EnvironmentHelper.InDevelopmentEnvironment Then
