@@ -192,6 +192,7 @@ Public Class ArrangementWithGridControl2
 #Region "Methods"
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
+        MyBase.OnLoad(e)
 
         ' At design time the setup is skipped, so the designer draws the control with its designer
         ' values and does not reach services.
