@@ -210,6 +210,7 @@ Partial Public Class PerformanceDataControl
     Private Sub AddEventHandler()
         'LanguageChanged
         ServiceLocator.Current.GetInstance(Of INotificationService)().AddSubscriber(Of LanguageChangedMessage)(AddressOf OnLanguageChanged)
+        _subscribed = True
 
 
     End Sub
@@ -427,10 +428,14 @@ Partial Public Class PerformanceDataControl
         components.Add(New DisposerComponent(AddressOf OnDisposing))
     End Sub
 
+    Private _subscribed As Boolean
+
     Private Sub OnDisposing(disposing As Boolean)
-        ' Undoes the AddSubscriber call in AddEventHandler. It runs even when Load returned early
-        ' or never ran, so no subscription may exist at this point.
-        ServiceLocator.Current.GetInstance(Of INotificationService)().RemoveSubscriber(Me)
+        ' Undoes the AddSubscriber call in AddEventHandler, only where Load has subscribed.
+        If _subscribed Then
+            ServiceLocator.Current.GetInstance(Of INotificationService)().RemoveSubscriber(Me)
+            _subscribed = False
+        End If
     End Sub
 
 
