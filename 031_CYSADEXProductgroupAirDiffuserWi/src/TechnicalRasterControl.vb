@@ -38,7 +38,9 @@ Public Class TechnicalRasterControl
         ' Without a grid ceiling system the previous picture is left in place.
         If airDiffuserWizardData.GridCeilingSystemData.WithGridCeilingSystem Then
             rasterPicture = GetDiffusersArrangementPicture(drawingdata, y, x, Font, False, False, False)
+            Dim previousImage As Image = pictureEdit.Image
             pictureEdit.Image = rasterPicture
+            If previousImage IsNot Nothing AndAlso previousImage IsNot rasterPicture Then previousImage.Dispose()
             pictureEdit.Properties.SizeMode = DevExpress.XtraEditors.Controls.PictureSizeMode.Squeeze
         End If
 
