@@ -521,7 +521,9 @@ Public Class AirDiffusersRoomWizardData
 		Dim _Translator As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 
 		_tmpLL23.Variables.Add("WizardDataAvailable", True)
-		_tmpLL23.Variables.Add("Picture_2.Bitmap", DrawingTools.GetDiffusersArrangementPicture(ArrangementData, 300, 450, New Font("Arial", 10), True, True, False))
+		Using arrangementFont As New Font("Arial", 10)
+			_tmpLL23.Variables.Add("Picture_2.Bitmap", DrawingTools.GetDiffusersArrangementPicture(ArrangementData, 300, 450, arrangementFont, True, True, False))
+		End Using
 
 		' tTitle and sSelections are two parallel columns split by "¶". Every line added to
 		' one must have a matching line in the other, or the labels and values drift apart.
