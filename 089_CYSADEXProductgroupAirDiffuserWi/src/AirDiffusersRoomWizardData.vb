@@ -352,8 +352,8 @@ Public Class AirDiffusersRoomWizardData
 					outletData.ElementsInLength = New MinMaxValue(arrData.NumberOfInWidth)
 				Else
 					outletData.Orientation = eOrientation.Widthwise
-					outletData.ElementsInWidth = New MinMaxValue(arrData.NumberOfInLength)
-					outletData.ElementsInLength = New MinMaxValue(arrData.NumberOfInWidth)
+					outletData.ElementsInWidth = New MinMaxValue(arrData.NumberOfInWidth)
+					outletData.ElementsInLength = New MinMaxValue(arrData.NumberOfInLength)
 				End If
 				' The spacing unit already in outletData decides whether spacing is stored as
 				' grid counts or as the distances A and B.
