@@ -58,6 +58,22 @@ Namespace AirWaterSystems
         End Sub
 
         ''' <summary>
+        ''' The passive beam's result for a constant water spread shows the water flow it finds in
+        ''' l/h, the unit the beam holds it in.
+        ''' </summary>
+        <Fact>
+        Public Sub PassiveBeam_TheWaterFlowForAConstantSpreadIsShownInLitresAnHour()
+            Using form As New MainForm()
+                Dim data = Assert.IsType(Of AirWaterSystemsExtData)(OpenSeries(form, "PKV2").DataObject)
+                Dim shown = form.Controls.Find("resVWater", True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single()
+
+                Assert.True(data.WaterVolumeFlow_DT > 0)
+                Assert.Equal("l/h", shown.Controls.Find("LabelUnit", True).Single().Text)
+                Assert.Equal(data.WaterVolumeFlow_DT, Double.Parse(shown.TextInput.Text), 0)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The active beam's page computes the cooling side and the air side for the default unit,
         ''' and a warmer room gives it a larger cooling capacity.
         ''' </summary>
