@@ -380,6 +380,23 @@ Namespace AirWaterSystems
         End Sub
 
         ''' <summary>
+        ''' With the ceiling grid on, the manual offset, turned on with it, is turned off on the room
+        ''' page: the wizard's data keeps the choice, so the beams are laid out without the offset.
+        ''' </summary>
+        <Fact>
+        Public Sub TheManualOffsetTurnedOff_IsKeptInTheWizardsData()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                ShowPages(wizard, "roomTabPage")
+                Field(Of DevExpress.XtraEditors.CheckEdit)(wizard, "withGridCeilingSystemCheckEdit").Checked = True
+                Assert.True(wizard.WizardData.GridCeilingSystemData.WithManualOffset)
+
+                Field(Of DevExpress.XtraEditors.CheckEdit)(wizard, "withManuelOffsetCheckEdit").Checked = False
+                Assert.False(wizard.WizardData.GridCeilingSystemData.WithManualOffset)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' Without the ceiling grid, as the page opens, a room of 6 x 8 m lists chilled beams in
         ''' rows; the picked one is added as many as its row shows, with its order code.
         ''' </summary>
