@@ -538,6 +538,30 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' A room whose planned exhaust is left empty weighs the DIN exhaust (40 m² give 277.8 l/s)
+        ''' against its technical extract: less a minimum room exhaust of 50 it stays below the
+        ''' technical maximum of 450, so the minimum required extract air is that maximum and the
+        ''' minimum room exhaust, 500.
+        ''' </summary>
+        <Fact>
+        Public Sub WithoutAPlannedExhaust_TheMinimumRequiredExtractAirWeighsTheDinExhaust()
+            Dim data As New LabControlWizardData()
+            data.Room.ShortDescription = "Lab 10"
+            data.Room.RoomSize = 40
+            data.Room.MinimumRoomExhaust = 50
+            Dim fumeCupboard As New FumeCupboardData(data.Room, False)
+            data.addSupplyExtractAirDevice(fumeCupboard)
+            fumeCupboard.VolumeflowMin = 100
+            fumeCupboard.VolumeflowMax = 200
+            Controller(data, "extract", SupplyExtractAirTypeData.EXTRACT, 60, 250)
+
+            Dim calculator As New RoomBalanceCalculator()
+            calculator.Init(data)
+            Dim required = calculator.GetSubBalances(ControlTypeData.OUTPUT).OfType(Of ExtractLed.Exhaust.MinimumRequiredExtractAirBalance)().Single()
+            Assert.Equal(450.0 + 50, required.Vmax)
+        End Sub
+
+        ''' <summary>
         ''' A variable controller of the air type with the volume flows given (l/s), a standard
         ''' controller unless another type is given.
         ''' </summary>
