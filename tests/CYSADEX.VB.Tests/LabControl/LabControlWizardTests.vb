@@ -562,6 +562,33 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' A fume cupboard whose reduced and increased operation are both possible is marked
+        ''' "red." and then "inc." in its row of the room balance.
+        ''' </summary>
+        <Fact>
+        Public Sub AFumeCupboardWithReducedAndIncreasedOperation_IsMarkedSoInTheRoomBalance()
+            Using form As New MainForm()
+                Dim data = OpenWizard(form).WizardData
+                data.Room.ShortDescription = "Lab 11"
+                data.Room.RoomSize = 40
+                Dim fumeCupboard As New FumeCupboardData(data.Room, False) With {.Name = "Lab 11 fume cupboard"}
+                data.addSupplyExtractAirDevice(fumeCupboard)
+                fumeCupboard.VolumeflowMin = 50
+                fumeCupboard.VolumeflowMax = 300
+                fumeCupboard.VolumeflowStandby = 50
+                fumeCupboard.VolumeflowEmerge = 300
+                fumeCupboard.VRedPossible = True
+                fumeCupboard.VIncPossible = True
+                fumeCupboard.recalculate()
+                Dim row = fumeCupboard.ResultGrid.Rows(0)
+                fumeCupboard.OrderCode = fumeCupboard.getOrdercode(CStr(row("Series")))
+                fumeCupboard.Dimension = CStr(row("Dimension"))
+                Dim listed = New LLRoomBalanceData(data).ListDetailsTables.SelectMany(Function(t) t.Rows.Cast(Of DataRow)()).Single(Function(r) CStr(r("Name")) = fumeCupboard.Name)
+                Assert.Equal("red." & vbCr & "inc.", CStr(listed("Shutoff")))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A variable controller of the air type with the volume flows given (l/s), a standard
         ''' controller unless another type is given.
         ''' </summary>
