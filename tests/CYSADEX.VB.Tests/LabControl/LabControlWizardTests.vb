@@ -92,6 +92,23 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' A room turned supply-led shows its room control input tab before its output tab, and
+        ''' turned back extract-led its output tab first again, the results tab staying last.
+        ''' </summary>
+        <Fact>
+        Public Sub ARoomTurnedSupplyLed_ShowsItsInputTabFirst_AndTheResultsTabStaysLast()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim tabs = DirectCast(wizard.Controls.Find("XtraTabControl1", True).Single(), DevExpress.XtraTab.XtraTabControl)
+                Dim lastTabs = Function() tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Skip(6).Select(Function(p) p.Name).ToList()
+                wizard.WizardData.Room.ControlType = ControlTypeData.INPUT
+                Assert.Equal({"tpRoomControlInput", "tpRoomControlOutput", "tpResults"}, lastTabs())
+                wizard.WizardData.Room.ControlType = ControlTypeData.OUTPUT
+                Assert.Equal({"tpRoomControlOutput", "tpRoomControlInput", "tpResults"}, lastTabs())
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A fume cupboard typed into its tab, 100 to 400 m³/h with standby 150 and emergency 400,
         ''' lists the controller that takes it with its range in m³/h; a standby typed below its
         ''' range, 80, lists none; typed back, the controller is picked again, its row shows the
