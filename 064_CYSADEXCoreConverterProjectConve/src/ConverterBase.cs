@@ -768,7 +768,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
             // Only a leading alias plus pre character is removed; other text is left unchanged.
             if (sourceOrdercode.StartsWith(origOC.SerieAlias + sstmp))
             {
-                sourceOrdercode = sourceOrdercode.Replace(origOC.SerieAlias + sstmp, "");
+                sourceOrdercode = sourceOrdercode.Substring((origOC.SerieAlias + sstmp).Length);
             }
 
             return sourceOrdercode;
