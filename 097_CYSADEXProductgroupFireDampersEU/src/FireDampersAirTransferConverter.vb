@@ -21,7 +21,7 @@ Public Class FireDampersAirTransferConverter : Inherits FireDampersConverterNew
         For Each helper In Me.ConverterHelpers
             sourceSerieName = helper.GetSerieName(origOC)
             If sourceOrdercode.StartsWith(sourceSerieName + origPrecharacter) Then
-                sourceOrdercode = sourceOrdercode.Replace(sourceSerieName + origPrecharacter, String.Empty)
+                sourceOrdercode = sourceOrdercode.Substring((sourceSerieName + origPrecharacter).Length)
                 Exit For
             End If
         Next
