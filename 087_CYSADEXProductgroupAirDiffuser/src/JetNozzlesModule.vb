@@ -92,6 +92,7 @@ Public Class JetNozzlesModule
         If productdata Is Nothing Then
             Throw New ArgumentException("Wrong datatype for this operation.")
         End If
+        _legacyJetNozzlesData = TryCast(dataObject, AirDiffuser.Data.JetNozzlesData)
         _legacyJetNozzles = New clsJetNozzles()
         ' The data is assigned before Init and SetData, which run on the new object.
         _legacyJetNozzles.ProductDataObject = productdata
