@@ -119,7 +119,7 @@ Public Class AirDiffusersModule
     End Sub
 
     Private Sub CleanupLegacyModule()
-        _legacyAirDiffusers.Dispose()
+        If _legacyAirDiffusers IsNot Nothing Then _legacyAirDiffusers.Dispose()
         _legacyAirDiffusers = Nothing
     End Sub
 
