@@ -19,6 +19,7 @@ Public Class AirWaterSystemsModule
             ' CType throws if the value is not AirWaterSystemsData. Init and SetData use the
             ' existing legacy module, so Initialize must have run first.
             _legacyAirWaterSystemsData = CType(value, CYSADEX.Productgroup.AirWaterSystems.Data.AirWaterSystemsData)
+            _legacyAirWaterSystemsModule.ProductDataObject = _legacyAirWaterSystemsData
             _legacyAirWaterSystemsModule.Init(Nothing)
             _legacyAirWaterSystemsModule.SetData()
         End Set
@@ -86,6 +87,7 @@ Public Class AirWaterSystemsModule
         ' before a module is created.
         If productData Is Nothing Then Throw New ArgumentException("Wrong datatype for this operation.")
 
+        _legacyAirWaterSystemsData = TryCast(dataObject, CYSADEX.Productgroup.AirWaterSystems.Data.AirWaterSystemsData)
         _legacyAirWaterSystemsModule = New clsAirWaterSystems With {
             .ProductDataObject = productData
     }
