@@ -74,8 +74,7 @@ Public Class AirWaterSystemsModule
     Public Overrides Sub Initialize(orderCode As ICode)
         Dim vbOrdercode = orderCode.GetOriginalOrderCode(Of IOrdercodeBase)()
         ' Disposes the previous legacy module before building a new one. On the first call the
-        ' field is Nothing and cleanup is skipped, because CleanupLegacyModule would
-        ' dereference it.
+        ' field is Nothing and cleanup is skipped.
         If _legacyAirWaterSystemsModule IsNot Nothing Then CleanupLegacyModule()
         InitializeLegacyModule(vbOrdercode)
     End Sub
@@ -96,7 +95,7 @@ Public Class AirWaterSystemsModule
     End Sub
 
     Private Sub CleanupLegacyModule()
-        _legacyAirWaterSystemsModule.Dispose()
+        If _legacyAirWaterSystemsModule IsNot Nothing Then _legacyAirWaterSystemsModule.Dispose()
         _legacyAirWaterSystemsModule = Nothing
     End Sub
 
