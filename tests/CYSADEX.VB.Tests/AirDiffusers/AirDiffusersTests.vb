@@ -129,6 +129,28 @@ Namespace AirDiffusers
         End Sub
 
         ''' <summary>
+        ''' A grille beside another one closer than 15 % of L throws 1.4 times as fast at L; the
+        ''' ticked "single grille arrangement" stays ticked and drops that factor at once.
+        ''' </summary>
+        <Fact>
+        Public Sub Grille_SingleArrangementTicked_DropsTheNeighbourFactor()
+            Using form As New MainForm()
+                Dim data = OpenSeries(form, "AT")
+                Dim singleGrille = form.Controls.Find("chkSingleGrill", True).OfType(Of DevExpress.XtraEditors.CheckEdit)().Single()
+                data.DistanceL.Value = 5
+                data.DistanceB.Value = 0.5
+
+                singleGrille.Checked = True
+                Dim throwSingle = data.VL
+                Assert.True(singleGrille.Checked)
+                Assert.True(data.SingleGrilleArrangement)
+                singleGrille.Checked = False
+
+                Assert.Equal(1.4 * throwSingle, data.VL, 6)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The option dialog of the grille's damper: the extract damper AS is forbidden with the
         ''' 150 mm height, and free with 300 mm.
         ''' </summary>
