@@ -147,7 +147,7 @@ Partial Public Class frmOptionStandard
 				' Each member then adds its own editor, chosen by its own control type, into
 				' one shared group box.
 				con = opts.Group.First.GetUIControlInfo
-				If Not con.ControlType = "CHK" Then Continue For
+				If con Is Nothing OrElse Not con.ControlType = "CHK" Then Continue For
 				'Controls hinzufügen 
 				pnl = CreateNewControl(opts.Group, (anzahl), top, parent)
 
@@ -168,9 +168,9 @@ Partial Public Class frmOptionStandard
 				_initialSelection = pnl
 			End If
 
-			' The panel is sized to its first child, the group box. A panel with no children
-			' is disposed and not counted, and top is not advanced for it.
-			If pnl.Controls.Count > 0 Then
+			' The panel is sized to its first child, the group box. A panel whose group box got
+			' no input control is disposed and not counted, and top is not advanced for it.
+			If pnl.Controls(0).Controls.Count > 0 Then
 				If TypeOf parent Is GroupControl Then
 					pnl.Height = pnl.Controls(0).Bottom
 					top = pnl.Bottom + 4
