@@ -494,6 +494,14 @@ Partial Public Class frmOptionStandard
 			End With
 		End If
 
+		' The buttons of the previous Init are detached and disposed at the next rebuild, like
+		' the option editors, since their click handler may still be running.
+		While pnlButtons.Controls.Count > 0
+			Dim oldButton = pnlButtons.Controls(0)
+			pnlButtons.Controls.RemoveAt(0)
+			_nextTimeDispose.Add(oldButton)
+		End While
+
 		pbtCancel = New SimpleButton
 		With Me.pbtCancel
 			' Clicking a button does not validate the focused editor first. OK validates
