@@ -1413,6 +1413,15 @@ Partial Public Class frmOptionStandard
 		ServiceLocator.Current.GetInstance(Of IOCService).SetState(_Ordercode, _OrdercodeStateInit, Nothing)
 	End Sub
 
+	Private Sub frmOptionStandard_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+		' Closing through the window's close box or system menu restores the initial order code
+		' state as the Cancel button does. Under Mono a modal form's DialogResult is still None
+		' here, and becomes Cancel only after the form has closed.
+		If Not e.Cancel AndAlso e.CloseReason = CloseReason.UserClosing AndAlso Me.DialogResult <> Windows.Forms.DialogResult.OK Then
+			ServiceLocator.Current.GetInstance(Of IOCService).SetState(_Ordercode, _OrdercodeStateInit, Nothing)
+		End If
+	End Sub
+
 
 	Protected Sub cmbOptions_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 		Dim cmb As LookUpEdit = CType(sender, LookUpEdit)
