@@ -1163,8 +1163,9 @@ Partial Public Class frmOptionStandard
 		Dim grv As GridView = DirectCast(sender, GridView)
 		Dim currSig As ISignature = CType(e.Row, ISignature)
 		If (currSig IsNot Nothing) Then
-			' A title such as "A;B|C" fills three columns, one part per column in visible
-			' order. A column beyond the last part stays empty.
+			' A title such as "A;B|C" fills three columns. A column's ValueIndex picks its part
+			' when it is in range, otherwise its visible position does. A column beyond the last
+			' part stays empty.
 			Dim titleParts() As String = currSig.Title.Split(";"c, "|"c)
 			Dim columnDefinition As ControlInfoColumnDefinition = Nothing
 			If (e.Column.Tag IsNot Nothing) Then
@@ -1173,8 +1174,9 @@ Partial Public Class frmOptionStandard
 			If (titleParts.Length > e.Column.VisibleIndex) Then
 				If (columnDefinition IsNot Nothing AndAlso columnDefinition.ValueIndex < titleParts.Length) Then
 					e.Value = titleParts(columnDefinition.ValueIndex)
+				Else
+					e.Value = titleParts(e.Column.VisibleIndex)
 				End If
-				e.Value = titleParts(e.Column.VisibleIndex)
 			End If
 		End If
 	End Sub
