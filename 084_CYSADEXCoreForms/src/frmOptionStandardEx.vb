@@ -178,7 +178,7 @@ Public Class frmOptionStandardEx
                 Dim con = opts.Group.First().GetUIControlInfo()
                 ' Groups of several options are shown only as checkboxes; other control types
                 ' give no panel.
-                If con.ControlType = "CHK" Then
+                If con IsNot Nothing AndAlso con.ControlType = "CHK" Then
                     Dim grp As DoubleBufferedPanel = CreateNewControl(opts.Group, anzahl, top, parent)
                     grp.Left = 2
                     If part.Equals(initialSelection) AndAlso _initialSelection Is Nothing Then _initialSelection = grp
