@@ -163,8 +163,9 @@ Public Class frmOptionStandardEx
                 grp.Left = 2
                 ' Only the first panel built for the initial part is kept.
                 If part.Equals(initialSelection) AndAlso _initialSelection Is Nothing Then _initialSelection = grp
-                ' Empty panels are disposed, so only shown panels advance top and anzahl.
-                If grp.Controls.Count > 0 Then
+                ' Panels whose group box got no input control are disposed, so only shown panels
+                ' advance top and anzahl.
+                If grp.Controls(0).Controls.Count > 0 Then
                     ' Fits the panel to its first child plus a 4 px gap.
                     grp.Height = grp.Controls(0).Bottom + 4
                     grp.Top = top
@@ -182,7 +183,7 @@ Public Class frmOptionStandardEx
                     Dim grp As DoubleBufferedPanel = CreateNewControl(opts.Group, anzahl, top, parent)
                     grp.Left = 2
                     If part.Equals(initialSelection) AndAlso _initialSelection Is Nothing Then _initialSelection = grp
-                    If grp.Controls.Count > 0 Then
+                    If grp.Controls(0).Controls.Count > 0 Then
                         grp.Height = grp.Controls(0).Bottom + 4
                         grp.Top = top
                         top += grp.Height
