@@ -166,7 +166,7 @@ Public Class frmOptionStandardATU
 
                 ' Multi-option groups are only drawn as check boxes; any other control type is
                 ' skipped.
-                If con.ControlType <> "CHK" Then
+                If con Is Nothing OrElse con.ControlType <> "CHK" Then
                     Continue For
                 End If
 
