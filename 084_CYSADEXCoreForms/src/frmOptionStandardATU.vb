@@ -185,7 +185,8 @@ Public Class frmOptionStandardATU
                 If part.Equals(initialSelection) AndAlso _initialSelection Is Nothing Then
                     _initialSelection = pnl
                 End If
-                If .Controls.Count > 0 Then
+                ' A panel whose group box got no input control is disposed.
+                If .Controls(0).Controls.Count > 0 Then
                     If TypeOf parent Is GroupControl Then
                         ' Height is taken from the first child, the group box; panels inside a
                         ' group are packed with a 4 px gap, top-level panels with cTop plus a 4 px
