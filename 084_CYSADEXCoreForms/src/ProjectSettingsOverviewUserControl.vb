@@ -221,10 +221,11 @@ Public Class ProjectSettingsOverviewUserControl
             Item.Left = 0
         Next
 
-        If ItemList IsNot Nothing Then
+        If ItemList IsNot Nothing AndAlso ItemList.Count > 0 Then
             counter = 0
             ' The first room view's column widths are the reference for the header, the project
-            ' view and every room view, which keeps the columns aligned.
+            ' view and every room view, which keeps the columns aligned. Without rooms there is
+            ' no room view and the widths stay as they are.
             Dim widthDict = ViewList(0).GetColumnsWidth
             ProjectSettingsOverviewScrollableHeader.Resizing(widthDict)
             ProjectSettingsOverviewProject.Resizing(widthDict)
