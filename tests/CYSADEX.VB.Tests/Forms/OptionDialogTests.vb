@@ -66,6 +66,30 @@ Namespace Forms
             End Using
         End Sub
 
+        <Fact>
+        Public Sub ClosingTheDialogByItsCloseBox_RestoresTheOrderCode()
+            Dim oc = _service.GetOrdercode(New OrderCodeString("TVR#02$01$200#04$01$~150"))
+            Dim controller = oc.GetPart("03").GetOption("01")
+            Dim initial = _service.GetOrdercodeString(oc).ToString()
+            Dim picked As String = Nothing
+
+            Using dialog As New frmOptionStandard() With {.Ordercode = oc}
+                dialog.Init(oc.GetParts())
+                AddHandler dialog.Shown, Sub()
+                                             Dim radios = AllControls(dialog).OfType(Of DevExpress.XtraEditors.RadioGroup)().Single(Function(r) r.Tag Is controller)
+                                             Dim items = radios.Properties.Items.Cast(Of DevExpress.XtraEditors.Controls.RadioGroupItem)().ToList()
+                                             radios.SelectedIndex = items.FindIndex(Function(item) DirectCast(item.Value, ISignature).SignaturKey = "P")
+                                             picked = oc.CurrentPresentation
+                                             dialog.Close()
+                                         End Sub
+
+                Assert.Equal(DialogResult.Cancel, dialog.ShowDialog())
+            End Using
+
+            Assert.Equal("TVR/200/P/150", picked)
+            Assert.Equal(initial, _service.GetOrdercodeString(oc).ToString())
+        End Sub
+
     End Class
 
 End Namespace
