@@ -65,6 +65,25 @@ Namespace MainWindow
             Assert.Equal(MaterialOptions.Steel, DirectCast(reopened.Settings("FumeCupboard"), ProjectSetting).Material)
         End Sub
 
+        ''' <summary>
+        ''' The project overview screen opens on a new project that holds no positions yet.
+        ''' </summary>
+        <Fact>
+        Public Sub TheProjectOverviewOfAProjectWithoutPositions_Opens()
+            Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Using form As New MainForm()
+                form.Show()
+                Dim project = projectService.CreateProjectItem("Laboratory")
+                Dim panel = form.Controls.Find("pnlGlobalSettings", True).OfType(Of ProjectPanel)().Single()
+
+                panel.ShowProjectSettings(project, False)
+
+                Dim screen = panel.Controls.OfType(Of ProjectSettingsOverviewUserControl)().Single()
+                Assert.Empty(screen.Controls.Find("flowLayoutPanelRooms", True).Single().Controls)
+                Assert.False(screen.ModifiedCurrentValues)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
