@@ -424,6 +424,7 @@ Public Class AirjetDiagramControl
     Public Function GetChartImage(ByVal format As Imaging.ImageFormat) As Image
         Using imageStream As New MemoryStream()
             Me.chartControl.ExportToImage(imageStream, format)
+            imageStream.Seek(0, SeekOrigin.Begin)
             Using streamImage As Image = Image.FromStream(imageStream)
                 Return New Bitmap(streamImage)
             End Using
