@@ -251,7 +251,7 @@ Public Class SilencersAcousticDataControl
                     cloneChart.ExportToImage(mstream, format)
                     ' The stream is rewound so that FromStream reads from the start.
                     mstream.Seek(0, IO.SeekOrigin.Begin)
-                    result = System.Drawing.Image.FromStream(mstream)
+                    result = System.Drawing.Image.FromStream(New System.IO.MemoryStream(mstream.ToArray()))
                 End Using
             End Using
 
