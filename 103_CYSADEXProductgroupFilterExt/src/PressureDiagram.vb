@@ -417,7 +417,7 @@ Public Class PressureDiagram
                     ' Rewind, because the export leaves the position at the end and FromStream
                     ' reads from the current position.
                     memStream.Seek(0, SeekOrigin.Begin)
-                    chartImage = Image.FromStream(memStream)
+                    chartImage = Image.FromStream(New MemoryStream(memStream.ToArray()))
                 End Using
             End Using
         Catch ex As Exception
