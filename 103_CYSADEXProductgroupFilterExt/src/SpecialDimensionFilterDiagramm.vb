@@ -454,7 +454,7 @@ Public Class SpecialDimensionFilterDiagramm
                     ' current position.
                     pStream.Seek(0, IO.SeekOrigin.Begin)
 
-                    result = Image.FromStream(pStream)
+                    result = Image.FromStream(New MemoryStream(pStream.ToArray()))
                 End Using
             End Using
 
