@@ -599,7 +599,10 @@ Partial Friend Class AcousticDataLayout
     Private Sub GridView1_CustomDrawCell(sender As Object, e As DevExpress.XtraGrid.Views.Base.RowCellCustomDrawEventArgs) Handles OctaveBandDataView.CustomDrawCell
 
         ' 96 and 120 dpi get their own point sizes; every other dpi uses the 3 pt fallback.
-        Dim dpiX As Single = OctaveBandData.CreateGraphics().DpiX
+        Dim dpiX As Single
+        Using g As Graphics = OctaveBandData.CreateGraphics()
+            dpiX = g.DpiX
+        End Using
         If dpiX = 96 Then
             OctaveBandData.Font = New Font(OctaveBandData.Font.Name, 3, FontStyle.Regular, GraphicsUnit.Point)
             OctaveBandDataView.Appearance.Row.Font = New Font(OctaveBandData.Font.Name, 7.5, FontStyle.Regular, GraphicsUnit.Point)
@@ -622,7 +625,10 @@ Partial Friend Class AcousticDataLayout
 
     Private Sub GridView1_CustomDrawColumnHeader(sender As System.Object, e As DevExpress.XtraGrid.Views.Grid.ColumnHeaderCustomDrawEventArgs) Handles OctaveBandDataView.CustomDrawColumnHeader
 
-        Dim dpiX As Single = OctaveBandData.CreateGraphics().DpiX
+        Dim dpiX As Single
+        Using g As Graphics = OctaveBandData.CreateGraphics()
+            dpiX = g.DpiX
+        End Using
         If dpiX = 96 Then
             OctaveBandData.Font = New Font(OctaveBandData.Font.Name, 3, FontStyle.Regular, GraphicsUnit.Point)
             OctaveBandDataView.Appearance.Row.Font = New Font(OctaveBandData.Font.Name, 3, FontStyle.Regular, GraphicsUnit.Point)
