@@ -620,7 +620,9 @@ Partial Friend Class AcousticDataLayout
         e.Appearance.BackColor = Color.White
         e.Appearance.ForeColor = Color.Black
 
-        e.Column.BestFit()
+        If e.Column.AbsoluteIndex <> 0 Then
+            e.Column.BestFit()
+        End If
     End Sub
 
     Private Sub GridView1_CustomDrawColumnHeader(sender As System.Object, e As DevExpress.XtraGrid.Views.Grid.ColumnHeaderCustomDrawEventArgs) Handles OctaveBandDataView.CustomDrawColumnHeader
