@@ -138,12 +138,14 @@ Partial Public Class ProductPanel
         If Me.DataObject IsNot Nothing AndAlso Me.DataObject.IsDirty Then
             Select Case UserRequest.Show(String.Format(ServiceLocator.Current.GetInstance(Of ITranslatingService).Translate("The position {0} has been changed. Do you want to apply the changes?"), DataObject.OrderCodePresentation), UserRequest.RequestType.Save)
                 Case UserRequest.RequestType.Accept
+                    Dim saved As Boolean
                     If item Is Nothing Then
                         ' A line not yet in the project is added instead of updated.
-                        Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.AddToProject, True))
+                        saved = Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.AddToProject, True))
                     Else
-                        Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.UpdatePosition, True))
+                        saved = Me.RaiseCommandClick(New CommandClickEventArgs(ContentPanelCommand.UpdatePosition, True))
                     End If
+                    If Not saved Then Return False
                     If Me.DataObject IsNot Nothing Then
                         Me.DataObject.IsDirty = False
                     End If
