@@ -85,6 +85,7 @@ Public Class PriceTableControl
     ''' </summary>
     Public Overloads Sub Dispose()
         RemoveEventHandlers()
+        MyBase.Dispose()
     End Sub
 
 #Region "Price Retrieval 2019"
