@@ -81,7 +81,7 @@ Namespace Controls.ContentPanels
         ''' </summary>
         Public Sub SetContentControl(control As Control)
             If control IsNot Nothing Then
-                For Each ctrl As Control In ContentPanel.Controls
+                For Each ctrl As Control In ContentPanel.Controls.Cast(Of Control)().ToList()
                     ctrl.DataBindings.Clear()
                     ctrl.Dispose()
                 Next
