@@ -119,7 +119,7 @@ Public Class MediaViewer
 
             Dim wsList = _
                 mediaCollection. _
-                Where(Function(m) m.IsValid AndAlso _
+                Where(Function(m) (m.IsValid OrElse Me.ShowAll) AndAlso _
                                   (m.Type <> MediaType.Drawing OrElse m.Language = Me.GetBestLanguage(m))). _
                 Select(Function(m) New With {.Text = Me.GetDisplayText(m, wsTranService), .Index = m.Index})
 
