@@ -364,12 +364,14 @@ Public Class MediaViewer
                     ' Drawn last, centred and larger, so the hint lies over any captions already
                     ' written.
                     If Not wsMda.IsValid Then
-                        wsSkBitmap.WriteText(ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate(MediaViewer.InvalidPhotoHint),
-                                             Me.ConvertFontToSKTypeface(New Font(Me.Font.Name, 16.0F, FontStyle.Bold)),
-                                             16.0F,
-                                             ImageExtensions.TextAlignments.MiddleCenter,
-                                             New CYSADEX.Core.Extensions.Margins(12, 12, 12, 12),
-                                             ConvertColorToSKColor(CysadexSkinManager.ControlTextColor()))
+                        Using hintFont As New Font(Me.Font.Name, 16.0F, FontStyle.Bold)
+                            wsSkBitmap.WriteText(ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate(MediaViewer.InvalidPhotoHint),
+                                                 Me.ConvertFontToSKTypeface(hintFont),
+                                                 16.0F,
+                                                 ImageExtensions.TextAlignments.MiddleCenter,
+                                                 New CYSADEX.Core.Extensions.Margins(12, 12, 12, 12),
+                                                 ConvertColorToSKColor(CysadexSkinManager.ControlTextColor()))
+                        End Using
                         Me.picMedia.Image = ConvertSKImageToSystemDrawingImage(Global.SkiaSharp.SKImage.FromBitmap(wsSkBitmap))
                     End If
                 End If
