@@ -299,6 +299,7 @@ Public Class MediaViewer
         End If
 
         Dim wsMda As MediaItem = Me.mediaCollection.Item(CInt(Me.cboMedia.EditValue))
+        Dim previousImage As System.Drawing.Image = Me.picMedia.Image
 
         Select Case wsMda.Type
 
@@ -378,6 +379,9 @@ Public Class MediaViewer
 
         End Select
 
+        If previousImage IsNot Nothing AndAlso previousImage IsNot Me.picMedia.Image Then
+            previousImage.Dispose()
+        End If
         wsMda = Nothing
 
         RaiseEvent EditValueChanged(Me, New EventArgs())
