@@ -53,6 +53,13 @@ Namespace Controls
             _errorProviderText = String.Empty
         End Sub
 
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing AndAlso _errorProvider IsNot Nothing Then
+                _errorProvider.Dispose()
+            End If
+            MyBase.Dispose(disposing)
+        End Sub
+
         ''' <summary>
         ''' Returns the normalized Double, not the display string. The setter selects only an exact
         ''' match and clears the selection otherwise.
