@@ -45,6 +45,27 @@ Namespace GenericAdapter
             Assert.Equal("DGW-2014", TargetSerie("DGW-1/600"))
         End Sub
 
+        ''' <summary>
+        ''' The PCD page draws its air-jet diagram from the points its product gives, with no
+        ''' calculator behind the control: the six curves are drawn and the chart gives its image.
+        ''' </summary>
+        <Fact>
+        Public Sub PcdAirJetDiagram_IsDrawnFromTheProductsPoints()
+            Dim data As New CYSADEX.Core.Forms.Controls.AirjetDiagram.AirjetDiagramGenericDataAdapter With {
+                .X_sym = 0, .Y_sym_top = 3, .Y_sym_bottom = 0, .X_gnd_l = -1.2, .X_gnd_r = 1.2, .Y_gnd = 0,
+                .X_jet1_l = -0.3, .X_jet1_r = 0.3, .Y_jet1 = 3, .X_jet2_l = -1, .X_jet2_r = 1, .Y_jet2 = 2.8,
+                .X_jet3_l = -1.5, .X_jet3_r = 1.5, .Y_jet3 = 2.2, .X_jet4_l = -1.4, .X_jet4_r = 1.4, .Y_jet4 = 1.2,
+                .X_jet5_l = -1.2, .X_jet5_r = 1.2, .Y_jet5 = 0, .X_atd_l = -0.3, .X_atd_r = 0.3, .Y_atd = 3,
+                .X_vmx_l = -0.9, .X_vmx_r = 0.9, .Y_vmx = 1.8, .WallDistance = 0.8, .FrontPlate = "R", .Size = "625"}
+            Using diagram As New CYSADEX.Core.Forms.Controls.AirjetDiagram.AirjetDiagramControl()
+                diagram.InitializeGeneric(data)
+                Assert.Equal(6, diagram.Controls.OfType(Of DevExpress.XtraCharts.ChartControl)().Single().Series.Count)
+                Using image = diagram.GetChartImage(System.Drawing.Imaging.ImageFormat.Png)
+                    Assert.True(image.Width > 0)
+                End Using
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
