@@ -104,6 +104,21 @@ Namespace AirDiffusers
         End Sub
 
         ''' <summary>
+        ''' A volume flow typed above the DLQL's range is flagged on its field, which the page reads
+        ''' to warn and to hold back the aerodynamic results.
+        ''' </summary>
+        <Fact>
+        Public Sub Dlql_VolumeFlowTypedAboveItsRangeIsFlagged()
+            Using form As New MainForm()
+                OpenSeries(form, "DLQL")
+                Dim field = form.Controls.Find("txtInputField(0)", True).OfType(Of CYSADEX.Core.Forms.Controls.InputField)().Single()
+                Assert.False(field.Cancel)
+                AllControls(field).OfType(Of DevExpress.XtraEditors.TextEdit)().Single().Text = "1000000"
+                Assert.True(field.Cancel)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The air grille calculates from its size alone: the throw velocity at L and the sound
         ''' power rise with the volume flow, and its limits come from the effective area.
         ''' </summary>
