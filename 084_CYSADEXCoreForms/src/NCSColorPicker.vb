@@ -178,7 +178,7 @@ Friend Class NCSColorPicker
         Dim _color2 = ""
 
         If cbxColorNum1.SelectedItem IsNot Nothing Then
-            _color1Num = cbxColorNum1.SelectedItem.ToString()
+            _color1Num = cbxColorNum1.SelectedItem.ToString().PadLeft(2, "0"c)
         End If
         If cbxColor2.SelectedItem IsNot Nothing Then
             _color2 = cbxColor2.SelectedItem.ToString()
@@ -266,8 +266,8 @@ Friend Class NCSColorPicker
         If e.NewValue IsNot Nothing Then
             Dim value As String = Convert.ToString(e.NewValue)
             e.NewValue = value.Trim()
-            Dim number As Double
-            e.Cancel = Not Double.TryParse(value, number)
+            Dim number As Integer
+            e.Cancel = Not Integer.TryParse(value.Trim(), System.Globalization.NumberStyles.None, System.Globalization.CultureInfo.InvariantCulture, number)
         End If
     End Sub
 
