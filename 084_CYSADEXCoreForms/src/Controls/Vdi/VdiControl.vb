@@ -43,6 +43,8 @@ Public Class VdiControl
 
     Public Shared msg_send As Boolean = False
 
+    Private _ViewerRestartPending As Boolean = False
+
 #End Region
 
 #Region "- Constructor -"
@@ -165,6 +167,7 @@ Public Class VdiControl
             If productData Is Nothing OrElse productData.Code Is Nothing Then
                 ShowErrorLabel(noPictureErrorText)
                 msg_send = True
+                _ViewerRestartPending = True
                 ' The cursor is reset here because this early return skips the reset at the end of
                 ' the method.
                 Me.Cursor = Cursors.Default
@@ -215,9 +218,10 @@ Public Class VdiControl
                 End Try
             End If
             ' Restarts the viewer after an earlier "no drawing" state before new data is sent.
-            If msg_send = True Then
+            If msg_send = True OrElse _ViewerRestartPending Then
                 StartViewer()
                 msg_send = False
+                _ViewerRestartPending = False
             End If
             ' Falls back to the label when saving produced no file or the file does not exist.
             If file IsNot Nothing AndAlso file.Exists Then
@@ -225,11 +229,13 @@ Public Class VdiControl
             Else
                 ShowErrorLabel(noPictureErrorText)
                 msg_send = True
+                _ViewerRestartPending = True
             End If
         Catch ex As Exception
             CloseViewer()
             ShowErrorLabel(noPictureErrorText)
             msg_send = True
+            _ViewerRestartPending = True
         End Try
         Me.Cursor = Cursors.Default
     End Sub
@@ -255,7 +261,7 @@ Public Class VdiControl
                 CreateViewer()
             End If
 
-            _Viewer.Start()
+            If _Viewer IsNot Nothing Then _Viewer.Start()
         Catch ex As VdiViewerException
             Log.Error(ex)
             ShowErrorMessageBox(ex.Message)
@@ -514,9 +520,16 @@ Public Class VdiControl
     ''' </summary>
     Private Sub ShowErrorLabel(text As String)
         Try
+            Dim oldControls As Control() = vdiGroupControl.Controls.Cast(Of Control)().ToArray()
             vdiGroupControl.Controls.Clear()
+            For Each oldControl As Control In oldControls
+                Dim oldFont As System.Drawing.Font = TryCast(oldControl.Tag, System.Drawing.Font)
+                oldControl.Dispose()
+                If oldFont IsNot Nothing Then oldFont.Dispose()
+            Next
             Dim label = New LabelControl() With {.Parent = vdiGroupControl}
             label.Font = New System.Drawing.Font(label.Font.Name, 24)
+            label.Tag = label.Font
             label.Dock = DockStyle.Fill
             label.AutoSizeMode = LabelAutoSizeMode.None
             label.Appearance.TextOptions.HAlignment = HorzAlignment.Center
