@@ -208,6 +208,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages.Controls
                     using (var temp = new MemoryStream())
                     {
                         diagramForPdfChartTemp.ExportToImage(temp, format);
+                        temp.Position = 0;
                         // The image is copied out of the stream so it stays usable after the stream is disposed.
                         using (var streamImage = Image.FromStream(temp))
                         {
