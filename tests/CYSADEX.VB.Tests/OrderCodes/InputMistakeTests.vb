@@ -74,6 +74,29 @@ Namespace OrderCodes
         End Sub
 
         ''' <summary>
+        ''' PFC's volume flow, whose range starts at 0, left empty is refused on the field, and the
+        ''' flow keeps its value instead of taking 0.
+        ''' </summary>
+        <Fact>
+        Public Sub AVolumeFlowLeftEmpty_IsRefused_AndTheFlowIsKept()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("PFC")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim input = Descendants(panel).OfType(Of InputControl)().First(Function(c) c.Name = "airVolumeflowInputControl")
+                Dim flow = input.InternalValue
+
+                input.TextInput.Text = ""
+                Dim leaving As New CancelEventArgs()
+                GetType(Control).GetMethod("OnValidating", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(input.TextInput, {leaving})
+
+                Assert.True(leaving.Cancel)
+                Assert.True(input.HasErrors)
+                Assert.Equal(flow, input.InternalValue)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' EK-EU's volume flow typed from the keyboard: 200000 left with Tab is refused; 3600 typed
         ''' over it and left with Tab reads whole once the icon is gone, shown from its first digit;
         ''' 200 typed and refused reads whole beside its icon.
