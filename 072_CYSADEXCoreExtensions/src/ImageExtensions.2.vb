@@ -49,9 +49,9 @@ Partial Public Module ImageExtensions
                     format.LineAlignment = StringAlignment.Near
 
                 Case ContentAlignment.MiddleLeft, ContentAlignment.MiddleCenter, ContentAlignment.MiddleRight
-                    ' Height 100, margins 4 and text 20 high gives Y = (100 - 4 - 4 - 20) / 2
-                    ' = 36.
-                    origin.Y = (self.Height - margins.Top - margins.Bottom - sizeF.Height) / 2
+                    ' Height 100, margins 4 and text 20 high gives Y = 4 + (100 - 4 - 4 - 20) / 2
+                    ' = 40.
+                    origin.Y = margins.Top + (self.Height - margins.Top - margins.Bottom - sizeF.Height) / 2
                     format.LineAlignment = StringAlignment.Center
 
                 Case ContentAlignment.BottomLeft, ContentAlignment.BottomCenter, ContentAlignment.BottomRight
@@ -65,7 +65,7 @@ Partial Public Module ImageExtensions
                     format.Alignment = StringAlignment.Near
 
                 Case ContentAlignment.TopCenter, ContentAlignment.MiddleCenter, ContentAlignment.BottomCenter
-                    origin.X = (self.Width - margins.Left - margins.Right - sizeF.Width) / 2
+                    origin.X = margins.Left + (self.Width - margins.Left - margins.Right - sizeF.Width) / 2
                     format.Alignment = StringAlignment.Center
 
                 Case ContentAlignment.TopRight, ContentAlignment.MiddleRight, ContentAlignment.BottomRight
