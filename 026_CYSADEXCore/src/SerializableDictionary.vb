@@ -101,9 +101,9 @@ Public Class SerializableDictionary(Of TKey, TValue)
     End Sub
 
     Private Sub WriteXmlOne(Of T)(tag As String, obj As T, writer As XmlWriter)
-        ' A Nothing key or value fails here, so the dictionary must hold no Nothing values
-        ' when written.
-        Dim objType = obj.GetType()
+        ' A Nothing value is written as T, since it has no runtime type to pick the
+        ' serializer.
+        Dim objType = If(obj Is Nothing, GetType(T), obj.GetType())
         Dim ser As XmlSerializer = New XmlSerializer(objType)
 
         writer.WriteStartElement(tag)
