@@ -79,8 +79,8 @@ Public Class SerializableDictionary(Of TKey, TValue)
 
     Private Sub WriteXmlOne(Of T)(tag As String, obj As T, writer As System.Xml.XmlWriter)
         ' The serializer follows the runtime type, so a subclass is written with its own
-        ' members. A Nothing key or value fails here, because GetType needs an instance.
-        Dim keyType As Type = obj.GetType()
+        ' members. A Nothing value is written as T, since it has no runtime type.
+        Dim keyType As Type = If(obj Is Nothing, GetType(T), obj.GetType())
         Dim keySerializer = New System.Xml.Serialization.XmlSerializer(keyType)
 
         writer.WriteStartElement(tag)
