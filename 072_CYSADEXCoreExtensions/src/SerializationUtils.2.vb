@@ -30,6 +30,7 @@ Public Module SerializationUtils
         ' except on KeyValuePair, whose Key and Value have no setter.
         For Each prop In properties.Where(Function(s) (s.PropertyType.FullName.Contains("CYSADEX") Or s.PropertyType.FullName.Contains("Object")) And Not Attribute.IsDefined(s, GetType(IgnoreDataMemberAttribute)))
             If prop.SetMethod Is Nothing And Not IsKeyValuePair(prop) Then Continue For
+            If prop.GetIndexParameters().Length > 0 Then Continue For
             ' Enumerables that are not ICollection, such as strings, are skipped and never
             ' enumerated.
             If IsNonIterable(prop) Then Continue For
