@@ -19,7 +19,7 @@ Public Class TextSectionMethodTextSupplier
         If html Then
             Select Case KindOfList
                 Case TextSectionList.AlphabeticSingle, TextSectionList.AlphabeticAll
-                    Return "<ul> <li> " & dataobject.GetProductDataText(html) & " </li> </ul>"
+                    Return "<ul style=""list-style-type: lower-alpha""> <li> " & dataobject.GetProductDataText(html) & " </li> </ul>"
 
                 Case TextSectionList.NumericSingle, TextSectionList.NumericAll
                     Return "<ol> <li> " & dataobject.GetProductDataText(html) & " </li> </ol>"
