@@ -31,7 +31,7 @@ Public Module ListOfStringExtensions
         For Each item In self
             s.AppendLine(String.Format("<li> {0} </li>", item))
         Next
-        Return String.Format("<ul> {0} </ul>", s.ToString)
+        Return String.Format("<ul style=""list-style-type: lower-alpha""> {0} </ul>", s.ToString)
     End Function
 
     ''' <summary>
@@ -58,7 +58,7 @@ Public Module ListOfStringExtensions
         For Each item In self
             s.AppendLine(String.Format("{0} <br>", item))
         Next
-        Return String.Format("<ul> <li> {0} </li> </ul>", s.ToString)
+        Return String.Format("<ul style=""list-style-type: lower-alpha""> <li> {0} </li> </ul>", s.ToString)
     End Function
 
     ''' <summary>
