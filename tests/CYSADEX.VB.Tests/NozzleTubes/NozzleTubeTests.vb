@@ -79,6 +79,25 @@ Namespace NozzleTubes
         End Sub
 
         ''' <summary>
+        ''' Supply air 4 K warmer than the exhaust (heating) gives a room air velocity below that of
+        ''' supply air 4 K cooler: the part the temperature difference drives is taken off instead of
+        ''' added.
+        ''' </summary>
+        <Fact>
+        Public Sub Heating_GivesTheRoomAirVelocity_BelowThatOfCooling()
+            Dim provider = ServiceLocator.Current.GetInstance(Of IModuleProvider)("NozzleTubeDiffuser")
+            Dim data = DirectCast(provider.GetDataBySerie(provider.GetDefaultOrderCodeBySerie("DR")), NozzleTubeDiffuserData)
+
+            Assert.Equal({24.0, 20.0}, {data.tAL.Value, data.tZL.Value})
+            Dim cooling = data.GetCalculator(0).VH1
+            data.tZL.Value = 28
+            Dim heating = data.GetCalculator(0).VH1
+
+            Assert.False(Double.IsNaN(heating))
+            Assert.True(heating < cooling, $"{heating} {cooling}")
+        End Sub
+
+        ''' <summary>
         ''' Three tubes with one outer row beside two inner rows share the room's air flow in
         ''' proportion to their nozzles, so the flows of the tubes add up to the room's; the
         ''' diameter ranges from the smallest tube of the table (250) to the largest (500).
