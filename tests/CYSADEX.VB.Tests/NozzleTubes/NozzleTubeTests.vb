@@ -98,6 +98,23 @@ Namespace NozzleTubes
         End Sub
 
         ''' <summary>
+        ''' Four times the room's default air flow enters the tube faster than 2.6 m/s: the comfort
+        ''' indicator of the duct inlet velocity leaves green and its value falls below the full 100.
+        ''' </summary>
+        <Fact>
+        Public Sub AFastDuctInlet_LowersItsComfortValue()
+            Dim provider = ServiceLocator.Current.GetInstance(Of IModuleProvider)("NozzleTubeDiffuser")
+            Dim data = DirectCast(provider.GetDataBySerie(provider.GetDefaultOrderCodeBySerie("DR")), NozzleTubeDiffuserData)
+            data.VRoom.Value = 4 * data.VRoom.Value
+
+            Dim calculator = data.GetCalculator(0)
+            Dim indicator = calculator.GetIndicator
+            Assert.True(calculator.KanalGeschwindigkeit > 2.6, calculator.KanalGeschwindigkeit.ToString())
+            Assert.NotEqual(System.Drawing.Color.DarkGreen, indicator.Kanaleintrittsgeschwindigkeit_Color)
+            Assert.InRange(indicator.Kanaleintrittsgeschwindigkeit_Value, 10, 99)
+        End Sub
+
+        ''' <summary>
         ''' Three tubes with one outer row beside two inner rows share the room's air flow in
         ''' proportion to their nozzles, so the flows of the tubes add up to the room's; the
         ''' diameter ranges from the smallest tube of the table (250) to the largest (500).
