@@ -19,6 +19,7 @@ Public Class AirWaterSystemsModule
             ' CType throws if the value is not AirWaterSystemsData. Init and SetData use the
             ' existing legacy module, so Initialize must have run first.
             _legacyAirWaterSystemsData = CType(value, CYSADEX.Productgroup.AirWaterSystems.Data.AirWaterSystemsData)
+            _legacyAirWaterSystemsModule.ProductDataObject = _legacyAirWaterSystemsData
             _legacyAirWaterSystemsModule.Init(Nothing)
             _legacyAirWaterSystemsModule.SetData()
         End Set
@@ -73,8 +74,7 @@ Public Class AirWaterSystemsModule
     Public Overrides Sub Initialize(orderCode As ICode)
         Dim vbOrdercode = orderCode.GetOriginalOrderCode(Of IOrdercodeBase)()
         ' Disposes the previous legacy module before building a new one. On the first call the
-        ' field is Nothing and cleanup is skipped, because CleanupLegacyModule would
-        ' dereference it.
+        ' field is Nothing and cleanup is skipped.
         If _legacyAirWaterSystemsModule IsNot Nothing Then CleanupLegacyModule()
         InitializeLegacyModule(vbOrdercode)
     End Sub
@@ -86,6 +86,7 @@ Public Class AirWaterSystemsModule
         ' before a module is created.
         If productData Is Nothing Then Throw New ArgumentException("Wrong datatype for this operation.")
 
+        _legacyAirWaterSystemsData = TryCast(dataObject, CYSADEX.Productgroup.AirWaterSystems.Data.AirWaterSystemsData)
         _legacyAirWaterSystemsModule = New clsAirWaterSystems With {
             .ProductDataObject = productData
     }
@@ -94,7 +95,7 @@ Public Class AirWaterSystemsModule
     End Sub
 
     Private Sub CleanupLegacyModule()
-        _legacyAirWaterSystemsModule.Dispose()
+        If _legacyAirWaterSystemsModule IsNot Nothing Then _legacyAirWaterSystemsModule.Dispose()
         _legacyAirWaterSystemsModule = Nothing
     End Sub
 

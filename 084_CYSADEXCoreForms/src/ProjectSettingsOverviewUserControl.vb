@@ -111,6 +111,7 @@ Public Class ProjectSettingsOverviewUserControl
         Finally
             Me.Cursor = Cursors.Default
             splashScreenManagerNew.CloseWaitForm()
+            splashScreenManagerNew.Dispose()
         End Try
 
     End Sub
@@ -140,7 +141,11 @@ Public Class ProjectSettingsOverviewUserControl
 
         RoomViews = New Dictionary(Of Guid, ProjectSettingsOverview)
 
+        Dim oldRoomViews As List(Of Control) = flowLayoutPanelRooms.Controls.Cast(Of Control)().ToList()
         flowLayoutPanelRooms.Controls.Clear()
+        For Each oldRoomView As Control In oldRoomViews
+            oldRoomView.Dispose()
+        Next
 
         ' The project view outlives repeated ShowGlobalSettings calls, so its binding is cleared
         ' before it is bound again.
@@ -216,10 +221,11 @@ Public Class ProjectSettingsOverviewUserControl
             Item.Left = 0
         Next
 
-        If ItemList IsNot Nothing Then
+        If ItemList IsNot Nothing AndAlso ItemList.Count > 0 Then
             counter = 0
             ' The first room view's column widths are the reference for the header, the project
-            ' view and every room view, which keeps the columns aligned.
+            ' view and every room view, which keeps the columns aligned. Without rooms there is
+            ' no room view and the widths stay as they are.
             Dim widthDict = ViewList(0).GetColumnsWidth
             ProjectSettingsOverviewScrollableHeader.Resizing(widthDict)
             ProjectSettingsOverviewProject.Resizing(widthDict)
@@ -268,6 +274,7 @@ Public Class ProjectSettingsOverviewUserControl
         Finally
             Me.Cursor = Cursors.Default
             splashScreenManagerNew.CloseWaitForm()
+            splashScreenManagerNew.Dispose()
         End Try
     End Sub
 

@@ -147,7 +147,7 @@ Partial Public Class frmOptionStandard
 				' Each member then adds its own editor, chosen by its own control type, into
 				' one shared group box.
 				con = opts.Group.First.GetUIControlInfo
-				If Not con.ControlType = "CHK" Then Continue For
+				If con Is Nothing OrElse Not con.ControlType = "CHK" Then Continue For
 				'Controls hinzufügen 
 				pnl = CreateNewControl(opts.Group, (anzahl), top, parent)
 
@@ -168,9 +168,9 @@ Partial Public Class frmOptionStandard
 				_initialSelection = pnl
 			End If
 
-			' The panel is sized to its first child, the group box. A panel with no children
-			' is disposed and not counted, and top is not advanced for it.
-			If pnl.Controls.Count > 0 Then
+			' The panel is sized to its first child, the group box. A panel whose group box got
+			' no input control is disposed and not counted, and top is not advanced for it.
+			If pnl.Controls(0).Controls.Count > 0 Then
 				If TypeOf parent Is GroupControl Then
 					pnl.Height = pnl.Controls(0).Bottom
 					top = pnl.Bottom + 4
@@ -493,6 +493,14 @@ Partial Public Class frmOptionStandard
 				.Width = rect.Width - (CLEFT * 2)
 			End With
 		End If
+
+		' The buttons of the previous Init are detached and disposed at the next rebuild, like
+		' the option editors, since their click handler may still be running.
+		While pnlButtons.Controls.Count > 0
+			Dim oldButton = pnlButtons.Controls(0)
+			pnlButtons.Controls.RemoveAt(0)
+			_nextTimeDispose.Add(oldButton)
+		End While
 
 		pbtCancel = New SimpleButton
 		With Me.pbtCancel
@@ -1155,8 +1163,9 @@ Partial Public Class frmOptionStandard
 		Dim grv As GridView = DirectCast(sender, GridView)
 		Dim currSig As ISignature = CType(e.Row, ISignature)
 		If (currSig IsNot Nothing) Then
-			' A title such as "A;B|C" fills three columns, one part per column in visible
-			' order. A column beyond the last part stays empty.
+			' A title such as "A;B|C" fills three columns. A column's ValueIndex picks its part
+			' when it is in range, otherwise its visible position does. A column beyond the last
+			' part stays empty.
 			Dim titleParts() As String = currSig.Title.Split(";"c, "|"c)
 			Dim columnDefinition As ControlInfoColumnDefinition = Nothing
 			If (e.Column.Tag IsNot Nothing) Then
@@ -1165,8 +1174,9 @@ Partial Public Class frmOptionStandard
 			If (titleParts.Length > e.Column.VisibleIndex) Then
 				If (columnDefinition IsNot Nothing AndAlso columnDefinition.ValueIndex < titleParts.Length) Then
 					e.Value = titleParts(columnDefinition.ValueIndex)
+				Else
+					e.Value = titleParts(e.Column.VisibleIndex)
 				End If
-				e.Value = titleParts(e.Column.VisibleIndex)
 			End If
 		End If
 	End Sub
@@ -1403,6 +1413,15 @@ Partial Public Class frmOptionStandard
 		' Rolls back every change made while the dialog was open, including changes that rules
 		' applied on top of the user's choices.
 		ServiceLocator.Current.GetInstance(Of IOCService).SetState(_Ordercode, _OrdercodeStateInit, Nothing)
+	End Sub
+
+	Private Sub frmOptionStandard_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+		' Closing through the window's close box or system menu restores the initial order code
+		' state as the Cancel button does. Under Mono a modal form's DialogResult is still None
+		' here, and becomes Cancel only after the form has closed.
+		If Not e.Cancel AndAlso e.CloseReason = CloseReason.UserClosing AndAlso Me.DialogResult <> Windows.Forms.DialogResult.OK Then
+			ServiceLocator.Current.GetInstance(Of IOCService).SetState(_Ordercode, _OrdercodeStateInit, Nothing)
+		End If
 	End Sub
 
 

@@ -28,6 +28,7 @@ Public Class AirDiffusersModule
             ' The module must already be initialized, because the setter reuses the existing
             ' AirDiffusers instance. Any value that is not AirDiffusersData fails the cast.
             _legacyAirDiffusersData = CType(value, AirDiffusersData)
+            _legacyAirDiffusers.ProductDataObject = _legacyAirDiffusersData
             _legacyAirDiffusers.Init(Nothing)
             _legacyAirDiffusers.SetData()
         End Set
@@ -100,6 +101,8 @@ Public Class AirDiffusersModule
             Throw New ArgumentException("Wrong datatype for this operation.")
         End If
 
+        _legacyAirDiffusersData = TryCast(dataObject, AirDiffusersData)
+
 
         ' Any order code containing "FLEXTRO" is rewritten with "X" in its place and rebuilt with
         ' the data's volume flow. This replaces the caller's data object's order code before the
@@ -116,7 +119,7 @@ Public Class AirDiffusersModule
     End Sub
 
     Private Sub CleanupLegacyModule()
-        _legacyAirDiffusers.Dispose()
+        If _legacyAirDiffusers IsNot Nothing Then _legacyAirDiffusers.Dispose()
         _legacyAirDiffusers = Nothing
     End Sub
 

@@ -23,6 +23,7 @@ Public Class JetNozzlesModule
             ' Initialize must have run first, because this setter re-runs Init and SetData on the
             ' existing legacy object.
             _legacyJetNozzlesData = value
+            _legacyJetNozzles.ProductDataObject = DirectCast(value, Core.ProductData.IProductDataBase)
             _legacyJetNozzles.Init(Nothing)
             _legacyJetNozzles.SetData()
         End Set
@@ -91,6 +92,7 @@ Public Class JetNozzlesModule
         If productdata Is Nothing Then
             Throw New ArgumentException("Wrong datatype for this operation.")
         End If
+        _legacyJetNozzlesData = TryCast(dataObject, AirDiffuser.Data.JetNozzlesData)
         _legacyJetNozzles = New clsJetNozzles()
         ' The data is assigned before Init and SetData, which run on the new object.
         _legacyJetNozzles.ProductDataObject = productdata
@@ -100,7 +102,7 @@ Public Class JetNozzlesModule
 
 
     Private Sub CleanupLegacyModule()
-        _legacyJetNozzles.Dispose()
+        If _legacyJetNozzles IsNot Nothing Then _legacyJetNozzles.Dispose()
         _legacyJetNozzles = Nothing
     End Sub
 

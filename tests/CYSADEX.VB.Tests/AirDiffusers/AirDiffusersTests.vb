@@ -104,6 +104,21 @@ Namespace AirDiffusers
         End Sub
 
         ''' <summary>
+        ''' A volume flow typed above the DLQL's range is flagged on its field, which the page reads
+        ''' to warn and to hold back the aerodynamic results.
+        ''' </summary>
+        <Fact>
+        Public Sub Dlql_VolumeFlowTypedAboveItsRangeIsFlagged()
+            Using form As New MainForm()
+                OpenSeries(form, "DLQL")
+                Dim field = form.Controls.Find("txtInputField(0)", True).OfType(Of CYSADEX.Core.Forms.Controls.InputField)().Single()
+                Assert.False(field.Cancel)
+                AllControls(field).OfType(Of DevExpress.XtraEditors.TextEdit)().Single().Text = "1000000"
+                Assert.True(field.Cancel)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The air grille calculates from its size alone: the throw velocity at L and the sound
         ''' power rise with the volume flow, and its limits come from the effective area.
         ''' </summary>
@@ -125,6 +140,28 @@ Namespace AirDiffusers
                 Assert.True(data.LWA(0) > sound300)
                 ' The opposed blade damper gives pressure drop and sound at 50 % and 25 % opening too.
                 Assert.True(data.Dp(0) < data.Dp(1) AndAlso data.Dp(1) < data.Dp(2))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A grille beside another one closer than 15 % of L throws 1.4 times as fast at L; the
+        ''' ticked "single grille arrangement" stays ticked and drops that factor at once.
+        ''' </summary>
+        <Fact>
+        Public Sub Grille_SingleArrangementTicked_DropsTheNeighbourFactor()
+            Using form As New MainForm()
+                Dim data = OpenSeries(form, "AT")
+                Dim singleGrille = form.Controls.Find("chkSingleGrill", True).OfType(Of DevExpress.XtraEditors.CheckEdit)().Single()
+                data.DistanceL.Value = 5
+                data.DistanceB.Value = 0.5
+
+                singleGrille.Checked = True
+                Dim throwSingle = data.VL
+                Assert.True(singleGrille.Checked)
+                Assert.True(data.SingleGrilleArrangement)
+                singleGrille.Checked = False
+
+                Assert.Equal(1.4 * throwSingle, data.VL, 6)
             End Using
         End Sub
 

@@ -92,6 +92,23 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' A room turned supply-led shows its room control input tab before its output tab, and
+        ''' turned back extract-led its output tab first again, the results tab staying last.
+        ''' </summary>
+        <Fact>
+        Public Sub ARoomTurnedSupplyLed_ShowsItsInputTabFirst_AndTheResultsTabStaysLast()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim tabs = DirectCast(wizard.Controls.Find("XtraTabControl1", True).Single(), DevExpress.XtraTab.XtraTabControl)
+                Dim lastTabs = Function() tabs.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().Skip(6).Select(Function(p) p.Name).ToList()
+                wizard.WizardData.Room.ControlType = ControlTypeData.INPUT
+                Assert.Equal({"tpRoomControlInput", "tpRoomControlOutput", "tpResults"}, lastTabs())
+                wizard.WizardData.Room.ControlType = ControlTypeData.OUTPUT
+                Assert.Equal({"tpRoomControlOutput", "tpRoomControlInput", "tpResults"}, lastTabs())
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' A fume cupboard typed into its tab, 100 to 400 m³/h with standby 150 and emergency 400,
         ''' lists the controller that takes it with its range in m³/h; a standby typed below its
         ''' range, 80, lists none; typed back, the controller is picked again, its row shows the
@@ -535,6 +552,57 @@ Namespace LabControl
             Assert.Equal(450 - 250 - 100, required.Vmax)
             supply.VolumeflowMax = 600
             Assert.Equal(450 - 600 - 100, required.Vmax)
+        End Sub
+
+        ''' <summary>
+        ''' A room whose planned exhaust is left empty weighs the DIN exhaust (40 m² give 277.8 l/s)
+        ''' against its technical extract: less a minimum room exhaust of 50 it stays below the
+        ''' technical maximum of 450, so the minimum required extract air is that maximum and the
+        ''' minimum room exhaust, 500.
+        ''' </summary>
+        <Fact>
+        Public Sub WithoutAPlannedExhaust_TheMinimumRequiredExtractAirWeighsTheDinExhaust()
+            Dim data As New LabControlWizardData()
+            data.Room.ShortDescription = "Lab 10"
+            data.Room.RoomSize = 40
+            data.Room.MinimumRoomExhaust = 50
+            Dim fumeCupboard As New FumeCupboardData(data.Room, False)
+            data.addSupplyExtractAirDevice(fumeCupboard)
+            fumeCupboard.VolumeflowMin = 100
+            fumeCupboard.VolumeflowMax = 200
+            Controller(data, "extract", SupplyExtractAirTypeData.EXTRACT, 60, 250)
+
+            Dim calculator As New RoomBalanceCalculator()
+            calculator.Init(data)
+            Dim required = calculator.GetSubBalances(ControlTypeData.OUTPUT).OfType(Of ExtractLed.Exhaust.MinimumRequiredExtractAirBalance)().Single()
+            Assert.Equal(450.0 + 50, required.Vmax)
+        End Sub
+
+        ''' <summary>
+        ''' A fume cupboard whose reduced and increased operation are both possible is marked
+        ''' "red." and then "inc." in its row of the room balance.
+        ''' </summary>
+        <Fact>
+        Public Sub AFumeCupboardWithReducedAndIncreasedOperation_IsMarkedSoInTheRoomBalance()
+            Using form As New MainForm()
+                Dim data = OpenWizard(form).WizardData
+                data.Room.ShortDescription = "Lab 11"
+                data.Room.RoomSize = 40
+                Dim fumeCupboard As New FumeCupboardData(data.Room, False) With {.Name = "Lab 11 fume cupboard"}
+                data.addSupplyExtractAirDevice(fumeCupboard)
+                fumeCupboard.VolumeflowMin = 50
+                fumeCupboard.VolumeflowMax = 300
+                fumeCupboard.VolumeflowStandby = 50
+                fumeCupboard.VolumeflowEmerge = 300
+                fumeCupboard.VRedPossible = True
+                fumeCupboard.VIncPossible = True
+                fumeCupboard.recalculate()
+                Dim row = fumeCupboard.ResultGrid.Rows(0)
+                fumeCupboard.OrderCode = fumeCupboard.getOrdercode(CStr(row("Series")))
+                fumeCupboard.Dimension = CStr(row("Dimension"))
+                Dim listed = New LLRoomBalanceData(data).ListDetailsTables.SelectMany(Function(t) t.Rows.Cast(Of DataRow)()).Single(Function(r) CStr(r("Name")) = fumeCupboard.Name)
+                Assert.Equal("red." & vbCr & "inc.", CStr(listed("Shutoff")))
+            End Using
         End Sub
 
         ''' <summary>

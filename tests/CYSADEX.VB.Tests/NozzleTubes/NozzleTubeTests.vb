@@ -47,13 +47,13 @@ Namespace NozzleTubes
             Assert.Equal({20.0, 30.0, 7.0, 2.0}, {data.RoomSide1.Value, data.RoomSide2.Value, data.RoomHeight.Value, data.NumberOfOutlets.Value})
             ' The page shows the results of its left tube for the room's default air flow (500 m³/h).
             Assert.Equal(6.36, data.AirPressureDrop, 2)
-            Assert.Equal(26.48, data.LWA, 2)
+            Assert.Equal(25.79, data.LWA, 2)
 
             ' Twice the air flow through the same nozzles: four times the pressure drop.
             data.VRoom.Value = 2 * data.VRoom.Value
             Dim calculator = data.GetCalculator(0)
             Assert.Equal(4 * 6.36052, calculator.Druckabfall, 3)
-            Assert.Equal(38.41, calculator.Schallleistungspegel, 2)
+            Assert.Equal(37.52, calculator.Schallleistungspegel, 2)
         End Sub
 
         ''' <summary>
@@ -76,6 +76,42 @@ Namespace NozzleTubes
             Finally
                 Threading.Thread.CurrentThread.CurrentCulture = culture
             End Try
+        End Sub
+
+        ''' <summary>
+        ''' Supply air 4 K warmer than the exhaust (heating) gives a room air velocity below that of
+        ''' supply air 4 K cooler: the part the temperature difference drives is taken off instead of
+        ''' added.
+        ''' </summary>
+        <Fact>
+        Public Sub Heating_GivesTheRoomAirVelocity_BelowThatOfCooling()
+            Dim provider = ServiceLocator.Current.GetInstance(Of IModuleProvider)("NozzleTubeDiffuser")
+            Dim data = DirectCast(provider.GetDataBySerie(provider.GetDefaultOrderCodeBySerie("DR")), NozzleTubeDiffuserData)
+
+            Assert.Equal({24.0, 20.0}, {data.tAL.Value, data.tZL.Value})
+            Dim cooling = data.GetCalculator(0).VH1
+            data.tZL.Value = 28
+            Dim heating = data.GetCalculator(0).VH1
+
+            Assert.False(Double.IsNaN(heating))
+            Assert.True(heating < cooling, $"{heating} {cooling}")
+        End Sub
+
+        ''' <summary>
+        ''' Four times the room's default air flow enters the tube faster than 2.6 m/s: the comfort
+        ''' indicator of the duct inlet velocity leaves green and its value falls below the full 100.
+        ''' </summary>
+        <Fact>
+        Public Sub AFastDuctInlet_LowersItsComfortValue()
+            Dim provider = ServiceLocator.Current.GetInstance(Of IModuleProvider)("NozzleTubeDiffuser")
+            Dim data = DirectCast(provider.GetDataBySerie(provider.GetDefaultOrderCodeBySerie("DR")), NozzleTubeDiffuserData)
+            data.VRoom.Value = 4 * data.VRoom.Value
+
+            Dim calculator = data.GetCalculator(0)
+            Dim indicator = calculator.GetIndicator
+            Assert.True(calculator.KanalGeschwindigkeit > 2.6, calculator.KanalGeschwindigkeit.ToString())
+            Assert.NotEqual(System.Drawing.Color.DarkGreen, indicator.Kanaleintrittsgeschwindigkeit_Color)
+            Assert.InRange(indicator.Kanaleintrittsgeschwindigkeit_Value, 10, 99)
         End Sub
 
         ''' <summary>

@@ -119,7 +119,7 @@ Public Class MediaViewer
 
             Dim wsList = _
                 mediaCollection. _
-                Where(Function(m) m.IsValid AndAlso _
+                Where(Function(m) (m.IsValid OrElse Me.ShowAll) AndAlso _
                                   (m.Type <> MediaType.Drawing OrElse m.Language = Me.GetBestLanguage(m))). _
                 Select(Function(m) New With {.Text = Me.GetDisplayText(m, wsTranService), .Index = m.Index})
 
@@ -299,6 +299,7 @@ Public Class MediaViewer
         End If
 
         Dim wsMda As MediaItem = Me.mediaCollection.Item(CInt(Me.cboMedia.EditValue))
+        Dim previousImage As System.Drawing.Image = Me.picMedia.Image
 
         Select Case wsMda.Type
 
@@ -364,18 +365,23 @@ Public Class MediaViewer
                     ' Drawn last, centred and larger, so the hint lies over any captions already
                     ' written.
                     If Not wsMda.IsValid Then
-                        wsSkBitmap.WriteText(ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate(MediaViewer.InvalidPhotoHint),
-                                             Me.ConvertFontToSKTypeface(New Font(Me.Font.Name, 16.0F, FontStyle.Bold)),
-                                             16.0F,
-                                             ImageExtensions.TextAlignments.MiddleCenter,
-                                             New CYSADEX.Core.Extensions.Margins(12, 12, 12, 12),
-                                             ConvertColorToSKColor(CysadexSkinManager.ControlTextColor()))
+                        Using hintFont As New Font(Me.Font.Name, 16.0F, FontStyle.Bold)
+                            wsSkBitmap.WriteText(ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate(MediaViewer.InvalidPhotoHint),
+                                                 Me.ConvertFontToSKTypeface(hintFont),
+                                                 16.0F,
+                                                 ImageExtensions.TextAlignments.MiddleCenter,
+                                                 New CYSADEX.Core.Extensions.Margins(12, 12, 12, 12),
+                                                 ConvertColorToSKColor(CysadexSkinManager.ControlTextColor()))
+                        End Using
                         Me.picMedia.Image = ConvertSKImageToSystemDrawingImage(Global.SkiaSharp.SKImage.FromBitmap(wsSkBitmap))
                     End If
                 End If
 
         End Select
 
+        If previousImage IsNot Nothing AndAlso previousImage IsNot Me.picMedia.Image Then
+            previousImage.Dispose()
+        End If
         wsMda = Nothing
 
         RaiseEvent EditValueChanged(Me, New EventArgs())
