@@ -326,9 +326,9 @@ Public Class VFCCalculator
                             ' requested. Otherwise the position in seriesList is used, and a
                             ' series not in the list gives −1.
                             If seriesList.Length = 1 AndAlso seriesIndex >= 0 Then
-                                row2(COL_CALC_SERIES_SORT) = seriesIndex
+                                row2(COL_CALC_SERIES_SORT) = seriesIndex.ToString.PadLeft(3, "0"c)
                             Else
-                                row2(COL_CALC_SERIES_SORT) = Array.IndexOf(seriesList, m_serie)
+                                row2(COL_CALC_SERIES_SORT) = Array.IndexOf(seriesList, m_serie).ToString.PadLeft(3, "0"c)
                             End If
                             row2(COL_CALC_DIMENSION_SORT) = getDimensionSortString(m_dim)
                             row2(COL_CALC_OMIT_PRICE) = False
@@ -822,7 +822,7 @@ Public Class VFCCalculator
         ' The width correction applies only to TVJ (including TVT, renamed above) and only to
         ' generated noise. It is added on top of the interpolated spectrum. Its volume flow is
         ' fixed at 0, and only pressure is interpolated.
-        If series.StartsWith("TVJ") AndAlso type = TYPE_GENERATED Then
+        If series.StartsWith("TVJ") AndAlso type = TYPE_GENERATED AndAlso result IsNot Nothing Then
             Dim coSpectralQueryDimension As String = getSpectralQueryDimension(series, dimension, TYPE_CORRECTION)
             Dim paBoundsCorrection As Bounds = getBounds(spectralData, series, coSpectralQueryDimension, TYPE_CORRECTION, 0, paValue, EXP_MIN_PA, EXP_MAX_PA, paValue)
             ApplyWidthCorrection(spectralData, series, coSpectralQueryDimension, paBoundsCorrection, result)
