@@ -96,7 +96,7 @@ Public Module AirDiffusersRoomWizardCalculations
                 Case eHeaders.A
                     result = translatingService.Translate("A") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Length) + "]"
                 Case eHeaders.B
-                    result = translatingService.Translate("B" & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Length)) + "]"
+                    result = translatingService.Translate("B") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Length) + "]"
                 Case eHeaders.FaceL
                     result = translatingService.Translate("Face L.") & Environment.NewLine & "[" + unit.Unit(clsUnits.eUnit.Length) + "]"
                 Case eHeaders.ActiveL
