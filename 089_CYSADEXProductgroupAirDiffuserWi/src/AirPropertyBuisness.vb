@@ -242,7 +242,8 @@ Public Class AirPropertyBuisness
     ''' </summary>
     Private Function CalculateCoolingHeatingLoad(airVolumeFlow As Double, roomBuisness As RoomMeasurementsBuisness, temperatureBuisness As AirTemperatureBuisness) As Double
         ' A flow of 360, a delta of 6 and an area of 20 give 360 * 6 * 0.336 * 3.6 / 20 =
-        ' 130.6368. Area is not checked for zero the way Volume is.
+        ' 130.6368. A zero area gives 0 with no exception.
+        If roomBuisness.Area.IsEqual(0, 3) Then Return 0
         Return airVolumeFlow * temperatureBuisness.DeltaTemperature * 0.336 * 3.6 / roomBuisness.Area
     End Function
     ''' <summary>
@@ -250,8 +251,9 @@ Public Class AirPropertyBuisness
     ''' </summary>
     Private Function CalculateAirVolumeFlow(coolingHeatingLoad As Double, roomBuisness As RoomMeasurementsBuisness, temperatureBuisness As AirTemperatureBuisness) As Double
         ' This is the inverse of CalculateCoolingHeatingLoad: a load of 130.6368, a delta of 6
-        ' and an area of 20 give 130.6368 / 3.6 / 0.1008 = 360. A delta of 0 makes the divisor
-        ' 0, giving Infinity or NaN.
+        ' and an area of 20 give 130.6368 / 3.6 / 0.1008 = 360. A delta of 0 keeps the current
+        ' flow, as any flow then gives a load of 0.
+        If temperatureBuisness.DeltaTemperature.IsEqual(0, 3) Then Return AirVolumeFlow
         Return coolingHeatingLoad / 3.6 / (temperatureBuisness.DeltaTemperature * 0.336 / roomBuisness.Area)
     End Function
 
@@ -274,8 +276,8 @@ Public Class AirPropertyBuisness
 
         ' With a delta of 6 and an area of 20, that flow range gives a load of 20.16 to 100.8.
         ' A delta of 0 gives a range of 0 to 0, which clamps the load to 0.
-        CoolingHeatingLoadMin = AirVolumeFlowMin * temperatureBuisness.DeltaTemperature * 0.336 * 3.6 / roomBuisness.Area
-        CoolingHeatingLoadMax = AirVolumeFlowMax * temperatureBuisness.DeltaTemperature * 0.336 * 3.6 / roomBuisness.Area
+        CoolingHeatingLoadMin = CalculateCoolingHeatingLoad(AirVolumeFlowMin, roomBuisness, temperatureBuisness)
+        CoolingHeatingLoadMax = CalculateCoolingHeatingLoad(AirVolumeFlowMax, roomBuisness, temperatureBuisness)
         CoolingHeatingLoad = System.Math.Max(CoolingHeatingLoadMin, System.Math.Min(CoolingHeatingLoad, CoolingHeatingLoadMax))
     End Sub
 
