@@ -97,7 +97,7 @@ Public Class SettingsUI
                 ' with the -1 written in lueAnz_EditValueChanged.
                 lueAnz.EditValue = SettingsValues.NumbersPerSeries.Last
             Else
-                lueAnz.EditValue = Data.NumberOfResults
+                lueAnz.EditValue = Data.NumberOfResults.ToString
             End If
         End If
     End Sub
