@@ -484,6 +484,7 @@ Public Partial Class SilencerGenericLayout
         Try
             ApplyFilterAndShowResult ()
         Catch ex As Exception
+            Log.Error(ex)
         End Try
     End Sub
 
@@ -491,6 +492,7 @@ Public Partial Class SilencerGenericLayout
         Try
             ApplyFilterAndShowResult ()
         Catch ex As Exception
+            Log.Error(ex)
         End Try
     End Sub
 
@@ -855,6 +857,7 @@ Public Partial Class SilencerGenericLayout
             _IsGettingPrices = priceService.GetPrices (listOfOrdercodeAdapters, _priceTaskId)
 
         Catch ex As Exception
+            Log.Error(ex)
             _IsGettingPrices = False
         End Try
         priceService = Nothing
