@@ -309,7 +309,7 @@ Partial Public Class SilencerLayout
         Try
             ApplyFilterAndShowResult()
         Catch ex As Exception
-
+            Log.Error(ex)
         End Try
     End Sub
 
@@ -317,7 +317,7 @@ Partial Public Class SilencerLayout
         Try
             ApplyFilterAndShowResult()
         Catch ex As Exception
-
+            Log.Error(ex)
         End Try
     End Sub
 
@@ -424,6 +424,10 @@ Partial Public Class SilencerLayout
         ResultGridPanel.cmdCalculateNew.Enabled = True
 
         _ResultList.Clear()
+        If Not String.IsNullOrEmpty(_priceTaskId) Then
+            ServiceLocator.Current.GetInstance(Of IPriceService)().CancelGetPrices(_priceTaskId)
+            _priceTaskId = Nothing
+        End If
 
     End Sub
 
