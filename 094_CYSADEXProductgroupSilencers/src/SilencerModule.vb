@@ -145,10 +145,12 @@ Public Class SilencerModule
             ' SilencersData fails in CType.
             If Not _isGeneric Then
                 _legacySilencersData = CType(value, SilencersData)
+                _legacySilencerModule.ProductDataObject = CType(value, Core.ProductData.IProductDataBase)
                 _legacySilencerModule.Init(Nothing)
                 _legacySilencerModule.SetData()
             Else
                 _genericSilencerData = value
+                _genericSilencerModule.ProductDataObject = value
                 _genericSilencerModule.Init(Nothing)
                 _genericSilencerModule.SetData()
             End If
