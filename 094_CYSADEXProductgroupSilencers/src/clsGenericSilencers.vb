@@ -70,6 +70,7 @@ Public Class clsGenericSilencers
         ' der neue Ordercode
         Dim neuerOrderCode As Core.Model.IOC.IOrderCode = obj.OrderCode.GetOriginalOrderCode(Of Core.Model.IOC.IOrderCode)()
         Dim _genericProductData As GenericAdapter.Data.GenericProductData = TryCast(_genericProductDataObject, GenericAdapter.Data.GenericProductData)
+        If _genericProductData Is Nothing Then Return
         Dim ocService As Core.Service.IOCService = CYSADEX.Core.Service.OCService.GetInstance()
 
         ' die Daten haben den falschen Ordercode. neuen DataObject anlegen
