@@ -172,7 +172,11 @@ Public Class frmSilencersOrderCode
                 For j As Integer = 0 To szBadValues.GetUpperBound(0)
                   If nLookPart > -1 Then
                     If partLookPart = eOrderCodePart.ProductConfig Then
-                      bFound = Ordercode(False).Part(eOrderCodePart.ProductConfig).Split("x"c)(nLookPart) = sTextBad
+                      If Ordercode(False).Part(eOrderCodePart.ProductConfig).Split("x"c)(nLookPart) = szBadValues(j) Then
+                        sTextBad = szBadValues(j)
+                        bFound = True
+                        Exit For
+                      End If
                     End If
                   Else
                     If Ordercode(False).Query(szBadValues(j), partLookPart) Then
@@ -243,6 +247,7 @@ Public Class frmSilencersOrderCode
                                 ' For example, "A-B-C" with bad "B" and good "S1" becomes "A-S1".
                                 If sTextGood.StartsWith("S") Then 'make sure signsystem 'S' will be added in the correct place
                                   ReDim Preserve temp(j)
+                                  Exit For
                                 End If
                               Else
                                 temp(j) = Nothing
@@ -259,7 +264,7 @@ Public Class frmSilencersOrderCode
                           If nLookPart > -1 Then
                             temp(nLookPart) = sTextGood
                           Else
-                            If sTextBad.StartsWith("!") Then
+                            If sTextBad.StartsWith("!") OrElse sTextBad = Ordercode(False).Part(partLookPart) Then
                               nFieldIndex = sTextBad.Split("x"c).Length - 1
                               temp(nFieldIndex) = sTextGood
                             Else
@@ -275,6 +280,7 @@ Public Class frmSilencersOrderCode
                           Ordercode(False).Part(partLookPart) = sTextGood
                       End Select
                       lblOrdercode.Text = Ordercode(False).ToString
+                      proofit = False
                     Case DialogResult.Cancel
                       e.Cancel = True
                   End Select
