@@ -25,6 +25,7 @@ Friend Class Broker
     Private _Interval As Integer = 500
     Private _RunningTasks As New ConcurrentBag(Of String)
     Private _CompletedTasks As New ConcurrentBag(Of String)
+    Private _TaskPriceLists As New ConcurrentDictionary(Of String, String)
 
     ''' <summary>
     ''' Rows of adapters with Advanced set use the IPrice cache below, and all others use this
@@ -67,11 +68,13 @@ Friend Class Broker
         Else
             Dim reducedDataTable As DataTable = GetReducedDataTable(ocRowPairs, dataTable)
             Dim myTaskId As String = String.Empty
+            Dim requestPriceList As String = GetCurrentPriceListString()
 
             ' Only rows still missing a price are sent. taskId is set only when the service
             ' accepts the request.
             If _PriceService IsNot Nothing AndAlso _PriceService.GetPrices(reducedDataTable, adapter, myTaskId) Then
                 taskId = String.Copy(myTaskId)
+                _TaskPriceLists(myTaskId) = requestPriceList
                 _RunningTasks.Add(myTaskId)
             Else
                 If _PriceService Is Nothing Then
@@ -147,9 +150,15 @@ Friend Class Broker
     ''' reused after it changes. A null current price list becomes String.Empty.
     ''' </summary>
     Private Function CreateCacheKey(ByVal adapter As IPriceTableAdapter, ByVal row As DataRow) As PriceBrokerKey
-        Dim currentPriceList As IPriceList = ServiceLocator.Current.GetInstance(Of IPriceService).CurrentPriceList
-        Dim currentPriceListString As String = If(currentPriceList IsNot Nothing, currentPriceList.ToString(), String.Empty)
+        Return CreateCacheKey(adapter, row, GetCurrentPriceListString())
+    End Function
 
+    Private Function GetCurrentPriceListString() As String
+        Dim currentPriceList As IPriceList = ServiceLocator.Current.GetInstance(Of IPriceService).CurrentPriceList
+        Return If(currentPriceList IsNot Nothing, currentPriceList.ToString(), String.Empty)
+    End Function
+
+    Private Function CreateCacheKey(ByVal adapter As IPriceTableAdapter, ByVal row As DataRow, ByVal currentPriceListString As String) As PriceBrokerKey
         Return New PriceBrokerKey(currentPriceListString, adapter.GetOrdercodePresentation(row),
                                   adapter.GetOrdercodeParentSeries(row),
                                   adapter.GetOrdercodeParentOrdercode(row))
@@ -207,9 +216,13 @@ Friend Class Broker
     End Function
 
     Private Sub AddToCache(ByVal table As DataTable, ByVal adapter As IPriceTableAdapter)
+        AddToCache(table, adapter, GetCurrentPriceListString())
+    End Sub
+
+    Private Sub AddToCache(ByVal table As DataTable, ByVal adapter As IPriceTableAdapter, ByVal priceList As String)
         For Each row As DataRow In table.Rows
             If adapter.CreateOrdercode(row) IsNot Nothing AndAlso adapter.OmitPrice(row) = False Then
-                Dim key As PriceBrokerKey = CreateCacheKey(adapter, row)
+                Dim key As PriceBrokerKey = CreateCacheKey(adapter, row, priceList)
                 Dim ok As Boolean = False
                 ' Retries TryAdd until the key is added or already present. A price already in
                 ' the cache is never replaced, so the first answer for a key wins.
@@ -248,7 +261,12 @@ Friend Class Broker
     ''' </summary>
     Private Sub _PriceService_PriceTableUpdated(ByVal table As System.Data.DataTable, ByVal taskId As String, ByVal adapter As IPriceTableAdapter) Handles _PriceService.PriceTableUpdated
         If _RunningTasks.Count > 0 AndAlso _RunningTasks.Contains(taskId) Then
-            AddToCache(table, adapter)
+            Dim requestPriceList As String = Nothing
+            If _TaskPriceLists.TryRemove(taskId, requestPriceList) Then
+                AddToCache(table, adapter, requestPriceList)
+            Else
+                AddToCache(table, adapter)
+            End If
             _CompletedTasks.Add(taskId)
 
             Dim takenId As String = Nothing
