@@ -36,15 +36,15 @@ Namespace Converter
 
             If convertibleItems.Count > 0 Then
 #Disable Warning BC42016
-                ' Only this one document decides whether any conversion runs at all.
+                ' The first document alone no longer decides whether any conversion runs.
                 Dim xmldoc As XDocument = convertibleItems.First().Value.First().Value
 #Enable Warning BC42016
 
                 ' Check CONVERTER
                 If xmldoc IsNot Nothing Then
-                    ' A matching version skips every group, including items queued for removal
-                    ' because their type data is missing.
-                    If Not Me.Is2BConverted(xmldoc) Then
+                    ' Every group is skipped only when all documents match the version and no
+                    ' items are queued for removal because their type data is missing.
+                    If Not convertibleItems.ContainsKey(ERROR_ITEM_REMOVER_ID) AndAlso Not convertibleItems.Values.Any(Function(g) g.Values.Any(Function(d) Me.Is2BConverted(d))) Then
                         Return
                     End If
                 End If
@@ -84,9 +84,10 @@ Namespace Converter
                         Dim itemdoc = XDocument.Parse(New StreamReader(tmpstream, Encoding.[Default]).ReadToEnd())
                         tmpstream.Position = 0
 
-                        Dim z As String = itemdoc.Root.GetNamespaceOfPrefix("z").ToString()
-                        Dim attrType As XAttribute = itemdoc.Root.Attribute(XName.[Get]("Type", z))
-                        Dim attrAssembly As XAttribute = itemdoc.Root.Attribute(XName.[Get]("Assembly", z))
+                        Dim zNs As XNamespace = itemdoc.Root.GetNamespaceOfPrefix("z")
+                        Dim z As String = If(zNs Is Nothing, Nothing, zNs.ToString())
+                        Dim attrType As XAttribute = If(z Is Nothing, Nothing, itemdoc.Root.Attribute(XName.[Get]("Type", z)))
+                        Dim attrAssembly As XAttribute = If(z Is Nothing, Nothing, itemdoc.Root.Attribute(XName.[Get]("Assembly", z)))
 
                         ' If either attribute is missing, the item goes to the error remover
                         ' instead of a converter.
