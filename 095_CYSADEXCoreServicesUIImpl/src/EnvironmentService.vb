@@ -338,8 +338,9 @@ Public Class EnvironmentService
             If v IsNot Nothing Then pathMap.Add(v, i)
         Next
 
-        If createCurrent AndAlso Not pathMap.ContainsKey(My.Application.Info.Version) Then
-            pathMap.Add(My.Application.Info.Version, Me.CreateDirectory(root.FullName, Me.VersionToString(My.Application.Info.Version)))
+        Dim currentKey As New Version(My.Application.Info.Version.Major, My.Application.Info.Version.Minor, 0, 0)
+        If createCurrent AndAlso Not pathMap.ContainsKey(currentKey) Then
+            pathMap.Add(currentKey, Me.CreateDirectory(root.FullName, Me.VersionToString(currentKey)))
         End If
 
         Return pathMap
