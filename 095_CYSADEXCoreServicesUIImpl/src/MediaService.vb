@@ -13,7 +13,7 @@ Imports Tools.Interchange.OrderCode
 
 ''' <summary>
 ''' Resolves media for order codes from a product plug-in or the medium repository, and
-''' remembers recent results per order code string.
+''' remembers recent results per order code string and media type.
 ''' </summary>
 Public Class MediaService
     Implements IMediaService
@@ -38,7 +38,7 @@ Public Class MediaService
     Public Function GetMediaCollectionByOrderCode(ordercode As ICode, mediatype As MediaType) As MediaCollection Implements IMediaService.GetMediaCollectionByOrderCode
         Dim mediumRepository As IMediumRepository = ServiceLocator.Current.GetInstance(Of IMediumRepository)()
         Dim media As MediaCollection = Nothing
-        If MediaCollectionCollection.TryGetValue(ordercode.OrderCodeAsString, media) Then
+        If MediaCollectionCollection.TryGetValue(ordercode.OrderCodeAsString & "|" & mediatype.ToString(), media) Then
             ' A cached entry is reused only if it is non-empty and its first item has a small
             ' or large image. Otherwise the media are loaded again.
             If media.Count <> 0 AndAlso (media.FirstOrDefault.ImageSmall IsNot Nothing Or media.FirstOrDefault.ImageLarge IsNot Nothing) Then
@@ -73,7 +73,7 @@ Public Class MediaService
             End If
             ' Results are stored even when empty; the reuse check above makes such entries
             ' reload on the next call.
-            AddToMediaCollectionCollection(ordercode.OrderCodeAsString, media)
+            AddToMediaCollectionCollection(ordercode.OrderCodeAsString & "|" & mediatype.ToString(), media)
         End If
         Return media
     End Function
