@@ -188,6 +188,7 @@ Public Class PriceRefresher
             ' Reset first, so that a signal left over from an earlier call or a late event
             ' does not end this wait at once.
             _CalculationFinished.Reset()
+            _Prices = Nothing
 
             Dim priceRefreshTimeout As Integer = _SettingsService.GetSettings(Of SettingsApplicationData)(Nothing).PriceRefreshTimeout
 
@@ -209,9 +210,9 @@ Public Class PriceRefresher
 
             stopwatch.Stop()
 
-            ' _Prices holds the dictionary from the most recent matching PricesChanged event
-            ' and is not cleared here. It is Nothing if no such event has arrived for this
-            ' instance.
+            ' _Prices holds the dictionary from a matching PricesChanged event of this call.
+            ' It is cleared before the request, so it is Nothing when no such event has
+            ' arrived, and the positions then take their cached prices.
             prices = _Prices
 
         Catch ex As Exception
@@ -237,7 +238,7 @@ Public Class PriceRefresher
 
             calcThread.Start(ordercodes.ToList())
             result = _CalculationFinished.WaitOne(TimeSpan.FromSeconds(If(priceRefreshTimeout <= 30, 90, priceRefreshTimeout)))
-            _TaskIdForRefreshPrices = String.Empty
+            _TaskIdForRefreshStandardVariants = String.Empty
 
             stopwatch.Stop()
 
@@ -338,10 +339,9 @@ Public Class PriceRefresher
                             Dim priceFromCache As IPrice = _PriceService.GetPriceFromCache(currentOC)
                             Dim priceKey As PriceKey = New PriceKey(OC)
                             If Not priceFromCache Is Nothing Then
-                                ' Dictionary.Add throws if a key is already present. A second
-                                ' position resolving to the same OC therefore ends in the
-                                ' outer Catch, and the method returns False.
-                                retryWithoutPrice.Add(priceKey, priceFromCache)
+                                ' A second position resolving to the same OC overwrites the
+                                ' entry with the same cached price.
+                                retryWithoutPrice(priceKey) = priceFromCache
                             End If
                         End If
                     End If
@@ -350,7 +350,7 @@ Public Class PriceRefresher
 
             notificationService = Nothing
 
-            If retryWithoutPrice.Any Then
+            If retryWithoutPrice.Any AndAlso (prices Is Nothing OrElse retryWithoutPrice.Keys.Any(Function(k) Not prices.ContainsKey(k))) Then
                 TryUpdatePricePositions(positions, ordercodes, retryWithoutPrice)
             End If
 
