@@ -375,6 +375,9 @@ Public Class PriceService
 			End Try
 		Next
 		Dim result = PriceManager.GenerateQuote(quoteData.QuoteNumber, requestList, quoteData.QuoteFootText)
+		If result Is Nothing Then
+			Return False
+		End If
 		' True only for an overall Success state. The per-line states below are updated either
 		' way.
 		Dim resultReturn = (result.State = MessageStates.Success)
@@ -517,13 +520,15 @@ Public Class PriceService
 			' Accepts a table-filler id from GetPrices(table, ...) or a task id from GetPrices
 			' and GetStandardVariants. CancelAsync ignores ids it does not hold, so both steps
 			' may run for either kind of id.
-			If (_PriceTableFillers.ContainsKey(taskId)) Then
-				Dim ptf As PriceTableFiller = _PriceTableFillers(taskId)
-				ptf.cancelPriceTask()
+			SyncLock _PriceTableFillers
+				If (_PriceTableFillers.ContainsKey(taskId)) Then
+					Dim ptf As PriceTableFiller = _PriceTableFillers(taskId)
+					ptf.cancelPriceTask()
 
-				RemoveHandler ptf.PriceTableUpdated, AddressOf OnPriceTableUpdated
-				_PriceTableFillers.Remove(taskId)
-			End If
+					RemoveHandler ptf.PriceTableUpdated, AddressOf OnPriceTableUpdated
+					_PriceTableFillers.Remove(taskId)
+				End If
+			End SyncLock
 
 			_PriceManager.CancelAsync(taskId)
 		Catch ex As Exception
@@ -557,7 +562,9 @@ Public Class PriceService
 				' task. taskId is the filler's own GUID, the id PriceTableUpdated reports, not
 				' the price request id.
 				Dim ptf As New PriceTableFiller(table, adapter)
-				_PriceTableFillers.Add(ptf.TaskId, ptf)
+				SyncLock _PriceTableFillers
+					_PriceTableFillers.Add(ptf.TaskId, ptf)
+				End SyncLock
 				AddHandler ptf.PriceTableUpdated, AddressOf OnPriceTableUpdated
 				ptf.GetPrices()
 				taskId = ptf.TaskId
@@ -824,7 +831,9 @@ Public Class PriceService
 		' Detached and removed before raising, so the finished filler is no longer referenced.
 		' This runs on whatever thread the filler raised from.
 		RemoveHandler sender.PriceTableUpdated, AddressOf OnPriceTableUpdated
-		_PriceTableFillers.Remove(sender.TaskId)
+		SyncLock _PriceTableFillers
+			_PriceTableFillers.Remove(sender.TaskId)
+		End SyncLock
 
 		' The adapter is held weakly; once it has been collected, the table update is dropped.
 		If (sender.Adapter IsNot Nothing) Then
@@ -933,7 +942,7 @@ Public Class PriceService
 					' e.State holds the MessageStates member name from Enum.GetName, e.g.
 					' AuthenticationFailed, so the compare ignores case. It is empty when no
 					' result message came back.
-					If (String.Compare(e.State, "AUTHENTICATIONFAILED", True) = 0) Then
+					If e.Error Is Nothing AndAlso (String.Compare(e.State, "AUTHENTICATIONFAILED", True) = 0) Then
 						HandleAuthenticationFailure()
 					End If
 
@@ -1017,7 +1026,7 @@ Public Class PriceService
 				   e.Results.Count = 0 OrElse
 				   e.Results.TrueForAll(Function(result) (String.Compare(result.State, "SUCCESS", True) <> 0)) Then
 
-					If (String.Compare(e.State, "AUTHENTICATIONFAILED", True) = 0) Then
+					If e.Error Is Nothing AndAlso (String.Compare(e.State, "AUTHENTICATIONFAILED", True) = 0) Then
 						HandleAuthenticationFailure()
 					End If
 
@@ -1287,8 +1296,8 @@ Public Class PriceService
 		Friend Sub CancelAsync(ByVal taskId As Object)
 			' Ids that are not pending are ignored. This covers ids already completed or
 			' cancelled and ids this manager never issued.
-			If TaskCanceled(taskId) = False Then
-				SyncLock (_UserStateToLifetime.SyncRoot)
+			SyncLock (_UserStateToLifetime.SyncRoot)
+				If TaskCanceled(taskId) = False Then
 					Dim asyncOp As AsyncOperation = CType(_UserStateToLifetime.Item(taskId), AsyncOperation)
 					Dim e As New GetPricesCompletedEventArgs(Nothing, Nothing, Nothing, True, asyncOp.UserSuppliedState, "Canceled", "Canceled", New TimeSpan)
 
@@ -1298,8 +1307,8 @@ Public Class PriceService
 					' later finds TaskCanceled true and posts nothing. A task cancelled here
 					' therefore gets no second completion from the worker.
 					asyncOp.PostOperationCompleted(Me._OnCompletedDelegate, e)
-				End SyncLock
-			End If
+				End If
+			End SyncLock
 		End Sub
 #End Region
 
@@ -1326,11 +1335,11 @@ Public Class PriceService
 			End SyncLock
 
 			' Start the asynchronous operation.
-			_WorkerDelegate = AddressOf RetrievalWorker
+			Dim worker As WorkerEventHandler = AddressOf RetrievalWorker
 			' Delegate.BeginInvoke queues the worker on a thread-pool thread, which works only
 			' on .NET Framework. The worker then calls the completion delegate directly on
 			' that pool thread.
-			_WorkerDelegate.BeginInvoke(requests, priceList, asyncOp, Me._CompletionMethodDelegate, Nothing, Nothing)
+			worker.BeginInvoke(requests, priceList, asyncOp, Me._CompletionMethodDelegate, Nothing, Nothing)
 
 			Return True
 		End Function
@@ -1351,10 +1360,10 @@ Public Class PriceService
 			End SyncLock
 
 			' Start the asynchronous operation.
-			_WorkerDelegate = AddressOf VariantsRetrievalWorker
+			Dim worker As WorkerEventHandler = AddressOf VariantsRetrievalWorker
 			' Same flow as GetPricesAsync, but the worker reads the variants cache and
 			' completes through the standard-variant delegate.
-			_WorkerDelegate.BeginInvoke(requests, priceList, asyncOp, Me._StandardVariantCompletionMethodDelegate, Nothing, Nothing)
+			worker.BeginInvoke(requests, priceList, asyncOp, Me._StandardVariantCompletionMethodDelegate, Nothing, Nothing)
 
 			Return True
 		End Function
@@ -1405,16 +1414,16 @@ Public Class PriceService
 			' Ensure that the operation is still outstanding. 
 			' If it was canceled, then the operation must be 
 			' removed from the dictionary of pending operations.
-			If (Me.TaskCanceled(asyncOp.UserSuppliedState) = False) Then
+			SyncLock (Me._UserStateToLifetime.SyncRoot)
 				' Raise GetPricesCompleted event
-				SyncLock (Me._UserStateToLifetime.SyncRoot)
+				If (Me.TaskCanceled(asyncOp.UserSuppliedState) = False) Then
 					' Removed before PostOperationCompleted, because an AsyncOperation may be
 					' completed only once and CancelAsync checks the same dictionary.
 					Me._UserStateToLifetime.Remove(asyncOp.UserSuppliedState)
 					' Finally, Post the GetPricesCompleted event
 					asyncOp.PostOperationCompleted(_OnCompletedDelegate, completedEventArgs)
-				End SyncLock
-			End If
+				End If
+			End SyncLock
 		End Sub
 
 		Private Sub StandardVariantCompletionMethod(calculateState As Object)
@@ -1438,14 +1447,14 @@ Public Class PriceService
 			' Ensure that the operation is still outstanding. 
 			' If it was canceled, then the operation must be 
 			' removed from the dictionary of pending operations.
-			If (Me.TaskCanceled(asyncOp.UserSuppliedState) = False) Then
+			SyncLock (Me._UserStateToLifetime.SyncRoot)
 				' Raise GetStandardVariantsCompleted event
-				SyncLock (Me._UserStateToLifetime.SyncRoot)
+				If (Me.TaskCanceled(asyncOp.UserSuppliedState) = False) Then
 					Me._UserStateToLifetime.Remove(asyncOp.UserSuppliedState)
 					' Finally, Post the GetStandardVariantsCompleted event
 					asyncOp.PostOperationCompleted(_OnStandardVariantCompletedDelegate, completedEventArgs)
-				End SyncLock
-			End If
+				End If
+			End SyncLock
 		End Sub
 
 		''' <summary>
@@ -1510,8 +1519,8 @@ Public Class PriceService
 					If _UseCache Then
 						SyncLock _ResultCache
 							results = requests.Where(Function(r As CYSADEXService.PriceRequest) _ResultCache.ContainsKey(Me.CreateKey(r, priceList.Id))) _
-								.Select(Function(r As CYSADEXService.PriceRequest) _ResultCache(Me.CreateKey(r, priceList.Id)))
-							myRequests = requests.Where(Function(r As CYSADEXService.PriceRequest) Not _ResultCache.ContainsKey(Me.CreateKey(r, priceList.Id))).Select(Function(r As CYSADEXService.PriceRequest) r)
+								.Select(Function(r As CYSADEXService.PriceRequest) _ResultCache(Me.CreateKey(r, priceList.Id))).ToList()
+							myRequests = requests.Where(Function(r As CYSADEXService.PriceRequest) Not _ResultCache.ContainsKey(Me.CreateKey(r, priceList.Id))).Select(Function(r As CYSADEXService.PriceRequest) r).ToList()
 						End SyncLock
 					Else
 						results = Nothing
@@ -1601,8 +1610,8 @@ Public Class PriceService
 					If _UseCache Then
 						SyncLock _variantsResultCache
 							results = requests.Where(Function(r As CYSADEXService.PriceRequest) _variantsResultCache.ContainsKey(Me.CreateKey(r, priceList.Id))) _
-								.Select(Function(r As CYSADEXService.PriceRequest) _variantsResultCache(Me.CreateKey(r, priceList.Id)))
-							myRequests = requests.Where(Function(r As CYSADEXService.PriceRequest) Not _variantsResultCache.ContainsKey(Me.CreateKey(r, priceList.Id))).Select(Function(r As CYSADEXService.PriceRequest) r)
+								.Select(Function(r As CYSADEXService.PriceRequest) _variantsResultCache(Me.CreateKey(r, priceList.Id))).ToList()
+							myRequests = requests.Where(Function(r As CYSADEXService.PriceRequest) Not _variantsResultCache.ContainsKey(Me.CreateKey(r, priceList.Id))).Select(Function(r As CYSADEXService.PriceRequest) r).ToList()
 						End SyncLock
 					Else
 						results = Nothing
@@ -1865,7 +1874,7 @@ Public Class PriceService
 
 					RaiseEvent PriceTableUpdated(Me, Me._dataTable, Me._priceTaskId)
 
-					RemoveHandler priceService.PricesChanged, AddressOf OnPricesChanged
+					Me.removeEventHandlers()
 				End If
 			Else
 				Me._adapter = Nothing
@@ -1986,7 +1995,7 @@ Public Class PriceService
 			End If
 
 			_Canceled = canceled
-			ex = ex
+			_Exception = ex
 			Me.asyncOp = asyncOp
 		End Sub
 
@@ -2014,7 +2023,7 @@ Public Class PriceService
 			End If
 
 			_Canceled = canceled
-			ex = ex
+			_Exception = ex
 			Me.asyncOp = asyncOp
 		End Sub
 
