@@ -443,7 +443,7 @@ Public Class ProjectService
         parentItem.Items.AddExisting(newItem)
 
         InsertItemToDictionary(item.Id, newItem)
-
+        Return newItem.Id
     End Function
 
     Public Sub InsertProjectSubItemsToDictionary(root As AbstractItem) Implements Services.IProjectService.InsertProjectSubItemsToDictionary
@@ -1285,7 +1285,7 @@ Public Class ProjectService
         If TypeOf data Is IProductData Then
             quant = DirectCast(data, IProductData).Quantity
         ElseIf TypeOf data Is IProductDataBase Then
-            quant = DirectCast(data, IProductData).Quantity
+            quant = DirectCast(data, IProductDataBase).Quantity
         ElseIf TypeOf data Is IErpData Then
             quant = DirectCast(data, IErpData).Quantity
         End If
@@ -1369,7 +1369,7 @@ Public Class ProjectService
         End If
         copy.Id = dataId
         ''' GetSubItem does not find actual SubItem2!!
-        _productData.AddOrUpdate(data.Id, copy, Function(id, d) copy)
+        _productData.AddOrUpdate(dataId, copy, Function(id, d) copy)
     End Sub
 #Region "Get Data Methoden"
 
