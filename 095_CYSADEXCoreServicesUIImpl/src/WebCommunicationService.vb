@@ -64,6 +64,8 @@ Public Class WebCommunicationService
         Dim p As WebProxy = Nothing
         If _NetworkService.TryGetUserdefinedProxy(p) Then
           Me._WebService.Proxy = CType(p, WebProxy)
+        Else
+          Me._WebService.Proxy = Nothing
         End If
 
         serviceProxy = Me._WebService
