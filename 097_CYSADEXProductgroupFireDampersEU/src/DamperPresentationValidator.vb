@@ -349,14 +349,14 @@ Public Class DamperPresentationValidator
 
         Select Case (technicalData.Serie)
             Case "FK-EU", "FKR-EU", "FK-EU-Airtransfer"
-                NotificationOnDimension = CInt(_Metric.Value(12, clsUnits.eUnit.ivelocityFireDamper))
+                NotificationOnDimension = 12
             Case "FKS-EU", "FKRS-EU"
-                NotificationOnDimension = CInt(_Metric.Value(10, clsUnits.eUnit.ivelocityFireDamper))
+                NotificationOnDimension = 10
         End Select
 
         ' The non-short-circuit Or evaluates both sides. The result is true when the velocity
-        ' lies within the Min/Max limits, or when it exceeds the series threshold converted to
-        ' display units and truncated by CInt. For an unlisted series the threshold stays 0,
+        ' lies within the Min/Max limits, or when it exceeds the series threshold in base
+        ' units. For an unlisted series the threshold stays 0,
         ' so any positive velocity counts as in bounds.
         Return (Not isOverstepOfBoundaryValue(_ValidationParameters.UpstreamVelocityMax, technicalData.UpStreamVelocity) AndAlso
                 Not isUndercutOfBoundaryValue(_ValidationParameters.UpstreamVelocityMin, technicalData.UpStreamVelocity)) Or
