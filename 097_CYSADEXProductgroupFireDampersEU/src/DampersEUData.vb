@@ -122,6 +122,9 @@ Public MustInherit Class DampersEUData : Inherits CYSADEX.Core.ProductData.Produ
         Get
             ' Below 15 the level is shown as "<15". Otherwise CInt rounds half to even, e.g.
             ' 42.5 gives "42" and 43.5 gives "44".
+            If Double.IsNaN(_soundPowerLevelResult) Then
+                Return String.Empty
+            End If
             If (_soundPowerLevelResult < 15) Then
                 Return "<15"
             Else
@@ -566,7 +569,8 @@ Public MustInherit Class DampersEUData : Inherits CYSADEX.Core.ProductData.Produ
                 columnFormatNumeric = If(textService.Translate("EffectiveFreeProfile").Length > 9, "{0,8}", columnFormatNumeric)
                 txt.AppendFormat(columnFormat, $"{textService.Translate("EffectiveFreeProfile"),-3} [{units.Unit(clsUnits.eUnit.Ratio)}]")
                 If Double.Parse(tmp.ToString(), System.Globalization.NumberFormatInfo.InvariantInfo) > 1.2 Then
-                    txt.AppendFormat(columnFormatNumeric, units.DisplayValue(Double.Parse(tmp.ToString(), System.Globalization.NumberFormatInfo.CurrentInfo), clsUnits.eUnit.Ratio))
+                    txt.AppendFormat(columnFormatNumeric, units.DisplayValue(Double.Parse(tmp.ToString(), System.Globalization.NumberFormatInfo.InvariantInfo), clsUnits.eUnit.Ratio))
+                    txt.AppendLine()
                 Else
                     txt.AppendFormat(columnFormatNumeric, units.DisplayValue(Double.Parse(tmp.ToString(), System.Globalization.NumberFormatInfo.InvariantInfo), clsUnits.eUnit.Ratio))
                     txt.AppendLine()
