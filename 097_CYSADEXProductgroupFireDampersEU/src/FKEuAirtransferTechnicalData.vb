@@ -148,7 +148,7 @@ Public Class FKEuAirtransferTechnicalData
                 Return _fdweight
             End If
         Catch
-            Return 0
+            Return Double.NaN
         End Try
     End Function
 
@@ -194,8 +194,8 @@ Public Class FKEuAirtransferTechnicalData
         End If
 
         ' An exact size match needs no interpolation. With no rows, or a count that none of
-        ' the branches below handles, _fdweight keeps its previous value, which is NaN before
-        ' the first load.
+        ' the branches below handles, _fdweight stays NaN.
+        _fdweight = Double.NaN
         If (result.Count = 1) Then
             _fdweight = CDbl(GetWeightForDepth(result(0)))
             Return
