@@ -139,11 +139,11 @@ Public Class FireDamperTechnicalDataController
         Next
         ' Melnolial indexes remove whole presentation rows, while horizontal indexes remove one
         ' entry from each remaining row.
-        For Each indexOfRemovedRow In indexesOfRemovedColumns
+        For Each indexOfRemovedRow In indexesOfRemovedColumns.OrderByDescending(Function(i) i)
             _PresentationMatrix.RemoveAt(indexOfRemovedRow)
         Next
         For Each row In _PresentationMatrix
-            For Each indexOfRemovedAt In indexesOfRemovedRows
+            For Each indexOfRemovedAt In indexesOfRemovedRows.OrderByDescending(Function(i) i)
                 row.RemoveAt(indexOfRemovedAt)
             Next
         Next
@@ -278,7 +278,7 @@ Public Class FireDamperTechnicalDataController
 
     ''' <summary>
     ''' Adds the missing column and/or row to both matrices. Passing a pair whose dimensions
-    ''' both exist already changes nothing, even if that cell is an Empty placeholder.
+    ''' both exist already adds nothing, but an Empty placeholder at that pair gets real data.
     ''' </summary>
     Private Sub AddSpecialSizeInternal(ByVal newHorizontalDimension As Integer, ByVal newMelnolialDimension As Integer)
         Dim newTechnicalData As IFireDamperTechnicalData = Nothing
@@ -314,6 +314,19 @@ Public Class FireDamperTechnicalDataController
         Dim rowIndex As Integer = ((If(Me._TechnicalDataMatrix.Count > 0, Me._TechnicalDataMatrix.ElementAt(0).Value.Keys.ToList(),
                                       New List(Of Integer)())).IndexOf(newMelnolialDimension))
         Dim columnIndex As Integer = enhancedHorizontalDimensions.IndexOf(newHorizontalDimension)
+        If Not horizontalDimensionIsNew AndAlso Not melnolialDimensionIsNew AndAlso
+           Not _StandardHorizontalDimensions.Contains(newHorizontalDimension) AndAlso
+           Not _StandardMelnolialDimensions.Contains(newMelnolialDimension) AndAlso
+           TypeOf _TechnicalDataMatrix(newHorizontalDimension)(newMelnolialDimension) Is EmptyTechnicalData Then
+            newTechnicalData = Me.CreateTechnicalData(newHorizontalDimension, newMelnolialDimension, True)
+            _TechnicalDataMatrix(newHorizontalDimension)(newMelnolialDimension) = newTechnicalData
+            If Me._Data.OrderCode.Serie.Equals("EK-EU") Then
+                newPresentation = New FireDamperTechnicalDataGridPresentation(New SmokeDamperPresentationValidator(_Data), newTechnicalData)
+            Else
+                newPresentation = New FireDamperTechnicalDataGridPresentation(New FireDamperPresentationValidator(_Data), newTechnicalData)
+            End If
+            Me._PresentationMatrix(rowIndex)(columnIndex) = newPresentation
+        End If
         ' The row is inserted before the column. The new row then already contains the new
         ' column's cell, and the loop below skips it by reference.
         If melnolialDimensionIsNew Then
