@@ -482,10 +482,10 @@ Friend Class FireDampersEUDetailReport
                 dataTableFirstTableRow = dataTabelFirstTable.NewRow()
                 dataTableFirstTableRow("Name") = $"{_TranslationService.Translate("EffectiveFreeProfile")}:"
                 ' The invariant parse decides the branch; above 1.2 the text is parsed again
-                ' with the current culture's format. Text that does not parse throws
+                ' with the invariant format. Text that does not parse throws
                 ' FormatException and aborts the table.
                 If Double.Parse(effectiveFreeProfile.ToString, Globalization.NumberFormatInfo.InvariantInfo) > 1.2 Then
-                    dataTableFirstTableRow("par1") = units.valueWithUnitsToString(Double.Parse(effectiveFreeProfile.ToString, Globalization.NumberFormatInfo.CurrentInfo), clsUnits.eUnit.eForce, " ")
+                    dataTableFirstTableRow("par1") = units.valueWithUnitsToString(Double.Parse(effectiveFreeProfile.ToString, Globalization.NumberFormatInfo.InvariantInfo), clsUnits.eUnit.eForce, " ")
                 Else
                     dataTableFirstTableRow("par1") = units.valueWithUnitsToString(Double.Parse(effectiveFreeProfile.ToString, Globalization.NumberFormatInfo.InvariantInfo), clsUnits.eUnit.eForce, " ")
                 End If
