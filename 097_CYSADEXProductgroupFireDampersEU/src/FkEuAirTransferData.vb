@@ -51,7 +51,7 @@ Public Class FkEuAirTransferData
                     ' is chosen. Part 05 option 01 must exist and have a current presentation, or
                     ' this throws.
                     If NewOrdercode.GetPart("05").GetOption("01").CurrentPresentation.Equals("A0") AndAlso target.Equals(EOptionTableTarget.OrderCode) Then
-                        CreateAndFormatRows(service, result, maxChars, service.Translate("Note1"), String.Empty, service.Translate("BSK_ABT_A0_Note"))
+                        CreateAndFormatRows(service, result, maxChars, "Note1", String.Empty, "BSK_ABT_A0_Note")
                     End If
                 Case Else
                     CreatePartRow(target, service, result, maxChars, part)
