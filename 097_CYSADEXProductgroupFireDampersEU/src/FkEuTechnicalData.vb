@@ -105,7 +105,8 @@ Public Class FkEuTechnicalData
             End If
             Return _fdweight
         Catch
-            Return 0
+            _fdweight = Double.NaN
+            Return Double.NaN
         End Try
     End Function
     Protected Overrides Function CalculateDuctVelocity(volumeflow As Double) As Double
