@@ -16,9 +16,18 @@ Public Class SettingsData
     Private Sub OnDeserialized(ByVal context As System.Runtime.Serialization.StreamingContext)
         For Each serie As eFireDampersSerie In SettingsDataHelper.ActiveSeries
             If Not SettingsSets.ContainsKey(serie) Then
-                SettingsSets.Add(serie, SettingsValues.DefaultSettingsSets.Item(serie))
+                SettingsSets.Add(serie, CopySet(SettingsValues.DefaultSettingsSets.Item(serie)))
             End If
         Next
     End Sub
+
+    Private Shared Function CopySet(ByVal source As SettingsDataSet) As SettingsDataSet
+        Dim serializer As New System.Runtime.Serialization.DataContractSerializer(source.GetType())
+        Using stream As New System.IO.MemoryStream()
+            serializer.WriteObject(stream, source)
+            stream.Position = 0
+            Return DirectCast(serializer.ReadObject(stream), SettingsDataSet)
+        End Using
+    End Function
 
 End Class
