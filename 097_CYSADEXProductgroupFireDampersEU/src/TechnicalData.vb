@@ -185,7 +185,7 @@ Public Class FkrsEuTechnicalData
         ' 10·log10(Σ10^(L/10)). Eight bands at 0 dB after offset give about 9.03 dB.
         CalculateLwaWithMR = 10.0 * Math.Log10(10 ^ ((lW63 - 26.2) / 10.0) + 10 ^ ((lW125 - 16.1) / 10.0) + 10 ^
                                                ((lW250 - 8.6) / 10.0) + 10 ^ ((lW500 - 3.2) / 10.0) + 10 ^ (lW1k / 10.0) + 10 ^
-                                               ((lW2k - 1.2) / 10.0) + 10 ^ ((lW4k + 1.0) / 10.0) + 10 ^ ((lW8k - 1.1) / 10.0))
+                                               ((lW2k + 1.2) / 10.0) + 10 ^ ((lW4k + 1.0) / 10.0) + 10 ^ ((lW8k - 1.1) / 10.0))
     End Function
 
 
