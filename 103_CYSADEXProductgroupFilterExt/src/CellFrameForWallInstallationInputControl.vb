@@ -119,7 +119,7 @@ Partial Public Class CellFrameForWallInstallationInputControl : Inherits System.
         End If
 
         'Daten in Modul schreiben
-        airVolumeflowInputControl.InternalValue = airVolumeflowInputControl.InternalValue
+        CellFrameForWallInstallationData.AirVolumeflow = airVolumeflowInputControl.InternalValue
 
     End Sub
 
