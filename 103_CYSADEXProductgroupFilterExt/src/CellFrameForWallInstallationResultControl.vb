@@ -125,7 +125,9 @@ Public Class CellFrameForWallInstallationResultControl
         Dim _settingsService As ISettingsService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ISettingsService)()
         Dim _clsUnits As clsUnits = New clsUnits(_settingsService.GetSettings(Of SettingsUnitsData)().SystemOfUnitsShortCut)
         filterDepthUnitControl.Text = _clsUnits.Unit(clsUnits.eUnit.Millimeter)
-        filterDepthOutputControl.Text = RecalculateValueForUnits()
+        ' The depth is written again in millimetres and converted once, since the converted
+        ' text replaces the millimetres in EditValue.
+        UpdateData(True)
 
     End Sub
 
@@ -197,6 +199,7 @@ Public Class CellFrameForWallInstallationResultControl
                 ' RecalculateValueForUnits splits on this exact " o. " separator, so change the
                 ' two together. The values here are not divided by 1000.
                 filterDepthOutputControl.EditValue = result.DepthFilter1.ToString + " o. " + result.DepthFilter2.ToString
+                filterDepthOutputControl.Text = RecalculateValueForUnits()
 
                 ' This is raised only when Calculate returned a result.
                 RaiseEvent CellFrameForWallInstallationResultDataChanged(Me, EventArgs.Empty)
