@@ -124,12 +124,12 @@ Public Class DCADuctInstallationResultControl
 
     Private Sub FilterDataSource()
         Dim filteredItems As List(Of FilterViewModel)
-        ' The last filtered input is kept so UpdateData can skip refiltering when it is unchanged.
-        ' A missing input is stored as NaN.
-        inputVolumeflowFilter = If(Me.DuctInstallationData.InputAirVolumeFlow, Double.NaN)
         Dim filterActivated = False
         If Me.DuctInstallationData.InputAirVolumeFlow <> inputVolumeflowFilter _
                 OrElse Me.DuctInstallationData.FilterTypeVolumeFlow <> currentVolumeflowFilterType Then filterActivated = True
+        ' The last filtered input is kept so UpdateData can skip refiltering when it is unchanged.
+        ' A missing input is stored as NaN.
+        inputVolumeflowFilter = If(Me.DuctInstallationData.InputAirVolumeFlow, Double.NaN)
 
         ' With no input, or with NaN, every size is listed.
         If Me.DuctInstallationData.InputAirVolumeFlow IsNot Nothing AndAlso Not Double.IsNaN(Me.DuctInstallationData.InputAirVolumeFlow.Value) Then
