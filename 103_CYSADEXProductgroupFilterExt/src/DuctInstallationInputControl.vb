@@ -88,7 +88,7 @@ Public Class DuctInstallationInputControl
 
 
     Private Sub OnAirVolumeflowInputControlValidated(ByVal sender As Object, ByVal e As EventArgs)
-        If Not DuctInstallationData.InputAirVolumeFlow.HasValue OrElse (Not DuctInstallationData.InputAirVolumeFlow.Value.IsEqual(2, 3)) Then
+        If Not DuctInstallationData.InputAirVolumeFlow.HasValue OrElse (Not DuctInstallationData.InputAirVolumeFlow.Value.IsEqual(airVolumeflowInputControl.InternalValue, 3)) Then
             DuctInstallationData.InputAirVolumeFlow = airVolumeflowInputControl.InternalValue
             RaiseEvent DuctInstallationInputDataChanged(Me, e)
         End If
