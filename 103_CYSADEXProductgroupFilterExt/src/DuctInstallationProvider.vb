@@ -31,9 +31,9 @@ Public Class DuctInstallationProvider : Inherits AbstractModuleProvider
     End Function
 
     Protected Overrides Function CreateProductData(orderCode As ICode) As IProductData
-        ' The name is set only once, so later calls keep the first series' name even for order
-        ' codes of another series.
-        If String.IsNullOrEmpty(PlugInName) Then
+        ' The name follows the series of each order code, so data for another series gets its
+        ' own series' name.
+        If String.IsNullOrEmpty(PlugInName) OrElse PlugInName <> orderCode.Serie Then
             PlugInName = orderCode.Serie
         End If
 
