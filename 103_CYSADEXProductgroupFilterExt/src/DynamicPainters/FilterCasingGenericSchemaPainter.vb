@@ -43,16 +43,18 @@ Namespace DynamicPainters
 
         Public Function SmallImage(product As IProduct) As SKBitmap Implements IMediaPainter.SmallImage
             Dim Painter = GetMediaPainter(product)
-            Dim MyImage As System.Drawing.Bitmap = Painter.DrawSmallImage
-            Dim Converter = ServiceLocator.Current.GetInstance(Of SkiaSharpHelperVb)
-            Return Converter.ConvertToSKBitmap(MyImage)
+            Using MyImage As System.Drawing.Bitmap = Painter.DrawSmallImage
+                Dim Converter = ServiceLocator.Current.GetInstance(Of SkiaSharpHelperVb)
+                Return Converter.ConvertToSKBitmap(MyImage)
+            End Using
         End Function
 
         Public Function LargeImage(product As IProduct) As SKBitmap Implements IMediaPainter.LargeImage
             Dim Converter = ServiceLocator.Current.GetInstance(Of SkiaSharpHelperVb)
             Dim Painter = GetMediaPainter(product)
-            Dim MyImage As System.Drawing.Bitmap = Painter.DrawLargeImage
-            Return Converter.ConvertToSKBitmap(MyImage)
+            Using MyImage As System.Drawing.Bitmap = Painter.DrawLargeImage
+                Return Converter.ConvertToSKBitmap(MyImage)
+            End Using
         End Function
 
     End Class
