@@ -22,7 +22,7 @@ Public Class FilterCasingSchemaPainter
     Private _EdgeLength As Single
     Private _Brace As Single
 
-    Private _Font As Font = New Font("Arial", 9)
+    Private _Font As Font
 
 
     ' Cell frame
@@ -62,6 +62,7 @@ Public Class FilterCasingSchemaPainter
         ' The caller owns the returned bitmap and must dispose it.
         Dim bmpRGB As New Bitmap(picWidth, picHeight, PixelFormat.Format24bppRgb)
 
+        _Font = New Font("Arial", 9)
         model.AddRange(CreateFilterCasing(model))
 
         ' A new 24 bit bitmap starts black, so the white fill below is needed for a light
@@ -76,6 +77,7 @@ Public Class FilterCasingSchemaPainter
         model.Autofit = True
         model.Draw(g)
         g.Dispose()
+        _Font.Dispose()
 
         Return bmpRGB
     End Function
