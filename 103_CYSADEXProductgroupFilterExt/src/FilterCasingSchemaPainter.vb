@@ -75,7 +75,7 @@ Public Class FilterCasingSchemaPainter
     Private Function GetSchemaPicture(picWidth As Integer, picHeight As Integer) As System.Drawing.Bitmap
 
         Dim model3D As Model3D = New Model3D()
-        Dim image As Bitmap = New Bitmap(picWidth, picHeight, PixelFormat.Format24bppRgb)
+        Dim image As Bitmap = Nothing
 
         model3D.AddRange(CreateFilterCasing(model3D))
 
@@ -94,7 +94,9 @@ Public Class FilterCasingSchemaPainter
                 Using skImage As SkiaSharp.SKImage = SkiaSharp.SKImage.FromBitmap(bitmap)
                     Using data As SkiaSharp.SKData = skImage.Encode(SkiaSharp.SKEncodedImageFormat.Png, 100)
                         Using ms As New System.IO.MemoryStream(data.ToArray())
-                            image = New Bitmap(ms)
+                            Using decoded As New Bitmap(ms)
+                                image = New Bitmap(decoded)
+                            End Using
                         End Using
                     End Using
                 End Using
