@@ -182,7 +182,9 @@ Public Class FilterComboBoxControl
     ''' </summary>
     Private Sub TextInputBox_Validated(sender As Object, e As EventArgs)
         ' aktuellen Wert aus dem Control übernehmen
-        _InternalValue = CDbl(TextInput.Text)
+        If Not String.IsNullOrWhiteSpace(TextInput.Text) Then
+            _InternalValue = CDbl(TextInput.Text)
+        End If
         MyBase.OnValidated(e)
     End Sub
 End Class
