@@ -86,7 +86,7 @@ Public Class FilterComboBoxFormatter
 
     Public Overrides Sub SetInternalValue(value As Double)
         valueInMM = TestInternalValue(value)
-        con.InternalValue = value
+        con.InternalValue = ConvertValue(valueInMM)
     End Sub
 
     Public Overrides Function TestInternalValue(value As Double) As Double
