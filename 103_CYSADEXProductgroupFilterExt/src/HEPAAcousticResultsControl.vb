@@ -110,7 +110,7 @@ Public Class HEPAAcousticResultsControl
 
         ' Clearing first keeps repeated updates from appending duplicate rows.
         _tableFilterSupplyAirAcousticalData.Rows.Clear()
-        _tableFilterSupplyAirAcousticalData.Rows.Add("Δpt", _settingsUnits.DisplayValue(acousticResults(0).Dp, clsUnits.eUnit.eVelocity), _settingsUnits.Unit(clsUnits.eUnit.eVelocity))
+        _tableFilterSupplyAirAcousticalData.Rows.Add("Δpt", _settingsUnits.DisplayValue(acousticResults(0).Dp, clsUnits.eUnit.ePressure), _settingsUnits.Unit(clsUnits.eUnit.ePressure))
         _tableFilterSupplyAirAcousticalData.Rows.Add("LWA", _settingsUnits.DisplayValue(acousticResults(0).LWA, clsUnits.eUnit.eSPL), _settingsUnits.Unit(clsUnits.eUnit.eSPL))
         _tableFilterSupplyAirAcousticalData.Rows.Add("LWNC", _settingsUnits.DisplayValue(acousticResults(0).NC, clsUnits.eUnit.eWeightFactor), _settingsUnits.Unit(clsUnits.eUnit.eWeightFactor))
 
