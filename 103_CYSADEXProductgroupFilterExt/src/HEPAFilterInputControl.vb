@@ -51,6 +51,7 @@ Public Class HEPAFilterInputControl
     ''' </summary>
     Public Sub Initialize()
         InitializeControls()
+        RemoveEventHandler()
         AddEventHandler()
     End Sub
 
@@ -342,6 +343,8 @@ Public Class HEPAFilterInputControl
             End If
         Else
             AvailableMediaGroupControl.Visible = False
+            Me.AvailableMediaTabularCombo.DataSource = Nothing
+            Me.AvailableMediaTabularCombo.EditValue = Nothing
         End If
     End Sub
 
