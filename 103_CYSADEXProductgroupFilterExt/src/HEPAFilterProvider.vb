@@ -20,7 +20,7 @@ Public Class HEPAFilterProvider
 
     Public Sub New()
         ' An empty name lets the first CreateProductData call set it to that order code's series.
-        ' Later calls keep it.
+        ' Later calls with a different series replace it.
         Me.PlugInName = ""
     End Sub
 
@@ -45,7 +45,7 @@ Public Class HEPAFilterProvider
     ''' <returns>The <see cref="IProductData" />.</returns>
     Protected Overrides Function CreateProductData(ByVal orderCode As ICode) As IProductData
 
-        If String.IsNullOrEmpty(Me.PlugInName) Then
+        If String.IsNullOrEmpty(Me.PlugInName) OrElse Me.PlugInName <> orderCode.Serie Then
             Me.PlugInName = orderCode.Serie
         End If
 
