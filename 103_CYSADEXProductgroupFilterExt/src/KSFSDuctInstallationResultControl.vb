@@ -173,8 +173,11 @@ Public Class KSFSDuctInstallationResultControl
                                             input.Value.IsLowerOrEqual(f.InternalVolumeflow, 3)).ToList
             If (newData.Count = 0) Then
                 ' If no row is in that band, all rows with the smallest flow at or above the input
-                ' are shown. First requires at least one such row.
-                Dim value = datalist.Where(Function(f) f.InternalVolumeflow.IsGreaterOrEqual(input.Value, 3)).OrderBy(Function(f) f.InternalVolumeflow).First
+                ' are shown. If no row reaches the input, the largest flow is used instead.
+                Dim value = datalist.Where(Function(f) f.InternalVolumeflow.IsGreaterOrEqual(input.Value, 3)).OrderBy(Function(f) f.InternalVolumeflow).FirstOrDefault
+                If value Is Nothing Then
+                    value = datalist.OrderByDescending(Function(f) f.InternalVolumeflow).First
+                End If
                 Dim notDataList = datalist.Where(Function(f) f.InternalVolumeflow.IsEqual(value.InternalVolumeflow, 3)).ToList
                 gridProductData.DataSource = notDataList
             Else
