@@ -165,9 +165,12 @@ Public Class KSFSSPDuctInstallationResultControl
             Dim newlist = filteredList.Where(Function(f) DoubleExtensions.IsLowerOrEqual(f.InternalVolumeflow / 1.2, inputAirVolumeFlow, 3) AndAlso DoubleExtensions.IsLowerOrEqual(inputAirVolumeFlow, f.InternalVolumeflow, 3)).ToList
             If newlist.Count = 0 Then
                 ' With nothing in that window, the smallest flow at or above the input is
-                ' used, and every row with that flow is shown. At least one row must reach the
-                ' input, or First throws.
-                Dim highestItem As FilterViewModel = filteredList.Where(Function(f) DoubleExtensions.IsGreaterOrEqual(f.InternalVolumeflow, inputAirVolumeFlow, 3)).OrderBy(Function(f) f.InternalVolumeflow).First
+                ' used, and every row with that flow is shown. If no row reaches the input,
+                ' the largest flow is used instead.
+                Dim highestItem As FilterViewModel = filteredList.Where(Function(f) DoubleExtensions.IsGreaterOrEqual(f.InternalVolumeflow, inputAirVolumeFlow, 3)).OrderBy(Function(f) f.InternalVolumeflow).FirstOrDefault
+                If highestItem Is Nothing Then
+                    highestItem = filteredList.OrderByDescending(Function(f) f.InternalVolumeflow).First
+                End If
                 Dim filterlist = filteredList.Where(Function(f) DoubleExtensions.IsEqual(f.InternalVolumeflow, highestItem.InternalVolumeflow, 3)).ToList
                 gridProductData.DataSource = filterlist
             Else
