@@ -184,11 +184,17 @@ Public Class SIFDuctInstallationResultControl
                     Dim selected = VariantList.Where(Function(f) f.InternalVolumeflow.IsGreaterOrEqual(minVolumeflow, 3)).OrderBy(Function(f) f.InternalVolumeflow).First()
                     MyBase.gridProductData.DataSource = VariantList.Where(Function(f) f.InternalVolumeflow.IsEqual(selected.InternalVolumeflow, 3)).ToList
                     MyBase.gridViewProductData.MakeRowVisible(MyBase.gridViewProductData.GetRowHandle(0))
+                    If setRange Then
+                        SetRanges(VariantList)
+                    End If
 
                     Return
                 End If
                 MyBase.gridProductData.DataSource = filteredList
                 MyBase.gridViewProductData.MakeRowVisible(MyBase.gridViewProductData.GetRowHandle(0))
+                If setRange Then
+                    SetRanges(VariantList)
+                End If
 
                 Return
             End If
@@ -198,8 +204,8 @@ Public Class SIFDuctInstallationResultControl
         MyBase.gridViewProductData.MakeRowVisible(MyBase.gridViewProductData.GetRowHandle(0))
 
 
-        ' Ranges are sent only here, when no input flow is set, because the filtered branches
-        ' return earlier.
+        ' Ranges are sent here when no input flow is set; the filtered branches send them
+        ' before they return.
         If setRange Then
             SetRanges(dataSource.Where(Function(f) f.Variante = variantenFilter).ToList)
         End If
