@@ -27,7 +27,9 @@ Public Class SpecialDimensionFilterInputControl
     ''' </summary>
     Public Sub Initialize()
         InitializeControls()
+        If SpecialDimensionFilterData Is Nothing Then Return
         UpdateData(True)
+        RemoveEventHandler()
         AddEventHandler()
     End Sub
 
