@@ -30,7 +30,9 @@ Public Class SpecialDimensionFilterResultControl
     Public Sub Initialize()
         InitializeControls()
         AddEventHandler()
-        UpdateData(True)
+        If SpecialDimensionFilterData IsNot Nothing Then
+            UpdateData(True)
+        End If
     End Sub
 
     Private Sub InitializeControls()
