@@ -193,7 +193,7 @@ Public Class LLLabControlProjectBalance
             Dim PreviewFiles As String() = System.IO.Directory.GetFiles(PreviewDataFolder, "Prv*")
             ' The header file, named "Prv0 (...)", must come first because every other section is
             ' appended into it.
-            Array.Sort(PreviewFiles)
+            PreviewFiles = PreviewFiles.OrderBy(Function(f) PreviewFileIndex(f)).ThenBy(Function(f) f).ToArray()
             Dim hStgsys0 As System.IntPtr = LL.Core.LlStgsysStorageOpen(PreviewFiles(0), PrintConfig.Location, False, True)
             Dim hStgt As System.IntPtr
             For i As Integer = 1 To PreviewFiles.Count - 1
@@ -323,6 +323,16 @@ Public Class LLLabControlProjectBalance
         LL.Core.LlPreviewDisplay(name, path, handle)
         LL.IncrementalPreview = True
     End Sub
+
+    Private Shared Function PreviewFileIndex(ByVal fileName As String) As Integer
+        Dim name As String = System.IO.Path.GetFileName(fileName)
+        Dim digits As String = New String(name.Skip(3).TakeWhile(Function(c) Char.IsDigit(c)).ToArray())
+        Dim index As Integer
+        If Integer.TryParse(digits, index) Then
+            Return index
+        End If
+        Return Integer.MaxValue
+    End Function
 
     Private Sub PrintPreviewFile(ByVal name As String, ByVal path As String)
 
