@@ -628,7 +628,7 @@ Public Class LLLabControlRoomBalance
 
                 ' A page break happens only when more rows follow. After the last row the page
                 ' is left open for the caller to finish.
-                If (RowCounter = maxRows) Then
+                If (RowCounter >= maxRows) Then
                     If (iCounter <> table.Rows.Count - 1) Then
                         RowCounter = 0
                         maxRows = 11
