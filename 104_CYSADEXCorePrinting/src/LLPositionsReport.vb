@@ -339,8 +339,9 @@ Public Class LLPositionsReport
                 LL.Core.LlPreviewDeleteFiles(prvFile, LocalApplicationDataFolder())
             End If
         Catch exp As evrilix.ListLabel23.LL_User_Aborted_Exception
-
+            EndInterruptedJob(bPrintingStarted, tormat, prvFile)
         Catch exp As evrilix.ListLabel23.LL_Exporting_Exception
+            EndInterruptedJob(bPrintingStarted, tormat, prvFile)
             DevExpress.XtraEditors.XtraMessageBox.Show(exp.Message, textService.Translate("Information"),
                                                        Windows.Forms.MessageBoxButtons.OK,
                                                        Windows.Forms.MessageBoxIcon.Information)
@@ -358,6 +359,22 @@ Public Class LLPositionsReport
             ' Wraps with the same message and keeps the original as inner exception.
             Throw New Exception(exp.Message, exp)
         End Try
+    End Sub
+
+    Private Sub EndInterruptedJob(ByVal bPrintingStarted As Boolean, ByVal tormat As String, ByVal prvFile As String)
+        If Not bPrintingStarted Then Return
+        Try
+            LL.Core.LlPrintEnd(0)
+        Catch
+            ' nothing to do here
+        End Try
+        If tormat = "PRV" Then
+            Try
+                LL.Core.LlPreviewDeleteFiles(prvFile, LocalApplicationDataFolder())
+            Catch
+                ' nothing to do here
+            End Try
+        End If
     End Sub
 
     Public Sub PrintCurrPosition(ByVal bpreview As Boolean, ByVal wHandle As IntPtr)
@@ -499,7 +516,7 @@ Public Class LLPositionsReport
             ' and reuse prvFile and the options set here.
             If posIndex = 0 Then
                 Dim outFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal),
-                                                     Path.GetTempFileName)
+                                                     Path.GetRandomFileName())
 
                 If bpreview Then
                     LL.Core.LlPrintWithBoxStart(evrilix.ListLabel23.LlProject.List, m_prjFileName,
@@ -632,6 +649,9 @@ Public Class LLPositionsReport
             Else
 
                 Dim reportDataObject = DirectCast(currentPrintableDataObject.GetPrintObject(), ProductDataDetailReportBase)
+                If reportDataObject Is Nothing Then
+                    Exit Sub
+                End If
                 reportDataObject.PreDefineLLVariables(LL)
 
                 LLDefineDataForPrint()

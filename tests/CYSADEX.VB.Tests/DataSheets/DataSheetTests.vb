@@ -84,7 +84,7 @@ Namespace DataSheets
                 Assert.Throws(Of FormatException)(Function() LLReportFactory.GetPositionsReport(LicensingInfo, ProjectInfo(), Datas(), False))
                 Dim ll = DirectCast(GetType(LLReport).GetField("_LL", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Reports.Positions), evrilix.ListLabel23.ListLabel)
                 ll.Core.LlPrintWithBoxStart(evrilix.ListLabel23.LlProject.List, "LLPositionsReport.lst", evrilix.ListLabel23.LlPrintMode.Export, evrilix.ListLabel23.LlBoxType.NormalWait, IntPtr.Zero, "Printing report...")
-                ll.Core.LlSetOptionString(evrilix.ListLabel23.LlOptionString.SaveAsPath, Path.GetTempFileName())
+                ll.Core.LlSetOptionString(evrilix.ListLabel23.LlOptionString.SaveAsPath, Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), Path.GetRandomFileName()))
                 loaded.GetLLPrintObject().LLDefineDataForPrint(ll, False)
                 ll.Core.LlPrint()
                 ll.Core.LlPrintEnd(0)
@@ -136,7 +136,7 @@ Namespace DataSheets
 
         ''' <summary>The export file the stand-in wrote for this test's job.</summary>
         Private Function PrintedText() As String
-            Dim printed = New DirectoryInfo(Path.GetTempPath()).GetFiles("*.tmp").Where(Function(f) f.LastWriteTime >= _started).OrderByDescending(Function(f) f.LastWriteTime).
+            Dim printed = New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)).GetFiles().Where(Function(f) f.LastWriteTime >= _started).OrderByDescending(Function(f) f.LastWriteTime).
                 First(Function(f) File.ReadAllText(f.FullName).StartsWith("List & Label stand-in output"))
             Dim text = File.ReadAllText(printed.FullName)
             printed.Delete()

@@ -224,7 +224,7 @@ Namespace JalleDor
 
         ''' <summary>The export file the stand-in wrote for this test's job.</summary>
         Private Function PrintedText() As String
-            Dim printed = New DirectoryInfo(Path.GetTempPath()).GetFiles("*.tmp").Where(Function(f) f.LastWriteTime >= _started).OrderByDescending(Function(f) f.LastWriteTime).
+            Dim printed = New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)).GetFiles().Where(Function(f) f.LastWriteTime >= _started).OrderByDescending(Function(f) f.LastWriteTime).
                 First(Function(f) File.ReadAllText(f.FullName).StartsWith("List & Label stand-in output"))
             Dim text = File.ReadAllText(printed.FullName)
             printed.Delete()
