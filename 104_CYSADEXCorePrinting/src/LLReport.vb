@@ -56,12 +56,13 @@ Public MustInherit Class LLReport
 #Region "Functions"
 
     ''' <summary>
-    ''' data must hold at least one entry, or ElementAt(0) throws. m_pjProject is set only by
-    ''' Initialize, which must run with data before ProjectTable is read.
+    ''' data must hold at least one entry, or ElementAt(0) throws. m_pjProject is set here and
+    ''' replaced when Initialize runs with data.
     ''' </summary>
     Public Sub New(ByVal PrjInfos As DataTable, ByVal data As Dictionary(Of Integer, IData))
         m_ProjectInfos = PrjInfos
         m_trvProjectTree = data.ElementAt(0).Value
+        m_pjProject = data
     End Sub
 
     Public Sub New(ByVal PrjInfos As DataTable, ByVal RooBalanceData As List(Of DataTable))
@@ -128,6 +129,9 @@ Public MustInherit Class LLReport
         ' An unknown or empty language name in the settings falls back to English.
         If Not System.Enum.TryParse(Of LlLanguage)(settings.Language, lang) Then
             lang = LlLanguage.English
+        End If
+        If LL IsNot Nothing Then
+            LL.Dispose()
         End If
         LL = New ListLabel(lang)
         LL.VarsCaseSensitive = True
@@ -291,6 +295,7 @@ Public MustInherit Class LLReport
             ' depth 3 gives 115 / 5 + 5 = 28, which the Int32 column stores.
             m_ProjectInfos.Rows(rowIndex)("Width") = (TextRenderer.MeasureText(m_ProjectInfos.Rows(rowIndex)("Title").ToString, font).Width + (oneSpaceTextSize * CInt(m_ProjectInfos.Rows(rowIndex)("Nestings")))) / 5.0 + 5
         Next
+        font.Dispose()
 
         For rowIndex = 0 To m_ProjectInfos.Rows.Count - 1
             ' Rows skipped above still hold DBNull in Text. They get a single space so that
