@@ -132,6 +132,8 @@ Public Class ProjectContentReport
             projectInfos.Rows(x)("Width") = (TextRenderer.MeasureText(projectInfos.Rows(x)("Title").ToString(), projectInfosFont).Width + offsetWidth * CInt(projectInfos.Rows(x)("Nestings"))) / 5 + 5
         Next
 
+        projectInfosFont.Dispose()
+
         Return _TempDT
     End Function
 
