@@ -176,7 +176,21 @@ Public Class Report
 
             Catch ex1 As evrilix.ListLabel23.LL_User_Aborted_Exception
                 ' Will be reached when the user cancels the print job (Esc)
+                If bprintStarted Then
+                    Try
+                        .Core.LlPrintEnd(0)
+                    Catch
+
+                    End Try
+                End If
             Catch lex As evrilix.ListLabel23.LL_Exporting_Exception
+                If bprintStarted Then
+                    Try
+                        .Core.LlPrintEnd(0)
+                    Catch
+
+                    End Try
+                End If
                 DevExpress.XtraEditors.XtraMessageBox.Show(lex.Message, translatorService.Translate("Information"), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Catch ex As Exception
 
