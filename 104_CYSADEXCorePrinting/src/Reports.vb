@@ -301,7 +301,14 @@ Public Class LLFreePositionReport
             End If
 
         Catch ex As LL_User_Aborted_Exception
-            ' Do nothing
+            ' Ends an open job and removes its preview files.
+            If bprintStarted Then
+                Try
+                    LL.Core.LlPrintEnd(0)
+                    LL.Core.LlPreviewDeleteFiles(prvFile, LocalApplicationDataFolder())
+                Catch
+                End Try
+            End If
 
         Catch ex As LL_Exporting_Exception
             XtraMessageBox.Show(ex.Message, translationService.Translate("Information"), MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -351,6 +358,13 @@ Public Class LLFreePositionReport
             End If
 
         Catch ex As LL_User_Aborted_Exception
+            If bprintStarted Then
+                Try
+                    LL.Core.LlPrintEnd(0)
+                    LL.Core.LlPreviewDeleteFiles(prvFile, LocalApplicationDataFolder())
+                Catch
+                End Try
+            End If
 
         Catch ex As LL_Exporting_Exception
             XtraMessageBox.Show(ex.Message, translationService.Translate("Information"), MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -446,9 +460,12 @@ Public Class LLFreePositionReport
 
         ' The designer opens only for positions whose code has an OriginalOrderCode. Otherwise the
         ' method does nothing.
-        If prr.OriginalOrderCode IsNot Nothing Then
+        If prr IsNot Nothing AndAlso prr.OriginalOrderCode IsNot Nothing Then
 
             Dim printObject As ProductDataDetailReportBase = CType(m_psCurrPosition.GetPrintObject(), ProductDataDetailReportBase)
+            If printObject Is Nothing Then
+                Return
+            End If
 
             LLDefineDataForPrint()
             LL.Fields.AddFromDataRow(ProjectTable.DefaultView(0).Row)
