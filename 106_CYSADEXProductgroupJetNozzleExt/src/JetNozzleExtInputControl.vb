@@ -204,7 +204,7 @@ Public Class JetNozzleExtInputControl
 #End Region
 
     Private Sub inpVolumeflow_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles inpVolumeflow.Validated
-        If Math.Abs(inpVolumeflow.InternalValue - inpVolumeflow.InternalValue) > 0.00001 Then
+        If Not Data Is Nothing AndAlso Math.Abs(inpVolumeflow.InternalValue - Data.VolumeFlow.Value) > 0.00001 Then
             RaiseEvent UpdateAcousticResultControl(sender, e)
         End If
     End Sub
