@@ -300,7 +300,7 @@ Public Class JetNozzleExtPage
               showWarning(String.Empty)
               Me.resultControl.UpdateToolTips(True, Trans_Service.Translate("NoMatchingResultAvailable"))
             Else
-              Dim sRecommendetText As String = String.Format("{0 } {1} {2}", Trans_Service.Translate("Recommendation:"), Trans_Service.Translate("Air discharge angle"), newAlphaHeat, clsUnit.valueWithUnitsToString(newAlphaHeat, clsUnits.eUnit.AngleDeg, " "))
+              Dim sRecommendetText As String = String.Format("{0 } {1} {3}", Trans_Service.Translate("Recommendation:"), Trans_Service.Translate("Air discharge angle"), newAlphaHeat, clsUnit.valueWithUnitsToString(newAlphaHeat, clsUnits.eUnit.AngleDeg, " "))
               showWarning(sRecommendetText)
               Me.resultControl.UpdateToolTips(True, String.Format("{0}{1}{2}", Trans_Service.Translate("NoMatchingResultAvailable"), Environment.NewLine, sRecommendetText))
             End If
@@ -665,8 +665,8 @@ Public Class JetNozzleExtPage
 
     Dim currentResult As Double = Double.NaN
     ' Double.NaN = Double.NaN is False in VB, but Double.NaN.Equals(Double.NaN) is True. That is
-    ' why the loop and its callers test NaN with Equals.
-    While currentResult.Equals(Double.NaN)
+    ' why the callers test NaN with Equals.
+    While Not (currentResult > 0)
       ' The angle steps down one degree per pass, and Math.Abs makes negative angles mirror
       ' positive ones. Starting at 10, it tries 9, 8 … 0, -1 … -31, then gives up with NaN. It
       ' stops at the first angle whose throw is greater than zero.
