@@ -590,7 +590,7 @@ Public Class DisplacementFlowDiffuserCalculator
         ' Check if SpecificPower is greater than 100 W/qm
         ' ... go out if that happens...
         If ((VolumeFlow * 3.6 / RoomArea) > 100) Then
-            SpecificPowerResult = LastPower * RoomArea
+            SpecificPowerResult = LastPower / RoomArea
             Return TestIsOkay
         End If
 
@@ -628,7 +628,7 @@ Public Class DisplacementFlowDiffuserCalculator
             Power = Power * (1 + 0.01 * Trdb_Calculated)
 
             If Power < 50 Then
-                SpecificPowerResult = LastPower * RoomArea
+                SpecificPowerResult = LastPower / RoomArea
                 Exit For
             End If
 
