@@ -693,7 +693,7 @@ Public Class DisplacementFlowDiffuserData
 #End Region
 
     Public Overrides Sub CreateNewOrderCode(value As String, previousOrdercode As String, VolumeFlow As Double)
-        m_OrderCode = New DisplacementFlowDiffuserOrderCode()
+        m_OrderCode = New DisplacementFlowDiffuserOrderCode(value) With {.WidthDistSpigot = m_WidthDistSpigot, .DepthDistSpigot = m_DepthDistSpigot}
     End Sub
 
     Public Overrides Function CreateOptionsTable(Optional target As EOptionTableTarget = EOptionTableTarget.Calculation) As DataTable
