@@ -704,6 +704,7 @@ Public Class DisplacementFlowDiffuserDetailReport
             .Add("Picture_1.Show", photo4)
             ' The image is drawn onto a new 800 × 600 bitmap, and the Path variable is left empty.
             .Add("Picture_1.Bitmap", bmp1.DrawOnCanvas(New Bitmap(800, 600), 10))
+            bmp1.Dispose()
             .Add("Picture_1.DrawBitmap", True)
 
             Dim bmp2 = New Bitmap(photo2)
@@ -711,6 +712,7 @@ Public Class DisplacementFlowDiffuserDetailReport
             .Add("Picture_2.Path", photo2)
             .Add("Picture_2.Show", photo4)
             .Add("Picture_2.Bitmap", bmp2.DrawOnCanvas(New Bitmap(800, 600), 10))
+            bmp2.Dispose()
             .Add("Picture_2.DrawBitmap", True)
 
             Dim bmp3 = New Bitmap(photo2)
@@ -720,6 +722,7 @@ Public Class DisplacementFlowDiffuserDetailReport
             ' photo3 makes File.Exists return False.
             .Add("Picture_3.Show", photo4 AndAlso RoomDataAvailable AndAlso IO.File.Exists(photo3))
             .Add("Picture_3.Bitmap", bmp3.DrawOnCanvas(New Bitmap(800, 600), 10))
+            bmp3.Dispose()
             .Add("Picture_3.DrawBitmap", True)
 
         End With
