@@ -533,7 +533,6 @@ Public Class DisplacementFlowDiffuserOrderCode
                         Dim sPart0 = __Part(0).ToString().Split(CChar("-"))
                         sPart0(2) = "EO"
                         SizeSplit(0) = String.Join("-", sPart0)
-                        __Part(0) = SizeSplit(0)
                 End Select
 
                 sResult = String.Join("/", SizeSplit)
