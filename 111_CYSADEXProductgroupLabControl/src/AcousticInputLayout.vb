@@ -78,6 +78,8 @@ _InputDeltaP.Validating, _InputRadiatedNoiseMax.Validating, _InputGeneratedNoise
                 End If
 
             End If
+        Else
+            tmp.ErrorTextID = String.Empty
         End If
     End Sub
     ''' <summary>
@@ -141,6 +143,7 @@ _InputDeltaP.Validating, _InputRadiatedNoiseMax.Validating, _InputGeneratedNoise
     End Sub
 
     Private Sub InitDataBinding()
+        If _BindingSource IsNot Nothing Then _BindingSource.Dispose()
         _BindingSource = New BindingSource
         _BindingSource.DataSource = _BindingData
         ' InitGui can run more than once, and adding a second binding to the same property throws,
