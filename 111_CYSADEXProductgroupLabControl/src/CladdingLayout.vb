@@ -48,7 +48,13 @@ Friend Class CladdingLayout
 
             Dim c = DirectCast(sender, LookUpEdit)
             Dim curCladding = _BindingData.CurrentCladding.Value
-            Dim newCladding = TryCast(c.EditValue, ComboBoxItem(Of Integer)).Value
+            Dim newItem = TryCast(c.EditValue, ComboBoxItem(Of Integer))
+            If newItem Is Nothing Then
+                ' An emptied editor takes the stored cladding back, so Validated never writes Nothing.
+                c.EditValue = _BindingData.CurrentCladding
+                Return
+            End If
+            Dim newCladding = newItem.Value
 
             If curCladding <> newCladding Then
                 If Not _BindingData.WouldHaveValidResults(LabControlBindingDataBase.ChangedField.CLADDING, CType(newCladding, Double), False) Then
@@ -102,6 +108,7 @@ Friend Class CladdingLayout
     End Sub
 
     Private Sub InitDataBinding()
+        _BindingSource?.Dispose()
         _BindingSource = New BindingSource()
         _BindingSource.DataSource = _BindingData
 
