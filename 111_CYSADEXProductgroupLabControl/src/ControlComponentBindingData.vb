@@ -560,4 +560,11 @@ Friend Class VariControlAirQuality
         End If
     End Function
 
+    Public Overrides Function GetHashCode() As Integer
+        If Key Is Nothing Then
+            Return 0
+        End If
+        Return Key.GetHashCode()
+    End Function
+
 End Class
