@@ -179,7 +179,7 @@ Public MustInherit Class LabControlBindingDataBase
                 _model.DeltaP = value
                 CalculateResultsAndUpdateOrdercode(ChangedField.DELTA_P)
                 ResumeRoutingOfOrderCodeNotifications()
-                RaisePropertyChangedEvent("DeltaP")
+                RaisePropertyChangedEvent("DeltaPa")
             End If
         End Set
     End Property
@@ -1544,7 +1544,7 @@ Public MustInherit Class LabControlBindingDataBase
 
     Public ReadOnly Property ShowAcousticData() As Boolean Implements ILabControlBindingData.ShowAcousticData
         Get
-            Return Not _model.SeriesData.HasAcousticData
+            Return _model.SeriesData.HasAcousticData
         End Get
     End Property
 
