@@ -244,6 +244,7 @@ Friend MustInherit Class LabControlControlComponentBindingDataBase
             ' flow-rate signatures. The choice is then enabled only for the device-function keys
             ' "SC" and "EC".
             Return ExtFlowRateSpecSignatures.Count > 1 AndAlso
+                   CurrentDeviceFunction IsNot Nothing AndAlso
                    {"SC", "EC"}.Contains(CurrentDeviceFunction.SignaturKey)
         End Get
     End Property
