@@ -39,23 +39,23 @@ Partial Class LabControlLayout
                 If _AcousticData IsNot Nothing Then
                     CType(_AcousticData, Control).Dispose()
                 End If
-            End If
 
-            If _PriceResultListPreparer IsNot Nothing Then
-                _PriceResultListPreparer.Dispose()
-                _PriceResultListPreparer = Nothing
+                If _PriceResultListPreparer IsNot Nothing Then
+                    _PriceResultListPreparer.Dispose()
+                    _PriceResultListPreparer = Nothing
+                End If
+                If _PriceResultListUpdater IsNot Nothing Then
+                    _PriceResultListUpdater.Dispose()
+                    _PriceResultListUpdater = Nothing
+                End If
+                If _NotificationService IsNot Nothing Then
+                    _NotificationService.RemoveSubscriber(Me)
+                    _NotificationService = Nothing
+                End If
+                _PriceService = Nothing
+                _SettingsService = Nothing
+                _TranslationService = Nothing
             End If
-            If _PriceResultListUpdater IsNot Nothing Then
-                _PriceResultListUpdater.Dispose()
-                _PriceResultListUpdater = Nothing
-            End If
-            If _NotificationService IsNot Nothing Then
-                _NotificationService.RemoveSubscriber(Me)
-                _NotificationService = Nothing
-            End If
-            _PriceService = Nothing
-            _SettingsService = Nothing
-            _TranslationService = Nothing
         Finally
             MyBase.Dispose(disposing)
         End Try
