@@ -979,7 +979,7 @@ exitloop:
             Dim priceText As String = String.Empty
             Try
                 rowid = CStr(row("RowId"))
-                If _PriceRowMapping.ContainsKey(rowid) Then
+                If _PriceRowMapping IsNot Nothing AndAlso _PriceRowMapping.ContainsKey(rowid) Then
                     withSilencer = _PriceRowMapping.Item(rowid).Count = 2
                     If prices IsNot Nothing Then
                         filteredPrices = From price As IPrice In prices.Values Where price IsNot Nothing AndAlso _PriceRowMapping.Item(rowid).Contains(price.OrdercodeText) AndAlso price.State = "SUCCESS"
