@@ -441,10 +441,10 @@ Friend Class LabControlModuleExpansionBindingData
             End If
 
             Return part IsNot Nothing AndAlso
-            (part.AccessState <> CYSADEX.Core.Model.Enumeration.AccessState.NotRelevant OrElse
+            (part.AccessState <> CYSADEX.Core.Model.Enumeration.AccessState.NotRelevant AndAlso
              part.AccessState <> CYSADEX.Core.Model.Enumeration.AccessState.HideMe) AndAlso
             ([option] IsNot Nothing AndAlso
-             ([option].AccessState <> CYSADEX.Core.Model.Enumeration.AccessState.NotRelevant OrElse
+             ([option].AccessState <> CYSADEX.Core.Model.Enumeration.AccessState.NotRelevant AndAlso
               [option].AccessState <> CYSADEX.Core.Model.Enumeration.AccessState.HideMe))
 
         End Get
@@ -466,10 +466,10 @@ Friend Class LabControlModuleExpansionBindingData
             End If
 
             Return part IsNot Nothing AndAlso
-            (part.AccessState <> CYSADEX.Core.Model.Enumeration.AccessState.NotRelevant OrElse
+            (part.AccessState <> CYSADEX.Core.Model.Enumeration.AccessState.NotRelevant AndAlso
              part.AccessState <> CYSADEX.Core.Model.Enumeration.AccessState.HideMe) AndAlso
             ([option] IsNot Nothing AndAlso
-             ([option].AccessState <> CYSADEX.Core.Model.Enumeration.AccessState.NotRelevant OrElse
+             ([option].AccessState <> CYSADEX.Core.Model.Enumeration.AccessState.NotRelevant AndAlso
               [option].AccessState <> CYSADEX.Core.Model.Enumeration.AccessState.HideMe))
 
         End Get
@@ -724,9 +724,9 @@ Friend Class LabControlModuleExpansionBindingData
 
     Protected Overrides Sub AdjustOrdercodeChanges()
 
-        ' The check uses the list as it is before the refresh. A list that is empty at this point
-        ' is not queried again, so an option with no relevant signatures keeps an empty list.
-        If HasAnyPowerSupply Then
+        ' The check uses the option, not the list as it is before the refresh, so a list that is
+        ' empty at this point is queried again and refills once signatures become relevant.
+        If _powerSupplyOption IsNot Nothing Then
             ' Clear and AddRange keep the same List instance, so anything holding
             ' PowerSupplySignatures sees the new entries without rebinding.
             _powerSupplySignatures.Clear()
@@ -739,7 +739,7 @@ Friend Class LabControlModuleExpansionBindingData
             _currentPowerSupply = Nothing
         End If
 
-        If HasAnyCommunicationInterfaceSignatures Then
+        If _communicationInterfaceOption IsNot Nothing Then
             _communicationInterfaceSignatures.Clear()
             _communicationInterfaceSignatures.AddRange(GetRelevantSignatures(_communicationInterfaceOption))
 
@@ -748,7 +748,7 @@ Friend Class LabControlModuleExpansionBindingData
             _currentCommunicationInterface = Nothing
         End If
 
-        If HasAnyAutomaticZeroBalanceSignatures Then
+        If _automaticZeroBalanceOption IsNot Nothing Then
             _automaticZeroBalanceSignatures.Clear()
             _automaticZeroBalanceSignatures.AddRange(GetRelevantSignatures(_automaticZeroBalanceOption))
 
@@ -757,7 +757,7 @@ Friend Class LabControlModuleExpansionBindingData
             _currentAutomaticZeroBalance = Nothing
         End If
 
-        If HasAnyLightingControlExpansions Then
+        If _lightingControlExpansionOption IsNot Nothing Then
             _lightingControlExpansionSignatures.Clear()
             ' If the option is Nothing the list stays empty after the Clear, and the current
             ' lighting control expansion keeps its previous value.
@@ -770,7 +770,7 @@ Friend Class LabControlModuleExpansionBindingData
             _currentLightingControlExpansion = Nothing
         End If
 
-        If HasAnyIPExpModule Then
+        If _IPExpModuleOption IsNot Nothing Then
             _iPExpModuleSignatures.Clear()
             ' Same handling as the lighting control block: with no option, the list is emptied and
             ' the current IP module is left unchanged.
@@ -783,7 +783,7 @@ Friend Class LabControlModuleExpansionBindingData
             _currentIPExpModule = Nothing
         End If
 
-        If HasAnyItems1 Then
+        If _item1Option IsNot Nothing Then
             ' Item1Signatures returns _item1Signatures, so clearing through the property empties
             ' the field's list.
             Item1Signatures.Clear()
@@ -794,7 +794,7 @@ Friend Class LabControlModuleExpansionBindingData
             End If
         End If
 
-        If HasAnyItems2 Then
+        If _item2Option IsNot Nothing Then
             Item2Signatures.Clear()
             If _item2Option IsNot Nothing Then
                 _item2Signatures.AddRange(GetRelevantSignatures(_item2Option))
@@ -803,7 +803,7 @@ Friend Class LabControlModuleExpansionBindingData
             End If
         End If
 
-        If HasAnyItems3 Then
+        If _item3Option IsNot Nothing Then
             Item3Signatures.Clear()
             If _item3Option IsNot Nothing Then
                 _item3Signatures.AddRange(GetRelevantSignatures(_item3Option))
