@@ -267,6 +267,8 @@ Friend Class LabControlModuleExpansionLayout
         '
         cmbIPExpModule.Properties.DropDownRows = 3
 
+        cmbIPExpModule.Visible = _BindingData.IsIPExpModuleRelevant
+
         ' This editor has no Visible binding, so the row follows IsIPExpModuleRelevant only when
         ' InitGui runs.
         LctrlItemIPExpModuleEdit.Visibility = If(_BindingData.IsIPExpModuleRelevant, DevExpress.XtraLayout.Utils.LayoutVisibility.Always, DevExpress.XtraLayout.Utils.LayoutVisibility.Never)
