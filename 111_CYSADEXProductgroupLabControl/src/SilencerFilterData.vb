@@ -108,21 +108,21 @@ Friend Class SilencerFilterData
                    Dim res1 = tempVariable.FirstOrDefault(Function(data) data.Titel = "Insulation thickness [mm]")
                    ' Missing Options become an empty string, which splits into one empty entry,
                    ' not an empty list. For example, "25;50" gives two entries.
-                   Insulations = New List(Of String)(If(res1.Options, String.Empty).Split(";"c))
+                   Insulations = New List(Of String)(If(res1 IsNot Nothing AndAlso res1.Options IsNot Nothing, res1.Options, String.Empty).Split(";"c))
 
                    Dim tempVariable1 As IEnumerable(Of OrdercodeOptionsLegacy) = vfcSilencerData.OfType(Of OrdercodeOptionsLegacy)
                    Dim res2 = tempVariable1.FirstOrDefault(Function(data) data.Titel = "Length [mm]")
-                   Lengths = New List(Of String)(If(res2.Options, String.Empty).Split(";"c))
+                   Lengths = New List(Of String)(If(res2 IsNot Nothing AndAlso res2.Options IsNot Nothing, res2.Options, String.Empty).Split(";"c))
                    ' Restriction lists stay Nothing when the row has none, so readers must treat
                    ' Nothing as "no restriction".
-                   If res2.Restriction IsNot Nothing Then
+                   If res2 IsNot Nothing AndAlso res2.Restriction IsNot Nothing Then
                        LengthsRestrictions = New List(Of String)(If(res2.Restriction, String.Empty).Split(";"c))
                    End If
 
                    Dim tempVariable2 As IEnumerable(Of OrdercodeOptionsLegacy) = vfcSilencerData.OfType(Of OrdercodeOptionsLegacy)
                    Dim res3 = tempVariable2.FirstOrDefault(Function(data) data.Titel = "Nominal size")
-                   NominalSizes = New List(Of String)(If(res3.Options, String.Empty).Split(";"c))
-                   If res3.Restriction IsNot Nothing Then
+                   NominalSizes = New List(Of String)(If(res3 IsNot Nothing AndAlso res3.Options IsNot Nothing, res3.Options, String.Empty).Split(";"c))
+                   If res3 IsNot Nothing AndAlso res3.Restriction IsNot Nothing Then
                        NominalSizesRestrictions = New List(Of String)(If(res3.Restriction, String.Empty).Split(";"c))
                    End If
 
