@@ -25,6 +25,7 @@ Friend Class SilencerLayout
 		'This call is required by the Windows Form Designer.
 		InitializeComponent()
 
+		OnPropertyChangedDelegate = AddressOf OnBindingDataPropertyChanged
 		_TranslationService = translation
 		_NotificationService = notification
 
@@ -104,6 +105,9 @@ Friend Class SilencerLayout
 	End Sub
 
 	Private Sub InitDataBinding()
+		If _BindingSource IsNot Nothing Then
+			_BindingSource.Dispose()
+		End If
 		_BindingSource = New BindingSource
 		_BindingSource.DataSource = _BindingData
 
