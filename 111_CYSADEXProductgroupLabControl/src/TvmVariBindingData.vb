@@ -436,12 +436,13 @@ Public Class TvmVariBindingData
         ' Order-code notifications are held back while the results are recalculated. They are
         ' resumed before the change event is raised.
         SuspendRoutingOfOrderCodeNotifications()
+        Try
+          Me._model.VolumeFlowMax = Value
 
-        Me._model.VolumeFlowMax = Value
-
-        Me.CalculateResultsAndUpdateOrdercode(ChangedField.VOLUME_FLOW_MAX)
-
-        ResumeRoutingOfOrderCodeNotifications()
+          Me.CalculateResultsAndUpdateOrdercode(ChangedField.VOLUME_FLOW_MAX)
+        Finally
+          ResumeRoutingOfOrderCodeNotifications()
+        End Try
 
         Me.raisePropertyChangedEvent("VolumeFlowConstant")
       End If
