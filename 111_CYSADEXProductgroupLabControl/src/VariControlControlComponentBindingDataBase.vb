@@ -88,7 +88,7 @@ Friend MustInherit Class VariControlControlComponentBindingDataBase
             ' recalculate(6) repopulates no option level, because the check changedOptionIndex < i
             ' never holds for i up to 5. Only the controller list is recomputed, for the new
             ' contamination state.
-            If value IsNot Nothing AndAlso Not value.Key.Equals(CurrentAirQualitySignature.SignaturKey) Then
+            If value IsNot Nothing AndAlso (CurrentAirQualitySignature Is Nothing OrElse Not value.Key.Equals(CurrentAirQualitySignature.SignaturKey)) Then
                 SuspendRoutingOfOrderCodeNotifications()
                 For Each aqSig As ISignature In AirQualitySignatures
                     If aqSig.SignaturKey.Equals(value.Key) Then
@@ -473,7 +473,7 @@ Friend MustInherit Class VariControlControlComponentBindingDataBase
             _currentOption(optionIndex) = value
             recalculate(optionIndex, previousValue)
             ResumeRoutingOfOrderCodeNotifications()
-            RaisePropertyChangedEvent("CurrentOption6")
+            RaisePropertyChangedEvent("CurrentOption" & CStr(optionIndex + 1))
         End If
     End Sub
     ''' <summary>
