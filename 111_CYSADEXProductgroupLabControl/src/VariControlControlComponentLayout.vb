@@ -213,6 +213,8 @@ Friend Class VariControlControlComponentLayout
             cmbOption4.Enabled = True
             cmbOption5.Enabled = True
             cmbOption6.Enabled = True
+        Else
+            cmbOption1.Enabled = True
         End If
     End Sub
 
