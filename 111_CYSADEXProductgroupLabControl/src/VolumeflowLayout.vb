@@ -199,8 +199,8 @@ Partial Class VolumeflowLayout
         End If
 
         ' Update the text for the tab pages
-        _VariableVolumeflowTabPage.TabControl.Text = _TranslationService.Translate("Variable")
-        _ConstantVolumeflowTabPage.TabControl.Text = _TranslationService.Translate("Constant")
+        _VariableVolumeflowTabPage.Text = _TranslationService.Translate("Variable")
+        _ConstantVolumeflowTabPage.Text = _TranslationService.Translate("Constant")
     End Sub
     ''' <summary>
     ''' Reload all values in the user interface
