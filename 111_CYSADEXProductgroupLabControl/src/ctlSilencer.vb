@@ -52,7 +52,9 @@ Friend Class ctlSilencer
                     ' Only the flag is set here. Panel2.Visible itself changes when the popup
                     ' opens.
                     m_Panel2Visible = (Not (m_SilencerFilterData.Count = 1 AndAlso (m_SilencerFilterData(0).Serie.StartsWith("T") OrElse m_SilencerFilterData(0).Serie = "CAK")))
+                    Me.AdjustView()
                     Me.AdjustSelections()
+                    ' Again after the restore, so that the types AdjustView forces still apply.
                     Me.AdjustView()
                     ' If the controls now yield a different string than the stored one, the host
                     ' gets SilencerValidating and SilencerValidated as if OK were pressed. One
@@ -256,11 +258,13 @@ Friend Class ctlSilencer
                 RemoveHandler chkP100.KeyUp, AddressOf PressReturnHandler
 
 
+                ' A mode-only string leaves the boxes as they are. Otherwise the stored string has
+                ' the four parts written by setselection, with types, lengths and thicknesses at
+                ' indexes 1 to 3.
+                If selection.GetUpperBound(0) >= 3 Then
                 Me.chkCA.Checked = False
                 Me.chkCS.Checked = False
                 Me.chkCF.Checked = False
-                ' Precondition: the stored string has the four parts written by setselection, with
-                ' types, lengths and thicknesses at indexes 1 to 3.
                 Dim ch() As String = selection(1).Split(",")
                 For i = 0 To ch.GetUpperBound(0)
                     Select Case ch(i)
@@ -313,6 +317,7 @@ Friend Class ctlSilencer
                             Me.chkP100.Checked = True
                     End Select
                 Next
+                End If
 
                 AddHandler chkCA.CheckedChanged, AddressOf chkType_CheckedChanged
                 AddHandler chkCS.CheckedChanged, AddressOf chkType_CheckedChanged
@@ -632,7 +637,9 @@ Friend Class ctlSilencer
             ' Create a memory stream from the byte array
             Using ms As New IO.MemoryStream(bytes)
                 ' Create a System.Drawing.Image from the memory stream
-                Return System.Drawing.Image.FromStream(ms)
+                Using img As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
+                    Return New System.Drawing.Bitmap(img)
+                End Using
             End Using
         End Using
     End Function
@@ -709,8 +716,8 @@ Friend Class ctlSilencer
                         ' VB passes the Image property ByRef through a temporary and writes it
                         ' back after the call, so a found photo lands on the item.
                         TryGetProductPhoto(mediumRepository, m_SilencerFilterData(0).Serie, m_Item(2).Image)
+                        m_Item(2).Text = $"{m_SilencerFilterData(0).Serie}"
                     End If
-                    m_Item(2).Text = $"{m_SilencerFilterData(0).Serie}"
                     SuperToolTip1.Items.Add(m_Item(2))
                 End If
             Else
