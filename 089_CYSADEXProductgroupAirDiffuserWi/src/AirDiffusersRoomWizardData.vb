@@ -645,7 +645,7 @@ Public Class AirDiffusersRoomWizardData
 						' exists.
 						Dim actualVal = SelectedResult.vH1
 						Dim tarVal = Me.ComfortCriteriaData.AirVelocityTargetValue.MaxValue
-						geschwIsAusserhalb = actualVal < tarVal OrElse actualVal > tarVal
+						geschwIsAusserhalb = actualVal > tarVal
 					End If
 					Dim leistungIsAusserhalb = False
 					If Not Double.IsNaN(Me.ComfortCriteriaData.SoundPowerLevelTargetValue.MaxValue) Then
@@ -881,6 +881,11 @@ Public Class AirDiffusersRoomWizardData
 			_Orientation = eOrientation.Undefined
 		End Sub
 
+		<OnDeserializing()>
+		Private Sub OnDeserializing(context As StreamingContext)
+			_NotSelectedProducts = New List(Of String)
+		End Sub
+
 		Public ReadOnly Property AllowedProducts() As List(Of String)
 			Get
 				Return _AllowedProducts
@@ -930,8 +935,8 @@ Public Class AirDiffusersRoomWizardData
 		Public Property ProductIsSelected(name As String) As Boolean
 			Get
 				' _NotSelectedProducts is an optional contract member and constructors do not
-				' run on deserialization, so it can be Nothing after reading data that lacks
-				' it.
+				' run on deserialization, so OnDeserializing creates it before the data is
+				' read.
 				Return Not _NotSelectedProducts.Contains(name)
 			End Get
 			Set(value As Boolean)
@@ -1069,7 +1074,7 @@ Public Class AirDiffusersRoomWizardData
 				Return toReturn
 			End Get
 			Set(value As MinMaxValue)
-				Me.AirVolumeFlow.Value = value.Value * Me.Length.Value * Me.Width.Value / 0.336 / System.Math.Abs(_RoomAirTemperature.Value - _SupplyAirTemperature.Value)
+				Me.AirVolumeFlow = New MinMaxValue With {.Value = value.Value * Me.Length.Value * Me.Width.Value / 3.6 / 0.336 / System.Math.Abs(_RoomAirTemperature.Value - _SupplyAirTemperature.Value)}
 				Me._CoolingHeatingLoad = value
 			End Set
 		End Property
