@@ -102,6 +102,34 @@ Namespace DisplacementFlowDiffuser
             Assert.Contains("DataTable.Value1 = ≈1.40 m", sheet)
         End Sub
 
+        ''' <summary>
+        ''' Strategy 2 for a room of 5 x 4 m taking 600 l/s (108 m³/(h·m²), above the iteration's
+        ''' limit of 100): the specific power is the room's power per m² of its floor.
+        ''' </summary>
+        <Fact>
+        Public Sub Strategy2_AboveTheFlowLimit_GivesThePowerPerSquareMetre()
+            Dim data As New DisplacementFlowDiffuserData("QL-WF-EU-0/600x1000x250-200x150/0/0/0/RAL 9010/0/0")
+            Dim bo As New DisplacementFlowDiffuserBO With {.PositionData = data, .Strategy = CalculationStrategy.Strategy2}
+            bo.RoomSide1.Value = 5
+            bo.RoomSide2.Value = 4
+            bo.RoomHeight.Value = 3
+            bo.VolumeflowRoom.Value = 600
+            bo.tRtB.Value = 2
+            bo.Calculate()
+
+            Assert.True(bo.DeltaT.Value > 0)
+            Assert.Equal(600 * bo.Rho * bo.DeltaT.Value / 20, bo.SpecificPower.Value, 6)
+        End Sub
+
+        ''' <summary>The calculation pages write QL-WF-E's spigot field as EO; the order code itself stays.</summary>
+        <Fact>
+        Public Sub PrettyString_LeavesTheOrderCodeAsItIs()
+            Dim orderCode As New DisplacementFlowDiffuserOrderCode("QL-WF-E-0/600x1000x250-200x150/0/0/0/RAL 9010/0/0")
+
+            Assert.StartsWith("QL-WF-EO-0 / 600 x 1000 x 250 - 200 x 150 / ", orderCode.PrettyString)
+            Assert.Equal("QL-WF-E-0/600x1000x250-200x150/0/0/0/RAL 9010/0/0", orderCode.ToString())
+        End Sub
+
         Private Shared Iterator Function AllControls(parent As Control) As IEnumerable(Of Control)
             For Each child As Control In parent.Controls
                 Yield child
