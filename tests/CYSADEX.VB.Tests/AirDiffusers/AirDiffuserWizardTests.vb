@@ -181,6 +181,22 @@ Namespace AirDiffusers
         End Sub
 
         ''' <summary>
+        ''' With the flow taken from the cooling load, a supply air as warm as the room keeps the
+        ''' room's flow and air change rate instead of turning them into no number.
+        ''' </summary>
+        <Fact>
+        Public Sub ASupplyAsWarmAsTheRoom_KeepsTheFlowOfTheLoad()
+            Using form As New MainForm()
+                Dim data = OpenWizard(form).WizardData
+                data.AirPropertyData.Method = AirPropertyData.AirPropertyMethod.CoolingHeatingLoad
+                data.AirTemperatureData.RoomAirTemperature = 22
+                data.AirTemperatureData.SupplyAirTemperature = 22
+                Assert.False(Double.IsNaN(data.AirPropertyData.AirVolumeFlow))
+                Assert.False(Double.IsNaN(data.AirPropertyData.AirChangeRate))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The room of 6 x 8 x 3 m under a 600 mm grid, 10 air changes, 22 °C / 16 °C, category II; the
         ''' results page is opened and its grid's view returned.
         ''' </summary>
