@@ -59,6 +59,18 @@ Namespace Services
             Assert.Equal(3, position.Quantity)
         End Sub
 
+        ''' <summary>A converter hands the converted data of a position in under the position's id.</summary>
+        <Fact>
+        Public Sub DataStoredUnderAPositionsId_IsThatPositionsData()
+            _service = New ProjectService()
+            Dim project = _service.CreateProjectItem("Office building")
+            Dim item = _service.CreateProductItem(project.Id, Nothing, 3, New FreeProductData("FreePosition") With {.OrderCode = "TRS-R/300x100/A"})
+
+            _service.AddOrUpdateProductdata(item.Id, New FreeProductData("FreePosition") With {.OrderCode = "TRS-R/300x100"})
+
+            Assert.Equal("TRS-R/300x100", _service.GetDataById(Of FreeProductData)(item.Id).OrderCode)
+        End Sub
+
         <Fact>
         Public Sub AFileThatIsNoProject_IsRefused()
             File.WriteAllText(_file.FullName, "no project")
