@@ -102,6 +102,30 @@ Namespace Services
         End Sub
 
         ''' <summary>
+        ''' A price fetched for the first time is counted once, though it also lands in the cache.
+        ''' </summary>
+        <Fact>
+        Public Sub AFreshlyFetchedPrice_IsCountedOnce()
+            _prices.CurrentPriceList = _prices.GetPriceLists(False).Single(Function(l) l.CompanyCountryIso2Letter = "DE")
+            Dim code As New OrdercodeAdapter(ServiceLocatorOC().GetOrdercode(New OrderCodeString("AGS-2014#02$01$600x500")))
+            Assert.Equal("AGS/600x500", code.ToStringUnmodified())
+            Dim message As String = Nothing
+            Using done As New ManualResetEventSlim()
+                AddHandler _prices.StateChanged, Sub(m, state, id)
+                                                     If state = IPriceService.PriceState.Finished Then
+                                                         message = m
+                                                         done.Set()
+                                                     End If
+                                                 End Sub
+                Assert.True(_prices.GetPrices(New List(Of IOrdercodeBase) From {code}, Nothing))
+                Assert.True(done.Wait(TimeSpan.FromSeconds(20)))
+            End Using
+
+            Dim translations = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)()
+            Assert.Equal(translations.Translate("Retrieved all prices."), message)
+        End Sub
+
+        ''' <summary>
         ''' Two parts joined into one price, one of them without a base price: the total is the
         ''' sum of their complete prices, 120 x 2 + 50 = 290, with no attachment counted twice.
         ''' </summary>
