@@ -148,7 +148,8 @@ Public Class FkEuTechnicalData
         ' A single row means the size is in the table. Two rows at the same height are
         ' interpolated over width, and two at the same width over height. Four rows are
         ' interpolated first over width, then over height. With any other count, _fdweight
-        ' keeps its previous value.
+        ' stays NaN.
+        _fdweight = Double.NaN
         If weights.Count = 1 Then
             _fdweight = Convert.ToDouble(GetWeightForDepth(weights(0)))
         Else
