@@ -21,7 +21,7 @@ Public Class SettingsData
         Next
     End Sub
 
-    Private Shared Function CopySet(ByVal source As SettingsDataSet) As SettingsDataSet
+    Friend Shared Function CopySet(ByVal source As SettingsDataSet) As SettingsDataSet
         Dim serializer As New System.Runtime.Serialization.DataContractSerializer(source.GetType())
         Using stream As New System.IO.MemoryStream()
             serializer.WriteObject(stream, source)

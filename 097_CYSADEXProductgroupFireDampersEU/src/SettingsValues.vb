@@ -206,12 +206,12 @@ Public Class SettingsValues
 
 
     ''' <summary>
-    ''' Returns the shared dictionary itself. SettingsData inserts these same instances, so editing
-    ''' a loaded set also edits the default for every later load.
+    ''' Returns copies of the default sets, so editing a set taken from here leaves the defaults
+    ''' for every later load or reset unchanged.
     ''' </summary>
     Public Shared ReadOnly Property DefaultSettingsSets As System.Collections.Generic.IDictionary(Of eFireDampersSerie, SettingsDataSet)
         Get
-            Return _DefaultSettingsSets
+            Return _DefaultSettingsSets.ToDictionary(Function(s) s.Key, Function(s) SettingsData.CopySet(s.Value))
         End Get
     End Property
 
