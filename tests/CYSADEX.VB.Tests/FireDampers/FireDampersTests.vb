@@ -141,6 +141,19 @@ Namespace FireDampers
             Assert.Equal({"0.0", "12.0", "5.0", "0", "60", "0", "60", "500", "35000"}, fields.OfType(Of CYSADEX.Core.Forms.InputControl)().Select(Function(f) f.TextInput.Text))
         End Sub
 
+        ''' <summary>A limit typed on the options page goes back to its default with the page's Default button.</summary>
+        <Fact>
+        Public Sub SettingsPage_DefaultButtonGivesBackTheLimitsAfterAnEdit()
+            Dim controller = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsController)("SettingsFireDampersEU")
+            Dim fields = Descendants(controller.SettingsControl).ToList()
+            Dim velocityMax = fields.OfType(Of CYSADEX.Core.Forms.InputControl)().ElementAt(1)
+            velocityMax.TextInput.Text = "20"
+            velocityMax.TextInput.DoValidate()
+            Assert.Equal(20.0, DirectCast(controller.Data, SettingsData).SettingsSets(eFireDampersSerie.FK_EU).UpstreamVelocityMax)
+            fields.OfType(Of DevExpress.XtraEditors.SimpleButton)().Single().PerformClick()
+            Assert.Equal("12.0", velocityMax.TextInput.Text)
+        End Sub
+
         Private Shared Function Descendants(parent As System.Windows.Forms.Control) As IEnumerable(Of System.Windows.Forms.Control)
             Return parent.Controls.Cast(Of System.Windows.Forms.Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
         End Function
