@@ -154,6 +154,23 @@ Namespace FireDampers
             Assert.Equal("12.0", velocityMax.TextInput.Text)
         End Sub
 
+        ''' <summary>
+        ''' Under Imperial units an FK-EU cell at 13 m/s, above the series' 12 m/s, still notes that a
+        ''' damper without spring return actuator takes at most 8 m/s (1575 fpm).
+        ''' </summary>
+        <Fact>
+        Public Sub SizeGrid_UnderImperialUnits_NotesTheVelocityLimitWithoutActuator()
+            Dim settings = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService)()
+            settings.GetUnsavedSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)().SystemOfUnits = "Imperial/USA units"
+            settings.Save(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)()
+            Dim data = Open("FireDampersEU", "FK-EU")
+            Dim controller As New FireDamperTechnicalDataController(DirectCast(data, RectangularDampersData))
+            controller.SetVolumeflow(1560)
+            Dim cell = controller.PresentationData.SelectMany(Function(r) r.Cast(Of IFireDamperTechnicalDataGridPresentation)()).Single(Function(c) c.TechnicalData Is controller.GetTechnicalData(400, 300))
+            Assert.Equal(13.0, cell.TechnicalData.UpStreamVelocity, 6)
+            Assert.Contains("FireDamperUpstreamVelocityMax8WithoutSpringReturnActuatorWarning", cell.UpstreamVelocityWarningMessages)
+        End Sub
+
         Private Shared Function Descendants(parent As System.Windows.Forms.Control) As IEnumerable(Of System.Windows.Forms.Control)
             Return parent.Controls.Cast(Of System.Windows.Forms.Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
         End Function
