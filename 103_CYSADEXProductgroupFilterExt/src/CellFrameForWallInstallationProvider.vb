@@ -23,11 +23,11 @@ Public Class CellFrameForWallInstallationProvider
   End Function
 
   ''' <summary>
-  ''' PlugInName is taken from the first order code's series and then kept for every later call on
-  ''' this provider.
+  ''' PlugInName is taken from the order code's series, so data for another series gets its own
+  ''' series' name.
   ''' </summary>
   Protected Overrides Function CreateProductData(orderCode As ICode) As IProductData
-    If String.IsNullOrEmpty(PlugInName) Then
+    If String.IsNullOrEmpty(PlugInName) OrElse PlugInName <> orderCode.Serie Then
       PlugInName = orderCode.Serie
     End If
     Dim result As New CellFrameForWallInstallationData(orderCode, PlugInName)
