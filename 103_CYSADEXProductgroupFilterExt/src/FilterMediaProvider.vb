@@ -37,9 +37,9 @@ Public Class FilterMediaProvider
     ''' <inheritdoc />
     Protected Overrides Function CreateProductData(orderCode As ICode) As IProductData
 
-        ' The name is set only once. Later order codes of other series keep the first series'
-        ' name.
-        If String.IsNullOrEmpty(Me.PlugInName) Then
+        ' The name follows the series of each order code, so data for another series gets its
+        ' own series' name.
+        If String.IsNullOrEmpty(Me.PlugInName) OrElse Me.PlugInName <> orderCode.Serie Then
             Me.PlugInName = orderCode.Serie
         End If
 
