@@ -250,9 +250,13 @@ Partial Public MustInherit Class DuctInstallationPage : Inherits ProductPage
         Dim filterCasingSchemaPainter = New FilterCasingSchemaPainter(DuctInstallationData.CasingDepth, DuctInstallationData.CasingBorder, DuctInstallationData.EdgeLength, DuctInstallationData.Brace, DuctInstallationData.CellFrameHorizontal, DuctInstallationData.CellFrameMelnolial, DuctInstallationData.HasTopLeftOrigin)
 
         Dim converter = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)()
-        mediaItem.ImageSmall = Global.SkiaSharp.SKImage.FromBitmap(converter.ConvertToSKBitmap(filterCasingSchemaPainter.DrawSmallImage()))
+        Using smallImage = filterCasingSchemaPainter.DrawSmallImage()
+            mediaItem.ImageSmall = Global.SkiaSharp.SKImage.FromBitmap(converter.ConvertToSKBitmap(smallImage))
+        End Using
 
-        mediaItem.ImageLarge = Global.SkiaSharp.SKImage.FromBitmap(converter.ConvertToSKBitmap(filterCasingSchemaPainter.DrawLargeImage()))
+        Using largeImage = filterCasingSchemaPainter.DrawLargeImage()
+            mediaItem.ImageLarge = Global.SkiaSharp.SKImage.FromBitmap(converter.ConvertToSKBitmap(largeImage))
+        End Using
 
     End Sub
 
