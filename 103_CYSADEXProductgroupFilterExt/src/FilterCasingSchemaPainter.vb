@@ -17,7 +17,7 @@ Public Class FilterCasingSchemaPainter
     Private Const CONST_LargeImageWidth As Integer = 1024
     Private Const CONST_LargeImageHeight As Integer = 1024
 
-    Private _Font As Font = New Font("Arial", 9.0F)
+    Private _Font As Font
 
     Private _CasingDepth, _CasingBorder As Single
     Private _EdgeLength, _Brace As Single
@@ -77,7 +77,9 @@ Public Class FilterCasingSchemaPainter
         Dim model3D As Model3D = New Model3D()
         Dim image As Bitmap = Nothing
 
+        _Font = New Font("Arial", 9.0F)
         model3D.AddRange(CreateFilterCasing(model3D))
+        _Font.Dispose()
 
         Using bitmap As New SkiaSharp.SKBitmap(picWidth, picHeight, SkiaSharp.SKColorType.Rgba8888, SkiaSharp.SKAlphaType.Premul)
             Using canvas As New SkiaSharp.SKCanvas(bitmap)
