@@ -106,6 +106,23 @@ Namespace Filters
         End Sub
 
         ''' <summary>
+        ''' Each volume flow typed on the casing's page and left with Tab is taken, also after 7.2 m³/h
+        ''' (2 l/s).
+        ''' </summary>
+        <Fact>
+        Public Sub Casing_TakesEachVolumeFlowTypedOnItsPage()
+            Dim data = Open(Of DuctInstallationData)("UCA")
+            Dim input = _window.Controls.Find("airVolumeflowInputControl", True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single()
+            Dim box = input.Controls.Find("TextInput", True).Single().Controls.OfType(Of System.Windows.Forms.ComboBox)().Single()
+            For Each typed In {7.2, 3600.0}
+                box.Focus()
+                box.Text = typed.ToString()
+                _window.SelectNextControl(box, True, True, True, True)
+                Assert.Equal(typed / 3.6, data.InputAirVolumeFlow.Value, 6)
+            Next
+        End Sub
+
+        ''' <summary>
         ''' A dimension of the casing's drawing that runs right and up on the screen, as its depth
         ''' does: the arrow at each end points outward with its wings along the line, so nothing is
         ''' drawn past either end (15 pixels beyond each end, on the line, stays white).
