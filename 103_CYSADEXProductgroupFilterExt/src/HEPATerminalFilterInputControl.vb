@@ -27,6 +27,7 @@ Public Class HEPATerminalFilterInputControl
 
     Public Sub Initialize()
         InitializeControls()
+        RemoveEventHandler()
         AddEventHandler()
     End Sub
 
