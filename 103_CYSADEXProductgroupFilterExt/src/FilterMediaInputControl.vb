@@ -23,6 +23,7 @@ Public Class FilterMediaInputControl
 
     Public Sub Initialize()
         InitializeControls()
+        RemoveEventHandler()
         AddEventHandler()
     End Sub
 
