@@ -874,7 +874,7 @@ Public Class SpecialDimensionFilterDiagramm
         Select Case _Units.Location
             Case "DE_lps", "DE_m3ph"
                 With _diagramm.AxisY
-                    .WholeRange.MaxValue = _Units.Value(pVolumeFlow120Permeability, clsUnits.eUnit.Pressure) + 0.1
+                    .WholeRange.MaxValue = pVolumeFlow120Permeability + 0.1
                     ' A logarithmic axis cannot include zero, so WholeRange.MinValue is set to a
                     ' small positive number below.
                     .Logarithmic = True
@@ -893,7 +893,7 @@ Public Class SpecialDimensionFilterDiagramm
                     .NumericScaleOptions.AutoGrid = True
                     .GridLines.MinorVisible = True
                     .MinorCount = 8
-                    .WholeRange.MaxValue = _Units.Value(pVolumeFlow120Permeability, clsUnits.eUnit.Pressure) + 0.1
+                    .WholeRange.MaxValue = pVolumeFlow120Permeability + 0.1
                     .NumericScaleOptions.GridSpacing = CDbl(.WholeRange.MaxValue) / 3
                     .WholeRange.MinValue = 0.000995
                 End With
