@@ -985,11 +985,11 @@ Public Class SpecialDimensionFilterDiagramm
             Case "US"
                 ' This keeps the same 1.1 factor as the DE branch, while the loop below still
                 ' stops at the unscaled value plus 0.1.
-                _diagramm.AxisY.WholeRange.MaxValue = _Units.Value(pdPInitial, clsUnits.eUnit.Pressure) * 1.1 + 0.1
+                _diagramm.AxisY.WholeRange.MaxValue = pdPInitial * 1.1 + 0.1
                 _diagramm.AxisY.NumericScaleOptions.GridSpacing = 0.1
 
                 ' make tick marks
-                For _i As Double = 0 To (_Units.Value(pdPInitial, clsUnits.eUnit.Pressure) + 0.1) Step _diagramm.AxisY.NumericScaleOptions.GridSpacing
+                For _i As Double = 0 To (pdPInitial + 0.1) Step _diagramm.AxisY.NumericScaleOptions.GridSpacing
                     _CustomAxisLabel = New CustomAxisLabel()
                     If (_i < _dP) And (_i + _diagramm.AxisY.NumericScaleOptions.GridSpacing > _dP) Then
                         ' Value is to close to the maximum value; so we draw the real value instead
