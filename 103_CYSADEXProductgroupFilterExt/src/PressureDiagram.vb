@@ -858,9 +858,9 @@ Public Class PressureDiagram
             Case "DE_lps", "DE_m3ph"
 
                 With xyDiagram.AxisY
-                    ' Example: a converted value of 0.5 gives a top of 0.6 and a grid spacing of
+                    ' Example: a permeability of 0.5 gives a top of 0.6 and a grid spacing of
                     ' 0.2.
-                    .WholeRange.MaxValue = clsUnits.Value(pVolumeFlow120Permeability, clsUnits.eUnit.Pressure) + 0.1
+                    .WholeRange.MaxValue = pVolumeFlow120Permeability + 0.1
                     .Logarithmic = True
                     .NumericScaleOptions.GridSpacing = Math.Round(CDec(.WholeRange.MaxValue) / 3, 2)
                     .GridLines.MinorVisible = True
@@ -874,7 +874,7 @@ Public Class PressureDiagram
                     .NumericScaleOptions.AutoGrid = True
                     .GridLines.MinorVisible = True
                     .MinorCount = 8
-                    .WholeRange.MaxValue = clsUnits.Value(pVolumeFlow120Permeability, clsUnits.eUnit.Pressure) + 0.1
+                    .WholeRange.MaxValue = pVolumeFlow120Permeability + 0.1
                     .NumericScaleOptions.GridSpacing = CDec(.WholeRange.MaxValue) / 3
                     .WholeRange.MinValue = 0.000995
                 End With
