@@ -940,9 +940,9 @@ Public Class PressureDiagram
             Case "US"
                 ' The US top includes the 1.1 factor, but the labels stop near pdPInitial plus
                 ' 0.1.
-                Diagram.AxisY.WholeRange.MaxValue = (clsUnits.Value(pdPInitial, clsUnits.eUnit.Pressure) * 1.1) + 0.1
+                Diagram.AxisY.WholeRange.MaxValue = (pdPInitial * 1.1) + 0.1
                 Diagram.AxisY.NumericScaleOptions.GridSpacing = 0.1
-                Dim Steps = clsUnits.Value(pdPInitial, clsUnits.eUnit.Pressure) + 0.1
+                Dim Steps = pdPInitial + 0.1
                 For d As Double = 0 To Steps Step Diagram.AxisY.NumericScaleOptions.GridSpacing
                     customLabel = New CustomAxisLabel()
                     If d < _dP And d + Diagram.AxisY.NumericScaleOptions.GridSpacing > _dP Then
