@@ -148,6 +148,21 @@ Namespace Filters
             Assert.Equal({42.0, 250.0}, {data.Vmin, data.Vmax})
         End Sub
 
+        ''' <summary>Ticking the single row arrangement is one change of the filter terminal's input.</summary>
+        <Fact>
+        Public Sub HepaTerminal_SingleRowTicked_IsOneChange()
+            Open(Of HEPAFilterData)("TFP")
+            Dim box = DirectCast(_window.Controls.Find("cbSingleRow", True).Single(), DevExpress.XtraEditors.CheckEdit)
+            Dim input As System.Windows.Forms.Control = box
+            Do
+                input = input.Parent
+            Loop Until TypeOf input Is HEPAFilterInputControl
+            Dim changes = 0
+            AddHandler DirectCast(input, HEPAFilterInputControl).HEPAFilteInputDataChanged, Sub() changes += 1
+            box.Checked = True
+            Assert.Equal(1, changes)
+        End Sub
+
     End Class
 
 End Namespace
