@@ -163,6 +163,23 @@ Namespace Filters
             Assert.Equal(1, changes)
         End Sub
 
+        ''' <summary>
+        ''' Under imperial units the special dimension filter's permeability diagram, which has no
+        ''' unit to convert, tops its typical curve's last point (120 %) by 0.1.
+        ''' </summary>
+        <Fact>
+        Public Sub SpecialDimension_UnderImperialUnits_PermeabilityAxisHoldsItsCurve()
+            Dim settings = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService)()
+            settings.GetUnsavedSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)().SystemOfUnits = "Imperial/USA units"
+            settings.Save(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)()
+            Using diagram As New SpecialDimensionFilterDiagramm()
+                diagram.SetDataDiagramm(1000, 800, 2.0)
+                Dim chart = DirectCast(diagram.Controls.Find("ChartdpDiagramm", True).Single(), DevExpress.XtraCharts.ChartControl)
+                Dim curve = DirectCast(chart.Series("Polynom").DataSource, System.Data.DataView)
+                Assert.Equal(CDbl(curve(curve.Count - 1)("y")) + 0.1, CDbl(DirectCast(chart.Diagram, DevExpress.XtraCharts.XYDiagram).AxisY.WholeRange.MaxValue), 6)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
