@@ -104,6 +104,13 @@ Friend Class VariControlController
         End If
     End Function
 
+    Public Overrides Function GetHashCode() As Integer
+        If Key Is Nothing Then
+            Return 0
+        End If
+        Return Key.GetHashCode()
+    End Function
+
 End Class
 
 ''' <summary>
