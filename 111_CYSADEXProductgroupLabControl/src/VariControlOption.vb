@@ -90,4 +90,8 @@ Friend Class VariControlOption
 
 		Return Key.Equals(DirectCast(obj, VariControlOption).Key) AndAlso PreviousCode.Equals(DirectCast(obj, VariControlOption).PreviousCode)
 	End Function
+
+	Public Overrides Function GetHashCode() As Integer
+		Return Key.GetHashCode()
+	End Function
 End Class
