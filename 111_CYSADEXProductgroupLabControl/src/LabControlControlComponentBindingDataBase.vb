@@ -313,9 +313,9 @@ Friend MustInherit Class LabControlControlComponentBindingDataBase
 #Region "DeviceFunctions"
 
 
-        ' HasAnyDeviceFunctions reads the list before it is refilled. For a non-sub-item, a list
-        ' that is empty here is never refilled, and the current device function becomes Nothing.
-        If HasAnyDeviceFunctions Or IsProductSubItem Then
+        ' The check uses the options, not the list as it is before the refill, so a list that is
+        ' empty here is queried again and refills once signatures become relevant.
+        If _deviceFunctionsOptions.Count > 0 Or IsProductSubItem Then
             _deviceFunctionsSignatures.Clear()
             If IsProductSubItem Then
                 _deviceFunctionsSignatures.AddRange(GetRelevantSignaturesProductSubItem(_deviceFunctionsOptions))
