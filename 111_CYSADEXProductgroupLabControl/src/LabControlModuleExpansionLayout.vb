@@ -156,6 +156,7 @@ Friend Class LabControlModuleExpansionLayout
     Private Sub InitDataBinding()
         ' Property names in the bindings below are plain strings resolved on the binding data, so
         ' renaming a property there needs the same change here.
+        If _BindingSource IsNot Nothing Then _BindingSource.Dispose()
         _BindingSource = New BindingSource
         _BindingSource.DataSource = _BindingData
 
