@@ -184,6 +184,7 @@ Friend Class LabControlControlComponentLayout
     ''' <summary> Initializes the data binding. </summary>
     Private Sub InitDataBinding()
 
+        If Me._BindingSource IsNot Nothing Then Me._BindingSource.Dispose()
         Me._BindingSource = New BindingSource
         Me._BindingSource.DataSource = Me._BindingData
 
