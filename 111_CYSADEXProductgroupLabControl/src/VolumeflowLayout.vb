@@ -74,8 +74,11 @@ Partial Class VolumeflowLayout
         Dim oldValue As Double = GetOldValue(changedVariableType)
         Dim newValue As Double = checkField.EditValueAsInternalUnit
         ' Double.Equals treats NaN as equal to NaN. An unchanged value, including a field left
-        ' empty, skips every check and keeps any error text it already has.
-        If oldValue.Equals(newValue) Then Return
+        ' empty, skips every check and clears any error text an earlier value left.
+        If oldValue.Equals(newValue) Then
+            checkField.ErrorTextID = String.Empty
+            Return
+        End If
 
         ' The order check runs first. The result check runs only if it passes, and the error
         ' text is cleared only when both pass.
