@@ -530,6 +530,29 @@ Namespace LabControl
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The cladding picked on the TVR page reaches the order code at once; the editor emptied
+        ''' afterwards takes that cladding back instead of failing on the empty value.
+        ''' </summary>
+        <Fact>
+        Public Sub TvrVari_ACladdingPicked_ReachesTheOrderCode_AndTheEmptiedEditorTakesItBack()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Vari")
+                Dim data = Assert.IsType(Of LabControlData)(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject)
+                Dim cladding = form.Controls.Find("LookUpCladding", True).OfType(Of DevExpress.XtraEditors.LookUpEdit)().Single()
+                Dim list = Descendants(cladding).OfType(Of ComboBox)().Single()
+                list.Focus()
+                list.SelectedIndex = list.FindStringExact("with cladding")
+                Assert.StartsWith("TVRD/160/", data.OrderCodePresentation)
+
+                list.SelectedIndex = -1
+                Assert.Equal("with cladding", list.Text)
+                Assert.StartsWith("TVRD/160/", data.OrderCodePresentation)
+                form.Controls.Find("gridVFCSelection", True).Single().Focus()
+            End Using
+        End Sub
+
         Private Shared Function Range(binding As ILabControlBindingData, size As String) As String
             Dim row = binding.ResultTable.Rows.Cast(Of DataRow)().First(Function(r) CStr(r("Size")) = size)
             Return String.Join("/", {"VMinVon", "VMinBis", "VMaxVon", "VMaxBis"}.Select(Function(c) row(c)))
