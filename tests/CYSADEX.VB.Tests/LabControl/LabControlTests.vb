@@ -553,6 +553,24 @@ Namespace LabControl
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The pressure drop typed on the TVR page is stored in whole pascals, and the field shows
+        ''' the value stored: 120.6 Pa reads 121.
+        ''' </summary>
+        <Fact>
+        Public Sub APressureDropTypedOnTheTvrPage_ShowsTheWholePascalsItIsStoredWith()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Vari")
+                Dim data = Assert.IsType(Of LabControlData)(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject)
+                Dim input = form.Controls.Find("_InputDeltaP", True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single()
+                input.TextInput.Text = "120.6"
+                input.TextInput.DoValidate()
+                Assert.Equal(121, Facade(data).LabControlModule.BindingData.DeltaPa)
+                Assert.Equal("121", input.TextInput.Text)
+            End Using
+        End Sub
+
         Private Shared Function Range(binding As ILabControlBindingData, size As String) As String
             Dim row = binding.ResultTable.Rows.Cast(Of DataRow)().First(Function(r) CStr(r("Size")) = size)
             Return String.Join("/", {"VMinVon", "VMinBis", "VMaxVon", "VMaxBis"}.Select(Function(c) row(c)))
