@@ -107,23 +107,23 @@ Public Class SilencerFilterData
 				Dim insulationData = ordercodeOptions.OfType(Of OrdercodeOptionsLegacy).FirstOrDefault(Function(data) data.Titel = "Insulation thickness [mm]")
 				' Options are ";"-separated. A Nothing options string gives a list with one
 				' empty entry, not an empty list.
-				Dim filterInsulations = New List(Of String)((If(insulationData.Options, String.Empty)).Split(";"c))
+				Dim filterInsulations = New List(Of String)((If(insulationData IsNot Nothing AndAlso insulationData.Options IsNot Nothing, insulationData.Options, String.Empty)).Split(";"c))
 
 				Dim lengthData = ordercodeOptions.OfType(Of OrdercodeOptionsLegacy).FirstOrDefault(Function(data) data.Titel = "Length [mm]")
-				Dim filterLengths = New List(Of String)((If(lengthData.Options, String.Empty)).Split(";"c))
+				Dim filterLengths = New List(Of String)((If(lengthData IsNot Nothing AndAlso lengthData.Options IsNot Nothing, lengthData.Options, String.Empty)).Split(";"c))
 				Dim filterLengthsRestrictions As List(Of String)
 				' Callers index the restrictions by the position of the matching option, and
 				' test for Nothing, so an absent restriction stays Nothing.
-				If lengthData.Restriction IsNot Nothing Then
+				If lengthData IsNot Nothing AndAlso lengthData.Restriction IsNot Nothing Then
 					filterLengthsRestrictions = New List(Of String)((If(lengthData.Restriction, String.Empty)).Split(";"c))
 				Else
 					filterLengthsRestrictions = Nothing
 				End If
 
 				Dim nominalSizeData = ordercodeOptions.OfType(Of OrdercodeOptionsLegacy).FirstOrDefault(Function(data) data.Titel = "Nominal size")
-				Dim filterNominalSizes = New List(Of String)((If(nominalSizeData.Options, String.Empty)).Split(";"c))
+				Dim filterNominalSizes = New List(Of String)((If(nominalSizeData IsNot Nothing AndAlso nominalSizeData.Options IsNot Nothing, nominalSizeData.Options, String.Empty)).Split(";"c))
 				Dim filterNominalSizesRestrictions As List(Of String)
-				If nominalSizeData.Restriction IsNot Nothing Then
+				If nominalSizeData IsNot Nothing AndAlso nominalSizeData.Restriction IsNot Nothing Then
 					filterNominalSizesRestrictions = New List(Of String)((If(nominalSizeData.Restriction, String.Empty)).Split(";"c))
 				Else
 					filterNominalSizesRestrictions = Nothing
