@@ -209,6 +209,7 @@ Partial Class VolumeflowLayout
     ''' Reload all values in the user interface
     ''' </summary>
     Friend Sub InitGui()
+        _BindingSource?.Dispose()
         ' This must be created before the tab control is built. Building the tabs creates the
         ' inputs, and their data bindings refer to this binding source.
         _BindingSource = New BindingSource With {.DataSource = _BindingData}
