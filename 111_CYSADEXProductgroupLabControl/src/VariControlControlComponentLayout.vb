@@ -193,6 +193,7 @@ Friend Class VariControlControlComponentLayout
     End Sub
 
     Private Sub InitDataBinding()
+        _BindingSource?.Dispose()
         _BindingSource = New BindingSource()
         _BindingSource.DataSource = _BindingData
 
