@@ -379,9 +379,12 @@ Public Class TvmVariBindingData : Inherits LabControlBindingDataBase
         ' Order code notifications stay suspended while the model value and results are updated.
         ' They resume before the property change is raised.
         SuspendRoutingOfOrderCodeNotifications()
-        _model.VolumeFlowMax = value
-        CalculateResultsAndUpdateOrdercode(ChangedField.VOLUME_FLOW_MAX)
-        ResumeRoutingOfOrderCodeNotifications()
+        Try
+          _model.VolumeFlowMax = value
+          CalculateResultsAndUpdateOrdercode(ChangedField.VOLUME_FLOW_MAX)
+        Finally
+          ResumeRoutingOfOrderCodeNotifications()
+        End Try
         Me.raisePropertyChangedEvent("VolumeFlowConstant")
       End If
     End Set
