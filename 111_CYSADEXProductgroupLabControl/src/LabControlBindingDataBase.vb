@@ -302,9 +302,12 @@ Public MustInherit Class LabControlBindingDataBase
         Set(value As Double)
             If Not value.Equals(_model.VolumeFlowMax) Then
                 SuspendRoutingOfOrderCodeNotifications()
-                _model.VolumeFlowMax = value
-                CalculateResultsAndUpdateOrdercode(ChangedField.VOLUME_FLOW_MAX)
-                ResumeRoutingOfOrderCodeNotifications()
+                Try
+                    _model.VolumeFlowMax = value
+                    CalculateResultsAndUpdateOrdercode(ChangedField.VOLUME_FLOW_MAX)
+                Finally
+                    ResumeRoutingOfOrderCodeNotifications()
+                End Try
                 RaisePropertyChangedEvent("VolumeFlowConstant")
             End If
         End Set
