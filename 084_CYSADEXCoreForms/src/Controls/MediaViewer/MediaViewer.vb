@@ -456,7 +456,9 @@ Public Class MediaViewer
         Using data As SKData = skImage.Encode(SKEncodedImageFormat.Png, 100)
             ' Laden des Bildes von der SkData-Instanz
             Using memoryStream As New System.IO.MemoryStream(data.ToArray())
-                Return System.Drawing.Image.FromStream(memoryStream)
+                Using img As System.Drawing.Image = System.Drawing.Image.FromStream(memoryStream)
+                    Return New System.Drawing.Bitmap(img)
+                End Using
             End Using
         End Using
     End Function
