@@ -69,7 +69,7 @@ Public Class SilencersAcousticDataControl
         Dim chartDe As New XYDiagram
         chartDe.AxisX.CustomLabels.AddRange(lstAxisCustomLabels)
 
-        series2.BeginInit()
+        series2.EndInit()
 
         Dim charttitle2 = New ChartTitle With {.Visible = False}
 
