@@ -426,8 +426,9 @@ Public Class LLPositionsReport
                     End If
                 End If
             Catch exp As evrilix.ListLabel23.LL_User_Aborted_Exception
-
+                EndInterruptedJob(bPrintingStarted, tormat, prvFile)
             Catch exp As evrilix.ListLabel23.LL_Exporting_Exception
+                EndInterruptedJob(bPrintingStarted, tormat, prvFile)
                 DevExpress.XtraEditors.XtraMessageBox.Show(exp.Message, textService.Translate("Information"),
                                                            Windows.Forms.MessageBoxButtons.OK,
                                                            Windows.Forms.MessageBoxIcon.Information)
