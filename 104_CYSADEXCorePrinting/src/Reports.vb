@@ -311,6 +311,13 @@ Public Class LLFreePositionReport
             End If
 
         Catch ex As LL_Exporting_Exception
+            If bprintStarted Then
+                Try
+                    LL.Core.LlPrintEnd(0)
+                    LL.Core.LlPreviewDeleteFiles(prvFile, LocalApplicationDataFolder())
+                Catch
+                End Try
+            End If
             XtraMessageBox.Show(ex.Message, translationService.Translate("Information"), MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         Catch ex As Exception
@@ -367,6 +374,13 @@ Public Class LLFreePositionReport
             End If
 
         Catch ex As LL_Exporting_Exception
+            If bprintStarted Then
+                Try
+                    LL.Core.LlPrintEnd(0)
+                    LL.Core.LlPreviewDeleteFiles(prvFile, LocalApplicationDataFolder())
+                Catch
+                End Try
+            End If
             XtraMessageBox.Show(ex.Message, translationService.Translate("Information"), MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         Catch ex As Exception
