@@ -713,7 +713,21 @@ Public Class LLLabControlRoomBalance
                 LL.Core.LlPreviewDeleteFiles(prvFile, LocalApplicationDataFolder())
             End If
         Catch ex As LL_User_Aborted_Exception
+            If bstarted Then
+                Try
+                    LL.Core.LlPrintEnd(0)
+                    LL.Core.LlPreviewDeleteFiles(prvFile, LocalApplicationDataFolder())
+                Catch
+                End Try
+            End If
         Catch ex As LL_Exporting_Exception
+            If bstarted Then
+                Try
+                    LL.Core.LlPrintEnd(0)
+                    LL.Core.LlPreviewDeleteFiles(prvFile, LocalApplicationDataFolder())
+                Catch
+                End Try
+            End If
             XtraMessageBox.Show(ex.Message, TranslatingService.Translate("Information"), MessageBoxButtons.OK,
                                   MessageBoxIcon.Information)
         Catch ex As Exception
