@@ -348,6 +348,34 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' A balance of 32 devices in three groups: the third group starts on the 21st row, which
+        ''' then fills the first page, so the 22nd row is printed on the next page.
+        ''' </summary>
+        <Fact>
+        Public Sub ARoomBalanceLongerThanItsFirstPage_GoesOnOnTheNextPage()
+            Dim data As New LabControlWizardData()
+            data.Room.ShortDescription = "Lab 1"
+            data.Room.RoomSize = 40
+            Dim row = 0
+            Dim groups = {"Fume cupboards", "Supply air", "Extract air"}.Zip({19, 1, 12}, Function(name, count)
+                                                                                             Dim group As New DataTable(name)
+                                                                                             For column = 0 To 18
+                                                                                                 group.Columns.Add()
+                                                                                             Next
+                                                                                             For i = 1 To count
+                                                                                                 row += 1
+                                                                                                 group.Rows.Add("Device " & row & ".")
+                                                                                             Next
+                                                                                             Return group
+                                                                                         End Function).ToList()
+            Assert.Throws(Of FormatException)(Function() LLReportFactory.GetLabControlRommBalanceReport("<LL-LICENSING-INFO>", New LLRoomBalanceData(data).LLRoomDataHeaderTable, groups))
+            Reports.RoomBalance.StartPrinting(PrintOptions.ReportWithLogo, IntPtr.Zero)
+            Dim printed = PrintedText()
+            Dim last = printed.IndexOf("Device 21.")
+            Assert.Contains("=== Page", printed.Substring(last, printed.IndexOf("Device 22.") - last))
+        End Sub
+
+        ''' <summary>
         ''' Two rooms finished from the wizard are added to the project, and the project balance
         ''' (File > Projekt Bilanz) prints them.
         ''' </summary>
