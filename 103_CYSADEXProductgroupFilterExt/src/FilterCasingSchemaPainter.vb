@@ -17,7 +17,7 @@ Public Class FilterCasingSchemaPainter
     Private Const CONST_LargeImageWidth As Integer = 1024
     Private Const CONST_LargeImageHeight As Integer = 1024
 
-    Private _Font As Font = New Font("Arial", 9.0F)
+    Private _Font As Font
 
     Private _CasingDepth, _CasingBorder As Single
     Private _EdgeLength, _Brace As Single
@@ -75,9 +75,11 @@ Public Class FilterCasingSchemaPainter
     Private Function GetSchemaPicture(picWidth As Integer, picHeight As Integer) As System.Drawing.Bitmap
 
         Dim model3D As Model3D = New Model3D()
-        Dim image As Bitmap = New Bitmap(picWidth, picHeight, PixelFormat.Format24bppRgb)
+        Dim image As Bitmap = Nothing
 
+        _Font = New Font("Arial", 9.0F)
         model3D.AddRange(CreateFilterCasing(model3D))
+        _Font.Dispose()
 
         Using bitmap As New SkiaSharp.SKBitmap(picWidth, picHeight, SkiaSharp.SKColorType.Rgba8888, SkiaSharp.SKAlphaType.Premul)
             Using canvas As New SkiaSharp.SKCanvas(bitmap)
@@ -94,7 +96,9 @@ Public Class FilterCasingSchemaPainter
                 Using skImage As SkiaSharp.SKImage = SkiaSharp.SKImage.FromBitmap(bitmap)
                     Using data As SkiaSharp.SKData = skImage.Encode(SkiaSharp.SKEncodedImageFormat.Png, 100)
                         Using ms As New System.IO.MemoryStream(data.ToArray())
-                            image = New Bitmap(ms)
+                            Using decoded As New Bitmap(ms)
+                                image = New Bitmap(decoded)
+                            End Using
                         End Using
                     End Using
                 End Using

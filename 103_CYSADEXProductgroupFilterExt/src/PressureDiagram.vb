@@ -858,9 +858,9 @@ Public Class PressureDiagram
             Case "DE_lps", "DE_m3ph"
 
                 With xyDiagram.AxisY
-                    ' Example: a converted value of 0.5 gives a top of 0.6 and a grid spacing of
+                    ' Example: a permeability of 0.5 gives a top of 0.6 and a grid spacing of
                     ' 0.2.
-                    .WholeRange.MaxValue = clsUnits.Value(pVolumeFlow120Permeability, clsUnits.eUnit.Pressure) + 0.1
+                    .WholeRange.MaxValue = pVolumeFlow120Permeability + 0.1
                     .Logarithmic = True
                     .NumericScaleOptions.GridSpacing = Math.Round(CDec(.WholeRange.MaxValue) / 3, 2)
                     .GridLines.MinorVisible = True
@@ -874,7 +874,7 @@ Public Class PressureDiagram
                     .NumericScaleOptions.AutoGrid = True
                     .GridLines.MinorVisible = True
                     .MinorCount = 8
-                    .WholeRange.MaxValue = clsUnits.Value(pVolumeFlow120Permeability, clsUnits.eUnit.Pressure) + 0.1
+                    .WholeRange.MaxValue = pVolumeFlow120Permeability + 0.1
                     .NumericScaleOptions.GridSpacing = CDec(.WholeRange.MaxValue) / 3
                     .WholeRange.MinValue = 0.000995
                 End With
@@ -940,9 +940,9 @@ Public Class PressureDiagram
             Case "US"
                 ' The US top includes the 1.1 factor, but the labels stop near pdPInitial plus
                 ' 0.1.
-                Diagram.AxisY.WholeRange.MaxValue = (clsUnits.Value(pdPInitial, clsUnits.eUnit.Pressure) * 1.1) + 0.1
+                Diagram.AxisY.WholeRange.MaxValue = (pdPInitial * 1.1) + 0.1
                 Diagram.AxisY.NumericScaleOptions.GridSpacing = 0.1
-                Dim Steps = clsUnits.Value(pdPInitial, clsUnits.eUnit.Pressure) + 0.1
+                Dim Steps = pdPInitial + 0.1
                 For d As Double = 0 To Steps Step Diagram.AxisY.NumericScaleOptions.GridSpacing
                     customLabel = New CustomAxisLabel()
                     If d < _dP And d + Diagram.AxisY.NumericScaleOptions.GridSpacing > _dP Then

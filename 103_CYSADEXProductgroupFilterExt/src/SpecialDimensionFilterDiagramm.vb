@@ -874,7 +874,7 @@ Public Class SpecialDimensionFilterDiagramm
         Select Case _Units.Location
             Case "DE_lps", "DE_m3ph"
                 With _diagramm.AxisY
-                    .WholeRange.MaxValue = _Units.Value(pVolumeFlow120Permeability, clsUnits.eUnit.Pressure) + 0.1
+                    .WholeRange.MaxValue = pVolumeFlow120Permeability + 0.1
                     ' A logarithmic axis cannot include zero, so WholeRange.MinValue is set to a
                     ' small positive number below.
                     .Logarithmic = True
@@ -893,7 +893,7 @@ Public Class SpecialDimensionFilterDiagramm
                     .NumericScaleOptions.AutoGrid = True
                     .GridLines.MinorVisible = True
                     .MinorCount = 8
-                    .WholeRange.MaxValue = _Units.Value(pVolumeFlow120Permeability, clsUnits.eUnit.Pressure) + 0.1
+                    .WholeRange.MaxValue = pVolumeFlow120Permeability + 0.1
                     .NumericScaleOptions.GridSpacing = CDbl(.WholeRange.MaxValue) / 3
                     .WholeRange.MinValue = 0.000995
                 End With
@@ -985,11 +985,11 @@ Public Class SpecialDimensionFilterDiagramm
             Case "US"
                 ' This keeps the same 1.1 factor as the DE branch, while the loop below still
                 ' stops at the unscaled value plus 0.1.
-                _diagramm.AxisY.WholeRange.MaxValue = _Units.Value(pdPInitial, clsUnits.eUnit.Pressure) * 1.1 + 0.1
+                _diagramm.AxisY.WholeRange.MaxValue = pdPInitial * 1.1 + 0.1
                 _diagramm.AxisY.NumericScaleOptions.GridSpacing = 0.1
 
                 ' make tick marks
-                For _i As Double = 0 To (_Units.Value(pdPInitial, clsUnits.eUnit.Pressure) + 0.1) Step _diagramm.AxisY.NumericScaleOptions.GridSpacing
+                For _i As Double = 0 To (pdPInitial + 0.1) Step _diagramm.AxisY.NumericScaleOptions.GridSpacing
                     _CustomAxisLabel = New CustomAxisLabel()
                     If (_i < _dP) And (_i + _diagramm.AxisY.NumericScaleOptions.GridSpacing > _dP) Then
                         ' Value is to close to the maximum value; so we draw the real value instead

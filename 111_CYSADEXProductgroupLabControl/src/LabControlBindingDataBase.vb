@@ -179,7 +179,7 @@ Public MustInherit Class LabControlBindingDataBase
                 _model.DeltaP = value
                 CalculateResultsAndUpdateOrdercode(ChangedField.DELTA_P)
                 ResumeRoutingOfOrderCodeNotifications()
-                RaisePropertyChangedEvent("DeltaP")
+                RaisePropertyChangedEvent("DeltaPa")
             End If
         End Set
     End Property
@@ -302,9 +302,12 @@ Public MustInherit Class LabControlBindingDataBase
         Set(value As Double)
             If Not value.Equals(_model.VolumeFlowMax) Then
                 SuspendRoutingOfOrderCodeNotifications()
-                _model.VolumeFlowMax = value
-                CalculateResultsAndUpdateOrdercode(ChangedField.VOLUME_FLOW_MAX)
-                ResumeRoutingOfOrderCodeNotifications()
+                Try
+                    _model.VolumeFlowMax = value
+                    CalculateResultsAndUpdateOrdercode(ChangedField.VOLUME_FLOW_MAX)
+                Finally
+                    ResumeRoutingOfOrderCodeNotifications()
+                End Try
                 RaisePropertyChangedEvent("VolumeFlowConstant")
             End If
         End Set
@@ -1544,7 +1547,7 @@ Public MustInherit Class LabControlBindingDataBase
 
     Public ReadOnly Property ShowAcousticData() As Boolean Implements ILabControlBindingData.ShowAcousticData
         Get
-            Return Not _model.SeriesData.HasAcousticData
+            Return _model.SeriesData.HasAcousticData
         End Get
     End Property
 

@@ -244,6 +244,7 @@ Friend MustInherit Class LabControlControlComponentBindingDataBase
             ' flow-rate signatures. The choice is then enabled only for the device-function keys
             ' "SC" and "EC".
             Return ExtFlowRateSpecSignatures.Count > 1 AndAlso
+                   CurrentDeviceFunction IsNot Nothing AndAlso
                    {"SC", "EC"}.Contains(CurrentDeviceFunction.SignaturKey)
         End Get
     End Property
@@ -312,9 +313,9 @@ Friend MustInherit Class LabControlControlComponentBindingDataBase
 #Region "DeviceFunctions"
 
 
-        ' HasAnyDeviceFunctions reads the list before it is refilled. For a non-sub-item, a list
-        ' that is empty here is never refilled, and the current device function becomes Nothing.
-        If HasAnyDeviceFunctions Or IsProductSubItem Then
+        ' The check uses the options, not the list as it is before the refill, so a list that is
+        ' empty here is queried again and refills once signatures become relevant.
+        If _deviceFunctionsOptions.Count > 0 Or IsProductSubItem Then
             _deviceFunctionsSignatures.Clear()
             If IsProductSubItem Then
                 _deviceFunctionsSignatures.AddRange(GetRelevantSignaturesProductSubItem(_deviceFunctionsOptions))

@@ -156,6 +156,7 @@ Friend Class LabControlModuleExpansionLayout
     Private Sub InitDataBinding()
         ' Property names in the bindings below are plain strings resolved on the binding data, so
         ' renaming a property there needs the same change here.
+        If _BindingSource IsNot Nothing Then _BindingSource.Dispose()
         _BindingSource = New BindingSource
         _BindingSource.DataSource = _BindingData
 
@@ -266,6 +267,8 @@ Friend Class LabControlModuleExpansionLayout
         ' If the IPExpModule field is displayed, it should always remain visible
         '
         cmbIPExpModule.Properties.DropDownRows = 3
+
+        cmbIPExpModule.Visible = _BindingData.IsIPExpModuleRelevant
 
         ' This editor has no Visible binding, so the row follows IsIPExpModuleRelevant only when
         ' InitGui runs.

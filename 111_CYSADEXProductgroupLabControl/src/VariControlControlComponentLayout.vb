@@ -193,6 +193,7 @@ Friend Class VariControlControlComponentLayout
     End Sub
 
     Private Sub InitDataBinding()
+        _BindingSource?.Dispose()
         _BindingSource = New BindingSource()
         _BindingSource.DataSource = _BindingData
 
@@ -213,6 +214,8 @@ Friend Class VariControlControlComponentLayout
             cmbOption4.Enabled = True
             cmbOption5.Enabled = True
             cmbOption6.Enabled = True
+        Else
+            cmbOption1.Enabled = True
         End If
     End Sub
 

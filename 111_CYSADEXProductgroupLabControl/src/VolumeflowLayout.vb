@@ -74,8 +74,11 @@ Partial Class VolumeflowLayout
         Dim oldValue As Double = GetOldValue(changedVariableType)
         Dim newValue As Double = checkField.EditValueAsInternalUnit
         ' Double.Equals treats NaN as equal to NaN. An unchanged value, including a field left
-        ' empty, skips every check and keeps any error text it already has.
-        If oldValue.Equals(newValue) Then Return
+        ' empty, skips every check and clears any error text an earlier value left.
+        If oldValue.Equals(newValue) Then
+            checkField.ErrorTextID = String.Empty
+            Return
+        End If
 
         ' The order check runs first. The result check runs only if it passes, and the error
         ' text is cleared only when both pass.
@@ -199,13 +202,14 @@ Partial Class VolumeflowLayout
         End If
 
         ' Update the text for the tab pages
-        _VariableVolumeflowTabPage.TabControl.Text = _TranslationService.Translate("Variable")
-        _ConstantVolumeflowTabPage.TabControl.Text = _TranslationService.Translate("Constant")
+        _VariableVolumeflowTabPage.Text = _TranslationService.Translate("Variable")
+        _ConstantVolumeflowTabPage.Text = _TranslationService.Translate("Constant")
     End Sub
     ''' <summary>
     ''' Reload all values in the user interface
     ''' </summary>
     Friend Sub InitGui()
+        _BindingSource?.Dispose()
         ' This must be created before the tab control is built. Building the tabs creates the
         ' inputs, and their data bindings refer to this binding source.
         _BindingSource = New BindingSource With {.DataSource = _BindingData}

@@ -106,6 +106,23 @@ Namespace Filters
         End Sub
 
         ''' <summary>
+        ''' Each volume flow typed on the casing's page and left with Tab is taken, also after 7.2 m³/h
+        ''' (2 l/s).
+        ''' </summary>
+        <Fact>
+        Public Sub Casing_TakesEachVolumeFlowTypedOnItsPage()
+            Dim data = Open(Of DuctInstallationData)("UCA")
+            Dim input = _window.Controls.Find("airVolumeflowInputControl", True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single()
+            Dim box = input.Controls.Find("TextInput", True).Single().Controls.OfType(Of System.Windows.Forms.ComboBox)().Single()
+            For Each typed In {7.2, 3600.0}
+                box.Focus()
+                box.Text = typed.ToString()
+                _window.SelectNextControl(box, True, True, True, True)
+                Assert.Equal(typed / 3.6, data.InputAirVolumeFlow.Value, 6)
+            Next
+        End Sub
+
+        ''' <summary>
         ''' A dimension of the casing's drawing that runs right and up on the screen, as its depth
         ''' does: the arrow at each end points outward with its wings along the line, so nothing is
         ''' drawn past either end (15 pixels beyond each end, on the line, stays white).
@@ -129,6 +146,38 @@ Namespace Filters
             Assert.Equal("TFP-P-DLQL-H/625x250x300", data.OrderCodePresentation)
             Assert.Equal("610x610x78", data.NominalsizeFilterelement)
             Assert.Equal({42.0, 250.0}, {data.Vmin, data.Vmax})
+        End Sub
+
+        ''' <summary>Ticking the single row arrangement is one change of the filter terminal's input.</summary>
+        <Fact>
+        Public Sub HepaTerminal_SingleRowTicked_IsOneChange()
+            Open(Of HEPAFilterData)("TFP")
+            Dim box = DirectCast(_window.Controls.Find("cbSingleRow", True).Single(), DevExpress.XtraEditors.CheckEdit)
+            Dim input As System.Windows.Forms.Control = box
+            Do
+                input = input.Parent
+            Loop Until TypeOf input Is HEPAFilterInputControl
+            Dim changes = 0
+            AddHandler DirectCast(input, HEPAFilterInputControl).HEPAFilteInputDataChanged, Sub() changes += 1
+            box.Checked = True
+            Assert.Equal(1, changes)
+        End Sub
+
+        ''' <summary>
+        ''' Under imperial units the special dimension filter's permeability diagram, which has no
+        ''' unit to convert, tops its typical curve's last point (120 %) by 0.1.
+        ''' </summary>
+        <Fact>
+        Public Sub SpecialDimension_UnderImperialUnits_PermeabilityAxisHoldsItsCurve()
+            Dim settings = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService)()
+            settings.GetUnsavedSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)().SystemOfUnits = "Imperial/USA units"
+            settings.Save(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)()
+            Using diagram As New SpecialDimensionFilterDiagramm()
+                diagram.SetDataDiagramm(1000, 800, 2.0)
+                Dim chart = DirectCast(diagram.Controls.Find("ChartdpDiagramm", True).Single(), DevExpress.XtraCharts.ChartControl)
+                Dim curve = DirectCast(chart.Series("Polynom").DataSource, System.Data.DataView)
+                Assert.Equal(CDbl(curve(curve.Count - 1)("y")) + 0.1, CDbl(DirectCast(chart.Diagram, DevExpress.XtraCharts.XYDiagram).AxisY.WholeRange.MaxValue), 6)
+            End Using
         End Sub
 
     End Class

@@ -141,6 +141,36 @@ Namespace FireDampers
             Assert.Equal({"0.0", "12.0", "5.0", "0", "60", "0", "60", "500", "35000"}, fields.OfType(Of CYSADEX.Core.Forms.InputControl)().Select(Function(f) f.TextInput.Text))
         End Sub
 
+        ''' <summary>A limit typed on the options page goes back to its default with the page's Default button.</summary>
+        <Fact>
+        Public Sub SettingsPage_DefaultButtonGivesBackTheLimitsAfterAnEdit()
+            Dim controller = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsController)("SettingsFireDampersEU")
+            Dim fields = Descendants(controller.SettingsControl).ToList()
+            Dim velocityMax = fields.OfType(Of CYSADEX.Core.Forms.InputControl)().ElementAt(1)
+            velocityMax.TextInput.Text = "20"
+            velocityMax.TextInput.DoValidate()
+            Assert.Equal(20.0, DirectCast(controller.Data, SettingsData).SettingsSets(eFireDampersSerie.FK_EU).UpstreamVelocityMax)
+            fields.OfType(Of DevExpress.XtraEditors.SimpleButton)().Single().PerformClick()
+            Assert.Equal("12.0", velocityMax.TextInput.Text)
+        End Sub
+
+        ''' <summary>
+        ''' Under Imperial units an FK-EU cell at 13 m/s, above the series' 12 m/s, still notes that a
+        ''' damper without spring return actuator takes at most 8 m/s (1575 fpm).
+        ''' </summary>
+        <Fact>
+        Public Sub SizeGrid_UnderImperialUnits_NotesTheVelocityLimitWithoutActuator()
+            Dim settings = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService)()
+            settings.GetUnsavedSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)().SystemOfUnits = "Imperial/USA units"
+            settings.Save(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)()
+            Dim data = Open("FireDampersEU", "FK-EU")
+            Dim controller As New FireDamperTechnicalDataController(DirectCast(data, RectangularDampersData))
+            controller.SetVolumeflow(1560)
+            Dim cell = controller.PresentationData.SelectMany(Function(r) r.Cast(Of IFireDamperTechnicalDataGridPresentation)()).Single(Function(c) c.TechnicalData Is controller.GetTechnicalData(400, 300))
+            Assert.Equal(13.0, cell.TechnicalData.UpStreamVelocity, 6)
+            Assert.Contains("FireDamperUpstreamVelocityMax8WithoutSpringReturnActuatorWarning", cell.UpstreamVelocityWarningMessages)
+        End Sub
+
         Private Shared Function Descendants(parent As System.Windows.Forms.Control) As IEnumerable(Of System.Windows.Forms.Control)
             Return parent.Controls.Cast(Of System.Windows.Forms.Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
         End Function
