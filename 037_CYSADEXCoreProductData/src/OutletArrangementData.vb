@@ -605,7 +605,7 @@ Public Class OutletArrangementData
                     ' does not block.
                     SlotType = Zalnero.eSlotType.Continuous
                 End If
-                'DEFECT 7013 Round Spacing
+                'Round Spacing
                 If InvolveRasterInX Or InvolveChannelAndRasterInX Then
                     ' Spacing snaps to the nearest grid step, up or down.
                     Me._distanceBetweenElementsInX.Value = JustifyByRaster(Me._distanceBetweenElementsInX.Value, RasterJustification.inBetweenX, JustificationMode.Nearest)
@@ -1450,7 +1450,7 @@ Public Class OutletArrangementData
             Return Me._outlet.Form
         End Get
         Set(ByVal Value As String)
-            Me._outlet.Form = Value 'DEFECT 7013
+            Me._outlet.Form = Value
         End Set
     End Property
 

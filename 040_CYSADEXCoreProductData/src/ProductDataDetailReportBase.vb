@@ -1723,9 +1723,9 @@ Public MustInherit Class ProductDataDetailReportBase
 
             .Add("layoutValues.Text", "")
 
-            .Add("DataObject.Cancel", False) 'Bug #3756 - TopSoft-Zeichnung
-            .Add("DataObject.IsCooling", False) 'Bug #3756 - TopSoft-Zeichnung
-            .Add("DataObject.IsHeating", False) 'Bug #3756 - TopSoft-Zeichnung
+            .Add("DataObject.Cancel", False) 'TopSoft-Zeichnung
+            .Add("DataObject.IsCooling", False) 'TopSoft-Zeichnung
+            .Add("DataObject.IsHeating", False) 'TopSoft-Zeichnung
 
 
             .Add("DataTableFirst.Header", "")

@@ -23,7 +23,7 @@ Public Class XCubeOrderCodeHelper
     ''' <b>Warning:</b> This part was never orderkey relevant.
     ''' It was used to build the different kinds of option in productdata GUI.
     ''' <br /><br />
-    ''' Now (ID-00992) this part is orderkey relevant and can be chanced during productdata runs.
+    ''' Now this part is orderkey relevant and can be chanced during productdata runs.
     ''' </summary>
     Private Shared ReadOnly ocFeet As New Tuple(Of String, String)("11", "01")
 

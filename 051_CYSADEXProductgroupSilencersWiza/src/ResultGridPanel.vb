@@ -362,7 +362,6 @@ Public Class ResultGridPanel
 
     Private Sub gvSilencer_CustomColumnDisplayText(sender As Object, e As CustomColumnDisplayTextEventArgs) Handles gvSilencer.CustomColumnDisplayText
 
-        ' TFS Bug 4880
         If IsNumeric(e.Value) Then
             ' This only changes the shown text; a negative value still reaches RowCellStyle and
             ' the limit checks unchanged.
@@ -371,7 +370,7 @@ Public Class ResultGridPanel
             End If
         End If
 
-        ' ----- TFS 6648 Remove all conversions here -----
+        ' ----- Remove all conversions here -----
         ' ----- All properties shallready returns value in the desired unitsystem -----
     End Sub
 
@@ -387,7 +386,6 @@ Public Class ResultGridPanel
             e.DisplayText = args.Value
         End If
 
-        ' TFS Bug #4843 - TFS 6648
         ' Insertion loss columns 63 Hz to 8 kHz
         Select Case e.Column.AbsoluteIndex
             ' AbsoluteIndex follows the order of Columns.AddRange in the designer file, where 11
@@ -609,7 +607,7 @@ Public Class ResultGridPanel
 
     Private Sub SetUnitsInTableHeader()
         Dim units = GetMetricShortCut()
-        ' ----- TFS 6648 Remove all conversions here -----
+        ' ----- Remove all conversions here -----
         colWeight.Caption = $"[{units.Unit(clsUnits.eUnit.Weight)}]"
         colPa.Caption = $"[{units.Unit(clsUnits.eUnit.Pressure)}]"
         colvs.Caption = $"[{units.Unit(clsUnits.eUnit.Velocity)}]"
@@ -620,7 +618,7 @@ Public Class ResultGridPanel
         ' Reason for not using the cache but reloading from disk:
         ' User opens Options Dialog, changes some setting in Products tab and cancels.
         ' A few seconds later one silencer is calculated.
-        ' Then, due to Revision #11958, the cache is deleted when the Options Dialog is cancelled.
+        ' Then the cache is deleted when the Options Dialog is cancelled.
         ' Next time the calculation runs, a null reference exception is thrown.
         Dim shortCut As String = service.GetUnsavedSettings(Of SettingsUnitsData)().SystemOfUnitsShortCut
         Dim units As New clsUnits(shortCut)

@@ -135,8 +135,7 @@ Public Class TvrkVariLabData
                 Case "05"
 
                     For Each ocoption In ocpart.GetOptions
-                        'issue UT - 418 Med Add
-                        'Due to issue UT-418, we display Actuator and Controller calling BM0 Control non-published methods in order to Access only MasterUnit codes
+                        'We display Actuator and Controller calling BM0 Control non-published methods in order to Access only MasterUnit codes
 
                         If ocoption.AccessState <> AccessState.NotAvailable AndAlso ocoption.CurrentSignature IsNot Nothing Then
 
@@ -327,8 +326,7 @@ Public Class TvzVariLabData
                 Case "05"
 
                     For Each ocoption In ocpart.GetOptions
-                        'issue UT - 418 Med Add
-                        'Due to issue UT-418, we display Actuator and Controller calling BM0 Control non-published methods in order to Access only MasterUnit codes
+                        'We display Actuator and Controller calling BM0 Control non-published methods in order to Access only MasterUnit codes
 
                         If ocoption.AccessState <> AccessState.NotAvailable AndAlso ocoption.CurrentSignature IsNot Nothing Then
 
@@ -516,8 +514,7 @@ Public Class TvaVariLabData
                 Case "05"
 
                     For Each ocoption In ocpart.GetOptions
-                        'issue UT - 418 Med Add
-                        'Due to issue UT-418, we display Actuator and Controller calling BM0 Control non-published methods in order to Access only MasterUnit codes
+                        'We display Actuator and Controller calling BM0 Control non-published methods in order to Access only MasterUnit codes
 
                         If ocoption.AccessState <> AccessState.NotAvailable AndAlso ocoption.CurrentSignature IsNot Nothing Then
 

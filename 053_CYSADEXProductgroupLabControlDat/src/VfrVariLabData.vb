@@ -251,7 +251,6 @@ Public Class VfrVariLabData
             If items.Count = 1 Then
                 Return translator.Translate(items.FirstOrDefault.Controller)
             Else
-                'EPFUI-5637 '
                 Return String.Empty
             End If
 
@@ -297,7 +296,6 @@ Public Class VfrVariLabData
             If items.Count = 1 Then
                 Return translator.Translate(items.FirstOrDefault.Actuator)
             Else
-                'EPFUI-5637 '
                 Return String.Empty
             End If
 

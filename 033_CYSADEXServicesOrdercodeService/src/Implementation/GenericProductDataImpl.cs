@@ -545,7 +545,7 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
                 }
             }
 
-            // propagate the single product accessories that the data consistent (update to latest revision - see 388 revision level issue)
+            // propagate the single product accessories that the data consistent (update to latest revision)
             if (_accessories.Count > 0)
             {
                 Business.PropagateAccessories();
@@ -767,7 +767,7 @@ namespace CYSADEX.Services.OrdercodeService.Implementation
 
                                     foreach (IOrderCodePart partToCompare in partsToCompare)
                                     {
-                                        //this will throw an exception for filterpullerbox, if Generic16 is missing, see DEV-15144
+                                        //this will throw an exception for filterpullerbox, if Generic16 is missing
                                         if (((IOrderCode)accessory.Ordercode.OriginalOrderCode).GetPart(partToCompare.Key).CurrentPresentation != partToCompare.CurrentPresentation)
                                         {
                                             allMatch = false;
