@@ -1065,8 +1065,7 @@ Public Class MainWizardData
                 Next
             Next
 
-            Dim icountRealys As Integer = icountRelaysInControlbox + icountRelaysInLooseComponent + icountRelaysInSpecialControlbox
-            Return icountRealys
+            Return icountRelaysInControlbox + icountRelaysInLooseComponent + icountRelaysInSpecialControlbox
         End Get
     End Property
 

@@ -280,20 +280,17 @@ Public Class ProductPage
 
     Protected Overridable Function CreateInputControl() As Control
         Dim TS As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)
-        Dim newControl = New GroupControl With {.Location = New Point(3, 3), .Text = TS.Translate("Input")}
-        Return newControl
+        Return New GroupControl With {.Location = New Point(3, 3), .Text = TS.Translate("Input")}
     End Function
 
     Protected Overridable Function CreateResultLeftControl() As Control
         Dim TS As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)
-        Dim newControl = New GroupControl With {.Location = New Point(3, 3), .Text = TS.Translate("Results")}
-        Return newControl
+        Return New GroupControl With {.Location = New Point(3, 3), .Text = TS.Translate("Results")}
     End Function
 
     Protected Overridable Function CreateResultRightControl() As Control
         Dim TS As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)
-        Dim newControl = New GroupControl With {.Location = New Point(3, 3), .Text = TS.Translate("Results")}
-        Return newControl
+        Return New GroupControl With {.Location = New Point(3, 3), .Text = TS.Translate("Results")}
     End Function
 
     Public Overridable Sub OnOrderCodeChanged(message As OrderCodeChangedMessage)

@@ -60,9 +60,7 @@ namespace CYSADEX.Services.DataContracts
                 // UTF-8 is used here and is expected to match the encoding of the incoming text.
                 var myStream = new MemoryStream(Encoding.UTF8.GetBytes(content));
                 var jsonSerializer = new DataContractJsonSerializer(typeof(TechnicalPropertyState));
-                var techState = (TechnicalPropertyState)jsonSerializer.ReadObject(myStream);
-                
-                return techState;
+                return (TechnicalPropertyState)jsonSerializer.ReadObject(myStream);
             }
 
             return base.ConvertFrom(context, culture, value);
@@ -81,9 +79,7 @@ namespace CYSADEX.Services.DataContracts
                 // The stream must be rewound after writing, or ReadToEnd returns an empty string.
                 stream.Position = 0;
                 var reader = new StreamReader(stream);
-                var content = reader.ReadToEnd();
-
-                return content;
+                return reader.ReadToEnd();
             }
 
             return base.ConvertTo(context, culture, value, destinationType);

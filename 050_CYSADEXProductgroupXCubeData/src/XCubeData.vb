@@ -1722,8 +1722,7 @@ Public Class XCubeData
         Dim settingsDatas As SettingsUnitsData = ServiceLocator.Current.GetInstance(Of ISettingsService)().GetUnsavedSettings(Of SettingsUnitsData)(Nothing)
         Dim shortCut As String = settingsDatas.SystemOfUnitsShortCut
         ' A new unit wrapper is built from the settings on each call.
-        Dim metrisch As clsUnits = New clsUnits(shortCut)
-        Return metrisch
+        Return New clsUnits(shortCut)
     End Function
 
     Private Function getMedium(ByVal frostProtection As Double) As String

@@ -82,8 +82,7 @@ Public Class TamLabData
     ''' </summary>
     Public Overrides ReadOnly Property PreliminaryText() As String
         Get
-            Dim p As String = ServiceLocator.Current.GetInstance(Of ISpecificationTextService).GetPreliminaryText("/PreliminaryText/ELAB", "ELABLONPRELIMINARYTEXT")
-            Return p
+            Return ServiceLocator.Current.GetInstance(Of ISpecificationTextService).GetPreliminaryText("/PreliminaryText/ELAB", "ELABLONPRELIMINARYTEXT")
         End Get
     End Property
 

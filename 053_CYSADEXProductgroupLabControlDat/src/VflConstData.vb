@@ -126,8 +126,7 @@ Public Class VflConstData
                 driveKey = If(_newOrdercode.Serie.StartsWith("LVC"), "", " ")
             End If
             Dim data As VFC_ComponentsForSeriesLegacy = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie), New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, driveKey))).FirstOrDefault()
-            Dim controllername As String = If(data Is Nothing, String.Empty, translator.Translate(data.Controller))
-            Return controllername
+            Return If(data Is Nothing, String.Empty, translator.Translate(data.Controller))
         End Get
     End Property
 
@@ -139,9 +138,7 @@ Public Class VflConstData
                 driveKey = If(_newOrdercode.Serie.StartsWith("LVC"), "", " ")
             End If
             Dim data As VFC_ComponentsForSeriesLegacy = Zalnero.GetLegacy_VFC_ComponentsForSeries(New AndCondition(New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Series, _newOrdercode.Serie), New EqualCondition(VFC_ComponentsForSeriesLegacy.Column.Actuator, driveKey))).FirstOrDefault()
-            Dim actuatorname As String = If(data Is Nothing, String.Empty, translator.Translate(data.Actuator))
-
-            Return actuatorname
+            Return If(data Is Nothing, String.Empty, translator.Translate(data.Actuator))
         End Get
     End Property
 

@@ -187,8 +187,7 @@ Public Class XCubeAccessoryData
         Get
             ' Wraps NewOrdercode in a new adapter on each call. The setter ignores assigned
             ' values, so NewOrdercode is the order code to change.
-            Dim oca = New Tools.OrderCode.OrdercodeAdapter(NewOrdercode)
-            Return oca
+            Return New Tools.OrderCode.OrdercodeAdapter(NewOrdercode)
         End Get
         Set(value As Tools.Interchange.OrderCode.IOrdercodeBase)
         End Set
@@ -461,9 +460,7 @@ Public Class XCubeAccessoryData
             teiler.Add(codeTeiler)
         Loop
 
-        Dim result = teiler.Contains(medium.PhotoKey)
-
-        Return result
+        Return teiler.Contains(medium.PhotoKey)
     End Function
 
     Public Function CreateCustomizedOptionsTable() As DataTable Implements ICustomizedTextProvider.CreateCustomizedOptionsTable

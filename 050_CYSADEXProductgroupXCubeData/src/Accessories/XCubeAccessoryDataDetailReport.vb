@@ -502,9 +502,7 @@ Namespace Accessories
         End Function
 
         Protected Overrides Function CreateAeroDynamicsTable() As DataTable
-            Dim result As DataTable = MyBase.CreateAeroDynamicsTable()
-
-            Return result
+            Return MyBase.CreateAeroDynamicsTable()
         End Function
 
         Protected Overrides Sub DefineLayout(ByVal LL As evrilix.ListLabel23.ListLabel, ByVal WizardDataAvailable As Boolean)
