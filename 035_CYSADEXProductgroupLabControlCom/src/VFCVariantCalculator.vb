@@ -1457,10 +1457,10 @@ Public Class VFCVariantCalculator
     Dim result = New Double(7) {}
 
     'set default return value
-    Dim result2 As DataTable = Nothing
+    Dim acousticsTable As DataTable = Nothing
 
     If (Not SpectralData Is Nothing) Then
-      result2 = CreateAcousticsTable()
+      acousticsTable = CreateAcousticsTable()
 
       'crate dictionary for possible schall types
       Dim resultDic As New Dictionary(Of AcousticTypes, Double())
@@ -1572,13 +1572,13 @@ Public Class VFCVariantCalculator
           octaveName = [Enum].GetName(GetType(AcousticTypes), type)
           result = resultDic(type)
 
-          result2.Rows.Add(New Object() {octaveName, result(0), result(1), result(2), result(3), result(4), result(5), result(6), result(7)})
+          acousticsTable.Rows.Add(New Object() {octaveName, result(0), result(1), result(2), result(3), result(4), result(5), result(6), result(7)})
         End If
       Next
 
     End If
 
-    Return result2
+    Return acousticsTable
   End Function
 
   ''' <summary>
@@ -1743,51 +1743,51 @@ Public Class VFCVariantCalculator
     result = Nothing
     'die zwei Zellenwerte links und rechts erhalten
     'den Volumenstrom suchen
-    Dim List1 As List(Of Integer) = New List(Of Integer)(From item In interpolationRows.OrderBy(Function(row As DataRow) row(VolumeflowIndex)).Select(Function(row As DataRow) CInt(row(VolumeflowIndex))).Distinct)
-    Dim List2 As IEnumerable(Of Integer) = (From item In List1 Where item <= VFTarget)
+    Dim gridValues As List(Of Integer) = New List(Of Integer)(From item In interpolationRows.OrderBy(Function(row As DataRow) row(VolumeflowIndex)).Select(Function(row As DataRow) CInt(row(VolumeflowIndex))).Distinct)
+    Dim gridValuesUpToTarget As IEnumerable(Of Integer) = (From item In gridValues Where item <= VFTarget)
 
-    If List2.Count > 0 Then
+    If gridValuesUpToTarget.Count > 0 Then
       result = New Dictionary(Of KindOfThing, Double)
 
-      Dim lowvf As Double = List2.Last
-      Dim highvf As Double
-      Dim factorvf As Double
+      Dim lowValue As Double = gridValuesUpToTarget.Last
+      Dim highValue As Double
+      Dim factor As Double
 
       ' At or above the top grid value both bounds are the top value and the factor is 1, so the
       ' top row is used without extrapolation.
-      If List1.Last = lowvf Then
-        highvf = lowvf
-        factorvf = 1
+      If gridValues.Last = lowValue Then
+        highValue = lowValue
+        factor = 1
       Else
-        highvf = List1(List1.IndexOf(CInt(lowvf)) + 1)
+        highValue = gridValues(gridValues.IndexOf(CInt(lowValue)) + 1)
         'factor to calculate the value to lower volume current and next higher
-        factorvf = Math.Round((highvf - lowvf) / (VFTarget - lowvf), 6)
+        factor = Math.Round((highValue - lowValue) / (VFTarget - lowValue), 6)
       End If
 
-      result.Add(KindOfThing.LowVf, lowvf)
-      result.Add(KindOfThing.HighVf, highvf)
-      result.Add(KindOfThing.FactorVf, factorvf)
+      result.Add(KindOfThing.LowVf, lowValue)
+      result.Add(KindOfThing.HighVf, highValue)
+      result.Add(KindOfThing.FactorVf, factor)
 
       'find pa the limits
-      List1 = New List(Of Integer)(From item In interpolationRows.OrderBy(Function(row As DataRow) row(PressureIndex)).Select(Function(row As DataRow) CInt(row(PressureIndex))).Distinct)
+      gridValues = New List(Of Integer)(From item In interpolationRows.OrderBy(Function(row As DataRow) row(PressureIndex)).Select(Function(row As DataRow) CInt(row(PressureIndex))).Distinct)
       ' A pressure below the smallest grid pressure leaves this sequence empty, and Last throws
       ' InvalidOperationException. The pressure list comes from all rows, so every volume flow
       ' needs a row at every pressure. Otherwise the Single lookups in GetInterpolationOctaves
       ' throw.
-      lowvf = (From item In List1 Where item <= PATarget).Last
+      lowValue = (From item In gridValues Where item <= PATarget).Last
 
-      If List1.Last = lowvf Then
-        highvf = lowvf
-        factorvf = 1
+      If gridValues.Last = lowValue Then
+        highValue = lowValue
+        factor = 1
       Else
-        highvf = List1(List1.IndexOf(CInt(lowvf)) + 1)
+        highValue = gridValues(gridValues.IndexOf(CInt(lowValue)) + 1)
         'factor to calculate the value to lower pressure and next higher
-        factorvf = Math.Round((highvf - lowvf) / (PATarget - lowvf), 6)
+        factor = Math.Round((highValue - lowValue) / (PATarget - lowValue), 6)
       End If
 
-      result.Add(KindOfThing.LowPa, lowvf)
-      result.Add(KindOfThing.HighPa, highvf)
-      result.Add(KindOfThing.FactorPa, factorvf)
+      result.Add(KindOfThing.LowPa, lowValue)
+      result.Add(KindOfThing.HighPa, highValue)
+      result.Add(KindOfThing.FactorPa, factor)
     End If
 
     Return result

@@ -52,19 +52,19 @@ Public Class TranslationService
     ''' </summary>
     Private Function IsTranslatable(text As String) As Boolean
         Dim result = True
-        Dim num = text.Trim()
+        Dim trimmedText = text.Trim()
         'Single letters must not be translated. It's like BX text.
-        If num.Length = 1 Then
+        If trimmedText.Length = 1 Then
             result = False
-        ElseIf num.IsNumericSafe() Then
+        ElseIf trimmedText.IsNumericSafe() Then
             result = False
-        ElseIf (num.Replace("°", " ").Trim()).IsNumericSafe() Then
+        ElseIf (trimmedText.Replace("°", " ").Trim()).IsNumericSafe() Then
             result = False
-        ElseIf System.Text.RegularExpressions.Regex.IsMatch(num, "^RAL\s*\d{1,4}$") Then
+        ElseIf System.Text.RegularExpressions.Regex.IsMatch(trimmedText, "^RAL\s*\d{1,4}$") Then
             result = False
-        ElseIf System.Text.RegularExpressions.Regex.IsMatch(num, "^\d+\s?x\s?\d+$") Then
+        ElseIf System.Text.RegularExpressions.Regex.IsMatch(trimmedText, "^\d+\s?x\s?\d+$") Then
             result = False
-        ElseIf num.StartsWith("%") AndAlso num.EndsWith("%") Then
+        ElseIf trimmedText.StartsWith("%") AndAlso trimmedText.EndsWith("%") Then
             result = False
         End If
 

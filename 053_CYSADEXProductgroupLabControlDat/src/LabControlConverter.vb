@@ -681,24 +681,24 @@ Public Class LabControlConverter
     ''' </summary>
     Private Function GetState(ByVal state As String) As AccessState
 
-        Dim ass As AccessState = CYSADEX.Core.Model.Enumeration.AccessState.NotRelevant
+        Dim result As AccessState = CYSADEX.Core.Model.Enumeration.AccessState.NotRelevant
 
         Select Case state
 
             Case "RelevantNotChangeable"
-                ass = CYSADEX.Core.Model.Enumeration.AccessState.RelevantNotChangeable
+                result = CYSADEX.Core.Model.Enumeration.AccessState.RelevantNotChangeable
             Case "RelevantChangeable"
-                ass = CYSADEX.Core.Model.Enumeration.AccessState.RelevantChangeable
+                result = CYSADEX.Core.Model.Enumeration.AccessState.RelevantChangeable
             Case "Hidden"
-                ass = CYSADEX.Core.Model.Enumeration.AccessState.Hidden
+                result = CYSADEX.Core.Model.Enumeration.AccessState.Hidden
             Case "NotRelevantChangeable"
-                ass = CYSADEX.Core.Model.Enumeration.AccessState.NotRelevantChangeable
+                result = CYSADEX.Core.Model.Enumeration.AccessState.NotRelevantChangeable
             Case "NotRelevant"
-                ass = CYSADEX.Core.Model.Enumeration.AccessState.NotRelevant
+                result = CYSADEX.Core.Model.Enumeration.AccessState.NotRelevant
 
         End Select
 
-        Return ass
+        Return result
     End Function
 
     ''' <summary>
@@ -706,9 +706,9 @@ Public Class LabControlConverter
     ''' this call.
     ''' </summary>
     Public Shared Function GetVersionToUpgradeForWizardSubItem(ByVal sourceProductItem As IProductItem, ByRef versionsToUpgrade As Dictionary(Of SerieLegacy, String), ByVal sourceXmlDocument As XDocument) As IEnumerable(Of String)
-        Dim obj As New LabControlConverter()
+        Dim converter As New LabControlConverter()
 
-        Return obj.GetVersionNumberToUpgrade(sourceProductItem, versionsToUpgrade, sourceXmlDocument)
+        Return converter.GetVersionNumberToUpgrade(sourceProductItem, versionsToUpgrade, sourceXmlDocument)
     End Function
 
 
