@@ -250,7 +250,7 @@ Friend Class GAEBPanel
                 End Select
 
                 ' delete more then one tab in pos-line
-                If listSpec.Item(isList).Contains(vbTab) Then listSpec.Item(isList) = listSpec.Item(isList).Replace(vbTab, CStr(" "))
+                If listSpec.Item(isList).Contains(vbTab) Then listSpec.Item(isList) = listSpec.Item(isList).Replace(vbTab, " ")
             End If
         Next
 

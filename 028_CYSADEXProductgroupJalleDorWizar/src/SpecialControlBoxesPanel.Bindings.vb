@@ -408,7 +408,7 @@ Partial Public Class SpecialControlBoxesPanel
         btnDeleteControlBox.Enabled = True
         txeReserveModulesSpace.Enabled = True
 
-        lblSelectedControlBox.Text = String.Format(Translate("TNClblSelectedControlBox"), CStr(tcControlBoxes.SelectedTabPage.Text.ToString))
+        lblSelectedControlBox.Text = String.Format(Translate("TNClblSelectedControlBox"), tcControlBoxes.SelectedTabPage.Text.ToString)
         ' The product image is reset for each rebuild.
         pbxProductImage.Image = My.Resources.empty
 

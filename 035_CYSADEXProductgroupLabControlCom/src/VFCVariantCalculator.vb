@@ -1669,7 +1669,7 @@ Public Class VFCVariantCalculator
       sngLewhol26 = Math.Round(Octaves(InterpolationRowType.LowVFHighPa)(i) + (Octaves(InterpolationRowType.HighVFHighPa)(i) - Octaves(InterpolationRowType.LowVFHighPa)(i)) / InterpolationTargets(KindOfThing.FactorVf), 5)
 
 
-      result(i) = CDbl(Math.Round(sngLewlol26 + (sngLewhol26 - sngLewlol26) / InterpolationTargets(KindOfThing.FactorPa)))
+      result(i) = Math.Round(sngLewlol26 + (sngLewhol26 - sngLewlol26) / InterpolationTargets(KindOfThing.FactorPa))
     Next
 
     Return result

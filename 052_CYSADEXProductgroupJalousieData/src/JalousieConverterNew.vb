@@ -135,7 +135,7 @@ Public Class JalousieConverterNew
         Dim productData As JalousieData
 
         If TypeOf data Is JalousieData Then
-            productData = DirectCast(data, JalousieData)
+            productData = data
             JalousieData.AssignJalousieData(item, xmlDocument, productData)
         Else
             Throw New Exception("Jalousie data retrieving failed")

@@ -657,7 +657,7 @@ Public Class LabControlDataDetailReport
         Dim txtPictureVariables = LL.Variables
         ' The logo is expected as Data\LOGO.wmf under the application startup folder.
         Dim strLogoPath As String = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IEnvironmentService)().ApplicationStartupPath.FullName & "\Data\LOGO.wmf"
-        txtPictureVariables.Add("LogoPath", CStr(strLogoPath))
+        txtPictureVariables.Add("LogoPath", strLogoPath)
     End Sub
 
 
