@@ -392,7 +392,7 @@ Public Class ResultGridPanel
             ' to 18 are dB63Hz through dB8kHz. Reordering or inserting columns there shifts this
             ' range. This runs after the DisplayValue event, so it replaces whatever subscribers
             ' wrote for these columns.
-            Case 11 To 18
+            Case SilencersHeaders.eHeaders.dB63Hz To SilencersHeaders.eHeaders.dB8kHz
                 e.DisplayText = _units.DisplayValue(CDbl(e.CellValue), clsUnits.eUnit.ValueNoUnit)
         End Select
     End Sub
