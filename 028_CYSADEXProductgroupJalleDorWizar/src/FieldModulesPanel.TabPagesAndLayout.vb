@@ -12,9 +12,9 @@ Partial Public Class FieldModulesPanel
 
 
     Private Sub Prepare_Tabpages()
-        Dim x As Int32
+        Dim projectCount As Int32
         'Wir sichern uns hier schonmal, ob es mehr als ein Projekt gibt
-        x = ServiceLocator.Current.GetInstance(Of IProjectService)().GetIds.Count
+        projectCount = ServiceLocator.Current.GetInstance(Of IProjectService)().GetIds.Count
 
         'Diese Pages sollen beim Start nicht angezeigt werden
         For Each TabPage As DevExpress.XtraTab.XtraTabPage In (CType(Parent.Parent, DevExpress.XtraTab.XtraTabControl)).TabPages
@@ -71,7 +71,7 @@ Partial Public Class FieldModulesPanel
                             End If
 
                         End If
-                        If TypeOf TabPage.Controls.Item(0) Is GAEBPanel And x > 1 Then
+                        If TypeOf TabPage.Controls.Item(0) Is GAEBPanel And projectCount > 1 Then
                             TabPage.PageVisible = True
 
                         End If
@@ -116,7 +116,7 @@ Partial Public Class FieldModulesPanel
                     For Each TabPage As DevExpress.XtraTab.XtraTabPage In (CType(Parent.Parent, DevExpress.XtraTab.XtraTabControl)).TabPages
                         If TypeOf TabPage.Controls.Item(0) Is CableAndAccessoriesPanel Then TabPage.PageVisible = True
 
-                        If TypeOf TabPage.Controls.Item(0) Is GAEBPanel And x > 1 Then TabPage.PageVisible = True
+                        If TypeOf TabPage.Controls.Item(0) Is GAEBPanel And projectCount > 1 Then TabPage.PageVisible = True
                         If TypeOf TabPage.Controls.Item(0) Is ResultsPanel Then TabPage.PageVisible = True
                         If TypeOf TabPage.Controls.Item(0) Is StandardControlBoxesPanel Then _BindingData.Refresh(TabPage)
                         If TypeOf TabPage.Controls.Item(0) Is StandardControlBoxesPanelAdditional Then _BindingData.Refresh(TabPage)
@@ -148,7 +148,7 @@ Partial Public Class FieldModulesPanel
 
                     For Each TabPage As DevExpress.XtraTab.XtraTabPage In (CType(Parent.Parent, DevExpress.XtraTab.XtraTabControl)).TabPages
                         If TypeOf TabPage.Controls.Item(0) Is StandardControlBoxesPanelAdditional Then TabPage.PageVisible = True
-                        If TypeOf TabPage.Controls.Item(0) Is GAEBPanel And x > 1 Then TabPage.PageVisible = True
+                        If TypeOf TabPage.Controls.Item(0) Is GAEBPanel And projectCount > 1 Then TabPage.PageVisible = True
                         If TypeOf TabPage.Controls.Item(0) Is ResultsPanel Then TabPage.PageVisible = True
                         If TypeOf TabPage.Controls.Item(0) Is StandardControlBoxesPanel Then _BindingData.Refresh(TabPage)
                         If TypeOf TabPage.Controls.Item(0) Is SpecialControlBoxesPanel Then _BindingData.Refresh(TabPage)

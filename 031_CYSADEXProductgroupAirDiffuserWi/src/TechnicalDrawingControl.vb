@@ -43,18 +43,17 @@ Public Class TechnicalDrawingControl
         ' Null data or an empty result list clears the drawing data, which stops later redraws
         ' and zooming.
         If Not IsNothing(airDiffuserRoomWizardData) AndAlso Not airDiffuserRoomWizardData.Results.Count.Equals(0) Then
-            ' x holds the height and y the width; the drawing call takes width first, as in
-            ' the resize handler.
-            Dim x = pictureEdit.Height
-            Dim y = pictureEdit.Width
-            If y = 0 OrElse x = 0 Then Exit Sub
+            ' The drawing call takes width first, as in the resize handler.
+            Dim pictureHeight = pictureEdit.Height
+            Dim pictureWidth = pictureEdit.Width
+            If pictureWidth = 0 OrElse pictureHeight = 0 Then Exit Sub
 
             _outletDrawingData = New OutletArrangementDrawingData(airDiffuserRoomWizardData.ArrangementData)
             _forceDetails = forceDetails
             _withoutNumbers = withoutNumbers
             _showRasterInfo = showRasterInfo
 
-            pictureEdit.Image = GetDiffusersArrangementPicture(_outletDrawingData, y, x, Font, forceDetails, withoutNumbers, showRasterInfo)
+            pictureEdit.Image = GetDiffusersArrangementPicture(_outletDrawingData, pictureWidth, pictureHeight, Font, forceDetails, withoutNumbers, showRasterInfo)
         Else
             _outletDrawingData = Nothing
         End If
@@ -66,9 +65,9 @@ Public Class TechnicalDrawingControl
             pictureEdit.Image = Nothing
         End If
 
-        Dim x = pictureEdit.Height
-        Dim y = pictureEdit.Width
-        If y = 0 OrElse x = 0 Then Exit Sub
+        Dim pictureHeight = pictureEdit.Height
+        Dim pictureWidth = pictureEdit.Width
+        If pictureWidth = 0 OrElse pictureHeight = 0 Then Exit Sub
 
         Dim arrangementData As New OutletArrangementData
         AirDiffusersRoomWizardData.CreateOutletArrangementData(arrangementData, wizardData)
@@ -76,7 +75,7 @@ Public Class TechnicalDrawingControl
         _forceDetails = forceDetails
         _withoutNumbers = withoutNumbers
         _showRasterInfo = showRasterInfo
-        pictureEdit.Image = GetDiffusersArrangementPicture(_outletDrawingData, y, x, Font, forceDetails, withoutNumbers, showRasterInfo)
+        pictureEdit.Image = GetDiffusersArrangementPicture(_outletDrawingData, pictureWidth, pictureHeight, Font, forceDetails, withoutNumbers, showRasterInfo)
 
         ' Changing the width raises SizeChanged, so the resize handler draws the picture again
         ' with the same three options.

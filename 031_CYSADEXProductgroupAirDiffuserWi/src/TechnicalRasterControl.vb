@@ -24,9 +24,9 @@ Public Class TechnicalRasterControl
     Private Sub ViewRasterImage(airDiffuserWizardData As Data.AirDiffuserWizardData)
 
         Dim rasterdata As New RasterDataObject
-        ' x holds the height and y the width; they are passed width first.
-        Dim x = pictureEdit.Height
-        Dim y = pictureEdit.Width
+        ' They are passed width first.
+        Dim pictureHeight = pictureEdit.Height
+        Dim pictureWidth = pictureEdit.Width
         Dim rasterPicture As Bitmap
 
         ' Global initialisation
@@ -37,7 +37,7 @@ Public Class TechnicalRasterControl
 
         ' Without a grid ceiling system the previous picture is left in place.
         If airDiffuserWizardData.GridCeilingSystemData.WithGridCeilingSystem Then
-            rasterPicture = GetDiffusersArrangementPicture(drawingdata, y, x, Font, False, False, False)
+            rasterPicture = GetDiffusersArrangementPicture(drawingdata, pictureWidth, pictureHeight, Font, False, False, False)
             Dim previousImage As Image = pictureEdit.Image
             pictureEdit.Image = rasterPicture
             If previousImage IsNot Nothing AndAlso previousImage IsNot rasterPicture Then previousImage.Dispose()
