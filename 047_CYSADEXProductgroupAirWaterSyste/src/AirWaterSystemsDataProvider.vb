@@ -1034,9 +1034,9 @@ Friend Module AirWaterSystemsDataProvider
   End Function
 
   Private Function GetDataFromAKNozzlesTable(sSerie As String, sNozzleType As String, sState As String) As AK_NozzlesLegacy
-    Dim oAKNozzlesList = Zalnero.GetLegacy_AK_Nozzles(New AndCondition(New EqualCondition(AK_NozzlesLegacy.Column.Serie, CStr(sSerie)),
-                                                                   New EqualCondition(AK_NozzlesLegacy.Column.State, CStr(sState)),
-                                                                   New EqualCondition(AK_NozzlesLegacy.Column.Type, CStr(sNozzleType))))
+    Dim oAKNozzlesList = Zalnero.GetLegacy_AK_Nozzles(New AndCondition(New EqualCondition(AK_NozzlesLegacy.Column.Serie, sSerie),
+                                                                   New EqualCondition(AK_NozzlesLegacy.Column.State, sState),
+                                                                   New EqualCondition(AK_NozzlesLegacy.Column.Type, sNozzleType)))
     If oAKNozzlesList.Count > 0 Then
       Return oAKNozzlesList.FirstOrDefault
     End If
@@ -1050,8 +1050,8 @@ Friend Module AirWaterSystemsDataProvider
   ''' </summary>
   Private Function GetDataFromHeatExchangerTable(sSerie As String, sCoilType As String) As HeatExchangerLegacy
 
-    Dim oHeatExchangersList = Zalnero.GetLegacy_HeatExchanger(New AndCondition(New EqualCondition(HeatExchangerLegacy.Column.Serie, CStr(sSerie)),
-                                                                        New EqualCondition(HeatExchangerLegacy.Column.HXType, CStr(sCoilType))))
+    Dim oHeatExchangersList = Zalnero.GetLegacy_HeatExchanger(New AndCondition(New EqualCondition(HeatExchangerLegacy.Column.Serie, sSerie),
+                                                                        New EqualCondition(HeatExchangerLegacy.Column.HXType, sCoilType)))
 
     If oHeatExchangersList.Count > 0 Then
       Return oHeatExchangersList.FirstOrDefault
@@ -1065,9 +1065,9 @@ Friend Module AirWaterSystemsDataProvider
   ''' matches.
   ''' </summary>
   Private Function GetDataFromKNozzlesTable(sSerie As String, VH As String, LN As Boolean) As KNozzlesLegacy
-    Dim oKNozzlesList = Zalnero.GetLegacy_KNozzles(New AndCondition(New EqualCondition(KNozzlesLegacy.Column.Serie, CStr(sSerie)),
-                                                                   New EqualCondition(KNozzlesLegacy.Column.VH, CStr(VH)),
-                                                                New EqualCondition(KNozzlesLegacy.Column.Long, CBool(LN))
+    Dim oKNozzlesList = Zalnero.GetLegacy_KNozzles(New AndCondition(New EqualCondition(KNozzlesLegacy.Column.Serie, sSerie),
+                                                                   New EqualCondition(KNozzlesLegacy.Column.VH, VH),
+                                                                New EqualCondition(KNozzlesLegacy.Column.Long, LN)
                                                                    ))
     If oKNozzlesList.Count > 0 Then
       Return oKNozzlesList.FirstOrDefault
@@ -1080,9 +1080,9 @@ Friend Module AirWaterSystemsDataProvider
   ''' Series, length and coil type must all match. Duplicates resolve to the first row returned.
   ''' </summary>
   Private Function GetDataFromLNNozzlesTable(sSerie As String, sLengthN As String, CoilType As String) As LNNozzlesLegacy
-    Dim oLNNozzlesList = Zalnero.GetLegacy_LNNozzles(New AndCondition(New EqualCondition(LNNozzlesLegacy.Column.Serie, CStr(sSerie)),
-                                                                   New EqualCondition(LNNozzlesLegacy.Column.LN, CStr(sLengthN)),
-                                                                  New EqualCondition(LNNozzlesLegacy.Column.HXType, CStr(CoilType))))
+    Dim oLNNozzlesList = Zalnero.GetLegacy_LNNozzles(New AndCondition(New EqualCondition(LNNozzlesLegacy.Column.Serie, sSerie),
+                                                                   New EqualCondition(LNNozzlesLegacy.Column.LN, sLengthN),
+                                                                  New EqualCondition(LNNozzlesLegacy.Column.HXType, CoilType)))
     If oLNNozzlesList.Count > 0 Then
       Return oLNNozzlesList.FirstOrDefault
     End If
@@ -1094,10 +1094,10 @@ Friend Module AirWaterSystemsDataProvider
   ''' The state is part of the key, so the same nozzle can have different rows for each state.
   ''' </summary>
   Private Function GetDataFromNozzlesTable(sSerie As String, sCoilType As String, sNozzleType As String, sState As String) As NozzlesLegacy
-    Dim oNozzlesList = Zalnero.GetLegacy_Nozzles(New AndCondition(New EqualCondition(NozzlesLegacy.Column.Serie, CStr(sSerie)),
-                                                                   New EqualCondition(NozzlesLegacy.Column.HXType, CStr(sCoilType)),
-                                                                   New EqualCondition(NozzlesLegacy.Column.Type, CStr(sNozzleType)),
-                                                                   New EqualCondition(NozzlesLegacy.Column.State, CStr(sState))))
+    Dim oNozzlesList = Zalnero.GetLegacy_Nozzles(New AndCondition(New EqualCondition(NozzlesLegacy.Column.Serie, sSerie),
+                                                                   New EqualCondition(NozzlesLegacy.Column.HXType, sCoilType),
+                                                                   New EqualCondition(NozzlesLegacy.Column.Type, sNozzleType),
+                                                                   New EqualCondition(NozzlesLegacy.Column.State, sState)))
     If oNozzlesList.Count > 0 Then
       Return oNozzlesList.FirstOrDefault
     End If
