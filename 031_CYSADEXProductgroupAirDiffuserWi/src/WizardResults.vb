@@ -118,15 +118,15 @@ Public Class WizardResults
 
     Private Sub CalculationSucceded(counter As Integer, row As Object())
         ' Add new row.
-        Dim test As DataRow() = _dataTable.[Select](Data.AirDiffusersRoomWizardCalculations.GridHeaders(Data.AirDiffusersRoomWizardCalculations.GridHeaderPosition) & " = '" & CType(row(Data.AirDiffusersRoomWizardCalculations.GridHeaderPosition), String) & "'")
+        Dim existingRows As DataRow() = _dataTable.[Select](Data.AirDiffusersRoomWizardCalculations.GridHeaders(Data.AirDiffusersRoomWizardCalculations.GridHeaderPosition) & " = '" & CType(row(Data.AirDiffusersRoomWizardCalculations.GridHeaderPosition), String) & "'")
         ' An existing row with the same key column is updated in place; only the first match is
         ' used. The array positions map to column ordinals. Nothing becomes DBNull.
-        If test.Length > 0 Then
+        If existingRows.Length > 0 Then
             For rowCount As Integer = 0 To row.Length - 1
                 If row(rowCount) Is Nothing Then
-                    test(0)(rowCount) = DBNull.Value
+                    existingRows(0)(rowCount) = DBNull.Value
                 Else
-                    test(0)(rowCount) = row(rowCount)
+                    existingRows(0)(rowCount) = row(rowCount)
                 End If
             Next
         Else

@@ -44,12 +44,12 @@ Friend Class PricesDialog
 
         Dim GridView As GridView = DirectCast(sender, GridView)
         If GridView.FocusedColumn.FieldName = "UnitPrice" Then
-            Dim test As Double = 0
-            Double.TryParse(e.Value.ToString(), test)
+            Dim unitPrice As Double = 0
+            Double.TryParse(e.Value.ToString(), unitPrice)
 
-            ' A value that does not parse leaves test at 0, so text is rejected the same way as a
+            ' A value that does not parse leaves unitPrice at 0, so text is rejected the same way as a
             ' zero or negative price.
-            If test <= 0 Then
+            If unitPrice <= 0 Then
                 e.Valid = False
                 e.ErrorText = "The price must be greater than 0."
                 Return
@@ -68,8 +68,8 @@ Friend Class PricesDialog
         End If
         If GridView.FocusedColumn.FieldName = "PriceGroup" Then
             ' Accepts one or two digits or exactly NETTO, the column's default.
-            Dim test As Boolean = Regex.IsMatch(CStr(e.Value), "(^[0-9]{1,2}$)|(^NETTO$)")
-            If Not test Then
+            Dim isPriceGroup As Boolean = Regex.IsMatch(CStr(e.Value), "(^[0-9]{1,2}$)|(^NETTO$)")
+            If Not isPriceGroup Then
                 e.Valid = False
                 e.ErrorText = "Please enter the price group or 'NETTO'."
                 Return
