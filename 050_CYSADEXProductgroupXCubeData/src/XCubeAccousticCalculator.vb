@@ -394,8 +394,7 @@ Public Class XCubeAccousticCalculator
         Dim tmp As Double = (10 ^ ((previoussumlwstrlog - deofcomponent) / 10))
 
         Dim tmp2 As Double = (10 ^ (lwofcomponent / 10))
-        Dim result As Double = 10 * Math.Log10(tmp + tmp2)
-        Return result
+        Return 10 * Math.Log10(tmp + tmp2)
     End Function
 
     ''' <summary>
