@@ -391,10 +391,10 @@ Public Class XCubeAccousticCalculator
         ' The incoming level is reduced by the component's De and summed energetically with the
         ' component's own Lw. For 80 dB in, De 10 and Lw 60, the sum is 10^7 + 10^6, which gives
         ' 70.41 dB.
-        Dim tmp As Double = (10 ^ ((previoussumlwstrlog - deofcomponent) / 10))
+        Dim reducedIncomingEnergy As Double = (10 ^ ((previoussumlwstrlog - deofcomponent) / 10))
 
-        Dim tmp2 As Double = (10 ^ (lwofcomponent / 10))
-        Return 10 * Math.Log10(tmp + tmp2)
+        Dim componentEnergy As Double = (10 ^ (lwofcomponent / 10))
+        Return 10 * Math.Log10(reducedIncomingEnergy + componentEnergy)
     End Function
 
     ''' <summary>
