@@ -144,7 +144,7 @@ Namespace Forms
             _ServiceHost.Close()
             _ServiceHost = Nothing
 
-            'NOTE: Invoke main form to run on ui thread (Issue 64889 - Crash CYSADEX as Service)
+            'NOTE: Invoke main form to run on ui thread (else CYSADEX crashes as a service)
             If Me.InvokeRequired Then
                 Me.Invoke(Sub()
                               Me.Close()

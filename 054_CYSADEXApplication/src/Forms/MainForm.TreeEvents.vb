@@ -119,7 +119,7 @@ Partial Public Class MainForm
                     ' Version 2.17.1.1 - 11.06.2013
                     '----------------------------------------
                     ' Update all associated laborator items, if this product item has changed
-                    ' "Update the Laborator if product parameters are changed" (#155384)
+                    ' "Update the Laborator if product parameters are changed"
                     RemoveHandler tvwProject.ItemSelected, AddressOf tvwProject_ItemSelected
                     ' The ItemSelected handler is detached around this loop, so nothing raised
                     ' while sub-items are replaced in the tree can re-enter this method. Only
@@ -194,7 +194,7 @@ Partial Public Class MainForm
                         ' Version 2.17.1.1 - 12.06.2013
                         '----------------------------------------
                         ' Update all containerData associated with a laborator after opening the project
-                        ' "Open Upgrade.ztproj in 2.17: Redants actuator does not have free connextion" (#155778)
+                        ' "Open Upgrade.ztproj in 2.17: Redants actuator does not have free connextion"
 
                         ' Synchronize WizardData
                         Me._ViewMode = MainFormViewMode.Startup
@@ -232,7 +232,7 @@ Partial Public Class MainForm
                         ' Version 2.17.1.1 - 11.06.2013
                         '----------------------------------------
                         ' Update all containerData and laborator items, if this project was opened
-                        ' "Open Upgrade.ztproj in 2.17: Redants actuator does not have free connexion" (#155778)
+                        ' "Open Upgrade.ztproj in 2.17: Redants actuator does not have free connexion"
                         Me.ShowStartupItem()
                         Me._ViewMode = MainFormViewMode.Startup
                     End If

@@ -251,7 +251,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 															"DID600B-L" }).Contains(target.Code.DisplaySerie))
 					{
 						//Abstand H (DiD614, DiD632, DiD642, DiD312, DiD300B, DiD604, DiD-R, DiD-E2, DiD600B-L)
-						//Corrigire since it was not taken over as is, ref task 11801
+						//Corrigire since it was not taken over as is
 						SetTarget(distanceH1+ 1.8 , clsUnits.eUnit.mm, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("b45fc9f3-f000-4e40-a392-c0e7395ba090")]);
 					}
 					else

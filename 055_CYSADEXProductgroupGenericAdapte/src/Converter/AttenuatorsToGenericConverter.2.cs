@@ -111,7 +111,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 						message = "error"
 					});
 			}
-			//ordercode conversion takes place #5273
+			//ordercode conversion takes place
 			else if (!String.Equals(OrigOrderCode, targetOc.CurrentPresentation))
 				souvenirBag?.Add(new AbstractProjectItemConverter.ConversionEvent
 				{

@@ -2365,7 +2365,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             }
 
 
-            // #18177 - Not setting of automatic the longitudinal seam crosswise overlap to 60 mm within the OC Part 10 Option 2. This means absolutley 0 value with 0 checkboxes.
+            // Not setting of automatic the longitudinal seam crosswise overlap to 60 mm within the OC Part 10 Option 2. This means absolutley 0 value with 0 checkboxes.
             int specialprojectproductgroup = 1701;
             if(loadedData.SerieId == specialprojectproductgroup)
             {
@@ -2377,7 +2377,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
 
             product.SetCalculationState(CalculationState.TECHNICALPROPERTYLOADED);
 
-            //#33696 FC: Lüftungssystem change from WRG to Abluft causes error in FK-EU 
+            //FC: Lüftungssystem change from WRG to Abluft causes error in FK-EU 
             foreach (var ps in product.TechnicalPropertySetsInput.Union(product.TechnicalPropertySetsInputFilter).Union(product.TechnicalPropertySetsOutput))
             {
                 foreach (var prop in ps.Properties)

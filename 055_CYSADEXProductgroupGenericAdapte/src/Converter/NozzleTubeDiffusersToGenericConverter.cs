@@ -287,10 +287,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 SetTarget(z.Value - a.Value, clsUnits.eUnit.eK, targetProduct.TechnicalPropertiesByIdDict[new Guid("ba195867-7ccc-4932-0002-000000000007")]);
                 SetTarget(a.Value, clsUnits.eUnit.eMC, targetProduct.TechnicalPropertiesByIdDict[new Guid("fe292416-d526-469e-bda0-0858aef83e1b")]);
 
-                string sideOfCalculator = GetStringValue(sourceXmlDocument, "SideOfCalculator"); // #2328 there is no valid propertie for this
+                string sideOfCalculator = GetStringValue(sourceXmlDocument, "SideOfCalculator"); // there is no valid propertie for this
 
                 // and ignore this. this property is writeonly 
-                double? airPressureDrop = GetDoubleValue(sourceXmlDocument, "_AirPressureDrop"); // #2329 there is no valid propertie for this
+                double? airPressureDrop = GetDoubleValue(sourceXmlDocument, "_AirPressureDrop"); // there is no valid propertie for this
 
                 // Axis X
                 double? DistanceToWallx1 = GetDoubleValue(sourceXmlDocument, "_roomSide1", "_Value");

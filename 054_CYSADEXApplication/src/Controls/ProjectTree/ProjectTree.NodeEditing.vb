@@ -549,7 +549,6 @@ Partial Public Class ProjectTree
 
         If itm Is Nothing Then Return retVal
 
-        'Begin TFS 903
         Select Case itm.TypeCode
             ' Positions and wizards can be moved and duplicated, but never receive inserts or
             ' pastes.
@@ -581,7 +580,6 @@ Partial Public Class ProjectTree
             Case Else
                 retVal = ExplorerTree.NodeActions.None
         End Select
-        'End TFS 903
 
         Return retVal
     End Function
