@@ -41,9 +41,9 @@ Partial Public Class VDI_Part05
                 ' Presentation(0). A presentation already written with spaces gets doubled spaces
                 ' and finds no match.
                 Dim sPresentation As String = ordercode.GetPart("09").CurrentPresentation.Replace("x", " x ")
-                Dim obj = V110.V700.FirstOrDefault(Function(o) o.Presentation(0) = sPresentation)
-                If obj IsNot Nothing Then
-                    result = obj.Index
+                Dim record700 = V110.V700.FirstOrDefault(Function(o) o.Presentation(0) = sPresentation)
+                If record700 IsNot Nothing Then
+                    result = record700.Index
                 Else
                     Throw New NotSupportedException
                 End If
@@ -140,9 +140,9 @@ Partial Public Class VDI_Part05
             Case "560"
             Case "700"
                 Dim sPresentation As String = ordercode.GetPart("09").CurrentPresentation.Replace("x", " x ")
-                Dim obj = V110.V700.FirstOrDefault(Function(o) o.Presentation(0) = sPresentation)
-                If obj IsNot Nothing Then
-                    result = obj.Index
+                Dim record700 = V110.V700.FirstOrDefault(Function(o) o.Presentation(0) = sPresentation)
+                If record700 IsNot Nothing Then
+                    result = record700.Index
                 Else
                     Throw New NotSupportedException
                 End If
@@ -241,9 +241,9 @@ Partial Public Class VDI_Part05
                         Throw New NotSupportedException
                 End Select
 
-                Dim obj = V110.V700.FirstOrDefault(Function(o) o.Presentation(0) = sPresentation)
-                If obj IsNot Nothing Then
-                    result = obj.Index
+                Dim record700 = V110.V700.FirstOrDefault(Function(o) o.Presentation(0) = sPresentation)
+                If record700 IsNot Nothing Then
+                    result = record700.Index
                 Else
                     Throw New NotSupportedException
                 End If
@@ -328,9 +328,9 @@ Partial Public Class VDI_Part05
             Case "700"
                 ' Format/ Breite x Hoehe
                 Dim sPresentation As String = ordercode.GetPart("09").CurrentPresentation.Replace("x", " x ")
-                Dim obj = V110.V700.FirstOrDefault(Function(o) o.Presentation(0) = sPresentation)
-                If obj IsNot Nothing Then
-                    result = obj.Index
+                Dim record700 = V110.V700.FirstOrDefault(Function(o) o.Presentation(0) = sPresentation)
+                If record700 IsNot Nothing Then
+                    result = record700.Index
                 Else
                     Throw New NotSupportedException
                 End If

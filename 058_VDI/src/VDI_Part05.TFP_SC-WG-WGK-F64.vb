@@ -123,16 +123,16 @@ Partial Public Class VDI_Part05
         Dim get_00790024_I16, get_00790024_I20, get_00790024_I25, get_00790024_I26, get_00790024_I30, get_00790024_I35, get_00790024_I36, get_00790024_I40 As Integer
         Dim get_00790024_I46, get_00790024_I50, get_00790024_I55, get_00790024_I56 As Integer
 
-        Dim text002 = String.Empty
+        Dim ralColour = String.Empty
 
         Dim tmpORD = DirectCast(ordercode, Tools.OrderCode.OrdercodeAdapter)
 
         ' "P1-RAL9010" gives "RAL9010", which becomes "RAL 9010"; text that already has the space
         ' is left as is.
         If tmpORD.NewOrdercode.GetPart(3).CurrentPresentation.StartsWith("P1-RAL") Then
-            text002 = tmpORD.NewOrdercode.GetPart(3).CurrentPresentation.Split("-")(1)
-            If Not text002.Contains("RAL ") Then
-                text002 = text002.Replace("RAL", "RAL ")
+            ralColour = tmpORD.NewOrdercode.GetPart(3).CurrentPresentation.Split("-")(1)
+            If Not ralColour.Contains("RAL ") Then
+                ralColour = ralColour.Replace("RAL", "RAL ")
             End If
         End If
 
@@ -162,7 +162,7 @@ Partial Public Class VDI_Part05
 
         ' Both calls take the same positional arguments; I70 sits in the 14th slot and the
         ' unassigned indices are 0.
-        Dim text001 = CopyIndexToString(get_00790024_I16, get_00790024_I20, get_00790024_I25, get_00790024_I26, get_00790024_I30, get_00790024_I35, get_00790024_I36, get_00790024_I40, get_00790024_1_bpo, get_00790024_I46, get_00790024_I50, get_00790024_I55, get_00790024_I56, get_00790024_I70, 0)
+        Dim vdiIndex = CopyIndexToString(get_00790024_I16, get_00790024_I20, get_00790024_I25, get_00790024_I26, get_00790024_I30, get_00790024_I35, get_00790024_I36, get_00790024_I40, get_00790024_1_bpo, get_00790024_I46, get_00790024_I50, get_00790024_I55, get_00790024_I56, get_00790024_I70, 0)
         Dim dic_001 = CopyIndexToDic(get_00790024_I16, get_00790024_I20, get_00790024_I25, get_00790024_I26, get_00790024_I30, get_00790024_I35, get_00790024_I36, get_00790024_I40, get_00790024_1_bpo, get_00790024_I46, get_00790024_I50, get_00790024_I55, get_00790024_I56, get_00790024_I70, 0)
 
         Dim bxx0 = get_00790024_1_bopt_0
@@ -189,8 +189,8 @@ Partial Public Class VDI_Part05
         dic_001.Add("H1", bxx1.ToString())
 
         dic_001.Add("FARBE1", Farbe1.ToString())
-        dic_001.Add("VDIIND", text001)
-        dic_001.Add("RALFarbe", text002)
+        dic_001.Add("VDIIND", vdiIndex)
+        dic_001.Add("RALFarbe", ralColour)
 
         Return dic_001
 
@@ -222,14 +222,14 @@ Partial Public Class VDI_Part05
             farbe1 = 60
         End If
 
-        Dim text001 = CopyIndexToString(0, 0, 0, 0, 0, 0, 0, 0, get_00790024_1_bpo, 0, 0, 0, 0, i, 0)
+        Dim vdiIndex = CopyIndexToString(0, 0, 0, 0, 0, 0, 0, 0, get_00790024_1_bpo, 0, 0, 0, 0, i, 0)
         Dim dic_001 = CopyIndexToDic(0, 0, 0, 0, 0, 0, 0, 0, get_00790024_1_bpo, 0, 0, 0, 0, i, 0)
 
         dic_001.Add("B", bxx.ToString())
         dic_001.Add("H", szn.ToString())
 
         dic_001.Add("FARBE1", farbe1.ToString())
-        dic_001.Add("VDIIND", text001)
+        dic_001.Add("VDIIND", vdiIndex)
         dic_001.Add("RALFarbe", color)
 
         Return dic_001
@@ -375,7 +375,7 @@ Partial Public Class VDI_Part05
 
         ' Any index of 0 or less prints "???". I16, I25, I26, I35 and I36 are never set here, so
         ' they always print "???", e.g. "???/005/???/???/002/???/???".
-        Dim text002 = String.Format("{0}/{1}/{2}/{3}/{4}/{5}/{6}",
+        Dim vdiIndex = String.Format("{0}/{1}/{2}/{3}/{4}/{5}/{6}",
                               If(get_00790024_I16 > 0, get_00790024_I16.ToString("000"), "???"),
                               If(get_00790024_I20 > 0, get_00790024_I20.ToString("000"), "???"),
                               If(get_00790024_I25 > 0, get_00790024_I25.ToString("000"), "???"),
@@ -415,7 +415,7 @@ Partial Public Class VDI_Part05
                     {"I55", get_00790024_I55.ToString},
                     {"I56", get_00790024_I56.ToString},
                     {"I70", i.ToString},
-                    {"VDIIND", text002}
+                    {"VDIIND", vdiIndex}
                     }
 
     End Function
