@@ -43,8 +43,7 @@ Public Class WeatherGridInputControl
         Dim direction = Me.JalousieData.SplitDirection
         ' A face area of zero yields Infinity or NaN here rather than an exception.
         Dim fArea = WeatherGridTechnicalData.CalculateFaceArea(gridWidth, gridHeight, totalframewidth, direction)
-        Dim velocity As Double = (volumeflow_m3_per_hour / (3600 * fArea))
-        Return velocity
+        Return volumeflow_m3_per_hour / (3600 * fArea)
     End Function
     ''' <summary>
     ''' Inverse of GetAirVelocityByAirVolumeflow: 2 with a face area of 0.5 gives 2 * 0.5 * 3600 /
@@ -60,8 +59,7 @@ Public Class WeatherGridInputControl
         Dim gridWidth As Integer = Me.JalousieData.GetWidth()
         Dim direction = Me.JalousieData.SplitDirection
         Dim fArea = WeatherGridTechnicalData.CalculateFaceArea(gridWidth, gridHeight, totalframewidth, direction)
-        Dim volumeflow As Double = ((velocity * fArea * 3600) / 3.6)
-        Return volumeflow
+        Return (velocity * fArea * 3600) / 3.6
     End Function
 
     ''' <summary>

@@ -53,8 +53,7 @@ Public Class NozzleTubeModule
     ''' </summary>
     Public Overrides Function GetManfacturerInfoText(ByVal orderCode As ICode) As String
 
-        Dim productSpecification = _legacyNozzleTubeModule.ProductDataObject.GetProductSpecification("{0}", "")
-        Return productSpecification
+        Return _legacyNozzleTubeModule.ProductDataObject.GetProductSpecification("{0}", "")
     End Function
 
     Public Overrides Function CanShowVDIGraphic() As Boolean

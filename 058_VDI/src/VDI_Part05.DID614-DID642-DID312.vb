@@ -65,8 +65,7 @@ Partial Public Class VDI_Part05
                 Dim fm = $"{ordercode.GetPart("02").GetOption("01").CurrentPresentation}x{ordercode.GetPart("02").GetOption("02").CurrentPresentation}"
                 ' Single throws if the "<opt01>x<opt02>" key matches no V700 entry or more than
                 ' one.
-                Dim vdiIndex700 = (From m In V110.V700 Where m.Fm = fm).Single().Index
-                Return vdiIndex700
+                Return (From m In V110.V700 Where m.Fm = fm).Single().Index
         End Select
         Return Result
 
@@ -239,8 +238,7 @@ Partial Public Class VDI_Part05
                 ' "[3]", which must match exactly one Fm in the V250 list.
                 Dim anzahl = $"[{ordercode.GetPart("03").GetOption("01").CurrentSignature.SignaturKey.Replace("1x", "")}]"
                 ' The recursive "200" lookup throws unless part 01 option 02 is "2" or "4".
-                Dim vdiIndex250 = (From m In V110.V200(VDIINDEX_DID642(ordercode, "200")).V250 Where m.Fm = anzahl).Single().Index
-                Return vdiIndex250
+                Return (From m In V110.V200(VDIINDEX_DID642(ordercode, "200")).V250 Where m.Fm = anzahl).Single().Index
             Case "260"
             Case "300"
                 Select Case ordercode.GetPart("01").GetOption("04").CurrentSignature.SignaturKey
@@ -300,15 +298,13 @@ Partial Public Class VDI_Part05
                 'Herstellerartikel
             Case "700"
                 Dim fm = $"{ordercode.GetPart("02").GetOption("01").CurrentPresentation}x{ordercode.GetPart("02").GetOption("02").CurrentPresentation}"
-                Dim vdiIndex700 = (From m In V110.V700 Where m.Fm = fm).Single().Index
-                Return vdiIndex700
+                Return (From m In V110.V700 Where m.Fm = fm).Single().Index
             Case "700.01"
                 Dim fm = $"{ordercode.GetPart("02").GetOption("01").CurrentPresentation}x{ordercode.GetPart("02").GetOption("02").CurrentPresentation}"
                 Dim vdiIndex700 = (From m In V110.V700 Where m.Fm = fm).Single()
                 Dim dWO = ordercode.GetPart("02").GetOption("03").CurrentSignature.GetValue(Of Double)()
                 ' WOD is compared to the option value by exact Double equality.
-                Dim vdiIndex70001 = (From m In vdiIndex700.V71001 Where m.WOD = dWO).SingleOrDefault().Index
-                Return vdiIndex70001
+                Return (From m In vdiIndex700.V71001 Where m.WOD = dWO).SingleOrDefault().Index
 
         End Select
         Return Result

@@ -21,8 +21,7 @@ Public NotInheritable Class VdiGenerator
 
     Public Shared Function GetVdiFileName(productName As String) As String
         Dim pathVdiFile As String = String.Format("{0}_{1}.geo", productName, Process.GetCurrentProcess().Id)
-        Dim vdiFilePath As String = Path.Combine(_EnvironmentService.TempPath.FullName, pathVdiFile)
-        Return vdiFilePath
+        Return Path.Combine(_EnvironmentService.TempPath.FullName, pathVdiFile)
     End Function
 
     Public Shared Function AlterGeo(geoFile As VDI_Geometrie, isForVDIViewer As Boolean) As VDI_Geometrie

@@ -934,8 +934,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
         private static string BuildOrderCodePartsToCompare(string currentOrderCode)
         {
             var matring = currentOrderCode.Split('/');
-            var orderCodePartsToCompare = $"{matring[0]}/{matring[1]}";
-            return orderCodePartsToCompare;
+            return $"{matring[0]}/{matring[1]}";
         }
 
         public override void SynchronizeWithChild(IData child)
