@@ -898,7 +898,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             try
                             {
                                 oldData = projectService.Load<LabControlData>(sourceXmlDocument);
-                                var mappingValue = (double)Math.Round((double)this.GetVolumeFlowFactor(double.Parse(oldData.NewOrdercode?.GetPart("08").GetOption("03").CurrentPresentation), unit).Value, 0);
+                                var mappingValue = Math.Round((double)this.GetVolumeFlowFactor(double.Parse(oldData.NewOrdercode?.GetPart("08").GetOption("03").CurrentPresentation), unit).Value, 0);
                                 this.SetTarget(mappingValue, clsUnits.eUnit.None, targetProperties[Guid.Parse("BA195867-7CCC-4932-0002-000000000001")]);
                             }
                             catch (Exception)
@@ -931,8 +931,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         }
                         else
                         {
-                            peak = (double)Math.Round((double)this.GetVolumeFlowFactor(double.Parse(target.OrderCode.GetPart("08").GetOption("01").CurrentPresentation), unit).Value, 0);
-                            avg = (double)Math.Round((double)this.GetVolumeFlowFactor(double.Parse(target.OrderCode.GetPart("08").GetOption("02").CurrentPresentation), unit).Value, 0);
+                            peak = Math.Round((double)this.GetVolumeFlowFactor(double.Parse(target.OrderCode.GetPart("08").GetOption("01").CurrentPresentation), unit).Value, 0);
+                            avg = Math.Round((double)this.GetVolumeFlowFactor(double.Parse(target.OrderCode.GetPart("08").GetOption("02").CurrentPresentation), unit).Value, 0);
                         }
 
                         this.SetTarget(peak, clsUnits.eUnit.None, targetProperties[Guid.Parse("4701ED82-4B8B-4B5F-852F-5BC723BB8BF6")]);
