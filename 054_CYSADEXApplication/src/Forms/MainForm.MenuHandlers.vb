@@ -695,8 +695,8 @@ Namespace Forms
 
         Private Sub mnuTestAutomat_ItemClick(sender As Object, e As ItemClickEventArgs) Handles mnuTestAutomat.ItemClick
 #If VDI Then
-            Dim test As New MainTestAutomat()
-            test.TestSeries()
+            Dim testAutomat As New MainTestAutomat()
+            testAutomat.TestSeries()
 #End If
         End Sub
 

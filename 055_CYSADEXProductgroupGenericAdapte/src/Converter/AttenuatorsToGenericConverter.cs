@@ -313,10 +313,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 dd = new Tools.Interchange.clsUnits(GetCurrentMetric());
                 // The cast truncates toward zero, so a stored 2.9 becomes 2.
                 target.Quantity = (Int32)GetDoubleValue(sourceXmlDocument, "_Quantity");
-                double temp1 = GetDoubleValue(sourceXmlDocument, "_Volumeflow", "_Value");
-                //temp1 = 0 should be homogenious with air diffuser products
-                temp1 = (temp1 == 0) ? 0.2777777777777778 : temp1;
-                SetTarget(temp1, Tools.Interchange.clsUnits.eUnit.u_Flow, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000001")]);
+                double volumeflow = GetDoubleValue(sourceXmlDocument, "_Volumeflow", "_Value");
+                //volumeflow = 0 should be homogenious with air diffuser products
+                volumeflow = (volumeflow == 0) ? 0.2777777777777778 : volumeflow;
+                SetTarget(volumeflow, Tools.Interchange.clsUnits.eUnit.u_Flow, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000001")]);
                 if (new string[] { "MK", "XK", "RS" }.Contains(target.OrderCode.SerieAlias))
                     target.Business.StrategyId = Guid.Parse("1b98a6e2-a574-45ee-84a6-b0aa4453572b");
 

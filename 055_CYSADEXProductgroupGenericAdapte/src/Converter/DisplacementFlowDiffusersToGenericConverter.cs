@@ -169,7 +169,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
              sourceProductItemOrderCode);
          // Keeps the full code, including the alias, because the parameter is replaced by its
          // alias-stripped form below.
-         string aaa = (string)sourceProductItemOrderCode.Clone();
+         string fullSourceOrderCode = (string)sourceProductItemOrderCode.Clone();
          Core.Model.IOC.IOrderCode targetOrderCode;
          string origSerie = string.Empty;
          origSerie = GetOrigSerie(sourceProductItemOrderCode);
@@ -187,7 +187,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
          bool hit = false;
          int sourceOCPartIdx = -1;
          Core.SyntaxParser syntaxParser = new Core.SyntaxParser();
-         string identifiere = CompleteAliasName(aaa, bl, true);
+         string identifiere = CompleteAliasName(fullSourceOrderCode, bl, true);
          // The second dash-separated field of the identifier selects part 01 option 01, for
          // example "WE" from "QL-WE". This needs a code that starts with "QL-" or has alias QL-xx;
          // otherwise the identifier is empty and index 1 throws.

@@ -933,8 +933,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
         /// </summary>
         private static string BuildOrderCodePartsToCompare(string currentOrderCode)
         {
-            var matring = currentOrderCode.Split('/');
-            return $"{matring[0]}/{matring[1]}";
+            var orderCodeParts = currentOrderCode.Split('/');
+            return $"{orderCodeParts[0]}/{orderCodeParts[1]}";
         }
 
         public override void SynchronizeWithChild(IData child)
