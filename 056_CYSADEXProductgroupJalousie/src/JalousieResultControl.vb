@@ -84,7 +84,7 @@ Public Class JalousieResultControl
     End Sub
 
     Public Sub UpdateData(ByVal writeToControl As Boolean)
-        Dim trnaslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
+        Dim translatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
         Dim attachmentText As String = String.Empty
 
         ' Is and = have equal precedence and are evaluated left to right, so this reads as
@@ -105,7 +105,7 @@ Public Class JalousieResultControl
 
                 ' Reads as two units of the given size, for example "2 Multileaf dampers à"
                 ' followed by the size text from EvaluateSplittingSize.
-                lbcSplittingInfo.Text = String.Format("2 {0} à {1}", trnaslatingService.Translate(technicianName), EvaluateSplittingSize())
+                lbcSplittingInfo.Text = String.Format("2 {0} à {1}", translatingService.Translate(technicianName), EvaluateSplittingSize())
                 LayoutCtrlItemSplitInfo.Visibility = Utils.LayoutVisibility.Always
                 ClapOrientationLabelControl.Visible = True
                 LayoutControlItemClapOrientation.Visibility = Utils.LayoutVisibility.Always
@@ -289,7 +289,7 @@ Public Class JalousieResultControl
     End Function
 
     Private Function GetAttachmentText() As String
-        Dim trnaslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
+        Dim translatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
         Dim attachmentText As String
 
         ' Without a selected construction the orientation label gets no suffix.
@@ -298,9 +298,9 @@ Public Class JalousieResultControl
             ' Only "FE" yields attachments; every other value, including Nothing, yields drives.
             Select Case durchschlagsicherung
                 Case "FE"
-                    attachmentText = ", 2 " & trnaslatingService.Translate("Attachments")
+                    attachmentText = ", 2 " & translatingService.Translate("Attachments")
                 Case Else
-                    attachmentText = ", 2 " & trnaslatingService.Translate("Drives")
+                    attachmentText = ", 2 " & translatingService.Translate("Drives")
             End Select
         Else
             attachmentText = String.Empty
