@@ -228,7 +228,7 @@ Namespace Controls.ProjectTree
 
             Try
 
-                Dim plist1 As List(Of IData) =
+                Dim productDataList As List(Of IData) =
                     (From obj In GetDataObjects(selectedItems) Where TypeOf obj Is IProductData).Distinct.ToList
                 Dim projService As IProjectService = ServiceLocator.Current.GetInstance(Of IProjectService)
                 Dim selectedItemsNew As New List(Of AbstractItem)
@@ -238,7 +238,7 @@ Namespace Controls.ProjectTree
                     End If
                 Next
                 Dim projectInfo As DataTable = projService.GetProjectSelection(selectedItemsNew)
-                Dim datasList As Dictionary(Of Integer, IData) = GetDataObjectHashTable(plist1)
+                Dim datasList As Dictionary(Of Integer, IData) = GetDataObjectHashTable(productDataList)
                 If projectInfo IsNot Nothing Then
 
                     Dim printing As IPrintingService = ServiceLocator.Current.GetInstance(Of IPrintingService)()
@@ -298,16 +298,16 @@ Namespace Controls.ProjectTree
                 End If
 
 
-                Dim plist1 = (From obj In itemslist Where TypeOf obj Is IProductData).ToList
+                Dim productDataList = (From obj In itemslist Where TypeOf obj Is IProductData).ToList
 
 
                 Dim projService As IProjectService = ServiceLocator.Current.GetInstance(Of IProjectService)
                 Dim projectInfo As DataTable = projService.GetProjectInfo(rootData)
-                Dim datasList As Dictionary(Of Integer, IData) = GetDataObjectHashTable(plist1)
+                Dim datasList As Dictionary(Of Integer, IData) = GetDataObjectHashTable(productDataList)
                 If projectInfo IsNot Nothing Then
                     ' More than one product data selects printAllOptions; one or none selects
                     ' printOptions. IIf returns Object, hence the CType.
-                    Dim options As PrintOptions = CType(VBLang.IIf(plist1.Count > 1, printAllOptions, printOptions),
+                    Dim options As PrintOptions = CType(VBLang.IIf(productDataList.Count > 1, printAllOptions, printOptions),
                                                         PrintOptions)
                     Dim printing As IPrintingService = ServiceLocator.Current.GetInstance(Of IPrintingService)()
                     ' **** 23.05.18 ****
