@@ -69,7 +69,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             {
                 if (convertibleItems.First().Value.Parent == null)
                 {
-                    bool displayFormCreatedByConverterNotDueToPM2147 = false;
+                    bool displayFormCreatedByConverter = false;
                     string messageDecision = MessageDecision;
                     string actionDecision = ActionDecision;
                     // The list is replaced on every call, so events from an earlier run are not
@@ -79,7 +79,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     List<ConversionEvent> notificationEvents = new List<ConversionEvent>();
 
                     VisitConvertibleProjectItems<List<ConversionEvent>>(projectItem, convertibleItems, ConvertProjectItem, _ConversionEvents);
-                    TreatConvwersionEvents(projectItem, convertibleItems, ref displayFormCreatedByConverterNotDueToPM2147, ref messageDecision, ref actionDecision, ref popupEvents, notificationEvents);
+                    TreatConvwersionEvents(projectItem, convertibleItems, ref displayFormCreatedByConverter, ref messageDecision, ref actionDecision, ref popupEvents, notificationEvents);
                     return;
                 }
             }
