@@ -79,14 +79,14 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             LabControlAccessoriesData data = (LabControlAccessoriesData)target;
             RetrieveDataObject(item, sourceXmlDocument, data);
 
-            AbstractItem item2 = item as AbstractItem;
+            AbstractItem abstractItem = item as AbstractItem;
             // After a sub-item changes, its parent's data is synchronised and stored again so that
             // the parent reflects the child.
-            if (item2 is ProductSubItem)
+            if (abstractItem is ProductSubItem)
             {
-                IProductData dataById3 = projService.GetDataById<IProductData>(item2.Parent.Id);
-                dataById3.SynchronizeWithProject(item2.Parent);
-                projService.AddOrUpdateProductdata(dataById3.Id, dataById3);
+                IProductData parentData = projService.GetDataById<IProductData>(abstractItem.Parent.Id);
+                parentData.SynchronizeWithProject(abstractItem.Parent);
+                projService.AddOrUpdateProductdata(parentData.Id, parentData);
             }
 
             ConversionEvent conversion = new ConversionEvent();
@@ -344,9 +344,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 if (item.GetType() == typeof(ProductSubItem))
                 {
                     ProductSubItem productSubItem = (ProductSubItem)item;
-                    IProductData dataById3 = projectService.GetDataById<IProductData>(productSubItem.Parent.Id);
-                    dataById3.SynchronizeWithProject(null);
-                    projectService.AddOrUpdateProductdata(dataById3.Id, dataById3);
+                    IProductData parentData = projectService.GetDataById<IProductData>(productSubItem.Parent.Id);
+                    parentData.SynchronizeWithProject(null);
+                    projectService.AddOrUpdateProductdata(parentData.Id, parentData);
                     projectService.DeleteItem(item.Id);
                 }
                 else

@@ -227,17 +227,17 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                                 new NotNullCondition(SerieLegacy.Column.PlugInName),
                                                 new LikeCondition(SerieLegacy.Column.PlugInName, "GENERIC_ADAPTER"));
 
-            var enumera1 = serieRepository.Where(andCondition1);
+            var aliasSeries = serieRepository.Where(andCondition1);
 
             // When the market area maps to another series, the last series found for the original
             // alias is also included.
-            if (localSerieAlias != serieAlias && enumera1.Any())
+            if (localSerieAlias != serieAlias && aliasSeries.Any())
             {
                 try
                 {
                     IOrderCodeRepository orderCodeRepository = ServiceLocator.Current.GetInstance<IOrderCodeRepository>();
                     // A duplicate from SingleOrDefault is reported as a duplicated version.
-                    var secondAndCondition = new AndCondition(new EqualCondition(OrderCodeLegacy.Column.SerieID, enumera1.Last().SerieID),
+                    var secondAndCondition = new AndCondition(new EqualCondition(OrderCodeLegacy.Column.SerieID, aliasSeries.Last().SerieID),
                                                       new EqualCondition(OrderCodeLegacy.Column.Valid, true));
 
                     // At most one available order code per series is allowed; more than one
@@ -245,7 +245,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     var legacyOrdercodeh = orderCodeRepository.Where(secondAndCondition).SingleOrDefault();
                     if (legacyOrdercodeh != null)
                     {
-                        allFound.Add(enumera1.Last(), legacyOrdercodeh.Version);
+                        allFound.Add(aliasSeries.Last(), legacyOrdercodeh.Version);
                     }
                 }
                 catch (Exception ex)

@@ -402,14 +402,14 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                 var rangeV2 = part.GetOption("02").Range;
                                 // This holds minVolume within the range. With a range of 50..500,
                                 // 20 gives 50 and 600 gives 500.
-                                var val1 = Math.Min(Math.Max(rangeV1.Min, minVolume), rangeV1.Max);
+                                var vMin = Math.Min(Math.Max(rangeV1.Min, minVolume), rangeV1.Max);
                                 // This holds maxVolume within the range. With a range of 50..500,
                                 // 900 gives 500 and 20 gives 50.
-                                var val2 = Math.Min(Math.Max(rangeV2.Min, maxVolume), rangeV2.Max);
-                                part.GetOption("01").SetCurrentSignatureValue(val1, true);
-                                part.GetOption("02").SetCurrentSignatureValue(val2, true);
-                                opValDic.Add("Vmin", val1);
-                                opValDic.Add("Vmax", val2);
+                                var vMax = Math.Min(Math.Max(rangeV2.Min, maxVolume), rangeV2.Max);
+                                part.GetOption("01").SetCurrentSignatureValue(vMin, true);
+                                part.GetOption("02").SetCurrentSignatureValue(vMax, true);
+                                opValDic.Add("Vmin", vMin);
+                                opValDic.Add("Vmax", vMax);
                             }
                             break;
                         case "2P":
