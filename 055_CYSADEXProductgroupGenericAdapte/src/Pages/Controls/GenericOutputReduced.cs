@@ -181,36 +181,36 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages.Controls
                     Name = "labelName",
                     Text = vm.DisplayName
                 };
-                var item1 = new LayoutControlItem(this.layoutControl1, labelName)
+                var nameItem = new LayoutControlItem(this.layoutControl1, labelName)
                 {
                     TextVisible = false,
                     Name = vm.Id.ToString() + "_Name",
                     Control = labelName,
                 };
-                itemControlMaster.AddItem(item1);
+                itemControlMaster.AddItem(nameItem);
                 var labelValue = new LabelControl()
                 {
                     Name = "labelValue",
                     Text = vm.DisplayValue
                 };
-                var item2 = new LayoutControlItem(this.layoutControl1, labelValue)
+                var valueItem = new LayoutControlItem(this.layoutControl1, labelValue)
                 {
                     TextVisible = false,
                     Name = vm.Id.ToString() + "_Value",
                 };
-                item2.Move(item1, InsertType.Top);
+                valueItem.Move(nameItem, InsertType.Top);
                 var labelUnit = new LabelControl()
                 {
                     Name = "labelUnit",
                     Text = vm.DisplayUnit
                 };
-                var item3 = new LayoutControlItem(this.layoutControl1, labelUnit)
+                var unitItem = new LayoutControlItem(this.layoutControl1, labelUnit)
                 {
                     TextVisible = false,
                     Name = vm.Id.ToString() + "_Unit",
                 };
-                item3.Move(item2, InsertType.Top);
-                item2.Move(item2, InsertType.Top);
+                unitItem.Move(valueItem, InsertType.Top);
+                valueItem.Move(valueItem, InsertType.Top);
                 this.layoutControl1.Root.Add(itemControlMaster);
                 if (last != null)
                     itemControlMaster.Move(last, InsertType.Bottom);
