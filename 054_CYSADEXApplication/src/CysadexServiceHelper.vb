@@ -874,10 +874,10 @@ Public Class CysadexServiceHelper
                             ' Pressure comes from the set's own property whose name contains "Δ".
                             ' Without one, every setting repeats the shared static pressure
                             ' property.
-                            Dim tp1 As CYSADEX.Business.Product.Objects.ITechnicalProperty = If(propertySet.Properties.FirstOrDefault(Function(tp) tp.Name.Contains("Δ")), staticPressureDifferentialTechnicalProperty)
+                            Dim pressureDiffProperty As CYSADEX.Business.Product.Objects.ITechnicalProperty = If(propertySet.Properties.FirstOrDefault(Function(tp) tp.Name.Contains("Δ")), staticPressureDifferentialTechnicalProperty)
 
-                            If tp1 IsNot Nothing Then
-                                currentSetting.PressureDiffCurveY.Add(System.Math.Round(tp1.Value, tp1.Precision))
+                            If pressureDiffProperty IsNot Nothing Then
+                                currentSetting.PressureDiffCurveY.Add(System.Math.Round(pressureDiffProperty.Value, pressureDiffProperty.Precision))
                             End If
 
                             ' Single throws when no name, or more than one name, in the set
@@ -898,10 +898,10 @@ Public Class CysadexServiceHelper
                         ' point, even though the setting belongs to another set. All settings
                         ' therefore get the same attenuation values.
                         If outputAcoustic IsNot Nothing Then
-                            Dim tp1 As CYSADEX.Business.Product.Objects.ITechnicalProperty = outputAcoustic.Properties.FirstOrDefault(Function(tp) tp.Name.Contains("63"))
+                            Dim band63HzProperty As CYSADEX.Business.Product.Objects.ITechnicalProperty = outputAcoustic.Properties.FirstOrDefault(Function(tp) tp.Name.Contains("63"))
 
-                            If tp1 IsNot Nothing Then
-                                Dim tpIndexc As Integer = outputAcoustic.Properties.IndexOf(tp1)
+                            If band63HzProperty IsNot Nothing Then
+                                Dim tpIndexc As Integer = outputAcoustic.Properties.IndexOf(band63HzProperty)
 
                                 For ix As Integer = 0 To 8 - 1
                                     currentSetting.AttenuationCurveY(CType(ix + 1, AcousticType)).Add(System.Math.Round(outputAcoustic.Properties((tpIndexc + ix)).Value, outputAcoustic.Properties((tpIndexc + ix)).Precision))

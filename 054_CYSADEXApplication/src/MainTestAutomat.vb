@@ -409,15 +409,15 @@ Friend Class MainTestAutomat
             Dim col1_serie As GridColumn = gv.Columns(0)
             Dim col2_dim As GridColumn = gv.Columns(1)
             Dim idx As Integer
-            Dim c1 As Object
-            Dim c2 As Object
+            Dim serieValue As Object
+            Dim dimensionValue As Object
             For idx = 0 To gv.RowCount - 1
-                c1 = gv.GetRowCellValue(idx, col1_serie)
-                c2 = gv.GetRowCellValue(idx, col2_dim)
+                serieValue = gv.GetRowCellValue(idx, col1_serie)
+                dimensionValue = gv.GetRowCellValue(idx, col2_dim)
                 ' Both columns must match the cell text exactly, and the first matching row gets
                 ' focus. When no row matches, the focused row stays as it was and a modal message
                 ' halts the run until it is confirmed.
-                If c1.ToString = col1 And c2.ToString = col2 Then
+                If serieValue.ToString = col1 And dimensionValue.ToString = col2 Then
                     found = True
                     gv.FocusedRowHandle = gv.GetRowHandle(idx)
                     Exit For
