@@ -69,7 +69,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             {
                 if (convertibleItems.First().Value.Parent == null)
                 {
-                    bool displayFormCreatedByConverterNotDueToPM2147 = false;
+                    bool displayFormCreatedByConverter = false;
                     string messageDecision = MessageDecision;
                     string actionDecision = ActionDecision;
                     // The list is replaced on every call, so events from an earlier run are not
@@ -79,7 +79,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                     List<ConversionEvent> notificationEvents = new List<ConversionEvent>();
 
                     VisitConvertibleProjectItems<List<ConversionEvent>>(projectItem, convertibleItems, ConvertProjectItem, _ConversionEvents);
-                    TreatConvwersionEvents(projectItem, convertibleItems, ref displayFormCreatedByConverterNotDueToPM2147, ref messageDecision, ref actionDecision, ref popupEvents, notificationEvents);
+                    TreatConvwersionEvents(projectItem, convertibleItems, ref displayFormCreatedByConverter, ref messageDecision, ref actionDecision, ref popupEvents, notificationEvents);
                     return;
                 }
             }
@@ -313,10 +313,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 dd = new Tools.Interchange.clsUnits(GetCurrentMetric());
                 // The cast truncates toward zero, so a stored 2.9 becomes 2.
                 target.Quantity = (Int32)GetDoubleValue(sourceXmlDocument, "_Quantity");
-                double temp1 = GetDoubleValue(sourceXmlDocument, "_Volumeflow", "_Value");
-                //temp1 = 0 should be homogenious with air diffuser products
-                temp1 = (temp1 == 0) ? 0.2777777777777778 : temp1;
-                SetTarget(temp1, Tools.Interchange.clsUnits.eUnit.u_Flow, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000001")]);
+                double volumeflow = GetDoubleValue(sourceXmlDocument, "_Volumeflow", "_Value");
+                //volumeflow = 0 should be homogenious with air diffuser products
+                volumeflow = (volumeflow == 0) ? 0.2777777777777778 : volumeflow;
+                SetTarget(volumeflow, Tools.Interchange.clsUnits.eUnit.u_Flow, targetProduct.TechnicalPropertiesByIdDict[Guid.Parse("ba195867-7ccc-4932-0002-000000000001")]);
                 if (new string[] { "MK", "XK", "RS" }.Contains(target.OrderCode.SerieAlias))
                     target.Business.StrategyId = Guid.Parse("1b98a6e2-a574-45ee-84a6-b0aa4453572b");
 

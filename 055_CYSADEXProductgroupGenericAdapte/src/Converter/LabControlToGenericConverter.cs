@@ -402,14 +402,14 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                 var rangeV2 = part.GetOption("02").Range;
                                 // This holds minVolume within the range. With a range of 50..500,
                                 // 20 gives 50 and 600 gives 500.
-                                var val1 = Math.Min(Math.Max(rangeV1.Min, minVolume), rangeV1.Max);
+                                var vMin = Math.Min(Math.Max(rangeV1.Min, minVolume), rangeV1.Max);
                                 // This holds maxVolume within the range. With a range of 50..500,
                                 // 900 gives 500 and 20 gives 50.
-                                var val2 = Math.Min(Math.Max(rangeV2.Min, maxVolume), rangeV2.Max);
-                                part.GetOption("01").SetCurrentSignatureValue(val1, true);
-                                part.GetOption("02").SetCurrentSignatureValue(val2, true);
-                                opValDic.Add("Vmin", val1);
-                                opValDic.Add("Vmax", val2);
+                                var vMax = Math.Min(Math.Max(rangeV2.Min, maxVolume), rangeV2.Max);
+                                part.GetOption("01").SetCurrentSignatureValue(vMin, true);
+                                part.GetOption("02").SetCurrentSignatureValue(vMax, true);
+                                opValDic.Add("Vmin", vMin);
+                                opValDic.Add("Vmax", vMax);
                             }
                             break;
                         case "2P":
@@ -898,7 +898,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             try
                             {
                                 oldData = projectService.Load<LabControlData>(sourceXmlDocument);
-                                var mappingValue = (double)Math.Round((double)this.GetVolumeFlowFactor(double.Parse(oldData.NewOrdercode?.GetPart("08").GetOption("03").CurrentPresentation), unit).Value, 0);
+                                var mappingValue = Math.Round((double)this.GetVolumeFlowFactor(double.Parse(oldData.NewOrdercode?.GetPart("08").GetOption("03").CurrentPresentation), unit).Value, 0);
                                 this.SetTarget(mappingValue, clsUnits.eUnit.None, targetProperties[Guid.Parse("BA195867-7CCC-4932-0002-000000000001")]);
                             }
                             catch (Exception)
@@ -931,8 +931,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                         }
                         else
                         {
-                            peak = (double)Math.Round((double)this.GetVolumeFlowFactor(double.Parse(target.OrderCode.GetPart("08").GetOption("01").CurrentPresentation), unit).Value, 0);
-                            avg = (double)Math.Round((double)this.GetVolumeFlowFactor(double.Parse(target.OrderCode.GetPart("08").GetOption("02").CurrentPresentation), unit).Value, 0);
+                            peak = Math.Round((double)this.GetVolumeFlowFactor(double.Parse(target.OrderCode.GetPart("08").GetOption("01").CurrentPresentation), unit).Value, 0);
+                            avg = Math.Round((double)this.GetVolumeFlowFactor(double.Parse(target.OrderCode.GetPart("08").GetOption("02").CurrentPresentation), unit).Value, 0);
                         }
 
                         this.SetTarget(peak, clsUnits.eUnit.None, targetProperties[Guid.Parse("4701ED82-4B8B-4B5F-852F-5BC723BB8BF6")]);

@@ -933,9 +933,8 @@ namespace CYSADEX.Productgroup.GenericAdapter.Data
         /// </summary>
         private static string BuildOrderCodePartsToCompare(string currentOrderCode)
         {
-            var matring = currentOrderCode.Split('/');
-            var orderCodePartsToCompare = $"{matring[0]}/{matring[1]}";
-            return orderCodePartsToCompare;
+            var orderCodeParts = currentOrderCode.Split('/');
+            return $"{orderCodeParts[0]}/{orderCodeParts[1]}";
         }
 
         public override void SynchronizeWithChild(IData child)
