@@ -590,12 +590,12 @@ Public Class frmAWSOrderCode
 	''' e.Cancel so the dialog stays open.
 	''' </summary>
 	Protected Overrides Sub frmOptions_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
-		Dim flag = True
+		Dim bDone = True
 		Dim m_translator As CYSADEX.Core.ITranslatingService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.ITranslatingService)()
 
 		If Me.DialogResult = DialogResult.OK Then
-			Dim str1 As String
-			Dim str2 As String
+			Dim sRuleOption As String
+			Dim sTitle As String
 			Dim oMessage(2) As String
 			Dim sRuleOptionText As String
 			Dim sRulesBadGoodText As String
@@ -615,19 +615,19 @@ Public Class frmAWSOrderCode
 			Dim sLookPart As String
 			Dim oRules = Tools.Zalnero.GetRules(AWSOrderCode.Serie).ToArray()
 			Do
-				flag = True
+				bDone = True
 				' does conflict rules exist?
 				If oRules IsNot Nothing Then
 
 					For i As Integer = 0 To oRules.GetUpperBound(0)
-						Dim tmp = oRules(i).Control
-						Select Case tmp
+						Dim sControl = oRules(i).Control
+						Select Case sControl
 							Case "MSB"
 								' any conflict rule
 
 								' get Options ( RuleOption, RuleOptionText )
-								str2 = If(oRules(i).Titel, String.Empty)
-								str1 = If(oRules(i).RuleOption, String.Empty)
+								sTitle = If(oRules(i).Titel, String.Empty)
+								sRuleOption = If(oRules(i).RuleOption, String.Empty)
 								sRuleOptionText = If(oRules(i).RuleOptionText, String.Empty)
 								sRulesBadGoodText = If(oRules(i).RulesBadGoodText, String.Empty)
 								sRulePart = If(oRules(i).RulePart, String.Empty)
@@ -642,7 +642,7 @@ Public Class frmAWSOrderCode
 									eOrdercodePart = Tools.OrderCode.OrdercodeHelper.StringToOrderCodePart(sLookPart)
 									iIndex = -1
 								End If
-								If AWSOrderCode.EvaluateOrdercode(str1, sRulePart) Then
+								If AWSOrderCode.EvaluateOrdercode(sRuleOption, sRulePart) Then
 									sBadValue = If(oRules(i).BadValue, String.Empty)
 									sGoodValue = If(oRules(i).GoodValue, String.Empty)
 									' A "?" good value is replaced by a character taken from the
@@ -656,7 +656,7 @@ Public Class frmAWSOrderCode
 										sBadValue = CStr(GetCharacter(Ordercode.Part(Interchange.eOrderCodePart.SOCKET), sBadValue, sBadValue(0)))
 										sGoodValue = sGoodValue.Replace("?", sBadValue)
 									End If
-									Dim Flag3 = False
+									Dim bBadValueFound = False
 									' BadValue may list alternatives separated by ';'. The first
 									' one found in the part becomes sBadValue and is the one that
 									' gets replaced.
@@ -669,20 +669,20 @@ Public Class frmAWSOrderCode
 											' never triggers.
 											If eOrdercodePart = Interchange.eOrderCodePart.SOCKET Then
 												Dim oParts() As String = AWSOrderCode.Part(Interchange.eOrderCodePart.SOCKET).Split("x"c)
-												Flag3 = (oParts(iIndex) = sBadValue)
+												bBadValueFound = (oParts(iIndex) = sBadValue)
 											End If
 
 										Else
 											If AWSOrderCode.Query(oBadValues.GetValue(j).ToString(), eOrdercodePart) Then
 												sBadValue = oBadValues.GetValue(j).ToString()
-												Flag3 = True
+												bBadValueFound = True
 												Exit For
 											End If
 										End If
 
 
 									Next
-									If Flag3 Then
+									If bBadValueFound Then
 										If sRulesBadGoodText.Length > 0 Then
 											' RulesBadGoodText must have the form "bad;good".
 											' Without a ';', GetValue(1) throws.
@@ -692,13 +692,13 @@ Public Class frmAWSOrderCode
 											sRuleMessageBad = ""
 											sRuleMessageGood = ""
 										End If
-										Dim s = str1
+										Dim s = sRuleOption
 										' RuleOption must not be empty here. Only the text before
 										' ':' is shown to the user.
-										If str1(0) = "!"c Then
-											oMessage(2) = String.Format(oMessage(1), m_translator.Translate(s.TrimStart("!"c).Split(":"c)(0)), m_translator.Translate(sRuleOptionText), m_translator.Translate(str2), m_translator.Translate(sBadValue), m_translator.Translate(sGoodValue), m_translator.Translate(CStr(sRuleMessageBad)), m_translator.Translate(CStr(sRuleMessageGood)))
+										If sRuleOption(0) = "!"c Then
+											oMessage(2) = String.Format(oMessage(1), m_translator.Translate(s.TrimStart("!"c).Split(":"c)(0)), m_translator.Translate(sRuleOptionText), m_translator.Translate(sTitle), m_translator.Translate(sBadValue), m_translator.Translate(sGoodValue), m_translator.Translate(CStr(sRuleMessageBad)), m_translator.Translate(CStr(sRuleMessageGood)))
 										Else
-											oMessage(2) = String.Format(oMessage(0), m_translator.Translate(s.Split(":"c)(0)), m_translator.Translate(sRuleOptionText), m_translator.Translate(str2), m_translator.Translate(sBadValue), m_translator.Translate(sGoodValue), m_translator.Translate(CStr(sRuleMessageBad)), m_translator.Translate(CStr(sRuleMessageGood)))
+											oMessage(2) = String.Format(oMessage(0), m_translator.Translate(s.Split(":"c)(0)), m_translator.Translate(sRuleOptionText), m_translator.Translate(sTitle), m_translator.Translate(sBadValue), m_translator.Translate(sGoodValue), m_translator.Translate(CStr(sRuleMessageBad)), m_translator.Translate(CStr(sRuleMessageGood)))
 										End If
 										' The check scans the whole message, so any "a" followed
 										' by a space and a vowel switches the article to "an".
@@ -711,7 +711,7 @@ Public Class frmAWSOrderCode
 
 										' Only Cancel reaches e.Cancel below. OK and other results
 										' continue with the next rule.
-										Select Case XtraMessageBox.Show(oMessage(2), m_translator.Translate(str2), MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+										Select Case XtraMessageBox.Show(oMessage(2), m_translator.Translate(sTitle), MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
 											Case DialogResult.OK
 												' set new value
 												Select Case eOrdercodePart
@@ -811,7 +811,7 @@ Public Class frmAWSOrderCode
 					Next
 				End If
 				' handle exit point of loop (if break or by end until check)
-			Loop Until flag
+			Loop Until bDone
 		End If
 	End Sub
 
@@ -823,11 +823,11 @@ Public Class frmAWSOrderCode
 		'fix for PKV
 		' we have to a check if part Options 4 can be enabled or disabled
 		If (Me.rbtOptionsGroup2 IsNot Nothing) AndAlso (Me.rbtOptionsGroup2.GetLength(0) >= 4) AndAlso (String.Compare(_Ordercode.Serie, "PKV", True) = 0) Then
-			Dim flag As Boolean = (CStr(rbtOptionsGroup2(0).EditValue) = "R")
-			rbtOptionsGroup2(3).Enabled = flag
-			rbtOptionsGroup2(3).Properties.Items(0).Enabled = flag
-			rbtOptionsGroup2(3).Properties.Items(1).Enabled = flag
-			If flag AndAlso (CStr(rbtOptionsGroup2(3).EditValue) = "") Then
+			Dim bGroup4Enabled As Boolean = (CStr(rbtOptionsGroup2(0).EditValue) = "R")
+			rbtOptionsGroup2(3).Enabled = bGroup4Enabled
+			rbtOptionsGroup2(3).Properties.Items(0).Enabled = bGroup4Enabled
+			rbtOptionsGroup2(3).Properties.Items(1).Enabled = bGroup4Enabled
+			If bGroup4Enabled AndAlso (CStr(rbtOptionsGroup2(3).EditValue) = "") Then
 				rbtOptionsGroup2(3).EditValue = "E"
 			End If
 		End If
@@ -835,12 +835,12 @@ Public Class frmAWSOrderCode
 		If (String.Compare(_Ordercode.Serie, "DID312", True) = 0) AndAlso (_Part = Interchange.eOrderCodePart.NOTDEFINED) Then
 			' For DID312, items 1 and 2 of group 1 are enabled only with "(LL)" or "(RR)" selected
 			' in combo 2; otherwise the group is cleared.
-			Dim flag As Boolean = (cmbOptions(2).EditValue IsNot Nothing) AndAlso ((cmbOptions(2).EditValue.ToString().Contains("(LL)") OrElse (cmbOptions(2).EditValue.ToString().Contains("(RR)"))))
-			If Not flag Then
+			Dim bLLOrRRSelected As Boolean = (cmbOptions(2).EditValue IsNot Nothing) AndAlso ((cmbOptions(2).EditValue.ToString().Contains("(LL)") OrElse (cmbOptions(2).EditValue.ToString().Contains("(RR)"))))
+			If Not bLLOrRRSelected Then
 				rbtOptionsGroup2(1).EditValue = String.Empty
 			End If
-			rbtOptionsGroup2(1).Properties.Items(1).Enabled = flag
-			rbtOptionsGroup2(1).Properties.Items(2).Enabled = flag
+			rbtOptionsGroup2(1).Properties.Items(1).Enabled = bLLOrRRSelected
+			rbtOptionsGroup2(1).Properties.Items(2).Enabled = bLLOrRRSelected
 		End If
 
 		UpdateOrderCode(grbOptions, _Part, Sender)
@@ -916,9 +916,9 @@ Public Class frmAWSOrderCode
 								' leaves the item as it is.
 								sControlOption = CType(OptionsBag, Dictionary(Of Object, String))(item).Split(";"c).GetValue(1).ToString().Trim()
 								If sControlOption.Length > 0 Then
-									Dim Flag = item.Enabled
+									Dim bWasEnabled = item.Enabled
 									item.Enabled = AWSOrderCode.EvaluateOrdercode(sControlOption, s)
-									If Flag Xor item.Enabled Then
+									If bWasEnabled Xor item.Enabled Then
 										' force change
 										UpdateOrderCode(grbOptions, _Part, Sender)
 									End If
@@ -942,12 +942,12 @@ Public Class frmAWSOrderCode
 					sControlOption = ctlChild.Tag.ToString().Split(";"c).GetValue(1).ToString().Trim()
 					If sControlOption.Length > 0 Then
 						Dim chkBox As CheckBox = DirectCast(ctlChild, CheckBox)
-						Dim Flag = chkBox.Enabled
+						Dim bWasEnabled = chkBox.Enabled
 						chkBox.Enabled = AWSOrderCode.EvaluateOrdercode(sControlOption, s)
 						If Not chkBox.Enabled Then
 							chkBox.Checked = False
 						End If
-						If Flag Xor chkBox.Enabled Then
+						If bWasEnabled Xor chkBox.Enabled Then
 							' force change
 							UpdateOrderCode(grbOptions, _Part, Sender)
 						End If
@@ -957,12 +957,12 @@ Public Class frmAWSOrderCode
 					sControlOption = ctlChild.Tag.ToString().Split(";"c).GetValue(1).ToString().Trim()
 					If sControlOption.Length > 0 Then
 						Dim chkBox As CheckEdit = DirectCast(ctlChild, CheckEdit)
-						Dim Flag = chkBox.Enabled
+						Dim bWasEnabled = chkBox.Enabled
 						chkBox.Enabled = AWSOrderCode.EvaluateOrdercode(sControlOption, s)
 						If Not chkBox.Enabled Then
 							chkBox.Checked = False
 						End If
-						If Flag Xor chkBox.Enabled Then
+						If bWasEnabled Xor chkBox.Enabled Then
 							' force change
 							UpdateOrderCode(grbOptions, _Part, Sender)
 						End If
