@@ -1062,17 +1062,17 @@ Public MustInherit Class AbstractSupplyExtractAirData
                 ResultGridStatus = ResultGridStatusType.NOISEISVALID
                 For Each row As DataRow In gridFound.Rows
                     Dim seriescode As String = row.Field(Of String)("Series")
-                    Dim ncvvar3 As UnitValue = row.Field(Of UnitValue)("Vminmin")
-                    Dim ncvvar4 As UnitValue = row.Field(Of UnitValue)("Vmaxmin")
-                    Dim ncvvar5 As UnitValue = row.Field(Of UnitValue)("Vminmax")
-                    Dim ncvvar6 As UnitValue = row.Field(Of UnitValue)("Vmaxmax")
+                    Dim rowVMinMin As UnitValue = row.Field(Of UnitValue)("Vminmin")
+                    Dim rowVMaxMin As UnitValue = row.Field(Of UnitValue)("Vmaxmin")
+                    Dim rowVMinMax As UnitValue = row.Field(Of UnitValue)("Vminmax")
+                    Dim rowVMaxMax As UnitValue = row.Field(Of UnitValue)("Vmaxmax")
 
-                    Dim ncvvar7 As UnitValue = row.Field(Of UnitValue)("Vmin")
-                    Dim ncvvar8 As UnitValue = row.Field(Of UnitValue)("Vmax")
-                    Dim volumeFlowDataTable As Integer = row.Field(Of Integer)("VolumeFlow")
-                    Dim presureDropDataTable As Integer = row.Field(Of Integer)("PressureDrop")
-                    Dim GeneratedNoisePrice As String = row.Field(Of String)("GeneratedNoise")
-                    Dim radiatedNoisePrice As String = row.Field(Of String)("RadiatedNoise")
+                    Dim rowVMin As UnitValue = row.Field(Of UnitValue)("Vmin")
+                    Dim rowVMax As UnitValue = row.Field(Of UnitValue)("Vmax")
+                    Dim rowVolumeFlow As Integer = row.Field(Of Integer)("VolumeFlow")
+                    Dim rowPressureDrop As Integer = row.Field(Of Integer)("PressureDrop")
+                    Dim rowGeneratedNoise As String = row.Field(Of String)("GeneratedNoise")
+                    Dim rowRadiatedNoise As String = row.Field(Of String)("RadiatedNoise")
                     Try
                         Dim prodmaxfilter As Integer
                         ' Noise counts as valid only for the operating point it was stored for.
@@ -1090,40 +1090,40 @@ Public MustInherit Class AbstractSupplyExtractAirData
                         ' Clearing the noise writes only into the copied row of the result
                         ' table, so the shared cache table keeps its stored noise.
                         Dim noiseIsValid As Boolean = True
-                        If Not (volumeFlowDataTable = prodmaxfilter AndAlso
-                                presureDropDataTable = PaValue) OrElse
-                           String.IsNullOrEmpty(GeneratedNoisePrice) OrElse
-                           String.IsNullOrEmpty(radiatedNoisePrice) Then
+                        If Not (rowVolumeFlow = prodmaxfilter AndAlso
+                                rowPressureDrop = PaValue) OrElse
+                           String.IsNullOrEmpty(rowGeneratedNoise) OrElse
+                           String.IsNullOrEmpty(rowRadiatedNoise) Then
                             noiseIsValid = False
                         End If
 
-                        Dim filtervar7 As Boolean = False
-                        Dim filtervar8 As Boolean = False
+                        Dim minFilterFits As Boolean = False
+                        Dim maxFilterFits As Boolean = False
                         If HasVariableVolumeFlow Then
                             ' For variable flow the range columns are used when any of the four is
                             ' set. The scaled minimum must then lie within [Vminmin, Vminmax] and
                             ' the scaled maximum within [Vmaxmin, Vmaxmax]. A row with only some
                             ' of them set throws on a Nothing value, and the Catch drops that row.
-                            If Not (ncvvar3 Is Nothing AndAlso ncvvar4 Is Nothing AndAlso ncvvar5 Is Nothing) OrElse
-                               ncvvar6 IsNot Nothing Then
-                                filtervar7 = ncvvar3.Value <= minFilter * maxprazu AndAlso minFilter * maxprazu <= ncvvar5.Value
-                                filtervar8 = ncvvar4.Value <= maxFilter * maxprazu AndAlso maxFilter * maxprazu <= ncvvar6.Value
+                            If Not (rowVMinMin Is Nothing AndAlso rowVMaxMin Is Nothing AndAlso rowVMinMax Is Nothing) OrElse
+                               rowVMaxMax IsNot Nothing Then
+                                minFilterFits = rowVMinMin.Value <= minFilter * maxprazu AndAlso minFilter * maxprazu <= rowVMinMax.Value
+                                maxFilterFits = rowVMaxMin.Value <= maxFilter * maxprazu AndAlso maxFilter * maxprazu <= rowVMaxMax.Value
                             Else
-                                filtervar7 = ncvvar7.Value <= minFilter * maxprazu
-                                filtervar8 = maxFilter * maxprazu <= ncvvar8.Value
+                                minFilterFits = rowVMin.Value <= minFilter * maxprazu
+                                maxFilterFits = maxFilter * maxprazu <= rowVMax.Value
                             End If
                         Else
                             ' Without variable flow, both the scaled minimum and the scaled
                             ' maximum must fall inside the row's [Vmin, Vmax]. Example: min 100
                             ' and max 200 become 360 and 720, which need Vmin ≤ 360 and 720 ≤
                             ' Vmax.
-                            filtervar7 = ncvvar7.Value <= minFilter * maxprazu AndAlso minFilter * maxprazu <= ncvvar8.Value
-                            filtervar8 = ncvvar7.Value <= maxFilter * maxprazu AndAlso
-                                     maxFilter * maxprazu <= ncvvar8.Value
+                            minFilterFits = rowVMin.Value <= minFilter * maxprazu AndAlso minFilter * maxprazu <= rowVMax.Value
+                            maxFilterFits = rowVMin.Value <= maxFilter * maxprazu AndAlso
+                                     maxFilter * maxprazu <= rowVMax.Value
                         End If
                         ' A row must also belong to one of the requested series. Rows are copied
                         ' by value into the result table.
-                        If (serieses.Contains(seriescode) AndAlso filtervar7 = True) AndAlso filtervar8 = True Then
+                        If (serieses.Contains(seriescode) AndAlso minFilterFits = True) AndAlso maxFilterFits = True Then
                             Dim addedRow As DataRow = resultDataTable.Rows.Add(row.ItemArray)
                             If Not noiseIsValid Then
                                 ' Any added row with invalid noise marks the whole result as not valid.
@@ -1214,7 +1214,7 @@ Public MustInherit Class AbstractSupplyExtractAirData
 
         Dim setting As SettingsUnitsData = SettingsService.GetSettings(Of SettingsUnitsData)(Nothing)
 
-        Dim CultureInfo1 As CultureInfo = Culture.GetLanguageCultureInfo(SettingsUnitsValues.Languages.
+        Dim languageCulture As CultureInfo = Culture.GetLanguageCultureInfo(SettingsUnitsValues.Languages.
             SingleOrDefault(Function(l) l.Presentation = setting.Language))
 
         Dim SysOfUnits = New SystemOfUnits With {
@@ -1225,7 +1225,7 @@ Public MustInherit Class AbstractSupplyExtractAirData
             0.0,
             VolumeflowRangeList.Where(Function(item) Not item = 0.000).Min())
         If Not TypeOf Me Is AdditionalSupplyExtractAirData OrElse serieses(0) = "DummySerieLab" Then
-            Return calculator.CalculateVFCSet(serieses, minvolumeflow, VolumeflowRangeList.Max(), VolumeflowAccousticList.Max(), PaValue, SysOfUnits, CultureInfo1, serieses(0) <> "DummySerieLab", -1, True)
+            Return calculator.CalculateVFCSet(serieses, minvolumeflow, VolumeflowRangeList.Max(), VolumeflowAccousticList.Max(), PaValue, SysOfUnits, languageCulture, serieses(0) <> "DummySerieLab", -1, True)
         Else
             Log.Warn(" CallCalculator should only be called for DummySerieLab, please check ")
             Dim datatables As New ConcurrentBag(Of DataTable)
@@ -1247,9 +1247,9 @@ Public MustInherit Class AbstractSupplyExtractAirData
                     ' The varying calculation uses fixed bounds and the loop index, not the
                     ' entered volume flows.
                     datatables.Add(calculator.CalculateVaryVFCSet({serieses(index)}, Units, True, 0.0, 49000.0,
-                                                          0.0, Me.PaValue, SysOfUnits, CultureInfo1, index, True))
+                                                          0.0, Me.PaValue, SysOfUnits, languageCulture, index, True))
                 Else
-                    datatables.Add(calculator.CalculateVFCSet({serieses(index)}, minvolumeflow, VolumeflowRangeList.Max(), VolumeflowAccousticList.Max(), PaValue, SysOfUnits, CultureInfo1, False, index, True))
+                    datatables.Add(calculator.CalculateVFCSet({serieses(index)}, minvolumeflow, VolumeflowRangeList.Max(), VolumeflowAccousticList.Max(), PaValue, SysOfUnits, languageCulture, False, index, True))
                 End If
             Next
             Dim resultDataTable = calculator.InitVFCSet()

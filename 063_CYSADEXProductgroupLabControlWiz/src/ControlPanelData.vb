@@ -144,11 +144,11 @@ Public Class ControlPanelData
             If Me.SignatureKey Is Nothing Then
                 Return Nothing
             Else
-                Dim ordercode1 As IOrderCode = OCService.GetInstance().GetOrdercode("BE-Lab", True)
+                Dim beLabOrdercode As IOrderCode = OCService.GetInstance().GetOrdercode("BE-Lab", True)
                 ' Part 01, option 01 of the BE-Lab order code is set to this panel's signature
                 ' key.
-                ordercode1.GetPart("01").GetOption("01").SetCurrent(SignatureKey)
-                Return ordercode1
+                beLabOrdercode.GetPart("01").GetOption("01").SetCurrent(SignatureKey)
+                Return beLabOrdercode
             End If
         End Get
     End Property

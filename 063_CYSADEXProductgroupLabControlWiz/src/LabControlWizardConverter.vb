@@ -86,42 +86,42 @@ Public Class LabControlWizardConverter
 
 		For Each sa As VariableSupplyExtractAirData In labtControlData.VariableSupplyExtractAirDevices.GetList.Where(Function(x) x.ControllerType.Name.Equals("StandardVolumeFlowController"))
 			ProjectService.MoveDataToProjectService(sa.Id)
-			Dim ls1 As AdditionalSupplyExtractAirData = New AdditionalSupplyExtractAirData(labtControlData.Room)
+			Dim additionalDevice As AdditionalSupplyExtractAirData = New AdditionalSupplyExtractAirData(labtControlData.Room)
 
-			ls1.Id = sa.Id
-			ls1.ExtItemSelectionType = ExtItemSelectionData.TROXITEM
+			additionalDevice.Id = sa.Id
+			additionalDevice.ExtItemSelectionType = ExtItemSelectionData.TROXITEM
 
-			ls1.Name = sa.Name
-			ls1.VolumeflowType = sa.VolumeflowType
-			ls1.ControllerType = sa.ControllerType
-			ls1.ControlComponentType = sa.ControlComponentType
+			additionalDevice.Name = sa.Name
+			additionalDevice.VolumeflowType = sa.VolumeflowType
+			additionalDevice.ControllerType = sa.ControllerType
+			additionalDevice.ControlComponentType = sa.ControlComponentType
 
-			ls1.Volumeflow = sa.Volumeflow
-			ls1.Volumeflow1 = sa.Volumeflow1
-			ls1.Volumeflow2 = sa.Volumeflow2
-			ls1.Volumeflow3 = sa.Volumeflow3
-			ls1.VolumeflowMin = sa.VolumeflowMin
-			ls1.VolumeflowMax = sa.VolumeflowMax
+			additionalDevice.Volumeflow = sa.Volumeflow
+			additionalDevice.Volumeflow1 = sa.Volumeflow1
+			additionalDevice.Volumeflow2 = sa.Volumeflow2
+			additionalDevice.Volumeflow3 = sa.Volumeflow3
+			additionalDevice.VolumeflowMin = sa.VolumeflowMin
+			additionalDevice.VolumeflowMax = sa.VolumeflowMax
 
 			If (sa.VolumeflowType.SignatureKey.Equals("Konstant")) Then
-				ls1.VolumeflowEmerge = sa.Volumeflow
-				ls1.VolumeflowStandby = sa.Volumeflow
+				additionalDevice.VolumeflowEmerge = sa.Volumeflow
+				additionalDevice.VolumeflowStandby = sa.Volumeflow
 			End If
 
-			ls1.VRedPossible = sa.VRedPossible
-			ls1.VIncPossible = sa.VIncPossible
+			additionalDevice.VRedPossible = sa.VRedPossible
+			additionalDevice.VIncPossible = sa.VIncPossible
 
-			ls1.DeviceVolumeflowMin = sa.DeviceVolumeflowMin
-			ls1.DeviceVolumeflowMax = sa.DeviceVolumeflowMax
+			additionalDevice.DeviceVolumeflowMin = sa.DeviceVolumeflowMin
+			additionalDevice.DeviceVolumeflowMax = sa.DeviceVolumeflowMax
 
-			ls1.DeviceGeneratedNoise = sa.DeviceGeneratedNoise
-			ls1.DeviceRadiatedNoise = sa.DeviceRadiatedNoise
+			additionalDevice.DeviceGeneratedNoise = sa.DeviceGeneratedNoise
+			additionalDevice.DeviceRadiatedNoise = sa.DeviceRadiatedNoise
 
-			ls1.Quantity = sa.Quantity
-			ls1.OrderCode = sa.OrderCode
+			additionalDevice.Quantity = sa.Quantity
+			additionalDevice.OrderCode = sa.OrderCode
 
-			labtControlData.AdditionalSupplyExtractAirDevices.Add(ls1)
-			ProjectService.UpdateSelectabilitySubItem(ls1.Id, True)
+			labtControlData.AdditionalSupplyExtractAirDevices.Add(additionalDevice)
+			ProjectService.UpdateSelectabilitySubItem(additionalDevice.Id, True)
 			TAD_Obsolete.Add(sa)
 		Next
 
