@@ -814,28 +814,28 @@ Public Module CalculateAcoustics
 
                 'Korrections
                 If bKorr Then
-                    Dim cols2 As IEnumerable(Of KORRLegacy) = GetLegacy_KORR(New AndCondition(New EqualCondition(KORRLegacy.Column.Serie, dpData(n).Serie)))
+                    Dim korrRows As IEnumerable(Of KORRLegacy) = GetLegacy_KORR(New AndCondition(New EqualCondition(KORRLegacy.Column.Serie, dpData(n).Serie)))
                     ' Several correction rows for one series are narrowed by direction. Only an
                     ' exactly single match is applied; otherwise the uncorrected 0° values remain
                     ' and the 45° and 90° slots stay NaN.
-                    If cols2.Count > 1 Then
-                        cols2 = GetLegacy_KORR(New AndCondition(New EqualCondition(KORRLegacy.Column.Serie, dpData(n).Serie), New EqualCondition(KORRLegacy.Column.SUPPLY_EXTRACT_AIR, dpData(n).SUPPLY_EXTRACT_AIR)))
+                    If korrRows.Count > 1 Then
+                        korrRows = GetLegacy_KORR(New AndCondition(New EqualCondition(KORRLegacy.Column.Serie, dpData(n).Serie), New EqualCondition(KORRLegacy.Column.SUPPLY_EXTRACT_AIR, dpData(n).SUPPLY_EXTRACT_AIR)))
                     End If
-                    If cols2.Count = 1 Then
-                        Dim row2 As KORRLegacy = cols2.FirstOrDefault
+                    If korrRows.Count = 1 Then
+                        Dim korrRow As KORRLegacy = korrRows.FirstOrDefault
                         ' The 45° and 90° values are derived from the uncorrected 0° value before
                         ' that value is scaled, so these three steps must stay in this order. A
                         ' missing DP_45 gives NaN for 45°. The pressure correction is a factor,
                         ' while the level corrections are dB values that are added.
-                        muni.PressureDrop(nSupplyExtractAir + 1) = muni.PressureDrop(nSupplyExtractAir + 0) * If(row2.DP_45, Double.NaN)
-                        muni.PressureDrop(nSupplyExtractAir + 2) = muni.PressureDrop(nSupplyExtractAir + 0) * row2.DP_90
-                        muni.PressureDrop(nSupplyExtractAir + 0) = muni.PressureDrop(nSupplyExtractAir + 0) * row2.DP_0
-                        muni.LWA(nSupplyExtractAir + 1) = muni.LWA(nSupplyExtractAir + 0) + If(row2.LWA_45, Double.NaN)
-                        muni.LWA(nSupplyExtractAir + 2) = muni.LWA(nSupplyExtractAir + 0) + row2.LWA_90
-                        muni.LWA(nSupplyExtractAir + 0) = muni.LWA(nSupplyExtractAir + 0) + row2.LWA_0
-                        muni.NoiseCriterion(nSupplyExtractAir + 1) = muni.NoiseCriterion(nSupplyExtractAir + 0) + If(row2.NC_45, Double.NaN)
-                        muni.NoiseCriterion(nSupplyExtractAir + 2) = muni.NoiseCriterion(nSupplyExtractAir + 0) + row2.NC_90
-                        muni.NoiseCriterion(nSupplyExtractAir + 0) = muni.NoiseCriterion(nSupplyExtractAir + 0) + row2.NC_0
+                        muni.PressureDrop(nSupplyExtractAir + 1) = muni.PressureDrop(nSupplyExtractAir + 0) * If(korrRow.DP_45, Double.NaN)
+                        muni.PressureDrop(nSupplyExtractAir + 2) = muni.PressureDrop(nSupplyExtractAir + 0) * korrRow.DP_90
+                        muni.PressureDrop(nSupplyExtractAir + 0) = muni.PressureDrop(nSupplyExtractAir + 0) * korrRow.DP_0
+                        muni.LWA(nSupplyExtractAir + 1) = muni.LWA(nSupplyExtractAir + 0) + If(korrRow.LWA_45, Double.NaN)
+                        muni.LWA(nSupplyExtractAir + 2) = muni.LWA(nSupplyExtractAir + 0) + korrRow.LWA_90
+                        muni.LWA(nSupplyExtractAir + 0) = muni.LWA(nSupplyExtractAir + 0) + korrRow.LWA_0
+                        muni.NoiseCriterion(nSupplyExtractAir + 1) = muni.NoiseCriterion(nSupplyExtractAir + 0) + If(korrRow.NC_45, Double.NaN)
+                        muni.NoiseCriterion(nSupplyExtractAir + 2) = muni.NoiseCriterion(nSupplyExtractAir + 0) + korrRow.NC_90
+                        muni.NoiseCriterion(nSupplyExtractAir + 0) = muni.NoiseCriterion(nSupplyExtractAir + 0) + korrRow.NC_0
                     End If
                 End If
 
@@ -1183,11 +1183,11 @@ Public Module CalculateAcoustics
                     ' exactly. A null maximum becomes NaN: Math.Max with NaN is NaN and every
                     ' comparison with it is false, so later range checks reject every flow and the
                     ' result stays NaN.
-                    Dim obj As Object = row.GetType.GetProperty(v_max).GetValue(row, Nothing)
-                    If obj Is Nothing Then
+                    Dim maxValue As Object = row.GetType.GetProperty(v_max).GetValue(row, Nothing)
+                    If maxValue Is Nothing Then
                         dVmax = Double.NaN
                     Else
-                        dVmax = CDbl(obj.ToString)
+                        dVmax = CDbl(maxValue.ToString)
                     End If
 
 
@@ -1201,10 +1201,10 @@ Public Module CalculateAcoustics
                     If LTKey.Contains("/") Then
                         Dim fields() As String = LTKey.Split("/"c)
                         LTKey = fields(0) & "-"
-                        Dim tmp() As String
-                        tmp = fields(1).Split("x"c)
-                        nbreit = CType(tmp(0), Integer)
-                        nhoch = CType(tmp(1), Integer)
+                        Dim sizes() As String
+                        sizes = fields(1).Split("x"c)
+                        nbreit = CType(sizes(0), Integer)
+                        nhoch = CType(sizes(1), Integer)
                     End If
                     Dim Aeff As Double = CalculateEffectiveArea(LTKey, nbreit, nhoch, False)
                     row = Zalnero.GetLegacy_AeroDynamicData(LTKey).FirstOrDefault
