@@ -95,10 +95,10 @@ Public Module SerializationUtils
         ' Objects without ISerializationCallback pass through with no call.
         If TypeOf item Is ISerializationCallback Then
 
-            Dim obj = DirectCast(item, ISerializationCallback)
+            Dim callback = DirectCast(item, ISerializationCallback)
 
-            If obj IsNot Nothing Then
-                obj.OnSerialization()
+            If callback IsNot Nothing Then
+                callback.OnSerialization()
             End If
 
         End If

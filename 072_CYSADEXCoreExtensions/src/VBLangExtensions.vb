@@ -24,18 +24,18 @@ Public Module VBLang
     Public Function IsNumeric(exp As Object) As Boolean
         ' Char arrays are not IConvertible, so they are turned into a string and tested as
         ' text. Nothing and any other non-IConvertible value give False.
-        Dim obj As IConvertible = TryCast(exp, IConvertible)
-        If obj Is Nothing Then
+        Dim convertible As IConvertible = TryCast(exp, IConvertible)
+        If convertible Is Nothing Then
             Dim arr As Char() = TryCast(exp, Char())
             If arr IsNot Nothing Then
-                obj = New [String](arr)
+                convertible = New [String](arr)
             Else
                 Return False
             End If
         End If
-        Select Case obj.GetTypeCode()
+        Select Case convertible.GetTypeCode()
             Case TypeCode.[Char], TypeCode.[String]
-                Dim s = obj.ToString(Nothing)
+                Dim s = convertible.ToString(Nothing)
                 ' Text such as "&H1F" or "&O17" counts as numeric. A bad prefix or bad digits
                 ' make IsHexOrOctValue throw, which gives False here, while the three fatal
                 ' runtime exceptions are rethrown.
@@ -61,7 +61,7 @@ Public Module VBLang
             Case Else
                 ' Boolean counts as numeric here, while SByte, the unsigned integers and
                 ' DateTime do not.
-                Return IsOldNumericTypeCode(obj.GetTypeCode())
+                Return IsOldNumericTypeCode(convertible.GetTypeCode())
         End Select
     End Function
 
@@ -187,10 +187,10 @@ Public Module VBLang
 
 
     Public Function IsDBNull(exp As Object) As Boolean
-        Dim obj As IConvertible = TryCast(exp, IConvertible)
+        Dim convertible As IConvertible = TryCast(exp, IConvertible)
         ' DBNull reports TypeCode.DBNull through IConvertible. Nothing and non-IConvertible
         ' values give False.
-        Return If(Not IsNothing(exp), (If(obj Is Nothing, False, obj.GetTypeCode() = TypeCode.DBNull)), False)
+        Return If(Not IsNothing(exp), (If(convertible Is Nothing, False, convertible.GetTypeCode() = TypeCode.DBNull)), False)
     End Function
 
 
