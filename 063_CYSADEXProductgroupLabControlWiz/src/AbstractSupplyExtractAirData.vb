@@ -1768,8 +1768,7 @@ Public MustInherit Class AbstractSupplyExtractAirData
         Dim volumeflowUnit As String = "l/s"
         volumeflowUnit = If(volumeflowUnit = "cfm", "ft3/min", volumeflowUnit)
         Dim qnt As PhysicalMeasure.Quantity = New PhysicalMeasure.Quantity(sourceValue, PhysicalMeasure.Unit.Parse(volumeflowUnit, Nothing))
-        Dim qnt2 As PhysicalMeasure.Quantity = qnt.ConvertTo(PhysicalMeasure.Unit.Parse(targetUnit, Nothing))
-        Return qnt2
+        Return qnt.ConvertTo(PhysicalMeasure.Unit.Parse(targetUnit, Nothing))
     End Function
 
     ''' <summary>

@@ -1201,8 +1201,7 @@ Public Class LLRoomBalanceData
 
 
     Private Function GetAccessoryOrdercode(ByVal accessoryData As IAccessoryData, ByVal groupName As String) As IOrderCode
-        Dim result As IOrderCode = If(accessoryData Is Nothing, Nothing, accessoryData.GetValidOrdercodeSelection(Of IOrderCode)(groupName))
-        Return result
+        Return If(accessoryData Is Nothing, Nothing, accessoryData.GetValidOrdercodeSelection(Of IOrderCode)(groupName))
     End Function
 
     ''' <summary>

@@ -43,8 +43,7 @@ Public Class LabControlWizard
     Public Overrides Function GetDefaultDataObject(Optional productData As IProductData = Nothing) As IWizardData
         ' IsDefaultObject marks the data as freshly created rather than loaded. productData is
         ' not used.
-        Dim wizardData = New LabControlWizardData() With {.IsDefaultObject = True}
-        Return wizardData
+        Return New LabControlWizardData() With {.IsDefaultObject = True}
     End Function
 
 #Region "IDisposable Support "

@@ -194,9 +194,7 @@ Public Class LabControlWizardConverter
 
 		LabControlWizardConverter.GetVersions(OCVersionRelevantForConversion, origVersion, environmentVersion)
 
-		Dim result As Boolean = If(origVersion.CompareTo(environmentVersion) < 0, False, True)
-
-		Return result
+		Return If(origVersion.CompareTo(environmentVersion) < 0, False, True)
 	End Function
 
 
@@ -299,9 +297,7 @@ Public Class LabControlWizardConverter
 
 		LabControlWizardConverter.GetVersions(OCVersionRelevantForConversion, origVersion, environmentVersion)
 
-		Dim result As Boolean = If(origVersion.CompareTo(environmentVersion) < 0, If(origVersion.CompareTo(lastVersion2Convert) < 0, True, False), False)
-
-		Return result
+		Return If(origVersion.CompareTo(environmentVersion) < 0, If(origVersion.CompareTo(lastVersion2Convert) < 0, True, False), False)
 	End Function
 
 	Private Shared Function GetOrigVersionFromXML(ByVal sourceXmlDocument As XDocument, ByVal origOcVersionFromXML As String) As String

@@ -390,15 +390,13 @@ Public Class RoomPanelDatabinding
 
     Public ReadOnly Property IsExhaustBalanceOptimizationVisible As Boolean
         Get
-            Dim visible = _RoomData.System.Equals(SystemData.EASYLAB) AndAlso _RoomData.ControlType.Equals(ControlTypeData.OUTPUT)
-            Return visible
+            Return _RoomData.System.Equals(SystemData.EASYLAB) AndAlso _RoomData.ControlType.Equals(ControlTypeData.OUTPUT)
         End Get
     End Property
 
     Public ReadOnly Property IsExhaustBalanceOptimizationEnabled As Boolean
         Get
-            Dim enabled = Double.IsNaN(_RoomData.MinimumRoomExhaust)
-            Return enabled
+            Return Double.IsNaN(_RoomData.MinimumRoomExhaust)
         End Get
 
     End Property
@@ -501,8 +499,7 @@ Public Class RoomPanelDatabinding
 
     Public ReadOnly Property IsMinimumRoomExhaustVisible As Boolean
         Get
-            Dim enabled = _RoomData.ControlType.Equals(ControlTypeData.OUTPUT)
-            Return enabled
+            Return _RoomData.ControlType.Equals(ControlTypeData.OUTPUT)
         End Get
     End Property
 

@@ -219,11 +219,7 @@ Public Class AirWaterSystemsExtActivePage
     End Sub
 
     Private Function GetWarnings() As List(Of IAirWaterSystemsExtWarning)
-        Dim result = New List(Of IAirWaterSystemsExtWarning)
-
-
-
-        Return result
+        Return New List(Of IAirWaterSystemsExtWarning)
     End Function
 
     Private Sub AddWarning(ByVal warningMessage As String, ByVal warningId As String, ByRef result As List(Of IAirWaterSystemsExtWarning))
