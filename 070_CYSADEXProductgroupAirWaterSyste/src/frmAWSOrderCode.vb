@@ -696,9 +696,9 @@ Public Class frmAWSOrderCode
 										' RuleOption must not be empty here. Only the text before
 										' ':' is shown to the user.
 										If sRuleOption(0) = "!"c Then
-											oMessage(2) = String.Format(oMessage(1), m_translator.Translate(s.TrimStart("!"c).Split(":"c)(0)), m_translator.Translate(sRuleOptionText), m_translator.Translate(sTitle), m_translator.Translate(sBadValue), m_translator.Translate(sGoodValue), m_translator.Translate(CStr(sRuleMessageBad)), m_translator.Translate(CStr(sRuleMessageGood)))
+											oMessage(2) = String.Format(oMessage(1), m_translator.Translate(s.TrimStart("!"c).Split(":"c)(0)), m_translator.Translate(sRuleOptionText), m_translator.Translate(sTitle), m_translator.Translate(sBadValue), m_translator.Translate(sGoodValue), m_translator.Translate(sRuleMessageBad), m_translator.Translate(sRuleMessageGood))
 										Else
-											oMessage(2) = String.Format(oMessage(0), m_translator.Translate(s.Split(":"c)(0)), m_translator.Translate(sRuleOptionText), m_translator.Translate(sTitle), m_translator.Translate(sBadValue), m_translator.Translate(sGoodValue), m_translator.Translate(CStr(sRuleMessageBad)), m_translator.Translate(CStr(sRuleMessageGood)))
+											oMessage(2) = String.Format(oMessage(0), m_translator.Translate(s.Split(":"c)(0)), m_translator.Translate(sRuleOptionText), m_translator.Translate(sTitle), m_translator.Translate(sBadValue), m_translator.Translate(sGoodValue), m_translator.Translate(sRuleMessageBad), m_translator.Translate(sRuleMessageGood))
 										End If
 										' The check scans the whole message, so any "a" followed
 										' by a space and a vowel switches the article to "an".
