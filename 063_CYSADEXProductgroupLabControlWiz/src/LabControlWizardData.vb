@@ -2068,7 +2068,7 @@ Public Class LabControlWizardData
             ' both upper bounds take DeviceVolumeflowMax.
             data.SeriesData.VolumeFlowMinMin = CInt(device.DeviceVolumeflowMin * 3.6)
             data.SeriesData.VolumeFlowMaxMin = CInt(device.DeviceVolumeflowMax * 3.6)
-            data.SeriesData.VolumeFlowMinMax = CInt(device.DeviceVolumeflowMin * 3.6) 'FM-2192
+            data.SeriesData.VolumeFlowMinMax = CInt(device.DeviceVolumeflowMin * 3.6)
             data.SeriesData.VolumeFlowMaxMax = CInt(device.DeviceVolumeflowMax * 3.6)
         End If
 
@@ -2239,7 +2239,6 @@ Public Class LabControlWizardData
                         existingCHeck = True
                         Try
                             'this scenario occured when creating new generic for lab control while doing conversion with lab control standard (v16)
-                            'see bug FM-3498
                             'so we need to check the FCs before checking the supplyextract devices 
                             Dim deviceFunction As String = DirectCast(checkItem, AbstractDeviceFunctionData).DeviceFunction.Description
                             ' These device functions are reported as unavailable for VMR and VME

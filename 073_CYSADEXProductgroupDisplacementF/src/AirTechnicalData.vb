@@ -321,7 +321,6 @@ Public Class AirTechnicalData
     End Sub
 
     Private Sub BindDatatables2Controls(ByVal myDTChart As DataTable)
-        ' https://www.devexpress.com/support/center/ticket/details/s13836/a-clone-of-chartcontrol-disables-charts-native-series-click-double-click-or-hottrack-events
         ' Thanks to devExpress for the workaround !!!
         'wen den Clone nach dem großen Chartcontrol anfertigt, fehlen sämtliche Click - und Doubleclick - Funktionen
         'dadurch funktioniert uebriegens auch das Regenerieren der Temperaturlinien nicht in der GUI-Ebene

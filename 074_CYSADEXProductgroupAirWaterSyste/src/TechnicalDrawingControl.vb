@@ -72,7 +72,6 @@ Public Class TechnicalDrawingControl
         If previousImage IsNot Nothing Then previousImage.Dispose()
 
         'If you don't set this, then PictureSizeMode.Zoom would always zoom in to fill, causing problems in this case.
-        'https://supportcenter.devexpress.com/ticket/details/t352476/pictureedit-doesnt-show-the-whole-image-when-the-control-size-is
         pictureEdit.Width = pictureEdit.Width + 1
 
     End Sub
