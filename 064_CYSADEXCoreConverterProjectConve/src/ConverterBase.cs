@@ -913,8 +913,8 @@ namespace CYSADEX.Core.Converter.ProjectConverter
             var ocPartsList = new List<string>(sourceProductItemOrderCode.Split(OrigOCSeparator));
             // Tracks whether the current option matched a signature; a match of any option of a
             // part decides below whether the part index advances.
-            var partFount = false;
-            int ccc = 0;
+            var partFound = false;
+            int partIndex = 0;
             var parser = new SyntaxParser();
             foreach (OrderCodePart origOCPart in sourceOc.GetParts())
             {
@@ -922,7 +922,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                 if (!origOCPart.GenConvRelevant)
                 {
                     // Skipped parts still consume a slot of the split order code.
-                    ccc++;
+                    partIndex++;
                     continue;
                 }
                 var targetOCPart = origOCPart.Key;
@@ -932,7 +932,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                 foreach (OrderCodeOption origOCOption in origOCPart.GetOptions().Where(opt => opt.GenConvRelevant))
                 {
                     targetOcOption = origOCOption.Key;
-                    partFount = false;
+                    partFound = false;
                     Log.Debug<OrderCodeOption>("     Option:  {0}", origOCOption);
                     // Iterate through the signaturs to find a valid one
                     foreach (var signature in origOCOption.GetSignatures())
@@ -944,18 +944,18 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                         List<string> options = new List<string>();
                         Log.Debug<string>("         Signature: {0}", signature.Presentation);
                         
-                        if (ccc < ocPartsList.Count)
+                        if (partIndex < ocPartsList.Count)
                         {
                             if (!string.IsNullOrEmpty(ssPreCharacter))
                             {
-                                foreach (string st in ocPartsList[ccc].Split(ssPreCharacter[0]))
+                                foreach (string st in ocPartsList[partIndex].Split(ssPreCharacter[0]))
                                 {
                                     options.Add(st);
                                 }
                             }
                             else
                             {
-                                options.Add(ocPartsList[ccc]);
+                                options.Add(ocPartsList[partIndex]);
                             }
                         }
 
@@ -969,7 +969,7 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                                     // Resolve doubled signatures in source oc, translate signature into display value
                                     var resolvedPresentation = parser.EvaluatePresentation(signature.Presentation, (OrderCode)sourceOc);
                                     sourceOc.GetPart(targetOCPart).GetOption(targetOcOption).SetCurrent(resolvedPresentation);
-                                    partFount = true;
+                                    partFound = true;
                                     Log.Debug<int, int, string>("     Presentation: {0} was set {1}", 0, 1, signature.Presentation);
                                     Log.Debug<string>("     TargetOC: {0}", signature.Presentation);
 
@@ -1001,22 +1001,22 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                                             sourceOc.GetPart(targetOCPart).GetOption(targetOcOption).SetCurrentSignatureValue(string.Empty);
                                             Log.Debug<string>("     TargetOC: {0}", sourceOc.CurrentPresentation);
                                         }
-                                        partFount = true;
+                                        partFound = true;
                                         break;
                                     }
                                 }
                             }
                         }
-                        if (partFount)
+                        if (partFound)
                         {
                             //Exit from signature loop
                             break;
                         }
                     }
 
-                    optionFound |= partFount;
+                    optionFound |= partFound;
                     // default case no match found, set option to default
-                    if (!partFount)
+                    if (!partFound)
                     {
                         // Without a default signature the option keeps whatever value the order
                         // code already had.
@@ -1028,9 +1028,9 @@ namespace CYSADEX.Core.Converter.ProjectConverter
                     }
                 }
                 // force part incrementation
-                if (optionFound || ccc == 0)
+                if (optionFound || partIndex == 0)
                 {
-                    ccc++;
+                    partIndex++;
                 }
             }
                 
