@@ -143,9 +143,9 @@ namespace CYSADEX.Services.SilencersWizards.Generic.PatternConfiguration
 
             // Rounds the product maximum down to a whole number of width steps. For example, 2450
             // with a step of 200 gives 12 * 200 = 2400.
-            var v = maxWidth / GetWidthStep(slotWidth);
+            var stepCount = maxWidth / GetWidthStep(slotWidth);
 
-            maxWidth = GetWidthStep(slotWidth) * v;
+            maxWidth = GetWidthStep(slotWidth) * stepCount;
 
             // Steps the width down until the split unit is no longer too big. The splitter count
             // is derived from the width, so both shrink together.
@@ -178,7 +178,7 @@ namespace CYSADEX.Services.SilencersWizards.Generic.PatternConfiguration
         /// </summary>
         public List<int> GetSteps(int from, int to, int step, int specialValue)
         {
-            var arr = new List<int>();
+            var steps = new List<int>();
 
             // With from equal to specialValue the plain loop is used, which still includes it as
             // the first step.
@@ -190,28 +190,28 @@ namespace CYSADEX.Services.SilencersWizards.Generic.PatternConfiguration
                 {
                     specValuePos = i;
 
-                    arr.Add(specValuePos);
+                    steps.Add(specValuePos);
                 }
 
                 if (specValuePos < specialValue)
                 {
-                    arr.Add(specialValue);
+                    steps.Add(specialValue);
                 }
 
                 for (var i = (specValuePos + step); i <= to; i += step)
                 {
-                    arr.Add(i);
+                    steps.Add(i);
                 }
             }
             else
             {
                 for (var i = from; i <= to; i += step)
                 {
-                    arr.Add(i);
+                    steps.Add(i);
                 }
             }
 
-            return arr;
+            return steps;
         }
 
         public bool IsValidSlotWidth(int slotWidth)
