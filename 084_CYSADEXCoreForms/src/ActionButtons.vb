@@ -73,8 +73,6 @@ Public Class ActionButtons
         ''' </summary>
         ReplacePosition = 16
 
-        ' 05.05.2021 TFS 7338
-        ' 21.02.2023 TFS 29165
         ''' <summary>
         ''' Aktionsbutton zum Exportieren aus der Bemusterung
         ''' </summary>

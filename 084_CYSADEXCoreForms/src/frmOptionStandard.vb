@@ -652,7 +652,7 @@ Partial Public Class frmOptionStandard
 				.Text = ts.Translate(opt.GetSignatures.Item(0).Title)
 			End If
 
-			' in this case we want to display the checkbox disabled #23754
+			' in this case we want to display the checkbox disabled
 			If opt.CurrentSignature.State = AccessStateSignature.Disabled Then
 				.Enabled = False
 			End If
@@ -784,7 +784,7 @@ Partial Public Class frmOptionStandard
 			.Left = .Parent.DisplayRectangle.Left + CLEFT
 			.Name = "cmbInfo"
 
-			' #12717 Deaktiviert Textauswahl im GroupControl 
+			' Deaktiviert Textauswahl im GroupControl 
 			.Views.SimpleView.Padding = New DevExpress.Portable.PortablePadding(1, 0, 1, 0)
 			.ActiveViewType = DevExpress.XtraRichEdit.RichEditViewType.Simple
 			.ActiveView.BackColor = .Parent.BackColor
@@ -1053,7 +1053,7 @@ Partial Public Class frmOptionStandard
 			.Left = .Parent.DisplayRectangle.Left + CLEFT
 			.Name = "cmbInfo"
 
-			' #12717 Deaktiviert Textauswahl im GroupControl 
+			' Deaktiviert Textauswahl im GroupControl 
 			.Views.SimpleView.Padding = New DevExpress.Portable.PortablePadding(1, 0, 1, 0)
 			.ActiveViewType = DevExpress.XtraRichEdit.RichEditViewType.Simple
 			.ActiveView.BackColor = .Parent.BackColor
@@ -1379,16 +1379,16 @@ Partial Public Class frmOptionStandard
 			If (String.IsNullOrEmpty(sig.Title)) Then
 				description = String.Empty
 			Else
-				description = service.Translate(sig.Title.Trim().Replace("/n", ControlChars.NewLine)) '#10349
+				description = service.Translate(sig.Title.Trim().Replace("/n", ControlChars.NewLine))
 			End If
 		Else
 			If sig.Title.Trim() = sig.Presentation.Trim() Then
-				description = service.Translate(sig.Title.Trim().Replace("/n", ControlChars.NewLine)) '#10349
+				description = service.Translate(sig.Title.Trim().Replace("/n", ControlChars.NewLine))
 			Else
 				' A presentation that differs from the title is appended after two spaces, for
 				' example "Red" with "R" gives "Red  (R)". The "/n" sequences become line
 				' breaks.
-				description = service.Translate(sig.Title.Trim()).Replace("/n", ControlChars.NewLine) & "  (" & sig.Presentation & ")" '#10349
+				description = service.Translate(sig.Title.Trim()).Replace("/n", ControlChars.NewLine) & "  (" & sig.Presentation & ")"
 			End If
 		End If
 
@@ -1709,7 +1709,7 @@ Partial Public Class frmOptionStandard
 			infoText = infoText.Replace("{2}", selectedOption)
 
 			infoText = infoText.Replace("{3}", oldSelectedOptionSignatureCode)
-			infoText = infoText.Replace("{4}", newSelectedOptionSignatureCode) '#12437
+			infoText = infoText.Replace("{4}", newSelectedOptionSignatureCode)
 			infoText = infoText.Replace("{5}", oldSelectedOptionSignatureTitle)
 			infoText = infoText.Replace("{6}", newSelectedOptionSignatureTitle)
 

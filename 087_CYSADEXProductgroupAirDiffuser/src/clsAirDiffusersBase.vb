@@ -79,7 +79,7 @@ Public MustInherit Class clsAirDiffusersBase
     Protected pnlInputTemperatures As DevExpress.XtraEditors.PanelControl
     Protected pnlInputVolumeFlow As DevExpress.XtraEditors.PanelControl
     Protected tlpAirDiffusers As System.Windows.Forms.TableLayoutPanel
-    Protected txtInputField() As Forms.Controls.InputField '#4952
+    Protected txtInputField() As Forms.Controls.InputField
     Protected BindX() As System.Windows.Forms.Binding
     ''' <summary>
     ''' Binding Diffuser Length
@@ -87,7 +87,7 @@ Public MustInherit Class clsAirDiffusersBase
     ''' <remarks></remarks>
     Protected bndDistanceL As System.Windows.Forms.Binding
     Protected ComfortDiffuser_Binding As BindingSource
-    Protected DiffuserType As eProductGroupType '#3825 March2008
+    Protected DiffuserType As eProductGroupType
     Protected cmbDischargeAngle As DevExpress.XtraEditors.ComboBoxEdit
     Protected grbArrangement As DevExpress.XtraEditors.GroupControl
     Protected grbCeiling As DevExpress.XtraEditors.GroupControl
@@ -99,9 +99,9 @@ Public MustInherit Class clsAirDiffusersBase
     Protected grbResultsAerodynamic As DevExpress.XtraEditors.GroupControl
     Protected grbRoomRaster As DevExpress.XtraEditors.GroupControl
     Protected lblDischargeAngle As DevExpress.XtraEditors.LabelControl
-    Protected lblDistanceL As Forms.Controls.txLabel '#4711
+    Protected lblDistanceL As Forms.Controls.txLabel
     Protected lblInfo As DevExpress.XtraEditors.LabelControl
-    Protected lblInputRange() As Forms.Controls.InputFieldLabel '#4007
+    Protected lblInputRange() As Forms.Controls.InputFieldLabel
     Protected pnlDischargeAngle As DevExpress.XtraEditors.PanelControl
     Protected pnlResultsAerodynamic As DevExpress.XtraEditors.PanelControl
 
@@ -198,7 +198,7 @@ Public MustInherit Class clsAirDiffusersBase
 
 #Region "Methods"
 
-    '#4847 Liest die Daten aus den ListViews eines Produktes
+    'Liest die Daten aus den ListViews eines Produktes
     Protected Friend Function GetData(ByVal listView As System.Windows.Forms.ListView) As DataTable
         ' Builds a table of strings. Column names come from the header texts, e.g. headers "Hz"
         ' and "dB" with an item "125" / "40" give one row ("125", "40"). An empty list gives the
@@ -229,19 +229,19 @@ Public MustInherit Class clsAirDiffusersBase
     ''' </summary>
     Protected Overridable Sub SetDataDiffusers()
 
-        '#4078 : Update dependent controls
+        'Update dependent controls
         UpdateDataDependences()
         'Must reinitialize controls when data is changed
         UpdateControls()
 
         'set the wizard mode
-        Dim projectService As IProjectService = ServiceLocator.Current.GetInstance(Of IProjectService)() '#21224
+        Dim projectService As IProjectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
         ' If the product is not found as a project item, the current enabled state of the inputs
         ' is left unchanged.
-        Dim item As CYSADEX.Core.Model.Projects.AbstractItem = projectService.GetItemById(Me.ProductDataObject.Id) '#21224
-        If item IsNot Nothing Then '#21224
-            Dim wizardMode As Boolean = item.IsWizardMode '#21224
-            SetWizardMode(wizardMode) '#21224
+        Dim item As CYSADEX.Core.Model.Projects.AbstractItem = projectService.GetItemById(Me.ProductDataObject.Id)
+        If item IsNot Nothing Then
+            Dim wizardMode As Boolean = item.IsWizardMode
+            SetWizardMode(wizardMode)
         End If
 
     End Sub
@@ -257,13 +257,12 @@ Public MustInherit Class clsAirDiffusersBase
 
         Dim t As Forms.Controls.InputField = CType(Sender, Forms.Controls.InputField)
 
-        '#14004
         Dim tService As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 
         ' A flagged value only raises a warning. e.Cancel is reset to False so focus can leave the
         ' field and the value is kept.
         If t.Cancel Then
-            t.ErrorProvider.SetError(t, String.Format(tService.Translate("Warning for value : {0}"), t.Value.ToString), DXErrorProvider.ErrorType.Warning) '#17468
+            t.ErrorProvider.SetError(t, String.Format(tService.Translate("Warning for value : {0}"), t.Value.ToString), DXErrorProvider.ErrorType.Warning)
             e.Cancel = False
         Else
             ' A value that is not flagged gets a white background again.
@@ -272,7 +271,7 @@ Public MustInherit Class clsAirDiffusersBase
 
     End Sub
 
-    Protected Overridable Sub InitForm(DiffuserGroup As eProductGroupType) '#13891
+    Protected Overridable Sub InitForm(DiffuserGroup As eProductGroupType)
 
         Cursor = Cursors.WaitCursor
 
@@ -300,7 +299,6 @@ Public MustInherit Class clsAirDiffusersBase
     ' infoButton
     Protected Sub c_MouseLeave(ByVal Sender As Object, ByVal e As System.EventArgs)
 
-        '#14004
         Dim tService As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 
         ' Restores the default hint once the mouse leaves an info symbol.
@@ -310,7 +308,6 @@ Public MustInherit Class clsAirDiffusersBase
 
     Protected Sub pbtOrdercode_MouseLeave(ByVal Sender As Object, ByVal e As System.EventArgs)
 
-        '#14004
         Dim tService As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 
         ' Restores the group caption once the mouse leaves an order code button.
@@ -359,9 +356,9 @@ Public MustInherit Class clsAirDiffusersBase
         Dim oc As Tools.OrderCode.Ordercode = TryCast(Me.ProductDataObject.OrderCode, Tools.OrderCode.Ordercode)
         If Not oc Is Nothing Then
             ' Get "wizard mode" status and apply
-            Dim projectService As IProjectService = ServiceLocator.Current.GetInstance(Of IProjectService)() '#21224
-            Dim item As CYSADEX.Core.Model.Projects.AbstractItem = projectService.GetItemById(Me.ProductDataObject.Id) '#21224
-            Dim wizardMode As Boolean = item IsNot Nothing AndAlso item.IsWizardMode '#21224
+            Dim projectService As IProjectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Dim item As CYSADEX.Core.Model.Projects.AbstractItem = projectService.GetItemById(Me.ProductDataObject.Id)
+            Dim wizardMode As Boolean = item IsNot Nothing AndAlso item.IsWizardMode
 
             ' wizardMode is already False when item is Nothing, so this branch runs only for a
             ' project item that is in wizard mode.
