@@ -122,8 +122,7 @@ Public NotInheritable Class Bootstrapper
                     assemblyExtension)
 
                 If (System.IO.File.Exists(assemblyPath)) Then
-                    Dim loadedAssembly As Assembly = Assembly.LoadFile(assemblyPath)
-                    Return loadedAssembly
+                    Return Assembly.LoadFile(assemblyPath)
                 End If
             Catch ex As Exception
                 RemoveHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf AssemblyResolve

@@ -59,8 +59,7 @@ namespace CYSADEX.Data.Product
             if (ProductDefinitionCache.ContainsKey(productId))
                 return ProductDefinitionCache[productId];
             var xml = ServiceLocator.Current.GetInstance<IProductDefinitionRepository>().GetByKey(productId).DefinitionXml_MsgPack;
-            var res = LoadMsgPackBinaryFromBase64<ProductDefinitionData>(xml);
-            return res;
+            return LoadMsgPackBinaryFromBase64<ProductDefinitionData>(xml);
         }
 
         /// <summary>
@@ -91,12 +90,9 @@ namespace CYSADEX.Data.Product
         /// </summary>
         public static T LoadMsgPackBinaryFromBase64<T>(string xmlBase64)
         {
-            T data;
             byte[] dataBytes = Convert.FromBase64String(xmlBase64);
 
-            data = MessagePackSerializer.Deserialize<T>(dataBytes);
-
-            return data;
+            return MessagePackSerializer.Deserialize<T>(dataBytes);
         }
 
         #endregion

@@ -14,8 +14,7 @@ Public Class ProconDifCalculatorBuilder
         ' Nothing is returned.
         Dim ds As Models.ADD_ProcondifLegacy = ADD_ProcondifLoadData(orderCode).FirstOrDefault
         If ds Is Nothing Then Return Nothing
-        Dim calc = CYSADEX.Core.Math.Calculators.ProcondifCalculator.Parse(ds)
-        Return calc
+        Return CYSADEX.Core.Math.Calculators.ProcondifCalculator.Parse(ds)
     End Function
 
 End Class

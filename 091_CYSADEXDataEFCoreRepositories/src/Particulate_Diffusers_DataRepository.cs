@@ -28,8 +28,7 @@ namespace CYSADEX.Data.EFCore.Repositories
 
 		public Particulate_Diffusers_DataLegacy GetByKey(int id)
 		{
-			var returnValue = First(x => x.Id == id);
-			return returnValue;
+			return First(x => x.Id == id);
 		}
 
 		/// <summary>

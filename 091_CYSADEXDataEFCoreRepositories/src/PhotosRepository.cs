@@ -28,9 +28,7 @@ namespace CYSADEX.Data.EFCore.Repositories
 		public PhotosLegacy GetByKey(int iD)
 		{
 			// The match is on Id only. The parameter iD is that key value.
-			var returnValue = First(x => x.Id == iD);
-
-			return returnValue;
+			return First(x => x.Id == iD);
 		}
 	}
 }

@@ -28,8 +28,7 @@ namespace CYSADEX.Data.EFCore.Repositories
 
 		public ProductDefinitionLegacy GetByKey(Guid id)
 		{
-			var returnValue = First(x => x.Id == id);
-			return returnValue;
+			return First(x => x.Id == id);
 		}
 
 		public void UpdateDefinition(Guid id, string DefinitionXml)

@@ -29,8 +29,7 @@ namespace CYSADEX.Data.EFCore.Repositories
 		public ProductWizardSearchResultingListStructureLegacy GetByKey(int id)
 		{
 			// The match is on Id alone, with no other filter.
-			var returnValue = First(x => x.Id == id);
-			return returnValue;
+			return First(x => x.Id == id);
 		}
 	}
 }

@@ -31,8 +31,7 @@ namespace CYSADEX.Data.EFCore.Repositories
 		/// </summary>
 		ProductWizardSearch_1_SilencerTypesLegacy IProductWizardSearch_1_SilencerTypesRepository.GetByKey(int id)
 		{
-			var returnValue = First(x => x.Id == id);
-			return returnValue;
+			return First(x => x.Id == id);
 		}
 	}
 }
