@@ -1524,8 +1524,8 @@ Partial Public Class frmOptionStandard
 
 		' SetCurrent is called only when the key actually changes, so selecting the current
 		' item again raises no order code change.
-		If (CType(rb.Properties.Items(rb.SelectedIndex).Value, Signature).SignaturKey <> CType(CType(CType(grb, Windows.Forms.Control).Tag, IOrderCodeOption).CurrentSignature, Signature).SignaturKey) Then
-			Dim opt As IOrderCodeOption = CType(CType(grb, Windows.Forms.Control).Tag, IOrderCodeOption)
+		If (CType(rb.Properties.Items(rb.SelectedIndex).Value, Signature).SignaturKey <> CType(CType(grb.Tag, IOrderCodeOption).CurrentSignature, Signature).SignaturKey) Then
+			Dim opt As IOrderCodeOption = CType(grb.Tag, IOrderCodeOption)
 			Dim sig As ISignature = CType(rb.Properties.Items(rb.SelectedIndex).Value, Signature)
 			opt.SetCurrent(sig)
 		End If

@@ -1532,7 +1532,7 @@ Public Class frmOptionStandardATU
     Protected Sub RadioGroup_SelectedIndexChanged(sender As Object, e As EventArgs)
         Dim lControl As RadioGroup = CType(sender, RadioGroup)
         Dim parentControl As Control = lControl.Parent
-        Dim option1 As IOrderCodeOption = CType(CType(parentControl.Tag, IOrderCodeOption), IOrderCodeOption)
+        Dim option1 As IOrderCodeOption = CType(parentControl.Tag, IOrderCodeOption)
         ' The option is only set when the chosen key differs from the current one, so re-selecting
         ' the same item does nothing; the items must be Signature instances.
         If CType(lControl.Properties.Items(lControl.SelectedIndex).Value, Signature).SignaturKey <> CType(option1.CurrentSignature, Signature).SignaturKey Then
@@ -2008,7 +2008,7 @@ Public Class frmOptionStandardATU
         End If
 
         Dim grd As GridControl = CType(con, GridControl)
-        Dim grdView As Grid.GridView = CType(CType(grd.MainView, Grid.GridView), Grid.GridView)
+        Dim grdView As Grid.GridView = CType(grd.MainView, Grid.GridView)
 
         ' Detached so refocusing the current row during the refill does not call SetCurrent.
         RemoveHandler grdView.FocusedRowChanged, AddressOf Me.grdView_FocusedRowChanged

@@ -819,7 +819,7 @@ Public Class PriceTableControl
                                     dr("colPriceGroup") = TS.Translate("PricesLoading")
 
                                     If TypeOf di Is IProductData Then
-                                        itemsNeedingNewPrices.Add(CType(di, IProductData))
+                                        itemsNeedingNewPrices.Add(di)
                                     End If
                                     ' NaN propagates through every later addition, so one unpriced
                                     ' item makes the grand total NaN, which GetPriceAsString shows
