@@ -1265,8 +1265,8 @@ Public Class frmOptionStandardATU
         ' ends up using ToolTipController2.
         cmbBox.ToolTipController = Me.ToolTipController2
         Dim sig As ISignature = opt.CurrentSignature
-        Dim sigList2 = From signature In opt.GetSignatures Where signature.State = AccessStateSignature.Enabled Select signature
-        Dim res = sigList2.ToList()
+        Dim sigList = From signature In opt.GetSignatures Where signature.State = AccessStateSignature.Enabled Select signature
+        Dim res = sigList.ToList()
 
         Dim lst As New List(Of ISignature)
         Dim Service As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
@@ -1441,10 +1441,10 @@ Public Class frmOptionStandardATU
     Protected Sub cmbInfo_SelectedIndexChanged(sender As Object, e As EventArgs)
         Dim lControl As LookUpEdit = CType(sender, LookUpEdit)
         Dim cmbInfo As DevExpress.XtraRichEdit.RichEditControl = CType(lControl.Tag, DevExpress.XtraRichEdit.RichEditControl)
-        Dim option1 As IOrderCodeOption = CType(cmbInfo.Tag, IOrderCodeOption)
+        Dim opt As IOrderCodeOption = CType(cmbInfo.Tag, IOrderCodeOption)
         Dim currentSig As ISignature = CType(lControl.EditValue, ISignature)
 
-        option1.SetCurrent(currentSig)
+        opt.SetCurrent(currentSig)
         cmbInfo.HtmlText = String.Format("<FONT STYLE=""font-family: Tahoma; font-size: 8.5pt"">{0}</FONT>", currentSig.Description)
     End Sub
 
@@ -1532,13 +1532,13 @@ Public Class frmOptionStandardATU
     Protected Sub RadioGroup_SelectedIndexChanged(sender As Object, e As EventArgs)
         Dim lControl As RadioGroup = CType(sender, RadioGroup)
         Dim parentControl As Control = lControl.Parent
-        Dim option1 As IOrderCodeOption = CType(parentControl.Tag, IOrderCodeOption)
+        Dim opt As IOrderCodeOption = CType(parentControl.Tag, IOrderCodeOption)
         ' The option is only set when the chosen key differs from the current one, so re-selecting
         ' the same item does nothing; the items must be Signature instances.
-        If CType(lControl.Properties.Items(lControl.SelectedIndex).Value, Signature).SignaturKey <> CType(option1.CurrentSignature, Signature).SignaturKey Then
-            Dim option2 As IOrderCodeOption = CType(parentControl.Tag, IOrderCodeOption)
+        If CType(lControl.Properties.Items(lControl.SelectedIndex).Value, Signature).SignaturKey <> CType(opt.CurrentSignature, Signature).SignaturKey Then
+            Dim targetOption As IOrderCodeOption = CType(parentControl.Tag, IOrderCodeOption)
             Dim signature As ISignature = CType(lControl.Properties.Items(lControl.SelectedIndex).Value, Signature)
-            option2.SetCurrent(signature)
+            targetOption.SetCurrent(signature)
         End If
     End Sub
 
@@ -1889,7 +1889,7 @@ Public Class frmOptionStandardATU
     End Sub
 
     Private Sub UpdateRadioButtons(con As Control)
-        Dim option2 As IOrderCodeOption = CType(con.Tag, IOrderCodeOption)
+        Dim opt As IOrderCodeOption = CType(con.Tag, IOrderCodeOption)
         Dim signature As ISignature
         Dim Service As ITranslatingService = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
         Dim selectedIndex As Integer = -1
@@ -1903,15 +1903,15 @@ Public Class frmOptionStandardATU
                 rb.Properties.Items.BeginUpdate()
                 rb.Properties.Items.Clear()
                 'Loop durch alle Optionen die die eine Option hat und in den gruppen Radiobuttons hinzu fügen
-                For count As Integer = 0 To option2.GetSignatures().Count() - 1
-                    signature = option2.GetSignatures.Item(count)
+                For count As Integer = 0 To opt.GetSignatures().Count() - 1
+                    signature = opt.GetSignatures.Item(count)
                     Dim rbItem As New DevExpress.XtraEditors.Controls.RadioGroupItem
                     With rbItem
                         .Description = GetDescription(Service, signature)
-                        If signature.SignaturKey = option2.CurrentSignature.SignaturKey Then
+                        If signature.SignaturKey = opt.CurrentSignature.SignaturKey Then
                             rb.EditValue = signature
-                            rb.Parent.Tag = option2
-                            rb.Tag = option2
+                            rb.Parent.Tag = opt
+                            rb.Tag = opt
                         End If
 
                         .Value = signature
@@ -1927,13 +1927,13 @@ Public Class frmOptionStandardATU
                                 If _showAllOptions Then
                                     .Enabled = False
                                     rb.Properties.Items.Add(rbItem)
-                                    If signature.SignaturKey = option2.CurrentSignature.SignaturKey Then
+                                    If signature.SignaturKey = opt.CurrentSignature.SignaturKey Then
                                         selectedIndex = rb.Properties.Items.Count - 1
                                     End If
                                 End If
                             Case Else
                                 rb.Properties.Items.Add(rbItem)
-                                If signature.SignaturKey = option2.CurrentSignature.SignaturKey Then
+                                If signature.SignaturKey = opt.CurrentSignature.SignaturKey Then
                                     selectedIndex = rb.Properties.Items.Count - 1
                                 End If
                         End Select
@@ -1941,7 +1941,7 @@ Public Class frmOptionStandardATU
 
                     End With
                 Next
-                rb.Enabled = option2.AccessState = AccessState.Enabled AndAlso CType(option2.Parent, IOrderCodePart).AccessState = AccessState.Enabled
+                rb.Enabled = opt.AccessState = AccessState.Enabled AndAlso CType(opt.Parent, IOrderCodePart).AccessState = AccessState.Enabled
                 rb.Properties.Items.EndUpdate()
                 rb.AutoSize = True
                 ' selectedIndex stays -1 when the current signature is not listed, which clears
@@ -1953,37 +1953,37 @@ Public Class frmOptionStandardATU
     End Sub
 
     Private Sub UpdateCheckBox(con As Control)
-        Dim option1 As IOrderCodeOption = CType(con.Tag, IOrderCodeOption)
+        Dim opt As IOrderCodeOption = CType(con.Tag, IOrderCodeOption)
         Dim chk As CheckBox = CType(con, CheckBox)
         ' Detached while Checked is set from the option, so the refresh does not toggle the option
         ' back.
         RemoveHandler chk.CheckStateChanged, AddressOf Me.OnCheckStateChanged
-        chk.Checked = option1.CurrentPresentation <> ""
-        chk.Enabled = option1.AccessState = AccessState.Enabled AndAlso
-            CType(option1.Parent, IOrderCodePart).AccessState = AccessState.Enabled
+        chk.Checked = opt.CurrentPresentation <> ""
+        chk.Enabled = opt.AccessState = AccessState.Enabled AndAlso
+            CType(opt.Parent, IOrderCodePart).AccessState = AccessState.Enabled
         AddHandler chk.CheckStateChanged, AddressOf Me.OnCheckStateChanged
     End Sub
 
 
     Private Sub UpdateCheckEdit(con As Control)
-        Dim option1 As IOrderCodeOption = CType(con.Tag, IOrderCodeOption)
+        Dim opt As IOrderCodeOption = CType(con.Tag, IOrderCodeOption)
         Dim chk As CheckEdit = CType(con, CheckEdit)
         RemoveHandler chk.CheckStateChanged, AddressOf Me.OnCheckStateChanged
-        chk.Checked = option1.CurrentPresentation <> ""
-        chk.Enabled = option1.AccessState = AccessState.Enabled AndAlso
-            CType(option1.Parent, IOrderCodePart).AccessState = AccessState.Enabled
+        chk.Checked = opt.CurrentPresentation <> ""
+        chk.Enabled = opt.AccessState = AccessState.Enabled AndAlso
+            CType(opt.Parent, IOrderCodePart).AccessState = AccessState.Enabled
         AddHandler chk.CheckStateChanged, AddressOf Me.OnCheckStateChanged
     End Sub
 
     Private Sub UpdateComboBox(con As Control)
-        Dim option2 As IOrderCodeOption = CType(con.Tag, IOrderCodeOption)
+        Dim opt As IOrderCodeOption = CType(con.Tag, IOrderCodeOption)
         Dim cmb As LookUpEdit = CType(con, LookUpEdit)
         ' Detached while the list is refilled; otherwise setting EditValue would call SetCurrent
         ' again.
         RemoveHandler cmb.EditValueChanged, AddressOf Me.cmbOptions_SelectedIndexChanged
-        CreateCmbBoxEditItems(cmb, option2)
-        cmb.Enabled = option2.AccessState = AccessState.Enabled AndAlso
-            CType(option2.Parent, IOrderCodePart).AccessState = AccessState.Enabled
+        CreateCmbBoxEditItems(cmb, opt)
+        cmb.Enabled = opt.AccessState = AccessState.Enabled AndAlso
+            CType(opt.Parent, IOrderCodePart).AccessState = AccessState.Enabled
         AddHandler cmb.EditValueChanged, AddressOf Me.cmbOptions_SelectedIndexChanged
     End Sub
 
@@ -1998,13 +1998,13 @@ Public Class frmOptionStandardATU
     End Sub
 
     Private Sub UpdatListBox(con As Control)
-        Dim option2 As IOrderCodeOption
+        Dim opt As IOrderCodeOption
         Dim rtc As DevExpress.XtraRichEdit.RichEditControl = TryCast(con.Tag, DevExpress.XtraRichEdit.RichEditControl)
 
         If rtc Is Nothing Then
-            option2 = CType(con.Tag, IOrderCodeOption)
+            opt = CType(con.Tag, IOrderCodeOption)
         Else
-            option2 = CType(rtc.Tag, IOrderCodeOption)
+            opt = CType(rtc.Tag, IOrderCodeOption)
         End If
 
         Dim grd As GridControl = CType(con, GridControl)
@@ -2012,27 +2012,27 @@ Public Class frmOptionStandardATU
 
         ' Detached so refocusing the current row during the refill does not call SetCurrent.
         RemoveHandler grdView.FocusedRowChanged, AddressOf Me.grdView_FocusedRowChanged
-        Me.CreateListBoxItems(grd, option2)
-        grd.Enabled = option2.AccessState = AccessState.Enabled AndAlso
-            CType(option2.Parent, IOrderCodePart).AccessState = AccessState.Enabled
+        Me.CreateListBoxItems(grd, opt)
+        grd.Enabled = opt.AccessState = AccessState.Enabled AndAlso
+            CType(opt.Parent, IOrderCodePart).AccessState = AccessState.Enabled
         AddHandler grdView.FocusedRowChanged, AddressOf Me.grdView_FocusedRowChanged
     End Sub
 
     Private Sub UpdateRALPicker(con As Control)
         Dim rcp As RALColorPicker = CType(con, RALColorPicker)
-        Dim option2 As IOrderCodeOption = rcp.OCOption
+        Dim opt As IOrderCodeOption = rcp.OCOption
 
         rcp.InitColors()
-        rcp.Enabled = option2.AccessState = AccessState.Enabled AndAlso
-            CType(option2.Parent, IOrderCodePart).AccessState = AccessState.Enabled
+        rcp.Enabled = opt.AccessState = AccessState.Enabled AndAlso
+            CType(opt.Parent, IOrderCodePart).AccessState = AccessState.Enabled
     End Sub
     Private Sub UpdateNCSPicker(con As Control)
         Dim ncs As NCSColorPicker = CType(con, NCSColorPicker)
-        Dim option2 As IOrderCodeOption = ncs.OCOption
+        Dim opt As IOrderCodeOption = ncs.OCOption
 
         ncs.InitColors()
-        ncs.Enabled = option2.AccessState = AccessState.Enabled AndAlso
-            CType(option2.Parent, IOrderCodePart).AccessState = AccessState.Enabled
+        ncs.Enabled = opt.AccessState = AccessState.Enabled AndAlso
+            CType(opt.Parent, IOrderCodePart).AccessState = AccessState.Enabled
     End Sub
 
     ''' <summary>
@@ -2042,8 +2042,8 @@ Public Class frmOptionStandardATU
         Dim key As String
 
         If TryCast(segview, IOrderCodeOption)?.Parent IsNot Nothing Then
-            Dim option1 As IOrderCodeOption = CType(segview, IOrderCodeOption)
-            key = CType(option1.Parent, IOrderCodePart).Key & "." & option1.Key
+            Dim opt As IOrderCodeOption = CType(segview, IOrderCodeOption)
+            key = CType(opt.Parent, IOrderCodePart).Key & "." & opt.Key
         Else
             key = String.Empty
         End If
