@@ -270,7 +270,7 @@ Public Class ProjectSettingsDefaultSettingsEditControl
         If Not RadioGroupMaterial.EditValue Is Nothing AndAlso
            Not RadioGroupMaterial.EditValue.Equals(DBNull.Value) Then
 
-            If CInt(RadioGroupMaterial.EditValue) = 6 Then
+            If CInt(RadioGroupMaterial.EditValue) = MaterialOptions.PP Then
                 chkCladding.Checked = False
                 chkCladding.Enabled = False
             Else
