@@ -1261,43 +1261,43 @@ Public Module AirWaterSystemsRoomWizardCalculations
                     _GridHeaders(i) = translationService.Translate("QTY")
                 Case AirWaterSystem.eHeaders.Ordercode
                     _GridHeaders(i) = translationService.Translate("Order code")
-                Case 15
+                Case AirWaterSystem.eHeaders.A
                     _GridHeaders(i) = translationService.Translate("A") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.Length) & "]"
-                Case 16
+                Case AirWaterSystem.eHeaders.B
                     _GridHeaders(i) = translationService.Translate("B") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.Length) & "]"
-                Case 2
+                Case AirWaterSystem.eHeaders.V
                     _GridHeaders(i) = translationService.Translate("V(pr)") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.AirVolumeFlow) & "]"
-                Case 7
+                Case AirWaterSystem.eHeaders.coolVw
                     _GridHeaders(i) = translationService.Translate("V(W)") & Environment.NewLine & translationService.Translate("Cool.") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.WaterVolumeFlow) & "]"
-                Case 6
+                Case AirWaterSystem.eHeaders.coolQsec
                     _GridHeaders(i) = translationService.Translate("Q(sec)") & Environment.NewLine & translationService.Translate("Cool.") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.Power) & "]"
-                Case 5
+                Case AirWaterSystem.eHeaders.coolQges
                     _GridHeaders(i) = translationService.Translate("Q(ges)") & Environment.NewLine & translationService.Translate("Cool.") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.Power) & "]"
-                Case 9
+                Case AirWaterSystem.eHeaders.coolTwr
                     _GridHeaders(i) = translationService.Translate("t(wr)") & Environment.NewLine & translationService.Translate("Cool.") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.Temperature) & "]"
-                Case 8
+                Case AirWaterSystem.eHeaders.coolDpW
                     _GridHeaders(i) = translationService.Translate("Δp(W)") & Environment.NewLine & translationService.Translate("Cool.") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.WaterPressure) & "]"
-                Case 12
+                Case AirWaterSystem.eHeaders.heatVw
                     _GridHeaders(i) = translationService.Translate("V(W)") & Environment.NewLine & translationService.Translate("Heat.") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.WaterVolumeFlow) & "]"
-                Case 11
+                Case AirWaterSystem.eHeaders.heatQsec
                     _GridHeaders(i) = translationService.Translate("Q(sec)") & Environment.NewLine & translationService.Translate("Heat.") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.Power) & "]"
-                Case 10
+                Case AirWaterSystem.eHeaders.heatQges
                     _GridHeaders(i) = translationService.Translate("Q(ges)") & Environment.NewLine & translationService.Translate("Heat.") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.Power) & "]"
-                Case 14
+                Case AirWaterSystem.eHeaders.heatTwr
                     _GridHeaders(i) = translationService.Translate("t(wr)") & Environment.NewLine & translationService.Translate("Heat.") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.Temperature) & "]"
-                Case 13
+                Case AirWaterSystem.eHeaders.heatDpW
                     _GridHeaders(i) = translationService.Translate("Δp(W)") & Environment.NewLine & translationService.Translate("Heat.") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.WaterPressure) & "]"
-                Case 20
+                Case AirWaterSystem.eHeaders.dtL
                     _GridHeaders(i) = translationService.Translate("Δt at L") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.AirTempDiff2) & "]"
-                Case 18
+                Case AirWaterSystem.eHeaders.vL
                     _GridHeaders(i) = translationService.Translate("v at L") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.Velocity3) & "]"
-                Case 19
+                Case AirWaterSystem.eHeaders.dtH1
                     _GridHeaders(i) = translationService.Translate("Δt at H1") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.AirTempDiff2) & "]"
-                Case 17
+                Case AirWaterSystem.eHeaders.vH1
                     _GridHeaders(i) = translationService.Translate("v at H1") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.Velocity3) & "]"
-                Case 4
+                Case AirWaterSystem.eHeaders.LWA
                     _GridHeaders(i) = translationService.Translate("LWA") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.SoundPowerLevel) & "]"
-                Case 3
+                Case AirWaterSystem.eHeaders.dp
                     _GridHeaders(i) = translationService.Translate("Δpt") & Environment.NewLine & "[" & units.Unit(clsUnits.eUnit.Pressure) & "]"
                 Case AirWaterSystem.eHeaders.UnitPrice
                     ' Without a price list the unit shows as empty brackets.
