@@ -196,9 +196,7 @@ namespace evrilix.cRM.COM
 					null);
 				// Unlike the other getters, a null result is still wrapped; check IsNull on the
 				// returned list.
-				CallList callList = new CallList(obj);
-
-				return callList;
+				return new CallList(obj);
 			}
 		}
 
@@ -324,9 +322,7 @@ namespace evrilix.cRM.COM
 					null);
 
 				// Count is widened to Int64 through its text form; a null result throws.
-				System.Int64 Count = System.Int64.Parse(obj.ToString());
-
-				return Count;
+				return System.Int64.Parse(obj.ToString());
 			}
 		}
 

@@ -39,8 +39,7 @@ namespace evrilix.cRM.COM
       get
       {
         var obj = this.hostApp.GetType().InvokeMember("Mail", BindingFlags.GetProperty, null, this.hostApp, null);
-        var mail = new Mail(obj);
-        return mail;
+        return new Mail(obj);
       }
     }
     public bool StopFurtherAction

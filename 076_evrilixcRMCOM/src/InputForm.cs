@@ -96,8 +96,7 @@ namespace evrilix.cRM.COM
         {
             object[] parameterArray = new object[1];
             parameterArray[0] = fieldName;
-            Object o = this.inputForm.GetType().InvokeMember("GetContentsValueByName", BindingFlags.InvokeMethod, null, this.inputForm, parameterArray);
-            return o;
+            return this.inputForm.GetType().InvokeMember("GetContentsValueByName", BindingFlags.InvokeMethod, null, this.inputForm, parameterArray);
         }
 
         public Boolean SetContentsByName(string name, string contents)

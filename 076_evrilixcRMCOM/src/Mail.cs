@@ -39,8 +39,7 @@ namespace evrilix.cRM.COM
       get
       {
         var obj = this.mail.GetType().InvokeMember("Attachments", BindingFlags.GetProperty, null, this.mail, null);
-        var att = new Attachments(obj);
-        return att;
+        return new Attachments(obj);
       }
     }
     public string BodyMessage

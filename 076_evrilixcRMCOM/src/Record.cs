@@ -141,8 +141,7 @@ namespace evrilix.cRM.COM
         public object GetContentsValueByName(string fieldName)
         {
             object[] param = {fieldName};
-            object o = record.GetType().InvokeMember("GetContentsValueByName", BindingFlags.InvokeMethod, null, record, param);
-            return o;
+            return record.GetType().InvokeMember("GetContentsValueByName", BindingFlags.InvokeMethod, null, record, param);
         }
 
         /// <summary>

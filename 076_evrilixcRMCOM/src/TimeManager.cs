@@ -58,9 +58,7 @@ namespace evrilix.cRM.COM
 
 				// The view number is passed back unchanged; its meaning is defined by the
 				// application.
-				System.Int64 ActiveView = System.Int64.Parse(obj.ToString());
-
-				return ActiveView;
+				return System.Int64.Parse(obj.ToString());
 			}
 			set
 			{
@@ -114,9 +112,7 @@ namespace evrilix.cRM.COM
 					this.timemanager,
 					null);
 
-				System.String HostID = obj.ToString();
-
-				return HostID;
+				return obj.ToString();
 			}
 		}
 
@@ -130,9 +126,7 @@ namespace evrilix.cRM.COM
 					this.timemanager,
 					null);
 
-				System.Boolean ShowReminder = System.Boolean.Parse(obj.ToString());
-
-				return ShowReminder;
+				return System.Boolean.Parse(obj.ToString());
 			}
 		}
 
@@ -162,9 +156,7 @@ namespace evrilix.cRM.COM
 
 				// Parsed from text using the current culture, so the round trip depends on the
 				// application and this process formatting dates alike.
-				System.DateTime ViewDate = DateTime.Parse(obj.ToString());
-
-				return ViewDate;
+				return DateTime.Parse(obj.ToString());
 			}
 			set
 			{
@@ -191,9 +183,7 @@ namespace evrilix.cRM.COM
 					this.timemanager,
 					null);
 
-				System.Boolean Visible = System.Boolean.Parse(obj.ToString());
-
-				return Visible;
+				return System.Boolean.Parse(obj.ToString());
 			}
 			set
 			{
@@ -275,9 +265,7 @@ namespace evrilix.cRM.COM
 					this.appointments,
 					null);
 
-				System.Int64 Count = System.Int64.Parse(obj.ToString());
-
-				return Count;
+				return System.Int64.Parse(obj.ToString());
 			}
 		}
 

@@ -79,9 +79,7 @@ namespace evrilix.cRM.COM
 				// The value travels through its string form, so a null result throws, and text
 				// that is not a plain whole number in the current culture, such as "2.0", fails to
 				// parse.
-				int AbsenceState = System.Int32.Parse(obj.ToString());
-
-				return AbsenceState;
+				return System.Int32.Parse(obj.ToString());
 			}
 		}
 
@@ -99,9 +97,7 @@ namespace evrilix.cRM.COM
 
 				// ToString throws on a null return, so an unset property is not mapped to an empty
 				// string here.
-				System.String Assistant = obj.ToString();
-
-				return Assistant;
+				return obj.ToString();
 			}
 		}
 
@@ -115,9 +111,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String Department = obj.ToString();
-
-				return Department;
+				return obj.ToString();
 			}
 		}
 
@@ -131,9 +125,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String Email = obj.ToString();
-
-				return Email;
+				return obj.ToString();
 			}
 		}
 
@@ -147,9 +139,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String Email2 = obj.ToString();
-
-				return Email2;
+				return obj.ToString();
 			}
 		}
 
@@ -163,9 +153,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String Fax = obj.ToString();
-
-				return Fax;
+				return obj.ToString();
 			}
 		}
 
@@ -179,9 +167,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String FirstName = obj.ToString();
-
-				return FirstName;
+				return obj.ToString();
 			}
 		}
 
@@ -195,9 +181,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String GroupNames = obj.ToString();
-
-				return GroupNames;
+				return obj.ToString();
 			}
 		}
 
@@ -213,9 +197,7 @@ namespace evrilix.cRM.COM
 
 				// Boolean.Parse accepts only "True" or "False" (case-insensitive, trimmed); a
 				// numeric value such as "0" or "-1" throws FormatException.
-				System.Boolean IsLoggedIn = System.Boolean.Parse(obj.ToString());
-
-				return IsLoggedIn;
+				return System.Boolean.Parse(obj.ToString());
 			}
 		}
 
@@ -229,9 +211,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String LastName = obj.ToString();
-
-				return LastName;
+				return obj.ToString();
 			}
 		}
 
@@ -245,9 +225,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String LoginName = obj.ToString();
-
-				return LoginName;
+				return obj.ToString();
 			}
 		}
 
@@ -261,9 +239,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String Mobile = obj.ToString();
-
-				return Mobile;
+				return obj.ToString();
 			}
 		}
 
@@ -277,9 +253,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String Phone = obj.ToString();
-
-				return Phone;
+				return obj.ToString();
 			}
 		}
 
@@ -293,9 +267,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String Phone2 = obj.ToString();
-
-				return Phone2;
+				return obj.ToString();
 			}
 		}
 
@@ -309,9 +281,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String Position = obj.ToString();
-
-				return Position;
+				return obj.ToString();
 			}
 		}
 
@@ -325,9 +295,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String Signature = obj.ToString();
-
-				return Signature;
+				return obj.ToString();
 			}
 		}
 
@@ -341,9 +309,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String ShortName = obj.ToString();
-
-				return ShortName;
+				return obj.ToString();
 			}
 		}
 
@@ -359,9 +325,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String TimeZone = obj.ToString();
-
-				return TimeZone;
+				return obj.ToString();
 			}
 		}
 
@@ -375,9 +339,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String Title = obj.ToString();
-
-				return Title;
+				return obj.ToString();
 			}
 		}
 
@@ -393,9 +355,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String UserDefined1 = obj.ToString();
-
-				return UserDefined1;
+				return obj.ToString();
 			}
 		}
 
@@ -411,9 +371,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String UserDefined2 = obj.ToString();
-
-				return UserDefined2;
+				return obj.ToString();
 			}
 		}
 
@@ -429,9 +387,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String UserDefined3 = obj.ToString();
-
-				return UserDefined3;
+				return obj.ToString();
 			}
 		}
 
@@ -447,9 +403,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String UserDefined4 = obj.ToString();
-
-				return UserDefined4;
+				return obj.ToString();
 			}
 		}
 
@@ -465,9 +419,7 @@ namespace evrilix.cRM.COM
 					this.user,
 					null);
 
-				System.String UserDefined5 = obj.ToString();
-
-				return UserDefined5;
+				return obj.ToString();
 			}
 		}
 		#endregion
