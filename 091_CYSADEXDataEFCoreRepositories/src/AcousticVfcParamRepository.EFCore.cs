@@ -34,10 +34,8 @@ namespace CYSADEX.Data.EFCore.Repositories
         {
             // The cast to the base class makes the call bind to the base Where taking a predicate
             // rather than the hiding Where(IWhereCondition).
-            var result = ((BaseRepository < AcousticVfcParam > )this).Where(x => x.Serie == serie && x.SerieExt == SerieExt && x.Typ == typ && x.Daemmschale == hasCladding && x.Groesse == 0)
+            return ((BaseRepository < AcousticVfcParam > )this).Where(x => x.Serie == serie && x.SerieExt == SerieExt && x.Typ == typ && x.Daemmschale == hasCladding && x.Groesse == 0)
                 .OrderBy(o => o.Sort);
-
-            return result;
         }
 
         /// <summary>
@@ -46,10 +44,8 @@ namespace CYSADEX.Data.EFCore.Repositories
         /// </summary>
         public IEnumerable<AcousticVFCParamLegacy> GetParams(string serie, string SerieExt, int size, int typ, bool hasCladding)
         {
-            var result = ((BaseRepository < AcousticVfcParam >)this).Where(x => x.Serie == serie && x.SerieExt == SerieExt && x.Typ == typ && x.Daemmschale == hasCladding && x.Groesse == size)
+            return ((BaseRepository < AcousticVfcParam >)this).Where(x => x.Serie == serie && x.SerieExt == SerieExt && x.Typ == typ && x.Daemmschale == hasCladding && x.Groesse == size)
                 .OrderBy(o => o.Sort);
-
-            return result;
         }
 
         /// <summary>
@@ -58,10 +54,8 @@ namespace CYSADEX.Data.EFCore.Repositories
         /// </summary>
         public IEnumerable<AcousticVFCParamLegacy> GetSilencerParamsBySerie(string serie, string SerieExt, int size)
         {
-            var result = ((BaseRepository < AcousticVfcParam >)this).Where(x => x.Serie == serie && x.SerieExt == SerieExt && x.Groesse == size)
+            return ((BaseRepository < AcousticVfcParam >)this).Where(x => x.Serie == serie && x.SerieExt == SerieExt && x.Groesse == size)
                 .OrderBy(o => o.Sort);
-
-            return result;
         }
     }
 }

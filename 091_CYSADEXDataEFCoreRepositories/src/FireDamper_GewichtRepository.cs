@@ -55,11 +55,9 @@ namespace CYSADEX.Data.EFCore.Repositories
         /// </summary>
         public IEnumerable<FireDamper_GewichtLegacy> GetWeightsInRangeOfSize(string serie, int? hoehe, int? breite, int rangeMinHeight, int rangeMaxHeight, int rangeMinWidht, int rangeMaxWidth)
         {
-            var records = this.Where(x => x.Serie == serie && 
+            return this.Where(x => x.Serie == serie && 
             x.Hoehe >= hoehe - rangeMinHeight && x.Hoehe <= hoehe + rangeMaxHeight && 
             x.Breite >= breite - rangeMinWidht && x.Breite <= breite + rangeMaxWidth);
-
-            return records;
         }
 
         /// <summary>
@@ -99,12 +97,10 @@ namespace CYSADEX.Data.EFCore.Repositories
         public IEnumerable<FireDamper_GewichtLegacy> GetWeightsInRangeOfSizeAndConfiguration(string serie, int? hoehe, int? breite, 
             int rangeMinHeight, int rangeMaxHeight, int rangeMinWidht, int rangeMaxWidth, string config)
         {
-            var records = this.Where(x => x.Serie == serie && 
+            return this.Where(x => x.Serie == serie && 
             x.Hoehe >= hoehe - rangeMinHeight && x.Hoehe <= hoehe + rangeMaxHeight && 
             x.Breite >= breite - rangeMinWidht && x.Breite <= breite + rangeMaxWidth && 
             x.OCOption == config);
-
-            return records;
         }
 
         /// <summary>

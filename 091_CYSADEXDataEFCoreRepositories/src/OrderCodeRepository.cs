@@ -33,13 +33,11 @@ namespace CYSADEX.Data.EFCore.Repositories
 			{
 				// Parts, rules and mappings load with the code. First throws when no order code
 				// has this ID.
-				var returnValue = Query()
+				return Query()
 						.Include(p => p.OrderCodeParts)
 						.Include(r => r.Rules)
 						.Include(t => t.TechnicalDataMappings)
 						.First(x => x.OrderCodeID == orderCodeID);
-
-				return returnValue;
 			}
 		}
 
@@ -49,7 +47,7 @@ namespace CYSADEX.Data.EFCore.Repositories
 			{
 				// Takes the serie's order code with the highest Version, including options and
 				// their signatures. Returns null when the serie has none.
-				var returnValue = Query()
+				return Query()
 						.Include(p => p.OrderCodeParts)
 							.ThenInclude(o => o.Options)
 								.ThenInclude(s => s.Signatures)
@@ -58,8 +56,6 @@ namespace CYSADEX.Data.EFCore.Repositories
 						.Where(oc => oc.SerieID == serieId)
 						.OrderByDescending(oc => oc.Version)
 						.FirstOrDefault();
-
-				return returnValue;
 			}
 		}
 	}

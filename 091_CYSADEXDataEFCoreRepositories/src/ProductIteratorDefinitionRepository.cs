@@ -22,14 +22,12 @@ namespace CYSADEX.Data.EFCore.Repositories
 			{
 				// AsNoTracking means edits to the result are not saved unless it is attached
 				// first. Returns null when no definition matches both kind and serie.
-				var returnValue = Query()
+				return Query()
 					.AsNoTracking()
 					.Include(p => p.UsedParts)
 					.Include(i => i.IteratorKind)
 					.Include(s => s.Serie)
 					.FirstOrDefault(x => x.IteratorKind.Id == kind && x.SerieId == serieId);
-
-				return returnValue;
 			}
 		}
 		public IEnumerable<ProductIteratorDefinition> GetBySerie(int serieId)
@@ -37,14 +35,12 @@ namespace CYSADEX.Data.EFCore.Repositories
 			lock (dbContext)
 			{
 				// Serie is not loaded, because every result shares the requested serieId.
-				var returnValue = Query()
+				return Query()
 					.AsNoTracking()
 					.Include(p => p.UsedParts)
 					.Include(i => i.IteratorKind)
 					.Where(x => x.SerieId == serieId)
 					.ToList();
-
-				return returnValue;
 			}
 		}
 
@@ -52,14 +48,12 @@ namespace CYSADEX.Data.EFCore.Repositories
 		{
 			lock (dbContext)
 			{
-				var returnValue = Query()
+				return Query()
 					.AsNoTracking()
 					.Include(p => p.UsedParts)
 					.Include(i => i.IteratorKind)
 					.Include(s => s.Serie)
 					.FirstOrDefault(x => x.Id == id);
-
-				return returnValue;
 			}
 		}
 
