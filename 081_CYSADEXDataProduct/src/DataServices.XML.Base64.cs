@@ -11,15 +11,15 @@ namespace CYSADEX.Data.Product
         /// <returns>The deserialized value</returns>
         public static T LoadFromXmlBase64<T>(string xmlBase64)
         {
-            T functionReturnValue = default;
+            T result = default;
             var utf8Bytes = Convert.FromBase64String(xmlBase64);
             var utf8XML = System.Text.Encoding.UTF8.GetString(utf8Bytes);
             var xRSettings = new System.Xml.XmlReaderSettings() { CloseInput = true };
             var xmlr = System.Xml.XmlReader.Create(new System.IO.StringReader(utf8XML), xRSettings);
             try
             {
-                var NDCS = new System.Runtime.Serialization.DataContractSerializer(typeof(T));
-                functionReturnValue = (T)NDCS.ReadObject(xmlr);
+                var serializer = new System.Runtime.Serialization.DataContractSerializer(typeof(T));
+                result = (T)serializer.ReadObject(xmlr);
             }
             finally
             {
@@ -27,7 +27,7 @@ namespace CYSADEX.Data.Product
                     xmlr.Close();
             }
 
-            return functionReturnValue;
+            return result;
         }
     }
 }
