@@ -1591,7 +1591,7 @@ Partial Public Class InputControl
             Select Case True
                 ' AndAlso binds tighter than OrElse. The text is empty when RangeFormat is Nothing
                 ' or when both bounds are unbounded.
-                Case CStr(RangeFormat) Is Nothing OrElse (Double.IsNaN(_MinValue) OrElse Double.IsNegativeInfinity(_MinValue)) AndAlso (Double.IsNaN(_MaxValue) OrElse Double.IsPositiveInfinity(_MaxValue))
+                Case RangeFormat Is Nothing OrElse (Double.IsNaN(_MinValue) OrElse Double.IsNegativeInfinity(_MinValue)) AndAlso (Double.IsNaN(_MaxValue) OrElse Double.IsPositiveInfinity(_MaxValue))
                     LabelRange.Text = ""
                 Case Double.IsNaN(_MinValue) And Not Double.IsNaN(_MaxValue) OrElse Double.IsNegativeInfinity(_MinValue) And Not Double.IsNaN(_MaxValue) OrElse Double.MinValue = _MinValue And Not Double.IsNaN(_MaxValue)
                     ' Takes the last {…} placeholder of RangeFormat, so the max's number format
