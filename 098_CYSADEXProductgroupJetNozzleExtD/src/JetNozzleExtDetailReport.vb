@@ -54,7 +54,6 @@ Public Class JetNozzleExtDetailReport
 
     Protected Overrides Sub DefineLayout(LL As ListLabel, WizardDataAvailable As Boolean)
 
-        ' Bug 18578
         Dim pt As Tools.Interchange.OrderCode.eProductGroupType = Tools.Interchange.OrderCode.eProductGroupType.Diffusor
 
         ' This value is also published to the layout. It moves height between parts 2 and 4
@@ -245,7 +244,7 @@ Public Class JetNozzleExtDetailReport
         LL.Variables.Add("DataTable4.ValueWidth", 0)
         LL.Variables.Add("DataTable4.ValueShow", False)
 
-        'Bug 20995 Diffusor nicht und Druckverlustserror also not certified Textposition in X-Value42
+        'Diffusor nicht und Druckverlustserror also not certified Textposition in X-Value42
         Dim hasIsothermal As Boolean = False
         ' This must agree with the matching tests in CreateResultDataTable. Rows go to the
         ' first result table exactly when this is true, and the header below then reads "Axial
@@ -558,7 +557,7 @@ Public Class JetNozzleExtDetailReport
         AddRowInputDataTable(String.Format("{0} V:", _translationService.Translate("Volume flow")), convUnits.valueWithUnitsToString(_DataObject.VolumeFlow.Value, clsUnits.eUnit.VolFlow, " "), table)
 
 
-        '' Bug 20864 : X-cube 05.06.2023
+        '' X-cube 05.06.2023
         ' Since X-Cube all Jet nozzle have only the cooling operations
         If Me._DataObject.OperationType = "A" Then '
             ' Tabelle "Input data" (oberen Teil des Ausgabebereichs)unter Jet beim ersten Einstieg z.B.für
@@ -566,7 +565,7 @@ Public Class JetNozzleExtDetailReport
             AddRowInputDataTable(String.Format("{0} a:", _translationService.Translate("Distance")), convUnits.valueWithUnitsToString(_DataObject.DistanceA.Value, clsUnits.eUnit.LengthMeterSmall, " "), table)
             AddRowInputDataTable(String.Format("{0} b:", _translationService.Translate("Distance")), convUnits.valueWithUnitsToString(_DataObject.DistanceB.Value, clsUnits.eUnit.LengthMeterSmall, " "), table)
             AddRowInputDataTable(String.Format("{0} h:", _translationService.Translate("Distance")), convUnits.valueWithUnitsToString(_DataObject.DistanceH.Value, clsUnits.eUnit.LengthMeterSmall, " "), table)
-            ' Bug 21315 - X-cube Jet discharge one way
+            ' X-cube Jet discharge one way
 
             If _DataObject.BlowingAgainstEachOther = True Then
                 AddRowInputDataTable(String.Format("{0}:", _translationService.Translate("Air discharge")), _translationService.Translate("Discharging towards each other"), table)
@@ -583,7 +582,7 @@ Public Class JetNozzleExtDetailReport
         ' as V{L}.
         AddRowInputDataTable(String.Format("{0} {1}:", _translationService.Translate("Duct air velocity"), "V{K1}"), convUnits.valueWithUnitsToString(_DataObject.vK1, clsUnits.eUnit.VelInDucts, " "), table)
         AddRowInputDataTable(String.Format("{0} {1}:", _translationService.Translate("Duct air velocity"), "V{K2}"), convUnits.valueWithUnitsToString(_DataObject.vK2, clsUnits.eUnit.VelInDucts, " "), table)
-        ''Bug 20158 : – D-Option gehört nicht zur EBP (D-Blendenanordnung)
+        ''D-Option gehört nicht zur EBP (D-Blendenanordnung)
         If _DataObject.HasDOption = True Then
             If (_DataObject.HasBobcup = True) Then
                 AddRowInputDataTable(String.Format("{0}:", _translationService.Translate("Swirl unit cover")), _translationService.Translate("with cover"), table)
@@ -623,7 +622,7 @@ Public Class JetNozzleExtDetailReport
 
         '' initializing units converter
         Dim convUnits = New clsUnits(_settingsService.GetSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)(Nothing).SystemOfUnitsShortCut)
-        '' Bug 20158 : – D-Option gehört nicht zur EBP (D-Blendenanordnung)
+        '' D-Option gehört nicht zur EBP (D-Blendenanordnung)
         Select Case Me._DataObject.OperationType
             ' Value1 holds cooling and Value2 heating; the H1 row has no heating value.
             Case "A" ' Kühlen - Vertikal - Gegeneinander blasend 
@@ -719,8 +718,8 @@ Public Class JetNozzleExtDetailReport
         Select Case Me._DataObject.OperationType
             Case "A"
                 ' hier „Δp5/6“ und „Δp1/2“, Zeile 1 = Kühl.- und 2. Spalte = Heiz.
-                '' Bug 21504 : Δr muss Δp heissen 09.05.2023
-                '' Bug 21843 E-blend Seitnanordnung druckverlust fehlt 05.06.2023
+                '' Δr muss Δp heissen 09.05.2023
+                '' E-blend Seitnanordnung druckverlust fehlt 05.06.2023
 
                 Dim hasIsothermal As Boolean = False
 
