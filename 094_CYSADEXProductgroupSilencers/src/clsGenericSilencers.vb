@@ -66,9 +66,9 @@ Public Class clsGenericSilencers
 
     End Sub
 
-    Private Sub OnOrderCodeChanged(ByVal obj As Core.OrderCodeChangedMessage)
+    Private Sub OnOrderCodeChanged(ByVal message As Core.OrderCodeChangedMessage)
         ' der neue Ordercode
-        Dim neuerOrderCode As Core.Model.IOC.IOrderCode = obj.OrderCode.GetOriginalOrderCode(Of Core.Model.IOC.IOrderCode)()
+        Dim neuerOrderCode As Core.Model.IOC.IOrderCode = message.OrderCode.GetOriginalOrderCode(Of Core.Model.IOC.IOrderCode)()
         Dim _genericProductData As GenericAdapter.Data.GenericProductData = TryCast(_genericProductDataObject, GenericAdapter.Data.GenericProductData)
         If _genericProductData Is Nothing Then Return
         Dim ocService As Core.Service.IOCService = CYSADEX.Core.Service.OCService.GetInstance()

@@ -1136,15 +1136,15 @@ Public Class ProjectService
     End Sub
 
     Private Overloads Function Load(Of T)(source As XDocument) As T Implements Services.IProjectService.Load
-        Dim obj As T = Nothing
+        Dim project As T = Nothing
         Using projectDataStream As New MemoryStream
             source.Save(projectDataStream)
             projectDataStream.Position = 0
             ' Projectfile
             Dim projectSerializer As New NetDataContractSerializer With {.AssemblyFormat = Formatters.FormatterAssemblyStyle.Simple}
-            obj = CType(projectSerializer.ReadObject(projectDataStream), T)
+            project = CType(projectSerializer.ReadObject(projectDataStream), T)
         End Using
-        Return obj
+        Return project
     End Function
 
     Public Function IsSubItem(itemId As Guid) As Boolean Implements Services.IProjectService.IsSubItem

@@ -39,9 +39,9 @@ namespace evrilix.ReportServer.ClientApi.Services
                 .SendAsync())
             {
                 await response.ThrowForHttpErrorAsync();
-                ReportTask obj = new ReportTask(_client);
+                ReportTask reportTask = new ReportTask(_client);
                 var replyBody = await response.DeserializeTo<TaskEntry>();
-                return obj.InitPropertiesFromDto(replyBody);
+                return reportTask.InitPropertiesFromDto(replyBody);
             }
         }
 
