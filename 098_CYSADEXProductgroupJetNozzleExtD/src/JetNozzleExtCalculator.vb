@@ -132,8 +132,7 @@ Public Class JetNozzleExtCalculator
         Dim vk2 As Double = vduese * (d5 ^ 2 / (d3 - 10) ^ 2)
         ' The exponent is negative, so k9 falls as vk2/vk1 rises. A ratio of 1 gives 0.844.
         Dim k9 As Double = 0.844 * (vk2 / vk1) ^ (-1.9109)
-        Dim deltapt As Double = (0.6 * (vduese ^ 2 + k9 * vk2 ^ 2)) * dpKorrektur
-        Return deltapt
+        Return (0.6 * (vduese ^ 2 + k9 * vk2 ^ 2)) * dpKorrektur
     End Function
 
     Public Function Lwaaxial(ByVal ageo As Double, ByVal k4 As Double, ByVal k5 As Double, ByVal k6 As Double, ByVal k7 As Double, ByVal k8 As Double, ByVal deltapt As Double, ByVal vduese As Double, ByVal vstutzen As Double, ByVal lwakorrektur As Double) As Double
@@ -195,8 +194,7 @@ Public Class JetNozzleExtCalculator
 
         ' Blowing against each other always gives h + y. Otherwise the result is h + y only while
         ' |y| < h: y −1.5 and h 3 give 1.5.
-        Dim ret As Double = If(True = blowingAgainstEachOther, (h + y), (If(Math.Abs(y) < h, (h + y), 0)))
-        Return ret
+        Return If(True = blowingAgainstEachOther, (h + y), (If(Math.Abs(y) < h, (h + y), 0)))
     End Function
 
     ''' <summary>

@@ -101,8 +101,7 @@ Public Class DCADuctInstallationResultControl
 
     Private Function Calculate() As DuctInstallationResultData
         Dim calculator As New DuctInstallationCalculator()
-        Dim result As DuctInstallationResultData = calculator.Calculate(DuctInstallationData)
-        Return result
+        Return calculator.Calculate(DuctInstallationData)
     End Function
 
     Public Overrides Sub HandleGridRowChanged(e As FocusedRowChangedEventArgs)

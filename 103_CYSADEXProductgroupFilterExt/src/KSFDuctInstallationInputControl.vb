@@ -47,8 +47,7 @@ Public Class KSFDuctInstallationInputControl
 
     Private Function GetTranslatedFilterTypeItems() As String()
         Dim items As List(Of FilterTypeViewModel) = (From item As FilterTypeViewModel In Me.filterTypes Order By item.Type Descending).ToList
-        Dim translatedFilterTypeItems As String() = (From f As FilterTypeViewModel In items Select f.TranslatedType).ToArray
-        Return translatedFilterTypeItems
+        Return (From f As FilterTypeViewModel In items Select f.TranslatedType).ToArray
     End Function
 
     Private Sub MakeFilterCombinationInvisible()

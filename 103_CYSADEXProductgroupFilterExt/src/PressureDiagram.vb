@@ -496,8 +496,7 @@ Public Class PressureDiagram
     Private Shared Function PolynomC(ByVal volumeFlow As Double, ByVal filterArea As Double) As Double
         'y=0.0022x²-0.0031x+0.0024
         Dim nbiVariable As Double = volumeFlow / filterArea / 10.0R
-        Dim y As Double = 0.0022 * (CType(nbiVariable, Double) ^ 2) - 0.0031 * (CType(nbiVariable, Double)) + 0.0024
-        Return y
+        Return 0.0022 * (CType(nbiVariable, Double) ^ 2) - 0.0031 * (CType(nbiVariable, Double)) + 0.0024
     End Function
 
     Private Shared Function PolynomD(ByVal volumeFlow As Double, ByVal filterArea As Double, ByVal Koeff_A As Double, ByVal Koeff_B As Double, ByVal Koeff_C As Double) As Double

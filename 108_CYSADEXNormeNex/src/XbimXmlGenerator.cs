@@ -115,8 +115,7 @@ namespace CYSADEX.NormeNex
         {
             var stringForDataElement = CreateStringFromDoubleValueList(data);
 
-            var xDataElement = new XElement("data", stringForDataElement);
-            return xDataElement;
+            return new XElement("data", stringForDataElement);
         }
 
         /// <summary>

@@ -190,8 +190,7 @@ Namespace Converter
         Protected Overridable Function GetSubElementByName(element As XElement, elmtName As String) As XElement
             ' Returns Nothing if there is no direct child with that name. Throws if there is more
             ' than one.
-            Dim result = (From el As XElement In element.Elements() Where el.Name.LocalName = elmtName Select el).SingleOrDefault()
-            Return result
+            Return (From el As XElement In element.Elements() Where el.Name.LocalName = elmtName Select el).SingleOrDefault()
         End Function
     End Class
 End Namespace

@@ -70,8 +70,7 @@ namespace evrilix.ReportServer.ClientApi.Objects
 			if (disposedValue)
 				throw new ObjectDisposedException(nameof(RepositorySession));
 
-			var repositoryEntries = await _client.Repository.GetAllItemsAsync(this).ConfigureAwait(false);
-			return repositoryEntries;
+			return await _client.Repository.GetAllItemsAsync(this).ConfigureAwait(false);
 		}
 
 		internal async Task CreateOrUpdateItemAsync(TemplateRepositoryItem item, byte[] content)

@@ -58,9 +58,8 @@ namespace evrilix.ReportServer.ClientApi.Services
                 // The server reply is written back into the caller's own instance, so fields the
                 // server sets (timestamps, owner, id) become visible on the passed task without
                 // returning a new object.
-                ReportTask obj = task;
                 var replyBody = await response.DeserializeTo<TaskEntry>();
-                obj.InitPropertiesFromDto(replyBody);
+                task.InitPropertiesFromDto(replyBody);
             }
         }
 
