@@ -25,8 +25,7 @@ Public Class FilterComboBoxControl
         ' Add any initialization after the InitializeComponent() call.
         TableLayoutPanel1.ColumnStyles(0).Width = DefaultLabelWidth
         ' Columns 0 to 3 are label, input, unit and range, all absolute widths in pixels; column 4
-        ' takes the rest. Keep these constants in step with the DefaultValue attributes of the
-        ' width properties.
+        ' takes the rest. The DefaultValue attributes of the width properties name these constants.
         TableLayoutPanel1.ColumnStyles(1).Width = DefaultInputWidth
         TableLayoutPanel1.ColumnStyles(2).Width = DefaultUnitWidth
         TableLayoutPanel1.ColumnStyles(3).Width = DefaultRangeWidth
@@ -102,7 +101,7 @@ Public Class FilterComboBoxControl
     ''' </summary>
     <System.ComponentModel.Category("Configuration Label")>
     <System.ComponentModel.Description("Gibt den Bereich an oder setzt diesen, der vor dem Eingabefeld zur Verfügung gestellt wird.")>
-    <System.ComponentModel.DefaultValue(75)>
+    <System.ComponentModel.DefaultValue(DefaultLabelWidth)>
     Public Property LabelWidth As Single
         Get
             Return TableLayoutPanel1.ColumnStyles(0).Width
@@ -115,7 +114,7 @@ Public Class FilterComboBoxControl
 
     <System.ComponentModel.Category("Configuration Unit")>
     <System.ComponentModel.Description("Gibt den Bereich an oder setzt diesen, der vor dem Eingabefeld zur Verfügung gestellt wird.")>
-    <System.ComponentModel.DefaultValue(50)>
+    <System.ComponentModel.DefaultValue(DefaultUnitWidth)>
     Public Property UnitWidth As Single
         Get
             Return TableLayoutPanel1.ColumnStyles(2).Width
@@ -128,7 +127,7 @@ Public Class FilterComboBoxControl
 
     <System.ComponentModel.Category("Configuration TextInput")>
     <System.ComponentModel.Description("Gibt oder setzt die Breite des Eingabefeldes.")>
-    <System.ComponentModel.DefaultValue(80)>
+    <System.ComponentModel.DefaultValue(DefaultInputWidth)>
     Public Property InputWidth As Single
         Get
             Return TableLayoutPanel1.ColumnStyles(1).Width

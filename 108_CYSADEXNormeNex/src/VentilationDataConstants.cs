@@ -17,9 +17,8 @@ namespace CYSADEX.NormeNex
         internal const string MERKMAL_ID_GASDICHTE = "Gasdichte";
         internal const string MERKMAL_ID_FREQUENZ = "Frequenz";
         /// <summary>
-        /// These are the single Gasdichte and Temperatur values of the pressure-loss datasets. The
-        /// sound-power datasets write their own literals 1.2 and 20.0, so a change here should be
-        /// made there too.
+        /// These are the single Gasdichte and Temperatur values of the pressure-loss and the
+        /// sound-power datasets.
         /// </summary>
         internal const double MERKMAL_VALUE_GASDICHTE = 1.2;
         internal const string MERKMAL_ID_TEMPERATUR = "Temperatur";

@@ -76,9 +76,9 @@ namespace CYSADEX.NormeNex
             // volume-flow steps are marked relevant.
             var merkmalGasdichte = CreateMerkmalXElement(idAndDescription: "Gasdichte",
                 unit: EUnit.eUnitKGpM3.ToString(),
-                values: new List<double> { 1.2 });
+                values: new List<double> { VentilationDataConstants.MERKMAL_VALUE_GASDICHTE });
             var merkmalTemperature = CreateMerkmalXElement("Temperatur", EUnit.eUnitAbsKelvin.ToString(),
-                new List<double> { 20.0 });
+                new List<double> { VentilationDataConstants.MERKMAL_VALUE_TEMPERATUR });
 
             var xDataElementOctavElement = CreateDataXElement(dataValues);
 
