@@ -979,7 +979,7 @@ Public Partial Class SilencerGenericLayout
         End If
         ' Only the octave-band attenuation columns are supplied here. Other headers keep their
         ' value.
-        Dim header = CType (e.Header, SilencersHeaders.eHeaders)
+        Dim header = e.Header
         Select Case header
             Case SilencersHeaders.eHeaders.db63Hz
                 e.Value = _wizardResults (e.ResultKey).Db63Hz.Value

@@ -304,7 +304,7 @@ Public Class frmSilencersOrderCode
     Dim i As DevExpress.XtraEditors.Controls.RadioGroupItem = rbtOptionsGroup2(nrb).Properties.Items(j)
     ' The template's "%1" receives the option code. The replacements remove empty brackets and a
     ' leading dash, so "(-%1)" with an empty code vanishes.
-    i.Description = CType(ServiceLocator.Current.GetInstance(Of ITranslatingService), ITranslatingService).Translate(aOptionText(j)) & sOpt.Replace("%1", aOptions(j)).Replace("(-", "(").Replace("(-)", "").Replace("()", "").Replace("-DLQ", "DLQ").Replace("-ADLQ", "ADLQ")
+    i.Description = ServiceLocator.Current.GetInstance(Of ITranslatingService).Translate(aOptionText(j)) & sOpt.Replace("%1", aOptions(j)).Replace("(-", "(").Replace("(-)", "").Replace("()", "").Replace("-DLQ", "DLQ").Replace("-ADLQ", "ADLQ")
     i.Value = aOptions(j)
     ' An item is selectable only while its restriction holds for the current order code.
     i.Enabled = _Ordercode.EvaluateOrdercode(aRestrictions(j), sRestrictionsPart)

@@ -137,7 +137,7 @@ Public Class PriceService
 
 			' Both getter and setter pass the value through CloneDataContract inside the lock
 			' rather than handing over the stored reference. Nothing stays Nothing.
-			SyncLock (CType(_CurrentPriceListLockObject, Object))
+			SyncLock (_CurrentPriceListLockObject)
 				result = If(Me._CurrentPriceList Is Nothing,
 							Nothing,
 							CloneExtensions.CloneDataContract(Of IPriceList)(Me._CurrentPriceList))
@@ -146,7 +146,7 @@ Public Class PriceService
 			Return result
 		End Get
 		Set(value As IPriceList)
-			SyncLock (CType(_CurrentPriceListLockObject, Object))
+			SyncLock (_CurrentPriceListLockObject)
 				Me._CurrentPriceList = If(value Is Nothing,
 										  Nothing,
 										  CloneExtensions.CloneDataContract(Of IPriceList)(value))

@@ -1158,11 +1158,11 @@ Public Class ProjectService
         'Im Dictionary enthaltene DatenObjekte sind immer von einem tatsälchlich existierenden
         'in der Projektstruktur vorhandenen Knotent referenziert
 
-        If DirectCast(itm, AbstractItem) Is Nothing OrElse itm.Parent Is Nothing Then
+        If itm Is Nothing OrElse itm.Parent Is Nothing Then
             Return False
         End If
         'Können die Daten eines Wizard sein? Ein Wizzardcodeteil in einem Wizzard haben wohl Parentdaten vom Typ IProductdata
-        If Not _productData.ContainsKey(itm.Parent.Id) And Not TypeOf (DirectCast(itm, AbstractItem).Parent) Is ClassificationItem Then
+        If Not _productData.ContainsKey(itm.Parent.Id) And Not TypeOf (itm.Parent) Is ClassificationItem Then
             Return False
         End If
 
@@ -1365,7 +1365,7 @@ Public Class ProjectService
         If DoNotCloneData Then
             copy = data
         Else
-            copy = DirectCast(data.Clone(), Positions.IData)
+            copy = data.Clone()
         End If
         copy.Id = dataId
         ''' GetSubItem does not find actual SubItem2!!

@@ -63,7 +63,7 @@ Public Class WebCommunicationService
 
         Dim p As WebProxy = Nothing
         If _NetworkService.TryGetUserdefinedProxy(p) Then
-          Me._WebService.Proxy = CType(p, WebProxy)
+          Me._WebService.Proxy = p
         Else
           Me._WebService.Proxy = Nothing
         End If

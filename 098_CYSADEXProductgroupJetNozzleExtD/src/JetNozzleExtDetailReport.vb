@@ -897,7 +897,7 @@ Public Class JetNozzleExtDetailReport
                 ' Example: DeltaTCool 0 with BlowingAgainstEachOther True gives
                 ' CoolingHeatingIsothermalAirTowardsEachOther, while DeltaTCool 4 with it
                 ' False gives CoolingHeatingAirSingleSide.
-                If CDbl(Me._DataObject.DeltaTCool.Value) = 0 Then
+                If Me._DataObject.DeltaTCool.Value = 0 Then
                     res = If(Me._DataObject.BlowingAgainstEachOther = True, CoolHeatOperationIsothermal.CoolingHeatingIsothermalAirTowardsEachOther, CoolHeatOperationIsothermal.CoolingHeatingIsothermalAirSingleSide)
                 Else
                     res = If(Me._DataObject.BlowingAgainstEachOther = True, CoolHeatOperationIsothermal.CoolingHeatingAirTowardsEachOther, CoolHeatOperationIsothermal.CoolingHeatingAirSingleSide)

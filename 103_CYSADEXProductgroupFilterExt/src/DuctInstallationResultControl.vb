@@ -72,7 +72,7 @@ Public Class DuctInstallationResultControl
     End Sub
 
     Private Sub InitializePriceBroker()
-        _PriceBroker = DirectCast(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Services.Prices.IPriceService)(), CYSADEX.Core.Services.Prices.IPriceService).GetBroker()
+        _PriceBroker = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Services.Prices.IPriceService)().GetBroker()
         _priceTaskId = String.Empty
         _priceListAdapter = New PriceListAdapter(Me)
     End Sub

@@ -197,7 +197,7 @@ Public Class KSFDuctInstallationResultControl
 
     Private Sub SetRanges(dataList As List(Of FilterViewModel))
         ' Max throws on an empty list. The minimum is always 0.
-        Dim maxVolumeFlow As Double = CDbl(dataList.Select(Function(f) f.InternalVolumeflow).Max())
+        Dim maxVolumeFlow As Double = dataList.Select(Function(f) f.InternalVolumeflow).Max()
         DuctInstallationData.InputAirVolumeFlowMax = maxVolumeFlow
         DuctInstallationData.InputAirVolumeFlowMin = CDbl(0)
 

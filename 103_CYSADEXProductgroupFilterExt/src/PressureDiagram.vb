@@ -98,7 +98,7 @@ Public Class PressureDiagram
 
         chartDiagram.Series("Polynom").DataSource = _dtPolynom.DefaultView
         ' Runs last because it reads _dP set above.
-        DrawAxis4PolynomA(CType(pVolumeFlowNenn, Double), CType(pVolumeFlow, Double), pdPInitial)
+        DrawAxis4PolynomA(pVolumeFlowNenn, pVolumeFlow, pdPInitial)
 
     End Sub
 
@@ -258,7 +258,7 @@ Public Class PressureDiagram
 
         ' Passes the typical pressure at 120 percent flow, so the Y range covers the ends of both
         ' curves.
-        DrawAxis4PolynomD(CType(pVolumeFlow, Double), PolynomD(pVolumeFlow * 1.2, flowArea, KoeffA, KoeffB, KoeffC))
+        DrawAxis4PolynomD(pVolumeFlow, PolynomD(pVolumeFlow * 1.2, flowArea, KoeffA, KoeffB, KoeffC))
 
     End Sub
 
@@ -319,7 +319,7 @@ Public Class PressureDiagram
         dr.Item("y") = PolynomB(pVelocityNominal, gradient)
         _dtPolynom.Rows.Add(dr)
         chartDiagram.Series("PolynomB").DataSource = _dtPolynom.DefaultView
-        DrawAxis4PolynomB(CType(pVelocity, Double), CType(pdPInitial, Integer))
+        DrawAxis4PolynomB(pVelocity, pdPInitial)
 
     End Sub
 
@@ -398,7 +398,7 @@ Public Class PressureDiagram
 
         ' Argument order differs from DrawAxis4PolynomD: the permeability at 120 percent comes
         ' first.
-        DrawAxis4PolynomC(CType(PolynomC(pVolumeFlow * 1.2, filterArea), Double), CType(pVolumeFlow, Double))
+        DrawAxis4PolynomC(PolynomC(pVolumeFlow * 1.2, filterArea), pVolumeFlow)
     End Sub
 
     ''' <summary>
@@ -496,7 +496,7 @@ Public Class PressureDiagram
     Private Shared Function PolynomC(ByVal volumeFlow As Double, ByVal filterArea As Double) As Double
         'y=0.0022x²-0.0031x+0.0024
         Dim nbiVariable As Double = volumeFlow / filterArea / 10.0R
-        Return 0.0022 * (CType(nbiVariable, Double) ^ 2) - 0.0031 * (CType(nbiVariable, Double)) + 0.0024
+        Return 0.0022 * (nbiVariable ^ 2) - 0.0031 * (nbiVariable) + 0.0024
     End Function
 
     Private Shared Function PolynomD(ByVal volumeFlow As Double, ByVal filterArea As Double, ByVal Koeff_A As Double, ByVal Koeff_B As Double, ByVal Koeff_C As Double) As Double
@@ -507,7 +507,7 @@ Public Class PressureDiagram
 
         ' Example: 3600 over an area of 2 gives 1.8 as the polynomial argument.
         nbiVariable = volumeFlow / filterArea / 1000.0R
-        Return clsUnits.Value(Koeff_A * (CType(nbiVariable, Double) ^ 2) + Koeff_B * (CType(nbiVariable, Double)) + Koeff_C, clsUnits.eUnit.Pressure)
+        Return clsUnits.Value(Koeff_A * (nbiVariable ^ 2) + Koeff_B * (nbiVariable) + Koeff_C, clsUnits.eUnit.Pressure)
     End Function
 
     Private Shared Function BuildPolynomADatatableSchema() As DataTable
@@ -705,7 +705,7 @@ Public Class PressureDiagram
 
         Select Case clsUnits.Location
             Case "DE_lps", "DE_m3ph"
-                Diagram.AxisY.WholeRange.MaxValue = CInt(pdPInitial) + 10
+                Diagram.AxisY.WholeRange.MaxValue = pdPInitial + 10
                 Diagram.AxisY.NumericScaleOptions.GridSpacing = 10
                 If pdPInitial > 150 Then
                     Diagram.AxisY.NumericScaleOptions.GridSpacing = 20
@@ -784,7 +784,7 @@ Public Class PressureDiagram
 
         Select Case clsUnits.Location
             Case "DE_lps", "DE_m3ph"
-                XyDiagram.AxisY.WholeRange.MaxValue = CInt(pdPInitial) + 20
+                XyDiagram.AxisY.WholeRange.MaxValue = pdPInitial + 20
                 XyDiagram.AxisY.NumericScaleOptions.GridSpacing = 10
                 If pdPInitial > 150 Then
                     XyDiagram.AxisY.NumericScaleOptions.GridSpacing = 20

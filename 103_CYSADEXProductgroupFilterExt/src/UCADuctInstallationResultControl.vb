@@ -216,7 +216,7 @@ Public Class UCADuctInstallationResultControl
     Private Sub SetRanges(dataList As List(Of FilterViewModel))
         ' The range runs from 0 to the largest flow of the variant. For example, flows of 800,
         ' 1500 and 2400 give a range of 0 to 2400.
-        Dim maxVolumeFlow As Double = dataList.Select(Of Double)(Function(f) CType(f.InternalVolumeflow, Double)).Max()
+        Dim maxVolumeFlow As Double = dataList.Select(Of Double)(Function(f) f.InternalVolumeflow).Max()
 
         DuctInstallationData.InputAirVolumeFlowMax = maxVolumeFlow
         DuctInstallationData.InputAirVolumeFlowMin = 0

@@ -164,7 +164,7 @@ Public Class LLFreePositionReport
     End Sub
 
     Private Sub AddDictionary()
-        Dim translationService As ITranslatingService = CType(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)(), ITranslatingService)
+        Dim translationService As ITranslatingService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)()
         With LL.Variables
             .Add("Dic.Date", translationService.Translate("Date: "))
             .Add("Dic.Page", translationService.Translate("Page"))
@@ -186,9 +186,9 @@ Public Class LLFreePositionReport
 
     Private Sub LLDefineDataForPrint()
         Dim settingsProvider = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService)()
-        Dim translationService As ITranslatingService = CType(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)(), ITranslatingService)
-        Dim envService As IEnvironmentService = CType(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IEnvironmentService)(), IEnvironmentService)
-        Dim projectService As IProjectService = CType(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IProjectService)(), IProjectService)
+        Dim translationService As ITranslatingService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)()
+        Dim envService As IEnvironmentService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IEnvironmentService)()
+        Dim projectService As IProjectService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IProjectService)()
 
         With LL.Variables
             If settingsProvider.GetSettings(Of CYSADEX.Core.Settings.Data.SettingsApplicationData)(Nothing).AllowPrintAndExportFilename Then
@@ -241,8 +241,8 @@ Public Class LLFreePositionReport
         Dim prvFile As String = System.Guid.NewGuid().ToString() & Path.GetFileName(Path.ChangeExtension(m_prjFileName, ".ll"))
         Dim TargetFormat As String = "PRV"
 
-        Dim translationService As ITranslatingService = CType(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)(), ITranslatingService)
-        Dim projectService As IProjectService = CType(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IProjectService)(), IProjectService)
+        Dim translationService As ITranslatingService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)()
+        Dim projectService As IProjectService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of IProjectService)()
 
         bprintStarted = False
 
@@ -470,7 +470,7 @@ Public Class LLFreePositionReport
         End If
 
         Dim prr As ICode = productData.Code
-        Dim translationService As ITranslatingService = CType(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)(), ITranslatingService)
+        Dim translationService As ITranslatingService = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 
         ' The designer opens only for positions whose code has an OriginalOrderCode. Otherwise the
         ' method does nothing.

@@ -553,7 +553,7 @@ Public Class DisplacementFlowDiffuserBO
 
 		Try
 			'V0 besser 
-			m_V0.Value = Calculator.CalcDischargeVelocity(CDbl(m_VolumeFlow.Value), CDbl(EffectiveOutletArea))
+			m_V0.Value = Calculator.CalcDischargeVelocity(m_VolumeFlow.Value, EffectiveOutletArea)
 		Catch ex As Exception
 		End Try
 

@@ -395,7 +395,7 @@ Public Class DisplacementFlowDiffuserCalculator
                     EffectiveNozzleFrameWidth = (Width - InactiveNozzleFrameWidth)
                     result.Add(EffectiveNozzleFrameWidth)
                 Case GeometrieCode.Quarter
-                    EffectiveNozzleFrameWidth = ((Width - DistanceNozzleFrame - (0.4 * Width)) * CDbl(Math.PI / 2) + 0.8 * Width - InactiveNozzleFrameWidth)
+                    EffectiveNozzleFrameWidth = ((Width - DistanceNozzleFrame - (0.4 * Width)) * (Math.PI / 2) + 0.8 * Width - InactiveNozzleFrameWidth)
                     result.Add(EffectiveNozzleFrameWidth)
                 Case GeometrieCode.Semicircular
                     EffectiveNozzleFrameWidth = (Width - 2 * DistanceNozzleFrame) * Math.PI / 2 + (2 * (Depth - (Width / 2))) - InactiveNozzleFrameWidth

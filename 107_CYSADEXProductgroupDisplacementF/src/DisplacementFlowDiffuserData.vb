@@ -328,7 +328,7 @@ Public Class DisplacementFlowDiffuserData
 
     Public ReadOnly Property DisplacementFlowDiffuserOrderCode As DisplacementFlowDiffuserOrderCode
         Get
-            Return DirectCast(m_OrderCode, DisplacementFlowDiffuserOrderCode)
+            Return m_OrderCode
         End Get
     End Property
 
