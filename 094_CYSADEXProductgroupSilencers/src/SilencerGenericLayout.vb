@@ -972,7 +972,7 @@ Public Partial Class SilencerGenericLayout
         Return recalculationRequired
     End Function
 
-    Private Sub ResultGridPanel_DisplayValue(ByVal seder As Object, ByRef e As Wizards.ResultGridPanel.DisplayValueEventArgs) Handles ResultGridPanel.DisplayValue
+    Private Sub ResultGridPanel_DisplayValue(ByVal sender As Object, ByRef e As Wizards.ResultGridPanel.DisplayValueEventArgs) Handles ResultGridPanel.DisplayValue
         ' Keys that are not in the current wizard results leave the cell value unchanged.
         If _wizardResults.ContainsKey (e.ResultKey) = False Then
             Exit Sub
