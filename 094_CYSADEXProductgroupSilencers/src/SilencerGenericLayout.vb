@@ -972,14 +972,14 @@ Public Partial Class SilencerGenericLayout
         Return recalculationRequired
     End Function
 
-    Private Sub ResultGridPanel_DisplayValue(ByVal seder As Object, ByRef e As Wizards.ResultGridPanel.DisplayValueEventArgs) Handles ResultGridPanel.DisplayValue
+    Private Sub ResultGridPanel_DisplayValue(ByVal sender As Object, ByRef e As Wizards.ResultGridPanel.DisplayValueEventArgs) Handles ResultGridPanel.DisplayValue
         ' Keys that are not in the current wizard results leave the cell value unchanged.
         If _wizardResults.ContainsKey (e.ResultKey) = False Then
             Exit Sub
         End If
         ' Only the octave-band attenuation columns are supplied here. Other headers keep their
         ' value.
-        Dim header = CType (e.Header, SilencersHeaders.eHeaders)
+        Dim header = e.Header
         Select Case header
             Case SilencersHeaders.eHeaders.db63Hz
                 e.Value = _wizardResults (e.ResultKey).Db63Hz.Value

@@ -1136,15 +1136,15 @@ Public Class ProjectService
     End Sub
 
     Private Overloads Function Load(Of T)(source As XDocument) As T Implements Services.IProjectService.Load
-        Dim obj As T = Nothing
+        Dim project As T = Nothing
         Using projectDataStream As New MemoryStream
             source.Save(projectDataStream)
             projectDataStream.Position = 0
             ' Projectfile
             Dim projectSerializer As New NetDataContractSerializer With {.AssemblyFormat = Formatters.FormatterAssemblyStyle.Simple}
-            obj = CType(projectSerializer.ReadObject(projectDataStream), T)
+            project = CType(projectSerializer.ReadObject(projectDataStream), T)
         End Using
-        Return obj
+        Return project
     End Function
 
     Public Function IsSubItem(itemId As Guid) As Boolean Implements Services.IProjectService.IsSubItem
@@ -1158,11 +1158,11 @@ Public Class ProjectService
         'Im Dictionary enthaltene DatenObjekte sind immer von einem tatsälchlich existierenden
         'in der Projektstruktur vorhandenen Knotent referenziert
 
-        If DirectCast(itm, AbstractItem) Is Nothing OrElse itm.Parent Is Nothing Then
+        If itm Is Nothing OrElse itm.Parent Is Nothing Then
             Return False
         End If
         'Können die Daten eines Wizard sein? Ein Wizzardcodeteil in einem Wizzard haben wohl Parentdaten vom Typ IProductdata
-        If Not _productData.ContainsKey(itm.Parent.Id) And Not TypeOf (DirectCast(itm, AbstractItem).Parent) Is ClassificationItem Then
+        If Not _productData.ContainsKey(itm.Parent.Id) And Not TypeOf (itm.Parent) Is ClassificationItem Then
             Return False
         End If
 
@@ -1365,7 +1365,7 @@ Public Class ProjectService
         If DoNotCloneData Then
             copy = data
         Else
-            copy = DirectCast(data.Clone(), Positions.IData)
+            copy = data.Clone()
         End If
         copy.Id = dataId
         ''' GetSubItem does not find actual SubItem2!!
