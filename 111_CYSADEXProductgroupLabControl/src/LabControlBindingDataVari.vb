@@ -290,7 +290,7 @@ Public Class TvlkVariBindingData : Inherits LabControlBindingDataBase
     End Get
   End Property
 
-  ''' <remarks>Durch Jira # 5260 Wert in m3/h </remarks>
+  ''' <remarks>Wert in m3/h </remarks>
   Private Function SetV3RangeMax() As Double
     ' An empty repository falls back to the option's own range, since Max over no values would
     ' throw.
@@ -302,7 +302,7 @@ Public Class TvlkVariBindingData : Inherits LabControlBindingDataBase
     Return GetOption("08", "03").Range.Max
   End Function
 
-  ''' <remarks>Durch Jira # 5260 Wert in m3/h </remarks>
+  ''' <remarks>Wert in m3/h </remarks>
   Private Function SetV3RangeMin() As Double
     If _model.SeriesDataRepository.Count > 0 Then
       ' The V3 range runs from the smallest VolumeFlowMinMax to the largest VolumeFlowMaxMax.
@@ -312,7 +312,7 @@ Public Class TvlkVariBindingData : Inherits LabControlBindingDataBase
     Return GetOption("08", "03").Range.Min
   End Function
 
-  ''' <remarks>Durch Jira # 5260 Wert in m3/h </remarks>
+  ''' <remarks>Wert in m3/h </remarks>
   Private Function SetV1RangeMin() As Double
     If _model.SeriesDataRepository.Count > 0 Then
       ' Uses the smallest VolumeFlowMinMin over all series, divided by 3.6. For example, 36
@@ -322,7 +322,7 @@ Public Class TvlkVariBindingData : Inherits LabControlBindingDataBase
     Return GetOption("08", "01").Range.Min
   End Function
 
-  ''' <remarks>Durch Jira # 5260 Wert in m3/h </remarks>
+  ''' <remarks>Wert in m3/h </remarks>
   Private Function SetV1RangeMax() As Double
     If _model.SeriesDataRepository.Count > 0 Then
       Return _model.SeriesDataRepository.Values.Max(Function(v) v.VolumeFlowMaxMin) / 3.6
@@ -587,7 +587,7 @@ Public Class AkExVariBindingData : Inherits LabControlBindingDataBase
     End Get
   End Property
 
-  ''' <remarks>Durch Jira # 5260 Wert in m3/h </remarks>
+  ''' <remarks>Wert in m3/h </remarks>
   Private Function SetV3RangeMax() As Double
     If _model.SeriesDataRepository.Count > 0 Then
       ' Takes the largest VolumeFlowMaxMax over every series in the repository, divided by 3.6.
@@ -597,7 +597,7 @@ Public Class AkExVariBindingData : Inherits LabControlBindingDataBase
     Return GetOption("08", "03").Range.Max
   End Function
 
-  ''' <remarks>Durch Jira # 5260 Wert in m3/h </remarks>
+  ''' <remarks>Wert in m3/h </remarks>
   Private Function SetV3RangeMin() As Double
     If _model.SeriesDataRepository.Count > 0 Then
       ' The V3 range runs from the smallest VolumeFlowMinMax to the largest VolumeFlowMaxMax.
@@ -607,7 +607,7 @@ Public Class AkExVariBindingData : Inherits LabControlBindingDataBase
     Return GetOption("08", "03").Range.Min
   End Function
 
-  ''' <remarks>Durch Jira # 5260 Wert in m3/h </remarks>
+  ''' <remarks>Wert in m3/h </remarks>
   Private Function SetV1RangeMin() As Double
     If _model.SeriesDataRepository.Count > 0 Then
       Return _model.SeriesDataRepository.Values.Min(Function(v) v.VolumeFlowMinMin) / 3.6
@@ -615,7 +615,7 @@ Public Class AkExVariBindingData : Inherits LabControlBindingDataBase
     Return GetOption("08", "01").Range.Min
   End Function
 
-  ''' <remarks>Durch Jira # 5260 Wert in m3/h </remarks>
+  ''' <remarks>Wert in m3/h </remarks>
   Private Function SetV1RangeMax() As Double
     If _model.SeriesDataRepository.Count > 0 Then
       Return _model.SeriesDataRepository.Values.Max(Function(v) v.VolumeFlowMaxMin) / 3.6

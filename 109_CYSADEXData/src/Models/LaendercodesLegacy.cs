@@ -32,7 +32,7 @@ namespace CYSADEX.Data.Models
         // Column DB: ISO_3166_3letter_code
         // Column Type: nchar
         // Column Length: 3
-        // Removed on 25.01.2022 per FDB-352
+        // Removed on 25.01.2022
         [DisplayName("ISO_3166_3letter_code")]
         [System.Obsolete("TEST", true)]
         public virtual string ISO_3166_3letter_code { get { return GetStringValue((int)Column.ISO_3166_3letter_code); } set { /* Data are read-only */ } }
@@ -50,7 +50,7 @@ namespace CYSADEX.Data.Models
         // Column Type: nvarchar
         // Column Length: 16
         // Column Description: 
-        // Removed on 25.01.2022 per FDB-352
+        // Removed on 25.01.2022
         [DisplayName("Currency_Name")]
         [System.Obsolete("TEST", true)]
         public virtual string Currency_Name { get { return GetStringValue((int)Column.Currency_Name); } set { /* Data are read-only */ } }
@@ -77,7 +77,7 @@ namespace CYSADEX.Data.Models
         // Column Type: bit
         // Column Length: 1
         // Column Description: The language is supported by THF
-        // Removed on 25.01.2022 per FDB-352
+        // Removed on 25.01.2022
         [DisplayName("CYSADEX_Language")]
         [System.Obsolete("TEST", true)]
         public virtual bool CYSADEX_Language { get { return GetNonNullableValue<bool>((int)Column.CYSADEX_Language); } set { /* Data are read-only */ } }
@@ -87,7 +87,7 @@ namespace CYSADEX.Data.Models
         // Column Type: nchar
         // Column Length: 2
         // Column Description: See http://msdn.microsoft.com/en-US/goglobal/bb896001.aspx
-        // Removed on 25.01.2022 per FDB-352
+        // Removed on 25.01.2022
         [DisplayName("WindowsLanguage2Letter")]
         [System.Obsolete("TEST", true)]
         public virtual string WindowsLanguage2Letter { get { return GetNullOrStringValue((int)Column.WindowsLanguage2Letter); } set { /* Data are read-only */ } }
