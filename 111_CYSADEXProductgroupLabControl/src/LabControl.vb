@@ -20,9 +20,7 @@ Public Class LabControl
     ''' </summary>
     Protected Overrides Function CheckAddProductLine(ByVal product As CysadexProcessbackground.Base.CysadexProcessbackgroundDataBase) As Boolean
         ' Always False, so no product from this group is ever stored as a line item.
-        Dim Ok As Boolean = False
-
-        Return Ok
+        Return False
     End Function
 
     ''' <summary>

@@ -376,8 +376,7 @@ Public Class TZSilenzioBindingData
         Dim tmpArray As String() = New String() {seriewithSilencer, ""}
         ' Without "+" the result is {serie, ""}. Each further "+" adds another element.
         If seriewithSilencer.Contains("+") Then
-            Dim strTmp As String() = seriewithSilencer.Split("+"c)
-            Return strTmp
+            Return seriewithSilencer.Split("+"c)
         End If
         Return tmpArray
 

@@ -116,9 +116,7 @@ namespace CYSADEX.Data.Models
                 // subtracted and the max offset is added. For example, hoehe 300 with
                 // rangeMinHeight 50 and rangeMaxHeight 100 gives hoehe from 250 to 400. Pass
                 // positive offsets to widen the window.
-                var gewichte = new CYSADEX.Data.DataCollections.DataCollection<FireDamper_GewichtLegacy>(String.Format(FireDamper_GewichtLegacy.sqlByRanges, EscapeSql(serie), hoehe-rangeMinHeight, hoehe+rangeMaxHeight, breite-rangeMinWidht, breite+rangeMaxWidth), cn);
-
-				return gewichte;
+                return new CYSADEX.Data.DataCollections.DataCollection<FireDamper_GewichtLegacy>(String.Format(FireDamper_GewichtLegacy.sqlByRanges, EscapeSql(serie), hoehe-rangeMinHeight, hoehe+rangeMaxHeight, breite-rangeMinWidht, breite+rangeMaxWidth), cn);
 
 			}
 			/// <summary>
@@ -126,9 +124,7 @@ namespace CYSADEX.Data.Models
 			/// </summary>
 			public static CYSADEX.Data.DataCollections.DataCollection<FireDamper_GewichtLegacy> GetWeightsInRangeOfSizeAndConfiguration(string serie, int? hoehe, int? breite, int rangeMinHeight, int rangeMaxHeight, int rangeMinWidht, int rangeMaxWidth, string config, DbConnection cn){
 				
-                var gewichte = new CYSADEX.Data.DataCollections.DataCollection<FireDamper_GewichtLegacy>(String.Format(FireDamper_GewichtLegacy.sqlByRangesAndConfig, EscapeSql(serie), hoehe-rangeMinHeight, hoehe+rangeMaxHeight, breite-rangeMinWidht, breite+rangeMaxWidth, EscapeSql(config)), cn);
-
-				return gewichte;
+                return new CYSADEX.Data.DataCollections.DataCollection<FireDamper_GewichtLegacy>(String.Format(FireDamper_GewichtLegacy.sqlByRangesAndConfig, EscapeSql(serie), hoehe-rangeMinHeight, hoehe+rangeMaxHeight, breite-rangeMinWidht, breite+rangeMaxWidth, EscapeSql(config)), cn);
 
 			}
 

@@ -137,8 +137,7 @@ namespace CYSADEX.Data.Models
 
         internal static DataCollection<Filter_MFLegacy> GetList(IWhereCondition whereCondition, System.Data.Common.DbConnection cn)
         {
-            DataCollection<Filter_MFLegacy> ret = new DataCollection<Filter_MFLegacy>(sql + whereCondition.ToQuery(), cn);
-            return ret;
+            return new DataCollection<Filter_MFLegacy>(sql + whereCondition.ToQuery(), cn);
         }
         #endregion
 

@@ -155,8 +155,7 @@ namespace CYSADEX.Data.Models
 
         internal static DataCollection<Filter_MPLegacy> GetList(IWhereCondition whereCondition, System.Data.Common.DbConnection cn)
         {
-            DataCollection<Filter_MPLegacy> ret = new DataCollection<Filter_MPLegacy>(sql + whereCondition.ToQuery(), cn);
-            return ret;
+            return new DataCollection<Filter_MPLegacy>(sql + whereCondition.ToQuery(), cn);
         }
         #endregion
      }

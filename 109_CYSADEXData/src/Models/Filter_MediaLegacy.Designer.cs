@@ -470,8 +470,7 @@ namespace CYSADEX.Data.Models
 
         internal static DataCollection<Filter_MediaLegacy> GetList(IWhereCondition whereCondition, System.Data.Common.DbConnection cn)
         {
-            DataCollection<Filter_MediaLegacy> ret = new DataCollection<Filter_MediaLegacy>(sql + whereCondition.ToQuery(), cn);
-            return ret;
+            return new DataCollection<Filter_MediaLegacy>(sql + whereCondition.ToQuery(), cn);
         }
         #endregion
 

@@ -375,8 +375,7 @@ namespace CYSADEX.Data.Models
 
         internal static DataCollection<Filter_Media_AktivkohleLegacy> GetList(IWhereCondition whereCondition, System.Data.Common.DbConnection cn)
         {
-            DataCollection<Filter_Media_AktivkohleLegacy> ret = new DataCollection<Filter_Media_AktivkohleLegacy>(sql + whereCondition.ToQuery(), cn);
-            return ret;
+            return new DataCollection<Filter_Media_AktivkohleLegacy>(sql + whereCondition.ToQuery(), cn);
         }
         #endregion
 

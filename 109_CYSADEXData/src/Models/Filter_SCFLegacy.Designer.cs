@@ -177,8 +177,7 @@ namespace CYSADEX.Data.Models
 
         internal static DataCollection<Filter_SCFLegacy> GetList(IWhereCondition whereCondition, System.Data.Common.DbConnection cn)
         {
-            DataCollection<Filter_SCFLegacy> ret = new DataCollection<Filter_SCFLegacy>(sql + whereCondition.ToQuery(), cn);
-            return ret;
+            return new DataCollection<Filter_SCFLegacy>(sql + whereCondition.ToQuery(), cn);
         }
         #endregion
 

@@ -303,8 +303,7 @@ namespace CYSADEX.Data.Models
 
         internal static DataCollection<Filter_SIFLegacy> GetList(IWhereCondition whereCondition, System.Data.Common.DbConnection cn)
         {
-            DataCollection<Filter_SIFLegacy> ret = new DataCollection<Filter_SIFLegacy>(sql + whereCondition.ToQuery(), cn);
-            return ret;
+            return new DataCollection<Filter_SIFLegacy>(sql + whereCondition.ToQuery(), cn);
         }
         #endregion
 

@@ -295,8 +295,7 @@ namespace CYSADEX.Data.Models
 
         internal static DataCollection<Filter_TFMLegacy> GetList(IWhereCondition whereCondition, System.Data.Common.DbConnection cn)
         {
-            DataCollection<Filter_TFMLegacy> ret = new DataCollection<Filter_TFMLegacy>(sql + whereCondition.ToQuery(), cn);
-            return ret;
+            return new DataCollection<Filter_TFMLegacy>(sql + whereCondition.ToQuery(), cn);
         }
         #endregion
 

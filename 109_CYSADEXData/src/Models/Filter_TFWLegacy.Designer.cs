@@ -215,8 +215,7 @@ namespace CYSADEX.Data.Models
 
         internal static DataCollection<Filter_TFWLegacy> GetList(IWhereCondition whereCondition, System.Data.Common.DbConnection cn)
         {
-            DataCollection<Filter_TFWLegacy> ret = new DataCollection<Filter_TFWLegacy>(sql + whereCondition.ToQuery(), cn);
-            return ret;
+            return new DataCollection<Filter_TFWLegacy>(sql + whereCondition.ToQuery(), cn);
         }
         #endregion
 

@@ -39,9 +39,7 @@ namespace CYSADEX.Data.DataAccess.Implementations
                 new EqualCondition(Volumeflowcontrollers_Basic_Unit_C_ValuesLegacy.Column.Size_D_or_B, Diameter),
                 new EqualCondition(Volumeflowcontrollers_Basic_Unit_C_ValuesLegacy.Column.Height, Height.Equals("")? "-1": Height));
 
-            Volumeflowcontrollers_Basic_Unit_C_ValuesLegacy values = Where(queryConditions).Single();
-
-            return values;
+            return Where(queryConditions).Single();
         }
 
         public override IEnumerable<Volumeflowcontrollers_Basic_Unit_C_ValuesLegacy> GetAll()

@@ -55,9 +55,7 @@ namespace CYSADEX.Data.DataAccess.Implementations
             );
 
             // Sorting by torque before First makes the smallest qualifying torque win.
-            var coefficients = Where(queryConditions).OrderBy(i => i.Dreh_moment).ToList().First();
-
-            return coefficients;
+            return Where(queryConditions).OrderBy(i => i.Dreh_moment).ToList().First();
         }
 
         /// <summary>

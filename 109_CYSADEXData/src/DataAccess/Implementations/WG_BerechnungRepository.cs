@@ -21,8 +21,7 @@ namespace CYSADEX.Data.DataAccess.Implementations
         {
             var data = GetAll().ToList(); 
 
-            WG_BerechnungLegacy variant = data.FirstOrDefault(f => f.Variante == variante);
-            return variant;
+            return data.FirstOrDefault(f => f.Variante == variante);
         }
 
         public override IEnumerable<WG_BerechnungLegacy> GetAll()

@@ -21,8 +21,7 @@ namespace CYSADEX.Data.DataAccess.Implementations
         {
             var data = GetAll().ToList(); 
 
-            WG_TechnischeDatenLegacy i = data.FirstOrDefault(f => f.Variante == variante);
-            return i;
+            return data.FirstOrDefault(f => f.Variante == variante);
         }
 
         /// <summary>

@@ -22,8 +22,7 @@ namespace CYSADEX.Data.DataAccess.Implementations
         {
             var data = GetAll().ToList();
 
-            XGrille_KoeffizientenLegacy find = data.FirstOrDefault(f => f.Material == material && f.Koeffizient == coefficient);
-            return find;
+            return data.FirstOrDefault(f => f.Material == material && f.Koeffizient == coefficient);
         }
 
         public override IEnumerable<XGrille_KoeffizientenLegacy> GetAll()

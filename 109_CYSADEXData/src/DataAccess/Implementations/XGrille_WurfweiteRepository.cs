@@ -21,8 +21,7 @@ namespace CYSADEX.Data.DataAccess.Implementations
         {
            var data = GetAll().ToList(); 
 
-            XGrille_WurfweiteLegacy i = data.FirstOrDefault(f => f.L == l && f.H == h);
-            return i;
+            return data.FirstOrDefault(f => f.L == l && f.H == h);
         }
 
         public override IEnumerable<XGrille_WurfweiteLegacy> GetAll()
