@@ -146,8 +146,8 @@ Public Class SilencersService
             Dim aInsertionLoss As Double() = InsertionLoss(sSerie, orderKey.SplitterThickness, orderKey.SlotWidth, orderKey.Length)
             Dim dSplThickness As Double = CDbl(orderKey.SplitterThickness)
             Dim dSlotWidth As Double = CDbl(orderKey.SlotWidth)
-            Dim dWidth As Double = CDbl(orderKey.Width)
-            Dim dHeight As Double = CDbl(orderKey.Height)
+            Dim dWidth As Double = orderKey.Width
+            Dim dHeight As Double = orderKey.Height
             ' Sound power depends on the velocity and pressure drop computed above, so those two
             ' must be calculated first.
             Dim aSoundPowerLevel As Double() = SoundPowerLevel(orderKey.Serie, dAirVelocity, airPresureDrop, dSplThickness, dSlotWidth, dWidth, dHeight)

@@ -260,7 +260,7 @@ Public Class AkVariBindingData
         If _model.SeriesDataRepository.Count > 0 Then
             Return CDbl(_model.SeriesDataRepository.Values.Max(Function(v) v.VolumeFlowMaxMax)) / 3.6
         Else
-            Return CDbl(GetOption("08", "03").Range.Max)
+            Return GetOption("08", "03").Range.Max
         End If
     End Function
 
@@ -271,7 +271,7 @@ Public Class AkVariBindingData
         If _model.SeriesDataRepository.Count > 0 Then
             Return CDbl(_model.SeriesDataRepository.Values.Min(Function(v) v.VolumeFlowMinMax)) / 3.6
         Else
-            Return CDbl(GetOption("08", "03").Range.Min)
+            Return GetOption("08", "03").Range.Min
         End If
     End Function
 
@@ -282,7 +282,7 @@ Public Class AkVariBindingData
         If _model.SeriesDataRepository.Count > 0 Then
             Return CDbl(_model.SeriesDataRepository.Values.Min(Function(v) v.VolumeFlowMinMin)) / 3.6
         Else
-            Return CDbl(GetOption("08", "01").Range.Min)
+            Return GetOption("08", "01").Range.Min
         End If
     End Function
 
@@ -293,7 +293,7 @@ Public Class AkVariBindingData
         If _model.SeriesDataRepository.Count > 0 Then
             Return CDbl(_model.SeriesDataRepository.Values.Max(Function(v) v.VolumeFlowMaxMin)) / 3.6
         Else
-            Return CDbl(GetOption("08", "01").Range.Max)
+            Return GetOption("08", "01").Range.Max
         End If
     End Function
 

@@ -259,7 +259,7 @@ Public Class AkkVariBindingData
         If _model.SeriesDataRepository.Count > 0 Then
             Return CDbl(_model.SeriesDataRepository.Values.Max(Function(v) v.VolumeFlowMaxMax)) / 3.6
         Else
-            Return CDbl(GetOption("08", "03").Range.Max)
+            Return GetOption("08", "03").Range.Max
         End If
     End Function
 
@@ -270,7 +270,7 @@ Public Class AkkVariBindingData
         If _model.SeriesDataRepository.Count > 0 Then
             Return CDbl(_model.SeriesDataRepository.Values.Min(Function(v) v.VolumeFlowMinMax)) / 3.6
         Else
-            Return CDbl(GetOption("08", "03").Range.Min)
+            Return GetOption("08", "03").Range.Min
         End If
     End Function
 
@@ -281,7 +281,7 @@ Public Class AkkVariBindingData
         If _model.SeriesDataRepository.Count > 0 Then
             Return CDbl(_model.SeriesDataRepository.Values.Min(Function(v) v.VolumeFlowMinMin)) / 3.6
         Else
-            Return CDbl(GetOption("08", "01").Range.Min)
+            Return GetOption("08", "01").Range.Min
         End If
     End Function
 
@@ -292,7 +292,7 @@ Public Class AkkVariBindingData
         If _model.SeriesDataRepository.Count > 0 Then
             Return CDbl(_model.SeriesDataRepository.Values.Max(Function(v) v.VolumeFlowMaxMin)) / 3.6
         Else
-            Return CDbl(GetOption("08", "01").Range.Max)
+            Return GetOption("08", "01").Range.Max
         End If
     End Function
 

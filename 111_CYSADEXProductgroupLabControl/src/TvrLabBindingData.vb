@@ -239,12 +239,12 @@ Public Class TvrLabBindingData
         Dim GrilleOpt As String = GetOption("05", "05").CurrentSignature.SignaturKey
         Dim ControlMode As String = GetOption("07", "01").CurrentSignature.SignaturKey
 
-        Dim VolumeFlowOptIsFree As Boolean = CBool(opt.AccessState = Core.Model.Enumeration.AccessState.Free)
+        Dim VolumeFlowOptIsFree As Boolean = opt.AccessState = Core.Model.Enumeration.AccessState.Free
         Dim VolumeFlowValueDiffers As Boolean
         ' Double.Equals treats NaN as equal to NaN, so NaN against an empty option does not
         ' count as a change.
         VolumeFlowValueDiffers = Not CurrentValue.Equals(NewValue)
-        Dim VolumeFlowOptIsSet As Boolean = CBool(opt.AccessState = Core.Model.Enumeration.AccessState.Free)
+        Dim VolumeFlowOptIsSet As Boolean = opt.AccessState = Core.Model.Enumeration.AccessState.Free
 
         Dim CondXEval As Boolean
 

@@ -222,11 +222,11 @@ Public Class TvrkLabBindingData
         Dim GrilleOpt As String = GetOption("05", "05").CurrentSignature.SignaturKey
         Dim ControlMode As String = GetOption("07", "01").CurrentSignature.SignaturKey
 
-        Dim VolumeFlowOptIsFree As Boolean = CBool(opt.AccessState = Core.Model.Enumeration.AccessState.Free)
+        Dim VolumeFlowOptIsFree As Boolean = opt.AccessState = Core.Model.Enumeration.AccessState.Free
         ' Double.Equals treats NaN as equal to NaN, so NaN against an empty option does not
         ' count as a change.
         Dim VolumeFlowValueDiffers As Boolean = Not CurrentValue.Equals(NewValue)
-        Dim VolumeFlowOptIsSet As Boolean = CBool(opt.AccessState = Core.Model.Enumeration.AccessState.Free)
+        Dim VolumeFlowOptIsSet As Boolean = opt.AccessState = Core.Model.Enumeration.AccessState.Free
 
         Dim CondXEval As Boolean = False
 

@@ -244,7 +244,7 @@ Public Class TvrkVariBindingData
 
         ' The stored signature is read as text. An empty string counts as NaN, and any other
         ' text must convert to a number or CType throws.
-        Dim s As String = CType(opt.CurrentSignature.GetValue(Of String), String)
+        Dim s As String = opt.CurrentSignature.GetValue(Of String)
         Dim CurrentSignatureValue As Double = If(s = String.Empty, Double.NaN, CType(s, Double))
 
         ' Only an EDITABLE option is written, so a PRESELECTED option stays unchanged even

@@ -94,7 +94,7 @@ Public Class VmeLabBindingData
         Get
             ' V2 needs two things: option 08/02 must not be HideDeactivate, and 05/01 must
             ' show "FH-3P" or 05/04 must show "3P".
-            Return CType(_ordercode.GetPart("08").GetOption("02").AccessState, Enumeration.AccessState) <> Enumeration.AccessState.HideDeactivate AndAlso (_ordercode.GetPart("05").GetOption("01").CurrentPresentation.Equals("FH-3P") OrElse _ordercode.GetPart("05").GetOption("04").CurrentPresentation.Equals("3P"))
+            Return _ordercode.GetPart("08").GetOption("02").AccessState <> Enumeration.AccessState.HideDeactivate AndAlso (_ordercode.GetPart("05").GetOption("01").CurrentPresentation.Equals("FH-3P") OrElse _ordercode.GetPart("05").GetOption("04").CurrentPresentation.Equals("3P"))
         End Get
     End Property
 
@@ -121,7 +121,7 @@ Public Class VmeLabBindingData
 
     Public Overrides ReadOnly Property V4Visible As Boolean
         Get
-            Return CType(_ordercode.GetPart("08").GetOption("04").AccessState, Enumeration.AccessState) <> Enumeration.AccessState.HideDeactivate
+            Return _ordercode.GetPart("08").GetOption("04").AccessState <> Enumeration.AccessState.HideDeactivate
         End Get
     End Property
 
@@ -133,7 +133,7 @@ Public Class VmeLabBindingData
 
     Public Overrides ReadOnly Property V5Visible As Boolean
         Get
-            Return CType(_ordercode.GetPart("08").GetOption("05").AccessState, Enumeration.AccessState) <> Enumeration.AccessState.HideDeactivate
+            Return _ordercode.GetPart("08").GetOption("05").AccessState <> Enumeration.AccessState.HideDeactivate
         End Get
     End Property
 
@@ -145,7 +145,7 @@ Public Class VmeLabBindingData
 
     Public Overrides ReadOnly Property V6Visible As Boolean
         Get
-            Return CType(_ordercode.GetPart("08").GetOption("06").AccessState, Enumeration.AccessState) <> Enumeration.AccessState.HideDeactivate
+            Return _ordercode.GetPart("08").GetOption("06").AccessState <> Enumeration.AccessState.HideDeactivate
         End Get
     End Property
 
@@ -331,7 +331,7 @@ Public Class VmeLabBindingData
             Dim isRelevant As Boolean = False
             Dim part As IOC.IOrderCodePart = _ordercode.GetPart("06")
             If IsControlComponentRelevant AndAlso part IsNot Nothing Then
-                isRelevant = (CType(part.AccessState, Enumeration.AccessState) <> Enumeration.AccessState.HideDeactivate)
+                isRelevant = (part.AccessState <> Enumeration.AccessState.HideDeactivate)
             End If
             Return isRelevant
         End Get

@@ -90,7 +90,7 @@ Public Class VmrkLabBindingData
         Get
             ' V2 needs option 08/02 not HideDeactivate, and either 05/01 showing "FH-3P" or
             ' 05/04 showing "3P".
-            Return CType(_ordercode.GetPart("08").GetOption("02").AccessState, Enumeration.AccessState) <> Enumeration.AccessState.HideDeactivate AndAlso (_ordercode.GetPart("05").GetOption("01").CurrentPresentation.Equals("FH-3P") OrElse _ordercode.GetPart("05").GetOption("04").CurrentPresentation.Equals("3P"))
+            Return _ordercode.GetPart("08").GetOption("02").AccessState <> Enumeration.AccessState.HideDeactivate AndAlso (_ordercode.GetPart("05").GetOption("01").CurrentPresentation.Equals("FH-3P") OrElse _ordercode.GetPart("05").GetOption("04").CurrentPresentation.Equals("3P"))
         End Get
     End Property
 
@@ -114,7 +114,7 @@ Public Class VmrkLabBindingData
 
     Public Overrides ReadOnly Property V4Visible As Boolean
         Get
-            Return CType(_ordercode.GetPart("08").GetOption("04").AccessState, Enumeration.AccessState) <> Enumeration.AccessState.HideDeactivate
+            Return _ordercode.GetPart("08").GetOption("04").AccessState <> Enumeration.AccessState.HideDeactivate
         End Get
     End Property
 
@@ -126,7 +126,7 @@ Public Class VmrkLabBindingData
 
     Public Overrides ReadOnly Property V5Visible As Boolean
         Get
-            Return CType(_ordercode.GetPart("08").GetOption("05").AccessState, Enumeration.AccessState) <> Enumeration.AccessState.HideDeactivate
+            Return _ordercode.GetPart("08").GetOption("05").AccessState <> Enumeration.AccessState.HideDeactivate
         End Get
     End Property
 
@@ -138,7 +138,7 @@ Public Class VmrkLabBindingData
 
     Public Overrides ReadOnly Property V6Visible As Boolean
         Get
-            Return CType(_ordercode.GetPart("08").GetOption("06").AccessState, Enumeration.AccessState) <> Enumeration.AccessState.HideDeactivate
+            Return _ordercode.GetPart("08").GetOption("06").AccessState <> Enumeration.AccessState.HideDeactivate
         End Get
     End Property
 
@@ -312,7 +312,7 @@ Public Class VmrkLabBindingData
             Dim isRelevant As Boolean = False
             Dim part As IOC.IOrderCodePart = _ordercode.GetPart("06")
             If IsControlComponentRelevant AndAlso part IsNot Nothing Then
-                isRelevant = (CType(part.AccessState, Enumeration.AccessState) <> Enumeration.AccessState.HideDeactivate)
+                isRelevant = (part.AccessState <> Enumeration.AccessState.HideDeactivate)
             End If
             Return isRelevant
         End Get
