@@ -77,159 +77,157 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Id")]
 		public virtual int Id
 		{
-			// Ordinal 0 matches the position of Id in Column; keep getter ordinals and enum order
-			// in step.
-			get { return GetNonNullableValue<int>(0); }
+			get { return GetNonNullableValue<int>((int)Column.Id); }
 			set { }
 		}
 		[DisplayName("Serie")]
 		public virtual string Serie
 		{
-			get { return GetStringValue(1); }
+			get { return GetStringValue((int)Column.Serie); }
 			set { }
 		}
 		[DisplayName("MarketArea")]
 		public virtual string MarketArea
 		{
-			get { return GetStringValue(2); }
+			get { return GetStringValue((int)Column.MarketArea); }
 			set { }
 		}
 		[DisplayName("Valid")]
 		public virtual bool Valid
 		{
-			get { return GetNonNullableValue<bool>(3); }
+			get { return GetNonNullableValue<bool>((int)Column.Valid); }
 			set { }
 		}
 		[DisplayName("NozzleType")]
 		public virtual string NozzleType
 		{
-			get { return GetStringValue(4); }
+			get { return GetStringValue((int)Column.NozzleType); }
 			set { }
 		}
 		[DisplayName("Length")]
 		public virtual string Length
 		{
-			get { return GetStringValue(5); }
+			get { return GetStringValue((int)Column.Length); }
 			set { }
 		}
 		[DisplayName("DTYP")]
 		public virtual double DTYP
 		{
-			get { return GetNonNullableValue<double>(6); }
+			get { return GetNonNullableValue<double>((int)Column.DTYP); }
 			set { }
 		}
 		[DisplayName("VL_MIN_L")]
 		public virtual double VL_MIN_L
 		{
-			get { return GetNonNullableValue<double>(7); }
+			get { return GetNonNullableValue<double>((int)Column.VL_MIN_L); }
 			set { }
 		}
 		[DisplayName("VL_MAX_L")]
 		public virtual double VL_MAX_L
 		{
-			get { return GetNonNullableValue<double>(8); }
+			get { return GetNonNullableValue<double>((int)Column.VL_MAX_L); }
 			set { }
 		}
 		[DisplayName("VL_BEST_X")]
 		public virtual double VL_BEST_X
 		{
-			get { return GetNonNullableValue<double>(9); }
+			get { return GetNonNullableValue<double>((int)Column.VL_BEST_X); }
 			set { }
 		}
 		[DisplayName("VL_C1")]
 		public virtual double VL_C1
 		{
-			get { return GetNonNullableValue<double>(10); }
+			get { return GetNonNullableValue<double>((int)Column.VL_C1); }
 			set { }
 		}
 		[DisplayName("VL_C2")]
 		public virtual double VL_C2
 		{
-			get { return GetNonNullableValue<double>(11); }
+			get { return GetNonNullableValue<double>((int)Column.VL_C2); }
 			set { }
 		}
 		[DisplayName("VL_VEXP")]
 		public virtual double VL_VEXP
 		{
-			get { return GetNonNullableValue<double>(12); }
+			get { return GetNonNullableValue<double>((int)Column.VL_VEXP); }
 			set { }
 		}
 		[DisplayName("DT_C1")]
 		public virtual double DT_C1
 		{
-			get { return GetNonNullableValue<double>(13); }
+			get { return GetNonNullableValue<double>((int)Column.DT_C1); }
 			set { }
 		}
 		[DisplayName("DT_C2")]
 		public virtual double DT_C2
 		{
-			get { return GetNonNullableValue<double>(14); }
+			get { return GetNonNullableValue<double>((int)Column.DT_C2); }
 			set { }
 		}
 		[DisplayName("VH1_MIN_H1")]
 		public virtual double VH1_MIN_H1
 		{
-			get { return GetNonNullableValue<double>(15); }
+			get { return GetNonNullableValue<double>((int)Column.VH1_MIN_H1); }
 			set { }
 		}
 		[DisplayName("VH1_MAX_H1")]
 		public virtual double VH1_MAX_H1
 		{
-			get { return GetNonNullableValue<double>(16); }
+			get { return GetNonNullableValue<double>((int)Column.VH1_MAX_H1); }
 			set { }
 		}
 		[DisplayName("VH1_BEST_H1")]
 		public virtual double VH1_BEST_H1
 		{
-			get { return GetNonNullableValue<double>(17); }
+			get { return GetNonNullableValue<double>((int)Column.VH1_BEST_H1); }
 			set { }
 		}
 		[DisplayName("VH1_MIN_A")]
 		public virtual double VH1_MIN_A
 		{
-			get { return GetNonNullableValue<double>(18); }
+			get { return GetNonNullableValue<double>((int)Column.VH1_MIN_A); }
 			set { }
 		}
 		[DisplayName("VH1_MAX_A")]
 		public virtual double VH1_MAX_A
 		{
-			get { return GetNonNullableValue<double>(19); }
+			get { return GetNonNullableValue<double>((int)Column.VH1_MAX_A); }
 			set { }
 		}
 		[DisplayName("VH1_BEST_A")]
 		public virtual double VH1_BEST_A
 		{
-			get { return GetNonNullableValue<double>(20); }
+			get { return GetNonNullableValue<double>((int)Column.VH1_BEST_A); }
 			set { }
 		}
 		[DisplayName("VH1_C1")]
 		public virtual double VH1_C1
 		{
-			get { return GetNonNullableValue<double>(21); }
+			get { return GetNonNullableValue<double>((int)Column.VH1_C1); }
 			set { }
 		}
 		[DisplayName("VH1_C2")]
 		public virtual double VH1_C2
 		{
-			get { return GetNonNullableValue<double>(22); }
+			get { return GetNonNullableValue<double>((int)Column.VH1_C2); }
 			set { }
 		}
 		[DisplayName("VH1_VEXP")]
 		public virtual double VH1_VEXP
 		{
-			get { return GetNonNullableValue<double>(23); }
+			get { return GetNonNullableValue<double>((int)Column.VH1_VEXP); }
 			set { }
 		}
 		[DisplayName("XK_C1")]
 		public virtual double XK_C1
 		{
-			get { return GetNonNullableValue<double>(24); }
+			get { return GetNonNullableValue<double>((int)Column.XK_C1); }
 			set { }
 		}
 		[DisplayName("XK_C2")]
 		public virtual double XK_C2
 		{
-			get { return GetNonNullableValue<double>(25); }
+			get { return GetNonNullableValue<double>((int)Column.XK_C2); }
 			set { }
 		}
 		#endregion
@@ -271,8 +269,7 @@ namespace CYSADEX.Data.Models
 		#region Table details
 		/// <summary>
 		/// The column list is built from the names in Column in declaration order, which fixes the
-		/// reader ordinals used by the getters. Renaming or reordering a member changes the query
-		/// and shifts every later property.
+		/// reader ordinals used by the getters. Renaming a member changes the query.
 		/// </summary>
 		private static string sql = 
 			string.Format("select {0} from [dbo].[AWS_AeroDynamicData]", string.Join(", ", Enum.GetNames(typeof(AWS_AeroDynamicDataLegacy.Column))));

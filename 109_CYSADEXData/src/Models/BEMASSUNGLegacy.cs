@@ -43,32 +43,32 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Id")]
 		public virtual int Id
 		{
-			get { return GetNonNullableValue<int>(0); }
+			get { return GetNonNullableValue<int>((int)Column.Id); }
 			set { }
 		}
 		[DisplayName("Serie")]
 		public virtual string Serie
 		{
-			get { return GetStringValue(1); }
+			get { return GetStringValue((int)Column.Serie); }
 			set { }
 		}
 		[DisplayName("MarketArea")]
 		public virtual string MarketArea
 		{
-			get { return GetStringValue(2); }
+			get { return GetStringValue((int)Column.MarketArea); }
 			set { }
 		}
 		[DisplayName("Valid")]
 		public virtual bool Valid
 		{
-			get { return GetNonNullableValue<bool>(3); }
+			get { return GetNonNullableValue<bool>((int)Column.Valid); }
 			set { }
 		}
 		[DisplayName("A0")]
 		public virtual double? A0
 		{
 			// Dimension columns may be null in the table, so they are exposed as nullable doubles.
-			get { return GetNullableValue<double>(4); }
+			get { return GetNullableValue<double>((int)Column.A0); }
 			set { }
 		}
 		/// <summary>
@@ -80,271 +80,271 @@ namespace CYSADEX.Data.Models
 		[DisplayName("b")]
 		public virtual double? b
 		{
-			get { return GetNullableValue<double>(5); }
+			get { return GetNullableValue<double>((int)Column.b); }
 			set { }
 		}
 		[DisplayName("B0")]
 		public virtual double? B0
 		{
-			get { return GetNullableValue<double>(6); }
+			get { return GetNullableValue<double>((int)Column.B0); }
 			set { }
 		}
 		[DisplayName("B1")]
 		public virtual double? B1
 		{
-			get { return GetNullableValue<double>(7); }
+			get { return GetNullableValue<double>((int)Column.B1); }
 			set { }
 		}
 		[DisplayName("B2")]
 		public virtual double? B2
 		{
-			get { return GetNullableValue<double>(8); }
+			get { return GetNullableValue<double>((int)Column.B2); }
 			set { }
 		}
 		[DisplayName("C0")]
 		public virtual double? C0
 		{
-			get { return GetNullableValue<double>(9); }
+			get { return GetNullableValue<double>((int)Column.C0); }
 			set { }
 		}
 		[DisplayName("D0")]
 		public virtual double? D0
 		{
-			get { return GetNullableValue<double>(10); }
+			get { return GetNullableValue<double>((int)Column.D0); }
 			set { }
 		}
 		[DisplayName("D1")]
 		public virtual double? D1
 		{
-			get { return GetNullableValue<double>(11); }
+			get { return GetNullableValue<double>((int)Column.D1); }
 			set { }
 		}
 		[DisplayName("D2")]
 		public virtual double? D2
 		{
-			get { return GetNullableValue<double>(12); }
+			get { return GetNullableValue<double>((int)Column.D2); }
 			set { }
 		}
 		[DisplayName("D3")]
 		public virtual double? D3
 		{
-			get { return GetNullableValue<double>(13); }
+			get { return GetNullableValue<double>((int)Column.D3); }
 			set { }
 		}
 		[DisplayName("D4")]
 		public virtual double? D4
 		{
-			get { return GetNullableValue<double>(14); }
+			get { return GetNullableValue<double>((int)Column.D4); }
 			set { }
 		}
 		[DisplayName("D5")]
 		public virtual double? D5
 		{
-			get { return GetNullableValue<double>(15); }
+			get { return GetNullableValue<double>((int)Column.D5); }
 			set { }
 		}
 		[DisplayName("E1")]
 		public virtual double? E1
 		{
-			get { return GetNullableValue<double>(16); }
+			get { return GetNullableValue<double>((int)Column.E1); }
 			set { }
 		}
 		[DisplayName("F1")]
 		public virtual double? F1
 		{
-			get { return GetNullableValue<double>(17); }
+			get { return GetNullableValue<double>((int)Column.F1); }
 			set { }
 		}
 		[DisplayName("G0")]
 		public virtual double? G0
 		{
-			get { return GetNullableValue<double>(18); }
+			get { return GetNullableValue<double>((int)Column.G0); }
 			set { }
 		}
 		[DisplayName("H0")]
 		public virtual double? H0
 		{
-			get { return GetNullableValue<double>(19); }
+			get { return GetNullableValue<double>((int)Column.H0); }
 			set { }
 		}
 		[DisplayName("H1")]
 		public virtual double? H1
 		{
-			get { return GetNullableValue<double>(20); }
+			get { return GetNullableValue<double>((int)Column.H1); }
 			set { }
 		}
 		[DisplayName("H2")]
 		public virtual double? H2
 		{
-			get { return GetNullableValue<double>(21); }
+			get { return GetNullableValue<double>((int)Column.H2); }
 			set { }
 		}
 		[DisplayName("H3")]
 		public virtual double? H3
 		{
-			get { return GetNullableValue<double>(22); }
+			get { return GetNullableValue<double>((int)Column.H3); }
 			set { }
 		}
 		[DisplayName("H4")]
 		public virtual double? H4
 		{
-			get { return GetNullableValue<double>(23); }
+			get { return GetNullableValue<double>((int)Column.H4); }
 			set { }
 		}
 		[DisplayName("H5")]
 		public virtual double? H5
 		{
-			get { return GetNullableValue<double>(24); }
+			get { return GetNullableValue<double>((int)Column.H5); }
 			set { }
 		}
 		[DisplayName("H6")]
 		public virtual double? H6
 		{
-			get { return GetNullableValue<double>(25); }
+			get { return GetNullableValue<double>((int)Column.H6); }
 			set { }
 		}
 		[DisplayName("H7")]
 		public virtual double? H7
 		{
-			get { return GetNullableValue<double>(26); }
+			get { return GetNullableValue<double>((int)Column.H7); }
 			set { }
 		}
 		[DisplayName("H8")]
 		public virtual double? H8
 		{
-			get { return GetNullableValue<double>(27); }
+			get { return GetNullableValue<double>((int)Column.H8); }
 			set { }
 		}
 		[DisplayName("K0")]
 		public virtual double? K0
 		{
-			get { return GetNullableValue<double>(28); }
+			get { return GetNullableValue<double>((int)Column.K0); }
 			set { }
 		}
 		[DisplayName("K1")]
 		public virtual double? K1
 		{
-			get { return GetNullableValue<double>(29); }
+			get { return GetNullableValue<double>((int)Column.K1); }
 			set { }
 		}
 		[DisplayName("K2")]
 		public virtual double? K2
 		{
-			get { return GetNullableValue<double>(30); }
+			get { return GetNullableValue<double>((int)Column.K2); }
 			set { }
 		}
 		[DisplayName("K3")]
 		public virtual double? K3
 		{
-			get { return GetNullableValue<double>(31); }
+			get { return GetNullableValue<double>((int)Column.K3); }
 			set { }
 		}
 		[DisplayName("K4")]
 		public virtual double? K4
 		{
-			get { return GetNullableValue<double>(32); }
+			get { return GetNullableValue<double>((int)Column.K4); }
 			set { }
 		}
 		[DisplayName("L0")]
 		public virtual double? L0
 		{
-			get { return GetNullableValue<double>(33); }
+			get { return GetNullableValue<double>((int)Column.L0); }
 			set { }
 		}
 		[DisplayName("L1")]
 		public virtual double? L1
 		{
-			get { return GetNullableValue<double>(34); }
+			get { return GetNullableValue<double>((int)Column.L1); }
 			set { }
 		}
 		[DisplayName("L2")]
 		public virtual double? L2
 		{
-			get { return GetNullableValue<double>(35); }
+			get { return GetNullableValue<double>((int)Column.L2); }
 			set { }
 		}
 		[DisplayName("L3")]
 		public virtual double? L3
 		{
-			get { return GetNullableValue<double>(36); }
+			get { return GetNullableValue<double>((int)Column.L3); }
 			set { }
 		}
 		[DisplayName("P0")]
 		public virtual double? P0
 		{
-			get { return GetNullableValue<double>(37); }
+			get { return GetNullableValue<double>((int)Column.P0); }
 			set { }
 		}
 		[DisplayName("Q0")]
 		public virtual double? Q0
 		{
-			get { return GetNullableValue<double>(38); }
+			get { return GetNullableValue<double>((int)Column.Q0); }
 			set { }
 		}
 		[DisplayName("Q1")]
 		public virtual double? Q1
 		{
-			get { return GetNullableValue<double>(39); }
+			get { return GetNullableValue<double>((int)Column.Q1); }
 			set { }
 		}
 		[DisplayName("Q2")]
 		public virtual double? Q2
 		{
-			get { return GetNullableValue<double>(40); }
+			get { return GetNullableValue<double>((int)Column.Q2); }
 			set { }
 		}
 		[DisplayName("Q3")]
 		public virtual double? Q3
 		{
-			get { return GetNullableValue<double>(41); }
+			get { return GetNullableValue<double>((int)Column.Q3); }
 			set { }
 		}
 		[DisplayName("Q4")]
 		public virtual double? Q4
 		{
-			get { return GetNullableValue<double>(42); }
+			get { return GetNullableValue<double>((int)Column.Q4); }
 			set { }
 		}
 		[DisplayName("R0")]
 		public virtual double? R0
 		{
-			get { return GetNullableValue<double>(43); }
+			get { return GetNullableValue<double>((int)Column.R0); }
 			set { }
 		}
 		[DisplayName("R1")]
 		public virtual double? R1
 		{
-			get { return GetNullableValue<double>(44); }
+			get { return GetNullableValue<double>((int)Column.R1); }
 			set { }
 		}
 		[DisplayName("R2")]
 		public virtual double? R2
 		{
-			get { return GetNullableValue<double>(45); }
+			get { return GetNullableValue<double>((int)Column.R2); }
 			set { }
 		}
 		[DisplayName("R3")]
 		public virtual double? R3
 		{
-			get { return GetNullableValue<double>(46); }
+			get { return GetNullableValue<double>((int)Column.R3); }
 			set { }
 		}
 		[DisplayName("S1")]
 		public virtual double? S1
 		{
-			get { return GetNullableValue<double>(47); }
+			get { return GetNullableValue<double>((int)Column.S1); }
 			set { }
 		}
 		[DisplayName("S2")]
 		public virtual double? S2
 		{
-			get { return GetNullableValue<double>(48); }
+			get { return GetNullableValue<double>((int)Column.S2); }
 			set { }
 		}
 		[DisplayName("S3")]
 		public virtual double? S3
 		{
-			get { return GetNullableValue<double>(49); }
+			get { return GetNullableValue<double>((int)Column.S3); }
 			set { }
 		}
 		/// <summary>
@@ -354,97 +354,97 @@ namespace CYSADEX.Data.Models
 		[DisplayName("T")]
 		public virtual string T
 		{
-			get { return GetNullOrStringValue(50); }
+			get { return GetNullOrStringValue((int)Column.T); }
 			set { }
 		}
 		[DisplayName("T1")]
 		public virtual double? T1
 		{
-			get { return GetNullableValue<double>(51); }
+			get { return GetNullableValue<double>((int)Column.T1); }
 			set { }
 		}
 		[DisplayName("T2")]
 		public virtual double? T2
 		{
-			get { return GetNullableValue<double>(52); }
+			get { return GetNullableValue<double>((int)Column.T2); }
 			set { }
 		}
 		[DisplayName("U1")]
 		public virtual double? U1
 		{
-			get { return GetNullableValue<double>(53); }
+			get { return GetNullableValue<double>((int)Column.U1); }
 			set { }
 		}
 		[DisplayName("U2")]
 		public virtual double? U2
 		{
-			get { return GetNullableValue<double>(54); }
+			get { return GetNullableValue<double>((int)Column.U2); }
 			set { }
 		}
 		[DisplayName("U3")]
 		public virtual double? U3
 		{
-			get { return GetNullableValue<double>(55); }
+			get { return GetNullableValue<double>((int)Column.U3); }
 			set { }
 		}
 		[DisplayName("U4")]
 		public virtual double? U4
 		{
-			get { return GetNullableValue<double>(56); }
+			get { return GetNullableValue<double>((int)Column.U4); }
 			set { }
 		}
 		[DisplayName("U5")]
 		public virtual double? U5
 		{
-			get { return GetNullableValue<double>(57); }
+			get { return GetNullableValue<double>((int)Column.U5); }
 			set { }
 		}
 		[DisplayName("U6")]
 		public virtual double? U6
 		{
-			get { return GetNullableValue<double>(58); }
+			get { return GetNullableValue<double>((int)Column.U6); }
 			set { }
 		}
 		[DisplayName("V0")]
 		public virtual double? V0
 		{
-			get { return GetNullableValue<double>(59); }
+			get { return GetNullableValue<double>((int)Column.V0); }
 			set { }
 		}
 		[DisplayName("W0")]
 		public virtual double? W0
 		{
-			get { return GetNullableValue<double>(60); }
+			get { return GetNullableValue<double>((int)Column.W0); }
 			set { }
 		}
 		[DisplayName("Y0")]
 		public virtual double? Y0
 		{
-			get { return GetNullableValue<double>(61); }
+			get { return GetNullableValue<double>((int)Column.Y0); }
 			set { }
 		}
 		[DisplayName("Z")]
 		public virtual string Z
 		{
-			get { return GetNullOrStringValue(62); }
+			get { return GetNullOrStringValue((int)Column.Z); }
 			set { }
 		}
 		[DisplayName("Z0")]
 		public virtual string Z0
 		{
-			get { return GetNullOrStringValue(63); }
+			get { return GetNullOrStringValue((int)Column.Z0); }
 			set { }
 		}
 		[DisplayName("KOM")]
 		public virtual double? KOM
 		{
-			get { return GetNullableValue<double>(64); }
+			get { return GetNullableValue<double>((int)Column.KOM); }
 			set { }
 		}
 		[DisplayName("KOMMENTAR")]
 		public virtual string KOMMENTAR
 		{
-			get { return GetNullOrStringValue(65); }
+			get { return GetNullOrStringValue((int)Column.KOMMENTAR); }
 			set { }
 		}
 		#endregion
@@ -483,8 +483,8 @@ namespace CYSADEX.Data.Models
 
 		#region Table details
 		/// <summary>
-		/// Column names go into the select in enum order. That order must match the getter ordinals
-		/// 0 to 65.
+		/// Column names go into the select in enum order, which gives the getter ordinals 0 to
+		/// 65.
 		/// </summary>
 		private static string sql = 
 			string.Format("select {0} from [dbo].[BEMASSUNG]", string.Join(", ", Enum.GetNames(typeof(BEMASSUNGLegacy.Column))));

@@ -17,8 +17,7 @@ namespace CYSADEX.Data.Models
 		/// <summary>
 		/// The select list is built from the Column names in declaration order, so each enum name
 		/// must match a column of the table, and the position of a member is the index its property
-		/// reads. Inserting or reordering members without updating the Get...Value indices makes
-		/// properties read the wrong column.
+		/// reads.
 		/// </summary>
 		private static string sql = String.Format("select {0} from [dbo].[FireDamper_Gewicht]", 
 			String.Join(", ", Enum.GetNames(typeof(Column))));
@@ -37,7 +36,7 @@ namespace CYSADEX.Data.Models
 
 		/// <summary>
 		/// Ordinals run from Serie = 0 to OCOption = 6 and match the indices used by the getters
-		/// below. Add new columns at the end and give each one a getter with the next index.
+		/// below.
 		/// </summary>
 		public enum Column
 		{
@@ -170,7 +169,7 @@ namespace CYSADEX.Data.Models
         [System.ComponentModel.DisplayName("Serie")]		
         public virtual string Serie
         {
-            get { return GetStringValue(0); }
+            get { return GetStringValue((int)Column.Serie); }
             // The setter discards assigned values. Row values come only from the data reader, so
             // assigning a property does not change what the getter returns.
             set {}
@@ -179,21 +178,21 @@ namespace CYSADEX.Data.Models
         [System.ComponentModel.DisplayName("Durchmesser")]		
         public virtual int? Durchmesser
         {
-            get { return GetNullableValue<int>(1); }
+            get { return GetNullableValue<int>((int)Column.Durchmesser); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("Hoehe")]		
         public virtual int? Hoehe
         {
-            get { return GetNullableValue<int>(2); }
+            get { return GetNullableValue<int>((int)Column.Hoehe); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("Breite")]		
         public virtual int? Breite
         {
-            get { return GetNullableValue<int>(3); }
+            get { return GetNullableValue<int>((int)Column.Breite); }
             set {}
         }  
 
@@ -202,21 +201,21 @@ namespace CYSADEX.Data.Models
         {
             // Read with GetNonNullableValue, so this column is expected never to hold NULL.
             // ReduziertesGewicht, next, may be absent.
-            get { return GetNonNullableValue<decimal>(4); }
+            get { return GetNonNullableValue<decimal>((int)Column.Gewicht); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("ReduziertesGewicht")]		
         public virtual decimal? ReduziertesGewicht
         {
-            get { return GetNullableValue<decimal>(5); }
+            get { return GetNullableValue<decimal>((int)Column.ReduziertesGewicht); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("OCOption")]		
         public virtual string OCOption
         {
-            get { return GetStringValue(6); }
+            get { return GetStringValue((int)Column.OCOption); }
             set {}
         }  
 		#endregion
@@ -254,8 +253,7 @@ namespace CYSADEX.Data.Models
 		#region Columns
 
 		/// <summary>
-		/// Frequency and K4 to K8 are all read as non-nullable decimals at indices 1 to 6. Keep
-		/// this order in step with those getters.
+		/// Frequency and K4 to K8 are all read as non-nullable decimals at indices 1 to 6.
 		/// </summary>
 		public enum Column
 		{
@@ -286,49 +284,49 @@ namespace CYSADEX.Data.Models
         [System.ComponentModel.DisplayName("Serie")]		
         public virtual string Serie
         {
-            get { return GetStringValue(0); }
+            get { return GetStringValue((int)Column.Serie); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("Frequency")]		
         public virtual decimal Frequency
         {
-            get { return GetNonNullableValue<decimal>(1); }
+            get { return GetNonNullableValue<decimal>((int)Column.Frequency); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K4")]		
         public virtual decimal K4
         {
-            get { return GetNonNullableValue<decimal>(2); }
+            get { return GetNonNullableValue<decimal>((int)Column.K4); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K5")]		
         public virtual decimal K5
         {
-            get { return GetNonNullableValue<decimal>(3); }
+            get { return GetNonNullableValue<decimal>((int)Column.K5); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K6")]		
         public virtual decimal K6
         {
-            get { return GetNonNullableValue<decimal>(4); }
+            get { return GetNonNullableValue<decimal>((int)Column.K6); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K7")]		
         public virtual decimal K7
         {
-            get { return GetNonNullableValue<decimal>(5); }
+            get { return GetNonNullableValue<decimal>((int)Column.K7); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K8")]		
         public virtual decimal K8
         {
-            get { return GetNonNullableValue<decimal>(6); }
+            get { return GetNonNullableValue<decimal>((int)Column.K8); }
             set {}
         }  
 		#endregion
@@ -361,8 +359,7 @@ namespace CYSADEX.Data.Models
 		#region Columns
 
 		/// <summary>
-		/// Id is last, at index 6, and its position must stay in step with the getter reading index
-		/// 6.
+		/// Id is last, at index 6.
 		/// </summary>
 		public enum Column
 		{
@@ -393,49 +390,49 @@ namespace CYSADEX.Data.Models
         [System.ComponentModel.DisplayName("Type")]		
         public virtual string Type
         {
-            get { return GetStringValue(0); }
+            get { return GetStringValue((int)Column.Type); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("Attachment")]		
         public virtual string Attachment
         {
-            get { return GetNullOrStringValue(1); }
+            get { return GetNullOrStringValue((int)Column.Attachment); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("Mode")]		
         public virtual string Mode
         {
-            get { return GetNullOrStringValue(2); }
+            get { return GetNullOrStringValue((int)Column.Mode); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K1")]		
         public virtual double? K1
         {
-            get { return GetNullableValue<double>(3); }
+            get { return GetNullableValue<double>((int)Column.K1); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K2")]		
         public virtual double? K2
         {
-            get { return GetNullableValue<double>(4); }
+            get { return GetNullableValue<double>((int)Column.K2); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K3")]		
         public virtual double? K3
         {
-            get { return GetNullableValue<double>(5); }
+            get { return GetNullableValue<double>((int)Column.K3); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("Id")]		
         public virtual int Id
         {
-            get { return GetNonNullableValue<int>(6); }
+            get { return GetNonNullableValue<int>((int)Column.Id); }
             set {}
         }  
 		#endregion
@@ -478,7 +475,7 @@ namespace CYSADEX.Data.Models
 
 		/// <summary>
 		/// There are 39 columns, from Id = 0 to Active = 38. Each getter index below matches one of
-		/// these positions, so a column added in the middle shifts every later index.
+		/// these positions.
 		/// </summary>
 		public enum Column
 		{
@@ -541,56 +538,56 @@ namespace CYSADEX.Data.Models
         [System.ComponentModel.DisplayName("Id")]		
         public virtual int Id
         {
-            get { return GetNonNullableValue<int>(0); }
+            get { return GetNonNullableValue<int>((int)Column.Id); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("Ordercode")]		
         public virtual string Ordercode
         {
-            get { return GetNullOrStringValue(1); }
+            get { return GetNullOrStringValue((int)Column.Ordercode); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("Type")]		
         public virtual string Type
         {
-            get { return GetStringValue(2); }
+            get { return GetStringValue((int)Column.Type); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("Version")]		
         public virtual int? Version
         {
-            get { return GetNullableValue<int>(3); }
+            get { return GetNullableValue<int>((int)Column.Version); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("RearAssembly")]		
         public virtual string RearAssembly
         {
-            get { return GetStringValue(4); }
+            get { return GetStringValue((int)Column.RearAssembly); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("SupplyReturn")]		
         public virtual string SupplyReturn
         {
-            get { return GetStringValue(5); }
+            get { return GetStringValue((int)Column.SupplyReturn); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("ThrottleDamper")]		
         public virtual string ThrottleDamper
         {
-            get { return GetStringValue(6); }
+            get { return GetStringValue((int)Column.ThrottleDamper); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("Category")]		
         public virtual string Category
         {
-            get { return GetStringValue(7); }
+            get { return GetStringValue((int)Column.Category); }
             // Only Ordercode, Version, OffsetDeltaL and K2_DP are read as nullable. Every other
             // value column is expected to be non-null in the table.
             set {}
@@ -599,217 +596,217 @@ namespace CYSADEX.Data.Models
         [System.ComponentModel.DisplayName("OffsetDeltaL")]		
         public virtual double? OffsetDeltaL
         {
-            get { return GetNullableValue<double>(8); }
+            get { return GetNullableValue<double>((int)Column.OffsetDeltaL); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K1_Dp")]		
         public virtual double K1_Dp
         {
-            get { return GetNonNullableValue<double>(9); }
+            get { return GetNonNullableValue<double>((int)Column.K1_Dp); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K2_DP")]		
         public virtual double? K2_DP
         {
-            get { return GetNullableValue<double>(10); }
+            get { return GetNullableValue<double>((int)Column.K2_DP); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K1_63")]		
         public virtual double K1_63
         {
-            get { return GetNonNullableValue<double>(11); }
+            get { return GetNonNullableValue<double>((int)Column.K1_63); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K2_63")]		
         public virtual double K2_63
         {
-            get { return GetNonNullableValue<double>(12); }
+            get { return GetNonNullableValue<double>((int)Column.K2_63); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K1_125")]		
         public virtual double K1_125
         {
-            get { return GetNonNullableValue<double>(13); }
+            get { return GetNonNullableValue<double>((int)Column.K1_125); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K2_125")]		
         public virtual double K2_125
         {
-            get { return GetNonNullableValue<double>(14); }
+            get { return GetNonNullableValue<double>((int)Column.K2_125); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K1_250")]		
         public virtual double K1_250
         {
-            get { return GetNonNullableValue<double>(15); }
+            get { return GetNonNullableValue<double>((int)Column.K1_250); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K2_250")]		
         public virtual double K2_250
         {
-            get { return GetNonNullableValue<double>(16); }
+            get { return GetNonNullableValue<double>((int)Column.K2_250); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K1_500")]		
         public virtual double K1_500
         {
-            get { return GetNonNullableValue<double>(17); }
+            get { return GetNonNullableValue<double>((int)Column.K1_500); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K2_500")]		
         public virtual double K2_500
         {
-            get { return GetNonNullableValue<double>(18); }
+            get { return GetNonNullableValue<double>((int)Column.K2_500); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K1_1k")]		
         public virtual double K1_1k
         {
-            get { return GetNonNullableValue<double>(19); }
+            get { return GetNonNullableValue<double>((int)Column.K1_1k); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K2_1k")]		
         public virtual double K2_1k
         {
-            get { return GetNonNullableValue<double>(20); }
+            get { return GetNonNullableValue<double>((int)Column.K2_1k); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K1_2k")]		
         public virtual double K1_2k
         {
-            get { return GetNonNullableValue<double>(21); }
+            get { return GetNonNullableValue<double>((int)Column.K1_2k); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K2_2k")]		
         public virtual double K2_2k
         {
-            get { return GetNonNullableValue<double>(22); }
+            get { return GetNonNullableValue<double>((int)Column.K2_2k); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K1_4k")]		
         public virtual double K1_4k
         {
-            get { return GetNonNullableValue<double>(23); }
+            get { return GetNonNullableValue<double>((int)Column.K1_4k); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K2_4k")]		
         public virtual double K2_4k
         {
-            get { return GetNonNullableValue<double>(24); }
+            get { return GetNonNullableValue<double>((int)Column.K2_4k); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K1_8k")]		
         public virtual double K1_8k
         {
-            get { return GetNonNullableValue<double>(25); }
+            get { return GetNonNullableValue<double>((int)Column.K1_8k); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K2_8k")]		
         public virtual double K2_8k
         {
-            get { return GetNonNullableValue<double>(26); }
+            get { return GetNonNullableValue<double>((int)Column.K2_8k); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K1_LWA")]		
         public virtual double K1_LWA
         {
-            get { return GetNonNullableValue<double>(27); }
+            get { return GetNonNullableValue<double>((int)Column.K1_LWA); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K2_LWA")]		
         public virtual double K2_LWA
         {
-            get { return GetNonNullableValue<double>(28); }
+            get { return GetNonNullableValue<double>((int)Column.K2_LWA); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K3_LWA")]		
         public virtual double K3_LWA
         {
-            get { return GetNonNullableValue<double>(29); }
+            get { return GetNonNullableValue<double>((int)Column.K3_LWA); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K3")]		
         public virtual double K3
         {
-            get { return GetNonNullableValue<double>(30); }
+            get { return GetNonNullableValue<double>((int)Column.K3); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K4_vFR_Vgeo")]		
         public virtual double K4_vFR_Vgeo
         {
-            get { return GetNonNullableValue<double>(31); }
+            get { return GetNonNullableValue<double>((int)Column.K4_vFR_Vgeo); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K5")]		
         public virtual double K5
         {
-            get { return GetNonNullableValue<double>(32); }
+            get { return GetNonNullableValue<double>((int)Column.K5); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K6")]		
         public virtual double K6
         {
-            get { return GetNonNullableValue<double>(33); }
+            get { return GetNonNullableValue<double>((int)Column.K6); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K7")]		
         public virtual double K7
         {
-            get { return GetNonNullableValue<double>(34); }
+            get { return GetNonNullableValue<double>((int)Column.K7); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("K8")]		
         public virtual double K8
         {
-            get { return GetNonNullableValue<double>(35); }
+            get { return GetNonNullableValue<double>((int)Column.K8); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("DH")]		
         public virtual int DH
         {
-            get { return GetNonNullableValue<int>(36); }
+            get { return GetNonNullableValue<int>((int)Column.DH); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("DL")]		
         public virtual int DL
         {
-            get { return GetNonNullableValue<int>(37); }
+            get { return GetNonNullableValue<int>((int)Column.DL); }
             set {}
         }  
 
         [System.ComponentModel.DisplayName("Active")]		
         public virtual int Active
         {
-            get { return GetNonNullableValue<int>(38); }
+            get { return GetNonNullableValue<int>((int)Column.Active); }
             set {}
         }  
 		#endregion

@@ -80,7 +80,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("identifier")]
 		public virtual string identifier
 		{
-			get {return GetStringValue(0);}
+			get {return GetStringValue((int)Column.identifier);}
 			set { }
 		}
 
@@ -90,7 +90,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("type")]
 		public virtual string type
 		{
-			get {return GetStringValue(1);}
+			get {return GetStringValue((int)Column.type);}
 			set { }
 		}
 
@@ -100,7 +100,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("name")]
 		public virtual string name
 		{
-			get {return GetStringValue(2);}
+			get {return GetStringValue((int)Column.name);}
 			set { }
 		}
 
@@ -110,7 +110,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Comment")]
 		public virtual string Comment
 		{
-			get {return GetNullOrStringValue(3);}
+			get {return GetNullOrStringValue((int)Column.Comment);}
 			set { }
 		}
 
@@ -120,7 +120,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("sort")]
 		public virtual string sort
 		{
-			get {return GetNullOrStringValue(4);}
+			get {return GetNullOrStringValue((int)Column.sort);}
 			set { }
 		}
 
@@ -130,7 +130,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("main_type")]
 		public virtual string main_type
 		{
-			get {return GetNullOrStringValue(5);}
+			get {return GetNullOrStringValue((int)Column.main_type);}
 			set { }
 		}
 
@@ -140,7 +140,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("sub_type")]
 		public virtual string sub_type
 		{
-			get {return GetNullOrStringValue(6);}
+			get {return GetNullOrStringValue((int)Column.sub_type);}
 			set { }
 		}
 
@@ -150,7 +150,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("display_name")]
 		public virtual string display_name
 		{
-			get {return GetNullOrStringValue(7);}
+			get {return GetNullOrStringValue((int)Column.display_name);}
 			set { }
 		}
 
@@ -160,7 +160,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("space_consuming_in_controlbox")]
 		public virtual string space_consuming_in_controlbox
 		{
-			get {return GetNullOrStringValue(8);}
+			get {return GetNullOrStringValue((int)Column.space_consuming_in_controlbox);}
 			set { }
 		}
 
@@ -170,7 +170,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("space_in_r")]
 		public virtual string space_in_r
 		{
-			get {return GetNullOrStringValue(9);}
+			get {return GetNullOrStringValue((int)Column.space_in_r);}
 			set { }
 		}
 
@@ -180,7 +180,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("space_in_k")]
 		public virtual string space_in_k
 		{
-			get {return GetNullOrStringValue(10);}
+			get {return GetNullOrStringValue((int)Column.space_in_k);}
 			set { }
 		}
 
@@ -190,7 +190,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("count_relay")]
 		public virtual string count_relay
 		{
-			get {return GetNullOrStringValue(11);}
+			get {return GetNullOrStringValue((int)Column.count_relay);}
 			set { }
 		}
 
@@ -200,7 +200,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("display_relevant")]
 		public virtual string display_relevant
 		{
-			get {return GetNullOrStringValue(12);}
+			get {return GetNullOrStringValue((int)Column.display_relevant);}
 			set { }
 		}
 
@@ -210,7 +210,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("additional_text")]
 		public virtual string additional_text
 		{
-			get {return GetNullOrStringValue(13);}
+			get {return GetNullOrStringValue((int)Column.additional_text);}
 			set { }
 		}
 
@@ -219,7 +219,7 @@ namespace CYSADEX.Data.Models
 		/// </summary>
 		public virtual string space_reserve
 		{
-			get {return GetNullOrStringValue(14);}
+			get {return GetNullOrStringValue((int)Column.space_reserve);}
 			set { }
 		}
 
@@ -228,7 +228,7 @@ namespace CYSADEX.Data.Models
 		/// </summary>
 		public virtual string net_space_in_r
 		{
-			get {return GetNullOrStringValue(15);}
+			get {return GetNullOrStringValue((int)Column.net_space_in_r);}
 			set { }
 		}
 
@@ -237,7 +237,7 @@ namespace CYSADEX.Data.Models
 		/// </summary>
 		public virtual string net_space_in_k
 		{
-			get {return GetNullOrStringValue(16);}
+			get {return GetNullOrStringValue((int)Column.net_space_in_k);}
 			set { }
 		}
 		#endregion

@@ -61,8 +61,7 @@ namespace CYSADEX.Data.Models
 		{
 /// <summary>
 /// Member order is both the column order in the select and the index each getter reads, from
-/// Variante at 0 to GeraeteGroesse at 17. Inserting, removing or reordering a member without
-/// renumbering the getters makes them read the wrong column.
+/// Variante at 0 to GeraeteGroesse at 17.
 /// </summary>
 Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,J,L,F,U,S,A,nxt,E,G,Gewicht,GeraeteGroesse		}
 
@@ -91,7 +90,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("Variante")]
 		public virtual String Variante
 		{
-			get { return GetStringValue(0);}
+			get { return GetStringValue((int)Column.Variante);}
 			// The setter discards the value, so every property here only reflects what the row was
 			// loaded with.
 			set { }
@@ -108,7 +107,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("Nenngroesse_VDW")]
 		public virtual String Nenngroesse_VDW
 		{
-			get { return GetStringValue(1);}
+			get { return GetStringValue((int)Column.Nenngroesse_VDW);}
 			set { }
 		}
 
@@ -123,7 +122,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("Nenngroesse_Filterelement")]
 		public virtual String Nenngroesse_Filterelement
 		{
-			get { return GetStringValue(2);}
+			get { return GetStringValue((int)Column.Nenngroesse_Filterelement);}
 			set { }
 		}
 
@@ -140,7 +139,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		{
 			// Durchmesser may be null in this table, unlike Filter_HEPA_TFP, where it is
 			// non-nullable.
-			get { return GetNullableValue<Int32>(3); }
+			get { return GetNullableValue<Int32>((int)Column.Durchmesser); }
 			set { }
 		}
 
@@ -155,7 +154,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("Gehausehoehe")]
 		public virtual Int32 Gehausehoehe
 		{
-			get { return GetNonNullableValue<Int32>(4); }
+			get { return GetNonNullableValue<Int32>((int)Column.Gehausehoehe); }
 			set { }
 		}
 
@@ -170,7 +169,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("K")]
 		public virtual Int32 K
 		{
-			get { return GetNonNullableValue<Int32>(5); }
+			get { return GetNonNullableValue<Int32>((int)Column.K); }
 			set { }
 		}
 
@@ -185,7 +184,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("M")]
 		public virtual Int32 M
 		{
-			get { return GetNonNullableValue<Int32>(6); }
+			get { return GetNonNullableValue<Int32>((int)Column.M); }
 			set { }
 		}
 
@@ -200,7 +199,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("J")]
 		public virtual Int32 J
 		{
-			get { return GetNonNullableValue<Int32>(7); }
+			get { return GetNonNullableValue<Int32>((int)Column.J); }
 			set { }
 		}
 
@@ -215,7 +214,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("L")]
 		public virtual Int32 L
 		{
-			get { return GetNonNullableValue<Int32>(8); }
+			get { return GetNonNullableValue<Int32>((int)Column.L); }
 			set { }
 		}
 
@@ -230,7 +229,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("F")]
 		public virtual Int32 F
 		{
-			get { return GetNonNullableValue<Int32>(9); }
+			get { return GetNonNullableValue<Int32>((int)Column.F); }
 			set { }
 		}
 
@@ -245,7 +244,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("U")]
 		public virtual Int32? U
 		{
-			get { return GetNullableValue<Int32>(10); }
+			get { return GetNullableValue<Int32>((int)Column.U); }
 			set { }
 		}
 
@@ -260,7 +259,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("S")]
 		public virtual Int32? S
 		{
-			get { return GetNullableValue<Int32>(11); }
+			get { return GetNullableValue<Int32>((int)Column.S); }
 			set { }
 		}
 
@@ -275,7 +274,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("A")]
 		public virtual Int32? A
 		{
-			get { return GetNullableValue<Int32>(12); }
+			get { return GetNullableValue<Int32>((int)Column.A); }
 			set { }
 		}
 
@@ -290,7 +289,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("nxt")]
 		public virtual String nxt
 		{
-			get { return GetNullOrStringValue(13);}
+			get { return GetNullOrStringValue((int)Column.nxt);}
 			set { }
 		}
 
@@ -305,7 +304,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("E")]
 		public virtual Int32? E
 		{
-			get { return GetNullableValue<Int32>(14); }
+			get { return GetNullableValue<Int32>((int)Column.E); }
 			set { }
 		}
 
@@ -320,7 +319,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("G")]
 		public virtual Int32 G
 		{
-			get { return GetNonNullableValue<Int32>(15); }
+			get { return GetNonNullableValue<Int32>((int)Column.G); }
 			set { }
 		}
 
@@ -335,7 +334,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("Gewicht")]
 		public virtual Int32 Gewicht
 		{
-			get { return GetNonNullableValue<Int32>(16); }
+			get { return GetNonNullableValue<Int32>((int)Column.Gewicht); }
 			set { }
 		}
 
@@ -355,7 +354,7 @@ Variante,Nenngroesse_VDW,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,K,M,
 		[DisplayName("GeraeteGroesse")]
 		public virtual String GeraeteGroesse
 		{
-			get { return GetNullOrStringValue(17);}
+			get { return GetNullOrStringValue((int)Column.GeraeteGroesse);}
 			set { }
 		}
 

@@ -53,8 +53,7 @@ namespace CYSADEX.Data.Models
 		public enum Column
 		{
 /// <summary>
-/// Getters read by position, from Variante at 0 to VMax at 10. Keep this order and the getter
-/// indices in step, or values shift into the wrong properties.
+/// Getters read by position, from Variante at 0 to VMax at 10.
 /// </summary>
 Variante,Nenngroesse,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,M,J,L,Gewicht,VMin,VMax		}
 
@@ -80,7 +79,7 @@ Variante,Nenngroesse,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,M,J,L,Ge
 		[DisplayName("Variante")]
 		public virtual String Variante
 		{
-			get { return GetStringValue(0);}
+			get { return GetStringValue((int)Column.Variante);}
 			// Assignments are ignored, so the value always comes from the loaded row.
 			set { }
 		}
@@ -97,7 +96,7 @@ Variante,Nenngroesse,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,M,J,L,Ge
 		public virtual Int32 Nenngroesse
 		{
 			// Nenngroesse is an Int32 here, whereas Filter_HEPA holds Nenngroesse_VDW as a string.
-			get { return GetNonNullableValue<Int32>(1); }
+			get { return GetNonNullableValue<Int32>((int)Column.Nenngroesse); }
 			set { }
 		}
 
@@ -112,7 +111,7 @@ Variante,Nenngroesse,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,M,J,L,Ge
 		[DisplayName("Nenngroesse_Filterelement")]
 		public virtual String Nenngroesse_Filterelement
 		{
-			get { return GetStringValue(2);}
+			get { return GetStringValue((int)Column.Nenngroesse_Filterelement);}
 			set { }
 		}
 
@@ -128,7 +127,7 @@ Variante,Nenngroesse,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,M,J,L,Ge
 		public virtual Int32 Durchmesser
 		{
 			// Durchmesser is non-nullable here, unlike Filter_HEPA, where it may be null.
-			get { return GetNonNullableValue<Int32>(3); }
+			get { return GetNonNullableValue<Int32>((int)Column.Durchmesser); }
 			set { }
 		}
 
@@ -143,7 +142,7 @@ Variante,Nenngroesse,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,M,J,L,Ge
 		[DisplayName("Gehausehoehe")]
 		public virtual Int32 Gehausehoehe
 		{
-			get { return GetNonNullableValue<Int32>(4); }
+			get { return GetNonNullableValue<Int32>((int)Column.Gehausehoehe); }
 			set { }
 		}
 
@@ -158,7 +157,7 @@ Variante,Nenngroesse,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,M,J,L,Ge
 		[DisplayName("M")]
 		public virtual Int32 M
 		{
-			get { return GetNonNullableValue<Int32>(5); }
+			get { return GetNonNullableValue<Int32>((int)Column.M); }
 			set { }
 		}
 
@@ -173,7 +172,7 @@ Variante,Nenngroesse,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,M,J,L,Ge
 		[DisplayName("J")]
 		public virtual Int32 J
 		{
-			get { return GetNonNullableValue<Int32>(6); }
+			get { return GetNonNullableValue<Int32>((int)Column.J); }
 			set { }
 		}
 
@@ -188,7 +187,7 @@ Variante,Nenngroesse,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,M,J,L,Ge
 		[DisplayName("L")]
 		public virtual Int32 L
 		{
-			get { return GetNonNullableValue<Int32>(7); }
+			get { return GetNonNullableValue<Int32>((int)Column.L); }
 			set { }
 		}
 
@@ -203,7 +202,7 @@ Variante,Nenngroesse,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,M,J,L,Ge
 		[DisplayName("Gewicht")]
 		public virtual Int32 Gewicht
 		{
-			get { return GetNonNullableValue<Int32>(8); }
+			get { return GetNonNullableValue<Int32>((int)Column.Gewicht); }
 			set { }
 		}
 
@@ -218,7 +217,7 @@ Variante,Nenngroesse,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,M,J,L,Ge
 		[DisplayName("VMin")]
 		public virtual Int32 VMin
 		{
-			get { return GetNonNullableValue<Int32>(9); }
+			get { return GetNonNullableValue<Int32>((int)Column.VMin); }
 			set { }
 		}
 
@@ -233,7 +232,7 @@ Variante,Nenngroesse,Nenngroesse_Filterelement,Durchmesser,Gehausehoehe,M,J,L,Ge
 		[DisplayName("VMax")]
 		public virtual Int32 VMax
 		{
-			get { return GetNonNullableValue<Int32>(10); }
+			get { return GetNonNullableValue<Int32>((int)Column.VMax); }
 			set { }
 		}
 

@@ -113,7 +113,7 @@ Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("Breite")]
 		public virtual Int32 Breite
 		{
-			get { return GetNonNullableValue<Int32>(0); }
+			get { return GetNonNullableValue<Int32>((int)Column.Breite); }
 			// The setter discards the value, so data come only from the row.
 			set { }
 		}
@@ -129,7 +129,7 @@ Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("Hoehe")]
 		public virtual Int32 Hoehe
 		{
-			get { return GetNonNullableValue<Int32>(1); }
+			get { return GetNonNullableValue<Int32>((int)Column.Hoehe); }
 			set { }
 		}
 
@@ -144,7 +144,7 @@ Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("Tiefe")]
 		public virtual Int32 Tiefe
 		{
-			get { return GetNonNullableValue<Int32>(2); }
+			get { return GetNonNullableValue<Int32>((int)Column.Tiefe); }
 			set { }
 		}
 
@@ -159,7 +159,7 @@ Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("FilterBreite")]
 		public virtual Int32 FilterBreite
 		{
-			get { return GetNonNullableValue<Int32>(3); }
+			get { return GetNonNullableValue<Int32>((int)Column.FilterBreite); }
 			set { }
 		}
 
@@ -174,7 +174,7 @@ Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("FilterHoehe")]
 		public virtual Int32 FilterHoehe
 		{
-			get { return GetNonNullableValue<Int32>(4); }
+			get { return GetNonNullableValue<Int32>((int)Column.FilterHoehe); }
 			set { }
 		}
 
@@ -189,7 +189,7 @@ Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("FilterTiefe")]
 		public virtual Int32 FilterTiefe
 		{
-			get { return GetNonNullableValue<Int32>(5); }
+			get { return GetNonNullableValue<Int32>((int)Column.FilterTiefe); }
 			set { }
 		}
 
@@ -204,7 +204,7 @@ Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("Gewicht")]
 		public virtual Int32 Gewicht
 		{
-			get { return GetNonNullableValue<Int32>(6); }
+			get { return GetNonNullableValue<Int32>((int)Column.Gewicht); }
 			set { }
 		}
 

@@ -88,7 +88,7 @@ namespace CYSADEX.Data.Models
 		{
 /// <summary>
 /// This order fixes both the select list and the indices: Variante at 0, then Breite at 1 through
-/// Gewicht at 7. Any reorder needs matching getter indices.
+/// Gewicht at 7.
 /// </summary>
 Variante,Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 
@@ -114,7 +114,7 @@ Variante,Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("Variante")]
 		public virtual String Variante
 		{
-			get { return GetStringValue(0);}
+			get { return GetStringValue((int)Column.Variante);}
 			// Assignments are dropped, so the value comes only from the loaded row.
 			set { }
 		}
@@ -130,7 +130,7 @@ Variante,Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("Breite")]
 		public virtual Int32 Breite
 		{
-			get { return GetNonNullableValue<Int32>(1); }
+			get { return GetNonNullableValue<Int32>((int)Column.Breite); }
 			set { }
 		}
 
@@ -145,7 +145,7 @@ Variante,Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("Hoehe")]
 		public virtual Int32 Hoehe
 		{
-			get { return GetNonNullableValue<Int32>(2); }
+			get { return GetNonNullableValue<Int32>((int)Column.Hoehe); }
 			set { }
 		}
 
@@ -160,7 +160,7 @@ Variante,Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("Tiefe")]
 		public virtual Int32 Tiefe
 		{
-			get { return GetNonNullableValue<Int32>(3); }
+			get { return GetNonNullableValue<Int32>((int)Column.Tiefe); }
 			set { }
 		}
 
@@ -175,7 +175,7 @@ Variante,Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("FilterBreite")]
 		public virtual Int32 FilterBreite
 		{
-			get { return GetNonNullableValue<Int32>(4); }
+			get { return GetNonNullableValue<Int32>((int)Column.FilterBreite); }
 			set { }
 		}
 
@@ -190,7 +190,7 @@ Variante,Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("FilterHoehe")]
 		public virtual Int32 FilterHoehe
 		{
-			get { return GetNonNullableValue<Int32>(5); }
+			get { return GetNonNullableValue<Int32>((int)Column.FilterHoehe); }
 			set { }
 		}
 
@@ -205,7 +205,7 @@ Variante,Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("FilterTiefe")]
 		public virtual Int32 FilterTiefe
 		{
-			get { return GetNonNullableValue<Int32>(6); }
+			get { return GetNonNullableValue<Int32>((int)Column.FilterTiefe); }
 			set { }
 		}
 
@@ -220,7 +220,7 @@ Variante,Breite,Hoehe,Tiefe,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 		[DisplayName("Gewicht")]
 		public virtual Int32 Gewicht
 		{
-			get { return GetNonNullableValue<Int32>(7); }
+			get { return GetNonNullableValue<Int32>((int)Column.Gewicht); }
 			set { }
 		}
 

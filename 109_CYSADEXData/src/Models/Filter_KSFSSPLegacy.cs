@@ -88,7 +88,7 @@ namespace CYSADEX.Data.Models
 		{
 /// <summary>
 /// Gehaeuse sits between Tiefe and the filter dimensions, which puts FilterBreite at 5, FilterHoehe
-/// at 6, FilterTiefe at 7 and Gewicht at 8. Getter indices must follow any change here.
+/// at 6, FilterTiefe at 7 and Gewicht at 8.
 /// </summary>
 Variante,Breite,Hoehe,Tiefe,Gehaeuse,FilterBreite,FilterHoehe,FilterTiefe,Gewicht		}
 
@@ -114,7 +114,7 @@ Variante,Breite,Hoehe,Tiefe,Gehaeuse,FilterBreite,FilterHoehe,FilterTiefe,Gewich
 		[DisplayName("Variante")]
 		public virtual String Variante
 		{
-			get { return GetStringValue(0);}
+			get { return GetStringValue((int)Column.Variante);}
 			// Assignments are discarded, so values come only from the row.
 			set { }
 		}
@@ -130,7 +130,7 @@ Variante,Breite,Hoehe,Tiefe,Gehaeuse,FilterBreite,FilterHoehe,FilterTiefe,Gewich
 		[DisplayName("Breite")]
 		public virtual Int32 Breite
 		{
-			get { return GetNonNullableValue<Int32>(1); }
+			get { return GetNonNullableValue<Int32>((int)Column.Breite); }
 			set { }
 		}
 
@@ -145,7 +145,7 @@ Variante,Breite,Hoehe,Tiefe,Gehaeuse,FilterBreite,FilterHoehe,FilterTiefe,Gewich
 		[DisplayName("Hoehe")]
 		public virtual Int32 Hoehe
 		{
-			get { return GetNonNullableValue<Int32>(2); }
+			get { return GetNonNullableValue<Int32>((int)Column.Hoehe); }
 			set { }
 		}
 
@@ -160,7 +160,7 @@ Variante,Breite,Hoehe,Tiefe,Gehaeuse,FilterBreite,FilterHoehe,FilterTiefe,Gewich
 		[DisplayName("Tiefe")]
 		public virtual Int32 Tiefe
 		{
-			get { return GetNonNullableValue<Int32>(3); }
+			get { return GetNonNullableValue<Int32>((int)Column.Tiefe); }
 			set { }
 		}
 
@@ -175,7 +175,7 @@ Variante,Breite,Hoehe,Tiefe,Gehaeuse,FilterBreite,FilterHoehe,FilterTiefe,Gewich
 		[DisplayName("Gehaeuse")]
 		public virtual Int16 Gehaeuse
 		{
-			get { return GetNonNullableValue<Int16>(4); }
+			get { return GetNonNullableValue<Int16>((int)Column.Gehaeuse); }
 			set { }
 		}
 
@@ -190,7 +190,7 @@ Variante,Breite,Hoehe,Tiefe,Gehaeuse,FilterBreite,FilterHoehe,FilterTiefe,Gewich
 		[DisplayName("FilterBreite")]
 		public virtual Int32 FilterBreite
 		{
-			get { return GetNonNullableValue<Int32>(5); }
+			get { return GetNonNullableValue<Int32>((int)Column.FilterBreite); }
 			set { }
 		}
 
@@ -205,7 +205,7 @@ Variante,Breite,Hoehe,Tiefe,Gehaeuse,FilterBreite,FilterHoehe,FilterTiefe,Gewich
 		[DisplayName("FilterHoehe")]
 		public virtual Int32 FilterHoehe
 		{
-			get { return GetNonNullableValue<Int32>(6); }
+			get { return GetNonNullableValue<Int32>((int)Column.FilterHoehe); }
 			set { }
 		}
 
@@ -220,7 +220,7 @@ Variante,Breite,Hoehe,Tiefe,Gehaeuse,FilterBreite,FilterHoehe,FilterTiefe,Gewich
 		[DisplayName("FilterTiefe")]
 		public virtual Int32 FilterTiefe
 		{
-			get { return GetNonNullableValue<Int32>(7); }
+			get { return GetNonNullableValue<Int32>((int)Column.FilterTiefe); }
 			set { }
 		}
 
@@ -235,7 +235,7 @@ Variante,Breite,Hoehe,Tiefe,Gehaeuse,FilterBreite,FilterHoehe,FilterTiefe,Gewich
 		[DisplayName("Gewicht")]
 		public virtual Int32 Gewicht
 		{
-			get { return GetNonNullableValue<Int32>(8); }
+			get { return GetNonNullableValue<Int32>((int)Column.Gewicht); }
 			set { }
 		}
 

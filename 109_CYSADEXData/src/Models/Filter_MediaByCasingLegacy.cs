@@ -102,7 +102,7 @@ namespace CYSADEX.Data.Models
 		public enum Column
 		{
 /// <summary>
-/// The getters read positions 0 to 9 in this order, so keep the two in step.
+/// The getters read positions 0 to 9 in this order.
 /// </summary>
 Serie,NominalSize,CasingHeight,FilterSerie,Filterklasse,Construction,ConstructionText,FilterSize,FT,Volumenstrom		}
 
@@ -128,7 +128,7 @@ Serie,NominalSize,CasingHeight,FilterSerie,Filterklasse,Construction,Constructio
 		[DisplayName("Serie")]
 		public virtual String Serie
 		{
-			get { return GetStringValue(0);}
+			get { return GetStringValue((int)Column.Serie);}
 			// Setters discard assignments, so values come from the loaded row.
 			set { }
 		}
@@ -145,7 +145,7 @@ Serie,NominalSize,CasingHeight,FilterSerie,Filterklasse,Construction,Constructio
 		[Browsable(false)]
 		public virtual String NominalSize
 		{
-			get { return GetStringValue(1);}
+			get { return GetStringValue((int)Column.NominalSize);}
 			set { }
 		}
 
@@ -161,7 +161,7 @@ Serie,NominalSize,CasingHeight,FilterSerie,Filterklasse,Construction,Constructio
 		[Browsable(false)]
 		public virtual Int32 CasingHeight
 		{
-			get { return GetNonNullableValue<Int32>(2); }
+			get { return GetNonNullableValue<Int32>((int)Column.CasingHeight); }
 			set { }
 		}
 
@@ -176,7 +176,7 @@ Serie,NominalSize,CasingHeight,FilterSerie,Filterklasse,Construction,Constructio
 		[DisplayName("Filter")]
 		public virtual String FilterSerie
 		{
-			get { return GetStringValue(3);}
+			get { return GetStringValue((int)Column.FilterSerie);}
 			set { }
 		}
 
@@ -191,7 +191,7 @@ Serie,NominalSize,CasingHeight,FilterSerie,Filterklasse,Construction,Constructio
 		[DisplayName("Filter class")]
 		public virtual String Filterklasse
 		{
-			get { return GetStringValue(4);}
+			get { return GetStringValue((int)Column.Filterklasse);}
 			set { }
 		}
 
@@ -206,7 +206,7 @@ Serie,NominalSize,CasingHeight,FilterSerie,Filterklasse,Construction,Constructio
 		[DisplayName("Construction")]
 		public virtual String Construction
 		{
-			get { return GetNullOrStringValue(5);}
+			get { return GetNullOrStringValue((int)Column.Construction);}
 			set { }
 		}
 
@@ -224,7 +224,7 @@ Serie,NominalSize,CasingHeight,FilterSerie,Filterklasse,Construction,Constructio
 		{
 			// ConstructionText shares the display name "Construction" with Construction but is
 			// hidden from browsing.
-			get { return GetNullOrStringValue(6);}
+			get { return GetNullOrStringValue((int)Column.ConstructionText);}
 			set { }
 		}
 
@@ -240,7 +240,7 @@ Serie,NominalSize,CasingHeight,FilterSerie,Filterklasse,Construction,Constructio
 		[Browsable(false)]
 		public virtual String FilterSize
 		{
-			get { return GetStringValue(7);}
+			get { return GetStringValue((int)Column.FilterSize);}
 			set { }
 		}
 
@@ -256,7 +256,7 @@ Serie,NominalSize,CasingHeight,FilterSerie,Filterklasse,Construction,Constructio
 		[Browsable(false)]
 		public virtual Int32? FT
 		{
-			get { return GetNullableValue<Int32>(8); }
+			get { return GetNullableValue<Int32>((int)Column.FT); }
 			set { }
 		}
 
@@ -272,7 +272,7 @@ Serie,NominalSize,CasingHeight,FilterSerie,Filterklasse,Construction,Constructio
 		[Browsable(false)]
 		public virtual Double Volumenstrom
 		{
-			get { return GetNonNullableValue<Double>(9); }
+			get { return GetNonNullableValue<Double>((int)Column.Volumenstrom); }
 			set { }
 		}
 

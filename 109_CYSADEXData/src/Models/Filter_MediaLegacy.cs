@@ -31,7 +31,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetStringValue(0);
+				return GetStringValue((int)Column.Serie);
 			}
 			set
 			{
@@ -43,7 +43,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNullOrStringValue(1);
+				return GetNullOrStringValue((int)Column.Variante);
 			}
 			set
 			{
@@ -55,7 +55,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetStringValue(2);
+				return GetStringValue((int)Column.Abmessung);
 			}
 			set
 			{
@@ -71,7 +71,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNullableValue<int>(3);
+				return GetNullableValue<int>((int)Column.Laenge);
 			}
 			set
 			{
@@ -87,7 +87,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNullableValue<int>(4);
+				return GetNullableValue<int>((int)Column.Durchmesser);
 			}
 			set
 			{
@@ -99,7 +99,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNullableValue<int>(5);
+				return GetNullableValue<int>((int)Column.FT);
 			}
 			set
 			{
@@ -111,7 +111,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNonNullableValue<double>(6);
+				return GetNonNullableValue<double>((int)Column.Volumenstrom);
 			}
 			set
 			{
@@ -123,7 +123,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNullableValue<double>(7);
+				return GetNullableValue<double>((int)Column.Anstroemgeschwindigkeit);
 			}
 			set
 			{
@@ -135,7 +135,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNullableValue<double>(8);
+				return GetNullableValue<double>((int)Column.VMin);
 			}
 			set
 			{
@@ -151,7 +151,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNullableValue<double>(9);
+				return GetNullableValue<double>((int)Column.VMax);
 			}
 			set
 			{
@@ -163,7 +163,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetStringValue(10);
+				return GetStringValue((int)Column.Filterklasse);
 			}
 			set
 			{
@@ -176,7 +176,7 @@ namespace CYSADEX.Data.Models {
 			get
 			{
 				// Read as a non-nullable decimal. Gewicht follows the same pattern.
-				return GetNonNullableValue<decimal>(11);
+				return GetNonNullableValue<decimal>((int)Column.Filterflaeche);
 			}
 			set
 			{
@@ -188,7 +188,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNullableValue<int>(12);
+				return GetNullableValue<int>((int)Column.Taschenzahl);
 			}
 			set
 			{
@@ -200,7 +200,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNonNullableValue<decimal>(13);
+				return GetNonNullableValue<decimal>((int)Column.Gewicht);
 			}
 			set
 			{
@@ -212,7 +212,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNullableValue<double>(14);
+				return GetNullableValue<double>((int)Column.ModifikatorBreite);
 			}
 			set
 			{
@@ -224,7 +224,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNullableValue<double>(15);
+				return GetNullableValue<double>((int)Column.ModifikatorHoehe);
 			}
 			set
 			{
@@ -236,7 +236,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNullableValue<double>(16);
+				return GetNullableValue<double>((int)Column.Faktor);
 			}
 			set
 			{
@@ -250,7 +250,7 @@ namespace CYSADEX.Data.Models {
 			{
 				// Read with GetStringValue, unlike Energieklasse and Filterpaket, which use
 				// GetNullOrStringValue.
-				return GetStringValue(17);
+				return GetStringValue((int)Column.PolynomTyp);
 			}
 			set
 			{
@@ -262,7 +262,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNullOrStringValue(18);
+				return GetNullOrStringValue((int)Column.Energieklasse);
 			}
 			set
 			{
@@ -274,7 +274,7 @@ namespace CYSADEX.Data.Models {
 		{
 			get
 			{
-				return GetNullOrStringValue(19);
+				return GetNullOrStringValue((int)Column.Filterpaket);
 			}
 			set
 			{

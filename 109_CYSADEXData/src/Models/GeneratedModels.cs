@@ -74,9 +74,7 @@ namespace CYSADEX.Data.Models {
         }
         /// <summary>
         /// The select list is built from Enum.GetNames in declaration order, so each property's
-        /// ordinal below matches its enum member's position; reordering, inserting or removing a
-        /// Column member without renumbering the getters shifts every later property onto the wrong
-        /// column.
+        /// ordinal below matches its enum member's position.
         /// </summary>
         private static string sql = string.Format("select {0} from [dbo].[AWSExt_DID614_CapacityData]", string.Join(", ", Enum.GetNames(typeof(Column))));
 
@@ -106,101 +104,101 @@ namespace CYSADEX.Data.Models {
         }
 
         [DisplayName("Serie")]
-        public virtual string Serie { get { return GetStringValue(0); } set { } }
+        public virtual string Serie { get { return GetStringValue((int)Column.Serie); } set { } }
         [DisplayName("Nominal_Length")]
-        public virtual string Nominal_Length { get { return GetStringValue(1); } set { } }
+        public virtual string Nominal_Length { get { return GetStringValue((int)Column.Nominal_Length); } set { } }
         [DisplayName("Nozzle")]
-        public virtual string Nozzle { get { return GetStringValue(2); } set { } }
+        public virtual string Nozzle { get { return GetStringValue((int)Column.Nozzle); } set { } }
         [DisplayName("K1_2LC")]
-        public virtual double? K1_2LC { get { return GetNullableValue<double>(3); } set { } }
+        public virtual double? K1_2LC { get { return GetNullableValue<double>((int)Column.K1_2LC); } set { } }
         [DisplayName("K2_2LC")]
-        public virtual double? K2_2LC { get { return GetNullableValue<double>(4); } set { } }
+        public virtual double? K2_2LC { get { return GetNullableValue<double>((int)Column.K2_2LC); } set { } }
         [DisplayName("K1_2LH")]
-        public virtual double? K1_2LH { get { return GetNullableValue<double>(5); } set { } }
+        public virtual double? K1_2LH { get { return GetNullableValue<double>((int)Column.K1_2LH); } set { } }
         [DisplayName("K2_2LH")]
-        public virtual double? K2_2LH { get { return GetNullableValue<double>(6); } set { } }
+        public virtual double? K2_2LH { get { return GetNullableValue<double>((int)Column.K2_2LH); } set { } }
         [DisplayName("K1_4LC")]
-        public virtual double? K1_4LC { get { return GetNullableValue<double>(7); } set { } }
+        public virtual double? K1_4LC { get { return GetNullableValue<double>((int)Column.K1_4LC); } set { } }
         [DisplayName("K2_4LC")]
-        public virtual double? K2_4LC { get { return GetNullableValue<double>(8); } set { } }
+        public virtual double? K2_4LC { get { return GetNullableValue<double>((int)Column.K2_4LC); } set { } }
         [DisplayName("K1_4L")]
-        public virtual double? K1_4L { get { return GetNullableValue<double>(9); } set { } }
+        public virtual double? K1_4L { get { return GetNullableValue<double>((int)Column.K1_4L); } set { } }
         [DisplayName("K2_4L")]
-        public virtual double? K2_4L { get { return GetNullableValue<double>(10); } set { } }
+        public virtual double? K2_4L { get { return GetNullableValue<double>((int)Column.K2_4L); } set { } }
         [DisplayName("K3factor_ADC")]
-        public virtual double? K3factor_ADC { get { return GetNullableValue<double>(11); } set { } }
+        public virtual double? K3factor_ADC { get { return GetNullableValue<double>((int)Column.K3factor_ADC); } set { } }
         [DisplayName("K3factor_Covered_Front")]
-        public virtual double? K3factor_Covered_Front { get { return GetNullableValue<double>(12); } set { } }
+        public virtual double? K3factor_Covered_Front { get { return GetNullableValue<double>((int)Column.K3factor_Covered_Front); } set { } }
         [DisplayName("K3factor_NN1")]
-        public virtual double? K3factor_NN1 { get { return GetNullableValue<double>(13); } set { } }
+        public virtual double? K3factor_NN1 { get { return GetNullableValue<double>((int)Column.K3factor_NN1); } set { } }
         [DisplayName("K3factor_NN2")]
-        public virtual double? K3factor_NN2 { get { return GetNullableValue<double>(14); } set { } }
+        public virtual double? K3factor_NN2 { get { return GetNullableValue<double>((int)Column.K3factor_NN2); } set { } }
         [DisplayName("A12L_cooling")]
-        public virtual double? A12L_cooling { get { return GetNullableValue<double>(15); } set { } }
+        public virtual double? A12L_cooling { get { return GetNullableValue<double>((int)Column.A12L_cooling); } set { } }
         [DisplayName("A22L_cooling")]
-        public virtual double? A22L_cooling { get { return GetNullableValue<double>(16); } set { } }
+        public virtual double? A22L_cooling { get { return GetNullableValue<double>((int)Column.A22L_cooling); } set { } }
         [DisplayName("x02L_cooling")]
-        public virtual double? x02L_cooling { get { return GetNullableValue<double>(17); } set { } }
+        public virtual double? x02L_cooling { get { return GetNullableValue<double>((int)Column.x02L_cooling); } set { } }
         [DisplayName("p2L_cooling")]
-        public virtual double? p2L_cooling { get { return GetNullableValue<double>(18); } set { } }
+        public virtual double? p2L_cooling { get { return GetNullableValue<double>((int)Column.p2L_cooling); } set { } }
         [DisplayName("A12L_heating")]
-        public virtual double? A12L_heating { get { return GetNullableValue<double>(19); } set { } }
+        public virtual double? A12L_heating { get { return GetNullableValue<double>((int)Column.A12L_heating); } set { } }
         [DisplayName("A22L_heating")]
-        public virtual double? A22L_heating { get { return GetNullableValue<double>(20); } set { } }
+        public virtual double? A22L_heating { get { return GetNullableValue<double>((int)Column.A22L_heating); } set { } }
         [DisplayName("x02L_heating")]
-        public virtual double? x02L_heating { get { return GetNullableValue<double>(21); } set { } }
+        public virtual double? x02L_heating { get { return GetNullableValue<double>((int)Column.x02L_heating); } set { } }
         [DisplayName("p2L_heating")]
-        public virtual double? p2L_heating { get { return GetNullableValue<double>(22); } set { } }
+        public virtual double? p2L_heating { get { return GetNullableValue<double>((int)Column.p2L_heating); } set { } }
         [DisplayName("A14L_cooling")]
-        public virtual double? A14L_cooling { get { return GetNullableValue<double>(23); } set { } }
+        public virtual double? A14L_cooling { get { return GetNullableValue<double>((int)Column.A14L_cooling); } set { } }
         [DisplayName("A24L_cooling")]
-        public virtual double? A24L_cooling { get { return GetNullableValue<double>(24); } set { } }
+        public virtual double? A24L_cooling { get { return GetNullableValue<double>((int)Column.A24L_cooling); } set { } }
         [DisplayName("x04L_cooling")]
-        public virtual double? x04L_cooling { get { return GetNullableValue<double>(25); } set { } }
+        public virtual double? x04L_cooling { get { return GetNullableValue<double>((int)Column.x04L_cooling); } set { } }
         [DisplayName("p4L_cooling")]
-        public virtual double? p4L_cooling { get { return GetNullableValue<double>(26); } set { } }
+        public virtual double? p4L_cooling { get { return GetNullableValue<double>((int)Column.p4L_cooling); } set { } }
         [DisplayName("A14L_heating")]
-        public virtual double? A14L_heating { get { return GetNullableValue<double>(27); } set { } }
+        public virtual double? A14L_heating { get { return GetNullableValue<double>((int)Column.A14L_heating); } set { } }
         [DisplayName("A24L_heating")]
-        public virtual double? A24L_heating { get { return GetNullableValue<double>(28); } set { } }
+        public virtual double? A24L_heating { get { return GetNullableValue<double>((int)Column.A24L_heating); } set { } }
         [DisplayName("x04L_heating")]
-        public virtual double? x04L_heating { get { return GetNullableValue<double>(29); } set { } }
+        public virtual double? x04L_heating { get { return GetNullableValue<double>((int)Column.x04L_heating); } set { } }
         [DisplayName("p4L_heating")]
-        public virtual double? p4L_heating { get { return GetNullableValue<double>(30); } set { } }
+        public virtual double? p4L_heating { get { return GetNullableValue<double>((int)Column.p4L_heating); } set { } }
         /// <summary>
         /// Tube counts are integers and may be null when the table has no value for that pipe and
         /// mode combination.
         /// </summary>
         [DisplayName("HEx_No_off_tubes_Cooling_2Pipe")]
-        public virtual int? HEx_No_off_tubes_Cooling_2Pipe { get { return GetNullableValue<int>(31); } set { } }
+        public virtual int? HEx_No_off_tubes_Cooling_2Pipe { get { return GetNullableValue<int>((int)Column.HEx_No_off_tubes_Cooling_2Pipe); } set { } }
         [DisplayName("HEx_No_off_tubes_heating_2Pipe")]
-        public virtual int? HEx_No_off_tubes_heating_2Pipe { get { return GetNullableValue<int>(32); } set { } }
+        public virtual int? HEx_No_off_tubes_heating_2Pipe { get { return GetNullableValue<int>((int)Column.HEx_No_off_tubes_heating_2Pipe); } set { } }
         [DisplayName("HEx_No_off_tubes_Cooling_4Pipe")]
-        public virtual int? HEx_No_off_tubes_Cooling_4Pipe { get { return GetNullableValue<int>(33); } set { } }
+        public virtual int? HEx_No_off_tubes_Cooling_4Pipe { get { return GetNullableValue<int>((int)Column.HEx_No_off_tubes_Cooling_4Pipe); } set { } }
         [DisplayName("HEx_No_off_tubes_Heating_4Pipe")]
-        public virtual int? HEx_No_off_tubes_Heating_4Pipe { get { return GetNullableValue<int>(34); } set { } }
+        public virtual int? HEx_No_off_tubes_Heating_4Pipe { get { return GetNullableValue<int>((int)Column.HEx_No_off_tubes_Heating_4Pipe); } set { } }
         [DisplayName("HEx_Finned_width")]
-        public virtual double? HEx_Finned_width { get { return GetNullableValue<double>(35); } set { } }
+        public virtual double? HEx_Finned_width { get { return GetNullableValue<double>((int)Column.HEx_Finned_width); } set { } }
         [DisplayName("HEx_Finned_Height")]
-        public virtual double? HEx_Finned_Height { get { return GetNullableValue<double>(36); } set { } }
+        public virtual double? HEx_Finned_Height { get { return GetNullableValue<double>((int)Column.HEx_Finned_Height); } set { } }
         [DisplayName("HEx_Distance_Finned_Lenght")]
-        public virtual double? HEx_Distance_Finned_Lenght { get { return GetNullableValue<double>(37); } set { } }
+        public virtual double? HEx_Distance_Finned_Lenght { get { return GetNullableValue<double>((int)Column.HEx_Distance_Finned_Lenght); } set { } }
         [DisplayName("HEx_FPI")]
-        public virtual double? HEx_FPI { get { return GetNullableValue<double>(38); } set { } }
+        public virtual double? HEx_FPI { get { return GetNullableValue<double>((int)Column.HEx_FPI); } set { } }
         /// <summary>
         /// Unlike the three key strings, this text column is read with the null-tolerant accessor,
         /// so a missing geometry can come back as null.
         /// </summary>
         [DisplayName("HEx_Geometry")]
-        public virtual string HEx_Geometry { get { return GetNullOrStringValue(39); } set { } }
+        public virtual string HEx_Geometry { get { return GetNullOrStringValue((int)Column.HEx_Geometry); } set { } }
         [DisplayName("HEx_Tube_Inner_Diameter")]
-        public virtual double? HEx_Tube_Inner_Diameter { get { return GetNullableValue<double>(40); } set { } }
+        public virtual double? HEx_Tube_Inner_Diameter { get { return GetNullableValue<double>((int)Column.HEx_Tube_Inner_Diameter); } set { } }
         [DisplayName("HEx_Tube_Outer_Diameter")]
-        public virtual double? HEx_Tube_Outer_Diameter { get { return GetNullableValue<double>(41); } set { } }
+        public virtual double? HEx_Tube_Outer_Diameter { get { return GetNullableValue<double>((int)Column.HEx_Tube_Outer_Diameter); } set { } }
         [DisplayName("HEx_Row_Spacing")]
-        public virtual double? HEx_Row_Spacing { get { return GetNullableValue<double>(42); } set { } }
+        public virtual double? HEx_Row_Spacing { get { return GetNullableValue<double>((int)Column.HEx_Row_Spacing); } set { } }
         [DisplayName("HEx_Tube_Spacing")]
-        public virtual double? HEx_Tube_Spacing { get { return GetNullableValue<double>(43); } set { } }
+        public virtual double? HEx_Tube_Spacing { get { return GetNullableValue<double>((int)Column.HEx_Tube_Spacing); } set { } }
     }
     /// <summary>
     /// Row of the VFL2 coefficient table keyed by Serie and Size; setters ignore values, so edits
@@ -283,85 +281,85 @@ namespace CYSADEX.Data.Models {
         }
 
         [DisplayName("Serie")]
-        public virtual string Serie { get { return GetStringValue(0); } set { } }
+        public virtual string Serie { get { return GetStringValue((int)Column.Serie); } set { } }
         [DisplayName("Size")]
-        public virtual string Size { get { return GetStringValue(1); } set { } }
+        public virtual string Size { get { return GetStringValue((int)Column.Size); } set { } }
         [DisplayName("K1_63")]
-        public virtual double? K1_63 { get { return GetNullableValue<double>(2); } set { } }
+        public virtual double? K1_63 { get { return GetNullableValue<double>((int)Column.K1_63); } set { } }
         [DisplayName("K2_63")]
-        public virtual double? K2_63 { get { return GetNullableValue<double>(3); } set { } }
+        public virtual double? K2_63 { get { return GetNullableValue<double>((int)Column.K2_63); } set { } }
         [DisplayName("K3_63")]
-        public virtual double? K3_63 { get { return GetNullableValue<double>(4); } set { } }
+        public virtual double? K3_63 { get { return GetNullableValue<double>((int)Column.K3_63); } set { } }
         [DisplayName("K1_125")]
-        public virtual double? K1_125 { get { return GetNullableValue<double>(5); } set { } }
+        public virtual double? K1_125 { get { return GetNullableValue<double>((int)Column.K1_125); } set { } }
         [DisplayName("K2_125")]
-        public virtual double? K2_125 { get { return GetNullableValue<double>(6); } set { } }
+        public virtual double? K2_125 { get { return GetNullableValue<double>((int)Column.K2_125); } set { } }
         [DisplayName("K3_125")]
-        public virtual double? K3_125 { get { return GetNullableValue<double>(7); } set { } }
+        public virtual double? K3_125 { get { return GetNullableValue<double>((int)Column.K3_125); } set { } }
         [DisplayName("K1_250")]
-        public virtual double? K1_250 { get { return GetNullableValue<double>(8); } set { } }
+        public virtual double? K1_250 { get { return GetNullableValue<double>((int)Column.K1_250); } set { } }
         [DisplayName("K2_250")]
-        public virtual double? K2_250 { get { return GetNullableValue<double>(9); } set { } }
+        public virtual double? K2_250 { get { return GetNullableValue<double>((int)Column.K2_250); } set { } }
         [DisplayName("K3_250")]
-        public virtual double? K3_250 { get { return GetNullableValue<double>(10); } set { } }
+        public virtual double? K3_250 { get { return GetNullableValue<double>((int)Column.K3_250); } set { } }
         [DisplayName("K1_500")]
-        public virtual double? K1_500 { get { return GetNullableValue<double>(11); } set { } }
+        public virtual double? K1_500 { get { return GetNullableValue<double>((int)Column.K1_500); } set { } }
         [DisplayName("K2_500")]
-        public virtual double? K2_500 { get { return GetNullableValue<double>(12); } set { } }
+        public virtual double? K2_500 { get { return GetNullableValue<double>((int)Column.K2_500); } set { } }
         [DisplayName("K3_500")]
-        public virtual double? K3_500 { get { return GetNullableValue<double>(13); } set { } }
+        public virtual double? K3_500 { get { return GetNullableValue<double>((int)Column.K3_500); } set { } }
         [DisplayName("K1_1k")]
-        public virtual double? K1_1k { get { return GetNullableValue<double>(14); } set { } }
+        public virtual double? K1_1k { get { return GetNullableValue<double>((int)Column.K1_1k); } set { } }
         [DisplayName("K2_1k")]
-        public virtual double? K2_1k { get { return GetNullableValue<double>(15); } set { } }
+        public virtual double? K2_1k { get { return GetNullableValue<double>((int)Column.K2_1k); } set { } }
         [DisplayName("K3_1k")]
-        public virtual double? K3_1k { get { return GetNullableValue<double>(16); } set { } }
+        public virtual double? K3_1k { get { return GetNullableValue<double>((int)Column.K3_1k); } set { } }
         [DisplayName("K1_2k")]
-        public virtual double? K1_2k { get { return GetNullableValue<double>(17); } set { } }
+        public virtual double? K1_2k { get { return GetNullableValue<double>((int)Column.K1_2k); } set { } }
         [DisplayName("K2_2k")]
-        public virtual double? K2_2k { get { return GetNullableValue<double>(18); } set { } }
+        public virtual double? K2_2k { get { return GetNullableValue<double>((int)Column.K2_2k); } set { } }
         [DisplayName("K3_2k")]
-        public virtual double? K3_2k { get { return GetNullableValue<double>(19); } set { } }
+        public virtual double? K3_2k { get { return GetNullableValue<double>((int)Column.K3_2k); } set { } }
         [DisplayName("K1_4k")]
-        public virtual double? K1_4k { get { return GetNullableValue<double>(20); } set { } }
+        public virtual double? K1_4k { get { return GetNullableValue<double>((int)Column.K1_4k); } set { } }
         [DisplayName("K2_4k")]
-        public virtual double? K2_4k { get { return GetNullableValue<double>(21); } set { } }
+        public virtual double? K2_4k { get { return GetNullableValue<double>((int)Column.K2_4k); } set { } }
         [DisplayName("K3_4k")]
-        public virtual double? K3_4k { get { return GetNullableValue<double>(22); } set { } }
+        public virtual double? K3_4k { get { return GetNullableValue<double>((int)Column.K3_4k); } set { } }
         [DisplayName("K1_8k")]
-        public virtual double? K1_8k { get { return GetNullableValue<double>(23); } set { } }
+        public virtual double? K1_8k { get { return GetNullableValue<double>((int)Column.K1_8k); } set { } }
         [DisplayName("K2_8k")]
-        public virtual double? K2_8k { get { return GetNullableValue<double>(24); } set { } }
+        public virtual double? K2_8k { get { return GetNullableValue<double>((int)Column.K2_8k); } set { } }
         [DisplayName("K3_8k")]
-        public virtual double? K3_8k { get { return GetNullableValue<double>(25); } set { } }
+        public virtual double? K3_8k { get { return GetNullableValue<double>((int)Column.K3_8k); } set { } }
         [DisplayName("K1_LwA")]
-        public virtual double? K1_LwA { get { return GetNullableValue<double>(26); } set { } }
+        public virtual double? K1_LwA { get { return GetNullableValue<double>((int)Column.K1_LwA); } set { } }
         [DisplayName("K2_LwA")]
-        public virtual double? K2_LwA { get { return GetNullableValue<double>(27); } set { } }
+        public virtual double? K2_LwA { get { return GetNullableValue<double>((int)Column.K2_LwA); } set { } }
         [DisplayName("K3_LwA")]
-        public virtual double? K3_LwA { get { return GetNullableValue<double>(28); } set { } }
+        public virtual double? K3_LwA { get { return GetNullableValue<double>((int)Column.K3_LwA); } set { } }
         [DisplayName("Raste01")]
-        public virtual double? Raste01 { get { return GetNullableValue<double>(29); } set { } }
+        public virtual double? Raste01 { get { return GetNullableValue<double>((int)Column.Raste01); } set { } }
         [DisplayName("Raste02")]
-        public virtual double? Raste02 { get { return GetNullableValue<double>(30); } set { } }
+        public virtual double? Raste02 { get { return GetNullableValue<double>((int)Column.Raste02); } set { } }
         [DisplayName("Raste03")]
-        public virtual double? Raste03 { get { return GetNullableValue<double>(31); } set { } }
+        public virtual double? Raste03 { get { return GetNullableValue<double>((int)Column.Raste03); } set { } }
         [DisplayName("Raste04")]
-        public virtual double? Raste04 { get { return GetNullableValue<double>(32); } set { } }
+        public virtual double? Raste04 { get { return GetNullableValue<double>((int)Column.Raste04); } set { } }
         [DisplayName("Raste05")]
-        public virtual double? Raste05 { get { return GetNullableValue<double>(33); } set { } }
+        public virtual double? Raste05 { get { return GetNullableValue<double>((int)Column.Raste05); } set { } }
         [DisplayName("Raste06")]
-        public virtual double? Raste06 { get { return GetNullableValue<double>(34); } set { } }
+        public virtual double? Raste06 { get { return GetNullableValue<double>((int)Column.Raste06); } set { } }
         [DisplayName("Raste07")]
-        public virtual double? Raste07 { get { return GetNullableValue<double>(35); } set { } }
+        public virtual double? Raste07 { get { return GetNullableValue<double>((int)Column.Raste07); } set { } }
         [DisplayName("Raste08")]
-        public virtual double? Raste08 { get { return GetNullableValue<double>(36); } set { } }
+        public virtual double? Raste08 { get { return GetNullableValue<double>((int)Column.Raste08); } set { } }
         [DisplayName("Raste09")]
-        public virtual double? Raste09 { get { return GetNullableValue<double>(37); } set { } }
+        public virtual double? Raste09 { get { return GetNullableValue<double>((int)Column.Raste09); } set { } }
         [DisplayName("Raste10")]
-        public virtual double? Raste10 { get { return GetNullableValue<double>(38); } set { } }
+        public virtual double? Raste10 { get { return GetNullableValue<double>((int)Column.Raste10); } set { } }
         [DisplayName("Raste11")]
-        public virtual double? Raste11 { get { return GetNullableValue<double>(39); } set { } }
+        public virtual double? Raste11 { get { return GetNullableValue<double>((int)Column.Raste11); } set { } }
     }
     /// <summary>
     /// Row of the PKV2 beam table keyed by Serie and BeamWidth; unlike the other two tables, every
@@ -415,32 +413,32 @@ namespace CYSADEX.Data.Models {
         }
 
         [DisplayName("Serie")]
-        public virtual string Serie { get { return GetStringValue(0); } set { } }
+        public virtual string Serie { get { return GetStringValue((int)Column.Serie); } set { } }
         [DisplayName("BeamWidth")]
-        public virtual string BeamWidth { get { return GetStringValue(1); } set { } }
+        public virtual string BeamWidth { get { return GetStringValue((int)Column.BeamWidth); } set { } }
         /// <summary>
         /// Read with the non-nullable accessor, so a NULL in the database is not represented as
         /// null here; the same applies to all ten factors of this class.
         /// </summary>
         [DisplayName("f1a")]
-        public virtual double f1a { get { return GetNonNullableValue<double>(2); } set { } }
+        public virtual double f1a { get { return GetNonNullableValue<double>((int)Column.f1a); } set { } }
         [DisplayName("f1b")]
-        public virtual double f1b { get { return GetNonNullableValue<double>(3); } set { } }
+        public virtual double f1b { get { return GetNonNullableValue<double>((int)Column.f1b); } set { } }
         [DisplayName("f2c")]
-        public virtual double f2c { get { return GetNonNullableValue<double>(4); } set { } }
+        public virtual double f2c { get { return GetNonNullableValue<double>((int)Column.f2c); } set { } }
         [DisplayName("f2d")]
-        public virtual double f2d { get { return GetNonNullableValue<double>(5); } set { } }
+        public virtual double f2d { get { return GetNonNullableValue<double>((int)Column.f2d); } set { } }
         [DisplayName("f2e")]
-        public virtual double f2e { get { return GetNonNullableValue<double>(6); } set { } }
+        public virtual double f2e { get { return GetNonNullableValue<double>((int)Column.f2e); } set { } }
         [DisplayName("f3m")]
-        public virtual double f3m { get { return GetNonNullableValue<double>(7); } set { } }
+        public virtual double f3m { get { return GetNonNullableValue<double>((int)Column.f3m); } set { } }
         [DisplayName("f4A1")]
-        public virtual double f4A1 { get { return GetNonNullableValue<double>(8); } set { } }
+        public virtual double f4A1 { get { return GetNonNullableValue<double>((int)Column.f4A1); } set { } }
         [DisplayName("f4A2")]
-        public virtual double f4A2 { get { return GetNonNullableValue<double>(9); } set { } }
+        public virtual double f4A2 { get { return GetNonNullableValue<double>((int)Column.f4A2); } set { } }
         [DisplayName("f4Re0")]
-        public virtual double f4Re0 { get { return GetNonNullableValue<double>(10); } set { } }
+        public virtual double f4Re0 { get { return GetNonNullableValue<double>((int)Column.f4Re0); } set { } }
         [DisplayName("f4p")]
-        public virtual double f4p { get { return GetNonNullableValue<double>(11); } set { } }
+        public virtual double f4p { get { return GetNonNullableValue<double>((int)Column.f4p); } set { } }
     }
 }

@@ -34,9 +34,7 @@ namespace CYSADEX.Data.Models
         [DisplayName("Id")]
         public virtual Int32 Id
         {
-            // Ordinal 0 is Id. Each getter index below has to equal its member's position in
-            // Column.
-            get { return GetNonNullableValue<Int32>(0); }
+            get { return GetNonNullableValue<Int32>((int)Column.Id); }
             // Values assigned here are discarded.
             set { }
         }
@@ -44,63 +42,63 @@ namespace CYSADEX.Data.Models
         [DisplayName("Type")]
         public virtual String Type
         {
-            get { return GetStringValue(1); }
+            get { return GetStringValue((int)Column.Type); }
             set { }
         }
 
         [DisplayName("Oc_p01_o01")]
         public virtual String Oc_p01_o01
         {
-            get { return GetNullOrStringValue(2); }
+            get { return GetNullOrStringValue((int)Column.Oc_p01_o01); }
             set { }
         }
 
         [DisplayName("Oc_p01_o02")]
         public virtual String Oc_p01_o02
         {
-            get { return GetNullOrStringValue(3); }
+            get { return GetNullOrStringValue((int)Column.Oc_p01_o02); }
             set { }
         }
 
         [DisplayName("Oc_p01_o03")]
         public virtual String Oc_p01_o03
         {
-            get { return GetNullOrStringValue(4); }
+            get { return GetNullOrStringValue((int)Column.Oc_p01_o03); }
             set { }
         }
 
         [DisplayName("Oc_p02_o01")]
         public virtual String Oc_p02_o01
         {
-            get { return GetNullOrStringValue(5); }
+            get { return GetNullOrStringValue((int)Column.Oc_p02_o01); }
             set { }
         }
 
         [DisplayName("Oc_p02_o02")]
         public virtual String Oc_p02_o02
         {
-            get { return GetNullOrStringValue(6); }
+            get { return GetNullOrStringValue((int)Column.Oc_p02_o02); }
             set { }
         }
 
         [DisplayName("Oc_p02_o03")]
         public virtual String Oc_p02_o03
         {
-            get { return GetNullOrStringValue(7); }
+            get { return GetNullOrStringValue((int)Column.Oc_p02_o03); }
             set { }
         }
 
         [DisplayName("Oc_p02_o04")]
         public virtual String Oc_p02_o04
         {
-            get { return GetNullOrStringValue(8); }
+            get { return GetNullOrStringValue((int)Column.Oc_p02_o04); }
             set { }
         }
 
         [DisplayName("Oc_p03_o01")]
         public virtual String Oc_p03_o01
         {
-            get { return GetNullOrStringValue(9); }
+            get { return GetNullOrStringValue((int)Column.Oc_p03_o01); }
             set { }
         }
 
@@ -109,7 +107,7 @@ namespace CYSADEX.Data.Models
         {
             // Oc_p04_o01 is read as nullable here, while the Types and UnitVariants records read
             // the same-named column with GetStringValue.
-            get { return GetNullOrStringValue(10); }
+            get { return GetNullOrStringValue((int)Column.Oc_p04_o01); }
             set { }
         }
 
@@ -118,28 +116,28 @@ namespace CYSADEX.Data.Models
         {
             // Silencer_category uses GetStringValue here, while the Types record reads its
             // Silencer_category with GetNullOrStringValue.
-            get { return GetStringValue(11); }
+            get { return GetStringValue((int)Column.Silencer_category); }
             set { }
         }
 
         [DisplayName("Unit_image")]
         public virtual String Unit_image
         {
-            get { return GetNullOrStringValue(12); }
+            get { return GetNullOrStringValue((int)Column.Unit_image); }
             set { }
         }
 
         [DisplayName("Oc_text")]
         public virtual String Oc_text
         {
-            get { return GetNullOrStringValue(13); }
+            get { return GetNullOrStringValue((int)Column.Oc_text); }
             set { }
         }
 
         [DisplayName("Market")]
         public virtual String Market
         {
-            get { return GetNullOrStringValue(14); }
+            get { return GetNullOrStringValue((int)Column.Market); }
             set { }
         }
 
@@ -148,14 +146,14 @@ namespace CYSADEX.Data.Models
         {
             // Silencer_id and Silencer_serie_id are read as non-nullable, in the same way as the
             // columns of the same names in the Types record.
-            get { return GetNonNullableValue<Guid>(15); }
+            get { return GetNonNullableValue<Guid>((int)Column.Silencer_id); }
             set { }
         }
 
         [DisplayName("Silencer_serie_id")]
         public virtual Int32 Silencer_serie_id
         {
-            get { return GetNonNullableValue<Int32>(16); }
+            get { return GetNonNullableValue<Int32>((int)Column.Silencer_serie_id); }
             set { }
         }
 

@@ -59,7 +59,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("K1")]
 		public virtual double K1
 		{
-			get {return GetNonNullableValue<double>(0);}
+			get {return GetNonNullableValue<double>((int)Column.K1);}
 			set { }
 		}
 
@@ -69,7 +69,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("K2")]
 		public virtual double K2
 		{
-			get {return GetNonNullableValue<double>(1);}
+			get {return GetNonNullableValue<double>((int)Column.K2);}
 			set { }
 		}
 
@@ -79,7 +79,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("K3")]
 		public virtual double K3
 		{
-			get {return GetNonNullableValue<double>(2);}
+			get {return GetNonNullableValue<double>((int)Column.K3);}
 			set { }
 		}
 
@@ -89,7 +89,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("K4")]
 		public virtual double K4
 		{
-			get {return GetNonNullableValue<double>(3);}
+			get {return GetNonNullableValue<double>((int)Column.K4);}
 			set { }
 		}
 
@@ -99,7 +99,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("K5")]
 		public virtual double K5
 		{
-			get {return GetNonNullableValue<double>(4);}
+			get {return GetNonNullableValue<double>((int)Column.K5);}
 			set { }
 		}
 
@@ -109,7 +109,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("K6")]
 		public virtual double K6
 		{
-			get {return GetNonNullableValue<double>(5);}
+			get {return GetNonNullableValue<double>((int)Column.K6);}
 			set { }
 		}
 
@@ -119,7 +119,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("K7")]
 		public virtual double K7
 		{
-			get {return GetNonNullableValue<double>(6);}
+			get {return GetNonNullableValue<double>((int)Column.K7);}
 			set { }
 		}
 
@@ -129,7 +129,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("K8")]
 		public virtual double K8
 		{
-			get {return GetNonNullableValue<double>(7);}
+			get {return GetNonNullableValue<double>((int)Column.K8);}
 			set { }
 		}
 		#endregion

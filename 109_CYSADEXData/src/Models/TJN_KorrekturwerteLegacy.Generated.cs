@@ -68,7 +68,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Groesse")]
 		public virtual string Groesse
 		{
-			get {return GetStringValue(0);}
+			get {return GetStringValue((int)Column.Groesse);}
 			set { }
 		}
 
@@ -78,7 +78,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Variante")]
 		public virtual int Variante
 		{
-			get {return GetNonNullableValue<int>(1);}
+			get {return GetNonNullableValue<int>((int)Column.Variante);}
 			set { }
 		}
 
@@ -88,7 +88,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Neigungswinkel")]
 		public virtual int Neigungswinkel
 		{
-			get {return GetNonNullableValue<int>(2);}
+			get {return GetNonNullableValue<int>((int)Column.Neigungswinkel);}
 			set { }
 		}
 
@@ -98,7 +98,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("DPx")]
 		public virtual double DPx
 		{
-			get {return GetNonNullableValue<double>(3);}
+			get {return GetNonNullableValue<double>((int)Column.DPx);}
 			set { }
 		}
 
@@ -108,7 +108,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Lwa")]
 		public virtual double Lwa
 		{
-			get {return GetNonNullableValue<double>(4);}
+			get {return GetNonNullableValue<double>((int)Column.Lwa);}
 			set { }
 		}
 		#endregion

@@ -59,7 +59,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Serie")]
 		public virtual string Serie
 		{
-			get {return GetStringValue(0);}
+			get {return GetStringValue((int)Column.Serie);}
 			set { }
 		}
 
@@ -69,7 +69,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Groesse")]
 		public virtual int Groesse
 		{
-			get {return GetNonNullableValue<int>(1);}
+			get {return GetNonNullableValue<int>((int)Column.Groesse);}
 			set { }
 		}
 
@@ -79,7 +79,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("D5")]
 		public virtual int D5
 		{
-			get {return GetNonNullableValue<int>(2);}
+			get {return GetNonNullableValue<int>((int)Column.D5);}
 			set { }
 		}
 
@@ -89,7 +89,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("D4")]
 		public virtual int D4
 		{
-			get {return GetNonNullableValue<int>(3);}
+			get {return GetNonNullableValue<int>((int)Column.D4);}
 			set { }
 		}
 
@@ -99,7 +99,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("D3")]
 		public virtual int D3
 		{
-			get {return GetNonNullableValue<int>(4);}
+			get {return GetNonNullableValue<int>((int)Column.D3);}
 			set { }
 		}
 
@@ -109,7 +109,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Ageo")]
 		public virtual double Ageo
 		{
-			get {return GetNonNullableValue<double>(5);}
+			get {return GetNonNullableValue<double>((int)Column.Ageo);}
 			set { }
 		}
 
@@ -119,7 +119,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Aeff")]
 		public virtual double Aeff
 		{
-			get {return GetNonNullableValue<double>(6);}
+			get {return GetNonNullableValue<double>((int)Column.Aeff);}
 			set { }
 		}
 
@@ -129,7 +129,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("dEff")]
 		public virtual double dEff
 		{
-			get {return GetNonNullableValue<double>(7);}
+			get {return GetNonNullableValue<double>((int)Column.dEff);}
 			set { }
 		}
 		#endregion

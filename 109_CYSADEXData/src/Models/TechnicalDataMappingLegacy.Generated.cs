@@ -67,7 +67,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("MappingID")]
 		public virtual int MappingID
 		{
-			get {return GetNonNullableValue<int>(0);}
+			get {return GetNonNullableValue<int>((int)Column.MappingID);}
 			set { }
 		}
 
@@ -77,7 +77,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Mapping")]
 		public virtual string Mapping
 		{
-			get {return GetStringValue(1);}
+			get {return GetStringValue((int)Column.Mapping);}
 			set { }
 		}
 
@@ -88,7 +88,7 @@ namespace CYSADEX.Data.Models
         [DisplayName("Comment")]
         public virtual string Comment
         {
-            get { return GetNullOrStringValue(2); }
+            get { return GetNullOrStringValue((int)Column.Comment); }
             set { }
         }
 
@@ -98,7 +98,7 @@ namespace CYSADEX.Data.Models
         [DisplayName("OrderCodeID")]
         public virtual int OrderCodeID
 		{
-			get {return GetNonNullableValue<int>(3);}
+			get {return GetNonNullableValue<int>((int)Column.OrderCodeID);}
 			set { }
 		}
 		#endregion

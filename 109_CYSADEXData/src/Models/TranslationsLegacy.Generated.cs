@@ -78,7 +78,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("UI_ID")]
 		public virtual string UI_ID
 		{
-			get {return GetStringValue(0);}
+			get {return GetStringValue((int)Column.UI_ID);}
 			set { }
 		}
 
@@ -88,7 +88,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Language")]
 		public virtual string Language
 		{
-			get {return GetStringValue(1);}
+			get {return GetStringValue((int)Column.Language);}
 			set { }
 		}
 
@@ -98,7 +98,7 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Text")]
 		public virtual string Text
 		{
-			get {return GetNullOrStringValue(2);}
+			get {return GetNullOrStringValue((int)Column.Text);}
 			set { }
 		}
 		#endregion

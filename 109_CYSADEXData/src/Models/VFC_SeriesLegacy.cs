@@ -31,52 +31,52 @@ namespace CYSADEX.Data.Models
         }
 
         [DisplayName(@"Valid")]
-        public virtual bool Valid { get { return GetNonNullableValue<bool>(0);} set{} }
+        public virtual bool Valid { get { return GetNonNullableValue<bool>((int)Column.Valid);} set{} }
         [DisplayName(@"Series")]
-        public virtual string Series { get { return GetStringValue(1); } set { } }
+        public virtual string Series { get { return GetStringValue((int)Column.Series); } set { } }
         [DisplayName(@"Type")]
-        public virtual string Type { get { return GetNullOrStringValue(2);} set{} }
+        public virtual string Type { get { return GetNullOrStringValue((int)Column.Type);} set{} }
         [DisplayName(@"HasVolumeflowData")]
-        public virtual bool HasVolumeflowData { get { return GetNonNullableValue<bool>(3);} set{} }
+        public virtual bool HasVolumeflowData { get { return GetNonNullableValue<bool>((int)Column.HasVolumeflowData);} set{} }
         [DisplayName(@"HasConstantFlow")]
-        public virtual bool HasConstantFlow { get { return GetNonNullableValue<bool>(4);} set{} }
+        public virtual bool HasConstantFlow { get { return GetNonNullableValue<bool>((int)Column.HasConstantFlow);} set{} }
         [DisplayName(@"HasVariableFlow")]
-        public virtual bool HasVariableFlow { get { return GetNonNullableValue<bool>(5);} set{} }
+        public virtual bool HasVariableFlow { get { return GetNonNullableValue<bool>((int)Column.HasVariableFlow);} set{} }
         [DisplayName(@"HasAcousticData")]
-        public virtual bool HasAcousticData { get { return GetNonNullableValue<bool>(6);} set{} }
+        public virtual bool HasAcousticData { get { return GetNonNullableValue<bool>((int)Column.HasAcousticData);} set{} }
         [DisplayName(@"DeltaPaMin")]
-        public virtual int DeltaPaMin { get { return GetNonNullableValue<int>(7);} set{} }
+        public virtual int DeltaPaMin { get { return GetNonNullableValue<int>((int)Column.DeltaPaMin);} set{} }
         [DisplayName(@"DeltaPaMax")]
-        public virtual int DeltaPaMax { get { return GetNonNullableValue<int>(8);} set{} }
+        public virtual int DeltaPaMax { get { return GetNonNullableValue<int>((int)Column.DeltaPaMax);} set{} }
         [DisplayName(@"DeltaPaDefault")]
-        public virtual int DeltaPaDefault { get { return GetNonNullableValue<int>(9);} set{} }
+        public virtual int DeltaPaDefault { get { return GetNonNullableValue<int>((int)Column.DeltaPaDefault);} set{} }
         [DisplayName(@"StandardSilencer")]
-        public virtual string StandardSilencer { get { return GetNullOrStringValue(10);} set{} }
+        public virtual string StandardSilencer { get { return GetNullOrStringValue((int)Column.StandardSilencer);} set{} }
         [DisplayName(@"SpigotType")]
-        public virtual string SpigotType { get { return GetNullOrStringValue(11);} set{} }
+        public virtual string SpigotType { get { return GetNullOrStringValue((int)Column.SpigotType);} set{} }
         [DisplayName(@"Leaflet")]
-        public virtual string Leaflet { get { return GetNullOrStringValue(12);} set{} }
+        public virtual string Leaflet { get { return GetNullOrStringValue((int)Column.Leaflet);} set{} }
         [DisplayName(@"Size")]
-        public virtual string Size { get { return GetStringValue(13); } set { } }
+        public virtual string Size { get { return GetStringValue((int)Column.Size); } set { } }
         [DisplayName(@"CValue")]
-        public virtual double CValue { get { return GetNonNullableValue<double>(14);} set{} }
+        public virtual double CValue { get { return GetNonNullableValue<double>((int)Column.CValue);} set{} }
         [DisplayName(@"Torque")]
-        public virtual int Torque { get { return GetNonNullableValue<int>(15);} set{} }
+        public virtual int Torque { get { return GetNonNullableValue<int>((int)Column.Torque);} set{} }
         [DisplayName(@"Volume1")]
-        public virtual int Volume1 { get { return GetNonNullableValue<int>(16);} set{} }
+        public virtual int Volume1 { get { return GetNonNullableValue<int>((int)Column.Volume1);} set{} }
         /// <summary>
         /// Volume2 to Volume4 may be null, while Volume1 and Volume5 are read as non-nullable.
         /// </summary>
         [DisplayName(@"Volume2")]
-        public virtual int? Volume2 { get { return GetNullableValue<int>(17);} set{} }
+        public virtual int? Volume2 { get { return GetNullableValue<int>((int)Column.Volume2);} set{} }
         [DisplayName(@"Volume3")]
-        public virtual int? Volume3 { get { return GetNullableValue<int>(18);} set{} }
+        public virtual int? Volume3 { get { return GetNullableValue<int>((int)Column.Volume3);} set{} }
         [DisplayName(@"Volume4")]
-        public virtual int? Volume4 { get { return GetNullableValue<int>(19);} set{} }
+        public virtual int? Volume4 { get { return GetNullableValue<int>((int)Column.Volume4);} set{} }
         [DisplayName(@"Volume5")]
-        public virtual int Volume5 { get { return GetNonNullableValue<int>(20);} set{} }
+        public virtual int Volume5 { get { return GetNonNullableValue<int>((int)Column.Volume5);} set{} }
         [DisplayName(@"VolumeFlowStep")]
-        public virtual string VolumeFlowStep { get { return GetNullOrStringValue(21);} set{} }
+        public virtual string VolumeFlowStep { get { return GetNullOrStringValue((int)Column.VolumeFlowStep);} set{} }
         internal static DataCollection<VFC_SeriesLegacy> GetList(DbConnection cn)
         {
             return new DataCollection<VFC_SeriesLegacy>(sql, cn);

@@ -26,46 +26,46 @@ namespace CYSADEX.Data.Models
         }
 
         [DisplayName(@"Id")]
-        public virtual int Id { get { return GetNonNullableValue<int>(0);} set{} }
+        public virtual int Id { get { return GetNonNullableValue<int>((int)Column.Id);} set{} }
         [DisplayName(@"Valid")]
-        public virtual bool Valid { get { return GetNonNullableValue<bool>(1);} set{} }
+        public virtual bool Valid { get { return GetNonNullableValue<bool>((int)Column.Valid);} set{} }
         [DisplayName(@"InternalName")]
-        public virtual string InternalName { get { return GetStringValue(2); } set { } }
+        public virtual string InternalName { get { return GetStringValue((int)Column.InternalName); } set { } }
         [DisplayName(@"DisplayName")]
-        public virtual string DisplayName { get { return GetStringValue(3); } set { } }
+        public virtual string DisplayName { get { return GetStringValue((int)Column.DisplayName); } set { } }
         /// <summary>
         /// Marked obsolete with error set, so any compiled reference to this property fails to
         /// build; the column is still selected to keep later ordinals aligned.
         /// </summary>
         [Obsolete(@"DATAOBJECTCREATOR: This is obsolete.", true)]
         [DisplayName(@"Description")]
-        public virtual string Description { get { return GetNullOrStringValue(4);} set{} }
+        public virtual string Description { get { return GetNullOrStringValue((int)Column.Description);} set{} }
         [DisplayName(@"VFCOnly")]
-        public virtual bool VFCOnly { get { return GetNonNullableValue<bool>(5);} set{} }
+        public virtual bool VFCOnly { get { return GetNonNullableValue<bool>((int)Column.VFCOnly);} set{} }
         [DisplayName(@"OrderCodeTemplate")]
-        public virtual string OrderCodeTemplate { get { return GetNullOrStringValue(6);} set{} }
+        public virtual string OrderCodeTemplate { get { return GetNullOrStringValue((int)Column.OrderCodeTemplate);} set{} }
         [DisplayName(@"Lengths")]
-        public virtual string Lengths { get { return GetNullOrStringValue(7);} set{} }
+        public virtual string Lengths { get { return GetNullOrStringValue((int)Column.Lengths);} set{} }
         [DisplayName(@"NominalWidthMin")]
-        public virtual int? NominalWidthMin { get { return GetNullableValue<int>(8);} set{} }
+        public virtual int? NominalWidthMin { get { return GetNullableValue<int>((int)Column.NominalWidthMin);} set{} }
         /// <summary>
         /// Read with GetStringValue rather than GetNullOrStringValue, unlike the optional text
         /// columns around it.
         /// </summary>
         [DisplayName(@"Usage")]
-        public virtual string Usage { get { return GetStringValue(9);} set{} }
+        public virtual string Usage { get { return GetStringValue((int)Column.Usage);} set{} }
         [Obsolete(@"DATAOBJECTCREATOR: This is obsolete.", true)]
         [DisplayName(@"ProductGroup")]
-        public virtual string ProductGroup { get { return GetNullOrStringValue(10);} set{} }
+        public virtual string ProductGroup { get { return GetNullOrStringValue((int)Column.ProductGroup);} set{} }
         [Obsolete(@"DATAOBJECTCREATOR: This is obsolete.", true)]
         [DisplayName(@"Branch")]
-        public virtual string Branch { get { return GetNullOrStringValue(11);} set{} }
+        public virtual string Branch { get { return GetNullOrStringValue((int)Column.Branch);} set{} }
         [Obsolete(@"DATAOBJECTCREATOR: This is obsolete.", true)]
         [DisplayName(@"DateCreated")]
-        public virtual DateTime? DateCreated { get { return GetNullableValue<DateTime>(12);} set{} }
+        public virtual DateTime? DateCreated { get { return GetNullableValue<DateTime>((int)Column.DateCreated);} set{} }
         [Obsolete(@"DATAOBJECTCREATOR: This is obsolete.", true)]
         [DisplayName(@"DateChanged")]
-        public virtual DateTime? DateChanged { get { return GetNullableValue<DateTime>(13);} set{} }
+        public virtual DateTime? DateChanged { get { return GetNullableValue<DateTime>((int)Column.DateChanged);} set{} }
         internal static DataCollection<VFC_SilencersLegacy> GetList(DbConnection cn)
         {
             return new DataCollection<VFC_SilencersLegacy>(sql, cn);

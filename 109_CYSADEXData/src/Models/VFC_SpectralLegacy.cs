@@ -28,36 +28,36 @@ namespace CYSADEX.Data.Models
         }
 
         [DisplayName(@"Id")]
-        public virtual int Id { get { return GetNonNullableValue<int>(0);} set{} }
+        public virtual int Id { get { return GetNonNullableValue<int>((int)Column.Id);} set{} }
         [DisplayName(@"Series")]
-        public virtual string Series { get { return GetStringValue(1); } set { } }
+        public virtual string Series { get { return GetStringValue((int)Column.Series); } set { } }
         /// <summary>
         /// Size may be null here, unlike Series and Type.
         /// </summary>
         [DisplayName(@"Size")]
-        public virtual string Size { get { return GetNullOrStringValue(2);} set{} }
+        public virtual string Size { get { return GetNullOrStringValue((int)Column.Size);} set{} }
         [DisplayName(@"Type")]
-        public virtual string Type { get { return GetStringValue(3); } set { } }
+        public virtual string Type { get { return GetStringValue((int)Column.Type); } set { } }
         [DisplayName(@"VolumeFlow")]
-        public virtual double VolumeFlow { get { return GetNonNullableValue<double>(4);} set{} }
+        public virtual double VolumeFlow { get { return GetNonNullableValue<double>((int)Column.VolumeFlow);} set{} }
         [DisplayName(@"PAValue")]
-        public virtual int PAValue { get { return GetNonNullableValue<int>(5);} set{} }
+        public virtual int PAValue { get { return GetNonNullableValue<int>((int)Column.PAValue);} set{} }
         [DisplayName(@"F63Hz")]
-        public virtual double F63Hz { get { return GetNonNullableValue<double>(6);} set{} }
+        public virtual double F63Hz { get { return GetNonNullableValue<double>((int)Column.F63Hz);} set{} }
         [DisplayName(@"F125Hz")]
-        public virtual double F125Hz { get { return GetNonNullableValue<double>(7);} set{} }
+        public virtual double F125Hz { get { return GetNonNullableValue<double>((int)Column.F125Hz);} set{} }
         [DisplayName(@"F250Hz")]
-        public virtual double F250Hz { get { return GetNonNullableValue<double>(8);} set{} }
+        public virtual double F250Hz { get { return GetNonNullableValue<double>((int)Column.F250Hz);} set{} }
         [DisplayName(@"F500Hz")]
-        public virtual double F500Hz { get { return GetNonNullableValue<double>(9);} set{} }
+        public virtual double F500Hz { get { return GetNonNullableValue<double>((int)Column.F500Hz);} set{} }
         [DisplayName(@"F1kHz")]
-        public virtual double F1kHz { get { return GetNonNullableValue<double>(10);} set{} }
+        public virtual double F1kHz { get { return GetNonNullableValue<double>((int)Column.F1kHz);} set{} }
         [DisplayName(@"F2kHz")]
-        public virtual double F2kHz { get { return GetNonNullableValue<double>(11);} set{} }
+        public virtual double F2kHz { get { return GetNonNullableValue<double>((int)Column.F2kHz);} set{} }
         [DisplayName(@"F4kHz")]
-        public virtual double F4kHz { get { return GetNonNullableValue<double>(12);} set{} }
+        public virtual double F4kHz { get { return GetNonNullableValue<double>((int)Column.F4kHz);} set{} }
         [DisplayName(@"F8kHz")]
-        public virtual double F8kHz { get { return GetNonNullableValue<double>(13);} set{} }
+        public virtual double F8kHz { get { return GetNonNullableValue<double>((int)Column.F8kHz);} set{} }
         internal static DataCollection<VFC_SpectralLegacy> GetList(DbConnection cn)
         {
             return new DataCollection<VFC_SpectralLegacy>(sql, cn);

@@ -28,25 +28,25 @@ namespace CYSADEX.Data.Models
         }
 
         [DisplayName(@"Id")]
-        public virtual int Id { get { return GetNonNullableValue<int>(0);} set{} }
+        public virtual int Id { get { return GetNonNullableValue<int>((int)Column.Id);} set{} }
         [DisplayName(@"Type")]
-        public virtual string Type { get { return GetStringValue(1); } set { } }
+        public virtual string Type { get { return GetStringValue((int)Column.Type); } set { } }
         [DisplayName(@"F63Hz")]
-        public virtual double F63Hz { get { return GetNonNullableValue<double>(2);} set{} }
+        public virtual double F63Hz { get { return GetNonNullableValue<double>((int)Column.F63Hz);} set{} }
         [DisplayName(@"F125Hz")]
-        public virtual double F125Hz { get { return GetNonNullableValue<double>(3);} set{} }
+        public virtual double F125Hz { get { return GetNonNullableValue<double>((int)Column.F125Hz);} set{} }
         [DisplayName(@"F250Hz")]
-        public virtual double F250Hz { get { return GetNonNullableValue<double>(4);} set{} }
+        public virtual double F250Hz { get { return GetNonNullableValue<double>((int)Column.F250Hz);} set{} }
         [DisplayName(@"F500Hz")]
-        public virtual double F500Hz { get { return GetNonNullableValue<double>(5);} set{} }
+        public virtual double F500Hz { get { return GetNonNullableValue<double>((int)Column.F500Hz);} set{} }
         [DisplayName(@"F1kHz")]
-        public virtual double F1kHz { get { return GetNonNullableValue<double>(6);} set{} }
+        public virtual double F1kHz { get { return GetNonNullableValue<double>((int)Column.F1kHz);} set{} }
         [DisplayName(@"F2kHz")]
-        public virtual double F2kHz { get { return GetNonNullableValue<double>(7);} set{} }
+        public virtual double F2kHz { get { return GetNonNullableValue<double>((int)Column.F2kHz);} set{} }
         [DisplayName(@"F4kHz")]
-        public virtual double F4kHz { get { return GetNonNullableValue<double>(8);} set{} }
+        public virtual double F4kHz { get { return GetNonNullableValue<double>((int)Column.F4kHz);} set{} }
         [DisplayName(@"F8kHz")]
-        public virtual double F8kHz { get { return GetNonNullableValue<double>(9);} set{} }
+        public virtual double F8kHz { get { return GetNonNullableValue<double>((int)Column.F8kHz);} set{} }
         internal static DataCollection<VFC_SystemAttenuationLegacy> GetList(DbConnection cn)
         {
             return new DataCollection<VFC_SystemAttenuationLegacy>(sql, cn);
@@ -67,7 +67,7 @@ namespace CYSADEX.Data.Models
 
         /// <summary>
         /// Select list comes from Column in declaration order, so the ten members map to ordinals 0
-        /// through 9 and must stay aligned with the getters.
+        /// through 9.
         /// </summary>
         private static readonly string sql = $"select {string.Join(", ", Enum.GetNames(typeof (Column)))} from " + @"[dbo].[VFC_SystemAttenuation]" + "";
 

@@ -28,36 +28,36 @@ namespace CYSADEX.Data.Models
         }
 
         [DisplayName(@"Position01")]
-        public virtual double? Position01 { get { return GetNullableValue<double>(0);} set{} }
+        public virtual double? Position01 { get { return GetNullableValue<double>((int)Column.Position01);} set{} }
         [DisplayName(@"Position02")]
-        public virtual double? Position02 { get { return GetNullableValue<double>(1);} set{} }
+        public virtual double? Position02 { get { return GetNullableValue<double>((int)Column.Position02);} set{} }
         [DisplayName(@"Position03")]
-        public virtual double? Position03 { get { return GetNullableValue<double>(2);} set{} }
+        public virtual double? Position03 { get { return GetNullableValue<double>((int)Column.Position03);} set{} }
         [DisplayName(@"Position04")]
-        public virtual double? Position04 { get { return GetNullableValue<double>(3);} set{} }
+        public virtual double? Position04 { get { return GetNullableValue<double>((int)Column.Position04);} set{} }
         [DisplayName(@"Position05")]
-        public virtual double? Position05 { get { return GetNullableValue<double>(4);} set{} }
+        public virtual double? Position05 { get { return GetNullableValue<double>((int)Column.Position05);} set{} }
         [DisplayName(@"Position06")]
-        public virtual double? Position06 { get { return GetNullableValue<double>(5);} set{} }
+        public virtual double? Position06 { get { return GetNullableValue<double>((int)Column.Position06);} set{} }
         [DisplayName(@"Position07")]
-        public virtual double? Position07 { get { return GetNullableValue<double>(6);} set{} }
+        public virtual double? Position07 { get { return GetNullableValue<double>((int)Column.Position07);} set{} }
         [DisplayName(@"Position08")]
-        public virtual double? Position08 { get { return GetNullableValue<double>(7);} set{} }
+        public virtual double? Position08 { get { return GetNullableValue<double>((int)Column.Position08);} set{} }
         [DisplayName(@"Position09")]
-        public virtual double? Position09 { get { return GetNullableValue<double>(8);} set{} }
+        public virtual double? Position09 { get { return GetNullableValue<double>((int)Column.Position09);} set{} }
         [DisplayName(@"Position10")]
-        public virtual double? Position10 { get { return GetNullableValue<double>(9);} set{} }
+        public virtual double? Position10 { get { return GetNullableValue<double>((int)Column.Position10);} set{} }
         [DisplayName(@"Position11")]
-        public virtual double? Position11 { get { return GetNullableValue<double>(10);} set{} }
+        public virtual double? Position11 { get { return GetNullableValue<double>((int)Column.Position11);} set{} }
         [DisplayName(@"Unit")]
-        public virtual string Unit { get { return GetStringValue(11); } set { } }
+        public virtual string Unit { get { return GetStringValue((int)Column.Unit); } set { } }
         /// <summary>
         /// Size is an int here, while the series table stores Size as a string.
         /// </summary>
         [DisplayName(@"Size")]
-        public virtual int Size { get { return GetNonNullableValue<int>(12);} set{} }
+        public virtual int Size { get { return GetNonNullableValue<int>((int)Column.Size);} set{} }
         [DisplayName(@"Valid")]
-        public virtual bool Valid { get { return GetNonNullableValue<bool>(13);} set{} }
+        public virtual bool Valid { get { return GetNonNullableValue<bool>((int)Column.Valid);} set{} }
         internal static DataCollection<VFC_Volumeflows_VFLLegacy> GetList(DbConnection cn)
         {
             return new DataCollection<VFC_Volumeflows_VFLLegacy>(sql, cn);
