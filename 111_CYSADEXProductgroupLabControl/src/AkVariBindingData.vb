@@ -202,7 +202,7 @@ Public Class AkVariBindingData
     End Sub
 
     Private Sub SetVolumeFlowAsCurrentSignatureValue(ByVal InpValue As Double, ByVal DataValue As Double, ByRef opt As OrderCodeOption)
-        Dim val8 As Double = If(Double.IsNaN(InpValue), DataValue, InpValue)
+        Dim newValue As Double = If(Double.IsNaN(InpValue), DataValue, InpValue)
         Dim valueStr As String = opt.CurrentSignature.GetValue(Of String)()
         ' Empty text is read as NaN. Other text is parsed by CDbl using the current culture, and
         ' non-numeric text throws.
@@ -210,11 +210,11 @@ Public Class AkVariBindingData
         Dim accessstatecondition As Boolean = (opt.AccessState = AccessState.Visible)
         ' Double.Equals counts NaN as equal to NaN, unlike =, so a NaN never replaces an empty
         ' value.
-        Dim valueChanged As Boolean = Not (valueOld.Equals(val8))
+        Dim valueChanged As Boolean = Not (valueOld.Equals(newValue))
 
         If accessstatecondition Then
             If valueChanged Then
-                opt.SetCurrentSignatureValue(val8, True)
+                opt.SetCurrentSignatureValue(newValue, True)
             End If
         End If
     End Sub

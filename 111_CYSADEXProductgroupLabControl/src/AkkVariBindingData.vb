@@ -201,7 +201,7 @@ Public Class AkkVariBindingData
     End Sub
 
     Private Sub SetVolumeFlowAsCurrentSignatureValue(ByVal InpValue As Double, ByVal DataValue As Double, ByRef opt As OrderCodeOption)
-        Dim val8 As Double = If(Double.IsNaN(InpValue), DataValue, InpValue)
+        Dim newValue As Double = If(Double.IsNaN(InpValue), DataValue, InpValue)
         Dim valueStr As String = opt.CurrentSignature.GetValue(Of String)()
         ' An empty stored value counts as NaN. Any other text goes through CDbl, which parses with
         ' the current culture and throws on non-numeric text.
@@ -209,11 +209,11 @@ Public Class AkkVariBindingData
         Dim accessstatecondition As Boolean = (opt.AccessState = AccessState.Visible)
         ' Double.Equals treats NaN as equal to NaN (unlike =), so NaN never overwrites an empty
         ' value.
-        Dim valueChanged As Boolean = Not (valueOld.Equals(val8))
+        Dim valueChanged As Boolean = Not (valueOld.Equals(newValue))
 
         If accessstatecondition Then
             If valueChanged Then
-                opt.SetCurrentSignatureValue(val8, True)
+                opt.SetCurrentSignatureValue(newValue, True)
             End If
         End If
     End Sub

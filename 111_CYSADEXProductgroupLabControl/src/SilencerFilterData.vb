@@ -80,7 +80,7 @@ Friend Class SilencerFilterData
 		' rows. A row matches when the VFC column contains the series followed by a semicolon
 		' anywhere.
 		Dim vfcSilencers As IEnumerable(Of VFC_SilencersLegacy) = Zalnero.GetLegacy_VFC_Silencers(New AndCondition(New LikeCondition(VFC_SilencersLegacy.Column.InternalName, Series.Replace("-Ex", "") & ";", LikePlaceholder.Both)))
-		Dim res As OrdercodeOptionsLegacy
+		Dim firstRow As OrdercodeOptionsLegacy
 		Dim vfcSilencerData As IEnumerable(Of OrdercodeOptionsLegacy)
 
 		For Each vfcSilencerItem As VFC_SilencersLegacy In vfcSilencers
@@ -100,30 +100,30 @@ Friend Class SilencerFilterData
                        New AndCondition(New EqualCondition(OrdercodeOptionsLegacy.Column.Serie, vfcSilencerItem.DisplayName)))
                    ' Expects at least one option row for the display name. Serie is taken from
                    ' the first row.
-                   res = vfcSilencerData.FirstOrDefault()
-                   Serie = res.Serie
+                   firstRow = vfcSilencerData.FirstOrDefault()
+                   Serie = firstRow.Serie
                    OrderCodeTemplate = vfcSilencerItem.OrderCodeTemplate
 
-                   Dim tempVariable As IEnumerable(Of OrdercodeOptionsLegacy) = vfcSilencerData.OfType(Of OrdercodeOptionsLegacy)
-                   Dim res1 = tempVariable.FirstOrDefault(Function(data) data.Titel = "Insulation thickness [mm]")
+                   Dim insulationCandidates As IEnumerable(Of OrdercodeOptionsLegacy) = vfcSilencerData.OfType(Of OrdercodeOptionsLegacy)
+                   Dim insulationRow = insulationCandidates.FirstOrDefault(Function(data) data.Titel = "Insulation thickness [mm]")
                    ' Missing Options become an empty string, which splits into one empty entry,
                    ' not an empty list. For example, "25;50" gives two entries.
-                   Insulations = New List(Of String)(If(res1 IsNot Nothing AndAlso res1.Options IsNot Nothing, res1.Options, String.Empty).Split(";"c))
+                   Insulations = New List(Of String)(If(insulationRow IsNot Nothing AndAlso insulationRow.Options IsNot Nothing, insulationRow.Options, String.Empty).Split(";"c))
 
-                   Dim tempVariable1 As IEnumerable(Of OrdercodeOptionsLegacy) = vfcSilencerData.OfType(Of OrdercodeOptionsLegacy)
-                   Dim res2 = tempVariable1.FirstOrDefault(Function(data) data.Titel = "Length [mm]")
-                   Lengths = New List(Of String)(If(res2 IsNot Nothing AndAlso res2.Options IsNot Nothing, res2.Options, String.Empty).Split(";"c))
+                   Dim lengthCandidates As IEnumerable(Of OrdercodeOptionsLegacy) = vfcSilencerData.OfType(Of OrdercodeOptionsLegacy)
+                   Dim lengthRow = lengthCandidates.FirstOrDefault(Function(data) data.Titel = "Length [mm]")
+                   Lengths = New List(Of String)(If(lengthRow IsNot Nothing AndAlso lengthRow.Options IsNot Nothing, lengthRow.Options, String.Empty).Split(";"c))
                    ' Restriction lists stay Nothing when the row has none, so readers must treat
                    ' Nothing as "no restriction".
-                   If res2 IsNot Nothing AndAlso res2.Restriction IsNot Nothing Then
-                       LengthsRestrictions = New List(Of String)(If(res2.Restriction, String.Empty).Split(";"c))
+                   If lengthRow IsNot Nothing AndAlso lengthRow.Restriction IsNot Nothing Then
+                       LengthsRestrictions = New List(Of String)(If(lengthRow.Restriction, String.Empty).Split(";"c))
                    End If
 
-                   Dim tempVariable2 As IEnumerable(Of OrdercodeOptionsLegacy) = vfcSilencerData.OfType(Of OrdercodeOptionsLegacy)
-                   Dim res3 = tempVariable2.FirstOrDefault(Function(data) data.Titel = "Nominal size")
-                   NominalSizes = New List(Of String)(If(res3 IsNot Nothing AndAlso res3.Options IsNot Nothing, res3.Options, String.Empty).Split(";"c))
-                   If res3 IsNot Nothing AndAlso res3.Restriction IsNot Nothing Then
-                       NominalSizesRestrictions = New List(Of String)(If(res3.Restriction, String.Empty).Split(";"c))
+                   Dim nominalSizeCandidates As IEnumerable(Of OrdercodeOptionsLegacy) = vfcSilencerData.OfType(Of OrdercodeOptionsLegacy)
+                   Dim nominalSizeRow = nominalSizeCandidates.FirstOrDefault(Function(data) data.Titel = "Nominal size")
+                   NominalSizes = New List(Of String)(If(nominalSizeRow IsNot Nothing AndAlso nominalSizeRow.Options IsNot Nothing, nominalSizeRow.Options, String.Empty).Split(";"c))
+                   If nominalSizeRow IsNot Nothing AndAlso nominalSizeRow.Restriction IsNot Nothing Then
+                       NominalSizesRestrictions = New List(Of String)(If(nominalSizeRow.Restriction, String.Empty).Split(";"c))
                    End If
 
                    ' Flanged at both ends keeps only series starting with "CA". A raised edge at
