@@ -206,10 +206,8 @@ Public Class FmsLabBindingData
         'Alle ergebniszeilen durchlaufen und nach größe und lw mit Bestellcode Überprüfen
         'Ergebnis kann nur true sein wenn auch mit und ohne kasten vorhanden ist
 
-        Dim resultValue As Boolean = False
-
         'Fms hat nur eine ergebniszeile mit D1 und D2 
-        Return resultValue
+        Return False
     End Function
 
     ''' <summary>
