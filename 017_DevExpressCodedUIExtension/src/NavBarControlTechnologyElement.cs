@@ -1,263 +1,155 @@
+using System;
 using System.Collections.Generic;
+using System.Diagnostics.CodeAnalysis;
+using System.Drawing;
 using System.Runtime.InteropServices;
-using DevExpress.CodedUITest.Utils;
 using DevExpress.Utils.CodedUISupport;
 using Microsoft.VisualStudio.TestTools.UITest.Extension;
 
 namespace DevExpress.CodedUIExtension {
 	/// <summary>
-	/// NavBar expand button, always named by its class name.
+	/// Coded UI test element for the navigation side bar as a whole. It hands out child elements
+	/// for its groups, links, buttons and splitter.
 	/// </summary>
 	[ComVisible(true)]
-	public class NavBarExpandButtonTechnologyElement : NavBarElementBaseTechnologyElement {
-		public NavBarExpandButtonTechnologyElement(NavBarControlTechnologyElement navBar) : base(navBar) { }
-		public override string ControlTypeName {
-			get { return TestControlsHelper.DXControlTypes.NavBarExpandButton; }
-		}
-		protected override string GetName() {
-			return ClassName;
-		}
-		public override string ClassName {
-			get { return "NavBarExpandButton"; }
-		}
-		public override string ElementRectangleAsString {
-			// The remote call may scroll the element into view before returning its bounds.
-			get { return IpcConnectionHelper.GetRemoteObject(WindowHandle).NavBarMethods.GetNavBarElementRectangleOrMakeElementVisible(WindowHandle, NavBarControlElements.ExpandButton, null, null); }
-		}
-	}
-	/// <summary>
-	/// Overflow panel button, identified and named by its group caption.
-	/// </summary>
-	[ComVisible(true)]
-	public class NavBarOverflowPanelButtonTechnologyElement : NavBarElementBaseTechnologyElement {
-		protected string groupCaptionInternal;
-		public NavBarOverflowPanelButtonTechnologyElement(NavBarControlTechnologyElement navBar, string groupCaption)
-			: base(navBar) {
-			groupCaptionInternal = groupCaption;
-		}
-		public override string ControlTypeName {
-			get { return TestControlsHelper.DXControlTypes.NavBarOverflowPanelButton; }
-		}
-		public override string ClassName {
-			get { return "NavBarOverflowPanelButton"; }
-		}
-		public virtual string GroupCaption {
-			get { return groupCaptionInternal; }
-		}
-		protected override string GetName() {
-			return GroupCaption;
-		}
-		public override object GetPropertyValue(string propertyName) {
-			// Text reports the same value as Name, the group caption.
-			if(propertyName == "Text") return Name;
-			return base.GetPropertyValue(propertyName);
-		}
-		public override string ElementRectangleAsString {
-			get { return IpcConnectionHelper.GetRemoteObject(WindowHandle).NavBarMethods.GetNavBarElementRectangleOrMakeElementVisible(WindowHandle, NavBarControlElements.OverflowPanelButton, GroupCaption, null); }
-		}
-	}
-	/// <summary>
-	/// NavBar splitter; only one is addressed, so the class name is its name.
-	/// </summary>
-	[ComVisible(true)]
-	public class NavBarSplitterTechnologyElement : NavBarElementBaseTechnologyElement {
-		public NavBarSplitterTechnologyElement(NavBarControlTechnologyElement navBar) : base(navBar) { }
-		public override string ControlTypeName {
-			get { return TestControlsHelper.DXControlTypes.NavBarSplitter; }
-		}
-		public override string ClassName {
-			get { return "NavBarSplitter"; }
-		}
-		protected override string GetName() {
-			return ClassName;
-		}
-		public override string ElementRectangleAsString {
-			get { return IpcConnectionHelper.GetRemoteObject(WindowHandle).NavBarMethods.GetNavBarElementRectangleOrMakeElementVisible(WindowHandle, NavBarControlElements.Splitter, null, null); }
-		}
-	}
-	/// <summary>
-	/// One class serves both scroll buttons; the flag picks type, class and remote element.
-	/// </summary>
-	[ComVisible(true)]
-	public class NavBarUpDownButtonTechnologyElement : NavBarElementBaseTechnologyElement {
-		protected bool isUpButtonInternal;
-		public NavBarUpDownButtonTechnologyElement(NavBarControlTechnologyElement navBar, bool isUpButton)
-			: base(navBar) {
-			isUpButtonInternal = isUpButton;
-		}
+	public class NavBarControlTechnologyElement : DXTechnologyElement {
+		public NavBarControlTechnologyElement(IntPtr windowHandle) : base(windowHandle) { }
 		public override string ControlTypeName {
 			get {
-				if(IsUpButton)
-					return TestControlsHelper.DXControlTypes.NavBarUpButton;
-				return TestControlsHelper.DXControlTypes.NavBarDownButton;
+				return TestControlsHelper.DXControlTypes.NavBar;
 			}
 		}
-		public override string ClassName {
+		/// <summary>
+		/// Yields 0 when the remote value does not parse as an integer, because TryParse sets its
+		/// out value to 0 on failure.
+		/// </summary>
+		public virtual int NavigationPaneMaxVisibleGroups {
 			get {
-				if(IsUpButton)
-					return "NavBarUpButton";
-				return "NavBarDownButton";
+				int ret = 0;
+				int.TryParse(IpcConnectionHelper.GetRemoteObject(this.windowHandleInternal).GetProperty(this.windowHandleInternal, "NavigationPaneMaxVisibleGroups"), out ret);
+				return ret;
 			}
 		}
-		public virtual bool IsUpButton {
-			get { return isUpButtonInternal; }
-		}
-		protected override string GetName() {
-			return ClassName;
-		}
-		public override string ElementRectangleAsString {
+		/// <summary>
+		/// The caption of the active group is used as the name of the active child.
+		/// </summary>
+		public virtual string ActiveChildName {
 			get {
-				string elementRectangle;
-				if(IsUpButton)
-					elementRectangle = IpcConnectionHelper.GetRemoteObject(WindowHandle).NavBarMethods.GetNavBarElementRectangleOrMakeElementVisible(WindowHandle, NavBarControlElements.UpButton, null, null);
-				else
-					elementRectangle = IpcConnectionHelper.GetRemoteObject(WindowHandle).NavBarMethods.GetNavBarElementRectangleOrMakeElementVisible(WindowHandle, NavBarControlElements.DownButton, null, null);
-				return elementRectangle;
-			}
-		}
-	}
-	/// <summary>
-	/// Link whose parent is always a new group element with the same caption, not a looked-up
-	/// instance.
-	/// </summary>
-	[ComVisible(true)]
-	public class NavBarLinkTechnologyElement : NavBarElementBaseTechnologyElement {
-		protected string groupCaptionInternal;
-		protected string itemCaptionInternal;
-		public NavBarLinkTechnologyElement(NavBarControlTechnologyElement navBar, string groupCaption, string itemCaption)
-			: base(navBar) {
-			groupCaptionInternal = groupCaption;
-			itemCaptionInternal = itemCaption;
-			// Setting the parent here places the link under its group in the tree.
-			parentInternal = new NavBarGroupTechnologyElement(navBar, groupCaption);
-		}
-		public override string ControlTypeName {
-			get { return TestControlsHelper.DXControlTypes.NavBarLink; }
-		}
-		public override string ClassName {
-			get { return "NavBarLink"; }
-		}
-		public virtual string GroupCaption {
-			get { return groupCaptionInternal; }
-		}
-		public virtual string ItemCaption {
-			get { return itemCaptionInternal; }
-		}
-		protected override string GetName() {
-			return ItemCaption;
-		}
-		public override string ElementRectangleAsString {
-			get {
-				string elementRectangle = IpcConnectionHelper.GetRemoteObject(WindowHandle).NavBarMethods.GetNavBarElementRectangleOrMakeElementVisible(WindowHandle, NavBarControlElements.Link, GroupCaption, ItemCaption);
-				// A null rectangle gets one retry after 100 ms while the group expands or scrolls;
-				// a second null is returned as is.
-				if(elementRectangle == null) {
-					System.Threading.Thread.Sleep(100);
-					elementRectangle = IpcConnectionHelper.GetRemoteObject(WindowHandle).NavBarMethods.GetNavBarElementRectangleOrMakeElementVisible(WindowHandle, NavBarControlElements.Link, GroupCaption, ItemCaption);
-				}
-				return elementRectangle;
-			}
-		}
-		public override object GetPropertyValue(string propertyName) {
-			if(propertyName == "Text") return Name;
-			return base.GetPropertyValue(propertyName);
-		}
-	}
-	/// <summary>
-	/// Group header button, parented to its group like links are.
-	/// </summary>
-	[ComVisible(true)]
-	public class NavBarGroupButtonTechnologyElement : NavBarElementBaseTechnologyElement {
-		protected string groupCaptionInternal;
-		public NavBarGroupButtonTechnologyElement(NavBarControlTechnologyElement navBar, string groupCaption)
-			: base(navBar) {
-			groupCaptionInternal = groupCaption;
-			parentInternal = new NavBarGroupTechnologyElement(navBar, groupCaption);
-		}
-		public override string ControlTypeName {
-			get { return TestControlsHelper.DXControlTypes.NavBarGroupButton; }
-		}
-		public override string ClassName {
-			get { return "NavBarGroupButton"; }
-		}
-		public virtual string GroupCaption {
-			get { return groupCaptionInternal; }
-		}
-		protected override string GetName() {
-			return GroupCaption;
-		}
-		public override string ElementRectangleAsString {
-			get {
-				string elementRectangle = IpcConnectionHelper.GetRemoteObject(WindowHandle).NavBarMethods.GetNavBarElementRectangleOrMakeElementVisible(WindowHandle, NavBarControlElements.GroupButton, GroupCaption, null);
-				// One retry after 50 ms if the bounds are not yet available.
-				if(elementRectangle == null) {
-					System.Threading.Thread.Sleep(50);
-					elementRectangle = IpcConnectionHelper.GetRemoteObject(WindowHandle).NavBarMethods.GetNavBarElementRectangleOrMakeElementVisible(WindowHandle, NavBarControlElements.GroupButton, GroupCaption, null);
-				}
-				return elementRectangle;
-			}
-		}
-	}
-	/// <summary>
-	/// NavBar group found by caption; links and its header button are produced on request.
-	/// </summary>
-	[ComVisible(true)]
-	public class NavBarGroupTechnologyElement : NavBarElementBaseTechnologyElement {
-		protected string groupCaptionInternal;
-		public NavBarGroupTechnologyElement(NavBarControlTechnologyElement navBar, string groupCaption)
-			: base(navBar) {
-			groupCaptionInternal = groupCaption;
-		}
-		public override string ControlTypeName {
-			get { return TestControlsHelper.DXControlTypes.NavBarGroup; }
-		}
-		public bool Expanded {
-			get {
-				string expanded = IpcConnectionHelper.GetRemoteObject(windowHandleInternal).NavBarMethods.GetNavBarGroupExpandedState(windowHandleInternal, GroupCaption);
-				// An empty remote answer is read as collapsed.
-				return expanded != null && CodedUIUtils.ConvertFromString<bool>(expanded);
-			}
-		}
-		public virtual string GroupCaption {
-			get {
-				return groupCaptionInternal;
-			}
-		}
-		protected override string GetName() {
-			return GroupCaption;
-		}
-		public override string ClassName {
-			get { return "NavBarGroup"; }
-		}
-		public override UITechnologyElement[] GetChildren(SearchProperties searchProperties) {
-			List<UITechnologyElement> matchedElements = new List<UITechnologyElement>();
-			// The class name is compared with control-type constants; a link takes the search name
-			// as its caption, which may be null.
-			if(searchProperties.ClassName.Value == TestControlsHelper.DXControlTypes.NavBarGroupButton)
-				matchedElements.Add(new NavBarGroupButtonTechnologyElement(NavBar, GroupCaption));
-			else if(searchProperties.ClassName.Value == TestControlsHelper.DXControlTypes.NavBarLink)
-				matchedElements.Add(new NavBarLinkTechnologyElement(NavBar, GroupCaption, searchProperties.Name.Value));
-			if(matchedElements.Count == 0)
-				return base.GetChildren(searchProperties);
-			return matchedElements.ToArray();
-		}
-		public override string ElementRectangleAsString {
-			get {
-				string elementRectangle = IpcConnectionHelper.GetRemoteObject(WindowHandle).NavBarMethods.GetNavBarElementRectangleOrMakeElementVisible(WindowHandle, NavBarControlElements.Group, GroupCaption, null);
-				// One retry after 100 ms, since the group may still be scrolling into view.
-				if(elementRectangle == null) {
-					System.Threading.Thread.Sleep(100);
-					elementRectangle = IpcConnectionHelper.GetRemoteObject(WindowHandle).NavBarMethods.GetNavBarElementRectangleOrMakeElementVisible(WindowHandle, NavBarControlElements.Group, GroupCaption, null);
-				}
-				return elementRectangle;
+				return IpcConnectionHelper.GetRemoteObject(this.windowHandleInternal).GetProperty(this.windowHandleInternal, "ActiveGroup.Caption");
 			}
 		}
 		public override object GetPropertyValue(string propertyName) {
 			switch(propertyName) {
-				case "Text": return Name;
-				case "Expanded": return Expanded;
+				case "NavigationPaneMaxVisibleGroups":
+					return NavigationPaneMaxVisibleGroups;
+				case "ActiveChildName":
+					return ActiveChildName;
+				default:
+					return base.GetPropertyValue(propertyName);
 			}
-			return base.GetPropertyValue(propertyName);
+		}
+
+		/// <summary>
+		/// At most one child is built, chosen by the searched class name. Groups and overflow panel
+		/// buttons are told apart by the searched Name. The scroll, expand and splitter elements
+		/// are identified by their type alone. Class names not handled here fall through to the
+		/// base search.
+		/// </summary>
+		public override UITechnologyElement[] GetChildren(SearchProperties searchProperties) {
+			List<UITechnologyElement> result = new List<UITechnologyElement>();
+			if(searchProperties.ClassName.Value == TestControlsHelper.DXControlTypes.NavBarGroup) {
+			   result.Add(new NavBarGroupTechnologyElement(this, searchProperties.Name.Value));
+			} else if(searchProperties.ClassName.Value == TestControlsHelper.DXControlTypes.NavBarUpButton) {
+				result.Add(new NavBarUpDownButtonTechnologyElement(this, true));
+			} else if(searchProperties.ClassName.Value == TestControlsHelper.DXControlTypes.NavBarDownButton) {
+				result.Add(new NavBarUpDownButtonTechnologyElement(this, false));
+			} else if(searchProperties.ClassName.Value == TestControlsHelper.DXControlTypes.NavBarExpandButton) {
+				result.Add(new NavBarExpandButtonTechnologyElement(this));
+			} else if(searchProperties.ClassName.Value == TestControlsHelper.DXControlTypes.NavBarOverflowPanelButton) {
+				result.Add(new NavBarOverflowPanelButtonTechnologyElement(this, searchProperties.Name.Value));
+			} else if(searchProperties.ClassName.Value == TestControlsHelper.DXControlTypes.NavBarSplitter) {
+				result.Add(new NavBarSplitterTechnologyElement(this));
+			} 
+			if(result.Count == 0) {
+				return base.GetChildren(searchProperties);
+			}
+			return result.ToArray();
+		}
+		/// <summary>
+		/// The point is turned into control-relative coordinates before the remote hit test. Only
+		/// links carry a relative rectangle; the other parts are found again by name or type.
+		/// </summary>
+		public override IUITechnologyElement GetChildFromPoint(int pointX, int pointY) {
+			GetRelativePointFromScreenPoint(ref pointX, ref pointY);
+			string name, relativeRectangle;
+			NavBarControlElements elementType = IpcConnectionHelper.GetRemoteObject(windowHandleInternal).NavBarMethods.GetNavBarElementFromPoint(windowHandleInternal,
+				pointX, pointY, out name, out relativeRectangle);
+			switch(elementType) {
+				case NavBarControlElements.Group:
+					return new NavBarGroupTechnologyElement(this, name);
+				case NavBarControlElements.GroupButton:
+					return new NavBarGroupButtonTechnologyElement(this, name);
+				case NavBarControlElements.Link:
+					return new NavBarLinkTechnologyElement(this, name, relativeRectangle);
+				case NavBarControlElements.UpButton:
+					return new NavBarUpDownButtonTechnologyElement(this, true);
+				case NavBarControlElements.DownButton:
+					return new NavBarUpDownButtonTechnologyElement(this, false);
+				case NavBarControlElements.ExpandButton:
+					return new NavBarExpandButtonTechnologyElement(this);
+				case NavBarControlElements.OverflowPanelButton:
+					return new NavBarOverflowPanelButtonTechnologyElement(this, name);
+				case NavBarControlElements.Splitter:
+					return new NavBarSplitterTechnologyElement(this);
+				// A point over no recognised part resolves to the side bar itself.
+				default:
+					return this;
+			}
 		}
 	}
+
+	/// <summary>
+	/// Base for side bar parts that have no window of their own. They are located through the
+	/// owning side bar.
+	/// </summary>
+	[ComVisible(true)]
+	public abstract class NavBarElementBaseTechnologyElement : NotControlBasedTechnologyElement {
+		protected NavBarControlTechnologyElement navBarInternal;
+		public NavBarElementBaseTechnologyElement(NavBarControlTechnologyElement navBar) : base(navBar) { 
+			navBarInternal = navBar;
+		}
+		public virtual NavBarControlTechnologyElement NavBar {
+			get {
+				return navBarInternal;
+			}
+		}
+		/// <summary>
+		/// The class name is whatever ControlTypeName a subclass reports, so each part is matched
+		/// by its type name.
+		/// </summary>
+		public override string ClassName {
+			get {
+				return ControlTypeName;
+			}
+		}
+		protected override string GetFriendlyName() {
+			return Name;
+		}
+		[SuppressMessage("Microsoft.Usage", "CA2201:DoNotRaiseReservedExceptionTypes")]
+		[SuppressMessage("Microsoft.Design", "CA1031:DoNotCatchGeneralExceptionTypes")]
+		public override void GetBoundingRectangleFromRelativeRectangleAsString(string elementRectangleAsString, out int left, out int top, out int width, out int height) {
+			NavBar.GetBoundingRectangle(out left, out top, out width, out height);
+			if(elementRectangleAsString == null)
+				return;
+			// The relative rectangle moves the origin and replaces the size. For example, a side
+			// bar at (100, 200) with a part at Left 10, Top 20, Width 50, Height 16 gives 110,
+			// 220, 50, 16.
+			Rectangle relativeRect = CodedUIUtils.ConvertFromString<Rectangle>(elementRectangleAsString);
+			left = left + relativeRect.Left;
+			top = top + relativeRect.Top;
+			width = relativeRect.Width;
+			height = relativeRect.Height;
+		}
+	}
+
 }
