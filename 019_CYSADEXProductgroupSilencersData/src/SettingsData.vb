@@ -13,52 +13,52 @@ Public Class SettingsData
     Public Property SoundPowerLevel As Double
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Property FixedHeight As Boolean
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Property FixedLength As Boolean
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Property FixedWidth As Boolean
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Property FixedDiameter As Boolean
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Property FixedCircularLength As Boolean
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Property SplitterAllOctavos As Boolean
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Property CircularAllOctavos As Boolean
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Property SplitterAttenuationAt250Hz As Double
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Property CircularAttenuationAt250Hz As Double
 
     ''' <summary>
-    ''' DEMO-2088: Number of output results defined by user for each series
+    ''' Number of output results defined by user for each series
     ''' </summary>
     Public Property NumberOfResults As Integer
 

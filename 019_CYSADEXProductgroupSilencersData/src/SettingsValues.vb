@@ -32,52 +32,52 @@ Public Class SettingsValues
     Public Shared ReadOnly Property DefaultSoundPowerLevel As Double = 65.0R
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Shared ReadOnly Property DefaultFixedHeight As Boolean = False
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Shared ReadOnly Property DefaultFixedLength As Boolean = False
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Shared ReadOnly Property DefaultFixedWidth As Boolean = False
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Shared ReadOnly Property DefaultFixedDiameter As Boolean = False
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Shared ReadOnly Property DefaultFixedCircularLength As Boolean = False
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Shared ReadOnly Property DefaultSplitterAllOctavos As Boolean = False
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Shared ReadOnly Property DefaultCircularAllOctavos As Boolean = False
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Shared ReadOnly Property DefaultSplitterAttenuationAt250Hz As Double = 30.0R
 
     ''' <summary>
-    ''' 36441: Octavo-Felder entfernen
+    ''' Octavo-Felder entfernen
     ''' </summary>
     Public Shared ReadOnly Property DefaultCircularAttenuationAt250Hz As Double = 10.0R
 
     ''' <summary>
-    ''' DEMO-2088: Number of output results defined by user for each series
+    ''' Number of output results defined by user for each series
     ''' </summary>
     Public Shared ReadOnly Property DefaultNumberOfResults As Integer = 5
 End Class

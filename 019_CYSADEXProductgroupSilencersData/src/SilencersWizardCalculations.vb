@@ -21,7 +21,6 @@ Partial Public Module SilencersWizardCalculations
 
         ' No results with Width above selected maximum for silencers with splitters 
         ' with more than 16 elements or with more than five segments for the same row
-        ' see CSI 5544
         If SilencersDataProvider.GetTypeBySerie(sSerie) = AttenuatorType.WithCasing AndAlso nWidth > 4000 AndAlso
            (nWidth / nSplitters * CInt(Math.Ceiling(nSplitters / 2)) > 2400 Or nSplitters > 16) Then
             IsSplittedAttenuatorTooBig = True

@@ -47,7 +47,7 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
             // Gives the control a short moment to settle before its value is read.
             System.Threading.Thread.Sleep(50);
 
-            //WorkItem T199187, fix RangeTrackBarControl get value issue
+            //Fix RangeTrackBarControl get value issue
             object valueString;
             SetValueAction setValueAction;
             // A range track bar has two thumbs, so both ends are stored space-separated, for

@@ -252,7 +252,7 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
 
             'Round lower min to upper value and upper max to lower value after calculation of min and max border.
             'to avoid min>max when value get from external controller / sap / order code
-            'bugfix #4027: because of the rounding, two ranges can be overlap, 
+            'because of the rounding, two ranges can be overlap, 
             'So make sure that rang(min) < rang(max) in the validations
 
             Vmin_min = Math.Round(Vmin_min)
@@ -300,7 +300,7 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
 
                 currentV_1.SetRange(New Model.OC.Range(Vmin_min, Math.Min((V2), Vmin_max)))
 
-                currentV_3.SetRange(New Model.OC.Range(Math.Max((V2), Vmax_min), (Vmax_max))) 'changed: new for fix bug 2024
+                currentV_3.SetRange(New Model.OC.Range(Math.Max((V2), Vmax_min), (Vmax_max))) 'changed: new, as a bug fix
 
                 oc = AdjustFumeCupboardMinMax(oc, OCChangeInfo, currentV_min, currentV_max, currentV_1, currentV_2, currentV_3, currentVConst)
 
@@ -432,7 +432,7 @@ Inherits CYSADEX.Core.Model.Constrain.BaseClasses.ActionBase
                 ' second check sees the clamped value.
                 vconst = Vmin_min
 
-                currentVConst.SetCurrentSignatureValue(Vmin_min, True) 'changed: true instead of false for fix bug 2024
+                currentVConst.SetCurrentSignatureValue(Vmin_min, True) 'changed: true instead of false, as a bug fix
 
             End If
 
