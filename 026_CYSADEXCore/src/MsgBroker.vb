@@ -288,7 +288,7 @@ Public Class MsgBroker
 			For Each current As MethodIdentifier In methodList
 				Try
 					If (current.ObjectPointer.IsAlive) Then
-						Dim obj As Object = current.ObjectPointer.Target
+						Dim target As Object = current.ObjectPointer.Target
 						Dim isStandardChannelContained As Boolean = False
 						Dim isChannelContained As Boolean = False
 						If (_subscribers(msg.GetType())).ContainsKey(channel) Then
@@ -301,12 +301,12 @@ Public Class MsgBroker
 						If (Not isChannelContained And Not isStandardChannelContained) Then
 							Continue For
 						End If
-						Dim targetType = obj.GetType()
+						Dim targetType = target.GetType()
 						' The handler method is found by name and must take exactly the
 						' message's runtime type. If none matches, the resulting exception is
 						' logged like a handler error.
 						Dim method = targetType.GetMethod(current.MethodName, BindingFlags.FlattenHierarchy Or BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.[Public] Or BindingFlags.[Static], Nothing, New Type() {msg.GetType()}, Nothing)
-						method.Invoke(obj, New Object() {msg})
+						method.Invoke(target, New Object() {msg})
 					End If
 
 				Catch ex As Exception
@@ -345,12 +345,12 @@ Public Class MsgBroker
 			For Each current As MethodIdentifier In methodList
 				Try
 					If (current.ObjectPointer.IsAlive) Then
-						Dim obj As Object = current.ObjectPointer.Target
+						Dim target As Object = current.ObjectPointer.Target
 						If Not _subscribers(msg.GetType)(_standardChannel).Contains(current) Then Continue For
 
-						Dim targetType = obj.GetType()
+						Dim targetType = target.GetType()
 						Dim method = targetType.GetMethod(current.MethodName, BindingFlags.FlattenHierarchy Or BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.[Public] Or BindingFlags.[Static], Nothing, New Type() {msg.GetType()}, Nothing)
-						method.Invoke(obj, New Object() {msg})
+						method.Invoke(target, New Object() {msg})
 					End If
 
 				Catch ex As Exception
@@ -406,12 +406,12 @@ Public Class MsgBroker
 
 		Try
 
-			Dim num As Integer = 0
-			Dim num2 As Integer = 0
+			Dim typeCount As Integer = 0
+			Dim subscriberCount As Integer = 0
 
 			For Each typeEntry As KeyValuePair(Of Type, IDictionary(Of MsgChannel, IList(Of MethodIdentifier))) In _subscribers
 				builder.AppendLine(typeEntry.Key.ToString())
-				num += 1
+				typeCount += 1
 
 				For Each channelEntry As KeyValuePair(Of MsgChannel, IList(Of MethodIdentifier)) In typeEntry.Value
 
@@ -420,15 +420,15 @@ Public Class MsgBroker
 						If (current.ObjectPointer.IsAlive) Then
 							Dim target As Object = current.ObjectPointer.Target
 							builder.AppendLine(String.Format("     {0} -> {1}", target.GetType().ToString(), current.MethodName))
-							num2 += 1
+							subscriberCount += 1
 						End If
 					Next
 				Next
 
 			Next
 
-			builder.AppendLine(String.Format("Anzahl Typen: {0}", num))
-			builder.AppendLine(String.Format("Anzahl Subscriber: {0}", num2))
+			builder.AppendLine(String.Format("Anzahl Typen: {0}", typeCount))
+			builder.AppendLine(String.Format("Anzahl Subscriber: {0}", subscriberCount))
 
 		Catch ex As Exception
 			Throw
