@@ -120,8 +120,7 @@ namespace DevExpress.CodedUIExtension {
                 var uiTechElement = GetDXElement(windowHandle);
                 // The as-cast returns null if the child is not a DX element, so callers can
                 // receive null even over a DX window.
-                var dxElement = uiTechElement.GetChildFromPoint(pointX, pointY) as DXTechnologyElement;
-                return dxElement;
+                return uiTechElement.GetChildFromPoint(pointX, pointY) as DXTechnologyElement;
             }
             return null;
         }
@@ -160,8 +159,7 @@ namespace DevExpress.CodedUIExtension {
                 return new DesktopTechnologyElement(elementToConvert.WindowHandle);
             } else if(Utilities.GetDXControlNumber(elementToConvert.WindowHandle) > 0) {
                 supportLevel = 200;
-                IUITechnologyElement element = GetDXElement(elementToConvert.WindowHandle);
-                return element;
+                return GetDXElement(elementToConvert.WindowHandle);
             } else if(Utilities.IsTopLevelWindow(elementToConvert.WindowHandle)) {
                 if(!Utilities.AreDevExpressAssembliesLoaded) Utilities.LoadDevExpressAssemblies(elementToConvert.WindowHandle);
                 if(Utilities.AreDevExpressAssembliesLoaded) return GetDXElement(elementToConvert.WindowHandle);
@@ -247,8 +245,7 @@ namespace DevExpress.CodedUIExtension {
 
         public override IUITechnologyElement GetParent(IUITechnologyElement element) {
             if(element is DXTechnologyElement) {
-                UITechnologyElement parent = (element as DXTechnologyElement).Parent;
-                return parent;
+                return (element as DXTechnologyElement).Parent;
             }
             // Parents of non-DX elements are delegated to MSAA. This throws if no MSAA manager
             // could be resolved.
@@ -314,8 +311,7 @@ namespace DevExpress.CodedUIExtension {
         /// </summary>
         protected DXTechnologyElement GetDXElement(IntPtr windowHandle) {
             Utilities.LoadDevExpressAssemblies(windowHandle);
-            var resultElement = UIElementFactory.GetUIElement(windowHandle);
-            return resultElement;
+            return UIElementFactory.GetUIElement(windowHandle);
         }
         #endregion
     }

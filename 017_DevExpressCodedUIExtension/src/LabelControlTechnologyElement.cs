@@ -20,8 +20,7 @@ namespace DevExpress.CodedUIExtension {
                     return errorMessage;
                 if (!text.Contains("&") || text.IndexOf("&") + 1 >= text.Length)
                     return "None";
-                string result = "Alt+" + text[text.IndexOf("&") + 1];
-                return result;
+                return "Alt+" + text[text.IndexOf("&") + 1];
             }
         }
 

@@ -34,8 +34,7 @@ namespace DevExpress.CodedUIExtension {
         }
         public bool Selected {
             get {
-                bool isSelected = IpcConnectionHelper.GetRemoteObject(WindowHandle).PrintControlMethods.GetBrickSelectedState(WindowHandle, this.BrickPath);
-                return isSelected;
+                return IpcConnectionHelper.GetRemoteObject(WindowHandle).PrintControlMethods.GetBrickSelectedState(WindowHandle, this.BrickPath);
             }
         }
         public override object GetPropertyValue(string propertyName) {

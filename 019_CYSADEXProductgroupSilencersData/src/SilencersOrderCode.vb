@@ -77,8 +77,7 @@ Public Class SilencersOrderCode
     End Function
 
     Public Overrides Function CreateNewOrderCode(PreviousOrdercode As String, VolumeFlow As Double) As IOrdercodeBase
-        Dim olc = New SilencersOrderCode(ToString(), Me.PreviousOrdercode)
-        Return olc
+        Return New SilencersOrderCode(ToString(), Me.PreviousOrdercode)
     End Function
 
     Public Overrides Function CreateOptionsTable(Optional ByVal isShortVersion As Boolean = False, Optional ByVal isForReport As Boolean = False) As DataTable

@@ -475,8 +475,7 @@ Public Class CysadexServiceHelperNet
     End Function
 
     Public Shared Function ConvertToProductsXDocument(elements As List(Of XElement)) As XDocument
-        Dim x2 As XDocument = New XDocument(New XElement("products", elements))
-        Return x2
+        Return New XDocument(New XElement("products", elements))
     End Function
 
     Public Shared Function ConvertToProductXElement(serviceResult As IServiceResult, translatingService As ITranslatingService, soundPowerLevel As SoundPowerLevel, ignoreMissingGeo As Boolean) As XElement

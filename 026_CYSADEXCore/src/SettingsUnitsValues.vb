@@ -241,8 +241,7 @@ Public Class SettingsUnitsValues
     Public Shared Function GetMarketAreaForCountry(iso2LetterCode As String) As String
         ' The code is lower-cased to match the keys. An unknown code throws
         ' KeyNotFoundException.
-        Dim marketArea As String = Countries(iso2LetterCode.ToLowerInvariant()).Marketarea4Country
-        Return marketArea
+        Return Countries(iso2LetterCode.ToLowerInvariant()).Marketarea4Country
     End Function
 
     Public Shared Function GetCountriesInMarketarea(marketarea As String) As IEnumerable(Of Country)

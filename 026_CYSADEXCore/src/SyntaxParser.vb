@@ -163,8 +163,7 @@ Public Class SyntaxParser
         ' Exceptions from NCalc propagate. A blank or whitespace result counts as failure, and
         ' the caller then keeps the original text.
         value = Me.Evaluate(expression, currentOrdercode)
-        Dim success As Boolean = Not String.IsNullOrWhiteSpace(value)
-        Return success
+        Return Not String.IsNullOrWhiteSpace(value)
     End Function
 
     ''' <summary>

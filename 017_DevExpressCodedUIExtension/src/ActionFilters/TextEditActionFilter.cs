@@ -278,8 +278,7 @@ namespace DevExpress.CodedUIExtension.ActionFilters
             {
                 // If we have a DateTime here, then the text was successfully parsed
                 // and the converted back to invariant format
-                string result = (string)converter.ConvertTo(null, CultureInfo.InvariantCulture, date, typeof(string));
-                return result;
+                return (string)converter.ConvertTo(null, CultureInfo.InvariantCulture, date, typeof(string));
             }
 
             // The text was not recognized as a date

@@ -71,8 +71,7 @@ Public Class Edge3D : Implements IShape3D
         Else
         End If
 
-        Dim p = (New Vector3D(PointO)).MoveRel(PointZ, a)
-        Return p
+        Return (New Vector3D(PointO)).MoveRel(PointZ, a)
     End Function
 
     ''' <summary>

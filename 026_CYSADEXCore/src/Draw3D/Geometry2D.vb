@@ -51,8 +51,7 @@ Public Class Geometry2D
         Dim x2 = o2.X + b * z2.X
         Dim y2 = o2.Y + b * z2.Y
 
-        Dim p = New SKPoint(x1, y1)
-        Return p
+        Return New SKPoint(x1, y1)
     End Function
 
 

@@ -143,13 +143,11 @@ Public Class Geometry3D
             End If
         Else
         End If
-        Dim p = offset + span1 * a + span2 * b
-        Return p
+        Return offset + span1 * a + span2 * b
     End Function
 
     Public Shared Function Move(ByVal pointToMove As SKPoint, ByVal movement As SKPoint) As SKPoint
-        Dim p = New SKPoint(pointToMove.X + movement.X, pointToMove.Y + movement.Y)
-        Return p
+        Return New SKPoint(pointToMove.X + movement.X, pointToMove.Y + movement.Y)
     End Function
 
     ''' <summary>

@@ -605,14 +605,12 @@ Namespace Service
         Public Function GetSubRuleByName(ruleName As String, ByVal ocId As Integer, ByVal ruleSetName As String) As IRule
             Dim subRules As List(Of IRule) = GetSubRules(ocId, ruleSetName)
             ' Returns Nothing if no sub-rule has that name and throws if more than one does.
-            Dim result As IRule = subRules.Where(Function(sr) sr.Name = ruleName).SingleOrDefault()
-            Return result
+            Return subRules.Where(Function(sr) sr.Name = ruleName).SingleOrDefault()
         End Function
 
         Public Function GetRuleByName(ruleName As String, ByVal ocId As Integer, ByVal ruleSetName As String) As IRule
             Dim rules As List(Of IRule) = GetRules(ocId, ruleSetName)
-            Dim result As IRule = rules.Where(Function(sr) sr.Name = ruleName).SingleOrDefault()
-            Return result
+            Return rules.Where(Function(sr) sr.Name = ruleName).SingleOrDefault()
         End Function
 
 #End Region

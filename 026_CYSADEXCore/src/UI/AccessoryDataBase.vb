@@ -109,8 +109,7 @@ Namespace UI
         End Sub
 
         Public Function GetGroup(groupName As String) As IAccessoryGroup Implements IAccessoryData.GetGroup
-            Dim group As IAccessoryGroup = Me._Groups.Find(Function(localGroup) groupName.Equals(localGroup.Name))
-            Return group
+            Return Me._Groups.Find(Function(localGroup) groupName.Equals(localGroup.Name))
         End Function
 
         Public Sub New()

@@ -118,8 +118,7 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
 		}
 		public string[] GetChildRowNames(string parentRowName) {
 			IntPtr handle = (IntPtr)GetProperty("WindowHandle");			
-			string[] childRowNames = IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetRowNames(handle, parentRowName);
-			return childRowNames;
+			return IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetRowNames(handle, parentRowName);
 		}
 		public string GetRowParentName(string rowName) {
 			IntPtr handle = (IntPtr)GetProperty("WindowHandle");

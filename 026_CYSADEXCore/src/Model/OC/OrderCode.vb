@@ -418,8 +418,7 @@ Namespace Model.OC
         Public Function GetOptionByReference(partKey As String, optionKey As String) As IOrderCodeOption Implements IOrderCode.GetOptionByReference
             Dim part As IOrderCodePart = GetPart(partKey)
             If part Is Nothing Then Return Nothing
-            Dim option1 As IOrderCodeOption = part.GetOption(optionKey)
-            Return option1
+            Return part.GetOption(optionKey)
         End Function
 
         Public ReadOnly Property Manufacturer As String Implements IOrderCode.Manufacturer

@@ -293,8 +293,7 @@ Namespace Model.OC
         ''' returned.
         ''' </summary>
         Friend Function GetPresentationCopy() As String
-            Dim result As String = If(String.IsNullOrEmpty(_Presentation), Nothing, String.Copy(_Presentation))
-            Return result
+            Return If(String.IsNullOrEmpty(_Presentation), Nothing, String.Copy(_Presentation))
         End Function
 
         ''' <summary>

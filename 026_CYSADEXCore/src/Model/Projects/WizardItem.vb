@@ -53,8 +53,7 @@ Namespace Model.Projects
     Public Overrides Function Clone() As AbstractItem
       ' The cast requires the base Clone to return a WizardItem; any other type throws
       ' InvalidCastException.
-      Dim clonedItem As WizardItem = CType(MyBase.Clone(), WizardItem)
-      Return clonedItem
+      Return CType(MyBase.Clone(), WizardItem)
     End Function
 
     Public Overrides Function Validate() As ReadOnlyCollection(Of Exceptions.ValidationException)

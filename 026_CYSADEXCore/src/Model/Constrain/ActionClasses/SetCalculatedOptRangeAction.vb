@@ -65,8 +65,7 @@ Namespace Model.Constrain.ActionClasses
             Dim RuleParser As RuleParser = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of RuleParser)()
             Dim actionExpression As RuleExpression = RuleParser.Parse(AktionString, action.Part, action.Opt)
             Dim actionValueExpression As String = RuleParser.ReplaceVariablesByValue(ordercode, actionExpression.Expression, actionExpression.Variables)
-            Dim actionvalue As Double = RuleParser.Evaluate(actionValueExpression).Value
-            Return actionvalue
+            Return RuleParser.Evaluate(actionValueExpression).Value
 
         End Function
 

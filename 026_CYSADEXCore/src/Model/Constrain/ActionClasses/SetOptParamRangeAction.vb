@@ -67,8 +67,7 @@ Namespace Model.Constrain.ActionClasses
             Dim RuleParser As RuleParser = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of RuleParser)()
             Dim actionExpression As RuleExpression = RuleParser.Parse(AktionString, action.Part, action.Opt)
             Dim actionValueExpression As String = RuleParser.ReplaceVariablesByValue(ordercode, actionExpression.Expression, actionExpression.Variables)
-            Dim actionvalue As Double = CDbl(actionValueExpression)
-            Return actionvalue
+            Return CDbl(actionValueExpression)
 
         End Function
 

@@ -198,8 +198,7 @@ Namespace Model.Constrain.BaseClasses
             Dim formulaText As String = value.Single()
             Dim parser As RuleParser = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of RuleParser)()
             Dim formulaExpr As String = parser.ReplaceVariablesByValue(ordercode, formulaText)
-            Dim valueEvaluated As Double = parser.Evaluate(formulaExpr).Value
-            Return valueEvaluated
+            Return parser.Evaluate(formulaExpr).Value
         End Function
 
         ''' <summary>
