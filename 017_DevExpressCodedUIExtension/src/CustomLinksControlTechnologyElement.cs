@@ -147,8 +147,8 @@ namespace DevExpress.CodedUIExtension {
         // used to treat case that ListBoxControlInplaceEditor is different than supposed
         public override bool CompareChildQueryId(DXTechnologyElement child, SearchProperties childSearchProperties, SearchProperties otherSearchProperties) {
             bool result = child.CompareQueryId(childSearchProperties, otherSearchProperties);
-            if(!result && (IntPtr)child.WindowHandle != this.WindowHandle &&
-                (IntPtr)child.WindowHandle == IpcConnectionHelper.GetRemoteObject(WindowHandle).BarsMethods.GetBarActiveEditorHandle(WindowHandle)) {
+            if(!result && child.WindowHandle != this.WindowHandle &&
+                child.WindowHandle == IpcConnectionHelper.GetRemoteObject(WindowHandle).BarsMethods.GetBarActiveEditorHandle(WindowHandle)) {
                 string newChildName = IpcConnectionHelper.GetRemoteObject(WindowHandle).BarsMethods.GetLinkNameFromOldName(WindowHandle, childSearchProperties.Name.Value);
                 string newName = IpcConnectionHelper.GetRemoteObject(WindowHandle).BarsMethods.GetLinkNameFromOldName(WindowHandle, otherSearchProperties.Name.Value);
                 if(newName != null && newChildName != null) {

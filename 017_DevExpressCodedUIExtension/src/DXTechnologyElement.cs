@@ -367,7 +367,7 @@ namespace DevExpress.CodedUIExtension
         {
             get
             {
-                return (IntPtr)WindowHandle;
+                return WindowHandle;
             }
         }
         public override string Value

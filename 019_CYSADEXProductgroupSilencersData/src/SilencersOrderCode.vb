@@ -726,9 +726,9 @@ Public Class SilencersOrderCode
                         Case Is <= 750
                             n = 0
                         Case Is <= 1000
-                            If CType(strlenseitealt, Integer) <= 1500 Then
+                            If strlenseitealt <= 1500 Then
                                 n = 0
-                            ElseIf CType(strlenseitealt, Integer) <= 3000 Then
+                            ElseIf strlenseitealt <= 3000 Then
                                 n = 2
                             End If
                         Case Is <= 1800

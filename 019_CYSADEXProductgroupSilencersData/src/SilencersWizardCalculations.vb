@@ -849,7 +849,7 @@ WriteLog:
 
         ' Suche mit Splitter
         If wizardData.ProductSelectionData.UseSplitter Then
-            Dim wizardDataClone As SilencersSelectionData = DirectCast(wizardData, SilencersSelectionData).CloneDataContract
+            Dim wizardDataClone As SilencersSelectionData = wizardData.CloneDataContract
             Do
                 If Not wizardDataClone.ProductSelectionData.IsWidthAvailable Then
                     FillSplittersListWithoutWidth(wizardDataClone, stlResults, dWrongResults, Log)

@@ -864,7 +864,7 @@ Namespace OrderCode
                                         dummy(0) = CStr(Length)
 
                                 End Select
-                                Expression = Expression.Replace(" " & rgStatements.GetValue(Cnt).ToString.Trim & " ", _Check_Attachment_Dimension(CInt(dummy(0)), CInt(dummy(1))).ToString.ToString)
+                                Expression = Expression.Replace(" " & rgStatements.GetValue(Cnt).ToString.Trim & " ", _Check_Attachment_Dimension(CInt(dummy(0)), CInt(dummy(1))).ToString)
                             ' The text after "=" is compared with Length.ToString, so it must
                             ' match that exact formatting, e.g. "L=1000" matches only a Length
                             ' that prints as "1000".

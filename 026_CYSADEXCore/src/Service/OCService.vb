@@ -1548,7 +1548,7 @@ Namespace Service
 
             For Each partLegacy As OrderCodePartLegacy In ordercodePartList
                 Try
-                    Dim pclegacy As OrderCodePartLegacy = DirectCast((partLegacy), OrderCodePartLegacy)
+                    Dim pclegacy As OrderCodePartLegacy = partLegacy
                     Dim part As New Model.OC.OrderCodePart()
                     ' The part is added to the code before its key and signatures are set.
                     oc.AddOrderCodePart(part)
@@ -1622,7 +1622,7 @@ Namespace Service
 
             For Each partOptionRangElement As OrderCodeOptionLegacy In partOptionsRangeList
                 Try
-                    Dim pclegacy As OrderCodeOptionLegacy = DirectCast(partOptionRangElement, OrderCodeOptionLegacy)
+                    Dim pclegacy As OrderCodeOptionLegacy = partOptionRangElement
                     Dim partOption As New Model.OC.OrderCodeOption()
                     part.AddOrderCodeOption(partOption)
 
@@ -1741,7 +1741,7 @@ Namespace Service
 
             For Each optSigRangElement As SignatureLegacy In partSignaturesRangeList
                 Try
-                    Dim sigLegacy As SignatureLegacy = DirectCast(optSigRangElement, SignatureLegacy)
+                    Dim sigLegacy As SignatureLegacy = optSigRangElement
                     Dim signatureKey As String = sigLegacy.SignatureKey
                     Dim presentation As String = sigLegacy.Presentation
                     Dim sigLegacytitle As String = sigLegacy.Title

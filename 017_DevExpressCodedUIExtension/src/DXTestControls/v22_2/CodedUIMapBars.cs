@@ -150,7 +150,7 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
         /// without going through the CloseActiveEditor property.
         /// </summary>
         public void CloseEditor() {
-            IpcConnectionHelper.GetRemoteObject((IntPtr)WindowHandle).BarsMethods.CloseLinkEditors((IntPtr)WindowHandle);
+            IpcConnectionHelper.GetRemoteObject(WindowHandle).BarsMethods.CloseLinkEditors(WindowHandle);
         }
         /// <summary>
         /// Same rule as the sub-item list: unresolved or non-menu links are dropped, so the count

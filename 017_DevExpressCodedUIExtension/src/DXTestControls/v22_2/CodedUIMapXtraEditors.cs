@@ -73,13 +73,13 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
         }
         
         public void ClosePopup() {
-            IntPtr handle = (IntPtr)this.WindowHandle;
+            IntPtr handle = this.WindowHandle;
             // Invokes ClosePopup by name on the remote side with the single integer argument 20
             // and the flag true, both passed as given.
             IpcConnectionHelper.GetRemoteObject(handle).RunMethod(handle, "ClosePopup()", new int[]{20},true);
         }
         public void OpenPopup() {
-            IntPtr handle = (IntPtr)this.WindowHandle;
+            IntPtr handle = this.WindowHandle;
             // Returns the popup handle if the popup is already open and opens it otherwise, so
             // calling this twice does not fail.
             IpcConnectionHelper.GetRemoteObject(handle).GetPopupHandleOrOpenPopup(handle);
