@@ -89,15 +89,15 @@ Public Class CysadexServiceHelperNet
         SetTextsFor(product, s, translatingService, translatedSpecificationText)
 
         ' Check and Set ERP-Pricing
-        Dim setOperationPointsIfCompiled = False
-        Dim ex1 As Exception
+        Dim erpPricingFailed = False
+        Dim erpPricingError As Exception
         ' If ERP pricing throws, the price fields and components are skipped entirely. State
         ' stays as the earlier steps left it.
         Try
             GetErpPricingInfo(product, s, country)
         Catch ex As Exception
-            ex1 = ex
-            setOperationPointsIfCompiled = True
+            erpPricingError = ex
+            erpPricingFailed = True
         End Try
 
         ' Check and Set PimWebId
@@ -119,7 +119,7 @@ Public Class CysadexServiceHelperNet
             SetOperatingPoints(product, s, translatingService)
         End If
 
-        If setOperationPointsIfCompiled = False Then
+        If erpPricingFailed = False Then
             If product.Price IsNot Nothing Then
                 ' A NaN or zero price leaves UnitPrice and TotalPrice at their defaults.
                 If Not product.Price.PriceValueComplete().IsNaNOrZero() Then
@@ -168,9 +168,9 @@ Public Class CysadexServiceHelperNet
 
     Public Shared Function CreateServiceResultDataNew(Of T As {IServiceResult, New})(productData As IProductData, translatingService As ITranslatingService, addOperatingPoints As Boolean,
          country As String) As T
-        Dim t1 As New T()
-        t1.State = ServiceResultState.Ok
-        Dim result As IServiceResult = t1
+        Dim newResult As New T()
+        newResult.State = ServiceResultState.Ok
+        Dim result As IServiceResult = newResult
         Dim isVolumeFlowPropertyAdapted As Boolean = False
         Dim volumeFlowTechnicalProperty As ITechnicalProperty = Nothing
         ' AdaptVolumeFlowTechnicalPropertyValue here and ResetVolumeFlowTechnicalPropertyValue
@@ -198,22 +198,22 @@ Public Class CysadexServiceHelperNet
         result.State = state
         SetTextsFor(productData, result, translatingService)
         result.PimWebId = NormeNex.CysadexServiceHelper.GetPimWebIdFrom(productData.Code.Serie)
-        Dim setOperationPointsIfCompiled As Boolean = False
+        Dim erpPricingFailed As Boolean = False
         ' Unlike the TryCast above, these casts require productData to be both
         ' IBusinessAbstractData and GenericProductDataBase. Any other type throws here.
         Dim businessProductData = CType(productData, IBusinessAbstractData)
         Dim businessProduct = businessProductData.Business
         Dim genericProductData As GenericProductDataBase = productData
         result.ProductItem = genericProductData
-        Dim ex1 As Exception
+        Dim erpPricingError As Exception
         Try
             result.ErpPricingInfo = NormeNex.CysadexServiceHelper.GetErpPricingInfo(businessProduct, country)
         Catch ex As Exception
-            ex1 = ex
-            setOperationPointsIfCompiled = True
+            erpPricingError = ex
+            erpPricingFailed = True
         End Try
 
-        If Not setOperationPointsIfCompiled Then
+        If Not erpPricingFailed Then
             If productData.Price IsNot Nothing Then
                 If Not productData.Price.PriceValueComplete.IsNaNOrZero() Then
                     result.UnitPrice = productData.Price.PriceValueComplete()

@@ -641,10 +641,10 @@ namespace DevExpress.XtraCharts
                 for (double v = Math.Ceiling(min / step) * step; v <= max + step * 1e-9; v += step) labels.Add((v, axis.Label.NumericOptions.Text(v)));
             }
             if (!axis.Label.Visible) labels.Clear();
-            foreach (var (v, text0) in labels)
+            foreach (var (v, labelText) in labels)
             {
                 if (v < min - 1e-9 || v > max + 1e-9) continue;
-                var item = new AxisLabelItem { Text = text0, AxisValue = v, TextColor = axis.Label.TextColor, Axis = axis };
+                var item = new AxisLabelItem { Text = labelText, AxisValue = v, TextColor = axis.Label.TextColor, Axis = axis };
                 CustomDrawAxisLabel?.Invoke(this, new CustomDrawAxisLabelEventArgs(item));
                 float f = (float)((v - min) / (max - min));
                 using (var b = new SolidBrush(item.TextColor))
