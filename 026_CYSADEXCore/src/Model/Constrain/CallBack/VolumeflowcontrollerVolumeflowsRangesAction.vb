@@ -197,7 +197,7 @@ Namespace Model.Constrain.CallBack
                         If ocTImpulse IsNot Nothing Then ocTImpulsevalue = ocTImpulse.GetOption("01")
 
                         ' This is Nothing when part 15 is missing. It is read only for TVR-Ex.
-                        Dim oc666 = oc.GetPart("15")?.GetOption("02")
+                        Dim ocControlMode = oc.GetPart("15")?.GetOption("02")
 
                         Dim Vmin As Double = Convert.ToDouble(If(ocVmin Is Nothing, "0", If(String.IsNullOrEmpty(ocVmin.CurrentPresentation), "0", ocVmin.CurrentPresentation)))
                         Dim Vmax As Double = Convert.ToDouble(If(ocVmax Is Nothing, "0", If(String.IsNullOrEmpty(ocVmax.CurrentPresentation), "0", ocVmax.CurrentPresentation)))
@@ -472,8 +472,8 @@ Namespace Model.Constrain.CallBack
                                             ' fields get ranges: 2P sets V1 and V2, 3P sets V1 to
                                             ' V3, and F sets Vconst. E0 and E2 fall through to the
                                             ' general Vmin/Vmax branch.
-                                            If oc.SerieAlias.Equals("TVR-Ex") AndAlso Not oc666.CurrentSignature.GetValue(Of String)().Equals("E0") AndAlso Not oc666.CurrentSignature.GetValue(Of String)().Equals("E2") Then
-                                                Select Case oc666.CurrentSignature.GetValue(Of String)()
+                                            If oc.SerieAlias.Equals("TVR-Ex") AndAlso Not ocControlMode.CurrentSignature.GetValue(Of String)().Equals("E0") AndAlso Not ocControlMode.CurrentSignature.GetValue(Of String)().Equals("E2") Then
+                                                Select Case ocControlMode.CurrentSignature.GetValue(Of String)()
                                                     Case "2P"
                                                         ocV1.SetRange(New Model.OC.Range(Vmin_min, Math.Min(Math.Max(V2, Vmax_min), Vmin_max), 1, False, True))
                                                         ocV2.SetRange(New Model.OC.Range(Math.Max(Math.Min(V1, Vmin_max), Vmax_min), Vmax_max, 1, False, True))
@@ -550,8 +550,8 @@ Namespace Model.Constrain.CallBack
                                     Select Case If(ocVolume Is Nothing, "V", If(ocVolumeSignature IsNot Nothing AndAlso ocVolume.AccessState = AccessState.NotRelevant, ocVolumeSignature.CurrentSignature.SignaturKey, "V")) & "_" & VPvalue
 
                                         Case "V_V"
-                                            If oc.SerieAlias.Equals("TVR-Ex") AndAlso Not oc666.CurrentSignature.GetValue(Of String)().Equals("E0") AndAlso Not oc666.CurrentSignature.GetValue(Of String)().Equals("E2") Then
-                                                Select Case oc666.CurrentSignature.GetValue(Of String)()
+                                            If oc.SerieAlias.Equals("TVR-Ex") AndAlso Not ocControlMode.CurrentSignature.GetValue(Of String)().Equals("E0") AndAlso Not ocControlMode.CurrentSignature.GetValue(Of String)().Equals("E2") Then
+                                                Select Case ocControlMode.CurrentSignature.GetValue(Of String)()
                                                     Case "2P"
                                                         AdaptV1V2(oc, OCChangeInfo, ocV1, ocV2, V1, V2)
                                                     Case "3P"
