@@ -670,10 +670,10 @@ Public Class SilencersOrderCode
         Get
             Dim ret As New Dictionary(Of String, Integer)
             Dim OptionCount, HeightParts, LengthParts As Integer
-            Dim ilenseite As Integer
-            Dim slenseite As Integer
-            Dim strlenseitealt As Integer
-            Dim i, n As Integer
+            Dim thicknessValue As Integer
+            Dim roundedHeight As Integer
+            Dim roundedLength As Integer
+            Dim roundedWidth, n As Integer
             Dim AccessoriesArray() As Integer = SplitSizePartsForSplitters()
             HeightParts = AccessoriesArray(1)
             LengthParts = AccessoriesArray(2)
@@ -694,14 +694,14 @@ Public Class SilencersOrderCode
                         Case "300"
                             s += "6"
                     End Select
-                    ilenseite = CInt(SplitterThickness)
+                    thicknessValue = CInt(SplitterThickness)
                     OptionCount = CInt(SplitterAmount)
-                    i = CType(Math.Round(Width), Integer)
-                    slenseite = CType(Math.Round(Height), Integer)
-                    strlenseitealt = CType(Math.Round(Length), Integer)
+                    roundedWidth = CType(Math.Round(Width), Integer)
+                    roundedHeight = CType(Math.Round(Height), Integer)
+                    roundedLength = CType(Math.Round(Length), Integer)
 
                     ' n first comes from the length band. Lengths over 3000 leave it 0.
-                    Select Case strlenseitealt
+                    Select Case roundedLength
                         Case Is <= 750
                             n = 0
                         Case Is <= 1000
@@ -722,35 +722,35 @@ Public Class SilencersOrderCode
                     ' to 1800 decide only on length. Heights up to 3000 halve the length value,
                     ' e.g. height 1900 and length 2200 give 24 \ 2 - 2 = 10. Heights over 3000
                     ' keep the length value.
-                    Select Case slenseite
+                    Select Case roundedHeight
                         Case Is <= 750
                             n = 0
                         Case Is <= 1000
-                            If strlenseitealt <= 1500 Then
+                            If roundedLength <= 1500 Then
                                 n = 0
-                            ElseIf strlenseitealt <= 3000 Then
+                            ElseIf roundedLength <= 3000 Then
                                 n = 2
                             End If
                         Case Is <= 1800
-                            If strlenseitealt <= 1500 Then
+                            If roundedLength <= 1500 Then
                                 n = 0
-                            ElseIf strlenseitealt <= 3000 Then
+                            ElseIf roundedLength <= 3000 Then
                                 n = 4
                             End If
                         Case Is <= 2000
-                            If strlenseitealt <= 1500 Then
+                            If roundedLength <= 1500 Then
                                 n = n \ 2
-                            ElseIf strlenseitealt <= 3000 Then
+                            ElseIf roundedLength <= 3000 Then
                                 n = n \ 2 - 2
                             End If
                         Case Is <= 2100
-                            If strlenseitealt <= 3000 Then
+                            If roundedLength <= 3000 Then
                                 n = n \ 2
                             End If
                         Case Is <= 3000
-                            If strlenseitealt <= 1500 Then
+                            If roundedLength <= 1500 Then
                                 n = n \ 2
-                            ElseIf strlenseitealt <= 3000 Then
+                            ElseIf roundedLength <= 3000 Then
                                 n = n \ 2 + 2
                             End If
                     End Select
