@@ -290,9 +290,7 @@ Namespace Data
         End Function
 
         Private Function IsMediumValid(medium As Model.Media.MediaItem) As Boolean
-            Dim result = True
-
-            Return result
+            Return True
         End Function
 #End Region
 

@@ -748,9 +748,7 @@ Namespace Service
                                                            ordercodeId As Integer,
                                                            ruleSetName As String) _
             As Boolean
-            Dim result = _RuleFactory.CreateRulesAndSubRulesWithActions(ordercodeId, String.Empty)
-
-            Return result
+            Return _RuleFactory.CreateRulesAndSubRulesWithActions(ordercodeId, String.Empty)
         End Function
 
         Public Function CreateRulesAndSubRulesWithActionsForFilter(ordercodeId As Integer) _

@@ -227,9 +227,7 @@ Namespace Service
             If (initElement Is Nothing) Then
                 Return Nothing
             End If
-            Dim rule As IRule = New DefaultRule()
-
-            Return rule
+            Return New DefaultRule()
         End Function
 
 #End Region

@@ -138,9 +138,7 @@ Namespace Model.Projects
 
     Public Overrides Function Validate() As ReadOnlyCollection(Of Exceptions.ValidationException)
       Dim validationCollection As New List(Of Exceptions.ValidationException)
-      Dim validationResult As ReadOnlyCollection(Of Exceptions.ValidationException) = New ReadOnlyCollection(Of Exceptions.ValidationException)(validationCollection)
-
-      Return validationResult
+      Return New ReadOnlyCollection(Of Exceptions.ValidationException)(validationCollection)
     End Function
 
 #End Region

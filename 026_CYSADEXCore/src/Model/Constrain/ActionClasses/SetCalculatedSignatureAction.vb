@@ -15,9 +15,7 @@ Namespace Model.Constrain.ActionClasses
         Public Overrides Function Execute(ByVal oc As IOrderCode, OCChangeInfo As OrdercodeChangeInfo) As List(Of OrdercodeChangeInfo)
 
             Dim param As Double = GetActionParam(Me, oc)
-            Dim occlList As List(Of OrdercodeChangeInfo) = SetCalculatedSignature(oc, OCChangeInfo, param)
-
-            Return occlList
+            Return SetCalculatedSignature(oc, OCChangeInfo, param)
         End Function
 
         Private Function SetCalculatedSignature(ByVal oc As IOrderCode, OCChangeInfo As OrdercodeChangeInfo, ByVal newValue As Double) As List(Of OrdercodeChangeInfo)
