@@ -233,9 +233,9 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
                 // A null result from the remote side gives an empty array. Entries from other
                 // views are dropped.
                 if (selectedCells != null) {
-                    foreach (GridElementInfo obj in selectedCells) {
-                        if (obj.ViewName == Name) {
-                            result.Add(new DXCell(dxGrid, obj.ViewName, obj.ColumnName, obj.RowHandle));
+                    foreach (GridElementInfo cellInfo in selectedCells) {
+                        if (cellInfo.ViewName == Name) {
+                            result.Add(new DXCell(dxGrid, cellInfo.ViewName, cellInfo.ColumnName, cellInfo.RowHandle));
                         }
                     }
                 }
@@ -246,9 +246,9 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
                 List<DXRow> result = new List<DXRow>();
                 GridElementInfo[] selectedRows = IpcConnectionHelper.GetRemoteObject(dxGrid.WindowHandle).GridMethods.GetGridSelectedRows(dxGrid.WindowHandle, Name);
                 if (selectedRows != null) {
-                    foreach (GridElementInfo obj in selectedRows) {
-                        if (obj.ViewName == Name) {
-                            result.Add(new DXRow(dxGrid, obj.ViewName, obj.RowHandle));
+                    foreach (GridElementInfo rowInfo in selectedRows) {
+                        if (rowInfo.ViewName == Name) {
+                            result.Add(new DXRow(dxGrid, rowInfo.ViewName, rowInfo.RowHandle));
                         }
                     }
                 }

@@ -76,22 +76,22 @@ Public Class ATUVolumeflowRangesAction
 		''' </summary>
 		Public Function ExecuteThreadSave(ByVal oc As IOrderCode, ByVal OCChangeInfo As OrdercodeChangeInfo, ByVal getActionParameterFirst As String, ByVal getActionParametersSingle As String) As List(Of OrdercodeChangeInfo)
 
-			Dim obj = New ParameterObject()
+			Dim parameters = New ParameterObject()
 
-			obj = New ParameterObject()
-			obj.oc = oc
-			obj.OCChangeInfo = OCChangeInfo
-			obj.getActionParameterFirst = getActionParameterFirst
-			obj.getActionParametersSingle = getActionParametersSingle
+			parameters = New ParameterObject()
+			parameters.oc = oc
+			parameters.OCChangeInfo = OCChangeInfo
+			parameters.getActionParameterFirst = getActionParameterFirst
+			parameters.getActionParametersSingle = getActionParametersSingle
 
 			Dim myThread As Threading.Thread
 			myThread = New Threading.Thread(AddressOf Calculate)
-			myThread.Start(obj)
+			myThread.Start(parameters)
 			myThread.Join()
-			If obj.calculationError IsNot Nothing Then
-				Throw New InvalidOperationException("Volume flow range calculation failed.", obj.calculationError)
+			If parameters.calculationError IsNot Nothing Then
+				Throw New InvalidOperationException("Volume flow range calculation failed.", parameters.calculationError)
 			End If
-			Return obj.result
+			Return parameters.result
 		End Function
 		''' <summary>
 		''' Only "Get_Vmin_Vmax" is handled. Any other parameter returns False. So does any
@@ -225,9 +225,9 @@ Public Class ATUVolumeflowRangesAction
 		' the same value.
 		Dim getActionParameterFirst As String = GetActionParameters(Me).First
 		Dim getActionParametersSingle As String = GetActionParameters(Me).Single
-		Dim obj As VolumeFlowRange
-		obj = New VolumeFlowRange()
-		result = obj.ExecuteThreadSave(oc, OCChangeInfo, getActionParameterFirst, getActionParametersSingle)
+		Dim volumeFlowRange As VolumeFlowRange
+		volumeFlowRange = New VolumeFlowRange()
+		result = volumeFlowRange.ExecuteThreadSave(oc, OCChangeInfo, getActionParameterFirst, getActionParametersSingle)
 
 		Return result
 	End Function

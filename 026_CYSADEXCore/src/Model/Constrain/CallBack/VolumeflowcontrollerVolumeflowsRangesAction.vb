@@ -95,23 +95,23 @@ Namespace Model.Constrain.CallBack
             ''' exception raised in Calculate is thrown again here.
             ''' </summary>
             Public Function ExecuteThreadSave(oc As IOrderCode, OCChangeInfo As OrdercodeChangeInfo, getActionParameterFirst As String, getActionParametersSingle As String) As List(Of OrdercodeChangeInfo)
-                Dim obj As New ParameterObject()
+                Dim parameters As New ParameterObject()
 
-                obj = New ParameterObject()
-                obj.oc = oc
-                obj.OCChangeInfo = OCChangeInfo
-                obj.getActionParameterFirst = getActionParameterFirst
-                obj.getActionParametersSingle = getActionParametersSingle
+                parameters = New ParameterObject()
+                parameters.oc = oc
+                parameters.OCChangeInfo = OCChangeInfo
+                parameters.getActionParameterFirst = getActionParameterFirst
+                parameters.getActionParametersSingle = getActionParametersSingle
 
 
                 Dim calculationThread As New Thread(AddressOf Calculate)
-                calculationThread.Start(obj)
+                calculationThread.Start(parameters)
                 calculationThread.Join()
-                If obj.calculationError IsNot Nothing Then
-                    Throw New InvalidOperationException("Volume flow range calculation failed.", obj.calculationError)
+                If parameters.calculationError IsNot Nothing Then
+                    Throw New InvalidOperationException("Volume flow range calculation failed.", parameters.calculationError)
                 End If
 
-                Return obj.result
+                Return parameters.result
             End Function
 
 
