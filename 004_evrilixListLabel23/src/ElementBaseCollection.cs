@@ -1432,8 +1432,7 @@ namespace evrilix.ListLabel23 {
 
                 object tempvalue = dc.Content;
 
-                // If the user has a specific content and a specific field type we'll proceed without mapping - 
-                // fixes #33415
+                // If the user has a specific content and a specific field type we'll proceed without mapping
                 bool usesSpecificFieldType = false;
                 LlFieldType fieldType = dc.FieldType;
                 // A declared column type is trusted only when the column also has real content.
@@ -1467,7 +1466,7 @@ namespace evrilix.ListLabel23 {
                         // ToString text. This happens before the type comparison, so it applies
                         // even when the event left the type unchanged.
                         if (fieldType == LlFieldType.Text && dc.DataType == typeof(object)) {
-                            // workaround for untyped .NET null values - fixes #32980
+                            // workaround for untyped .NET null values
                             Add(fieldname, tempvalue.ToString(), LlFieldType.Text);
                         }
                         else if ((originalFieldType == fieldType) && !usesSpecificFieldType) {

@@ -214,7 +214,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         /// </summary>
         public void LoadData(string filterData)
         {
-            // #Task 3205 support mulitline filterData
+            // support mulitline filterData
             if (!string.IsNullOrWhiteSpace(filterData))
             {
                 var entries = filterData.Split(new[] { "\r\n", "\r", "\n" }, StringSplitOptions.RemoveEmptyEntries);
@@ -231,7 +231,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 _allowedSeries = new ReadOnlyCollection<string>(entryDict["ALLOWED_SERIES"]);
                 _allowedInsulationThicknessKeys = new ReadOnlyCollection<string>(entryDict["ALLOWED_INSULATIONTHICKNESSKEYS"]);
                 _allowedLengthKeys = new ReadOnlyCollection<string>(entryDict["ALLOWED_LENGTHKEYS"]);
-                // #7322 - send notification to re-generate list on open of filter
+                // send notification to re-generate list on open of filter
                 NotifyPropertyChanged("UPDATED");
             }
             else

@@ -478,7 +478,7 @@ Namespace Data
 
 		Public Function GetSpecificationText() As String
 			Dim manufacturerInfoText As String = Me.ManufacturerInfoText
-			'#6798 SpecificationText separate in two parts
+			'SpecificationText separate in two parts
 			Dim trans = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 
 			' TMI-FK funkt in LabControl als FK-EU -> Texte beinhalten jetzt auch Lüfter.
