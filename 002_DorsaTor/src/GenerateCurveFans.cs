@@ -474,7 +474,7 @@ namespace DorsaTor
         {
             double step = 100.0;
 
-            double Num = StaticPressure / Math.Pow(AirFlow, 2);
+            double parabolaCoefficient = StaticPressure / Math.Pow(AirFlow, 2);
             xy retVal = new xy();
 
             // Takes the curve with the largest MaximumValueX. On a tie, Find returns the first
@@ -491,7 +491,7 @@ namespace DorsaTor
 
             int result = 0;
 
-            // This walk brackets the point where the fan polynomial meets the parabola Num·q².
+            // This walk brackets the point where the fan polynomial meets the parabola parabolaCoefficient·q².
             // While result is 0 it moves toward larger flow. Each time the fan and parabola swap
             // which is higher, the step halves and the direction flips, which narrows in on the
             // crossing in the manner of a bisection. It stops after maxCycle passes; if the 0.1%
@@ -513,11 +513,11 @@ namespace DorsaTor
                 // the crossing is found at the requested density.
                 sum *= DensityCoefficient("AerodynamicCurve1");
 
-                double num1 = Num * Math.Pow(analysingFlow, 2);
+                double parabolaPressure = parabolaCoefficient * Math.Pow(analysingFlow, 2);
 
                 // This is a relative tolerance of about 0.1% between fan pressure and parabola
                 // pressure.
-                isOperatingPointInCurve = Math.Abs(1 - (sum / num1)) < 0.001f;
+                isOperatingPointInCurve = Math.Abs(1 - (sum / parabolaPressure)) < 0.001f;
 
                 if (isOperatingPointInCurve)
                 {
@@ -526,12 +526,12 @@ namespace DorsaTor
                 }
                 else
                 {
-                    if (num1 > sum && result == 0)
+                    if (parabolaPressure > sum && result == 0)
                     {
                         step /= 2.0;
                         result = 1;
                     }
-                    else if (sum > num1 && result == 1)
+                    else if (sum > parabolaPressure && result == 1)
                     {
                         step /= 2.0;
                         result = 0;

@@ -394,18 +394,18 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         // FindIndex returns 0 when nothing matches, so the first variant is selected.
         this._listIndex = this.FindIndex(this.CurrentItem, products);
         IProduct product = this._list[this._listIndex];
-        bool flag1 = this._listIndex == 0 && this._listIndex == this._listIndexPrevious;
-        bool flag2 = this.CurrentItem.Ordercode.CurrentPresentation != product.Ordercode.CurrentPresentation;
-        bool flag3;
+        bool firstIndexKept = this._listIndex == 0 && this._listIndex == this._listIndexPrevious;
+        bool ordercodeChanged = this.CurrentItem.Ordercode.CurrentPresentation != product.Ordercode.CurrentPresentation;
+        bool accessoriesChanged;
         if (this.CurrentItem.Accessories.Count == product.Accessories.Count)
-          flag3 = !this.CurrentItem.Accessories.All<KeyValuePair<Guid, IProduct>>((Func<KeyValuePair<Guid, IProduct>, bool>) (a =>
+          accessoriesChanged = !this.CurrentItem.Accessories.All<KeyValuePair<Guid, IProduct>>((Func<KeyValuePair<Guid, IProduct>, bool>) (a =>
           {
             IProduct product2;
             return product.Accessories.TryGetValue(a.Key, out product2) && product2.Ordercode.CurrentPresentation == a.Value.Ordercode.CurrentPresentation;
           }));
         else
-          flag3 = true;
-        bool flag4 = flag3;
+          accessoriesChanged = true;
+        bool accessoriesDiffer = accessoriesChanged;
         // The call is forced so that the product is written into CurrentItem even when the index
         // is unchanged.
         this.SetCurrentItem(this._listIndex, true);
@@ -566,9 +566,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         return;
       foreach (ITechnicalProperty technicalProperty in ((IEnumerable<ITechnicalPropertySet>) this.CurrentItem.TechnicalPropertySetsInputFilter).SelectMany<ITechnicalPropertySet, ITechnicalProperty>((Func<ITechnicalPropertySet, IEnumerable<ITechnicalProperty>>) (tps => tps.Properties)))
       {
-        double num;
-        if (this._currentPropertiesFilter.TryGetValue(technicalProperty.Id, out num))
-          technicalProperty.Value = num;
+        double savedValue;
+        if (this._currentPropertiesFilter.TryGetValue(technicalProperty.Id, out savedValue))
+          technicalProperty.Value = savedValue;
       }
     }
 

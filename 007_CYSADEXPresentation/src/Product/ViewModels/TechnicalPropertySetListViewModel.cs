@@ -77,7 +77,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
 
     protected override void Business_PropertyChanged(object sender, PropertyChangedEventArgs e)
     {
-      string text = e.PropertyName.ToLowerInvariant();
+      string propertyName = e.PropertyName.ToLowerInvariant();
       NotifyPropertyChanged(e.PropertyName);
     }
 

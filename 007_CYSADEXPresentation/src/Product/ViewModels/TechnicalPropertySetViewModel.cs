@@ -54,10 +54,10 @@ namespace CYSADEX.Presentation.Product.ViewModels
 
     protected override void Business_PropertyChanged(object sender, PropertyChangedEventArgs e)
     {
-      string text = e.PropertyName.ToLowerInvariant();
+      string propertyName = e.PropertyName.ToLowerInvariant();
       // Comparison is case-insensitive. A "measure" change is passed on as "MeasureValue" and
       // "MeasureUnit" instead of its own name.
-      if (text == "measure")
+      if (propertyName == "measure")
       {
         NotifyPropertyChanged("MeasureValue");
         NotifyPropertyChanged("MeasureUnit");

@@ -254,22 +254,22 @@ namespace CYSADEX.Presentation.Product.Views
 			{
 				// Filter classes and GAL/STA constructions depend only on MFC or MFP. ACF alone
 				// disables them, leaving MDF as the only usable construction.
-				bool flag = checkEditSeriesMFC.Checked || checkEditSeriesMFP.Checked;
+				bool mfcOrMfpChecked = checkEditSeriesMFC.Checked || checkEditSeriesMFP.Checked;
 				AvoidNoSelection(_checkEditsSeries, sender as CheckEdit);
 				// Each dependent box is cleared whenever it is disabled, so the Get* lists never
 				// report a class or construction that cannot apply. Clearing a box raises its own
 				// CheckedChanged handler, which also pushes an update.
-				checkEditFilterClassePM10_55.Enabled = flag;
+				checkEditFilterClassePM10_55.Enabled = mfcOrMfpChecked;
 				checkEditFilterClassePM10_55.Checked = checkEditFilterClassePM10_55.Enabled && checkEditFilterClassePM10_55.Checked;
-				((Control)checkEditFilterClassePM1_65).Enabled = flag;
+				((Control)checkEditFilterClassePM1_65).Enabled = mfcOrMfpChecked;
 				checkEditFilterClassePM1_65.Checked = ((Control)checkEditFilterClassePM1_65).Enabled && checkEditFilterClassePM1_65.Checked;
-				((Control)checkEditFilterClassePM1_90).Enabled = flag;
+				((Control)checkEditFilterClassePM1_90).Enabled = mfcOrMfpChecked;
 				checkEditFilterClassePM1_90.Checked = ((Control)checkEditFilterClassePM1_90).Enabled && checkEditFilterClassePM1_90.Checked;
 				((Control)checkEditConstructionMDF).Enabled = true;
 				checkEditConstructionMDF.Checked = ((Control)checkEditConstructionMDF).Enabled && checkEditConstructionMDF.Checked;
-				((Control)checkEditConstructionGAL).Enabled = flag;
+				((Control)checkEditConstructionGAL).Enabled = mfcOrMfpChecked;
 				checkEditConstructionGAL.Checked = ((Control)checkEditConstructionGAL).Enabled && checkEditConstructionGAL.Checked;
-				((Control)checkEditConstructionSTA).Enabled = flag;
+				((Control)checkEditConstructionSTA).Enabled = mfcOrMfpChecked;
 				checkEditConstructionSTA.Checked = ((Control)checkEditConstructionSTA).Enabled && checkEditConstructionSTA.Checked;
 				_viewModel.UpdatePreFilter(SelectedIndex, GetAllowedSeries(), GetAllowedFilterClasses(), GetAllowedConstructions());
 			}

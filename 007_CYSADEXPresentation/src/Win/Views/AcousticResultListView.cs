@@ -99,12 +99,12 @@ public class AcousticResultListView : DevExpress.XtraEditors.XtraUserControl
 	private void GridView1_CustomDrawCell(object sender, RowCellCustomDrawEventArgs e)
 	{
 		// The focused cell keeps the grid's focus colouring instead of the cell's own background.
-		bool num = gridView1.FocusedRowHandle == e.RowHandle && gridView1.FocusedColumn.VisibleIndex == e.Column.VisibleIndex;
+		bool isFocusedCell = gridView1.FocusedRowHandle == e.RowHandle && gridView1.FocusedColumn.VisibleIndex == e.Column.VisibleIndex;
 		if (!(e.CellValue is ResultCellBase resultCellBase))
 		{
 			return;
 		}
-		if (resultCellBase.Background != Color.Empty && !num)
+		if (resultCellBase.Background != Color.Empty && !isFocusedCell)
 		{
 			e.Appearance.BackColor = resultCellBase.Background;
 		}
@@ -191,8 +191,8 @@ public class AcousticResultListView : DevExpress.XtraEditors.XtraUserControl
 			gridColumn.AppearanceHeader.Combine(_appearanceHeader);
 			// The cap is the header width plus 16, at least 48. For example, a 100 px header gives
 			// 116, and a 20 px header gives 48.
-			int num = (int)graphics.MeasureString(column.Name, Font).Width;
-			gridColumn.MaxWidth = Math.Max(48, num + 16);
+			int headerWidth = (int)graphics.MeasureString(column.Name, Font).Width;
+			gridColumn.MaxWidth = Math.Max(48, headerWidth + 16);
 			gridColumn.MinWidth = 48;
 		}
 	}
