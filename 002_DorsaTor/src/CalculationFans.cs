@@ -440,8 +440,7 @@ namespace DorsaTor
 
             double electricalPower = getOperatingPower_AC(airflow, staticPressure);
 
-            double a = kW / electricalPower * 100;
-            return a;
+            return kW / electricalPower * 100;
         }
 
         double getOperatingStaticEfficiency_AC(double airflow, double staticPressure)
@@ -450,8 +449,7 @@ namespace DorsaTor
 
             double electricalPower = getOperatingPower_AC(airflow, staticPressure);
 
-            double a = kW / electricalPower * 100;
-            return a;
+            return kW / electricalPower * 100;
         }
 
         int getOperatingRPM_EC(double airflow, double staticPressure)
@@ -517,8 +515,7 @@ namespace DorsaTor
             double kW = airflow / 3600 * (staticPressure + dynamicPressure);
             double electricalPower = getOperatingPower_EC(airflow, staticPressure);
 
-            double a = kW / electricalPower * 100;
-            return a;
+            return kW / electricalPower * 100;
         }
 
         double getOperatingStaticEfficiency_EC(double airflow, double staticPressure)
@@ -526,8 +523,7 @@ namespace DorsaTor
             double kW = airflow / 3600 * staticPressure;
             double electricalPower = getOperatingPower_EC(airflow, staticPressure);
 
-            double a = kW / electricalPower * 100;
-            return a;
+            return kW / electricalPower * 100;
         }
         #endregion
 

@@ -64,8 +64,7 @@ namespace DorsaTor
                 addMelnolialLineToChart(c, _airflow, _staticPressure, minimumValueX, "OperatingPointMelnolialLine");
                 addLegendToChart(c);
 
-                Bitmap chartImage = GenerateBitmapFromChart(c);
-                return chartImage;
+                return GenerateBitmapFromChart(c);
             }
         }
 
@@ -258,8 +257,7 @@ namespace DorsaTor
             // LabelStyle.Interval 1 keeps every band and the total labelled.
             performanceChart = setCommonChartProperties(performanceChart, seriesName);
 
-            Bitmap performanceChartBitmap = GenerateBitmapFromChart(performanceChart);
-            return performanceChartBitmap;
+            return GenerateBitmapFromChart(performanceChart);
             }
             finally
             {

@@ -27,8 +27,7 @@ Public Class LabControlAccessoriesModuleProvider : Inherits ModuleProvider
     Public Overrides Function GetDataBySerie(orderCode As ICode) As IProductData
         ' Builds the same data as GetDataByOrderCode, so a series code and a full order code are
         ' handled alike; the data is built from the unwrapped IOrderCode.
-        Dim data = New Data.LabControlAccessoriesData(orderCode.GetOriginalOrderCode(Of IOrderCode))
-        Return data
+        Return New Data.LabControlAccessoriesData(orderCode.GetOriginalOrderCode(Of IOrderCode))
     End Function
 
     Public Overrides Function GetDefaultOrderCodeBySerie(serie As String) As ICode
@@ -37,8 +36,7 @@ Public Class LabControlAccessoriesModuleProvider : Inherits ModuleProvider
     End Function
 
     Public Overrides Function GetDataByOrderCode(orderCode As ICode) As IProductData
-        Dim data = New Data.LabControlAccessoriesData(orderCode.GetOriginalOrderCode(Of IOrderCode))
-        Return data
+        Return New Data.LabControlAccessoriesData(orderCode.GetOriginalOrderCode(Of IOrderCode))
     End Function
 
 End Class

@@ -454,8 +454,7 @@ Partial Public Class ControlSelectionCriteriaBindingData
         ' Convert.ToInt16 returns 0 for a Tag of Nothing, throws a FormatException for a
         ' non-numeric string, and throws an OverflowException outside -32768 to 32767. Tags must
         ' stay within that range.
-        Dim tmpTag As Integer = Convert.ToInt16(Me.SelectedController.Tag)
-        Return tmpTag
+        Return Convert.ToInt16(Me.SelectedController.Tag)
 
     End Function
 

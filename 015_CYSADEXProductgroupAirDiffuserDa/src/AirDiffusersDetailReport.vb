@@ -1596,8 +1596,7 @@ Public Class AirDiffusersDetailReport
 	''' Returns the base table unchanged, without the padding row the other XCube tables get.
 	''' </summary>
 	Protected Overrides Function CreateDataTableXCube1(LL As ListLabel, WizardDataAvailable As Boolean) As DataTable
-		Dim dt As DataTable = MyBase.CreateDataTableXCube1(LL, WizardDataAvailable)
-		Return dt
+		Return MyBase.CreateDataTableXCube1(LL, WizardDataAvailable)
 	End Function
 
 	Protected Overrides Function CreateDataTableXCube2(LL As ListLabel, WizardDataAvailable As Boolean) As DataTable

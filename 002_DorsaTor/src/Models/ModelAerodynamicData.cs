@@ -66,7 +66,6 @@ internal class ModelAerodynamicData
     {
         string texto = File.ReadAllText(@_path + "ui.ModelAerodynamicData.txt");
         texto = StringCipher.Decrypt(texto, "DATA_FILE_PASSPHRASE");
-        List<ModelAerodynamicData> o = JsonConvert.DeserializeObject<List<ModelAerodynamicData>>(texto);
-        return o;
+        return JsonConvert.DeserializeObject<List<ModelAerodynamicData>>(texto);
     }
 }

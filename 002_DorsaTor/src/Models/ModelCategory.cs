@@ -29,8 +29,7 @@ internal class ModelCategory
     {
         string texto = File.ReadAllText(@_path + "ui.ModelCategories.txt");
         texto = StringCipher.Decrypt(texto, "DATA_FILE_PASSPHRASE");
-        List<ModelCategory> o = JsonConvert.DeserializeObject<List<ModelCategory>>(texto);
-        return o;
+        return JsonConvert.DeserializeObject<List<ModelCategory>>(texto);
     }
 
     /// <summary>

@@ -43,7 +43,6 @@ internal class ModelErpData
     {
         string texto = File.ReadAllText(@_path + "ui.ModelErpData.txt");
         texto = StringCipher.Decrypt(texto, "DATA_FILE_PASSPHRASE");
-        List<ModelErpData> o = JsonConvert.DeserializeObject<List<ModelErpData>>(texto);
-        return o;
+        return JsonConvert.DeserializeObject<List<ModelErpData>>(texto);
     }
 }

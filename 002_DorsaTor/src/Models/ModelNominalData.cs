@@ -56,7 +56,6 @@ internal class ModelNominalData
     {
         string texto = File.ReadAllText(@_path + "ui.ModelNominalData.txt");
         texto = StringCipher.Decrypt(texto, "DATA_FILE_PASSPHRASE");
-        List<ModelNominalData> o = JsonConvert.DeserializeObject<List<ModelNominalData>>(texto);
-        return o;
+        return JsonConvert.DeserializeObject<List<ModelNominalData>>(texto);
     }
 }

@@ -30,8 +30,7 @@ internal class ModelRange
     {
         string texto = File.ReadAllText(@_path + "ui.ModelRange.txt");
         texto = StringCipher.Decrypt(texto, "DATA_FILE_PASSPHRASE");
-        List<ModelRange> o = JsonConvert.DeserializeObject<List<ModelRange>>(texto);
-        return o;
+        return JsonConvert.DeserializeObject<List<ModelRange>>(texto);
     }
 
     public virtual ICollection<ModelSeries> ModelSeries { get; set; } = new List<ModelSeries>();

@@ -36,8 +36,7 @@ internal class ModelSeries
     {
         string texto = File.ReadAllText(@_path + "ui.ModelSeries.txt");
         texto = StringCipher.Decrypt(texto, "DATA_FILE_PASSPHRASE");
-        List<ModelSeries> o = JsonConvert.DeserializeObject<List<ModelSeries>>(texto);
-        return o;
+        return JsonConvert.DeserializeObject<List<ModelSeries>>(texto);
     }
 
     /// <summary>

@@ -60,8 +60,7 @@ internal class Models
         string texto = File.ReadAllText(@_path + "ui.Models.txt");
         texto = StringCipher.Decrypt(texto, "DATA_FILE_PASSPHRASE");
         // Returns null if the decrypted JSON is the literal null.
-        List<Models> o = JsonConvert.DeserializeObject<List<Models>>(texto);
-        return o;
+        return JsonConvert.DeserializeObject<List<Models>>(texto);
     }
 
     /// <summary>

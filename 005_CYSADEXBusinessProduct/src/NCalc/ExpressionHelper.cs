@@ -2443,8 +2443,7 @@ namespace CYSADEX.Business.Product.NCalc
 
             var unit = UnitsHelper.CreateUnitFromString(prop.Unit);
             var targetUnit = UnitsHelper.GetTargetUnit(CYSADEXSystemOfUnits.SI, unit);
-            var value = UnitsHelper.Convert(prop.Value, unit.ToString(), targetUnit.ToString());
-            return value;
+            return UnitsHelper.Convert(prop.Value, unit.ToString(), targetUnit.ToString());
         }
 
         private double GetAccPropertyValueSI(Guid accessoryGroupId, Guid propertyId)
@@ -2453,8 +2452,7 @@ namespace CYSADEX.Business.Product.NCalc
 
             var unit = UnitsHelper.CreateUnitFromString(prop.Unit);
             var targetUnit = UnitsHelper.GetTargetUnit(CYSADEXSystemOfUnits.SI, unit);
-            var value = UnitsHelper.Convert(prop.Value, unit.ToString(), targetUnit.ToString());
-            return value;
+            return UnitsHelper.Convert(prop.Value, unit.ToString(), targetUnit.ToString());
         }
 
         private string GetPropertyUnitBySymbol(string propertySymbol)

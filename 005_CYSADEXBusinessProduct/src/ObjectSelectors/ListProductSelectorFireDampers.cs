@@ -336,8 +336,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
       this._currentFilter.PropertyChanged += new System.ComponentModel.PropertyChangedEventHandler(this._currentFilter_PropertyChanged);
       // List is never null after Init, even when UpdateList finds nothing.
       this._list = new List<IProduct>();
-      bool flag = this.UpdateList(forceUpdate);
-      return flag;
+      return this.UpdateList(forceUpdate);
     }
 
     /// <summary>

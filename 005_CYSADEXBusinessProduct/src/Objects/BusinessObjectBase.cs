@@ -69,8 +69,7 @@ namespace CYSADEX.Business.Product.Objects
 
     public override IList<ValidationResult> ValidateAllProperties()
     {
-      var validationResults = new List<ValidationResult>();
-      return validationResults;
+      return new List<ValidationResult>();
     }
 
     #endregion
