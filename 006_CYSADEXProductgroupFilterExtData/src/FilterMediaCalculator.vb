@@ -93,7 +93,7 @@ Public Class FilterMediaCalculator
             Case "A"
                 ' V is the flow as a percentage of Vmax. For example, 2700 / 3400 * 100 is about
                 ' 79.4.
-                Dim V As Double = CDbl((airVolumeflow / Vmax) * 100.0)
+                Dim V As Double = (airVolumeflow / Vmax) * 100.0
                 Dim Koeffizient_A As Double = filterData.Koeffizient_A
                 Dim Koeffizient_B As Double = filterData.Koeffizient_B
                 Dim Koeffizient_C As Double = filterData.Koeffizient_C

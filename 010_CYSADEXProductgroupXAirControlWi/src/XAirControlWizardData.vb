@@ -380,15 +380,15 @@ Public Class XAirControlWizardData
                ' "XAir_Commissioning total cost" key, so that line is always present when
                ' commissioning is on.
                If _CommissioningHours < 8 Then
-                   _results.Add("XAir_Commissioning total cost", CDbl(_costs_flat))
+                   _results.Add("XAir_Commissioning total cost", _costs_flat)
                Else
                    ' One overnight per full 8 hours, rounded down. 15.4 h gives 1 and 16.0 h
                    ' gives 2. The overnight line multiplies this by the 150 constant.
                    _Overnights = (System.Math.Floor(_CommissioningHours / 8))
-                   _results.Add("XAir_Arrival flat cost", CDbl(_costs_arrival_flat))
-                   _results.Add("XAir_Overnight flat cost", CDbl(_costs_overhight_flat * _Overnights))
-                   _results.Add("XAir_Business cost", CDbl(_CommissioningHours * _costs_per_hour))
-                   _results.Add("XAir_Commissioning total cost", CDbl((_CommissioningHours * _costs_per_hour) + _costs_arrival_flat + (_costs_overhight_flat * _Overnights)))
+                   _results.Add("XAir_Arrival flat cost", _costs_arrival_flat)
+                   _results.Add("XAir_Overnight flat cost", _costs_overhight_flat * _Overnights)
+                   _results.Add("XAir_Business cost", _CommissioningHours * _costs_per_hour)
+                   _results.Add("XAir_Commissioning total cost", (_CommissioningHours * _costs_per_hour) + _costs_arrival_flat + (_costs_overhight_flat * _Overnights))
                End If
            End If
 
