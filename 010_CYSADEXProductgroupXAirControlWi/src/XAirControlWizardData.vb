@@ -379,12 +379,12 @@ Public Class XAirControlWizardData
                ' Below 8 hours only the flat cost is added. Both branches add the
                ' "XAir_Commissioning total cost" key, so that line is always present when
                ' commissioning is on.
-               If _CommissioningHours < 8 Then
+               If _CommissioningHours < _business_hours Then
                    _results.Add("XAir_Commissioning total cost", _costs_flat)
                Else
                    ' One overnight per full 8 hours, rounded down. 15.4 h gives 1 and 16.0 h
                    ' gives 2. The overnight line multiplies this by the 150 constant.
-                   _Overnights = (System.Math.Floor(_CommissioningHours / 8))
+                   _Overnights = (System.Math.Floor(_CommissioningHours / _business_hours))
                    _results.Add("XAir_Arrival flat cost", _costs_arrival_flat)
                    _results.Add("XAir_Overnight flat cost", _costs_overhight_flat * _Overnights)
                    _results.Add("XAir_Business cost", _CommissioningHours * _costs_per_hour)
