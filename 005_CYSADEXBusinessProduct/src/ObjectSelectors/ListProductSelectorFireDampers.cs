@@ -399,8 +399,8 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         if (this.CurrentItem.Accessories.Count == product.Accessories.Count)
           accessoriesChanged = !this.CurrentItem.Accessories.All<KeyValuePair<Guid, IProduct>>((Func<KeyValuePair<Guid, IProduct>, bool>) (a =>
           {
-            IProduct product2;
-            return product.Accessories.TryGetValue(a.Key, out product2) && product2.Ordercode.CurrentPresentation == a.Value.Ordercode.CurrentPresentation;
+            IProduct newAccessory;
+            return product.Accessories.TryGetValue(a.Key, out newAccessory) && newAccessory.Ordercode.CurrentPresentation == a.Value.Ordercode.CurrentPresentation;
           }));
         else
           accessoriesChanged = true;
@@ -459,9 +459,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
           clonedProduct.Ordercode = currentItem.Ordercode;
           // NextVariant steps the options of this clone. Each variant is then copied into a fresh
           // clone of the current code, so CurrentItem's order code is not touched.
-          IOrderCode ordercode1 = currentItem.Ordercode.CloneDataContract<IOrderCode>();
-          string pattern = ordercode1.CreateRegex(this._relevantOptionReferences);
-          OCIterator ociterator = new OCIterator(ordercode1, this._relevantOptionReferences);
+          IOrderCode clonedOrdercode = currentItem.Ordercode.CloneDataContract<IOrderCode>();
+          string pattern = clonedOrdercode.CreateRegex(this._relevantOptionReferences);
+          OCIterator ociterator = new OCIterator(clonedOrdercode, this._relevantOptionReferences);
           while (ociterator.NextVariant())
           {
             try
@@ -469,7 +469,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
               IOrderCode ordercode3 = currentItem.Ordercode.CloneDataContract<IOrderCode>();
               foreach (OrderCodeOptionReference column in this._relevantOptionReferences)
               {
-                IOrderCodeOption option = ordercode1.GetPart(column.PartKey).GetOption(column.OptionKey);
+                IOrderCodeOption option = clonedOrdercode.GetPart(column.PartKey).GetOption(column.OptionKey);
                 ordercode3.GetPart(column.PartKey).GetOption(column.OptionKey).SetCurrent(option.CurrentSignature);
               }
               // A variant is kept only if its unmodified presentation matches the pattern built
@@ -658,29 +658,29 @@ namespace CYSADEX.Business.Product.ObjectSelectors
     {
       foreach (IAccessory accessory in group.Accessories.Where<IAccessory>((Func<IAccessory, bool>) (a => a.IsValidSelection)))
       {
-        IOrderCode ordercode1 = accessory.Ordercode == null ? (IOrderCode) null : (IOrderCode) ((object) accessory.Ordercode.OriginalOrderCode).CloneDataContract<object>();
+        IOrderCode accessoryOrdercode = accessory.Ordercode == null ? (IOrderCode) null : (IOrderCode) ((object) accessory.Ordercode.OriginalOrderCode).CloneDataContract<object>();
         // The group definition must contain the accessory's id, or First throws.
         AccessoryDefinition accessoryDefinition = groupDef.Accessories.First<AccessoryDefinition>((Func<AccessoryDefinition, bool>) (a => a.Id == accessory.Id));
-        if (filter == null || !filter.DenyAccessory(group.GroupId, product, ordercode1, accessoryDefinition))
+        if (filter == null || !filter.DenyAccessory(group.GroupId, product, accessoryOrdercode, accessoryDefinition))
         {
           IProduct clonedProduct = this._factory.GetClonedProduct(product);
           if (accessory.Ordercode != null)
           {
             Action<IProduct, IOrderCode> synchronizeOrdercode = accessoryDefinition.SynchronizeOrdercode;
             if (synchronizeOrdercode != null)
-              synchronizeOrdercode(clonedProduct, ordercode1);
+              synchronizeOrdercode(clonedProduct, accessoryOrdercode);
             clonedProduct.SetCalculationState(CalculationState.Deactivated);
             clonedProduct.RemoveAllAccessories(true);
-            AccessorySelectionData accessorySelectionData = this.CreateAccessorySelectionData(group.GroupId, accessoryDefinition.Id, ordercode1, accessory.QuantityFactor);
-            if (ordercode1 != null)
+            AccessorySelectionData accessorySelectionData = this.CreateAccessorySelectionData(group.GroupId, accessoryDefinition.Id, accessoryOrdercode, accessory.QuantityFactor);
+            if (accessoryOrdercode != null)
             {
-              IProduct product1 = this._factory.GetProduct(ordercode1.SerieId, (string) null, CYSADEXSystemOfUnits.Metric);
-              product1.Ordercode = CommonServiceLocator.ServiceLocator.Current.GetInstance<IOCService>().GetOrdercode(accessorySelectionData.OrdercodeState);
-              clonedProduct.AddOrUpdateAccessory(accessorySelectionData, product1, true);
+              IProduct accessoryProduct = this._factory.GetProduct(accessoryOrdercode.SerieId, (string) null, CYSADEXSystemOfUnits.Metric);
+              accessoryProduct.Ordercode = CommonServiceLocator.ServiceLocator.Current.GetInstance<IOCService>().GetOrdercode(accessorySelectionData.OrdercodeState);
+              clonedProduct.AddOrUpdateAccessory(accessorySelectionData, accessoryProduct, true);
               clonedProduct.SetCalculationState(CalculationState.Activated);
               Action<IProduct, IProduct> synchronizeProduct = accessoryDefinition.SynchronizeProduct;
               if (synchronizeProduct != null)
-                synchronizeProduct(clonedProduct, product1);
+                synchronizeProduct(clonedProduct, accessoryProduct);
             }
           }
           result.Add(clonedProduct);

@@ -209,27 +209,27 @@ namespace CYSADEX.Presentation.Win.Views
                 }
             }
 
-            XtraUserControl lowViscosityView = null;
+            XtraUserControl decentralizedUnitsView = null;
             if (_viewModel.CurrentItem.Ordercode.ProductType == "DecentralisedVentSystems")
             {
                 // An earlier call may already have put a decentralised filter view in Panel1. That
                 // view is reused, and it must then be the first control there.
                 if (splitContainerControl1?.Panel1?.Controls?.Count == 0)
                 {
-                    lowViscosityView = new ProductResultListFilterDecentralizedUnitsView(_viewModel);
-                    lowViscosityView.AutoSizeMode = AutoSizeMode.GrowAndShrink;
-                    lowViscosityView.Dock = DockStyle.Fill;
-                    lowViscosityView.Location = new Point(0, 0);
-                    lowViscosityView.Margin = new Padding(3, 5, 3, 5);
-                    lowViscosityView.MinimumSize = new Size(0, 98);
-                    lowViscosityView.Name = "ProductResultListFilterDecentralizedUnitsView";
-                    lowViscosityView.Size = new Size(755, 117);
-                    lowViscosityView.TabIndex = 1;
-                    splitContainerControl1.Panel1.Controls.Add(lowViscosityView);
+                    decentralizedUnitsView = new ProductResultListFilterDecentralizedUnitsView(_viewModel);
+                    decentralizedUnitsView.AutoSizeMode = AutoSizeMode.GrowAndShrink;
+                    decentralizedUnitsView.Dock = DockStyle.Fill;
+                    decentralizedUnitsView.Location = new Point(0, 0);
+                    decentralizedUnitsView.Margin = new Padding(3, 5, 3, 5);
+                    decentralizedUnitsView.MinimumSize = new Size(0, 98);
+                    decentralizedUnitsView.Name = "ProductResultListFilterDecentralizedUnitsView";
+                    decentralizedUnitsView.Size = new Size(755, 117);
+                    decentralizedUnitsView.TabIndex = 1;
+                    splitContainerControl1.Panel1.Controls.Add(decentralizedUnitsView);
                 }
                 else if (splitContainerControl1 != null)
                 {
-                    lowViscosityView = (ProductResultListFilterDecentralizedUnitsView)splitContainerControl1.Panel1.Controls[0];
+                    decentralizedUnitsView = (ProductResultListFilterDecentralizedUnitsView)splitContainerControl1.Panel1.Controls[0];
                 }
             }
 
@@ -280,13 +280,13 @@ namespace CYSADEX.Presentation.Win.Views
                     (filterView as ProductResultListFilterNEWView).SetViewModel((ProductResultListFilterFilterViewModel)_viewModel.Filter);
                 }
             }
-            else if (lowViscosityView != null && _viewModel.CurrentItem.Ordercode.ProductType == "DecentralisedVentSystems")
+            else if (decentralizedUnitsView != null && _viewModel.CurrentItem.Ordercode.ProductType == "DecentralisedVentSystems")
             {
-                ProductResultListFilterDecentralizedUnitsView lowViscosityView2 = ((ProductResultListFilterDecentralizedUnitsView)lowViscosityView);
+                ProductResultListFilterDecentralizedUnitsView decentralizedUnitsFilterView = ((ProductResultListFilterDecentralizedUnitsView)decentralizedUnitsView);
 
-                lowViscosityView2.SetViewModel((ProductResultListFilterDecentralizedUnitsViewModel)_viewModel.Filter);
+                decentralizedUnitsFilterView.SetViewModel((ProductResultListFilterDecentralizedUnitsViewModel)_viewModel.Filter);
                 // viewModel is the same instance as _viewModel at this point.
-                lowViscosityView2.SetTwoPipesChangeOver(((IBusinessObjectSelectorBase)viewModel.Business).CurrentItem);
+                decentralizedUnitsFilterView.SetTwoPipesChangeOver(((IBusinessObjectSelectorBase)viewModel.Business).CurrentItem);
             }
             else if (_viewModel.CurrentItem.Ordercode.ProductType == "Heat exchanger")
             {
