@@ -1120,7 +1120,7 @@ namespace evrilix.ListLabel23 {
                     }
                 }
 
-                // Use only properties which in fact have values - fixes VSTS-17146
+                // Use only properties which in fact have values
                 if (!bBad && pi1.CanRead &&  pi1.GetIndexParameters().Length == 0) {
                     object result = pi1.GetValue(value, null);
                     // Null results create a "(NULL)" field only for the listed nullable types and
@@ -1213,7 +1213,7 @@ namespace evrilix.ListLabel23 {
                         Add(namePrefix + fi.Name, nullableChar == null ? (int?)null : new int?((int)nullableChar.GetValueOrDefault()));
                     }
                 } else {
-                    // Use only fields which in fact have values - fixes VSTS-17146
+                    // Use only fields which in fact have values
                     if (result != null) {
                         Add(namePrefix + fi.Name, result);
                     }
