@@ -563,7 +563,7 @@ namespace evrilix.ListLabel23.DataProviders
                 }
             }
             else if (data.IsDouble)
-                return new JsonTableColumn(columnName, typeof(double), (double)(double)data);
+                return new JsonTableColumn(columnName, typeof(double), (double)data);
             else if (data.IsInt)
                 return new JsonTableColumn(columnName, typeof(int), (int)data);
             else if (data.IsLong)

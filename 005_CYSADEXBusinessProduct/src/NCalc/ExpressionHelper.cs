@@ -564,11 +564,11 @@ namespace CYSADEX.Business.Product.NCalc
                     var value = args.Parameters[0].Evaluate();
                     if (value is int)
                     {
-                        args.Result = EnforceUpdateValues((int)((int)value));
+                        args.Result = EnforceUpdateValues((int)value);
                     }
                     else if (value is double)
                     {
-                        args.Result = EnforceUpdateValues((double)(double)value);
+                        args.Result = EnforceUpdateValues((double)value);
                     }
                     else
                     {
