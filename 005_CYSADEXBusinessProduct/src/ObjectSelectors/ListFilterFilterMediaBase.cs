@@ -7,6 +7,7 @@ using System.ComponentModel;
 using System.Linq;
 using System.Text;
 using CYSADEX.Business.Product.Accessories;
+using CYSADEX.Business.Product.Accessories.Repositories;
 using CYSADEX.Common;
 using CYSADEX.Core;
 using CYSADEX.Core.Model.IOC;
@@ -53,10 +54,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             // A pre-filter is offered only for the listed series, and only when option 01/01 of
             // the unit has signature "PM". The null-conditional makes a missing option count as
             // "no pre-filter".
-            _canHavePreFilter = new[] { 1218, 1217 }.Contains(ordercode.SerieId) &&
+            _canHavePreFilter = new[] { KnownSeries.KSFS_2014, KnownSeries.KSFSSP_2014 }.Contains(ordercode.SerieId) &&
                                 ordercode.GetOptionByReference("01", "01")?.CurrentSignature.SignaturKey == "PM";
             // Main filters depend only on the series, with no option check.
-            _canHaveMainFilter = new[] { 1219, 1218, 1217 }.Contains(ordercode.SerieId);
+            _canHaveMainFilter = new[] { KnownSeries.KSF_2014, KnownSeries.KSFS_2014, KnownSeries.KSFSSP_2014 }.Contains(ordercode.SerieId);
 
             // LoadData runs inside the constructor, before any handler can subscribe, so its
             // "UPDATED" notification reaches no one here.
