@@ -218,7 +218,7 @@ Partial Public Class ZonesAreasPanel
     ''' Stores the current result-list item for the selected controller tag. The parameter is
     ''' not read.
     ''' </summary>
-    Private Sub SetSelectedVolumeController(_s As IProduct)
+    Private Sub SetSelectedVolumeController(selectedProduct As IProduct)
         Try
             Dim clonedProduct As IProduct = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Business.Product.IProductFactory)().GetClonedProduct(viewModel.CurrentItem)
             Dim productData As New GenericProductData(clonedProduct)
@@ -282,14 +282,14 @@ Partial Public Class ZonesAreasPanel
     ''' properties, discarding what the user typed.
     ''' </summary>
     Private Sub _ProductSelector_ChangeDenied(sender As Object, e As EventArgs) Handles _ProductSelector.ChangeDenied
-        Dim _s As Double = _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).Value
-        Dim _l As Double = _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).Value
+        Dim storedVMin As Double = _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).Value
+        Dim storedVMax As Double = _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).Value
 
         ' This reverses the conversion used on validation, so a stored 360 m³/h shows as 100. A
         ' stored 0 shows as an empty field (NaN), so 0 and NaN map onto each other in both
         ' directions.
-        icVolumeFlowMin.InternalValue = If(_s = 0, Double.NaN, UnitsHelper.Convert(_s, _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).DisplayUnit, "l/s"))
-        icVolumeFlowMax.InternalValue = If(_l = 0, Double.NaN, UnitsHelper.Convert(_l, _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).DisplayUnit, "l/s"))
+        icVolumeFlowMin.InternalValue = If(storedVMin = 0, Double.NaN, UnitsHelper.Convert(storedVMin, _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).DisplayUnit, "l/s"))
+        icVolumeFlowMax.InternalValue = If(storedVMax = 0, Double.NaN, UnitsHelper.Convert(storedVMax, _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).DisplayUnit, "l/s"))
     End Sub
 
     ''' <summary>
