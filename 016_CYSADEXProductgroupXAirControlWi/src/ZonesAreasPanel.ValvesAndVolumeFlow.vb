@@ -187,11 +187,11 @@ Partial Public Class ZonesAreasPanel
                 ' The fields are in l/s; the product properties hold them in the product's own
                 ' unit, so an entry of 100 is stored as 360 under m³/h. An empty field (NaN) is
                 ' stored as 0. The write happens only when the stored value differs.
-                If If(Double.IsNaN(icVolumeFlowMin.InternalValue), 0.0, UnitsHelper.Convert(icVolumeFlowMin.InternalValue, "l/s", _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).DisplayUnit)) <> _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).Value Then
-                    _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).Value = If(Double.IsNaN(icVolumeFlowMin.InternalValue), 0.0, UnitsHelper.Convert(icVolumeFlowMin.InternalValue, "l/s", _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).DisplayUnit))
+                If If(Double.IsNaN(icVolumeFlowMin.InternalValue), 0.0, UnitsHelper.Convert(icVolumeFlowMin.InternalValue, "l/s", _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(ListProductSelectorLabControl.ID_SELECT_V_MIN).DisplayUnit)) <> _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(ListProductSelectorLabControl.ID_SELECT_V_MIN).Value Then
+                    _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(ListProductSelectorLabControl.ID_SELECT_V_MIN).Value = If(Double.IsNaN(icVolumeFlowMin.InternalValue), 0.0, UnitsHelper.Convert(icVolumeFlowMin.InternalValue, "l/s", _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(ListProductSelectorLabControl.ID_SELECT_V_MIN).DisplayUnit))
                 End If
-                If If(Double.IsNaN(icVolumeFlowMax.InternalValue), 0.0, UnitsHelper.Convert(icVolumeFlowMax.InternalValue, "l/s", _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).DisplayUnit)) <> _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).Value Then
-                    _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).Value = If(Double.IsNaN(icVolumeFlowMax.InternalValue), 0.0, UnitsHelper.Convert(icVolumeFlowMax.InternalValue, "l/s", _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).DisplayUnit))
+                If If(Double.IsNaN(icVolumeFlowMax.InternalValue), 0.0, UnitsHelper.Convert(icVolumeFlowMax.InternalValue, "l/s", _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(ListProductSelectorLabControl.ID_SELECT_V_MAX).DisplayUnit)) <> _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(ListProductSelectorLabControl.ID_SELECT_V_MAX).Value Then
+                    _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(ListProductSelectorLabControl.ID_SELECT_V_MAX).Value = If(Double.IsNaN(icVolumeFlowMax.InternalValue), 0.0, UnitsHelper.Convert(icVolumeFlowMax.InternalValue, "l/s", _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(ListProductSelectorLabControl.ID_SELECT_V_MAX).DisplayUnit))
                 End If
             Catch ex As Exception
             End Try
@@ -282,14 +282,14 @@ Partial Public Class ZonesAreasPanel
     ''' properties, discarding what the user typed.
     ''' </summary>
     Private Sub _ProductSelector_ChangeDenied(sender As Object, e As EventArgs) Handles _ProductSelector.ChangeDenied
-        Dim storedVMin As Double = _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).Value
-        Dim storedVMax As Double = _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).Value
+        Dim storedVMin As Double = _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(ListProductSelectorLabControl.ID_SELECT_V_MIN).Value
+        Dim storedVMax As Double = _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(ListProductSelectorLabControl.ID_SELECT_V_MAX).Value
 
         ' This reverses the conversion used on validation, so a stored 360 m³/h shows as 100. A
         ' stored 0 shows as an empty field (NaN), so 0 and NaN map onto each other in both
         ' directions.
-        icVolumeFlowMin.InternalValue = If(storedVMin = 0, Double.NaN, UnitsHelper.Convert(storedVMin, _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("4701ed82-4b8b-4b5f-852f-5bc723bb8bf6")).DisplayUnit, "l/s"))
-        icVolumeFlowMax.InternalValue = If(storedVMax = 0, Double.NaN, UnitsHelper.Convert(storedVMax, _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(Guid.Parse("75abf422-d86a-4a32-8614-4160196bcff6")).DisplayUnit, "l/s"))
+        icVolumeFlowMin.InternalValue = If(storedVMin = 0, Double.NaN, UnitsHelper.Convert(storedVMin, _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(ListProductSelectorLabControl.ID_SELECT_V_MIN).DisplayUnit, "l/s"))
+        icVolumeFlowMax.InternalValue = If(storedVMax = 0, Double.NaN, UnitsHelper.Convert(storedVMax, _LastSelectedCurrentItem.TechnicalPropertiesByIdDict(ListProductSelectorLabControl.ID_SELECT_V_MAX).DisplayUnit, "l/s"))
     End Sub
 
     ''' <summary>
