@@ -580,14 +580,14 @@ namespace CYSADEX.Business.Product.ObjectSelectors
     /// </summary>
     private List<IProduct> GenericFilter(List<IProduct> unfilteredList)
     {
-      List<TechnicalPropertyColumnSet> list = this._columnlistProperies.Where<TechnicalPropertyColumnSet>((Func<TechnicalPropertyColumnSet, bool>) (p => p.TechnicalProperties.Count > 1)).ToList<TechnicalPropertyColumnSet>();
+      List<TechnicalPropertyColumnSet> rangeColumnSets = this._columnlistProperies.Where<TechnicalPropertyColumnSet>((Func<TechnicalPropertyColumnSet, bool>) (p => p.TechnicalProperties.Count > 1)).ToList<TechnicalPropertyColumnSet>();
       List<IProduct> products = new List<IProduct>();
       List<IProduct> source = unfilteredList;
-      foreach (TechnicalPropertyColumnSet propertyColumnSet in list)
+      foreach (TechnicalPropertyColumnSet propertyColumnSet in rangeColumnSets)
       {
-        DiscriminatorBase discriminatorBase1 = propertyColumnSet.TechnicalProperties.FirstOrDefault<DiscriminatorBase>((Func<DiscriminatorBase, bool>) (x => x.GetType() == typeof (TechnicalPropertyKey)));
-        DiscriminatorBase discriminatorBase2 = propertyColumnSet.TechnicalProperties.FirstOrDefault<DiscriminatorBase>((Func<DiscriminatorBase, bool>) (x => x.GetType() == typeof (InputFilterPropertyKey)));
-        if (discriminatorBase1 is TechnicalPropertyKey technicalPropertyKey && discriminatorBase2 is InputFilterPropertyKey filterPropertyKey)
+        DiscriminatorBase calculatedKey = propertyColumnSet.TechnicalProperties.FirstOrDefault<DiscriminatorBase>((Func<DiscriminatorBase, bool>) (x => x.GetType() == typeof (TechnicalPropertyKey)));
+        DiscriminatorBase inputKey = propertyColumnSet.TechnicalProperties.FirstOrDefault<DiscriminatorBase>((Func<DiscriminatorBase, bool>) (x => x.GetType() == typeof (InputFilterPropertyKey)));
+        if (calculatedKey is TechnicalPropertyKey technicalPropertyKey && inputKey is InputFilterPropertyKey filterPropertyKey)
         {
           string claculationFromValue = technicalPropertyKey.Guid;
           ITechnicalProperty inputProperty = this.CurrentItem.TechnicalPropertiesByIdDict[Guid.Parse(filterPropertyKey.Guid)];
