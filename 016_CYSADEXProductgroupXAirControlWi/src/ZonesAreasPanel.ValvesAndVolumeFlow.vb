@@ -397,10 +397,10 @@ Partial Public Class ZonesAreasPanel
             End Set
         End Property
 
-        Public Sub New(ByVal id As Integer, ByVal parentID As Integer, ByVal [_nodetext] As String, MyObject As Object)
+        Public Sub New(ByVal id As Integer, ByVal parentID As Integer, ByVal nodeText As String, MyObject As Object)
             _ID = id
             _ParentID = parentID
-            _NodeTextValue = [_nodetext]
+            _NodeTextValue = nodeText
             _MyObject = MyObject
         End Sub
 
