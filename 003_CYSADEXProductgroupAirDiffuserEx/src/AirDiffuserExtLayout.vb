@@ -680,7 +680,7 @@ Public Class AirDiffuserExtLayout
         Dim lTemperaturdifferenzWand As Double
 
         Dim lDistX As Double
-        With CType(Me._Calculator, AirDiffuserCalculator)
+        With Me._Calculator
             .Volumenstrom = Me._dataObject.VolumeFlow.Value
             If Me._dataObject.NewOrdercode.Serie.Equals("HKS") Or Me._dataObject.OrderCode.Serie.Equals("SB") Then
                 ' Uses the same test as the branch that creates _lblVolumeflow. For any other

@@ -26,7 +26,7 @@ Public Class FireDampersEUModuleProviderCache
             cacheManager.Add(key, data)
         End If
 
-        Return CType(data, IProductData)
+        Return data
     End Function
 
     ''' <summary>

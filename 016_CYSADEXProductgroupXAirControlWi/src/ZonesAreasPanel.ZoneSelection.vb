@@ -297,7 +297,7 @@ Partial Public Class ZonesAreasPanel
             ' Every item in the group must be a LayoutControlItem holding a CheckEdit. Any
             ' other item makes the cast fail. The caption uses the controls' Name, not their
             ' visible text.
-            If TypeOf controlItem Is LayoutControlItem AndAlso DirectCast(DirectCast(controlItem, LayoutControlItem).Control, CheckEdit).CheckState = System.Windows.Forms.CheckState.Checked Then strResult += DirectCast(DirectCast(controlItem, LayoutControlItem).Control, CheckEdit).Name & ", "
+            If TypeOf controlItem Is LayoutControlItem AndAlso DirectCast(controlItem.Control, CheckEdit).CheckState = System.Windows.Forms.CheckState.Checked Then strResult += DirectCast(controlItem.Control, CheckEdit).Name & ", "
 
         Next
 
