@@ -1575,9 +1575,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 		/// <summary>
 		/// Toggles the min phi input between DoNotcalculate and Calculate.
 		/// </summary>
-		/// <param name="flag">if set to <c>true</c> [flag].</param>
+		/// <param name="doNotCalculate">if set to <c>true</c> [doNotCalculate].</param>
 		/// <returns></returns>
-		protected Objects.TechnicalProperty SetInputFilterDoNotCalculate(bool flag)
+		protected Objects.TechnicalProperty SetInputFilterDoNotCalculate(bool doNotCalculate)
 		{
 			// Each First() below throws InvalidOperationException if the current item lacks the
 			// property. The MIN_PHI_H property is returned.
@@ -1586,10 +1586,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 				return null;
 			}
 			// As currentItem is shared we have to reset anyway
-			((Objects.TechnicalProperty)CurrentItem.AllTechnicalProperties.Where(x => x.Id == ID_SELECT_LPA).First()).DoNotCalculate = flag;
-			((Objects.TechnicalProperty)CurrentItem.AllTechnicalProperties.Where(x => x.Id == ID_SELECT_MIN_PHI_C).First()).DoNotCalculate = flag;
+			((Objects.TechnicalProperty)CurrentItem.AllTechnicalProperties.Where(x => x.Id == ID_SELECT_LPA).First()).DoNotCalculate = doNotCalculate;
+			((Objects.TechnicalProperty)CurrentItem.AllTechnicalProperties.Where(x => x.Id == ID_SELECT_MIN_PHI_C).First()).DoNotCalculate = doNotCalculate;
 			var retVal = (Objects.TechnicalProperty)CurrentItem.AllTechnicalProperties.Where(x => x.Id == ID_SELECT_MIN_PHI_H).First();
-			retVal.DoNotCalculate = flag;
+			retVal.DoNotCalculate = doNotCalculate;
 			return retVal;
 		}
 

@@ -703,14 +703,14 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             return true;
         }
 
-        private TechnicalProperty SetInputFilterDoNotCalculate(bool flag)
+        private TechnicalProperty SetInputFilterDoNotCalculate(bool doNotCalculate)
         {
             var inputFilterCoolingTech1 = (TechnicalProperty)CurrentItem.AllTechnicalProperties.Where(x => x.Id == ID_SELECT_DP_TL).First();
-            inputFilterCoolingTech1.DoNotCalculate = flag;
+            inputFilterCoolingTech1.DoNotCalculate = doNotCalculate;
             var inputFilterCoolingTech2 = (TechnicalProperty)CurrentItem.AllTechnicalProperties.Where(x => x.Id == ID_SELECT_DP_WATER_HEAT).First();
-            inputFilterCoolingTech2.DoNotCalculate = flag;
+            inputFilterCoolingTech2.DoNotCalculate = doNotCalculate;
             var inputFilterCoolingTech3 = (TechnicalProperty)CurrentItem.AllTechnicalProperties.Where(x => x.Id == ID_SELECT_PHI_H).First();
-            inputFilterCoolingTech3.DoNotCalculate = flag;
+            inputFilterCoolingTech3.DoNotCalculate = doNotCalculate;
             return inputFilterCoolingTech3;
         }
 
