@@ -70,20 +70,20 @@ Public Class AirDiffusersCalculationFacade
         If (dpKey.Length > 0) Then
             ' The library takes ltKey before dpKey, which is the reverse of this method's
             ' parameter order.
-            Dim temp As AirDiffuser.Lib.CalculateAcoustics.AcousticResultStructure = AirDiffuser.Lib.CalculateAcoustics.CalculateSeriesResult(ltKey, dpKey, volumeFlow, 1.0, 0, 0, modFactor)
+            Dim acoustics As AirDiffuser.Lib.CalculateAcoustics.AcousticResultStructure = AirDiffuser.Lib.CalculateAcoustics.CalculateSeriesResult(ltKey, dpKey, volumeFlow, 1.0, 0, 0, modFactor)
 
             ' Only the 0° value decides whether all three supply-air angles are added.
-            If (Double.IsNaN(temp.PressureDrop(0)) = False) Then
-                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.SupplyAir, 0, temp.LWA(0), temp.NoiseCriterion(0), temp.PressureDrop(0)))
-                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.SupplyAir, 45, temp.LWA(1), temp.NoiseCriterion(1), temp.PressureDrop(1)))
-                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.SupplyAir, 90, temp.LWA(2), temp.NoiseCriterion(2), temp.PressureDrop(2)))
+            If (Double.IsNaN(acoustics.PressureDrop(0)) = False) Then
+                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.SupplyAir, 0, acoustics.LWA(0), acoustics.NoiseCriterion(0), acoustics.PressureDrop(0)))
+                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.SupplyAir, 45, acoustics.LWA(1), acoustics.NoiseCriterion(1), acoustics.PressureDrop(1)))
+                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.SupplyAir, 90, acoustics.LWA(2), acoustics.NoiseCriterion(2), acoustics.PressureDrop(2)))
             End If
-            If (Double.IsNaN(temp.PressureDrop(3)) = False) Then
-                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.ExhaustAir, 0, temp.LWA(3), temp.NoiseCriterion(3), temp.PressureDrop(3)))
-                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.ExhaustAir, 45, temp.LWA(4), temp.NoiseCriterion(4), temp.PressureDrop(4)))
-                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.ExhaustAir, 90, temp.LWA(5), temp.NoiseCriterion(5), temp.PressureDrop(5)))
+            If (Double.IsNaN(acoustics.PressureDrop(3)) = False) Then
+                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.ExhaustAir, 0, acoustics.LWA(3), acoustics.NoiseCriterion(3), acoustics.PressureDrop(3)))
+                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.ExhaustAir, 45, acoustics.LWA(4), acoustics.NoiseCriterion(4), acoustics.PressureDrop(4)))
+                result.Add(New AcousticResultSet(Tools.Zalnero.eAirDirection.ExhaustAir, 90, acoustics.LWA(5), acoustics.NoiseCriterion(5), acoustics.PressureDrop(5)))
             End If
-            temp = Nothing
+            acoustics = Nothing
             ' An empty list becomes Nothing, so callers only have to test for one "no result"
             ' case.
             If (result.Count = 0) Then

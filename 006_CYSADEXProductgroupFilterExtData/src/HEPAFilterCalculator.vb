@@ -191,12 +191,12 @@ Public Class HEPAFilterCalculator
 
     GenerateAirDiffusersKeys(ltKey, dpKey, filterVariant, faceOutlet, nominalSize)
     Dim diffuserType As Tools.Interchange.OrderCode.eProductGroupType = Tools.OrderCode.OrdercodeHelper.DiffuserType(faceOutlet.ToString)
-    Dim temp As CYSADEX.Data.Models.AeroDynamicDataLegacy = Tools.Zalnero.GetLegacy_AeroDynamicData(ltKey).FirstOrDefault
+    Dim aeroDynamicData As CYSADEX.Data.Models.AeroDynamicDataLegacy = Tools.Zalnero.GetLegacy_AeroDynamicData(ltKey).FirstOrDefault
 
     ' Without keys or data, nothing is calculated. The flow is clamped and the distances copied.
     ' Example: vMin 100, vMax 800 and input 950 give 800; a NaN input stays NaN through Math.Max
     ' and Math.Min. nominalFilterSize, when given, needs three "x" parts here.
-    If String.IsNullOrEmpty(ltKey) OrElse IsNothing(temp) Then
+    If String.IsNullOrEmpty(ltKey) OrElse IsNothing(aeroDynamicData) Then
       With data
         .Volumeflow.Value = filterdata.AirVolumeflow.Value
         .Volumeflow.MaxValue = vMax
@@ -223,11 +223,11 @@ Public Class HEPAFilterCalculator
         ' The final bounds are the caller's vMax and the row's V_MIN, whatever the call above
         ' wrote.
         .MaxValue = vMax
-        .MinValue = temp.V_MIN.Value
+        .MinValue = aeroDynamicData.V_MIN.Value
         If Double.IsNaN(filterdata.AirVolumeflow.Value) Then
-          .Value = temp.V_Best.Value
+          .Value = aeroDynamicData.V_Best.Value
         End If
-        .DefaultValue = temp.A_EFF.Value * temp.VP_MIN.Value
+        .DefaultValue = aeroDynamicData.A_EFF.Value * aeroDynamicData.VP_MIN.Value
         ' A zero flow is replaced by the input's own minimum.
         If filterdata.AirVolumeflow.Value = 0 Then
           .Value = filterdata.AirVolumeflow.MinValue
@@ -241,43 +241,43 @@ Public Class HEPAFilterCalculator
         ' NaN means "not entered". The row's best value is used instead, and the same applies to
         ' H1, X and B below.
         If Double.IsNaN(filterdata.DistanceA.Value) Then
-          .Value = temp.VH1_BEST_A.Value
+          .Value = aeroDynamicData.VH1_BEST_A.Value
         Else
           .Value = filterdata.DistanceA.Value
         End If
-        .DefaultValue = temp.VH1_BEST_A.Value
-        .MinValue = temp.VH1_MIN_A.Value
+        .DefaultValue = aeroDynamicData.VH1_BEST_A.Value
+        .MinValue = aeroDynamicData.VH1_MIN_A.Value
         .MaxValue = Double.MaxValue
       End With
 
       'DistanceH1
       With .DistanceH1
         If Double.IsNaN(filterdata.DistanceH1.Value) Then
-          .Value = temp.VH1_BEST_H1.Value
+          .Value = aeroDynamicData.VH1_BEST_H1.Value
         Else
           .Value = filterdata.DistanceH1.Value
         End If
 
-        .DefaultValue = temp.VH1_BEST_H1.Value
-        .MinValue = temp.VH1_MIN_H1.Value
-        .MaxValue = temp.VH1_MAX_H1.Value
+        .DefaultValue = aeroDynamicData.VH1_BEST_H1.Value
+        .MinValue = aeroDynamicData.VH1_MIN_H1.Value
+        .MaxValue = aeroDynamicData.VH1_MAX_H1.Value
       End With
 
       'DistanceX
       With .DistanceX
         If Double.IsNaN(filterdata.DistanceX.Value) Then
-          .Value = temp.X_BEST.Value
+          .Value = aeroDynamicData.X_BEST.Value
         Else
           .Value = filterdata.DistanceX.Value
         End If
-        .DefaultValue = temp.X_BEST.Value
-        .MinValue = temp.X_MIN.Value
+        .DefaultValue = aeroDynamicData.X_BEST.Value
+        .MinValue = aeroDynamicData.X_MIN.Value
         .MaxValue = Double.MaxValue
       End With
 
       .SingleRowArrangement = filterdata.SingleRowArrangement
       'DistanceB
-      Dim bestB As Double = temp.VH1_BEST_B.Value
+      Dim bestB As Double = aeroDynamicData.VH1_BEST_B.Value
       ' A best B of -1 forces single-row arrangement whatever the input says.
       If bestB = -1 Then
         .SingleRowArrangement = True ' DLQ mit DistanceB wird es nie geben
@@ -285,7 +285,7 @@ Public Class HEPAFilterCalculator
       With .DistanceB
         If Double.IsNaN(filterdata.DistanceB.Value) Then
           ' DistanceB gets no default or limits, only a start value.
-          .Value = If(bestB <> -1, bestB, temp.VH1_MAX_A.Value)
+          .Value = If(bestB <> -1, bestB, aeroDynamicData.VH1_MAX_A.Value)
         Else
           .Value = filterdata.DistanceB.Value
         End If
