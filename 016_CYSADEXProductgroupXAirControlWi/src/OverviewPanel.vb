@@ -160,13 +160,13 @@ Public Class OverviewPanel
     ''' with the current UI culture.
     ''' </summary>
     Private Function GetPriceAsString(ByVal value As Double, ByVal format As String, ByVal translatingService As ITranslatingService) As Object
-        Dim s As Object
+        Dim priceText As Object
         If Double.IsNaN(value) Then
-            s = translatingService.Translate("on request")
+            priceText = translatingService.Translate("on request")
         Else
-            s = value.ToString(format, CultureInfo.CurrentUICulture)
+            priceText = value.ToString(format, CultureInfo.CurrentUICulture)
         End If
-        Return s
+        Return priceText
     End Function
 
     Private _PriceList As IDictionary(Of PriceKey, IPrice)
@@ -1007,25 +1007,25 @@ Public Class OverviewPanel
     Private Sub SimpleButton1_Click_1(ByVal sender As Object, ByVal e As EventArgs) Handles btnExcelExport.Click
         Try
             'hier werden alle Daten als Excel exportiert 
-            Dim temp As FileInfo = ExcelExportFile()
-            If temp IsNot Nothing Then
+            Dim exportFile As FileInfo = ExcelExportFile()
+            If exportFile IsNot Nothing Then
 
                 ' Keeps the set column widths in the export instead of fitting the columns to the
                 ' page width.
                 _gv.OptionsPrint.AutoWidth = False
-                Dim path = temp.Extension
+                Dim extension = exportFile.Extension
 
-                Select Case path
+                Select Case extension
                     Case ".xlsx"
 
-                        _exdg.ExportToXlsx(temp.FullName)
+                        _exdg.ExportToXlsx(exportFile.FullName)
 
                     Case ".xls"
-                        _exdg.ExportToXls(temp.FullName)
+                        _exdg.ExportToXls(exportFile.FullName)
                 End Select
 
                 Me.Cursor = Cursors.Default
-                System.Diagnostics.Process.Start(temp.FullName)
+                System.Diagnostics.Process.Start(exportFile.FullName)
             End If
             Me.Cursor = Cursors.Default
         Catch ex As Exception
