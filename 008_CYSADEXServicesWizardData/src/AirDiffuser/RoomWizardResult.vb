@@ -247,77 +247,77 @@ Namespace AirDiffuser
 
                 ' A VB array bound is the upper index, so Length - 1 gives one slot per header.
                 ' The eHeaders values must run from 0 without gaps.
-                Dim array([Enum].GetValues(GetType(eHeaders)).Length - 1) As Object
-                array(eHeaders.QTY) = QTY
+                Dim rowValues([Enum].GetValues(GetType(eHeaders)).Length - 1) As Object
+                rowValues(eHeaders.QTY) = QTY
 
                 ' A second order code is shown in the same cell on its own line.
                 If String.IsNullOrEmpty(Ordercode2) Then
-                    array(eHeaders.Ordercode) = Ordercode
+                    rowValues(eHeaders.Ordercode) = Ordercode
                 Else
-                    array(eHeaders.Ordercode) = Ordercode & Environment.NewLine & Ordercode2
+                    rowValues(eHeaders.Ordercode) = Ordercode & Environment.NewLine & Ordercode2
                 End If
 
-                array(eHeaders.V) = AirVolumeFlow
+                rowValues(eHeaders.V) = AirVolumeFlow
                 ' NaN is shown as 0 instead of being rounded. The same guard applies to dtH1, vL,
                 ' dtL, A and B.
-                array(eHeaders.Vh1) = If(Double.IsNaN(vH1), 0, vH1.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Speed)))
-                array(eHeaders.dtH1) = If(Double.IsNaN(dtH1), 0, dtH1.round(units.Precision(Tools.Interchange.clsUnits.eUnit.DeltaT)))
-                array(eHeaders.Vl) = If(Double.IsNaN(vL), 0, vL.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Speed)))
-                array(eHeaders.dtL) = If(Double.IsNaN(dtL), 0, dtL.round(units.Precision(Tools.Interchange.clsUnits.eUnit.DeltaT)))
+                rowValues(eHeaders.Vh1) = If(Double.IsNaN(vH1), 0, vH1.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Speed)))
+                rowValues(eHeaders.dtH1) = If(Double.IsNaN(dtH1), 0, dtH1.round(units.Precision(Tools.Interchange.clsUnits.eUnit.DeltaT)))
+                rowValues(eHeaders.Vl) = If(Double.IsNaN(vL), 0, vL.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Speed)))
+                rowValues(eHeaders.dtL) = If(Double.IsNaN(dtL), 0, dtL.round(units.Precision(Tools.Interchange.clsUnits.eUnit.DeltaT)))
                 ' DPt, LWA, NC and the L1, X and Y lengths have no NaN guard, so a NaN passes
                 ' through to the grid.
-                array(eHeaders.dp) = dPt.round(units.Precision(Tools.Interchange.clsUnits.eUnit.eDptCoefficient))
-                array(eHeaders.LWA) = LWA.round(units.Precision(Tools.Interchange.clsUnits.eUnit.eSoundpower))
+                rowValues(eHeaders.dp) = dPt.round(units.Precision(Tools.Interchange.clsUnits.eUnit.eDptCoefficient))
+                rowValues(eHeaders.LWA) = LWA.round(units.Precision(Tools.Interchange.clsUnits.eUnit.eSoundpower))
                 ' NC is rounded with the sound-power precision, the same as LWA.
-                array(eHeaders.NC) = NC.round(units.Precision(Tools.Interchange.clsUnits.eUnit.eSoundpower))
-                array(eHeaders.A) = If(Double.IsNaN(A), 0, A.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length)))
-                array(eHeaders.B) = If(Double.IsNaN(B), 0, B.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length)))
-                array(eHeaders.ActiveL) = ActiveL
-                array(eHeaders.FaceL) = DiffLength.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length)) 'L1
-                array(eHeaders.X1) = X1.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length))
-                array(eHeaders.X2) = X2.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length))
-                array(eHeaders.Y1) = Y1.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length))
-                array(eHeaders.Y2) = Y2.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length))
-                array(eHeaders.UnitPrice) = Price
-                array(eHeaders.TotalPrice) = PriceTotal
-                array(eHeaders.QTYSorted) = QTYSorted
-                array(eHeaders.OrderKeySorted) = OrderKeySorted
+                rowValues(eHeaders.NC) = NC.round(units.Precision(Tools.Interchange.clsUnits.eUnit.eSoundpower))
+                rowValues(eHeaders.A) = If(Double.IsNaN(A), 0, A.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length)))
+                rowValues(eHeaders.B) = If(Double.IsNaN(B), 0, B.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length)))
+                rowValues(eHeaders.ActiveL) = ActiveL
+                rowValues(eHeaders.FaceL) = DiffLength.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length)) 'L1
+                rowValues(eHeaders.X1) = X1.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length))
+                rowValues(eHeaders.X2) = X2.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length))
+                rowValues(eHeaders.Y1) = Y1.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length))
+                rowValues(eHeaders.Y2) = Y2.round(units.Precision(Tools.Interchange.clsUnits.eUnit.Length))
+                rowValues(eHeaders.UnitPrice) = Price
+                rowValues(eHeaders.TotalPrice) = PriceTotal
+                rowValues(eHeaders.QTYSorted) = QTYSorted
+                rowValues(eHeaders.OrderKeySorted) = OrderKeySorted
                 ' Sort key for vH1: values from 0.1 up are kept, positive values below 0.1 become
                 ' 0.1, and zero, negatives and NaN become 0. For example 0.05 gives 0.1 and -0.2
                 ' gives 0.
-                array(eHeaders.Vh1Sorted) = If(vH1 >= 0.1, vH1, CDbl(If(vH1 > 0, 0.1D, 0D)))
+                rowValues(eHeaders.Vh1Sorted) = If(vH1 >= 0.1, vH1, CDbl(If(vH1 > 0, 0.1D, 0D)))
                 ' Sort keys keep full precision, so rows that display equal after rounding still
                 ' order by their real value.
-                array(eHeaders.dtH1Sorted) = If(Double.IsNaN(dtH1), 0, dtH1)
-                array(eHeaders.VlSorted) = If(vL >= 0.1, vL, CDbl(If(vL > 0, 0.1D, 0D)))
-                array(eHeaders.dtLSorted) = If(Double.IsNaN(dtL), 0, dtL)
+                rowValues(eHeaders.dtH1Sorted) = If(Double.IsNaN(dtH1), 0, dtH1)
+                rowValues(eHeaders.VlSorted) = If(vL >= 0.1, vL, CDbl(If(vL > 0, 0.1D, 0D)))
+                rowValues(eHeaders.dtLSorted) = If(Double.IsNaN(dtL), 0, dtL)
                 ' LWA sort keys have a floor of 15, so 12 sorts as 15. NaN also becomes 15, since
                 ' NaN > 15 is false.
-                array(eHeaders.LWASorted) = If(LWA > 15, LWA, 15)
+                rowValues(eHeaders.LWASorted) = If(LWA > 15, LWA, 15)
                 ' NC sort keys have a floor of 9 by the same rule.
-                array(eHeaders.NCSorted) = If(NC > 9, NC, 9)
-                array(eHeaders.ASorted) = If(Double.IsNaN(A), 0, A)
-                array(eHeaders.BSorted) = If(Double.IsNaN(B), 0, B)
-                array(eHeaders.ActiveLSorted) = ActiveLSorted
-                array(eHeaders.PriceSorted) = PriceSorted
-                array(eHeaders.PriceTotalSorted) = PriceTotalSorted
-                array(eHeaders.ProductPicture) = ProductPicture 'LogoPath
+                rowValues(eHeaders.NCSorted) = If(NC > 9, NC, 9)
+                rowValues(eHeaders.ASorted) = If(Double.IsNaN(A), 0, A)
+                rowValues(eHeaders.BSorted) = If(Double.IsNaN(B), 0, B)
+                rowValues(eHeaders.ActiveLSorted) = ActiveLSorted
+                rowValues(eHeaders.PriceSorted) = PriceSorted
+                rowValues(eHeaders.PriceTotalSorted) = PriceTotalSorted
+                rowValues(eHeaders.ProductPicture) = ProductPicture 'LogoPath
 
                 ' Columns from here on carry the enum names as text and the raw identifiers, none
                 ' of them rounded.
-                array(eHeaders.Index) = Index
-                array(eHeaders.Key) = PrimaryKey
-                array(eHeaders.OutletTypeNo) = OutletType.ToString
-                array(eHeaders.OrientationNo) = Orientation.ToString
-                array(eHeaders.ElementsInWidth) = DiffInWidth
-                array(eHeaders.ElementsInLength) = DiffInLength
-                array(eHeaders.OrdercodeIntern) = OrdercodeIntern
-                array(eHeaders.Methode) = Methode
-                array(eHeaders.PriceState) = PriceState
-                array(eHeaders.Serie) = Serie
-                array(eHeaders.QTYHidden) = QTYHidden
+                rowValues(eHeaders.Index) = Index
+                rowValues(eHeaders.Key) = PrimaryKey
+                rowValues(eHeaders.OutletTypeNo) = OutletType.ToString
+                rowValues(eHeaders.OrientationNo) = Orientation.ToString
+                rowValues(eHeaders.ElementsInWidth) = DiffInWidth
+                rowValues(eHeaders.ElementsInLength) = DiffInLength
+                rowValues(eHeaders.OrdercodeIntern) = OrdercodeIntern
+                rowValues(eHeaders.Methode) = Methode
+                rowValues(eHeaders.PriceState) = PriceState
+                rowValues(eHeaders.Serie) = Serie
+                rowValues(eHeaders.QTYHidden) = QTYHidden
 
-                Return array
+                Return rowValues
             End Get
         End Property
     End Class

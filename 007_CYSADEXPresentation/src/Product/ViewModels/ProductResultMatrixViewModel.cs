@@ -258,9 +258,9 @@ namespace CYSADEX.Presentation.Product.ViewModels
 
       foreach (var matrixItem in _matrixItems)
       {
-        IList list = matrixItem as List<ResultCellBase>;
+        IList rowCells = matrixItem as List<ResultCellBase>;
 
-        foreach (var resultCell in list)
+        foreach (var resultCell in rowCells)
         {
           if (resultCell is ResultListCellTechnicalPropertyMatrix resultListCellTechnicalPropertyMatrix)
           {
