@@ -12,16 +12,16 @@ Public Class LabControlAccessoriesModuleProvider : Inherits ModuleProvider
 
     Public Overrides Function GetModulByData(data As IProductData) As ICysadexModule
         ' A new module is created on every call, so positions never share one.
-        Dim mod1 = New LabControlAccessoriesCysadexModule
-        mod1.Initialize(data)
+        Dim productModule = New LabControlAccessoriesCysadexModule
+        productModule.Initialize(data)
 
-        Return mod1
+        Return productModule
     End Function
 
     Public Overrides Function GetModulByOrderCode(orderCode As ICode) As ICysadexModule
-        Dim mod1 = New LabControlAccessoriesCysadexModule
-        mod1.Initialize(orderCode)
-        Return mod1
+        Dim productModule = New LabControlAccessoriesCysadexModule
+        productModule.Initialize(orderCode)
+        Return productModule
     End Function
 
     Public Overrides Function GetDataBySerie(orderCode As ICode) As IProductData

@@ -30,14 +30,14 @@ Public Class FireDampersEUModuleProvider
     ''' <returns>The Module</returns>
     Public Overrides Function GetModulByData(data As IProductData) As ICysadexModule
         ' Each call returns a new module. Modules are not cached or shared.
-        Dim mod1 As New FireDampersEUCysadexModule()
-        mod1.Initialize(data)
-        Return mod1
+        Dim productModule As New FireDampersEUCysadexModule()
+        productModule.Initialize(data)
+        Return productModule
     End Function
     Public Overrides Function GetModulByOrderCode(orderCode As ICode) As ICysadexModule
-        Dim mod1 As New FireDampersEUCysadexModule()
-        mod1.Initialize(orderCode)
-        Return mod1
+        Dim productModule As New FireDampersEUCysadexModule()
+        productModule.Initialize(orderCode)
+        Return productModule
     End Function
 
     ''' <summary>
