@@ -45,11 +45,11 @@ Partial Public Class ZonesAreasPanel
     ''' </summary>
     Private Sub CopyZone(ByVal _FromZone As Zone, ByVal _ToZone As Zone)
         ' Each target gets an OrderCode object produced by Clone, not the source's reference.
-        Dim oc1 As OrderCode = CType(CType(_FromZone.MyDataBindingSupply.CurrentOrderCode, ICloneable).Clone, OrderCode)
-        Dim oc2 As OrderCode = CType(CType(_FromZone.MyDataBindingExhaust.CurrentOrderCode, ICloneable).Clone, OrderCode)
+        Dim supplyOrderCode As OrderCode = CType(CType(_FromZone.MyDataBindingSupply.CurrentOrderCode, ICloneable).Clone, OrderCode)
+        Dim exhaustOrderCode As OrderCode = CType(CType(_FromZone.MyDataBindingExhaust.CurrentOrderCode, ICloneable).Clone, OrderCode)
 
-        _ToZone.MyDataBindingSupply.CurrentOrderCode = oc1
-        _ToZone.MyDataBindingExhaust.CurrentOrderCode = oc2
+        _ToZone.MyDataBindingSupply.CurrentOrderCode = supplyOrderCode
+        _ToZone.MyDataBindingExhaust.CurrentOrderCode = exhaustOrderCode
 
         ' Clearing first drops controllers the target held that the source lacks. It also
         ' keeps Add below from meeting a key that is already present.
