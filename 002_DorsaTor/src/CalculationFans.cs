@@ -487,9 +487,7 @@ namespace DorsaTor
             // Fan law: power scales with the cube of the speed ratio. The nearest power curve is
             // read at the starting point's airflow and then scaled. For example, 1120/1400 = 0.8
             // gives 0.512 times the curve value.
-            double e = Math.Pow(op / (double)pow.Rpm, 3) * _pow;
-
-            return e;
+            return Math.Pow(op / (double)pow.Rpm, 3) * _pow;
         }
 
         double getOperatingCurrent_EC(double inputVoltage, double airflow, double staticPressure, ref double electricalCorrectionCoefficient, ref double operatingCosPhi)
@@ -588,9 +586,7 @@ namespace DorsaTor
             // gives 0.84. Outside the rpm range the two end curves are extrapolated.
             double b = (y1 - y2) / (x2 - x1);
             double a = y1 - b * x2;
-            double y = b * RPM + a;
-
-            return y;
+            return b * RPM + a;
         }
 
 

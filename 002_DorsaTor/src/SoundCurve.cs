@@ -41,9 +41,7 @@ namespace DorsaTor
 
 		public double calcTerces(double airflow, double rpm, double pressure)
 		{
-			double ret = 0.0d;
-
-			return ret;
+			return 0.0d;
 		}
 
 		public double getSoundPower(double airflowOrStaticPressure, double rpm)

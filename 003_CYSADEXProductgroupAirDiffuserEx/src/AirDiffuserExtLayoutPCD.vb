@@ -66,9 +66,7 @@ Public Class AirDiffuserExtLayoutPCD
             Dim volumeInTargetUnits As String = objUnit.Unit(Tools.Interchange.clsUnits.eUnit.eVolumenstrom)
 
             ' Gives "= value unit", formatted in the unit system from the settings.
-            Dim result As String = String.Format("= {0} {1}", objUnit.DisplayValue(flowrate, Tools.Interchange.clsUnits.eUnit.eVolumenstrom), volumeInTargetUnits)
-
-            Return result
+            Return String.Format("= {0} {1}", objUnit.DisplayValue(flowrate, Tools.Interchange.clsUnits.eUnit.eVolumenstrom), volumeInTargetUnits)
         End Get
     End Property
 #End Region

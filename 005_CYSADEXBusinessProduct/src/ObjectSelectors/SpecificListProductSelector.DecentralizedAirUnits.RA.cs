@@ -694,9 +694,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 		/// <returns></returns>
 		protected override bool SurvivesFilter(IProduct entry)
 		{
-			var filter = base.SurvivesFilter(entry);
-
-			return filter;
+			return base.SurvivesFilter(entry);
 		}
 
 		protected override void LockCurrentOrdercode()
