@@ -96,7 +96,7 @@ Public Class XGrillDetailReport
 				uTop2 = uTop1 + 5
 				uTop3 = uTop2 + 10
 			End If
-			' fontsize holds a melnolial position, not a font size. It is exported as UPart4_Top
+			' fontsize holds a vertical position, not a font size. It is exported as UPart4_Top
 			' and used below as a top for tables and the specification.
 			fontsize = uTop3 + If(WizardDataAvailable, 25, 40) - If(eProductType = Tools.Interchange.OrderCode.eProductGroupType.AirDiffuserInduction, 10, 0)
 			uTop4 = fontsize + 30

@@ -61,7 +61,7 @@ namespace DorsaTor
                 // The guide lines run from the operating point left to minimumValueX and down to y
                 // = 0.
                 addHorizontalLineToChart(c, _airflow, _staticPressure, minimumValueX, "OperatingPointHorizontalLine");
-                addMelnolialLineToChart(c, _airflow, _staticPressure, minimumValueX, "OperatingPointMelnolialLine");
+                addVerticalLineToChart(c, _airflow, _staticPressure, minimumValueX, "OperatingPointVerticalLine");
                 addLegendToChart(c);
 
                 return GenerateBitmapFromChart(c);
@@ -150,7 +150,7 @@ namespace DorsaTor
             _chart.Series[lineName].IsVisibleInLegend = false;
         }
 
-        private void addMelnolialLineToChart(Chart _chart, double xCoordinate, double yCoordinate, double minAxisX, string lineName)
+        private void addVerticalLineToChart(Chart _chart, double xCoordinate, double yCoordinate, double minAxisX, string lineName)
         {
             _chart.Series.Add(lineName);
             _chart.Series[lineName].Points.AddXY(xCoordinate, yCoordinate);

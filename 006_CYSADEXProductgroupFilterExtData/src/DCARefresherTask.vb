@@ -54,7 +54,7 @@ Public Class DCARefresherTask
                     dataInstallation.Brace = 0
 
                     dataInstallation.CellFrameHorizontal = dataFilter.Horizontal
-                    dataInstallation.CellFrameMelnolial = dataFilter.Melnolial
+                    dataInstallation.CellFrameVertical = dataFilter.Vertical
                     ' The cell frame grid is laid out from the top left corner for this
                     ' series.
                     dataInstallation.HasTopLeftOrigin = True

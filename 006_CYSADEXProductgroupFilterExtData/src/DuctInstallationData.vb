@@ -32,7 +32,7 @@ Public Class DuctInstallationData
     <DataMember()> Private _edgeLength As Single
     <DataMember()> Private _brace As Single
     <DataMember()> Private _cellFrameHorizontal As Double
-    <DataMember()> Private _cellFrameMelnolial As Double
+    <DataMember()> Private _cellFrameVertical As Double
     <DataMember()> Private _hasTopLeftOrigin As Boolean
     ''' <summary>
     ''' Starts at -1 only for instances created in code. A deserialized object without this
@@ -170,12 +170,12 @@ Public Class DuctInstallationData
         End Set
     End Property
 
-    Public Property CellFrameMelnolial() As Double
+    Public Property CellFrameVertical() As Double
         Get
-            Return _cellFrameMelnolial
+            Return _cellFrameVertical
         End Get
         Set(ByVal value As Double)
-            _cellFrameMelnolial = value
+            _cellFrameVertical = value
         End Set
     End Property
 

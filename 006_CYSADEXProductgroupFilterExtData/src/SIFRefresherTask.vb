@@ -5,7 +5,7 @@ Imports CYSADEX.Data.DataAccess.Interfaces
 
 ''' <summary>
 ''' Fills duct installation data for the SIF series from the variant and the number of cell
-''' frames horizontally and melnolially.
+''' frames horizontally and vertically.
 ''' </summary>
 Public Class SIFRefresherTask
     Inherits FilterRefresherTask
@@ -18,7 +18,7 @@ Public Class SIFRefresherTask
 
     Private Const NumberCellFramesPartKey As String = "02"
     Private Const HorizontalOptionKey As String = "01"
-    Private Const MelnolialOptionKey As String = "02"
+    Private Const VerticalOptionKey As String = "02"
 
     Public Overrides Function CanDealWith(serie As String) As Boolean
         Return serie = SupportedSerie
@@ -41,11 +41,11 @@ Public Class SIFRefresherTask
                     ' them under that culture. E.g. "2.5" becomes "2,5" where the separator is
                     ' a comma.
                     Dim serieHorizontal = partNumberCellframes.GetOption(HorizontalOptionKey).CurrentSignature.SignaturKey.Replace(".", System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator)
-                    Dim serieMelnolial = partNumberCellframes.GetOption(MelnolialOptionKey).CurrentSignature.SignaturKey.Replace(".", System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator)
+                    Dim serieVertical = partNumberCellframes.GetOption(VerticalOptionKey).CurrentSignature.SignaturKey.Replace(".", System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator)
 
                     Dim serieVariante = partSerie.GetOption(VarianteOptionKey).CurrentSignature.SignaturKey
 
-                    Dim dataFilter = ServiceLocator.Current.GetInstance(Of IFilter_SIFRepository)().GetFilterData(serieVariante, serieHorizontal, serieMelnolial)
+                    Dim dataFilter = ServiceLocator.Current.GetInstance(Of IFilter_SIFRepository)().GetFilterData(serieVariante, serieHorizontal, serieVertical)
                     If dataFilter Is Nothing Then
                         Throw (New InvalidOperationException(String.Format("Filter data missing: Serie: '{0}', Variante: '{1}'", SupportedSerie, serieVariante)))
                     End If
@@ -53,7 +53,7 @@ Public Class SIFRefresherTask
                     ' CDbl parses under the current culture, matching the replacement above;
                     ' counts are stored as doubles and may be fractional.
                     dataInstallation.CellFrameHorizontal = CDbl(serieHorizontal)
-                    dataInstallation.CellFrameMelnolial = CDbl(serieMelnolial)
+                    dataInstallation.CellFrameVertical = CDbl(serieVertical)
 
                     ' Only the casing depth comes from the database; border and edge length
                     ' are fixed for this series.

@@ -52,7 +52,7 @@ Public Class UCARefresherTask
                     dataInstallation.Brace = 5
 
                     dataInstallation.CellFrameHorizontal = dataFilter.Horizontal
-                    dataInstallation.CellFrameMelnolial = dataFilter.Melnolial
+                    dataInstallation.CellFrameVertical = dataFilter.Vertical
                     ' The cell frame grid for this series is not laid out from the top left
                     ' corner.
                     dataInstallation.HasTopLeftOrigin = False

@@ -119,7 +119,7 @@ Partial Class LabControlAccessoriesLayout
         Me.infotextRichEditTextBox.Options.Behavior.Paste = DevExpress.XtraRichEdit.DocumentCapability.Disabled
         Me.infotextRichEditTextBox.Options.Behavior.Printing = DevExpress.XtraRichEdit.DocumentCapability.Disabled
         Me.infotextRichEditTextBox.Options.Behavior.ShowPopupMenu = DevExpress.XtraRichEdit.DocumentCapability.Disabled
-        Me.infotextRichEditTextBox.Options.MelnolialScrollbar.Visibility = DevExpress.XtraRichEdit.RichEditScrollbarVisibility.Visible
+        Me.infotextRichEditTextBox.Options.VerticalScrollbar.Visibility = DevExpress.XtraRichEdit.RichEditScrollbarVisibility.Visible
         Me.infotextRichEditTextBox.ReadOnly = True
         Me.infotextRichEditTextBox.Size = New System.Drawing.Size(671, 272)
         Me.infotextRichEditTextBox.TabIndex = 18

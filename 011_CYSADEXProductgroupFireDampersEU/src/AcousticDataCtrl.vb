@@ -216,7 +216,7 @@ Public Class AcousticDataCtrl
 
         Me.OctaveBandData.DataSource = myDTGrid.DefaultView
 
-        Me.RepositoryItemRichTextEdit1.MelnolialIndent = 0
+        Me.RepositoryItemRichTextEdit1.VerticalIndent = 0
         ' Column 0 holds the RTF label from Convert2RTF, so it needs the rich text editor to
         ' render it.
         Me.OctaveBandDataView.Columns(0).ColumnEdit = Me.RepositoryItemRichTextEdit1
@@ -250,7 +250,7 @@ Public Class AcousticDataCtrl
         Dim ctr As String = ""              ' TextAlignment
         Dim vspace As Integer = 0           ' VAlignment für Text im Grid
         Dim vert_rDPI As Integer = 0		' vert_rDPI
-        Dim vAlign As Integer				' Melnolial alignment
+        Dim vAlign As Integer				' Vertical alignment
         Dim rDPI As Single = 0
 
         Using g = Me.CreateGraphics()

@@ -414,7 +414,7 @@ Namespace OrderCode
         SILENCER_LAB = CInt(2 ^ 25) + 109
         CONTROL_UNIT = CInt(2 ^ 25) + 110
         eComfortDiffuser = Terminals
-        eComfortDiffuserMelnolial = VentilationTypesA
+        eComfortDiffuserVertical = VentilationTypesA
         eGrill = VariableDischarge
         eAirGrill = AirTerminals
         eFloorSeries = VariableSupplyDiffusers

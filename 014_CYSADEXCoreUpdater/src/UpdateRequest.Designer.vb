@@ -76,7 +76,7 @@ Partial Class UpdateRequest
         '
         'MessageLabel
         '
-        Me.MessageLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.MessageLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.TableLayoutPanel1.SetColumnSpan(Me.MessageLabel, 3)
         Me.MessageLabel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.MessageLabel.Location = New System.Drawing.Point(61, 7)

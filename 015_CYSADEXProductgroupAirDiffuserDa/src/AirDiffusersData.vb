@@ -459,7 +459,7 @@ Public Class AirDiffusersData
     ''' searches the discharge angle at which the jet reaches the occupied zone with the project's
     ''' maximum air velocity (isothermal with no temperature difference; at zero angle without a
     ''' search), the horizontal heating case the angle at which the warm jet still reaches the
-    ''' occupied zone, the melnolial heating case the penetration depth. Pressure drop and sound
+    ''' occupied zone, the vertical heating case the penetration depth. Pressure drop and sound
     ''' power follow at the angles found: slots 0 and 1 (cooling, heating) on the spigot, 3 and 4
     ''' mounted on the side of a duct. A case the operation does not calculate stays NaN.
     ''' </summary>
@@ -491,8 +491,8 @@ Public Class AirDiffusersData
                     Alpha_Heat = angle * 180 / Math.PI
                     VL_Heat = velocity : DTL_Heat = differenceL : DistanceL_Heat = length
                 End If
-            Case CoolHeatOperation.Heating_Melnolial
-                CalculateAeroDynamics.CalculateNozzlesHeatingMelnolialCase(AirDiffusersOrdercode.LTKey, volumeflow, _DeltaT_Heat.Value, aeff, length)
+            Case CoolHeatOperation.Heating_Vertical
+                CalculateAeroDynamics.CalculateNozzlesHeatingVerticalCase(AirDiffusersOrdercode.LTKey, volumeflow, _DeltaT_Heat.Value, aeff, length)
                 Alpha_Heat = 90
                 DistanceLMax = length
         End Select

@@ -57,9 +57,9 @@ Public Class AirDiffusersDetailReport
 		Const ULeftTitlePicture As Integer = 17
 
 		Dim eDiffuserType As OrderCode.eProductGroupType = _DataObject.AirDiffusersOrdercode.ProductType
-		' Selectable counts as melnolial here. DefinePhotos uses the same test for bShowDiagram, so
+		' Selectable counts as vertical here. DefinePhotos uses the same test for bShowDiagram, so
 		' layout and picture visibility stay in step; change both together.
-		Dim bMelnolial = _DataObject.AirDiffusersOrdercode.Airdirection = Zalnero.eAirDirection.Melnolial OrElse
+		Dim bVertical = _DataObject.AirDiffusersOrdercode.Airdirection = Zalnero.eAirDirection.Vertical OrElse
 			_DataObject.AirDiffusersOrdercode.Airdirection = Zalnero.eAirDirection.Selectable
 		Dim translationSvc = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 
@@ -104,10 +104,10 @@ Public Class AirDiffusersDetailReport
 				'DataTable5
 				UPart3_Top = UPart2_Top + If(WizardDataAvailable, 55, 30) - If(eDiffuserType = OrderCode.eProductGroupType.AirDiffDisplacement, 10, 0) + If(eDiffuserType = OrderCode.eProductGroupType.AirDiffRadial, 5, 0)
 				' This runs after UPart2_Top and UPart3_Top are computed and replaces both when
-				' the air direction is not melnolial. In that case Picture_1 is hidden, since
+				' the air direction is not vertical. In that case Picture_1 is hidden, since
 				' bShowDiagram is False in DefinePhotos. UPart4_Top to UPart6_Top then follow from
 				' the shortened UPart3_Top, so this block must stay before them.
-				If Not bMelnolial Then
+				If Not bVertical Then
 					UPart2_Top = UPart1_Top + 5
 					UPart3_Top = UPart2_Top + 10
 				End If
@@ -133,7 +133,7 @@ Public Class AirDiffusersDetailReport
 			' combined cooling-and-heating mode.
 			Dim bIsCoolingOrHeating As Boolean = _DataObject.CoolHeatOperationID = CoolHeatOperation.CoolingHeating Or
 												 _DataObject.CoolHeatOperationID = CoolHeatOperation.Heating_Horizontal Or
-												 _DataObject.CoolHeatOperationID = CoolHeatOperation.Heating_Melnolial
+												 _DataObject.CoolHeatOperationID = CoolHeatOperation.Heating_Vertical
 
 			' Picture 1
 			.Variables.Add("Picture_1Titel.Left", ULeftTitlePicture)
@@ -250,7 +250,7 @@ Public Class AirDiffusersDetailReport
 						Case CoolHeatOperation.CoolingHeating
 							bshowDatatable1 = True
 							bshowDatatable2 = True
-						Case CoolHeatOperation.Heating_Melnolial,
+						Case CoolHeatOperation.Heating_Vertical,
 							 CoolHeatOperation.Heating_Horizontal
 
 							bshowDatatable2 = True
@@ -429,10 +429,10 @@ Public Class AirDiffusersDetailReport
 			.Variables.Add("layout.Width", 42)
 			.Variables.Add("layout.Height", If(WizardDataAvailable, 72, 32))
 
-			' Hidden when cancelled or when the air direction is not melnolial. Otherwise a pendant
+			' Hidden when cancelled or when the air direction is not vertical. Otherwise a pendant
 			' shows it only with wizard data, a swing diffuser only when part 0 does not query as
 			' "F", and every other type always.
-			.Variables.Add("layoutValues.Show", If(_DataObject.Cancel, False, If(Not bMelnolial, False, If(eDiffuserType = OrderCode.eProductGroupType.AirDiffPendant, WizardDataAvailable, If(eDiffuserType = OrderCode.eProductGroupType.AirDiffSwing, Not _DataObject.OrderCode.Query("F", eOrderCodePart.P_0), True)))))
+			.Variables.Add("layoutValues.Show", If(_DataObject.Cancel, False, If(Not bVertical, False, If(eDiffuserType = OrderCode.eProductGroupType.AirDiffPendant, WizardDataAvailable, If(eDiffuserType = OrderCode.eProductGroupType.AirDiffSwing, Not _DataObject.OrderCode.Query("F", eOrderCodePart.P_0), True)))))
 			.Variables.Add("layoutValues.Left", 113)
 			' Both inner branches yield UPart2_Top, so without wizard data the product type does
 			' not move this text.
@@ -479,8 +479,8 @@ Public Class AirDiffusersDetailReport
 					heatingCooling = translationSvc.Translate("Cooling")
 				Case CoolHeatOperation.Heating_Horizontal
 					heatingCooling = translationSvc.Translate("Horizontal heating")
-				Case CoolHeatOperation.Heating_Melnolial
-					heatingCooling = translationSvc.Translate("Melnolial heating")
+				Case CoolHeatOperation.Heating_Vertical
+					heatingCooling = translationSvc.Translate("Vertical heating")
 				Case CoolHeatOperation.Isothermal
 					heatingCooling = translationSvc.Translate("Isothermal")
 				Case CoolHeatOperation.IsothermalZeroAngle
@@ -654,7 +654,7 @@ Public Class AirDiffusersDetailReport
 		Select Case _DataObject.CoolHeatOperationID
 			Case CoolHeatOperation.CoolingHeating,
 				 CoolHeatOperation.Heating_Horizontal,
-				 CoolHeatOperation.Heating_Melnolial
+				 CoolHeatOperation.Heating_Vertical
 				bIsHeating = True
 		End Select
 		LL.Variables.Add("DataObject.IsHeating", bIsHeating)
@@ -822,7 +822,7 @@ Public Class AirDiffusersDetailReport
 						sPicture1stdiagramTyp = "CTEO"
 					Case CoolHeatOperation.Heating_Horizontal
 						sPicture1stdiagramTyp = "WTEO"
-					Case CoolHeatOperation.Heating_Melnolial
+					Case CoolHeatOperation.Heating_Vertical
 						sPicture1stdiagramTyp = "WD"
 					Case CoolHeatOperation.Isothermal,
 						 CoolHeatOperation.IsothermalZeroAngle
@@ -883,9 +883,9 @@ Public Class AirDiffusersDetailReport
 
 		'---------------------------------------------------------------
 		Dim bShowDiagram As Boolean
-		' Must agree with bMelnolial in DefineLayout, which positions the diagrams for the same
+		' Must agree with bVertical in DefineLayout, which positions the diagrams for the same
 		' condition.
-		If _DataObject.AirDiffusersOrdercode.Airdirection = Zalnero.eAirDirection.Melnolial OrElse
+		If _DataObject.AirDiffusersOrdercode.Airdirection = Zalnero.eAirDirection.Vertical OrElse
 		   _DataObject.AirDiffusersOrdercode.Airdirection = Zalnero.eAirDirection.Selectable Then
 
 			bShowDiagram = True
@@ -902,7 +902,7 @@ Public Class AirDiffusersDetailReport
 			.Variables.Add("Picture_1.Show", bShowDiagram)
 
 			.Variables.Add("Picture_2.Path", sPicture2nddiagram)
-			' Requires a melnolial diagram plus one of: a pendant in CoolingHeating, a type that is
+			' Requires a vertical diagram plus one of: a pendant in CoolingHeating, a type that is
 			' neither pendant nor radial, or wizard data.
 			.Variables.Add("Picture_2.Show", bShowDiagram And
 					   (((eDiffuserType = OrderCode.eProductGroupType.AirDiffPendant) And
@@ -1040,7 +1040,7 @@ Public Class AirDiffusersDetailReport
 					dt.Rows.Add(dr)
 
 					' Angle of installation
-					If Not _DataObject.CoolHeatOperationID = CoolHeatOperation.Heating_Melnolial Then
+					If Not _DataObject.CoolHeatOperationID = CoolHeatOperation.Heating_Vertical Then
 						dr = dt.NewRow()
 						dr.Item("Parameter") = String.Concat(translationSvc.Translate("Installation angle"), " α{Inst}:")
 
@@ -1356,8 +1356,8 @@ Public Class AirDiffusersDetailReport
 					dt.Rows.Add(dr)
 
 					' Not applies to the comparison only, so this reads (mode is not
-					' Heating_Melnolial) Or displacement. Displacement always gets these rows.
-					If Not _DataObject.CoolHeatOperationID = CoolHeatOperation.Heating_Melnolial Or
+					' Heating_Vertical) Or displacement. Displacement always gets these rows.
+					If Not _DataObject.CoolHeatOperationID = CoolHeatOperation.Heating_Vertical Or
 						   diffuser = OrderCode.eProductGroupType.AirDiffDisplacement Then
 						dr = dt.NewRow()
 						dr.Item("Parameter") = String.Concat(translationSvc.Translate("Discharge angle"), " α:")
@@ -1521,8 +1521,8 @@ Public Class AirDiffusersDetailReport
 
 					End If
 
-					' Melnolial heating
-					If _DataObject.CoolHeatOperationID = CoolHeatOperation.Heating_Melnolial Or
+					' Vertical heating
+					If _DataObject.CoolHeatOperationID = CoolHeatOperation.Heating_Vertical Or
 					   diffuser = OrderCode.eProductGroupType.AirDiffDisplacement Then
 						dr = dt.NewRow()
 						dr.Item("Parameter") = String.Concat(translationSvc.Translate("Max. penetration depth"), " L{max}:")

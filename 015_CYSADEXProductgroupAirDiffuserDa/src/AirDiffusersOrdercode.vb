@@ -1415,7 +1415,7 @@ Public Class AirDiffusersOrdercode
 
     ''' <summary>
     ''' Extract for the extract versions ("A", for grilles the extract damper "AS"); otherwise the
-    ''' discharge direction the series part names ("V" melnolial, "H" horizontal) or, without one,
+    ''' discharge direction the series part names ("V" vertical, "H" horizontal) or, without one,
     ''' selectable. Grilles without the extract damper take supply and extract air; a jet nozzle,
     ''' whose "A" is its spigot connection, is selectable.
     ''' </summary>
@@ -1429,7 +1429,7 @@ Public Class AirDiffusersOrdercode
                 Case Me.Query("A")
                     Return Zalnero.eAirDirection.ExtractAir
                 Case Me.Query("V")
-                    Return Zalnero.eAirDirection.Melnolial
+                    Return Zalnero.eAirDirection.Vertical
                 Case Me.Query("H")
                     Return Zalnero.eAirDirection.Horizontal
                 Case Else

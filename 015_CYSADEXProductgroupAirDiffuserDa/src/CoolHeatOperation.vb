@@ -5,7 +5,7 @@
 Public Enum CoolHeatOperation
     Cooling = 0
     Heating_Horizontal
-    Heating_Melnolial
+    Heating_Vertical
     Isothermal
     IsothermalZeroAngle
     CoolingHeating

@@ -39,7 +39,7 @@ namespace DevExpress.CodedUIExtension {
 			// The client size follows the auto-sized label, so the text must be set first.
 			// MaximumSize caps the width at 300 and wraps longer text.
 			this.ClientSize = labelMessage.Size;
-			// Right-aligned and melnolially centred. For example, a 1920x1040 working area and a
+			// Right-aligned and vertically centred. For example, a 1920x1040 working area and a
 			// 316x200 window give the location (1604, 420).
 			this.Location = new System.Drawing.Point(screenWidth - this.Width, screenHeight / 2 - this.Height / 2);
 			this.ResumeLayout();

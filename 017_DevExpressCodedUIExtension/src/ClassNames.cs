@@ -69,7 +69,7 @@ namespace DevExpress.CodedUIExtension
         public const string PopupOutlookDateFilterControl = "PopupOutlookDateFilterControl";
         public const string PopupContainerForm = "PopupContainerForm";
         public const string PopupContainerEdit = "PopupContainerEdit";
-        public const string XtraScrollableControlMelnolialScroll = "XtraScrollableControlMelnolialScroll";
+        public const string XtraScrollableControlVerticalScroll = "XtraScrollableControlVerticalScroll";
         public const string XtraScrollableControlHorizontalScroll = "XtraScrollableControlHorizontalScroll";
         public const string ColumnCustomizationListBoxItem = "ColumnCustomizationListBoxItem";
         public const string BandCustomizationListBoxItem = "BandCustomizationListBoxItem";
@@ -185,17 +185,17 @@ namespace DevExpress.CodedUIExtension
         public const string NavBarUpButton = "NavBarUpButton";
         public const string NavBarDownButton = "NavBarDownButton";
 
-        public const string MelnolialGridCell = "MelnolialGridCell";
-        public const string MelnolialGridRow = "MelnolialGridRow";
-        public const string MelnolialGridCategoryRow = "MelnolialGridCategoryRow";
-        public const string MelnolialGridHeaderCell = "MelnolialGridHeaderCell";
-        public const string MelnolialGridExpandButton = "MelnolialGridExpandButton";
-        public const string MelnolialGridRecordValueEdge = "MelnolialGridRecordValueEdge";
-        public const string MelnolialGridHeaderSeparator = "MelnolialGridHeaderSeparator";
-        public const string MelnolialGridRowEdge = "MelnolialGridRowEdge";
-        public const string MelnolialGridMultiEditorCellSeparator = "MelnolialGridMultiEditorCellSeparator";
-        public const string MelnolialGridBandEdge = "MelnolialGridBandEdge";
-        public const string MelnolialGridHeaderCellImage = "MelnolialGridHeaderCellImage";
+        public const string VerticalGridCell = "VerticalGridCell";
+        public const string VerticalGridRow = "VerticalGridRow";
+        public const string VerticalGridCategoryRow = "VerticalGridCategoryRow";
+        public const string VerticalGridHeaderCell = "VerticalGridHeaderCell";
+        public const string VerticalGridExpandButton = "VerticalGridExpandButton";
+        public const string VerticalGridRecordValueEdge = "VerticalGridRecordValueEdge";
+        public const string VerticalGridHeaderSeparator = "VerticalGridHeaderSeparator";
+        public const string VerticalGridRowEdge = "VerticalGridRowEdge";
+        public const string VerticalGridMultiEditorCellSeparator = "VerticalGridMultiEditorCellSeparator";
+        public const string VerticalGridBandEdge = "VerticalGridBandEdge";
+        public const string VerticalGridHeaderCellImage = "VerticalGridHeaderCellImage";
 
         public const string PropertyGridCell = "PropertyGridCell";
         public const string PropertyGridRow = "PropertyGridRow";

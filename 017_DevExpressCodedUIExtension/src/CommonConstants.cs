@@ -24,7 +24,7 @@ namespace DevExpress.CodedUIExtension {
         public const string AutoSearchText = "[AutoSearchText]";
         public const string MRUEditItemsCountString = "[MRUEditItemsCount]";
         public const string MRUEditItemString = "[MRUItem]";
-        public const string MelnolialScroll = "MelnolialScroll";
+        public const string VerticalScroll = "VerticalScroll";
         public const string HorizontalScroll = "HorizontalScroll";
         public const string PopupForm = "PopupForm";
         public const string Group = "[Group]";

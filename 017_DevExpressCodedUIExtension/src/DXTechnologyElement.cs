@@ -268,9 +268,9 @@ namespace DevExpress.CodedUIExtension
             }
             else if (Parent is TreeListCellTechnologyElement)
                 return (Parent as TreeListCellTechnologyElement).GetActiveEditorName(this);
-            else if (Parent is MelnolialGridTechnologyElement)
+            else if (Parent is VerticalGridTechnologyElement)
             {
-                name = (Parent as MelnolialGridTechnologyElement).GetActiveEditorName(this);
+                name = (Parent as VerticalGridTechnologyElement).GetActiveEditorName(this);
                 if (name != null)
                     return name;
             }

@@ -72,7 +72,7 @@ namespace DevExpress.CodedUIExtension {
 				// call; a cached result with IsElementFound false is always refetched.
 				if((DateTime.Now - lastUpdateTime).TotalMilliseconds > 50 || !variableInfoInternal.IsElementFound) {
 					lastUpdateTime = DateTime.Now;
-					variableInfoInternal = IpcConnectionHelper.GetRemoteObject(WindowHandle).MelnolialGridMethods.GetPropertyDescriptionVariableInfo(WindowHandle);
+					variableInfoInternal = IpcConnectionHelper.GetRemoteObject(WindowHandle).VerticalGridMethods.GetPropertyDescriptionVariableInfo(WindowHandle);
 				}
 				return variableInfoInternal;
 			}

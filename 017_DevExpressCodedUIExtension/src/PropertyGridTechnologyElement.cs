@@ -6,11 +6,11 @@ namespace DevExpress.CodedUIExtension {
 	using System.Windows.Forms;
 
 	/// <summary>
-	/// Same behaviour as a melnolial grid; only the reported control type differs, which child
+	/// Same behaviour as a vertical grid; only the reported control type differs, which child
 	/// elements use to pick PropertyGrid names.
 	/// </summary>
 	[ComVisible(true)]
-	public class PropertyGridTechnologyElement : MelnolialGridTechnologyElement {
+	public class PropertyGridTechnologyElement : VerticalGridTechnologyElement {
 		public PropertyGridTechnologyElement(IntPtr windowHandle)
 			: base(windowHandle) {
 		}

@@ -25,13 +25,13 @@ namespace DevExpress.CodedUIExtension {
 		}
 	}
 	[System.Runtime.InteropServices.ComVisible(true)]
-	public class MelnolialRulerTechnologyElement : DXTechnologyElement {
-		public MelnolialRulerTechnologyElement(IntPtr windowHandle)
+	public class VerticalRulerTechnologyElement : DXTechnologyElement {
+		public VerticalRulerTechnologyElement(IntPtr windowHandle)
 			: base(windowHandle) {
 		}
 		public override string ControlTypeName {
 			get {
-				return TestControlsHelper.DXControlTypes.MelnolialRuler;
+				return TestControlsHelper.DXControlTypes.VerticalRuler;
 			}
 		}
 	}

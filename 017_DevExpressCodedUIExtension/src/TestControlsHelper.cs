@@ -96,21 +96,21 @@ namespace DevExpress.CodedUIExtension {
             testControlsTypes.Add(DXControlTypes.Window, typeof(DXWindow));
             testControlsTypes.Add(DXControlTypes.DockPanel, typeof(DXDockPanel));
             
-            testControlsTypes.Add(DXControlTypes.MelnolialGrid, typeof(DXMelnolialGrid));
-            testControlsTypes.Add(DXControlTypes.MelnolialGridCell, typeof(DXMelnolialGridCell));
-            testControlsTypes.Add(DXControlTypes.MelnolialGridRow, typeof(DXMelnolialGridRow));
+            testControlsTypes.Add(DXControlTypes.VerticalGrid, typeof(DXVerticalGrid));
+            testControlsTypes.Add(DXControlTypes.VerticalGridCell, typeof(DXVerticalGridCell));
+            testControlsTypes.Add(DXControlTypes.VerticalGridRow, typeof(DXVerticalGridRow));
             // Category rows use the same wrapper as ordinary rows.
-            testControlsTypes.Add(DXControlTypes.MelnolialGridCategoryRow, typeof(DXMelnolialGridRow));
-            testControlsTypes.Add(DXControlTypes.MelnolialGridHeaderCell, typeof(DXMelnolialGridHeaderCell));
+            testControlsTypes.Add(DXControlTypes.VerticalGridCategoryRow, typeof(DXVerticalGridRow));
+            testControlsTypes.Add(DXControlTypes.VerticalGridHeaderCell, typeof(DXVerticalGridHeaderCell));
 
-            // Property grid kinds reuse the melnolial grid wrappers one for one, including category
-            // rows. Their names are distinct, so none of these adds collides with the melnolial
+            // Property grid kinds reuse the vertical grid wrappers one for one, including category
+            // rows. Their names are distinct, so none of these adds collides with the vertical
             // grid entries.
-            testControlsTypes.Add(DXControlTypes.PropertyGrid, typeof(DXMelnolialGrid));
-            testControlsTypes.Add(DXControlTypes.PropertyGridCell, typeof(DXMelnolialGridCell));
-            testControlsTypes.Add(DXControlTypes.PropertyGridRow, typeof(DXMelnolialGridRow));
-            testControlsTypes.Add(DXControlTypes.PropertyGridCategoryRow, typeof(DXMelnolialGridRow));
-            testControlsTypes.Add(DXControlTypes.PropertyGridHeaderCell, typeof(DXMelnolialGridHeaderCell));
+            testControlsTypes.Add(DXControlTypes.PropertyGrid, typeof(DXVerticalGrid));
+            testControlsTypes.Add(DXControlTypes.PropertyGridCell, typeof(DXVerticalGridCell));
+            testControlsTypes.Add(DXControlTypes.PropertyGridRow, typeof(DXVerticalGridRow));
+            testControlsTypes.Add(DXControlTypes.PropertyGridCategoryRow, typeof(DXVerticalGridRow));
+            testControlsTypes.Add(DXControlTypes.PropertyGridHeaderCell, typeof(DXVerticalGridHeaderCell));
 
             testControlsTypes.Add(DXControlTypes.TreeList, typeof(DXTreeList));
             testControlsTypes.Add(DXControlTypes.TreeListCell, typeof(DXTreeListCell));
@@ -166,7 +166,7 @@ namespace DevExpress.CodedUIExtension {
         /// <summary>The class names the elements report, as ClassNames holds them.</summary>
         public class DXClassNames : ClassNames { }
         /// <summary>The names of the values the elements report, as the test controls' property names hold them.</summary>
-        public class DXValues : DXMelnolialGridRow.PropertyNames { }
+        public class DXValues : DXVerticalGridRow.PropertyNames { }
         /// <summary>The names of the properties read from the controls.</summary>
         public class DXPropertyNames : DXTestControl.PropertyNames { }
         public class DXControlTypes {
@@ -290,18 +290,18 @@ namespace DevExpress.CodedUIExtension {
             public static string TreeListSummaryFooterCell = "TreeListSummaryFooterCell";
             public static string TreeListElement = "TreeListElement";
 
-            public static string MelnolialGrid = "MelnolialGrid";
-            public static string MelnolialGridCell = "MelnolialGridCell";
-            public static string MelnolialGridRow = "MelnolialGridRow";
-            public static string MelnolialGridCategoryRow = "MelnolialGridCategoryRow";
-            public static string MelnolialGridHeaderCell = "MelnolialGridHeaderCell";
-            public static string MelnolialGridExpandButton = "MelnolialGridExpandButton";
-            public static string MelnolialGridRecordValueEdge = "MelnolialGridRecordValueEdge";
-            public static string MelnolialGridHeaderSeparator = "MelnolialGridHeaderSeparator";
-            public static string MelnolialGridRowEdge = "MelnolialGridRowEdge";
-            public static string MelnolialGridMultiEditorCellSeparator = "MelnolialGridMultiEditorCellSeparator";
-            public static string MelnolialGridBandEdge = "MelnolialGridBandEdge";
-            public static string MelnolialGridHeaderCellImage = "MelnolialGridHeaderCellImage";
+            public static string VerticalGrid = "VerticalGrid";
+            public static string VerticalGridCell = "VerticalGridCell";
+            public static string VerticalGridRow = "VerticalGridRow";
+            public static string VerticalGridCategoryRow = "VerticalGridCategoryRow";
+            public static string VerticalGridHeaderCell = "VerticalGridHeaderCell";
+            public static string VerticalGridExpandButton = "VerticalGridExpandButton";
+            public static string VerticalGridRecordValueEdge = "VerticalGridRecordValueEdge";
+            public static string VerticalGridHeaderSeparator = "VerticalGridHeaderSeparator";
+            public static string VerticalGridRowEdge = "VerticalGridRowEdge";
+            public static string VerticalGridMultiEditorCellSeparator = "VerticalGridMultiEditorCellSeparator";
+            public static string VerticalGridBandEdge = "VerticalGridBandEdge";
+            public static string VerticalGridHeaderCellImage = "VerticalGridHeaderCellImage";
 
             public static string PropertyGrid = "PropertyGrid";
             public static string PropertyGridCell = "PropertyGridCell";
@@ -319,7 +319,7 @@ namespace DevExpress.CodedUIExtension {
 
             public static string RichEdit = "RichEdit";
             public static string HorizontalRuler = "HorizontalRuler";
-            public static string MelnolialRuler = "MelnolialRuler";
+            public static string VerticalRuler = "VerticalRuler";
 
             public static string AccordionControl = "AccordionControl";
             public static string AccordionControlGroup = "AccordionControlGroup";

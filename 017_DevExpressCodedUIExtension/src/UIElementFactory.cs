@@ -274,17 +274,17 @@ namespace DevExpress.CodedUIExtension {
                 case DXControlsSupported.TreeListControl:
                     uiTechnologyElement = new TreeListTechnologyElement(handle);
                     break;
-                case DXControlsSupported.MelnolialGridControl:
-                    uiTechnologyElement = new MelnolialGridTechnologyElement(handle);
+                case DXControlsSupported.VerticalGridControl:
+                    uiTechnologyElement = new VerticalGridTechnologyElement(handle);
                     break;
                 case DXControlsSupported.PropertyGridControl:
                     uiTechnologyElement = new PropertyGridTechnologyElement(handle);
                     break;
-                case DXControlsSupported.MelnolialGridCustomizationForm:
-                    uiTechnologyElement = new MelnolialGridCustomizationFormTechnologyElement(handle);
+                case DXControlsSupported.VerticalGridCustomizationForm:
+                    uiTechnologyElement = new VerticalGridCustomizationFormTechnologyElement(handle);
                     break;
-                case DXControlsSupported.MelnolialGridCustomizationListBoxControl:
-                    uiTechnologyElement = new MelnolialGridCustomizationListBoxTechnologyElement(handle);
+                case DXControlsSupported.VerticalGridCustomizationListBoxControl:
+                    uiTechnologyElement = new VerticalGridCustomizationListBoxTechnologyElement(handle);
                     break;
                 case DXControlsSupported.PropertyGridPropertyDescription:
                     uiTechnologyElement = new PropertyGridPropertyDescriptionTechnologyElement(handle);
@@ -301,8 +301,8 @@ namespace DevExpress.CodedUIExtension {
                 case DXControlsSupported.HorizontalRuler:
                     uiTechnologyElement = new HorizontalRulerTechnologyElement(handle);
                     break;
-                case DXControlsSupported.MelnolialRuler:
-                    uiTechnologyElement = new MelnolialRulerTechnologyElement(handle);
+                case DXControlsSupported.VerticalRuler:
+                    uiTechnologyElement = new VerticalRulerTechnologyElement(handle);
                     break;
                 case DXControlsSupported.PivotCustomizationForm:
                     uiTechnologyElement = new PivotCustomizationFormTechnologyElement(handle);

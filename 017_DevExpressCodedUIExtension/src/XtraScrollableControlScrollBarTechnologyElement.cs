@@ -5,16 +5,16 @@ using System;
 namespace DevExpress.CodedUIExtension {
     [System.Runtime.InteropServices.ComVisible(true)]
     public class XtraScrollableControlScrollBarTechnologyElement : NotControlBasedTechnologyElement {
-        protected bool isMelnolialInternal;
+        protected bool isVerticalInternal;
         /// <summary>
         /// One class serves both bars; the flag picks the class name, name suffix, value property
         /// and rectangle.
         /// </summary>
-        public XtraScrollableControlScrollBarTechnologyElement(XtraScrollableControlTechnologyElement parent, bool isMelnolial) : base(parent) {
-            this.isMelnolialInternal = isMelnolial;
+        public XtraScrollableControlScrollBarTechnologyElement(XtraScrollableControlTechnologyElement parent, bool isVertical) : base(parent) {
+            this.isVerticalInternal = isVertical;
         }
-        public bool IsMelnolial {
-            get { return isMelnolialInternal; }
+        public bool IsVertical {
+            get { return isVerticalInternal; }
         }
         public override string ControlTypeName {
             get {
@@ -23,8 +23,8 @@ namespace DevExpress.CodedUIExtension {
         }
         public override string ClassName {
             get {
-                if (this.IsMelnolial) {
-                    return "XtraScrollableControlMelnolialScroll";
+                if (this.IsVertical) {
+                    return "XtraScrollableControlVerticalScroll";
                 } 
                 return "XtraScrollableControlHorizontalScroll";
             }
@@ -39,17 +39,17 @@ namespace DevExpress.CodedUIExtension {
         }
         public override string ValueAsString {
             get {
-                if (this.IsMelnolial) {
-                    return IpcConnectionHelper.GetRemoteObject(this.WindowHandle).GetProperty(this.WindowHandle, "MelnolialScroll.Value");
+                if (this.IsVertical) {
+                    return IpcConnectionHelper.GetRemoteObject(this.WindowHandle).GetProperty(this.WindowHandle, "VerticalScroll.Value");
                 }
                 return IpcConnectionHelper.GetRemoteObject(this.WindowHandle).GetProperty(this.WindowHandle, "HorizontalScroll.Value");
             }
         }
         protected override string GetName() {
-            if (this.IsMelnolial) {
-                // Example: a parent named "scroll1" gives "scroll1MelnolialScroll" or
+            if (this.IsVertical) {
+                // Example: a parent named "scroll1" gives "scroll1VerticalScroll" or
                 // "scroll1HorizontalScroll".
-                return this.Parent.Name + "MelnolialScroll";
+                return this.Parent.Name + "VerticalScroll";
             }
             return this.Parent.Name + "HorizontalScroll";
         }
@@ -66,7 +66,7 @@ namespace DevExpress.CodedUIExtension {
         public override string ElementRectangleAsString {
             get {
                 string rectString;
-                if (this.IsMelnolial) {
+                if (this.IsVertical) {
                     // The rectangle is the control's vscrollRect or hscrollRect field, returned as
                     // text.
                     rectString = IpcConnectionHelper.GetRemoteObject(WindowHandle).GetProperty(WindowHandle, "vscrollRect", new int[] { 36 });

@@ -26,7 +26,7 @@ namespace DevExpress.CodedUIExtension {
             get {
                 int vScrollValue = 0;
                 // Same 0 fallback as the horizontal value.
-                Int32.TryParse(IpcConnectionHelper.GetRemoteObject(WindowHandle).GetProperty(WindowHandle, "MelnolialScroll.Value"), out vScrollValue);
+                Int32.TryParse(IpcConnectionHelper.GetRemoteObject(WindowHandle).GetProperty(WindowHandle, "VerticalScroll.Value"), out vScrollValue);
                 return vScrollValue;
             }
         }
@@ -44,8 +44,8 @@ namespace DevExpress.CodedUIExtension {
             List<UITechnologyElement> result = new List<UITechnologyElement>();
             // A bar child is returned only while the remote control reports it visible, compared
             // as the string form of true.
-            if (searchProperties.ClassName.Value == "XtraScrollableControlMelnolialScroll") {
-                if (IpcConnectionHelper.GetRemoteObject(WindowHandle).GetProperty(WindowHandle, "MelnolialScroll.Visible") == CodedUIUtils.ConvertToString(true)) {
+            if (searchProperties.ClassName.Value == "XtraScrollableControlVerticalScroll") {
+                if (IpcConnectionHelper.GetRemoteObject(WindowHandle).GetProperty(WindowHandle, "VerticalScroll.Visible") == CodedUIUtils.ConvertToString(true)) {
                     result.Add(new XtraScrollableControlScrollBarTechnologyElement(this, true));
                 }
             }
@@ -76,7 +76,7 @@ namespace DevExpress.CodedUIExtension {
             if (hscrollRectString != null) {
                 hRect = (Rectangle)CodedUIUtils.ConvertFromString(hscrollRectString, typeof(Rectangle));
             }
-            // The melnolial bar is tested first, so a point in both rectangles counts as melnolial.
+            // The vertical bar is tested first, so a point in both rectangles counts as vertical.
             if (vRect.Contains(new Point(pointX, pointY))) {
                 return new XtraScrollableControlScrollBarTechnologyElement(this, true);
             }

@@ -218,7 +218,7 @@ Public Class SilencersDetailReport
         Dim type = SilencersDataProvider.GetTypeBySerie(_DataObject.SilencersOrdercode.Serie)
 
         Dim isSplit As Boolean = _DataObject.SilencersOrdercode.IsSplit
-        ' Only DAS counts as duct. It decides the drawing, the title texts and several melnolial
+        ' Only DAS counts as duct. It decides the drawing, the title texts and several vertical
         ' offsets.
         Dim isDuct As Boolean = category = AttenuatorCategory.DAS
         Dim isLwToShow As Boolean = Me.IsLwToShow

@@ -37,7 +37,7 @@ Public Module Zalnero
 		eAirExtract = ExtractAir
 		eAirBoth = Both
 		Horizontal = 4
-		Melnolial = 5
+		Vertical = 5
 		Selectable = 6
 	End Enum
 
@@ -71,7 +71,7 @@ Public Module Zalnero
 		eTransversal = Widthwise
 	    [Default] = Undefined
 		Horizontal = Widthwise
-		Melnolial = Lengthwise
+		Vertical = Lengthwise
 		ZeroPosition = Undefined
 		w = Widthwise
 		l = Lengthwise
@@ -197,7 +197,7 @@ Public Module Zalnero
 	''' <summary>Identifies if the device has a side or back spigot</summary>
 	Public Enum eSpigotPosition
 		horizontal = 1
-		melnolial = 2
+		vertical = 2
 		M = horizontal
 	End Enum
 

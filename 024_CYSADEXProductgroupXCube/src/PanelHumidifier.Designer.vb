@@ -201,7 +201,7 @@ Partial Class PanelHumidifier
         '
         'lblRelativeHumidity
         '
-        Me.lblRelativeHumidity.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lblRelativeHumidity.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lblRelativeHumidity.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lblRelativeHumidity.Location = New System.Drawing.Point(3, 52)
         Me.lblRelativeHumidity.MinimumSize = New System.Drawing.Size(50, 15)
@@ -212,7 +212,7 @@ Partial Class PanelHumidifier
         '
         'lblAbsoluteHumidity
         '
-        Me.lblAbsoluteHumidity.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lblAbsoluteHumidity.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lblAbsoluteHumidity.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lblAbsoluteHumidity.Location = New System.Drawing.Point(3, 82)
         Me.lblAbsoluteHumidity.MinimumSize = New System.Drawing.Size(50, 15)
@@ -224,7 +224,7 @@ Partial Class PanelHumidifier
         'lblAirIntake
         '
         Me.lblAirIntake.Appearance.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
-        Me.lblAirIntake.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lblAirIntake.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lblAirIntake.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lblAirIntake.Location = New System.Drawing.Point(95, 3)
         Me.lblAirIntake.Name = "lblAirIntake"
@@ -235,7 +235,7 @@ Partial Class PanelHumidifier
         '
         'lblAirTemperature
         '
-        Me.lblAirTemperature.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lblAirTemperature.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lblAirTemperature.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lblAirTemperature.Location = New System.Drawing.Point(3, 22)
         Me.lblAirTemperature.MinimumSize = New System.Drawing.Size(50, 15)
@@ -365,7 +365,7 @@ Partial Class PanelHumidifier
         'lblAirOutlet
         '
         Me.lblAirOutlet.Appearance.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
-        Me.lblAirOutlet.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lblAirOutlet.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lblAirOutlet.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lblAirOutlet.Location = New System.Drawing.Point(191, 3)
         Me.lblAirOutlet.Name = "lblAirOutlet"

@@ -117,7 +117,7 @@ Partial Class XCubeResultAirPropertiesControl
         Me.lbEcoDesign2018.Appearance.Options.UseTextOptions = True
         Me.lbEcoDesign2018.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Near
         Me.lbEcoDesign2018.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.Wrap
-        Me.lbEcoDesign2018.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lbEcoDesign2018.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lbEcoDesign2018.ImageAlignToText = DevExpress.XtraEditors.ImageAlignToText.RightCenter
         Me.lbEcoDesign2018.Location = New System.Drawing.Point(952, 475)
         Me.lbEcoDesign2018.Margin = New System.Windows.Forms.Padding(11, 1, 8, 1)
@@ -137,7 +137,7 @@ Partial Class XCubeResultAirPropertiesControl
         Me.lbEcoDesign2016.Appearance.Options.UseTextOptions = True
         Me.lbEcoDesign2016.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Far
         Me.lbEcoDesign2016.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.Wrap
-        Me.lbEcoDesign2016.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lbEcoDesign2016.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.TableLayoutPanel1.SetColumnSpan(Me.lbEcoDesign2016, 2)
         Me.lbEcoDesign2016.Cursor = System.Windows.Forms.Cursors.Default
         Me.lbEcoDesign2016.Dock = System.Windows.Forms.DockStyle.Right
@@ -174,7 +174,7 @@ Partial Class XCubeResultAirPropertiesControl
         Me.lbCtrlXCubeRltRemark.Appearance.Options.UseForeColor = True
         Me.lbCtrlXCubeRltRemark.Appearance.Options.UseTextOptions = True
         Me.lbCtrlXCubeRltRemark.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.Wrap
-        Me.lbCtrlXCubeRltRemark.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lbCtrlXCubeRltRemark.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lbCtrlXCubeRltRemark.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lbCtrlXCubeRltRemark.Location = New System.Drawing.Point(3, 47)
         Me.lbCtrlXCubeRltRemark.Name = "lbCtrlXCubeRltRemark"
@@ -191,7 +191,7 @@ Partial Class XCubeResultAirPropertiesControl
         Me.LbCtrlXCubeCofiguratorRemark.Appearance.Options.UseForeColor = True
         Me.LbCtrlXCubeCofiguratorRemark.Appearance.Options.UseTextOptions = True
         Me.LbCtrlXCubeCofiguratorRemark.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.Wrap
-        Me.LbCtrlXCubeCofiguratorRemark.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.LbCtrlXCubeCofiguratorRemark.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.LbCtrlXCubeCofiguratorRemark.Dock = System.Windows.Forms.DockStyle.Fill
         Me.LbCtrlXCubeCofiguratorRemark.Location = New System.Drawing.Point(3, 3)
         Me.LbCtrlXCubeCofiguratorRemark.Name = "LbCtrlXCubeCofiguratorRemark"

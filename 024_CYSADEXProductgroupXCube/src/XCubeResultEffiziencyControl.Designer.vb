@@ -56,7 +56,7 @@ Partial Class XCubeResultEffiziencyControl
         Me.propertiesGridView.OptionsView.ShowColumnHeaders = False
         Me.propertiesGridView.OptionsView.ShowGroupPanel = False
         Me.propertiesGridView.OptionsView.ShowHorizontalLines = DevExpress.Utils.DefaultBoolean.[False]
-        Me.propertiesGridView.OptionsView.ShowMelnolialLines = DevExpress.Utils.DefaultBoolean.[False]
+        Me.propertiesGridView.OptionsView.ShowVerticalLines = DevExpress.Utils.DefaultBoolean.[False]
         '
         'tlpResultProperties
         '
@@ -103,7 +103,7 @@ Partial Class XCubeResultEffiziencyControl
         Me.lbEcoDesign2016.Appearance.Image = My.Resources.Resources.CheckBoxHS
         Me.lbEcoDesign2016.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Far
         Me.lbEcoDesign2016.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.Wrap
-        Me.lbEcoDesign2016.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lbEcoDesign2016.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.tlpResultProperties.SetColumnSpan(Me.lbEcoDesign2016, 2)
         Me.lbEcoDesign2016.Dock = System.Windows.Forms.DockStyle.Right
         Me.lbEcoDesign2016.ImageAlignToText = DevExpress.XtraEditors.ImageAlignToText.RightCenter
@@ -121,7 +121,7 @@ Partial Class XCubeResultEffiziencyControl
         Me.lbEcoDesign2018.Appearance.Image = CType(resources.GetObject("lbEcoDesign2018.Appearance.Image"), System.Drawing.Image)
         Me.lbEcoDesign2018.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.[Near]
         Me.lbEcoDesign2018.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.Wrap
-        Me.lbEcoDesign2018.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lbEcoDesign2018.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lbEcoDesign2018.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lbEcoDesign2018.ImageAlignToText = DevExpress.XtraEditors.ImageAlignToText.RightCenter
         Me.lbEcoDesign2018.Location = New System.Drawing.Point(952, 573)
@@ -136,7 +136,7 @@ Partial Class XCubeResultEffiziencyControl
         Me.LbCtrlXCubeCofiguratorRemark.Appearance.Font = New System.Drawing.Font("Tahoma", 7.25!)
         Me.LbCtrlXCubeCofiguratorRemark.Appearance.ForeColor = System.Drawing.SystemColors.ActiveCaptionText
         Me.LbCtrlXCubeCofiguratorRemark.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.Wrap
-        Me.LbCtrlXCubeCofiguratorRemark.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.LbCtrlXCubeCofiguratorRemark.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.LbCtrlXCubeCofiguratorRemark.Dock = System.Windows.Forms.DockStyle.Fill
         Me.LbCtrlXCubeCofiguratorRemark.Location = New System.Drawing.Point(3, 3)
         Me.LbCtrlXCubeCofiguratorRemark.Name = "LbCtrlXCubeCofiguratorRemark"
@@ -178,7 +178,7 @@ Partial Class XCubeResultEffiziencyControl
         Me.LBcTRltRemark.Appearance.Font = New System.Drawing.Font("Tahoma", 7.25!)
         Me.LBcTRltRemark.Appearance.ForeColor = System.Drawing.SystemColors.ActiveCaptionText
         Me.LBcTRltRemark.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.Wrap
-        Me.LBcTRltRemark.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.LBcTRltRemark.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.LBcTRltRemark.Dock = System.Windows.Forms.DockStyle.Fill
         Me.LBcTRltRemark.Location = New System.Drawing.Point(3, 47)
         Me.LBcTRltRemark.Name = "LBcTRltRemark"

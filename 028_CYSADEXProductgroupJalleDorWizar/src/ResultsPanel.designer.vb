@@ -169,7 +169,7 @@ Partial Class ResultsPanel
         Me.gridViewWarnings.OptionsView.ShowGroupPanel = False
         Me.gridViewWarnings.OptionsView.ShowHorizontalLines = DevExpress.Utils.DefaultBoolean.[False]
         Me.gridViewWarnings.OptionsView.ShowIndicator = False
-        Me.gridViewWarnings.OptionsView.ShowMelnolialLines = DevExpress.Utils.DefaultBoolean.[False]
+        Me.gridViewWarnings.OptionsView.ShowVerticalLines = DevExpress.Utils.DefaultBoolean.[False]
         Me.gridViewWarnings.SortInfo.AddRange(New DevExpress.XtraGrid.Columns.GridColumnSortInfo() {New DevExpress.XtraGrid.Columns.GridColumnSortInfo(Me.colType, DevExpress.Data.ColumnSortOrder.Ascending)})
         '
         'colInfo

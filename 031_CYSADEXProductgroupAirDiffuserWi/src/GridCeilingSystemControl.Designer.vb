@@ -195,7 +195,7 @@ Partial Class GridCeilingSystemControl
         '
         'typeLabelControl
         '
-        Me.typeLabelControl.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.typeLabelControl.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.TableLayoutPanel1.SetColumnSpan(Me.typeLabelControl, 2)
         Me.typeLabelControl.Dock = System.Windows.Forms.DockStyle.Top
         Me.typeLabelControl.Location = New System.Drawing.Point(3, 185)

@@ -231,7 +231,7 @@ Friend Class NozzleTubeDiffuserDetailReport
     End Function
     Protected Overrides Sub DefineLayout(LL As  Global.evrilix.ListLabel23.ListLabel, WizardDataAvailable As Boolean)
         Dim bDrawTable1 As Boolean = True
-        ' Positions and sizes here are fixed layout values for the report engine. The melnolial
+        ' Positions and sizes here are fixed layout values for the report engine. The vertical
         ' ones derive from the part tops computed below.
         With LL.Variables
             Const UEnlargeCeiling = 15.0

@@ -502,7 +502,7 @@ Public Module DrawingTools
                     End If
 
                     ' At the end of the loop fLastY holds the y of the last line drawn. The
-                    ' melnolial lines below use it as their top end.
+                    ' vertical lines below use it as their top end.
                     fLastY = fY
                     fY = y1d
 
@@ -520,7 +520,7 @@ Public Module DrawingTools
                     Dim RasWandAbst As Double = ((If(Double.IsNaN(drawingData.Raster.MinimumDistanceToWallInY.Value), 0, drawingData.Raster.MinimumDistanceToWallInY.Value) + drawingData.Raster.ChannelsInY * drawingData.Raster.ChannelWidthInY) * ratio)
 
                     fX = np.X + fOffsetX
-                    ' For orientation Y the right end is the last gapped melnolial line. Otherwise
+                    ' For orientation Y the right end is the last gapped vertical line. Otherwise
                     ' it is the end of CellsInX cells, as set before the gapped loops.
                     Y2 = fLastX
                     y1d = np.Y + fOffsetY
@@ -727,7 +727,7 @@ Public Module DrawingTools
                     fTextCenterWidht = x1 + fMul * (fDist - 10) - textsize.Height
 
                     g.TranslateTransform(CSng(fTextCenterWidht), CSng(fTextCenterHeight))
-                    ' Rotating before the flip makes the text run along the melnolial dimension
+                    ' Rotating before the flip makes the text run along the vertical dimension
                     ' line. Both steps are undone in reverse order after drawing.
                     g.RotateTransform(90)
                     g.ScaleTransform(1, -1)

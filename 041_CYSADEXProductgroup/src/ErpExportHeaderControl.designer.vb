@@ -100,7 +100,7 @@ Partial Class ErpExportHeaderControl
         '
         'lblExportFile
         '
-        Me.lblExportFile.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lblExportFile.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lblExportFile.Location = New System.Drawing.Point(3, 33)
         Me.lblExportFile.Name = "lblExportFile"
         Me.lblExportFile.Size = New System.Drawing.Size(56, 13)
@@ -109,7 +109,7 @@ Partial Class ErpExportHeaderControl
         '
         'lblProjectName
         '
-        Me.lblProjectName.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lblProjectName.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lblProjectName.Location = New System.Drawing.Point(3, 3)
         Me.lblProjectName.Name = "lblProjectName"
         Me.lblProjectName.Size = New System.Drawing.Size(84, 13)
@@ -129,7 +129,7 @@ Partial Class ErpExportHeaderControl
         '
         'lblCellColors
         '
-        Me.lblCellColors.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lblCellColors.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lblCellColors.Location = New System.Drawing.Point(308, 3)
         Me.lblCellColors.Name = "lblCellColors"
         Me.lblCellColors.Size = New System.Drawing.Size(60, 13)

@@ -80,7 +80,7 @@ Public Class AirWaterSystemsExtDetailReport
             .Add("UPart4_Top", uPart4_Top)
 
             ' These flags are fixed, so only the constant-flow result column is shown. They
-            ' also set the column widths and the melnolial positions of ResultSecondTable and
+            ' also set the column widths and the vertical positions of ResultSecondTable and
             ' Specification.
             Dim showVol As Boolean = True
             Dim showDT As Boolean = False

@@ -21,7 +21,7 @@ namespace evrilix.ListLabel.Export.Example
         }
 
         static Export.ParagraphProperties Text(string content) =>
-            new Export.ParagraphProperties { content = content, fontName = "Arial", fontSize = 10, lineSpacingInPtFromFontSize = 12, melnolialAlignment = -1 };
+            new Export.ParagraphProperties { content = content, fontName = "Arial", fontSize = 10, lineSpacingInPtFromFontSize = 12, verticalAlignment = -1 };
 
         /// <summary>A cell's or row's rectangle in thousandths of a millimetre, with a thin single border.</summary>
         static RectProperties Box(double left, double top, double right, double bottom) => new RectProperties

@@ -57,7 +57,7 @@ namespace evrilix.ListLabel.Export
         [MarshalAs(UnmanagedType.Bool)]
         public bool fontStrikeout;
         public int horizontalAlignment;
-        public int melnolialAlignment;
+        public int verticalAlignment;
         public int rotation;
         public double lineSpacingInPt;
         public double lineSpacingInPtFromFontSize;

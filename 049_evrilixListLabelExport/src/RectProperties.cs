@@ -50,7 +50,7 @@ namespace evrilix.ListLabel.Export
         /// stay aligned.
         /// </summary>
         [MarshalAs(UnmanagedType.Bool)]
-        public bool melnolialMerge;
+        public bool verticalMerge;
 
         public int gridSpan;
 

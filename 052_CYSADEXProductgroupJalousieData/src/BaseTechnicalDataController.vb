@@ -34,9 +34,9 @@ Public MustInherit Class BaseTechnicalDataController(Of D As {Class, IBaseTechni
     'Referenzmatrix
     Protected _CalculationType As CalculationType = CalculationType.BY_VOLUMEFLOW
     Protected _StandardHorizontalDimensions As IEnumerable(Of Integer)
-    Protected _StandardMelnolialDimensions As IEnumerable(Of Integer)
+    Protected _StandardVerticalDimensions As IEnumerable(Of Integer)
     Protected _EnhancedHorizontalDimensions As List(Of Integer)
-    Protected _EnhancedMelnolialDimensions As List(Of Integer)
+    Protected _EnhancedVerticalDimensions As List(Of Integer)
     Protected _TechnicalDataMatrix As SortedDictionary(Of Integer, SortedDictionary(Of Integer, D))
     Protected _PresentationMatrix As IList(Of IList)
     'ENDE Referenzmatrix
@@ -77,7 +77,7 @@ Public MustInherit Class BaseTechnicalDataController(Of D As {Class, IBaseTechni
         Dim calcData As D = Nothing
         Dim presData As P = Nothing
         Dim horizontalChanged As Boolean = False
-        Dim melnolialChanged As Boolean = False
+        Dim verticalChanged As Boolean = False
 
         If Not _EnhancedHorizontalDimensions.Contains(width) Then
             horizontalChanged = True
@@ -86,7 +86,7 @@ Public MustInherit Class BaseTechnicalDataController(Of D As {Class, IBaseTechni
             Dim data As New SortedDictionary(Of Integer, D)
             ' At this point the height list does not yet hold a new height passed in the same
             ' call. That cell is added in the height step below.
-            For Each _height As Integer In _EnhancedMelnolialDimensions
+            For Each _height As Integer In _EnhancedVerticalDimensions
                 calcData = CreateDataObject(width, _height)
                 data.Add(_height, calcData)
             Next
@@ -94,9 +94,9 @@ Public MustInherit Class BaseTechnicalDataController(Of D As {Class, IBaseTechni
             _TechnicalDataMatrix.Add(width, data)
         End If
 
-        If Not _EnhancedMelnolialDimensions.Contains(height) Then
-            melnolialChanged = True
-            _EnhancedMelnolialDimensions.Add(height)
+        If Not _EnhancedVerticalDimensions.Contains(height) Then
+            verticalChanged = True
+            _EnhancedVerticalDimensions.Add(height)
             For Each _width As Integer In _EnhancedHorizontalDimensions
                 ' The column of a width added above was built before this height was in the list,
                 ' so it gets its cell here as well.
@@ -115,7 +115,7 @@ Public MustInherit Class BaseTechnicalDataController(Of D As {Class, IBaseTechni
         Dim rowIndexOfHeight As Integer = If(_TechnicalDataMatrix.Count > 0, _TechnicalDataMatrix.ElementAt(0).Value.Keys.ToList, New List(Of Integer)).IndexOf(height)
         Dim columnIndexOfWidth As Integer = _listOfWidth.IndexOf(width)
 
-        If melnolialChanged Then
+        If verticalChanged Then
             Dim tmpList As New List(Of P)
             For Each _width As Integer In _listOfWidth
                 Dim data As D = _TechnicalDataMatrix(_width)(height)
@@ -152,7 +152,7 @@ Public MustInherit Class BaseTechnicalDataController(Of D As {Class, IBaseTechni
         ' toBeRemovedHeights holds the added widths and toBeRemovedWidths the added heights.
         ' ToList fixes both sets before the lists they come from are changed below.
         Dim toBeRemovedHeights As IEnumerable(Of Integer) = _EnhancedHorizontalDimensions.Except(_StandardHorizontalDimensions).ToList
-        Dim toBeRemovedWidths As IEnumerable(Of Integer) = _EnhancedMelnolialDimensions.Except(_StandardMelnolialDimensions).ToList
+        Dim toBeRemovedWidths As IEnumerable(Of Integer) = _EnhancedVerticalDimensions.Except(_StandardVerticalDimensions).ToList
 
 
         Dim _listOfWidth As List(Of Integer) = _TechnicalDataMatrix.Keys.ToList
@@ -184,7 +184,7 @@ Public MustInherit Class BaseTechnicalDataController(Of D As {Class, IBaseTechni
         For Each _width As Integer In _StandardHorizontalDimensions
             For Each _height As Integer In toBeRemovedWidths
                 _TechnicalDataMatrix(_width).Remove(_height)
-                _EnhancedMelnolialDimensions.Remove(_height)
+                _EnhancedVerticalDimensions.Remove(_height)
             Next
         Next
 
@@ -266,11 +266,11 @@ Public MustInherit Class BaseTechnicalDataController(Of D As {Class, IBaseTechni
 
     Private Sub InitVariant()
         _StandardHorizontalDimensions = GetStandardHorizontalDimensions()
-        _StandardMelnolialDimensions = GetStandardMelnolialDimensions()
+        _StandardVerticalDimensions = GetStandardVerticalDimensions()
         ' These are copies, so adding special sizes leaves the standard lists unchanged.
         ' RemoveSpecialSizes compares against the standard lists to find the added sizes.
         _EnhancedHorizontalDimensions = New List(Of Integer)(_StandardHorizontalDimensions)
-        _EnhancedMelnolialDimensions = New List(Of Integer)(_StandardMelnolialDimensions)
+        _EnhancedVerticalDimensions = New List(Of Integer)(_StandardVerticalDimensions)
         InitCalculatorMatrix()
         InitPresentationMatrix()
     End Sub
@@ -308,7 +308,7 @@ Public MustInherit Class BaseTechnicalDataController(Of D As {Class, IBaseTechni
         Return _TechnicalData(_TechnicalDataVariant).Keys
     End Function
 
-    Private Function GetStandardMelnolialDimensions() As IEnumerable(Of Integer)
+    Private Function GetStandardVerticalDimensions() As IEnumerable(Of Integer)
         ' Heights are taken from the smallest width only and assume every width has the same
         ' bands. Each band gives its lower bound. Throws when the variant is unknown or has no
         ' widths.
@@ -324,7 +324,7 @@ Public MustInherit Class BaseTechnicalDataController(Of D As {Class, IBaseTechni
 
         For Each width As Integer In _StandardHorizontalDimensions
             Dim heightDict As New SortedDictionary(Of Integer, D)
-            For Each height As Integer In _StandardMelnolialDimensions
+            For Each height As Integer In _StandardVerticalDimensions
                 heightDict.Add(height, CreateDataObject(width, height))
             Next
             _TechnicalDataMatrix.Add(width, heightDict)
@@ -336,7 +336,7 @@ Public MustInherit Class BaseTechnicalDataController(Of D As {Class, IBaseTechni
 
         ' Presentation rows are heights and columns are widths, the reverse of
         ' _TechnicalDataMatrix, which is keyed by width first.
-        For Each height As Integer In _StandardMelnolialDimensions
+        For Each height As Integer In _StandardVerticalDimensions
             Dim presList As New List(Of P)
             For Each width As Integer In _StandardHorizontalDimensions
                 presList.Add(CreatePresentationObject(_TechnicalDataMatrix(width)(height)))
@@ -356,7 +356,7 @@ Public MustInherit Class BaseTechnicalDataController(Of D As {Class, IBaseTechni
         ' in the matrix. Cells created later by AddSpecialSize get only what CreateDataObject
         ' gives them.
         For Each width As Integer In _EnhancedHorizontalDimensions
-            For Each height As Integer In _EnhancedMelnolialDimensions
+            For Each height As Integer In _EnhancedVerticalDimensions
                 Dim data As D = _TechnicalDataMatrix(width)(height)
                 ' Cells holding Nothing are skipped.
                 If data Is Nothing Then Continue For

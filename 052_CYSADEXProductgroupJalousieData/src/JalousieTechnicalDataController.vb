@@ -60,9 +60,9 @@ Public Class JalousieTechnicalDataController
         ' The last argument is True unless the technical variant name contains "AL". Contains
         ' is case-sensitive.
         Dim width As Integer = JalousieTechnicalData.CalculateBestFitWidth(d.Width, d.Height, _StandardHorizontalDimensions,
-                                                                           _StandardMelnolialDimensions, If(_TechnicalDataVariant.Contains("AL"), False, True))
+                                                                           _StandardVerticalDimensions, If(_TechnicalDataVariant.Contains("AL"), False, True))
         Dim height As Integer = JalousieTechnicalData.CalculateBestFitHeight(d.Width, d.Height, _StandardHorizontalDimensions,
-                                                                             _StandardMelnolialDimensions, If(_TechnicalDataVariant.Contains("AL"), False, True))
+                                                                             _StandardVerticalDimensions, If(_TechnicalDataVariant.Contains("AL"), False, True))
 
         ' For a zero or negative width or height, the coefficients and table rows are left as
         ' they were. Each lookup throws KeyNotFoundException if the variant, width or height
@@ -79,15 +79,15 @@ Public Class JalousieTechnicalDataController
         ' Weight uses its own best-fit height, so its row can differ from the technical and
         ' torque row. It is set even when the check above skipped the lookups.
         Dim heightForWeight As Integer = JalousieTechnicalData.CalculateBestFitHeightForWeight(d.Width, d.Height, _StandardHorizontalDimensions,
-                                                                                                _StandardMelnolialDimensions, If(_TechnicalDataVariant.Contains("AL"), False, True))
+                                                                                                _StandardVerticalDimensions, If(_TechnicalDataVariant.Contains("AL"), False, True))
         d.Weight = _TechnicalData(_TechnicalDataVariant)(width)(New FuzzyKey(heightForWeight)).Gewicht
     End Sub
 
     Protected Overrides Function CreateDataObject(width As Integer, height As Integer) As IJalousieTechnicalData
         Dim bestFitWidth As Integer = JalousieTechnicalData.CalculateBestFitWidth(width, height, _StandardHorizontalDimensions,
-                                                                                  _StandardMelnolialDimensions, If(_TechnicalDataVariant.Contains("AL"), False, True))
+                                                                                  _StandardVerticalDimensions, If(_TechnicalDataVariant.Contains("AL"), False, True))
         Dim bestFitHeight As Integer = JalousieTechnicalData.CalculateBestFitHeight(width, height, _StandardHorizontalDimensions,
-                                                                                    _StandardMelnolialDimensions, If(_TechnicalDataVariant.Contains("AL"), False, True))
+                                                                                    _StandardVerticalDimensions, If(_TechnicalDataVariant.Contains("AL"), False, True))
 
         ' Passes the Max of the largest height key for the best-fit width and the largest
         ' width of the variant, both taken from the technical table.
@@ -97,7 +97,7 @@ Public Class JalousieTechnicalDataController
                                           _MinTorques(_TechnicalDataVariant)(bestFitWidth)(New FuzzyKey(bestFitHeight)))
 
         Dim heightForWeight As Integer = JalousieTechnicalData.CalculateBestFitHeightForWeight(width, height, _StandardHorizontalDimensions,
-                                                                                                _StandardMelnolialDimensions, If(_TechnicalDataVariant.Contains("AL"), False, True))
+                                                                                                _StandardVerticalDimensions, If(_TechnicalDataVariant.Contains("AL"), False, True))
         d.Weight = _TechnicalData(_TechnicalDataVariant)(bestFitWidth)(New FuzzyKey(heightForWeight)).Gewicht
 
         ' Duct velocity is applied only in BY_DUCTVELOCITY mode. Otherwise the object keeps

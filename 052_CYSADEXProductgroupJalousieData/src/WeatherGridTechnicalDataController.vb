@@ -43,15 +43,15 @@ Public Class WeatherGridTechnicalDataController
             Dim isWgK As Boolean = _CoefficientVariant.StartsWith("WGK")
             If (isWgK) Then
                 Dim allWidths As List(Of Integer) = techData.Keys.ToList()
-                newWidth = WeatherGridTechnicalData.CalculateBestFitWidth(d.Width, d.Height, allWidths, _StandardMelnolialDimensions, isWgK)
+                newWidth = WeatherGridTechnicalData.CalculateBestFitWidth(d.Width, d.Height, allWidths, _StandardVerticalDimensions, isWgK)
                 ' Item throws KeyNotFoundException if the fitted width is not a table key.
                 Dim keys As ICollection(Of FuzzyKey) = techData.Item(newWidth).Keys
                 ' The Min of each FuzzyKey is used as a candidate height.
                 Dim allHeights As List(Of Integer) = keys.Select(Function(key) CInt(key.Min)).ToList()
                 newHeight = WeatherGridTechnicalData.CalculateBestFitHeight(d.Width, d.Height, allWidths, allHeights, isWgK)
             Else
-                newWidth = WeatherGridTechnicalData.CalculateBestFitWidth(d.Width, d.Height, _StandardHorizontalDimensions, _StandardMelnolialDimensions, isWgK)
-                newHeight = WeatherGridTechnicalData.CalculateBestFitHeight(d.Width, d.Height, _StandardHorizontalDimensions, _StandardMelnolialDimensions, isWgK)
+                newWidth = WeatherGridTechnicalData.CalculateBestFitWidth(d.Width, d.Height, _StandardHorizontalDimensions, _StandardVerticalDimensions, isWgK)
+                newHeight = WeatherGridTechnicalData.CalculateBestFitHeight(d.Width, d.Height, _StandardHorizontalDimensions, _StandardVerticalDimensions, isWgK)
             End If
 
             ' There is no existence check here. A fitted size with no table row makes the
@@ -68,15 +68,15 @@ Public Class WeatherGridTechnicalDataController
         Dim isWgK As Boolean = _CoefficientVariant.StartsWith("WGK")
         If (isWgK) Then
             Dim allWidths As List(Of Integer) = techData.Keys.ToList()
-            newWidth = WeatherGridTechnicalData.CalculateBestFitWidth(width, height, allWidths, _StandardMelnolialDimensions, isWgK)
+            newWidth = WeatherGridTechnicalData.CalculateBestFitWidth(width, height, allWidths, _StandardVerticalDimensions, isWgK)
             If techData.ContainsKey(newWidth) Then
                 Dim keys As ICollection(Of FuzzyKey) = techData.Item(newWidth).Keys
                 Dim allHeights As List(Of Integer) = keys.Select(Function(key) CInt(key.Min)).ToList()
                 newHeight = WeatherGridTechnicalData.CalculateBestFitHeight(width, height, allWidths, allHeights, isWgK)
             End If
         Else
-            newWidth = WeatherGridTechnicalData.CalculateBestFitWidth(width, height, _StandardHorizontalDimensions, _StandardMelnolialDimensions, isWgK)
-            newHeight = WeatherGridTechnicalData.CalculateBestFitHeight(width, height, _StandardHorizontalDimensions, _StandardMelnolialDimensions, isWgK)
+            newWidth = WeatherGridTechnicalData.CalculateBestFitWidth(width, height, _StandardHorizontalDimensions, _StandardVerticalDimensions, isWgK)
+            newHeight = WeatherGridTechnicalData.CalculateBestFitHeight(width, height, _StandardHorizontalDimensions, _StandardVerticalDimensions, isWgK)
         End If
 
 
@@ -88,9 +88,9 @@ Public Class WeatherGridTechnicalDataController
                 ' The object keeps the requested size, not the fitted one. The fitted size
                 ' only selects the table row. The largest standard dimensions serve as split
                 ' limits. Note that height comes before width.
-                technicalData = New WeatherGridTechnicalData(height, width, _StandardMelnolialDimensions.Max(), _StandardHorizontalDimensions.Max(), _Volumeflow, _Coefficients(_CoefficientVariant), _TechnicalData(_TechnicalDataVariant)(newWidth)(New FuzzyKey(newHeight)))
+                technicalData = New WeatherGridTechnicalData(height, width, _StandardVerticalDimensions.Max(), _StandardHorizontalDimensions.Max(), _Volumeflow, _Coefficients(_CoefficientVariant), _TechnicalData(_TechnicalDataVariant)(newWidth)(New FuzzyKey(newHeight)))
             Else
-                technicalData = New WeatherGridTechnicalData(height, width, _StandardMelnolialDimensions.Max(), _StandardHorizontalDimensions.Max(), _Volumeflow, _Coefficients(_CoefficientVariant), _TechnicalData(_TechnicalDataVariant)(newWidth)(New FuzzyKey(newHeight)))
+                technicalData = New WeatherGridTechnicalData(height, width, _StandardVerticalDimensions.Max(), _StandardHorizontalDimensions.Max(), _Volumeflow, _Coefficients(_CoefficientVariant), _TechnicalData(_TechnicalDataVariant)(newWidth)(New FuzzyKey(newHeight)))
                 ' The object is first built from the volume flow. SetDuctVelocity then
                 ' replaces that volume flow with one derived from the duct velocity.
                 technicalData.SetDuctVelocity(Me._DuctVelocity, _VolumeflowBase)

@@ -177,7 +177,7 @@ Public Class JalousiePage
         Dim panel As New PanelControl With {
             .AutoScroll = True
         }
-        panel.MelnolialScroll.Visible = True
+        panel.VerticalScroll.Visible = True
         panel.Name = "Input"
         panel.Location = New System.Drawing.Point(3, 3)
         panel.Controls.Add(inputControl)

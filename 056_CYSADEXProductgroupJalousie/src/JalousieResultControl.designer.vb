@@ -133,7 +133,7 @@ Partial Class JalousieResultControl
         '
         Me.DuctVelocityWarning.Appearance.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Top
         Me.DuctVelocityWarning.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.Wrap
-        Me.DuctVelocityWarning.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.DuctVelocityWarning.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.DuctVelocityWarning.Location = New System.Drawing.Point(12, 82)
         Me.DuctVelocityWarning.Name = "DuctVelocityWarning"
         Me.DuctVelocityWarning.Size = New System.Drawing.Size(425, 46)
@@ -177,7 +177,7 @@ Partial Class JalousieResultControl
         'nmUnitLabel
         '
         Me.nmUnitLabel.Appearance.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
-        Me.nmUnitLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.nmUnitLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.nmUnitLabel.Location = New System.Drawing.Point(206, 198)
         Me.nmUnitLabel.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
         Me.nmUnitLabel.Name = "nmUnitLabel"
@@ -204,7 +204,7 @@ Partial Class JalousieResultControl
         'weightUnitLabel
         '
         Me.weightUnitLabel.Appearance.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
-        Me.weightUnitLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.weightUnitLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.weightUnitLabel.Location = New System.Drawing.Point(206, 176)
         Me.weightUnitLabel.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
         Me.weightUnitLabel.Name = "weightUnitLabel"
@@ -261,7 +261,7 @@ Partial Class JalousieResultControl
         'soundPowerLevelUnitLabel
         '
         Me.soundPowerLevelUnitLabel.Appearance.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
-        Me.soundPowerLevelUnitLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.soundPowerLevelUnitLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.soundPowerLevelUnitLabel.Location = New System.Drawing.Point(206, 154)
         Me.soundPowerLevelUnitLabel.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
         Me.soundPowerLevelUnitLabel.Name = "soundPowerLevelUnitLabel"
@@ -273,7 +273,7 @@ Partial Class JalousieResultControl
         'velocityUnitLabel
         '
         Me.velocityUnitLabel.Appearance.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
-        Me.velocityUnitLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.velocityUnitLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.velocityUnitLabel.Location = New System.Drawing.Point(206, 60)
         Me.velocityUnitLabel.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
         Me.velocityUnitLabel.Name = "velocityUnitLabel"
@@ -301,7 +301,7 @@ Partial Class JalousieResultControl
         'pressureDropUnitLabel
         '
         Me.pressureDropUnitLabel.Appearance.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
-        Me.pressureDropUnitLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.pressureDropUnitLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.pressureDropUnitLabel.Location = New System.Drawing.Point(206, 132)
         Me.pressureDropUnitLabel.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
         Me.pressureDropUnitLabel.Name = "pressureDropUnitLabel"
@@ -313,7 +313,7 @@ Partial Class JalousieResultControl
         'volumeflowUnitLabel
         '
         Me.volumeflowUnitLabel.Appearance.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
-        Me.volumeflowUnitLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.volumeflowUnitLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.volumeflowUnitLabel.Location = New System.Drawing.Point(206, 38)
         Me.volumeflowUnitLabel.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
         Me.volumeflowUnitLabel.Name = "volumeflowUnitLabel"

@@ -114,8 +114,8 @@ Partial Public Class WeatherGridPage
         Dim inputgroup As New DevExpress.XtraEditors.PanelControl() With {
             .AutoScroll = True
         }
-        ' The panel height is fixed at 300, so the input area scrolls melnolially.
-        inputgroup.MelnolialScroll.Visible = True
+        ' The panel height is fixed at 300, so the input area scrolls vertically.
+        inputgroup.VerticalScroll.Visible = True
 
         inputgroup.Name = "Input"
         inputgroup.Location = New Point(3, 3)

@@ -213,7 +213,7 @@ Public Class NozzleTubeDiagram
             For lRowsLeft = 1 To RowsLeft
                 myRow = m_dtJets.NewRow
                 ' Subtracting the angle from 180 mirrors the right-side position across the
-                ' melnolial axis: X changes sign and Y stays the same.
+                ' vertical axis: X changes sign and Y stays the same.
                 myRow("X") = (Math.Cos((Math.PI * (180 - CInt(lJetAngelFactors.Item(lRowsLeft)) * CDbl(lJetAngles.Item(TubeDiameter))) / 180)) * TubeDiameter / 2)
                 myRow("Y") = (Math.Sin((Math.PI * (180 - CInt(lJetAngelFactors.Item(lRowsLeft)) * CDbl(lJetAngles.Item(TubeDiameter))) / 180)) * TubeDiameter / 2)
                 m_dtJets.Rows.Add(myRow)

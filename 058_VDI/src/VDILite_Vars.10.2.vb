@@ -491,7 +491,7 @@ Partial Public Class VDILite_Vars
 
 
     ''' <summary>
-    ''' This builds a panel field from NH horizontal and NV melnolial modules of 610. Halves are
+    ''' This builds a panel field from NH horizontal and NV vertical modules of 610. Halves are
     ''' accepted up to 5.5 for NH and 4.5 for NV.
     ''' </summary>
     Protected Friend Shared Function VARSLite_SIF(ordercode As CYSADEX.Core.Model.IOC.IOrderCode) As VDI.VdiVariableData

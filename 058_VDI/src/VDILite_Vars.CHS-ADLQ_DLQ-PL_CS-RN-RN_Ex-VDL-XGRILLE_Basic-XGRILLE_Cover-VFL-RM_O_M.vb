@@ -864,7 +864,7 @@ Partial Public Class VDILite_Vars
         STEGVERTIKAL = 0
         N = 3
         G = 0.0
-        ' A horizontal bar is added only for H above 125 and a melnolial bar only for L above
+        ' A horizontal bar is added only for H above 125 and a vertical bar only for L above
         ' 625. A height of exactly 125 gets none.
         If H > 125 Then
             STEG = 1

@@ -524,7 +524,7 @@ Partial Public Class VDILite_Vars
         result.AddVariable(“T”, T)
         result.AddVariable(“H1”, H1) 'HEIGTH THIN BOTTOM SHEET
         result.AddVariable(“MSH”, MSH) 'ADDITIONAL BOTTOM FRAME HORIZONTALLY 
-        result.AddVariable(“MSV”, MSV) 'ADDITIONAL BOTTOM FRAME MELNOLIALLY 
+        result.AddVariable(“MSV”, MSV) 'ADDITIONAL BOTTOM FRAME VERTICALLY 
 
         result.AddVariable(“BDR”, BDR) 'WIDTH ENTRY LIGHT BARRIER
         result.AddVariable(“HDR”, HDR) 'HEIGHT ENTRY LIGHT BARRIER 

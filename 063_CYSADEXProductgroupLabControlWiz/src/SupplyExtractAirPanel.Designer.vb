@@ -541,7 +541,7 @@ Partial Class SupplyExtractAirPanel
         Me.gridViewAdditionalFunctions.OptionsView.ShowGroupPanel = False
         Me.gridViewAdditionalFunctions.OptionsView.ShowHorizontalLines = DevExpress.Utils.DefaultBoolean.[False]
         Me.gridViewAdditionalFunctions.OptionsView.ShowIndicator = False
-        Me.gridViewAdditionalFunctions.OptionsView.ShowMelnolialLines = DevExpress.Utils.DefaultBoolean.[False]
+        Me.gridViewAdditionalFunctions.OptionsView.ShowVerticalLines = DevExpress.Utils.DefaultBoolean.[False]
         '
         'colAdditionalFunctionDescription
         '
@@ -884,7 +884,7 @@ Partial Class SupplyExtractAirPanel
         Me.gridViewFumeCupboards.OptionsView.ShowGroupPanel = False
         Me.gridViewFumeCupboards.OptionsView.ShowHorizontalLines = DevExpress.Utils.DefaultBoolean.[False]
         Me.gridViewFumeCupboards.OptionsView.ShowIndicator = False
-        Me.gridViewFumeCupboards.OptionsView.ShowMelnolialLines = DevExpress.Utils.DefaultBoolean.[False]
+        Me.gridViewFumeCupboards.OptionsView.ShowVerticalLines = DevExpress.Utils.DefaultBoolean.[False]
         '
         'colStateImage
         '
@@ -1085,7 +1085,7 @@ Partial Class SupplyExtractAirPanel
         Me.gridViewDeviceFunctions.OptionsView.ShowGroupPanel = False
         Me.gridViewDeviceFunctions.OptionsView.ShowHorizontalLines = DevExpress.Utils.DefaultBoolean.[False]
         Me.gridViewDeviceFunctions.OptionsView.ShowIndicator = False
-        Me.gridViewDeviceFunctions.OptionsView.ShowMelnolialLines = DevExpress.Utils.DefaultBoolean.[False]
+        Me.gridViewDeviceFunctions.OptionsView.ShowVerticalLines = DevExpress.Utils.DefaultBoolean.[False]
         '
         'colDeviceFunctionDescription
         '
@@ -1802,7 +1802,7 @@ Partial Class SupplyExtractAirPanel
         Me.gridViewControlPanels.OptionsView.ShowGroupPanel = False
         Me.gridViewControlPanels.OptionsView.ShowHorizontalLines = DevExpress.Utils.DefaultBoolean.[False]
         Me.gridViewControlPanels.OptionsView.ShowIndicator = False
-        Me.gridViewControlPanels.OptionsView.ShowMelnolialLines = DevExpress.Utils.DefaultBoolean.[False]
+        Me.gridViewControlPanels.OptionsView.ShowVerticalLines = DevExpress.Utils.DefaultBoolean.[False]
         '
         'colControlPanelDescription
         '
@@ -1900,7 +1900,7 @@ Partial Class SupplyExtractAirPanel
         Me.gridViewControlPanelAdapter.OptionsView.ShowGroupPanel = False
         Me.gridViewControlPanelAdapter.OptionsView.ShowHorizontalLines = DevExpress.Utils.DefaultBoolean.[False]
         Me.gridViewControlPanelAdapter.OptionsView.ShowIndicator = False
-        Me.gridViewControlPanelAdapter.OptionsView.ShowMelnolialLines = DevExpress.Utils.DefaultBoolean.[False]
+        Me.gridViewControlPanelAdapter.OptionsView.ShowVerticalLines = DevExpress.Utils.DefaultBoolean.[False]
         '
         'colControlPanelAdapterDescription
         '

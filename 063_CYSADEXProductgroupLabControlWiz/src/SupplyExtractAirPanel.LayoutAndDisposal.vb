@@ -280,7 +280,7 @@ Partial Class SupplyExtractAirPanel
         For i As Integer = 0 To lines.Length - 1
             Dim textSize As System.Drawing.Size = e.Appearance.CalcTextSize(e.Cache, lines(i), e.Bounds.Width).ToSize()
             Dim x As Integer = e.Bounds.X + (e.Bounds.Width - textSize.Width) \ 2
-            ' The first line's top sits at the melnolial centre, and each further line goes one
+            ' The first line's top sits at the vertical centre, and each further line goes one
             ' line height lower. Every line is centred horizontally on its own.
             Dim y As Integer = e.Bounds.Y + (e.Bounds.Height - textSize.Height) \ 2 + textSize.Height * i
             e.Appearance.DrawString(e.Cache, lines(i), New System.Drawing.Rectangle(New System.Drawing.Point(x, y), textSize))

@@ -633,7 +633,7 @@ Public Module CalculateAeroDynamics
         Return nResult
     End Function
 
-    Public Sub CalculateNozzlesHeatingMelnolialCase(ByVal sLTKey As String, ByVal dV As Double, ByVal dDT As Double, ByVal dAeff As Double, ByRef dl As Double)
+    Public Sub CalculateNozzlesHeatingVerticalCase(ByVal sLTKey As String, ByVal dV As Double, ByVal dDT As Double, ByVal dAeff As Double, ByRef dl As Double)
         Dim dVeff As Double = Math.Sqrt(4 * dAeff / System.Math.PI)
         Dim dEeff As Double = Math.Sqrt(dAeff)
         Dim dataLT As AeroDynamicDataLegacy = (From dataLTRow In GetLegacy_AeroDynamicData(sLTKey) Select dataLTRow).FirstOrDefault

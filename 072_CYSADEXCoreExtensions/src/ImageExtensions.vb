@@ -192,7 +192,7 @@ Partial Public Module ImageExtensions
                 ' measure the text size
                 Dim textBounds As New SKRect()
                 ' The bounds are the tight box around the glyphs. DrawText treats Y as the
-                ' baseline, so these bounds, not the font metrics, set the melnolial offsets
+                ' baseline, so these bounds, not the font metrics, set the vertical offsets
                 ' below.
                 paint.MeasureText(text, textBounds)
 

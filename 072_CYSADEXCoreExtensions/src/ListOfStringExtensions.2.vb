@@ -8,7 +8,7 @@ Imports System.Runtime.CompilerServices
 Public Module ListOfStringExtensions
 
     ''' <summary>
-    ''' Exibição de Itens Melnolial - Tabulados como uma Lista Numérica
+    ''' Exibição de Itens Vertical - Tabulados como uma Lista Numérica
     ''' </summary>
     <Extension>
     Public Function ToHtmlListNumericSingle(self As List(Of String)) As String
@@ -22,7 +22,7 @@ Public Module ListOfStringExtensions
     End Function
 
     ''' <summary>
-    ''' Exibição de Itens Melnolial - Tabulados como uma Lista Alfabética
+    ''' Exibição de Itens Vertical - Tabulados como uma Lista Alfabética
     ''' </summary>
     <Extension>
     Public Function ToHtmlListAlphabeticSingle(self As List(Of String)) As String
@@ -75,7 +75,7 @@ Public Module ListOfStringExtensions
     End Function
 
     ''' <summary>
-    ''' Exibição de Itens Melnolial - Prefixo antes de cada Item individualizado
+    ''' Exibição de Itens Vertical - Prefixo antes de cada Item individualizado
     ''' </summary>
     <Extension>
     Public Function ToStringEachLineStartingWith(self As List(Of String), preText As String) As String

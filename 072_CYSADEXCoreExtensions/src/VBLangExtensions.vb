@@ -252,12 +252,12 @@ Public Module VBLang
             End Get
         End Property
         Private Shared _Tab As Char = System.Convert.ToChar(9)
-        Public Shared ReadOnly Property MelnolialTab() As Char
+        Public Shared ReadOnly Property VerticalTab() As Char
             Get
-                Return _MelnolialTab
+                Return _VerticalTab
             End Get
         End Property
-        Private Shared _MelnolialTab As Char = System.Convert.ToChar(11)
+        Private Shared _VerticalTab As Char = System.Convert.ToChar(11)
     End Class
 
     Public Function Fix(number As Double) As Double

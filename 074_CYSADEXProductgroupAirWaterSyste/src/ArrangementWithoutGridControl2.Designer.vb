@@ -65,7 +65,7 @@ Partial Class ArrangementWithoutGridControl2
         '
         'LabelControl3
         '
-        Me.LabelControl3.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.LabelControl3.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.LabelControl3.Dock = System.Windows.Forms.DockStyle.Top
         Me.LabelControl3.Location = New System.Drawing.Point(8, 27)
         Me.LabelControl3.Name = "LabelControl3"
@@ -135,7 +135,7 @@ Partial Class ArrangementWithoutGridControl2
         '
         'distanceWidthSimpleLabelItem
         '
-        Me.distanceWidthSimpleLabelItem.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.distanceWidthSimpleLabelItem.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.distanceWidthSimpleLabelItem.Dock = System.Windows.Forms.DockStyle.Top
         Me.distanceWidthSimpleLabelItem.Location = New System.Drawing.Point(3, 126)
         Me.distanceWidthSimpleLabelItem.Margin = New System.Windows.Forms.Padding(3, 8, 3, 3)
@@ -261,7 +261,7 @@ Partial Class ArrangementWithoutGridControl2
         '
         'LabelControl1
         '
-        Me.LabelControl1.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.LabelControl1.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.LabelControl1.Dock = System.Windows.Forms.DockStyle.Top
         Me.LabelControl1.Location = New System.Drawing.Point(8, 258)
         Me.LabelControl1.Name = "LabelControl1"
@@ -309,7 +309,7 @@ Partial Class ArrangementWithoutGridControl2
         '
         'totalLengthLabelItem
         '
-        Me.totalLengthLabelItem.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.totalLengthLabelItem.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.totalLengthLabelItem.Dock = System.Windows.Forms.DockStyle.Top
         Me.totalLengthLabelItem.Location = New System.Drawing.Point(3, 208)
         Me.totalLengthLabelItem.Margin = New System.Windows.Forms.Padding(3, 8, 3, 3)
@@ -320,7 +320,7 @@ Partial Class ArrangementWithoutGridControl2
         '
         'distanceLengthSimpleLabelItem
         '
-        Me.distanceLengthSimpleLabelItem.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.distanceLengthSimpleLabelItem.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.distanceLengthSimpleLabelItem.Dock = System.Windows.Forms.DockStyle.Top
         Me.distanceLengthSimpleLabelItem.Location = New System.Drawing.Point(3, 126)
         Me.distanceLengthSimpleLabelItem.Margin = New System.Windows.Forms.Padding(3, 8, 3, 3)
@@ -470,7 +470,7 @@ Partial Class ArrangementWithoutGridControl2
         '
         'LabelControl2
         '
-        Me.LabelControl2.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.LabelControl2.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.LabelControl2.Dock = System.Windows.Forms.DockStyle.Top
         Me.LabelControl2.Location = New System.Drawing.Point(8, 514)
         Me.LabelControl2.Name = "LabelControl2"

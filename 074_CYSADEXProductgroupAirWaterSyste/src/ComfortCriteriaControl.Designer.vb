@@ -203,7 +203,7 @@ Partial Class ComfortCriteriaControl
         '
         'baseOnSimpleLabel
         '
-        Me.baseOnSimpleLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.baseOnSimpleLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.baseOnSimpleLabel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.baseOnSimpleLabel.Location = New System.Drawing.Point(3, 3)
         Me.baseOnSimpleLabel.Name = "baseOnSimpleLabel"
@@ -213,7 +213,7 @@ Partial Class ComfortCriteriaControl
         '
         'roomTypeSimpleLabel
         '
-        Me.roomTypeSimpleLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.roomTypeSimpleLabel.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.roomTypeSimpleLabel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.roomTypeSimpleLabel.Location = New System.Drawing.Point(3, 31)
         Me.roomTypeSimpleLabel.Name = "roomTypeSimpleLabel"

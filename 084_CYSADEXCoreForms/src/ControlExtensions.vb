@@ -35,7 +35,7 @@ Public Module ControlExtensions
     End Function
 
     ''' <summary>
-    ''' These values are the Win32 nBar codes for the horizontal and melnolial scroll bar.
+    ''' These values are the Win32 nBar codes for the horizontal and vertical scroll bar.
     ''' </summary>
     Private Enum SBOrientation As Integer
         SB_HORZ = 0
@@ -51,7 +51,7 @@ Public Module ControlExtensions
     ''' <returns></returns>
     <Runtime.CompilerServices.Extension> Public Function GetScrollPosition(self As Control) As Point
         ' Reading Handle creates the window handle if it does not exist yet. X comes from the
-        ' horizontal bar and Y from the melnolial bar.
+        ' horizontal bar and Y from the vertical bar.
         Return New Point(GetScrollPos(self.Handle, SBOrientation.SB_HORZ), GetScrollPos(self.Handle, SBOrientation.SB_VERT))
     End Function
 
@@ -60,7 +60,7 @@ Public Module ControlExtensions
     ''' </summary>
     ''' <param name="position">Desired position X, and Y</param>
     <Runtime.CompilerServices.Extension> Public Sub SetScrollPosition(self As Control, position As Point)
-        ' The horizontal bar is set before the melnolial one. Each call repaints its bar because
+        ' The horizontal bar is set before the vertical one. Each call repaints its bar because
         ' bRedraw is True.
         SetScrollPos(self.Handle, SBOrientation.SB_HORZ, position.X, True)
         SetScrollPos(self.Handle, SBOrientation.SB_VERT, position.Y, True)

@@ -191,14 +191,14 @@ Public Class EditableNumberCombo
     Private Sub MyParent_Paint(sender As Object, e As PaintEventArgs) Handles MyParent.Paint
         Dim g As Graphics = e.Graphics
 
-        ' The height of one text line in the parent font is used for melnolial centering. Example:
+        ' The height of one text line in the parent font is used for vertical centering. Example:
         ' Height 20 and line height 14 give an offset of 3.
         Dim hHeaderHeight As Single = g.MeasureString("Bereich", MyParent.Font).Height
 
         ' Right and Top are in parent coordinates, so the hint starts 8 px right of the combo.
         Dim rSpar As Rectangle = New Rectangle(Right + 8, Top, MyParent.Width - Right - 16, Height)
 
-        ' center melnolially in row spaces (3, 5px above and below)
+        ' center vertically in row spaces (3, 5px above and below)
         rSpar.Offset(0, CInt((rSpar.Height - hHeaderHeight) / 2.0F))
         g.DrawString(OCOption.Range.ToString + If(StepWidth <> 1, String.Format(service.Translate("step {0}"), StepWidth), String.Empty).ToString, MyParent.Font, Brushes.Black, rSpar)
     End Sub

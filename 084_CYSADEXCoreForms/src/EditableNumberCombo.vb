@@ -172,7 +172,7 @@ Public Class EditableNumberCombo
         ' Parent coordinates: the text starts 8 pixels right of the field and stops 8 pixels short
         ' of the parent's right edge.
         Dim ControlRectangle As New Rectangle(Right + 8, Top, MyParent.Width - Right - 16, Height)
-        ' Centres the text melnolially, e.g. a field 20 high with text 14 high shifts down by 3.
+        ' Centres the text vertically, e.g. a field 20 high with text 14 high shifts down by 3.
         ControlRectangle.Offset(0, (ControlRectangle.Height - y) / 2)
         Gr.DrawString(OCOption.Range.ToString _
                            & If(StepWidth <> 1, String.Format(service.Translate("step {0}"), StepWidth), String.Empty).ToString, MyParent.Font, Brushes.Black, ControlRectangle)

@@ -84,7 +84,7 @@ Partial Class EfficencyGraph
         Me.ChartControl1.Diagram = GanttDiagram1
         Me.ChartControl1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ChartControl1.Legend.AlignmentHorizontal = DevExpress.XtraCharts.LegendAlignmentHorizontal.Right
-        Me.ChartControl1.Legend.AlignmentMelnolial = DevExpress.XtraCharts.LegendAlignmentMelnolial.Bottom
+        Me.ChartControl1.Legend.AlignmentVertical = DevExpress.XtraCharts.LegendAlignmentVertical.Bottom
         Me.ChartControl1.Legend.BackColor = System.Drawing.Color.FromArgb(CType(CType(207, Byte), Integer), CType(CType(221, Byte), Integer), CType(CType(238, Byte), Integer))
         Me.ChartControl1.Legend.Shadow.Visible = True
         Me.ChartControl1.Location = New System.Drawing.Point(0, 0)

@@ -96,14 +96,14 @@ Public Class EfficencyGraph
         Select Case _LegendStyle
             Case GanttLegendStyle.Standard
                 l.AlignmentHorizontal = LegendAlignmentHorizontal.Right
-                l.AlignmentMelnolial = LegendAlignmentMelnolial.Bottom
+                l.AlignmentVertical = LegendAlignmentVertical.Bottom
                 l.Direction = LegendDirection.TopToBottom
                 l.Shadow.Visible = False
                 l.Border.Visibility = DevExpress.Utils.DefaultBoolean.True
                 l.BackColor = CysadexSkinManager.ControlColor
             Case GanttLegendStyle.Bottom
                 l.AlignmentHorizontal = LegendAlignmentHorizontal.Center
-                l.AlignmentMelnolial = LegendAlignmentMelnolial.BottomOutside
+                l.AlignmentVertical = LegendAlignmentVertical.BottomOutside
                 l.Direction = LegendDirection.LeftToRight
                 l.Shadow.Visible = False
                 l.Border.Visibility = DevExpress.Utils.DefaultBoolean.False

@@ -156,7 +156,7 @@ Partial Public Class ExceptionDialog
 
         _reportDoc.Head.CssStyles.Add(
             CssFormat.td,
-            "font-family: Tahoma; font-size: 8pt; padding: 4px; melnolial-align:top")
+            "font-family: Tahoma; font-size: 8pt; padding: 4px; vertical-align:top")
 
         'Writing Body Content
         _reportDoc.Body.AppendText(ex.GetType.FullName, ParagraphType.h1)

@@ -596,7 +596,7 @@ Imports CYSADEX.Core.UI.UserControls
         Dim rowInfo As DevExpress.XtraTreeList.ViewInfo.RowInfo = ViewInfo.RowsInfo(FocusedNode)
         ' Unlike the mouse menu, this one covers only the focused node, not the selection.
         MyMenu = New ExplorerNodeMenu(FocusedNode, GetAllowedActions(FocusedNode), GetAdditionalMenuEntries(FocusedNode))
-        ' The menu opens 16 pixels in from the row's left edge at its melnolial middle. For a row
+        ' The menu opens 16 pixels in from the row's left edge at its vertical middle. For a row
         ' at top 40 with height 21, CInt(10.5) rounds to even, giving y = 50.
         MyMenu.Show(New System.Drawing.Point(rowInfo.Bounds.Left + 16, rowInfo.Bounds.Top + CInt(rowInfo.Bounds.Height / 2)))
     End Sub

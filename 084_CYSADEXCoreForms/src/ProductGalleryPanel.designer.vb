@@ -91,7 +91,7 @@ Partial Class ProductGalleryPanel
         '
         'LabelControl1
         '
-        Me.LabelControl1.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.LabelControl1.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.LabelControl1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.LabelControl1.Location = New System.Drawing.Point(10, 29)
         Me.LabelControl1.Name = "LabelControl1"

@@ -686,7 +686,7 @@ Public Class ProjectSettingsOverview
 
             Dim flp As FlowLayoutPanel = TryCast(Parent, FlowLayoutPanel)
             If flp IsNot Nothing Then
-                ' The grid's own scroll bar width stands in for the width of the panel's melnolial
+                ' The grid's own scroll bar width stands in for the width of the panel's vertical
                 ' bar.
                 If flp.VerticalScroll.Visible Then width = width - info.VScrollSize
             End If

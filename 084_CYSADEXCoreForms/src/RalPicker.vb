@@ -173,7 +173,7 @@ Public Class RalPicker
                 .Properties.TextEditStyle = TextEditStyles.DisableTextEditor
                 .LookAndFeel.SetDefaultStyle()
                 .Parent = pnlInput
-                ' Centres each combo melnolially in the 40 px input panel.
+                ' Centres each combo vertically in the 40 px input panel.
                 .Top = ((.Parent.ClientSize.Height) - .Height) \ 2
                 If i = 0 Then
                     .Left = cLeft
@@ -210,7 +210,7 @@ Public Class RalPicker
             .Parent = grbInput
             .Dock = DockStyle.Bottom
             .Text = TheTrans.Translate("CAUTION! We would like to draw your attention to the fact that the colour representation on monitors is only an approximation of the actual colour shades saved as paint samples. Neither the quality of the existing software nor the available hardware are to blame for this fact.")
-            .AutoSizeMode = LabelAutoSizeMode.Melnolial
+            .AutoSizeMode = LabelAutoSizeMode.Vertical
             .BringToFront()
         End With
 

@@ -32,7 +32,7 @@ Partial Class UserRequest
         Me.lblMessage.Appearance.Image = Global.CYSADEX.Core.Forms.My.Resources.Resources.Task_Inspector_Warning
         Me.lblMessage.Appearance.ImageAlign = System.Drawing.ContentAlignment.TopLeft
         Me.lblMessage.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.Wrap
-        Me.lblMessage.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lblMessage.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lblMessage.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lblMessage.ImageAlignToText = DevExpress.XtraEditors.ImageAlignToText.LeftTop
         Me.lblMessage.Location = New System.Drawing.Point(8, 0)

@@ -276,7 +276,7 @@ Public Class frmOptionStandard
 		' again.
 		If Me.Height > Screen.GetWorkingArea(Me).Height Then
 			Me.Height = Screen.GetWorkingArea(Me).Height
-			Me.Width = Me.Width + SystemInformation.MelnolialScrollBarWidth
+			Me.Width = Me.Width + SystemInformation.VerticalScrollBarWidth
 		Else
 			Me.Width = 550
 		End If
@@ -793,7 +793,7 @@ Public Class frmOptionStandard
 			.Options.HorizontalRuler.ShowRightIndent = False
 			.Options.HorizontalRuler.ShowTabs = False
 			.Options.HorizontalRuler.Visibility = RichEditRulerVisibility.Hidden
-			.Options.MelnolialRuler.Visibility = RichEditRulerVisibility.Hidden
+			.Options.VerticalRuler.Visibility = RichEditRulerVisibility.Hidden
 			.Options.Behavior.ShowPopupMenu = DocumentCapability.Disabled
 			.ReadOnly = True
 
@@ -1087,7 +1087,7 @@ Public Class frmOptionStandard
 			.Options.HorizontalRuler.ShowRightIndent = False
 			.Options.HorizontalRuler.ShowTabs = False
 			.Options.HorizontalRuler.Visibility = RichEditRulerVisibility.Hidden
-			.Options.MelnolialRuler.Visibility = RichEditRulerVisibility.Hidden
+			.Options.VerticalRuler.Visibility = RichEditRulerVisibility.Hidden
 			.Options.Behavior.ShowPopupMenu = DocumentCapability.Disabled
 			.ReadOnly = True
 

@@ -794,7 +794,7 @@ Partial Public Class frmOptionStandard
 			.Options.HorizontalRuler.ShowRightIndent = False
 			.Options.HorizontalRuler.ShowTabs = False
 			.Options.HorizontalRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
-			.Options.MelnolialRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
+			.Options.VerticalRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
 			.Options.Behavior.ShowPopupMenu = DevExpress.XtraRichEdit.DocumentCapability.Disabled
 
 			.ReadOnly = True
@@ -1062,7 +1062,7 @@ Partial Public Class frmOptionStandard
 			.Options.HorizontalRuler.ShowRightIndent = False
 			.Options.HorizontalRuler.ShowTabs = False
 			.Options.HorizontalRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
-			.Options.MelnolialRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
+			.Options.VerticalRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
 			.Options.Behavior.ShowPopupMenu = DevExpress.XtraRichEdit.DocumentCapability.Disabled
 
 			.ReadOnly = True

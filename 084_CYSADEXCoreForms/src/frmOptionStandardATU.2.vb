@@ -335,7 +335,7 @@ Public Class frmOptionStandardATU
         ' back to 550.
         If Height > Screen.GetWorkingArea(Me).Height Then
             Height = Screen.GetWorkingArea(Me).Height
-            Width = Width + SystemInformation.MelnolialScrollBarWidth
+            Width = Width + SystemInformation.VerticalScrollBarWidth
         Else
             Width = 550
         End If
@@ -816,7 +816,7 @@ Public Class frmOptionStandardATU
             .Options.HorizontalRuler.ShowRightIndent = False
             .Options.HorizontalRuler.ShowTabs = False
             .Options.HorizontalRuler.Visibility = RichEditRulerVisibility.Hidden
-            .Options.MelnolialRuler.Visibility = RichEditRulerVisibility.Hidden
+            .Options.VerticalRuler.Visibility = RichEditRulerVisibility.Hidden
             .Options.Behavior.ShowPopupMenu = DocumentCapability.Disabled
             .ReadOnly = True
             .Tag = opt
@@ -1059,7 +1059,7 @@ Public Class frmOptionStandardATU
             .Options.HorizontalRuler.ShowTabs = False
             .Options.HorizontalRuler.Visibility = RichEditRulerVisibility.Hidden
 
-            .Options.MelnolialRuler.Visibility = RichEditRulerVisibility.Hidden
+            .Options.VerticalRuler.Visibility = RichEditRulerVisibility.Hidden
             .Options.Behavior.ShowPopupMenu = DocumentCapability.Disabled
             .ReadOnly = True
             .Tag = opt

@@ -781,7 +781,7 @@ Public Class frmOptionStandardATU
             .Options.HorizontalRuler.ShowRightIndent = False
             .Options.HorizontalRuler.ShowTabs = False
             .Options.HorizontalRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
-            .Options.MelnolialRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
+            .Options.VerticalRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
 
             .Options.Behavior.ShowPopupMenu = DevExpress.XtraRichEdit.DocumentCapability.Disabled
 
@@ -1063,7 +1063,7 @@ Public Class frmOptionStandardATU
             .Options.HorizontalRuler.ShowRightIndent = False
             .Options.HorizontalRuler.ShowTabs = False
             .Options.HorizontalRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
-            .Options.MelnolialRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
+            .Options.VerticalRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
             .Options.Behavior.ShowPopupMenu = DevExpress.XtraRichEdit.DocumentCapability.Disabled
             .ReadOnly = True
             .Tag = opt

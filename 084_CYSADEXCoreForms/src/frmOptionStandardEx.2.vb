@@ -257,9 +257,9 @@ Partial Public Class frmOptionStandardEx
 
         If Me.Height > Screen.GetWorkingArea(Me).Height Then
             Me.Height = Screen.GetWorkingArea(Me).Height
-            ' Clipping the height brings up a melnolial scrollbar, so its width is added to the
+            ' Clipping the height brings up a vertical scrollbar, so its width is added to the
             ' computed width.
-            Me.Width = width + SystemInformation.MelnolialScrollBarWidth
+            Me.Width = width + SystemInformation.VerticalScrollBarWidth
         End If
 
         Me.CenterToScreen()

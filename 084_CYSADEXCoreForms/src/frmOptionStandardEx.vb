@@ -280,7 +280,7 @@ Public Class frmOptionStandardEx
 
         If Height > Screen.GetWorkingArea(Me).Height Then
             Height = Screen.GetWorkingArea(Me).Height
-            ' The melnolial scrollbar takes width from the client area, so its width is added.
+            ' The vertical scrollbar takes width from the client area, so its width is added.
             Width = workingWidth + SystemInformation.VerticalScrollBarWidth
         End If
 

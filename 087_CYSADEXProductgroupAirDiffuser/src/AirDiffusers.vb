@@ -344,7 +344,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
               End If
             End If
           Case eProductGroupType.eComfortDiffuser,
-             eProductGroupType.eComfortDiffuserMelnolial
+             eProductGroupType.eComfortDiffuserVertical
             Call CalculateVH1()
             Call CalculateVL()
             Call CalculateDT()
@@ -745,7 +745,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
       With Me
         Select Case ProductDataObject.AirDiffusersOrdercode.ProductType
           Case eProductGroupType.eComfortDiffuser,
-             eProductGroupType.eComfortDiffuserMelnolial,
+             eProductGroupType.eComfortDiffuserVertical,
              eProductGroupType.eFloorSeries,
              eProductGroupType.eAirGrill,
              eProductGroupType.eGrill,
@@ -766,7 +766,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
     With Me
       Select Case ProductDataObject.AirDiffusersOrdercode.ProductType
         Case eProductGroupType.eComfortDiffuser,
-             eProductGroupType.eComfortDiffuserMelnolial,
+             eProductGroupType.eComfortDiffuserVertical,
              eProductGroupType.eFloorSeries,
              eProductGroupType.eAirGrill,
              eProductGroupType.eGrill,
@@ -888,7 +888,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
     Dim L = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
     Dim sText As String
     Select Case ProductDataObject.AirDiffusersOrdercode.ProductType
-      Case eProductGroupType.eComfortDiffuser, eProductGroupType.eComfortDiffuserMelnolial
+      Case eProductGroupType.eComfortDiffuser, eProductGroupType.eComfortDiffuserVertical
         txtInputField(4).Visible = (bChecked = False AndAlso ProductDataObject.AreAeroDynamicalDataAvailable = True)
         ProductDataObject.SingleRowArrangement = bChecked
       Case eProductGroupType.eGrill
@@ -1064,7 +1064,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
 
     Select Case DiffuserGroup
       Case eProductGroupType.eComfortDiffuser,
-           eProductGroupType.eComfortDiffuserMelnolial
+           eProductGroupType.eComfortDiffuserVertical
         txtInputField(4).Titel = L.Translate("b")
     End Select
 
@@ -1088,7 +1088,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
         chkInputComfortdata.Text = L.Translate("single row arrangement")
         grbInput(4).Text = L.Translate("Operation")
         ' In the order of CoolHeatOperation.
-        cmbCoolHeatOperation.Properties.Items.AddRange(New String() {L.Translate("Cooling"), L.Translate("Horizontal heating"), L.Translate("Melnolial heating"), L.Translate("Isothermal"), L.Translate("Isothermal") & " α = 0°", L.Translate("Cooling and heating")})
+        cmbCoolHeatOperation.Properties.Items.AddRange(New String() {L.Translate("Cooling"), L.Translate("Horizontal heating"), L.Translate("Vertical heating"), L.Translate("Isothermal"), L.Translate("Isothermal") & " α = 0°", L.Translate("Cooling and heating")})
       Case eProductGroupType.eGrill
         chkInputComfortdata.Text = L.Translate("flush installation")
         grbInput(4).Text = L.Translate("Heating")
@@ -1099,7 +1099,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
         cmbDischargeAngle.Properties.Items.AddRange(New String() {L.Translate("45" & Chr(176)), L.Translate("60" & Chr(176)), L.Translate("75" & Chr(176)), L.Translate("90" & Chr(176))})
 
       Case eProductGroupType.eComfortDiffuser,
-           eProductGroupType.eComfortDiffuserMelnolial
+           eProductGroupType.eComfortDiffuserVertical
         chkInputComfortdata.Text = L.Translate("single row arrangement")
       Case eProductGroupType.eAirGrill
         chkSingleGrilleArrangement.Text = L.Translate("single grille arrangement")
@@ -1125,7 +1125,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
       lblResult(5).Text = L.Translate("v\eff\(critical)")
       lblResult(6).Text = L.Translate("A\eff\")
     ElseIf DiffuserGroup = eProductGroupType.AirDiffPendant Then
-      ' Cooling case (rows 0 to 5), horizontal heating (6 to 9), melnolial heating (10).
+      ' Cooling case (rows 0 to 5), horizontal heating (6 to 9), vertical heating (10).
       Dim titles = {"α\c\", "v\h1\", "Δt\h1\", "v\l\", "Δt\l\", "h\1\", "α\h\", "v\l,h\", "Δt\l,h\", "L\h\", "L\max\"}
       Dim units = {clsUnits.eUnit.eAngle, clsUnits.eUnit.eVelocity, clsUnits.eUnit.eTemperatureDiff, clsUnits.eUnit.eVelocity, clsUnits.eUnit.eTemperatureDiff, clsUnits.eUnit.eDistanceDuct, clsUnits.eUnit.eAngle, clsUnits.eUnit.eVelocity, clsUnits.eUnit.eTemperatureDiff, clsUnits.eUnit.eDistanceDuct, clsUnits.eUnit.eDistanceDuct}
       For i As Integer = 0 To titles.GetUpperBound(0)
@@ -1254,7 +1254,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
 
     Select Case DiffuserGroup
       Case eProductGroupType.eComfortDiffuser,
-           eProductGroupType.eComfortDiffuserMelnolial
+           eProductGroupType.eComfortDiffuserVertical
         StartIndex = 1
         StopIndex = 4
       Case eProductGroupType.eGrill
@@ -1292,7 +1292,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
 
     Select Case DiffuserGroup
       Case eProductGroupType.eComfortDiffuser,
-           eProductGroupType.eComfortDiffuserMelnolial,
+           eProductGroupType.eComfortDiffuserVertical,
            eProductGroupType.eFloorSeries,
            eProductGroupType.eGrill
         lblDistanceL = New txLabel
@@ -1319,7 +1319,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
 
     Select Case DiffuserGroup
       Case eProductGroupType.eComfortDiffuser,
-           eProductGroupType.eComfortDiffuserMelnolial,
+           eProductGroupType.eComfortDiffuserVertical,
            eProductGroupType.eFloorSeries,
            eProductGroupType.eGrill,
            eProductGroupType.eCeilingSeries,
@@ -1522,7 +1522,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
     ' UpdateDataDependences hides it.
     Select Case DiffuserGroup
       Case eProductGroupType.eComfortDiffuser,
-           eProductGroupType.eComfortDiffuserMelnolial,
+           eProductGroupType.eComfortDiffuserVertical,
            eProductGroupType.AirDiffPendant
         AddHandler chkInputComfortdata.CheckStateChanged, AddressOf chkInputComfortdata_CheckStateChanged
       Case eProductGroupType.eAirGrill
@@ -1566,7 +1566,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
     ' Row counts per group:
     Select Case DiffuserGroup
       Case eProductGroupType.eComfortDiffuser,
-           eProductGroupType.eComfortDiffuserMelnolial,
+           eProductGroupType.eComfortDiffuserVertical,
            eProductGroupType.eCeilingSeries
         j = 4
         ReDim lblResult(j)
@@ -2072,7 +2072,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
 
         Select Case DiffuserGroup
           Case eProductGroupType.eComfortDiffuser,
-           eProductGroupType.eComfortDiffuserMelnolial
+           eProductGroupType.eComfortDiffuserVertical
             Me.txtInputField(4).DataBindings.Add(New System.Windows.Forms.Binding("txtMinMaxValue", Me.ComfortDiffuser_Binding, "DistanceB", False, System.Windows.Forms.DataSourceUpdateMode.Never))
           Case eProductGroupType.eFloorSeries
             lblAirVolumeFlowSlots.DataBindings.Add(New System.Windows.Forms.Binding("TheValue", Me.ComfortDiffuser_Binding, "AirVolumeFlowForSlots", False, System.Windows.Forms.DataSourceUpdateMode.Never))
@@ -2093,7 +2093,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
 
     Select Case DiffuserGroup
       Case eProductGroupType.eComfortDiffuser,
-           eProductGroupType.eComfortDiffuserMelnolial,
+           eProductGroupType.eComfortDiffuserVertical,
            eProductGroupType.eFloorSeries,
            eProductGroupType.eGrill
         i = 0
@@ -2286,7 +2286,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
         End Select
 
       Case eProductGroupType.eComfortDiffuser,
-           eProductGroupType.eComfortDiffuserMelnolial
+           eProductGroupType.eComfortDiffuserVertical
         If itm.Type = Media.MediaType.TECHNICALDATA Then
           ' Technical data match by prefix and photos by equality, both ignoring case.
           If itm.PhotoKey.ToString().ToUpperInvariant().StartsWith(ProductDataObject.AirDiffusersOrdercode.PhotoKey.ToUpperInvariant()) = False Then itm.IsValid = False
@@ -2489,7 +2489,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
     With ProductDataObject
       Select Case .AirDiffusersOrdercode.ProductType
         Case eProductGroupType.eComfortDiffuser,
-             eProductGroupType.eComfortDiffuserMelnolial
+             eProductGroupType.eComfortDiffuserVertical
           lblDistanceLH1A.Visible = False
 
           chkInputComfortdata.Visible = ProductDataObject.IsRowsArrangementRelevant
@@ -2600,7 +2600,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
           cmbCoolHeatOperation.SelectedIndex = .CoolHeatOperationID
           AddHandler cmbCoolHeatOperation.SelectedIndexChanged, AddressOf cmbCoolHeatOperation_SelectedIndexChanged
 
-          Dim cooling As Boolean = .CoolHeatOperationID <> Data.CoolHeatOperation.Heating_Horizontal AndAlso .CoolHeatOperationID <> Data.CoolHeatOperation.Heating_Melnolial
+          Dim cooling As Boolean = .CoolHeatOperationID <> Data.CoolHeatOperation.Heating_Horizontal AndAlso .CoolHeatOperationID <> Data.CoolHeatOperation.Heating_Vertical
           Dim heating As Boolean = .CoolHeatOperationID = Data.CoolHeatOperation.Heating_Horizontal OrElse .CoolHeatOperationID = Data.CoolHeatOperation.CoolingHeating
           txtInputField(5).Enabled = .CoolHeatOperationID = Data.CoolHeatOperation.Cooling OrElse .CoolHeatOperationID = Data.CoolHeatOperation.CoolingHeating
           txtInputField(6).Enabled = Not cooling OrElse heating
@@ -2609,7 +2609,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
           txtInputField(8).Visible = Not .OrderCode.Query("A")
           ' A single row of nozzles blows to the wall, so the velocity and the temperature
           ' difference at h1 are those at l.
-          Dim rows = {cooling, cooling AndAlso Not .SingleRowArrangement, cooling AndAlso Not .SingleRowArrangement, cooling, cooling, cooling, heating, heating, heating, heating, .CoolHeatOperationID = Data.CoolHeatOperation.Heating_Melnolial}
+          Dim rows = {cooling, cooling AndAlso Not .SingleRowArrangement, cooling AndAlso Not .SingleRowArrangement, cooling, cooling, cooling, heating, heating, heating, heating, .CoolHeatOperationID = Data.CoolHeatOperation.Heating_Vertical}
           ' The rows of the other cases collapse; their labels stay shown, as the names, painted
           ' by hand, are not painted again on a resize.
           lblEqualSign(4).Visible = True
@@ -2732,7 +2732,7 @@ Partial Public Class AirDiffusers : Inherits clsAirDiffusersBase
         Case eProductGroupType.AirDiffPendant
           ccr = {.Volumeflow, .DistanceA, .DistanceH, .DistanceB, ccr, .DeltaT, .DeltaT_Heat, .V_DuctBefore, .V_DuctAfter}(index)
         Case eProductGroupType.eComfortDiffuser,
-             eProductGroupType.eComfortDiffuserMelnolial,
+             eProductGroupType.eComfortDiffuserVertical,
              eProductGroupType.eFloorSeries,
              eProductGroupType.eGrill
           Select Case index

@@ -55,10 +55,10 @@ namespace CYSADEX.Data.Models
         public override string AeroDynamicKey { get; set; }
 
         /// <summary>
-        /// HorizontalMelnolial
+        /// HorizontalVertical
         /// </summary>
-        [DisplayName("HorizontalMelnolial")]
-        public override string HorizontalMelnolial { get; set; }
+        [DisplayName("HorizontalVertical")]
+        public override string HorizontalVertical { get; set; }
 
         /// <summary>
         /// FrontDesignRound

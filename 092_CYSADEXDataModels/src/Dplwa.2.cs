@@ -64,11 +64,11 @@ namespace CYSADEX.Data.Models
 			set { base.AeroDynamicKey = value; }
 		} 
 		
-		[DisplayName("HorizontalMelnolial")]
-		public override string HorizontalMelnolial
+		[DisplayName("HorizontalVertical")]
+		public override string HorizontalVertical
 		{
-			get { return base.HorizontalMelnolial; }
-			set { base.HorizontalMelnolial = value; }
+			get { return base.HorizontalVertical; }
+			set { base.HorizontalVertical = value; }
 		} 
 		
 		[DisplayName("FrontDesignRound")]

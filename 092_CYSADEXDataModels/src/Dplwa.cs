@@ -54,8 +54,8 @@ namespace CYSADEX.Data.Models
         [DisplayName("AeroDynamicKey")]
         public override string AeroDynamicKey { get; set; }
 
-        [DisplayName("HorizontalMelnolial")]
-        public override string HorizontalMelnolial { get; set; }
+        [DisplayName("HorizontalVertical")]
+        public override string HorizontalVertical { get; set; }
 
         [DisplayName("FrontDesignRound")]
         public override bool FrontDesignRound { get; set; }

@@ -73,13 +73,13 @@ namespace CYSADEX.Data.Models
         [DisplayName("Horizontal")]
         public override double Horizontal
         {
-            // This type has no horizontal or melnolial values, so 0 stands for them here.
+            // This type has no horizontal or vertical values, so 0 stands for them here.
             get => 0;
         }
 
         [NotMapped]
-        [DisplayName("Melnolial")]
-        public override double Melnolial
+        [DisplayName("Vertical")]
+        public override double Vertical
         {
             get => 0;
         }

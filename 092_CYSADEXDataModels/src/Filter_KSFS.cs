@@ -83,13 +83,13 @@ namespace CYSADEX.Data.Models
         [DisplayName("Horizontal")]
         public override double Horizontal
         {
-            // Horizontal and Melnolial are not stored for this type and always read as 0.
+            // Horizontal and Vertical are not stored for this type and always read as 0.
             get => 0;
         }
 
         [NotMapped]
-        [DisplayName("Melnolial")]
-        public override double Melnolial
+        [DisplayName("Vertical")]
+        public override double Vertical
         {
             get => 0;
         }

@@ -89,13 +89,13 @@ namespace CYSADEX.Data.Models
         [DisplayName("Horizontal")]
         public override double Horizontal
         {
-            // Horizontal and Melnolial are not stored here and always read as 0.
+            // Horizontal and Vertical are not stored here and always read as 0.
             get => 0;
         }
 
         [NotMapped]
-        [DisplayName("Melnolial")]
-        public override double Melnolial
+        [DisplayName("Vertical")]
+        public override double Vertical
         {
             get => 0;
         }

@@ -85,8 +85,8 @@ namespace CYSADEX.Data.Models
         }
 
         [NotMapped]
-        [DisplayName("Melnolial")]
-        public override double Melnolial
+        [DisplayName("Vertical")]
+        public override double Vertical
         {
             get => Convert.ToDouble(vertikal);
         }

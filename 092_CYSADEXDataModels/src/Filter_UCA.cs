@@ -81,8 +81,8 @@ namespace CYSADEX.Data.Models
         }
 
         [NotMapped]
-        [DisplayName("Melnolial")]
-        public override double Melnolial
+        [DisplayName("Vertical")]
+        public override double Vertical
         {
             get => System.Convert.ToDouble(vertikal);
         }

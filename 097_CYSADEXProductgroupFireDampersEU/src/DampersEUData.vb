@@ -76,7 +76,7 @@ Public MustInherit Class DampersEUData : Inherits CYSADEX.Core.ProductData.Produ
     Public MustOverride Function IsInvalidSize(width As Integer, height As Integer) As Boolean
     Public MustOverride Function IsInvalidSize(diameter As Integer) As Boolean
 
-    Public MustOverride Function CreateTechnicalData(melnolialOrDiameter As Integer, horizontal As Integer, isLSRegion As Boolean) As IFireDamperTechnicalData
+    Public MustOverride Function CreateTechnicalData(verticalOrDiameter As Integer, horizontal As Integer, isLSRegion As Boolean) As IFireDamperTechnicalData
 
     <GridBrowsable("Volumeflow", Simple:=True, DisplayName:="Volumeflow", DisplayUnit:=CYSADEXGlobalization.eUnit.VolumeFlow, Precision:=0, Type:=GetType(String))>
     <NumericData(True)>

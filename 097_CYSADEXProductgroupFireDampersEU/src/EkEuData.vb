@@ -62,8 +62,8 @@ Public Class EkEuData
         End Get
     End Property
 
-    Public Overrides Function CreateTechnicalData(melnolialOrDiameter As Integer, horizontal As Integer, isLSRegion As Boolean) As IFireDamperTechnicalData
-        Return New EkEuTechnicalData(melnolialOrDiameter, horizontal, isLSRegion, Me)
+    Public Overrides Function CreateTechnicalData(verticalOrDiameter As Integer, horizontal As Integer, isLSRegion As Boolean) As IFireDamperTechnicalData
+        Return New EkEuTechnicalData(verticalOrDiameter, horizontal, isLSRegion, Me)
     End Function
 
     Public Overrides ReadOnly Property PlugInName As String

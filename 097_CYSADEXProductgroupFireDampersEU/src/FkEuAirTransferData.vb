@@ -19,8 +19,8 @@ Public Class FkEuAirTransferData
     Public Sub New(ByVal oc As IOrderCode, ByVal settings As SettingsDataSet)
         MyBase.New(oc, settings)
     End Sub
-    Public Overrides Function CreateTechnicalData(ByVal melnolialOrDiameter As Integer, ByVal horizontal As Integer, isLSRegion As Boolean) As IFireDamperTechnicalData
-        Return New FKEuAirtransferTechnicalData(melnolialOrDiameter, horizontal, isLSRegion, Me)
+    Public Overrides Function CreateTechnicalData(ByVal verticalOrDiameter As Integer, ByVal horizontal As Integer, isLSRegion As Boolean) As IFireDamperTechnicalData
+        Return New FKEuAirtransferTechnicalData(verticalOrDiameter, horizontal, isLSRegion, Me)
     End Function
     ''' <summary>
     ''' Every row has four columns: translated part or option title, translated code, text, and 0.

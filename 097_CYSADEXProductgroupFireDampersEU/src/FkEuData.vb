@@ -47,8 +47,8 @@ Public Class FkEuData
         End Get
     End Property
 
-    Public Overrides Function CreateTechnicalData(ByVal melnolialOrDiameter As Integer, ByVal horizontal As Integer, isLSRegion As Boolean) As IFireDamperTechnicalData
-        Return New FkEuTechnicalData(melnolialOrDiameter, horizontal, isLSRegion, Me)
+    Public Overrides Function CreateTechnicalData(ByVal verticalOrDiameter As Integer, ByVal horizontal As Integer, isLSRegion As Boolean) As IFireDamperTechnicalData
+        Return New FkEuTechnicalData(verticalOrDiameter, horizontal, isLSRegion, Me)
     End Function
 
     Public Overrides Function HasInstallationkitES() As Boolean

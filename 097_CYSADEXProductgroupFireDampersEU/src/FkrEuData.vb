@@ -19,7 +19,7 @@ Public Class FkrEuData
    ''' <summary>
    ''' Circular technical data takes only the diameter, so horizontal is ignored.
    ''' </summary>
-   Public Overrides Function CreateTechnicalData(ByVal melnolialOrDiameter As Integer, ByVal horizontal As Integer, isLSRegion As Boolean) As IFireDamperTechnicalData
-        Return New FkrEuTechnicalData(melnolialOrDiameter, isLSRegion, Me)
+   Public Overrides Function CreateTechnicalData(ByVal verticalOrDiameter As Integer, ByVal horizontal As Integer, isLSRegion As Boolean) As IFireDamperTechnicalData
+        Return New FkrEuTechnicalData(verticalOrDiameter, isLSRegion, Me)
     End Function
 End Class

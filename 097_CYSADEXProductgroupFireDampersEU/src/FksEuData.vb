@@ -52,8 +52,8 @@ Public Class FksEuData
         End Get
     End Property
 
-    Public Overrides Function CreateTechnicalData(ByVal melnolialOrDiameter As Integer, ByVal horizontal As Integer, isLSRegion As Boolean) As IFireDamperTechnicalData
-        Return New FksEuTechnicalData(melnolialOrDiameter, horizontal, isLSRegion, Me)
+    Public Overrides Function CreateTechnicalData(ByVal verticalOrDiameter As Integer, ByVal horizontal As Integer, isLSRegion As Boolean) As IFireDamperTechnicalData
+        Return New FksEuTechnicalData(verticalOrDiameter, horizontal, isLSRegion, Me)
     End Function
 
     Public Overrides Function GetProductSpecification(ByVal columnFormat As String, ByVal leadingSpace As String) As String

@@ -212,7 +212,7 @@ Public Class JetNozzleExtCalculator
         Dim i As Integer = 0
         ' At L = 0 the drop term is 0, so the starting residual equals h.
         Dim vergleich As Double = ((4442614 * ((DeltaTZ * (dEff ^ 3) * L ^ 3) / ((273 + tRaum) * (VolumeFlow * 3.6) ^ 2))))
-        ' cos(90° − alpha) equals sin(alpha). The residual is drop minus the jet's melnolial rise
+        ' cos(90° − alpha) equals sin(alpha). The residual is drop minus the jet's vertical rise
         ' less h.
         vergleich -= ((Math.Cos((90 - alpha) * Math.PI / 180) * L) - h)
         Dim increment As Double = 10

@@ -749,7 +749,7 @@ Public Class JetNozzleExtData
                 Case "B"
                     lTable.Rows.Add({"vK1", String.Format("{0:" & .StrFormat(clsUnits.eUnit.dm3PerS) & "} {1}", .DisplayValue(vK1, clsUnits.eUnit.mPs), .Unit(clsUnits.eUnit.mPs))})
                     lTable.Rows.Add({"vK2", String.Format("{0:" & .StrFormat(clsUnits.eUnit.dm3PerS) & "} {1}", .DisplayValue(vK2, clsUnits.eUnit.mPs), .Unit(clsUnits.eUnit.mPs))})
-                    lTable.Rows.Add({$"LMax ({lTranslatingService.Translate("Melnolial heating")})", String.Format("{0:" & .StrFormat(clsUnits.eUnit.mm) & "} {1}", .DisplayValue(DistanceLMax, clsUnits.eUnit.mm), .Unit(clsUnits.eUnit.mm))})
+                    lTable.Rows.Add({$"LMax ({lTranslatingService.Translate("Vertical heating")})", String.Format("{0:" & .StrFormat(clsUnits.eUnit.mm) & "} {1}", .DisplayValue(DistanceLMax, clsUnits.eUnit.mm), .Unit(clsUnits.eUnit.mm))})
                     lTable.Rows.Add({String.Empty, String.Empty})
                     If String.IsNullOrEmpty(OrderCode.GetPart(0).GetOption(0).CurrentPresentation) Then
                         lTable.Rows.Add({$"Δp({lTranslatingService.Translate("Axial,heat.")})", String.Format("{0:" & .StrFormat(clsUnits.eUnit.hPa) & "} {1}", .DisplayValue(PressureDropAxialHeating, clsUnits.eUnit.hPa), .Unit(clsUnits.eUnit.hPa))})

@@ -11,8 +11,8 @@ Imports Tools.Interchange
 
 ''' <summary>
 ''' Detail sheet for JetNozzleExtData. OperationType "A" covers cooling and heating, and "B"
-''' covers melnolial heating only. Any other value gives mostly blank tables plus the
-''' melnolial-heating title and photo key.
+''' covers vertical heating only. Any other value gives mostly blank tables plus the
+''' vertical-heating title and photo key.
 ''' </summary>
 Public Class JetNozzleExtDetailReport
     Inherits ProductDataDetailReportBase
@@ -104,7 +104,7 @@ Public Class JetNozzleExtDetailReport
         LL.Variables.Add("Picture_2Titel.Left", If(WizardDataAvailable, 17, 112))
         LL.Variables.Add("Picture_2Titel.Top", part1Top - If(WizardDataAvailable, 0, 5))
         LL.Variables.Add("Picture_2Titel.Width", If(WizardDataAvailable, 7, 80))
-        ' With wizard data the title becomes a melnolial band 7 wide and 75 high, as tall as
+        ' With wizard data the title becomes a vertical band 7 wide and 75 high, as tall as
         ' Picture_2. Without it, the title is a 7-high bar 5 above the picture at x 112.
         LL.Variables.Add("Picture_2Titel.Height", If(WizardDataAvailable, 60 + UEnlargeCeiling, 7))
         LL.Variables.Add("Picture_2Titel.Show", True)
@@ -122,7 +122,7 @@ Public Class JetNozzleExtDetailReport
         LL.Variables.Add("Acoustics_Titel.Width", 80)
         LL.Variables.Add("Acoustics_Titel.Height", 7)
 
-        'Melnolial heating, Variant '
+        'Vertical heating, Variant '
         LL.Variables.Add("Picture_1.Left", 17)
         LL.Variables.Add("Picture_1.Top", If((pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor) And WizardDataAvailable, part3Top, If(WizardDataAvailable, part2Top, part1Top)))
         LL.Variables.Add("Picture_1.Width", 80 - If(WizardDataAvailable, UEnlargeCeiling * 4 / 3, 0))
@@ -165,25 +165,25 @@ Public Class JetNozzleExtDetailReport
         LL.Variables.Add("DataTable0.ValueWidth", 30)
         LL.Variables.Add("DataTable0.ValueShow", True)
 
-        Dim hasNormalMelnolialHeating As Boolean = False
+        Dim hasNormalVerticalHeating As Boolean = False
         Dim hasIsothermalHeating As Boolean = False
 
-        ' "A" shows both heating tables, "B" only the melnolial heating table, and any other
+        ' "A" shows both heating tables, "B" only the vertical heating table, and any other
         ' type hides both.
         If pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor OrElse pt = Tools.Interchange.OrderCode.eProductGroupType.JetPlate Then
             Select Case Me._DataObject.OperationType
 
                 Case "A"
-                    hasNormalMelnolialHeating = True
+                    hasNormalVerticalHeating = True
                     hasIsothermalHeating = True
                 Case "B"
-                    hasNormalMelnolialHeating = True
+                    hasNormalVerticalHeating = True
                 Case Else
 
             End Select
         End If
 
-        LL.Variables.Add("DataTable1.Show", hasNormalMelnolialHeating)
+        LL.Variables.Add("DataTable1.Show", hasNormalVerticalHeating)
         LL.Variables.Add("DataTable1.Left", If(Not hasHeatingOperation, 112, 17))
         LL.Variables.Add("DataTable1.Top", part3Top)
         LL.Variables.Add("DataTable1.Width", 80)
@@ -355,13 +355,13 @@ Public Class JetNozzleExtDetailReport
             Case "A"
                 coolingText = _translationService.Translate("Cooling")
             Case "B"
-                coolingText = _translationService.Translate("Melnolial heating")
+                coolingText = _translationService.Translate("Vertical heating")
             Case Else
 
         End Select
 
         LL.Variables.Add("DataTable0.Header", "")
-        ' The header is "Cooling" for "A", "Melnolial heating" for "B", and empty for any other
+        ' The header is "Cooling" for "A", "Vertical heating" for "B", and empty for any other
         ' type.
         LL.Variables.Add("DataTable1.Header", coolingText)
 
@@ -373,8 +373,8 @@ Public Class JetNozzleExtDetailReport
         ' Isothermal variants of "A" are titled "Isothermal", and the other "A" variants
         ' "Cooling".
         Select Case CoolHeatOpID()
-            Case CoolHeatOperationIsothermal.Heating_Melnolial
-                picture1TitleText = _translationService.Translate("Melnolial heating")
+            Case CoolHeatOperationIsothermal.Heating_Vertical
+                picture1TitleText = _translationService.Translate("Vertical heating")
             Case CoolHeatOperationIsothermal.CoolingHeatingIsothermalAirSingleSide, CoolHeatOperationIsothermal.CoolingHeatingIsothermalAirTowardsEachOther
                 picture1TitleText = _translationService.Translate("Isothermal")
             Case Else
@@ -447,7 +447,7 @@ Public Class JetNozzleExtDetailReport
 
         Dim showInfoText = False
 
-        ' Only the four "A" variants set a third photo key and showInfoText. Heating_Melnolial
+        ' Only the four "A" variants set a third photo key and showInfoText. Heating_Vertical
         ' sets the second key only.
         Select Case CoolHeatOpID()
 
@@ -467,7 +467,7 @@ Public Class JetNozzleExtDetailReport
                 coolingHeatingPhoto2 = "ISS"
                 coolingHeatingPhoto3 = "WSS"
                 showInfoText = True
-            Case CoolHeatOperationIsothermal.Heating_Melnolial
+            Case CoolHeatOperationIsothermal.Heating_Vertical
                 coolingHeatingPhoto2 = "WD"
             Case Else
                 coolingHeatingPhoto2 = ""
@@ -878,7 +878,7 @@ Public Class JetNozzleExtDetailReport
     End Function
 
     Public Enum CoolHeatOperationIsothermal
-        Heating_Melnolial
+        Heating_Vertical
         CoolingHeatingAirSingleSide
         CoolingHeatingAirTowardsEachOther
         CoolingHeatingIsothermalAirSingleSide
@@ -888,9 +888,9 @@ Public Class JetNozzleExtDetailReport
     Private bIsOneResultTable As Boolean
 
     Public Function CoolHeatOpID() As CoolHeatOperationIsothermal
-        ' Heating_Melnolial is also the result for any OperationType other than "A" or "B", so
-        ' those types get the melnolial-heating title and the "WD" photo key.
-        Dim res As CoolHeatOperationIsothermal = CoolHeatOperationIsothermal.Heating_Melnolial
+        ' Heating_Vertical is also the result for any OperationType other than "A" or "B", so
+        ' those types get the vertical-heating title and the "WD" photo key.
+        Dim res As CoolHeatOperationIsothermal = CoolHeatOperationIsothermal.Heating_Vertical
         Select Case Me._DataObject.OperationType
             Case "A"
                 ' A zero cooling temperature difference selects the isothermal variants.
@@ -903,7 +903,7 @@ Public Class JetNozzleExtDetailReport
                     res = If(Me._DataObject.BlowingAgainstEachOther = True, CoolHeatOperationIsothermal.CoolingHeatingAirTowardsEachOther, CoolHeatOperationIsothermal.CoolingHeatingAirSingleSide)
                 End If
             Case "B"
-                res = CoolHeatOperationIsothermal.Heating_Melnolial
+                res = CoolHeatOperationIsothermal.Heating_Vertical
             Case Else
         End Select
         ' Assigning to the function name sets the return value, just as Return would.

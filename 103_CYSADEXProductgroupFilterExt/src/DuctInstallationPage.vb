@@ -247,7 +247,7 @@ Partial Public MustInherit Class DuctInstallationPage : Inherits ProductPage
 
         ' A new painter is built on every call from the current casing geometry, so both
         ' images reflect the data at the time of the call.
-        Dim filterCasingSchemaPainter = New FilterCasingSchemaPainter(DuctInstallationData.CasingDepth, DuctInstallationData.CasingBorder, DuctInstallationData.EdgeLength, DuctInstallationData.Brace, DuctInstallationData.CellFrameHorizontal, DuctInstallationData.CellFrameMelnolial, DuctInstallationData.HasTopLeftOrigin)
+        Dim filterCasingSchemaPainter = New FilterCasingSchemaPainter(DuctInstallationData.CasingDepth, DuctInstallationData.CasingBorder, DuctInstallationData.EdgeLength, DuctInstallationData.Brace, DuctInstallationData.CellFrameHorizontal, DuctInstallationData.CellFrameVertical, DuctInstallationData.HasTopLeftOrigin)
 
         Dim converter = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.SkiaSharp.Helper.Vb.SkiaSharpHelperVb)()
         Using smallImage = filterCasingSchemaPainter.DrawSmallImage()

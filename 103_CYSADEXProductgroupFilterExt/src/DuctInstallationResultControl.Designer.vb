@@ -50,7 +50,7 @@ Partial Public Class DuctInstallationResultControl
         Me.gridBandPriceFilterView = New DevExpress.XtraGrid.Views.BandedGrid.GridBand()
         Me.columnPrice = New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn()
         Me.columnSerie = New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn()
-        Me.columnMelnolial = New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn()
+        Me.columnVertical = New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn()
         Me.columnHorizontal = New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn()
         Me.columnTotal = New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn()
         Me.columnSeries = New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn()
@@ -66,7 +66,7 @@ Partial Public Class DuctInstallationResultControl
         Me.gridColVolumeFlow = New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn()
         Me.gridBandQuantity = New DevExpress.XtraGrid.Views.BandedGrid.GridBand()
         Me.gridColCellframesHorizontal = New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn()
-        Me.gridColCellframesMelnolial = New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn()
+        Me.gridColCellframesVertical = New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn()
         Me.gridColCellframesTotal = New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn()
         Me.gridBandWeight = New DevExpress.XtraGrid.Views.BandedGrid.GridBand()
         Me.gridColWeight = New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn()
@@ -109,7 +109,7 @@ Partial Public Class DuctInstallationResultControl
         Me.gridViewFilterSize.Appearance.FocusedCell.Options.UseBackColor = True
         Me.gridViewFilterSize.Bands.AddRange(New DevExpress.XtraGrid.Views.BandedGrid.GridBand() {Me.gridBandSizeFilterView, Me.gridBandFilterSizeFilterView, Me.gridBandVolumeFlowFilterView, Me.gridBandMediaCapacity, Me.gridBandCasingsFilterView, Me.gridBandWeightFilterView, Me.gridBandPriceFilterView})
         Me.gridViewFilterSize.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.gridViewFilterSize.Columns.AddRange(New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn() {Me.columnWidth, Me.columnHeight, Me.columnDepth, Me.columnSerie, Me.columnVMax, Me.columnMelnolial, Me.columnHorizontal, Me.columnTotal, Me.columnWeight, Me.columnSeries, Me.columnPrice, Me.columnNumber, Me.columnFilterWidth, Me.columnFilterHeight, Me.columnFilterDepth, Me.columnLaenge, Me.columnBreite, Me.columnHoehe, Me.columnCasings})
+        Me.gridViewFilterSize.Columns.AddRange(New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn() {Me.columnWidth, Me.columnHeight, Me.columnDepth, Me.columnSerie, Me.columnVMax, Me.columnVertical, Me.columnHorizontal, Me.columnTotal, Me.columnWeight, Me.columnSeries, Me.columnPrice, Me.columnNumber, Me.columnFilterWidth, Me.columnFilterHeight, Me.columnFilterDepth, Me.columnLaenge, Me.columnBreite, Me.columnHoehe, Me.columnCasings})
         Me.gridViewFilterSize.FocusRectStyle = DevExpress.XtraGrid.Views.Grid.DrawFocusRectStyle.None
         Me.gridViewFilterSize.GridControl = Me.gridProductData
         Me.gridViewFilterSize.Name = "gridViewFilterSize"
@@ -454,21 +454,21 @@ Partial Public Class DuctInstallationResultControl
         Me.columnSerie.Visible = True
         Me.columnSerie.Width = 40
         '
-        'columnMelnolial
+        'columnVertical
         '
-        Me.columnMelnolial.AppearanceCell.Options.UseTextOptions = True
-        Me.columnMelnolial.AppearanceCell.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Far
-        Me.columnMelnolial.AppearanceHeader.Options.UseTextOptions = True
-        Me.columnMelnolial.AppearanceHeader.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Far
-        Me.columnMelnolial.Caption = "melnolial"
-        Me.columnMelnolial.FieldName = "DisplayCellframe_V"
-        Me.columnMelnolial.MinWidth = 30
-        Me.columnMelnolial.Name = "columnMelnolial"
-        Me.columnMelnolial.OptionsColumn.AllowMove = False
-        Me.columnMelnolial.OptionsColumn.AllowSize = False
-        Me.columnMelnolial.OptionsColumn.AllowSort = DevExpress.Utils.DefaultBoolean.[True]
-        Me.columnMelnolial.Visible = True
-        Me.columnMelnolial.Width = 41
+        Me.columnVertical.AppearanceCell.Options.UseTextOptions = True
+        Me.columnVertical.AppearanceCell.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Far
+        Me.columnVertical.AppearanceHeader.Options.UseTextOptions = True
+        Me.columnVertical.AppearanceHeader.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Far
+        Me.columnVertical.Caption = "vertical"
+        Me.columnVertical.FieldName = "DisplayCellframe_V"
+        Me.columnVertical.MinWidth = 30
+        Me.columnVertical.Name = "columnVertical"
+        Me.columnVertical.OptionsColumn.AllowMove = False
+        Me.columnVertical.OptionsColumn.AllowSize = False
+        Me.columnVertical.OptionsColumn.AllowSort = DevExpress.Utils.DefaultBoolean.[True]
+        Me.columnVertical.Visible = True
+        Me.columnVertical.Width = 41
         '
         'columnHorizontal
         '
@@ -547,7 +547,7 @@ Partial Public Class DuctInstallationResultControl
         Me.gridViewProductData.Appearance.FocusedCell.Options.UseBackColor = True
         Me.gridViewProductData.Bands.AddRange(New DevExpress.XtraGrid.Views.BandedGrid.GridBand() {Me.GridBandSize, Me.gridBandVolumeflow, Me.gridBandQuantity, Me.gridBandWeight, Me.gridBandPrice})
         Me.gridViewProductData.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.gridViewProductData.Columns.AddRange(New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn() {Me.gridColWidth, Me.gridColHeight, Me.gridColDepth, Me.gridColCodeNumber, Me.gridColVolumeFlow, Me.gridColCellframesMelnolial, Me.gridColCellframesHorizontal, Me.gridColCellframesTotal, Me.gridColWeight, Me.gridColSeries, Me.gridColPrice, Me.gridColMediaCapacity, Me.gridColFilterWidth, Me.gridColFilterHeight, Me.gridColFilterDepth, Me.GridColUnit_L, Me.GridColUnit_b, Me.GridColUnit_h})
+        Me.gridViewProductData.Columns.AddRange(New DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn() {Me.gridColWidth, Me.gridColHeight, Me.gridColDepth, Me.gridColCodeNumber, Me.gridColVolumeFlow, Me.gridColCellframesVertical, Me.gridColCellframesHorizontal, Me.gridColCellframesTotal, Me.gridColWeight, Me.gridColSeries, Me.gridColPrice, Me.gridColMediaCapacity, Me.gridColFilterWidth, Me.gridColFilterHeight, Me.gridColFilterDepth, Me.GridColUnit_L, Me.GridColUnit_b, Me.GridColUnit_h})
         Me.gridViewProductData.FocusRectStyle = DevExpress.XtraGrid.Views.Grid.DrawFocusRectStyle.None
         Me.gridViewProductData.GridControl = Me.gridProductData
         Me.gridViewProductData.Name = "gridViewProductData"
@@ -685,7 +685,7 @@ Partial Public Class DuctInstallationResultControl
         Me.gridBandQuantity.AppearanceHeader.TextOptions.WordWrap = DevExpress.Utils.WordWrap.NoWrap
         Me.gridBandQuantity.Caption = "Quantity Standard cell frame"
         Me.gridBandQuantity.Columns.Add(Me.gridColCellframesHorizontal)
-        Me.gridBandQuantity.Columns.Add(Me.gridColCellframesMelnolial)
+        Me.gridBandQuantity.Columns.Add(Me.gridColCellframesVertical)
         Me.gridBandQuantity.Columns.Add(Me.gridColCellframesTotal)
         Me.gridBandQuantity.MinWidth = 160
         Me.gridBandQuantity.Name = "gridBandQuantity"
@@ -712,21 +712,21 @@ Partial Public Class DuctInstallationResultControl
         Me.gridColCellframesHorizontal.Visible = True
         Me.gridColCellframesHorizontal.Width = 65
         '
-        'gridColCellframesMelnolial
+        'gridColCellframesVertical
         '
-        Me.gridColCellframesMelnolial.AppearanceCell.Options.UseTextOptions = True
-        Me.gridColCellframesMelnolial.AppearanceCell.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Far
-        Me.gridColCellframesMelnolial.AppearanceHeader.Options.UseTextOptions = True
-        Me.gridColCellframesMelnolial.AppearanceHeader.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Far
-        Me.gridColCellframesMelnolial.Caption = "melnolial"
-        Me.gridColCellframesMelnolial.FieldName = "FramesMelnolial"
-        Me.gridColCellframesMelnolial.MinWidth = 30
-        Me.gridColCellframesMelnolial.Name = "gridColCellframesMelnolial"
-        Me.gridColCellframesMelnolial.OptionsColumn.AllowMove = False
-        Me.gridColCellframesMelnolial.OptionsColumn.AllowSize = False
-        Me.gridColCellframesMelnolial.OptionsColumn.AllowSort = DevExpress.Utils.DefaultBoolean.[True]
-        Me.gridColCellframesMelnolial.Visible = True
-        Me.gridColCellframesMelnolial.Width = 65
+        Me.gridColCellframesVertical.AppearanceCell.Options.UseTextOptions = True
+        Me.gridColCellframesVertical.AppearanceCell.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Far
+        Me.gridColCellframesVertical.AppearanceHeader.Options.UseTextOptions = True
+        Me.gridColCellframesVertical.AppearanceHeader.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Far
+        Me.gridColCellframesVertical.Caption = "vertical"
+        Me.gridColCellframesVertical.FieldName = "FramesVertical"
+        Me.gridColCellframesVertical.MinWidth = 30
+        Me.gridColCellframesVertical.Name = "gridColCellframesVertical"
+        Me.gridColCellframesVertical.OptionsColumn.AllowMove = False
+        Me.gridColCellframesVertical.OptionsColumn.AllowSize = False
+        Me.gridColCellframesVertical.OptionsColumn.AllowSort = DevExpress.Utils.DefaultBoolean.[True]
+        Me.gridColCellframesVertical.Visible = True
+        Me.gridColCellframesVertical.Width = 65
         '
         'gridColCellframesTotal
         '
@@ -981,7 +981,7 @@ Partial Public Class DuctInstallationResultControl
     Friend WithEvents gridColHeight As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
     Friend WithEvents gridColDepth As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
     Friend WithEvents gridColVolumeFlow As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
-    Friend WithEvents gridColCellframesMelnolial As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
+    Friend WithEvents gridColCellframesVertical As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
     Friend WithEvents gridColCellframesHorizontal As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
     Friend WithEvents gridColCodeNumber As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
     Friend WithEvents gridColCellframesTotal As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
@@ -1019,7 +1019,7 @@ Partial Public Class DuctInstallationResultControl
     Friend WithEvents columnWeight As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
     Friend WithEvents columnPrice As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
     Friend WithEvents columnSerie As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
-    Friend WithEvents columnMelnolial As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
+    Friend WithEvents columnVertical As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
     Friend WithEvents columnHorizontal As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
     Friend WithEvents columnTotal As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn
     Friend WithEvents columnSeries As DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn

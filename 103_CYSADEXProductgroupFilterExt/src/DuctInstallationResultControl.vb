@@ -132,7 +132,7 @@ Public Class DuctInstallationResultControl
         gridColHeight.Caption = translator.Translate("Height H 1")
 
         gridColCellframesHorizontal.Caption = translator.Translate("horizontal")
-        gridColCellframesMelnolial.Caption = translator.Translate("melnolial")
+        gridColCellframesVertical.Caption = translator.Translate("vertical")
         gridColCellframesTotal.Caption = translator.Translate("total:")
 
         gridBandFilterSizeFilterView.Caption = translator.Translate("filtersize") + " [" + oUnits.Unit(Tools.Interchange.clsUnits.eUnit.Dimension) + "]"

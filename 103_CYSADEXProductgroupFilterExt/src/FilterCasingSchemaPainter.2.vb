@@ -27,14 +27,14 @@ Public Class FilterCasingSchemaPainter
 
     ' Cell frame
     Private _CellFrameHorizontal As Double
-    Private _CellFrameMelnolial As Double
+    Private _CellFrameVertical As Double
 
     Private _HasTopLeftOrigin As Boolean
 
     ''' <summary>
     ''' Sizes are stored as given without checks, so zero frames give an empty cell grid.
     ''' </summary>
-    Public Sub New(ByVal casingDepth As Single, ByVal casingBorder As Single, ByVal edgeLength As Single, ByVal brace As Single, ByVal cellFrameHorizontal As Double, ByVal cellFrameMelnolial As Double, ByVal hasTopLeftOrigin As Boolean)
+    Public Sub New(ByVal casingDepth As Single, ByVal casingBorder As Single, ByVal edgeLength As Single, ByVal brace As Single, ByVal cellFrameHorizontal As Double, ByVal cellFrameVertical As Double, ByVal hasTopLeftOrigin As Boolean)
         'Note: The casing surface border does not match the filter size
         _CasingDepth = casingDepth
         _CasingBorder = casingBorder
@@ -42,7 +42,7 @@ Public Class FilterCasingSchemaPainter
         _Brace = brace
 
         _CellFrameHorizontal = cellFrameHorizontal
-        _CellFrameMelnolial = cellFrameMelnolial
+        _CellFrameVertical = cellFrameVertical
 
         _HasTopLeftOrigin = hasTopLeftOrigin
     End Sub
@@ -102,7 +102,7 @@ Public Class FilterCasingSchemaPainter
         ' Frames are whole multiples of 0.5, so doubling gives an exact count of single cells. For
         ' example, 2.5 becomes 5 columns.
         Dim cellColsCount = CInt(_CellFrameHorizontal * 2)
-        Dim cellRowsCount = CInt(_CellFrameMelnolial * 2)
+        Dim cellRowsCount = CInt(_CellFrameVertical * 2)
 
         Dim gap = (_EdgeLength + _CasingBorder) / 2
 
@@ -221,10 +221,10 @@ Public Class FilterCasingSchemaPainter
     End Function
 
     ''' <summary>
-    ''' Uses the same rule as the width, applied to the melnolial frames.
+    ''' Uses the same rule as the width, applied to the vertical frames.
     ''' </summary>
     Private Function CalculateCasingHeight() As Single
-        Return _CasingBorder + _CellFrameMelnolial * (_EdgeLength * 2) + Math.Max(0, Math.Floor(_CellFrameMelnolial - 1)) * _Brace
+        Return _CasingBorder + _CellFrameVertical * (_EdgeLength * 2) + Math.Max(0, Math.Floor(_CellFrameVertical - 1)) * _Brace
     End Function
 
 #End Region

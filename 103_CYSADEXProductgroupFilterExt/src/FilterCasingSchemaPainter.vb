@@ -21,7 +21,7 @@ Public Class FilterCasingSchemaPainter
 
     Private _CasingDepth, _CasingBorder As Single
     Private _EdgeLength, _Brace As Single
-    Private _CellFrameHorizontal, _CellFrameMelnolial As Double
+    Private _CellFrameHorizontal, _CellFrameVertical As Double
     Private _HasTopLeftOrigin As Boolean
 
     Rem Skia Brushes
@@ -37,14 +37,14 @@ Public Class FilterCasingSchemaPainter
         edgeLength As Single,
         brace As Single,
         cellFrameHorizontal As Double,
-        cellFrameMelnolial As Double,
+        cellFrameVertical As Double,
         hasTopLeftOrigin As Boolean)
         _CasingDepth = casingDepth
         _CasingBorder = casingBorder
         _EdgeLength = edgeLength
         _Brace = brace
         _CellFrameHorizontal = cellFrameHorizontal
-        _CellFrameMelnolial = cellFrameMelnolial
+        _CellFrameVertical = cellFrameVertical
         _HasTopLeftOrigin = hasTopLeftOrigin
 
         _LightGrayPaint = New SkiaSharp.SKPaint() With {
@@ -132,14 +132,14 @@ Public Class FilterCasingSchemaPainter
         ' Frame counts are multiples of 0.5, so doubling gives a whole number of virtual
         ' cells, each one edge long. For example, 2.5 frames gives 5.
         Dim _CellCountHorizontal As Integer = CInt(_CellFrameHorizontal * 2)
-        Dim _CellCountMelnolial As Integer = CInt(_CellFrameMelnolial * 2)
+        Dim _CellCountVertical As Integer = CInt(_CellFrameVertical * 2)
         ' Distance from the origin to the centre of the first virtual cell. With border 100
         ' and edge 305 this is 202.5, so the first double cell starts at 50, the inner edge of
         ' the front frame.
         Dim lateralMargin As Single = (_EdgeLength + _CasingBorder) / 2
         Dim result As New ModelGroup3D(model, Nothing, 0.0F)
         Dim physicalSize As New PointF(_EdgeLength * _CellCountHorizontal,
-                                       _EdgeLength * _CellCountMelnolial)
+                                       _EdgeLength * _CellCountVertical)
         ' Reference size for the mirroring below: the virtual cells plus half the margin.
         physicalSize = PointF.Add(physicalSize, New SizeF(lateralMargin / 2, lateralMargin / 2))
 
@@ -147,11 +147,11 @@ Public Class FilterCasingSchemaPainter
         ' gives a double-size cell that also covers the previous virtual cell. A last even
         ' index gives one single-size cell. With 5 virtual columns, indices 1 and 3 are double
         ' and index 4 is single. A count of 0 draws nothing.
-        For yPos As Integer = 0 To _CellCountMelnolial - 1
+        For yPos As Integer = 0 To _CellCountVertical - 1
             For xPos As Integer = 0 To _CellCountHorizontal - 1
 
                 ' add a cell for every other existing virtual cell
-                If yPos Mod 2 = 1 OrElse yPos = _CellCountMelnolial - 1 Then
+                If yPos Mod 2 = 1 OrElse yPos = _CellCountVertical - 1 Then
                     If xPos Mod 2 = 1 OrElse xPos = _CellCountHorizontal - 1 Then
 
                         Dim positioningOffsetX As Single = 0
@@ -267,8 +267,8 @@ Public Class FilterCasingSchemaPainter
     End Function
 
     Private Function CalculateCasingHeight() As Single
-        ' Uses the same rule as the width, with the melnolial frame count.
-        Return CSng(_CasingBorder + _CellFrameMelnolial * (_EdgeLength * 2) + Math.Max(0, Math.Floor(_CellFrameMelnolial - 1)) * _Brace)
+        ' Uses the same rule as the width, with the vertical frame count.
+        Return CSng(_CasingBorder + _CellFrameVertical * (_EdgeLength * 2) + Math.Max(0, Math.Floor(_CellFrameVertical - 1)) * _Brace)
     End Function
 
 End Class

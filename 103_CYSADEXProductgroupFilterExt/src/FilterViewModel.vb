@@ -62,13 +62,13 @@ Public Class FilterViewModel
             ' Total flow is the per-filter flow times the frame grid, e.g. 1000 × 2 × 1.5 = 3000.
             ' If both counts are 0 it uses the casing count, and if that is also 0 it uses a
             ' single filter.
-            If _item.Horizontal = 0 And _item.Melnolial = 0 Then
+            If _item.Horizontal = 0 And _item.Vertical = 0 Then
                 If _item.Casing = 0 Then
                     Return FilterVolumeflow
                 End If
                 Return FilterVolumeflow * _item.Casing
             End If
-            Return FilterVolumeflow * _item.Horizontal * _item.Melnolial
+            Return FilterVolumeflow * _item.Horizontal * _item.Vertical
         End Get
     End Property
 
@@ -83,13 +83,13 @@ Public Class FilterViewModel
 
     Public ReadOnly Property FramesTotal As String
         Get
-            Return GetFramesProductAsString(_item.Melnolial, _item.Horizontal)
+            Return GetFramesProductAsString(_item.Vertical, _item.Horizontal)
         End Get
     End Property
 
-    Public ReadOnly Property FramesMelnolial As String
+    Public ReadOnly Property FramesVertical As String
         Get
-            Return GetFramesAsString(_item.Melnolial)
+            Return GetFramesAsString(_item.Vertical)
         End Get
     End Property
 
@@ -99,9 +99,9 @@ Public Class FilterViewModel
         End Get
     End Property
 
-    Public ReadOnly Property NumberFramesMelnolial As Double
+    Public ReadOnly Property NumberFramesVertical As Double
         Get
-            Return _item.Melnolial
+            Return _item.Vertical
         End Get
     End Property
 

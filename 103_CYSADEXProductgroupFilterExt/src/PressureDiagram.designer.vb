@@ -108,7 +108,7 @@ Partial Class PressureDiagram
         Me.chartDiagram.Diagram = XyDiagram1
         Me.chartDiagram.Dock = System.Windows.Forms.DockStyle.Fill
         Me.chartDiagram.Legend.AlignmentHorizontal = DevExpress.XtraCharts.LegendAlignmentHorizontal.Center
-        Me.chartDiagram.Legend.AlignmentMelnolial = DevExpress.XtraCharts.LegendAlignmentMelnolial.Top
+        Me.chartDiagram.Legend.AlignmentVertical = DevExpress.XtraCharts.LegendAlignmentVertical.Top
         Me.chartDiagram.Legend.Direction = DevExpress.XtraCharts.LegendDirection.LeftToRight
         Me.chartDiagram.Location = New System.Drawing.Point(0, 0)
         Me.chartDiagram.Name = "chartDiagram"

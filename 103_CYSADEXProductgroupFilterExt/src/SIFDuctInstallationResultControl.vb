@@ -80,7 +80,7 @@ Public Class SIFDuctInstallationResultControl
         ' Frame counts are written in en-US "G" format so the signature keys do not depend on
         ' the UI culture, and SelectRow compares them in the same format.
         outOrdercode.GetPart("02").GetOption("01").SetCurrent(model.NumberFramesHorizontally.ToString("G", New System.Globalization.CultureInfo("en-US")))
-        outOrdercode.GetPart("02").GetOption("02").SetCurrent(model.NumberFramesMelnolial.ToString("G", New System.Globalization.CultureInfo("en-US")))
+        outOrdercode.GetPart("02").GetOption("02").SetCurrent(model.NumberFramesVertical.ToString("G", New System.Globalization.CultureInfo("en-US")))
         Return outOrdercode
 
     End Function
@@ -94,7 +94,7 @@ Public Class SIFDuctInstallationResultControl
         For Each row As FilterViewModel In dataSource
             If (ductInstallationData.OrderCode.GetPart("01").GetOption("01").CurrentPresentation = row.Variante And
                                ductInstallationData.OrderCode.GetPart("02").GetOption("01").CurrentSignature.SignaturKey = row.NumberFramesHorizontally.ToString("G", New System.Globalization.CultureInfo("en-US")) And
-                               ductInstallationData.OrderCode.GetPart("02").GetOption("02").CurrentSignature.SignaturKey = row.NumberFramesMelnolial.ToString("G", New System.Globalization.CultureInfo("en-US"))) Then
+                               ductInstallationData.OrderCode.GetPart("02").GetOption("02").CurrentSignature.SignaturKey = row.NumberFramesVertical.ToString("G", New System.Globalization.CultureInfo("en-US"))) Then
                 selectedRow = row
                 Exit For
             End If
@@ -119,7 +119,7 @@ Public Class SIFDuctInstallationResultControl
             dataSource.Add(fviewmodel)
             If (currentVariant = fviewmodel.Variante And
                 ductInstallationData.OrderCode.GetPart("02").GetOption("01").CurrentPresentation = fviewmodel.NumberFramesHorizontally.ToString() And
-                ductInstallationData.OrderCode.GetPart("02").GetOption("02").CurrentPresentation = fviewmodel.NumberFramesMelnolial.ToString()) Then
+                ductInstallationData.OrderCode.GetPart("02").GetOption("02").CurrentPresentation = fviewmodel.NumberFramesVertical.ToString()) Then
                 selected = fviewmodel
             End If
         Next
@@ -243,8 +243,8 @@ Public Class SIFDuctInstallationResultControl
                 ductInstallationData.OrderCode.GetPart("02").GetOption("01").SetCurrent(filterVM.NumberFramesHorizontally.ToString("G", New System.Globalization.CultureInfo("en-US")))
                 ordercodeChanged = True
             End If
-            If ductInstallationData.OrderCode.GetPart("02").GetOption("02").CurrentPresentation <> filterVM.NumberFramesMelnolial.ToString() Then
-                ductInstallationData.OrderCode.GetPart("02").GetOption("02").SetCurrent(filterVM.NumberFramesMelnolial.ToString("G", New System.Globalization.CultureInfo("en-US")))
+            If ductInstallationData.OrderCode.GetPart("02").GetOption("02").CurrentPresentation <> filterVM.NumberFramesVertical.ToString() Then
+                ductInstallationData.OrderCode.GetPart("02").GetOption("02").SetCurrent(filterVM.NumberFramesVertical.ToString("G", New System.Globalization.CultureInfo("en-US")))
                 ordercodeChanged = True
             End If
 
@@ -279,7 +279,7 @@ Public Class SIFDuctInstallationResultControl
                 If OrdercodeChangedByInput Then
                     Dim selectedOrdercodeDefault = dataList.First
                     ductInstallationData.OrderCode.GetPart("02").GetOption("01").SetCurrent(selectedOrdercodeDefault.NumberFramesHorizontally.ToString("G", New System.Globalization.CultureInfo("en-US")))
-                    ductInstallationData.OrderCode.GetPart("02").GetOption("02").SetCurrent(selectedOrdercodeDefault.NumberFramesMelnolial.ToString("G", New System.Globalization.CultureInfo("en-US")))
+                    ductInstallationData.OrderCode.GetPart("02").GetOption("02").SetCurrent(selectedOrdercodeDefault.NumberFramesVertical.ToString("G", New System.Globalization.CultureInfo("en-US")))
                     OrdercodeChangedByInput = False
                     SendOrderCodeChangedMessage(DuctInstallationModule.MessageChannelKey)
                     SendDataChangedMessage(DuctInstallationModule.MessageChannelKey)

@@ -105,7 +105,7 @@ Partial Class SpecialDimensionFilterDiagramm
         Me.ChartdpDiagramm.Diagram = XyDiagram1
         Me.ChartdpDiagramm.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ChartdpDiagramm.Legend.AlignmentHorizontal = DevExpress.XtraCharts.LegendAlignmentHorizontal.Center
-        Me.ChartdpDiagramm.Legend.AlignmentMelnolial = DevExpress.XtraCharts.LegendAlignmentMelnolial.TopOutside
+        Me.ChartdpDiagramm.Legend.AlignmentVertical = DevExpress.XtraCharts.LegendAlignmentVertical.TopOutside
         Me.ChartdpDiagramm.Legend.Direction = DevExpress.XtraCharts.LegendDirection.LeftToRight
         Me.ChartdpDiagramm.Location = New System.Drawing.Point(0, 0)
         Me.ChartdpDiagramm.Name = "ChartdpDiagramm"

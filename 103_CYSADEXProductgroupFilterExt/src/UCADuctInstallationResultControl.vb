@@ -168,7 +168,7 @@ Public Class UCADuctInstallationResultControl
         If HaveToRemoveHalfCellFilters(DuctInstallationData.FilterType, variantenFilter) Then
             ' A row is kept when at least one frame count is whole. For example, 1.5 x 2 stays and
             ' 1.5 x 1.5 is dropped.
-            data = data.Where(Function(f) f.NumberFramesHorizontally Mod 1 = 0 Or f.NumberFramesMelnolial Mod 1 = 0).ToList()
+            data = data.Where(Function(f) f.NumberFramesHorizontally Mod 1 = 0 Or f.NumberFramesVertical Mod 1 = 0).ToList()
         End If
 
         If DuctInstallationData.InputAirVolumeFlow.HasValue AndAlso Not Double.IsNaN(DuctInstallationData.InputAirVolumeFlow.Value) Then

@@ -122,7 +122,7 @@ Public Class JetNozzleExtPage
   Protected Overrides Function CreateInputControl() As Control
     Dim ctrlPanel = New DevExpress.XtraEditors.PanelControl
     ctrlPanel.AutoScroll = True
-    ctrlPanel.MelnolialScroll.Visible = True
+    ctrlPanel.VerticalScroll.Visible = True
 
 
     ctrlPanel.Name = "Input"

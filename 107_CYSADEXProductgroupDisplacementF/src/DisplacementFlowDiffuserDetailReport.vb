@@ -366,7 +366,7 @@ Public Class DisplacementFlowDiffuserDetailReport
     End Function
 
     ''' <summary>
-    ''' Sets the position and visibility of every report element. The melnolial positions depend only
+    ''' Sets the position and visibility of every report element. The vertical positions depend only
     ''' on the option table's row count.
     ''' </summary>
     Protected Overrides Sub DefineLayout(ByVal LL As ListLabel, ByVal WizardDataAvailable As Boolean)

@@ -399,7 +399,7 @@ Partial Friend Class AcousticDataLayout
         tbcAcousticData.SelectedTabPageIndex = 0
 
         OctaveBandData.DataSource = myDTGrid.DefaultView
-        _RowDescription.MelnolialIndent = 0
+        _RowDescription.VerticalIndent = 0
         ' Row titles are RTF from Convert2RTF and need the rich text editor to render.
         OctaveBandDataView.Columns(0).ColumnEdit = _RowDescription
 

@@ -33,7 +33,7 @@ namespace DevExpress.Utils.CodedUISupport
 
         public BarsMethods BarsMethods { get; } = new BarsMethods();
         public GridMethods GridMethods { get; } = new GridMethods();
-        public MelnolialGridMethods MelnolialGridMethods { get; } = new MelnolialGridMethods();
+        public VerticalGridMethods VerticalGridMethods { get; } = new VerticalGridMethods();
         public NavBarMethods NavBarMethods { get; } = new NavBarMethods();
         public PivotGridMethods PivotGridMethods { get; } = new PivotGridMethods();
         public PrintControlMethods PrintControlMethods { get; } = new PrintControlMethods();
@@ -516,26 +516,26 @@ namespace DevExpress.Utils.CodedUISupport
         public void SetGridViewColumnPosition(IntPtr windowHandle, string columnName, string viewName, int intVisibleIndex, int intGroupIndex) { }
     }
 
-    public class MelnolialGridMethods
+    public class VerticalGridMethods
     {
-        public void ApplyMelnolialGridElementVariableInfo(IntPtr windowHandle, MelnolialGridElementInfo elementInfo, MelnolialGridElementVariableInfo variableInfo) { }
+        public void ApplyVerticalGridElementVariableInfo(IntPtr windowHandle, VerticalGridElementInfo elementInfo, VerticalGridElementVariableInfo variableInfo) { }
         public void DragRowAction(IntPtr windowHandle, string rowName, string sourceRowName, string rowIndex, string parentRowName) { }
         public string GetCategoryName(IntPtr windowHandle, int index) { return null; }
         public IntPtr GetCustomizationFormHandleOrShowIt(IntPtr windowHandle) { return IntPtr.Zero; }
         public int GetCustomizationListBoxItemIndex(IntPtr windowHandle, string rowName) { return -1; }
         public string GetDragRowEffect(IntPtr windowHandle, string rowName, ref string parentRow, int oldRowVisibleIndex, string oldParentRowName, out bool isOnDragAndDrop, out bool isOnDragness) { isOnDragAndDrop = false; isOnDragness = false; return null; }
-        public bool GetInnerElementInformationForCustomizationListBoxItem(IntPtr windowHandle, int itemIndex, out IntPtr melnolialGridHandle, out MelnolialGridElementInfo melnolialGridElementInfo) { melnolialGridHandle = IntPtr.Zero; melnolialGridElementInfo = default(MelnolialGridElementInfo); return false; }
-        public IntPtr GetMelnolialGridActiveEditorHandle(IntPtr windowHandle) { return IntPtr.Zero; }
-        public IntPtr GetMelnolialGridActiveEditorHandleOrSetActiveEditor(IntPtr windowHandle, string rowName, int recordIndex, int cellIndex) { return IntPtr.Zero; }
-        public MelnolialGridElementInfo GetMelnolialGridElementFromPoint(IntPtr windowHandle, int pointX, int pointY) { return default(MelnolialGridElementInfo); }
-        public string GetMelnolialGridElementRectangle(IntPtr windowHandle, MelnolialGridElementInfo elementInfo) { return null; }
-        public MelnolialGridElementVariableInfo GetMelnolialGridElementVariableInfo(IntPtr windowHandle, MelnolialGridElementInfo elementInfo) { return default(MelnolialGridElementVariableInfo); }
-        public bool GetMelnolialGridFocus(IntPtr windowHandle, out string rowName, out int recordIndex, out int cellIndex) { rowName = null; recordIndex = 0; cellIndex = 0; return false; }
+        public bool GetInnerElementInformationForCustomizationListBoxItem(IntPtr windowHandle, int itemIndex, out IntPtr verticalGridHandle, out VerticalGridElementInfo verticalGridElementInfo) { verticalGridHandle = IntPtr.Zero; verticalGridElementInfo = default(VerticalGridElementInfo); return false; }
+        public IntPtr GetVerticalGridActiveEditorHandle(IntPtr windowHandle) { return IntPtr.Zero; }
+        public IntPtr GetVerticalGridActiveEditorHandleOrSetActiveEditor(IntPtr windowHandle, string rowName, int recordIndex, int cellIndex) { return IntPtr.Zero; }
+        public VerticalGridElementInfo GetVerticalGridElementFromPoint(IntPtr windowHandle, int pointX, int pointY) { return default(VerticalGridElementInfo); }
+        public string GetVerticalGridElementRectangle(IntPtr windowHandle, VerticalGridElementInfo elementInfo) { return null; }
+        public VerticalGridElementVariableInfo GetVerticalGridElementVariableInfo(IntPtr windowHandle, VerticalGridElementInfo elementInfo) { return default(VerticalGridElementVariableInfo); }
+        public bool GetVerticalGridFocus(IntPtr windowHandle, out string rowName, out int recordIndex, out int cellIndex) { rowName = null; recordIndex = 0; cellIndex = 0; return false; }
         public PropertyDescriptionVariableInfo GetPropertyDescriptionVariableInfo(IntPtr windowHandle) { return default(PropertyDescriptionVariableInfo); }
         public string[] GetRowNames(IntPtr windowHandle, string parentRowName) { return new string[0]; }
         public void OpenRightCustomizationTabPage(IntPtr windowHandle, string rowName) { }
         public void PostEditorValue(IntPtr windowHandle) { }
-        public void SetMelnolialGridFocus(IntPtr windowHandle, string rowName, int recordIndex, int cellIndex) { }
+        public void SetVerticalGridFocus(IntPtr windowHandle, string rowName, int recordIndex, int cellIndex) { }
         public void UpdateScrollBars(IntPtr windowHandle, int value, bool vertical) { }
     }
 

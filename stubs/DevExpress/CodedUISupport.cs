@@ -24,11 +24,11 @@ namespace DevExpress.Utils.CodedUISupport
         ImageEditControl, LookUpEditBaseControl, MemoExEditControl, MRUEditControl, TimeEditControl, DropDownButtonControl,
         FilterControl, FilterComboBox, GridCustomizationFormControl, CustomizationListBoxControl, LayoutControl,
         TreeListControl, TreeListCustomizationForm, TreeListCustomizationListBoxControl, PivotGridControl,
-        PivotCustomizationForm, PivotCustomizationListBoxControl, MelnolialGridControl, MelnolialGridCustomizationForm,
-        MelnolialGridCustomizationListBoxControl, PropertyGridControl, PropertyGridPropertyDescription, NavBarControl,
+        PivotCustomizationForm, PivotCustomizationListBoxControl, VerticalGridControl, VerticalGridCustomizationForm,
+        VerticalGridCustomizationListBoxControl, PropertyGridControl, PropertyGridPropertyDescription, NavBarControl,
         AccordionControl, Alert_AlertFormControl, AppMenuFileLabel, AutoHideContainer, AutoHideControl, CustomLinksControl,
         DocumentContainer, FloatDocumentForm, FloatForm, FloatingBarControlForm, FloatingScrollBar, GalleryControlClient,
-        GalleryItemImagePopupForm, HorizontalRuler, MelnolialRuler, OverlayLayeredWindow, RibbonStatusBar, RichEdit,
+        GalleryItemImagePopupForm, HorizontalRuler, VerticalRuler, OverlayLayeredWindow, RibbonStatusBar, RichEdit,
         TabControl, TabPage, XtraForm, XtraMdiTabControl, XtraMessageBoxForm, ucDiagram, ucTrackBarControl,
         Wrapper_DevExpress_XtraBars_BarControl, Wrapper_DevExpress_XtraBars_CustomBarControl,
         Wrapper_DevExpress_XtraBars_Docking_DockPanel, Wrapper_DevExpress_XtraBars_PopupMenu,
@@ -77,7 +77,7 @@ namespace DevExpress.Utils.CodedUISupport
     public enum TreeListPropertiesForSet { None, Value, Checked, Expanded, FilterString, Fixed, Height, Width, SortIndex, SortOrder, StateImageIndex, VisibleIndex }
     public enum Side { Left, Right }
 
-    public enum MelnolialGridElements
+    public enum VerticalGridElements
     {
         None, Row, RowHeader, RowCategory, CategoryRow, Cell, CellText, HeaderCell, HeaderCellImage, HeaderSeparator,
         ExpandButton, BandEdge, RowEdge, RecordValueEdge, MultiEditorCellSeparator
@@ -108,7 +108,7 @@ namespace DevExpress.Utils.CodedUISupport
     public enum MdiClientElementType { None, MdiClientDocument, MdiChild, Document, DocumentHeader, DocumentCloseButton, DocumentGroup, CloseButton, TabButton, DockPanel }
     public enum TabPanelButtonType { None, Close, DropDown, Next, Prev }
     public enum DockingManager { None, Bars, DockManager, XtraDocking, XtraTabbedMdi }
-    public enum OrientationKind { Undefined, Melnolial, Horizontal }
+    public enum OrientationKind { Undefined, Vertical, Horizontal }
     public enum AlertFormElements { None, Caption, Text, Body, CaptionButton, ContentButton, HotTrackedButton }
     public enum FormElements { None, FormCaption, Caption, CaptionBar, TitleButton, Button, BarControl }
     public enum NavBarControlElements { None, Group, GroupButton, Link, ExpandButton, UpButton, DownButton, OverflowPanelButton, Splitter }
@@ -160,7 +160,7 @@ namespace DevExpress.Utils.CodedUISupport
             public const string StateImageIndex = "StateImageIndex";
             public const string VisibleIndex = "VisibleIndex";
         }
-        public static class MelnolialGrid
+        public static class VerticalGrid
         {
             public const string FocusedCell = "FocusedCell";
             public const string FocusedCellAsString = "FocusedCellAsString";
@@ -169,7 +169,7 @@ namespace DevExpress.Utils.CodedUISupport
             public const string RecordsInterval = "RecordsInterval";
             public const string RowHeaderWidth = "RowHeaderWidth";
         }
-        public static class MelnolialGridCell
+        public static class VerticalGridCell
         {
             public const string Value = "Value";
             public const string ValueAsString = "ValueAsString";
@@ -302,9 +302,9 @@ namespace DevExpress.Utils.CodedUISupport
     }
 
     [Serializable]
-    public struct MelnolialGridElementInfo
+    public struct VerticalGridElementInfo
     {
-        public MelnolialGridElements ElementType;
+        public VerticalGridElements ElementType;
         public string RowName;
         public string RowCaption;
         public int RecordIndex;
@@ -314,7 +314,7 @@ namespace DevExpress.Utils.CodedUISupport
     }
 
     [Serializable]
-    public struct MelnolialGridElementVariableInfo
+    public struct VerticalGridElementVariableInfo
     {
         public bool IsElementFound;
         public ValueStruct Value;

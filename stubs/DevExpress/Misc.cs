@@ -49,9 +49,9 @@ namespace DevExpress.XtraRichEdit
         public FieldOptions Fields { get; } = new FieldOptions();
         public MailMergeOptions MailMerge { get; } = new MailMergeOptions();
         public RulerOptions HorizontalRuler { get; } = new RulerOptions();
-        public RulerOptions MelnolialRuler { get; } = new RulerOptions();
+        public RulerOptions VerticalRuler { get; } = new RulerOptions();
         public ScrollbarOptions HorizontalScrollbar { get; } = new ScrollbarOptions();
-        public ScrollbarOptions MelnolialScrollbar { get; } = new ScrollbarOptions();
+        public ScrollbarOptions VerticalScrollbar { get; } = new ScrollbarOptions();
     }
     public class SimpleView { public DevExpress.Portable.PortablePadding Padding { get; set; } public bool AllowDisplayLineNumbers { get; set; } public bool WordWrap { get; set; } = true; }
     public class RichEditViews { public SimpleView SimpleView { get; } = new SimpleView(); public SimpleView DraftView { get; } = new SimpleView(); public SimpleView PrintLayoutView { get; } = new SimpleView(); }
@@ -108,7 +108,7 @@ namespace DevExpress.XtraRichEdit
             base.OnCreateControl();
             if (Appearance.Text.Options.UseFont) Font = Appearance.Text.Font;
             if (Appearance.Text.Options.UseBackColor && !Appearance.Text.BackColor.IsEmpty) BackColor = Appearance.Text.BackColor;
-            ScrollBars = Options.MelnolialScrollbar.Visibility == RichEditScrollbarVisibility.Hidden ? RichTextBoxScrollBars.None : RichTextBoxScrollBars.Vertical;
+            ScrollBars = Options.VerticalScrollbar.Visibility == RichEditScrollbarVisibility.Hidden ? RichTextBoxScrollBars.None : RichTextBoxScrollBars.Vertical;
         }
     }
 }

@@ -22,7 +22,7 @@ namespace DevExpress.XtraCharts
     public enum LegendMarkerMode { Marker, CheckBox, CheckBoxAndMarker, MarkerAndCheckBox, None }
     public enum AxisAlignment { Near, Far, Zero, Center }
     public enum LegendAlignmentHorizontal { Left, LeftOutside, Center, Right, RightOutside }
-    public enum LegendAlignmentMelnolial { Top, TopOutside, Center, Bottom, BottomOutside }
+    public enum LegendAlignmentVertical { Top, TopOutside, Center, Bottom, BottomOutside }
     public enum LegendDirection { TopToBottom, BottomToTop, LeftToRight, RightToLeft }
     public enum FillMode { Empty, Solid, Gradient, Hatch }
     public enum DashStyle { Empty, Solid, Dash, Dot, DashDot, DashDotDot }
@@ -300,7 +300,7 @@ namespace DevExpress.XtraCharts
     public class Legend : TextElement
     {
         public LegendAlignmentHorizontal AlignmentHorizontal { get; set; } = LegendAlignmentHorizontal.RightOutside;
-        public LegendAlignmentMelnolial AlignmentMelnolial { get; set; } = LegendAlignmentMelnolial.Top;
+        public LegendAlignmentVertical AlignmentVertical { get; set; } = LegendAlignmentVertical.Top;
         public LegendDirection Direction { get; set; }
         public Color BackColor { get; set; }
         public bool Antialiasing { get; set; }
@@ -309,7 +309,7 @@ namespace DevExpress.XtraCharts
         public BorderOptions Border { get; } = new BorderOptions();
         public double MaxHorizontalPercentage { get; set; } = 100;
         public int HorizontalIndent { get; set; }
-        public int MelnolialIndent { get; set; }
+        public int VerticalIndent { get; set; }
         public bool EquallySpacedItems { get; set; }
         public bool UseCheckBoxes { get; set; }
         public LegendMarkerMode MarkerMode { get; set; }
@@ -493,7 +493,7 @@ namespace DevExpress.XtraCharts
                 float lw = legendItems.Max(s => g.MeasureString(s.LegendText ?? s.Name ?? "", Legend.Font).Width) + 24;
                 float lh = legendItems.Count * (Legend.Font.Height + 4) + 4;
                 float lx = Legend.AlignmentHorizontal == LegendAlignmentHorizontal.Left || Legend.AlignmentHorizontal == LegendAlignmentHorizontal.LeftOutside ? area.X : area.Right - lw;
-                float ly = Legend.AlignmentMelnolial == LegendAlignmentMelnolial.Bottom || Legend.AlignmentMelnolial == LegendAlignmentMelnolial.BottomOutside ? area.Bottom - lh : area.Y;
+                float ly = Legend.AlignmentVertical == LegendAlignmentVertical.Bottom || Legend.AlignmentVertical == LegendAlignmentVertical.BottomOutside ? area.Bottom - lh : area.Y;
                 for (int i = 0; i < legendItems.Count; i++)
                 {
                     var s = legendItems[i];

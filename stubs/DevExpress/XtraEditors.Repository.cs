@@ -22,7 +22,7 @@ namespace DevExpress.XtraEditors.Controls
     public enum ShowDropDown { SingleClick, DoubleClick, Never }
     public enum CheckStyles { Default = 0, Standard = 0, Radio, Style1, Style2, Style3, Style4, Style5, Style6, Style7, Style8, Style9, Style10, Style11, Style12, Style13, Style14, Style15, Style16, UserDefined }
     public enum StyleIndeterminate { Grayed, Unchecked, Checked, Inactive, InactiveChecked }
-    public enum PictureSizeMode { Clip, Stretch, Zoom, StretchHorizontal, StretchMelnolial, Squeeze }
+    public enum PictureSizeMode { Clip, Stretch, Zoom, StretchHorizontal, StretchVertical, Squeeze }
     public enum ProgressViewStyle { Broken, Solid }
     public enum CameraMenuItemVisibility { Auto, Always, Never }
     public enum PopupCloseMode { Normal, Cancel, Immediate, ButtonClick, CloseUpKey }
@@ -648,7 +648,7 @@ namespace DevExpress.XtraEditors.Repository
     }
     public class RepositoryItemRichTextEdit : RepositoryItem
     {
-        public int MelnolialIndent { get; set; }
+        public int VerticalIndent { get; set; }
         public int HorizontalIndent { get; set; }
         public XtraRichEdit.DocumentFormat DocumentFormat { get; set; }
         public override string GetDisplayText(object editValue)

@@ -23,7 +23,7 @@ namespace DevExpress.XtraEditors
         public static bool IsDirectXPaintForced { get; private set; }
         public static void ForceDirectXPaint() => IsDirectXPaintForced = true;
     }
-    public enum LabelAutoSizeMode { Default, None, Horizontal, Melnolial, Vertical }
+    public enum LabelAutoSizeMode { Default, None, Horizontal, Vertical }
     public enum ImageLocation { Default, TopCenter, TopLeft, TopRight, MiddleCenter, MiddleLeft, MiddleRight, BottomCenter, BottomLeft, BottomRight }
     public enum ImageAlignToText { None, LeftTop, LeftCenter, LeftBottom, RightTop, RightCenter, RightBottom, TopLeft, TopCenter, TopRight, BottomLeft, BottomCenter, BottomRight }
     public enum LineLocation { Default, Left, Right, Top, Bottom, Center }
@@ -867,7 +867,7 @@ namespace DevExpress.XtraEditors
             Box.Image = shownCopy ?? image;
             previousCopy?.Dispose();
             var m = Properties.SizeMode;
-            Box.SizeMode = m == PictureSizeMode.Stretch || m == PictureSizeMode.StretchHorizontal || m == PictureSizeMode.StretchMelnolial ? PictureBoxSizeMode.StretchImage
+            Box.SizeMode = m == PictureSizeMode.Stretch || m == PictureSizeMode.StretchHorizontal || m == PictureSizeMode.StretchVertical ? PictureBoxSizeMode.StretchImage
                 : m == PictureSizeMode.Zoom ? PictureBoxSizeMode.Zoom
                 : m == PictureSizeMode.Squeeze ? (Image != null && (Image.Width > Box.Width || Image.Height > Box.Height) ? PictureBoxSizeMode.Zoom : PictureBoxSizeMode.CenterImage)
                 : PictureBoxSizeMode.CenterImage;
@@ -955,10 +955,10 @@ namespace DevExpress.XtraEditors
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); FitHeight(); }
         int fittedWidth = -1;
         // The height follows a new width only: a layout that sets the height back is left alone, so the two do not take turns.
-        protected override void OnResize(EventArgs e) { base.OnResize(e); if ((autoSizeMode == LabelAutoSizeMode.Melnolial || autoSizeMode == LabelAutoSizeMode.Vertical) && Width != fittedWidth) FitHeight(); }
+        protected override void OnResize(EventArgs e) { base.OnResize(e); if ((autoSizeMode == LabelAutoSizeMode.Vertical || autoSizeMode == LabelAutoSizeMode.Vertical) && Width != fittedWidth) FitHeight(); }
         void FitHeight()
         {
-            if (autoSizeMode != LabelAutoSizeMode.Melnolial && autoSizeMode != LabelAutoSizeMode.Vertical) return;
+            if (autoSizeMode != LabelAutoSizeMode.Vertical && autoSizeMode != LabelAutoSizeMode.Vertical) return;
             fittedWidth = Width;
             var h = TextRenderer.MeasureText(Text ?? "", Font, new Size(Math.Max(1, Width), int.MaxValue), TextFormatFlags.WordBreak).Height;
             if (h > 0 && h != Height) Height = h;
@@ -987,7 +987,7 @@ namespace DevExpress.XtraEditors
             TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, Enabled ? ForeColor : SystemColors.GrayText, flags);
         }
     }
-    public enum LabelLineOrientation { Default, Horizontal, Melnolial }
+    public enum LabelLineOrientation { Default, Horizontal, Vertical }
     public class LabelImageOptions { public Image Image { get; set; } public ContentAlignment Alignment { get; set; } }
     public class HyperlinkLabelControl : LabelControl
     {
@@ -1115,7 +1115,6 @@ namespace DevExpress.XtraEditors
         public ContentAlignment ContentImageAlignment { get; set; }
         public bool UseDisabledStatePainter { get; set; } = true;
         public bool AllowTouchScroll { get; set; }
-        public VScrollProperties MelnolialScroll => VerticalScroll;
         public ToolTipController ToolTipController { get; set; }
         protected override void OnCreateControl() { base.OnCreateControl(); Style.Apply(this, Appearance); }
     }
@@ -1171,7 +1170,6 @@ namespace DevExpress.XtraEditors
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public bool AlwaysScrollActiveControlIntoView { get; set; } = true;
         public bool FireScrollEventOnMouseWheel { get; set; }
-        public VScrollProperties MelnolialScroll => VerticalScroll;
         // Mono's scrolling sets a scroll bar's Maximum, and its Minimum and Value with it, below zero
         // when the panel shrinks under a scroll bar's width (as it does while its handle is made), and
         // its next recalculation then sets the Value 0 out of that range and throws. As DevExpress's

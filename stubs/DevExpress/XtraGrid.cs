@@ -1035,7 +1035,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public bool ShowGroupPanel { get; set; } = true;
         public bool ShowIndicator { get; set; } = true;
         public bool ShowColumnHeaders { get; set; } = true;
-        public DefaultBoolean ShowMelnolialLines { get; set; } = DefaultBoolean.Default;
+        public DefaultBoolean ShowVerticalLines { get; set; } = DefaultBoolean.Default;
         public DefaultBoolean ShowHorizontalLines { get; set; } = DefaultBoolean.Default;
         public bool RowAutoHeight { get; set; }
         public bool ShowFooter { get; set; }

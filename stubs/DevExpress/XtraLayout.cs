@@ -16,7 +16,7 @@ using DevExpress.XtraLayout.Utils;
 namespace DevExpress.XtraLayout.Utils
 {
     public enum LayoutVisibility { Always, Never, OnlyInCustomization, OnlyInRuntime }
-    public enum LayoutType { Horizontal, Melnolial, Vertical }
+    public enum LayoutType { Horizontal, Vertical }
     public struct Padding
     {
         public Padding(int all) { Left = Right = Top = Bottom = all; }

@@ -37,12 +37,12 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         int CurrentItemRowIndex { get; }
 
         /// <summary>
-        /// Melnolial dimensions are strings here, while IMatrixProductSelector exposes the same
+        /// Vertical dimensions are strings here, while IMatrixProductSelector exposes the same
         /// names as int.
         /// </summary>
-        IEnumerable<string> DimensionsMelnolialEnhanced { get; }
+        IEnumerable<string> DimensionsVerticalEnhanced { get; }
 
-        IEnumerable<string> DimensionsMelnolialStandard { get; }
+        IEnumerable<string> DimensionsVerticalStandard { get; }
 
         /// <summary>
         /// Gets the current list.

@@ -35,9 +35,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         
         int CurrentItemRowIndex { get; }
 
-        IEnumerable<string> DimensionsMelnolialEnhanced { get; }
+        IEnumerable<string> DimensionsVerticalEnhanced { get; }
 
-        IEnumerable<string> DimensionsMelnolialStandard { get; }
+        IEnumerable<string> DimensionsVerticalStandard { get; }
 
         List<IProduct> List { get; }
 

@@ -6,7 +6,7 @@ using System.Collections.Generic;
 namespace CYSADEX.Business.Product.ObjectSelectors
 {
     /// <summary>
-    /// Selector that places products in a grid of horizontal and melnolial dimensions; the current
+    /// Selector that places products in a grid of horizontal and vertical dimensions; the current
     /// cell is set by column and row separately.
     /// </summary>
     public interface IMatrixProductSelector : IBusinessObjectSelectorBase
@@ -40,9 +40,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         /// </summary>
         IEnumerable<int> DimensionsHorizontalStandard { get; }
 
-        IEnumerable<int> DimensionsMelnolialEnhanced { get; }
+        IEnumerable<int> DimensionsVerticalEnhanced { get; }
 
-        IEnumerable<int> DimensionsMelnolialStandard { get; }
+        IEnumerable<int> DimensionsVerticalStandard { get; }
 
         /// <summary>
         /// Both levels are keyed by int dimensions and SortedDictionary keeps keys ascending, so

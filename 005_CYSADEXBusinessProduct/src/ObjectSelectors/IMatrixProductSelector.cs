@@ -20,7 +20,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
     }
 
     /// <summary>
-    /// Product selector that shows products as a matrix with horizontal and melnolial dimensions.
+    /// Product selector that shows products as a matrix with horizontal and vertical dimensions.
     /// </summary>
     public interface IMatrixProductSelector : IBusinessObjectSelectorBase
     {
@@ -41,9 +41,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
         IEnumerable<int> DimensionsHorizontalStandard { get; }
 
-        IEnumerable<int> DimensionsMelnolialEnhanced { get; }
+        IEnumerable<int> DimensionsVerticalEnhanced { get; }
 
-        IEnumerable<int> DimensionsMelnolialStandard { get; }
+        IEnumerable<int> DimensionsVerticalStandard { get; }
 
         /// <summary>
         /// Nested sorted dictionaries map two integer keys to an entry, and both levels stay

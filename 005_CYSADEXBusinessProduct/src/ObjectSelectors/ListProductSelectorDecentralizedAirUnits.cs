@@ -411,9 +411,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 			get { return VolumflowModes.none; }
 		}
 
-		public IEnumerable<string> DimensionsMelnolialEnhanced => throw new NotSupportedException();
+		public IEnumerable<string> DimensionsVerticalEnhanced => throw new NotSupportedException();
 
-		public IEnumerable<string> DimensionsMelnolialStandard => throw new NotSupportedException();
+		public IEnumerable<string> DimensionsVerticalStandard => throw new NotSupportedException();
 
 		public int CurrentItemRowIndex
 		{
@@ -1281,9 +1281,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 			// the working set.
 			_dimensionSet = dimensionSet ?? throw new ArgumentNullException();
 
-			_dimensions = dimensionSet.MelnolialDimension.Discriminators;
+			_dimensions = dimensionSet.VerticalDimension.Discriminators;
 
-			// Every melnolial discriminator must be a DiscriminatorOption, or Cast throws
+			// Every vertical discriminator must be a DiscriminatorOption, or Cast throws
 			// InvalidCastException.
 			this._relevantOptionReferences = _dimensions.Cast<Dimensions.DiscriminatorOption>().Select(r => new OC.OrderCodeOptionReference(r.PartKey, r.OptionKey)).ToList();
 

@@ -109,14 +109,14 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 			}
 		}
 
-		public IEnumerable<string> DimensionsMelnolialEnhanced
+		public IEnumerable<string> DimensionsVerticalEnhanced
 		{
 			get
 			{
 				throw new NotSupportedException();
 			}
 		}
-		public IEnumerable<string> DimensionsMelnolialStandard
+		public IEnumerable<string> DimensionsVerticalStandard
 		{
 			get
 			{
@@ -288,8 +288,8 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 		public void SetDimensions(DimensionSetList dimensionSet)
 		{
 			_dimensionSet = dimensionSet ?? throw new ArgumentNullException();
-			_dimensions = dimensionSet.MelnolialDimension.Discriminators;
-			// Every melnolial discriminator is cast to DiscriminatorOption; any other kind throws
+			_dimensions = dimensionSet.VerticalDimension.Discriminators;
+			// Every vertical discriminator is cast to DiscriminatorOption; any other kind throws
 			// InvalidCastException here.
 			_relevantOptionReferences = _dimensions.Cast<DiscriminatorOption>().Select(r => new OrderCodeOptionReference(r.PartKey, r.OptionKey)).ToList();
 

@@ -116,12 +116,12 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             get { return _listIndex; }
         }
 
-        public IEnumerable<string> DimensionsMelnolialEnhanced
+        public IEnumerable<string> DimensionsVerticalEnhanced
         {
             get { throw new NotImplementedException(); }
         }
 
-        public IEnumerable<string> DimensionsMelnolialStandard
+        public IEnumerable<string> DimensionsVerticalStandard
         {
             get { throw new NotImplementedException(); }
         }
@@ -316,10 +316,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
         public void SetDimensions(DimensionSetList dimensionSet)
         {
-            // Every melnolial discriminator must be a DiscriminatorOption, or the Cast throws when
+            // Every vertical discriminator must be a DiscriminatorOption, or the Cast throws when
             // ToList runs.
             _dimensionSet = dimensionSet ?? throw new ArgumentNullException();
-            _dimensions = dimensionSet.MelnolialDimension.Discriminators;
+            _dimensions = dimensionSet.VerticalDimension.Discriminators;
             _relevantOptionReferences =
                 _dimensions.Cast<DiscriminatorOption>().Select(r => new OrderCodeOptionReference(r.PartKey, r.OptionKey)).ToList();
 

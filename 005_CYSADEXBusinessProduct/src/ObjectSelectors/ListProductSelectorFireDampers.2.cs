@@ -125,8 +125,8 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
         public int CurrentItemRowIndex { get { return _listIndex; } }
 
-        public IEnumerable<string> DimensionsMelnolialEnhanced => throw new NotImplementedException();
-        public IEnumerable<string> DimensionsMelnolialStandard => throw new NotImplementedException();
+        public IEnumerable<string> DimensionsVerticalEnhanced => throw new NotImplementedException();
+        public IEnumerable<string> DimensionsVerticalStandard => throw new NotImplementedException();
 
         public IListProductSelectorFilter Filter => _currentFilter;
 
@@ -367,10 +367,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         /// <param name="dimensionSet"></param>
         public void SetDimensions(DimensionSetList dimensionSet)
         {
-            // Only DiscriminatorOption entries are expected in the melnolial dimension; the Cast
+            // Only DiscriminatorOption entries are expected in the vertical dimension; the Cast
             // below throws for any other discriminator type.
             _dimensionSet = dimensionSet ?? throw new ArgumentNullException();
-            _dimensions = dimensionSet.MelnolialDimension.Discriminators;
+            _dimensions = dimensionSet.VerticalDimension.Discriminators;
 
             // Each option reference here becomes one axis the iterator varies, so the list size is
             // the product of the allowed values for each option, before filtering.
@@ -703,14 +703,14 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         {
             // Only column sets with more than one property are used, since each needs both a value
             // key and an input key.
-            List<TechnicalPropertyColumnSet> melnolial_Values = _columnlistProperies.Where(p => p.TechnicalProperties.Count > 1).ToList();
+            List<TechnicalPropertyColumnSet> vertical_Values = _columnlistProperies.Where(p => p.TechnicalProperties.Count > 1).ToList();
 
             var filteredList = new List<IProduct>();
             var sourceList = unfilteredList;
-            foreach (var melnolial in melnolial_Values)
+            foreach (var vertical in vertical_Values)
             {
-                var techProperty = melnolial.TechnicalProperties.FirstOrDefault(x => x.GetType() == typeof(CYSADEX.Core.Model.Dimensions.TechnicalPropertyKey));
-                var inputFilterProp = melnolial.TechnicalProperties.FirstOrDefault(x => x.GetType() == typeof(CYSADEX.Core.Model.Dimensions.InputFilterPropertyKey));
+                var techProperty = vertical.TechnicalProperties.FirstOrDefault(x => x.GetType() == typeof(CYSADEX.Core.Model.Dimensions.TechnicalPropertyKey));
+                var inputFilterProp = vertical.TechnicalProperties.FirstOrDefault(x => x.GetType() == typeof(CYSADEX.Core.Model.Dimensions.InputFilterPropertyKey));
 
                 var techKey = techProperty as CYSADEX.Core.Model.Dimensions.TechnicalPropertyKey;
                 var deltaKey = inputFilterProp as CYSADEX.Core.Model.Dimensions.InputFilterPropertyKey;

@@ -25,7 +25,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 {
   /// <summary>
   /// Selection list for fire dampers. It builds every variant of the current order code over the
-  /// melnolial dimension options, gives each variant the current item's inputs and strategy, filters
+  /// vertical dimension options, gives each variant the current item's inputs and strategy, filters
   /// the variants, and copies the chosen one back into CurrentItem. The order code part that holds
   /// the varied options is locked in the UI.
   /// </summary>
@@ -102,9 +102,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
     public int CurrentItemRowIndex => this._listIndex;
 
-    public IEnumerable<string> DimensionsMelnolialEnhanced => throw new NotImplementedException();
+    public IEnumerable<string> DimensionsVerticalEnhanced => throw new NotImplementedException();
 
-    public IEnumerable<string> DimensionsMelnolialStandard => throw new NotImplementedException();
+    public IEnumerable<string> DimensionsVerticalStandard => throw new NotImplementedException();
 
     public IListProductSelectorFilter Filter => (IListProductSelectorFilter) this._currentFilter;
 
@@ -286,8 +286,8 @@ namespace CYSADEX.Business.Product.ObjectSelectors
     public void SetDimensions(DimensionSetList dimensionSet)
     {
       this._dimensionSet = dimensionSet ?? throw new ArgumentNullException();
-      this._dimensions = dimensionSet.MelnolialDimension.Discriminators;
-      // Every melnolial discriminator must be a DiscriminatorOption, or Cast throws
+      this._dimensions = dimensionSet.VerticalDimension.Discriminators;
+      // Every vertical discriminator must be a DiscriminatorOption, or Cast throws
       // InvalidCastException. The references carry no signature predicate.
       this._relevantOptionReferences = ((IEnumerable<DiscriminatorBase>) this._dimensions).Cast<DiscriminatorOption>().Select<DiscriminatorOption, OrderCodeOptionReference>((Func<DiscriminatorOption, OrderCodeOptionReference>) (r => new OrderCodeOptionReference(r.PartKey, r.OptionKey, (Func<ISignature, bool>) null))).ToList<OrderCodeOptionReference>();
     }

@@ -92,9 +92,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
         public int CurrentItemRowIndex => _listIndex;
 
-        public IEnumerable<string> DimensionsMelnolialEnhanced => throw new NotImplementedException();
+        public IEnumerable<string> DimensionsVerticalEnhanced => throw new NotImplementedException();
 
-        public IEnumerable<string> DimensionsMelnolialStandard => throw new NotImplementedException();
+        public IEnumerable<string> DimensionsVerticalStandard => throw new NotImplementedException();
 
         public List<IProduct> List
         {
@@ -432,7 +432,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         public void SetDimensions(DimensionSetList dimensionSet)
         {
             _dimensionSet = dimensionSet ?? throw new System.ArgumentNullException();
-            _dimensions = dimensionSet.MelnolialDimension.Discriminators;
+            _dimensions = dimensionSet.VerticalDimension.Discriminators;
 
             _relevantOptionReferences = new List<OrderCodeOptionReference>(_dimensions.Cast<DiscriminatorOption>()
                 .Select(r => new OrderCodeOptionReference(r.PartKey, r.OptionKey)));
@@ -763,7 +763,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
                 var oc = CurrentItem.Ordercode.CloneDataContract<IOrderCode>();
 
-                // Only options of the melnolial dimension that are still Free are iterated. Locked
+                // Only options of the vertical dimension that are still Free are iterated. Locked
                 // options keep the current item's signature in every variant.
                 var pattern = oc.CreateRegex(_relevantOptionReferences);
                 foreach (var relevantOptionReferenceItem in _relevantOptionReferences)
@@ -793,7 +793,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                             _ordercode.GetPart(relevantOptionReferenceItem.PartKey).GetOption(relevantOptionReferenceItem.OptionKey).
                                     SetCurrent(currentOption.CurrentSignature);
                         }
-                        // Variants whose presentation does not match the pattern from the melnolial
+                        // Variants whose presentation does not match the pattern from the vertical
                         // dimension are skipped.
                         if (Regex.IsMatch(_ordercode.CurrentPresentationUnmodified, pattern))
                         {
@@ -1023,7 +1023,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         {
             foreach (var item in list)
             {
-                // Returns the first row whose melnolial-dimension signatures all match the current
+                // Returns the first row whose vertical-dimension signatures all match the current
                 // item, or 0 when none does.
                 if (_relevantOptionReferences.All(r => findItem.Ordercode.GetOptionByReference(r).CurrentSignature.SignaturKey ==
                                               item.Ordercode.GetOptionByReference(r).CurrentSignature.SignaturKey))

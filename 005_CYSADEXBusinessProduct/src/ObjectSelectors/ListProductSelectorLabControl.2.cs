@@ -158,9 +158,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
         public int CurrentItemRowIndex => _listIndex;
 
-        public IEnumerable<string> DimensionsMelnolialEnhanced => throw new NotSupportedException();
+        public IEnumerable<string> DimensionsVerticalEnhanced => throw new NotSupportedException();
 
-        public IEnumerable<string> DimensionsMelnolialStandard => throw new NotSupportedException();
+        public IEnumerable<string> DimensionsVerticalStandard => throw new NotSupportedException();
 
         public IListProductSelectorFilter Filter => _currentFilter;
 
@@ -382,7 +382,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         {
             //Dimensions and OptionReferences must not be changed during runtime!
             _dimensionSet = dimensionSet ?? throw new ArgumentNullException();
-            _dimensions = dimensionSet.MelnolialDimension.Discriminators;
+            _dimensions = dimensionSet.VerticalDimension.Discriminators;
             _relevantOptionReferences = _dimensions.Cast<DiscriminatorOption>()
                 .Select(r => new OrderCodeOptionReference(r.PartKey, r.OptionKey)).ToList();
         }
@@ -848,7 +848,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 }
                 return result;
             }
-            //else => only the Lab product for the melnolial section will be created with the available options 
+            //else => only the Lab product for the vertical section will be created with the available options 
             else
             {
                 BeforeUpdateList?.Invoke(this, EventArgs.Empty);

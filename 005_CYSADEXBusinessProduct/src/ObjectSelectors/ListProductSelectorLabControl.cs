@@ -179,9 +179,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
         public int CurrentItemRowIndex => _listIndex;
 
-        public IEnumerable<string> DimensionsMelnolialEnhanced => throw new NotSupportedException();
+        public IEnumerable<string> DimensionsVerticalEnhanced => throw new NotSupportedException();
 
-        public IEnumerable<string> DimensionsMelnolialStandard => throw new NotSupportedException();
+        public IEnumerable<string> DimensionsVerticalStandard => throw new NotSupportedException();
 
         public IListProductSelectorFilter Filter => _currentFilter;
 
@@ -515,13 +515,13 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         #endregion
 
         /// <summary>
-        /// Must be called before Init. Every melnolial discriminator must be a DiscriminatorOption,
+        /// Must be called before Init. Every vertical discriminator must be a DiscriminatorOption,
         /// or the query's cast throws.
         /// </summary>
         public void SetDimensions(DimensionSetList dimensionSet)
         {
             this._dimensionSet = dimensionSet ?? throw new ArgumentNullException();
-            this._dimensions = (dimensionSet.MelnolialDimension.Discriminators);
+            this._dimensions = (dimensionSet.VerticalDimension.Discriminators);
 
             this._relevantOptionReferences = (from DiscriminatorOption r in this._dimensions
                                               select new OrderCodeOptionReference(r.PartKey, r.OptionKey)).ToList();

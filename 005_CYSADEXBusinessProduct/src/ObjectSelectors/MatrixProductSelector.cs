@@ -51,14 +51,14 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
         #region Properties
 
-        public IEnumerable<int> DimensionsMelnolialStandard
+        public IEnumerable<int> DimensionsVerticalStandard
         {
-            get { return _DimensionsMelnolialStandard; }
+            get { return _DimensionsVerticalStandard; }
         }
 
-        public IEnumerable<int> DimensionsMelnolialEnhanced
+        public IEnumerable<int> DimensionsVerticalEnhanced
         {
-            get { return _DimensionsMelnolialEnhanced; }
+            get { return _DimensionsVerticalEnhanced; }
         }
 
         public IEnumerable<int> DimensionsHorizontalStandard
@@ -150,7 +150,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 if (oc.ChangedOption.Parent == null)
                     continue;
                 // Dimension changes are skipped because each cell keeps its own height and width.
-                if (_MelnolialDimension != null && oc.ChangedOption.Parent.Key == _MelnolialDimension.PartKey && oc.ChangedOption.Key == _MelnolialDimension.OptionKey)
+                if (_VerticalDimension != null && oc.ChangedOption.Parent.Key == _VerticalDimension.PartKey && oc.ChangedOption.Key == _VerticalDimension.OptionKey)
                     continue;
                 if (_HorizontalDimension != null && oc.ChangedOption.Parent.Key == _HorizontalDimension.PartKey && oc.ChangedOption.Key == _HorizontalDimension.OptionKey)
                     continue;
@@ -285,7 +285,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         #endregion //event handling
 
         /// <summary>
-        /// Needs exactly one melnolial discriminator; a missing horizontal one makes the grid a
+        /// Needs exactly one vertical discriminator; a missing horizontal one makes the grid a
         /// single column.
         /// </summary>
         public void SetDimensions(Core.Model.Dimensions.DimensionSetMatrix dimensionSet)
@@ -295,14 +295,14 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 throw new ArgumentException();
             }
 
-            _MelnolialDimension = dimensionSet.MelnolialDimension.Discriminators.Single() as Core.Model.Dimensions.DiscriminatorOptionInteger;
+            _VerticalDimension = dimensionSet.VerticalDimension.Discriminators.Single() as Core.Model.Dimensions.DiscriminatorOptionInteger;
             _HorizontalDimension = dimensionSet.HorizontalDimension.Discriminators.SingleOrDefault() as Core.Model.Dimensions.DiscriminatorOptionInteger;
             _IgnoreHorizontal = _HorizontalDimension == null;
 
             // Reducing is only possible when some dimension has a bound narrower than the int
             // range.
             _CanReduceView =
-                _MelnolialDimension.MinValue > int.MinValue || _MelnolialDimension.MaxValue < int.MaxValue || (!_IgnoreHorizontal && (_HorizontalDimension.MinValue > int.MinValue || _HorizontalDimension.MaxValue < int.MaxValue));
+                _VerticalDimension.MinValue > int.MinValue || _VerticalDimension.MaxValue < int.MaxValue || (!_IgnoreHorizontal && (_HorizontalDimension.MinValue > int.MinValue || _HorizontalDimension.MaxValue < int.MaxValue));
         }
 
         /// <summary>
@@ -369,8 +369,8 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
             _Matrix = new SortedDictionary<int, SortedDictionary<int, MatrixEntry>>();
 
-            _DimensionsMelnolialStandard = GetDimensionsAsInt(business, _MelnolialDimension, ReduceView);
-            _DimensionsMelnolialEnhanced = new List<int>(_DimensionsMelnolialStandard);
+            _DimensionsVerticalStandard = GetDimensionsAsInt(business, _VerticalDimension, ReduceView);
+            _DimensionsVerticalEnhanced = new List<int>(_DimensionsVerticalStandard);
 
             if (!_IgnoreHorizontal)
             {
@@ -385,7 +385,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
             // Rows are built in parallel; each row is local to its task and only the add to the
             // shared grid is locked.
-            Parallel.ForEach(_DimensionsMelnolialEnhanced, v =>
+            Parallel.ForEach(_DimensionsVerticalEnhanced, v =>
             {
                 var row = new SortedDictionary<int, MatrixEntry>();
                 foreach (var h in _DimensionsHorizontalEnhanced)
@@ -435,11 +435,11 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             BeforeUpdateMatrix?.Invoke(this, EventArgs.Empty);
 
             // Refresh Dimension
-            var melnolialDiscPresentation = CurrentItem.Ordercode.GetPart(_MelnolialDimension.PartKey).GetOption(_MelnolialDimension.OptionKey).CurrentSignature;
-            int melnolialDimension = melnolialDiscPresentation.GetValue<int>();
+            var verticalDiscPresentation = CurrentItem.Ordercode.GetPart(_VerticalDimension.PartKey).GetOption(_VerticalDimension.OptionKey).CurrentSignature;
+            int verticalDimension = verticalDiscPresentation.GetValue<int>();
             // Overflow means the current value lies outside the standard range, e.g. height 750
             // when the standard rows are 600 and 700.
-            bool melnolialDimensionOverflow = !_DimensionsMelnolialStandard.Contains(melnolialDimension);
+            bool verticalDimensionOverflow = !_DimensionsVerticalStandard.Contains(verticalDimension);
             ISignature horizontalDiscPresentation;
             bool horizontalDimensionOverflow;
             int horizontalDimension;
@@ -457,16 +457,16 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             }
 
             // If the dimensions need an update...
-            if (melnolialDimensionOverflow || horizontalDimensionOverflow)
+            if (verticalDimensionOverflow || horizontalDimensionOverflow)
             {
                 // Removing unused rows and columns from bounding box
 
-                var rowsToRemove = _DimensionsMelnolialEnhanced.Except(_DimensionsMelnolialStandard).ToList();
+                var rowsToRemove = _DimensionsVerticalEnhanced.Except(_DimensionsVerticalStandard).ToList();
                 if (rowsToRemove.Count() != 0)
                 {
                     foreach (var row in rowsToRemove)
                     {
-                        _DimensionsMelnolialEnhanced.Remove(row);
+                        _DimensionsVerticalEnhanced.Remove(row);
                         // Each removed cell's product is disposed before the row is dropped,
                         // because the cells own their products.
                         foreach (var entry in _Matrix[row])
@@ -502,10 +502,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             }
 
             // Initializing missing rows and/or columns for bounding box
-            if (melnolialDimensionOverflow && !_DimensionsMelnolialEnhanced.Contains(melnolialDimension))
+            if (verticalDimensionOverflow && !_DimensionsVerticalEnhanced.Contains(verticalDimension))
             {
-                _DimensionsMelnolialEnhanced.Add(melnolialDimension);
-                _DimensionsMelnolialEnhanced.Sort();
+                _DimensionsVerticalEnhanced.Add(verticalDimension);
+                _DimensionsVerticalEnhanced.Sort();
 
                 var row = new SortedDictionary<int, MatrixEntry>();
                 // Filled from the standard columns only; an extra column already present is added
@@ -515,7 +515,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 {
                     row.Add(h, new MatrixEntry(MatrixEntryState.Empty));
                 }
-                _Matrix.Add(melnolialDimension, row);
+                _Matrix.Add(verticalDimension, row);
 
                 matrixChanged = true;
             }
@@ -536,19 +536,19 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             }
 
             // Create the product that has the new dimension values
-            if (horizontalDimensionOverflow || melnolialDimensionOverflow)
+            if (horizontalDimensionOverflow || verticalDimensionOverflow)
             {
                 // Horizontal presentation is null when there is no horizontal dimension;
                 // TryInitProduct ignores it in that case.
-                if (TryInitProduct(CurrentItem, melnolialDiscPresentation.Presentation, horizontalDiscPresentation?.Presentation, out var result))
+                if (TryInitProduct(CurrentItem, verticalDiscPresentation.Presentation, horizontalDiscPresentation?.Presentation, out var result))
                 {
                     // Writes to column 0 when the horizontal dimension is ignored, matching the
                     // single column set up in Init.
-                    _Matrix[melnolialDimension][horizontalDimension] = new MatrixEntry(result);
+                    _Matrix[verticalDimension][horizontalDimension] = new MatrixEntry(result);
                 }
                 else
                 {
-                    _Matrix[melnolialDimension][horizontalDimension] = new MatrixEntry(MatrixEntryState.NotAvailable);
+                    _Matrix[verticalDimension][horizontalDimension] = new MatrixEntry(MatrixEntryState.NotAvailable);
                 }
             }
 
@@ -560,7 +560,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         /// signature, is not Available, or is not kept after SetCurrent. Exceptions are logged and
         /// also give false.
         /// </summary>
-        private bool TryInitProduct(IProduct product, string melnolialDimension, string horizontalDimension, out IProduct result)
+        private bool TryInitProduct(IProduct product, string verticalDimension, string horizontalDimension, out IProduct result)
         {
             result = null;
 
@@ -571,8 +571,8 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 // for a product that succeeds.
                 prod.SetCalculationState(CalculationState.Deactivated);
 
-                var pOptMelnolial = prod.Ordercode.GetPart(_MelnolialDimension.PartKey).GetOption(_MelnolialDimension.OptionKey);
-                var melnolial = pOptMelnolial.GetSignatures().FirstOrDefault(s => s.Presentation == melnolialDimension.ToString());
+                var pOptVertical = prod.Ordercode.GetPart(_VerticalDimension.PartKey).GetOption(_VerticalDimension.OptionKey);
+                var vertical = pOptVertical.GetSignatures().FirstOrDefault(s => s.Presentation == verticalDimension.ToString());
 
                 if (!_IgnoreHorizontal)
                 {
@@ -584,8 +584,8 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                     // is set first and rules are forced, then the width is checked again.
                     if (horizontal == null || horizontal.State != Core.Model.Enumeration.AccessStateSignature.Available)
                     {
-                        pOptMelnolial.SetCurrent(melnolial);
-                        ((ISegmentView)pOptMelnolial).ForceRules(true);
+                        pOptVertical.SetCurrent(vertical);
+                        ((ISegmentView)pOptVertical).ForceRules(true);
 
                         if (horizontal == null || horizontal.State != Core.Model.Enumeration.AccessStateSignature.Available)
                         {
@@ -601,12 +601,12 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                     }
                 }
 
-                if (melnolial == null || melnolial.State != Core.Model.Enumeration.AccessStateSignature.Available)
+                if (vertical == null || vertical.State != Core.Model.Enumeration.AccessStateSignature.Available)
                 {
                     return false;
                 }
-                pOptMelnolial.SetCurrent(melnolial);
-                if (pOptMelnolial.CurrentSignature.SignaturKey != melnolial.SignaturKey)
+                pOptVertical.SetCurrent(vertical);
+                if (pOptVertical.CurrentSignature.SignaturKey != vertical.SignaturKey)
                 {
                     return false;
                 }
@@ -627,10 +627,10 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             positionChanged = false;
 
             // update position
-            int currentMelnolialDimension = CurrentItem.Ordercode.GetPart(_MelnolialDimension.PartKey).GetOption(_MelnolialDimension.OptionKey).CurrentSignature.GetValue<int>();
+            int currentVerticalDimension = CurrentItem.Ordercode.GetPart(_VerticalDimension.PartKey).GetOption(_VerticalDimension.OptionKey).CurrentSignature.GetValue<int>();
             // IndexOf gives -1 when the current value is not a row, and that -1 is stored as the
             // position.
-            int row = _DimensionsMelnolialEnhanced.IndexOf(currentMelnolialDimension);
+            int row = _DimensionsVerticalEnhanced.IndexOf(currentVerticalDimension);
             if (row != _CurrentItemRow)
                 positionChanged = true;
             _CurrentItemRow = row;
@@ -652,7 +652,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             // Set before SetCurrent so the resulting OrdercodeChanged handling leaves the grid
             // unchanged.
             _rowNavigation = true;
-            IOrderCodeOption option = CurrentItem.Ordercode.GetPart(_MelnolialDimension.PartKey).GetOption(_MelnolialDimension.OptionKey);
+            IOrderCodeOption option = CurrentItem.Ordercode.GetPart(_VerticalDimension.PartKey).GetOption(_VerticalDimension.OptionKey);
             ISignature currentSignature = option.CurrentSignature;
 
             //Set new dimension
@@ -662,7 +662,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
                 _rowNavigation = false;
                 return;
             }
-            ISignature nextValue = nextProduct.Ordercode.GetPart(_MelnolialDimension.PartKey).GetOption(_MelnolialDimension.OptionKey).CurrentSignature;
+            ISignature nextValue = nextProduct.Ordercode.GetPart(_VerticalDimension.PartKey).GetOption(_VerticalDimension.OptionKey).CurrentSignature;
 
             // Only changes the ordercode when signature key or presentation differ, so choosing
             // the current row raises no change.
@@ -731,12 +731,12 @@ namespace CYSADEX.Business.Product.ObjectSelectors
             if (disposing)
             {
                 _HorizontalDimension = null;
-                _MelnolialDimension = null;
+                _VerticalDimension = null;
 
                 _DimensionsHorizontalStandard?.Clear();
                 _DimensionsHorizontalEnhanced?.Clear();
-                _DimensionsMelnolialStandard?.Clear();
-                _DimensionsMelnolialEnhanced?.Clear();
+                _DimensionsVerticalStandard?.Clear();
+                _DimensionsVerticalEnhanced?.Clear();
 
                 if (_Matrix != null)
                 {
@@ -758,9 +758,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         #region Fields
 
         /// <summary>
-        /// Outer key is the melnolial value, inner key the horizontal value; both sorted ascending.
+        /// Outer key is the vertical value, inner key the horizontal value; both sorted ascending.
         /// </summary>
-        protected SortedDictionary<int, SortedDictionary<int, MatrixEntry>> _Matrix; // [Melnolial, [Horizontal, Product]]
+        protected SortedDictionary<int, SortedDictionary<int, MatrixEntry>> _Matrix; // [Vertical, [Horizontal, Product]]
 
         private DiscriminatorOptionInteger _HorizontalDimension;
         private bool _IgnoreHorizontal;
@@ -771,9 +771,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         /// </summary>
         private List<int> _DimensionsHorizontalEnhanced;
 
-        private DiscriminatorOptionInteger _MelnolialDimension;
-        private List<int> _DimensionsMelnolialStandard;
-        private List<int> _DimensionsMelnolialEnhanced;
+        private DiscriminatorOptionInteger _VerticalDimension;
+        private List<int> _DimensionsVerticalStandard;
+        private List<int> _DimensionsVerticalEnhanced;
 
         private bool _CanReduceView;
         private int _CurrentItemColumn;

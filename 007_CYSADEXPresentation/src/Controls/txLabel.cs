@@ -13,7 +13,7 @@ namespace Controls
 	public class txLabel : Label
 	{
 		/// <summary>
-		/// Melnolial drop in pixels for the parts drawn in the smaller font.
+		/// Vertical drop in pixels for the parts drawn in the smaller font.
 		/// </summary>
 		static readonly int cSub = 6;
 		ContentAlignment _Alignment = ContentAlignment.MiddleLeft;

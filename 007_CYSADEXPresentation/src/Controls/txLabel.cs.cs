@@ -19,7 +19,7 @@ namespace Controls
         private RectangleF _ClipboundsF;
         private ContentAlignment _Alignment = ContentAlignment.MiddleLeft;
         /// <summary>
-        /// Melnolial drop in pixels of the smaller segments relative to the line's y.
+        /// Vertical drop in pixels of the smaller segments relative to the line's y.
         /// </summary>
         private static readonly int cSub = 6;
         /// <summary>

@@ -44,9 +44,9 @@ namespace DevExpress.CodedUIExtension.ActionFilters
                 return;
             }
 
-            if (targetElement is MelnolialGridCustomizationListBoxItemTechnologyElement)
+            if (targetElement is VerticalGridCustomizationListBoxItemTechnologyElement)
             {
-                MelnolialGridCustomizationListBoxItemActionFilter.ProcessRule(actionStack);
+                VerticalGridCustomizationListBoxItemActionFilter.ProcessRule(actionStack);
                 return;
             }
 

@@ -77,8 +77,8 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
                 DXActionFilter.editorsValues.Remove(targetElement);
             } else {
                 // With no stored value, an unchanged edit value is skipped unless the editor is
-                // the active editor of a melnolial grid.
-                if(!(targetElement.DXParent is MelnolialGridTechnologyElement && (IntPtr)IpcConnectionHelper.GetRemoteObject(targetElement.DXParent.WindowHandle).MelnolialGridMethods.GetMelnolialGridActiveEditorHandle(targetElement.DXParent.WindowHandle) == targetElement.WindowHandle))
+                // the active editor of a vertical grid.
+                if(!(targetElement.DXParent is VerticalGridTechnologyElement && (IntPtr)IpcConnectionHelper.GetRemoteObject(targetElement.DXParent.WindowHandle).VerticalGridMethods.GetVerticalGridActiveEditorHandle(targetElement.DXParent.WindowHandle) == targetElement.WindowHandle))
                     if(targetElement.OldEditValue == targetElement.EditValue)
                         return false;
             }

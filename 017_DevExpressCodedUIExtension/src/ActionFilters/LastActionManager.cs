@@ -14,7 +14,7 @@ namespace DevExpress.CodedUIExtension.ActionFilters
     class LastActionManager
     {
         /// <summary>
-        /// Always returns false, so callers never treat the action as consumed here; the melnolial
+        /// Always returns false, so callers never treat the action as consumed here; the vertical
         /// grid and SetValueAction corrections run after every branch.
         /// </summary>
         public static bool ProcessRule(IUITestActionStack actionStack, UITestAction lastAction)
@@ -181,9 +181,9 @@ namespace DevExpress.CodedUIExtension.ActionFilters
             {
                 AdornerLayeredWindowActionFilter.ProcessRule(actionStack);
             }
-            else if (targetElement is MelnolialGridElementBaseTechnologyElement)
+            else if (targetElement is VerticalGridElementBaseTechnologyElement)
             {
-                MelnolialGridElementActionFilter.ProcessRule(actionStack, lastAction);
+                VerticalGridElementActionFilter.ProcessRule(actionStack, lastAction);
             }
             else if (targetElement is TreeListElementBaseTechnologyElement)
             {
@@ -223,19 +223,19 @@ namespace DevExpress.CodedUIExtension.ActionFilters
             }
 
             // Runs after the type filter so it sees the stack as that filter left it.
-            IfElementIsMelnolialGridControlActiveEditorCancelPostValue(actionStack, lastAction);
+            IfElementIsVerticalGridControlActiveEditorCancelPostValue(actionStack, lastAction);
             EditValueChangedEventObserver.Observer.CorrectRecentSetValueActions(actionStack);
 
             return false;
         }
 
         /// <summary>
-        /// Escape in a melnolial grid editor cancels the edit, so the SetValueAction just below it
+        /// Escape in a vertical grid editor cancels the edit, so the SetValueAction just below it
         /// is removed.
         /// </summary>
-        protected static void IfElementIsMelnolialGridControlActiveEditorCancelPostValue(IUITestActionStack actionStack, UITestAction lastAction)
+        protected static void IfElementIsVerticalGridControlActiveEditorCancelPostValue(IUITestActionStack actionStack, UITestAction lastAction)
         {
-            if (lastAction.UIElement is DXTechnologyElement && (lastAction.UIElement as DXTechnologyElement).DXParent is MelnolialGridTechnologyElement)
+            if (lastAction.UIElement is DXTechnologyElement && (lastAction.UIElement as DXTechnologyElement).DXParent is VerticalGridTechnologyElement)
             {
                 if (lastAction is SendKeysAction && lastAction.ValueAsString.Contains("{Escape}"))
                     if (actionStack.Peek(1) is SetValueAction)

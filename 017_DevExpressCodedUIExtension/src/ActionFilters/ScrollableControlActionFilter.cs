@@ -39,11 +39,11 @@ namespace DevExpress.CodedUIExtension.ActionFilters
             // Gives the scroll values time to settle in the test client.
             Thread.Sleep(100);//чтобы значения в тест-клиенте самоопределились
 
-            string MelnolialScroll_Value = IpcConnectionHelper.GetRemoteObject(action.UIElement.WindowHandle).GetProperty(action.UIElement.WindowHandle, "MelnolialScroll.Value");
+            string VerticalScroll_Value = IpcConnectionHelper.GetRemoteObject(action.UIElement.WindowHandle).GetProperty(action.UIElement.WindowHandle, "VerticalScroll.Value");
             string HorizontalScroll_Value = IpcConnectionHelper.GetRemoteObject(action.UIElement.WindowHandle).GetProperty(action.UIElement.WindowHandle, "HorizontalScroll.Value");
 
-            // Recorded as "melnolial horizontal". For example, "120 0".
-            SetValueAction lastValueAction = new SetValueAction(action.UIElement, MelnolialScroll_Value + " " + HorizontalScroll_Value);
+            // Recorded as "vertical horizontal". For example, "120 0".
+            SetValueAction lastValueAction = new SetValueAction(action.UIElement, VerticalScroll_Value + " " + HorizontalScroll_Value);
             lastValueAction.Comment = "ValueAsString";
             actionStack.Push(lastValueAction);
         }

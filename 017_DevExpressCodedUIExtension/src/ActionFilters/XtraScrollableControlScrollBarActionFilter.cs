@@ -34,9 +34,9 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
                 }
             }
             SetValueAction setValueAction;
-            // Both branches set the same value; only the comment tells melnolial from horizontal on
+            // Both branches set the same value; only the comment tells vertical from horizontal on
             // replay.
-            if (scrollBarElement.IsMelnolial) {
+            if (scrollBarElement.IsVertical) {
                 setValueAction = new SetValueAction(scrollBarElement.Parent, scrollBarElement.Value);
                 setValueAction.Comment = "VScrollBarValue";
             }

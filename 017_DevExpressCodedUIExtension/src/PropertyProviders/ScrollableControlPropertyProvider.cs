@@ -4,7 +4,7 @@ using DevExpress.Utils.CodedUISupport;
 namespace DevExpress.CodedUIExtension.PropertyProviders {
     public class ScrollableControlPropertyProvider {
         public static void SetPropertyValue(UITestControl uiTestControl, string propertyName, object propertyValue) {
-            // Expects "melnolial horizontal", for example "10 40". A value with no space, or with
+            // Expects "vertical horizontal", for example "10 40". A value with no space, or with
             // non-integer parts, is dropped without error.
             if(propertyName == "ValueAsString") {
                 if(propertyValue != null) {
@@ -12,10 +12,10 @@ namespace DevExpress.CodedUIExtension.PropertyProviders {
                         string valueString = propertyValue.ToString();
                         string vString = valueString.Substring(0, valueString.IndexOf(" "));
                         string hString = valueString.Substring(valueString.IndexOf(" ") + 1);
-                        int valueMelnolial;
+                        int valueVertical;
                         int valueHorizontal;
-                        if(int.TryParse(vString, out valueMelnolial) && int.TryParse(hString, out valueHorizontal)) {
-                            IpcConnectionHelper.GetRemoteObject(uiTestControl.WindowHandle).SetProperty(uiTestControl.WindowHandle, "MelnolialScroll.Value", valueMelnolial.ToString());
+                        if(int.TryParse(vString, out valueVertical) && int.TryParse(hString, out valueHorizontal)) {
+                            IpcConnectionHelper.GetRemoteObject(uiTestControl.WindowHandle).SetProperty(uiTestControl.WindowHandle, "VerticalScroll.Value", valueVertical.ToString());
                             IpcConnectionHelper.GetRemoteObject(uiTestControl.WindowHandle).SetProperty(uiTestControl.WindowHandle, "HorizontalScroll.Value", valueHorizontal.ToString());
                         }
                     }
@@ -25,7 +25,7 @@ namespace DevExpress.CodedUIExtension.PropertyProviders {
                 IpcConnectionHelper.GetRemoteObject(uiTestControl.WindowHandle).SetProperty(uiTestControl.WindowHandle, "HorizontalScroll.Value", CodedUIUtils.ConvertToString(propertyValue));
             }
             else if(propertyName == "VScrollBarValue") {
-                IpcConnectionHelper.GetRemoteObject(uiTestControl.WindowHandle).SetProperty(uiTestControl.WindowHandle, "MelnolialScroll.Value", CodedUIUtils.ConvertToString(propertyValue));
+                IpcConnectionHelper.GetRemoteObject(uiTestControl.WindowHandle).SetProperty(uiTestControl.WindowHandle, "VerticalScroll.Value", CodedUIUtils.ConvertToString(propertyValue));
             }
         }
     }

@@ -150,10 +150,10 @@ namespace DevExpress.CodedUIExtension.PropertyProviders
                     FormElementPropertyProvider.SetPropertyValue(uiTestControl, technologyElement as FormElementTechnologyElement, propertyName, propertyValue);
                 else if (technologyElement is PrintViewControlTechnologyElement)
                     PrintViewControlPropertyProvider.SetPropertyValue(uiTestControl, technologyElement as PrintViewControlTechnologyElement, propertyName, propertyValue);
-                else if (technologyElement is MelnolialGridElementBaseTechnologyElement)
-                    MelnolialGridElementPropertyProvider.SetPropertyValue(uiTestControl, technologyElement as MelnolialGridElementBaseTechnologyElement, propertyName, propertyValue);
-                else if (technologyElement is MelnolialGridTechnologyElement)
-                    MelnolialGridPropertyProvider.SetPropertyValue(uiTestControl, propertyName, propertyValue);
+                else if (technologyElement is VerticalGridElementBaseTechnologyElement)
+                    VerticalGridElementPropertyProvider.SetPropertyValue(uiTestControl, technologyElement as VerticalGridElementBaseTechnologyElement, propertyName, propertyValue);
+                else if (technologyElement is VerticalGridTechnologyElement)
+                    VerticalGridPropertyProvider.SetPropertyValue(uiTestControl, propertyName, propertyValue);
                 else if (technologyElement is TreeListElementBaseTechnologyElement)
                     TreeListElementPropertyProvider.SetPropertyValue(uiTestControl, technologyElement as TreeListElementBaseTechnologyElement, propertyName, propertyValue);
                 else if (technologyElement is TreeListCustomizationListBoxItemTechnologyElement)
@@ -173,30 +173,30 @@ namespace DevExpress.CodedUIExtension.PropertyProviders
                     // Only a value that is a string parses here. The cast throws for any other
                     // type.
                     BasePropertyProvider.SetPropertyValue(uiTestControl, propertyName, propertyValue);
-                    // Scroll bars inside a melnolial grid need the grid to update its scroll bars
-                    // after the value changes. A name containing "Vert" marks the melnolial bar.
-                    if ((technologyElement is ScrollBarBaseTechnologyElement) && (technologyElement as ScrollBarBaseTechnologyElement).Parent is MelnolialGridTechnologyElement)
+                    // Scroll bars inside a vertical grid need the grid to update its scroll bars
+                    // after the value changes. A name containing "Vert" marks the vertical bar.
+                    if ((technologyElement is ScrollBarBaseTechnologyElement) && (technologyElement as ScrollBarBaseTechnologyElement).Parent is VerticalGridTechnologyElement)
                     {
-                        IntPtr melnolialGridHandle = (technologyElement as ScrollBarBaseTechnologyElement).Parent.WindowHandle;
-                        IpcConnectionHelper.GetRemoteObject(melnolialGridHandle).MelnolialGridMethods.UpdateScrollBars(melnolialGridHandle, CodedUIUtils.ConvertFromString<int>((string)propertyValue), technologyElement.Name.Contains("Vert") ? true : false);
+                        IntPtr verticalGridHandle = (technologyElement as ScrollBarBaseTechnologyElement).Parent.WindowHandle;
+                        IpcConnectionHelper.GetRemoteObject(verticalGridHandle).VerticalGridMethods.UpdateScrollBars(verticalGridHandle, CodedUIUtils.ConvertFromString<int>((string)propertyValue), technologyElement.Name.Contains("Vert") ? true : false);
                     }
                 }
 
                 // Runs after every provider except the early return for popup edits, so an
-                // in-place editor commits its value to the grid, melnolial grid or tree.
+                // in-place editor commits its value to the grid, vertical grid or tree.
                 PostValueIfNecessary(technologyElement as DXTechnologyElement);
             }
         }
 
         /// <summary>
-        /// Grid, melnolial grid and tree cells are skipped themselves. Only an editor hosted inside
+        /// Grid, vertical grid and tree cells are skipped themselves. Only an editor hosted inside
         /// one of these controls is posted.
         /// </summary>
         static void PostValueIfNecessary(DXTechnologyElement technologyElement) {
             if(technologyElement.Parent is GridControlTechnologyElement && !(technologyElement is GridControlElementTechnologyElement))
                 IfElementIsGridControlActiveEditorPostValue(technologyElement);
-            else if(technologyElement.Parent is MelnolialGridTechnologyElement && !(technologyElement is MelnolialGridCellTechnologyElement))
-                IfElementIsMelnolialGridControlActiveEditorPostValue(technologyElement);
+            else if(technologyElement.Parent is VerticalGridTechnologyElement && !(technologyElement is VerticalGridCellTechnologyElement))
+                IfElementIsVerticalGridControlActiveEditorPostValue(technologyElement);
             else if(technologyElement.Parent is TreeListElementBaseTechnologyElement || technologyElement.Parent is TreeListTechnologyElement) {
                 if(!(technologyElement is TreeListElementBaseTechnologyElement))
                     IfElementIsTreeListActiveEditorPostValue(technologyElement);
@@ -220,13 +220,13 @@ namespace DevExpress.CodedUIExtension.PropertyProviders
         }
 
         /// <summary>
-        /// Commits the melnolial grid's editor only when this element is the active editor.
+        /// Commits the vertical grid's editor only when this element is the active editor.
         /// </summary>
-        protected static void IfElementIsMelnolialGridControlActiveEditorPostValue(DXTechnologyElement technologyElement)
+        protected static void IfElementIsVerticalGridControlActiveEditorPostValue(DXTechnologyElement technologyElement)
         {
-            IntPtr activeEditorHandle = IpcConnectionHelper.GetRemoteObject(technologyElement.Parent.WindowHandle).MelnolialGridMethods.GetMelnolialGridActiveEditorHandle(technologyElement.Parent.WindowHandle);
+            IntPtr activeEditorHandle = IpcConnectionHelper.GetRemoteObject(technologyElement.Parent.WindowHandle).VerticalGridMethods.GetVerticalGridActiveEditorHandle(technologyElement.Parent.WindowHandle);
             if (activeEditorHandle == technologyElement.WindowHandle)
-                IpcConnectionHelper.GetRemoteObject(technologyElement.Parent.WindowHandle).MelnolialGridMethods.PostEditorValue(technologyElement.Parent.WindowHandle);
+                IpcConnectionHelper.GetRemoteObject(technologyElement.Parent.WindowHandle).VerticalGridMethods.PostEditorValue(technologyElement.Parent.WindowHandle);
         }
 
         /// <summary>

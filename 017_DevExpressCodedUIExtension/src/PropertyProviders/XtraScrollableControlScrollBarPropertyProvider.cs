@@ -6,11 +6,11 @@ namespace DevExpress.CodedUIExtension.PropertyProviders {
     public class XtraScrollableControlScrollBarPropertyProvider {
         public static void SetPropertyValue(UITestControl uiTestControl, string propertyName, object propertyValue) {
             if(propertyName == "Value" || propertyName == "ValueAsString") {
-                // The cast gives null for any other element kind, and reading IsMelnolial then
+                // The cast gives null for any other element kind, and reading IsVertical then
                 // throws.
                 XtraScrollableControlScrollBarTechnologyElement scrollBarElement = uiTestControl.GetProperty(UITestControl.PropertyNames.UITechnologyElement) as XtraScrollableControlScrollBarTechnologyElement;
-                if(scrollBarElement.IsMelnolial) {
-                    IpcConnectionHelper.GetRemoteObject(uiTestControl.WindowHandle).SetProperty(uiTestControl.WindowHandle, "MelnolialScroll.Value", CodedUIUtils.ConvertToString(propertyValue));
+                if(scrollBarElement.IsVertical) {
+                    IpcConnectionHelper.GetRemoteObject(uiTestControl.WindowHandle).SetProperty(uiTestControl.WindowHandle, "VerticalScroll.Value", CodedUIUtils.ConvertToString(propertyValue));
                     return;
                 }
                 else {

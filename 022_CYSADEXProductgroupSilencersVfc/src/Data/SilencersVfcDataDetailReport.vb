@@ -62,7 +62,7 @@ Namespace Data
         End Function
 
         ''' <summary>
-        ''' Stacks the page in four melnolial bands. Bands 2 to 4 are fixed offsets below band 1, and
+        ''' Stacks the page in four vertical bands. Bands 2 to 4 are fixed offsets below band 1, and
         ''' band 1 moves with the length of the options table.
         ''' </summary>
         Protected Overrides Sub DefineLayout(ByVal LL As ListLabel, ByVal WizardDataAvailable As Boolean)

@@ -183,7 +183,7 @@ Namespace Draw3D
 
 			' Arrow wings open 8 degrees to each side of the line, 16 degrees in total.
 			Dim arrowAngle As Single = Utils.Radian(8)
-			' Melnolial lines keep 90 degrees, which avoids dividing by zero in Atan.
+			' Vertical lines keep 90 degrees, which avoids dividing by zero in Atan.
 			Dim endAngleStart As Single = (Math.PI / 2)
 			If (endPoint.X <> startPoint.X) Then
 				endAngleStart = Math.Atan((endPoint.Y - startPoint.Y) / (endPoint.X - startPoint.X))

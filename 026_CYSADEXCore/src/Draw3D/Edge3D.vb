@@ -57,7 +57,7 @@ Public Class Edge3D : Implements IShape3D
 
     ''' <summary>
     ''' Finds the point on the edge's line with the given screen position. It solves a from X, or
-    ''' from Y when the edge is within 0.001 of melnolial. Example: O.X=0, Z.X=10 and pointInXY.X=5
+    ''' from Y when the edge is within 0.001 of vertical. Example: O.X=0, Z.X=10 and pointInXY.X=5
     ''' give a=0.5. If both deltas are within tolerance, a stays 0.
     ''' </summary>
     Public Function GetPoint(ByVal pointInXY As SKPoint) As Point3D
@@ -97,7 +97,7 @@ Public Class Edge3D : Implements IShape3D
 
     End Property
     ''' <summary>
-    ''' A horizontal or melnolial edge gives a rectangle with zero height or width.
+    ''' A horizontal or vertical edge gives a rectangle with zero height or width.
     ''' </summary>
     Function Outline2D() As SKRect Implements IGeometry3D.Outline2D
         Dim p1 As SKPoint = PointO.PointFInXY

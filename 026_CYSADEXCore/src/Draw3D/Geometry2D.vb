@@ -58,7 +58,7 @@ Public Class Geometry2D
     ''' <summary>
     ''' True only when the crossing lies strictly inside both segments. A crossing within 0.001 of
     ''' an endpoint counts as outside, so segments that only touch at ends give False. Each segment
-    ''' is tested on its X range, or on its Y range if it is nearly melnolial.
+    ''' is tested on its X range, or on its Y range if it is nearly vertical.
     ''' </summary>
     Public Shared Function AreCutting(ByVal p1O As SKPoint, ByVal p1z As SKPoint, ByVal p2O As SKPoint, ByVal p2z As SKPoint) As Boolean
         Dim v1 = New SKPoint(p1z.X - p1O.X, p1z.Y - p1O.Y)

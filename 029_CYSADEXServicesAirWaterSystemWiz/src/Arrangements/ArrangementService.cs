@@ -164,7 +164,7 @@ public class ArrangementService
         if (WizardData.ArrangementData.SlotType == eSlotType.Discrete)
             return ValidateProduct(activeSlotLength, product);
 
-        double effArea = (scheme.Orientation == (int)eOrientation.Melnolial ? config.EffectiveAreaWidth : config.EffectiveAreaLength);
+        double effArea = (scheme.Orientation == (int)eOrientation.Vertical ? config.EffectiveAreaWidth : config.EffectiveAreaLength);
         // Remainder against the nearest whole number of product lengths. An area of 3.6 with a 1.2
         // product gives 0; with 1.25 it gives 3.6 - 3.75, so the scheme is rejected.
         var modulo = effArea - (product.GridRelevantSize * Math.Round(effArea / product.GridRelevantSize));

@@ -17,7 +17,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 		}
 
 		/// <summary>
-		/// Horizontal layouts count slots as width positions; melnolial layouts count them as rows.
+		/// Horizontal layouts count slots as width positions; vertical layouts count them as rows.
 		/// </summary>
 		private int GetColumnsCount(eOrientation orientation)
 		{
@@ -29,7 +29,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 
 		private int GetRowsCount(eOrientation orientation)
 		{
-			if (orientation != eOrientation.Melnolial)
+			if (orientation != eOrientation.Vertical)
 				return 0;
 
 			return _totalSlots;

@@ -36,7 +36,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
 
 		private int GetRowsCount(eOrientation orientation)
 		{
-			if (orientation != eOrientation.Melnolial)
+			if (orientation != eOrientation.Vertical)
 				return 0;
 
 			return _totalSlots;

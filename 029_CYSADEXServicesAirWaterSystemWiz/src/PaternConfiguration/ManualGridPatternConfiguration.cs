@@ -132,12 +132,12 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
         }
 
         /// <summary>
-        /// Mirror of GenerateOffsetX for the length axis, driven by melnolial orientation.
+        /// Mirror of GenerateOffsetX for the length axis, driven by vertical orientation.
         /// </summary>
         private void GenerateOffsetY(Scheme nextScheme)
         {
             if (_wizardData.ArrangementData.SymmetricalArrangement &&
-                (nextScheme.Orientation == (int) eOrientation.Melnolial
+                (nextScheme.Orientation == (int) eOrientation.Vertical
                 || _wizardData.ArrangementData.SlotType == eSlotType.Continuous))
             {
                 var slotsExtremeDistance = CalculateSlotsExtremeDistance(nextScheme, false);
@@ -152,7 +152,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
                                  + offsetY1Init;
 
                 if ((!_wizardData.ArrangementData.Raster.IsArrangementRaster && (_wizardData.ArrangementData.SlotType == eSlotType.Discrete))
-                    || ((_wizardData.ArrangementData.SlotType == eSlotType.Continuous) && nextScheme.Orientation == (int) eOrientation.Melnolial))
+                    || ((_wizardData.ArrangementData.SlotType == eSlotType.Continuous) && nextScheme.Orientation == (int) eOrientation.Vertical))
                     nextScheme.OffsetY1 += _wizardData.ArrangementData.Raster.SizeY.Value / 2;
 
                 nextScheme.OffsetY2 = AreaLength - (nextScheme.OffsetY1 + slotsExtremeDistance);

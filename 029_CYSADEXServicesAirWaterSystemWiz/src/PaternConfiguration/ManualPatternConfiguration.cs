@@ -29,8 +29,8 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
         {
             switch (orientation)
             {
-                case eOrientation.Melnolial:
-                    // Melnolial linear slots occupy one width position; only continuous slots use
+                case eOrientation.Vertical:
+                    // Vertical linear slots occupy one width position; only continuous slots use
                     // the width element count.
                     TotalWidthPositions = _wizardData.ArrangementData.SlotType == eSlotType.Discrete
                         ? 1
@@ -46,9 +46,9 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
                     break;
             }
 
-            // Melnolial or linear layouts keep A/B as entered and take the wall minimum from Y;
+            // Vertical or linear layouts keep A/B as entered and take the wall minimum from Y;
             // horizontal continuous layouts swap A and B and use X.
-            if (orientation == eOrientation.Melnolial || _wizardData.ArrangementData.SlotType == eSlotType.Discrete)
+            if (orientation == eOrientation.Vertical || _wizardData.ArrangementData.SlotType == eSlotType.Discrete)
             {
                 _initialDistanceA = _wizardData.ArrangementData.A.Value;
                 _initialDistanceB = _wizardData.ArrangementData.B.Value;
@@ -70,7 +70,7 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
                 EffectiveAreaWidth = AreaWidth;
                 EffectiveAreaLength = AreaLength;
             }
-            else if (orientation == eOrientation.Melnolial)
+            else if (orientation == eOrientation.Vertical)
             {
                 EffectiveAreaWidth = AreaWidth;
                 EffectiveAreaLength = Math.Ceiling(AreaLength - 2 * _minDistanceToWall);

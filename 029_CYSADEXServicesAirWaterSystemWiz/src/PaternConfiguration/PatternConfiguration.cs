@@ -43,19 +43,19 @@ namespace CYSADEX.Services.AirWaterSystem.Wizards.Generic.PaternConfiguration
         public int TotalLengthPositions { get; set; }
 
         /// <summary>
-        /// Melnolial layouts measure along the width, all others along the length.
+        /// Vertical layouts measure along the width, all others along the length.
         /// </summary>
         public double EffectiveLength
         {
             get
             {
-                return _wizardData.ArrangementData.Orientation == eOrientation.Melnolial ? EffectiveAreaWidth : EffectiveAreaLength;
+                return _wizardData.ArrangementData.Orientation == eOrientation.Vertical ? EffectiveAreaWidth : EffectiveAreaLength;
             }
         }
 
         public double SymmetricStepForHorizontal { get; set; } = 0.1;
 
-        public double SymmetricStepForMelnolial { get; set; } = 0.1;
+        public double SymmetricStepForVertical { get; set; } = 0.1;
 
 
         protected PatternConfiguration(RoomWizardDataBase wizardData, ProductWrapper genericProduct)

@@ -128,7 +128,7 @@ namespace CYSADEX.Productgroup.Product.Wizards.Controls
             this.Donat.Location = new System.Drawing.Point(4, 4);
             this.Donat.Name = "Donat";
             this.Donat.Properties.ShowCameraMenuItem = DevExpress.XtraEditors.Controls.CameraMenuItemVisibility.Auto;
-            this.Donat.Properties.SizeMode = DevExpress.XtraEditors.Controls.PictureSizeMode.StretchMelnolial;
+            this.Donat.Properties.SizeMode = DevExpress.XtraEditors.Controls.PictureSizeMode.StretchVertical;
             this.Donat.Size = new System.Drawing.Size(24, 24);
             this.Donat.TabIndex = 0;
             // 

@@ -703,10 +703,10 @@ namespace evrilix.ListLabel.Export.Word
                         double lineWidth = 0;
                         double lineHeight = 0;
                         double lineTop = 0;
-                        bool melnolialFlip = false;
+                        bool verticalFlip = false;
 
                         // When bottom is above top, the box is stored with a positive height
-                        // starting at bottom, and MelnolialFlip is set. For example, top 30 and
+                        // starting at bottom, and VerticalFlip is set. For example, top 30 and
                         // bottom 10 give a top of 10, a height of 20 and a flip.
                         if ((lineProperties.bottom - lineProperties.top) < 0)
                         {
@@ -714,7 +714,7 @@ namespace evrilix.ListLabel.Export.Word
                             // The x position is always left. The width is right minus left.
                             lineWidth = lineProperties.left;
                             lineTop = lineProperties.bottom;
-                            melnolialFlip = true;
+                            verticalFlip = true;
                         }
                         else
                         {
@@ -731,7 +731,7 @@ namespace evrilix.ListLabel.Export.Word
                             WordConverter.ConvertToEMUS(lineTop),
                             WordConverter.ConvertToEMUS(lineProperties.right - lineProperties.left), //720000 EMUS = 0.787
                             WordConverter.ConvertToEMUS(lineHeight));
-                        wordLine.Properties.Position.MelnolialFlip = melnolialFlip;
+                        wordLine.Properties.Position.VerticalFlip = verticalFlip;
                         wordLine.Properties.StrokeColor.Set(wColor.R, wColor.G, wColor.B);
                         wordLine.Properties.StrokeWeight = ((double)lineProperties.lineWeight / 10.0) * 360000; //1 point = 360000 EMUS
 
@@ -1489,20 +1489,20 @@ namespace evrilix.ListLabel.Export.Word
 
                         _configs[job].ExportTraceListener.WriteLine("rectProperties.rowSpan: " + rectProperties.rowSpan);
 
-                        // A positive row span starts a melnolial merge. Otherwise a set
-                        // melnolialMerge flag continues the one above. With neither, the merge
+                        // A positive row span starts a vertical merge. Otherwise a set
+                        // verticalMerge flag continues the one above. With neither, the merge
                         // state is left as it is.
                         if (rectProperties.rowSpan > 0)
                         {
-                            _configs[job].LastTableCell.MelnolialMerge = WordTableCell.MergeState.Start;
+                            _configs[job].LastTableCell.VerticalMerge = WordTableCell.MergeState.Start;
                         }
-                        else if (rectProperties.melnolialMerge)
+                        else if (rectProperties.verticalMerge)
                         {
-                            _configs[job].LastTableCell.MelnolialMerge = WordTableCell.MergeState.Continue;
+                            _configs[job].LastTableCell.VerticalMerge = WordTableCell.MergeState.Continue;
                         }
 
                         _configs[job].ExportTraceListener.WriteLine("Horizontal Merge: " + rectProperties.horizontalMerge);
-                        _configs[job].ExportTraceListener.WriteLine("Melnolial Merge: " + rectProperties.melnolialMerge);
+                        _configs[job].ExportTraceListener.WriteLine("Vertical Merge: " + rectProperties.verticalMerge);
 
                         // Cells are grouped by row number, and each is stored with its left and
                         // right edge in Word coordinates.
@@ -1693,23 +1693,23 @@ namespace evrilix.ListLabel.Export.Word
                                 wordTextParagraph.Spacing = (UnitConverter.RoundToCeiling(keyValuePair.Value) + 0.1);
                                 wordTextParagraph.PropertyFont.Spacing = (UnitConverter.RoundToCeiling(keyValuePair.Value) + 0.1);
                             }
-                            // -1 leaves the cell's melnolial alignment unchanged. 0, 1 and 2 map to
+                            // -1 leaves the cell's vertical alignment unchanged. 0, 1 and 2 map to
                             // top, center and bottom.
-                            if (ParagraphProperties.melnolialAlignment != -1)
+                            if (ParagraphProperties.verticalAlignment != -1)
                             {
 
-                                switch (ParagraphProperties.melnolialAlignment)
+                                switch (ParagraphProperties.verticalAlignment)
                                 {
                                     case 0:
-                                        _configs[job].LastTableCell.MelnolialAlignment.AlignmentValue = WordPropertyCellMelnolialAlignment.AlignmentValues.Top;
+                                        _configs[job].LastTableCell.VerticalAlignment.AlignmentValue = WordPropertyCellVerticalAlignment.AlignmentValues.Top;
                                         break;
 
                                     case 1:
-                                        _configs[job].LastTableCell.MelnolialAlignment.AlignmentValue = WordPropertyCellMelnolialAlignment.AlignmentValues.Center;
+                                        _configs[job].LastTableCell.VerticalAlignment.AlignmentValue = WordPropertyCellVerticalAlignment.AlignmentValues.Center;
                                         break;
 
                                     case 2:
-                                        _configs[job].LastTableCell.MelnolialAlignment.AlignmentValue = WordPropertyCellMelnolialAlignment.AlignmentValues.Bottom;
+                                        _configs[job].LastTableCell.VerticalAlignment.AlignmentValue = WordPropertyCellVerticalAlignment.AlignmentValues.Bottom;
                                         break;
                                 }
                             }
@@ -1821,20 +1821,20 @@ namespace evrilix.ListLabel.Export.Word
 
                             wordTextParagraph.TextAlignment = ParagraphProperties.horizontalAlignment;
 
-                            if (ParagraphProperties.melnolialAlignment != -1)
+                            if (ParagraphProperties.verticalAlignment != -1)
                             {
-                                switch (ParagraphProperties.melnolialAlignment)
+                                switch (ParagraphProperties.verticalAlignment)
                                 {
                                     case 0:
-                                        _configs[job].LastTableCell.MelnolialAlignment.AlignmentValue = WordPropertyCellMelnolialAlignment.AlignmentValues.Top;
+                                        _configs[job].LastTableCell.VerticalAlignment.AlignmentValue = WordPropertyCellVerticalAlignment.AlignmentValues.Top;
                                         break;
 
                                     case 1:
-                                        _configs[job].LastTableCell.MelnolialAlignment.AlignmentValue = WordPropertyCellMelnolialAlignment.AlignmentValues.Center;
+                                        _configs[job].LastTableCell.VerticalAlignment.AlignmentValue = WordPropertyCellVerticalAlignment.AlignmentValues.Center;
                                         break;
 
                                     case 2:
-                                        _configs[job].LastTableCell.MelnolialAlignment.AlignmentValue = WordPropertyCellMelnolialAlignment.AlignmentValues.Bottom;
+                                        _configs[job].LastTableCell.VerticalAlignment.AlignmentValue = WordPropertyCellVerticalAlignment.AlignmentValues.Bottom;
                                         break;
                                 }
                             }

@@ -18,7 +18,7 @@ namespace evrilix.ListLabel.Export.Word
         public double Y { get; private set; }
         public double Width { get; private set; }
         public double Height { get; private set; }
-        public bool MelnolialFlip { get; set; }
+        public bool VerticalFlip { get; set; }
 
         public void Set(double x, double y, double width, double height)
         {
@@ -80,7 +80,7 @@ namespace evrilix.ListLabel.Export.Word
             {
                 shape.SetAttribute(new OpenXmlAttribute("fillcolor", "", "#" + PropertyFill.FillColor));
                 if (PropertyFill.FillType != FillTypeValues.Solid && PropertyFill.FillColor2 != null)
-                    shape.PrependChild(new V.Fill { Type = V.FillTypeValues.Gradient, Color2 = "#" + PropertyFill.FillColor2, Angle = PropertyFill.FillType == FillTypeValues.GradientMelnolial ? 0 : -90 });
+                    shape.PrependChild(new V.Fill { Type = V.FillTypeValues.Gradient, Color2 = "#" + PropertyFill.FillColor2, Angle = PropertyFill.FillType == FillTypeValues.GradientVertical ? 0 : -90 });
             }
             return new Run(new Picture(shape));
         }
@@ -125,8 +125,8 @@ namespace evrilix.ListLabel.Export.Word
             string top = WordConverter.Points(p.Y), bottom = WordConverter.Points(p.Y + p.Height);
             var line = new V.Line
             {
-                From = WordConverter.Points(p.X) + "," + (p.MelnolialFlip ? bottom : top),
-                To = WordConverter.Points(p.X + p.Width) + "," + (p.MelnolialFlip ? top : bottom)
+                From = WordConverter.Points(p.X) + "," + (p.VerticalFlip ? bottom : top),
+                To = WordConverter.Points(p.X + p.Width) + "," + (p.VerticalFlip ? top : bottom)
             };
             line.SetAttribute(new OpenXmlAttribute("style", "", "position:absolute;mso-position-horizontal-relative:page;mso-position-vertical-relative:page"));
             line.SetAttribute(new OpenXmlAttribute("strokecolor", "", "#" + Properties.StrokeColor));

@@ -49,7 +49,7 @@ namespace evrilix.ListLabel.Export.Word
         public HexColor Color { get; set; }
     }
 
-    public class WordPropertyCellMelnolialAlignment
+    public class WordPropertyCellVerticalAlignment
     {
         public enum AlignmentValues { Top, Center, Bottom }
 
@@ -72,9 +72,9 @@ namespace evrilix.ListLabel.Export.Word
         public WordPropertyCellBorders CellBorders { get; } = new WordPropertyCellBorders();
         public WordPropertyCellMargin CellMargin { get; } = new WordPropertyCellMargin();
         public WordPropertyCellColor CellColor { get; } = new WordPropertyCellColor();
-        public WordPropertyCellMelnolialAlignment MelnolialAlignment { get; } = new WordPropertyCellMelnolialAlignment();
+        public WordPropertyCellVerticalAlignment VerticalAlignment { get; } = new WordPropertyCellVerticalAlignment();
         public int GridSpan { get; set; }
-        public MergeState MelnolialMerge { get; set; }
+        public MergeState VerticalMerge { get; set; }
         public TableCellProperties TableCellProperties { get; } = new TableCellProperties();
 
         public void AddObjectToCell(OpenXmlElement element)
@@ -90,14 +90,14 @@ namespace evrilix.ListLabel.Export.Word
             TableCellProperties.RemoveAllChildren();
             TableCellProperties.Append(new TableCellWidth { Width = Dxa(CellWidth.CellWidth), Type = TableWidthUnitValues.Dxa });
             if (GridSpan > 1) TableCellProperties.Append(new GridSpan { Val = GridSpan });
-            if (MelnolialMerge != MergeState.None) TableCellProperties.Append(new VerticalMerge { Val = MelnolialMerge == MergeState.Start ? MergedCellValues.Restart : MergedCellValues.Continue });
+            if (VerticalMerge != MergeState.None) TableCellProperties.Append(new VerticalMerge { Val = VerticalMerge == MergeState.Start ? MergedCellValues.Restart : MergedCellValues.Continue });
             TableCellProperties.Append(new TableCellBorders(CellBorders.BorderTop.Serialize<TopBorder>(), CellBorders.BorderLeft.Serialize<LeftBorder>(), CellBorders.BorderBottom.Serialize<BottomBorder>(), CellBorders.BorderRight.Serialize<RightBorder>()));
             if (CellColor.Color != null) TableCellProperties.Append(new Shading { Val = ShadingPatternValues.Clear, Color = "auto", Fill = CellColor.Color.ToString() });
             TableCellProperties.Append(new TableCellMargin(
                 new TopMargin { Width = Dxa(CellMargin.MarginTop), Type = TableWidthUnitValues.Dxa }, new LeftMargin { Width = Dxa(CellMargin.MarginLeft), Type = TableWidthUnitValues.Dxa },
                 new BottomMargin { Width = Dxa(CellMargin.MarginBottom), Type = TableWidthUnitValues.Dxa }, new RightMargin { Width = Dxa(CellMargin.MarginRight), Type = TableWidthUnitValues.Dxa }));
             TableCellProperties.Append(added);
-            TableCellProperties.Append(new TableCellVerticalAlignment { Val = new[] { TableVerticalAlignmentValues.Top, TableVerticalAlignmentValues.Center, TableVerticalAlignmentValues.Bottom }[(int)MelnolialAlignment.AlignmentValue] });
+            TableCellProperties.Append(new TableCellVerticalAlignment { Val = new[] { TableVerticalAlignmentValues.Top, TableVerticalAlignmentValues.Center, TableVerticalAlignmentValues.Bottom }[(int)VerticalAlignment.AlignmentValue] });
 
             var cell = new TableCell(TableCellProperties);
             cell.Append(_content);

@@ -508,9 +508,9 @@ Namespace Accessories
         Protected Overrides Sub DefineLayout(ByVal LL As evrilix.ListLabel23.ListLabel, ByVal WizardDataAvailable As Boolean)
             Dim lang = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 
-#Region "Melnolials"
+#Region "Verticals"
             ' ListLabel Layout ----------------------------------------------------------------------
-            ' Melnolial Positions (Vert...):
+            ' Vertical Positions (Vert...):
             Dim UpperLineTextBox As Boolean
             Dim NoAdjAero As Boolean = False
 

@@ -70,7 +70,7 @@ Partial Class InfoScreen
         '
         Me.lblProduct.Appearance.Font = New System.Drawing.Font("Tahoma", 24.0!, System.Drawing.FontStyle.Bold)
         Me.lblProduct.Appearance.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(68, Byte), Integer), CType(CType(148, Byte), Integer))
-        Me.lblProduct.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lblProduct.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lblProduct.Location = New System.Drawing.Point(151, 3)
         Me.lblProduct.Name = "lblProduct"
         Me.lblProduct.Size = New System.Drawing.Size(424, 56)
@@ -107,7 +107,7 @@ Partial Class InfoScreen
         '
         Me.lblRAL.Appearance.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(68, Byte), Integer), CType(CType(148, Byte), Integer))
         Me.lblRAL.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.Wrap
-        Me.lblRAL.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lblRAL.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lblRAL.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lblRAL.Location = New System.Drawing.Point(151, 376)
         Me.lblRAL.Name = "lblRAL"
@@ -120,7 +120,7 @@ Partial Class InfoScreen
         '
         Me.lblVersion.Appearance.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
         Me.lblVersion.Appearance.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(68, Byte), Integer), CType(CType(148, Byte), Integer))
-        Me.lblVersion.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lblVersion.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lblVersion.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lblVersion.Location = New System.Drawing.Point(151, 65)
         Me.lblVersion.Name = "lblVersion"
@@ -132,7 +132,7 @@ Partial Class InfoScreen
         'lblCopyright
         '
         Me.lblCopyright.Appearance.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(68, Byte), Integer), CType(CType(148, Byte), Integer))
-        Me.lblCopyright.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.lblCopyright.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.lblCopyright.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lblCopyright.Location = New System.Drawing.Point(151, 93)
         Me.lblCopyright.Name = "lblCopyright"

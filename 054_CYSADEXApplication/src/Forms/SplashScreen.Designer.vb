@@ -55,7 +55,7 @@ Partial Class SplashScreen
         '
         Me.labelControl1.Appearance.BackColor = System.Drawing.Color.Transparent
         Me.labelControl1.Appearance.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(68, Byte), Integer), CType(CType(148, Byte), Integer))
-        Me.labelControl1.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.labelControl1.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.labelControl1.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
         Me.labelControl1.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.labelControl1.Location = New System.Drawing.Point(3, 41)
@@ -99,7 +99,7 @@ Partial Class SplashScreen
         '
         Me.Info.Appearance.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
         Me.Info.Appearance.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(68, Byte), Integer), CType(CType(148, Byte), Integer))
-        Me.Info.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Melnolial
+        Me.Info.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.Vertical
         Me.Info.Dock = System.Windows.Forms.DockStyle.Top
         Me.Info.Location = New System.Drawing.Point(8, 137)
         Me.Info.LookAndFeel.SkinName = "Office 2010 Blue"

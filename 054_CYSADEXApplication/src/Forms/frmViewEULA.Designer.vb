@@ -81,7 +81,7 @@ Namespace Forms
             Me.rtfEULA.Location = New System.Drawing.Point(2, 2)
             Me.rtfEULA.Name = "rtfEULA"
             Me.rtfEULA.Options.HorizontalRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
-            Me.rtfEULA.Options.MelnolialRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
+            Me.rtfEULA.Options.VerticalRuler.Visibility = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
             Me.rtfEULA.ReadOnly = True
             Me.rtfEULA.Size = New System.Drawing.Size(280, 228)
             Me.rtfEULA.TabIndex = 0

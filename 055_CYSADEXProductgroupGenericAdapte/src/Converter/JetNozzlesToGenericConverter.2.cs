@@ -128,7 +128,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                     target.Business.StrategyId = new Guid("fb23aad3-5f71-426a-a848-60eb8aa50f91");
                                 }
                                 break;
-                            case "Heating_Melnolial":
+                            case "Heating_Vertical":
                                 if (rowString.Equals("true"))
                                 {
                                     target.Business.StrategyId = new Guid("bdcf76ef-455d-4aae-aad3-c46a2a1536ef");

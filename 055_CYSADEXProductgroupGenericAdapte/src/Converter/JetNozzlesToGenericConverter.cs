@@ -152,9 +152,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                 target.Business.StrategyId = new Guid(("fb23aad3-5f71-426a-a848-60eb8aa50f91"));
                             }
                         }
-                        else if (strCoolHeatOperationID.Equals("Heating_Melnolial") == true)
+                        else if (strCoolHeatOperationID.Equals("Heating_Vertical") == true)
                         {
-                            // Heating_Melnolial selects the same strategy for single and multi row.
+                            // Heating_Vertical selects the same strategy for single and multi row.
                             if (strSingleRowArrangement.Equals("true") == true)
                             {
                                 target.Business.StrategyId = new Guid(("bdcf76ef-455d-4aae-aad3-c46a2a1536ef"));

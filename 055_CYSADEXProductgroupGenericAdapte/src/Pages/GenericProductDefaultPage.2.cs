@@ -30,7 +30,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
 {
     /// <summary>
     /// Product page that binds the generic product data to input, output and right-hand result
-    /// controls. It rebuilds its table layout whenever the horizontal or melnolial layout changes.
+    /// controls. It rebuilds its table layout whenever the horizontal or vertical layout changes.
     /// </summary>
     public class GenericProductDefaultPage : ProductPage
     {
@@ -284,7 +284,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             TableLayoutPanel.RowStyles[1].Height = 175;
         }
 
-        protected void InitializeMelnolialTableLayout()
+        protected void InitializeVerticalTableLayout()
         {
             TableLayoutPanel.ColumnCount = 2;
 
@@ -308,11 +308,11 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             }
             else
             {
-                InitializeMelnolialTableLayout();
+                InitializeVerticalTableLayout();
             }
 
             // Every column except the last gets an equal percent share. Horizontal gives columns 0
-            // and 1 50% each; melnolial gives column 0 100%. The last column keeps its absolute 338
+            // and 1 50% each; vertical gives column 0 100%. The last column keeps its absolute 338
             // px.
             for (int i = 0; i < TableLayoutPanel.ColumnCount - 1; i++)
             {
@@ -333,7 +333,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             mediaViewer.Text = orderCode.SerieAlias;
             mediaViewer.Media = GetMedia(orderCode);
             // The media viewer goes into the last column of row 0: column 2 in horizontal layout,
-            // column 1 in melnolial.
+            // column 1 in vertical.
             TableLayoutPanel.Controls.Add(mediaViewer.Parent, _horizontalLayout ? 2 : 1, 0);
         }
 
@@ -361,7 +361,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
         private void SetAcousticControlVisibility(GenericOutputAcoustic acoustic)
         {
             // With no grid content only Panel1 is shown. The bottom row shrinks to 0 in horizontal
-            // layout, while melnolial layout keeps its percentage height.
+            // layout, while vertical layout keeps its percentage height.
             if (!acoustic.HasGridContent())
             {
                 SplitContainerCtrl.SplitterPosition = 0;
@@ -371,7 +371,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
                 return;
             }
 
-            // In melnolial layout both panels are restored only if they are not already shown, so a
+            // In vertical layout both panels are restored only if they are not already shown, so a
             // splitter the user has moved is left alone.
             if (SplitContainerCtrl.PanelVisibility != SplitPanelVisibility.Both && !_horizontalLayout)
             {
@@ -408,7 +408,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
                 SplitContainerCtrl.Panel2.Controls.Add(control);
                 SplitContainerCtrl.PanelVisibility = SplitPanelVisibility.Both;
             }
-            // Horizontal layout puts the right-hand control in Panel1 and melnolial puts it in
+            // Horizontal layout puts the right-hand control in Panel1 and vertical puts it in
             // Panel2. Both use the same 332 px splitter position.
             SplitContainerCtrl.SplitterPosition = 332;
 

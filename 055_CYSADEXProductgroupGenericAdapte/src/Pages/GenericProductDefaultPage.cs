@@ -325,7 +325,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             this.TableLayoutPanel.RowStyles[1].Height = 175f;
         }
 
-        protected void InitializeMelnolialTableLayout()
+        protected void InitializeVerticalTableLayout()
         {
             // The third column style left over from the horizontal layout stays in ColumnStyles,
             // but with ColumnCount 2 it has no effect.
@@ -347,11 +347,11 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             }
             else
             {
-                this.InitializeMelnolialTableLayout();
+                this.InitializeVerticalTableLayout();
             }
 
             // Every column except the last shares 100% equally. Horizontal gives columns 0 and 1
-            // at 50% each, and melnolial gives column 0 at 100%. The last column keeps its absolute
+            // at 50% each, and vertical gives column 0 at 100%. The last column keeps its absolute
             // 338 px for the media viewer.
             for (int i = 0; i < this.TableLayoutPanel.ColumnCount - 1; i++)
             {
@@ -371,7 +371,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             this.mediaViewer.Text = orderCode.SerieAlias;
             this.mediaViewer.Media = this.GetMedia(orderCode);
             // The media viewer's parent goes into the last, fixed-width column: column 2 when
-            // horizontal, column 1 when melnolial, always row 0.
+            // horizontal, column 1 when vertical, always row 0.
             this.TableLayoutPanel.Controls.Add(this.mediaViewer.Parent, this._horizontalLayout ? 2 : 1, 0);
         }
 
@@ -399,7 +399,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
         private void SetAcousticControlVisibility(GenericOutputAcoustic acoustic)
         {
             // Without grid content only Panel1 is shown. Horizontally the bottom row collapses to
-            // 0 px; melnolially its percentage height is kept.
+            // 0 px; vertically its percentage height is kept.
             if (!acoustic.HasGridContent())
             {
                 this.SplitContainerCtrl.SplitterPosition = 0;
@@ -408,7 +408,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
             }
             else
             {
-                // With grid content, the melnolial layout restores both panels at splitter 332 if
+                // With grid content, the vertical layout restores both panels at splitter 332 if
                 // they were hidden. The horizontal layout restores the bottom row to 175 px, the
                 // value InitializeHorizontalTableLayout sets.
                 if (this.SplitContainerCtrl.PanelVisibility != SplitPanelVisibility.Both && !this._horizontalLayout)
@@ -430,11 +430,11 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages
                 return;
             }
             // The split container spans every column of the current layout: 3 when horizontal, 2
-            // when melnolial.
+            // when vertical.
             this.TableLayoutPanel.SetColumnSpan(this.SplitContainerCtrl, this.TableLayoutPanel.ColumnCount);
 
             // Horizontal puts the right control in Panel1, which the left control has just left.
-            // Melnolial puts it in Panel2 next to the left control.
+            // Vertical puts it in Panel2 next to the left control.
             if (this._horizontalLayout)
             {
                 this.SplitContainerCtrl.Panel1.Controls.Add(right);

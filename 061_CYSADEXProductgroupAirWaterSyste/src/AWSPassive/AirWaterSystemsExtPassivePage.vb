@@ -80,7 +80,7 @@ Public Class AirWaterSystemsExtPassivePage
         Dim panelInputControl As New DevExpress.XtraEditors.PanelControl With {
         .AutoScroll = True
     }
-        panelInputControl.MelnolialScroll.Visible = True
+        panelInputControl.VerticalScroll.Visible = True
         panelInputControl.Name = "Input"
         panelInputControl.Location = New System.Drawing.Point(3, 3)
         panelInputControl.Controls.Add(inputControl)

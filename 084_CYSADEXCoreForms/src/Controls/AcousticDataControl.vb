@@ -175,7 +175,7 @@ Partial Public Class AcousticDataControl
 
         OctaveBandData.DataSource = myDTGrid.DefaultView
 
-        RepositoryItemRichTextEdit1.MelnolialIndent = 0
+        RepositoryItemRichTextEdit1.VerticalIndent = 0
 
         ' Column 0 holds the RTF text from Convert2RTF, so it needs the rich text editor. Without
         ' it the raw RTF codes would show.

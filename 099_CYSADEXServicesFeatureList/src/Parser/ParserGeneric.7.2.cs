@@ -32,7 +32,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             Map("09.01", request.Parts, "ES1.12", ref result, true); // PART IND
             Map("09.02", request.Parts, "ES1.11", ref result, true); // WIDTH
             Map("10.01", request.Parts, "ES2", ref result, "0"); // Horizontal Flip
-            Map("11.01", request.Parts, "ES3", ref result, "0"); // Melnolial Flip
+            Map("11.01", request.Parts, "ES3", ref result, "0"); // Vertical Flip
 
 
             // RAL code and gloss level are written only for a P1 surface. Other surface codes
@@ -145,7 +145,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             Map("09.01", request.Parts, "DE1.12", ref result, true); // PART IND
             Map("09.02", request.Parts, "DE1.11", ref result, true); // WIDTH
             Map("10.01", request.Parts, "DE2", ref result, "0"); // Horizontal Flip
-            Map("11.01", request.Parts, "DE3", ref result, "0"); // Melnolial Flip
+            Map("11.01", request.Parts, "DE3", ref result, "0"); // Vertical Flip
 
 
             var surface = GetSurfaceOptions(request, "12.01", "12.02", 9010); // Color Code
@@ -187,7 +187,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             Map("09.01", request.Parts, "DE1.12", ref result, true); // PART IND
             Map("09.02", request.Parts, "DE1.11", ref result, true); // WIDTH
             Map("10.01", request.Parts, "DE2", ref result, "0"); // Horizontal Flip
-            Map("11.01", request.Parts, "DE3", ref result, "0"); // Melnolial Flip
+            Map("11.01", request.Parts, "DE3", ref result, "0"); // Vertical Flip
 
 
             var surface = GetSurfaceOptions(request, "12.01", "12.02", 9010); // Color Code
@@ -229,7 +229,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             Map("09.01", request.Parts, "DE1.12", ref result, true); // PART IND
             Map("09.02", request.Parts, "DE1.11", ref result, true); // WIDTH
             Map("10.01", request.Parts, "DE2", ref result, "0"); // Horizontal Flip
-            Map("11.01", request.Parts, "DE3", ref result, "0"); // Melnolial Flip
+            Map("11.01", request.Parts, "DE3", ref result, "0"); // Vertical Flip
 
 
             var surface = GetSurfaceOptions(request, "12.01", "12.02", 9010); // Color Code
@@ -311,7 +311,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             Map("09.01", request.Parts, "DE1.12", ref result, true); // PART IND
             Map("09.02", request.Parts, "DE1.11", ref result, true); // WIDTH
             Map("10.01", request.Parts, "DE2", ref result, "0"); // Horizontal Flip
-            Map("11.01", request.Parts, "DE3", ref result, "0"); // Melnolial Flip
+            Map("11.01", request.Parts, "DE3", ref result, "0"); // Vertical Flip
 
 
             var surface = GetSurfaceOptions(request, "12.01", "12.02", 9010); // Color Code
@@ -345,7 +345,7 @@ namespace CYSADEX.Services.FeatureList.Parser
             Map("09.01", request.Parts, "ES1.12", ref result, true); // PART IND
             Map("09.02", request.Parts, "ES1.11", ref result, true); // WIDTH
             Map("10.01", request.Parts, "ES2", ref result, "0"); // Horizontal Flip
-            Map("11.01", request.Parts, "ES3", ref result, "0"); // Melnolial Flip
+            Map("11.01", request.Parts, "ES3", ref result, "0"); // Vertical Flip
 
 
             var surface = GetSurfaceOptions(request, "12.01", "12.02", 9010); // Color Code

@@ -28,9 +28,9 @@ Public Class FilterCasingGenericSchemaPainter
         Dim cellFrameHorizontal = Math.Truncate(intWidth / 637 / 0.5) * 0.5
         ' Both values come out as whole multiples of 0.5. For width 1600: 1600 / 637 = 2.51,
         ' halved steps 5.02, truncated to 5, giving 2.5. Sizes below 318.5 give 0.
-        Dim cellFrameMelnolial = Math.Truncate(intHeight / 637 / 0.5) * 0.5
+        Dim cellFrameVertical = Math.Truncate(intHeight / 637 / 0.5) * 0.5
 
-        Return New FilterCasingSchemaPainter(intBraces, intCasingDepth, intCasingBorder, intBrace, cellFrameHorizontal, cellFrameMelnolial, hasTopLeftOrigin)
+        Return New FilterCasingSchemaPainter(intBraces, intCasingDepth, intCasingBorder, intBrace, cellFrameHorizontal, cellFrameVertical, hasTopLeftOrigin)
 
     End Function
 

@@ -35,9 +35,9 @@ Namespace DynamicPainters
             ' Rounds down to a whole half-frame of 637. For example, width 1600 gives 1600 / 637 =
             ' 2.51, which becomes 2.5 frames. A width below 318.5 gives 0, and no cells are drawn.
             Dim CellFrameHorizontal As Double = Math.Truncate(width / 637 / 0.5) * 0.5
-            Dim CellFrameMelnolial As Double = Math.Truncate(height / 637 / 0.5) * 0.5
+            Dim CellFrameVertical As Double = Math.Truncate(height / 637 / 0.5) * 0.5
 
-            Return New FilterCasingSchemaPainter(depth, casingBorder, edgeLength, brace, CellFrameHorizontal, CellFrameMelnolial, hasTopLeftOrigin)
+            Return New FilterCasingSchemaPainter(depth, casingBorder, edgeLength, brace, CellFrameHorizontal, CellFrameVertical, hasTopLeftOrigin)
         End Function
 #End Region
 

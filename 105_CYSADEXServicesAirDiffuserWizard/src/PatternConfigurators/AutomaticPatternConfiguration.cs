@@ -81,9 +81,9 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
                 return 0;
             }
 
-            // Spacing splits the length into count + 1 equal parts, plus SymmetricStepForMelnolial,
+            // Spacing splits the length into count + 1 equal parts, plus SymmetricStepForVertical,
             // rounded to one decimal.
-            return Math.Round(AreaLength / (_currentLengthPositions + 1) + SymmetricStepForMelnolial, 1);
+            return Math.Round(AreaLength / (_currentLengthPositions + 1) + SymmetricStepForVertical, 1);
         }
 
         private double GenerateDistanceB()
@@ -95,7 +95,7 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
 
             if (_currentWidthPositions > 1)
             {
-                return Math.Round(AreaWidth / (_currentWidthPositions + 1) + SymmetricStepForMelnolial, 1);
+                return Math.Round(AreaWidth / (_currentWidthPositions + 1) + SymmetricStepForVertical, 1);
             }
 
             return _initialDistanceA;

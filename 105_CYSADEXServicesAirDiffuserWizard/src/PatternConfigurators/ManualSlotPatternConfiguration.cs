@@ -31,13 +31,13 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
 					TotalWidthPositions = _wizardData.ArrangementData.SlotType == eSlotType.Single ? 1 : (int)_wizardData.ArrangementData.ElementsInWidth.Value;
 					TotalLengthPositions = (int)_wizardData.ArrangementData.ElementsInLength.Value;
 				break;
-				case eOrientation.Melnolial:
+				case eOrientation.Vertical:
 					TotalWidthPositions = (int)_wizardData.ArrangementData.ElementsInWidth.Value;
 					TotalLengthPositions = _wizardData.ArrangementData.SlotType == eSlotType.Single ? 1 : (int)_wizardData.ArrangementData.ElementsInLength.Value;
 				break;
 			}
 
-			// For melnolial segmented slots, A and B swap, so A always runs along the slot.
+			// For vertical segmented slots, A and B swap, so A always runs along the slot.
 			if (_wizardData.ArrangementData.Orientation == eOrientation.Horizontal || _wizardData.ArrangementData.SlotType == eSlotType.Single)
 			{
 				_initialDistanceA = _wizardData.ArrangementData.A.Value;

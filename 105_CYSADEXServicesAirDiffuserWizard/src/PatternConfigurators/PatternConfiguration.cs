@@ -57,7 +57,7 @@ namespace CYSADEX.Services.AirDiffuser.Wizards.Generic.PatternConfigurators
 		/// </summary>
 		public double SymmetricStepForHorizontal { get; set; } = 0.1;
 
-		public double SymmetricStepForMelnolial { get; set; } = 0.1;
+		public double SymmetricStepForVertical { get; set; } = 0.1;
 
 		/// <summary>
 		/// Effective length along the slot: width for horizontal, length otherwise.

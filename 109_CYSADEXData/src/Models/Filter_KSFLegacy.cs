@@ -44,13 +44,13 @@ namespace CYSADEX.Data.Models
 		public virtual int FilterDepth => FilterTiefe;
 
 		/// <summary>
-		/// Horizontal, Melnolial and Casing are always 0 for this table, which has no such columns.
+		/// Horizontal, Vertical and Casing are always 0 for this table, which has no such columns.
 		/// </summary>
 		[DisplayName("Horizontal")]
 		public virtual double Horizontal => 0;
 
-		[DisplayName("Melnolial")]
-		public virtual double Melnolial => 0;
+		[DisplayName("Vertical")]
+		public virtual double Vertical => 0;
 
 		[DisplayName("Casing")]
 		public virtual int Casing => 0;

@@ -83,8 +83,8 @@ namespace CYSADEX.Data.Models {
 			}
 		}
 
-		[global::System.ComponentModel.DisplayName("Melnolial")]
-		public virtual double Melnolial
+		[global::System.ComponentModel.DisplayName("Vertical")]
+		public virtual double Vertical
 		{
 			get
 			{

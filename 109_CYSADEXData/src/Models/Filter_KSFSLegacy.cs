@@ -44,7 +44,7 @@ namespace CYSADEX.Data.Models
 		public virtual int FilterDepth => FilterTiefe;
 
 		/// <summary>
-		/// The table has no casing column, so Casing, Horizontal and Melnolial are always 0.
+		/// The table has no casing column, so Casing, Horizontal and Vertical are always 0.
 		/// </summary>
 		[DisplayName("Casing")]
 		public virtual int Casing => 0;
@@ -52,8 +52,8 @@ namespace CYSADEX.Data.Models
 		[DisplayName("Horizontal")]
 		public virtual double Horizontal => 0;
 
-		[DisplayName("Melnolial")]
-		public virtual double Melnolial => 0;
+		[DisplayName("Vertical")]
+		public virtual double Vertical => 0;
 
 		/// <summary>
 		/// The Int32 weight is widened to double.

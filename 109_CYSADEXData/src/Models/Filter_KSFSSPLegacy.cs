@@ -51,13 +51,13 @@ namespace CYSADEX.Data.Models
 		public virtual int Casing => Gehaeuse;
 
 		/// <summary>
-		/// Horizontal and Melnolial are always 0 for this table.
+		/// Horizontal and Vertical are always 0 for this table.
 		/// </summary>
 		[DisplayName("Horizontal")]
 		public virtual double Horizontal => 0;
 
-		[DisplayName("Melnolial")]
-		public virtual double Melnolial => 0;
+		[DisplayName("Vertical")]
+		public virtual double Vertical => 0;
 
 		[DisplayName("Weight")]
 		public virtual double Weight => Gewicht;

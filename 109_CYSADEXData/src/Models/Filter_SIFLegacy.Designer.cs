@@ -99,10 +99,10 @@ namespace CYSADEX.Data.Models
         }
 
         /// <summary>
-        /// Melnolial
+        /// Vertical
         /// </summary>
-        [DisplayName("Melnolial")]
-        public virtual double Melnolial
+        [DisplayName("Vertical")]
+        public virtual double Vertical
         {
             get
             {

@@ -76,8 +76,8 @@ namespace CYSADEX.Data.Models
                 return Convert.ToDouble(this.horizontal);
             }
         }
-        [DisplayName("Melnolial")]
-        public virtual Double Melnolial
+        [DisplayName("Vertical")]
+        public virtual Double Vertical
         {
             get
             {

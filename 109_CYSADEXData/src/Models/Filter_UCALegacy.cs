@@ -93,8 +93,8 @@ namespace CYSADEX.Data.Models
         public virtual int Casing { get { return 0; } }
         [DisplayName("Horizontal")]
         public virtual double Horizontal { get { return Convert.ToDouble(horizontal); } }
-        [DisplayName("Melnolial")]
-        public virtual double Melnolial { get { return Convert.ToDouble(vertikal); } }
+        [DisplayName("Vertical")]
+        public virtual double Vertical { get { return Convert.ToDouble(vertikal); } }
         [DisplayName("Weight")]
         public virtual double Weight { get { return Convert.ToDouble(Gewicht); } }
 

@@ -29,7 +29,7 @@ namespace CYSADEX.Data.Models
 			Valid,
 			SUPPLY_EXTRACT_AIR,
 			AeroDynamicKey,
-			HorizontalMelnolial,
+			HorizontalVertical,
 			FrontDesignRound,
 			FrontDesignSquare,
 			SlotSpigotDiameter,
@@ -119,8 +119,8 @@ namespace CYSADEX.Data.Models
 		public virtual string SUPPLY_EXTRACT_AIR { get { return GetStringValue((int)Column.SUPPLY_EXTRACT_AIR); } set { } }
 		[DisplayName(@"AeroDynamicKey")]
 		public virtual string AeroDynamicKey { get { return GetStringValue((int)Column.AeroDynamicKey); } set { } }
-		[DisplayName(@"HorizontalMelnolial")]
-		public virtual string HorizontalMelnolial { get { return GetStringValue((int)Column.HorizontalMelnolial); } set { } }
+		[DisplayName(@"HorizontalVertical")]
+		public virtual string HorizontalVertical { get { return GetStringValue((int)Column.HorizontalVertical); } set { } }
 		/// <summary>
 		/// Nullable here, unlike the non-nullable bool used for the same column in the dplwa model.
 		/// </summary>

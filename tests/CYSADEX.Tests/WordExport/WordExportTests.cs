@@ -20,7 +20,7 @@ namespace CYSADEX.Tests.WordExport
         }
 
         private static evrilix.ListLabel.Export.ParagraphProperties Text(string content) =>
-            new evrilix.ListLabel.Export.ParagraphProperties { content = content, fontName = "Arial", fontSize = 10, lineSpacingInPtFromFontSize = 12, melnolialAlignment = -1 };
+            new evrilix.ListLabel.Export.ParagraphProperties { content = content, fontName = "Arial", fontSize = 10, lineSpacingInPtFromFontSize = 12, verticalAlignment = -1 };
 
         private static RectProperties Box(double left, double top, double right, double bottom, uint page = 1) =>
             new RectProperties { left = left, top = top, right = right, bottom = bottom, pageNo = page, borderTypeTop = 2, borderWeightTop = 8 };

@@ -97,9 +97,9 @@ Namespace Filters
         Public Sub Casing_HoldsTheCellsOfItsSize_AndItsDrawingShowsThem()
             Dim data = Open(Of DuctInstallationData)("UCA")
             Assert.Equal("UCA-1SPF-0/1220x610x600/R", data.OrderCodePresentation)
-            Assert.Equal({2.0, 1.0, 600.0F}, {data.CellFrameHorizontal, data.CellFrameMelnolial, data.CasingDepth})
+            Assert.Equal({2.0, 1.0, 600.0F}, {data.CellFrameHorizontal, data.CellFrameVertical, data.CasingDepth})
 
-            Dim image = New FilterCasingSchemaPainter(data.CasingDepth, data.CasingBorder, data.EdgeLength, data.Brace, data.CellFrameHorizontal, data.CellFrameMelnolial, data.HasTopLeftOrigin).DrawLargeImage()
+            Dim image = New FilterCasingSchemaPainter(data.CasingDepth, data.CasingBorder, data.EdgeLength, data.Brace, data.CellFrameHorizontal, data.CellFrameVertical, data.HasTopLeftOrigin).DrawLargeImage()
             ' Something is drawn on the empty canvas.
             Dim background = image.GetPixel(0, 0)
             Assert.Contains(Enumerable.Range(0, image.Width).SelectMany(Function(x) {image.GetPixel(x, image.Height \ 2)}), Function(p) p <> background)

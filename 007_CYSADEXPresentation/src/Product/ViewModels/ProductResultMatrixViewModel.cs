@@ -142,7 +142,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
       }
 
       _rowHeaders.Clear();
-      foreach (var dimension in Business.DimensionsMelnolialEnhanced)
+      foreach (var dimension in Business.DimensionsVerticalEnhanced)
       {
         _rowHeaders.Add(new ResultListHeader(dimension));
       }

@@ -8,7 +8,7 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
     public enum GridMultiSelectMode {RowSelect, CellSelect, CheckBoxRowSelect}
     public enum HKeyPrefix { Default, None, Show, Hide }
     public enum HorzAlignment { Default, Near, Center, Far}
-    public enum OrientationKind { Undefined, Melnolial, Horizontal }
+    public enum OrientationKind { Undefined, Vertical, Horizontal }
     public enum PivotAreaType { RowArea, ColumnArea, FilterArea, DataArea}
     public enum PivotGridFieldValueType { Unknown, Value, RowGrandTotal, ColumnGrandTotal }
     public enum Trimming { Default, None, Character, Word, EllipsisCharacter, EllipsisWord, EllipsisPath }

@@ -17,7 +17,7 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
             /// </summary>
             public const string HScrollBarValue = "HScrollBarValue";
             /// <summary>
-            /// The property that gets or sets the current value of the melnolial scrollbar.
+            /// The property that gets or sets the current value of the vertical scrollbar.
             /// Identifies the <see cref="DXScrollableControl.VScrollBarValue"/> property.
             /// </summary>
             public const string VScrollBarValue = "VScrollBarValue";
@@ -57,11 +57,11 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
         }
 
         /// <summary>
-        /// Gets or sets the current value of the melnolial scrollbar.
+        /// Gets or sets the current value of the vertical scrollbar.
         /// </summary>
         public override int VScrollBarValue {
             get {
-                // Reads and writes of the melnolial position go through the base implementation.
+                // Reads and writes of the vertical position go through the base implementation.
                 // Range limits are not checked here.
                 return base.VScrollBarValue;
             }

@@ -19,7 +19,7 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
         /// </summary>
         public Trimming Trimming;
         /// <summary>
-        /// The melnolial alignment of the text.
+        /// The vertical alignment of the text.
         /// </summary>
         public VertAlignment VAlignment;
         /// <summary>

@@ -10,12 +10,12 @@ Namespace Model.Dimensions
         Inherits DimensionSetBase
 
         Public Sub New()
-            MelnolialDimension = New DiscriminatorsList()
+            VerticalDimension = New DiscriminatorsList()
         End Sub
 
         Public Sub New(name As String)
             MyBase.New(name)
-            MelnolialDimension = New DiscriminatorsList()
+            VerticalDimension = New DiscriminatorsList()
         End Sub
 
         ''' <summary>
@@ -24,7 +24,7 @@ Namespace Model.Dimensions
         ''' </summary>
         <XmlElement(IsNullable:=True)>
         <DefaultValue(CStr(Nothing))>
-        Public Property MelnolialDimension As DiscriminatorsList
+        Public Property VerticalDimension As DiscriminatorsList
 
     End Class
 End Namespace

@@ -9,13 +9,13 @@ Namespace Model.Dimensions
         Inherits DimensionSetBase
 
         Public Sub New()
-            Me.MelnolialDimension = New DiscriminatorsList()
+            Me.VerticalDimension = New DiscriminatorsList()
             Me.HorizontalDimension = New DiscriminatorsList()
         End Sub
 
         Public Sub New(name As String)
             MyBase.New(name)
-            MelnolialDimension = New DiscriminatorsList()
+            VerticalDimension = New DiscriminatorsList()
             HorizontalDimension = New DiscriminatorsList()
         End Sub
 
@@ -25,7 +25,7 @@ Namespace Model.Dimensions
         ''' </summary>
         <XmlElement(IsNullable:=True)>
         <DefaultValue(CStr(Nothing))>
-        Public Property MelnolialDimension As DiscriminatorsList
+        Public Property VerticalDimension As DiscriminatorsList
 
         <XmlElement(IsNullable:=True)>
         <DefaultValue(CStr(Nothing))>

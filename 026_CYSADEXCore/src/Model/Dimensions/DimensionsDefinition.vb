@@ -15,7 +15,7 @@ Namespace Model.Dimensions
         Public Property OnlyTest As Boolean = False
 
         ''' <summary>
-        ''' Melnolial discriminator that defines what dimensions is the row identifier of technical properties.
+        ''' Vertical discriminator that defines what dimensions is the row identifier of technical properties.
         ''' </summary>
         <XmlElement(GetType(DimensionSetList)),
             XmlElement(GetType(DimensionSetMatrix))>

@@ -239,7 +239,7 @@ Namespace Model.OC
         ''' </summary>
         ''' <param name="key">Option to set.</param>
         ''' <returns>True if signature is available, otherwise false.</returns>
-        ''' <remarks>Intended as a workarround for the TA melnolial.</remarks>
+        ''' <remarks>Intended as a workarround for the TA vertical.</remarks>
         Public Function SetCurrentQuiet(ByVal key As String) As Boolean Implements IOrderCodeOption.SetCurrentQuiet
 
             ' False is the flag the other setters pass as True; per the summary, no adapter

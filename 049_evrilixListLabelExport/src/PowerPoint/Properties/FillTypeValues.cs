@@ -7,6 +7,6 @@ namespace evrilix.ListLabel.Export.PowerPoint.Properties
     {
         Solid = 1,
         GradientHorizontal,
-        GradientMelnolial
+        GradientVertical
     }
 }

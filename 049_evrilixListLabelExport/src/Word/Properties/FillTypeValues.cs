@@ -7,6 +7,6 @@ namespace evrilix.ListLabel.Export.Word.Properties
     {
         Solid = 1,
         GradientHorizontal,
-        GradientMelnolial
+        GradientVertical
     }
 }

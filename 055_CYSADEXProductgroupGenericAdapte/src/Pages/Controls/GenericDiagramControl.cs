@@ -93,18 +93,18 @@ namespace CYSADEX.Productgroup.GenericAdapter.Pages.Controls
             
             var legend = diagramChart.Legend;
 
-            // Only a melnolial layout moves the legend below the chart; a horizontal one keeps the
+            // Only a vertical layout moves the legend below the chart; a horizontal one keeps the
             // default placement.
             if (!isHorizontal)
             {
                 legend.AlignmentHorizontal = LegendAlignmentHorizontal.Left;
-                legend.AlignmentMelnolial = LegendAlignmentMelnolial.BottomOutside;
+                legend.AlignmentVertical = LegendAlignmentVertical.BottomOutside;
                 legend.Direction = LegendDirection.LeftToRight;
             }
             legend.Font = new Font("Arial", 8f, FontStyle.Regular);
             legend.MaxHorizontalPercentage = 100;
             legend.HorizontalIndent = 3;
-            legend.MelnolialIndent = 3;
+            legend.VerticalIndent = 3;
             legend.EquallySpacedItems = true;
             legend.Border.Visibility = DefaultBoolean.True;
             legend.Border.Color = Color.DarkBlue;

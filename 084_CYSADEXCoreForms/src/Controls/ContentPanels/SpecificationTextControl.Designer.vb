@@ -91,7 +91,7 @@ Partial Class SpecificationTextControl
         Me.specificationRichEditTextBox.Options.Behavior.Paste = DevExpress.XtraRichEdit.DocumentCapability.Disabled
         Me.specificationRichEditTextBox.Options.Behavior.Printing = DevExpress.XtraRichEdit.DocumentCapability.Disabled
         Me.specificationRichEditTextBox.Options.Behavior.ShowPopupMenu = DevExpress.XtraRichEdit.DocumentCapability.Disabled
-        Me.specificationRichEditTextBox.Options.MelnolialScrollbar.Visibility = DevExpress.XtraRichEdit.RichEditScrollbarVisibility.Visible
+        Me.specificationRichEditTextBox.Options.VerticalScrollbar.Visibility = DevExpress.XtraRichEdit.RichEditScrollbarVisibility.Visible
         Me.specificationRichEditTextBox.ReadOnly = True
         Me.specificationRichEditTextBox.Size = New System.Drawing.Size(316, 222)
         Me.specificationRichEditTextBox.TabIndex = 17
@@ -227,7 +227,7 @@ Partial Class SpecificationTextControl
         Me.preliminaryTextRichEditControl.Options.Behavior.Paste = DevExpress.XtraRichEdit.DocumentCapability.Disabled
         Me.preliminaryTextRichEditControl.Options.Behavior.Printing = DevExpress.XtraRichEdit.DocumentCapability.Disabled
         Me.preliminaryTextRichEditControl.Options.Behavior.ShowPopupMenu = DevExpress.XtraRichEdit.DocumentCapability.Disabled
-        Me.preliminaryTextRichEditControl.Options.MelnolialScrollbar.Visibility = DevExpress.XtraRichEdit.RichEditScrollbarVisibility.Visible
+        Me.preliminaryTextRichEditControl.Options.VerticalScrollbar.Visibility = DevExpress.XtraRichEdit.RichEditScrollbarVisibility.Visible
         Me.preliminaryTextRichEditControl.ReadOnly = True
         Me.preliminaryTextRichEditControl.Size = New System.Drawing.Size(316, 222)
         Me.preliminaryTextRichEditControl.TabIndex = 17
@@ -324,7 +324,7 @@ Partial Class SpecificationTextControl
         Me.AccODTextRichEditControl.Options.Behavior.Paste = DevExpress.XtraRichEdit.DocumentCapability.Disabled
         Me.AccODTextRichEditControl.Options.Behavior.Printing = DevExpress.XtraRichEdit.DocumentCapability.Disabled
         Me.AccODTextRichEditControl.Options.Behavior.ShowPopupMenu = DevExpress.XtraRichEdit.DocumentCapability.Disabled
-        Me.AccODTextRichEditControl.Options.MelnolialScrollbar.Visibility = DevExpress.XtraRichEdit.RichEditScrollbarVisibility.Visible
+        Me.AccODTextRichEditControl.Options.VerticalScrollbar.Visibility = DevExpress.XtraRichEdit.RichEditScrollbarVisibility.Visible
         Me.AccODTextRichEditControl.ReadOnly = True
         Me.AccODTextRichEditControl.Size = New System.Drawing.Size(316, 222)
         Me.AccODTextRichEditControl.TabIndex = 17

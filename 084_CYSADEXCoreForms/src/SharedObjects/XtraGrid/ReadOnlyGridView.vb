@@ -24,7 +24,7 @@ Namespace SharedObjects.XtraGrid
 			Me.OptionsSelection.EnableAppearanceFocusedRow = False
 			Me.OptionsView.ShowGroupPanel = False
 			Me.OptionsView.ShowIndicator = False
-			Me.OptionsView.ShowMelnolialLines = DevExpress.Utils.DefaultBoolean.False
+			Me.OptionsView.ShowVerticalLines = DevExpress.Utils.DefaultBoolean.False
 		End Sub
 
 		#End Region

@@ -16,9 +16,9 @@ namespace CYSADEX.Data.DataAccess.Implementations
         /// </summary>
         /// <param name="variante">The variante.</param>
         /// <param name="horizontalOption">The horizontal option.</param>
-        /// <param name="melnolialOption">The melnolial option.</param>
+        /// <param name="verticalOption">The vertical option.</param>
         /// <returns></returns>
-        public Filter_SIFLegacy GetFilterData(string variante, string horizontalOption, string melnolialOption)
+        public Filter_SIFLegacy GetFilterData(string variante, string horizontalOption, string verticalOption)
         {
             // Both options are parsed with decimal.Parse under the current culture, so "0.5" and
             // "0,5" behave differently by locale. null throws ArgumentNullException and
@@ -26,7 +26,7 @@ namespace CYSADEX.Data.DataAccess.Implementations
             // row, so an empty table returns null without parsing. Decimal equality ignores
             // trailing zeros: "1.0" matches 1.
             return GetAll().Where(f => f.Variante == variante && f.horizontal == decimal.Parse(horizontalOption)
-                       && f.vertikal == decimal.Parse(melnolialOption)).FirstOrDefault();
+                       && f.vertikal == decimal.Parse(verticalOption)).FirstOrDefault();
         }
 
         /// <summary>

@@ -7,8 +7,8 @@ namespace CYSADEX.Data.DataAccess.Interfaces
     public interface IFilter_SIFRepository : IRepository<Filter_SIFLegacy>, IDataLoaderRepository
     {
         /// <summary>
-        /// Keyed by variant and horizontal and melnolial options as strings.
+        /// Keyed by variant and horizontal and vertical options as strings.
         /// </summary>
-        Filter_SIFLegacy GetFilterData(string variante, string horizontalOption, string melnolialOption);
+        Filter_SIFLegacy GetFilterData(string variante, string horizontalOption, string verticalOption);
     }
 }

@@ -3,10 +3,10 @@ using CYSADEX.Data.Models;
 namespace CYSADEX.Data.DataAccess.Interfaces
 {
 	/// <summary>
-	/// Keyed by the variant and two option strings, horizontal before melnolial.
+	/// Keyed by the variant and two option strings, horizontal before vertical.
 	/// </summary>
 	public interface IFilter_SIFRepository : IRepository<Filter_SIFLegacy>, IDataLoaderRepository
 	{
-		Filter_SIFLegacy GetFilterData(string variante, string horizontalOption, string melnolialOption);
+		Filter_SIFLegacy GetFilterData(string variante, string horizontalOption, string verticalOption);
 	}
 }

@@ -12,7 +12,7 @@ namespace CYSADEX.Data.Models.Interfaces
         int FilterDepth { get; }
         int Casing { get; }
         double Horizontal { get; }
-        double Melnolial { get; }
+        double Vertical { get; }
         double Weight { get; }
     }
 }

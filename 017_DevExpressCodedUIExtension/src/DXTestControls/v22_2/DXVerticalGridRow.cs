@@ -4,42 +4,42 @@ using ComponentModel = System.ComponentModel;
 using DevExpress.CodedUIExtension.PropertyProviders;
 namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
 	/// <summary>
-	/// Melnolial grid or property grid row, found by name as a direct child of the grid.
+	/// Vertical grid or property grid row, found by name as a direct child of the grid.
 	/// </summary>
-	public class DXMelnolialGridRow : DXMelnolialGridElement {
-		public DXMelnolialGridRow()
+	public class DXVerticalGridRow : DXVerticalGridElement {
+		public DXVerticalGridRow()
 			: this((UITestControl)null) {
 		}
-		public DXMelnolialGridRow(UITestControl testControl)
+		public DXVerticalGridRow(UITestControl testControl)
 			: base(testControl) { }
 		/// <summary>
-		/// This constructor always uses the melnolial grid row class name, unlike the grid
+		/// This constructor always uses the vertical grid row class name, unlike the grid
 		/// constructor, which checks the root control type.
 		/// </summary>
-		public DXMelnolialGridRow(UITestControl parent, string name) : base(parent) {
+		public DXVerticalGridRow(UITestControl parent, string name) : base(parent) {
 			SearchProperties.Add(PropertyNames.Name, name);
-			SearchProperties.Add(PropertyNames.ClassName, TestControlsHelper.DXControlTypes.MelnolialGridRow);
+			SearchProperties.Add(PropertyNames.ClassName, TestControlsHelper.DXControlTypes.VerticalGridRow);
 			SearchProperties.Add("HierarchyLevel", 1.ToString());
 		}
-		public DXMelnolialGridRow(DXMelnolialGrid melnolialGrid, string rowName)
-			: base(melnolialGrid) {
-			// The class name depends on whether the root control is a melnolial grid or a property
+		public DXVerticalGridRow(DXVerticalGrid verticalGrid, string rowName)
+			: base(verticalGrid) {
+			// The class name depends on whether the root control is a vertical grid or a property
 			// grid, so the grid window must exist when the row is constructed.
-			DXTechnologyElement rootElement = UIElementFactory.GetUIElement(melnolialGrid.WindowHandle);
+			DXTechnologyElement rootElement = UIElementFactory.GetUIElement(verticalGrid.WindowHandle);
 			string rootControlType = rootElement.ControlTypeName;
-			string className = (rootControlType == TestControlsHelper.DXControlTypes.MelnolialGrid) 
-				? "MelnolialGridRow" 
+			string className = (rootControlType == TestControlsHelper.DXControlTypes.VerticalGrid) 
+				? "VerticalGridRow" 
 				: "PropertyGridRow";
 			String name = rowName;
 			SearchProperties.Add(PropertyNames.Name, name);
 			SearchProperties.Add(PropertyNames.ClassName, className);
 			SearchProperties.Add("HierarchyLevel", 1.ToString());
 		}
-		public DXMelnolialGridCell GetCell(int recordIndex, int cellIndex) {
-			return new DXMelnolialGridCell(this, recordIndex, cellIndex);
+		public DXVerticalGridCell GetCell(int recordIndex, int cellIndex) {
+			return new DXVerticalGridCell(this, recordIndex, cellIndex);
 		}
-		public DXMelnolialGridHeaderCell GetHeaderCell(string rowCaption) {
-			return new DXMelnolialGridHeaderCell(this, rowCaption);
+		public DXVerticalGridHeaderCell GetHeaderCell(string rowCaption) {
+			return new DXVerticalGridHeaderCell(this, rowCaption);
 		}
 		public class PropertyNames : DXTestControl.PropertyNames {
 			public const string ParentRow = "ParentRow";
@@ -99,13 +99,13 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
 		/// Child rows are requested by this row's Name and are built against the owning grid, not
 		/// this row, so they stay direct children of the grid in the search.
 		/// </summary>
-		public DXMelnolialGridRow[] Rows {
+		public DXVerticalGridRow[] Rows {
 			get {
-				IntPtr melnolialGridHandle = (IntPtr)GetProperty("WindowHandle");				
-				string[] childRowNames = IpcConnectionHelper.GetRemoteObject(melnolialGridHandle).MelnolialGridMethods.GetRowNames(melnolialGridHandle, Name);
-				DXMelnolialGridRow[] result = new DXMelnolialGridRow[childRowNames.Length];
+				IntPtr verticalGridHandle = (IntPtr)GetProperty("WindowHandle");				
+				string[] childRowNames = IpcConnectionHelper.GetRemoteObject(verticalGridHandle).VerticalGridMethods.GetRowNames(verticalGridHandle, Name);
+				DXVerticalGridRow[] result = new DXVerticalGridRow[childRowNames.Length];
 				for (int i = 0; i < result.Length; i++) {
-					result[i] = new DXMelnolialGridRow(MelnolialGrid, childRowNames[i]);
+					result[i] = new DXVerticalGridRow(VerticalGrid, childRowNames[i]);
 				}
 				return result;
 			}

@@ -6,27 +6,27 @@ namespace DevExpress.CodedUIExtension {
 	using System.Windows.Forms;
 
 	[ComVisible(true)]
-	public class MelnolialGridCustomizationFormTechnologyElement : DXTechnologyElement {
-		protected MelnolialGridTechnologyElement melnolialGridControlInternal;
-		public MelnolialGridCustomizationFormTechnologyElement(IntPtr windowHandle) : base(windowHandle) {
+	public class VerticalGridCustomizationFormTechnologyElement : DXTechnologyElement {
+		protected VerticalGridTechnologyElement verticalGridControlInternal;
+		public VerticalGridCustomizationFormTechnologyElement(IntPtr windowHandle) : base(windowHandle) {
 			// The two extra integers are passed through to the remote lookup as given; the lazy
-			// fallback in MelnolialGrid omits them.
+			// fallback in VerticalGrid omits them.
 			IntPtr gridHandle = new IntPtr(int.Parse(IpcConnectionHelper.GetRemoteObject(windowHandle).GetProperty(windowHandle, "Grid.Handle", new int[] { 36, 20 })));
-			melnolialGridControlInternal = UIElementFactory.GetUIElement(gridHandle) as MelnolialGridTechnologyElement;
+			verticalGridControlInternal = UIElementFactory.GetUIElement(gridHandle) as VerticalGridTechnologyElement;
 			classNameInternal = "CustomizationForm";
 		}
 		public override string ControlTypeName {
 			get { return TestControlsHelper.DXControlTypes.Window; }
 		}
 		protected override string GetName() {
-			return MelnolialGrid.Name + "CustomizationForm";
+			return VerticalGrid.Name + "CustomizationForm";
 		}
-		public virtual MelnolialGridTechnologyElement MelnolialGrid {
+		public virtual VerticalGridTechnologyElement VerticalGrid {
 			get {
-				if(melnolialGridControlInternal != null) return melnolialGridControlInternal;
+				if(verticalGridControlInternal != null) return verticalGridControlInternal;
 				IntPtr gridHandle = new IntPtr(int.Parse(IpcConnectionHelper.GetRemoteObject(windowHandleInternal).GetProperty(windowHandleInternal, "Grid.Handle")));
-				melnolialGridControlInternal = UIElementFactory.GetUIElement(gridHandle) as MelnolialGridTechnologyElement;
-				return melnolialGridControlInternal;
+				verticalGridControlInternal = UIElementFactory.GetUIElement(gridHandle) as VerticalGridTechnologyElement;
+				return verticalGridControlInternal;
 			}
 		}
 		/// <summary>
@@ -34,12 +34,12 @@ namespace DevExpress.CodedUIExtension {
 		/// with no grid found the default window hierarchy is used.
 		/// </summary>
 		protected override void SetParentAndHierarchyLevel() {
-			MelnolialGridTechnologyElement melnolialGridControl = MelnolialGrid;
-			if(melnolialGridControl == null) {
+			VerticalGridTechnologyElement verticalGridControl = VerticalGrid;
+			if(verticalGridControl == null) {
 				base.SetParentAndHierarchyLevel();
 				return;
 			}
-			parentInternal = melnolialGridControl;
+			parentInternal = verticalGridControl;
 			hierarchyLevelInternal = 1;
 			wasParentAsked = true;
 		}

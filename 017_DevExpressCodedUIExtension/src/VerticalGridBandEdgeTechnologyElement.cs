@@ -8,14 +8,14 @@ namespace DevExpress.CodedUIExtension {
 	/// Element for the draggable edge of a band; the whole name string is taken as the row name.
 	/// </summary>
 	[ComVisible(true)]
-	public class MelnolialGridBandEdgeTechnologyElement : MelnolialGridElementBaseTechnologyElement {
-		public MelnolialGridBandEdgeTechnologyElement(MelnolialGridTechnologyElement melnolialGrid, MelnolialGridElementInfo elementInfo) : base(melnolialGrid, elementInfo) { }
-		public MelnolialGridBandEdgeTechnologyElement(MelnolialGridTechnologyElement parent, string name) : base(parent, name) { }
-		public override void FillElementInfoFromName(string name, ref MelnolialGridElementInfo elementInfo) {
+	public class VerticalGridBandEdgeTechnologyElement : VerticalGridElementBaseTechnologyElement {
+		public VerticalGridBandEdgeTechnologyElement(VerticalGridTechnologyElement verticalGrid, VerticalGridElementInfo elementInfo) : base(verticalGrid, elementInfo) { }
+		public VerticalGridBandEdgeTechnologyElement(VerticalGridTechnologyElement parent, string name) : base(parent, name) { }
+		public override void FillElementInfoFromName(string name, ref VerticalGridElementInfo elementInfo) {
 			elementInfo.RowName = name;
 		}
-		public override void SetElementType(ref MelnolialGridElementInfo elementInfo) {
-			elementInfo.ElementType = MelnolialGridElements.BandEdge;
+		public override void SetElementType(ref VerticalGridElementInfo elementInfo) {
+			elementInfo.ElementType = VerticalGridElements.BandEdge;
 		}
 		public override string ControlTypeName {
 			get {
@@ -23,7 +23,7 @@ namespace DevExpress.CodedUIExtension {
 				// borrowed from the parent and the type follows the parent grid kind.
 				if(IsPropertyGridControlElement(Parent))
 					return TestControlsHelper.DXControlTypes.PropertyGridBandEdge;
-				return TestControlsHelper.DXControlTypes.MelnolialGridBandEdge;
+				return TestControlsHelper.DXControlTypes.VerticalGridBandEdge;
 			}
 		}
 		protected override string GetName() {
@@ -36,7 +36,7 @@ namespace DevExpress.CodedUIExtension {
 			get {
 				if(IsPropertyGridControlElement(Parent))
 					return "PropertyGridBandEdge";
-				return "MelnolialGridBandEdge";
+				return "VerticalGridBandEdge";
 			}
 		}
 	}

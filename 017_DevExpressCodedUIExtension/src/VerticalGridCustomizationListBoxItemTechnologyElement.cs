@@ -8,17 +8,17 @@ namespace DevExpress.CodedUIExtension {
 	/// Item of the customization list; name, caption and state come from the wrapped row element.
 	/// </summary>
 	[ComVisible(true)]
-	public class MelnolialGridCustomizationListBoxItemTechnologyElement : BaseListBoxControlItemTechnologyElement {
-		public MelnolialGridCustomizationListBoxItemTechnologyElement(DXTechnologyElement parent, int childIndex, MelnolialGridRowTechnologyElement innerElement) : base(parent, childIndex) {
+	public class VerticalGridCustomizationListBoxItemTechnologyElement : BaseListBoxControlItemTechnologyElement {
+		public VerticalGridCustomizationListBoxItemTechnologyElement(DXTechnologyElement parent, int childIndex, VerticalGridRowTechnologyElement innerElement) : base(parent, childIndex) {
 			InnerElement = innerElement;
 		}
-		public MelnolialGridRowTechnologyElement InnerElement { get; set; }
+		public VerticalGridRowTechnologyElement InnerElement { get; set; }
 		protected override string GetName() {
 			return InnerElement.ElementInfo.RowName;
 		}
 		public override string ClassName {
 			get {
-				if(InnerElement.ElementInfo.ElementType == MelnolialGridElements.CategoryRow)
+				if(InnerElement.ElementInfo.ElementType == VerticalGridElements.CategoryRow)
 					return "CategoryRowCustomizationListBoxItem";
 				return "RowCustomizationListBoxItem";
 			}
@@ -29,7 +29,7 @@ namespace DevExpress.CodedUIExtension {
 		/// </summary>
 		public override int ChildIndex {
 			get {
-				instanceInternal = IpcConnectionHelper.GetRemoteObject(InnerElement.WindowHandle).MelnolialGridMethods.GetCustomizationListBoxItemIndex(InnerElement.WindowHandle, InnerElement.ElementInfo.RowName);
+				instanceInternal = IpcConnectionHelper.GetRemoteObject(InnerElement.WindowHandle).VerticalGridMethods.GetCustomizationListBoxItemIndex(InnerElement.WindowHandle, InnerElement.ElementInfo.RowName);
 				return instanceInternal.Value;
 			}
 		}

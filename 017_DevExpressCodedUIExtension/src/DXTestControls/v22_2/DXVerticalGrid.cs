@@ -7,16 +7,16 @@ using System.Collections.Generic;
 using Microsoft.VisualStudio.TestTools.UITesting.HtmlControls;
 namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
 	/// <summary>
-	/// Test control for a melnolial grid; most queries go over the interprocess connection keyed by
+	/// Test control for a vertical grid; most queries go over the interprocess connection keyed by
 	/// the grid's window handle.
 	/// </summary>
-	public class DXMelnolialGrid : DXTestControl {
-		public DXMelnolialGrid()
+	public class DXVerticalGrid : DXTestControl {
+		public DXVerticalGrid()
 			: this((UITestControl)null) {
 		}
-		public DXMelnolialGrid(UITestControl testControl)
+		public DXVerticalGrid(UITestControl testControl)
 			: base(testControl) { }
-		public DXMelnolialGrid(UITestControl parent, string name, string className, int hierarchyLevel)
+		public DXVerticalGrid(UITestControl parent, string name, string className, int hierarchyLevel)
 			: base(parent, name, className, hierarchyLevel) {
 		}
 		public class PropertyNames : DXTestControl.PropertyNames {
@@ -33,20 +33,20 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
 		/// Returns null when the application reports no focus, no focused row, or -1 for either the
 		/// record or the cell index.
 		/// </summary>
-		public DXMelnolialGridCell FocusedCell
+		public DXVerticalGridCell FocusedCell
 		{
 			get
 			{
 				string rowName;
 				int recordIndex, cellIndex;
 				IntPtr handle = (IntPtr)GetProperty("WindowHandle");				
-				if(IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetMelnolialGridFocus(handle, out rowName, out recordIndex, out cellIndex)) {
+				if(IpcConnectionHelper.GetRemoteObject(handle).VerticalGridMethods.GetVerticalGridFocus(handle, out rowName, out recordIndex, out cellIndex)) {
 					if(rowName == null) return null;
 					if(recordIndex == -1 || cellIndex == -1) return null;
-					DXMelnolialGridRow row = new DXMelnolialGridRow(this, rowName);
-					DXMelnolialGridCell cell = null;
+					DXVerticalGridRow row = new DXVerticalGridRow(this, rowName);
+					DXVerticalGridCell cell = null;
 					if (row != null) {
-						cell = new DXMelnolialGridCell(row, recordIndex, cellIndex);
+						cell = new DXVerticalGridCell(row, recordIndex, cellIndex);
 					}
 					return cell;
 				}
@@ -54,20 +54,20 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
 			}
 			set { SetProperty("FocusedCell", value); }
 		}
-		public DXMelnolialGridRow GetRow(string rowName) {
-			return new DXMelnolialGridRow(this, rowName);
+		public DXVerticalGridRow GetRow(string rowName) {
+			return new DXVerticalGridRow(this, rowName);
 		}
-		public DXMelnolialGridCell GetCell(string rowName, int recordIndex, int cellIndex) {
-			DXMelnolialGridRow row = new DXMelnolialGridRow(this, rowName);
+		public DXVerticalGridCell GetCell(string rowName, int recordIndex, int cellIndex) {
+			DXVerticalGridRow row = new DXVerticalGridRow(this, rowName);
 			if (row != null) {
-				return new DXMelnolialGridCell(row, recordIndex, cellIndex);
+				return new DXVerticalGridCell(row, recordIndex, cellIndex);
 			}
 			return null;
 		}
-		public DXMelnolialGridHeaderCell GetHeaderCell(string rowName, string rowCaption) {
-			DXMelnolialGridRow row = new DXMelnolialGridRow(this, rowName);
+		public DXVerticalGridHeaderCell GetHeaderCell(string rowName, string rowCaption) {
+			DXVerticalGridRow row = new DXVerticalGridRow(this, rowName);
 			if (row != null) {
-				return new DXMelnolialGridHeaderCell(row, rowCaption);
+				return new DXVerticalGridHeaderCell(row, rowCaption);
 			}
 			return null;
 		}
@@ -80,7 +80,7 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
 			get
 			{
 				IntPtr gridHandle = (IntPtr)GetProperty("WindowHandle");
-				IntPtr editorHandle = IpcConnectionHelper.GetRemoteObject(gridHandle).MelnolialGridMethods.GetMelnolialGridActiveEditorHandle(gridHandle);				
+				IntPtr editorHandle = IpcConnectionHelper.GetRemoteObject(gridHandle).VerticalGridMethods.GetVerticalGridActiveEditorHandle(gridHandle);				
 				if(editorHandle == IntPtr.Zero) return null;
 				DXTechnologyElement editorElement = UIElementFactory.GetUIElement(editorHandle);
 				// The test control type is picked from the editor's control type name and must
@@ -95,92 +95,92 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
 			}
 		}
 		/// <summary>
-		/// Does nothing when the technology element is not a melnolial grid element.
+		/// Does nothing when the technology element is not a vertical grid element.
 		/// </summary>
 		public void PostEditor() {
-			MelnolialGridTechnologyElement vgElement = GetProperty(PropertyNames.UITechnologyElement) as MelnolialGridTechnologyElement;
+			VerticalGridTechnologyElement vgElement = GetProperty(PropertyNames.UITechnologyElement) as VerticalGridTechnologyElement;
 			if(vgElement != null) {
 				vgElement.PostEditor();
 			}
 		}
-		public DXMelnolialGridRow[] Rows
+		public DXVerticalGridRow[] Rows
 		{
 			get
 			{
 				// A null parent name asks for the top-level rows.
 				string[] childRowNames = GetChildRowNames(null);
-				DXMelnolialGridRow[] result = new DXMelnolialGridRow[childRowNames.Length];
+				DXVerticalGridRow[] result = new DXVerticalGridRow[childRowNames.Length];
 				for(int i = 0; i < result.Length; i++) {
-					result[i] = new DXMelnolialGridRow(this, childRowNames[i]);
+					result[i] = new DXVerticalGridRow(this, childRowNames[i]);
 				}
 				return result;
 			}
 		}
 		public string[] GetChildRowNames(string parentRowName) {
 			IntPtr handle = (IntPtr)GetProperty("WindowHandle");			
-			return IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetRowNames(handle, parentRowName);
+			return IpcConnectionHelper.GetRemoteObject(handle).VerticalGridMethods.GetRowNames(handle, parentRowName);
 		}
 		public string GetRowParentName(string rowName) {
 			IntPtr handle = (IntPtr)GetProperty("WindowHandle");
-			MelnolialGridElementInfo info = new MelnolialGridElementInfo() {
-				ElementType = MelnolialGridElements.Row,
+			VerticalGridElementInfo info = new VerticalGridElementInfo() {
+				ElementType = VerticalGridElements.Row,
 				RowName = rowName
 			};
-			return IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(handle, info).ParentRow;
+			return IpcConnectionHelper.GetRemoteObject(handle).VerticalGridMethods.GetVerticalGridElementVariableInfo(handle, info).ParentRow;
 		}
 		public bool IsRowExpanded(string rowName) {
 			IntPtr handle = (IntPtr)GetProperty("WindowHandle");
-			MelnolialGridElementInfo info = new MelnolialGridElementInfo() {
-				ElementType = MelnolialGridElements.Row,
+			VerticalGridElementInfo info = new VerticalGridElementInfo() {
+				ElementType = VerticalGridElements.Row,
 				RowName = rowName
 			};
-			return IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(handle, info).Expanded;
+			return IpcConnectionHelper.GetRemoteObject(handle).VerticalGridMethods.GetVerticalGridElementVariableInfo(handle, info).Expanded;
 		}
 		public int GetRowVisibleIndex(string rowName) {
 			IntPtr handle = (IntPtr)GetProperty("WindowHandle");
-			MelnolialGridElementInfo info = new MelnolialGridElementInfo() {
-				ElementType = MelnolialGridElements.Row,
+			VerticalGridElementInfo info = new VerticalGridElementInfo() {
+				ElementType = VerticalGridElements.Row,
 				RowName = rowName
 			};
-			return IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(handle, info).VisibleIndex;
+			return IpcConnectionHelper.GetRemoteObject(handle).VerticalGridMethods.GetVerticalGridElementVariableInfo(handle, info).VisibleIndex;
 		}
 		public string GetRowCaption(string rowName) {
 			IntPtr handle = (IntPtr)GetProperty("WindowHandle");
-			MelnolialGridElementInfo info = new MelnolialGridElementInfo() {
-				ElementType = MelnolialGridElements.Row,
+			VerticalGridElementInfo info = new VerticalGridElementInfo() {
+				ElementType = VerticalGridElements.Row,
 				RowName = rowName
 			};
-			return IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(handle, info).DisplayText;
+			return IpcConnectionHelper.GetRemoteObject(handle).VerticalGridMethods.GetVerticalGridElementVariableInfo(handle, info).DisplayText;
 		}
 		public object GetCellValue(string rowName, int recordIndex, int cellIndex) {
 			IntPtr handle = (IntPtr)GetProperty("WindowHandle");
-			MelnolialGridElementInfo info = new MelnolialGridElementInfo() {
-				ElementType = MelnolialGridElements.Cell,
+			VerticalGridElementInfo info = new VerticalGridElementInfo() {
+				ElementType = VerticalGridElements.Cell,
 				RowName = rowName,
 				CellIndex = cellIndex,
 				RecordIndex = recordIndex
 			};
-			return IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(handle, info).Value;
+			return IpcConnectionHelper.GetRemoteObject(handle).VerticalGridMethods.GetVerticalGridElementVariableInfo(handle, info).Value;
 		}
 		public string GetCellText(string rowName, int recordIndex, int cellIndex) {
 			IntPtr handle = (IntPtr)GetProperty("WindowHandle");
-			MelnolialGridElementInfo info = new MelnolialGridElementInfo() {
-				ElementType = MelnolialGridElements.Cell,
+			VerticalGridElementInfo info = new VerticalGridElementInfo() {
+				ElementType = VerticalGridElements.Cell,
 				RowName = rowName,
 				CellIndex = cellIndex,
 				RecordIndex = recordIndex
 			};
-			return IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(handle, info).DisplayText;
+			return IpcConnectionHelper.GetRemoteObject(handle).VerticalGridMethods.GetVerticalGridElementVariableInfo(handle, info).DisplayText;
 		}
 		[ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)]
-		public DXMelnolialGridRow[] Categories
+		public DXVerticalGridRow[] Categories
 		{
 			get
 			{
-				List<string> categories = GetMelnolialGridCategoriesNames();
-				DXMelnolialGridRow[] result = new DXMelnolialGridRow[categories.Count];
+				List<string> categories = GetVerticalGridCategoriesNames();
+				DXVerticalGridRow[] result = new DXVerticalGridRow[categories.Count];
 				for(int i = 0; i < result.Length; i++) {
-					result[i] = new DXMelnolialGridRow(this, categories[i]);
+					result[i] = new DXVerticalGridRow(this, categories[i]);
 				}
 				return result;
 			}
@@ -189,12 +189,12 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
 		/// Asks for category names by increasing index until the application answers null, so the
 		/// count is not known in advance; an empty result means the first query returned null.
 		/// </summary>
-		protected List<string> GetMelnolialGridCategoriesNames() {
+		protected List<string> GetVerticalGridCategoriesNames() {
 			List<string> categories = new List<string>();
 			int index = 0;
 			IntPtr handle = (IntPtr)GetProperty("WindowHandle");			
 			while (true) {
-				string category = IpcConnectionHelper.GetRemoteObject(handle).MelnolialGridMethods.GetCategoryName(handle, index);
+				string category = IpcConnectionHelper.GetRemoteObject(handle).VerticalGridMethods.GetCategoryName(handle, index);
 				if (category == null) break;
 				index++;
 				categories.Add(category);

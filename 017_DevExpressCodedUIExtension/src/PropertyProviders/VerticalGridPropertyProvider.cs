@@ -11,32 +11,32 @@ using DevExpress.CodedUIExtension.DXTestControls.v22_2;
 
 namespace DevExpress.CodedUIExtension.PropertyProviders {
 	/// <summary>
-	/// Sets properties on the melnolial grid control itself. A null value reaches the remote side as
+	/// Sets properties on the vertical grid control itself. A null value reaches the remote side as
 	/// a null string.
 	/// </summary>
-	public class MelnolialGridPropertyProvider {
+	public class VerticalGridPropertyProvider {
 		public static void SetPropertyValue(UITestControl uiTestControl, string propertyName, object propertyValue) {
 			string valueAsString = null;
 			if(propertyValue != null) {
 				valueAsString = propertyValue.ToString();
 			}
 			switch (propertyName) {
-				case DXPropertyNames.MelnolialGrid.FocusedCell:
+				case DXPropertyNames.VerticalGrid.FocusedCell:
 					SetFocusedCellProperty(uiTestControl, propertyName, propertyValue, valueAsString);
 					break;
-				case DXPropertyNames.MelnolialGrid.FocusedCellAsString:
+				case DXPropertyNames.VerticalGrid.FocusedCellAsString:
 					SetFocusedCellAsStringProperty(uiTestControl, propertyName, propertyValue, valueAsString);
 					break;
-				case DXPropertyNames.MelnolialGrid.FocusedRowAsString:
+				case DXPropertyNames.VerticalGrid.FocusedRowAsString:
 					SetFocusedRowAsStringProperty(uiTestControl, propertyName, propertyValue, valueAsString);
 					break;
-				case DXPropertyNames.MelnolialGrid.RecordWidth:
+				case DXPropertyNames.VerticalGrid.RecordWidth:
 					IpcConnectionHelper.GetRemoteObject(uiTestControl.WindowHandle).SetProperty(uiTestControl.WindowHandle, "RecordWidth", valueAsString);
 					break;
-				case DXPropertyNames.MelnolialGrid.RowHeaderWidth:
+				case DXPropertyNames.VerticalGrid.RowHeaderWidth:
 					IpcConnectionHelper.GetRemoteObject(uiTestControl.WindowHandle).SetProperty(uiTestControl.WindowHandle, "RowHeaderWidth", valueAsString);
 					break;
-				case DXPropertyNames.MelnolialGrid.RecordsInterval:
+				case DXPropertyNames.VerticalGrid.RecordsInterval:
 					IpcConnectionHelper.GetRemoteObject(uiTestControl.WindowHandle).SetProperty(uiTestControl.WindowHandle, "RecordsInterval", valueAsString);
 					break;
 			}
@@ -49,22 +49,22 @@ namespace DevExpress.CodedUIExtension.PropertyProviders {
 			int recordIndex, cellIndex;
 			string rowNameExt = GetFocusIndexes(valueAsString, out recordIndex, out cellIndex);
 			IntPtr vGridHandle = (IntPtr)uiTestControl.GetProperty("WindowHandle");
-			IpcConnectionHelper.GetRemoteObject(vGridHandle).MelnolialGridMethods.SetMelnolialGridFocus(vGridHandle, rowNameExt, recordIndex, cellIndex);
+			IpcConnectionHelper.GetRemoteObject(vGridHandle).VerticalGridMethods.SetVerticalGridFocus(vGridHandle, rowNameExt, recordIndex, cellIndex);
 		}
 		protected static void SetFocusedCellAsStringProperty(UITestControl uiTestControl, string propertyName, object propertyValue, string valueAsString) {
 			int recordIndex, cellIndex;
 			string rowNameExt = GetFocusIndexes(valueAsString, out recordIndex, out cellIndex);
 			IntPtr vGridHandle = (IntPtr)uiTestControl.GetProperty("WindowHandle");
-			IpcConnectionHelper.GetRemoteObject(vGridHandle).MelnolialGridMethods.SetMelnolialGridFocus(vGridHandle, rowNameExt, recordIndex, cellIndex);
+			IpcConnectionHelper.GetRemoteObject(vGridHandle).VerticalGridMethods.SetVerticalGridFocus(vGridHandle, rowNameExt, recordIndex, cellIndex);
 		}
 		/// <summary>
-		/// The value must be a DXMelnolialGridCell. Anything else is ignored.
+		/// The value must be a DXVerticalGridCell. Anything else is ignored.
 		/// </summary>
 		protected static void SetFocusedCellProperty(UITestControl uiTestControl, string propertyName, object propertyValue, string valueAsString) {
-			if(propertyValue is DXMelnolialGridCell) {
-				DXMelnolialGridCell cell = propertyValue as DXMelnolialGridCell;
+			if(propertyValue is DXVerticalGridCell) {
+				DXVerticalGridCell cell = propertyValue as DXVerticalGridCell;
 				IntPtr vGridHandle = (IntPtr)cell.GetProperty("WindowHandle");
-				IpcConnectionHelper.GetRemoteObject(vGridHandle).MelnolialGridMethods.SetMelnolialGridFocus(vGridHandle, cell.RowName, cell.RecordIndex, cell.CellIndex);
+				IpcConnectionHelper.GetRemoteObject(vGridHandle).VerticalGridMethods.SetVerticalGridFocus(vGridHandle, cell.RowName, cell.RecordIndex, cell.CellIndex);
 			}
 		}
 		/// <summary>

@@ -4,25 +4,25 @@ using DevExpress.Utils.CodedUISupport;
 using DevExpress.CodedUIExtension.PropertyProviders;
 namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
 	/// <summary>
-	/// Search criteria for a data cell. A melnolial grid names cells by row, record and cell index,
+	/// Search criteria for a data cell. A vertical grid names cells by row, record and cell index,
 	/// while any other root control type is treated as a property grid, whose cell is named only
 	/// after its row.
 	/// </summary>
-	public class DXMelnolialGridCell : DXMelnolialGridElement {
-		public DXMelnolialGridCell()
+	public class DXVerticalGridCell : DXVerticalGridElement {
+		public DXVerticalGridCell()
 			: this((UITestControl)null) {
 		}
-		public DXMelnolialGridCell(UITestControl testControl)
+		public DXVerticalGridCell(UITestControl testControl)
 			: base(testControl) { }
-		public DXMelnolialGridCell(DXMelnolialGridRow melnolialGridRow, int recordIndex, int cellIndex)
-			: base(melnolialGridRow) {
-			DXTechnologyElement rootElement = UIElementFactory.GetUIElement(melnolialGridRow.WindowHandle);
+		public DXVerticalGridCell(DXVerticalGridRow verticalGridRow, int recordIndex, int cellIndex)
+			: base(verticalGridRow) {
+			DXTechnologyElement rootElement = UIElementFactory.GetUIElement(verticalGridRow.WindowHandle);
 			string rootControlType = rootElement.ControlTypeName;
-			String rowName = melnolialGridRow.Name;
+			String rowName = verticalGridRow.Name;
 			// The root type is read from the live application, so constructing a cell needs the
 			// grid window to exist.
-			if(rootControlType == TestControlsHelper.DXControlTypes.MelnolialGrid) {
-				SearchProperties.Add(PropertyNames.ClassName, "MelnolialGridCell");
+			if(rootControlType == TestControlsHelper.DXControlTypes.VerticalGrid) {
+				SearchProperties.Add(PropertyNames.ClassName, "VerticalGridCell");
 				// For row "Name", record 2 and cell 0 the searched name is
 				// "Name[RecordIndex]2[CellIndex]0".
 				SearchProperties.Add(PropertyNames.Name, rowName + "[RecordIndex]" + recordIndex + "[CellIndex]" + cellIndex);
@@ -41,11 +41,11 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
 			public const string CellWidth = "CellWidth";
 		}		
 		#region Properties
-		public DXMelnolialGridRow Row
+		public DXVerticalGridRow Row
 		{
 			// Assumes the cell sits two levels below the grid; otherwise the row is built with a
 			// null grid.
-			get { return new DXMelnolialGridRow(GetParent().GetParent() as DXMelnolialGrid, this.RowName); }
+			get { return new DXVerticalGridRow(GetParent().GetParent() as DXVerticalGrid, this.RowName); }
 		}
 		public string Text
 		{

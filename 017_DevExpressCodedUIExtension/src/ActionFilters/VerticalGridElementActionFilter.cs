@@ -15,11 +15,11 @@ using Microsoft.VisualStudio.TestTools.UITesting.WinControls;
 
 namespace DevExpress.CodedUIExtension.ActionFilters {
     /// <summary>
-    /// Rewrites the top recorded mouse action on a melnolial grid element into a value-setting step,
+    /// Rewrites the top recorded mouse action on a vertical grid element into a value-setting step,
     /// or drops it; the fields below carry state between separate calls, so only one drag is
     /// tracked at a time.
     /// </summary>
-    class MelnolialGridElementActionFilter {
+    class VerticalGridElementActionFilter {
         #region vars
         /// <summary>
         /// Row position captured on left button down, before any drag moves the row; -1 until the
@@ -35,7 +35,7 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
         protected internal static int mouseUpy = -1;
         #endregion vars
         public static void ProcessRule(IUITestActionStack actionStack, UITestAction lastAction) {
-            MelnolialGridElementBaseTechnologyElement element = actionStack.Peek().UIElement as MelnolialGridElementBaseTechnologyElement;
+            VerticalGridElementBaseTechnologyElement element = actionStack.Peek().UIElement as VerticalGridElementBaseTechnologyElement;
             // Elements hosted inside a lookup editor's popup belong to that editor's filter, so
             // they are handed off before any grid handling.
             LookUpEditBaseTechnologyElement lookUpElement = LookUpEditBasePopupChildrenActionFilter.IfElementLocatedInLookupEditPopupGetLookupEditElement(element.DXParent);
@@ -44,7 +44,7 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
                 return;
             }
             switch(element.ElementInfo.ElementType) {
-                case MelnolialGridElements.Cell: {
+                case VerticalGridElements.Cell: {
                         // A drag that starts on a value cell is not turned into a step; the raw
                         // action is just discarded.
                         if(ActionIdentifier.IsLeftButtonDragOrDragDropAction(lastAction)) {
@@ -53,10 +53,10 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
                             CellClickFilter(actionStack);
                         break;
                     }
-                case MelnolialGridElements.CellText:
-                case MelnolialGridElements.HeaderCell:
-                case MelnolialGridElements.HeaderCellImage:
-                case MelnolialGridElements.Row: {
+                case VerticalGridElements.CellText:
+                case VerticalGridElements.HeaderCell:
+                case VerticalGridElements.HeaderCellImage:
+                case VerticalGridElements.Row: {
                         // A press only records the starting position and leaves the stack as it
                         // is; the later click or drag action reads these values.
                         if(ActionIdentifier.IsMouseLeftButtonDown(lastAction)) {
@@ -71,29 +71,29 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
                         }
                         break;
                     }
-                case MelnolialGridElements.HeaderSeparator: {
+                case VerticalGridElements.HeaderSeparator: {
                         if(ActionIdentifier.IsLeftButtonDragOrDragDropAction(lastAction))
-                            HeaderSeparatorDragFilter(actionStack, element as MelnolialGridHeaderSeparatorTechnologyElement);
+                            HeaderSeparatorDragFilter(actionStack, element as VerticalGridHeaderSeparatorTechnologyElement);
                         break;
                     }
-                case MelnolialGridElements.RecordValueEdge: {
+                case VerticalGridElements.RecordValueEdge: {
                         if(ActionIdentifier.IsLeftButtonDragOrDragDropAction(lastAction))
-                            RecordValueEdgeDragFilter(actionStack, element as MelnolialGridRecordValueEdgeTechnologyElement);
+                            RecordValueEdgeDragFilter(actionStack, element as VerticalGridRecordValueEdgeTechnologyElement);
                         break;
                     }
-                case MelnolialGridElements.RowEdge: {
+                case VerticalGridElements.RowEdge: {
                         if(ActionIdentifier.IsLeftButtonDragOrDragDropAction(lastAction))
-                            RowEdgeDragFilter(actionStack, element as MelnolialGridRowEdgeTechnologyElement);
+                            RowEdgeDragFilter(actionStack, element as VerticalGridRowEdgeTechnologyElement);
                         break;
                     }
-                case MelnolialGridElements.MultiEditorCellSeparator: {
+                case VerticalGridElements.MultiEditorCellSeparator: {
                         if(ActionIdentifier.IsLeftButtonDragOrDragDropAction(lastAction))
-                            MultiEditorCellSeparatorDragFilter(actionStack, element as MelnolialGridMultiEditorCellSeparatorTechnologyElement);
+                            MultiEditorCellSeparatorDragFilter(actionStack, element as VerticalGridMultiEditorCellSeparatorTechnologyElement);
                         break;
                     }
-                case MelnolialGridElements.BandEdge: {
+                case VerticalGridElements.BandEdge: {
                         if(ActionIdentifier.IsLeftButtonDragOrDragDropAction(lastAction))
-                            BandEdgeDragFilter(actionStack, element as MelnolialGridBandEdgeTechnologyElement);
+                            BandEdgeDragFilter(actionStack, element as VerticalGridBandEdgeTechnologyElement);
                         break;
                     }
                 // Other element types keep their recorded action unchanged.
@@ -104,47 +104,47 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
         public static void CellClickFilter(IUITestActionStack actionStack) {
             UITestAction peekAction = actionStack.Peek();
             if(ActionIdentifier.IsMouseLeftClickOrDoubleClickAction(peekAction)) {
-                SetFocus(actionStack, peekAction.UIElement as MelnolialGridCellTechnologyElement);
+                SetFocus(actionStack, peekAction.UIElement as VerticalGridCellTechnologyElement);
             }
         }
         /// <summary>
         /// Replaces a double click with the row's expanded state after the grid has toggled it, so
         /// the step replays as a state rather than a click.
         /// </summary>
-        public static void RowExpandFilter(IUITestActionStack actionStack, MelnolialGridElementBaseTechnologyElement element) {
+        public static void RowExpandFilter(IUITestActionStack actionStack, VerticalGridElementBaseTechnologyElement element) {
             actionStack.Pop();
             // Gives the grid time to apply the toggle before its expanded state is read; reading
             // too early would record the old state.
             Thread.Sleep(100);
-            MelnolialGridRowTechnologyElement row = GetRowByElement(element);
+            VerticalGridRowTechnologyElement row = GetRowByElement(element);
             SetValueAction action = new SetValueAction(row, row.Expanded);
             action.Comment = "Expanded";
             actionStack.Push(action);
         }
 
-        public static void HeaderSeparatorDragFilter(IUITestActionStack actionStack, MelnolialGridHeaderSeparatorTechnologyElement separator) {
+        public static void HeaderSeparatorDragFilter(IUITestActionStack actionStack, VerticalGridHeaderSeparatorTechnologyElement separator) {
             actionStack.Pop();
             Thread.Sleep(100);
             // The separator's parent is expected to be the grid itself; a different parent makes
             // the cast null and the property read throws.
-            var action = new SetValueAction((separator.DXParent as MelnolialGridTechnologyElement), (separator.DXParent as MelnolialGridTechnologyElement).RowHeaderWidth);
+            var action = new SetValueAction((separator.DXParent as VerticalGridTechnologyElement), (separator.DXParent as VerticalGridTechnologyElement).RowHeaderWidth);
             action.Comment = "RowHeaderWidth";
             actionStack.Push(action);
         }
 
-        public static void RecordValueEdgeDragFilter(IUITestActionStack actionStack, MelnolialGridRecordValueEdgeTechnologyElement separator) {
+        public static void RecordValueEdgeDragFilter(IUITestActionStack actionStack, VerticalGridRecordValueEdgeTechnologyElement separator) {
             actionStack.Pop();
             Thread.Sleep(100);
-            var action = new SetValueAction((separator.DXParent as MelnolialGridTechnologyElement), (separator.DXParent as MelnolialGridTechnologyElement).RecordWidth);
+            var action = new SetValueAction((separator.DXParent as VerticalGridTechnologyElement), (separator.DXParent as VerticalGridTechnologyElement).RecordWidth);
             action.Comment = "RecordWidth";
             actionStack.Push(action);
         }
 
-        public static void RowEdgeDragFilter(IUITestActionStack actionStack, MelnolialGridRowEdgeTechnologyElement separator) {
+        public static void RowEdgeDragFilter(IUITestActionStack actionStack, VerticalGridRowEdgeTechnologyElement separator) {
             actionStack.Pop();
             Thread.Sleep(100);
             // A row edge belongs to a row, so the height is read from the row, not the grid.
-            var action = new SetValueAction((separator.DXParent as MelnolialGridRowTechnologyElement), (separator.DXParent as MelnolialGridRowTechnologyElement).RowHeight);
+            var action = new SetValueAction((separator.DXParent as VerticalGridRowTechnologyElement), (separator.DXParent as VerticalGridRowTechnologyElement).RowHeight);
             action.Comment = "RowHeight";
             actionStack.Push(action);
         }
@@ -153,33 +153,33 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
         /// A band edge drag changes the same record width as a record value edge, and records it
         /// the same way.
         /// </summary>
-        public static void BandEdgeDragFilter(IUITestActionStack actionStack, MelnolialGridBandEdgeTechnologyElement separator) {
+        public static void BandEdgeDragFilter(IUITestActionStack actionStack, VerticalGridBandEdgeTechnologyElement separator) {
             actionStack.Pop();
             Thread.Sleep(100);
-            var action = new SetValueAction((separator.DXParent as MelnolialGridTechnologyElement), (separator.DXParent as MelnolialGridTechnologyElement).RecordWidth);
+            var action = new SetValueAction((separator.DXParent as VerticalGridTechnologyElement), (separator.DXParent as VerticalGridTechnologyElement).RecordWidth);
             action.Comment = "RecordWidth";
             actionStack.Push(action);
         }
 
-        public static void MultiEditorCellSeparatorDragFilter(IUITestActionStack actionStack, MelnolialGridMultiEditorCellSeparatorTechnologyElement separatorOrCell) {
+        public static void MultiEditorCellSeparatorDragFilter(IUITestActionStack actionStack, VerticalGridMultiEditorCellSeparatorTechnologyElement separatorOrCell) {
             actionStack.Pop();
             Thread.Sleep(100);
             SetValueAction action;
-            MelnolialGridElementInfo info = separatorOrCell.ElementInfo;
+            VerticalGridElementInfo info = separatorOrCell.ElementInfo;
             // A record index of -1 marks a separator between header cells; any other index is a
             // separator between value cells of that record.
             if(separatorOrCell.ElementInfo.RecordIndex == -1) {
                 // The element info is reused with a new type so a header cell or value cell
                 // element can be built on the same position and its row reached through its
                 // parent.
-                info.ElementType = MelnolialGridElements.HeaderCell;
-                MelnolialGridHeaderCellTechnologyElement headerCell = new MelnolialGridHeaderCellTechnologyElement(separatorOrCell.DXParent.DXParent as MelnolialGridTechnologyElement, info);
-                action = new SetValueAction((headerCell.DXParent as MelnolialGridRowTechnologyElement), (headerCell.DXParent as MelnolialGridRowTechnologyElement).HeaderCellLengths);
+                info.ElementType = VerticalGridElements.HeaderCell;
+                VerticalGridHeaderCellTechnologyElement headerCell = new VerticalGridHeaderCellTechnologyElement(separatorOrCell.DXParent.DXParent as VerticalGridTechnologyElement, info);
+                action = new SetValueAction((headerCell.DXParent as VerticalGridRowTechnologyElement), (headerCell.DXParent as VerticalGridRowTechnologyElement).HeaderCellLengths);
                 action.Comment = "HeaderCellLengths";
             } else {
-                info.ElementType = MelnolialGridElements.Cell;
-                MelnolialGridCellTechnologyElement cell = new MelnolialGridCellTechnologyElement(separatorOrCell.DXParent.DXParent as MelnolialGridTechnologyElement, info);
-                action = new SetValueAction((cell.DXParent as MelnolialGridRowTechnologyElement), (cell.DXParent as MelnolialGridRowTechnologyElement).CellLengths);
+                info.ElementType = VerticalGridElements.Cell;
+                VerticalGridCellTechnologyElement cell = new VerticalGridCellTechnologyElement(separatorOrCell.DXParent.DXParent as VerticalGridTechnologyElement, info);
+                action = new SetValueAction((cell.DXParent as VerticalGridRowTechnologyElement), (cell.DXParent as VerticalGridRowTechnologyElement).CellLengths);
                 action.Comment = "CellLengths";
             }
             actionStack.Push(action);
@@ -189,7 +189,7 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
         /// Turns a finished row drag into a "DraggingDestination" step when the grid reports a real
         /// move; otherwise it retargets or drops the raw drag.
         /// </summary>
-        public static void RowDragFilter(IUITestActionStack actionStack, MelnolialGridElementBaseTechnologyElement rowOrHeaderCell) {
+        public static void RowDragFilter(IUITestActionStack actionStack, VerticalGridElementBaseTechnologyElement rowOrHeaderCell) {
             Thread.Sleep(100);
             string parentRow;
             bool isOnDragAndDrop, isOnDragness;
@@ -197,13 +197,13 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
                 var row = GetRowByElement(rowOrHeaderCell);
                 // Only rows and header parts pass their parent row; other elements send null, so
                 // the grid resolves the parent itself.
-                if(rowOrHeaderCell is MelnolialGridRowTechnologyElement || rowOrHeaderCell is MelnolialGridHeaderCellTechnologyElement || rowOrHeaderCell is MelnolialGridHeaderCellImageTechnologyElement)
+                if(rowOrHeaderCell is VerticalGridRowTechnologyElement || rowOrHeaderCell is VerticalGridHeaderCellTechnologyElement || rowOrHeaderCell is VerticalGridHeaderCellImageTechnologyElement)
                     parentRow = row.ParentRow;
                 else parentRow = null;
                 // Keeps the parent before the call, because the call may overwrite parentRow with
                 // the destination parent.
                 string rootRow = parentRow;
-                var effect = IpcConnectionHelper.GetRemoteObject(rowOrHeaderCell.WindowHandle).MelnolialGridMethods.GetDragRowEffect(rowOrHeaderCell.WindowHandle,
+                var effect = IpcConnectionHelper.GetRemoteObject(rowOrHeaderCell.WindowHandle).VerticalGridMethods.GetDragRowEffect(rowOrHeaderCell.WindowHandle,
                     rowOrHeaderCell.ElementInfo.RowName, ref parentRow, oldRowVisibleIndex, oldParentRowName, out isOnDragAndDrop, out isOnDragness);
                 if(effect != null && effect != "None" && isOnDragAndDrop && !isOnDragness) {
                     SetValueAction action;
@@ -253,7 +253,7 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
         /// Pushes a focused cell or row step beneath the triggering click, so replay sets focus
         /// first and then performs the click.
         /// </summary>
-        public static void SetFocus(IUITestActionStack actionStack, MelnolialGridElementBaseTechnologyElement element) {
+        public static void SetFocus(IUITestActionStack actionStack, VerticalGridElementBaseTechnologyElement element) {
             UITestAction lastActionPerformed = actionStack.Pop();
             // A closed element leaves the click popped and nothing pushed, so the action is
             // dropped from the recording.
@@ -264,9 +264,9 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
             string rowName;
             int recordIndex;
             int cellIndex;
-            if(IpcConnectionHelper.GetRemoteObject(element.WindowHandle).MelnolialGridMethods.GetMelnolialGridFocus(element.WindowHandle, out rowName, out recordIndex, out cellIndex)) {
+            if(IpcConnectionHelper.GetRemoteObject(element.WindowHandle).VerticalGridMethods.GetVerticalGridFocus(element.WindowHandle, out rowName, out recordIndex, out cellIndex)) {
                 if(rowName != null) {
-                    MelnolialGridRowTechnologyElement row = GetRowByElement(element);
+                    VerticalGridRowTechnologyElement row = GetRowByElement(element);
                     if(row != null) {
                         // Both indexes must be valid to record a cell, encoded as row name,
                         // "[RecordIndex]" and "[CellIndex]"; otherwise only the row name is
@@ -289,12 +289,12 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
         /// Header cells and value cells sit directly under their row, header images one level
         /// deeper; any other element not a row yields null.
         /// </summary>
-        protected static MelnolialGridRowTechnologyElement GetRowByElement(MelnolialGridElementBaseTechnologyElement element) {
-            if(element is MelnolialGridHeaderCellTechnologyElement || element is MelnolialGridCellTechnologyElement)
-                return element.DXParent as MelnolialGridRowTechnologyElement;
-            if(element is MelnolialGridHeaderCellImageTechnologyElement)
-                return element.DXParent.DXParent as MelnolialGridRowTechnologyElement;
-            return element as MelnolialGridRowTechnologyElement;
+        protected static VerticalGridRowTechnologyElement GetRowByElement(VerticalGridElementBaseTechnologyElement element) {
+            if(element is VerticalGridHeaderCellTechnologyElement || element is VerticalGridCellTechnologyElement)
+                return element.DXParent as VerticalGridRowTechnologyElement;
+            if(element is VerticalGridHeaderCellImageTechnologyElement)
+                return element.DXParent.DXParent as VerticalGridRowTechnologyElement;
+            return element as VerticalGridRowTechnologyElement;
         }
         /// <summary>
         /// Walks up the grid element tree until it leaves the DX element types, matching on window

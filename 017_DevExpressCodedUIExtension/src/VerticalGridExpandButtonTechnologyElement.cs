@@ -8,17 +8,17 @@ namespace DevExpress.CodedUIExtension {
 	/// Expand button of a row; Expanded and Style are read through the cached VariableInfo.
 	/// </summary>
 	[ComVisible(true)]
-	public class MelnolialGridExpandButtonTechnologyElement : MelnolialGridRowChildBaseTechnologyElement {
-		public MelnolialGridExpandButtonTechnologyElement(MelnolialGridTechnologyElement melnolialGrid, MelnolialGridElementInfo elementInfo) : base(melnolialGrid, elementInfo) { }
-		public MelnolialGridExpandButtonTechnologyElement(MelnolialGridRowTechnologyElement melnolialGridRow, string name) : base(melnolialGridRow, name) { }
-		public override void SetElementType(ref MelnolialGridElementInfo elementInfo) {
-			elementInfo.ElementType = MelnolialGridElements.ExpandButton;
+	public class VerticalGridExpandButtonTechnologyElement : VerticalGridRowChildBaseTechnologyElement {
+		public VerticalGridExpandButtonTechnologyElement(VerticalGridTechnologyElement verticalGrid, VerticalGridElementInfo elementInfo) : base(verticalGrid, elementInfo) { }
+		public VerticalGridExpandButtonTechnologyElement(VerticalGridRowTechnologyElement verticalGridRow, string name) : base(verticalGridRow, name) { }
+		public override void SetElementType(ref VerticalGridElementInfo elementInfo) {
+			elementInfo.ElementType = VerticalGridElements.ExpandButton;
 		}
 		public override string ControlTypeName {
 			get {
 				if(IsPropertyGridControlElement(Parent))
 					return TestControlsHelper.DXControlTypes.PropertyGridExpandButton;
-				return TestControlsHelper.DXControlTypes.MelnolialGridExpandButton;
+				return TestControlsHelper.DXControlTypes.VerticalGridExpandButton;
 			}
 		}
 		public bool Expanded { get { return VariableInfo.Expanded; } }
@@ -27,7 +27,7 @@ namespace DevExpress.CodedUIExtension {
 			get {
 				if(IsPropertyGridControlElement(Parent))
 					return "PropertyGridExpandButton";
-				return "MelnolialGridExpandButton";
+				return "VerticalGridExpandButton";
 			}
 		}
 		protected override string GetFriendlyName() {

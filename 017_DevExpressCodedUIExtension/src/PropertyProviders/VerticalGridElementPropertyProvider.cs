@@ -11,22 +11,22 @@ using DevExpress.CodedUIExtension.DXTestControls.v22_2;
 
 namespace DevExpress.CodedUIExtension.PropertyProviders {
 	/// <summary>
-	/// Sends changes for melnolial grid rows and cells. Other element kinds are ignored.
+	/// Sends changes for vertical grid rows and cells. Other element kinds are ignored.
 	/// </summary>
-	public class MelnolialGridElementPropertyProvider {
-		public static void SetPropertyValue(UITestControl uiTestControl, MelnolialGridElementBaseTechnologyElement technologyElement, string propertyName, object propertyValue) {
-			if(technologyElement is MelnolialGridRowTechnologyElement) {
-				SetRowPropertyValue(uiTestControl, (technologyElement as MelnolialGridRowTechnologyElement), propertyName, propertyValue);
+	public class VerticalGridElementPropertyProvider {
+		public static void SetPropertyValue(UITestControl uiTestControl, VerticalGridElementBaseTechnologyElement technologyElement, string propertyName, object propertyValue) {
+			if(technologyElement is VerticalGridRowTechnologyElement) {
+				SetRowPropertyValue(uiTestControl, (technologyElement as VerticalGridRowTechnologyElement), propertyName, propertyValue);
 				return;
 			}
-			if(technologyElement is MelnolialGridCellTechnologyElement) {
-				SetCellPropertyValue(uiTestControl, (technologyElement as MelnolialGridCellTechnologyElement), propertyName, propertyValue);
+			if(technologyElement is VerticalGridCellTechnologyElement) {
+				SetCellPropertyValue(uiTestControl, (technologyElement as VerticalGridCellTechnologyElement), propertyName, propertyValue);
 				return;
 			}
 		}
-		protected static void SetRowPropertyValue(UITestControl uiTestControl, MelnolialGridRowTechnologyElement row, string propertyName, object propertyValue) {
+		protected static void SetRowPropertyValue(UITestControl uiTestControl, VerticalGridRowTechnologyElement row, string propertyName, object propertyValue) {
 			// Edits are made on the row's VariableInfo, and that object is what gets sent.
-			MelnolialGridElementVariableInfo variableInfo = row.VariableInfo;
+			VerticalGridElementVariableInfo variableInfo = row.VariableInfo;
 			if(propertyName == "Expanded") {
 				variableInfo.Expanded = (bool)propertyValue;
 			} else if(propertyName == "Fixed") {
@@ -47,10 +47,10 @@ namespace DevExpress.CodedUIExtension.PropertyProviders {
 				variableInfo.CellLengths = (string)propertyValue;
 				// CellLengths and HeaderCellLengths are sent here, and they reach the final else
 				// below as well, so each of them is sent twice.
-				IpcConnectionHelper.GetRemoteObject(row.WindowHandle).MelnolialGridMethods.ApplyMelnolialGridElementVariableInfo(row.WindowHandle, row.ElementInfo, variableInfo);
+				IpcConnectionHelper.GetRemoteObject(row.WindowHandle).VerticalGridMethods.ApplyVerticalGridElementVariableInfo(row.WindowHandle, row.ElementInfo, variableInfo);
 			} else if(propertyName == "HeaderCellLengths") {
 				variableInfo.HeaderCellLengths = (string)propertyValue;
-				IpcConnectionHelper.GetRemoteObject(row.WindowHandle).MelnolialGridMethods.ApplyMelnolialGridElementVariableInfo(row.WindowHandle, row.ElementInfo, variableInfo);
+				IpcConnectionHelper.GetRemoteObject(row.WindowHandle).VerticalGridMethods.ApplyVerticalGridElementVariableInfo(row.WindowHandle, row.ElementInfo, variableInfo);
 			}
 			// This is a separate if, not part of the else-if chain above. Every property except
 			// DraggingDestination falls to the else and is applied.
@@ -66,25 +66,25 @@ namespace DevExpress.CodedUIExtension.PropertyProviders {
 						parentRowName = Utilities.GetStringBetweenTwoSubstrings((string)propertyValue, null, "[Row]");
 						sourceRowName = Utilities.GetStringBetweenTwoSubstrings((string)propertyValue, "[Row]", "[ParentName]");
 						rowIndex = Utilities.GetStringBetweenTwoSubstrings((string)propertyValue, "[ParentName]", null);
-						IpcConnectionHelper.GetRemoteObject(row.WindowHandle).MelnolialGridMethods.DragRowAction(row.WindowHandle, row.ElementInfo.RowName, sourceRowName, rowIndex, parentRowName);
+						IpcConnectionHelper.GetRemoteObject(row.WindowHandle).VerticalGridMethods.DragRowAction(row.WindowHandle, row.ElementInfo.RowName, sourceRowName, rowIndex, parentRowName);
 						return;
 					} else {
 						parentRowName = (string)propertyValue;
-						IpcConnectionHelper.GetRemoteObject(row.WindowHandle).MelnolialGridMethods.DragRowAction(row.WindowHandle, row.ElementInfo.RowName, sourceRowName, rowIndex, parentRowName);
+						IpcConnectionHelper.GetRemoteObject(row.WindowHandle).VerticalGridMethods.DragRowAction(row.WindowHandle, row.ElementInfo.RowName, sourceRowName, rowIndex, parentRowName);
 						// "MoveToEnd" is a special parent value. For it, the customization tab
 						// page is not opened.
 						if(parentRowName != "MoveToEnd") {
-							IpcConnectionHelper.GetRemoteObject(row.WindowHandle).MelnolialGridMethods.OpenRightCustomizationTabPage(row.WindowHandle, row.ElementInfo.RowName);
+							IpcConnectionHelper.GetRemoteObject(row.WindowHandle).VerticalGridMethods.OpenRightCustomizationTabPage(row.WindowHandle, row.ElementInfo.RowName);
 						}
 						return;
 					}
 				}
 			} else {
-				IpcConnectionHelper.GetRemoteObject(row.WindowHandle).MelnolialGridMethods.ApplyMelnolialGridElementVariableInfo(row.WindowHandle, row.ElementInfo, variableInfo);
+				IpcConnectionHelper.GetRemoteObject(row.WindowHandle).VerticalGridMethods.ApplyVerticalGridElementVariableInfo(row.WindowHandle, row.ElementInfo, variableInfo);
 			}
 		}
-		protected static void SetCellPropertyValue(UITestControl uiTestControl, MelnolialGridCellTechnologyElement cell, string propertyName, object propertyValue) {
-			MelnolialGridElementVariableInfo variableInfo = cell.VariableInfo;
+		protected static void SetCellPropertyValue(UITestControl uiTestControl, VerticalGridCellTechnologyElement cell, string propertyName, object propertyValue) {
+			VerticalGridElementVariableInfo variableInfo = cell.VariableInfo;
 			string valueAsString;
 			// A null value stays null instead of being converted, so the Value case can send a
 			// null value with a null type name.
@@ -94,38 +94,38 @@ namespace DevExpress.CodedUIExtension.PropertyProviders {
 				valueAsString = null;
 			}
 			switch (propertyName) {
-				case DXPropertyNames.MelnolialGridCell.CellWidth:
+				case DXPropertyNames.VerticalGridCell.CellWidth:
 					if(propertyValue is int) {
 						variableInfo.Width = (int)propertyValue;
 					} else {
 						variableInfo.Width = CodedUIUtils.ConvertFromString<int>((string)propertyValue);
 					}
-					IpcConnectionHelper.GetRemoteObject(cell.WindowHandle).MelnolialGridMethods.ApplyMelnolialGridElementVariableInfo(cell.WindowHandle, cell.ElementInfo, variableInfo);
+					IpcConnectionHelper.GetRemoteObject(cell.WindowHandle).VerticalGridMethods.ApplyVerticalGridElementVariableInfo(cell.WindowHandle, cell.ElementInfo, variableInfo);
 					break;
-				case DXPropertyNames.MelnolialGridCell.ValueAsString:
+				case DXPropertyNames.VerticalGridCell.ValueAsString:
 					variableInfo.Value.ValueAsString = valueAsString;
 					// The type name comes from the cell's current value, so the string is
 					// converted back to the type the cell holds now.
 					variableInfo.Value.ValueTypeName = cell.Value.GetType().FullName;
-					IpcConnectionHelper.GetRemoteObject(cell.WindowHandle).MelnolialGridMethods.ApplyMelnolialGridElementVariableInfo(cell.WindowHandle, cell.ElementInfo, variableInfo);
+					IpcConnectionHelper.GetRemoteObject(cell.WindowHandle).VerticalGridMethods.ApplyVerticalGridElementVariableInfo(cell.WindowHandle, cell.ElementInfo, variableInfo);
 					break;
-				case DXPropertyNames.MelnolialGridCell.Value:
+				case DXPropertyNames.VerticalGridCell.Value:
 					variableInfo.Value.ValueAsString = valueAsString;
 					if(propertyValue != null) {
 						variableInfo.Value.ValueTypeName = propertyValue.GetType().FullName;
 					} else {
 						variableInfo.Value.ValueTypeName = null;
 					}
-					IpcConnectionHelper.GetRemoteObject(cell.WindowHandle).MelnolialGridMethods.ApplyMelnolialGridElementVariableInfo(cell.WindowHandle, cell.ElementInfo, variableInfo);
+					IpcConnectionHelper.GetRemoteObject(cell.WindowHandle).VerticalGridMethods.ApplyVerticalGridElementVariableInfo(cell.WindowHandle, cell.ElementInfo, variableInfo);
 					break;
-				case DXPropertyNames.MelnolialGridCell.ActiveEditorValue:
-					IntPtr remoteActiveEditorHandle = IpcConnectionHelper.GetRemoteObject(cell.WindowHandle).MelnolialGridMethods.GetMelnolialGridActiveEditorHandleOrSetActiveEditor(cell.WindowHandle, cell.ElementInfo.RowName, cell.ElementInfo.RecordIndex, cell.ElementInfo.CellIndex);
+				case DXPropertyNames.VerticalGridCell.ActiveEditorValue:
+					IntPtr remoteActiveEditorHandle = IpcConnectionHelper.GetRemoteObject(cell.WindowHandle).VerticalGridMethods.GetVerticalGridActiveEditorHandleOrSetActiveEditor(cell.WindowHandle, cell.ElementInfo.RowName, cell.ElementInfo.RecordIndex, cell.ElementInfo.CellIndex);
 					if(remoteActiveEditorHandle == IntPtr.Zero) {
 						// The first call may only activate the editor, so it returns Zero. After a
 						// 50 ms pause the call is tried once more. If it is still Zero, the value
 						// is dropped.
 						Thread.Sleep(50);
-						remoteActiveEditorHandle = IpcConnectionHelper.GetRemoteObject(cell.WindowHandle).MelnolialGridMethods.GetMelnolialGridActiveEditorHandleOrSetActiveEditor(cell.WindowHandle, cell.ElementInfo.RowName, cell.ElementInfo.RecordIndex, cell.ElementInfo.CellIndex);
+						remoteActiveEditorHandle = IpcConnectionHelper.GetRemoteObject(cell.WindowHandle).VerticalGridMethods.GetVerticalGridActiveEditorHandleOrSetActiveEditor(cell.WindowHandle, cell.ElementInfo.RowName, cell.ElementInfo.RecordIndex, cell.ElementInfo.CellIndex);
 					}
 					if(remoteActiveEditorHandle != IntPtr.Zero) {
 						IpcConnectionHelper.GetRemoteObject(remoteActiveEditorHandle).SetProperty(remoteActiveEditorHandle, DXPropertyNames.TextEdit.EditValue, valueAsString, cell.Value.GetType().ToString());

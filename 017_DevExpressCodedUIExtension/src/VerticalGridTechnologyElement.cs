@@ -5,10 +5,10 @@ using DevExpress.Utils.CodedUISupport;
 
 namespace DevExpress.CodedUIExtension {
 	[System.Runtime.InteropServices.ComVisible(true)]
-	public class MelnolialGridTechnologyElement : DXTechnologyElement {
-		public MelnolialGridTechnologyElement(IntPtr windowHandle) : base(windowHandle) { }
+	public class VerticalGridTechnologyElement : DXTechnologyElement {
+		public VerticalGridTechnologyElement(IntPtr windowHandle) : base(windowHandle) { }
 		public override string ControlTypeName {
-			get { return TestControlsHelper.DXControlTypes.MelnolialGrid; }
+			get { return TestControlsHelper.DXControlTypes.VerticalGrid; }
 		}
 		/// <summary>
 		/// Builds "ClassName[Row]r[RecordIndex]i[CellIndex]c" from the grid element under the
@@ -21,61 +21,61 @@ namespace DevExpress.CodedUIExtension {
 			activeEditor.GetBoundingRectangle(out rectActiveEditorLeft, out rectActiveEditorTop, out rectActiveEditorWidth, out rectActiveEditorHeight);
 			// Screen rectangles become grid-relative here: an editor at left 150 in a grid at left
 			// 100 is looked up at x 52.
-			MelnolialGridElementInfo elementInfo = IpcConnectionHelper.GetRemoteObject(WindowHandle).MelnolialGridMethods.GetMelnolialGridElementFromPoint(WindowHandle, rectActiveEditorLeft - rectVGLeft + 2, rectActiveEditorTop - rectVGTop);
-			return elementInfo.ElementType == MelnolialGridElements.Cell ? activeEditor.ClassName + "[Row]" + elementInfo.RowName + "[RecordIndex]" + elementInfo.RecordIndex + "[CellIndex]" + elementInfo.CellIndex : null;
+			VerticalGridElementInfo elementInfo = IpcConnectionHelper.GetRemoteObject(WindowHandle).VerticalGridMethods.GetVerticalGridElementFromPoint(WindowHandle, rectActiveEditorLeft - rectVGLeft + 2, rectActiveEditorTop - rectVGTop);
+			return elementInfo.ElementType == VerticalGridElements.Cell ? activeEditor.ClassName + "[Row]" + elementInfo.RowName + "[RecordIndex]" + elementInfo.RecordIndex + "[CellIndex]" + elementInfo.CellIndex : null;
 		}
 		public override IUITechnologyElement GetChildFromPoint(int pointX, int pointY) {
 			// The remote lookup takes a point relative to the grid, so the screen coordinates are
 			// converted first.
 			this.GetRelativePointFromScreenPoint(ref pointX, ref pointY);
-			MelnolialGridElementInfo elementInfo = IpcConnectionHelper.GetRemoteObject(WindowHandle).MelnolialGridMethods.GetMelnolialGridElementFromPoint(WindowHandle, pointX, pointY);
+			VerticalGridElementInfo elementInfo = IpcConnectionHelper.GetRemoteObject(WindowHandle).VerticalGridMethods.GetVerticalGridElementFromPoint(WindowHandle, pointX, pointY);
 			// None and any unlisted element type map to the grid itself, so a hit test here always
 			// returns an element.
 			switch(elementInfo.ElementType) {
-				case MelnolialGridElements.Row: return new MelnolialGridRowTechnologyElement(this, elementInfo);
-				case MelnolialGridElements.CategoryRow: return new MelnolialGridCategoryRowTechnologyElement(this, elementInfo);
-				case MelnolialGridElements.Cell: return new MelnolialGridCellTechnologyElement(this, elementInfo);
-				case MelnolialGridElements.HeaderCell: return new MelnolialGridHeaderCellTechnologyElement(this, elementInfo);
-				case MelnolialGridElements.ExpandButton: return new MelnolialGridExpandButtonTechnologyElement(this, elementInfo);
-				case MelnolialGridElements.RecordValueEdge: return new MelnolialGridRecordValueEdgeTechnologyElement(this, elementInfo);
-				case MelnolialGridElements.HeaderSeparator: return new MelnolialGridHeaderSeparatorTechnologyElement(this, elementInfo);
-				case MelnolialGridElements.RowEdge: return new MelnolialGridRowEdgeTechnologyElement(this, elementInfo);
-				case MelnolialGridElements.MultiEditorCellSeparator: return new MelnolialGridMultiEditorCellSeparatorTechnologyElement(this, elementInfo);
-				case MelnolialGridElements.BandEdge: return new MelnolialGridBandEdgeTechnologyElement(this, elementInfo);
-				case MelnolialGridElements.HeaderCellImage: return new MelnolialGridHeaderCellImageTechnologyElement(this, elementInfo);
-				case MelnolialGridElements.None: return this;
+				case VerticalGridElements.Row: return new VerticalGridRowTechnologyElement(this, elementInfo);
+				case VerticalGridElements.CategoryRow: return new VerticalGridCategoryRowTechnologyElement(this, elementInfo);
+				case VerticalGridElements.Cell: return new VerticalGridCellTechnologyElement(this, elementInfo);
+				case VerticalGridElements.HeaderCell: return new VerticalGridHeaderCellTechnologyElement(this, elementInfo);
+				case VerticalGridElements.ExpandButton: return new VerticalGridExpandButtonTechnologyElement(this, elementInfo);
+				case VerticalGridElements.RecordValueEdge: return new VerticalGridRecordValueEdgeTechnologyElement(this, elementInfo);
+				case VerticalGridElements.HeaderSeparator: return new VerticalGridHeaderSeparatorTechnologyElement(this, elementInfo);
+				case VerticalGridElements.RowEdge: return new VerticalGridRowEdgeTechnologyElement(this, elementInfo);
+				case VerticalGridElements.MultiEditorCellSeparator: return new VerticalGridMultiEditorCellSeparatorTechnologyElement(this, elementInfo);
+				case VerticalGridElements.BandEdge: return new VerticalGridBandEdgeTechnologyElement(this, elementInfo);
+				case VerticalGridElements.HeaderCellImage: return new VerticalGridHeaderCellImageTechnologyElement(this, elementInfo);
+				case VerticalGridElements.None: return this;
 			}
 			return this;
 		}
 		public override Microsoft.VisualStudio.TestTools.UITest.Extension.UITechnologyElement[] GetChildren(SearchProperties searchProperties) {
 			List<UITechnologyElement> children = new List<UITechnologyElement>();			
 			switch(searchProperties.ClassName.Value) {
-				case TestControlsHelper.DXClassNames.MelnolialGridRow:
+				case TestControlsHelper.DXClassNames.VerticalGridRow:
 				case TestControlsHelper.DXClassNames.PropertyGridRow:
-					children.Add(new MelnolialGridRowTechnologyElement(this, searchProperties.Name.Value));
+					children.Add(new VerticalGridRowTechnologyElement(this, searchProperties.Name.Value));
 					break;
-				case TestControlsHelper.DXClassNames.MelnolialGridCategoryRow:
+				case TestControlsHelper.DXClassNames.VerticalGridCategoryRow:
 				case TestControlsHelper.DXClassNames.PropertyGridCategoryRow:
-					children.Add(new MelnolialGridCategoryRowTechnologyElement(this, searchProperties.Name.Value));
+					children.Add(new VerticalGridCategoryRowTechnologyElement(this, searchProperties.Name.Value));
 					break;
-				case TestControlsHelper.DXClassNames.MelnolialGridBandEdge:
+				case TestControlsHelper.DXClassNames.VerticalGridBandEdge:
 				case TestControlsHelper.DXClassNames.PropertyGridBandEdge:
-					children.Add(new MelnolialGridBandEdgeTechnologyElement(this, searchProperties.Name.Value));
+					children.Add(new VerticalGridBandEdgeTechnologyElement(this, searchProperties.Name.Value));
 					break;
-				case TestControlsHelper.DXClassNames.MelnolialGridHeaderSeparator:
+				case TestControlsHelper.DXClassNames.VerticalGridHeaderSeparator:
 				case TestControlsHelper.DXClassNames.PropertyGridHeaderSeparator:
-					children.Add(new MelnolialGridHeaderSeparatorTechnologyElement(this, searchProperties.Name.Value));
+					children.Add(new VerticalGridHeaderSeparatorTechnologyElement(this, searchProperties.Name.Value));
 					break;
-				case TestControlsHelper.DXClassNames.MelnolialGridRecordValueEdge:
+				case TestControlsHelper.DXClassNames.VerticalGridRecordValueEdge:
 				case TestControlsHelper.DXClassNames.PropertyGridRecordValueEdge:
-					children.Add(new MelnolialGridRecordValueEdgeTechnologyElement(this, searchProperties.Name.Value));
+					children.Add(new VerticalGridRecordValueEdgeTechnologyElement(this, searchProperties.Name.Value));
 					break;			
 				case TestControlsHelper.DXClassNames.CustomizationForm:
 					// A zero handle gets one immediate retry. If it is still zero, nothing is
 					// added and the search falls back to the base.
-					IntPtr ownerHandle = IpcConnectionHelper.GetRemoteObject(WindowHandle).MelnolialGridMethods.GetCustomizationFormHandleOrShowIt(WindowHandle);
+					IntPtr ownerHandle = IpcConnectionHelper.GetRemoteObject(WindowHandle).VerticalGridMethods.GetCustomizationFormHandleOrShowIt(WindowHandle);
 					if(ownerHandle == IntPtr.Zero) {
-						ownerHandle = IpcConnectionHelper.GetRemoteObject(WindowHandle).MelnolialGridMethods.GetCustomizationFormHandleOrShowIt(WindowHandle);
+						ownerHandle = IpcConnectionHelper.GetRemoteObject(WindowHandle).VerticalGridMethods.GetCustomizationFormHandleOrShowIt(WindowHandle);
 					}
 					if(ownerHandle != IntPtr.Zero) {
 						children.Add(UIElementFactory.GetUIElement(ownerHandle));
@@ -90,12 +90,12 @@ namespace DevExpress.CodedUIExtension {
 				string rowName = string.Empty;
 				int recordIndex, cellIndex;
 				SetOwnerActiveEditorParameters(searchProperties.Name.Value, out rowName, out recordIndex, out cellIndex);
-				IntPtr activeEditorHandle = IpcConnectionHelper.GetRemoteObject(this.windowHandleInternal).MelnolialGridMethods.GetMelnolialGridActiveEditorHandleOrSetActiveEditor(this.windowHandleInternal, rowName, recordIndex, cellIndex);
+				IntPtr activeEditorHandle = IpcConnectionHelper.GetRemoteObject(this.windowHandleInternal).VerticalGridMethods.GetVerticalGridActiveEditorHandleOrSetActiveEditor(this.windowHandleInternal, rowName, recordIndex, cellIndex);
 				// A zero handle is retried once after 50 ms. If it is still zero, no child is
 				// added.
 				if(activeEditorHandle == IntPtr.Zero) {
 					System.Threading.Thread.Sleep(50);
-					activeEditorHandle = IpcConnectionHelper.GetRemoteObject(this.windowHandleInternal).MelnolialGridMethods.GetMelnolialGridActiveEditorHandleOrSetActiveEditor(this.windowHandleInternal, rowName, recordIndex, cellIndex);
+					activeEditorHandle = IpcConnectionHelper.GetRemoteObject(this.windowHandleInternal).VerticalGridMethods.GetVerticalGridActiveEditorHandleOrSetActiveEditor(this.windowHandleInternal, rowName, recordIndex, cellIndex);
 				}
 				if(activeEditorHandle != IntPtr.Zero) {
 					children.Add(UIElementFactory.GetUIElement(activeEditorHandle));

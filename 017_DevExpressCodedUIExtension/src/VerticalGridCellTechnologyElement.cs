@@ -5,10 +5,10 @@ namespace DevExpress.CodedUIExtension {
 	using DevExpress.Utils.CodedUISupport;
 
 	[ComVisible(true)]
-	public class MelnolialGridCellTechnologyElement : MelnolialGridRowChildBaseTechnologyElement {
-		public MelnolialGridCellTechnologyElement(MelnolialGridTechnologyElement melnolialGrid, MelnolialGridElementInfo elementInfo) : base(melnolialGrid, elementInfo) { }
-		public MelnolialGridCellTechnologyElement(MelnolialGridRowTechnologyElement melnolialGridRow, string name) : base(melnolialGridRow, name) { }
-		public override void FillElementInfoFromName(string name, ref MelnolialGridElementInfo elementInfo) {
+	public class VerticalGridCellTechnologyElement : VerticalGridRowChildBaseTechnologyElement {
+		public VerticalGridCellTechnologyElement(VerticalGridTechnologyElement verticalGrid, VerticalGridElementInfo elementInfo) : base(verticalGrid, elementInfo) { }
+		public VerticalGridCellTechnologyElement(VerticalGridRowTechnologyElement verticalGridRow, string name) : base(verticalGridRow, name) { }
+		public override void FillElementInfoFromName(string name, ref VerticalGridElementInfo elementInfo) {
 			base.FillElementInfoFromName(name, ref elementInfo);
 			// Names without both markers keep only what the base parsed, so RecordIndex and
 			// CellIndex stay 0. Example: "Price[RecordIndex]2[CellIndex]1" gives record 2, cell 1.
@@ -19,14 +19,14 @@ namespace DevExpress.CodedUIExtension {
 				elementInfo.CellIndex = CodedUIUtils.ConvertFromString<int>(cellIndex);
 			}
 		}
-		public override void SetElementType(ref MelnolialGridElementInfo elementInfo) {
-			elementInfo.ElementType = MelnolialGridElements.Cell;
+		public override void SetElementType(ref VerticalGridElementInfo elementInfo) {
+			elementInfo.ElementType = VerticalGridElements.Cell;
 		}
 		public override string ControlTypeName {
 			get {
 				if(IsPropertyGridControlElement(Parent))
 					return TestControlsHelper.DXControlTypes.PropertyGridCell;
-				return TestControlsHelper.DXControlTypes.MelnolialGridCell;
+				return TestControlsHelper.DXControlTypes.VerticalGridCell;
 			}
 		}
 		/// <summary>
@@ -34,14 +34,14 @@ namespace DevExpress.CodedUIExtension {
 		/// equality.
 		/// </summary>
 		public override bool Equals(IUITechnologyElement element) {
-			return (element is MelnolialGridCellTechnologyElement) &&
-				((element as MelnolialGridCellTechnologyElement).ElementInfo.RowName == ElementInfo.RowName) &&
-				((element as MelnolialGridCellTechnologyElement).ElementInfo.RecordIndex == ElementInfo.RecordIndex) &&
-				((element as MelnolialGridCellTechnologyElement).ElementInfo.CellIndex == ElementInfo.CellIndex) &&
+			return (element is VerticalGridCellTechnologyElement) &&
+				((element as VerticalGridCellTechnologyElement).ElementInfo.RowName == ElementInfo.RowName) &&
+				((element as VerticalGridCellTechnologyElement).ElementInfo.RecordIndex == ElementInfo.RecordIndex) &&
+				((element as VerticalGridCellTechnologyElement).ElementInfo.CellIndex == ElementInfo.CellIndex) &&
 							base.Equals(element);
 		}
 		/// <summary>
-		/// Property grid cells are named by row alone, as there is one record; melnolial grid names
+		/// Property grid cells are named by row alone, as there is one record; vertical grid names
 		/// carry both indexes so GetName and FillElementInfoFromName round-trip.
 		/// </summary>
 		protected override string GetName() {
@@ -72,7 +72,7 @@ namespace DevExpress.CodedUIExtension {
 		/// so it is always current.
 		/// </summary>
 		public virtual int CellWidth {
-			get { return IpcConnectionHelper.GetRemoteObject(WindowHandle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(WindowHandle, ElementInfo).Width; }
+			get { return IpcConnectionHelper.GetRemoteObject(WindowHandle).VerticalGridMethods.GetVerticalGridElementVariableInfo(WindowHandle, ElementInfo).Width; }
 		}
 		public object Value {
 			get { return CodedUIUtils.GetValue(VariableInfo.Value); }
@@ -81,7 +81,7 @@ namespace DevExpress.CodedUIExtension {
 			get {
 				if(IsPropertyGridControlElement(Parent))
 					return "PropertyGridCell";
-				return "MelnolialGridCell";
+				return "VerticalGridCell";
 			}
 		}
 		public override object GetPropertyValue(string propertyName) {

@@ -5,36 +5,36 @@ namespace DevExpress.CodedUIExtension {
 	using DevExpress.Utils.CodedUISupport;
 
 	[ComVisible(true)]
-	public class MelnolialGridHeaderCellImageTechnologyElement : MelnolialGridElementBaseTechnologyElement {
+	public class VerticalGridHeaderCellImageTechnologyElement : VerticalGridElementBaseTechnologyElement {
 		/// <summary>
 		/// The parent header cell is built from the row's name and caption so this image sits under
 		/// a header even without a name path.
 		/// </summary>
-		public MelnolialGridHeaderCellImageTechnologyElement(MelnolialGridTechnologyElement melnolialGrid, MelnolialGridElementInfo elementInfo) : base(melnolialGrid, elementInfo) {
-			MelnolialGridElementInfo headerCellElementInfo = new MelnolialGridElementInfo();
-			headerCellElementInfo.ElementType = MelnolialGridElements.HeaderCell;
+		public VerticalGridHeaderCellImageTechnologyElement(VerticalGridTechnologyElement verticalGrid, VerticalGridElementInfo elementInfo) : base(verticalGrid, elementInfo) {
+			VerticalGridElementInfo headerCellElementInfo = new VerticalGridElementInfo();
+			headerCellElementInfo.ElementType = VerticalGridElements.HeaderCell;
 			headerCellElementInfo.RowName = elementInfo.RowName;
 			headerCellElementInfo.RowCaption = elementInfo.RowCaption;
-			parentInternal = new MelnolialGridHeaderCellTechnologyElement(melnolialGrid, headerCellElementInfo);
+			parentInternal = new VerticalGridHeaderCellTechnologyElement(verticalGrid, headerCellElementInfo);
 		}
-		public MelnolialGridHeaderCellImageTechnologyElement(MelnolialGridHeaderCellTechnologyElement parent, string name) : base(parent, name) { }
+		public VerticalGridHeaderCellImageTechnologyElement(VerticalGridHeaderCellTechnologyElement parent, string name) : base(parent, name) { }
 		/// <summary>
 		/// Name format is row name, "[Index]", image index, e.g. "Name[Index]0" gives row "Name"
 		/// and CaptionIndex 0, matching GetName.
 		/// </summary>
-		public override void FillElementInfoFromName(string name, ref MelnolialGridElementInfo elementInfo) {
+		public override void FillElementInfoFromName(string name, ref VerticalGridElementInfo elementInfo) {
 			elementInfo.RowName = Utilities.GetStringBetweenTwoSubstrings(name, null, "[Index]");
 			string imageIndex = Utilities.GetStringBetweenTwoSubstrings(name, "[Index]", null);
 			elementInfo.CaptionIndex = CodedUIUtils.ConvertFromString<int>(imageIndex);
 		}
-		public override void SetElementType(ref MelnolialGridElementInfo elementInfo) {
-			elementInfo.ElementType = MelnolialGridElements.HeaderCellImage;
+		public override void SetElementType(ref VerticalGridElementInfo elementInfo) {
+			elementInfo.ElementType = VerticalGridElements.HeaderCellImage;
 		}
 		public override string ControlTypeName {
 			get {
 				if(IsPropertyGridControlElement(Parent))
 					return TestControlsHelper.DXControlTypes.PropertyGridHeaderCellImage;
-				return TestControlsHelper.DXControlTypes.MelnolialGridHeaderCellImage;
+				return TestControlsHelper.DXControlTypes.VerticalGridHeaderCellImage;
 			}
 		}
 		protected override string GetName() {
@@ -47,7 +47,7 @@ namespace DevExpress.CodedUIExtension {
 			get {
 				if(IsPropertyGridControlElement(Parent))
 					return "PropertyGridHeaderCellImage";
-				return "MelnolialGridHeaderCellImage";
+				return "VerticalGridHeaderCellImage";
 			}
 		}
 	}

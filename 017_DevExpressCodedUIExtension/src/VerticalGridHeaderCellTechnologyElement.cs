@@ -4,23 +4,23 @@ using DevExpress.Utils.CodedUISupport;
 
 namespace DevExpress.CodedUIExtension {
 	[System.Runtime.InteropServices.ComVisible(true)]
-	public class MelnolialGridHeaderCellTechnologyElement : MelnolialGridRowChildBaseTechnologyElement {
-		public MelnolialGridHeaderCellTechnologyElement(MelnolialGridTechnologyElement melnolialGrid, MelnolialGridElementInfo elementInfo) : base(melnolialGrid, elementInfo) { }
-		public MelnolialGridHeaderCellTechnologyElement(MelnolialGridRowTechnologyElement melnolialGridRow, string name) : base(melnolialGridRow, name) { }
+	public class VerticalGridHeaderCellTechnologyElement : VerticalGridRowChildBaseTechnologyElement {
+		public VerticalGridHeaderCellTechnologyElement(VerticalGridTechnologyElement verticalGrid, VerticalGridElementInfo elementInfo) : base(verticalGrid, elementInfo) { }
+		public VerticalGridHeaderCellTechnologyElement(VerticalGridRowTechnologyElement verticalGridRow, string name) : base(verticalGridRow, name) { }
 		/// <summary>
 		/// This undoes GetName, so "Row1[Name]Caption" gives the caption "Caption". The row name
 		/// comes from the parent row through the base call, not from the text before the marker.
 		/// </summary>
-		public override void FillElementInfoFromName(string name, ref MelnolialGridElementInfo elementInfo) {
+		public override void FillElementInfoFromName(string name, ref VerticalGridElementInfo elementInfo) {
 			base.FillElementInfoFromName(name, ref elementInfo);
 			elementInfo.RowCaption = Utilities.GetStringBetweenTwoSubstrings(name, "[Name]", null);
 		}
-		public override void SetElementType(ref MelnolialGridElementInfo elementInfo) {
-			elementInfo.ElementType = MelnolialGridElements.HeaderCell;
+		public override void SetElementType(ref VerticalGridElementInfo elementInfo) {
+			elementInfo.ElementType = VerticalGridElements.HeaderCell;
 		}
 		public override string ControlTypeName {
 			get {
-				return IsPropertyGridControlElement(Parent) ? TestControlsHelper.DXControlTypes.PropertyGridHeaderCell : TestControlsHelper.DXControlTypes.MelnolialGridHeaderCell;
+				return IsPropertyGridControlElement(Parent) ? TestControlsHelper.DXControlTypes.PropertyGridHeaderCell : TestControlsHelper.DXControlTypes.VerticalGridHeaderCell;
 			}
 		}
 		protected override string GetName() {
@@ -35,10 +35,10 @@ namespace DevExpress.CodedUIExtension {
 		/// <summary>
 		/// This asks the remote grid on every read instead of using VariableInfo.
 		/// </summary>
-		public int CellWidth { get { return IpcConnectionHelper.GetRemoteObject(WindowHandle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(WindowHandle, ElementInfo).Width; } }
+		public int CellWidth { get { return IpcConnectionHelper.GetRemoteObject(WindowHandle).VerticalGridMethods.GetVerticalGridElementVariableInfo(WindowHandle, ElementInfo).Width; } }
 		public override string Text { get { return VariableInfo.DisplayText; } }
 		public override string ClassName {
-			get { return IsPropertyGridControlElement(Parent) ? TestControlsHelper.DXClassNames.PropertyGridHeaderCell : TestControlsHelper.DXClassNames.MelnolialGridHeaderCell; }
+			get { return IsPropertyGridControlElement(Parent) ? TestControlsHelper.DXClassNames.PropertyGridHeaderCell : TestControlsHelper.DXClassNames.VerticalGridHeaderCell; }
 		}
 		public override object GetPropertyValue(string propertyName) {
 			switch(propertyName) {
@@ -52,9 +52,9 @@ namespace DevExpress.CodedUIExtension {
 		public override Microsoft.VisualStudio.TestTools.UITest.Extension.UITechnologyElement[] GetChildren(SearchProperties searchProperties) {
 			List<UITechnologyElement> children = new List<UITechnologyElement>();
 			switch(searchProperties.ClassName.Value) {
-				case TestControlsHelper.DXClassNames.MelnolialGridHeaderCellImage:
+				case TestControlsHelper.DXClassNames.VerticalGridHeaderCellImage:
 				case TestControlsHelper.DXClassNames.PropertyGridHeaderCellImage:
-					children.Add(new MelnolialGridHeaderCellImageTechnologyElement(this, searchProperties.Name.Value));
+					children.Add(new VerticalGridHeaderCellImageTechnologyElement(this, searchProperties.Name.Value));
 					break;
 			}
 			// Only the header-cell image class names are built here. Every other search falls back

@@ -4,26 +4,26 @@ using DevExpress.Utils.CodedUISupport;
 
 namespace DevExpress.CodedUIExtension {
 	[System.Runtime.InteropServices.ComVisible(true)]
-	public class MelnolialGridMultiEditorCellSeparatorTechnologyElement : MelnolialGridRowChildBaseTechnologyElement {
-		public MelnolialGridMultiEditorCellSeparatorTechnologyElement(MelnolialGridTechnologyElement melnolialGrid, MelnolialGridElementInfo elementInfo) : base(melnolialGrid, elementInfo) { }
-		public MelnolialGridMultiEditorCellSeparatorTechnologyElement(MelnolialGridRowTechnologyElement parent, string name) : base(parent, name) { }
+	public class VerticalGridMultiEditorCellSeparatorTechnologyElement : VerticalGridRowChildBaseTechnologyElement {
+		public VerticalGridMultiEditorCellSeparatorTechnologyElement(VerticalGridTechnologyElement verticalGrid, VerticalGridElementInfo elementInfo) : base(verticalGrid, elementInfo) { }
+		public VerticalGridMultiEditorCellSeparatorTechnologyElement(VerticalGridRowTechnologyElement parent, string name) : base(parent, name) { }
 		/// <summary>
 		/// This parses names built by GetName: "Row1[RecordIndex]2[Index]0" gives record 2 and
 		/// separator 0. The row name comes from the parent row, not from the text before the first
 		/// marker.
 		/// </summary>
-		public override void FillElementInfoFromName(string name, ref MelnolialGridElementInfo elementInfo) {
+		public override void FillElementInfoFromName(string name, ref VerticalGridElementInfo elementInfo) {
 			base.FillElementInfoFromName(name, ref elementInfo);
 			string recordIndex = Utilities.GetStringBetweenTwoSubstrings(name, "[RecordIndex]", "[Index]");
 			string separatorIndex = Utilities.GetStringBetweenTwoSubstrings(name, "[Index]", null);
 			elementInfo.RecordIndex = CodedUIUtils.ConvertFromString<int>(recordIndex);
 			elementInfo.SeparatorIndex = CodedUIUtils.ConvertFromString<int>(separatorIndex);
 		}
-		public override void SetElementType(ref MelnolialGridElementInfo elementInfo) {
-			elementInfo.ElementType = MelnolialGridElements.MultiEditorCellSeparator;
+		public override void SetElementType(ref VerticalGridElementInfo elementInfo) {
+			elementInfo.ElementType = VerticalGridElements.MultiEditorCellSeparator;
 		}
 		public override string ControlTypeName {
-			get { return IsPropertyGridControlElement(Parent) ? TestControlsHelper.DXControlTypes.PropertyGridMultiEditorCellSeparator : TestControlsHelper.DXControlTypes.MelnolialGridMultiEditorCellSeparator; }
+			get { return IsPropertyGridControlElement(Parent) ? TestControlsHelper.DXControlTypes.PropertyGridMultiEditorCellSeparator : TestControlsHelper.DXControlTypes.VerticalGridMultiEditorCellSeparator; }
 		}
 		protected override string GetName() {
 			// The marker order here must match the parsing in FillElementInfoFromName.
@@ -38,7 +38,7 @@ namespace DevExpress.CodedUIExtension {
 		/// </summary>
 		public string SeparatorStyle { get { return VariableInfo.Style; } }
 		public override string ClassName {
-			get { return IsPropertyGridControlElement(Parent) ? TestControlsHelper.DXClassNames.PropertyGridMultiEditorCellSeparator : TestControlsHelper.DXClassNames.MelnolialGridMultiEditorCellSeparator; }
+			get { return IsPropertyGridControlElement(Parent) ? TestControlsHelper.DXClassNames.PropertyGridMultiEditorCellSeparator : TestControlsHelper.DXClassNames.VerticalGridMultiEditorCellSeparator; }
 		}
 		public override object GetPropertyValue(string propertyName) {
 			switch(propertyName) {

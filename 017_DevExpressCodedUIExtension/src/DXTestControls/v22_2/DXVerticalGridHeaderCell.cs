@@ -7,20 +7,20 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
 	/// Header cell search criteria; the class name follows the root control type, as for data
 	/// cells.
 	/// </summary>
-	public class DXMelnolialGridHeaderCell : DXMelnolialGridElement {
-		public DXMelnolialGridHeaderCell()
+	public class DXVerticalGridHeaderCell : DXVerticalGridElement {
+		public DXVerticalGridHeaderCell()
 			: this((UITestControl)null) {
 		}
-		public DXMelnolialGridHeaderCell(UITestControl testControl)
+		public DXVerticalGridHeaderCell(UITestControl testControl)
 			: base(testControl) { }
-		public DXMelnolialGridHeaderCell(DXMelnolialGridRow melnolialGridRow, string rowCaption)
-			: base(melnolialGridRow) {
-			DXTechnologyElement rootElement = UIElementFactory.GetUIElement(melnolialGridRow.WindowHandle);
+		public DXVerticalGridHeaderCell(DXVerticalGridRow verticalGridRow, string rowCaption)
+			: base(verticalGridRow) {
+			DXTechnologyElement rootElement = UIElementFactory.GetUIElement(verticalGridRow.WindowHandle);
 			string rootControlType = rootElement.ControlTypeName;
-			string className = (rootControlType == TestControlsHelper.DXControlTypes.MelnolialGrid)
-				? "MelnolialGridHeaderCell"
+			string className = (rootControlType == TestControlsHelper.DXControlTypes.VerticalGrid)
+				? "VerticalGridHeaderCell"
 				: "PropertyGridHeaderCell";
-			String rowName = melnolialGridRow.Name;
+			String rowName = verticalGridRow.Name;
 			// For row "Name" and caption "Price" the searched name is "Name[Name]Price".
 			string name = rowName + "[Name]" + rowCaption;
 			SearchProperties.Add(PropertyNames.Name, name);
@@ -32,9 +32,9 @@ namespace DevExpress.CodedUIExtension.DXTestControls.v22_2 {
 			public const string CellWidth = "CellWidth";
 		}
 		#region Properties
-		public DXMelnolialGridRow Row
+		public DXVerticalGridRow Row
 		{
-			get { return new DXMelnolialGridRow(GetParent().GetParent() as DXMelnolialGrid, this.RowName); }
+			get { return new DXVerticalGridRow(GetParent().GetParent() as DXVerticalGrid, this.RowName); }
 		}
 		public string Text
 		{

@@ -7,26 +7,26 @@ namespace DevExpress.CodedUIExtension {
 	using DevExpress.Utils.CodedUISupport;
 
 	[ComVisible(true)]
-	public abstract class MelnolialGridElementBaseTechnologyElement : NotControlBasedTechnologyElement {
-		protected MelnolialGridTechnologyElement melnolialGridInternal;
-		public MelnolialGridElementInfo ElementInfo;
+	public abstract class VerticalGridElementBaseTechnologyElement : NotControlBasedTechnologyElement {
+		protected VerticalGridTechnologyElement verticalGridInternal;
+		public VerticalGridElementInfo ElementInfo;
 		private DateTime lastUpdateTime;
-		private MelnolialGridElementVariableInfo variableInfoInternal;
-		public abstract void FillElementInfoFromName(string name, ref MelnolialGridElementInfo elementInfo);
-		public abstract void SetElementType(ref MelnolialGridElementInfo elementInfo);
-		public MelnolialGridElementBaseTechnologyElement(MelnolialGridTechnologyElement melnolialGrid, MelnolialGridElementInfo elementInfo) : base(melnolialGrid) {
-			melnolialGridInternal = melnolialGrid;
+		private VerticalGridElementVariableInfo variableInfoInternal;
+		public abstract void FillElementInfoFromName(string name, ref VerticalGridElementInfo elementInfo);
+		public abstract void SetElementType(ref VerticalGridElementInfo elementInfo);
+		public VerticalGridElementBaseTechnologyElement(VerticalGridTechnologyElement verticalGrid, VerticalGridElementInfo elementInfo) : base(verticalGrid) {
+			verticalGridInternal = verticalGrid;
 			ElementInfo = elementInfo;
 		}
-		public MelnolialGridElementBaseTechnologyElement(PropertyGridTechnologyElement propertyGrid, MelnolialGridElementInfo elementInfo) : base(propertyGrid) {
-			melnolialGridInternal = propertyGrid;
+		public VerticalGridElementBaseTechnologyElement(PropertyGridTechnologyElement propertyGrid, VerticalGridElementInfo elementInfo) : base(propertyGrid) {
+			verticalGridInternal = propertyGrid;
 			ElementInfo = elementInfo;
 		}
 		/// <summary>
 		/// Element info is built empty and then filled from the name, so subclasses must parse
 		/// every field their GetName writes.
 		/// </summary>
-		public MelnolialGridElementBaseTechnologyElement(MelnolialGridTechnologyElement melnolialGrid, string name) : this(melnolialGrid, new MelnolialGridElementInfo()) {
+		public VerticalGridElementBaseTechnologyElement(VerticalGridTechnologyElement verticalGrid, string name) : this(verticalGrid, new VerticalGridElementInfo()) {
 			FillElementInfoFromName(name, ref ElementInfo);
 			SetElementType(ref ElementInfo);
 		}
@@ -34,13 +34,13 @@ namespace DevExpress.CodedUIExtension {
 		/// The parent is set explicitly so these elements hang under the given row or header rather
 		/// than the grid.
 		/// </summary>
-		public MelnolialGridElementBaseTechnologyElement(MelnolialGridElementBaseTechnologyElement parent, string name) : this(parent.MelnolialGrid, new MelnolialGridElementInfo()) {
+		public VerticalGridElementBaseTechnologyElement(VerticalGridElementBaseTechnologyElement parent, string name) : this(parent.VerticalGrid, new VerticalGridElementInfo()) {
 			parentInternal = parent;
 			FillElementInfoFromName(name, ref ElementInfo);
 			SetElementType(ref ElementInfo);
 		}
-		public MelnolialGridTechnologyElement MelnolialGrid {
-			get { return melnolialGridInternal; }
+		public VerticalGridTechnologyElement VerticalGrid {
+			get { return verticalGridInternal; }
 		}
 		protected override string GetName() {
 			return nameInternal;
@@ -61,10 +61,10 @@ namespace DevExpress.CodedUIExtension {
 		/// </summary>
 		public override string ElementRectangleAsString {
 			get {
-				string rectangle = IpcConnectionHelper.GetRemoteObject(WindowHandle).MelnolialGridMethods.GetMelnolialGridElementRectangle(WindowHandle, ElementInfo);
+				string rectangle = IpcConnectionHelper.GetRemoteObject(WindowHandle).VerticalGridMethods.GetVerticalGridElementRectangle(WindowHandle, ElementInfo);
 				for(int attempt = 0; attempt < 3 && rectangle == null; attempt++) {
 					Thread.Sleep(20);
-					rectangle = IpcConnectionHelper.GetRemoteObject(WindowHandle).MelnolialGridMethods.GetMelnolialGridElementRectangle(WindowHandle, ElementInfo);
+					rectangle = IpcConnectionHelper.GetRemoteObject(WindowHandle).VerticalGridMethods.GetVerticalGridElementRectangle(WindowHandle, ElementInfo);
 				}
 				return rectangle;
 			}
@@ -74,7 +74,7 @@ namespace DevExpress.CodedUIExtension {
 		/// null rectangle the grid's own bounds are returned.
 		/// </summary>
 		public override void GetBoundingRectangleFromRelativeRectangleAsString(string elementRectangleAsString, out int left, out int top, out int width, out int height) {
-			MelnolialGrid.GetBoundingRectangle(out left, out top, out width, out height);
+			VerticalGrid.GetBoundingRectangle(out left, out top, out width, out height);
 			if(elementRectangleAsString == null)
 				return;
 			Rectangle relativeRectangle = CodedUIUtils.ConvertFromString<Rectangle>(elementRectangleAsString);
@@ -83,11 +83,11 @@ namespace DevExpress.CodedUIExtension {
 			width = relativeRectangle.Width;
 			height = relativeRectangle.Height;
 		}
-		public MelnolialGridElementVariableInfo VariableInfo {
+		public VerticalGridElementVariableInfo VariableInfo {
 			get {
 				if((DateTime.Now - lastUpdateTime).TotalMilliseconds > 50 || !variableInfoInternal.IsElementFound) {
 					lastUpdateTime = DateTime.Now;
-					variableInfoInternal = IpcConnectionHelper.GetRemoteObject(WindowHandle).MelnolialGridMethods.GetMelnolialGridElementVariableInfo(WindowHandle, ElementInfo);
+					variableInfoInternal = IpcConnectionHelper.GetRemoteObject(WindowHandle).VerticalGridMethods.GetVerticalGridElementVariableInfo(WindowHandle, ElementInfo);
 				}
 				return variableInfoInternal;
 			}
