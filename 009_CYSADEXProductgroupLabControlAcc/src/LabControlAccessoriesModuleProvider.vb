@@ -12,23 +12,22 @@ Public Class LabControlAccessoriesModuleProvider : Inherits ModuleProvider
 
     Public Overrides Function GetModulByData(data As IProductData) As ICysadexModule
         ' A new module is created on every call, so positions never share one.
-        Dim mod1 = New LabControlAccessoriesCysadexModule
-        mod1.Initialize(data)
+        Dim productModule = New LabControlAccessoriesCysadexModule
+        productModule.Initialize(data)
 
-        Return mod1
+        Return productModule
     End Function
 
     Public Overrides Function GetModulByOrderCode(orderCode As ICode) As ICysadexModule
-        Dim mod1 = New LabControlAccessoriesCysadexModule
-        mod1.Initialize(orderCode)
-        Return mod1
+        Dim productModule = New LabControlAccessoriesCysadexModule
+        productModule.Initialize(orderCode)
+        Return productModule
     End Function
 
     Public Overrides Function GetDataBySerie(orderCode As ICode) As IProductData
         ' Builds the same data as GetDataByOrderCode, so a series code and a full order code are
         ' handled alike; the data is built from the unwrapped IOrderCode.
-        Dim data = New Data.LabControlAccessoriesData(orderCode.GetOriginalOrderCode(Of IOrderCode))
-        Return data
+        Return New Data.LabControlAccessoriesData(orderCode.GetOriginalOrderCode(Of IOrderCode))
     End Function
 
     Public Overrides Function GetDefaultOrderCodeBySerie(serie As String) As ICode
@@ -37,8 +36,7 @@ Public Class LabControlAccessoriesModuleProvider : Inherits ModuleProvider
     End Function
 
     Public Overrides Function GetDataByOrderCode(orderCode As ICode) As IProductData
-        Dim data = New Data.LabControlAccessoriesData(orderCode.GetOriginalOrderCode(Of IOrderCode))
-        Return data
+        Return New Data.LabControlAccessoriesData(orderCode.GetOriginalOrderCode(Of IOrderCode))
     End Function
 
 End Class

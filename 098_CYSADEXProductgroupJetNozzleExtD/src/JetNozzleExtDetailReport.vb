@@ -11,8 +11,8 @@ Imports Tools.Interchange
 
 ''' <summary>
 ''' Detail sheet for JetNozzleExtData. OperationType "A" covers cooling and heating, and "B"
-''' covers melnolial heating only. Any other value gives mostly blank tables plus the
-''' melnolial-heating title and photo key.
+''' covers vertical heating only. Any other value gives mostly blank tables plus the
+''' vertical-heating title and photo key.
 ''' </summary>
 Public Class JetNozzleExtDetailReport
     Inherits ProductDataDetailReportBase
@@ -54,7 +54,6 @@ Public Class JetNozzleExtDetailReport
 
     Protected Overrides Sub DefineLayout(LL As ListLabel, WizardDataAvailable As Boolean)
 
-        ' Bug 18578
         Dim pt As Tools.Interchange.OrderCode.eProductGroupType = Tools.Interchange.OrderCode.eProductGroupType.Diffusor
 
         ' This value is also published to the layout. It moves height between parts 2 and 4
@@ -105,7 +104,7 @@ Public Class JetNozzleExtDetailReport
         LL.Variables.Add("Picture_2Titel.Left", If(WizardDataAvailable, 17, 112))
         LL.Variables.Add("Picture_2Titel.Top", part1Top - If(WizardDataAvailable, 0, 5))
         LL.Variables.Add("Picture_2Titel.Width", If(WizardDataAvailable, 7, 80))
-        ' With wizard data the title becomes a melnolial band 7 wide and 75 high, as tall as
+        ' With wizard data the title becomes a vertical band 7 wide and 75 high, as tall as
         ' Picture_2. Without it, the title is a 7-high bar 5 above the picture at x 112.
         LL.Variables.Add("Picture_2Titel.Height", If(WizardDataAvailable, 60 + UEnlargeCeiling, 7))
         LL.Variables.Add("Picture_2Titel.Show", True)
@@ -123,7 +122,7 @@ Public Class JetNozzleExtDetailReport
         LL.Variables.Add("Acoustics_Titel.Width", 80)
         LL.Variables.Add("Acoustics_Titel.Height", 7)
 
-        'Melnolial heating, Variant '
+        'Vertical heating, Variant '
         LL.Variables.Add("Picture_1.Left", 17)
         LL.Variables.Add("Picture_1.Top", If((pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor) And WizardDataAvailable, part3Top, If(WizardDataAvailable, part2Top, part1Top)))
         LL.Variables.Add("Picture_1.Width", 80 - If(WizardDataAvailable, UEnlargeCeiling * 4 / 3, 0))
@@ -166,25 +165,25 @@ Public Class JetNozzleExtDetailReport
         LL.Variables.Add("DataTable0.ValueWidth", 30)
         LL.Variables.Add("DataTable0.ValueShow", True)
 
-        Dim hasNormalMelnolialHeating As Boolean = False
+        Dim hasNormalVerticalHeating As Boolean = False
         Dim hasIsothermalHeating As Boolean = False
 
-        ' "A" shows both heating tables, "B" only the melnolial heating table, and any other
+        ' "A" shows both heating tables, "B" only the vertical heating table, and any other
         ' type hides both.
         If pt = Tools.Interchange.OrderCode.eProductGroupType.Diffusor OrElse pt = Tools.Interchange.OrderCode.eProductGroupType.JetPlate Then
             Select Case Me._DataObject.OperationType
 
                 Case "A"
-                    hasNormalMelnolialHeating = True
+                    hasNormalVerticalHeating = True
                     hasIsothermalHeating = True
                 Case "B"
-                    hasNormalMelnolialHeating = True
+                    hasNormalVerticalHeating = True
                 Case Else
 
             End Select
         End If
 
-        LL.Variables.Add("DataTable1.Show", hasNormalMelnolialHeating)
+        LL.Variables.Add("DataTable1.Show", hasNormalVerticalHeating)
         LL.Variables.Add("DataTable1.Left", If(Not hasHeatingOperation, 112, 17))
         LL.Variables.Add("DataTable1.Top", part3Top)
         LL.Variables.Add("DataTable1.Width", 80)
@@ -245,7 +244,7 @@ Public Class JetNozzleExtDetailReport
         LL.Variables.Add("DataTable4.ValueWidth", 0)
         LL.Variables.Add("DataTable4.ValueShow", False)
 
-        'Bug 20995 Diffusor nicht und Druckverlustserror also not certified Textposition in X-Value42
+        'Diffusor nicht und Druckverlustserror also not certified Textposition in X-Value42
         Dim hasIsothermal As Boolean = False
         ' This must agree with the matching tests in CreateResultDataTable. Rows go to the
         ' first result table exactly when this is true, and the header below then reads "Axial
@@ -356,13 +355,13 @@ Public Class JetNozzleExtDetailReport
             Case "A"
                 coolingText = _translationService.Translate("Cooling")
             Case "B"
-                coolingText = _translationService.Translate("Melnolial heating")
+                coolingText = _translationService.Translate("Vertical heating")
             Case Else
 
         End Select
 
         LL.Variables.Add("DataTable0.Header", "")
-        ' The header is "Cooling" for "A", "Melnolial heating" for "B", and empty for any other
+        ' The header is "Cooling" for "A", "Vertical heating" for "B", and empty for any other
         ' type.
         LL.Variables.Add("DataTable1.Header", coolingText)
 
@@ -374,8 +373,8 @@ Public Class JetNozzleExtDetailReport
         ' Isothermal variants of "A" are titled "Isothermal", and the other "A" variants
         ' "Cooling".
         Select Case CoolHeatOpID()
-            Case CoolHeatOperationIsothermal.Heating_Melnolial
-                picture1TitleText = _translationService.Translate("Melnolial heating")
+            Case CoolHeatOperationIsothermal.Heating_Vertical
+                picture1TitleText = _translationService.Translate("Vertical heating")
             Case CoolHeatOperationIsothermal.CoolingHeatingIsothermalAirSingleSide, CoolHeatOperationIsothermal.CoolingHeatingIsothermalAirTowardsEachOther
                 picture1TitleText = _translationService.Translate("Isothermal")
             Case Else
@@ -448,7 +447,7 @@ Public Class JetNozzleExtDetailReport
 
         Dim showInfoText = False
 
-        ' Only the four "A" variants set a third photo key and showInfoText. Heating_Melnolial
+        ' Only the four "A" variants set a third photo key and showInfoText. Heating_Vertical
         ' sets the second key only.
         Select Case CoolHeatOpID()
 
@@ -468,7 +467,7 @@ Public Class JetNozzleExtDetailReport
                 coolingHeatingPhoto2 = "ISS"
                 coolingHeatingPhoto3 = "WSS"
                 showInfoText = True
-            Case CoolHeatOperationIsothermal.Heating_Melnolial
+            Case CoolHeatOperationIsothermal.Heating_Vertical
                 coolingHeatingPhoto2 = "WD"
             Case Else
                 coolingHeatingPhoto2 = ""
@@ -558,7 +557,7 @@ Public Class JetNozzleExtDetailReport
         AddRowInputDataTable(String.Format("{0} V:", _translationService.Translate("Volume flow")), convUnits.valueWithUnitsToString(_DataObject.VolumeFlow.Value, clsUnits.eUnit.VolFlow, " "), table)
 
 
-        '' Bug 20864 : X-cube 05.06.2023
+        '' X-cube 05.06.2023
         ' Since X-Cube all Jet nozzle have only the cooling operations
         If Me._DataObject.OperationType = "A" Then '
             ' Tabelle "Input data" (oberen Teil des Ausgabebereichs)unter Jet beim ersten Einstieg z.B.für
@@ -566,7 +565,7 @@ Public Class JetNozzleExtDetailReport
             AddRowInputDataTable(String.Format("{0} a:", _translationService.Translate("Distance")), convUnits.valueWithUnitsToString(_DataObject.DistanceA.Value, clsUnits.eUnit.LengthMeterSmall, " "), table)
             AddRowInputDataTable(String.Format("{0} b:", _translationService.Translate("Distance")), convUnits.valueWithUnitsToString(_DataObject.DistanceB.Value, clsUnits.eUnit.LengthMeterSmall, " "), table)
             AddRowInputDataTable(String.Format("{0} h:", _translationService.Translate("Distance")), convUnits.valueWithUnitsToString(_DataObject.DistanceH.Value, clsUnits.eUnit.LengthMeterSmall, " "), table)
-            ' Bug 21315 - X-cube Jet discharge one way
+            ' X-cube Jet discharge one way
 
             If _DataObject.BlowingAgainstEachOther = True Then
                 AddRowInputDataTable(String.Format("{0}:", _translationService.Translate("Air discharge")), _translationService.Translate("Discharging towards each other"), table)
@@ -583,7 +582,7 @@ Public Class JetNozzleExtDetailReport
         ' as V{L}.
         AddRowInputDataTable(String.Format("{0} {1}:", _translationService.Translate("Duct air velocity"), "V{K1}"), convUnits.valueWithUnitsToString(_DataObject.vK1, clsUnits.eUnit.VelInDucts, " "), table)
         AddRowInputDataTable(String.Format("{0} {1}:", _translationService.Translate("Duct air velocity"), "V{K2}"), convUnits.valueWithUnitsToString(_DataObject.vK2, clsUnits.eUnit.VelInDucts, " "), table)
-        ''Bug 20158 : – D-Option gehört nicht zur EBP (D-Blendenanordnung)
+        ''D-Option gehört nicht zur EBP (D-Blendenanordnung)
         If _DataObject.HasDOption = True Then
             If (_DataObject.HasBobcup = True) Then
                 AddRowInputDataTable(String.Format("{0}:", _translationService.Translate("Swirl unit cover")), _translationService.Translate("with cover"), table)
@@ -623,7 +622,7 @@ Public Class JetNozzleExtDetailReport
 
         '' initializing units converter
         Dim convUnits = New clsUnits(_settingsService.GetSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)(Nothing).SystemOfUnitsShortCut)
-        '' Bug 20158 : – D-Option gehört nicht zur EBP (D-Blendenanordnung)
+        '' D-Option gehört nicht zur EBP (D-Blendenanordnung)
         Select Case Me._DataObject.OperationType
             ' Value1 holds cooling and Value2 heating; the H1 row has no heating value.
             Case "A" ' Kühlen - Vertikal - Gegeneinander blasend 
@@ -719,8 +718,8 @@ Public Class JetNozzleExtDetailReport
         Select Case Me._DataObject.OperationType
             Case "A"
                 ' hier „Δp5/6“ und „Δp1/2“, Zeile 1 = Kühl.- und 2. Spalte = Heiz.
-                '' Bug 21504 : Δr muss Δp heissen 09.05.2023
-                '' Bug 21843 E-blend Seitnanordnung druckverlust fehlt 05.06.2023
+                '' Δr muss Δp heissen 09.05.2023
+                '' E-blend Seitnanordnung druckverlust fehlt 05.06.2023
 
                 Dim hasIsothermal As Boolean = False
 
@@ -879,7 +878,7 @@ Public Class JetNozzleExtDetailReport
     End Function
 
     Public Enum CoolHeatOperationIsothermal
-        Heating_Melnolial
+        Heating_Vertical
         CoolingHeatingAirSingleSide
         CoolingHeatingAirTowardsEachOther
         CoolingHeatingIsothermalAirSingleSide
@@ -889,22 +888,22 @@ Public Class JetNozzleExtDetailReport
     Private bIsOneResultTable As Boolean
 
     Public Function CoolHeatOpID() As CoolHeatOperationIsothermal
-        ' Heating_Melnolial is also the result for any OperationType other than "A" or "B", so
-        ' those types get the melnolial-heating title and the "WD" photo key.
-        Dim res As CoolHeatOperationIsothermal = CoolHeatOperationIsothermal.Heating_Melnolial
+        ' Heating_Vertical is also the result for any OperationType other than "A" or "B", so
+        ' those types get the vertical-heating title and the "WD" photo key.
+        Dim res As CoolHeatOperationIsothermal = CoolHeatOperationIsothermal.Heating_Vertical
         Select Case Me._DataObject.OperationType
             Case "A"
                 ' A zero cooling temperature difference selects the isothermal variants.
                 ' Example: DeltaTCool 0 with BlowingAgainstEachOther True gives
                 ' CoolingHeatingIsothermalAirTowardsEachOther, while DeltaTCool 4 with it
                 ' False gives CoolingHeatingAirSingleSide.
-                If CDbl(Me._DataObject.DeltaTCool.Value) = 0 Then
+                If Me._DataObject.DeltaTCool.Value = 0 Then
                     res = If(Me._DataObject.BlowingAgainstEachOther = True, CoolHeatOperationIsothermal.CoolingHeatingIsothermalAirTowardsEachOther, CoolHeatOperationIsothermal.CoolingHeatingIsothermalAirSingleSide)
                 Else
                     res = If(Me._DataObject.BlowingAgainstEachOther = True, CoolHeatOperationIsothermal.CoolingHeatingAirTowardsEachOther, CoolHeatOperationIsothermal.CoolingHeatingAirSingleSide)
                 End If
             Case "B"
-                res = CoolHeatOperationIsothermal.Heating_Melnolial
+                res = CoolHeatOperationIsothermal.Heating_Vertical
             Case Else
         End Select
         ' Assigning to the function name sets the return value, just as Return would.

@@ -72,7 +72,7 @@ Public Class DuctInstallationResultControl
     End Sub
 
     Private Sub InitializePriceBroker()
-        _PriceBroker = DirectCast(CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Services.Prices.IPriceService)(), CYSADEX.Core.Services.Prices.IPriceService).GetBroker()
+        _PriceBroker = CommonServiceLocator.ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Services.Prices.IPriceService)().GetBroker()
         _priceTaskId = String.Empty
         _priceListAdapter = New PriceListAdapter(Me)
     End Sub
@@ -132,7 +132,7 @@ Public Class DuctInstallationResultControl
         gridColHeight.Caption = translator.Translate("Height H 1")
 
         gridColCellframesHorizontal.Caption = translator.Translate("horizontal")
-        gridColCellframesMelnolial.Caption = translator.Translate("melnolial")
+        gridColCellframesVertical.Caption = translator.Translate("vertical")
         gridColCellframesTotal.Caption = translator.Translate("total:")
 
         gridBandFilterSizeFilterView.Caption = translator.Translate("filtersize") + " [" + oUnits.Unit(Tools.Interchange.clsUnits.eUnit.Dimension) + "]"

@@ -168,7 +168,7 @@ Public Class UCADuctInstallationResultControl
         If HaveToRemoveHalfCellFilters(DuctInstallationData.FilterType, variantenFilter) Then
             ' A row is kept when at least one frame count is whole. For example, 1.5 x 2 stays and
             ' 1.5 x 1.5 is dropped.
-            data = data.Where(Function(f) f.NumberFramesHorizontally Mod 1 = 0 Or f.NumberFramesMelnolial Mod 1 = 0).ToList()
+            data = data.Where(Function(f) f.NumberFramesHorizontally Mod 1 = 0 Or f.NumberFramesVertical Mod 1 = 0).ToList()
         End If
 
         If DuctInstallationData.InputAirVolumeFlow.HasValue AndAlso Not Double.IsNaN(DuctInstallationData.InputAirVolumeFlow.Value) Then
@@ -216,7 +216,7 @@ Public Class UCADuctInstallationResultControl
     Private Sub SetRanges(dataList As List(Of FilterViewModel))
         ' The range runs from 0 to the largest flow of the variant. For example, flows of 800,
         ' 1500 and 2400 give a range of 0 to 2400.
-        Dim maxVolumeFlow As Double = dataList.Select(Of Double)(Function(f) CType(f.InternalVolumeflow, Double)).Max()
+        Dim maxVolumeFlow As Double = dataList.Select(Of Double)(Function(f) f.InternalVolumeflow).Max()
 
         DuctInstallationData.InputAirVolumeFlowMax = maxVolumeFlow
         DuctInstallationData.InputAirVolumeFlowMin = 0

@@ -25,7 +25,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 {
   /// <summary>
   /// Selection list for fire dampers. It builds every variant of the current order code over the
-  /// melnolial dimension options, gives each variant the current item's inputs and strategy, filters
+  /// vertical dimension options, gives each variant the current item's inputs and strategy, filters
   /// the variants, and copies the chosen one back into CurrentItem. The order code part that holds
   /// the varied options is locked in the UI.
   /// </summary>
@@ -102,9 +102,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
 
     public int CurrentItemRowIndex => this._listIndex;
 
-    public IEnumerable<string> DimensionsMelnolialEnhanced => throw new NotImplementedException();
+    public IEnumerable<string> DimensionsVerticalEnhanced => throw new NotImplementedException();
 
-    public IEnumerable<string> DimensionsMelnolialStandard => throw new NotImplementedException();
+    public IEnumerable<string> DimensionsVerticalStandard => throw new NotImplementedException();
 
     public IListProductSelectorFilter Filter => (IListProductSelectorFilter) this._currentFilter;
 
@@ -286,8 +286,8 @@ namespace CYSADEX.Business.Product.ObjectSelectors
     public void SetDimensions(DimensionSetList dimensionSet)
     {
       this._dimensionSet = dimensionSet ?? throw new ArgumentNullException();
-      this._dimensions = dimensionSet.MelnolialDimension.Discriminators;
-      // Every melnolial discriminator must be a DiscriminatorOption, or Cast throws
+      this._dimensions = dimensionSet.VerticalDimension.Discriminators;
+      // Every vertical discriminator must be a DiscriminatorOption, or Cast throws
       // InvalidCastException. The references carry no signature predicate.
       this._relevantOptionReferences = ((IEnumerable<DiscriminatorBase>) this._dimensions).Cast<DiscriminatorOption>().Select<DiscriminatorOption, OrderCodeOptionReference>((Func<DiscriminatorOption, OrderCodeOptionReference>) (r => new OrderCodeOptionReference(r.PartKey, r.OptionKey, (Func<ISignature, bool>) null))).ToList<OrderCodeOptionReference>();
     }
@@ -336,8 +336,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
       this._currentFilter.PropertyChanged += new System.ComponentModel.PropertyChangedEventHandler(this._currentFilter_PropertyChanged);
       // List is never null after Init, even when UpdateList finds nothing.
       this._list = new List<IProduct>();
-      bool flag = this.UpdateList(forceUpdate);
-      return flag;
+      return this.UpdateList(forceUpdate);
     }
 
     /// <summary>
@@ -394,18 +393,18 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         // FindIndex returns 0 when nothing matches, so the first variant is selected.
         this._listIndex = this.FindIndex(this.CurrentItem, products);
         IProduct product = this._list[this._listIndex];
-        bool flag1 = this._listIndex == 0 && this._listIndex == this._listIndexPrevious;
-        bool flag2 = this.CurrentItem.Ordercode.CurrentPresentation != product.Ordercode.CurrentPresentation;
-        bool flag3;
+        bool firstIndexKept = this._listIndex == 0 && this._listIndex == this._listIndexPrevious;
+        bool ordercodeChanged = this.CurrentItem.Ordercode.CurrentPresentation != product.Ordercode.CurrentPresentation;
+        bool accessoriesChanged;
         if (this.CurrentItem.Accessories.Count == product.Accessories.Count)
-          flag3 = !this.CurrentItem.Accessories.All<KeyValuePair<Guid, IProduct>>((Func<KeyValuePair<Guid, IProduct>, bool>) (a =>
+          accessoriesChanged = !this.CurrentItem.Accessories.All<KeyValuePair<Guid, IProduct>>((Func<KeyValuePair<Guid, IProduct>, bool>) (a =>
           {
-            IProduct product2;
-            return product.Accessories.TryGetValue(a.Key, out product2) && product2.Ordercode.CurrentPresentation == a.Value.Ordercode.CurrentPresentation;
+            IProduct newAccessory;
+            return product.Accessories.TryGetValue(a.Key, out newAccessory) && newAccessory.Ordercode.CurrentPresentation == a.Value.Ordercode.CurrentPresentation;
           }));
         else
-          flag3 = true;
-        bool flag4 = flag3;
+          accessoriesChanged = true;
+        bool accessoriesDiffer = accessoriesChanged;
         // The call is forced so that the product is written into CurrentItem even when the index
         // is unchanged.
         this.SetCurrentItem(this._listIndex, true);
@@ -460,9 +459,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
           clonedProduct.Ordercode = currentItem.Ordercode;
           // NextVariant steps the options of this clone. Each variant is then copied into a fresh
           // clone of the current code, so CurrentItem's order code is not touched.
-          IOrderCode ordercode1 = currentItem.Ordercode.CloneDataContract<IOrderCode>();
-          string pattern = ordercode1.CreateRegex(this._relevantOptionReferences);
-          OCIterator ociterator = new OCIterator(ordercode1, this._relevantOptionReferences);
+          IOrderCode clonedOrdercode = currentItem.Ordercode.CloneDataContract<IOrderCode>();
+          string pattern = clonedOrdercode.CreateRegex(this._relevantOptionReferences);
+          OCIterator ociterator = new OCIterator(clonedOrdercode, this._relevantOptionReferences);
           while (ociterator.NextVariant())
           {
             try
@@ -470,7 +469,7 @@ namespace CYSADEX.Business.Product.ObjectSelectors
               IOrderCode ordercode3 = currentItem.Ordercode.CloneDataContract<IOrderCode>();
               foreach (OrderCodeOptionReference column in this._relevantOptionReferences)
               {
-                IOrderCodeOption option = ordercode1.GetPart(column.PartKey).GetOption(column.OptionKey);
+                IOrderCodeOption option = clonedOrdercode.GetPart(column.PartKey).GetOption(column.OptionKey);
                 ordercode3.GetPart(column.PartKey).GetOption(column.OptionKey).SetCurrent(option.CurrentSignature);
               }
               // A variant is kept only if its unmodified presentation matches the pattern built
@@ -566,9 +565,9 @@ namespace CYSADEX.Business.Product.ObjectSelectors
         return;
       foreach (ITechnicalProperty technicalProperty in ((IEnumerable<ITechnicalPropertySet>) this.CurrentItem.TechnicalPropertySetsInputFilter).SelectMany<ITechnicalPropertySet, ITechnicalProperty>((Func<ITechnicalPropertySet, IEnumerable<ITechnicalProperty>>) (tps => tps.Properties)))
       {
-        double num;
-        if (this._currentPropertiesFilter.TryGetValue(technicalProperty.Id, out num))
-          technicalProperty.Value = num;
+        double savedValue;
+        if (this._currentPropertiesFilter.TryGetValue(technicalProperty.Id, out savedValue))
+          technicalProperty.Value = savedValue;
       }
     }
 
@@ -581,14 +580,14 @@ namespace CYSADEX.Business.Product.ObjectSelectors
     /// </summary>
     private List<IProduct> GenericFilter(List<IProduct> unfilteredList)
     {
-      List<TechnicalPropertyColumnSet> list = this._columnlistProperies.Where<TechnicalPropertyColumnSet>((Func<TechnicalPropertyColumnSet, bool>) (p => p.TechnicalProperties.Count > 1)).ToList<TechnicalPropertyColumnSet>();
+      List<TechnicalPropertyColumnSet> rangeColumnSets = this._columnlistProperies.Where<TechnicalPropertyColumnSet>((Func<TechnicalPropertyColumnSet, bool>) (p => p.TechnicalProperties.Count > 1)).ToList<TechnicalPropertyColumnSet>();
       List<IProduct> products = new List<IProduct>();
       List<IProduct> source = unfilteredList;
-      foreach (TechnicalPropertyColumnSet propertyColumnSet in list)
+      foreach (TechnicalPropertyColumnSet propertyColumnSet in rangeColumnSets)
       {
-        DiscriminatorBase discriminatorBase1 = propertyColumnSet.TechnicalProperties.FirstOrDefault<DiscriminatorBase>((Func<DiscriminatorBase, bool>) (x => x.GetType() == typeof (TechnicalPropertyKey)));
-        DiscriminatorBase discriminatorBase2 = propertyColumnSet.TechnicalProperties.FirstOrDefault<DiscriminatorBase>((Func<DiscriminatorBase, bool>) (x => x.GetType() == typeof (InputFilterPropertyKey)));
-        if (discriminatorBase1 is TechnicalPropertyKey technicalPropertyKey && discriminatorBase2 is InputFilterPropertyKey filterPropertyKey)
+        DiscriminatorBase calculatedKey = propertyColumnSet.TechnicalProperties.FirstOrDefault<DiscriminatorBase>((Func<DiscriminatorBase, bool>) (x => x.GetType() == typeof (TechnicalPropertyKey)));
+        DiscriminatorBase inputKey = propertyColumnSet.TechnicalProperties.FirstOrDefault<DiscriminatorBase>((Func<DiscriminatorBase, bool>) (x => x.GetType() == typeof (InputFilterPropertyKey)));
+        if (calculatedKey is TechnicalPropertyKey technicalPropertyKey && inputKey is InputFilterPropertyKey filterPropertyKey)
         {
           string claculationFromValue = technicalPropertyKey.Guid;
           ITechnicalProperty inputProperty = this.CurrentItem.TechnicalPropertiesByIdDict[Guid.Parse(filterPropertyKey.Guid)];
@@ -659,29 +658,29 @@ namespace CYSADEX.Business.Product.ObjectSelectors
     {
       foreach (IAccessory accessory in group.Accessories.Where<IAccessory>((Func<IAccessory, bool>) (a => a.IsValidSelection)))
       {
-        IOrderCode ordercode1 = accessory.Ordercode == null ? (IOrderCode) null : (IOrderCode) ((object) accessory.Ordercode.OriginalOrderCode).CloneDataContract<object>();
+        IOrderCode accessoryOrdercode = accessory.Ordercode == null ? (IOrderCode) null : (IOrderCode) ((object) accessory.Ordercode.OriginalOrderCode).CloneDataContract<object>();
         // The group definition must contain the accessory's id, or First throws.
         AccessoryDefinition accessoryDefinition = groupDef.Accessories.First<AccessoryDefinition>((Func<AccessoryDefinition, bool>) (a => a.Id == accessory.Id));
-        if (filter == null || !filter.DenyAccessory(group.GroupId, product, ordercode1, accessoryDefinition))
+        if (filter == null || !filter.DenyAccessory(group.GroupId, product, accessoryOrdercode, accessoryDefinition))
         {
           IProduct clonedProduct = this._factory.GetClonedProduct(product);
           if (accessory.Ordercode != null)
           {
             Action<IProduct, IOrderCode> synchronizeOrdercode = accessoryDefinition.SynchronizeOrdercode;
             if (synchronizeOrdercode != null)
-              synchronizeOrdercode(clonedProduct, ordercode1);
+              synchronizeOrdercode(clonedProduct, accessoryOrdercode);
             clonedProduct.SetCalculationState(CalculationState.Deactivated);
             clonedProduct.RemoveAllAccessories(true);
-            AccessorySelectionData accessorySelectionData = this.CreateAccessorySelectionData(group.GroupId, accessoryDefinition.Id, ordercode1, accessory.QuantityFactor);
-            if (ordercode1 != null)
+            AccessorySelectionData accessorySelectionData = this.CreateAccessorySelectionData(group.GroupId, accessoryDefinition.Id, accessoryOrdercode, accessory.QuantityFactor);
+            if (accessoryOrdercode != null)
             {
-              IProduct product1 = this._factory.GetProduct(ordercode1.SerieId, (string) null, CYSADEXSystemOfUnits.Metric);
-              product1.Ordercode = CommonServiceLocator.ServiceLocator.Current.GetInstance<IOCService>().GetOrdercode(accessorySelectionData.OrdercodeState);
-              clonedProduct.AddOrUpdateAccessory(accessorySelectionData, product1, true);
+              IProduct accessoryProduct = this._factory.GetProduct(accessoryOrdercode.SerieId, (string) null, CYSADEXSystemOfUnits.Metric);
+              accessoryProduct.Ordercode = CommonServiceLocator.ServiceLocator.Current.GetInstance<IOCService>().GetOrdercode(accessorySelectionData.OrdercodeState);
+              clonedProduct.AddOrUpdateAccessory(accessorySelectionData, accessoryProduct, true);
               clonedProduct.SetCalculationState(CalculationState.Activated);
               Action<IProduct, IProduct> synchronizeProduct = accessoryDefinition.SynchronizeProduct;
               if (synchronizeProduct != null)
-                synchronizeProduct(clonedProduct, product1);
+                synchronizeProduct(clonedProduct, accessoryProduct);
             }
           }
           result.Add(clonedProduct);

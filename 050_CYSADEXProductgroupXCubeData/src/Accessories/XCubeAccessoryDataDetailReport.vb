@@ -502,17 +502,15 @@ Namespace Accessories
         End Function
 
         Protected Overrides Function CreateAeroDynamicsTable() As DataTable
-            Dim result As DataTable = MyBase.CreateAeroDynamicsTable()
-
-            Return result
+            Return MyBase.CreateAeroDynamicsTable()
         End Function
 
         Protected Overrides Sub DefineLayout(ByVal LL As evrilix.ListLabel23.ListLabel, ByVal WizardDataAvailable As Boolean)
             Dim lang = ServiceLocator.Current.GetInstance(Of ITranslatingService)()
 
-#Region "Melnolials"
+#Region "Verticals"
             ' ListLabel Layout ----------------------------------------------------------------------
-            ' Melnolial Positions (Vert...):
+            ' Vertical Positions (Vert...):
             Dim UpperLineTextBox As Boolean
             Dim NoAdjAero As Boolean = False
 

@@ -142,7 +142,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
       }
 
       _rowHeaders.Clear();
-      foreach (var dimension in Business.DimensionsMelnolialEnhanced)
+      foreach (var dimension in Business.DimensionsVerticalEnhanced)
       {
         _rowHeaders.Add(new ResultListHeader(dimension));
       }
@@ -231,7 +231,7 @@ namespace CYSADEX.Presentation.Product.ViewModels
 
     protected override void Business_PropertyChanged(object sender, PropertyChangedEventArgs e)
     {
-      string text = e.PropertyName.ToLowerInvariant();
+      string propertyName = e.PropertyName.ToLowerInvariant();
       NotifyPropertyChanged(e.PropertyName);
     }
 
@@ -258,9 +258,9 @@ namespace CYSADEX.Presentation.Product.ViewModels
 
       foreach (var matrixItem in _matrixItems)
       {
-        IList list = matrixItem as List<ResultCellBase>;
+        IList rowCells = matrixItem as List<ResultCellBase>;
 
-        foreach (var resultCell in list)
+        foreach (var resultCell in rowCells)
         {
           if (resultCell is ResultListCellTechnicalPropertyMatrix resultListCellTechnicalPropertyMatrix)
           {
