@@ -10,9 +10,8 @@ namespace DevExpress.CodedUIExtension.ActionFilters {
 		/// </summary>
 		public static void ProcessRule(IUITestActionStack actionStack) {
 			UITestAction lastAction = actionStack.Peek();
-			// Any action that is neither a DragDropAction nor a MouseAction makes the cast yield
-			// null and throw here.
-			if (lastAction != null && (lastAction is DragDropAction || (((lastAction as MouseAction).MouseButton == MouseButtons.Left) && ((lastAction as MouseAction).ActionType == MouseActionType.MouseDown)))) {
+			// Any other action is left as recorded.
+			if (lastAction != null && (lastAction is DragDropAction || (lastAction is MouseAction && ((lastAction as MouseAction).MouseButton == MouseButtons.Left) && ((lastAction as MouseAction).ActionType == MouseActionType.MouseDown)))) {
 				actionStack.Pop();
 				PrintControlMarginTechnologyElement margin = lastAction.UIElement as PrintControlMarginTechnologyElement;
 				// The margin's DXParent is the print view control that owns the four margin

@@ -1,7 +1,9 @@
 using System;
+using System.Collections.Generic;
 using System.Windows.Forms;
 using DevExpress.CodedUIExtension;
 using DevExpress.XtraEditors;
+using Microsoft.VisualStudio.TestTools.UITest.Common;
 using Microsoft.VisualStudio.TestTools.UITest.Extension;
 using Xunit;
 
@@ -93,6 +95,30 @@ namespace CYSADEX.Tests.CodedUI
             Assert.Null(cookie);
             Assert.False(Manager.MatchElement(element, cookie, out useEngine));
             Assert.True(useEngine);
+        }
+
+        [Fact]
+        public void ActionFilter_LeavesAKeyPressOnAPrintMarginAsRecorded()
+        {
+            var margin = new PrintControlMarginTechnologyElement(new PrintViewControlTechnologyElement(cityEdit.Handle), "Left");
+            var keys = new SendKeysAction(margin) { Text = "{Left}" };
+            var stack = new ActionStack();
+            stack.Push(keys);
+            ((UITestActionFilter)package.GetService(typeof(UITestActionFilter))).ProcessRule(stack);
+            Assert.Same(keys, stack.Peek());
+            Assert.Equal(1, stack.Count);
+        }
+
+        /// <summary>The recorder's action stack, newest on top.</summary>
+        class ActionStack : IUITestActionStack
+        {
+            readonly List<UITestAction> actions = new List<UITestAction>();
+            public int Count => actions.Count;
+            public UITestAction Peek() => Peek(0);
+            public UITestAction Peek(int index) => actions[actions.Count - 1 - index];
+            public UITestAction Pop() => Pop(0);
+            public UITestAction Pop(int index) { var action = Peek(index); actions.RemoveAt(actions.Count - 1 - index); return action; }
+            public void Push(UITestAction action) => actions.Add(action);
         }
 
         [Fact]
