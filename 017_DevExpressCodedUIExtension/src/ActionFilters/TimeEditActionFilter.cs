@@ -73,9 +73,7 @@ namespace DevExpress.CodedUIExtension.ActionFilters
                 }
                 catch
                 {//if dateTimeValue is empty string or some other error info (which leads to cast exception in ConvertFromString)
-                    // When either string cannot be converted, one more action is dropped from the
-                    // stack.
-                    actionStack.Pop();
+                    // When either string cannot be converted, no set-value step is recorded.
                 }
         }
     }
