@@ -20,41 +20,41 @@ namespace DevExpress.CodedUIExtension {
 			return Name;
 		}
 		/// <summary>
-		/// The dock-info properties below apply only to MDI children; any other element type throws
+		/// The dock-info properties below apply only to documents; any other element type throws
 		/// NotSupportedException, so querying them on other containers fails rather than returning
 		/// a default.
 		/// </summary>
 		public int DocumentGroupIndex {
 			get {
-				if(DocumentInfo.ElementType == MdiClientElementType.MdiChild)
+				if(DocumentInfo.ElementType == MdiClientElementType.Document)
 					return IpcConnectionHelper.GetRemoteObject(new IntPtr(DocumentInfo.MdiClientHandle)).BarsMethods.GetMdiClientDocumentDockInfo(new IntPtr(DocumentInfo.MdiClientHandle), DocumentInfo).DocumentGroupIndex;
 				throw new NotSupportedException();
 			}
 		}
 		public int DocumentIndex {
 			get {
-				if(DocumentInfo.ElementType == MdiClientElementType.MdiChild)
+				if(DocumentInfo.ElementType == MdiClientElementType.Document)
 					return IpcConnectionHelper.GetRemoteObject(new IntPtr(DocumentInfo.MdiClientHandle)).BarsMethods.GetMdiClientDocumentDockInfo(new IntPtr(DocumentInfo.MdiClientHandle), DocumentInfo).DocumentIndex;
 				throw new NotSupportedException();
 			}
 		}
 		public bool IsFloating {
 			get {
-				if(DocumentInfo.ElementType == MdiClientElementType.MdiChild)
+				if(DocumentInfo.ElementType == MdiClientElementType.Document)
 					return IpcConnectionHelper.GetRemoteObject(new IntPtr(DocumentInfo.MdiClientHandle)).BarsMethods.GetMdiClientDocumentDockInfo(new IntPtr(DocumentInfo.MdiClientHandle), DocumentInfo).IsFloating;
 				throw new NotSupportedException();
 			}
 		}
 		public OrientationKind Orientation {
 			get {
-				if(DocumentInfo.ElementType == MdiClientElementType.MdiChild)
+				if(DocumentInfo.ElementType == MdiClientElementType.Document)
 					return IpcConnectionHelper.GetRemoteObject(new IntPtr(DocumentInfo.MdiClientHandle)).BarsMethods.GetMdiClientDocumentDockInfo(new IntPtr(DocumentInfo.MdiClientHandle), DocumentInfo).Orientation;
 				throw new NotSupportedException();
 			}
 		}
 		/// <summary>
 		/// These names map to the dock-info properties, so they inherit the NotSupportedException
-		/// for non-MDI-child documents.
+		/// for containers that hold no document.
 		/// </summary>
 		public override object GetPropertyValue(string propertyName) {
 			switch(propertyName) {
