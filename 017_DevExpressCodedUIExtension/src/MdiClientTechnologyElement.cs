@@ -25,11 +25,11 @@ namespace DevExpress.CodedUIExtension {
         public override IUITechnologyElement GetChildFromPoint(int pointX, int pointY) {
             this.GetRelativePointFromScreenPoint(ref pointX, ref pointY);
             MdiClientElementInfo info = IpcConnectionHelper.GetRemoteObject(WindowHandle).BarsMethods.GetMdiClientElementFromPoint(WindowHandle, pointX, pointY);
-            // Element types other than these three fall through, and the MDI client itself is
-            // returned.
+            // Element types other than these fall through, and the MDI client itself is returned.
             switch(info.ElementType) {
                 case MdiClientElementType.Document:
                     return new MdiClientDocumentHeaderTechnologyElement(this, info);
+                case MdiClientElementType.DocumentCloseButton:
                 case MdiClientElementType.CloseButton:
                     return new MdiClientDocumentCloseButtonTechnologyElement(this, info);
                 case MdiClientElementType.TabButton:
