@@ -26,9 +26,9 @@ namespace DevExpress.CodedUIExtension {
                 if(elementType == BarElementTypes.CustomOuterBorder) {
                     return new SizeGripTechnologyElement(this);
                 }
-                if(elementType == BarElementTypes.DockPanelButton) {
-                    // For a dock panel button the arrow part is returned, wrapped around the link
-                    // it belongs to.
+                if(elementType == BarElementTypes.OpenSubItemArrow) {
+                    // For an item's drop-down arrow the arrow part is returned, wrapped around the
+                    // link it belongs to.
                     return new BarItemOpenArrowTechnologyElement(new BarItemLinkTechnologyElement(this, linkName));
                 }
                 return new BarItemLinkTechnologyElement(this, linkName);
