@@ -142,10 +142,14 @@ Public Class AcousticDataCtrl
             Exit Sub
         End If
 
+        ' The table of the previous fields gives way to the new one; the designer's rows stay.
+        tlpResults.Controls.Remove(m_OutPut)
         m_OutPut = New Core.Forms.Controls.ResultFields(m_OutputFields.Count)
 
         With m_OutPut
 
+            ' Through tlpResults the table's fourth parent is this control, whose colour it takes.
+            .Parent = tlpResults
             .Dock = DockStyle.Top
             .AutoSize = True
             .BackColor = .Parent.Parent.Parent.Parent.BackColor

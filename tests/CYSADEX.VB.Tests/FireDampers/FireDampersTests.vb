@@ -70,6 +70,19 @@ Namespace FireDampers
             Assert.Equal(5.09, data.PressureDropResult, 2)
         End Sub
 
+        ''' <summary>Result fields given to the acoustic data on FK-EU's page show their values in a table among its results.</summary>
+        <Fact>
+        Public Sub AcousticData_ShowsTheResultFieldsItIsGiven()
+            Open("FireDampersEU", "FK-EU")
+            Dim acoustics = Descendants(_modules.Last().GetProductPage()).OfType(Of CYSADEX.Productgroup.FireDampersEU.AcousticDataCtrl)().Single()
+            acoustics.OutputFields = New List(Of CYSADEX.Core.Forms.Controls.AcousticDataControlOutput) From {
+                New CYSADEX.Core.Forms.Controls.AcousticDataControlOutput("L\WNC", "0", Tools.Interchange.clsUnits.eUnit.eUnitSchalleistungskorrektur, Nothing)}
+            acoustics.OutputValues = {"23"}
+            Dim result = DirectCast(Descendants(acoustics).Single(Function(c) c.Name = "Result"), CYSADEX.Core.Forms.Controls.ResultFields)
+            Assert.Equal("tlpResults", result.Parent.Name)
+            Assert.Equal("23", result.ValueLabel(0).Text)
+        End Sub
+
         <Fact>
         Public Sub SizeGrid_TakesSpecialSizesInsideTheStandardSizesOnly_AndInterpolatesTheirWeight()
             Dim data = Open("FireDampersEU", "FK-EU")
