@@ -55,7 +55,6 @@ namespace CYSADEX.Business.Product
             _serieRepository = serieRepository;
             _seriesAccessoriesRepository = seriesAccessoriesRepository;
             _environmentService = environmentService;
-            // Unlike the other dependencies, the country provider has no service locator fallback.
             _countryProvider = countryProvider;
         }
 
@@ -161,7 +160,7 @@ namespace CYSADEX.Business.Product
             // transporter. The other overloads pass the code straight to the provider.
             var country = string.IsNullOrEmpty(countryIso2L)
                 ? SettingsTransporter.GetCountry()
-                : _countryProvider.GetCountry(countryIso2L);
+                : CountryProvider.GetCountry(countryIso2L);
             var product = new Objects.Product(definition, data, ordercode, false, this, country, systemOfUnits);
             Log.Trace("{0}.{1}: EXIT {2}", LogTypeName, method, st.Elapsed);
             return product;
@@ -235,7 +234,7 @@ namespace CYSADEX.Business.Product
             // New products from a series are built in internal expert mode, while products from
             // saved data are not. The country code is passed to the provider as is, even when
             // null.
-            var product = new Objects.Product(definition, data, ordercode, initial: true, factory: this, country: _countryProvider.GetCountry(countryIso2L), systemOfUnits: systemOfUnits);
+            var product = new Objects.Product(definition, data, ordercode, initial: true, factory: this, country: CountryProvider.GetCountry(countryIso2L), systemOfUnits: systemOfUnits);
             Log.Trace("{0}.{1}: EXIT {2}", LogTypeName, method, st.Elapsed);
             return product;
         }
@@ -259,7 +258,7 @@ namespace CYSADEX.Business.Product
             var ordercode = OrdercodeService.GetOrdercode(serieId);
             var data = CreateProductData(definition, serieId, ordercode);
             // Products built from an encoded definition are created in internal expert mode.
-            var product = new Objects.Product(definition, data, ordercode, true, this, _countryProvider.GetCountry(countryIso2L));
+            var product = new Objects.Product(definition, data, ordercode, true, this, CountryProvider.GetCountry(countryIso2L));
             Log.Trace("{0}.{1}: EXIT {2}", LogTypeName, method, st.Elapsed);
             return product;
         }
@@ -673,6 +672,17 @@ namespace CYSADEX.Business.Product
         /// Countryprovider
         /// </summary>
         private readonly ICountryProvider _countryProvider;
+
+        /// <summary>
+        /// Countryprovider
+        /// </summary>
+        private ICountryProvider CountryProvider
+        {
+            get
+            {
+                return _countryProvider ?? CommonServiceLocator.ServiceLocator.Current.GetInstance<ICountryProvider>();
+            }
+        }
 
         /// <summary>
         /// SeriesAccessoriesMixedRepository which gets the SeriesAccessoryRepository from the SeriesBasedRepository and converts the entities to AccessoryGroupDefinitions

@@ -94,6 +94,18 @@ namespace CYSADEX.Tests.Product
             Assert.Equal(1.0, copy.AllTechnicalProperties.Single(tp => tp.Symbol == "v").Value, 6);
         }
 
+        /// <summary>
+        /// A factory made without its services takes the country provider from the container, as it
+        /// takes its other services, and builds the product of a series for the country asked.
+        /// </summary>
+        [Fact]
+        public void AFactoryMadeWithoutItsServices_BuildsTheProductOfASeriesForTheCountryAsked()
+        {
+            var product = new ProductFactory().GetProduct(AirGrilleSerieId, countryIso2L: "de");
+            Assert.Equal("AGS-2014", product.Ordercode.Serie);
+            Assert.Equal("DE", product.Country.Iso2LetterCode);
+        }
+
         [Fact]
         public void SplittedByIndex_SplitsTheCurrentSignatureOfAnOrdercodeOption()
         {
