@@ -148,6 +148,31 @@ Namespace Filters
             Assert.Equal({42.0, 250.0}, {data.Vmin, data.Vmax})
         End Sub
 
+        ''' <summary>
+        ''' Unticking MFP while it is the only pre-filter series ticked leaves it ticked, and its filter
+        ''' class and construction stay ticked and usable, and are what the list's filter holds.
+        ''' </summary>
+        <Fact>
+        Public Sub PreFilter_UntickingItsOnlySeries_KeepsItsClassAndConstruction()
+            Dim ordercode = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Service.IOCService)().GetOrdercode("TFP")
+            Dim business As New CYSADEX.Business.Product.ObjectSelectors.ListFilterFilterMediaBase(ordercode, Nothing, Nothing, Nothing)
+            ' The list's filter of a unit that takes a pre filter (series 1217 or 1218 with option 01/01 "PM"), whose rows don't ship.
+            business.GetType().GetField("_canHavePreFilter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(business, True)
+            Using view As New CYSADEX.Presentation.Product.Views.ProductResultListFilterNEWView()
+                view.SetViewModel(New CYSADEX.Presentation.Product.ViewModels.ProductResultListFilterFilterViewModel(business))
+                Dim preFilter = view.Controls.Find("productResultListFilterPreFilterView1", True).Single()
+                Dim box = Function(name As String) DirectCast(preFilter.Controls.Find(name, True).Single(), DevExpress.XtraEditors.CheckEdit)
+                box("checkEditSeriesMFP").Checked = False
+
+                Assert.True(box("checkEditSeriesMFP").Checked)
+                Assert.True(box("checkEditFilterClassePM1_65").Checked AndAlso box("checkEditFilterClassePM1_65").Enabled)
+                Assert.True(box("checkEditConstructionGAL").Checked AndAlso box("checkEditConstructionSTA").Enabled)
+                Assert.Equal({"MFP-2014"}, business.AllowedPreFilterSeries)
+                Assert.Equal({"ePM1-65%"}, business.AllowedPreFilterFilterClasses)
+                Assert.Equal({"GAL"}, business.AllowedPreFilterConstructions)
+            End Using
+        End Sub
+
         ''' <summary>Ticking the single row arrangement is one change of the filter terminal's input.</summary>
         <Fact>
         Public Sub HepaTerminal_SingleRowTicked_IsOneChange()

@@ -254,8 +254,8 @@ namespace CYSADEX.Presentation.Product.Views
 			{
 				// Filter classes and GAL/STA constructions depend only on MFC or MFP. ACF alone
 				// disables them, leaving MDF as the only usable construction.
-				bool mfcOrMfpChecked = checkEditSeriesMFC.Checked || checkEditSeriesMFP.Checked;
 				AvoidNoSelection(_checkEditsSeries, sender as CheckEdit);
+				bool mfcOrMfpChecked = checkEditSeriesMFC.Checked || checkEditSeriesMFP.Checked;
 				// Each dependent box is cleared whenever it is disabled, so the Get* lists never
 				// report a class or construction that cannot apply. Clearing a box raises its own
 				// CheckedChanged handler, which also pushes an update.
