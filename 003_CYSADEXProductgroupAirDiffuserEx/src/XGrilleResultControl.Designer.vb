@@ -114,7 +114,7 @@ Partial Class XGrilleResultControl
         Me.resultB02InputControl.TabStop = False
         Me.resultB02InputControl.TextInputBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
         Me.resultB02InputControl.Tooltip = ""
-        Me.resultB02InputControl.Unit = Tools.Interchange.clsUnits.eUnit.u_Geschwindigkeit
+        Me.resultB02InputControl.Unit = Tools.Interchange.clsUnits.eUnit.DistanceMeter
         Me.resultB02InputControl.UnitWidth = 30.0!
         '
         'resultMaxVelocityInputControl

@@ -76,7 +76,7 @@ Public Class XGrilleResultControl
         If Not XGrilleData.WithCeilingEffect Then
             ' Unit and precision are set again on every update, overriding the designer values for
             ' this field.
-            ResultStrahlAblenkungInputControl.Unit = clsUnits.eUnit.u_Geschwindigkeit
+            ResultStrahlAblenkungInputControl.Unit = clsUnits.eUnit.DistanceMeter
             ResultStrahlAblenkungInputControl.CustomDecimalPrecision = 2
             ResultStrahlAblenkungInputControl.InternalValue = XGrilleData.resultStrahlablenkung
         Else

@@ -81,6 +81,22 @@ Namespace AirDiffusers
         End Sub
 
         ''' <summary>
+        ''' The X-GRILLE's results that are lengths read in metres: the jet deflection Y, shown
+        ''' without the ceiling effect, and the spread b0,2, shown with it.
+        ''' </summary>
+        <Fact>
+        Public Sub XGrille_DeflectionAndSpreadReadInMetres()
+            Using form As New MainForm()
+                Dim data = Assert.IsType(Of XGrilleData)(OpenSeries(form, "X-GRILLE"))
+                Dim deflection = form.Controls.Find("ResultStrahlAblenkungInputControl", True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single()
+                Assert.Equal("m", deflection.UnitString)
+                Assert.Equal(data.resultStrahlablenkung.ToString("0.00"), deflection.TextInput.Text)
+                form.Controls.Find("withCeilingEffectCheckBox", True).OfType(Of DevExpress.XtraEditors.CheckEdit)().Single().Checked = True
+                Assert.Equal("m", form.Controls.Find("resultB02InputControl", True).OfType(Of CYSADEX.Core.Forms.InputControl)().Single().UnitString)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The WD's calculator, built from its aerodynamic data row, gives pressure drop and sound
         ''' power that rise with the volume flow.
         ''' </summary>
