@@ -216,15 +216,11 @@ Partial Public Class HeaterCoolerDropDown
         End If
 
         'chiller
-        If Not XCubeData.XCubeHeaterData.HeaterTypeSelection = KindOfCoil.Chilled_Water_Cooling_Coil Then
+        If Not XCubeData.XCubeChillerData.ChillerTypeSelection = ChillerSelection.Chiller Then
             DropDownTextChiller = AddTabs(2) & "PKW: " & Translate("No selection")
         Else
-            ' Only reached for Chilled_Water_Cooling_Coil, so splitting on "_" gives "Chilled",
-            ' "Water", "Cooling", "Coil", and s(1) is "Water".
-            Dim s = Split(XCubeData.XCubeHeaterData.HeaterTypeSelection.ToString, "_")
-
             DropDownTextChiller = String.Format("{0} {1} {2}" _
-            , (AddTabs(3) & s(1) & ":" & vbTab) _
+            , (AddTabs(3) & "PKW:" & vbTab) _
             , GetCaption(XCubeData.XCubeChillerData, Translate("Te. ") & ":", True) _
             , GetCaption(XCubeData.XCubeChillerData, Translate("VL/RL") & ":", True))
         End If

@@ -395,6 +395,26 @@ Namespace XCube
         End Sub
 
         ''' <summary>
+        ''' The PWW heater with PKW cooler module chosen in the heater/cooler popup: the bar reads its
+        ''' chiller under PKW, with the air leaving at 18 °C and the 6/12 °C water.
+        ''' </summary>
+        <Fact>
+        Public Sub HeaterCoolerBar_ReadsTheChillerOfTheHeaterCoolerModule()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+                Dim dropDown = form.Controls.Find("xcubeHeaterCoolerDropDown", True).Single()
+                Dim bar = DirectCast(dropDown.Controls.Find("DropDown", True).Single(), DevExpress.XtraEditors.DropDownButton)
+                bar.ShowDropDown()
+                Dim content = DirectCast(GetType(DropDownWithPopUp).GetProperty("PopUpControl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(dropDown), Control)
+                DirectCast(content.Controls.Find("chkHeaterPWWCoolerPKW", True).Single(), DevExpress.XtraEditors.CheckEdit).Checked = True
+
+                Assert.Contains("PKW:" & vbTab & " Te. :  n. WRG/18.0", bar.Text)
+                Assert.Contains("VL/RL:  6.0/12.0", bar.Text)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The unit added from its Accessories tab with its replacement filter set: a double click
         ''' on its Filter sub-position in the project tree opens that position's page, its option
         ''' groups in their scrolled panel, and nothing reaches the error report.
