@@ -902,7 +902,7 @@ Public Class ProjectService
     End Function
 
     Private Function ReadDataFromXml(xmlData As String) As Positions.IData
-        Dim serializer As New NetDataContractSerializer With {.AssemblyFormat = Formatters.FormatterAssemblyStyle.Simple}
+        Dim serializer As New NetDataContractSerializer With {.AssemblyFormat = Formatters.FormatterAssemblyStyle.Simple, .Binder = New KnownTypesBinder()}
         Using stringReaderOrdercodes As New StringReader(WithClrTypes(xmlData))
             ' Read through a dictionary reader: from a plain XmlReader, Mono's serializer registers
             ' the id of an array of numbers twice and refuses the data.
@@ -1103,7 +1103,7 @@ Public Class ProjectService
                     projectFile.Entries.Where(Function(i) i.FileName = "Structure").First.Extract(projectDataStream)
                     projectDataStream.Position = 0
                     ' Projectfile
-                    Dim projectSerializer As New NetDataContractSerializer With {.AssemblyFormat = Formatters.FormatterAssemblyStyle.Simple}
+                    Dim projectSerializer As New NetDataContractSerializer With {.AssemblyFormat = Formatters.FormatterAssemblyStyle.Simple, .Binder = New KnownTypesBinder()}
                     Dim xdoc = XDocument.Load(projectDataStream)
                     projectDataStream.Position = 0
                     Dim projectItemTemp As Model.Projects.ProjectItem = DirectCast(projectSerializer.ReadObject(projectDataStream), Model.Projects.ProjectItem)
@@ -1141,7 +1141,7 @@ Public Class ProjectService
             source.Save(projectDataStream)
             projectDataStream.Position = 0
             ' Projectfile
-            Dim projectSerializer As New NetDataContractSerializer With {.AssemblyFormat = Formatters.FormatterAssemblyStyle.Simple}
+            Dim projectSerializer As New NetDataContractSerializer With {.AssemblyFormat = Formatters.FormatterAssemblyStyle.Simple, .Binder = New KnownTypesBinder()}
             project = CType(projectSerializer.ReadObject(projectDataStream), T)
         End Using
         Return project

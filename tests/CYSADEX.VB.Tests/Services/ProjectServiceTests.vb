@@ -79,6 +79,23 @@ Namespace Services
             Assert.Throws(Of FileLoadException)(Sub() _service.LoadProject(New FileInfo(_file.FullName)))
         End Sub
 
+        ''' <summary>
+        ''' A project file whose structure is of a type that no project holds, here a version
+        ''' number, is refused by the serializer before anything of that type is built.
+        ''' </summary>
+        <Fact>
+        Public Sub AProjectFileOfATypeNoProjectHolds_IsRefusedUnbuilt()
+            Using projectFile As New Ionic.Zip.ZipFile(), stored As New MemoryStream()
+                Call New System.Runtime.Serialization.NetDataContractSerializer().WriteObject(stored, New Version(1, 2))
+                projectFile.AddEntry("Structure", stored.ToArray())
+                projectFile.Save(_file.FullName)
+            End Using
+            _service = New ProjectService()
+
+            Dim refused = Assert.Throws(Of FileLoadException)(Sub() _service.LoadProject(New FileInfo(_file.FullName)))
+            Assert.IsType(Of System.Runtime.Serialization.SerializationException)(refused.InnerException)
+        End Sub
+
         ''' <summary>No ERP agent is attached; the project group's agent service is not part of this test.</summary>
         Private Class NoErpAgent
             Implements IErpAgentService
