@@ -30,7 +30,7 @@ Public Class XAirControlWizardConverter
     Protected Overrides Sub ConvertProjectItem(ByVal item As CYSADEX.Core.IItem, ByVal sourceXmlDocument As System.Xml.Linq.XDocument, ByVal souvenirBag As List(Of AbstractProjectItemConverter.ConversionEvent))
         Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)
         Dim dataOrigin As XAirControlWizardData
-        Dim dcSerializer = New System.Runtime.Serialization.NetDataContractSerializer
+        Dim dcSerializer = New System.Runtime.Serialization.NetDataContractSerializer With {.Binder = New CYSADEX.Core.Extensions.KnownTypesBinder()}
         dataOrigin = CType(dcSerializer.ReadObject(sourceXmlDocument.CreateReader()), XAirControlWizardData)
         For Each zone As Data.Zone In dataOrigin.ProjectData.Zones
             For Each itemController As KeyValuePair(Of Integer, ControlSelectionCriteriaBindingData.SelectedControllerData) In zone.MyDataBindingSupply.VolumeFlowControllersNew

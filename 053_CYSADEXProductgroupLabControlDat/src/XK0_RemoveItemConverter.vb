@@ -66,7 +66,7 @@ Public Class XK0_RemoveItemConverter
     Private Sub DeserializeData(xmlDocument As XDocument)
         Dim data As IData
 
-        Dim serializer = New NetDataContractSerializer()
+        Dim serializer = New NetDataContractSerializer() With {.Binder = New KnownTypesBinder()}
         data = DirectCast(serializer.ReadObject(xmlDocument.CreateReader()), IData)
 
         ServiceLocator.Current.GetInstance(Of IProjectService).UpdateData(data)

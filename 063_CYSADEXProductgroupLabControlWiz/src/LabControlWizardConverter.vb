@@ -41,7 +41,7 @@ Public Class LabControlWizardConverter
 	Protected Overrides Sub ConvertProjectItem(item As IItem, sourceXmlDocument As XDocument, souvenirBag As List(Of ConversionEvent))
 		Dim ProjectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
 		Dim LabWizardItem As WizardItem = item
-		Dim serializer As New NetDataContractSerializer
+		Dim serializer As New NetDataContractSerializer With {.Binder = New KnownTypesBinder()}
 		Dim projectItems As ProjectItems = LabWizardItem.Items
 		Dim digitalInstallationNeeded As Boolean = True
 		Dim isConvertedFrom As String = String.Empty

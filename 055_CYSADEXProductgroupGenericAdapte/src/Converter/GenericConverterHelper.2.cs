@@ -1615,6 +1615,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             {
                 NetDataContractSerializer dcs = new NetDataContractSerializer();
                 dcs.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple;
+                dcs.Binder = new CYSADEX.Core.Extensions.KnownTypesBinder();
 
                 stread = new StringReader(xmlData.ToString());
                 using (reader = XmlReader.Create(stread))

@@ -2177,6 +2177,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
             {
                 NetDataContractSerializer serializer = new NetDataContractSerializer();
                 serializer.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple;
+                serializer.Binder = new CYSADEX.Core.Extensions.KnownTypesBinder();
                 sr = new StringReader(xmlData.ToString());
 
 

@@ -689,6 +689,23 @@ Namespace LabControl
             Return text
         End Function
 
+        ''' <summary>
+        ''' A room of an older project is converted from its stored data; stored data of a type that
+        ''' no room holds, here a version number, is refused before anything of it is built.
+        ''' </summary>
+        <Fact>
+        Public Sub ARoomToConvert_WhoseDataIsOfATypeNoRoomHolds_IsRefusedUnbuilt()
+            Dim project = ServiceLocator.Current.GetInstance(Of IProjectService)().CreateProjectItem("Office building")
+            Dim room = project.Items.AddWizard("Lab 9")
+            room.Id = Guid.NewGuid()
+            Dim stored As New MemoryStream()
+            Call New System.Runtime.Serialization.NetDataContractSerializer().WriteObject(stored, New Version(1, 2))
+            stored.Position = 0
+            Dim converter = ServiceLocator.Current.GetInstance(Of IProjectItemConverter)("LabControlWizardConverter")
+
+            Assert.Throws(Of System.Runtime.Serialization.SerializationException)(Sub() converter.ConvertProjectItems(project, New Dictionary(Of Guid, XDocument) From {{room.Id, XDocument.Load(stored)}}))
+        End Sub
+
         ''' <summary>Wizards > lab-control room wizard, as the user opens it.</summary>
         ''' <summary>
         ''' The room page's required fields are marked by a red asterisk behind their captions, which

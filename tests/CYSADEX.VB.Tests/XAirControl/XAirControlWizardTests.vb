@@ -275,6 +275,21 @@ Namespace XAirControl
             Return data
         End Function
 
+        ''' <summary>
+        ''' An X-AIRCONTROL item of an older project is converted from its stored data; stored data
+        ''' of a type that no such item holds, here a version number, is refused before anything of it is
+        ''' built.
+        ''' </summary>
+        <Fact>
+        Public Sub AnItemToConvert_WhoseDataIsOfATypeNoItemHolds_IsRefusedUnbuilt()
+            Dim project = ServiceLocator.Current.GetInstance(Of IProjectService)().CreateProjectItem("Office building")
+            Dim stored As New MemoryStream()
+            Call New System.Runtime.Serialization.NetDataContractSerializer().WriteObject(stored, New Version(1, 2))
+            stored.Position = 0
+
+            Assert.Throws(Of System.Runtime.Serialization.SerializationException)(Sub() Call New XAirControlWizardConverter().ConvertProjectItems(project, New Dictionary(Of Guid, System.Xml.Linq.XDocument) From {{project.Id, System.Xml.Linq.XDocument.Load(stored)}}))
+        End Sub
+
         ''' <summary>Wizards > X-AIRCONTROL wizard, as the user opens it.</summary>
         Private Shared Function OpenWizard(form As MainForm) As XAirControlWizardPanel
             form.Show()
