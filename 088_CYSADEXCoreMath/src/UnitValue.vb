@@ -116,7 +116,7 @@ Public Class UnitValue
     ''' <param name="reader"></param>
     ''' <remarks></remarks>
     Public Sub ReadXml(reader As XmlReader) Implements IXmlSerializable.ReadXml
-        Dim binaryFormatter As BinaryFormatter = New BinaryFormatter()
+        Dim binaryFormatter As BinaryFormatter = New BinaryFormatter() With {.Binder = New CYSADEX.Core.Extensions.KnownTypesBinder()}
         Dim valueAsByteArray As Byte() = Convert.FromBase64String(reader.ReadElementString())
 
         Using memoryStream As MemoryStream = New MemoryStream()

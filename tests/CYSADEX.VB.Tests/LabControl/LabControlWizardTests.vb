@@ -690,6 +690,33 @@ Namespace LabControl
         End Function
 
         ''' <summary>
+        ''' A controller's flow limit, kept in the room's result list as a unit value in the user's
+        ''' culture, comes back from the stored room as it was; stored data of another type than the
+        ''' unit value's own is refused before anything of it is built.
+        ''' </summary>
+        <Fact>
+        Public Sub AStoredFlowLimit_ComesBack_AndStoredDataOfAnotherTypeIsRefused()
+            Dim metric As New CYSADEXGlobalization.SystemOfUnits With {.CYSADEXSystemOfUnits = CYSADEXGlobalization.CYSADEXSystemOfUnits.SystemOfUnitsMetric}
+            Dim stored As New System.Text.StringBuilder()
+            Using writer = System.Xml.XmlWriter.Create(stored, New System.Xml.XmlWriterSettings With {.ConformanceLevel = System.Xml.ConformanceLevel.Fragment})
+                Call New CYSADEX.Core.Math.UnitValue(90, Global.Tools.Interchange.clsUnits.eUnit.eUnitNONE, metric, metric, New System.Globalization.CultureInfo("de-DE")).WriteXml(writer)
+            End Using
+            Dim read = Function(xml As String)
+                           Dim value As New CYSADEX.Core.Math.UnitValue()
+                           Using reader = System.Xml.XmlReader.Create(New StringReader(xml), New System.Xml.XmlReaderSettings With {.ConformanceLevel = System.Xml.ConformanceLevel.Fragment})
+                               reader.MoveToContent()
+                               value.ReadXml(reader)
+                           End Using
+                           Return value
+                       End Function
+            Assert.Equal(90.0, read(stored.ToString()).Value)
+
+            Dim other As New MemoryStream()
+            Call New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(other, New Version(1, 2))
+            Assert.Throws(Of System.Runtime.Serialization.SerializationException)(Function() read("<UnitValueBinaryData>" & Convert.ToBase64String(other.ToArray()) & "</UnitValueBinaryData>"))
+        End Sub
+
+        ''' <summary>
         ''' A room of an older project is converted from its stored data; stored data of a type that
         ''' no room holds, here a version number, is refused before anything of it is built.
         ''' </summary>
