@@ -30,7 +30,8 @@ Public Class SerializableDictionary(Of TKey, TValue)
 #Region "XMLSerialization Support"
     ''' <summary>
     ''' Without a "type" attribute the declared T is used. Type.GetType ignores case and throws
-    ''' for an unknown name. A type not assignable to T raises InvalidOperationException.
+    ''' for an unknown name. A type not assignable to T, or not one that the program stores,
+    ''' raises InvalidOperationException.
     ''' </summary>
     Private Function ReadXmlOne(Of T)(tag As String, reader As System.Xml.XmlReader) As T
         reader.MoveToContent()
@@ -43,6 +44,9 @@ Public Class SerializableDictionary(Of TKey, TValue)
 
         If Not GetType(T).IsAssignableFrom(type) Then
             Throw New InvalidOperationException(String.Format("Unable to assign {0} from {1}", GetType(T), type))
+        End If
+        If type IsNot GetType(T) AndAlso Not KnownTypesBinder.IsKnown(type) Then
+            Throw New InvalidOperationException(String.Format("{0} is not a type that the program stores", type))
         End If
 
         reader.ReadStartElement(tag)

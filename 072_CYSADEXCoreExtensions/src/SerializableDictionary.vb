@@ -34,7 +34,7 @@ Public Class SerializableDictionary(Of TKey, TValue)
 
     ''' <summary>
     ''' Without a "type" attribute the element is read as T. Otherwise the named type must
-    ''' resolve and be assignable to T, or this throws.
+    ''' resolve, be assignable to T and be one that the program stores, or this throws.
     ''' </summary>
     Private Function ReadXmlOne(Of T)(ByVal tag As String,
                                       ByVal reader As XmlReader) As T
@@ -53,6 +53,11 @@ Public Class SerializableDictionary(Of TKey, TValue)
                       String.Format("Unable to assign {0} from {1}",
                                     GetType(T),
                                     itemType))
+        End If
+
+        If itemType IsNot GetType(T) AndAlso Not KnownTypesBinder.IsKnown(itemType) Then
+            Throw New InvalidOperationException(
+                      String.Format("{0} is not a type that the program stores", itemType))
         End If
 
         reader.ReadStartElement(tag)
