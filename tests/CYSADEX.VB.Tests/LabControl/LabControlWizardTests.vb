@@ -689,6 +689,50 @@ Namespace LabControl
             Return text
         End Function
 
+        ''' <summary>
+        ''' A controller's flow limit, kept in the room's result list as a unit value in the user's
+        ''' culture, comes back from the stored room as it was; stored data of another type than the
+        ''' unit value's own is refused before anything of it is built.
+        ''' </summary>
+        <Fact>
+        Public Sub AStoredFlowLimit_ComesBack_AndStoredDataOfAnotherTypeIsRefused()
+            Dim metric As New CYSADEXGlobalization.SystemOfUnits With {.CYSADEXSystemOfUnits = CYSADEXGlobalization.CYSADEXSystemOfUnits.SystemOfUnitsMetric}
+            Dim stored As New System.Text.StringBuilder()
+            Using writer = System.Xml.XmlWriter.Create(stored, New System.Xml.XmlWriterSettings With {.ConformanceLevel = System.Xml.ConformanceLevel.Fragment})
+                Call New CYSADEX.Core.Math.UnitValue(90, Global.Tools.Interchange.clsUnits.eUnit.eUnitNONE, metric, metric, New System.Globalization.CultureInfo("de-DE")).WriteXml(writer)
+            End Using
+            Dim read = Function(xml As String)
+                           Dim value As New CYSADEX.Core.Math.UnitValue()
+                           Using reader = System.Xml.XmlReader.Create(New StringReader(xml), New System.Xml.XmlReaderSettings With {.ConformanceLevel = System.Xml.ConformanceLevel.Fragment})
+                               reader.MoveToContent()
+                               value.ReadXml(reader)
+                           End Using
+                           Return value
+                       End Function
+            Assert.Equal(90.0, read(stored.ToString()).Value)
+
+            Dim other As New MemoryStream()
+            Call New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(other, New Version(1, 2))
+            Assert.Throws(Of System.Runtime.Serialization.SerializationException)(Function() read("<UnitValueBinaryData>" & Convert.ToBase64String(other.ToArray()) & "</UnitValueBinaryData>"))
+        End Sub
+
+        ''' <summary>
+        ''' A room of an older project is converted from its stored data; stored data of a type that
+        ''' no room holds, here a version number, is refused before anything of it is built.
+        ''' </summary>
+        <Fact>
+        Public Sub ARoomToConvert_WhoseDataIsOfATypeNoRoomHolds_IsRefusedUnbuilt()
+            Dim project = ServiceLocator.Current.GetInstance(Of IProjectService)().CreateProjectItem("Office building")
+            Dim room = project.Items.AddWizard("Lab 9")
+            room.Id = Guid.NewGuid()
+            Dim stored As New MemoryStream()
+            Call New System.Runtime.Serialization.NetDataContractSerializer().WriteObject(stored, New Version(1, 2))
+            stored.Position = 0
+            Dim converter = ServiceLocator.Current.GetInstance(Of IProjectItemConverter)("LabControlWizardConverter")
+
+            Assert.Throws(Of System.Runtime.Serialization.SerializationException)(Sub() converter.ConvertProjectItems(project, New Dictionary(Of Guid, XDocument) From {{room.Id, XDocument.Load(stored)}}))
+        End Sub
+
         ''' <summary>Wizards > lab-control room wizard, as the user opens it.</summary>
         ''' <summary>
         ''' The room page's required fields are marked by a red asterisk behind their captions, which
