@@ -84,7 +84,7 @@ Public Class XCubeModuleProvider
         heaterData.DownstreamTemperatureOut = 24
         heaterData.DownstreamRelHumidityIn = Double.NaN
         heaterData.CalculatedWRGSelection = True
-        heaterData.HeaterTypeSelection = KindOfCoil.Glycol
+        heaterData.HeaterTypeSelection = KindOfCoil.PWW_Modul
         ' Heater medium 55 in, 35 out gives a 20 K spread with no glycol.
         heaterData.MediaTemperatureIn = 55
         heaterData.MediaTemperatureOut = 35

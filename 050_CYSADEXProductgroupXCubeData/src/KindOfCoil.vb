@@ -15,5 +15,4 @@ Public Enum KindOfCoil
     HeaterModulPWW = PWW_Modul
     HeaterPWWChillerPKW = PWW_PKW_Modul
     Chilled_Water_Cooling_Coil = PWW_PKW_Modul
-    Glycol = PWW_Modul
 End Enum

@@ -450,6 +450,22 @@ Namespace XCube
         End Sub
 
 
+        ''' <summary>
+        ''' The default unit's heater is the water heater module with 55/35 °C plain water: the
+        ''' heater/cooler bar names no glycol coil.
+        ''' </summary>
+        <Fact>
+        Public Sub DefaultHeater_IsTheWaterModuleWithoutGlycol()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+                Dim bar = form.Controls.Find("xcubeHeaterCoolerDropDown", True).Single().Controls.Find("DropDown", True).Single()
+                Assert.Contains("VL/RL:  55.0/35.0", bar.Text)
+                Assert.DoesNotContain("Glycol", bar.Text)
+            End Using
+        End Sub
+
+
         Private Shared Iterator Function Lines(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
             For Each node As TreeNode In nodes
                 Yield node
