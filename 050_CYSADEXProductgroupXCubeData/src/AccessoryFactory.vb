@@ -323,11 +323,9 @@ Public Class AccessoryFactory
                         _CurrentFeetAccessory = itm
                         SetValidFeet(currentAccessoryGroup)
                     Else
-                        ' This runs before the field is cleared, so entry validity here follows
-                        ' the feet found by the previous call. If there was none, every entry
-                        ' becomes invalid.
-                        SetValidFeet(currentAccessoryGroup)
+                        ' No feet match this unit, so every entry becomes invalid.
                         _CurrentFeetAccessory = Nothing
+                        SetValidFeet(currentAccessoryGroup)
                     End If
                 End If
 
