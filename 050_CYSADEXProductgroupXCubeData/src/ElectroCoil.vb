@@ -228,7 +228,7 @@ Public Class ElectroCoil
 
         Return ProductDataWarning.Create(
                             String.Format(transSvc.Translate("Electric heater air outlet temperature {0} {1} can not be reached. This heater was calculated with {2} {3}"),
-                                              clsUnit.DisplayValue(airOutTemp, Tools.Interchange.clsUnits.eUnit.TemperatureRelativ, 1), clsUnit.Unit(Tools.Interchange.clsUnits.eUnit.TemperatureRelativ), reacheableTemp, clsUnit.Unit(Tools.Interchange.clsUnits.eUnit.TemperatureRelativ)),
+                                              clsUnit.DisplayValue(airOutTemp, Tools.Interchange.clsUnits.eUnit.TemperatureRelativ, 1), clsUnit.Unit(Tools.Interchange.clsUnits.eUnit.TemperatureRelativ), clsUnit.DisplayValue(reacheableTemp, Tools.Interchange.clsUnits.eUnit.TemperatureRelativ, 1), clsUnit.Unit(Tools.Interchange.clsUnits.eUnit.TemperatureRelativ)),
                             "AirOutletTemperature")
 
     End Function

@@ -795,7 +795,7 @@ Public Class XCube
                 Else
                     Trace.WriteLine($"   Erhitzer Ausgabe:  {Environment.NewLine}{xcubeout.PWWOutHeater}")
                     If xcubeout.PWWOutHeater.HeatingTemperatureMax > 0 AndAlso xcubeout.PWWOutHeater.HeatingTemperatureMax < xcubeinputHeater.PwwInHeater.AirOutletTemperature Then
-                        warningMessageText = String.Format(translate.Translate("Heater air outlet temperature {0} {1} can not be reached"), xcubeinputHeater.PwwInHeater.AirOutletTemperature, metricShortCut.Unit(clsUnits.eUnit.eTemperature))
+                        warningMessageText = String.Format(translate.Translate("Heater air outlet temperature {0} {1} can not be reached"), metricShortCut.DisplayValue(xcubeinputHeater.PwwInHeater.AirOutletTemperature, clsUnits.eUnit.TemperatureRelativ, 1), metricShortCut.Unit(clsUnits.eUnit.TemperatureRelativ))
                         xcubeout.PWWOutHeater.WarningMessage.Add(ProductDataWarning.Create(warningMessageText, "AirOutletTemperature"))
                     End If
                 End If
@@ -838,7 +838,7 @@ Public Class XCube
                     Dim warningMessageText As String = String.Empty
                     Trace.WriteLine($"  Kühler Ausgabe:  {Environment.NewLine}{xcubeout.PWWOutCooler}")
                     If xcubeout.PWWOutCooler.CoolingTemperatureMin > 0 AndAlso xcubeout.PWWOutCooler.CoolingTemperatureMin > xcubeinput.PwwInCooler.AirOutletTemperature Then
-                        warningMessageText = String.Format(translate.Translate("Cooler air outlet temperature {0} {1} can not be reached"), xcubeinput.PwwInCooler.AirOutletTemperature, metricShortCut.Unit(clsUnits.eUnit.eTemperature))
+                        warningMessageText = String.Format(translate.Translate("Cooler air outlet temperature {0} {1} can not be reached"), metricShortCut.DisplayValue(xcubeinput.PwwInCooler.AirOutletTemperature, clsUnits.eUnit.TemperatureRelativ, 1), metricShortCut.Unit(clsUnits.eUnit.TemperatureRelativ))
                         xcubeout.PWWOutCooler.WarningMessage.Add(ProductDataWarning.Create(warningMessageText, "AirOutletTemperature"))
                     End If
                 End If
@@ -943,9 +943,9 @@ Public Class XCube
     Private Function SetWarningMessage(airOutTemp As Double, recheableTemp As Double) As IProductDataWarnings
         Dim metricShortCut As clsUnits = GetMetricShortCut()
         Return ProductDataWarning.Create(String.Format(ServiceLocator.Current.GetInstance(Of ITranslatingService)().Translate("Preheater air outlet temperature {0} {1} can not be reached. This heater was calculated with {2} {3}"),
-                                                           metricShortCut.DisplayValue(airOutTemp, clsUnits.eUnit.eTemperature, 1),
-                                                           metricShortCut.Unit(clsUnits.eUnit.eTemperature), recheableTemp,
-                                                           metricShortCut.Unit(clsUnits.eUnit.eTemperature)),
+                                                           metricShortCut.DisplayValue(airOutTemp, clsUnits.eUnit.TemperatureRelativ, 1),
+                                                           metricShortCut.Unit(clsUnits.eUnit.TemperatureRelativ), metricShortCut.DisplayValue(recheableTemp, clsUnits.eUnit.TemperatureRelativ, 1),
+                                                           metricShortCut.Unit(clsUnits.eUnit.TemperatureRelativ)),
                                              "AirOutletTemperature")
 
 

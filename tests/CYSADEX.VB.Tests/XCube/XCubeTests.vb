@@ -465,6 +465,31 @@ Namespace XCube
             End Using
         End Sub
 
+        ''' <summary>
+        ''' Under imperial units an electric heater asked for 60 °C (140 °F) behind an R2000 at
+        ''' 2000 m³/h and 15 °C warns with the temperature it reaches in °F too; so does the default
+        ''' unit's water heater asked for 60 °C.
+        ''' </summary>
+        <Fact>
+        Public Sub HeaterOutletNotReached_UnderImperialUnits_WarnsInFahrenheit()
+            Dim settings = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService)()
+            settings.GetUnsavedSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)().SystemOfUnits = "Imperial/USA units"
+            settings.Save(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)()
+            Dim coil = New ElectroCoil().CalculateCoil(New CoilIn With {.AirInletVolume = 2000, .AirInletTemperature = 15, .AirInletHumidity = 0.4, .AirOutletTemperature = 60}, XCubeType.R2000)
+            Assert.Equal($"Electric heater air outlet temperature 140.0 F can not be reached. This heater was calculated with {coil.AirOutTemperature * 1.8 + 32:F1} F", coil.WarningMessage.Single().Message)
+
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+                Dim data = DirectCast(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject, XCubeData)
+                data.XCubeHeaterData.DownstreamTemperatureOut = 60
+                Dim page = form.Controls.Find("xcubeResultGridControl", True).Single().Parent
+                While Not TypeOf page Is CYSADEX.Productgroup.XCube.XCubeProductPage : page = page.Parent : End While
+                DirectCast(page, CYSADEX.Productgroup.XCube.XCubeProductPage).OnCalculateButtonClick(form.Controls.Find("calculateButton", True).Single(), EventArgs.Empty)
+                Assert.All(data.XCubeResultData.XCubeResults, Sub(r) Assert.Contains(r.Warnings, Function(w) w.Message = "Heater air outlet temperature 140.0 F can not be reached"))
+            End Using
+        End Sub
+
 
         Private Shared Iterator Function Lines(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
             For Each node As TreeNode In nodes
