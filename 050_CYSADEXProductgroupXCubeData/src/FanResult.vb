@@ -40,16 +40,15 @@ Public Class FanResult
 
     Public Shared Function GetFanReply(nArticleNo As Integer, resultFan As ResultFan) As FanResult
         ' TYPE, the INSTALLATION_* sizes and controlVoltage are never set here and keep their
-        ' defaults. InputPower is divided by 1000, so 1500 becomes 1.5. motorTorque is taken from
-        ' ErpData.RotationalSpeed through ToString and Double.Parse, and both use the current
-        ' culture.
+        ' defaults. InputPower is divided by 1000, so 1500 becomes 1.5. motorTorque is InputPower
+        ' over the angular speed of RotationSpeed (1/min), in N·m.
         Dim reply As FanResult = New FanResult() With {
                 .ArticleNo = nArticleNo,
                 .fanSpeed = resultFan.CalculationData.RotationSpeed,
                 .shaftPower = resultFan.CalculationData.InputPower / 1000,
                 .electricCurrent = resultFan.CalculationData.Current,
                 .totalEfficiency = resultFan.CalculationData.TotalEfficiency,
-                .motorTorque = Double.Parse(resultFan.ErpData.RotationalSpeed.ToString()),
+                .motorTorque = resultFan.CalculationData.InputPower * 30 / (Math.PI * resultFan.CalculationData.RotationSpeed),
                 .motorEfficiency = resultFan.CalculationData.StaticEfficiency,
                 .LWA = resultFan.CalculationData.SoundPressure,
                 .LWA5 = resultFan.CalculationData.SoundPowerInlet,

@@ -490,6 +490,19 @@ Namespace XCube
             End Using
         End Sub
 
+        ''' <summary>
+        ''' A fan's reply gives its motor torque from its input power and speed: 1500 W at
+        ''' 1432.4 1/min is 10 N·m, whatever speed its eco-design data names.
+        ''' </summary>
+        <Fact>
+        Public Sub FanReply_MotorTorque_IsPowerOverAngularSpeed()
+            Dim bands = {63, 125, 250, 500, 1000, 2000, 4000, 8000}.Select(Function(f) New GraphPoint(f, 40)).ToList()
+            Dim fan As New ResultFan With {
+                .CalculationData = New CalculationData With {.InputPower = 1500, .RotationSpeed = 1432.394, .WeightedSpectrumInlet = bands, .WeightedSpectrumOutlet = bands},
+                .ErpData = New ErpData With {.RotationalSpeed = 1450}}
+            Assert.Equal(10.0, FanResult.GetFanReply(1, fan).motorTorque, 3)
+        End Sub
+
 
         Private Shared Iterator Function Lines(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
             For Each node As TreeNode In nodes
