@@ -450,6 +450,60 @@ Namespace XCube
         End Sub
 
 
+        ''' <summary>
+        ''' The default unit's heater is the water heater module with 55/35 °C plain water: the
+        ''' heater/cooler bar names no glycol coil.
+        ''' </summary>
+        <Fact>
+        Public Sub DefaultHeater_IsTheWaterModuleWithoutGlycol()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+                Dim bar = form.Controls.Find("xcubeHeaterCoolerDropDown", True).Single().Controls.Find("DropDown", True).Single()
+                Assert.Contains("VL/RL:  55.0/35.0", bar.Text)
+                Assert.DoesNotContain("Glycol", bar.Text)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Under imperial units an electric heater asked for 60 °C (140 °F) behind an R2000 at
+        ''' 2000 m³/h and 15 °C warns with the temperature it reaches in °F too; so does the default
+        ''' unit's water heater asked for 60 °C.
+        ''' </summary>
+        <Fact>
+        Public Sub HeaterOutletNotReached_UnderImperialUnits_WarnsInFahrenheit()
+            Dim settings = ServiceLocator.Current.GetInstance(Of CYSADEX.Core.Settings.ISettingsService)()
+            settings.GetUnsavedSettings(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)().SystemOfUnits = "Imperial/USA units"
+            settings.Save(Of CYSADEX.Core.Settings.Data.SettingsUnitsData)()
+            Dim coil = New ElectroCoil().CalculateCoil(New CoilIn With {.AirInletVolume = 2000, .AirInletTemperature = 15, .AirInletHumidity = 0.4, .AirOutletTemperature = 60}, XCubeType.R2000)
+            Assert.Equal($"Electric heater air outlet temperature 140.0 F can not be reached. This heater was calculated with {coil.AirOutTemperature * 1.8 + 32:F1} F", coil.WarningMessage.Single().Message)
+
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("XCUBE")
+                Dim data = DirectCast(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject, XCubeData)
+                data.XCubeHeaterData.DownstreamTemperatureOut = 60
+                Dim page = form.Controls.Find("xcubeResultGridControl", True).Single().Parent
+                While Not TypeOf page Is CYSADEX.Productgroup.XCube.XCubeProductPage : page = page.Parent : End While
+                DirectCast(page, CYSADEX.Productgroup.XCube.XCubeProductPage).OnCalculateButtonClick(form.Controls.Find("calculateButton", True).Single(), EventArgs.Empty)
+                Assert.All(data.XCubeResultData.XCubeResults, Sub(r) Assert.Contains(r.Warnings, Function(w) w.Message = "Heater air outlet temperature 140.0 F can not be reached"))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A fan's reply gives its motor torque from its input power and speed: 1500 W at
+        ''' 1432.4 1/min is 10 N·m, whatever speed its eco-design data names.
+        ''' </summary>
+        <Fact>
+        Public Sub FanReply_MotorTorque_IsPowerOverAngularSpeed()
+            Dim bands = {63, 125, 250, 500, 1000, 2000, 4000, 8000}.Select(Function(f) New GraphPoint(f, 40)).ToList()
+            Dim fan As New ResultFan With {
+                .CalculationData = New CalculationData With {.InputPower = 1500, .RotationSpeed = 1432.394, .WeightedSpectrumInlet = bands, .WeightedSpectrumOutlet = bands},
+                .ErpData = New ErpData With {.RotationalSpeed = 1450}}
+            Assert.Equal(10.0, FanResult.GetFanReply(1, fan).motorTorque, 3)
+        End Sub
+
+
         Private Shared Iterator Function Lines(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
             For Each node As TreeNode In nodes
                 Yield node
