@@ -184,16 +184,19 @@ Public Class MinMaxValue : Implements IComparable
   End Function
 
   ''' <summary>
-  ''' Returns 0 only when all four numbers are equal, otherwise -1 and never 1, so it cannot order
-  ''' values. Name is ignored, and any NaN field makes the result -1, even against itself.
+  ''' Orders by Value, then MinValue, MaxValue and DefaultValue, as Double.CompareTo does: NaN
+  ''' comes first and equals NaN. Returns 0 only when all four numbers are equal. Name is ignored,
+  ''' and anything that is not a MinMaxValue gives -1.
   ''' </summary>
   Public Overloads Function CompareTo(x As Object) As Integer Implements IComparable.CompareTo
     Dim mmv As MinMaxValue = TryCast(x, MinMaxValue)
 
     If mmv IsNot Nothing Then
-      If mmv.DefaultValue = Me.DefaultValue And mmv.MaxValue = Me.MaxValue And mmv.MinValue = Me.MinValue And mmv.Value = Me.Value Then
-        Return 0
-      End If
+      Dim result As Integer = Me.Value.CompareTo(mmv.Value)
+      If result = 0 Then result = Me.MinValue.CompareTo(mmv.MinValue)
+      If result = 0 Then result = Me.MaxValue.CompareTo(mmv.MaxValue)
+      If result = 0 Then result = Me.DefaultValue.CompareTo(mmv.DefaultValue)
+      Return result
     End If
 
     Return -1
