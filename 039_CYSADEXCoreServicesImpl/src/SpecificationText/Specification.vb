@@ -731,13 +731,13 @@ Namespace SpecificationText
     ''' </summary>
     Public ReadOnly Property AccessoriesText As String Implements ISpecification.AccessoriesText
       Get
-        Return _SubSections(4).GetText(_XmlFile, _ProductData)
+        Return _SubSections(2).GetText(_XmlFile, _ProductData)
       End Get
     End Property
 
     Public ReadOnly Property AccessoriesTitle As String Implements ISpecification.AccessoriesTitle
       Get
-        Return _SubSections(4).Title
+        Return _SubSections(2).Title
       End Get
     End Property
 
@@ -755,13 +755,13 @@ Namespace SpecificationText
 
     Public ReadOnly Property FinishText As String Implements ISpecification.FinishText
       Get
-        Return _SubSections(3).GetText(_XmlFile, _ProductData)
+        Return _SubSections(4).GetText(_XmlFile, _ProductData)
       End Get
     End Property
 
     Public ReadOnly Property FinishTitle As String Implements ISpecification.FinishTitle
       Get
-        Return _SubSections(3).Title
+        Return _SubSections(4).Title
       End Get
     End Property
 
@@ -779,13 +779,13 @@ Namespace SpecificationText
 
     Public ReadOnly Property VariantsText As String Implements ISpecification.VariantsText
       Get
-        Return _SubSections(2).GetText(_XmlFile, _ProductData)
+        Return _SubSections(3).GetText(_XmlFile, _ProductData)
       End Get
     End Property
 
     Public ReadOnly Property VariantsTitle As String Implements ISpecification.VariantsTitle
       Get
-        Return _SubSections(2).Title
+        Return _SubSections(3).Title
       End Get
     End Property
 

@@ -4,6 +4,7 @@ Imports CYSADEX.Core.Boostrapper.Bootstrap
 Imports CYSADEX.Core.Model.IOC
 Imports CYSADEX.Core.Model.Positions
 Imports CYSADEX.Core.Service
+Imports CYSADEX.Core.Services.SpecificationText
 Imports CYSADEX.Core.Services.UI
 Imports CYSADEX.Productgroup.FireDampersEU.Data
 Imports Xunit
@@ -68,6 +69,20 @@ Namespace FireDampers
             Assert.Equal("FK-EU-0/600x300x500/0/00/Z01", data.OrderCodePresentation)
             Assert.Equal(15.1, data.WeightResult, 6)
             Assert.Equal(5.09, data.PressureDropResult, 2)
+        End Sub
+
+        ''' <summary>
+        ''' FK-EU's specification serves each section under its own title; its order-code options
+        ''' are the variants.
+        ''' </summary>
+        <Fact>
+        Public Sub FkEuSpecification_ServesTheVariantsUnderTheirTitle()
+            Dim data = Open("FireDampersEU", "FK-EU")
+            Dim service = ServiceLocator.Current.GetInstance(Of ISpecificationTextService)("FireDampersEU")
+            Dim specification = service.GetSpecification(data, Nothing)
+
+            Assert.Equal({"Accessories:", "VARIANTS:", "FINISH:"}, {specification.AccessoriesTitle, specification.VariantsTitle, specification.FinishTitle})
+            Assert.Contains("Lip seal", service.GetVariantsText(data))
         End Sub
 
         ''' <summary>Result fields given to the acoustic data on FK-EU's page show their values in a table among its results.</summary>
