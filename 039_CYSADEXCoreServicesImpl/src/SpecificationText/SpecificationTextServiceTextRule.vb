@@ -406,7 +406,7 @@ Namespace SpecificationText
                 Using myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
                     Dim mySerializer As New XmlSerializer(GetType(TextRule))
                     Dim myTextRule = DirectCast(mySerializer.Deserialize(myFileStream), TextRule)
-                    Return myTextRule.GetMaterialText(positionData, False, TranslationService)
+                    Return myTextRule.GetControlComponentText(positionData, False, TranslationService)
                 End Using
             Else
                 Dim objTextReader = LoadTextRuleObject(positionData.Code.Serie)
@@ -416,7 +416,7 @@ Namespace SpecificationText
                 End If
 
                 Dim mySerializer As New XmlSerializer(GetType(TextRule))
-                Return DirectCast(mySerializer.Deserialize(objTextReader), TextRule).GetMaterialText(positionData, False, TranslationService)
+                Return DirectCast(mySerializer.Deserialize(objTextReader), TextRule).GetControlComponentText(positionData, False, TranslationService)
             End If
         End Function
 

@@ -6,6 +6,7 @@ Imports CYSADEX.Core.Boostrapper.Bootstrap
 Imports CYSADEX.Core.Model.Positions
 Imports CYSADEX.Core.Printing
 Imports CYSADEX.Core.Services
+Imports CYSADEX.Core.Services.SpecificationText
 Imports CYSADEX.Productgroup.GenericAdapter.Data
 Imports Xunit
 
@@ -76,6 +77,19 @@ Namespace MainWindow
             Assert.Contains("PositionsName = Entrance", text)
             Assert.Contains("PositionsName = Hall", text)
             Assert.Contains("SpecificationText = DESCRIPTION" & vbLf & "Air grille for supply and extract air, for walls and duct faces, with adjustable horizontal blades." & vbLf & vbLf & "MATERIAL" & vbLf & "Front frame and blades of extruded aluminium, powder coated.", text)
+        End Sub
+
+        ''' <summary>
+        ''' The positions report adds a position's control component text after its material; the
+        ''' grille's text rule has none, so its material is not given in its place.
+        ''' </summary>
+        <Fact>
+        Public Sub TheControlComponentText_OfAPositionWithoutOne_IsEmpty()
+            Dim service = ServiceLocator.Current.GetInstance(Of ISpecificationTextService)("GENERIC_ADAPTER")
+            Dim position = _datas.Values.First()
+
+            Assert.Contains("Front frame and blades", service.GetMaterialText(position))
+            Assert.Equal("", service.GetControlComponentText(position))
         End Sub
 
         ''' <summary>The net price list (File > Print > with comments) prints the positions with their remarks.</summary>
