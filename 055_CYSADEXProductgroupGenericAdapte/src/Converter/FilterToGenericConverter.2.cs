@@ -324,10 +324,10 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                 return;
             }
             foreach (IOrderCodePart part in oldOC.GetParts()) {
-                // These are reset for every option before any redirect applies, so one redirect
-                // does not carry over to the next option.
-                newPart = part.Key;
                 foreach (IOrderCodeOption option in part.GetOptions()) {
+                    // These are reset for every option before any redirect applies, so one redirect
+                    // does not carry over to the next option.
+                    newPart = part.Key;
                     newOption = option.Key;
                     string oldSignature = oldOC.GetPart(part.Key).GetOption(option.Key).CurrentSignature.SignaturKey;
                     ISignature signature = targetOC.GetPart(part.Key).GetOption(option.Key).GetSignature(oldSignature);
