@@ -258,9 +258,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                                     // Marker signatures are set regardless of signature state.
                                     string[] exceptionartSignature = new string[] { "DONOTCONVERT", "DISCONTINUE" };
                                     // The signature is set now only when its state is
-                                    // NotSelectable or it is one of the two markers. Any other
+                                    // Selectable or it is one of the two markers. Any other
                                     // state, or a signature the option lacks, pencils it.
-                                    if (targetOption.GetSignature(signature)?.State == AccessStateSignature.NotSelectable ||
+                                    if (targetOption.GetSignature(signature)?.State == AccessStateSignature.Selectable ||
                                         exceptionartSignature.Contains(signature))
                                     {
                                         targetOrdercode.GetPart(targetpart).GetOption(targetoption).SetCurrent(signature);
@@ -323,7 +323,7 @@ namespace CYSADEX.Productgroup.GenericAdapter.Converter
                             {
                                 // Same state rule as the first pass. Of the two markers, only
                                 // DISCONTINUE is accepted here.
-                                if (option.Key.GetSignature(option.Value)?.State == AccessStateSignature.NotSelectable ||
+                                if (option.Key.GetSignature(option.Value)?.State == AccessStateSignature.Selectable ||
                                     option.Value == "DISCONTINUE")
                                 {
                                     string partKey = option.Key.Parent.Key;

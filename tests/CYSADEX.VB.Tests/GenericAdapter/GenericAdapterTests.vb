@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports CommonServiceLocator
 Imports CYSADEX.Core.Boostrapper.Bootstrap
+Imports CYSADEX.Core.Service
 Imports CYSADEX.Core.Services
 Imports Xunit
 
@@ -43,6 +44,28 @@ Namespace GenericAdapter
         Public Sub SavedDgAndDgwPositions_TakeTheirOwnSeries()
             Assert.Equal("DG2-2014", TargetSerie("DG-1/600"))
             Assert.Equal("DGW-2014", TargetSerie("DGW-1/600"))
+        End Sub
+
+        ''' <summary>
+        ''' An option of a saved position whose signature maps to a selectable signature of the
+        ''' new order code takes that signature there.
+        ''' </summary>
+        <Fact>
+        Public Sub AMappedSignatureThatIsSelectable_IsSetOnTheNewOrderCode()
+            Dim converter = ServiceLocator.Current.GetInstance(Of IProjectItemConverter)("AirGrillesToGenericConverter")
+            Dim saved = OCService.GetInstance().GetOrdercode("AGS-2014", True)
+            saved.GetPart("02").SetGenConvRelevant(True)
+            saved.GetPart("02").GetOption("01").SetGenConvRelevant(True)
+            saved.GetPart("02").GetOption("01").SetCurrent("600x500")
+            ' The saved front size maps to "600x500", as a signature's GenConvPresentation row gives it.
+            Dim signature = saved.GetPart("02").GetOption("01").CurrentSignature
+            signature.GetType().GetField("_GenConvPresentation", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(signature, "600x500")
+            converter.GetType().GetField("_origOrderCode", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(converter, saved)
+
+            Dim target = OCService.GetInstance().GetOrdercode("AGS-2014", True)
+            converter.GetType().GetMethod("UpdateTargetOrdercode", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(converter, {Nothing, Nothing, target, Nothing})
+
+            Assert.Equal("600x500", target.GetPart("02").GetOption("01").CurrentPresentation)
         End Sub
 
         ''' <summary>
