@@ -145,9 +145,9 @@ namespace CYSADEX.Productgroup.GenericAdapter.Module
             
             product.Ordercode = oc;
 
-            // Unit entries are copied only when none with the title "Unit" are present yet, so
-            // existing unit info is never duplicated.
-            if(product.Ordercode.GetAdditionalInfos().Where(ai => ai.Title == "Unit").ToList().Count == 0)
+            // Infos are copied only when the product order code is not the original order code
+            // and has no info titled "Unit" yet, so existing infos are never duplicated.
+            if(!ReferenceEquals(product.Ordercode, oc) && product.Ordercode.GetAdditionalInfos().Where(ai => ai.Title == "Unit").ToList().Count == 0)
             {   
                 foreach (IOrderCodeAdditionalInfo ai in oc.GetAdditionalInfos())
                 {
