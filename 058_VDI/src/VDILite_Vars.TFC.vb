@@ -940,10 +940,12 @@ Partial Public Class VDILite_Vars
                         End If
                 End Select
 
-                ' With "ED", K = 825.
+                ' With "ED", K = 825; without it no K is given, so K and Q stay 0.
                 If DPFKY = "ED" Then
                     J = W + 3 + 2 * T
                     K = 810 + 15
+                Else
+                    J = W + 3 + 2 * T
                 End If
                 Q = K
         End Select

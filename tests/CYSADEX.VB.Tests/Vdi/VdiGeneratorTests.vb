@@ -1,5 +1,8 @@
 Imports System.IO
+Imports System.Reflection
 Imports CommonServiceLocator
+Imports CYSADEX.Core.Model.Enumeration
+Imports CYSADEX.Core.Model.IOC
 Imports CYSADEX.Core.Model.OC
 Imports CYSADEX.Core.ProductData.Services
 Imports CYSADEX.Core.Service
@@ -59,6 +62,46 @@ Namespace Vdi
             Assert.StartsWith("TVJ_", second.Name)
             Assert.True(IO.File.Exists(first.FullName))
         End Sub
+
+        <Fact>
+        Public Sub VdiLiteVariables_OfATfcHoodOfSize825WithoutTheLid_GiveItsWidthJ()
+            Dim oc = OrderCodeOf("TFC-2014", "02", "01", "825", "02", "04", "2", "01", "08", "")
+
+            ' J is W + 3 + 2 * T, as for every other size: 788 + 3 + 4.
+            Assert.Equal("795", VDILite_Vars.GeoMetrie(oc).Variables("J"))
+        End Sub
+
+        ''' <summary>
+        ''' An order code of the series with one signature chosen for each (part, option,
+        ''' presentation) triple, built of the order-code classes as OCService builds it from the
+        ''' rows; every other option that the variables read has an empty signature.
+        ''' </summary>
+        Private Shared Function OrderCodeOf(serie As String, ParamArray chosen As String()) As IOrderCode
+            Const friendly = BindingFlags.Instance Or BindingFlags.NonPublic
+            Dim oc = DirectCast(Activator.CreateInstance(GetType(OrderCode), True), OrderCode)
+            GetType(OrderCode).GetMethod("SetSerie", friendly).Invoke(oc, {serie})
+            Dim values As New Dictionary(Of String, String)
+            For i = 0 To chosen.Length - 1 Step 3
+                values(chosen(i) & "$" & chosen(i + 1)) = chosen(i + 2)
+            Next
+            For Each partKey In {"01", "02", "03", "04", "05", "06"}
+                Dim part = Activator.CreateInstance(GetType(OrderCodePart), True)
+                GetType(OrderCodePart).GetMethod("SetKey", friendly).Invoke(part, {partKey})
+                GetType(OrderCode).GetMethod("AddOrderCodePart", friendly).Invoke(oc, {part})
+                For optionIndex = 1 To 8
+                    Dim optionKey = optionIndex.ToString("00")
+                    Dim value As String = Nothing
+                    If Not values.TryGetValue(partKey & "$" & optionKey, value) Then value = ""
+                    Dim ocOption = Activator.CreateInstance(GetType(OrderCodeOption), True)
+                    GetType(OrderCodeOption).GetMethod("SetKey", friendly).Invoke(ocOption, {optionKey})
+                    GetType(OrderCodePart).GetMethod("AddOrderCodeOption", friendly).Invoke(part, {ocOption})
+                    Dim signature As New Signature(value, value, value, value, Nothing, AccessStateSignature.Selectable, True, value, Nothing, True)
+                    signature.SetValue(value)
+                    GetType(SegmentView).GetMethod("AddSignature", friendly).Invoke(ocOption, {signature, True})
+                Next
+            Next
+            Return oc
+        End Function
 
     End Class
 
