@@ -907,10 +907,14 @@ Partial Public Class VDILite_Vars
                             End If
 
 
+                            ' Without "ED" E takes the K of "ED", as in every other size; no K or
+                            ' F is given, so K and Q stay 0 and F keeps the order's value.
                             If Steuerung = "ED" Then
                                 F = 15
                                 E = 815
                                 K = 825
+                            Else
+                                E = 825
                             End If
                             Q = K
                         End If
