@@ -664,14 +664,14 @@ Partial Public Class VDILite_Vars
             MK = 0
         End If
 
-        ' P1 takes the colour from option 02 and PS from option 03; Farbe2 is the shaded form of
-        ' the same colour.
+        ' P1 takes the colour from option 02, PS from option 03 and S2 from option 04; Farbe2 is
+        ' the shaded form of the same colour.
         If TEMP_Motor_Befestigung = "P1" Then
             TEMP_Material = ordercode.GetPart("06").GetOption("02").CurrentSignature.Presentation
         ElseIf TEMP_Motor_Befestigung = "PS" Then
             TEMP_Material = ordercode.GetPart("06").GetOption("03").CurrentSignature.Presentation
-        ElseIf TEMP_Material = "S2" Then
-            TEMP_Motor_Befestigung = ordercode.GetPart("06").GetOption("04").CurrentSignature.Presentation
+        ElseIf TEMP_Motor_Befestigung = "S2" Then
+            TEMP_Material = ordercode.GetPart("06").GetOption("04").CurrentSignature.Presentation
         ElseIf TEMP_Material = "S3" Then
             TEMP_Motor_Befestigung = "E6-C-0"
         End If

@@ -730,14 +730,14 @@ Partial Public Class VDILite_Vars
             lvkb = 0
         End If
 
-        ' P1 takes the colour from part 06, option 02 and PS from option 03. All other seal codes
-        ' keep ZINKMATT.
+        ' P1 takes the colour from part 06, option 02, PS from option 03 and S2 from option 04. All
+        ' other seal codes keep ZINKMATT.
         If ladeckendichtung = "P1" Then
             lvferlaub = ordercode.GetPart("06").GetOption("02").CurrentSignature.Presentation
         ElseIf ladeckendichtung = "PS" Then
             lvferlaub = ordercode.GetPart("06").GetOption("03").CurrentSignature.Presentation
-        ElseIf lvferlaub = "S2" Then
-            ladeckendichtung = ordercode.GetPart("06").GetOption("04").CurrentSignature.Presentation
+        ElseIf ladeckendichtung = "S2" Then
+            lvferlaub = ordercode.GetPart("06").GetOption("04").CurrentSignature.Presentation
         ElseIf lvferlaub = "S3" Then
             ladeckendichtung = "E6-C-0"
         End If

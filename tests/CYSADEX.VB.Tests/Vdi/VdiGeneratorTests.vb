@@ -71,6 +71,14 @@ Namespace Vdi
             Assert.Equal("795", VDILite_Vars.GeoMetrie(oc).Variables("J"))
         End Sub
 
+        <Fact>
+        Public Sub VdiLiteVariables_OfAnEk2CeilingSealS2_TakeTheColourOfOption04()
+            Dim oc = OrderCodeOf("EK2-EU-2014", "03", "01", "400", "03", "02", "300", "03", "03", "500",
+                                 "06", "01", "S2", "06", "04", "RAL 9010")
+
+            Assert.Equal("RAL 9010", VDILite_Vars.GeoMetrie(oc).Colors("Farbe1"))
+        End Sub
+
         ''' <summary>
         ''' An order code of the series with one signature chosen for each (part, option,
         ''' presentation) triple, built of the order-code classes as OCService builds it from the
