@@ -306,9 +306,6 @@ Partial Public Class VDILite_Vars
 
 			If (H - 510) > 2 Then
 				PB2 = (H - X1 * 165 - 15) / 2.0
-				' In band 3, X1S is set as soon as PB2 is computed, even when option 06 is not
-				' "S".
-				X1S = 1
 			End If
 
 			' The offsets subtracted from H / 2 are 90 for bands 2–3, 255 for 4, 420 for 5–6, 585

@@ -79,6 +79,15 @@ Namespace Vdi
             Assert.Equal("RAL 9010", VDILite_Vars.GeoMetrie(oc).Colors("Farbe1"))
         End Sub
 
+        <Fact>
+        Public Sub VdiLiteVariables_OfAWgJzDoorInTheThirdHeightBandWithoutS_LeaveNsAt0()
+            Dim oc = OrderCodeOf("WG-JZ-2014", "02", "01", "600", "02", "02", "600", "01", "06", "")
+
+            Dim vars = VDILite_Vars.GeoMetrie(oc).Variables
+            Assert.Equal("3", vars("N"))
+            Assert.Equal("0", vars("NS"))
+        End Sub
+
         ''' <summary>
         ''' An order code of the series with one signature chosen for each (part, option,
         ''' presentation) triple, built of the order-code classes as OCService builds it from the
