@@ -20,7 +20,7 @@ Partial Friend Class StandardControlBoxesPanelAdditional
     ''' </summary>
     Public Property CountASEMModulesFD() As Integer
         Get
-            Return _BindingData.CountASEPModulesFD
+            Return _BindingData.CountASEMModulesFD
         End Get
         Set(value As Integer)
             'Do not remove the prameter
@@ -30,7 +30,7 @@ Partial Friend Class StandardControlBoxesPanelAdditional
 
     Public Property CountASEMModulesSD() As Integer
         Get
-            Return _BindingData.CountASEPModulesFD
+            Return _BindingData.CountASEMModulesSD
         End Get
         Set(value As Integer)
             'Do not remove the prameter

@@ -180,6 +180,24 @@ Namespace JalleDor
         End Sub
 
         ''' <summary>
+        ''' The additional control boxes page counts the AS-EM modules of the fire dampers (four
+        ''' spring-return actuators) and of the smoke detectors (two), not the three AS-EP modules of
+        ''' the ten fusible links.
+        ''' </summary>
+        <Fact>
+        Public Sub TheAdditionalControlBoxesPage_CountsTheASEMModulesOfEachDevice()
+            Using form As New MainForm(), answers = Answering(DialogResult.Yes)
+                Dim wizard = OpenWizard(form)
+                TypeValue(wizard, "txeFusibleLinkOneSwitch", 10)
+                TypeValue(wizard, "txeWithSpringReturnAttenuator", 4)
+                TypeValue(wizard, "txeSmokeDetectors", 2)
+                Dim page = DirectCast(wizard.Controls.Find("tcWizardPages", True).Single(), DevExpress.XtraTab.XtraTabControl).TabPages.Single(Function(p) p.Name = "tpStandardControlBoxesPanelAdditional").Controls(0)
+                Assert.Equal(4, CInt(CallByName(page, "CountASEMModulesFD", CallType.Get)))
+                Assert.Equal(2, CInt(CallByName(page, "CountASEMModulesSD", CallType.Get)))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' Four smoke detectors alone at postcode 70 on the X-CUBE system: the field modules added
         ''' to the project are the smoke detectors' AS-EM modules, with no empty fire-damper line.
         ''' </summary>
