@@ -159,10 +159,14 @@ public class ArrangementService
     {
         double activeSlotLength = CalculateActiveSlotLength(product, scheme, WizardData.ArrangementData.SlotType);
 
-        // Discrete schemes skip the fit and count steps and are validated with whatever Count the
-        // product already holds.
+        // A discrete scheme holds one product a slot, so Count is the slot count. It is set before
+        // SetSchemeProductProperties, which divides the airflow by it.
         if (WizardData.ArrangementData.SlotType == eSlotType.Discrete)
+        {
+            product.Count = scheme.Slots;
+            SetSchemeProductProperties(scheme);
             return ValidateProduct(activeSlotLength, product);
+        }
 
         double effArea = (scheme.Orientation == (int)eOrientation.Vertical ? config.EffectiveAreaWidth : config.EffectiveAreaLength);
         // Remainder against the nearest whole number of product lengths. An area of 3.6 with a 1.2
@@ -363,8 +367,9 @@ public class ArrangementService
         }
         else if (wizarddata.ArrangementData.SlotType == eSlotType.Discrete)
         {
-            result.QTY = $"{result.Slots * patternScheme.Product.Count} ({result.Slots}x{patternScheme.Product.Count})";
-            result.ActiveL = $"{result.Slots * activeLenght} m ({result.Slots}x[{activeLenght} m={patternScheme.Product.Count}x{patternScheme.Product.GridRelevantActiveSize * 1000.0}])";
+            // Count covers all slots, one product each, e.g. 3 slots print "3 (3x1)".
+            result.QTY = $"{patternScheme.Product.Count} ({result.Slots}x{patternScheme.Product.Count / result.Slots})";
+            result.ActiveL = $"{activeLenght} m ({result.Slots}x[{activeLenght / result.Slots} m={patternScheme.Product.Count / result.Slots}x{patternScheme.Product.GridRelevantActiveSize * 1000.0}])";
         }
         else
         {
@@ -374,8 +379,8 @@ public class ArrangementService
             result.ActiveL = $"{result.Slots * activeLenght} m ({result.Slots}x[{activeLenght} m={patternScheme.Product.Count}x{patternScheme.Product.GridRelevantActiveSize * 1000.0}])";
         }
 
-        // A continuous row's Count already covers all its slots, as its QTY shows.
-        result.QTYHidden = wizarddata.ArrangementData.SlotType == eSlotType.Continuous && patternScheme.AdditionalProduct == null ? patternScheme.Product.Count : (patternScheme.Slots * patternScheme.Product.Count);
+        // A continuous or discrete row's Count already covers all its slots, as its QTY shows.
+        result.QTYHidden = patternScheme.AdditionalProduct == null ? patternScheme.Product.Count : (patternScheme.Slots * patternScheme.Product.Count);
         // Fixed-width zero-padded fields make this string sort by quantity and then grid length.
         result.QTYSorted = string.Format("{0:0000}x{1:0000}{2}{3}", result.QTYHidden, gridLenght, patternScheme.Product.Product.Ordercode.Serie, (patternScheme.Product.GridRelevantSize * 1000.0));
         result.PrimaryKey = $"{result.OrdercodeIntern}_{result.DiffInWidth:000}_{result.A:000}";

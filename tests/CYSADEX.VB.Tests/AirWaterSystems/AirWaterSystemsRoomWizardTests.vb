@@ -141,6 +141,30 @@ Namespace AirWaterSystems
         End Sub
 
         ''' <summary>
+        ''' A manual layout of six discrete beams along the length gives solutions of six beams, each
+        ''' with its share of the air.
+        ''' </summary>
+        <Fact>
+        Public Sub AManualLayoutOfDiscreteBeams_SharesTheAirAmongThem()
+            Dim data = Room(196)
+            With data.ArrangementData
+                .AutomaticalArrangement = False
+                .SlotType = eSlotType.Discrete
+                .Raster.Type = eRaster.NoRaster
+                .ElementsInWidth = New MinMaxValue(1)
+                .ElementsInLength = New MinMaxValue(6)
+            End With
+            Dim results = New AWSWizardResultsService().BuildWizardGridData(data)
+
+            Assert.NotEmpty(results)
+            Assert.All(results.Values, Sub(r)
+                                           Assert.Equal("6 (6x1)", r.QTY)
+                                           Assert.Equal(6, r.QTYHidden)
+                                           Assert.Equal(196 / 6, r.AirVolumeFlow, 6)
+                                       End Sub)
+        End Sub
+
+        ''' <summary>
         ''' An air volume no layout of beams takes within their primary air range (20 to 250 m³/h
         ''' a beam) gives no solution.
         ''' </summary>
