@@ -106,10 +106,11 @@ namespace CYSADEX.Application.API.GenericSilencers
 
         public double CalulateAirVolumeFlow(string sSerie, double dVelSlot, double dSlotWidth, int nSplitters, double dWidth, double dHeight)
         {
-            // Seems useless as one has to pass the AirVolumeFlow as part of the argument to initialize the product :/
-            return Utils.GetTechnicalPropertyValue(
-                Utils.InitializeProduct(sSerie, double.NaN, double.NaN, dSlotWidth, nSplitters, dWidth, dHeight, double.NaN),
-                PropertiesPool.VolumeFlow);
+            // The product takes a volume flow and gives the slot velocity, which goes with the flow:
+            // its own flow is scaled by the velocity asked over the unrounded velocity it gives.
+            var product = Utils.InitializeProduct(sSerie, double.NaN, double.NaN, dSlotWidth, nSplitters, dWidth, dHeight, double.NaN);
+            product.TechnicalPropertiesByIdDict.TryGetValue(PropertiesPool.SilencerVelocity, out var velocity);
+            return Utils.GetTechnicalPropertyValue(product, PropertiesPool.VolumeFlow) * dVelSlot / (velocity?.Value ?? double.NaN);
         }
 
         public double[] CalulateInsertionLoss(string sProductType, int nSplThickness, int nSlotWidth, double dLength)

@@ -76,6 +76,17 @@ Namespace Silencers
         End Sub
 
         ''' <summary>
+        ''' The volume flow for a slot velocity is the one that gives it: 5 m/s through two 100 mm
+        ''' slots 600 mm high (0.12 m²) is 2160 m³/h, twice that at 10 m/s.
+        ''' </summary>
+        <Fact>
+        Public Sub TheVolumeFlow_GivesTheSlotVelocityAsked()
+            Assert.Equal(5.0, _service.CalulateAirVelocity("MS-2014", 2160, 100, 2, 600, 600))
+            Assert.Equal(2160, _service.CalulateAirVolumeFlow("MS-2014", 5, 100, 2, 600, 600), 6)
+            Assert.Equal(4320, _service.CalulateAirVolumeFlow("MS-2014", 10, 100, 2, 600, 600), 6)
+        End Sub
+
+        ''' <summary>
         ''' Thicker splitters damp the low octaves more, up to the 50 dB cap; at 2 kHz and above
         ''' both thicknesses damp alike. Slot width 100 mm, length 1500 mm.
         ''' </summary>
