@@ -141,6 +141,8 @@ Public Class AerodynamicPanel
         Set(value As Boolean)
             If (Not _bindingData Is Nothing) Then
                 _bindingData.PanelEnabled = value
+                ' The data raises no change for this flag, so the bound Enabled states are read again.
+                _bindingSource.ResetBindings(False)
             End If
         End Set
     End Property

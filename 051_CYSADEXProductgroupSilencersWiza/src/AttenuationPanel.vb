@@ -170,6 +170,8 @@ Public Class AttenuationPanel
         Set(ByVal value As Boolean)
             If _bindingData IsNot Nothing Then
                 _bindingData.PanelEnabled = value
+                ' The data raises no change for this flag, so the bound Enable states are read again.
+                _bindingSource.ResetBindings(False)
             End If
         End Set
     End Property

@@ -85,6 +85,27 @@ Namespace Silencers
         End Sub
 
         ''' <summary>
+        ''' A page made read-only, as a silencer below another position opens, disables the volume
+        ''' flow and the choice of all octaves, which follow the enabled state of their panels.
+        ''' </summary>
+        <Fact>
+        Public Sub AReadOnlyPage_DisablesTheInputsOfItsPanels()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("MSA")
+                Dim panel = form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single()
+                Dim volumeFlow = panel.Controls.Find("InputVolumeflow", True).Single()
+                Dim allOctaves = panel.Controls.Find("AllOctaven", True).Single()
+                Assert.True(volumeFlow.Enabled AndAlso allOctaves.Enabled)
+
+                Descendants(panel).OfType(Of CYSADEX.Productgroup.Silencers.SilencerLayout)().Single().SetReadOnly()
+
+                Assert.False(volumeFlow.Enabled)
+                Assert.False(allOctaves.Enabled)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' Shift+Tab on the page goes back to the field that Tab left.
         ''' </summary>
         <Fact>
