@@ -88,6 +88,18 @@ Namespace Vdi
             Assert.Equal("0", vars("NS"))
         End Sub
 
+        <Fact>
+        Public Sub VdiVariables_OfADlqOfASizeWithoutA700Record_AreNone()
+            Dim catalogue As New VDI100.VDI110("110;1;1;DLQ", "5")
+            catalogue.Add("700;1;1;DLQ- /400;400")
+            Dim oc = OrderCodeOf("DLQ-2014", "01", "03", "A", "02", "01", "500")
+
+            Dim args As Object() = {oc, Nothing}
+            GetType(VDI_Part05).GetMethod("TryGetVariables", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(New VDI_Part05(catalogue), args)
+
+            Assert.Null(args(1))
+        End Sub
+
         ''' <summary>
         ''' An order code of the series with one signature chosen for each (part, option,
         ''' presentation) triple, built of the order-code classes as OCService builds it from the
