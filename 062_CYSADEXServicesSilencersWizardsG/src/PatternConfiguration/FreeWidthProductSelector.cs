@@ -62,14 +62,14 @@ namespace CYSADEX.Services.SilencersWizards.Generic.PatternConfiguration
         /// <summary>
         /// Finds the band with the largest shortfall, input minus product value, and classifies it.
         /// A later band only replaces the current one if it has a positive input and a strictly
-        /// larger shortfall, so ties keep the lower band. The loop stops before Octavo_8000, so 8
-        /// kHz is never compared unless it is the starting band.
+        /// larger shortfall, so ties keep the lower band. The loop runs up to and including
+        /// Octavo_8000.
         /// </summary>
         private InsertionLossCheckResult GetInsertionLossCheckResult()
         {
             var bestInputValue = _insertionLossInput[_minOctavosInput];
             var bestValue = (int) GenericProduct.InsertionLossProperty[_minOctavosInput].Value;
-            for (var octavo = _minOctavosInput; octavo < eOctavos.OCTAVO_8000; octavo++)
+            for (var octavo = _minOctavosInput; octavo <= eOctavos.OCTAVO_8000; octavo++)
             {
                 if (_insertionLossInput[octavo] <= 0 ||
                     _insertionLossInput[octavo] - (int) GenericProduct.InsertionLossProperty[octavo].Value <=

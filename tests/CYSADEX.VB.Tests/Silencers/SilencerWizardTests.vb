@@ -154,6 +154,31 @@ Namespace Silencers
         End Sub
 
         ''' <summary>
+        ''' 10 dB at 250 Hz and 30 dB at 8 kHz for splitters of a free width: the slot is narrowed
+        ''' until 8 kHz is met as well, so rows come without lowering the requirement.
+        ''' </summary>
+        <Fact>
+        Public Sub ARequirementAt8kHz_NarrowsTheSplitterSlot_UntilItIsMet()
+            Dim splitters As New SilencersSelectionData(True, "")
+            splitters.ProductSelectionData.Category = AttenuatorCategory.Rectangular
+            splitters.Products = {"MS", "XS"}
+            splitters.ProductSelectionData.Type = AttenuatorType.Splitter
+            splitters.ProductSelectionData.AirVolumeFlowValue = 1000
+            splitters.ProductSelectionData.SpecifyWholeOctaveBand = True
+            splitters.ProductSelectionData.AttenuationAt250HzValue = 10
+            splitters.ProductSelectionData.AttenuationAt8kHzValue = 30
+
+            Dim messages As New ConcurrentBag(Of String)
+            Dim service As New WizardResultsService()
+            AddHandler service.OnNextPatternMessage, Sub(sender, message) messages.Add(message)
+            Dim rows = service.BuildWizardGridData(Nothing, splitters.CloneBinary().GetProductSelectionData()).Values
+
+            Assert.DoesNotContain("Reduce requirements...", messages)
+            Assert.NotEmpty(rows)
+            Assert.All(rows, Sub(r) Assert.True(r.Db8kHz.Key >= 30))
+        End Sub
+
+        ''' <summary>
         ''' The type switched to Circular in its list lists the CF-2014 sizes; each material the
         ''' casing list offers, chosen there and recalculated, lists its series' sizes (CA-2014_CZ
         ''' galvanised, CAK-2014 of plastic), and the row chosen is added, saved and opened again.
