@@ -179,7 +179,7 @@ Public Class RoomPanelDatabinding
             ' DinExhaust fallback.
             If Double.IsNaN(value) Then
                 _PlannedExhaustHasBeenResetted = True
-                RaiseEvent PropertyChangedWrapper(Me, New PropertyChangedEventArgs(NameOf(PlannedExhaust)))
+                RaiseEvent PropertyChangedWrapper(Me, New PropertyChangedEventArgs(NameOf(PlannedExhaustSupply)))
             End If
         End Set
     End Property

@@ -71,6 +71,26 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' The planned exhaust of an extract-led room, typed and then cleared, shows again the DIN
+        ''' exhaust that the room size gives.
+        ''' </summary>
+        <Fact>
+        Public Sub APlannedExhaustCleared_ShowsTheDinExhaustAgain()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                Dim roomSize = DirectCast(wizard.Controls.Find("inpRoomSize", True).Single(), CYSADEX.Core.Forms.InputControl)
+                roomSize.TextInput.Text = "40"
+                roomSize.TextInput.DoValidate()
+                Dim planned = DirectCast(wizard.Controls.Find("inpPlannedExhaustSupply", True).Single(), CYSADEX.Core.Forms.InputControl)
+                planned.TextInput.Text = "800"
+                planned.TextInput.DoValidate()
+                planned.TextInput.Text = ""
+                planned.TextInput.DoValidate()
+                Assert.Equal(DirectCast(wizard.Controls.Find("inpDinExhaust", True).Single(), CYSADEX.Core.Forms.InputControl).InternalValue, planned.InternalValue)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The room size typed key by key into its field, 2 then 5, stands as typed and is the
         ''' room's size once the field is left.
         ''' </summary>
