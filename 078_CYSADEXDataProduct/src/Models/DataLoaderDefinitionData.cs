@@ -491,21 +491,21 @@ namespace CYSADEX.Data.Product.Models
             set { values = value; }
         }
 
-        private void OnDeserializing()
+        [OnDeserializing]
+        private void OnDeserializing(StreamingContext context)
         {
-            // Sets both warn limits to NaN, so a limit absent from stored data reads as NaN rather
-            // than 0.
+            // Sets both warn limits to NaN before the stored members are read, so a limit absent
+            // from stored data reads as NaN rather than 0.
             this.ValueMinWarn = double.NaN;
             this.ValueMaxWarn = double.NaN;
         }
 
         /// <summary>
-        /// This IDeserializationCallback runs after the object is filled, so it overwrites
-        /// ValueMinWarn and ValueMaxWarn with NaN even when the data held real values.
+        /// This IDeserializationCallback runs after the object is filled, so it leaves the warn
+        /// limits as read; OnDeserializing has set them beforehand.
         /// </summary>
         public void OnDeserialization(object sender)
         {
-            OnDeserializing();
         }
     }
 

@@ -95,6 +95,23 @@ namespace CYSADEX.Tests.Product
         }
 
         /// <summary>
+        /// The warn limits of a product's property come back with its copied data.
+        /// </summary>
+        [Fact]
+        public void ACopiedGenericProductData_KeepsTheWarnLimitsOfItsProperties()
+        {
+            var product = ServiceLocator.Current.GetInstance<IProductFactory>().GetProduct(AirGrilleSerieId);
+            var velocity = product.AllTechnicalProperties.Single(tp => tp.Symbol == "v");
+            velocity.ValueMinWarn = 0.5;
+            velocity.ValueMaxWarn = 2.5;
+
+            var copy = new GenericProductDataBase(product).CloneDataContract().Business.AllTechnicalProperties.Single(tp => tp.Symbol == "v");
+
+            Assert.Equal(0.5, copy.ValueMinWarn);
+            Assert.Equal(2.5, copy.ValueMaxWarn);
+        }
+
+        /// <summary>
         /// A factory made without its services takes the country provider from the container, as it
         /// takes its other services, and builds the product of a series for the country asked.
         /// </summary>
