@@ -141,19 +141,19 @@ namespace CYSADEX.Core.CrossPlatform.Extensions
                 );
         }
 
-        private static IEnumerable<T> CloneCollection<T>(this IEnumerable<T> source)
+        private static IEnumerable<T> CloneCollection<T>(this IEnumerable<T> source, IDictionary<object, object> internedObjects)
         {
             // A null source gives an empty sequence rather than null.
-            return source?.Select(arg => (T)arg.Clone()) ?? Enumerable.Empty<T>();
+            return source?.Select(arg => (T)arg.Clone(internedObjects)) ?? Enumerable.Empty<T>();
         }
 
-        private static Dictionary<T1, T2> CloneDictionary<T1, T2>(this IDictionary<T1, T2> source)
+        private static Dictionary<T1, T2> CloneDictionary<T1, T2>(this IDictionary<T1, T2> source, IDictionary<object, object> internedObjects)
         {
-            // A null source gives null. Keys and values are cloned one by one, each with its own
-            // map.
+            // A null source gives null. Keys and values are cloned one by one, with the map of the
+            // object that holds the dictionary.
             return source?.ToDictionary(
-                kv => (T1)kv.Key.Clone(),
-                kv => (T2)kv.Value.Clone()
+                kv => (T1)kv.Key.Clone(internedObjects),
+                kv => (T2)kv.Value.Clone(internedObjects)
             );
         }
 
@@ -245,7 +245,7 @@ namespace CYSADEX.Core.CrossPlatform.Extensions
                     return sourceExpression;
 
                 case Type t when sourceType.IsArray:
-                    return CallArrayCloneExpression(sourceType, sourceExpression);
+                    return CallArrayCloneExpression(sourceType, sourceExpression, internedObjectsParameter);
 
                 // Non-collection reference members go through Clone(object, IDictionary) with the
                 // current map. Shared and circular references are kept this way.
@@ -258,14 +258,14 @@ namespace CYSADEX.Core.CrossPlatform.Extensions
                         );
 
                 case Type t when ImplementsInterface(sourceType, typeof(IDictionary<,>)):
-                    return CallDictionaryCloneExpression(sourceType, sourceExpression);
+                    return CallDictionaryCloneExpression(sourceType, sourceExpression, internedObjectsParameter);
 
                 // A member declared as IList<T> or List<T> becomes a new List<T>.
                 case Type t when IsOfInterfaceType(sourceType, typeof(IList<>)) || IsOfInterfaceType(sourceType, typeof(List<>)):
-                    return CallEnumerableCloneExpression(sourceType, sourceExpression);
+                    return CallEnumerableCloneExpression(sourceType, sourceExpression, internedObjectsParameter);
 
                 case Type t when IsOfInterfaceType(sourceType, typeof(IEnumerable<>)):
-                    return CallEnumerableCloneExpression(sourceType, sourceExpression);
+                    return CallEnumerableCloneExpression(sourceType, sourceExpression, internedObjectsParameter);
 
                 default:
                     return CallMethodWithConversion(_cloneMethodForRef, sourceType, sourceExpression, internedObjectsParameter);
@@ -283,7 +283,7 @@ namespace CYSADEX.Core.CrossPlatform.Extensions
             );
         }
 
-        private static Expression CallArrayCloneExpression(Type propertyType, Expression propertyValueGetter)
+        private static Expression CallArrayCloneExpression(Type propertyType, Expression propertyValueGetter, Expression internedObjectsParameter)
         {
             if (!propertyType.IsArray)
             {
@@ -296,7 +296,8 @@ namespace CYSADEX.Core.CrossPlatform.Extensions
             // Enumerable.ToArray. For example, string[] yields a new string[] of the same length.
             Expression cloneResultValue = Expression.Call(
                 _cloneCollectionMethodInfo.MakeGenericMethod(elementype),
-                propertyValueGetter
+                propertyValueGetter,
+                internedObjectsParameter
             );
 
             MethodInfo toArrayMethodInfoGeneric = _toArrayMethodInfo.MakeGenericMethod(elementype);
@@ -304,7 +305,7 @@ namespace CYSADEX.Core.CrossPlatform.Extensions
             return Expression.Call(null, toArrayMethodInfoGeneric, cloneResultValue);
         }
 
-        private static Expression CallEnumerableCloneExpression(Type propertyType, Expression propertyValueGetter)
+        private static Expression CallEnumerableCloneExpression(Type propertyType, Expression propertyValueGetter, Expression internedObjectsParameter)
         {
             IEnumerable<Type> interfaces;
             if (!ImplementsInterface(propertyType, typeof(IEnumerable<>), out interfaces))
@@ -320,7 +321,8 @@ namespace CYSADEX.Core.CrossPlatform.Extensions
 
             Expression cloneResultValue = Expression.Call(
                 _cloneCollectionMethodInfo.MakeGenericMethod(elementType),
-                propertyValueGetter
+                propertyValueGetter,
+                internedObjectsParameter
             );
 
             // if is not IList<>, we dont need to call ToList()
@@ -352,7 +354,7 @@ namespace CYSADEX.Core.CrossPlatform.Extensions
             return Expression.New(propertyType.GetConstructor(new[] { typeof(List<>).MakeGenericType(propertyType.GenericTypeArguments) }), toListMethodCall);
         }
 
-        private static Expression CallDictionaryCloneExpression(Type propertyType, Expression propertyValueGetter)
+        private static Expression CallDictionaryCloneExpression(Type propertyType, Expression propertyValueGetter, Expression internedObjectsParameter)
         {
             if (!ImplementsInterface(propertyType, typeof(IDictionary<,>)))
             {
@@ -365,7 +367,8 @@ namespace CYSADEX.Core.CrossPlatform.Extensions
 
             Expression cloneResultValue = Expression.Call(
                 _cloneDictionaryMethodInfo.MakeGenericMethod(genericArguments),
-                propertyValueGetter
+                propertyValueGetter,
+                internedObjectsParameter
             );
 
             // ReadOnlyDictionary wraps the cloned Dictionary. The result stays read-only with its
