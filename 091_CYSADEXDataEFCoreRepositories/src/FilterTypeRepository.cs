@@ -32,7 +32,7 @@ namespace CYSADEX.Data.EFCore.Repositories
 
         public IEnumerable<Models.FilterTypeLegacy> GetFilterData(string serie, string variante)
         {
-            return Where(x => x.Serie == serie || x.Variante == variante);
+            return Where(x => x.Serie == serie && x.Variante == variante);
         }
     }
 }

@@ -117,6 +117,19 @@ namespace CYSADEX.Tests.Data
         }
 
         [Fact]
+        public void FilterTypeRepository_GetFilterData_TakesTheRowsOfTheSerieAndTheVarianteTogether()
+        {
+            var legacy = new LegacyRepositories.FilterTypeRepository().GetFilterData("UCA", "1SPF").Select(f => f.Filtertyp).OrderBy(f => f).ToList();
+            using (var context = NewContext())
+            {
+                var efCore = new EFCoreRepositories.FilterTypeRepository(context).GetFilterData("UCA", "1SPF").Select(f => f.Filtertyp).OrderBy(f => f).ToList();
+
+                Assert.Equal(new[] { "Minipleat filter", "Pocket filter" }, legacy);
+                Assert.Equal(legacy, efCore);
+            }
+        }
+
+        [Fact]
         public void SerieRepository_ExistsInMarketArea_FollowsTheMapping()
         {
             using (var context = NewContext())

@@ -12,12 +12,12 @@ namespace CYSADEX.Data.DataAccess.Implementations
     public class FilterTypeRepository : Repository<FilterTypeLegacy>, IFilterTypeRepository
     {
         /// <summary>
-        /// Loads every row and filters in memory. A row is returned when either its serie or its
-        /// variante matches, so both values need not agree.
+        /// Loads every row and filters in memory. A row is returned when both its serie and its
+        /// variante match.
         /// </summary>
         public IEnumerable<FilterTypeLegacy> GetFilterData(string serie, string variante)
         {
-            return GetAll().Where(FilterType => FilterType.Serie == serie || FilterType.Variante == variante);
+            return GetAll().Where(FilterType => FilterType.Serie == serie && FilterType.Variante == variante);
         }
 
         public override IEnumerable<FilterTypeLegacy> GetAll()
