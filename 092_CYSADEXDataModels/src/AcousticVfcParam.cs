@@ -12,7 +12,8 @@ namespace CYSADEX.Data.Models
     public class AcousticVfcParam : AcousticVFCParamLegacy
     {
         /// <summary>
-        /// Serie alone is the declared key, even though rows also differ by Frequenz and Groesse.
+        /// Serie leads the key; CysadexCoreDbContext declares it with Daemmschale, Groesse and
+        /// Frequenz, by which the rows of one series differ.
         /// </summary>
         [Key]
         [DisplayName("Serie")]

@@ -58,7 +58,7 @@ CREATE TABLE [AcousticVFCParam] (
     [Sort] INTEGER,
     [Typ] INTEGER,
     [Zeta] REAL,
-    PRIMARY KEY ([Serie])
+    PRIMARY KEY ([Serie], [Daemmschale], [Groesse], [Frequenz])
 );
 CREATE TABLE [ADDExt_AeroDynamicData] (
     [Valid] INTEGER,

@@ -130,6 +130,19 @@ namespace CYSADEX.Tests.Data
         }
 
         [Fact]
+        public void AcousticVfcParamRepository_RowsOfOneSerieThatDifferByFrequencyOrSize_AreAddedAsTheirOwnRows()
+        {
+            using (var context = NewContext())
+            {
+                var rows = new[] { new AcousticVfcParam { Serie = "TVR", Groesse = 100, Frequenz = "125" }, new AcousticVfcParam { Serie = "TVR", Groesse = 100, Frequenz = "250" }, new AcousticVfcParam { Serie = "TVR", Groesse = 125, Frequenz = "125" } };
+
+                new EFCoreRepositories.AcousticVfcParamRepository(context).AddRange(rows);
+
+                Assert.Equal(3, context.ChangeTracker.Entries<AcousticVfcParam>().Count());
+            }
+        }
+
+        [Fact]
         public void SerieRepository_ExistsInMarketArea_FollowsTheMapping()
         {
             using (var context = NewContext())

@@ -83,7 +83,7 @@ namespace CYSADEX.Data.EFCore
             modelBuilder.Entity<AccessoryGroupDefinitionAccessoryDefinition>()
                 .HasKey(agdad => new { agdad.AccessoryGroupDefinitionId, agdad.AccessoryDefinitionId });
 
-            modelBuilder.Entity<AcousticVfcParam>();
+            modelBuilder.Entity<AcousticVfcParam>().HasKey(k => new { k.Serie, k.Daemmschale, k.Groesse, k.Frequenz });
             // Composite keys are declared here with the fluent API, and the listed order is the
             // column order of the primary key. Each row is unique per Valid, Serie and MarketArea.
             modelBuilder.Entity<ADD_Procondif>().HasKey(k => new { k.Valid, k.Serie, k.MarketArea });
