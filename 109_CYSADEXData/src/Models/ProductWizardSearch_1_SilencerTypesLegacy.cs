@@ -198,10 +198,10 @@ namespace CYSADEX.Data.Models
 
         /// <summary>
         /// Built once, when the type is initialised. It yields "select Id, Type, Oc_p01_o01, ...,
-        /// Silencer_serie_id, SilencerGroupId, SilencerType from [ProductWizardSearch_SilencerVariants]", 19
+        /// Silencer_serie_id, SilencerGroupId, SilencerType from [ProductWizardSearch_1_SilencerTypes]", 19
         /// unquoted columns.
         /// </summary>
-        private static string sql = string.Format("select {0} from [ProductWizardSearch_SilencerVariants]", string.Join(", ", Enum.GetNames(typeof(Column))));
+        private static string sql = string.Format("select {0} from [ProductWizardSearch_1_SilencerTypes]", string.Join(", ", Enum.GetNames(typeof(Column))));
 
     }
 }
