@@ -117,6 +117,32 @@ namespace CYSADEX.Tests.Data
         }
 
         [Fact]
+        public void FilterTypeRepository_GetFilterData_TakesTheRowsOfTheSerieAndTheVarianteTogether()
+        {
+            var legacy = new LegacyRepositories.FilterTypeRepository().GetFilterData("UCA", "1SPF").Select(f => f.Filtertyp).OrderBy(f => f).ToList();
+            using (var context = NewContext())
+            {
+                var efCore = new EFCoreRepositories.FilterTypeRepository(context).GetFilterData("UCA", "1SPF").Select(f => f.Filtertyp).OrderBy(f => f).ToList();
+
+                Assert.Equal(new[] { "Minipleat filter", "Pocket filter" }, legacy);
+                Assert.Equal(legacy, efCore);
+            }
+        }
+
+        [Fact]
+        public void AcousticVfcParamRepository_RowsOfOneSerieThatDifferByFrequencyOrSize_AreAddedAsTheirOwnRows()
+        {
+            using (var context = NewContext())
+            {
+                var rows = new[] { new AcousticVfcParam { Serie = "TVR", Groesse = 100, Frequenz = "125" }, new AcousticVfcParam { Serie = "TVR", Groesse = 100, Frequenz = "250" }, new AcousticVfcParam { Serie = "TVR", Groesse = 125, Frequenz = "125" } };
+
+                new EFCoreRepositories.AcousticVfcParamRepository(context).AddRange(rows);
+
+                Assert.Equal(3, context.ChangeTracker.Entries<AcousticVfcParam>().Count());
+            }
+        }
+
+        [Fact]
         public void SerieRepository_ExistsInMarketArea_FollowsTheMapping()
         {
             using (var context = NewContext())
