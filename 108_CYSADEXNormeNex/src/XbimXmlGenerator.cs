@@ -67,7 +67,7 @@ namespace CYSADEX.NormeNex
         {
             var dataSet = CreateDataSet(dataSetIdAndDescription, EUnit.eUnitDb.ToString());
 
-            var merkmalDruckverlust = CreateMerkmalXElement("Druckverlust", EUnit.eUnitDb.ToString(),
+            var merkmalDruckverlust = CreateMerkmalXElement("Druckverlust", EUnit.eUnitPascal.ToString(),
                 soundPowerLevel.StepsStaticDifferentialPressure.ToList(), false);
             var merkmalVolumenstrom = CreateMerkmalXElement(idAndDescription: "Volumenstrom",
                 unit: EUnit.eUnitM3pH.ToString(),
@@ -91,7 +91,7 @@ namespace CYSADEX.NormeNex
         static XElement CreateDataSetDruckverlust(SoundPowerLevel soundPowerLevel, string dataSetIdAndDescription,
             List<double> dataValues)
         {
-            var dataSet = CreateDataSet(dataSetIdAndDescription, EUnit.eUnitDb.ToString());
+            var dataSet = CreateDataSet(dataSetIdAndDescription, EUnit.eUnitPascal.ToString());
 
             var merkmalVolumenstrom = CreateMerkmalXElement(VentilationDataConstants.MERKMAL_ID_VOLUMENSTROM,
                 EUnit.eUnitM3pH.ToString(), new List<double> { soundPowerLevel.VolumeFlowValues.Current });

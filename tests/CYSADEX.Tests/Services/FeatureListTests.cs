@@ -175,5 +175,23 @@ namespace CYSADEX.Tests.Services
             Assert.Contains(dataSets[0].Descendants(), e => e.Value == "50.00");
             Assert.Contains(dataSets[1].Descendants(), e => e.Value == "10.00");
         }
+
+        [Fact]
+        public void XbimPressureLossIsLabelledWithAPressureUnitAndTheSoundPowerInDecibels()
+        {
+            var soundPowerLevel = new SoundPowerLevel
+            {
+                VolumeFlowValues = new TechnicalPropertyValues { Current = 400, Min = 100, Max = 900 },
+                StaticDifferentialPressureValues = new TechnicalPropertyValues { Current = 20, Min = 10, Max = 50 },
+                StepsVolumeFlow = new List<double> { 100, 900 },
+                StepsStaticDifferentialPressure = new List<double> { 10, 50 }
+            };
+
+            var dataSets = XbimXmlGenerator.CreateVentilationDataXElementFrom(soundPowerLevel).Elements().ToList();
+
+            Assert.Equal("eUnitPascal", (string)dataSets[0].Attribute("unit"));
+            Assert.Equal("eUnitDb", (string)dataSets[2].Attribute("unit"));
+            Assert.Equal("eUnitPascal", (string)dataSets[2].Elements("merkmal").Single(m => (string)m.Attribute("id") == "Druckverlust").Attribute("unit"));
+        }
     }
 }
