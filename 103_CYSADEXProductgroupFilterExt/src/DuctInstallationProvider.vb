@@ -42,9 +42,9 @@ Public Class DuctInstallationProvider : Inherits AbstractModuleProvider
         Select Case orderCode.Serie
             Case "SIF"
                 ductInstallationData = New SIFDuctInstallationData(orderCode, PlugInName)
-            ' KSFS and KSFSSP share the KSF data class. KSF itself, UCA, DCA and unknown
-            ' series fall back to the base DuctInstallationData.
-            Case "KSFS", "KSFSSP"
+            ' KSF, KSFS and KSFSSP share the KSF data class. UCA, DCA and unknown series
+            ' fall back to the base DuctInstallationData.
+            Case "KSF", "KSFS", "KSFSSP"
                 ductInstallationData = New KSFDuctInstallationData(orderCode, PlugInName)
             Case Else
                 ductInstallationData = New DuctInstallationData(orderCode, PlugInName)
