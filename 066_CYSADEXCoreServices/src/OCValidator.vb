@@ -267,7 +267,7 @@ Public Function ValidateOrderCode(ordercodeRequest As OrdercodeValidationRequest
     ' An exception ends the loop. The option being handled is pencilled, which makes the
     ' result False unless that option is in listOfOptionsReset.
     If targetOption IsNot Nothing Then
-      notSetOptions.Add(targetOption, signatureToSet)
+      notSetOptions(targetOption) = signatureToSet
       Log.Debug($"      Signature was pencilled: targetPart = '{targetPart}', targetOption = '{targetOption}', SetSignature = '{signatureToSet}' ")
     End If
   End Try

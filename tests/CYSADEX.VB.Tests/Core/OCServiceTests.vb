@@ -26,7 +26,8 @@ Namespace Core
                 .Register(Of ISeparatorRepository)(Function() New SeparatorRepository()) _
                 .Register(Of IRulesRepository)(Function() New RulesRepository()) _
                 .Register(Of ITechnicalDataMappingRepository)(Function() New TechnicalDataMappingRepository()) _
-                .Register(Of IOCService)(Function() _service)
+                .Register(Of IOCService)(Function() _service) _
+                .Register(Of CYSADEX.Core.Model.Constrain.RuleParser)(Function() New CYSADEX.Core.Model.Constrain.RuleParser())
         End Sub
 
         <Fact>
@@ -67,6 +68,18 @@ Namespace Core
             Assert.Equal(OCExceptionType.NoRowsException, ex.ExceptionType)
             Assert.Equal("NO-SUCH-SERIES", ex.Key)
             Assert.Equal(OCExceptionType.KeyNotFoundException, DirectCast(ex.InnerException, OrderCodeException).ExceptionType)
+        End Sub
+
+        <Fact>
+        Public Sub ValidateOrderCode_AnUnknownPartAfterAPencilledOption_ReturnsFalse()
+            Dim request As New CYSADEX.Core.Services.OrdercodeValidationRequest With {
+                .SeriesId = 1, .Presentation = "TVR/200/E/150",
+                .State = New CYSADEX.Services.DataContracts.OrdercodeState With {.OptionStates = New List(Of CYSADEX.Services.DataContracts.OrdercodeOptionState) From {
+                    New CYSADEX.Services.DataContracts.OrdercodeOptionState With {.PartKey = "03", .OptionKey = "01", .SignatureKey = "X"},
+                    New CYSADEX.Services.DataContracts.OrdercodeOptionState With {.PartKey = "99", .OptionKey = "01", .SignatureKey = "X"}}}}
+            Dim country As New CYSADEX.Services.DataContracts.Country With {.EnglishName = "Germany", .IsoTwoLetterCode = "DE"}
+
+            Assert.False(New CYSADEX.Core.Services.OCValidator().ValidateOrderCode(request, country, Nothing, Nothing, Nothing))
         End Sub
 
     End Class
