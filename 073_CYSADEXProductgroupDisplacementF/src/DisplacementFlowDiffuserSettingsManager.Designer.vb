@@ -22,7 +22,7 @@ Partial Class DisplacementFlowDiffuserSettingsManager
     'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.TabPageDisplFlowDiffSettings = New DevExpress.XtraTab.XtraTabPage()
+        Me.TabPageDisplFlowDiffSettings = New System.Windows.Forms.TabPage()
         Me.dummyTextEdit = New DevExpress.XtraEditors.TextEdit()
         Me.grbHeight = New System.Windows.Forms.GroupBox()
         Me.grbAirDensity = New System.Windows.Forms.GroupBox()
@@ -107,7 +107,7 @@ Partial Class DisplacementFlowDiffuserSettingsManager
 
     End Sub
 
-    Friend WithEvents TabPageDisplFlowDiffSettings As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents TabPageDisplFlowDiffSettings As System.Windows.Forms.TabPage
     Friend WithEvents dummyTextEdit As DevExpress.XtraEditors.TextEdit
     Friend WithEvents GridView1 As DevExpress.XtraGrid.Views.Grid.GridView
     Friend WithEvents TabControlDisplacemFlDiff As TabControl
