@@ -94,9 +94,8 @@ Public Class ComfortCriteriaControl
             Return
         End If
         Dim value = node.GetValue("Value")
-        Dim roomCategoryName = node.GetValue("Name")
         'Set Roomtype from RoomCategory
-        roomTypePopupContainerEdit.EditValue = roomCategoryName
+        roomTypePopupContainerEdit.EditValue = categoryKey
         'Set Sound pressure values from roomcategory
         If Not value Is Nothing Then
             ' Value is Nothing for categories that carry no limits.
@@ -129,7 +128,7 @@ Public Class ComfortCriteriaControl
         If e.Node Is Nothing Then
             Return
         End If
-        roomTypePopupContainerEdit.EditValue = e.Node.GetValue("Name")
+        roomTypePopupContainerEdit.EditValue = e.Node.GetValue("Key")
         Dim value = e.Node.GetValue("Value")
         ' A category without limits only updates the displayed name. RoomCategory is not written
         ' back and no event is raised.
@@ -174,7 +173,7 @@ Public Class ComfortCriteriaControl
 
         Dim title As String = CStr(roomTypePopupContainerEdit.EditValue)
         'Set Sound pressure level values from RoomCategory that satisfies current Norm
-        Dim roomCat = roomCategories.FirstOrDefault(Function(rc) rc.Name = title)
+        Dim roomCat = roomCategories.FirstOrDefault(Function(rc) rc.Key = title)
         If Not roomCat Is Nothing Then
             UpdateSoundPressureLevelValues(roomCat.Value)
         End If

@@ -167,6 +167,29 @@ Namespace AirWaterSystems
         End Sub
 
         ''' <summary>
+        ''' A type of space picked in the comfort criteria gives its sound pressure range again when
+        ''' the guideline is set to none and then chosen once more.
+        ''' </summary>
+        <Fact>
+        Public Sub ATypeOfSpacePicked_GivesItsSoundPressureRangeAgain_WhenTheGuidelineIsChosenOnceMore()
+            Using form As New MainForm()
+                Dim wizard = OpenWizard(form)
+                ShowPages(wizard, "comfortDataTabPage")
+                Dim norm = Field(Of DevExpress.XtraEditors.ComboBoxEdit)(wizard, "normComboBoxEdit")
+                Dim categories = Field(Of DevExpress.XtraTreeList.TreeList)(wizard, "roomCategoryTreeList")
+                Dim soundPressure = Field(Of CYSADEX.Core.Forms.InputControl)(wizard, "soundPressureLevelInputControl")
+                Dim guidelines = norm.Properties.Items.Cast(Of CYSADEX.Productgroup.AirWaterSystems.Data.ComfortNormCategory)().ToList()
+                norm.EditValue = guidelines.First(Function(g) g.Key = "EN15251 Category II")
+
+                categories.FocusedNode = categories.FindNodeByKeyID("Places of assembly\Auditoriums")
+                norm.EditValue = guidelines.Single(Function(g) g.Key = "<without>")
+                norm.EditValue = guidelines.First(Function(g) g.Key = "EN15251 Category II")
+
+                Assert.Equal({30.0, 35.0}, {soundPressure.MinValue, soundPressure.MaxValue})
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' With 672 m³/h of primary air the result cells show each column in its header's unit:
         ''' the sound power in dB(A), the cooling output in W, the primary air per beam in m³/h.
         ''' </summary>
@@ -338,7 +361,7 @@ Namespace AirWaterSystems
                 Assert.True(Field(Of Control)(reopened, "waterFlowHeatingInputControl").Enabled)
                 ' The primary air is shown within the room's range, not the default room's.
                 Assert.Equal("200", Field(Of CYSADEX.Core.Forms.InputControl)(reopened, "airVolumFlowInputControl").TextInput.Text)
-                Assert.Equal("Landscaped offices", CStr(Field(Of DevExpress.XtraEditors.PopupContainerEdit)(reopened, "roomTypePopupContainerEdit").EditValue))
+                Assert.Equal("Landscaped offices", Field(Of DevExpress.XtraEditors.PopupContainerEdit)(reopened, "roomTypePopupContainerEdit").Text)
                 Assert.Equal(CInt(CYSADEX.Productgroup.AirWaterSystems.Wizards.AirOutletType.Radial), CInt(Field(Of DevExpress.XtraEditors.RadioGroup)(reopened, "airOutletTypeRadioGroup").EditValue))
                 Assert.All(typed, Sub(entry)
                                       Dim edit = Field(Of Control)(reopened, entry.Key)
