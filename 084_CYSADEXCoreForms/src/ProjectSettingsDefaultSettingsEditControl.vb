@@ -239,14 +239,10 @@ Public Class ProjectSettingsDefaultSettingsEditControl
         ' reset after them.
         Modified = False
 
-        chkCladding.Enabled = True
-        chkLightSwitch.Enabled = True
-        ' This restores the accessory state InitializeControls leaves behind: Load enabled, Flange
-        ' disabled.
-        Dim index2 As Integer = RadioGroupAccesoires.Properties.Items.GetItemIndexByValue(AccessoiresOptions.Load)
-        RadioGroupAccesoires.Properties.Items.Item(index2).Enabled = True
-        Dim index3 As Integer = RadioGroupAccesoires.Properties.Items.GetItemIndexByValue(AccessoiresOptions.Counterflange)
-        RadioGroupAccesoires.Properties.Items.Item(index3).Enabled = False
+        ' The locks follow the restored values, also where reading them changed nothing.
+        OnMaterialChanged(Nothing, Nothing)
+        OnPowerSupplyChanged(Nothing, Nothing)
+        OnFlangeChanged(Nothing, Nothing)
     End Sub
 
     Private Sub OnPowerSupplyChanged(sender As Object, e As EventArgs) Handles RadioGroupPowerSupply.EditValueChanged

@@ -66,6 +66,33 @@ Namespace MainWindow
         End Sub
 
         ''' <summary>
+        ''' Reverting the default settings screen keeps the light switch box locked where the
+        ''' restored supply is RS232.
+        ''' </summary>
+        <Fact>
+        Public Sub RevertingTheDefaultSettings_KeepsTheLockOfTheRestoredSupply()
+            Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Using form As New MainForm()
+                form.Show()
+                Dim panel = form.Controls.Find("pnlGlobalSettings", True).OfType(Of ProjectPanel)().Single()
+                panel.ShowProjectSettings(projectService.CreateProjectItem("Laboratory"), True)
+                Dim screen = panel.Controls.OfType(Of ProjectSettingsDefaultSettingsControl)().Single()
+                Dim fumeCupboard = screen.Controls.Find("ProjectSettingsEditControlFumeCupboard", True).Single()
+                Dim supply = fumeCupboard.Controls.Find("RadioGroupPowerSupply", True).OfType(Of RadioGroup)().Single()
+                Dim lightSwitch = fumeCupboard.Controls.Find("chkLightSwitch", True).Single()
+                supply.EditValue = PowerSupplyOptions.RS232
+                screen.SaveDefaultSettings()
+                supply.EditValue = PowerSupplyOptions.V24
+                Assert.True(lightSwitch.Enabled)
+
+                screen.RevertDefaultSettings()
+
+                Assert.Equal(PowerSupplyOptions.RS232, CType(supply.EditValue, PowerSupplyOptions))
+                Assert.False(lightSwitch.Enabled)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The project overview screen opens on a new project that holds no positions yet.
         ''' </summary>
         <Fact>
