@@ -112,10 +112,10 @@ Friend Class RALColorPicker
         ris.Clear()
         If Me.cboPart1.SelectedItem Is Nothing OrElse Me.cboPart2.SelectedItem Is Nothing Then Exit Sub
         Dim filter As List(Of String)
-        ' Only open signatures whose presentation parses as a RAL colour go into the filter. The
-        ' filter stays Nothing when there are none.
+        ' Only signatures that are not open and whose presentation parses as a RAL colour go into
+        ' the filter. The filter stays Nothing when there are none.
         For Each i As Model.IOC.ISignature In Me.OCOption.GetSignatures
-            If i.State <> Model.Enumeration.AccessStateSignature.Open Then Continue For
+            If i.State = Model.Enumeration.AccessStateSignature.Open Then Continue For
             If RALColorData.RALColorShared.Parse(i.Presentation) Is Nothing Then Continue For
             filter = If(filter, New List(Of String))
             filter.Add(RALColorData.RALColorShared.Parse(i.Presentation))
