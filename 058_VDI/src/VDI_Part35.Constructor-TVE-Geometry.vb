@@ -127,7 +127,8 @@ Partial Public Class VDI_Part35
     ''' <summary>
     ''' Maps one record type to its 1-based index in the sheet data. Sources: 160, 200 and 300 from
     ''' part 01 options 01-03, 350 from part 03, 400 and 700 from part 02 option 01, 500 from part
-    ''' 04, 550 from part 05. Types 250, 260, 360, 450 and 460 always return -1.
+    ''' 04, 550 from part 05. Types 250, 260, 360, 450 and 460 always return -1. An option that
+    ''' no 160, 200, 300, 400 or 500 record holds throws NotSupportedException.
     ''' </summary>
     Private Function VDIINDEX_TVE(ordercode As CYSADEX.Core.Model.IOC.IOrderCode, recordType As String) As Integer
 
@@ -216,6 +217,9 @@ Partial Public Class VDI_Part35
 
             End Select
 
+        Catch ex As NotSupportedException
+            ' An option value that the sheet lacks is reported to the caller.
+            Throw
         Catch ex As Exception
         End Try
 

@@ -100,6 +100,19 @@ Namespace Vdi
             Assert.Null(args(1))
         End Sub
 
+        <Fact>
+        Public Sub VdiVariables_OfATveWithACladdingThatTheSheetLacks_AreRefused()
+            Dim catalogue As New VDI100.VDI110("110;1;1;TVE", "35")
+            catalogue.Add("700;1;1;;;;250")
+            Dim oc = OrderCodeOf("TVE-Vari-2014", "01", "01", "K", "02", "01", "250")
+
+            Dim args As Object() = {oc, "", Nothing}
+            Dim ex = Assert.Throws(Of TargetInvocationException)(
+                Sub() GetType(VDI_Part35).GetMethod("TryGetVariables", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(New VDI_Part35(catalogue), args))
+
+            Assert.IsType(Of NotSupportedException)(ex.InnerException)
+        End Sub
+
         ''' <summary>
         ''' An order code of the series with one signature chosen for each (part, option,
         ''' presentation) triple, built of the order-code classes as OCService builds it from the
