@@ -890,8 +890,7 @@ Public Class VDI100
                     If sArray.GetUpperBound(0) > 15 Then SpaltenbreiteMaximal = sArray(15)
                     If sArray.GetUpperBound(0) > 16 Then AnzahlKulissenMinimal = sArray(16)
                     If sArray.GetUpperBound(0) > 17 Then AnzahlKulissenMaximal = sArray(17)
-                    If sArray.GetUpperBound(0) > 18 Then SpaltenbreiteMaximal = sArray(18)
-                    If sArray.GetUpperBound(0) > 19 Then SpaltenbreiteMaximal = sArray(19)
+                    ' Fields 18 and 19 have no member here; they are read by position (sArray).
                     If sArray.GetUpperBound(0) > 20 Then KulissenDicke = sArray(20)
                     If sArray.GetUpperBound(0) > 21 Then Radienfaktor = sArray(21)
                 Case "10" 'Lufteinlass

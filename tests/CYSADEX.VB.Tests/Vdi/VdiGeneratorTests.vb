@@ -113,6 +113,14 @@ Namespace Vdi
             Assert.IsType(Of NotSupportedException)(ex.InnerException)
         End Sub
 
+        <Fact>
+        Public Sub VdiSheet14_Record700WithAllItsFields_KeepsTheMaximumGapWidth()
+            Dim catalogue As New VDI100.VDI110("110;1;1;MSA", "14")
+            catalogue.Add("700;1;1;MSA100;KULISSE;;;;;;;;;;;250;;;100;")
+
+            Assert.Equal("250", catalogue.V700(1).SpaltenbreiteMaximal)
+        End Sub
+
         ''' <summary>
         ''' An order code of the series with one signature chosen for each (part, option,
         ''' presentation) triple, built of the order-code classes as OCService builds it from the
