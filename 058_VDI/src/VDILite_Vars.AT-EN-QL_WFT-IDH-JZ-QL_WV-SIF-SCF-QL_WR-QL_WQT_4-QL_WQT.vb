@@ -254,8 +254,8 @@ Partial Public Class VDILite_Vars
             A = 1235
         End If
 
-        ' Reads the presentation of the same option that supplies the width.
-        If ordercode.GetPart("02").GetOption("01").CurrentSignature.Presentation = "WT" Then
+        ' Option WT is option 02 of part 01, between the coil count (01) and the cable side (03).
+        If ordercode.GetPart("01").GetOption("02").CurrentSignature.Presentation = "WT" Then
             Z = 1
         End If
 

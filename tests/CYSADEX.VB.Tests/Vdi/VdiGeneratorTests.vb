@@ -101,6 +101,14 @@ Namespace Vdi
         End Sub
 
         <Fact>
+        Public Sub VdiLiteVariables_OfAnIdhWithTheOptionWT_SetZ()
+            Dim oc = OrderCodeOf("IDH-2014", "01", "01", "2", "01", "02", "WT", "01", "03", "E1",
+                                 "02", "01", "1000", "05", "01", "P0")
+
+            Assert.Equal("1", VDILite_Vars.GeoMetrie(oc).Variables("Z"))
+        End Sub
+
+        <Fact>
         Public Sub VdiVariables_OfATveWithACladdingThatTheSheetLacks_AreRefused()
             Dim catalogue As New VDI100.VDI110("110;1;1;TVE", "35")
             catalogue.Add("700;1;1;;;;250")
