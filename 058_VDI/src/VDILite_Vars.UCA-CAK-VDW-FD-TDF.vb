@@ -195,12 +195,6 @@ Partial Public Class VDILite_Vars
             _N = 16
         End If
 
-        If _DN < 315 Then
-            _N = 8
-        Else
-            _N = 10
-        End If
-
         data.AddVariable("DN", _DN)
         data.AddVariable("L", _L)
         data.AddVariable("RD", _RD)

@@ -109,6 +109,13 @@ Namespace Vdi
         End Sub
 
         <Fact>
+        Public Sub VdiLiteVariables_OfACakOfNominalSize400_Give16Bolts()
+            Dim oc = OrderCodeOf("CAK-2014", "02", "01", "400", "02", "03", "500")
+
+            Assert.Equal("16", VDILite_Vars.GeoMetrie(oc).Variables("N"))
+        End Sub
+
+        <Fact>
         Public Sub VdiVariables_OfATveWithACladdingThatTheSheetLacks_AreRefused()
             Dim catalogue As New VDI100.VDI110("110;1;1;TVE", "35")
             catalogue.Add("700;1;1;;;;250")
