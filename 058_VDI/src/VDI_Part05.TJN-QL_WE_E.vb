@@ -267,6 +267,8 @@ Partial Public Class VDI_Part05
                                _INDEX350, _INDEX360, _INDEX400, _INDEX450, _INDEX460, _INDEX500, _
                                _INDEX550, _INDEX560, _INDEX700)
 
+        ' When any 710.x lookup found no row, no variables can be built and Nothing is returned.
+        If _INDEX71011 < 0 OrElse _INDEX71012 < 0 OrElse _INDEX71013 < 0 OrElse _INDEX71014 < 0 OrElse _INDEX71015 < 0 Then Return Nothing
         ' Dimensions are read from the V700 record chosen by _INDEX700, which is always 1 here.
         ' The same record is searched by VDIINDEX_QL_WE_E.
         Dim BL As Double = V110(_INDEX700).V71011(_INDEX71011).sArray(2)

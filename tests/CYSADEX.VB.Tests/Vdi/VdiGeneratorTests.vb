@@ -136,6 +136,20 @@ Namespace Vdi
             Assert.Equal("250", catalogue.V700(1).SpaltenbreiteMaximal)
         End Sub
 
+        <Fact>
+        Public Sub VdiVariables_OfAQlWeEWithADimensionThatTheSheetLacks_AreNone()
+            Dim catalogue As New VDI100.VDI110("110;1;1;QL-WE-E", "5")
+            ' The dimension rows are numbered from 0, so their lists have no empty first place.
+            For Each line In {"700;1;1;QL-WE-E", "710.11;0;600", "710.12;0;300", "710.13;0;150", "710.14;0;500", "710.15;0;300"}
+                catalogue.Add(line)
+            Next
+            Dim oc As New Tools.OrderCode.OrdercodeAdapter(OrderCodeOf("QL-WE-E", "02", "01", "600x300x150-500x400"))
+
+            Dim vars = GetType(VDI_Part05).GetMethod("Vars_QL_WE_E", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(New VDI_Part05(catalogue), {oc})
+
+            Assert.Null(vars)
+        End Sub
+
         ''' <summary>
         ''' An order code of the series with one signature chosen for each (part, option,
         ''' presentation) triple, built of the order-code classes as OCService builds it from the
