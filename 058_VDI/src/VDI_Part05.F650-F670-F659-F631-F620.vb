@@ -248,11 +248,12 @@ Partial Public Class VDI_Part05
         Dim FARBE1 As Integer
         Dim FARBE2 As Integer
 
-        ' The overhang (L1) is picked by the record-700 index, so that index must fall in the
-        ' range 0 to 3.
+        ' The overhang (L1) is picked by the record-700 index. A width without record 700, or
+        ' with an index past this table, gives no variables.
         IS01 = {0, 7, 26, 45}
 
         KMa = VDIINDEX_F631(V110, ordercode, "700")
+        If KMa < 0 OrElse KMa >= IS01.Length Then Return Nothing
         KMn = VDIINDEX_F631(V110, ordercode, "710.01")
         VDIINDEX_F631(V110, ordercode, "720")
         VDIINDEX_F631(V110, ordercode, "760")

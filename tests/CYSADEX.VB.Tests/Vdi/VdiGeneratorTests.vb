@@ -150,6 +150,20 @@ Namespace Vdi
             Assert.Null(vars)
         End Sub
 
+        <Fact>
+        Public Sub VdiVariables_OfAnF631OfAWidthWithoutA700Record_AreNone()
+            Dim catalogue As New VDI100.VDI110("110;1;1;F631", "5")
+            Dim code = OrderCodeOf("F631")
+            Dim width As New CYSADEX.Core.Model.OC.Strategy.StaticValueSearchStrategy()
+            width.AddParam("1")
+            GetType(OrderCode).GetMethod("SetSearchStrategies", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(code,
+                {New Dictionary(Of String, CYSADEX.Core.Model.IOC.Strategy.ISearchStrategy(Of String, String)) From {{"Width", width}}})
+
+            Dim vars = GetType(VDI_Part05).GetMethod("Vars_F631", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(New VDI_Part05(catalogue), {catalogue, New Tools.OrderCode.OrdercodeAdapter(code)})
+
+            Assert.Null(vars)
+        End Sub
+
         ''' <summary>
         ''' An order code of the series with one signature chosen for each (part, option,
         ''' presentation) triple, built of the order-code classes as OCService builds it from the
