@@ -1525,6 +1525,9 @@ Public Class VDI_Part16
         Dim idxVdi As String = CopyIndexToString(i160, i200, i250, i260, i300, i350, i360, i400, i450, i460, i470, i480, i490, i700)
         Dim Variables As Dictionary(Of String, String) = CopyIndexToDic(i160, i200, i250, i260, i300, i350, i360, i400, i450, i460, i470, i480, i490, i700)
 
+        ' VDIINDEX_EKJZ reads only a new order code; for any other code, or a value that the sheet
+        ' lacks, an index is -1 and no variables can be built.
+        If i700 < 0 OrElse i400 < 0 OrElse i460 < 0 Then Return Nothing
         Dim sBr As Double = VdiIWert("700", i700, 4)
         sBr = ordercode.Part(2).Split("x"c)(0)
 
