@@ -100,6 +100,70 @@ Namespace Vdi
             Assert.Null(args(1))
         End Sub
 
+        <Fact>
+        Public Sub VdiLiteVariables_OfAnIdhWithTheOptionWT_SetZ()
+            Dim oc = OrderCodeOf("IDH-2014", "01", "01", "2", "01", "02", "WT", "01", "03", "E1",
+                                 "02", "01", "1000", "05", "01", "P0")
+
+            Assert.Equal("1", VDILite_Vars.GeoMetrie(oc).Variables("Z"))
+        End Sub
+
+        <Fact>
+        Public Sub VdiLiteVariables_OfACakOfNominalSize400_Give16Bolts()
+            Dim oc = OrderCodeOf("CAK-2014", "02", "01", "400", "02", "03", "500")
+
+            Assert.Equal("16", VDILite_Vars.GeoMetrie(oc).Variables("N"))
+        End Sub
+
+        <Fact>
+        Public Sub VdiVariables_OfATveWithACladdingThatTheSheetLacks_AreRefused()
+            Dim catalogue As New VDI100.VDI110("110;1;1;TVE", "35")
+            catalogue.Add("700;1;1;;;;250")
+            Dim oc = OrderCodeOf("TVE-Vari-2014", "01", "01", "K", "02", "01", "250")
+
+            Dim args As Object() = {oc, "", Nothing}
+            Dim ex = Assert.Throws(Of TargetInvocationException)(
+                Sub() GetType(VDI_Part35).GetMethod("TryGetVariables", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(New VDI_Part35(catalogue), args))
+
+            Assert.IsType(Of NotSupportedException)(ex.InnerException)
+        End Sub
+
+        <Fact>
+        Public Sub VdiSheet14_Record700WithAllItsFields_KeepsTheMaximumGapWidth()
+            Dim catalogue As New VDI100.VDI110("110;1;1;MSA", "14")
+            catalogue.Add("700;1;1;MSA100;KULISSE;;;;;;;;;;;250;;;100;")
+
+            Assert.Equal("250", catalogue.V700(1).SpaltenbreiteMaximal)
+        End Sub
+
+        <Fact>
+        Public Sub VdiVariables_OfAQlWeEWithADimensionThatTheSheetLacks_AreNone()
+            Dim catalogue As New VDI100.VDI110("110;1;1;QL-WE-E", "5")
+            ' The dimension rows are numbered from 0, so their lists have no empty first place.
+            For Each line In {"700;1;1;QL-WE-E", "710.11;0;600", "710.12;0;300", "710.13;0;150", "710.14;0;500", "710.15;0;300"}
+                catalogue.Add(line)
+            Next
+            Dim oc As New Tools.OrderCode.OrdercodeAdapter(OrderCodeOf("QL-WE-E", "02", "01", "600x300x150-500x400"))
+
+            Dim vars = GetType(VDI_Part05).GetMethod("Vars_QL_WE_E", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(New VDI_Part05(catalogue), {oc})
+
+            Assert.Null(vars)
+        End Sub
+
+        <Fact>
+        Public Sub VdiVariables_OfAnF631OfAWidthWithoutA700Record_AreNone()
+            Dim catalogue As New VDI100.VDI110("110;1;1;F631", "5")
+            Dim code = OrderCodeOf("F631")
+            Dim width As New CYSADEX.Core.Model.OC.Strategy.StaticValueSearchStrategy()
+            width.AddParam("1")
+            GetType(OrderCode).GetMethod("SetSearchStrategies", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(code,
+                {New Dictionary(Of String, CYSADEX.Core.Model.IOC.Strategy.ISearchStrategy(Of String, String)) From {{"Width", width}}})
+
+            Dim vars = GetType(VDI_Part05).GetMethod("Vars_F631", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(New VDI_Part05(catalogue), {catalogue, New Tools.OrderCode.OrdercodeAdapter(code)})
+
+            Assert.Null(vars)
+        End Sub
+
         ''' <summary>
         ''' An order code of the series with one signature chosen for each (part, option,
         ''' presentation) triple, built of the order-code classes as OCService builds it from the
