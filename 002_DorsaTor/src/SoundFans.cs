@@ -132,7 +132,7 @@ namespace DorsaTor
 		}
 
 		/// <summary>
-		/// Total gets the last point, which holds the overall octave level. With no curves this
+		/// Total gets the last point, which holds the overall A-weighted level. With no curves this
 		/// returns null and leaves Total unchanged.
 		/// </summary>
 		public List<GraphPoint> getCumulativeOctaveSoundPowerLevelAWeighted(double airflowOrStaticPressure, double rpm, ref double Total)
@@ -225,6 +225,10 @@ namespace DorsaTor
 		{
 			List<double> thirdOctaveSoundPowerSpectrum = getThirdOctaveSoundPowerSpectrum(airflowOrStaticPressure, rpm);
 			List<double> octaveSoundPowerSpectrum = new List<double>();
+			List<double> Wt = getWeightingFunction();
+
+			// Each third-octave level is A-weighted before the bands are grouped.
+			for (int i = 0; i < soundCurves.Count(); i++) thirdOctaveSoundPowerSpectrum[i] += Wt[i];
 
 			//slice por 3
 			//lista de 3 thirdOctaveBandToOctaveBand

@@ -89,6 +89,17 @@ namespace CYSADEX.Tests.DorsaTor
         }
 
         [Fact]
+        public void Calculation_gives_the_A_weighted_octave_spectrum_and_its_total()
+        {
+            var d = new CalculationFans(dir).CalculateFan(new CriteriaCalculation { IdFans = 1, AirFlow = 1000, Density = 1.2, StaticPressure = true }).CalculationData;
+
+            // The 65 dB bands at 400, 500 and 630 Hz lose about 4.8, 3.2 and 1.9 dB, as in the A-weighted total.
+            Assert.Equal(500, d.WeightedSpectrumOutlet[0].X);
+            Assert.InRange(d.WeightedSpectrumOutlet[0].Y, d.SoundPowerOutlet - 0.05, d.SoundPowerOutlet + 0.05);
+            Assert.InRange(d.WeightedSoundPowerInlet, d.SoundPowerInlet - 0.05, d.SoundPowerInlet + 0.05);
+        }
+
+        [Fact]
         public void Calculation_turns_total_pressure_into_static_and_finds_airflow_for_pressure()
         {
             var total = new CalculationFans(dir).CalculateFan(new CriteriaCalculation { IdFans = 1, AirFlow = 1000, RequestPressure = 305, Density = 1.2, TotalPressure = true });
