@@ -481,9 +481,9 @@ Imports CommonServiceLocator
     ''' </summary>
     Private Function GetNormByFilterClass(ByVal filterClass As String) As String
         Select Case filterClass
-            Case "M5", "M6", "F9", "F7"
+            Case "M5", "M6", "F9", "F7", "F8"
                 Return "EN 779"
-            Case "E10", "E11", "H13", "H14", "U15", "U16"
+            Case "E10", "E11", "E12", "H13", "H13/600", "H14", "H14/ALC", "U15", "U16", "U17"
                 Return "EN 1822"
             Case "PF", "G4"
                 Return ""

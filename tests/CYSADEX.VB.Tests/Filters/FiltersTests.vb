@@ -93,6 +93,22 @@ Namespace Filters
             Assert.Equal(2000 / 3400 * 100, CDbl(Assert.IsType(Of System.Data.DataView)(painted)(0)(0)), 2)
         End Sub
 
+        ''' <summary>
+        ''' A media filter's data sheet names the norm of each class whose arrestance precision is
+        ''' known: F8 by EN 779, H14/ALC by EN 1822.
+        ''' </summary>
+        <Fact>
+        Public Sub MediaFilter_DataSheetNamesTheNormOfItsClass()
+            Dim data As New FilterMediaData()
+            For Each expected In {"F8 according to EN 779", "H14/ALC according to EN 1822"}
+                data.FilterClass = expected.Split(" "c)(0)
+                Dim table As New System.Data.DataTable()
+                table.Columns.AddRange({"Parameter", "Value1", "Value2"}.Select(Function(c) New System.Data.DataColumn(c)).ToArray())
+                data.FillDataTable(table)
+                Assert.Equal(expected, table.Rows(0)("Value1"))
+            Next
+        End Sub
+
         <Fact>
         Public Sub Casing_HoldsTheCellsOfItsSize_AndItsDrawingShowsThem()
             Dim data = Open(Of DuctInstallationData)("UCA")
