@@ -578,9 +578,9 @@ Namespace Model.Constrain.CallBack
                                                     Vwarmmin = ocVwarmmin.Range.Min
                                                 End If
                                                 If CInt(ocVwarmmin.CurrentPresentation) > ocVwarmmin.Range.Max Then
-                                                    ocVwarmmin.SetCurrentSignatureValue(ocVwarmmin.Range.Min, False)
+                                                    ocVwarmmin.SetCurrentSignatureValue(ocVwarmmin.Range.Max, False)
                                                     makeMessage(oc, OCChangeInfo, "08", "05")
-                                                    Vwarmmin = ocVwarmmin.Range.Min
+                                                    Vwarmmin = ocVwarmmin.Range.Max
                                                 End If
 
                                                 If CInt(ocVwarmmax.CurrentPresentation) < ocVwarmmax.Range.Min Then
@@ -606,9 +606,9 @@ Namespace Model.Constrain.CallBack
                                                 End If
 
                                                 If CInt(ocVcoldmax.CurrentPresentation) < ocVcoldmax.Range.Min Then
-                                                    ocVcoldmax.SetCurrentSignatureValue(ocVcoldmax.Range.Max, False)
+                                                    ocVcoldmax.SetCurrentSignatureValue(ocVcoldmax.Range.Min, False)
                                                     makeMessage(oc, OCChangeInfo, "08", "08")
-                                                    Vcoldmax = ocVcoldmax.Range.Max
+                                                    Vcoldmax = ocVcoldmax.Range.Min
                                                 End If
                                                 If CInt(ocVcoldmax.CurrentPresentation) > ocVcoldmax.Range.Max Then
                                                     ocVcoldmax.SetCurrentSignatureValue(ocVcoldmax.Range.Max, False)
