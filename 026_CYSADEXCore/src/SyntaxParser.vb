@@ -227,9 +227,7 @@ Public Class SyntaxParser
                                                    Exit Select
                                                Case "GetSeriesPresentation"
                                                    Dim partName As String = args.Parameters(0).Evaluate()
-                                                   ' Reads Title, the same value GetSeriesTitle
-                                                   ' returns.
-                                                   Dim presentation As String = currentOrdercode.GetPart(partName).CurrentSignature.Title
+                                                   Dim presentation As String = currentOrdercode.GetPart(partName).CurrentSignature.Presentation
                                                    args.Result = If(presentation, String.Empty)
                                                    Exit Select
                                                Case "ConvertBinToHex"

@@ -71,6 +71,13 @@ Namespace Core
         End Sub
 
         <Fact>
+        Public Sub Evaluate_GetSeriesPresentation_GivesThePresentationOfTheSeriesNotItsTitle()
+            Dim oc = _service.GetOrdercode("VAV-2014")
+
+            Assert.Equal("VAV", New CYSADEX.Core.SyntaxParser().Evaluate("GetSeriesPresentation('01')", DirectCast(oc, OrderCode)))
+        End Sub
+
+        <Fact>
         Public Sub ValidateOrderCode_AnUnknownPartAfterAPencilledOption_ReturnsFalse()
             Dim request As New CYSADEX.Core.Services.OrdercodeValidationRequest With {
                 .SeriesId = 1, .Presentation = "TVR/200/E/150",
