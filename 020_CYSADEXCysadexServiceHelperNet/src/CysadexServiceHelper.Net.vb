@@ -831,7 +831,7 @@ Public Class CysadexServiceHelperNet
     End Function
 
     Public Shared Sub SetPimWebId(serie As String, ByRef result As IServiceResult)
-        Dim serieLegacy As SerieLegacy = ServiceLocator.Current.GetInstance(Of ISerieRepository)().Where(New EqualCondition(SerieLegacy.Column.Serie, serie)).Single()
+        Dim serieLegacy As SerieLegacy = ServiceLocator.Current.GetInstance(Of ISerieRepository)().Where(New EqualCondition(SerieLegacy.Column.Serie, serie)).SingleOrDefault()
         result.PimWebId = If(serieLegacy Is Nothing, Nothing, serieLegacy.PimWebId)
     End Sub
 
