@@ -50,8 +50,6 @@ namespace CYSADEX.Services.DataContracts
         /// </summary>
         protected bool Equals(OrdercodeOptionState other)
         {
-            // ParentRef is compared with object.Equals, so two separate ParentRef instances with
-            // equal keys count as different unless that type overrides Equals.
             return string.Equals(PartKey, other.PartKey) && string.Equals(OptionKey, other.OptionKey) && string.Equals(SignatureKey, other.SignatureKey) && Equals(ParentRef, other.ParentRef) && IsSizePart == other.IsSizePart;
         }
 
