@@ -280,6 +280,29 @@ Namespace LabControl
         End Sub
 
         ''' <summary>
+        ''' TVR-Lab's page set up again takes new binding data and detaches the one it replaces: a
+        ''' control panel chosen afterwards is relayed by the new binding only.
+        ''' </summary>
+        <Fact>
+        Public Sub TvrLab_ABindingReplaced_NoLongerRelaysAnAccessoryAdded()
+            Using form As New MainForm()
+                form.Show()
+                form.Controls.Find("tvwProduct", True).OfType(Of ProductTree)().Single().ActivateNode("TVR-Lab")
+                Dim data = Assert.IsType(Of LabControlData)(form.Controls.Find("productPanel", True).OfType(Of ProductPanel)().Single().DataObject)
+                Dim labModule = Facade(data).LabControlModule
+                Dim replaced = labModule.BindingData
+                Dim relayed = 0
+                AddHandler replaced.AddedAccessory, Sub() relayed += 1
+                labModule.SetData()
+                Assert.NotSame(replaced, labModule.BindingData)
+
+                data.GetAccessoryData().SelectOrdercode("Control panels", "BE-SEG-02")
+                Assert.Equal("BE-SEG-02", data.ControlPanelOrdercode.CurrentPresentation)
+                Assert.Equal(0, relayed)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' TVR-Lab's device function set to room pressure control (PC) in its option dialog leaves
         ''' the page working: the accessories panel, whose data also holds the hidden TAM groups,
         ''' shows the transducer and silencer groups, with the room pressure transducers.
