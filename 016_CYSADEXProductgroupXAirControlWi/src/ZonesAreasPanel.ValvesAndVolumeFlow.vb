@@ -177,9 +177,9 @@ Partial Public Class ZonesAreasPanel
     End Sub
 
     Private Sub icVolumeFlowMin_Validated(sender As Object, e As EventArgs) Handles icVolumeFlowMin.Validated, icVolumeFlowMax.Validated
-        ' Nothing is stored until a controller series is chosen and the zone has at least one
-        ' controller entry.
-        If _CurrentVolumeFlowController <> String.Empty AndAlso _SelectedZoneData.VolumeFlowControllersNew.Count <> 0 Then
+        ' Nothing is stored until a controller series is chosen and the zone has a controller
+        ' entry under the selected controller.
+        If _CurrentVolumeFlowController <> String.Empty AndAlso IsInVolumeFlowControllerDictionary() Then
             Me.Cursor = Cursors.WaitCursor
             _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag()).SelectedVMin = icVolumeFlowMin.InternalValue
             _SelectedZoneData.VolumeFlowControllersNew(GetSelectedControllerTag()).SelectedVMax = icVolumeFlowMax.InternalValue

@@ -124,6 +124,33 @@ Namespace XAirControl
         End Sub
 
         ''' <summary>
+        ''' A zone with the TVR in its first air terminal unit and the second unit pressed next (it
+        ''' holds none): a flow left in its field is stored under no unit, and the cursor comes back.
+        ''' </summary>
+        <Fact>
+        Public Sub AFlowLeftAfterAnEmptyUnitIsPressed_IsStoredUnderNoUnit()
+            Using form As New MainForm(), answers = Answering(DialogResult.Yes)
+                Dim wizard = OpenWizard(form)
+                Dim edit = DirectCast(wizard.Controls.Find("txeTotalNumbersOfZones", True).Single(), TextEdit)
+                edit.EditValue = 1
+                edit.DataBindings("EditValue").WriteValue()
+                DirectCast(wizard.Controls.Find("btnBordingSupply", True).Single(), SimpleButton).PerformClick()
+                Zones(wizard).FocusedNode = Zones(wizard).Nodes(0)
+                Dim criteria = wizard.Controls.Find("ControlSelectionCriteriaSupply", True).Single()
+                Dim unit = Function(name As String) criteria.Controls.Find(name, True).Single().Controls.OfType(Of ComboBox)().Single()
+                Dim press = Sub(list As ComboBox) GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(list, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                press(unit("cmbAirFlowController1"))
+                unit("cmbAirFlowController1").SelectedIndex = unit("cmbAirFlowController1").FindStringExact("Variable volume flow controller TVR")
+                Dim stored = wizard.BindingData.Zones(0).MyDataBindingSupply.VolumeFlowControllersNew.Values.Single()
+                press(unit("cmbAirFlowController2"))
+
+                TypeIn(Flows(wizard)(0), "300")
+                Assert.True(Double.IsNaN(stored.SelectedVMin))
+                Assert.Equal(Cursors.Default, Descendants(wizard).OfType(Of ZonesAreasPanel)().Single().Cursor)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' Under "SI units with l/s" and under Imperial units the zone's TVR lists its sizes on the
         ''' flows typed in l/s, the list shows the max in its own unit, and the size picked is the
         ''' zone's controller; the next zone, not yet given flows, shows empty fields.
