@@ -22,8 +22,8 @@ Public Class CybetecFanImporter
 
 
     ''' <summary>
-    ''' Always returns a ResultFan with CalculationData, NominalData and ErpData set. If the library
-    ''' call fails, the fields that were not copied keep their default values.
+    ''' Returns a ResultFan with CalculationData, NominalData and ErpData set. If the library call
+    ''' fails or its result lacks a section, XCubeCalculatorException is thrown.
     ''' </summary>
     Public Function calculateFan(ByVal faninput As CriteriaCalculation) As ResultFan
         Dim fanresult As New ResultFan()
@@ -51,7 +51,7 @@ Public Class CybetecFanImporter
         Dim name As String
 
         ' All copy steps share one Try in a fixed order. A failure at any step, including a
-        ' Nothing spectrum list, leaves that section and every later one at defaults.
+        ' Nothing spectrum list, ends the calculation with XCubeCalculatorException.
         Try
             ' GetDirectoryName returns no trailing separator, so the literal adds both separators.
             ' For example, C:\App\X.dll gives C:\App\cybetec\.
@@ -112,8 +112,7 @@ Public Class CybetecFanImporter
             fanresult.NominalData.ImpelerDiameter = result.NominalData.ImpelerDiameter
 
 
-            ' Energy-label data is copied last, so it is the first section lost when an earlier
-            ' step fails.
+            ' Energy-label data is copied last.
             fanresult.ErpData.OverallEfficiency = result.ErpData.OverallEfficiency
             fanresult.ErpData.MeasurementCategory = result.ErpData.MeasurementCategory
             fanresult.ErpData.EfficiencyCategory = result.ErpData.EfficiencyCategory
@@ -126,7 +125,7 @@ Public Class CybetecFanImporter
             fanresult.ErpData.SpecificRatio = result.ErpData.SpecificRatio
 
         Catch ex As Exception
-
+            Throw New XCubeCalculatorException(XCubeExceptionType.CybetecException, ex.Message)
         End Try
 
         ' This runs outside the Try, so an exception here reaches the caller. An IdFans value with

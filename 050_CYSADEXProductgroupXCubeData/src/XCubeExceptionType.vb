@@ -1,5 +1,5 @@
 ''' <summary>
-''' Implicit values run 0 to 5, so inserting a member shifts all later ones.
+''' Implicit values run 0 to 6, so inserting a member shifts all later ones.
 ''' </summary>
 Public Enum XCubeExceptionType
     FendaLiaException
@@ -9,5 +9,6 @@ Public Enum XCubeExceptionType
 
     PressureDropTooHigh
     CoilNotValid
+    CybetecException
 
 End Enum

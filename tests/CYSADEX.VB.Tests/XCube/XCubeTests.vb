@@ -503,6 +503,16 @@ Namespace XCube
             Assert.Equal(10.0, FanResult.GetFanReply(1, fan).motorTorque, 3)
         End Sub
 
+        ''' <summary>
+        ''' A fan the fan library cannot calculate (a number it holds no fan for) is refused with the
+        ''' calculator's exception, which drops that unit size, and not answered with zeros.
+        ''' </summary>
+        <Fact>
+        Public Sub AFanTheLibraryCannotCalculate_IsRefused()
+            Dim criteria As New CriteriaCalculation With {.IdFans = 1, .AirFlow = 1300, .RequestPressure = 400, .Density = 1.2, .Frequency = "50-60", .StaticPressure = True}
+            Assert.Throws(Of XCubeCalculatorException)(Function() New CybetecFanImporter().calculateFan(criteria))
+        End Sub
+
 
         Private Shared Iterator Function Lines(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
             For Each node As TreeNode In nodes
