@@ -5,6 +5,7 @@ using CommonServiceLocator;
 using CYSADEX.Business.Product;
 using CYSADEX.Business.Product.Accessories.Repositories;
 using CYSADEX.Business.Product.NCalc;
+using CYSADEX.Common.Enums;
 using CYSADEX.Core;
 using CYSADEX.Core.Extensions;
 using CYSADEX.Core.Service;
@@ -13,6 +14,7 @@ using CYSADEX.Productgroup.GenericAdapter.Data;
 using CYSADEX.Data.DataAccess.DataSource;
 using CYSADEX.Data.DataAccess.Interfaces;
 using CYSADEX.Data.EFCore;
+using CYSADEX.Presentation.Product.ViewModels;
 using CYSADEX.Tests.Start;
 using Unity;
 using Unity.Injection;
@@ -75,6 +77,24 @@ namespace CYSADEX.Tests.Product
             // 0.3 m³/s through 0.4 m x 0.5 m.
             Assert.Equal(1.5, velocity.Value, 6);
             Assert.Equal("m/s", velocity.DisplayUnit);
+        }
+
+        /// <summary>
+        /// A matrix result cell refused for a target after the last one is not left on the product,
+        /// so the product goes on calculating its inputs.
+        /// </summary>
+        [Fact]
+        public void AMatrixResultCellRefusedForItsTarget_LeavesTheProductCalculating()
+        {
+            var product = ServiceLocator.Current.GetInstance<IProductFactory>().GetProduct(AirGrilleSerieId);
+            var width = product.AllTechnicalProperties.Single(tp => tp.Symbol == "B");
+
+            Assert.Throws<NotSupportedException>(() => new ResultListCellTechnicalPropertyMatrix(product, width, TechnicalPropertyTarget.ValueDefault + 1));
+
+            width.Value = 400;
+            product.AllTechnicalProperties.Single(tp => tp.Symbol == "H").Value = 500;
+            product.AllTechnicalProperties.Single(tp => tp.Symbol == "q").Value = 1080;
+            Assert.Equal(1.5, product.AllTechnicalProperties.Single(tp => tp.Symbol == "v").Value, 6);
         }
 
         /// <summary>

@@ -39,8 +39,11 @@ namespace CYSADEX.Presentation.Product.ViewModels
         {
             _relevantTechnicalProperties = new List<ITechnicalProperty>();
 
-            // The handlers are attached before the target check below, so a NotSupportedException
-            // leaves them subscribed to the product.
+            // Targets ordered after ValueDefault, the last target, are rejected before any handler
+            // is attached to the product.
+            if ((int)target > (int)TechnicalPropertyTarget.ValueDefault)
+                throw new NotSupportedException();
+
             this.Business.StrategyChanged += new EventHandler<ProductStrategyChangedEventArgs>(Business_StrategyChanged);
             this.Business.Calculated += new EventHandler<EventArgs>(Business_Calculated);
 
@@ -52,10 +55,6 @@ namespace CYSADEX.Presentation.Product.ViewModels
                     this.HoverText = sheerProperty.ExternalValidation.Message;
                 }
             }
-
-            // Targets ordered after ValueDefault, the last target, are rejected.
-            if ((int)target > (int)TechnicalPropertyTarget.ValueDefault)
-                throw new NotSupportedException();
 
             SetTechnicalProperty(technicalProperty, target);
         }
