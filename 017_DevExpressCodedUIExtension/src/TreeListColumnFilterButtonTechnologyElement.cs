@@ -13,7 +13,7 @@ namespace DevExpress.CodedUIExtension {
             // The parent header is built from the same element info with the type switched to
             // header, so it keeps the column name.
             TreeListElementInfo info = elementInfo;
-            info.ElementType = TreeListElements.TreeListColumnHeader;
+            info.ElementType = TreeListElements.ColumnHeader;
             parentInternal = new TreeListColumnHeaderTechnologyElement(treeList, info);
         }
         public TreeListColumnFilterButtonTechnologyElement(TreeListColumnHeaderTechnologyElement parent, string name)

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
 using DevExpress.CodedUIExtension;
+using DevExpress.Utils.CodedUISupport;
 using DevExpress.XtraEditors;
 using Microsoft.VisualStudio.TestTools.UITest.Common;
 using Microsoft.VisualStudio.TestTools.UITest.Extension;
@@ -107,6 +108,21 @@ namespace CYSADEX.Tests.CodedUI
             ((UITestActionFilter)package.GetService(typeof(UITestActionFilter))).ProcessRule(stack);
             Assert.Same(keys, stack.Peek());
             Assert.Equal(1, stack.Count);
+        }
+
+        /// <summary>
+        /// A column's filter button under the pointer hangs under that column's header, whose
+        /// remote lookups name a column header as the header found by its name does.
+        /// </summary>
+        [Fact]
+        public void FilterButtonUnderThePointer_HangsUnderItsColumnsHeader()
+        {
+            var treeList = new TreeListTechnologyElement(cityEdit.Handle);
+            var button = new TreeListColumnFilterButtonTechnologyElement(treeList, new TreeListElementInfo { ElementType = TreeListElements.ColumnFilterButton, ColumnName = "Price" });
+
+            var header = Assert.IsType<TreeListColumnHeaderTechnologyElement>(button.Parent);
+            Assert.Equal("Price", header.ElementInfo.ColumnName);
+            Assert.Equal(new TreeListColumnHeaderTechnologyElement(treeList, "Price").ElementInfo.ElementType, header.ElementInfo.ElementType);
         }
 
         /// <summary>The recorder's action stack, newest on top.</summary>
