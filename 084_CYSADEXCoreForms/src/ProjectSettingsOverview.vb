@@ -270,7 +270,7 @@ Public Class ProjectSettingsOverview
                 ' does not stop the others. Any other exception type leaves the loop, and earlier
                 ' rows stay updated but unsaved.
                 Try
-                    If item.CladdingEnum IsNot Nothing Then SetCladding(CType(d, AbstractProductData).OrderCode, item.CladdingEnum.Value)
+                    If item.CladdingEnum IsNot Nothing Then CYSADEX.Core.ProjectSettingsHelper.SetCladding(CType(d, AbstractProductData).OrderCode, item.CladdingEnum.Value)
                 Catch ex As ProjectSettingsException
                     exceptionList.Add(ex)
                 End Try
@@ -318,7 +318,7 @@ Public Class ProjectSettingsOverview
                 End Try
 
                 Try
-                    If item.Actuator IsNot Nothing Then SetActuator(o, item.Actuator.Value)
+                    If item.Actuator IsNot Nothing Then CYSADEX.Core.ProjectSettingsHelper.SetActuator(o, item.Actuator.Value)
                 Catch ex As ProjectSettingsException
                     exceptionList.Add(ex)
                 End Try
@@ -327,8 +327,10 @@ Public Class ProjectSettingsOverview
                 projectService.UpdateData(d)
             Next
 
-            ' One save for all modified rows, after every row has been updated.
+            ' One save for all modified rows, after every row has been updated. The settings that
+            ' could not be applied are then shown, one line each.
             projectService.SaveProject()
+            If exceptionList.Count > 0 Then XtraMessageBox.Show(String.Join(Environment.NewLine, exceptionList.Select(Function(ex) ex.Message)))
         End If
     End Sub
 

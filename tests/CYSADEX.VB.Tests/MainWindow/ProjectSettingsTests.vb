@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports CommonServiceLocator
 Imports CYSADEX.Application.Forms
@@ -6,6 +7,8 @@ Imports CYSADEX.Core
 Imports CYSADEX.Core.Boostrapper.Bootstrap
 Imports CYSADEX.Core.Forms
 Imports CYSADEX.Core.Services
+Imports CYSADEX.Productgroup.GenericAdapter.Data
+Imports CYSADEX.Productgroup.LabControl.Wizards
 Imports DevExpress.XtraEditors
 Imports Xunit
 
@@ -108,6 +111,43 @@ Namespace MainWindow
                 Dim screen = panel.Controls.OfType(Of ProjectSettingsOverviewUserControl)().Single()
                 Assert.Empty(screen.Controls.Find("flowLayoutPanelRooms", True).Single().Controls)
                 Assert.False(screen.ModifiedCurrentValues)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The actuator chosen for a room in the project overview reaches the order codes of the
+        ''' room's positions when the overview is saved, and a position that has no such actuator is
+        ''' named in the message shown then: SD goes into the supply controller TVR-Lab-2014, while
+        ''' the outlet DID642 knows no SD.
+        ''' </summary>
+        <Fact>
+        Public Sub TheActuatorChosenInTheOverview_ReachesTheRoomsController_AndAPositionWithoutItIsNamed()
+            Dim projectService = ServiceLocator.Current.GetInstance(Of IProjectService)()
+            Dim factory = ServiceLocator.Current.GetInstance(Of CYSADEX.Business.Product.IProductFactory)()
+            Dim messages As New List(Of String)
+            Using form As New MainForm(), closer As New Timer With {.Interval = 100}
+                AddHandler closer.Tick, Sub()
+                                            For Each box In System.Windows.Forms.Application.OpenForms.OfType(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                                messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box)))
+                                                box.DialogResult = DialogResult.OK
+                                            Next
+                                        End Sub
+                closer.Start()
+                form.Show()
+                Dim project = projectService.CreateProjectItem("Laboratory")
+                projectService.SaveProject(New FileInfo(_projectFile))
+                Dim room = projectService.CreateWizardItem(project.Id, "Lab 1", New LabControlWizardData())
+                Dim supply = projectService.CreateSubItem(room.Id, "Supply", 1, New GenericProductData(factory.GetProduct(63001)))
+                Dim outlet = projectService.CreateSubItem(room.Id, "Outlet", 1, New GenericProductData(factory.GetProduct(24004)))
+                Dim panel = form.Controls.Find("pnlGlobalSettings", True).OfType(Of ProjectPanel)().Single()
+                panel.ShowProjectSettings(project, False)
+                Dim screen = panel.Controls.OfType(Of ProjectSettingsOverviewUserControl)().Single()
+
+                screen.Controls.Find("flowLayoutPanelRooms", True).Single().Controls.OfType(Of ProjectSettingsOverview)().Single().SetValueAll(GlobalSettingsColumns.Actuator, Actuator.SD)
+                panel.PerformUpdate()
+
+                Assert.Equal("TVR-Lab/200/Elab/m3/h/IC-EC-E0/SD", supply.OrderCode)
+                Assert.Equal({"Option: 'Actuator' does not exit on item '" & outlet.OrderCode & "'"}, messages)
             End Using
         End Sub
 
